@@ -1,0 +1,52 @@
+Partial Class pmsdisplayMfgNew
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ToolStripContainer1 As System.Windows.Forms.ToolStripContainer
+    Friend WithEvents ToolBar As System.Windows.Forms.ToolStrip
+    Friend WithEvents SplitBtnSort As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AscendingToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DescendingToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSplitBtnExport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToExcelToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToWordToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToHTMLToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToPDFToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSplitBtnSearch As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FindToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ReplaceToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSplitBtnSetting As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveDefaultColPosToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GetDefaultColPosToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSplitBtnGrid As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EditableToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SplitToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FreezeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator34 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents InsertRowToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents InsertColToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RemoveRowToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RemoveColToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSplitBtnSTotal As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SubTotalToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ClearSubTotalToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSplitBtnFunction As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SUMRowToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SUMColumnToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator37 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MaxRowToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MaxColumnToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator38 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MinRowToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MinColumnToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripBtnClose As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents btnClose As System.Windows.Forms.Button
+    Friend WithEvents ToolStripBtnPrint As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripBtnExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator290 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator300 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator310 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator320 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator330 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator35 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator36 As System.Windows.Forms.ToolStripSeparator
+End Class

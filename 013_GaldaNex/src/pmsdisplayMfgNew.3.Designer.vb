@@ -1,0 +1,61 @@
+Partial Class pmsdisplayMfgNew
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents DetailToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents MonthlySaleOutstandingReportToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem9 As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents SaleRegisterBillWiseToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuaccountbookssales As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuaccountbookssalesdatewise As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuaccountbookssalesaccount As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuaccountbookssalecreditregister As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuaccountbookssaleparty As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AdjustToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents UnAdjustToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AllToolStripMenuItem4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AdjustToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents UnAdjustToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AllToolStripMenuItem5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator31 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator32 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator33 As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents GSTLedgerToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents ElectronicCashLedgerToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents ElectronicCreditLedgerOfRegisteredPersonToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents ElectronicLiabilityRegisterOfRegisteredPersonToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents GSTReportToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator48 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripBtnMail As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator51 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents dg As System.Windows.Forms.DataGridView
+    Public WithEvents mnuSpecialReport As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents ReportsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnuFavorite As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFav1 As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnuFrequent As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnuFre1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents QCChemistToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ProductionToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OtherMasterToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PRODUCTIONSECTIONToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ProductionToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BMRSTEPSSOPWISEALLFORMToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AnalysisEntryToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents QCDepttToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DMWaterMgtToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents pnlMenuArrangement As System.Windows.Forms.Panel
+    Friend WithEvents PictureBox3 As System.Windows.Forms.PictureBox
+    Friend WithEvents lblCallHelp As System.Windows.Forms.Label
+    Friend WithEvents ListingRegisterToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DMWaterReportToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents UnToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ProductionToolStripMenuItem3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DatePlanWiseToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ProductWiseToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PlanProductWiseToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ProductionReportToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ProductionReportRptToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+End Class
