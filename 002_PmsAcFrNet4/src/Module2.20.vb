@@ -7,7 +7,7 @@ Partial Module Module2
     ''' BillCompSelect. Shift 1 rebuilds it from the cached product string. Other Shift values
     ''' change nothing.
     ''' </summary>
-    Function Sk_ResetSelectionWndUnv_BillSeries(ByRef Shift, ByRef KeyCode, ByRef P_Tgt As AxMSHierarchicalFlexGridLib.AxMSHFlexGrid, ByRef BillCompSelect) As Object
+    Function Sk_ResetSelectionWndUnv_BillSeries(ByRef Shift As Object, ByRef KeyCode As Object, ByRef P_Tgt As AxMSHierarchicalFlexGridLib.AxMSHFlexGrid, ByRef BillCompSelect As Object) As Object
         'BillCompSelect paramerter For Filtering Company Wise Selection In Masters  
         On Error Resume Next
         Dim rtag, rtext, ropencol, ockcount, rowposition, crow, rold, ColumnCount

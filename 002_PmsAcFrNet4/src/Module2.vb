@@ -37,16 +37,6 @@ Partial Module Module2
     ' Declare the API function:
     Public Declare Function GetWindowRect Lib "user32" (ByVal hwnd As Integer, ByRef lpRect As RECT) As Integer
 
-    ''' <summary>
-    ''' The field order must stay Left, Top, Right, Bottom to match the Win32 layout GetWindowRect
-    ''' fills. Values are screen coordinates, and width is Right - Left (100 and 740 give 640).
-    ''' </summary>
-    Public Structure RECT
-        Dim Left As Integer
-        Dim Top As Integer
-        Dim Right As Integer
-        Dim Bottom As Integer
-    End Structure
 
 
     Public Declare Function putfocus Lib "user32" Alias "SetFocus" (ByVal hwnd As Long) As Long

@@ -3,7 +3,7 @@ Imports System.Drawing.ColorTranslator
 Imports Microsoft.VisualBasic.Compatibility
 Imports ADODB
 Imports Microsoft.Office.Interop.Access.Dao
-Imports Interop.DateFormatDll
+Imports DateFormatDll
 Imports System.Drawing
 Imports AxMSHierarchicalFlexGridLib
 Imports CrystalDecisions.CrystalReports.Engine

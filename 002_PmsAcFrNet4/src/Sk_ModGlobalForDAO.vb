@@ -10,7 +10,7 @@ Partial Module Sk_ModGlobalForDAO
     'Function for New Multi User No
     Function SK_NewMultiSeriesNoDAO_SALE(ByRef P_Prf As String, ByRef Fd As String, _
     ByRef Tbl As String, ByRef P_Db As Database, _
-    ByRef P_Date, ByRef Dfd As String, _
+    ByRef P_Date As Object, ByRef Dfd As String, _
     Optional ByRef P_Startno As Integer = 0, Optional ByRef Fd2 As String = "", Optional ByRef Fd3 As String = "")
         On Error Resume Next
         Dim aa, dd As Object, ff As Object

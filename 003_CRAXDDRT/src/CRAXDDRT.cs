@@ -199,7 +199,7 @@ namespace CRAXDDRT
         {
             // Finalize is called directly, and SuppressFinalize then stops the garbage collector
             // from running it a second time.
-            Finalize();
+            ((System.Action)Finalize)();
             System.GC.SuppressFinalize(this);
         }
 
@@ -610,7 +610,7 @@ namespace CRAXDDRT
 
         public void Dispose()
         {
-            Finalize();
+            ((System.Action)Finalize)();
             System.GC.SuppressFinalize(this);
         }
 
@@ -618,15 +618,14 @@ namespace CRAXDDRT
 
 
     /// <summary>
-    /// This is a ComImport class. new creates the COM object registered under this CLSID, and each
-    /// extern InternalCall method is forwarded to it by the runtime. FCanCreate marks the class as
-    /// creatable.
+    /// There is no COM here, so this is a plain class: new makes it, and OpenReport is done in
+    /// CRAXDDRT.Missing.cs; the extern InternalCall methods have no engine behind them.
+    /// FCanCreate marks the class as creatable.
     /// </summary>
     [System.Runtime.InteropServices.GuidAttribute("2B78E4B8-E7D0-49BF-8F16-CFD6324DB307")]
     [System.Runtime.InteropServices.TypeLibTypeAttribute( ((System.Runtime.InteropServices.TypeLibTypeFlags)(System.Runtime.InteropServices.TypeLibTypeFlags.FCanCreate)) )]
-    [System.Runtime.InteropServices.ComImportAttribute()]
     [System.Runtime.InteropServices.ClassInterfaceAttribute(System.Runtime.InteropServices.ClassInterfaceType.None)]
-    public class ApplicationClass : IApplication, Application
+    public partial class ApplicationClass : IApplication, Application
     {
         /// <summary>
         /// Optional parameters marshal as VARIANTs (UnmanagedType.Struct). When a C# caller omits

@@ -20,7 +20,7 @@ Public Class AutoReportAccSetting
 
         settingFilePath = Path.Combine(folderPathReportMenu, "SaleReportBillCopyByProductDatewise_Weekly.xml")
         Dim repnet As New ReportEssNet
-        If File.Exists(settingFilePath) Then
+        If IO.File.Exists(settingFilePath) Then
             Dim document As New XmlDocument
             ' Keeps Load from resolving any external DTD or entity the file refers to.
             document.XmlResolver = Nothing
@@ -81,7 +81,7 @@ Public Class AutoReportAccSetting
             ' The status file is loaded into the same document only after every setting has been
             ' taken from it.
             settingFilePath = Path.Combine(folderPathReportMenu, "ReportStatus.xml")
-            If File.Exists(settingFilePath) Then
+            If IO.File.Exists(settingFilePath) Then
                 document.Load(settingFilePath)
 
                 For Each node1 As XmlNode In document.DocumentElement.ChildNodes

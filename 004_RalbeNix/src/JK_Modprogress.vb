@@ -673,7 +673,7 @@ Module JK_Modprogress
 
 
                 'Check Destination file length
-                If File.Exists(CustFile) Then
+                If IO.File.Exists(CustFile) Then
                     Dim bytes1 As Byte() = IO.File.ReadAllBytes(CustFile)
                     ContLengthDest = bytes1.Length
                 Else
@@ -712,7 +712,7 @@ Module JK_Modprogress
         PrgDisplayFilejk.Clear()
         PrgDisplayTimejk.Clear()
         Try
-            If File.Exists(My.Application.Info.DirectoryPath & "\Operation\PrgImage\CustomImage.xml") Then
+            If IO.File.Exists(My.Application.Info.DirectoryPath & "\Operation\PrgImage\CustomImage.xml") Then
                 CustomImagexml = XDocument.Load(My.Application.Info.DirectoryPath & "\Operation\PrgImage\CustomImage.xml")
             Else
                 Exit Sub
@@ -730,7 +730,7 @@ Module JK_Modprogress
                     Continue For
                 End If
                 If JK_IsInPrgImageFolder(My.Application.Info.DirectoryPath & "\Operation\PrgImage\" & Doc.Name.ToString) AndAlso _
-                   File.Exists(My.Application.Info.DirectoryPath & "\Operation\PrgImage\" & Doc.Name.ToString) Then
+                   IO.File.Exists(My.Application.Info.DirectoryPath & "\Operation\PrgImage\" & Doc.Name.ToString) Then
                     PrgDisplayFilejk.Add(Doc.Name.ToString)
                     PrgDisplayTimejk.Add(Doc.Value.ToString)
                 End If

@@ -167,9 +167,9 @@ Partial Public Class ReportEssNet
             k = "Sale Report Area Company Wise Detail - " & Format(cdt1, "dd/MM/yy") & " To " & Format(cdt2, "dd/MM/yy")
 
             If Val(Cnt2) = 1 Then
-                proc = SolnoRex.pmsSetProcess("Please Wait !!! Preparing Report.....", k)
+                proc = pmsSetProcess("Please Wait !!! Preparing Report.....", k)
             Else
-                If SolnoRex.pmsProcessStatus(proc, "") = True Then Exit Sub
+                If pmsProcessStatus(proc, "") = True Then Exit Sub
             End If
             msgg = "Gathering Information....."
             AreaA = pms_rs.Fields("areaname").Value
@@ -451,7 +451,7 @@ Partial Public Class ReportEssNet
         myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
 
         SolnoRex.WriteUserlog(myform.Text, Mid(myform.Label3.Text, 1, 200), constring, LoginOperator)
-        SolnoRex.pmsCloseProcess(proc)
+        pmsCloseProcess(proc)
         If Not IsNothing(pms_rs) Then
             If pms_rs.State = 1 Then pms_rs.Close() : pms_rs = Nothing
         End If

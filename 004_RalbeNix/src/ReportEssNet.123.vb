@@ -119,7 +119,7 @@ Partial Public Class ReportEssNet
         Dim saleheader, saleheaderwhere As String
 
 
-        Tran_MovementQty = UseReportDateUniv
+        Dim Tran_MovementQty = UseReportDateUniv
         cdt1 = cddt1
         cdt2 = cddt2
         If Not UseReportDateUniv Then

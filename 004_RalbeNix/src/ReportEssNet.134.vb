@@ -606,22 +606,6 @@ Partial Public Class ReportEssNet
     End Sub
 
     ''' <summary>
-    ''' Turns a comma-separated list into one holding only numbers, written in the invariant
-    ''' culture, for use inside an SQL IN list. Tokens that do not parse as numbers are dropped, so
-    ''' " 4, 07,ab" becomes "4,7", and input with no numbers gives an empty string.
-    ''' </summary>
-    Private Function DistrictNoList(ByVal list As Object) As String
-        Dim parts As New System.Collections.Generic.List(Of String)
-        For Each item As String In CStr(list).Split(","c)
-            Dim v As Double
-            If Double.TryParse(item.Trim(), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, v) Then
-                parts.Add(v.ToString(System.Globalization.CultureInfo.InvariantCulture))
-            End If
-        Next
-        Return String.Join(",", parts.ToArray())
-    End Function
-
-    ''' <summary>
     ''' Runs a query whose text holds two ? placeholders, binding p_Dt1 to the first and p_Dt2 to
     ''' the second as ADO date parameters. Both strings are parsed with the invariant culture, so a
     ''' slash-separated date is read month first. A string that does not parse raises an error

@@ -35,7 +35,7 @@ Partial Public Class ReportEssNet
 		Dim ccp As String
 		Dim sqlstring1 As String
 		Dim sqlstring2 As String
-		Dim PNO121 As String
+		Dim PNO12 As String
 		Dim PNO1 As String
 		Dim vstring3 As String
 		Dim frm1 As String

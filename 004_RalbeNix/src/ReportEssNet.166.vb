@@ -99,7 +99,7 @@ Select_Group:
             ' Column 1 holds the check state and column 3 holds the group account number.
             ' Str(Val(...)) keeps only numbers; Str adds a leading space to positive values, so
             ' "12" and "15" become " 12, 15", and text that is not a number becomes 0.
-            If SK_FrmCusparty.MSHFlexGrid1.TextMatrix(rec, 1) = vbChecked Then
+            If SK_FrmCusparty.MSHFlexGrid1.TextMatrix(rec, 1) = CheckState.Checked Then
 
                 If strparties = "" Then
                     strparties = Str(Val(SK_FrmCusparty.MSHFlexGrid1.TextMatrix(rec, 3)))
@@ -165,7 +165,7 @@ Select_Group:
         I = 0
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then GoTo ExitPath
         For rec = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
-            If SK_FrmCusparty.MSHFlexGrid1.TextMatrix(rec, 1) = vbChecked Then
+            If SK_FrmCusparty.MSHFlexGrid1.TextMatrix(rec, 1) = CheckState.Checked Then
 
                 If strparty2s = "" Then
                     ' Party codes are joined exactly as shown, without Val, so codes made of text
@@ -193,7 +193,7 @@ Select_Group:
         ' Column 2 of the field grid holds the field name.
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then GoTo ExitPath
         For rec = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
-            If SK_FrmCusparty.MSHFlexGrid2.TextMatrix(rec, 1) = vbChecked Then
+            If SK_FrmCusparty.MSHFlexGrid2.TextMatrix(rec, 1) = CheckState.Checked Then
 
                 If strpartyinfo = "" Then
                     strpartyinfo = SK_FrmCusparty.MSHFlexGrid2.TextMatrix(rec, 2)

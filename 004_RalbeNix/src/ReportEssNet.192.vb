@@ -10,7 +10,7 @@ Partial Public Class ReportEssNet
     ''' Sums each tax row's amount over rsD2 in row order; later rows see earlier rows' tax through
     ''' tramt, so row order changes the total.
     ''' </summary>
-    Public Function Sk_StockClTax_100909(ByVal rsD2 As ADODB.Recordset, ByVal P_CLQ, ByVal P_CLF, ByVal P_TXRATE, ByVal P_TXMRP) As Object
+    Public Function Sk_StockClTax_100909(ByVal rsD2 As ADODB.Recordset, ByVal P_CLQ As Object, ByVal P_CLF As Object, ByVal P_TXRATE As Object, ByVal P_TXMRP As Object) As Object
         On Error Resume Next
 
         Dim rate As Double

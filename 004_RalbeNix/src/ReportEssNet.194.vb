@@ -1,5 +1,5 @@
 Partial Public Class ReportEssNet
-    Public Function SK_StockReportSummarySql_100909_G23032021(ByVal P_Tgt As AxMSHierarchicalFlexGridLib.AxMSHFlexGrid, ByVal P_Rtype, ByVal P_SRS, ByVal P_Dt1, ByVal P_Dt2, ByVal P_Rt10 As Integer, ByVal P_Rt2 As Integer, ByVal P_Rt3 As Integer, ByVal P_IFRC, ByVal P_Head As String, ByVal P_Lbl, ByVal UseNetRate As Boolean, ByVal ptyper As Boolean, ByVal constr As String) As Object
+    Public Function SK_StockReportSummarySql_100909_G23032021(ByVal P_Tgt As AxMSHierarchicalFlexGridLib.AxMSHFlexGrid, ByVal P_Rtype As Object, ByVal P_SRS As Object, ByVal P_Dt1 As Object, ByVal P_Dt2 As Object, ByVal P_Rt10 As Integer, ByVal P_Rt2 As Integer, ByVal P_Rt3 As Integer, ByVal P_IFRC As Object, ByVal P_Head As String, ByVal P_Lbl As Object, ByVal UseNetRate As Boolean, ByVal ptyper As Boolean, ByVal constr As String) As Object
         On Error Resume Next
         Dim serr As New clsPmsErrorLog
         Dim dc As New ADODB.Connection

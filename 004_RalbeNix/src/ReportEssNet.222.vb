@@ -4,7 +4,6 @@ Imports System.Math
 Imports System.Drawing.Color
 Imports System.Drawing.Printing.PrinterSettings
 Imports System.Drawing.Printing.PaperSize
-Imports System.Drawing.Printing.PaperKind
 Imports SKAutoFillReport
 Imports PmsReport.ExcelClass
 

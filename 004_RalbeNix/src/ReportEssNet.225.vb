@@ -119,9 +119,9 @@ Partial Public Class ReportEssNet
             StrTmp = "Party Collection State Wise Summary From : " & Format(cdt1, "dd/MM/yy") & " To " & Format(cdt2, "dd/MM/yy")
 
             If Val(RecNo) = 1 Then
-                ProcessNo = dorlelioSetProcess("Please Wait !!! Preparing Report.....", StrTmp)
+                ProcessNo = pmsSetProcess("Please Wait !!! Preparing Report.....", StrTmp)
             Else
-                If dorlelioProcessStatus(ProcessNo, "") Then Exit Sub
+                If pmsProcessStatus(ProcessNo, "") Then Exit Sub
             End If
             Str11 = "Gathering Information....."
 
@@ -486,7 +486,7 @@ Partial Public Class ReportEssNet
             myform.mshflexgrid1.fixedrows = 1
         End If
 
-        dorlelioCloseProcess(ProcessNo)
+        pmsCloseProcess(ProcessNo)
         SK_ModGlobal.WriteUserlog(myform.Text, Mid(myform.Label3.Text, 1, 200), constring, LoginOperator)
 
         myform = Nothing

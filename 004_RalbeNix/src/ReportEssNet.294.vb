@@ -30,7 +30,7 @@ Partial Public Class ReportEssNet
         Dim GridStr As Object
         Dim st As String
         Dim st1 As String
-        Dim st2 As String
+        Dim st2, st3 As String
         Dim ms As String
         Dim ARG1 As String
         Dim ff As String

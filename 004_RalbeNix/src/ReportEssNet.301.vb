@@ -270,21 +270,21 @@ Partial Public Class ReportEssNet
         If dorlelioUseFastMode Then
             listofpartiesdetailstatustotal = New System.Collections.Generic.Dictionary(Of String, Object())
             cn = "select creditdetail.pno1 as pno1, creditdetail.status as status, sum(creditdetail.quantity + creditdetail.quantityfree) as m4ss1, sum(creditdetail.amount) as m4ss2 from  (creditdetail left join credit on credit.creditno=creditdetail.creditno) where credit.creditdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and credit.Pcode in (" + p_tprod + ") and creditdetail.status in ('B','E','F') group by creditdetail.pno1, creditdetail.status"
-            DorlelioLoadBreakagePartyStatusTotals(CN1, cn, listofpartiesdetailstatustotal)
+            PmsLoadBreakagePartyStatusTotals(CN1, cn, listofpartiesdetailstatustotal)
             cn = "select replaceindetail.pno1 as pno1, replaceindetail.status as status, sum(replaceindetail.quantity + replaceindetail.quantityfree) as m4ss1, sum(replaceindetail.amount) as m4ss2 from  (replaceindetail left join replacein on replaceindetail.creditno=replacein.creditno) where replacein.creditdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and replacein.pcode in (" + p_tprod + ") and replaceindetail.status in ('B','E','F') group by replaceindetail.pno1, replaceindetail.status"
-            DorlelioLoadBreakagePartyStatusTotals(CN1, cn, listofpartiesdetailstatustotal)
+            PmsLoadBreakagePartyStatusTotals(CN1, cn, listofpartiesdetailstatustotal)
 
             If qtype = 2 Then
                 cn = "select salesreturndetail.pno1 as pno1, salesreturndetail.status as status, sum(salesreturndetail.quantity + salesreturndetail.quantityfree) as m4ss1, sum(salesreturndetail.amount) as m4ss2 from  (salesreturndetail left join sale on salesreturndetail.creditno=sale.invno) where sale.invdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and sale.pcode in (" + p_tprod + ") and salesreturndetail.status in ('B','E','F') group by salesreturndetail.pno1, salesreturndetail.status"
-                DorlelioLoadBreakagePartyStatusTotals(CN1, cn, listofpartiesdetailstatustotal)
+                PmsLoadBreakagePartyStatusTotals(CN1, cn, listofpartiesdetailstatustotal)
 
                 cn = "select toutreturndetail.pno1 as pno1, toutreturndetail.status as status, sum(toutreturndetail.quantity + toutreturndetail.quantityfree) as m4ss1, sum(toutreturndetail.amount) as m4ss2 from  (toutreturndetail left join transferout on toutreturndetail.creditno=transferout.invno) where transferout.invdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and transferout.pcode in (" + p_tprod + ") and toutreturndetail.status = 'B' group by toutreturndetail.pno1, toutreturndetail.status"
-                DorlelioLoadBreakagePartyStatusTotals(CN1, cn, listofpartiesdetailstatustotal)
+                PmsLoadBreakagePartyStatusTotals(CN1, cn, listofpartiesdetailstatustotal)
             End If
 
             If qtype = 3 Then
                 cn = "select toutreturndetail.pno1 as pno1, toutreturndetail.status as status, sum(toutreturndetail.quantity + toutreturndetail.quantityfree) as m4ss1, sum(toutreturndetail.amount) as m4ss2 from  (toutreturndetail left join transferout on toutreturndetail.creditno=transferout.invno) where transferout.invdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and transferout.pcode in (" + p_tprod + ") and toutreturndetail.status in ('E','F') group by toutreturndetail.pno1, toutreturndetail.status"
-                DorlelioLoadBreakagePartyStatusTotals(CN1, cn, listofpartiesdetailstatustotal)
+                PmsLoadBreakagePartyStatusTotals(CN1, cn, listofpartiesdetailstatustotal)
             End If
 
         End If
@@ -301,8 +301,8 @@ Partial Public Class ReportEssNet
                 rowCtr = rowpos
                 i_rowCtr = "Breakage/Expired Sales Return From : " & Format(cdt1, "dd/MM/yy") & " To " & Format(cdt2, "dd/MM/yy")
                 If Val(rowCtr) = 1 Then
-                    ProgHwnd = SK_ModGlobal.dorlelioSetProcess("Please Wait !!! Preparing Report.....", i_rowCtr)
-                ElseIf SK_ModGlobal.dorlelioProcessStatus(ProgHwnd, i_rowCtr) Then
+                    ProgHwnd = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", i_rowCtr)
+                ElseIf SK_ModGlobal.pmsProcessStatus(ProgHwnd, i_rowCtr) Then
                     Exit Sub
                 End If
             End If
@@ -389,7 +389,7 @@ Partial Public Class ReportEssNet
 
             '----------------------------- Breakage ---------------------------------
             If dorlelioUseFastMode Then
-                DorlelioGetBreakagePartyStatusTotal(pro, "B", listofpartiesdetailstatustotal, pgtdetailstatusqty, pgtdetailstatusamt)
+                PmsGetBreakagePartyStatusTotal(pro, "B", listofpartiesdetailstatustotal, pgtdetailstatusqty, pgtdetailstatusamt)
                 If pgtdetailstatusqty > 0 Or pgtdetailstatusamt > 0 Then
                     grand1 = grand1 + pgtdetailstatusqty
                     grand2 = grand2 + pgtdetailstatusamt
@@ -497,7 +497,7 @@ Partial Public Class ReportEssNet
             pgtdetailstatusqty = 0
             pgtdetailstatusamt = 0
             If dorlelioUseFastMode Then
-                DorlelioGetBreakagePartyStatusTotal(pro, "E", listofpartiesdetailstatustotal, pgtdetailstatusqty, pgtdetailstatusamt)
+                PmsGetBreakagePartyStatusTotal(pro, "E", listofpartiesdetailstatustotal, pgtdetailstatusqty, pgtdetailstatusamt)
                 If pgtdetailstatusqty > 0 Or pgtdetailstatusamt > 0 Then
                     grand3 = grand3 + pgtdetailstatusqty
                     grand4 = grand4 + pgtdetailstatusamt
@@ -605,7 +605,7 @@ Partial Public Class ReportEssNet
             pgtdetailstatusqty = 0
             pgtdetailstatusamt = 0
             If dorlelioUseFastMode Then
-                DorlelioGetBreakagePartyStatusTotal(pro, "F", listofpartiesdetailstatustotal, pgtdetailstatusqty, pgtdetailstatusamt)
+                PmsGetBreakagePartyStatusTotal(pro, "F", listofpartiesdetailstatustotal, pgtdetailstatusqty, pgtdetailstatusamt)
                 If pgtdetailstatusqty > 0 Or pgtdetailstatusamt > 0 Then
                     grand5 = grand5 + pgtdetailstatusqty
                     grand6 = grand6 + pgtdetailstatusamt
@@ -852,7 +852,7 @@ Partial Public Class ReportEssNet
             rstmp = Nothing
         End If
 
-        SK_ModGlobal.dorlelioCloseProcess(ProgHwnd)
+        SK_ModGlobal.pmsCloseProcess(ProgHwnd)
         SK_ModGlobal.WriteUserlog(myform.Text, Mid(myform.Label3.Text, 1, 200), constring, LoginOperator)
 
         CN1.Close()

@@ -82,8 +82,8 @@ Partial Public Class ReportEssNet
             End If
         End If
         ' Dates become month-first strings whatever the machine locale.
-        dtfrom = Format(cdt1, "MM/dd/yyyy")
-        dtto = Format(cdt2, "MM/dd/yyyy")
+        dtfrom = Strings.Format(cdt1, "MM/dd/yyyy")
+        dtto = Strings.Format(cdt2, "MM/dd/yyyy")
 
 
         cddt1 = cdt1

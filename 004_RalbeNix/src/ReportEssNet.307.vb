@@ -126,8 +126,8 @@ Partial Public Class ReportEssNet
 
         ' Month-first text, for example 03/31/2024, stored in history columns 3 and 4 beside the
         ' Date values.
-        t1 = Format(cdt1, "MM/dd/yyyy")
-        t2 = Format(cdt2, "MM/dd/yyyy")
+        t1 = Strings.Format(cdt1, "MM/dd/yyyy")
+        t2 = Strings.Format(cdt2, "MM/dd/yyyy")
         cddt1 = cdt1
         cddt2 = cdt2
 

@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On
 Imports ADODB
-Imports ADODB.CursorTypeEnum
 Partial Public Class ReportEssNet
 
     ''' <summary>
@@ -106,7 +105,7 @@ Partial Public Class ReportEssNet
             Dim rsdtst As New ADODB.Recordset
             With rsdtst
                 eSql = "SELECT yearfrom, yearto,prefix From company"
-                .Open(eSql, cn23, adOpenStatic)
+                .Open(eSql, cn23, ADODB.CursorTypeEnum.adOpenStatic)
                 ' A date equal to the bare midnight value counts as not chosen. In that case both
                 ' ends of the range are taken from the company's yearfrom and yearto.
                 If Not IsDate(cdt1) Or cdt1 = CType("12:00:00 AM", Date) Or _
@@ -156,11 +155,11 @@ Partial Public Class ReportEssNet
         rsPNo = Nothing
         rsPNo = New ADODB.Recordset
         ' The product count sizes the grid before the product rows are read.
-        rsPNo.Open("select count(*) as ppno from  product ", cn23, adOpenStatic)
+        rsPNo.Open("select count(*) as ppno from  product ", cn23, ADODB.CursorTypeEnum.adOpenStatic)
         prod = rsPNo.Fields("ppno").Value
         rsPNo = Nothing
         rsPNo = New ADODB.Recordset
-        rsPNo.Open("select product.* from  product order by pno1", cn23, adOpenStatic)
+        rsPNo.Open("select product.* from  product order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
 
         'free statement
@@ -276,7 +275,7 @@ Partial Public Class ReportEssNet
         rsfreegrp1.Open("select pno1,sum(qtyfree) as m1ss2,sum(qtyfree*purchaserate) as m1ss4" _
         & " from  purchasedetail where sno in (select purchase.sno from  purchase" _
         & " where sdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" _
-        & " group by pno1 order by pno1", cn23, adOpenStatic)
+        & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
         'free transferin
         rsTinnew = Nothing
@@ -284,7 +283,7 @@ Partial Public Class ReportEssNet
         rsTinnew.Open("select pno1,sum(qtyfree) as m8ss2,sum(qtyfree*purchaserate) as m8ss4" _
       & " from  transferindetail where sno in (select transferin.sno from  transferin" _
       & " where (sdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) )" _
-      & " group by pno1 order by pno1", cn23, adOpenStatic)
+      & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
         'free Return
         rsCredit = Nothing
@@ -294,7 +293,7 @@ Partial Public Class ReportEssNet
         rsCredit.Open("select pno1,sum(quantityfree) as m4ss3,sum(quantityfree*rate1) as m4ss2" _
         & " from  creditdetail where (creditno in (select credit.creditno from  credit" _
         & " where creditdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and status='F')" _
-        & " group by pno1 order by pno1", cn23, adOpenStatic)
+        & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
         'free surplus
         rsNew = Nothing
@@ -302,7 +301,7 @@ Partial Public Class ReportEssNet
         rsNew.Open("select pno1,sum(freequantity) as m9ss2,sum(freequantity*rate) as m9ss3" _
         & " from  surplusdetail where invno in (select surplus.invno from  surplus" _
         & " where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" _
-        & " group by pno1 order by pno1", cn23, adOpenStatic)
+        & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
 
         'free sale
@@ -311,7 +310,7 @@ Partial Public Class ReportEssNet
         rsSale.Open("select pno1,sum(freequantity) as m10ss2,sum(freequantity*rate) as m10ss4" _
         & " from  saledetail where invno in (select sale.invno from  sale" _
         & " where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" _
-        & " group by pno1 order by pno1", cn23, adOpenStatic)
+        & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
         'free transferout
         rsToutNew = Nothing
@@ -319,7 +318,7 @@ Partial Public Class ReportEssNet
         rsToutNew.Open("select pno1,sum(freequantity) as m11ss2,sum(freequantity*rate) as m11ss4" _
         & " from  transferoutdetail where invno in (select transferout.invno from  transferout" _
         & " where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" _
-        & " group by pno1 order by pno1", cn23, adOpenStatic)
+        & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
 
         'free sampleout
@@ -328,7 +327,7 @@ Partial Public Class ReportEssNet
         rsSampleOutNew.Open("select pno1,sum(freequantity) as m12ss2,sum(freequantity*rate) as m12ss4" _
         & " from  sampledetail where invno in (select sample.invno from  sample" _
         & " where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" _
-        & " group by pno1 order by pno1", cn23, adOpenStatic)
+        & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
         'free debit
         rsDebit = Nothing
@@ -336,7 +335,7 @@ Partial Public Class ReportEssNet
         rsDebit.Open("select pno1,sum(quantityfree) as m13ss3,sum(quantityfree*rate1) as m13ss2" _
         & " from  debitdetail where (creditno in (select debit.creditno from  debit" _
          & " where creditdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and status='F')" _
-        & " group by pno1 order by pno1", cn23, adOpenStatic)
+        & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
         'free shortage
         rsShortage = Nothing
@@ -344,7 +343,7 @@ Partial Public Class ReportEssNet
         rsShortage.Open("select pno1,sum(freequantity) as m14ss1,sum(freequantity*rate) as m14ss3" _
         & " from  shortagedetail where invno in (select shortage.invno from  shortage" _
         & " where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" _
-        & " group by pno1 order by pno1", cn23, adOpenStatic)
+        & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
 
 
@@ -354,7 +353,7 @@ Partial Public Class ReportEssNet
         rsBreakage1.Open("select pno1,sum(freequantity) as m15ss2,sum(freequantity*rate) as m15ss3" _
          & " from  breakagedetail where invno in (select breakage.invno from  breakage" _
          & " where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" _
-        & " group by pno1 order by pno1", cn23, adOpenStatic)
+        & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
 
         'free hold
@@ -363,7 +362,7 @@ Partial Public Class ReportEssNet
         rsHold1.Open("select pno1,sum(freequantity) as m16ss2,sum(freequantity*rate) as m16ss3" _
       & " from  holddetail where invno in (select hold.invno from  hold" _
       & " where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" _
-      & " group by pno1 order by pno1", cn23, adOpenStatic)
+      & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
 
         'free salreturn
@@ -372,7 +371,7 @@ Partial Public Class ReportEssNet
         rsSaleRet1.Open("select pno1,sum(quantityfree) as m19ss3,sum(quantityfree*rate1) as m19ss2" _
         & " from  salesreturndetail where (creditno in (select sale.invno from  sale" _
         & " where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and status='F')" _
-        & " group by pno1 order by pno1", cn23, adOpenStatic)
+        & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
 
         'free trasferout return
@@ -381,7 +380,7 @@ Partial Public Class ReportEssNet
         rsToutRet1.Open("select pno1,sum(quantityfree) as m20ss3,sum(quantityfree*rate1) as m20ss2" _
         & " from  toutreturndetail where (creditno in (select transferout.invno from  transferout" _
          & " where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and status='F')" _
-        & " group by pno1 order by pno1", cn23, adOpenStatic)
+        & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
 
         'free release
@@ -390,7 +389,7 @@ Partial Public Class ReportEssNet
         rsRelOut1.Open("select pno1,sum(freequantity) as m21ss2,sum(freequantity*rate) as m21ss3" _
         & " from  releasedetail where invno in (select release.invno from  release" _
         & " where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" _
-        & " group by pno1 order by pno1", cn23, adOpenStatic)
+        & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
         'free replacein
         rsReplaceIn = Nothing
@@ -398,7 +397,7 @@ Partial Public Class ReportEssNet
         rsReplaceIn.Open("select pno1,sum(quantityfree) as m22ss3,sum(quantityfree*rate1) as m22ss2" _
         & " from  replaceindetail where (creditno in (select replacein.creditno from  replacein" _
         & " where creditdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and status='F')" _
-        & " group by pno1 order by pno1", cn23, adOpenStatic)
+        & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
         'free pack
         rsPack = Nothing
@@ -407,7 +406,7 @@ Partial Public Class ReportEssNet
         rsPack.Open("select pno1,sum(freequantity) as m23ss2,sum(freequantity*rate) as m23ss4" _
         & " from  packdetail where invno in (select pack.invno from  pack" _
         & " where (invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and convert=false)" _
-        & " group by pno1 order by pno1", cn23, adOpenStatic)
+        & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
         'free replaceout
         rsReplaceOut = Nothing
@@ -415,7 +414,7 @@ Partial Public Class ReportEssNet
         rsReplaceOut.Open("select pno1,sum(freequantity) as m24ss2,sum(freequantity*rate) as m24ss4" _
         & " from  replaceoutdetail where invno in (select replaceout.invno from  replaceout" _
         & " where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" _
-        & " group by pno1 order by pno1", cn23, adOpenStatic)
+        & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
         ' Every cursor starts at its first row before the walk. An empty result is left at EOF, so
         ' its section is passed over for every product.
@@ -478,7 +477,7 @@ Partial Public Class ReportEssNet
             eSql = "select * from party where pcode=" & rsPNo.Fields("company").Value
             rsrate = Nothing
             rsrate = New ADODB.Recordset
-            rsrate.Open(eSql, cn23, adOpenStatic)
+            rsrate.Open(eSql, cn23, ADODB.CursorTypeEnum.adOpenStatic)
             If rsrate.RecordCount > 0 Then
                 myform.MSHFlexGrid1.set_TextMatrix(irow, 2, LTrim(RTrim(rsrate.Fields("pname").Value)))
             End If
@@ -492,7 +491,7 @@ Partial Public Class ReportEssNet
             sSql = "select LAST(STOCK.PURCHASERATE) AS PURCHASERATE,LAST(STOCK.MRP) AS MRP,LAST(STOCK.SALERATE) AS SALERATE,LAST(STOCK.traderate) AS traderate,LAST(STOCK.instrate) AS instrate,LAST(STOCK.netrate) AS netrate from stock WHERE pno1=" & LTrim(RTrim(Str(ppno)))
             rsrate1 = Nothing
             rsrate1 = New ADODB.Recordset
-            rsrate1.Open(sSql, cn23, adOpenStatic)
+            rsrate1.Open(sSql, cn23, ADODB.CursorTypeEnum.adOpenStatic)
             If rsrate1.RecordCount > 0 Then
                 ' A null rate leaves its cell empty. The format shows two decimals with at least
                 ' one digit before the point, and quantities below use one decimal.

@@ -1004,23 +1004,4 @@ Partial Public Class ReportEssNet
 
 End Sub
 
-    ''' <summary>
-    ''' Builds the SQL IN list from a comma-separated code string. Each item is stripped of spaces
-    ''' and single quotes and kept only if it parses as a Long. Example: "'12', 7,abc" gives "12,7",
-    ''' and nothing valid gives "NULL".
-    ''' </summary>
-    Private Function PartyCodeList(ByVal codes As Object) As String
-        Dim parts As New System.Collections.Generic.List(Of String)
-        Dim code As Long
-        For Each item As String In Convert.ToString(codes).Split(","c)
-            ' Trimming spaces, then quotes, then spaces again accepts items such as " '12' ".
-            If Long.TryParse(item.Trim().Trim("'"c).Trim(), code) Then
-                parts.Add(code.ToString(System.Globalization.CultureInfo.InvariantCulture))
-            End If
-        Next
-        ' "NULL" keeps the IN clause valid SQL while matching no row.
-        If parts.Count = 0 Then Return "NULL"
-        Return String.Join(",", parts.ToArray())
-    End Function
-
 End Class

@@ -937,23 +937,4 @@ Partial Public Class ReportEssNet
         rs19 = Nothing
         GC.Collect()
     End Sub
-
-    ''' <summary>
-    ''' Splits the codes on commas, trims spaces and single quotes from each piece, and keeps
-    ''' only whole numbers within Int64 with an optional leading sign, rewritten in invariant
-    ''' form. Example: "' 12 ', 7,abc,-3" gives "12,7,-3". Nothing, an empty string, or no valid
-    ''' piece gives "". Duplicates are kept. Decimals and values beyond Int64 are dropped.
-    ''' </summary>
-    Private Function AgeOutPartyCodeList(ByVal codes As Object) As String
-        Dim items As New System.Collections.Generic.List(Of String)
-        Dim code As Long
-        For Each part As String In Convert.ToString(codes).Split(","c)
-            ' Trimming again after the quotes handles pieces like "' 12 '", whose spaces sit
-            ' inside the quotes.
-            If Long.TryParse(part.Trim().Trim("'"c).Trim(), Globalization.NumberStyles.AllowLeadingSign, Globalization.CultureInfo.InvariantCulture, code) Then
-                items.Add(code.ToString(Globalization.CultureInfo.InvariantCulture))
-            End If
-        Next
-        Return String.Join(",", items.ToArray())
-    End Function
 End Class

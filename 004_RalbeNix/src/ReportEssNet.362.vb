@@ -1149,23 +1149,4 @@ Partial Public Class ReportEssNet
         GC.Collect()
 
     End Sub
-
-    ''' <summary>
-    ''' Splits the selection on commas and strips spaces and single quotes from each item. Only
-    ''' items that parse as Long are kept, written back without culture formatting. For example,
-    ''' "'12', 7 ,abc" gives "12,7". Nothing or an empty string gives "", and duplicates are kept.
-    ''' </summary>
-    Private Function AgeOutPartyCodeList(ByVal codes As Object) As String
-        Dim parts As New System.Collections.Generic.List(Of String)
-        Dim code As Long
-        For Each item As String In Convert.ToString(codes).Split(","c)
-            ' Trimming spaces, then quotes, then spaces again turns "' 12 '" into "12".
-            If Long.TryParse(item.Trim().Trim("'"c).Trim(), code) Then
-                ' Invariant culture keeps the digits free of group separators or culture-specific
-                ' symbols inside the SQL IN list.
-                parts.Add(code.ToString(System.Globalization.CultureInfo.InvariantCulture))
-            End If
-        Next
-        Return String.Join(",", parts.ToArray())
-    End Function
 End Class

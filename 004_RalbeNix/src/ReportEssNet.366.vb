@@ -1,5 +1,5 @@
 #Region "Imports"
-Imports SM = SK_ModGlobal
+Imports SM = RalbeNix.SK_ModGlobal
 #End Region
 
 Partial Public Class ReportEssNet

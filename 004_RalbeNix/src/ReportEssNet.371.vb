@@ -59,8 +59,8 @@ Partial Public Class ReportEssNet
 
         ' The fixed MM/dd/yyyy pattern keeps the date text independent of the machine's regional
         ' settings.
-        sdt1 = Format(cdt1, "MM/dd/yyyy")
-        sdt2 = Format(cdt2, "MM/dd/yyyy")
+        sdt1 = Strings.Format(cdt1, "MM/dd/yyyy")
+        sdt2 = Strings.Format(cdt2, "MM/dd/yyyy")
         cddt1 = cdt1
         cddt2 = cdt2
         ' DispStack is passed ByVal, so the caller sees the new depth only through key "1" of

@@ -1,5 +1,4 @@
 Imports ADODB
-Imports ADODB.CursorTypeEnum
 Partial Public Class ReportEssNet
     Sub Sk_CollectionCompanyWise(ByVal myform As Object, ByVal constring As String, ByVal p_Dt1 As String, ByVal p_Dt2 As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal P_TPROD1 As String, ByVal P_RTYPE As Integer, ByVal [ctype] As Integer, ByVal h_cdt1 As Date, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0, Optional ByVal pmsUseFastMode As Boolean = False)
         On Error Resume Next
@@ -96,7 +95,7 @@ Partial Public Class ReportEssNet
         JK_ShowProgressbar("Collection Report Company Wise... ", "Preparing...Plz Wait...", Nothing, 0, 0, "")
 
         Q1 = "SELECT DISTINCT PARTY.PNAME FROM PARTY WHERE PARTY.PCODE IN(" & P_TPROD1 & ") ORDER BY PNAME"
-        RSPARTY = Nothing : RSPARTY = New ADODB.Recordset : RSPARTY.Open(Q1, rsSelection, adOpenStatic)
+        RSPARTY = Nothing : RSPARTY = New ADODB.Recordset : RSPARTY.Open(Q1, rsSelection, ADODB.CursorTypeEnum.adOpenStatic)
         frmReport.MSHFlexGrid1.Clear()
         frmReport.MSHFlexGrid1.Rows = 1
         frmReport.MSHFlexGrid1.Cols = 6
@@ -167,7 +166,7 @@ Partial Public Class ReportEssNet
 
 
         P_TPROD = P_TPROD1
-        RS4 = Nothing : RS4 = New Recordset : RS4.Open("Select * From Parameter", rsSelection, adOpenStatic)
+        RS4 = Nothing : RS4 = New Recordset : RS4.Open("Select * From Parameter", rsSelection, ADODB.CursorTypeEnum.adOpenStatic)
         If RS4.Fields("SaleReportWord").Value <> "" Then
             SQ1 = "'" & RS4.Fields("SaleReportWord").Value & "-'"
         Else
@@ -189,7 +188,7 @@ Partial Public Class ReportEssNet
             TQUERY = TQUERY & " UNION ALL SELECT adjustvalue.tono,adjustvalue.TOTYPE,len(adjustvalue.tono) as linv,SUM(adjustvalue.amount) AS AMT,'' as MRECNO FROM (adjustvalue LEFT JOIN journal ON journal.mno=adjustvalue.fromno) WHERE adjustvalue.totype IN('DISTRIBUTION','TRANSFEROUT')AND adjustvalue.type=20 AND JOURNAL.MDATE between # " & p_Dt1 & "# and # " & p_Dt2 & "#  GROUP BY adjustvalue.tono,adjustvalue.TOTYPE "
             TQUERY = TQUERY & " UNION ALL SELECT adjustvalue.tono,adjustvalue.TOTYPE,len(adjustvalue.tono) as linv,SUM(adjustvalue.amount) AS AMT,'' AS MRecno FROM (adjustvalue LEFT JOIN credit ON CREDIT.CREDITNO=adjustvalue.fromno) WHERE adjustvalue.totype IN('DISTRIBUTION','TRANSFEROUT')AND adjustvalue.type=3 AND CREDIT.CREDITDATE between # " & p_Dt1 & "# and # " & p_Dt2 & "# GROUP BY adjustvalue.tono,adjustvalue.TOTYPE"
 
-            RSAdjust = Nothing : RSAdjust = New ADODB.Recordset : RSAdjust.Open(TQUERY & " ORDER BY linv,adjustvalue.tono", rsSelection, adOpenStatic)
+            RSAdjust = Nothing : RSAdjust = New ADODB.Recordset : RSAdjust.Open(TQUERY & " ORDER BY linv,adjustvalue.tono", rsSelection, ADODB.CursorTypeEnum.adOpenStatic)
             RSAdjust.MoveFirst()
 
             lTotalRecords = RSAdjust.RecordCount
@@ -204,7 +203,7 @@ Partial Public Class ReportEssNet
                 Else
                     DET1 = "select TRANSFEROUT.invno,TRANSFEROUT.invdate,KPARTY.PNAME AS PPARTY,sum(TRANSFEROUT.gross) as gross ,sum(TRANSFEROUTdetail.amount)as amount,Sum(TRANSFEROUTdetail.Quantity*TRANSFEROUTdetail.rate-TRANSFEROUTdetail.discount) AS Net,party.pname from (((TRANSFEROUT left join TRANSFEROUTdetail on TRANSFEROUT.invno=TRANSFEROUTdetail.invno) left join product on product.pno1=TRANSFEROUTdetail.pno1) left join party on party.pcode=product.company) LEFT JOIN PARTY AS KPARTY ON TRANSFEROUT.PCODE=KPARTY.PCODE where TRANSFEROUT.invno='" & Replace(RSAdjust.Fields("tono").Value & "", "'", "''") & "' and PARTY.PCODE IN(" & P_TPROD1 & ") group by TRANSFEROUT.invno,TRANSFEROUT.invdate,KPARTY.PNAME,party.pname order by invdate,invdate,TRANSFEROUT.invno,party.pname"
                 End If
-                RSUnionAdjust = Nothing : RSUnionAdjust = New ADODB.Recordset : RSUnionAdjust.Open(DET1, rsSelection, adOpenStatic)
+                RSUnionAdjust = Nothing : RSUnionAdjust = New ADODB.Recordset : RSUnionAdjust.Open(DET1, rsSelection, ADODB.CursorTypeEnum.adOpenStatic)
                 If RSUnionAdjust.RecordCount > 0 Then
                     RSUnionAdjust.MoveFirst()
 
@@ -274,7 +273,7 @@ Partial Public Class ReportEssNet
                 TQUERY = Q1 & " UNION " & Q2 & " UNION " & Q3 & " Order By Invdate,Linv,Invno,Company"
             End If
 
-            RSUnion = Nothing : RSUnion = New ADODB.Recordset : RSUnion.Open(TQUERY, rsSelection, adOpenStatic)
+            RSUnion = Nothing : RSUnion = New ADODB.Recordset : RSUnion.Open(TQUERY, rsSelection, ADODB.CursorTypeEnum.adOpenStatic)
 
 
 
@@ -284,7 +283,7 @@ Partial Public Class ReportEssNet
                 Q1 = "SELECT " & SQ1 & " + ADJUSTVALUE.TONO AS Invno,[money].MRecno AS MRecno FROM [money] INNER JOIN adjustvalue ON money.mno = adjustvalue.fromno WHERE adjustvalue.totype IN('DISTRIBUTION') AND ADJUSTVALUE.TYPE IN(15)"
                 Q1 = Q1 & " UNION ALL SELECT " & SQ2 & " + ADJUSTVALUE.TONO AS Invno,[money].MRecno AS MRecno FROM [money] INNER JOIN adjustvalue ON money.mno = adjustvalue.fromno WHERE ucase(adjustvalue.totype) IN('TRANSFEROUT') AND ADJUSTVALUE.TYPE IN(15)"
 
-                RSTEMPMON = Nothing : RSTEMPMON = New ADODB.Recordset : RSTEMPMON.Open(Q1, rsSelection, adOpenStatic)
+                RSTEMPMON = Nothing : RSTEMPMON = New ADODB.Recordset : RSTEMPMON.Open(Q1, rsSelection, ADODB.CursorTypeEnum.adOpenStatic)
                 If RSTEMPMON.RecordCount > 0 Then
                     RSTEMPMON.MoveFirst()
                 End If
@@ -352,7 +351,7 @@ Partial Public Class ReportEssNet
 
                             frmReport.MSHFlexGrid1.TextMatrix(R, frmReport.MSHFlexGrid1.Cols - 1) = MINVNO
                         Else
-                            RSTEMPMON = Nothing : RSTEMPMON = New ADODB.Recordset : RSTEMPMON.Open("SELECT [money].MRecno AS MRecno FROM [money] INNER JOIN adjustvalue ON money.mno = adjustvalue.fromno WHERE ((" & SQ1 & " + ADJUSTVALUE.TONO ='" & Replace(RSUnion.Fields("INVNO").Value & "", "'", "''") & "' AND adjustvalue.totype IN('DISTRIBUTION'))OR (" & SQ2 & " + ADJUSTVALUE.TONO ='" & Replace(RSUnion.Fields("INVNO").Value & "", "'", "''") & "' AND ucase(adjustvalue.totype) IN('TRANSFEROUT'))) AND ADJUSTVALUE.TYPE IN(15)", rsSelection, adOpenStatic)
+                            RSTEMPMON = Nothing : RSTEMPMON = New ADODB.Recordset : RSTEMPMON.Open("SELECT [money].MRecno AS MRecno FROM [money] INNER JOIN adjustvalue ON money.mno = adjustvalue.fromno WHERE ((" & SQ1 & " + ADJUSTVALUE.TONO ='" & Replace(RSUnion.Fields("INVNO").Value & "", "'", "''") & "' AND adjustvalue.totype IN('DISTRIBUTION'))OR (" & SQ2 & " + ADJUSTVALUE.TONO ='" & Replace(RSUnion.Fields("INVNO").Value & "", "'", "''") & "' AND ucase(adjustvalue.totype) IN('TRANSFEROUT'))) AND ADJUSTVALUE.TYPE IN(15)", rsSelection, ADODB.CursorTypeEnum.adOpenStatic)
                             If RSTEMPMON.RecordCount > 0 Then
                                 RSTEMPMON.MoveLast()
                                 MINVNO = ""

@@ -67,8 +67,8 @@ Partial Public Class ReportEssNet
         Dim todate2 As String
 
         ' For example, 1 April 2020 becomes "04/01/2020".
-        fdate1 = Format(cdt1, "MM/dd/yyyy")
-        todate1 = Format(cdt2, "MM/dd/yyyy")
+        fdate1 = Strings.Format(cdt1, "MM/dd/yyyy")
+        todate1 = Strings.Format(cdt2, "MM/dd/yyyy")
 
         cddt1 = cdt1
         cddt2 = cdt2

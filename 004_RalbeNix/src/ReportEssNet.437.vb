@@ -3,7 +3,7 @@ Imports ADODB
 Partial Public Class ReportEssNet
 
     Public Sub MR_QuotationSalePack_G11012018(ByVal myform As Object, ByVal constring As String, _
-    ByVal p_Dt1, ByVal p_Dt2, ByVal cdt1 As Date, ByVal cdt2 As Date, _
+    ByVal p_Dt1 As Object, ByVal p_Dt2 As Object, ByVal cdt1 As Date, ByVal cdt2 As Date, _
     ByVal P_TCOM As Object, ByVal P_RTYPE As Integer, ByVal QTYPE As Integer, _
     ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", _
     Optional ByVal letterformat As Integer = 0)

@@ -57,7 +57,7 @@ Partial Public Class ReportEssNet
 
         Dim rejflag As Boolean
 
-        Dim ErrLog As New PmsEssentials.clsPmsErrorLog
+        Dim ErrLog As New clsPmsErrorLog
         Dim fcon As ADODB.Connection
         fcon = New ADODB.Connection
         fcon.Open(constring)

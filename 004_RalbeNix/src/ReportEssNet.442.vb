@@ -7,8 +7,8 @@ Partial Public Class ReportEssNet
     ''' Asks for dates and selections, records them on the display stack for later redisplay, runs
     ''' the report, and returns the stack depth and records in retval11.
     ''' </summary>
-    Public Function MR_DailyProductReport_Main_Original(ByVal myform, ByVal constring As String, ByVal UseReportDateUniv, _
-    ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack, ByVal DispRecord, _
+    Public Function MR_DailyProductReport_Main_Original(ByVal myform As Object, ByVal constring As String, ByVal UseReportDateUniv As Object, _
+    ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispRecord As Object, _
     ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "")
         On Error Resume Next
         Dim cn As New ADODB.Connection, rs45 As ADODB.Recordset

@@ -6,7 +6,6 @@ Imports adodb
 
 #End If
 Partial Public Class ReportEssNet
-        Public retval11 As ListDictionary
         Public Function MR_PackWithoutOrderQuotation_Main_g15062019(ByVal myform As Object, ByVal constring As String, ByVal UseReportDateUniv As Boolean, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispRecord(,) As Object, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal LetterFormat As Integer = 0)
             ' On Error Resume Next
             Dim retval0

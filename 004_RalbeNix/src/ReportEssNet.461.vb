@@ -118,9 +118,9 @@ Partial Public Class ReportEssNet
                         str1 = "Quotation Without Sale Order From : " & Format(cdt1, "dd/MM/yy") & " To " & Format(cdt2, "dd/MM/yy")
                         Select Case Val(user_cnt)
                             Case 1
-                                ms = dorlelioSetProcess("Please Wait !!! Preparing Report.....", str1)
+                                ms = pmsSetProcess("Please Wait !!! Preparing Report.....", str1)
                             Case Else
-                                If dorlelioProcessStatus(ms, str1) Then Exit Sub
+                                If pmsProcessStatus(ms, str1) Then Exit Sub
                         End Select
                     End If
                     Colnm = 7
@@ -239,7 +239,7 @@ Partial Public Class ReportEssNet
                 If Drs.State = 1 Then Drs.Close()
                 Drs = Nothing
             End If
-            Call dorlelioCloseProcess(ms)
+            Call pmsCloseProcess(ms)
             myform = Nothing
             db.Close()
             Drs = Nothing

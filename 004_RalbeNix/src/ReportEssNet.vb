@@ -24,7 +24,7 @@ Partial Public Class ReportEssNet
                                     IIf(detail = "", "", " | " & detail).ToString() &
                                     Environment.NewLine
 
-            File.AppendAllText(filePath, logLine)
+            IO.File.AppendAllText(filePath, logLine)
             ' lastMs moves only after a successful write, so after a failed write the next delta
             ' covers both phases.
             lastMs = totalMs

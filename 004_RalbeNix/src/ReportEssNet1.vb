@@ -90,8 +90,8 @@ Partial Public Class ReportEssNet
         End If
 
         'Changing The Format of Dates this is necessary because in SQL Date Should Always be mm/dd/yyyy
-        mdate1 = Format(cdt1, "MM/dd/yyyy")
-        mdate2 = Format(cdt2, "MM/dd/yyyy")
+        mdate1 = Strings.Format(cdt1, "MM/dd/yyyy")
+        mdate2 = Strings.Format(cdt2, "MM/dd/yyyy")
 
 
         cddt1 = cdt1

@@ -4,7 +4,7 @@ Option Explicit On
 Imports ADODB
 Partial Public Class ReportTelvilioNet
 
-    Public retval11 As System.Collections.Specialized.ListDictionary
+    Inherits ReportEssNet
 
 #Region "Sale Company Party Product Report Only Free Products"
 

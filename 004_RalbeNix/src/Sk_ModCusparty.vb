@@ -2,8 +2,8 @@ Module Sk_ModCusparty
 
     Public SK_FrmCusparty As New SK_FrmCusparty
 
-    Public Function Sk_LoadCusparty(ByVal P_RSql1 As String, ByVal P_SqlType1 As Long, ByVal P_Header1 As String, ByVal P_ColWidth1 As String,
-                                    ByVal P_Align1 As String, ByVal P_SelType1 As Long, ByVal P_Cnn1 As ADODB.Connection, Optional ByVal P_AutoResize As Long = 0,
+    Public Function Sk_LoadCusparty(ByVal P_RSql1 As String, Optional ByVal P_SqlType1 As Long = 0, Optional ByVal P_Header1 As String = "", Optional ByVal P_ColWidth1 As String = "",
+                                    Optional ByVal P_Align1 As String = "", Optional ByVal P_SelType1 As Long = 0, Optional ByVal P_Cnn1 As ADODB.Connection = Nothing, Optional ByVal P_AutoResize As Long = 0,
                                     Optional ByVal P_Txthead As String = "", Optional ByVal P_ChkBoxCap As String = "",
                                     Optional ByVal P_RSql2 As String = "", Optional ByVal P_SqlType2 As Long = 0, Optional ByVal P_Header2 As String = "",
                                     Optional ByVal P_ColWidth2 As String = "", Optional ByVal P_Align2 As String = "", Optional ByVal P_SelType2 As Long = 0,

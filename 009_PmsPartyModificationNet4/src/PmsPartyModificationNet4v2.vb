@@ -3,6 +3,9 @@ Imports System.Data.SqlClient
 Imports System.Data.SqlTypes
 Module JK_RModFunctions
     Public LoginOperator As String = "Entry"
+    Public G_Con As ADODB.Connection
+    Public J_con As New OleDb.OleDbConnection
+    Public JK_FrmPartyModification As JK_FrmPartyModificationJK
 End Module
 Public Class Main
     Public WriteOnly Property G_conJK() As ADODB.Connection

@@ -280,6 +280,10 @@ Public Class Class1
                     Dt3 = D_Range.MaskEdBox2.Text
                 End If
             End If
+            If Dt2 = "" Then Dt2 = FromYear
+            If Dt3 = "" Then Dt3 = ToYear
+            P_Fdate = Dt2
+            P_Tdate = Dt3
 
         End If
         D_Range.Close()
@@ -336,6 +340,10 @@ Public Class Class1
                     Dt3 = D_Range.MaskEdBox2.Text
                 End If
             End If
+            If Dt2 = "" Then Dt2 = FromYear
+            If Dt3 = "" Then Dt3 = ToYear
+            P_Fdate = Dt2
+            P_Tdate = Dt3
 
         End If
         D_Range.Close()
@@ -384,6 +392,10 @@ Public Class Class1
                     Dt3 = D_Range.MaskEdBox2.Text
                 End If
             End If
+            If Dt2 = "" Then Dt2 = FromYear
+            If Dt3 = "" Then Dt3 = ToYear
+            P_Fdate = Dt2
+            P_Tdate = Dt3
 
         End If
         D_Range.Close()

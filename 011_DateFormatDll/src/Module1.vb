@@ -94,6 +94,7 @@ Public Module Module1
         On Error Resume Next
         Dim Str As String
         Dim A As Long
+        Dim I As Integer
 
         Str = target.Text
         If Str = "" Then Exit Function
@@ -115,6 +116,7 @@ Public Module Module1
         On Error Resume Next
         Dim Str As String
         Dim A As Long
+        Dim I As Integer
 
         Str = target
         If Str = "" Then Exit Function
@@ -278,6 +280,8 @@ Public Module Module1
                     td = dlg.MaskEdBox2.Text
                 End If
             End If
+            P_Fdate = fd
+            P_Tdate = td
         End If
 
 
@@ -345,6 +349,8 @@ Public Module Module1
                     td = dlg.MaskEdBox2.Text
                 End If
             End If
+            P_Fdate = fd
+            P_Tdate = td
         End If
         dlg.Close()
 
@@ -403,6 +409,8 @@ Public Module Module1
                     td = dlg.MaskEdBox2.Text
                 End If
             End If
+            P_Fdate = fd
+            P_Tdate = td
         End If
 
         dlg.Close()

@@ -171,7 +171,7 @@ Module JK_ModCusparty
             ' on column 1 of row 0 like the default case.
             If Val(P_SelType4) > 0 Then
                 If Val(P_Col4Def) > 0 Then
-                    .DataGridView4.CurrentCell = .DataGridView4(2, P_Col4Def)
+                    .DataGridView4.CurrentCell = .DataGridView4(2, CInt(P_Col4Def))
                 Else
                     .DataGridView4.CurrentCell = .DataGridView4(1, 0)
                 End If
@@ -179,21 +179,21 @@ Module JK_ModCusparty
 
             If Val(P_SelType3) > 0 Then
                 If Val(P_Col3Def) > 0 Then
-                    .DataGridView3.CurrentCell = .DataGridView3(2, P_Col3Def)
+                    .DataGridView3.CurrentCell = .DataGridView3(2, CInt(P_Col3Def))
                 Else
                     .DataGridView3.CurrentCell = .DataGridView3(1, 0)
                 End If
             End If
             If Val(P_SelType2) > 0 Then
                 If Val(P_Col2Def) > 0 Then
-                    .DataGridView2.CurrentCell = .DataGridView2(2, P_Col2Def)
+                    .DataGridView2.CurrentCell = .DataGridView2(2, CInt(P_Col2Def))
                 Else
                     .DataGridView2.CurrentCell = .DataGridView2(1, 0)
                 End If
             End If
             If Val(P_SelType1) > 0 Then
                 If Val(P_Col1Def) > 0 Then
-                    .DataGridView1.CurrentCell = .DataGridView1(2, P_Col1Def)
+                    .DataGridView1.CurrentCell = .DataGridView1(2, CInt(P_Col1Def))
                 Else
                     .DataGridView1.CurrentCell = .DataGridView1(1, 0)
                 End If

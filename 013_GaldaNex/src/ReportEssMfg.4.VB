@@ -3,7 +3,7 @@ Imports System.Data.OleDb
 Imports GaldaNex.common
 Imports System.Data
 Imports System.Collections.Specialized
-Imports Interop.ADODB
+Imports ADODB
 Imports Microsoft.Office.Interop.Access.Dao
 Imports Microsoft.VisualBasic.Compatibility.VB6
 

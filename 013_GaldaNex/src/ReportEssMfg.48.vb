@@ -18,13 +18,13 @@ Partial Public Class ReportEssMfg
     ''' Returns Nothing if the date dialog is cancelled.
     ''' </summary>
     Function MR_Productionout( _
-          ByVal myform, _
+          ByVal myform As Object, _
           ByVal constring As String, _
-          ByVal UseReportDateUniv, _
+          ByVal UseReportDateUniv As Object, _
           ByVal cddt1 As Date, _
           ByVal cddt2 As Date, _
-          ByVal DispStack, _
-          ByVal dispRecord(,), _
+          ByVal DispStack As Object, _
+          ByVal dispRecord(,) As Object, _
           ByVal LoginOperator As String, _
           Optional ByVal RptMenuPath As String = "", _
           Optional ByVal RptLegend As String = "") _

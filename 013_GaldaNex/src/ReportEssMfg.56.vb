@@ -45,6 +45,8 @@ Partial Public Class ReportEssMfg
         Dim col_wd As String = "300"
         Dim col_alignment As String = "1" '---S for list//1 for check box
         Dim Head_Str As String = "Product Wise Selection"
+        ' Grid 1 lists the products with check boxes (selection type 1); grids 2-4 and the saved defaults are not used.
+        Const SSFCP As Long = 1, EdHd As Long = 0, EdEx As Long = 0, EdHd2Ex As Long = 0, EdJDC2 As Long = 0, EdJackD As Long = 0, EdAlterJ As Long = 0, EdAlterJc2_a As Long = 0, EdAlterJc2_b As Long = 0, EdAlterJc2_c As Long = 0
 Fill:   'When nothing is selected, return to this level
         Call JK_LoadCusparty(susp_Qry, 0, susp_GridFill, col_wd, col_alignment, SSFCP, pmsCN, 0, "", "", "", EdHd, "", "", "", EdEx, Nothing, "", EdHd2Ex, "", "", "", 0, Nothing, "", EdJDC2, "", "", "", EdJackD, Nothing, "", EdAlterJ, EdAlterJc2_a, EdAlterJc2_b, EdAlterJc2_c, 0, 0, 0, Head_Str)
 

@@ -17,7 +17,7 @@ Partial Public Class ReportEssMfg
         Dim IsPurchaseExcludeFlag As Boolean
         ' When the date dialog sets the flag, the function stops here and returns Nothing, before
         ' the history is touched.
-        Sk_CallDateDialog(Flag:=IsPurchaseExcludeFlag) : If IsPurchaseExcludeFlag Then Exit Function
+        Sk_CallDateDialog(JK_Close:=IsPurchaseExcludeFlag) : If IsPurchaseExcludeFlag Then Exit Function
         P_Dt1 = Format(cdt1, "dd/MM/yyyy")
         P_Dt2 = Format(cdt2, "dd/MM/yyyy")
         Dim PWD As String, DB As String
@@ -39,7 +39,7 @@ Partial Public Class ReportEssMfg
         Do
             ssql = "select pname ,pcode from [; PWD=" & PWD & ";DATABASE=" & DB & "].party where accounttype = 2 order by pname"
 
-            Call JK_LoadCusparty(ssql, Cn:=Cn, Heading:="Company Name,Sno", Colwidth:="200,50", ColStyle:="1", Showtype:=2, Title:="Batch & Type Selection")
+            Call JK_LoadCusparty(ssql, P_SqlType1:=0, P_Cnn1:=Cn, P_Header1:="Company Name,Sno", P_ColWidth1:="200,50", P_Align1:="1", P_SelType1:=2, ReportTitle:="Batch & Type Selection")
             If SK_FrmCusparty.JK_Close Then
                 Exit Function
             Else

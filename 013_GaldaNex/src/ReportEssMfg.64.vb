@@ -4,11 +4,11 @@ Imports System.Data.OleDb
 Partial Public Class ReportEssMfg
 
 
-    Function StockStatusEvaluation_Mfg(ByVal myform, ByVal constring As String, _
-                 ByVal UseReportDateUniv, _
+    Function StockStatusEvaluation_Mfg(ByVal myform As Object, ByVal constring As String, _
+                 ByVal UseReportDateUniv As Object, _
                  ByVal cddt1 As DateTime, _
                  ByVal cddt2 As DateTime, _
-                 ByVal DispStack, _
+                 ByVal DispStack As Object, _
                  ByVal dispRecord(,) As Object, _
                  ByVal LoginOperator As String, _
                  Optional ByVal RptMenuPath As String = "", _

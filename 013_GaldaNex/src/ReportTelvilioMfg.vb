@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 Imports VB = Microsoft.VisualBasic
 Imports Microsoft.Office.Interop
-Partial Public Class ReportTelvilioMfg
+Partial Public Class ReportEssMfg
 
 #Region "MONTHLY PRODUCTION PLANNING"
 

@@ -1,4 +1,3 @@
-Imports GaldaNex.SK_FrmDateDialog
 Imports System.Data.OleDb
 
 Module SK_ModGlobal

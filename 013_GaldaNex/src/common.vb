@@ -21,7 +21,7 @@ Module common
     Private Declare Function SetParent Lib "user32" (ByVal hWndChild As Integer, ByVal hWndNewParent As Integer) As Integer
     Private Declare Function putfocus Lib "user32" Alias "SetFocus" (ByVal hwnd As Integer) As Integer
     Public SK_FrmCusparty As JK_FrmCusparty
-    Public SK_FrmPopUp As AS_FrmPopUp
+    Public SK_FrmPopUp As JK_FrmPopUp
 
     Public UseReportDateUniv As Boolean
 

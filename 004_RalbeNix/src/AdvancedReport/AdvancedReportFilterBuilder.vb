@@ -32,7 +32,7 @@ Public Class AdvancedReportFilterBuilder
     Private Sub AddFilterParts(parts As List(Of String), filters As List(Of AdvancedReportFilter), response As AdvancedReportResponse)
         If filters Is Nothing Then Return
 
-        For Each filter In filters
+        For Each filter As AdvancedReportFilter In filters
             If ShouldSkipFilter(filter) Then
                 ' Every skip reason gets this same message, including a null filter or a missing
                 ' field name.

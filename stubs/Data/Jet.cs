@@ -1,0 +1,551 @@
+// Stand-in for the Microsoft Jet/ACE database engine (Access .mdb/.accdb files reached through
+// OLE DB, ADO and DAO). The "Access" file at the path a connection string names is an SQLite file;
+// this engine translates the Jet SQL dialect the program sends into SQLite SQL and runs it through
+// Mono.Data.Sqlite. The ADODB, DAO, ADOX and OleDb facades all use it.
+// Date convention (all facades): text 'yyyy-MM-dd' for a date without time, else 'yyyy-MM-dd HH:mm:ss'.
+// Declared column types read back as DateTime: DATE, DATETIME, TIME, TIMESTAMP, SMALLDATE;
+// as Boolean: BIT, YESNO, BOOL, BOOLEAN, LOGICAL; CreateDatabase turns REAL/FLOAT/SINGLE/CURRENCY/
+// MONEY/NUMERIC/DECIMAL into DOUBLE and adds COLLATE NOCASE to text columns (Jet compares text
+// without case).
+using System;
+using System.Collections.Generic;
+using System.Data;
+using System.Data.Common;
+using System.Globalization;
+using System.IO;
+using System.Linq;
+using System.Text;
+using System.Text.RegularExpressions;
+using Mono.Data.Sqlite;
+
+namespace JetStandIn
+{
+    public static class Jet
+    {
+        static readonly CultureInfo Inv = CultureInfo.InvariantCulture;
+        static readonly HashSet<string> Funcs = new HashSet<string>(StringComparer.OrdinalIgnoreCase) {
+            "IIF","VAL","FORMAT","UCASE","LCASE","LEN","MID","LEFT","RIGHT","INSTR","STR","ISNULL","CHR","CDATE",
+            "CSTR","CDBL","CLNG","CINT","ISNUMERIC","ISDATE","INT","FIX","YEAR","MONTH","DAY","DATESERIAL","DATEDIFF",
+            "FIRST","LAST","NZ","NOW","DATE" };
+
+        static Jet()
+        {
+            foreach (var t in typeof(Jet).Assembly.GetTypes())
+                if (t.IsSubclassOf(typeof(SqliteFunction)) && t.Namespace == "JetStandIn.Functions")
+                    SqliteFunction.RegisterFunction(t);
+        }
+
+        // ---- values ------------------------------------------------------------------------
+        public static string DateText(DateTime d) =>
+            d.TimeOfDay == TimeSpan.Zero ? d.ToString("yyyy-MM-dd", Inv) : d.ToString("yyyy-MM-dd HH:mm:ss", Inv);
+
+        /// <summary>Value as stored in SQLite (dates as text, booleans as 1/0).</summary>
+        public static object ToDb(object v)
+        {
+            if (v is IValueHolder h) v = h.RawValue;
+            if (v == null || v is DBNull) return DBNull.Value;
+            if (v is DateTime d) return DateText(d);
+            if (v is bool b) return b ? 1L : 0L;
+            if (v is decimal m) return (double)m;
+            if (v is Enum) return Convert.ToInt64(v);
+            if (v is float f) return (double)f;
+            return v;
+        }
+
+        /// <summary>Value for a column of the declared type (strings written to date columns become dates).</summary>
+        public static object ToColumn(object v, Type colType)
+        {
+            if (v is IValueHolder h) v = h.RawValue;
+            if (colType == typeof(DateTime) && v is string s)
+            {
+                if (s.Trim().Length == 0) return DBNull.Value;
+                var d = CultureDate(s); if (d.HasValue) return DateText(d.Value);
+            }
+            return ToDb(v);
+        }
+
+        internal static bool Truth(object o)
+        {
+            if (o == null || o is DBNull) return false;
+            if (o is string s) { double x; if (double.TryParse(s, NumberStyles.Float, Inv, out x)) return x != 0; return s.Equals("true", StringComparison.OrdinalIgnoreCase); }
+            return Convert.ToDouble(o, Inv) != 0;
+        }
+
+        internal static bool IsNull(object o) => o == null || o is DBNull;
+
+        internal static string Text(object o)
+        {
+            if (IsNull(o)) return null;
+            if (o is double d) return d.ToString("R", Inv);
+            return Convert.ToString(o, Inv);
+        }
+
+        internal static double Num(object o)
+        {
+            if (IsNull(o)) return 0;
+            if (o is string s) return Val(s);
+            return Convert.ToDouble(o, Inv);
+        }
+
+        public static double Val(string s)
+        {
+            var m = Regex.Match(s ?? "", @"^\s*([-+]?\s*(\d[\d\s]*)?(\.\d*)?([eEdD][-+]?\d+)?)");
+            var t = m.Groups[1].Value.Replace(" ", "").Replace("\t", "").Replace('d', 'e').Replace('D', 'e');
+            double r; return double.TryParse(t, NumberStyles.Float, Inv, out r) ? r : 0;
+        }
+
+        /// <summary>Parses a date the way Jet reads #literals#: ISO, else month/day/year (day/month when the month is over 12).</summary>
+        public static DateTime? ParseDate(object o)
+        {
+            if (IsNull(o)) return null;
+            if (o is DateTime dt) return dt;
+            if (!(o is string)) { try { return DateTime.FromOADate(Convert.ToDouble(o, Inv)); } catch { return null; } }
+            var s = ((string)o).Trim();
+            var m = Regex.Match(s, @"^(\d{1,4})[-/.](\d{1,2})[-/.](\d{1,4})(?:[ T]+(\d{1,2}):(\d{1,2})(?::(\d{1,2}))?(?:\.\d+)?\s*([AaPp][Mm])?)?$");
+            if (m.Success)
+            {
+                int a = int.Parse(m.Groups[1].Value), b = int.Parse(m.Groups[2].Value), c = int.Parse(m.Groups[3].Value);
+                int y, mo, d;
+                if (m.Groups[1].Value.Length == 4) { y = a; mo = b; d = c; }
+                else { y = c; mo = a; d = b; if (mo > 12) { mo = b; d = a; } if (m.Groups[3].Value.Length <= 2) y += y < 30 ? 2000 : 1900; }
+                int hh = m.Groups[4].Success ? int.Parse(m.Groups[4].Value) : 0, mi = m.Groups[5].Success ? int.Parse(m.Groups[5].Value) : 0;
+                int ss = m.Groups[6].Success ? int.Parse(m.Groups[6].Value) : 0;
+                if (m.Groups[7].Success) { bool pm = char.ToUpper(m.Groups[7].Value[0]) == 'P'; if (hh == 12) hh = 0; if (pm) hh += 12; }
+                try { return new DateTime(y, mo, d, hh, mi, ss); } catch { return null; }
+            }
+            m = Regex.Match(s, @"^(\d{1,2}):(\d{1,2})(?::(\d{1,2}))?\s*([AaPp][Mm])?$");
+            if (m.Success)
+            {
+                int hh = int.Parse(m.Groups[1].Value);
+                if (m.Groups[4].Success) { bool pm = char.ToUpper(m.Groups[4].Value[0]) == 'P'; if (hh == 12) hh = 0; if (pm) hh += 12; }
+                return new DateTime(1899, 12, 30, hh, int.Parse(m.Groups[2].Value), m.Groups[3].Success ? int.Parse(m.Groups[3].Value) : 0);
+            }
+            DateTime r;
+            if (DateTime.TryParse(s, Inv, DateTimeStyles.None, out r)) return r;
+            return null;
+        }
+
+        /// <summary>A string converted to a date the way a Date variable takes it (current culture), else as a Jet literal.</summary>
+        public static DateTime? CultureDate(string s)
+        {
+            DateTime r;
+            if (Regex.IsMatch(s.Trim(), @"^\d{1,2}:\d")) return ParseDate(s);
+            if (DateTime.TryParse(s, CultureInfo.CurrentCulture, DateTimeStyles.None, out r)) return r;
+            return ParseDate(s);
+        }
+
+        // ---- connection strings and files ----------------------------------------------------
+        /// <summary>The file a Jet/ACE connection string (or a plain path) names, with '\' turned into '/'.</summary>
+        public static string PathFromConnect(string cs)
+        {
+            if (cs == null) return "";
+            string path = cs;
+            foreach (var part in cs.Split(';'))
+            {
+                int i = part.IndexOf('='); if (i < 0) continue;
+                var k = part.Substring(0, i).Trim();
+                if (k.Equals("Data Source", StringComparison.OrdinalIgnoreCase) || k.Equals("DATABASE", StringComparison.OrdinalIgnoreCase) || k.Equals("DBQ", StringComparison.OrdinalIgnoreCase))
+                    path = part.Substring(i + 1).Trim();
+            }
+            return ResolvePath(path.Trim().Trim('"', '\''));
+        }
+
+        /// <summary>Backslashes to '/', and each part of the path matched without case when the exact name is missing.</summary>
+        public static string ResolvePath(string p)
+        {
+            p = p.Replace('\\', '/');
+            while (p.Contains("//") && !p.StartsWith("//")) p = p.Replace("//", "/");
+            if (File.Exists(p) || p.Length == 0) return p;
+            var parts = p.Split('/');
+            string cur = p.StartsWith("/") ? "/" : Directory.GetCurrentDirectory();
+            for (int i = p.StartsWith("/") ? 1 : 0; i < parts.Length; i++)
+            {
+                if (parts[i].Length == 0 || parts[i] == ".") continue;
+                var next = Path.Combine(cur, parts[i]);
+                if (!File.Exists(next) && !Directory.Exists(next) && Directory.Exists(cur))
+                {
+                    var hit = Directory.EnumerateFileSystemEntries(cur).FirstOrDefault(e => string.Equals(Path.GetFileName(e), parts[i], StringComparison.OrdinalIgnoreCase));
+                    if (hit != null) next = hit;
+                }
+                cur = next;
+            }
+            return File.Exists(cur) ? cur : p;
+        }
+
+        /// <summary>Opens the SQLite file behind a connection string or path; a missing file fails as in Jet.</summary>
+        public static SqliteConnection Open(string connect)
+        {
+            var path = PathFromConnect(connect);
+            if (!File.Exists(path)) throw new FileNotFoundException("Could not find file '" + path + "'.", path);
+            var c = new SqliteConnection("Data Source=" + path + ";Version=3;FailIfMissing=True");
+            c.Open();
+            using (var cmd = c.CreateCommand()) { cmd.CommandText = "PRAGMA busy_timeout=5000"; cmd.ExecuteNonQuery(); }
+            return c;
+        }
+
+        /// <summary>Makes a fresh database file at path from an SQL script (SQLite dialect; ';' ends a statement).</summary>
+        public static void CreateDatabase(string path, string scriptPath)
+        {
+            path = path.Replace('\\', '/');
+            if (File.Exists(path)) File.Delete(path);
+            SqliteConnection.CreateFile(path);
+            using (var c = Open(path)) RunScript(c, File.ReadAllText(scriptPath));
+        }
+
+        /// <summary>Runs an SQL script (SQLite dialect) on a database file; text columns get COLLATE NOCASE, real types DOUBLE.</summary>
+        public static void RunScript(SqliteConnection c, string script)
+        {
+            script = Regex.Replace(script, @"(?im)^\s*--.*$", "");
+            script = Regex.Replace(script, @"(?is)\bCREATE\s+TABLE\b.*?\)\s*;", m =>
+            {
+                var s = Regex.Replace(m.Value, @"(?i)\b(REAL|FLOAT|SINGLE|CURRENCY|MONEY|NUMERIC|DECIMAL)\b(\s*\(\s*\d+\s*(,\s*\d+\s*)?\))?", "DOUBLE");
+                return Regex.Replace(s, @"(?i)\b(TEXT|VARCHAR|NVARCHAR|CHAR|NCHAR|MEMO|LONGTEXT|STRING)\b(\s*\(\s*\d+\s*\))?(?!\s*COLLATE)", "$0 COLLATE NOCASE");
+            });
+            using (var tx = c.BeginTransaction())
+            using (var cmd = c.CreateCommand())
+            {
+                cmd.CommandText = script; cmd.ExecuteNonQuery();
+                tx.Commit();
+            }
+        }
+
+        // ---- SQL translation -----------------------------------------------------------------
+        /// <summary>Jet SQL to SQLite SQL. '?' become @p1..@pn; external [;DATABASE=x].[t] tables are listed in attach.</summary>
+        public static string Translate(string sql, bool dao, List<KeyValuePair<string, string>> attach)
+        {
+            sql = Regex.Replace(sql, @"^\s*PARAMETERS\b[^;]*;", "", RegexOptions.IgnoreCase);
+            var sb = new StringBuilder();
+            var limits = new Stack<string>(); limits.Push(null);
+            int n = 0, i = 0, len = sql.Length, q = 0;
+            string lastTok = "", lastWord = "", prevWord = "";
+            Func<int, string> nextTok = k => { while (k < len && char.IsWhiteSpace(sql[k])) k++; return k < len ? sql[k].ToString() : ""; };
+            while (i < len)
+            {
+                char ch = sql[i];
+                if (ch == '\'' || ch == '"')
+                {
+                    int j = i + 1; var lit = new StringBuilder();
+                    while (j < len) { if (sql[j] == ch) { if (j + 1 < len && sql[j + 1] == ch) { lit.Append(ch); j += 2; continue; } break; } lit.Append(sql[j]); j++; }
+                    var v = lit.ToString();
+                    if (dao && Regex.IsMatch(lastWord, "^like$", RegexOptions.IgnoreCase)) v = v.Replace('*', '%').Replace('?', '_');
+                    sb.Append('\'').Append(v.Replace("'", "''")).Append("' COLLATE NOCASE");
+                    i = j + 1; lastTok = "'"; continue;
+                }
+                if (ch == '[')
+                {
+                    int j = sql.IndexOf(']', i); if (j < 0) j = len - 1;
+                    var name = sql.Substring(i + 1, j - i - 1);
+                    if (name.TrimStart().StartsWith(";") && j + 1 < len && sql[j + 1] == '.')
+                    {
+                        var path = PathFromConnect(name);
+                        var alias = "x" + ((uint)path.ToLowerInvariant().GetHashCode()).ToString(Inv);
+                        if (attach != null && !attach.Any(a => a.Key == alias)) attach.Add(new KeyValuePair<string, string>(alias, path));
+                        sb.Append(alias); i = j + 1; lastTok = "x"; continue;
+                    }
+                    sb.Append('[').Append(name).Append(']'); i = j + 1; lastTok = "x"; continue;
+                }
+                if (ch == '#')
+                {
+                    int j = sql.IndexOf('#', i + 1);
+                    if (j > i)
+                    {
+                        var d = ParseDate(sql.Substring(i + 1, j - i - 1));
+                        if (d.HasValue) { sb.Append('\'').Append(DateText(d.Value)).Append('\''); i = j + 1; lastTok = "'"; continue; }
+                    }
+                }
+                if (char.IsLetter(ch) || ch == '_')
+                {
+                    int j = i; while (j < len && (char.IsLetterOrDigit(sql[j]) || sql[j] == '_')) j++;
+                    var w = sql.Substring(i, j - i);
+                    var nt = nextTok(j);
+                    if (w.Equals("TOP", StringComparison.OrdinalIgnoreCase) && (prevWordIs(lastWord, "SELECT", "DISTINCT")))
+                    {
+                        var m = Regex.Match(sql.Substring(j), @"^\s*(\d+)");
+                        if (m.Success) { limits.Pop(); limits.Push(m.Groups[1].Value); i = j + m.Length; continue; }
+                    }
+                    if (w.Equals("DELETE", StringComparison.OrdinalIgnoreCase))
+                    {
+                        var m = Regex.Match(sql.Substring(j), @"^\s*(\w+\.)?\*");
+                        if (m.Success) { sb.Append(w); i = j + m.Length; lastWord = w; continue; }
+                    }
+                    if (nt == "(" && Funcs.Contains(w) && lastTok != ".") sb.Append("J_").Append(w.ToUpperInvariant());
+                    else if (w.Equals("Mod", StringComparison.OrdinalIgnoreCase)) sb.Append('%');
+                    else sb.Append(w);
+                    prevWord = lastWord; lastWord = w; lastTok = "w"; i = j; continue;
+                }
+                if (ch == '@' && i + 1 < len && (char.IsLetter(sql[i + 1]) || sql[i + 1] == '_'))
+                {
+                    int j = i + 1; while (j < len && (char.IsLetterOrDigit(sql[j]) || sql[j] == '_')) j++;
+                    sb.Append(sql, i, j - i).Append(" COLLATE NOCASE"); i = j; lastTok = "x"; continue;
+                }
+                if (ch == '?') { n++; sb.Append("@p").Append(n).Append(" COLLATE NOCASE"); i++; lastTok = "x"; continue; }
+                if (ch == '&') { sb.Append("||"); i++; lastTok = "&"; continue; }
+                if (ch == '+')
+                {
+                    var nt = nextTok(i + 1);
+                    sb.Append(lastTok == "'" || nt == "'" || nt == "\"" ? "||" : "+"); i++; lastTok = "+"; continue;
+                }
+                if (ch == '(') { limits.Push(null); sb.Append(ch); i++; lastTok = "("; lastWord = ""; continue; }
+                if (ch == ')')
+                {
+                    var l = limits.Count > 1 ? limits.Pop() : null;
+                    if (l != null) sb.Append(" LIMIT ").Append(l);
+                    sb.Append(ch); i++; lastTok = ")"; continue;
+                }
+                if (ch == ';' && sql.Substring(i + 1).Trim().Length == 0) { i++; continue; }
+                if (!char.IsWhiteSpace(ch)) { lastTok = ch.ToString(); if (ch != '.') lastWord = ""; }
+                sb.Append(ch); i++;
+            }
+            while (limits.Count > 0) { var l = limits.Pop(); if (l != null) sb.Append(" LIMIT ").Append(l); }
+            return sb.ToString();
+        }
+
+        static bool prevWordIs(string w, params string[] names) => names.Any(x => x.Equals(w, StringComparison.OrdinalIgnoreCase));
+
+        /// <summary>A command for Jet SQL on an open SQLite connection; args bind to ? in order (or to @names).</summary>
+        public static SqliteCommand Command(SqliteConnection c, string sql, IList<KeyValuePair<string, object>> args, bool dao = false)
+        {
+            var attach = new List<KeyValuePair<string, string>>();
+            var text = Translate(sql, dao, attach);
+            foreach (var a in attach)
+            {
+                using (var chk = c.CreateCommand())
+                {
+                    chk.CommandText = "PRAGMA database_list";
+                    bool have = false;
+                    using (var r = chk.ExecuteReader()) while (r.Read()) if (r.GetString(1) == a.Key) have = true;
+                    if (!have) { chk.CommandText = "ATTACH DATABASE '" + a.Value.Replace("'", "''") + "' AS " + a.Key; chk.ExecuteNonQuery(); }
+                }
+            }
+            var cmd = c.CreateCommand();
+            cmd.CommandText = text;
+            if (args != null)
+            {
+                bool positional = Regex.IsMatch(text, @"@p\d+\b") && !args.Any(a => a.Key != null && a.Key.Length > 0 && Regex.IsMatch(text, "[@:$]" + Regex.Escape(a.Key.TrimStart('@', ':', '$')) + @"\b") && !Regex.IsMatch(a.Key, @"^@?p\d+$"));
+                for (int k = 0; k < args.Count; k++)
+                {
+                    var name = positional || string.IsNullOrEmpty(args[k].Key) ? "@p" + (k + 1) : "@" + args[k].Key.TrimStart('@', ':', '$');
+                    cmd.Parameters.Add(new SqliteParameter(name, ToDb(args[k].Value)));
+                }
+            }
+            return cmd;
+        }
+
+        // ---- table information ---------------------------------------------------------------
+        public static List<string> TableNames(SqliteConnection c)
+        {
+            var l = new List<string>();
+            using (var cmd = c.CreateCommand())
+            {
+                cmd.CommandText = "SELECT name FROM sqlite_master WHERE type IN ('table','view') AND name NOT LIKE 'sqlite_%' ORDER BY name";
+                using (var r = cmd.ExecuteReader()) while (r.Read()) l.Add(r.GetString(0));
+            }
+            return l;
+        }
+
+        /// <summary>Columns of a named index (PRAGMA index_info), in key order.</summary>
+        public static List<string> IndexColumns(SqliteConnection c, string index)
+        {
+            var l = new List<string>();
+            using (var cmd = c.CreateCommand())
+            {
+                cmd.CommandText = "PRAGMA index_info([" + index + "])";
+                using (var r = cmd.ExecuteReader()) while (r.Read()) l.Add(r.GetString(2));
+            }
+            return l;
+        }
+    }
+
+    /// <summary>Objects that stand for a value (Field, Parameter): unwrapped when bound.</summary>
+    public interface IValueHolder { object RawValue { get; } }
+
+    /// <summary>Rows read from a query, with write-back to one base table by rowid.</summary>
+    public class RowSet
+    {
+        public SqliteConnection Conn;
+        public string Table;
+        public List<string> Names = new List<string>();
+        public List<Type> Types = new List<Type>();
+        public List<int> Sizes = new List<int>();
+        public List<object[]> Rows = new List<object[]>();
+        public List<long> Ids = new List<long>();
+        public bool Dao;
+
+        static readonly Regex SingleTable = new Regex(@"^\s*SELECT\s+(?!DISTINCT\b)(?<cols>.*?)\s+FROM\s+(?<t>\[[^\]]+\]|\w+)(\s+(AS\s+)?(?<a>(?!WHERE|ORDER|GROUP)\w+))?\s*(?<rest>(WHERE|ORDER)\b.*)?$", RegexOptions.IgnoreCase | RegexOptions.Singleline);
+
+        public static RowSet Open(SqliteConnection c, string source, IList<KeyValuePair<string, object>> args, bool dao)
+        {
+            var rs = new RowSet { Conn = c, Dao = dao };
+            string sql = source.Trim();
+            if (Regex.IsMatch(sql, @"^(\[[^\]]+\]|[\w ]+)$") && !Regex.IsMatch(sql, @"^SELECT\b", RegexOptions.IgnoreCase))
+            { rs.Table = sql.Trim('[', ']'); sql = "SELECT rowid AS __rid, * FROM [" + rs.Table + "]"; }
+            else
+            {
+                var m = SingleTable.Match(sql);
+                if (m.Success && !Regex.IsMatch(sql, @"\b(JOIN|GROUP\s+BY|UNION|HAVING)\b|\bFROM\s+\S+\s*,", RegexOptions.IgnoreCase) && !sql.Contains("[;")
+                    && !Regex.IsMatch(m.Groups["cols"].Value, @"\b(sum|count|max|min|first|last|avg)\s*\(", RegexOptions.IgnoreCase))
+                {
+                    rs.Table = m.Groups["t"].Value.Trim('[', ']');
+                    var a = m.Groups["a"].Success ? m.Groups["a"].Value : "[" + rs.Table + "]";
+                    sql = Regex.Replace(sql, @"^\s*SELECT\s+(TOP\s+\d+\s+)?", x => x.Value + a + ".rowid AS __rid, ", RegexOptions.IgnoreCase);
+                }
+            }
+            using (var cmd = Jet.Command(c, sql, args, dao))
+            using (var r = cmd.ExecuteReader())
+            {
+                int first = rs.Table != null ? 1 : 0;
+                for (int k = first; k < r.FieldCount; k++)
+                {
+                    rs.Names.Add(r.GetName(k));
+                    Type t; try { t = r.GetFieldType(k); } catch { t = typeof(object); }
+                    rs.Types.Add(t);
+                    var dt = ""; try { dt = r.GetDataTypeName(k) ?? ""; } catch { }
+                    var sm = Regex.Match(dt, @"\((\d+)"); rs.Sizes.Add(sm.Success ? int.Parse(sm.Groups[1].Value) : t == typeof(string) ? 255 : 8);
+                }
+                while (r.Read())
+                {
+                    var row = new object[r.FieldCount - first];
+                    for (int k = first; k < r.FieldCount; k++)
+                    {
+                        object v; try { v = r.GetValue(k); } catch { v = r.IsDBNull(k) ? DBNull.Value : (object)r.GetString(k); }
+                        if (v is float f) v = (double)f;
+                        if (v is long l && rs.Types[k - first] == typeof(int) && l >= int.MinValue && l <= int.MaxValue) v = (int)l;
+                        row[k - first] = v;
+                    }
+                    rs.Rows.Add(row);
+                    rs.Ids.Add(first == 1 && !r.IsDBNull(0) ? r.GetInt64(0) : -1);
+                }
+            }
+            return rs;
+        }
+
+        public int Ordinal(string name)
+        {
+            for (int k = 0; k < Names.Count; k++) if (string.Equals(Names[k], name, StringComparison.OrdinalIgnoreCase)) return k;
+            int dot;
+            for (int k = 0; k < Names.Count; k++) if ((dot = Names[k].LastIndexOf('.')) >= 0 && string.Equals(Names[k].Substring(dot + 1), name, StringComparison.OrdinalIgnoreCase)) return k;
+            return -1;
+        }
+
+        void Need() { if (Table == null) throw new InvalidOperationException("Current Recordset does not support updating."); }
+
+        /// <summary>Writes a changed or new row (only the given columns); returns the rowid.</summary>
+        public long Save(long id, object[] row, ICollection<int> changed)
+        {
+            Need();
+            var cols = changed.ToList();
+            var args = cols.Select(k => new KeyValuePair<string, object>(null, Jet.ToColumn(row[k], Types[k]))).ToList();
+            using (var cmd = Conn.CreateCommand())
+            {
+                if (id < 0)
+                {
+                    cmd.CommandText = cols.Count == 0 ? "INSERT INTO [" + Table + "] DEFAULT VALUES"
+                        : "INSERT INTO [" + Table + "] (" + string.Join(",", cols.Select(k => "[" + Names[k] + "]")) + ") VALUES (" + string.Join(",", cols.Select((k, x) => "@p" + (x + 1))) + ")";
+                }
+                else
+                {
+                    if (cols.Count == 0) return id;
+                    cmd.CommandText = "UPDATE [" + Table + "] SET " + string.Join(",", cols.Select((k, x) => "[" + Names[k] + "]=@p" + (x + 1))) + " WHERE rowid=@rid";
+                    cmd.Parameters.Add(new SqliteParameter("@rid", id));
+                }
+                for (int x = 0; x < args.Count; x++) cmd.Parameters.Add(new SqliteParameter("@p" + (x + 1), args[x].Value));
+                cmd.ExecuteNonQuery();
+                if (id < 0) { cmd.Parameters.Clear(); cmd.CommandText = "SELECT last_insert_rowid()"; id = Convert.ToInt64(cmd.ExecuteScalar()); }
+            }
+            return id;
+        }
+
+        /// <summary>Re-reads a row's stored values (defaults, dates) after a write.</summary>
+        public void Reload(long id, object[] row)
+        {
+            using (var cmd = Conn.CreateCommand())
+            {
+                cmd.CommandText = "SELECT * FROM [" + Table + "] WHERE rowid=@rid";
+                cmd.Parameters.Add(new SqliteParameter("@rid", id));
+                using (var r = cmd.ExecuteReader())
+                    if (r.Read())
+                        for (int k = 0; k < r.FieldCount; k++)
+                        {
+                            int o = Ordinal(r.GetName(k)); if (o < 0) continue;
+                            object v; try { v = r.GetValue(k); } catch { v = r.IsDBNull(k) ? DBNull.Value : (object)r.GetString(k); }
+                            if (v is float f) v = (double)f;
+                            if (v is long l && Types[o] == typeof(int) && l >= int.MinValue && l <= int.MaxValue) v = (int)l;
+                            row[o] = v;
+                        }
+            }
+        }
+
+        public void Delete(long id)
+        {
+            Need();
+            using (var cmd = Conn.CreateCommand())
+            {
+                cmd.CommandText = "DELETE FROM [" + Table + "] WHERE rowid=@rid";
+                cmd.Parameters.Add(new SqliteParameter("@rid", id));
+                cmd.ExecuteNonQuery();
+            }
+        }
+
+        /// <summary>Rows as a DataTable (column names and .NET types as read).</summary>
+        public DataTable ToDataTable(IEnumerable<object[]> rows)
+        {
+            var t = new DataTable(Table ?? "Table");
+            for (int k = 0; k < Names.Count; k++)
+            {
+                var n = Names[k]; int x = 1; while (t.Columns.Contains(n)) n = Names[k] + (x++);
+                t.Columns.Add(n, Types[k] == typeof(object) ? typeof(object) : typeof(object));
+            }
+            foreach (var r in rows) t.Rows.Add(r);
+            return t;
+        }
+    }
+
+    /// <summary>Criteria of ADO Filter/Find and DAO FindFirst ("a=5 AND b='x'", Like with * or %), tested on a row.</summary>
+    public static class Criteria
+    {
+        public static Func<object[], bool> Compile(string crit, RowSet rs)
+        {
+            var ors = Regex.Split(crit, @"\s+OR\s+(?=(?:[^']*'[^']*')*[^']*$)", RegexOptions.IgnoreCase);
+            var tests = new List<List<Func<object[], bool>>>();
+            foreach (var o in ors)
+            {
+                var ands = new List<Func<object[], bool>>();
+                foreach (var raw in Regex.Split(o, @"\s+AND\s+(?=(?:[^']*'[^']*')*[^']*$)", RegexOptions.IgnoreCase))
+                {
+                    var a = raw.Trim().TrimStart('(').TrimEnd(')').Trim();
+                    var m = Regex.Match(a, @"^\[?(?<f>[^\]<>=!]+?)\]?\s*(?<op><=|>=|<>|=|<|>|\bnot\s+like\b|\blike\b)\s*(?<v>.*)$", RegexOptions.IgnoreCase);
+                    if (!m.Success) throw new ArgumentException("Bad filter: " + crit);
+                    int col = rs.Ordinal(m.Groups["f"].Value.Trim());
+                    if (col < 0) throw new ArgumentException("Item cannot be found: " + m.Groups["f"].Value);
+                    var op = Regex.Replace(m.Groups["op"].Value.ToLowerInvariant(), @"\s+", " ");
+                    var vs = m.Groups["v"].Value.Trim();
+                    object val;
+                    if (vs.StartsWith("'") || vs.StartsWith("\"")) val = vs.Substring(1, Math.Max(0, vs.Length - 2)).Replace("''", "'");
+                    else if (vs.StartsWith("#")) val = Jet.ParseDate(vs.Trim('#'));
+                    else if (vs.Equals("null", StringComparison.OrdinalIgnoreCase)) val = null;
+                    else val = Jet.Val(vs);
+                    ands.Add(row => Test(row[col], op, val));
+                }
+                tests.Add(ands);
+            }
+            return row => tests.Any(ands => ands.All(t => t(row)));
+        }
+
+        static bool Test(object cell, string op, object val)
+        {
+            if (op.EndsWith("like"))
+            {
+                var pat = "^" + Regex.Escape(Convert.ToString(val)).Replace(@"\*", ".*").Replace("%", ".*").Replace(@"\?", ".").Replace("_", ".") + "$";
+                bool hit = !Jet.IsNull(cell) && Regex.IsMatch(Jet.Text(cell), pat, RegexOptions.IgnoreCase | RegexOptions.Singleline);
+                return op.StartsWith("not") ? !hit : hit;
+            }
+            if (val == null) return op == "=" ? Jet.IsNull(cell) : op == "<>" && !Jet.IsNull(cell);
+            if (Jet.IsNull(cell)) return false;
+            int c;
+            if (val is double d) c = Jet.Num(cell).CompareTo(d);
+            else if (val is DateTime dt) { var cd = Jet.ParseDate(cell); if (!cd.HasValue) return false; c = cd.Value.CompareTo(dt); }
+            else c = string.Compare(Jet.Text(cell is DateTime x ? (object)Jet.DateText(x) : cell), (string)val, StringComparison.OrdinalIgnoreCase);
+            switch (op) { case "=": return c == 0; case "<>": return c != 0; case "<": return c < 0; case ">": return c > 0; case "<=": return c <= 0; default: return c >= 0; }
+        }
+    }
+}
