@@ -145,9 +145,9 @@ Public Class Form11JK
             Exit Sub
         End If
 
-        If e.keyCode = vbKeyF3 Then
+        If e.keyCode = Keys.F3 Then
             JK_SaveReportDefColPos(Me.Text, MSHFlexGrid1, G_Con)
-        ElseIf e.keyCode = vbKeyF4 Then
+        ElseIf e.keyCode = Keys.F4 Then
             JK_GetReportDefColPos(Me.Text, MSHFlexGrid1, G_Con)
         End If
     End Sub

@@ -367,7 +367,7 @@ Partial Friend Class Form7JK
     End Sub
 
 
-    Private Sub Combo6_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles Combo6.KeyDown
+    Private Sub Combo6_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles Combo6.KeyDown, Command5.KeyDown
         Dim KeyCode As Short = eventArgs.KeyCode
         ' Modifier bits sit above the key code: Shift is &H10000, Ctrl &H20000 and Alt &H40000.
         ' Ctrl+A gives KeyData &H20041, and &H20041 \ &H10000 = 2.

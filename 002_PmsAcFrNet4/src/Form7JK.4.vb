@@ -81,7 +81,7 @@ Partial Friend Class Form7JK
 	End Sub
 	
 	
-	Private Sub Command8_MouseDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles Command8.MouseDown
+	Private Sub Command8_MouseDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles Command8.MouseDown, Command7.MouseDown
 		' This turns MouseButtons flags into VB6 button codes, so Left (&H100000) becomes 1 and
 		' Right becomes 2.
 		Dim Button As Short = eventArgs.Button \ &H100000
@@ -410,7 +410,7 @@ jk:
 	Private Sub MSHFlexGrid1_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As AxMSHierarchicalFlexGridLib.DMSHFlexGridEvents_KeyDownEvent) Handles MSHFlexGrid1.KeyDownEvent
 		On Error Resume Next
 		' Ctrl+A or F9 jumps to Combo3.
-		If (eventArgs.keyCode = vbKeyA And eventArgs.shift = 2) Or (eventArgs.shift = 0 And eventArgs.keyCode = vbKeyF9) Then
+		If (eventArgs.keyCode = Keys.A And eventArgs.shift = 2) Or (eventArgs.shift = 0 And eventArgs.keyCode = Keys.F9) Then
 			Combo3.Focus()
 		End If
 	End Sub

@@ -1,5 +1,5 @@
 Imports ADODB
-Imports VB6 = Microsoft.VisualBasic.Compatibility
+Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 
 Partial Module Module2
 

@@ -28,7 +28,7 @@ Partial Module Module2
         Dim L_Condition As Object
         Dim L_Clmns As Object
         Dim L_CompsStr As Object
-        If KeyCode = vbKeyF2 Then
+        If KeyCode = Keys.F2 Then
             L_SelFl = 0
             L_Str1 = P_Tgt.Text
             L_Pos = P_Tgt.Col

@@ -5,17 +5,17 @@ Partial Module Module2
     '-------Purpose To Get Two Date TextBoxes from the Dialog ...to Select the Pereod
     Public Function Get_Dialog() As Object
         On Error Resume Next
-        ' Show(1) is modal, so the text boxes are read only after the user leaves the dialog.
-        DateFormatDllClass1_definst.DateDialog.Show(1)
+        ' DateDialog shows the range window modally and hands the picked dates back in F1 and F2.
+        Dim F1 As Object = cdt1, F2 As Object = cdt2
+        DateFormatDllClass1_definst.DateDialog(G_Con, Mytable1000, 0, F1, F2)
         ' An invalid date leaves cdt1 or cdt2 at its previous value.
-        If IsDate(DateFormatDllClass1_definst.DateDialog.TextBox1.Text) = True Then
-            cdt1 = DateFormatDllClass1_definst.DateDialog.TextBox1.Text
+        If IsDate(F1) = True Then
+            cdt1 = F1
         End If
 
-        If IsDate(DateFormatDllClass1_definst.DateDialog.TextBox2.Text) = True Then
-            cdt2 = DateFormatDllClass1_definst.DateDialog.TextBox2.Text
+        If IsDate(F2) = True Then
+            cdt2 = F2
         End If
-        DateFormatDllClass1_definst.DateDialog.close()
     End Function
 
 

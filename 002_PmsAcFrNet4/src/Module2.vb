@@ -27,8 +27,8 @@ Partial Module Module2
     ''' Index -16 selects the window style for SetWindowLong, so the value passed replaces the whole
     ''' style rather than adding bits.
     ''' </summary>
-    Private Const GWL_STYLE As Short = -16
-    Private Const WS_CHILD As Integer = &H40000000
+    Friend Const GWL_STYLE As Short = -16
+    Friend Const WS_CHILD As Integer = &H40000000
     ''' <summary>
     ''' Same bit value as WS_CHILD, so either one gives the same style.
     ''' </summary>

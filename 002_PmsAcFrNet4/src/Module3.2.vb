@@ -63,7 +63,7 @@ Partial Module Module3
         '-----PRINTS COMPANYHEAD-----
         If comphead = True Then
             CompanyHeadDosGeneralReport(ctr)
-            PrintLine(1, Tab(1), StrDup(i4, "-"))
+            PrintLine(1, Tab(1), StrDup(CInt(i4), "-"))
             nh = nh + 5
         End If
         '-----PRINTS REPORTHEAD-----
@@ -117,7 +117,7 @@ Partial Module Module3
                     For cr = 0 To sc - 1
                         blueline = blueline + VB.Int(CType(tar, AxMSHierarchicalFlexGridLib.AxMSHFlexGrid).get_ColWidth(cr) / 135) + 1
                     Next
-                    PrintLine(1, Tab(1), StrDup(blueline, "-"))
+                    PrintLine(1, Tab(1), StrDup(CInt(blueline), "-"))
                     GoTo aa
                 End If
                 back = 0
@@ -212,7 +212,7 @@ Partial Module Module3
             If rw = 1 Then
                 ' The rule under the heading row prints in normal pitch, then the chosen pitch is
                 ' selected again for the body.
-                PrintLine(1, Tab(1), Chr(18) & StrDup(i4, "-"))
+                PrintLine(1, Tab(1), Chr(18) & StrDup(CInt(i4), "-"))
                 If printmode = 1 Then
                     Print(1, Chr(18))
                 ElseIf printmode = 2 Then
@@ -229,7 +229,7 @@ Partial Module Module3
             ' never breaks here, so the closing footer prints only once.
             If (rw + c1) Mod nh = 0 And rw < dpl Then
                 Print(1, Chr(18))
-                PrintLine(1, Tab(1), StrDup(i4, "-"))
+                PrintLine(1, Tab(1), StrDup(CInt(i4), "-"))
                 ' The column position restarts at 1 so the repeated headings align on the new
                 ' page.
                 ch = 1
@@ -251,7 +251,7 @@ Partial Module Module3
                 PrintLine(1, Tab(i4 - 10), " Contd...")
                 If comphead = True Then
                     CompanyHeadDosGeneralReport(ctr)
-                    PrintLine(1, Tab(1), StrDup(i4, "-"))
+                    PrintLine(1, Tab(1), StrDup(CInt(i4), "-"))
                 End If
                 If rhead = True Then
                     ' Line counts from later report heads are not added, so every page keeps the
@@ -290,7 +290,7 @@ Partial Module Module3
                     End If
                     ch = ch + (l + 1)
                 Next
-                PrintLine(1, Tab(1), Chr(18) & StrDup(i4, "-"))
+                PrintLine(1, Tab(1), Chr(18) & StrDup(CInt(i4), "-"))
                 If printmode = 1 Then
                     Print(1, Chr(18))
                 ElseIf printmode = 2 Then
@@ -306,7 +306,7 @@ aa:
             dclick(i) = -1
         Next
         ' TO REMOVE DUPLICATION
-        PrintLine(1, Tab(1), Chr(18) & StrDup(i4, "-"))
+        PrintLine(1, Tab(1), Chr(18) & StrDup(CInt(i4), "-"))
         PrintLine(1, Chr(18))
         If footer = True Then
             PrintLine(1, l3)

@@ -51,7 +51,7 @@ Partial Module PMSModMailSMS
 
             .Txtmgtperson.Text = ""
             .txtmgtPersonNo.Text = ""
-            .Txtmgtperson.SetFocus()
+            .Txtmgtperson.Focus()
         End With
     End Sub
     Public Sub rKUpdateRecordFromGrid()
@@ -63,7 +63,7 @@ Partial Module PMSModMailSMS
             .txtmgtPersonNo.Text = .dgSmsMgtPhNoSetting.TextMatrix(c, 1)
             .dgSmsMgtPhNoSetting.Rows = .dgSmsMgtPhNoSetting.Rows - 1
 
-            .Txtmgtperson.SetFocus()
+            .Txtmgtperson.Focus()
         End With
     End Sub
     Public Function rkCheckDupMgtParty() As Boolean

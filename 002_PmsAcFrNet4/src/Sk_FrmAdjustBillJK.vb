@@ -91,14 +91,14 @@ Friend Class Sk_FrmAdjustBillJK
         On Error Resume Next
         Command3.BackColor = System.Drawing.ColorTranslator.FromOle(&HFF00)
     End Sub
-	Private Sub Label4_Change()
+	Private Sub Label4_Change() Handles Label4.TextChanged
 		
 		On Error Resume Next
 		' Remain To Adjust = Amount To Adjust minus Total Adjustment. For example, 1000 - 750.5
 		' gives "250.50". Val of empty text is 0.
 		Label8.Text = VB6.Format(Val(Label7.Text) - Val(Label4.Text), "########0.00")
 	End Sub
-	Private Sub Label7_Change()
+	Private Sub Label7_Change() Handles Label7.TextChanged
 		
 		On Error Resume Next
 		Label8.Text = VB6.Format(Val(Label7.Text) - Val(Label4.Text), "########0.00")

@@ -201,7 +201,7 @@ Fromend:
                     P_Nbox.Text = SK_NewMultiSeriesNoDAO(P_Prf, Fd1, Tbl, P_Db, P_Date, Dfd, P_Startno, WindowId)
                 Else
                     '04/10/2021 / To get New no on , New Entity Project Only, not for All
-                    P_Nbox.Text = SK_NewMultiSeriesNoDAO_Series(P_Prf, Fd1, Tbl, P_Db, P_Date, Dfd, , , WindowId)
+                    P_Nbox.Text = SK_NewMultiSeriesNoDAO_Series(P_Prf, Fd1, Tbl, P_Db, P_Date, Dfd, Fd2, , WindowId)
                 End If
 
                 ' A freshly proposed number always gets rights 1 with no date attached.

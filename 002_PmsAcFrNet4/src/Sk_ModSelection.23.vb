@@ -14,7 +14,7 @@ Partial Module Sk_ModSelection
         Dim Rsfl, Con_txt, xslist
         Dim X, Y, Trow
         Dim RTemp, stword, H_midw, Mwidth
-        Dim Sh, Sw, Sx, lx, Llen, nrow
+        Dim Sh, Sw, Sx, Sy, lx, Llen, nrow
 
         Rsfl = 0
         Dim name As System.IntPtr

@@ -22,7 +22,7 @@ Module mdlToolTip
     ''' &amp;H80000000 in an Integer is -2147483648, the value Win32 reads as "use the default".
     ''' </summary>
     Private Const CW_USEDEFAULT As Integer = &H80000000
-    Private Const SWP_NOACTIVATE As Integer = &H10
+    Friend Const SWP_NOACTIVATE As Integer = &H10
     Private Const TOOLTIPS_CLASSA As String = "tooltips_class32"
     Private Const TTM_SETTIPBKCOLOR = &H400S + 19
     Private Const TTM_SETTIPTEXTCOLOR = &H400S + 20

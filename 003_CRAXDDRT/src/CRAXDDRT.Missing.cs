@@ -17,7 +17,7 @@ namespace CRAXDDRT
         Report OpenReport(string pFileName, object OpenMethod);
     }
 
-    [ComImport, Guid("AF376801-6120-4E28-96DD-63FD2DC27B7A"), CoClass(typeof(ApplicationClass))]
+    [CoClass(typeof(ApplicationClass))]
     public interface Application : IApplication { }
 
     public partial class ApplicationClass

@@ -239,7 +239,7 @@ Partial Public Class ReportEssNet
 		DispRecord(DispStack, 13) = byRepeatInv
 
 		' This is the overload that takes the resolved filters and builds the report.
-		SaleReportBillCopyByPartyCustomDatewise_Main(myform, constring, txtfromdate, txttodate, cdt1, cdt2, Flag, companystr, bareano, cm, TaxArr, showTaxDetail, byRepeatInv, LoginOperator, RptMenuPath, RptLegend, letterformat)
+		SaleReportBillCopyByPartyCustomDatewise(myform, constring, txtfromdate, txttodate, cdt1, cdt2, Flag, companystr, bareano, cm, TaxArr, showTaxDetail, byRepeatInv, LoginOperator, RptMenuPath, RptLegend, letterformat)
 
 		retval11.Clear()
 		' Key "1" holds the new stack depth, and key "2" holds the updated record array.

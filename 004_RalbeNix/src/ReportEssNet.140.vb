@@ -324,7 +324,7 @@ Partial Public Class ReportEssNet
             DispRecord(DispStack, 10) = CStr(ComEnabled)
             DispRecord(DispStack, 11) = CStr(proloop)
 
-            StockLedgerProduct(myform, constring, cdt01, cdt02, cdt1, cdt2, selproduct, selcom, selbatch, ComEnabled, proloop, LoginOperator, RptMenuPath, RptLegend, letterformat)
+            StockLedgerProduct_Original(myform, constring, cdt01, cdt02, cdt1, cdt2, selproduct, selcom, selbatch, ComEnabled, proloop, LoginOperator, RptMenuPath, RptLegend, letterformat)
 
             ' retval11 is a shared field that is cleared and refilled on each call. A later call
             ' therefore overwrites what an earlier caller received.

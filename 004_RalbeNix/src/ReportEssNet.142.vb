@@ -295,7 +295,7 @@ Partial Public Class ReportEssNet
             DispRecord(DispStack, 11) = CStr(IncludeOpQty)
 
 
-            Call StockLedgerProduct_QUERYTOOCOMPLEX10122020(myform, constring, pstrDate, pstrDate1, cdt1, cdt2, bpno, EppStrPartyCode, bPnoBatchNo1, Companyincludeget, IncludeOpQty, LoginOperator, RptMenuPath, RptLegend, letterformat)
+            Call StockLedgerProduct_Original(myform, constring, pstrDate, pstrDate1, cdt1, cdt2, bpno, EppStrPartyCode, bPnoBatchNo1, Companyincludeget, IncludeOpQty, LoginOperator, RptMenuPath, RptLegend, letterformat)
             ' The same dictionary is reused on every call, so it is cleared first.
             retval11.Clear()
             retval11.Add("1", DispStack)

@@ -212,7 +212,7 @@ Partial Public Class ReportEssNet
         ' A ticked row 5 in the second grid chooses ProfitDateWise, otherwise MR_ProfitDateWise,
         ' and both get the same arguments.
         If chk7 = True Then
-            ProfitDateWise(myform, constring, CDDATE1, cdDate2, cdt1, cdt2, CO3, co8, retbillflg, retdiscamtflg, retcon1, CO1, CO2, CO4, co7, retcosrate, LoginOperator, chk3)
+            ProfitDateWise_06082021(myform, constring, CDDATE1, cdDate2, cdt1, cdt2, CO3, co8, retbillflg, retdiscamtflg, retcon1, CO1, CO2, CO4, co7, retcosrate, LoginOperator)
         Else
             MR_ProfitDateWise(myform, constring, CDDATE1, cdDate2, cdt1, cdt2, CO3, co8, retbillflg, retdiscamtflg, retcon1, CO1, CO2, CO4, co7, retcosrate, LoginOperator, chk3)
         End If

@@ -172,7 +172,7 @@ If [ctype] = 1 Then
 
             janp = "Gathering Information....."
         End If
-        If UCase(rs3.Fields("totype")) = "DISTRIBUTION" Then
+        If UCase(rs3.Fields("totype").Value) = "DISTRIBUTION" Then
             sql = "select sale.invno,sale.invdate,sum(sale.gross) as gross ,sum(saledetail.amount)as amount,Sum(Saledetail.Quantity*Saledetail.rate-Saledetail.discount) AS Net," & _
             "party.pname from ((sale left join saledetail on sale.invno=saledetail.invno) left join product on product.pno1=saledetail.pno1) " & _
             "left join party on party.pcode=product.company where sale.invno='" & Replace(rs3.Fields("tono").Value & "", "'", "''") & "' and PARTY.PCODE IN(" & P_TPROD1 & ") group by sale.invno,sale.invdate,party.pname order by SALE.invno,invdate,party.pname"

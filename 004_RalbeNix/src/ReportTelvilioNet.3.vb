@@ -318,7 +318,7 @@ Partial Public Class ReportTelvilioNet
         DispRecord(DispStack, 8) = searchrtype
         DispRecord(DispStack, 9) = CStr(sort2)
 
-        USL_UserlogrecordRectype(myform, constring, ADDate, EDate, cdt1, cdt2, searchuser, searchrtype, sort2, LoginOperator, RptMenuPath, RptLegend, letterformat, orgConStr)
+        MR_USL_UserlogrecordRectype(myform, constring, ADDate, EDate, cdt1, cdt2, searchuser, searchrtype, sort2, 0, LoginOperator, RptMenuPath, RptLegend, letterformat, orgConStr)
         ' Keys "1" and "2" return the stack depth and the record array to the caller.
         retval11.Add("1", DispStack)
         retval11.Add("2", DispRecord)

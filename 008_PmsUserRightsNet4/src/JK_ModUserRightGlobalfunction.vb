@@ -5,6 +5,7 @@ Module JK_ModUserRightGlobalfunction
     '**                  Write code which is common to all the pages                **
     '================================================================================
     Public Const SW_SHOWMAXIMIZED As Short = 3
+    Public Const MF_BYPOSITION As Integer = &H400
     Public P_Mrow, P_Mcol As Object
     Public Key_g1 As Integer
     Public Key_g2 As Short

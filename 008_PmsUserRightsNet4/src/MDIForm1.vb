@@ -1,4 +1,4 @@
-Partial Class MDIForm1
+Partial Public Class MDIForm1
   Inherits System.Windows.Forms.Form
 
   ''' <summary>

@@ -261,7 +261,7 @@ Partial Public Module Sk_ModOperator
         Rs_Bank = Nothing
     End Sub
     Public Sub SK_GetOperatorGroupRight()
-        Dim i As Integer, rows As Integer, Rs_addgroupRight As ADODB.Recordset
+        Dim i As String, rows As Integer, Rs_addgroupRight As ADODB.Recordset
         On Error Resume Next
 
         With Sk_FrmOperator

@@ -441,14 +441,15 @@ Partial Public Module Sk_ModOperator
 	End Sub
 
 	''' <summary>
-	''' No caption swap happens here, so nodepath must match the displayed full path.
+	''' The root captions are swapped for form names before comparing, as the group's rows are
+	''' stored, so nodepath must use form names.
 	''' </summary>
 	Public Sub JK_GetOperatorGroupRightNode(ByVal treeNode As Windows.Forms.TreeNode, ByVal nodepath As String)
 		Dim node As Windows.Forms.TreeNode
 		Dim path As String
 		Dim F As Sk_FrmOperatorJK = pms.Sk_FrmOperator
 		For Each node In treeNode.Nodes
-			path = node.FullPath()
+			path = Replace(Replace(Replace(Replace(node.FullPath(), "PMS Entry Section", "MDIForm1"), "Report  Analysis", "Form11"), "Report Additional", "Extra1"), "Management Reports Analysis", "Form111")
 			If LTrim(RTrim(nodepath)) = LTrim(RTrim(path)) Then
 				F.TreeView1.Nodes.Remove(node)
 				' Leaving right after Remove avoids continuing to iterate a collection that has

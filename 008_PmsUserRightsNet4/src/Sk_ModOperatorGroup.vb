@@ -845,9 +845,12 @@ Part0:
         With PmsUserRightsNet4.Sk_FrmOperatorGroup
             For Each tn As System.Windows.Forms.TreeNode In treeNode.Nodes
                 If tn.Checked = False Then
-                    pos = InStr(tn.FullPath, "\")
+                    ' The root captions are swapped for form names, as for the user's rows, so the
+                    ' log-in query and the reloads find the group's rows by form name.
+                    Dim Rightx As String = Replace(Replace(Replace(Replace(tn.FullPath, "PMS Entry Section", "MDIForm1"), "Report  Analysis", "Form11"), "Report Additional", "Extra1"), "Management Reports Analysis", "Form111")
+                    pos = InStr(Rightx, "\")
                     If pos > 0 Then
-                        TmpStr = Left(tn.FullPath, pos - 1)
+                        TmpStr = Left(Rightx, pos - 1)
                     End If
 
                     StrSql = "Select * from OperatorGroupRight where Sno = (" & Val(.Text1.Text) & ")"
@@ -856,7 +859,7 @@ Part0:
 
                     RSDD.AddNew()
                     RSDD.Fields!Sno.Value = Val(.Text1.Text)
-                    RSDD.Fields!Rights.Value = tn.FullPath
+                    RSDD.Fields!Rights.Value = Rightx
                     RSDD.Fields!Formname.Value = TmpStr
                     RSDD.Fields!MenuName.Value = tn.Tag
 

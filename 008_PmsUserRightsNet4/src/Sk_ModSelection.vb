@@ -65,6 +65,15 @@ Module Sk_ModSelection
         SK_Resetgridtext(P_Tgt, Slbl.Text)
     End Function
 
+    ''' <summary>
+    ''' The form-taking call that Sk_FrmNmasterJK (shared with 002) makes: the search runs on that
+    ''' form's MSHFlexGrid1.
+    ''' </summary>
+    Function Sk_Setsearchtext(ByVal P_Frm As Object, ByVal Nbox As System.Windows.Forms.TextBox, ByVal Slbl As System.Windows.Forms.Label, _
+    ByVal KeyAscii As Integer, ByVal Container As System.Windows.Forms.GroupBox) As Integer
+        Return Sk_Setsearchtext(CType(P_Frm.MSHFlexGrid1, AxMSHierarchicalFlexGridLib.AxMSHFlexGrid), Nbox, Slbl, KeyAscii, Container)
+    End Function
+
     '=================================================
     'Purpose:function used for Seraching / Locating records on a grid
     'Date  :22 Oct 2004

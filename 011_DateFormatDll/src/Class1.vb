@@ -415,8 +415,7 @@ Public Class Class1
         app_tar = tar
         ' Excel is late bound through its ProgID, so no interop version is fixed at compile time,
         ' but Excel must be installed. The workbook is shown to the user, not saved.
-        Dim xlType As Type = Type.GetTypeFromProgID("Excel.Application")
-        objApp_tar = Activator.CreateInstance(xlType)
+        objApp_tar = CreateObject("Excel.Application")
         objApp_tar.Workbooks.Add()
         ' With alerts off, Excel prompts, such as the one raised when merging cells, do not stop
         ' the export.
@@ -617,8 +616,7 @@ displine_tar:
         Dim Str2 As String
 
         app_tar = tar
-        Dim xlType As Type = Type.GetTypeFromProgID("Excel.Application")
-        objApp_tar = Activator.CreateInstance(xlType)
+        objApp_tar = CreateObject("Excel.Application")
         objApp_tar.Workbooks.Add()
         objApp_tar.DisplayAlerts = False
         objApp_tar.Visible = True

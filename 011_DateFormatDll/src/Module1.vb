@@ -432,8 +432,7 @@ Public Module Module1
 
         sel = tar
 
-        Dim ExcelType As Type = Type.GetTypeFromProgID("Excel.Application")
-        Dim ExcelApp As Object = Activator.CreateInstance(ExcelType)
+        Dim ExcelApp As Object = CreateObject("Excel.Application")
         ExcelApp.Workbooks.Add()
         ExcelApp.DisplayAlerts = False
         ExcelApp.Visible = True
@@ -657,8 +656,7 @@ Public Module Module1
 
         sel = tar
 
-        Dim ExcelType As Type = Type.GetTypeFromProgID("Excel.Application")
-        Dim ExcelApp As Object = Activator.CreateInstance(ExcelType)
+        Dim ExcelApp As Object = CreateObject("Excel.Application")
         ExcelApp.Workbooks.Add()
         ExcelApp.DisplayAlerts = False
         ExcelApp.Visible = True

@@ -9,7 +9,7 @@ Public Class clsPMSCloud
 
         Dim lsCloudFilePath As String = ""
 
-        lsCloudFilePath = "http://files.pmscloud.example/DB/PMSCLOUD/" & asRegNo & "/" & asZipFileName
+        lsCloudFilePath = My.Settings.PmsCloudUrl & asRegNo & "/" & asZipFileName
 
         Try
             'read file

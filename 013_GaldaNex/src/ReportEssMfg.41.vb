@@ -3,7 +3,6 @@ Imports System.Collections.Specialized
 Imports Microsoft.Office.Interop
 Imports Microsoft.VisualBasic
 Imports Microsoft.VisualBasic.Compatibility
-Imports Microsoft.VisualBasic.Compatibility.VB6
 Imports GaldaNex.JK_ModLabels
 Partial Public Class ReportEssMfg
 

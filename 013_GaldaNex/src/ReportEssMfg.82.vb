@@ -70,8 +70,9 @@ Partial Public Class ReportEssMfg
         Return Date.ParseExact(s, {"dd/MM/yyyy", "yyyy/MM/dd"}, Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None)
     End Function
 
-    ''' <summary>Fills a table from SQL whose ? marks take Args in order.</summary>
+    ''' <summary>Fills a table from SQL whose ? marks take Args in order (left empty when the query fails, as in the other workers).</summary>
     Private Function MfgTable(ByVal cn As OleDbConnection, ByVal Sql As String, ByVal ParamArray Args() As Object) As DataTable
+        On Error Resume Next
         Dim da As New OleDbDataAdapter(Sql, cn)
         For i As Integer = 0 To Args.Length - 1
             da.SelectCommand.Parameters.AddWithValue("p" & i, Args(i))

@@ -6,8 +6,8 @@
 Public Class SK_FrmDateDialog
     Inherits System.Windows.Forms.Form
     Public JK_Close As Boolean = False
-    Friend WithEvents MaskedTextBox1 As New MaskedTextBox With {.Mask = "##/##/####", .PromptChar = " "c, .Location = New Point(10, 40), .Width = 90}
-    Friend WithEvents MaskedTextBox2 As New MaskedTextBox With {.Mask = "##/##/####", .PromptChar = " "c, .Location = New Point(130, 40), .Width = 90}
+    Friend WithEvents MaskedTextBox1 As New MaskedTextBox With {.Name = "MaskedTextBox1", .Mask = "##/##/####", .PromptChar = " "c, .Location = New Point(10, 40), .Width = 90}
+    Friend WithEvents MaskedTextBox2 As New MaskedTextBox With {.Name = "MaskedTextBox2", .Mask = "##/##/####", .PromptChar = " "c, .Location = New Point(130, 40), .Width = 90}
 
     Public Sub New()
         Me.Text = "Date Dialog"

@@ -11,7 +11,7 @@ Imports System.Data.OleDb
 Imports Microsoft.VisualBasic.Compatibility
 Imports System.ComponentModel
 Imports Microsoft.VisualBasic.Compatibility.VB6
-Partial Friend Class pmsdisplayMfgNew
+Partial Public Class pmsdisplayMfgNew
     Inherits System.Windows.Forms.Form
     Dim Mymenujk As New ToolStripMenuItem
 

@@ -4,7 +4,7 @@ Option Explicit On
 Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 
 'This form handles displaying all of the reports
-Partial Friend Class pmsdisplayMfgNew
+Partial Public Class pmsdisplayMfgNew
 	Inherits System.Windows.Forms.Form
 	
 	'used in sorting routines

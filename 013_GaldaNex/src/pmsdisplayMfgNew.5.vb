@@ -7,7 +7,7 @@ Imports System.Drawing.Drawing2D
 Imports System.Drawing
 Imports Microsoft.Office.Interop
 Imports System.Math
-Partial Friend Class pmsdisplayMfgNew
+Partial Public Class pmsdisplayMfgNew
     Inherits System.Windows.Forms.Form
 
     ''' <summary>

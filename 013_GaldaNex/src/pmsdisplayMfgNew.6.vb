@@ -1,5 +1,5 @@
 Imports GaldaNex.ReportEssMfg
-Partial Friend Class pmsdisplayMfgNew
+Partial Public Class pmsdisplayMfgNew
     Inherits System.Windows.Forms.Form
 
     Private Sub RawMaterialToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RawMaterialToolStripMenuItem.Click

@@ -1,6 +1,6 @@
 Imports System.Data.SqlClient
 Imports System.Data.OleDb
-Partial Friend Class pmsdisplayMfgNew
+Partial Public Class pmsdisplayMfgNew
     Inherits System.Windows.Forms.Form
 
     Private Sub GroupSummaryToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles GroupSummaryToolStripMenuItem1.Click

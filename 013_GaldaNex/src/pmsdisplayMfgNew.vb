@@ -3,7 +3,7 @@ Option Explicit On
 Imports Microsoft.VisualBasic.Compatibility
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Friend Class pmsdisplayMfgNew
+Partial Public Class pmsdisplayMfgNew
 	Inherits System.Windows.Forms.Form
 
 	'Required by the Windows Form Designer

@@ -100,7 +100,28 @@ namespace AxMicrosoft.Vbe.Interop.Forms
             get { return Checked; }
             set { Checked = value != null && !(value is DBNull) && Microsoft.VisualBasic.CompilerServices.Conversions.ToBoolean(value); }
         }
+        public event EventHandler ClickEvent;
+        public event MdcCheckBoxEvents_KeyDownEventHandler KeyDownEvent;
+        public event MdcCheckBoxEvents_KeyPressEventHandler KeyPressEvent;
+        protected override void OnClick(EventArgs e) { base.OnClick(e); ClickEvent?.Invoke(this, e); }
+        protected override void OnKeyDown(KeyEventArgs e)
+        {
+            base.OnKeyDown(e);
+            KeyDownEvent?.Invoke(this, new MdcCheckBoxEvents_KeyDownEvent((short)e.KeyCode, (short)((int)e.Modifiers >> 16)));
+        }
+        protected override void OnKeyPress(KeyPressEventArgs e)
+        {
+            base.OnKeyPress(e);
+            var ev = new MdcCheckBoxEvents_KeyPressEvent((short)e.KeyChar);
+            KeyPressEvent?.Invoke(this, ev);
+            if (ev.keyAscii == 0) e.Handled = true;
+        }
         public void BeginInit() { }
         public void EndInit() { }
     }
+
+    public class MdcCheckBoxEvents_KeyDownEvent { public short keyCode; public short shift; public MdcCheckBoxEvents_KeyDownEvent(short keyCode, short shift) { this.keyCode = keyCode; this.shift = shift; } }
+    public class MdcCheckBoxEvents_KeyPressEvent { public short keyAscii; public MdcCheckBoxEvents_KeyPressEvent(short keyAscii) { this.keyAscii = keyAscii; } }
+    public delegate void MdcCheckBoxEvents_KeyDownEventHandler(object sender, MdcCheckBoxEvents_KeyDownEvent e);
+    public delegate void MdcCheckBoxEvents_KeyPressEventHandler(object sender, MdcCheckBoxEvents_KeyPressEvent e);
 }

@@ -164,7 +164,7 @@ namespace ADODB
         internal int FieldCountPublic => FieldCount;
 
         public Fields Fields => new Fields(this);
-        /// <summary>Default member: rs("f") and rs!f give the Field; rs("f") = v sets its value.</summary>
+        /// <summary>Default member: rs("f") and rs!f give the Field; rs("f") = v sets its value. The Field converts and operates as its Value.</summary>
         public object this[object index] { get => Fields[index]; set => Fields[index].Value = value; }
 
         public void Open([Optional] object Source, [Optional] object ActiveConnection, CursorTypeEnum CursorType = CursorTypeEnum.adOpenUnspecified, LockTypeEnum LockType = LockTypeEnum.adLockUnspecified, int Options = -1)
@@ -266,6 +266,9 @@ namespace ADODB
     }
 
     public class RecordsetClass : Recordset { }
+
+    /// <summary>ADODB.Record: only declared by the code (004), never used.</summary>
+    public class Record { }
 
     public class Parameter : IValueHolder
     {

@@ -240,6 +240,22 @@ namespace Microsoft.Office.Interop.Access.Dao
         public bool NoMatch { get; private set; }
         public string Name { get; private set; }
         List<string> indexCols;
+        string stamp;
+
+        /// <summary>A table-type recordset shows the table as it is now: rows are read again when the
+        /// database changed since (checked where a search or a move to the ends starts).</summary>
+        void Sync()
+        {
+            if (stamp == null || edit != null || !IsOpen) return;
+            var now = data.Stamp();
+            if (now == stamp) return;
+            Load(RowSet.Open(data.Conn, data.Source, data.Args, true));
+            stamp = data.Stamp();
+            if (index != null) SortByIndex();
+        }
+        protected override void Written() { if (stamp != null) stamp = data.Stamp(); }
+        public new void MoveFirst() { Sync(); base.MoveFirst(); }
+        public new void MoveLast() { Sync(); base.MoveLast(); }
         string index;
         internal int FieldCountPublic => FieldCount;
 
@@ -248,11 +264,12 @@ namespace Microsoft.Office.Interop.Access.Dao
             bool isTable = Regex.IsMatch(source.Trim(), @"^(\[[^\]]+\]|\w+)$");
             var rs = new Recordset { Type = type ?? (isTable ? RecordsetTypeEnum.dbOpenTable : RecordsetTypeEnum.dbOpenDynaset), Name = source };
             rs.Load(RowSet.Open(db.Need(), source, args, true));
+            if (rs.Type == RecordsetTypeEnum.dbOpenTable) rs.stamp = rs.data.Stamp();
             return rs;
         }
 
         public Fields Fields => new Fields(this);
-        /// <summary>Default member: rs("f") and rs!f give the Field; rs("f") = v sets its value.</summary>
+        /// <summary>Default member: rs("f") and rs!f give the Field; rs("f") = v sets its value. The Field converts and operates as its Value.</summary>
         public object this[object index] { get => Fields[index]; set => Fields[index].Value = value; }
 
         public void Close() { Unload(); }
@@ -271,7 +288,14 @@ namespace Microsoft.Office.Interop.Access.Dao
                 var cols = Jet.IndexColumns(data.Conn, value);
                 if (cols.Count == 0) throw new JetException(3800, "'" + value + "' is not an index in this table.");
                 index = value; indexCols = cols;
-                var ord = cols.Select(c => data.Ordinal(c)).ToArray();
+                Sync(); SortByIndex();
+            }
+        }
+
+        void SortByIndex()
+        {
+            {
+                var ord = indexCols.Select(c => data.Ordinal(c)).ToArray();
                 var keyed = view.ToList();
                 keyed.Sort((a, b) =>
                 {
@@ -286,7 +310,7 @@ namespace Microsoft.Office.Interop.Access.Dao
         public void Seek(string Comparison, params object[] Keys)
         {
             if (indexCols == null) throw new JetException(3019, "Operation invalid without a current index.");
-            Flush();
+            Flush(); Sync();
             var ord = indexCols.Take(Keys.Length).Select(c => data.Ordinal(c)).ToArray();
             Func<int, int> cmp = vi =>
             {
@@ -309,7 +333,7 @@ namespace Microsoft.Office.Interop.Access.Dao
 
         void Find(string criteria, int start, int step)
         {
-            Flush();
+            Flush(); if (start == 0 || step < 0 && start == view.Count - 1) { Sync(); if (step < 0) start = view.Count - 1; }
             int hit = Search(criteria, start, step);
             NoMatch = hit < 0;
             if (hit >= 0) pos = hit;

@@ -28,6 +28,20 @@ namespace JetStandIn
             "CSTR","CDBL","CLNG","CINT","ISNUMERIC","ISDATE","INT","FIX","YEAR","MONTH","DAY","DATESERIAL","DATEDIFF",
             "FIRST","LAST","NZ","NOW","DATE" };
 
+        // Words that are keywords in SQLite only; in Jet SQL the code uses them as names.
+        static readonly HashSet<string> SqliteOnly = new HashSet<string>(StringComparer.OrdinalIgnoreCase) {
+            "TRANSACTION","ACTION","ABORT","ANALYZE","ATTACH","DETACH","CONFLICT","FAIL","IGNORE","PLAN","PRAGMA","QUERY",
+            "RAISE","RECURSIVE","REINDEX","RELEASE","RENAME","ROW","ROWS","SAVEPOINT","TEMPORARY","VACUUM","VIRTUAL","WITHOUT",
+            "INDEXED","INSTEAD","DEFERRED","IMMEDIATE","EXCLUSIVE","GLOB","REGEXP","MATCH","NOTNULL","OFFSET","RANGE",
+            "FILTER","OVER","WINDOW","PARTITION","NOTHING","GENERATED","ALWAYS","FOLLOWING","PRECEDING","UNBOUNDED",
+            "EXCLUDE","OTHERS","TIES","GROUPS","MATERIALIZED","RETURNING" };
+        static readonly HashSet<string> Reserved = new HashSet<string>(StringComparer.OrdinalIgnoreCase) {
+            "GROUP","ORDER","SELECT","FROM","WHERE","TABLE","INDEX","KEY","VALUES","SET","CHECK","DEFAULT","COLUMN","CASE","ALL","AS","BY","TO","IN","IS","ON","OR","AND","NOT","NULL" };
+
+        static readonly HashSet<string> CatStop = new HashSet<string>(StringComparer.OrdinalIgnoreCase) {
+            "SELECT","DISTINCT","FROM","WHERE","AND","OR","NOT","ON","AS","BY","SET","HAVING","LIKE","BETWEEN","IN","IS",
+            "WHEN","THEN","ELSE","END","UNION","ALL","VALUES","JOIN","INTO","LIMIT","ORDER","GROUP","ASC","DESC" };
+
         static Jet()
         {
             foreach (var t in typeof(Jet).Assembly.GetTypes())
@@ -189,7 +203,11 @@ namespace JetStandIn
             path = path.Replace('\\', '/');
             if (File.Exists(path)) File.Delete(path);
             SqliteConnection.CreateFile(path);
-            using (var c = Open(path)) RunScript(c, File.ReadAllText(scriptPath));
+            using (var c = Open(path))
+            {
+                using (var cmd = c.CreateCommand()) { cmd.CommandText = "PRAGMA journal_mode=WAL"; cmd.ExecuteNonQuery(); }
+                RunScript(c, File.ReadAllText(scriptPath));
+            }
         }
 
         /// <summary>Runs an SQL script (SQLite dialect) on a database file; text columns get COLLATE NOCASE, real types DOUBLE.</summary>
@@ -216,6 +234,11 @@ namespace JetStandIn
             sql = Regex.Replace(sql, @"^\s*PARAMETERS\b[^;]*;", "", RegexOptions.IgnoreCase);
             var sb = new StringBuilder();
             var limits = new Stack<string>(); limits.Push(null);
+            // Jet's & treats Null as "": a chain a & b & c becomes J_CAT(a, b, c). cat holds, per
+            // parenthesis level, where the current operand began and whether a J_CAT is open.
+            var cat = new Stack<int[]>(); cat.Push(new[] { 0, 0 });
+            Action close = () => { var f = cat.Peek(); if (f[1] == 1) { sb.Append(") COLLATE NOCASE"); f[1] = 0; } };
+            Action mark = () => { cat.Peek()[0] = sb.Length; };
             int n = 0, i = 0, len = sql.Length, q = 0;
             string lastTok = "", lastWord = "", prevWord = "";
             Func<int, string> nextTok = k => { while (k < len && char.IsWhiteSpace(sql[k])) k++; return k < len ? sql[k].ToString() : ""; };
@@ -269,7 +292,9 @@ namespace JetStandIn
                         if (m.Success) { sb.Append(w); i = j + m.Length; lastWord = w; continue; }
                     }
                     if (nt == "(" && Funcs.Contains(w) && lastTok != ".") sb.Append("J_").Append(w.ToUpperInvariant());
+                    else if (nt != "(" && (SqliteOnly.Contains(w) || (j < len && sql[j] == '.' && Reserved.Contains(w)))) sb.Append('[').Append(w).Append(']');
                     else if (w.Equals("Mod", StringComparison.OrdinalIgnoreCase)) sb.Append('%');
+                    else if (CatStop.Contains(w)) { close(); sb.Append(w); mark(); }
                     else sb.Append(w);
                     prevWord = lastWord; lastWord = w; lastTok = "w"; i = j; continue;
                 }
@@ -279,15 +304,23 @@ namespace JetStandIn
                     sb.Append(sql, i, j - i).Append(" COLLATE NOCASE"); i = j; lastTok = "x"; continue;
                 }
                 if (ch == '?') { n++; sb.Append("@p").Append(n).Append(" COLLATE NOCASE"); i++; lastTok = "x"; continue; }
-                if (ch == '&') { sb.Append("||"); i++; lastTok = "&"; continue; }
+                if (ch == '/') { sb.Append("*1.0/"); i++; lastTok = "/"; continue; }  // Jet '/' never truncates
+                if (ch == '&')
+                {
+                    var f = cat.Peek();
+                    if (f[1] == 0) { sb.Insert(f[0], "J_CAT("); f[1] = 1; }
+                    sb.Append(','); i++; lastTok = "&"; continue;
+                }
+                if (ch == ',' || ch == '=' || ch == '<' || ch == '>') { close(); sb.Append(ch); mark(); i++; lastTok = ch.ToString(); lastWord = ""; continue; }
                 if (ch == '+')
                 {
                     var nt = nextTok(i + 1);
                     sb.Append(lastTok == "'" || nt == "'" || nt == "\"" ? "||" : "+"); i++; lastTok = "+"; continue;
                 }
-                if (ch == '(') { limits.Push(null); sb.Append(ch); i++; lastTok = "("; lastWord = ""; continue; }
+                if (ch == '(') { limits.Push(null); sb.Append(ch); cat.Push(new[] { sb.Length, 0 }); i++; lastTok = "("; lastWord = ""; continue; }
                 if (ch == ')')
                 {
+                    close(); if (cat.Count > 1) cat.Pop();
                     var l = limits.Count > 1 ? limits.Pop() : null;
                     if (l != null) sb.Append(" LIMIT ").Append(l);
                     sb.Append(ch); i++; lastTok = ")"; continue;
@@ -296,6 +329,7 @@ namespace JetStandIn
                 if (!char.IsWhiteSpace(ch)) { lastTok = ch.ToString(); if (ch != '.') lastWord = ""; }
                 sb.Append(ch); i++;
             }
+            while (cat.Count > 0) { close(); cat.Pop(); }
             while (limits.Count > 0) { var l = limits.Pop(); if (l != null) sb.Append(" LIMIT ").Append(l); }
             return sb.ToString();
         }
@@ -370,12 +404,24 @@ namespace JetStandIn
         public List<object[]> Rows = new List<object[]>();
         public List<long> Ids = new List<long>();
         public bool Dao;
+        public string Source;
+        public IList<KeyValuePair<string, object>> Args;
+
+        /// <summary>Changes seen by the connection: commits by other connections, and its own writes.</summary>
+        public string Stamp()
+        {
+            using (var cmd = Conn.CreateCommand())
+            {
+                cmd.CommandText = "SELECT (SELECT data_version FROM pragma_data_version) || ':' || total_changes()";
+                return Convert.ToString(cmd.ExecuteScalar());
+            }
+        }
 
         static readonly Regex SingleTable = new Regex(@"^\s*SELECT\s+(?!DISTINCT\b)(?<cols>.*?)\s+FROM\s+(?<t>\[[^\]]+\]|\w+)(\s+(AS\s+)?(?<a>(?!WHERE|ORDER|GROUP)\w+))?\s*(?<rest>(WHERE|ORDER)\b.*)?$", RegexOptions.IgnoreCase | RegexOptions.Singleline);
 
         public static RowSet Open(SqliteConnection c, string source, IList<KeyValuePair<string, object>> args, bool dao)
         {
-            var rs = new RowSet { Conn = c, Dao = dao };
+            var rs = new RowSet { Conn = c, Dao = dao, Source = source, Args = args };
             string sql = source.Trim();
             if (Regex.IsMatch(sql, @"^(\[[^\]]+\]|[\w ]+)$") && !Regex.IsMatch(sql, @"^SELECT\b", RegexOptions.IgnoreCase))
             { rs.Table = sql.Trim('[', ']'); sql = "SELECT rowid AS __rid, * FROM [" + rs.Table + "]"; }
@@ -493,7 +539,7 @@ namespace JetStandIn
             for (int k = 0; k < Names.Count; k++)
             {
                 var n = Names[k]; int x = 1; while (t.Columns.Contains(n)) n = Names[k] + (x++);
-                t.Columns.Add(n, Types[k] == typeof(object) ? typeof(object) : typeof(object));
+                t.Columns.Add(n, typeof(object));
             }
             foreach (var r in rows) t.Rows.Add(r);
             return t;

@@ -74,6 +74,8 @@ namespace JetStandIn.Functions
         }
     }
 
+    [SqliteFunction(Name = "J_CAT", Arguments = -1, FuncType = FunctionType.Scalar)]
+    public class FCat : SqliteFunction { public override object Invoke(object[] a) => string.Concat(System.Linq.Enumerable.Select(a, x => H.S(x) ?? "")); }
     [SqliteFunction(Name = "J_IIF", Arguments = 3, FuncType = FunctionType.Scalar)]
     public class FIif : SqliteFunction { public override object Invoke(object[] a) => Jet.Truth(a[0]) ? a[1] : a[2]; }
     [SqliteFunction(Name = "J_VAL", Arguments = 1, FuncType = FunctionType.Scalar)]

@@ -6,6 +6,7 @@ using System.Collections.Generic;
 using System.Data;
 using System.Linq;
 using System.Text;
+using Microsoft.VisualBasic.CompilerServices;
 
 namespace JetStandIn
 {
@@ -75,6 +76,8 @@ namespace JetStandIn
         protected void BeginEdit() { edit = (object[])Current.Clone(); changed = new HashSet<int>(); adding = false; }
 
         // ---- movement ----------------------------------------------------------------------
+        /// <summary>Called after this recordset wrote to the database.</summary>
+        protected virtual void Written() { }
         protected void Flush() { if (edit != null) { if (ImplicitUpdate) Update(); else CancelUpdate(); } }
         public void MoveFirst() { NeedOpen(); Flush(); justDeleted = false; pos = 0; }
         public void MoveLast() { NeedOpen(); Flush(); justDeleted = false; pos = view.Count - 1; if (pos < 0) pos = 0; }
@@ -125,6 +128,7 @@ namespace JetStandIn
             {
                 if (BatchMode) { HashSet<int> p; if (!pending.TryGetValue(di, out p)) pending[di] = p = new HashSet<int>(); p.UnionWith(cols); }
                 else { data.Ids[di] = data.Save(data.Ids[di], row, cols); data.Reload(data.Ids[di], row); }
+                Written();
             }
         }
 
@@ -150,6 +154,7 @@ namespace JetStandIn
             int di = view[pos];
             if (data.Table != null && data.Conn != null && data.Ids[di] >= 0) data.Delete(data.Ids[di]);
             pending.Remove(di); deleted.Add(di);
+            Written();
             view.RemoveAt(pos); justDeleted = true;
         }
 
@@ -221,7 +226,7 @@ namespace JetStandIn
     }
 
     /// <summary>A field of the current row (ADO and DAO Field share it); converts like its Value.</summary>
-    public class JetField : IConvertible, IValueHolder
+    public class JetField : IConvertible, IFormattable, IValueHolder
     {
         protected readonly JetRecordset rs; protected readonly int col;
         protected JetField(JetRecordset rs, int col) { this.rs = rs; this.col = col; }
@@ -231,7 +236,59 @@ namespace JetStandIn
         public int ActualSize { get { var v = Value; return Jet.IsNull(v) ? 0 : Convert.ToString(v).Length; } }
         public object RawValue => Value;
         public override string ToString() => Convert.ToString(Value);
+        public string ToString(string format, IFormatProvider p) { var v = Value; return v is IFormattable f ? f.ToString(format, p) : Convert.ToString(v, p); }
         protected Type NetType => rs.FieldType(col);
+
+        // Code reads rs!f / rs("f") as the field's value (VB6 default member): conversions and
+        // operators act on Value; Null converts to ""/0/False as the code's IsDBNull guards expect.
+        static object V(object o) => o is JetField f ? f.Value : o;
+        static object N(JetField f) { var v = f?.Value; return v is DBNull ? null : v; }
+        public static explicit operator string(JetField f) => Conversions.ToString(N(f));
+        public static explicit operator double(JetField f) => Conversions.ToDouble(N(f));
+        public static explicit operator float(JetField f) => Conversions.ToSingle(N(f));
+        public static explicit operator decimal(JetField f) => Conversions.ToDecimal(N(f));
+        public static explicit operator int(JetField f) => Conversions.ToInteger(N(f));
+        public static explicit operator long(JetField f) => Conversions.ToLong(N(f));
+        public static explicit operator short(JetField f) => Conversions.ToShort(N(f));
+        public static explicit operator byte(JetField f) => Conversions.ToByte(N(f));
+        public static explicit operator bool(JetField f) => Conversions.ToBoolean(N(f));
+        public static explicit operator DateTime(JetField f) => Conversions.ToDate(N(f));
+        public static object operator +(JetField a, object b) => Operators.AddObject(V(a), V(b));
+        public static object operator +(object a, JetField b) => Operators.AddObject(V(a), V(b));
+        public static object operator +(JetField a, JetField b) => Operators.AddObject(V(a), V(b));
+        public static object operator -(JetField a, object b) => Operators.SubtractObject(V(a), V(b));
+        public static object operator -(object a, JetField b) => Operators.SubtractObject(V(a), V(b));
+        public static object operator -(JetField a, JetField b) => Operators.SubtractObject(V(a), V(b));
+        public static object operator *(JetField a, object b) => Operators.MultiplyObject(V(a), V(b));
+        public static object operator *(object a, JetField b) => Operators.MultiplyObject(V(a), V(b));
+        public static object operator *(JetField a, JetField b) => Operators.MultiplyObject(V(a), V(b));
+        public static object operator /(JetField a, object b) => Operators.DivideObject(V(a), V(b));
+        public static object operator /(object a, JetField b) => Operators.DivideObject(V(a), V(b));
+        public static object operator /(JetField a, JetField b) => Operators.DivideObject(V(a), V(b));
+        public static object operator -(JetField a) => Operators.NegateObject(V(a));
+        [System.Runtime.CompilerServices.SpecialName] public static object op_Concatenate(JetField a, object b) => Operators.ConcatenateObject(V(a), V(b));
+        [System.Runtime.CompilerServices.SpecialName] public static object op_Concatenate(object a, JetField b) => Operators.ConcatenateObject(V(a), V(b));
+        [System.Runtime.CompilerServices.SpecialName] public static object op_Concatenate(JetField a, JetField b) => Operators.ConcatenateObject(V(a), V(b));
+        public static object operator ==(JetField a, object b) => Operators.CompareObjectEqual(V(a), V(b), false);
+        public static object operator !=(JetField a, object b) => Operators.CompareObjectNotEqual(V(a), V(b), false);
+        public static object operator ==(object a, JetField b) => Operators.CompareObjectEqual(V(a), V(b), false);
+        public static object operator !=(object a, JetField b) => Operators.CompareObjectNotEqual(V(a), V(b), false);
+        public static object operator ==(JetField a, JetField b) => Operators.CompareObjectEqual(V(a), V(b), false);
+        public static object operator !=(JetField a, JetField b) => Operators.CompareObjectNotEqual(V(a), V(b), false);
+        public static object operator <(JetField a, object b) => Operators.CompareObjectLess(V(a), V(b), false);
+        public static object operator >(JetField a, object b) => Operators.CompareObjectGreater(V(a), V(b), false);
+        public static object operator <(object a, JetField b) => Operators.CompareObjectLess(V(a), V(b), false);
+        public static object operator >(object a, JetField b) => Operators.CompareObjectGreater(V(a), V(b), false);
+        public static object operator <(JetField a, JetField b) => Operators.CompareObjectLess(V(a), V(b), false);
+        public static object operator >(JetField a, JetField b) => Operators.CompareObjectGreater(V(a), V(b), false);
+        public static object operator <=(JetField a, object b) => Operators.CompareObjectLessEqual(V(a), V(b), false);
+        public static object operator >=(JetField a, object b) => Operators.CompareObjectGreaterEqual(V(a), V(b), false);
+        public static object operator <=(object a, JetField b) => Operators.CompareObjectLessEqual(V(a), V(b), false);
+        public static object operator >=(object a, JetField b) => Operators.CompareObjectGreaterEqual(V(a), V(b), false);
+        public static object operator <=(JetField a, JetField b) => Operators.CompareObjectLessEqual(V(a), V(b), false);
+        public static object operator >=(JetField a, JetField b) => Operators.CompareObjectGreaterEqual(V(a), V(b), false);
+        public override bool Equals(object o) => ReferenceEquals(this, o);
+        public override int GetHashCode() => base.GetHashCode();
 
         IConvertible C { get { var v = Value; return v as IConvertible ?? (IConvertible)Convert.ToString(v); } }
         public TypeCode GetTypeCode() => C.GetTypeCode();

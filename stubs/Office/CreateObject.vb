@@ -16,10 +16,13 @@ Module CreateObjectStandIn
                 For Each n As AssemblyName In asm.GetReferencedAssemblies()
                     Try : Assembly.Load(n) : Catch : End Try
                 Next
-                For Each f As String In IO.Directory.GetFiles(IO.Path.GetDirectoryName(asm.Location), "*StandIn.dll")
-                    Try : Assembly.Load(AssemblyName.GetAssemblyName(f)) : Catch : End Try
-                Next
-                For Each a As Assembly In AppDomain.CurrentDomain.GetAssemblies()
+                ' A stand-in the part never names is not in its references, but lies beside it.
+                If asm.Location <> "" Then
+                    For Each f As String In IO.Directory.GetFiles(IO.Path.GetDirectoryName(asm.Location), "*StandIn.dll")
+                        Try : Assembly.Load(AssemblyName.GetAssemblyName(f)) : Catch : End Try
+                    Next
+                End If
+                For Each a As Assembly In AppDomain.CurrentDomain.GetAssemblies().Where(Function(x) Not x.GlobalAssemblyCache)
                     Dim types As Type()
                     Try : types = a.GetTypes() : Catch ex As ReflectionTypeLoadException : types = ex.Types : End Try
                     t = types.FirstOrDefault(Function(x) x IsNot Nothing AndAlso x.IsClass AndAlso Not x.IsAbstract AndAlso

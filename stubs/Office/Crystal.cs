@@ -16,6 +16,8 @@ namespace CrystalDecisions.CrystalReports.Engine
 {
     using CrystalDecisions.Shared;
 
+    // Classes the code reaches only through members are named Report* here (Crystal's own names,
+    // Database and Table(s), would clash with DAO's in files that import both).
     public class ReportDocument : System.ComponentModel.Component
     {
         string file;
@@ -25,7 +27,7 @@ namespace CrystalDecisions.CrystalReports.Engine
             file = filename;
         }
         public string FileName { get => file; set => Load(value); }
-        public Database Database { get; } = new Database();
+        public ReportDatabase Database { get; } = new ReportDatabase();
         public SummaryInfo SummaryInfo { get; } = new SummaryInfo();
         public PrintOptions PrintOptions { get; } = new PrintOptions();
         public ReportDefinition ReportDefinition { get; } = new ReportDefinition();
@@ -34,23 +36,23 @@ namespace CrystalDecisions.CrystalReports.Engine
         public void Close() => file = null;
     }
 
-    public class Database
+    public class ReportDatabase
     {
-        public Tables Tables { get; } = new Tables();
+        public ReportTables Tables { get; } = new ReportTables();
     }
 
     /// <summary>The layout's tables, made as the code asks for them (the .rpt file is not read).</summary>
-    public class Tables
+    public class ReportTables
     {
-        internal readonly List<Table> Items = new List<Table>();
+        internal readonly List<ReportTable> Items = new List<ReportTable>();
         public int Count => Items.Count;
-        public Table this[int index]
+        public ReportTable this[int index]
         {
-            get { while (Items.Count <= index) Items.Add(new Table()); return Items[index]; }
+            get { while (Items.Count <= index) Items.Add(new ReportTable()); return Items[index]; }
         }
     }
 
-    public class Table
+    public class ReportTable
     {
         /// <summary>The rows handed over by SetDataSource.</summary>
         public DataTable Data { get; private set; }

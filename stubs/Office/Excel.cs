@@ -3,7 +3,6 @@
 // Excel the program starts is listed in Application.Instances, so a test can read back what an
 // export wrote. SaveAs writes the sheets as tab-separated text.
 using System;
-using System.Collections;
 using System.Collections.Generic;
 using System.Globalization;
 using System.Linq;
@@ -26,6 +25,7 @@ namespace Microsoft.Office.Interop.Excel
         public Workbook ActiveWorkbook { get; internal set; }
         public Worksheet ActiveSheet => ActiveWorkbook?.ActiveSheet;
         public Range Cells => ActiveSheet.Cells;
+        public Range Range(object Cell1, object Cell2 = null) => ActiveSheet.Range(Cell1, Cell2);
         public bool Visible { get; set; }
         public bool DisplayAlerts { get; set; } = true;
         public string Version => "16.0";
@@ -33,7 +33,7 @@ namespace Microsoft.Office.Interop.Excel
         public void Quit() { Running = false; Visible = false; }
     }
 
-    public class Workbooks : IEnumerable
+    public class Workbooks
     {
         readonly Application app;
         internal readonly List<Workbook> Items = new List<Workbook>();
@@ -46,7 +46,6 @@ namespace Microsoft.Office.Interop.Excel
         }
         public int Count => Items.Count;
         public Workbook this[object Index] => Index is string s ? Items.First(w => string.Equals(w.Name, s, StringComparison.OrdinalIgnoreCase)) : Items[Convert.ToInt32(Index) - 1];
-        public IEnumerator GetEnumerator() => Items.GetEnumerator();
     }
 
     public class Workbook
@@ -71,7 +70,7 @@ namespace Microsoft.Office.Interop.Excel
             object AddToMru = null, object TextCodepage = null, object TextVisualLayout = null, object Local = null)
         {
             var lines = new List<string>();
-            foreach (Worksheet ws in Sheets) { lines.Add("[" + ws.Name + "]"); lines.AddRange(ws.TextLines()); }
+            foreach (var ws in Sheets.Items) { lines.Add("[" + ws.Name + "]"); lines.AddRange(ws.TextLines()); }
             System.IO.File.WriteAllLines(FullName = Convert.ToString(Filename), lines);
             Name = System.IO.Path.GetFileName(FullName);
         }
@@ -84,21 +83,20 @@ namespace Microsoft.Office.Interop.Excel
         }
     }
 
-    public class Sheets : IEnumerable
+    public class Sheets
     {
         internal readonly List<Worksheet> Items = new List<Worksheet>();
         public int Count => Items.Count;
         public Worksheet this[object Index] => Index is string s ? Items.First(w => string.Equals(w.Name, s, StringComparison.OrdinalIgnoreCase)) : Items[Convert.ToInt32(Index) - 1];
-        public IEnumerator GetEnumerator() => Items.GetEnumerator();
     }
 
     public class Worksheet
     {
         internal const int MaxRows = 1048576, MaxCols = 16384;
         internal readonly Dictionary<long, object> Values = new Dictionary<long, object>();
-        // Formats are kept as the list of (area, name, value) settings, the last one that covers
+        // Each format is kept as the list of (area, value) settings made, the last one that covers
         // a cell wins; so a format on whole columns costs one entry.
-        internal readonly List<Tuple<int, int, int, int, string, object>> Formats = new List<Tuple<int, int, int, int, string, object>>();
+        internal readonly Dictionary<string, List<(int r1, int c1, int r2, int c2, object v)>> Formats = new Dictionary<string, List<(int, int, int, int, object)>>();
         internal readonly List<int[]> Merged = new List<int[]>();
         internal readonly Dictionary<int, double> Widths = new Dictionary<int, double>();
         internal Worksheet(Workbook wb, string name) { Parent = wb; Name = name; }
@@ -133,11 +131,9 @@ namespace Microsoft.Office.Interop.Excel
         internal object Get(int r, int c) => Values.TryGetValue(Key(r, c), out var v) ? v : null;
         internal object Format(int r, int c, string name, object dflt)
         {
-            for (int i = Formats.Count - 1; i >= 0; i--)
-            {
-                var f = Formats[i];
-                if (f.Item5 == name && r >= f.Item1 && r <= f.Item3 && c >= f.Item2 && c <= f.Item4) return f.Item6;
-            }
+            if (Formats.TryGetValue(name, out var list))
+                for (int i = list.Count - 1; i >= 0; i--)
+                    if (r >= list[i].r1 && r <= list[i].r2 && c >= list[i].c1 && c <= list[i].c2) return list[i].v;
             return dflt;
         }
 
@@ -225,7 +221,11 @@ namespace Microsoft.Office.Interop.Excel
         internal static string Show(object v) => v is double d ? d.ToString(CultureInfo.InvariantCulture) : Convert.ToString(v, CultureInfo.InvariantCulture) ?? "";
 
         internal object GetFormat(string name, object dflt) => Sheet.Format(R1, C1, name, dflt);
-        internal void SetFormat(string name, object v) => Sheet.Formats.Add(Tuple.Create(R1, C1, R2, C2, name, v));
+        internal void SetFormat(string name, object v)
+        {
+            if (!Sheet.Formats.TryGetValue(name, out var list)) Sheet.Formats[name] = list = new List<(int, int, int, int, object)>();
+            list.Add((R1, C1, R2, C2, v));
+        }
 
         public object NumberFormat { get => GetFormat("NumberFormat", "General"); set => SetFormat("NumberFormat", value); }
         public object HorizontalAlignment { get => GetFormat("HorizontalAlignment", 1); set => SetFormat("HorizontalAlignment", value); }
@@ -255,7 +255,6 @@ namespace Microsoft.Office.Interop.Excel
         {
             foreach (var g in Sheet.Values.GroupBy(kv => (int)(kv.Key % (Worksheet.MaxCols + 1))))
             {
-                int r0 = (int)(g.First().Key / (Worksheet.MaxCols + 1));
                 if (g.Key >= C1 && g.Key <= C2)
                     Sheet.Widths[g.Key] = Math.Max(8.43, g.Where(kv => { long r = kv.Key / (Worksheet.MaxCols + 1); return r >= R1 && r <= R2; })
                         .Select(kv => Show(kv.Value).Length + 1.0).DefaultIfEmpty(0).Max());

@@ -65,14 +65,14 @@ namespace IWshRuntimeLibrary
         public TextStream CreateTextFile(string FileName, bool Overwrite = true, bool Unicode = false)
         {
             if (!Overwrite && System.IO.File.Exists(FileName)) throw new IOException("File already exists");
-            return new TextStream(new StreamWriter(FileName, false, Unicode ? Encoding.Unicode : new UTF8Encoding(false)));
+            return new TextStream(FileName, FileMode.Create, Unicode ? Encoding.Unicode : new UTF8Encoding(false));
         }
         public TextStream OpenTextFile(string FileName, IOMode IOMode = IOMode.ForReading, bool Create = false, Tristate Format = Tristate.TristateFalse)
         {
             if (!Create && !System.IO.File.Exists(FileName)) throw new FileNotFoundException("File not found", FileName);
             var enc = Format == Tristate.TristateTrue ? Encoding.Unicode : new UTF8Encoding(false);
-            if (IOMode == IOMode.ForReading) return new TextStream(new StreamReader(FileName, enc));
-            return new TextStream(new StreamWriter(FileName, IOMode == IOMode.ForAppending, enc));
+            if (IOMode == IOMode.ForReading) return new TextStream(new StreamReader(new FileStream(FileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite | FileShare.Delete), enc));
+            return new TextStream(FileName, IOMode == IOMode.ForAppending ? FileMode.OpenOrCreate : FileMode.Create, enc);
         }
     }
 
@@ -102,14 +102,19 @@ namespace IWshRuntimeLibrary
     public class TextStream
     {
         readonly TextReader reader;
-        readonly TextWriter writer;
+        readonly string path;
+        readonly Encoding enc;
+        TextWriter writer;
         internal TextStream(TextReader r) { reader = r; }
-        internal TextStream(TextWriter w) { writer = w; }
+        // The file is made (or emptied) now but held open only from the first write to Close: in
+        // VB6 a stream the code drops, as some callers do, closed at once and locked nothing.
+        internal TextStream(string p, FileMode m, Encoding e) { new FileStream(p, m, FileAccess.Write).Dispose(); path = p; enc = e; }
+        TextWriter W() => writer ?? (writer = new StreamWriter(new FileStream(path, FileMode.Append, FileAccess.Write, FileShare.ReadWrite | FileShare.Delete), enc));
         public bool AtEndOfStream => reader.Peek() < 0;
         public string ReadLine() => reader.ReadLine();
         public string ReadAll() => reader.ReadToEnd();
-        public void Write(string Text) => writer.Write(Text);
-        public void WriteLine(string Text = "") => writer.Write(Text + "\r\n");
+        public void Write(string Text) => W().Write(Text);
+        public void WriteLine(string Text = "") => W().Write(Text + "\r\n");
         public void Close() { reader?.Dispose(); writer?.Dispose(); }
     }
 
