@@ -18,3 +18,34 @@ End Class
 Public Enum enmReportFormat
     RepDefault = 0
 End Enum
+
+' Report codes written into the display stack record ("<title>|PMS|<code>"); the code the other
+' entries give is 5.
+Public Enum SubReports
+    SUB_ANALYSISPRODUCTSALE = 5
+    SUB_ANALYSISSALEPAYMENT = 5
+End Enum
+
+Public Enum Enumdate
+    Mis = 5
+End Enum
+
+Public Enum er
+    userlog = 5
+End Enum
+
+Public Enum enmReportAction
+    RepAcDisplay = 5
+End Enum
+
+Public Enum PmsModuleNumber
+    PmsMR = 5
+End Enum
+
+Public Enum PMS
+    Sale_Report = 5
+End Enum
+
+Module ReportCodes
+    Public Const Version_1 As Integer = 5
+End Module

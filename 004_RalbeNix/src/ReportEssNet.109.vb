@@ -450,7 +450,7 @@ Partial Public Class ReportEssNet
         myform.MSHFlexGrid1.TextMatrix(Cnt1, 13) = Format(GSCNT6, "########0.00")
         myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
 
-        SolnoRex.WriteUserlog(myform.Text, Mid(myform.Label3.Text, 1, 200), constring, LoginOperator)
+        WriteUserlog(myform.Text, Mid(myform.Label3.Text, 1, 200), constring, LoginOperator)
         pmsCloseProcess(proc)
         If Not IsNothing(pms_rs) Then
             If pms_rs.State = 1 Then pms_rs.Close() : pms_rs = Nothing

@@ -180,7 +180,7 @@ Partial Public Class ReportEssNet
         DispRecord(DispStack, 9) = str4
         DispRecord(DispStack, 10) = CStr(MRs)
         DispRecord(DispStack, 11) = str5
-        SaleReportBillCopyByProductDatewise_g29082018(myform, constring, Str1, Str2, cdt1, cdt2, m, str3, str4, MRs, str5, LoginOperator, RptMenuPath, RptLegend, letterformat)
+        SaleReportBillCopyByProductDatewise(myform, constring, Str1, Str2, cdt1, cdt2, m, str3, str4, MRs, str5, LoginOperator, RptMenuPath, RptLegend, letterformat)
         ' After Clear, key "1" holds the new stack depth and key "2" holds the history array.
         retval11.Clear()
         retval11.Add("1", DispStack)

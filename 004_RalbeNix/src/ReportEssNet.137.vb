@@ -275,7 +275,7 @@ Partial Public Class ReportEssNet
 				SK_FrmCusparty.MSHFlexGrid1.Clear()
 				
 				title = "Select Product Wise Report"
-				Sk_LoadCusparty(Sqlstring, , TITLE, Totalling_Amount, Assigning_Declaration, , constr, 1, "", , , , , , , , , constr, , , , , , , , , , , , , , , , , , , , , , False, title)
+				Sk_LoadCusparty(Sqlstring, , TITLE, Totalling_Amount, Assigning_Declaration, , constr, 1, "", , , , , , , , constr, , , , , , , , , , , , , , , , , , , , , , , False, title)
 				
 				If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
 					Exit Function
@@ -324,7 +324,7 @@ Partial Public Class ReportEssNet
 				title = "Select Batch Wise Report"
 				
 				SK_FrmCusparty.MSHFlexGrid1.Clear()
-				Sk_LoadCusparty(Sqlstring, , Declaration, Totalling_Amount, Assigning_Declaration, , constr, , "", , , , , , , , , constr, , , , , , , , , , , , , , , , , , , , , , False, title)
+				Sk_LoadCusparty(Sqlstring, , Declaration, Totalling_Amount, Assigning_Declaration, , constr, , "", , , , , , , , constr, , , , , , , , , , , , , , , , , , , , , , , False, title)
 				
 				
 				If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then

@@ -748,7 +748,7 @@ Partial Public Class ReportEssNet
 
             ' datefrom and dateto carry the chosen range. tmp1 and tmp2 carry each year's bounds,
             ' with one entry per connection in tmpSelectedYear.
-            Call MRV_StockLedgerProduct_RUNNINGONLYTRANSACTED_15042021(myform, constring, datefrom, dateto, cdt1, cdt2, tmpSelectedProduct, sqlstrparty, strtempproductbatch, tmpcalyear, strcheckproductAll, LoginOperator, tmpSelectedYear, tmp1, tmp2, tmpMultiyearFlag, D_pwd, WArea, RptMenuPath, RptLegend, letterformat)
+            Call MRV_StockLedgerProduct(myform, constring, datefrom, dateto, cdt1, cdt2, tmpSelectedProduct, sqlstrparty, strtempproductbatch, tmpcalyear, strcheckproductAll, LoginOperator, tmpSelectedYear, tmp1, tmp2, tmpMultiyearFlag, D_pwd, WArea, RptMenuPath, RptLegend, letterformat)
 
             ' retval11 is not local, so it is cleared before reuse. Key "1" holds the stack depth
             ' and key "2" the record array.

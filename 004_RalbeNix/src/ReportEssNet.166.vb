@@ -85,7 +85,7 @@ Select_Group:
         pvartext = "Select Group Name, Group A/c No"
         pvarstring4 = "Select Group Wise Report "
 
-        Call Sk_LoadCusparty(pvarstring3, 0, pvartext, fields, fldstring, 1, con, 0, "", "", "", 0, "", "", "", 0, pvarstring5, "", 0, "", "", "", 0, pvarstring5, "", 0, "", "", "", 0, pvarstring5, "", 0, 0, 0, 0, 0, 0, 0, False, pvarstring4, "", "", False)
+        Call Sk_LoadCusparty(pvarstring3, 0, pvartext, fields, fldstring, 1, con, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, pvarstring4, "", "", False)
 
         ' If the reject box is checked, the function stops before any report is run.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
@@ -158,7 +158,7 @@ Select_Group:
         fields2 = "4000"
         pvarstring4 = "Select Party Information Wise Report "
 
-        Call Sk_LoadCusparty(pvarstring3, 0, pvartext, fields, fldstring, 1, con, 0, "", "", fields3, 1, FiledName1, fields2, fldstring, 1, con, "", 0, "", "", "", 0, pvarstring5, "", 0, "", "", "", 0, pvarstring5, "", 0, 0, 0, 0, 0, 0, 0, False, pvarstring4, "", "", False)
+        Call Sk_LoadCusparty(pvarstring3, 0, pvartext, fields, fldstring, 1, con, 0, "", "", fields3, 1, FiledName1, fields2, fldstring, 1, con, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, pvarstring4, "", "", False)
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
             GoTo ExitPath
         End If

@@ -187,7 +187,7 @@ Partial Public Class ReportEssNet
                 DispRecord(DispStack, 10) = CStr(DayFormat)
                 DispRecord(DispStack, 11) = CStr(yf)
                 DispRecord(DispStack, 12) = CStr(ShowTaxDetail)
-                SaleReportBillAll_Original(myform, constring, scd1, scd2, cdt1, cdt2, Mtype1, DayTot, showcoll, DayFormat, yf, ShowTaxDetail, LoginOperator, RptMenuPath, RptLegend, PrintOpentrans)
+                SaleReportBillAll(myform, constring, scd1, scd2, cdt1, cdt2, Mtype1, DayTot, showcoll, DayFormat, yf, ShowTaxDetail, LoginOperator, RptMenuPath, RptLegend, PrintOpentrans)
             Else
                 DispStack += 1
                 DispRecord(DispStack, 0) = "Bill Wise Sale Report All|PMS|" + CStr(5)
@@ -203,7 +203,7 @@ Partial Public Class ReportEssNet
                 DispRecord(DispStack, 10) = CStr(DayFormat)
                 DispRecord(DispStack, 11) = CStr(yf)
                 DispRecord(DispStack, 12) = CStr(ShowTaxDetail)
-                MR_SaleReportBillAll_Original(myform, constring, scd1, scd2, cdt1, cdt2, Mtype1, DayTot, showcoll, DayFormat, yf, ShowTaxDetail, LoginOperator, RptMenuPath, RptLegend, PrintOpentrans)
+                MR_SaleReportBillAll(myform, constring, scd1, scd2, cdt1, cdt2, Mtype1, DayTot, showcoll, DayFormat, yf, ShowTaxDetail, LoginOperator, RptMenuPath, RptLegend, PrintOpentrans)
             End If
             cn.Close()
             ' Key "1" holds the new stack depth and key "2" the record array.

@@ -697,7 +697,7 @@ Partial Public Class ReportEssNet
                         DispRecord(DispStack, 31) = CStr(cmpnycstk)
                         DispRecord(DispStack, 32) = CStr(cmpnygrpstk)
 
-                        Call SK_StockReportSummary_100909_G19032021(myform, constring, Strdate, Enddate, cdt1, cdt2, RgSalePurchase, RgGoodBit, RGGrCategory, RGOrder, RgGoodsetting, RgLesOrZero, RGPartyNonMoving, PartyCode, RgWholesale, RGSearchItemname, RGWithMake, RGSearchMake, RGTotal, RGIncDec, RgInlcudefreecol, RgProductTotal, RGStockOnLastRate, RGNetRate, RgCase, cost1, uptoDate, RgWithTaxColumn, uptoDate1, Rgrate, cmpnycstk, cmpnygrpstk, LoginOperator, RptMenuPath, RptLegend)
+                        Call SK_StockReportSummary_100909(myform, constring, Strdate, Enddate, cdt1, cdt2, RgSalePurchase, RgGoodBit, RGGrCategory, RGOrder, RgGoodsetting, RgLesOrZero, RGPartyNonMoving, PartyCode, RgWholesale, RGSearchItemname, RGWithMake, RGSearchMake, RGTotal, RGIncDec, RgInlcudefreecol, RgProductTotal, RGStockOnLastRate, RGNetRate, RgCase, cost1, uptoDate, RgWithTaxColumn, uptoDate1, Rgrate, cmpnycstk, cmpnygrpstk, LoginOperator, RptMenuPath, RptLegend)
                     Else
 
                         If RgSalePurchase = 2 Then
@@ -776,7 +776,7 @@ Partial Public Class ReportEssNet
                             DispRecord(DispStack, 30) = CStr(Rgrate)
                             DispRecord(DispStack, 31) = CStr(RgTaxColums)
 
-                            Call SK_StockReportDetail_100909_G19032021(myform, constring, Strdate, Enddate, cdt1, cdt2, RgSalePurchase, RgGoodBit, RGGrCategory, RGOrder, RgGoodsetting, RgLesOrZero, RGPartyNonMoving, PartyCode, RgWholesale, RGSearchItemname, RGWithMake, RGSearchMake, RGTotal, RGIncDec, RgInlcudefreecol, RgProductTotal, RGStockOnLastRate, RGNetRate, RgCase, cost1, uptoDate, RgWithTaxColumn, uptoDate1, Rgrate, RgTaxColums, LoginOperator, RptMenuPath, RptLegend)
+                            Call SK_StockReportDetail_100909(myform, constring, Strdate, Enddate, cdt1, cdt2, RgSalePurchase, RgGoodBit, RGGrCategory, RGOrder, RgGoodsetting, RgLesOrZero, RGPartyNonMoving, PartyCode, RgWholesale, RGSearchItemname, RGWithMake, RGSearchMake, RGTotal, RGIncDec, RgInlcudefreecol, RgProductTotal, RGStockOnLastRate, RGNetRate, RgCase, cost1, uptoDate, RgWithTaxColumn, uptoDate1, Rgrate, RgTaxColums, LoginOperator, RptMenuPath, RptLegend)
                         End If
                     End If
                 End If

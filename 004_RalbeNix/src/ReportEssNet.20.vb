@@ -143,7 +143,7 @@ Partial Public Class ReportEssNet
             DispRecord(DispStack, 9) = CStr(bypouch1)
             DispRecord(DispStack, 10) = CStr(bypouch)
             DispRecord(DispStack, 11) = CStr(FromYdateSt)
-            SaleReportBillAll_g2192018(myform, constring, xcdt1, xcdt2, cdt1, cdt2, billreportflag, billreportflag2, bypouch1, CInt(bypouch), FromYdateSt, LoginOperator, RptMenuPath, RptLegend, CInt(blnwarehousewisesaleyn))
+            SaleReportBillAll(myform, constring, xcdt1, xcdt2, cdt1, cdt2, billreportflag, billreportflag2, bypouch1, CInt(bypouch), FromYdateSt, LoginOperator, RptMenuPath, RptLegend, CInt(blnwarehousewisesaleyn))
         Else
             DispStack = DispStack + 1
             DispRecord(DispStack, 0) = "Bill Wise Sale Report All|PMS|" & 5

@@ -169,7 +169,7 @@ Partial Public Class ReportEssNet
             DispRecord(DispStack, 9) = CStr(slcode)
 
 
-            RG_HSNSummary_g27052019(myform, constring, csdate, cedate, cdt1, cdt2, rejYn, MultiYn, slcode, LoginOperator)
+            RG_HSNSummary(myform, constring, csdate, cedate, cdt1, cdt2, rejYn, MultiYn, slcode, LoginOperator)
 
 
             ' retval11 is a shared field, so it is cleared first; ListDictionary.Add throws on

@@ -221,7 +221,7 @@ Partial Public Class ReportEssNet
 			DispRecord(DispStack, 9) = _rettitlevalue2
 			DispRecord(DispStack, 10) = CStr(marpack)
 			DispRecord(DispStack, 11) = CStr(cddt)
-			nk_ProfitProductWiseBatch_Original(myform, constring, dt1, dt2, cdt1, cdt2, invtype, _rettitlevalue, _rettitlevalue2, marpack, cddt, LoginOperator, RptMenuPath, RptLegend, letterformat, acntcopby) '*
+			nk_ProfitProductWiseBatch_Original(myform, constring, dt1, dt2, cdt1, cdt2, invtype, _rettitlevalue, _rettitlevalue2, marpack, cddt, LoginOperator, RptMenuPath, RptLegend, letterformat) '*
 		Else
 			DispStack = DispStack + 1
 			DispRecord(DispStack, 0) = "Product Wise Profit Analysis|PMS|" & 5

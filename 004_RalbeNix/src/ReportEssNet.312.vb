@@ -203,7 +203,7 @@ Partial Public Class ReportEssNet
             DispRecord(DispStack, 10) = CStr(showinvestornos)
             DispRecord(DispStack, 11) = rejectwithweight
 
-            NK_StockReconciliationAllDetail_G12032021(myform, constring, cdt11, cdt21, cdt1, cdt2, showopcl, showinmrp, typ, showinwithcasecalc, showinvestornos, valids, shwtotalqty, rejectwithweight, LoginOperator, RptMenuPath, RptLegend, letterformat)
+            NK_StockReconciliationAllDetail(myform, constring, cdt11, cdt21, cdt1, cdt2, showopcl, showinmrp, typ, showinwithcasecalc, showinvestornos, valids, shwtotalqty, rejectwithweight, LoginOperator, RptMenuPath, RptLegend, letterformat)
         ElseIf SK_FrmCusparty.MSHFlexGrid1.TextMatrix(2, 1) = 1 Then
             SK_FrmCusparty.Close()
             dbSales.Close()
@@ -220,7 +220,7 @@ Partial Public Class ReportEssNet
             DispRecord(DispStack, 9) = CStr(showinwithcasecalc)
             DispRecord(DispStack, 10) = CStr(showinvestornos)
 
-            StockReconciliationAllSummaryDetail_G12032021(myform, constring, cdt11, cdt21, cdt1, cdt2, showopcl, showinmrp, typ, showinwithcasecalc, showinvestornos, shwtotalqty, rejectwithweight, LoginOperator, RptMenuPath, RptLegend, letterformat)
+            StockReconciliationAllSummaryDetail(myform, constring, cdt11, cdt21, cdt1, cdt2, showopcl, showinmrp, typ, showinwithcasecalc, showinvestornos, shwtotalqty, rejectwithweight, LoginOperator, RptMenuPath, RptLegend, letterformat)
         ElseIf SK_FrmCusparty.MSHFlexGrid1.TextMatrix(3, 1) = 1 Then
             dbSales.Close()
             DispStack = DispStack + 1
@@ -236,7 +236,7 @@ Partial Public Class ReportEssNet
             DispRecord(DispStack, 9) = CStr(showinwithcasecalc)
             DispRecord(DispStack, 10) = CStr(showinvestornos)
 
-            StockReconciliationAllSummary_G12032021(myform, constring, cdt11, cdt21, cdt1, cdt2, showopcl, showinmrp, typ, showinwithcasecalc, showinvestornos, showReportoption, valids, showinkurtaj, shwtotalqty, rejectwithweight, LoginOperator, RptMenuPath, RptLegend, 0)
+            StockReconciliationAllSummary(myform, constring, cdt11, cdt21, cdt1, cdt2, showopcl, showinmrp, typ, showinwithcasecalc, showinvestornos, showReportoption, valids, showinkurtaj, shwtotalqty, rejectwithweight, LoginOperator, RptMenuPath, RptLegend, 0)
         End If
         ' retval11 is a single shared object that is cleared and refilled on each call. Any
         ' reference returned earlier therefore sees the new contents.

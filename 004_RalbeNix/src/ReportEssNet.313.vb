@@ -202,7 +202,7 @@ Partial Public Class ReportEssNet
             DispRecord(DispStack, 8) = CStr(optsorttype)
             DispRecord(DispStack, 9) = CStr(DispChln)
             DispRecord(DispStack, 10) = CStr(DispClstk)
-            Call NK_StockReconciliationAllDetail_Original(myform, constring, cb, di, cdt1, cdt2, msc, FBCheck0, optsorttype, DispChln, DispClstk, lessthanqty, cmptradeterms, LoginOperator, RptMenuPath, RptLegend, letterformat)
+            Call NK_StockReconciliationAllDetail(myform, constring, cb, di, cdt1, cdt2, msc, FBCheck0, optsorttype, DispChln, DispClstk, lessthanqty, cmptradeterms, LoginOperator, RptMenuPath, RptLegend, letterformat)
 
         ElseIf SK_FrmCusparty.MSHFlexGrid1.TextMatrix(2, 1) = 1 Then  'GROUP SUMMARY
             SK_FrmCusparty.Close()
@@ -220,7 +220,7 @@ Partial Public Class ReportEssNet
             DispRecord(DispStack, 9) = CStr(DispChln)
             DispRecord(DispStack, 10) = CStr(DispClstk)
 
-            Call StockReconciliationAllSummaryDetail_Original(myform, constring, cb, di, cdt1, cdt2, msc, FBCheck0, optsorttype, DispChln, DispClstk, cmptradeterms, LoginOperator, RptMenuPath, RptLegend, letterformat)
+            Call StockReconciliationAllSummaryDetail(myform, constring, cb, di, cdt1, cdt2, msc, FBCheck0, optsorttype, DispChln, DispClstk, cmptradeterms, LoginOperator, RptMenuPath, RptLegend, letterformat)
 
         ElseIf SK_FrmCusparty.MSHFlexGrid1.TextMatrix(3, 1) = 1 Then 'SUMMARY-last
             sqlconn1.Close()
@@ -236,7 +236,7 @@ Partial Public Class ReportEssNet
             DispRecord(DispStack, 8) = CStr(optsorttype)
             DispRecord(DispStack, 9) = CStr(DispChln)
             DispRecord(DispStack, 10) = CStr(DispClstk)
-            Call StockReconciliationAllSummary_Original(myform, constring, cb, di, cdt1, cdt2, msc, FBCheck0, optsorttype, DispChln, DispClstk, OPCasewise, lessthanqty, FBOPCaseCheck, cmptradeterms, LoginOperator, RptMenuPath, RptLegend, 0)
+            Call StockReconciliationAllSummary(myform, constring, cb, di, cdt1, cdt2, msc, FBCheck0, optsorttype, DispChln, DispClstk, OPCasewise, lessthanqty, FBOPCaseCheck, cmptradeterms, LoginOperator, RptMenuPath, RptLegend, 0)
         End If
         ' retval11 is shared across calls, so earlier entries are cleared. Key "1" holds DispStack
         ' and key "2" holds DispRecord.

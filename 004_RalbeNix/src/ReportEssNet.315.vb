@@ -214,7 +214,7 @@ Partial Public Class ReportEssNet
                 DispRecord(DispStack, 10) = CStr(k7)
                 DispRecord(DispStack, 11) = CStr(k71)
                 DispRecord(DispStack, 12) = CStr(k8)
-                StockReconciliationGroupDetail_Original(myform, constring, cdt1ZZ, cdt2ZZ, cdt1, cdt2, stno, k10, k61, k7, k71, k8, LoginOperator, RptMenuPath, RptLegend, letterformat)
+                StockReconciliationGroupDetail(myform, constring, cdt1ZZ, cdt2ZZ, cdt1, cdt2, stno, k10, k61, k7, k71, k8, LoginOperator, RptMenuPath, RptLegend, letterformat)
             ElseIf Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.TextMatrix(2, 1) = 1 Then
                 DispStack = DispStack + 1
                 DispRecord(DispStack, 0) = "Sales And Stock Statement Group Summary" & "|PMS|" & 5
@@ -230,7 +230,7 @@ Partial Public Class ReportEssNet
                 DispRecord(DispStack, 9) = CStr(k7)
                 DispRecord(DispStack, 10) = CStr(k71)
                 DispRecord(DispStack, 11) = CStr(k8)
-                StockReconciliationGroupGroupSummary_Original(myform, constring, cdt1ZZ, cdt2ZZ, cdt1, cdt2, stno, k61, k7, k71, k8, LoginOperator, RptMenuPath, RptLegend, letterformat)
+                StockReconciliationGroupGroupSummary(myform, constring, cdt1ZZ, cdt2ZZ, cdt1, cdt2, stno, k61, k7, k71, k8, LoginOperator, RptMenuPath, RptLegend, letterformat)
             ElseIf Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.TextMatrix(3, 1) = 1 Then
                 ' Check1 is read only for the summary view.
                 If Sk_ModCusparty.SK_FrmCusparty.Check1.Checked = True Then
@@ -257,7 +257,7 @@ Partial Public Class ReportEssNet
                 DispRecord(DispStack, 15) = CStr(1)
                 DispRecord(DispStack, 16) = CStr(k8)
                 DispRecord(DispStack, 17) = CStr(showOnlyQTY)
-                StockReconciliationGROUPSummary_Original(myform, constring, cdt1ZZ, cdt2ZZ, cdt1, cdt2, SHOWzero, stno, k61, k7, k9, k71, stockLessthan, 1, 1, k8, showOnlyQTY, LoginOperator, RptMenuPath, RptLegend, letterformat)
+                StockReconciliationGROUPSummary(myform, constring, cdt1ZZ, cdt2ZZ, cdt1, cdt2, SHOWzero, stno, k61, k7, k9, k71, stockLessthan, 1, 1, k8, showOnlyQTY, LoginOperator, RptMenuPath, RptLegend, letterformat)
             End If
 
 

@@ -133,7 +133,7 @@ Partial Public Class ReportEssNet
                         v = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & WArea1 & ad5 & ".mdb;Persist Security Info=False;Jet OLEDB:Database Password=" & D_pwd
 
                         SKCON1 = Nothing
-                        SKCON1 = New ADODB.Recordset
+                        SKCON1 = New ADODB.Connection
                         SKCON1.Open(v)
                         ae = ""
                         t3 = 0

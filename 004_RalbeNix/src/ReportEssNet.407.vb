@@ -343,7 +343,7 @@ Partial Public Class ReportEssNet
             DispRecord(DispStack, 13) = postringout
             DispRecord(DispStack, 14) = params
 
-            Call Sk_AgewisePartyOut_040210_OriginalRunning09042021(myform, constring, fdate1, todate1, cdt1, cdt2, extype, repsl, repdesc, _
+            Call Sk_AgewisePartyOut_040210(myform, constring, fdate1, todate1, cdt1, cdt2, extype, repsl, repdesc, _
                  repLetterFormat, postringin, qu2, postringout, params, LoginOperator, RptMenuPath, RptLegend, letterformat)
 
             retval11.Clear()

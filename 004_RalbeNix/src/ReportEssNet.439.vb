@@ -124,7 +124,7 @@ Partial Public Class ReportEssNet
                 DispRecord(DispStack, 7) = CStr(UserCriteriaColno3)
                 DispRecord(DispStack, 8) = item
 
-                Call MR_CompGroupBillProd_Original30122020(myform, constring, cb, dh, cdt1, cdt2, UserCriteriaColno3, item, LoginOperator, RptMenuPath, RptLegend, letterformat)
+                Call MR_CompGroupBillProd(myform, constring, cb, dh, cdt1, cdt2, UserCriteriaColno3, item, LoginOperator, RptMenuPath, RptLegend, letterformat)
 
                 ' retval11 is not created here, so it must already exist. Clearing it drops the
                 ' result of any earlier call.

@@ -206,10 +206,10 @@ Partial Public Class ReportEssNet
 
 
             If (DispType = 1) Then
-                MRV_CompGroupBillProdCommission_RunningOKChanges4MultiYear08022021(myform, constring, cdStr1, cdStr2, Module1.cdt1, Module1.cdt2, incCompany, incParty, _
+                MRV_CompGroupBillProdCommission(myform, constring, cdStr1, cdStr2, Module1.cdt1, Module1.cdt2, incCompany, incParty, _
                 incChg, DispType, LoginOperator, RptMenuPath, RptLegend, letterformat)
             Else
-                MRV_CompGroupBillProd_RunningOKChanges4MultiYear08022021(myform, constring, cdStr1, cdStr2, Module1.cdt1, Module1.cdt2, incCompany, incParty, _
+                MRV_CompGroupBillProd(myform, constring, cdStr1, cdStr2, Module1.cdt1, Module1.cdt2, incCompany, incParty, _
                 incChg, DispType, LoginOperator, RptMenuPath, RptLegend, letterformat)
             End If
 

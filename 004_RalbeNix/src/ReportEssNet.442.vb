@@ -160,7 +160,7 @@ Partial Public Class ReportEssNet
         DispRecord(DispStack, 11) = CStr(namt)
         DispRecord(DispStack, 12) = CStr(tDivisionType)
         DispRecord(DispStack, 13) = tflat_disc_per
-        MR_DailyProductReport_Original(myform, constring, tDate1, tDate2, cdt1, cdt2, tdivision, _
+        MR_DailyProductReport(myform, constring, tDate1, tDate2, cdt1, cdt2, tdivision, _
         tcolect, tSelect, namt, tDivisionType, tflat_disc_per, LoginOperator, RptMenuPath, RptLegend)
 
         retval11.Clear()

@@ -260,7 +260,7 @@ Partial Public Class ReportEssNet
         DispRecord(DispStack, 15) = SpProduct
         DispRecord(DispStack, 16) = SpCustomer
 
-        MR_DailyProductReport_g26062019(myform, constring, ftime, ttime, cdt1, cdt2, taxval, thisproduct, sort1, thisval, sortgroup, CheckLabel, defaultvar, SpProduct, SpCustomer, LoginOperator, RptMenuPath, RptLegend)
+        MR_DailyProductReport(myform, constring, ftime, ttime, cdt1, cdt2, taxval, thisproduct, sort1, thisval, sortgroup, CheckLabel, defaultvar, SpProduct, SpCustomer, LoginOperator, RptMenuPath, RptLegend)
 
         retval11.Clear()
         ' DispStack is passed ByVal, so the caller sees the incremented value only through key "1"

@@ -210,7 +210,7 @@ Partial Public Class ReportEssNet
         DispRecord(DispStack, 15) = ModuleExit
         DispRecord(DispStack, 16) = SalePurchase
 
-        Call MR_DailyProductReport_G11042019(myform, constring, cdate1, cdate2, cdt1, cdt2, inivalue, groupcode, Option3, d, Option4, CorpObjPurchase, Ncodes, ModuleExit, SalePurchase, LoginOperator, RptMenuPath, RptLegend)
+        Call MR_DailyProductReport(myform, constring, cdate1, cdate2, cdt1, cdt2, inivalue, groupcode, Option3, d, Option4, CorpObjPurchase, Ncodes, ModuleExit, SalePurchase, LoginOperator, RptMenuPath, RptLegend)
         ' The same ListDictionary is cleared and refilled on every call. Key "1" holds the new
         ' stack height and key "2" holds the records.
         retval11.Clear()

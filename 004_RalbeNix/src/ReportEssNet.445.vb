@@ -117,9 +117,9 @@ Partial Public Class ReportEssNet
         newColFormat = "1,1"
         SK_FrmCusparty.Text1.MaxLength = 5
         If Val(ColNo) > 0 Then
-            Sk_LoadCusparty(strfield1, 0, strfield2, strfield3, newColFormat, 1, dbConn, 0, "", "", strfield4A, 0, strfield5A, strfield6A, newwIdthsInTwips, 1, dbConn, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, 0, False, "Select The Range", "", "", False)
+            Sk_LoadCusparty(strfield1, 0, strfield2, strfield3, newColFormat, 1, dbConn, 0, "", "", strfield4A, 0, strfield5A, strfield6A, newwIdthsInTwips, 1, dbConn, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select The Range", "", "", False)
         Else
-            Sk_LoadCusparty(strfield1, 0, strfield2, strfield3, newColFormat, 1, dbConn, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, 0, False, "Select The Range", "", "", False)
+            Sk_LoadCusparty(strfield1, 0, strfield2, strfield3, newColFormat, 1, dbConn, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select The Range", "", "", False)
 
         End If
 
@@ -310,7 +310,7 @@ Partial Public Class ReportEssNet
 
                 SK_FrmCusparty.Text1.MaxLength = 5
 
-                Sk_LoadCusparty(strfield4A, 0, strfield5A, strfield6A, strfield4B, 1, dbConn, 0, "", "Show Qty In Upper Limit", strfield1, 0, strfield2, strfield3, strfield4, 1, dbConn, strfield5B, 1, strfield7A, strfield6B, strfield7B, 2, dbConn, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, 0, False, "Select The Range", "", "", False)
+                Sk_LoadCusparty(strfield4A, 0, strfield5A, strfield6A, strfield4B, 1, dbConn, 0, "", "Show Qty In Upper Limit", strfield1, 0, strfield2, strfield3, strfield4, 1, dbConn, strfield5B, 1, strfield7A, strfield6B, strfield7B, 2, dbConn, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select The Range", "", "", False)
 
                 If SK_FrmCusparty.cbCheckReject.Checked = True Then
                     Exit Function

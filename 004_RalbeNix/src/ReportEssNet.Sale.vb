@@ -245,7 +245,7 @@ Partial Public Class ReportEssNet
 
             DispRecord(DispStack, 12) = taxdetail
 
-            Call SaleReportBillCopyByProductDatewise_OriginalRunning31032021(myform, constring, cntdt1, cntdt2 _
+            Call SaleReportBillCopyByProductDatewise(myform, constring, cntdt1, cntdt2 _
                             , cdt1, cdt2, billtype, objec, invoice, sstartdate, tax, taxdetail _
                             , LoginOperator, RptMenuPath, RptLegend, letterformat)
         End If

@@ -81,7 +81,7 @@ Public Class Main
         If OperatorName.Trim <> "" Then LoginOperator = OperatorName
 
         If IsNothing(MdiFormx) = False Then JK_Mdiparent = MdiFormx
-        G_Con = R_Con : file = G_Con.Properties(7).Value
+        G_Con = R_Con : file = G_Con.Properties(7).Value : ADOStrcnn = G_Con.ConnectionString
         ' These are opened without a state check, so this expects both recordsets to be closed. On
         ' a repeat call the reopen error is skipped and they stay on the connection they were
         ' first opened with.

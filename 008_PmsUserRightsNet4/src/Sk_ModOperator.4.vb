@@ -93,9 +93,8 @@ Partial Public Module Sk_ModOperator
         ' FindRows searches on the sort key, so the view must stay sorted by MenuName.
         dvw.Sort = "MenuName"
         Ttc = dvw.Count - 1
-        ' Ttc is the count minus one, so menus are processed only when the view holds at least two
-        ' rows.
-        If Ttc > 0 Then
+        ' Ttc is the count minus one, so menus are processed when the view holds any row.
+        If Ttc >= 0 Then
             Ck = 0
             For Each Cotr In P_Frm.Controls
                 If TypeOf Cotr Is MenuStrip Then

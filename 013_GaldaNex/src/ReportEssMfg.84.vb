@@ -115,7 +115,7 @@ Partial Public Class ReportEssMfg
             Dim Rate As Double = If(Rt.Rows.Count > 0, Val(Rt.Rows(Rt.Rows.Count - 1)("R") & ""), 0)
             Dim Op As Double = Val(ReturnOpeningStock_Mfg(CLng(Pno), d1) & "")
             Dim Mv(,) As Double = If(Moves.ContainsKey(Pno), Moves(Pno), New Double(Src.Length - 1, 1) {})
-            Dim InQ, InF, OutQ, OutF As Double
+            Dim InQ As Double = 0, InF As Double = 0, OutQ As Double = 0, OutF As Double = 0
             For s As Integer = 0 To Src.Length - 1
                 If s < 4 Then InQ += Mv(s, 0) : InF += Mv(s, 1) Else OutQ += Mv(s, 0) : OutF += Mv(s, 1)
             Next

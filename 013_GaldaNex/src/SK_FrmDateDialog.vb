@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Date dialog of the reports (the form of 004_RalbeNix, with the JK_Close flag this part reads):
 ''' From/To boxes filled from cdt1/cdt2; Enter in the From box moves on, Enter in the To box accepts,
-''' Escape closes with JK_Close = True. A blank box ("  /  /") leaves the caller's year default.
+''' Escape or closing the window gives JK_Close = True. A blank box ("  /  /") leaves the caller's year default.
 ''' </summary>
 Public Class SK_FrmDateDialog
     Inherits System.Windows.Forms.Form
@@ -25,9 +25,12 @@ Public Class SK_FrmDateDialog
         If cdt2 <> Date.MinValue Then MaskedTextBox2.Text = Format(cdt2, "dd/MM/yyyy")
     End Sub
 
+    Private Sub SK_FrmDateDialog_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
+        JK_Close = True
+    End Sub
+
     Private Sub SK_FrmDateDialog_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.Escape Then
-            JK_Close = True
             Me.Close()
         ElseIf e.KeyCode = Keys.Enter Then
             If MaskedTextBox1.Focused Then MaskedTextBox2.Focus() Else Me.Hide()

@@ -122,7 +122,15 @@ namespace AxMSHierarchicalFlexGridLib
             if (nRows < 0 || nCols < 0) throw new ArgumentException("Invalid Rows or Cols value");
             if (nRows < rows.Count) rows.RemoveRange(nRows, rows.Count - nRows);
             while (rows.Count < nRows) rows.Add(new RowData());
-            if (nCols < cols.Count) cols.RemoveRange(nCols, cols.Count - nCols);
+            if (nCols < cols.Count)
+            {
+                cols.RemoveRange(nCols, cols.Count - nCols);
+                foreach (var rd in rows)
+                {
+                    if (rd.Text.Length > nCols) Array.Resize(ref rd.Text, nCols);
+                    if (rd.Fmt != null && rd.Fmt.Length > nCols) Array.Resize(ref rd.Fmt, nCols);
+                }
+            }
             while (cols.Count < nCols) cols.Add(new ColInfo());
             if (fixedRows > nRows) fixedRows = nRows;
             if (fixedCols > nCols) fixedCols = nCols;
@@ -527,13 +535,13 @@ namespace AxMSHierarchicalFlexGridLib
                     NewLateBinding.LateCall(value, null, "MoveFirst", new object[0], null, null, null, true);
                 }
                 rows.Clear(); cols.Clear();
-                int hdr = Math.Max(fixedRows, 1);
+                int hdr = fixedRows;
                 SetSize(hdr + Math.Max(data.Count, 1), Math.Max(n, fixedCols + 1));
                 for (int i = 0; i < n; i++)
                 {
                     string name = Conversions.ToString(NewLateBinding.LateGet(FieldAt(fields, i), null, "Name", new object[0], null, null, null));
                     cols[i].DataField = name;
-                    set_TextMatrix(hdr - 1, i, name);
+                    if (hdr > 0) set_TextMatrix(hdr - 1, i, name);
                 }
                 for (int r = 0; r < data.Count; r++) rows[hdr + r].Text = data[r];
                 row = rowSel = Math.Min(fixedRows, rows.Count - 1); col = colSel = Math.Min(fixedCols, cols.Count - 1);
@@ -759,11 +767,11 @@ namespace AxMSHierarchicalFlexGridLib
         void ShowCellAt(int r, int c)
         {
             if (r < topRow) TopRow = r;
-            else while (topRow < r && !get_RowIsVisibleFully(r)) TopRow = topRow + 1;
+            else while (topRow < r && !RowFullyVisible(r)) TopRow = topRow + 1;
             if (c < leftCol) LeftCol = c;
-            else while (leftCol < c && !get_ColIsVisible(c + 0)) LeftCol = leftCol + 1;
+            else while (leftCol < c && !get_ColIsVisible(c)) LeftCol = leftCol + 1;
         }
-        bool get_RowIsVisibleFully(int r)
+        bool RowFullyVisible(int r)
         {
             int y = FixedHeight();
             for (int i = topRow; i <= r; i++) y += RowPx(i);

@@ -177,11 +177,12 @@ namespace ADODB
                 if (st.Saved == null) throw new JetException(3709, "The stream holds no recordset.");
                 LoadRows(st.Saved); this.LockType = LockType == LockTypeEnum.adLockUnspecified ? LockTypeEnum.adLockBatchOptimistic : LockType; return;
             }
-            if (Source is Command cmd) { ActiveConnection = cmd.ActiveConnection; Source = cmd.CommandText; }
+            List<KeyValuePair<string, object>> args = null;
+            if (Source is Command cmd) { ActiveConnection = cmd.ActiveConnection; Source = cmd.CommandText; args = cmd.Args(); }
             Connection con = ActiveConnection as Connection;
             if (con == null && ActiveConnection is string cs) { con = new Connection(); con.Open(cs); }
             if (con == null) throw new JetException(3709, "The connection cannot be used to perform this operation. It is either closed or invalid in this context.");
-            OpenOn(con, Convert.ToString(Source), null, CursorType, LockType);
+            OpenOn(con, Convert.ToString(Source), args, CursorType, LockType);
         }
 
         internal void OpenOn(Connection con, string source, IList<KeyValuePair<string, object>> args, CursorTypeEnum ct, LockTypeEnum lt)
@@ -189,7 +190,9 @@ namespace ADODB
             if (ct != CursorTypeEnum.adOpenUnspecified) CursorType = ct;
             if (lt != LockTypeEnum.adLockUnspecified) LockType = lt;
             ActiveConnection = con; Source = source;
-            Load(RowSet.Open(con.Need(), source, args, false));
+            var rows = RowSet.Open(con.Need(), source, args, false);
+            if (rows.Names.Count == 0) return;  // an action query: ADO leaves the recordset closed
+            Load(rows);
             filter = 0;
         }
 
@@ -318,10 +321,12 @@ namespace ADODB
         public Parameter CreateParameter(string Name = "", DataTypeEnum Type = DataTypeEnum.adEmpty, ParameterDirectionEnum Direction = ParameterDirectionEnum.adParamInput, int Size = 0, object Value = null)
             => new Parameter { Name = Name, Type = Type, Direction = Direction, Size = Size, Value = Value is Missing ? null : Value };
 
+        internal List<KeyValuePair<string, object>> Args() => Parameters.list.Select(p => new KeyValuePair<string, object>(p.Name, p.RawValue)).ToList();
+
         public Recordset Execute([Optional] ref object RecordsAffected, [Optional] ref object Parameters, int Options = -1)
         {
             var con = active as Connection ?? throw new JetException(3709, "The connection cannot be used to perform this operation. It is either closed or invalid in this context.");
-            var vals = this.Parameters.list.Select(p => new KeyValuePair<string, object>(p.Name, p.RawValue)).ToList();
+            var vals = Args();
             if (Parameters is Array arr) { vals.Clear(); foreach (var v in arr) vals.Add(new KeyValuePair<string, object>(null, v)); }
             var sql = CommandType == CommandTypeEnum.adCmdTable || CommandType == CommandTypeEnum.adCmdTableDirect ? "SELECT * FROM [" + CommandText + "]" : CommandText;
             if (System.Text.RegularExpressions.Regex.IsMatch(sql, @"^\s*(\(\s*)*SELECT\b", System.Text.RegularExpressions.RegexOptions.IgnoreCase))

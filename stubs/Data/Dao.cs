@@ -255,7 +255,11 @@ namespace Microsoft.Office.Interop.Access.Dao
         }
         protected override void Written() { if (stamp != null) stamp = data.Stamp(); }
         public new void MoveFirst() { Sync(); base.MoveFirst(); }
-        public new void MoveLast() { Sync(); base.MoveLast(); }
+        public new void MoveLast(int Options = 0) { Sync(); base.MoveLast(); }
+        public new void Update(int UpdateType = 1, bool Force = false) => base.Update();
+        public new void CancelUpdate(int UpdateType = 1) => base.CancelUpdate();
+        /// <summary>Queries run synchronously here.</summary>
+        public bool StillExecuting => false;
         string index;
         internal int FieldCountPublic => FieldCount;
 

@@ -237,7 +237,7 @@ namespace JetStandIn
             // Jet's & treats Null as "": a chain a & b & c becomes J_CAT(a, b, c). cat holds, per
             // parenthesis level, where the current operand began and whether a J_CAT is open.
             var cat = new Stack<int[]>(); cat.Push(new[] { 0, 0 });
-            Action close = () => { var f = cat.Peek(); if (f[1] == 1) { sb.Append(") COLLATE NOCASE"); f[1] = 0; } };
+            Action close = () => { var f = cat.Peek(); if (f[1] == 1) { sb.Append(") COLLATE NOCASE "); f[1] = 0; } };
             Action mark = () => { cat.Peek()[0] = sb.Length; };
             int n = 0, i = 0, len = sql.Length, q = 0;
             string lastTok = "", lastWord = "", prevWord = "";
@@ -308,7 +308,7 @@ namespace JetStandIn
                 if (ch == '&')
                 {
                     var f = cat.Peek();
-                    if (f[1] == 0) { sb.Insert(f[0], "J_CAT("); f[1] = 1; }
+                    if (f[1] == 0) { sb.Insert(f[0], " J_CAT("); f[1] = 1; }
                     sb.Append(','); i++; lastTok = "&"; continue;
                 }
                 if (ch == ',' || ch == '=' || ch == '<' || ch == '>') { close(); sb.Append(ch); mark(); i++; lastTok = ch.ToString(); lastWord = ""; continue; }

@@ -194,6 +194,29 @@ namespace JetStandIn
             => new RowUpdatedEventArgs(dataRow, command, statementType, tableMapping);
     }
 
+    public static class RecordsetFill
+    {
+        /// <summary>OleDbDataAdapter.Fill(DataTable, ADODB recordset): adds the recordset's columns and its rows from the current one on.</summary>
+        public static int Fill(DataTable table, object recordset)
+        {
+            var rs = (JetRecordset)recordset;
+            var names = rs.FieldNames;
+            var types = Enumerable.Range(0, names.Length).Select(i => rs.FieldType(i)).ToArray();
+            for (int i = 0; i < names.Length; i++)
+                if (!table.Columns.Contains(names[i])) table.Columns.Add(names[i], types[i] == typeof(object) ? typeof(object) : types[i]);
+            int n = 0;
+            table.BeginLoadData();
+            foreach (var r in rs.Rows.Skip(Math.Max(0, rs.pos)))
+            {
+                var row = table.NewRow();
+                for (int i = 0; i < names.Length; i++) row[names[i]] = r[i] ?? DBNull.Value;
+                table.Rows.Add(row); n++;
+            }
+            table.EndLoadData();
+            return n;
+        }
+    }
+
     public class JetCommandBuilder : DbCommandBuilder
     {
         public JetCommandBuilder() { QuotePrefix = "["; QuoteSuffix = "]"; }

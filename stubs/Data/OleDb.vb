@@ -169,6 +169,9 @@ Namespace Global.System.Data.OleDb
         Public Sub New(selectCommandText As String, selectConnectionString As String)
             Me.SelectCommand = New OleDbCommand(selectCommandText, New OleDbConnection(selectConnectionString))
         End Sub
+        Public Overloads Function Fill(dataTable As DataTable, ADODBRecordSet As Object) As Integer
+            Return JetStandIn.RecordsetFill.Fill(dataTable, ADODBRecordSet)
+        End Function
         Public Shadows Property SelectCommand As OleDbCommand
             Get
                 Return CType(MyBase.SelectCommand, OleDbCommand)

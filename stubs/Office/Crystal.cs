@@ -31,6 +31,8 @@ namespace CrystalDecisions.CrystalReports.Engine
         public SummaryInfo SummaryInfo { get; } = new SummaryInfo();
         public PrintOptions PrintOptions { get; } = new PrintOptions();
         public ReportDefinition ReportDefinition { get; } = new ReportDefinition();
+        // The layout's own tables are not read, so there is nothing to check against and the rows
+        // are always those last handed over.
         public void VerifyDatabase() { }
         public void Refresh() { }
         public void Close() => file = null;
@@ -104,7 +106,8 @@ namespace CrystalDecisions.Windows.Forms
                 foreach (var t in rd.Database.Tables.Items)
                     if (t.Data != null) { grid.DataSource = t.Data; break; }
         }
-        public void Zoom(int ZoomLevel) => grid.Font = new System.Drawing.Font(Font.FontFamily, Font.Size * Math.Max(ZoomLevel, 25) / 100f);
+        /// <summary>1 (page width) and 2 (whole page) show the rows at full size; 25 to 400 is a percentage.</summary>
+        public void Zoom(int ZoomLevel) => grid.Font = new System.Drawing.Font(Font.FontFamily, ZoomLevel <= 2 ? Font.Size : Font.Size * ZoomLevel / 100f);
     }
 }
 

@@ -77,7 +77,7 @@ namespace Microsoft.Office.Interop.Excel
 
         public void Close(object SaveChanges = null, object Filename = null, object RouteWorkbook = null)
         {
-            if (Convert.ToBoolean(SaveChanges ?? false) && Filename != null) SaveAs(Filename);
+            if (Convert.ToBoolean(SaveChanges ?? false)) SaveAs(Filename ?? FullName);
             Closed = true; app.Workbooks.Items.Remove(this);
             if (app.ActiveWorkbook == this) app.ActiveWorkbook = app.Workbooks.Items.LastOrDefault();
         }

@@ -88,7 +88,6 @@ namespace IWshRuntimeLibrary
     {
         readonly string dir;
         internal Files(string d) { dir = d; }
-        public int Count => Directory.GetFiles(dir).Length;
         public IEnumerator GetEnumerator() => Directory.GetFiles(dir).Select(f => new File(f)).GetEnumerator();
     }
 
@@ -112,7 +111,6 @@ namespace IWshRuntimeLibrary
         TextWriter W() => writer ?? (writer = new StreamWriter(new FileStream(path, FileMode.Append, FileAccess.Write, FileShare.ReadWrite | FileShare.Delete), enc));
         public bool AtEndOfStream => reader.Peek() < 0;
         public string ReadLine() => reader.ReadLine();
-        public string ReadAll() => reader.ReadToEnd();
         public void Write(string Text) => W().Write(Text);
         public void WriteLine(string Text = "") => W().Write(Text + "\r\n");
         public void Close() { reader?.Dispose(); writer?.Dispose(); }

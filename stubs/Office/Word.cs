@@ -2,7 +2,6 @@
 // the files use). Documents and their tables are kept in memory; every Word the program starts
 // is listed in Application.Instances, so a test can read back the tables an export filled.
 using System;
-using System.Collections;
 using System.Collections.Generic;
 using System.Runtime.InteropServices;
 
@@ -24,7 +23,7 @@ namespace Microsoft.Office.Interop.Word
         public void Quit(object SaveChanges = null, object OriginalFormat = null, object RouteDocument = null) => Running = false;
     }
 
-    public class Documents : IEnumerable
+    public class Documents
     {
         readonly List<Document> items = new List<Document>();
         public Document Add(object Template = null, object NewTemplate = null, object DocumentType = null, object Visible = null)
@@ -33,7 +32,6 @@ namespace Microsoft.Office.Interop.Word
         }
         public int Count => items.Count;
         public Document this[object Index] => items[Convert.ToInt32(Index) - 1];
-        public IEnumerator GetEnumerator() => items.GetEnumerator();
     }
 
     public class Document
@@ -47,7 +45,7 @@ namespace Microsoft.Office.Interop.Word
         public string Text { get; set; } = "";
     }
 
-    public class Tables : IEnumerable
+    public class Tables
     {
         readonly List<Table> items = new List<Table>();
         public Table Add(Range Range, int NumRows, int NumColumns, object DefaultTableBehavior = null, object AutoFitBehavior = null)
@@ -56,7 +54,6 @@ namespace Microsoft.Office.Interop.Word
         }
         public int Count => items.Count;
         public Table this[int Index] => items[Index - 1];
-        public IEnumerator GetEnumerator() => items.GetEnumerator();
     }
 
     public class Table

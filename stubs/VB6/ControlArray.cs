@@ -1,7 +1,6 @@
 // Stand-in for the control arrays of Microsoft.VisualBasic.Compatibility.VB6 (BaseControlArray,
 // BaseOcxArray, LabelArray): controls kept by Short index, events hooked when the index is set.
 using System;
-using System.Collections;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Runtime.CompilerServices;
@@ -9,7 +8,7 @@ using System.Windows.Forms;
 
 namespace Microsoft.VisualBasic.Compatibility.VB6
 {
-    public abstract class BaseControlArray : Component, ISupportInitialize, IEnumerable
+    public abstract class BaseControlArray : Component, ISupportInitialize
     {
         readonly SortedDictionary<short, object> items = new SortedDictionary<short, object>();
         readonly Dictionary<object, short> indices = new Dictionary<object, short>();
@@ -17,9 +16,6 @@ namespace Microsoft.VisualBasic.Compatibility.VB6
 
         protected BaseControlArray() { }
         protected BaseControlArray(IContainer Container) { Container?.Add(this); }
-
-        public short Count() { return (short)items.Count; }
-        public IEnumerator GetEnumerator() { return items.Values.GetEnumerator(); }
 
         protected abstract Type GetControlInstanceType();
         // A derived array adds its own handlers after calling this.
@@ -65,8 +61,6 @@ namespace Microsoft.VisualBasic.Compatibility.VB6
         public bool CanExtend(object target) { return BaseCanExtend(target); }
         public short GetIndex(Label o) { return BaseGetIndex(o); }
         public void SetIndex(Label o, short Index) { BaseSetIndex(o, Index); }
-        public bool ShouldSerializeIndex(Label o) { return BaseShouldSerializeIndex(o); }
-        public void ResetIndex(Label o) { BaseResetIndex(o); }
         [IndexerName("Item")]
         public Label this[short Index] { get { return (Label)BaseGetItem(Index); } }
         protected override Type GetControlInstanceType() { return typeof(Label); }

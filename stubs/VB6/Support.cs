@@ -72,6 +72,12 @@ namespace Microsoft.VisualBasic.Compatibility.VB6
         public static string Format(object Expression, string Style = "",
             FirstDayOfWeek DayOfWeek = FirstDayOfWeek.Sunday, FirstWeekOfYear WeekOfYear = FirstWeekOfYear.Jan1)
         {
+            // A data field passed without .Value (rs!amount) gives its value.
+            if (Expression is IConvertible ic && !Expression.GetType().IsPrimitive && !(Expression is string || Expression is decimal || Expression is DateTime || Expression is DBNull))
+            {
+                var tc = ic.GetTypeCode();
+                Expression = tc == TypeCode.Empty || tc == TypeCode.DBNull ? null : Convert.ChangeType(Expression, tc);
+            }
             if (Expression == null || Expression is DBNull) return "";
             if (Style == null) Style = "";
             if (Expression is string s)
@@ -88,12 +94,6 @@ namespace Microsoft.VisualBasic.Compatibility.VB6
 
         static string FormatDate(DateTime d, string style, FirstDayOfWeek fdw, FirstWeekOfYear fwy)
         {
-            switch (style.ToLowerInvariant())
-            {
-                case "general date": case "long date": case "medium date": case "short date":
-                case "long time": case "medium time": case "short time":
-                    return Strings.Format(d, style);
-            }
             var dtf = CultureInfo.CurrentCulture.DateTimeFormat;
             string lower = style.ToLowerInvariant();
             bool twelve = lower.Contains("am/pm") || lower.Contains("a/p") || lower.Contains("ampm");
@@ -110,9 +110,9 @@ namespace Microsoft.VisualBasic.Compatibility.VB6
                     int e = style.IndexOf('"', i + 1); if (e < 0) e = style.Length;
                     sb.Append(style, i + 1, e - i - 1); i = e + 1; continue;
                 }
-                if (lower.Substring(i).StartsWith("am/pm")) { sb.Append(Ampm(d, style.Substring(i, 5), 'a', "AM", "PM")); i += 5; continue; }
+                if (lower.Substring(i).StartsWith("am/pm")) { sb.Append(Ampm(d, style.Substring(i, 5), "AM", "PM")); i += 5; continue; }
                 if (lower.Substring(i).StartsWith("ampm")) { sb.Append(d.Hour < 12 ? dtf.AMDesignator : dtf.PMDesignator); i += 4; continue; }
-                if (lower.Substring(i).StartsWith("a/p")) { sb.Append(Ampm(d, style.Substring(i, 3), 'a', "A", "P")); i += 3; continue; }
+                if (lower.Substring(i).StartsWith("a/p")) { sb.Append(Ampm(d, style.Substring(i, 3), "A", "P")); i += 3; continue; }
                 int n = 1;
                 while (i + n < style.Length && char.ToLowerInvariant(style[i + n]) == lc) n++;
                 switch (lc)
@@ -168,7 +168,7 @@ namespace Microsoft.VisualBasic.Compatibility.VB6
             return false;
         }
 
-        static string Ampm(DateTime d, string token, char lowerMark, string am, string pm)
+        static string Ampm(DateTime d, string token, string am, string pm)
         {
             string r = d.Hour < 12 ? am : pm;
             return char.IsLower(token[d.Hour < 12 ? 0 : token.IndexOf('/') + 1]) ? r.ToLowerInvariant() : r;

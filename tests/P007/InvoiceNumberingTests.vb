@@ -9,15 +9,17 @@ Public Class InvoiceNumberingTests
 
     Public Sub New()
         IO.Directory.CreateDirectory(dir)
-        cs = MakeDb("pms1.mdb", "CREATE TABLE xxx (Sno TEXT(50), [No] TEXT(50), [Name] TEXT(50), CL TEXT(50), [Date] DATETIME, [Time] DATETIME, loggedinuser TEXT(50), loggedindatetime DATETIME, windowid TEXT(50));" &
-            "CREATE TABLE sale (invno TEXT(50), SeriesName TEXT(20), csno INTEGER, invdate DATETIME);")
-        vatCs = MakeDb("pmsvat1.mdb", "CREATE TABLE invnolist (invno TEXT(50), SeriesName TEXT(20), csno INTEGER, invdate DATETIME, usingstatus INTEGER DEFAULT 0, windowid TEXT(50));")
+        cs = MakeDb("pms1.mdb", "pms.sql")
+        vatCs = MakeDb("pmsvat1.mdb", "pmsvat.sql")
     End Sub
 
+    ' A database file made from the project's schema script (schema/ at the top of the tree).
     Private Function MakeDb(name As String, script As String) As String
-        Dim sqlFile As String = IO.Path.Combine(dir, name & ".sql")
-        IO.File.WriteAllText(sqlFile, script)
-        JetStandIn.Jet.CreateDatabase(IO.Path.Combine(dir, name), sqlFile)
+        Dim top As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until IO.File.Exists(IO.Path.Combine(top, "schema", script))
+            top = IO.Path.GetDirectoryName(top.TrimEnd("/"c, "\"c))
+        Loop
+        JetStandIn.Jet.CreateDatabase(IO.Path.Combine(dir, name), IO.Path.Combine(top, "schema", script))
         Return "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & dir & "\" & name & ";Jet OLEDB:Database Password=x"
     End Function
 

@@ -15,20 +15,17 @@ Public Class MfgReportTests
     Private ReadOnly rec(100, 40) As Object
 
     Public Sub New()
-        MakeDb(Mfg, "CREATE TABLE ISlipType (Sno INTEGER, Sname TEXT(50)); CREATE TABLE ROrderType (Sno INTEGER, Sname TEXT(50));" &
-            "CREATE TABLE ISlip (Sno INTEGER, Sdate DATETIME, Type INTEGER, Pno1 TEXT(20), Batchno TEXT(20), SampleQty DOUBLE, Tested BIT, PSno TEXT(20));" &
-            "CREATE TABLE ROrder (Sno INTEGER, Sdate DATETIME, Type INTEGER, ISlip INTEGER, RStandard TEXT(50)); CREATE TABLE ProdGroupType (Type TEXT(5), Groupname TEXT(50));" &
-            "CREATE TABLE DailyMfgDMWater (Sno INTEGER, DateOfMfg DATETIME, BatchNo TEXT(20), QuantityProduced DOUBLE, TestReportNo TEXT(20), TestReportDate DATETIME);" &
-            "CREATE TABLE Batchtable (Batchtablename TEXT(50), BatchSizeLt DOUBLE, BatchSizeUnit DOUBLE); CREATE TABLE Batchtabledetail1 (Batchtablename TEXT(50), Pno INTEGER, Quantity DOUBLE);" &
-            "CREATE TABLE Processing (Processingname TEXT(50), Dateofprocessing DATETIME, Planforprocessing TEXT(50), BatchNo TEXT(20), Naration TEXT(50), Remarks TEXT(50), Mfgdate DATETIME, Expdate DATETIME);" &
-            "CREATE TABLE ProcessingInDetail (Processingname TEXT(50), Inpno1 INTEGER, Inpno1qty DOUBLE, Rate DOUBLE, BatchNo TEXT(20));" &
-            "CREATE TABLE ProcessingOutDetail (Processingname TEXT(50), Outpno1 INTEGER, Outpno1qty DOUBLE, Rate DOUBLE, BatchNo TEXT(20));")
-        MakeDb(Main, "CREATE TABLE Product (Pno1 INTEGER, Pname TEXT(50), Groupname TEXT(50)); CREATE TABLE [Group] (Gno INTEGER, Groupname TEXT(50));" &
-            "CREATE TABLE Stock (Pno1 INTEGER, Pno2 INTEGER, Batchno TEXT(20), Expdate DATETIME, Quantity DOUBLE, Purchaserate DOUBLE, Salerate DOUBLE, Mrp DOUBLE, Netrate DOUBLE, Traderate DOUBLE, Instrate DOUBLE);" &
-            "CREATE TABLE ProdStockOpening (Pno1 INTEGER, Quantity DOUBLE, QuantityFree DOUBLE); CREATE TABLE Sale (Invno TEXT(20), Invdate DATETIME);" &
-            "CREATE TABLE SaleDetail (Invno TEXT(20), Pno1 INTEGER, Quantity DOUBLE, FreeQuantity DOUBLE, RepQty DOUBLE, Rate DOUBLE);")
-        Exec(mainCs, "insert into Product values (1,'PARACETAMOL','TABLET'); insert into Product values (2,'STARCH','RAW')")
-        Exec(cs, "insert into ProdGroupType values ('R','RAW'); insert into ProdGroupType values ('F','TABLET')")
+        MakeDb(Mfg, "pmsM.sql")
+        MakeDb(Main, "pms.sql")
+        ' Columns the reports read that schema/pmsM.sql does not hold yet (kept if it does).
+        For Each d As String In {"prodgrouptype ADD COLUMN Groupname TEXT", "dailymfgdmwater ADD COLUMN batchno TEXT", "dailymfgdmwater ADD COLUMN testreportno TEXT", "dailymfgdmwater ADD COLUMN testreportdate DATETIME"}
+            Try
+                Exec(cs, "ALTER TABLE " & d)
+            Catch ex As Exception
+            End Try
+        Next
+        Exec(mainCs, "insert into Product (pno1,pname,Groupname) values (1,'PARACETAMOL','TABLET'); insert into Product (pno1,pname,Groupname) values (2,'STARCH','RAW')")
+        Exec(cs, "insert into ProdGroupType (Type,Groupname) values ('R','RAW'); insert into ProdGroupType (Type,Groupname) values ('F','TABLET')")
         r.InitializeConString(mainCs, cs)
         f = New GaldaNex.pmsdisplayMfgNew
     End Sub
@@ -36,11 +33,17 @@ Public Class MfgReportTests
     Public Sub Dispose() Implements IDisposable.Dispose
         f.Dispose()
         OleDbConnection.ReleaseObjectPool()
+        For Each n As String In {Mfg, Main}
+            IO.File.Delete(n)
+        Next
     End Sub
 
     Private Sub MakeDb(name As String, script As String)
-        IO.File.WriteAllText(name & ".sql", script)
-        JetStandIn.Jet.CreateDatabase(name, name & ".sql")
+        Dim d As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until IO.File.Exists(IO.Path.Combine(d, "schema", script))
+            d = IO.Path.GetDirectoryName(d.TrimEnd("/"c))
+        Loop
+        JetStandIn.Jet.CreateDatabase(name, IO.Path.Combine(d, "schema", script))
     End Sub
 
     Private Sub Exec(conStr As String, sql As String)
@@ -59,7 +62,7 @@ Public Class MfgReportTests
 
     <Fact>
     Public Sub TypeListPushesHistoryAndListsTypes()
-        Exec(cs, "insert into ISlipType values (2,'RAW SLIP'); insert into ISlipType values (1,'FINISHED SLIP')")
+        Exec(cs, "insert into ISlipType (Sno,Sname) values ('2','RAW SLIP'); insert into ISlipType (Sno,Sname) values ('1','FINISHED SLIP')")
         Dim d = r.SK_ISliptypeList(f, cs, False, Today, Today, -1, rec, "op")
         Assert.Equal(0, d("1"))
         Assert.StartsWith("List Of Intimation Slip Type|PMS|", rec(0, 0))
@@ -68,7 +71,7 @@ Public Class MfgReportTests
 
     <Fact>
     Public Sub DailyMfgRegisterListsWaterOfThePeriod()
-        Exec(cs, "insert into DailyMfgDMWater values (1,#4/15/2024#,'W1',500,'T1',#4/6/2024#); insert into DailyMfgDMWater values (2,#5/5/2024#,'W2',300,'T2',#5/6/2024#)")
+        Exec(cs, "insert into DailyMfgDMWater (sno,dateofmfg,batchno,quantityproduced,testreportno,testreportdate) values ('1',#4/15/2024#,'W1',500,'T1',#4/16/2024#); insert into DailyMfgDMWater (sno,dateofmfg,batchno,quantityproduced,testreportno,testreportdate) values ('2',#5/5/2024#,'W2',300,'T2',#5/6/2024#)")
         Modal.WhenShown("SK_FrmDateDialog", Sub(d)
                                                  Modal.Ctl(d, "MaskedTextBox1").Text = "13/04/2024"
                                                  Modal.Ctl(d, "MaskedTextBox2").Text = "30/04/2024"
@@ -81,16 +84,16 @@ Public Class MfgReportTests
 
     <Fact>
     Public Sub ProductionPlanShowsShortageAgainstStock()
-        Exec(cs, "insert into Batchtable values ('TAB-A',100,1000); insert into Batchtabledetail1 values ('TAB-A',2,50)")
-        Exec(mainCs, "insert into Stock (Pno1,Pno2,Quantity) values (2,1,30)")
+        Exec(cs, "insert into Batchtable (batchtablename,BatchSizeLt,BatchSizeUnit) values ('TAB-A','100','1000'); insert into Batchtabledetail1 (batchtablename,pno,quantity) values ('TAB-A','2',50)")
+        Exec(mainCs, "insert into Stock (Pno1,pno2,quantity) values (2,1,30)")
         r.ar_ProductionPlan(f, cs, "01/04/2024", "30/04/2024", Today, Today, "'TAB-A'", Nothing, "op")
         Assert.Equal({"TAB-A|1000||", "   STARCH|50|30|20"}, Rows().Take(2))
     End Sub
 
     <Fact>
     Public Sub QCRegisterShowsRawSlipsWithTheirRelease()
-        Exec(cs, "insert into ISlip values (7,#4/3/2024#,1,'2','B9',2,1,'1'); insert into ISlip values (8,#4/3/2024#,1,'1','B1',2,0,'1');" &
-            "insert into ROrder values (3,#4/4/2024#,1,7,'IP')")
+        Exec(cs, "insert into ISlip (Sno,Sdate,Type,Pno1,Batchno,SampleQty,Tested) values ('7',#4/3/2024#,'1',2,'B9',2,1); insert into ISlip (Sno,Sdate,Type,Pno1,Batchno,SampleQty,Tested) values ('8',#4/3/2024#,'1',1,'B1',2,0);" &
+            "insert into ROrder (Sno,Sdate,Type,Islip,RStandard) values ('3',#4/4/2024#,'1','7','IP')")
         r.ar_RawQCRegister(f, cs, "01/04/2024", "30/04/2024", Today, Today, Nothing, "op")
         Assert.Equal({"7|03/04/2024||STARCH|B9|2|YES|3|04/04/2024|IP", "|||||||||"}, Rows())
     End Sub
@@ -98,8 +101,8 @@ Public Class MfgReportTests
     <Fact>
     Public Sub UntestedFinishedListsBatchesWithoutTestedSlip()
         Exec(cs, "insert into Processing (Processingname,Dateofprocessing,Planforprocessing) values ('P1',#4/10/2024#,'TAB-A');" &
-            "insert into ProcessingOutDetail values ('P1',1,1000,2,'B1'); insert into ProcessingOutDetail values ('P1',1,500,2,'B2');" &
-            "insert into ISlip values (9,#4/11/2024#,1,'1','B2',2,1,'P1')")
+            "insert into ProcessingOutDetail (processingname,outpno1,outpno1qty,rate,BatchNo) values ('P1',1,1000,2,'B1'); insert into ProcessingOutDetail (processingname,outpno1,outpno1qty,rate,BatchNo) values ('P1',1,500,2,'B2');" &
+            "insert into ISlip (Sno,Sdate,Type,Pno1,Batchno,SampleQty,Tested) values ('9',#4/11/2024#,'1',1,'B2',2,1)")
         r.ar_UntestedFinishedMaterials(f, cs, "01/04/2024", "30/04/2024", Today, Today, 0, Nothing, "op")
         Assert.Equal(2, f.dg.Rows.Count)
         Assert.StartsWith("PARACETAMOL|B1|1000", Rows()(0))
@@ -107,7 +110,7 @@ Public Class MfgReportTests
 
     <Fact>
     Public Sub ReleaseOrderRegisterListsOrdersOfPickedType()
-        Exec(cs, "insert into ROrderType values (1,'QC'); insert into ROrderType values (2,'RM'); insert into ROrder values (4,#4/8/2024#,1,7,'BP'); insert into ROrder values (5,#6/8/2024#,1,8,'BP')")
+        Exec(cs, "insert into ROrderType (Sno,Sname) values ('1','QC'); insert into ROrderType (Sno,Sname) values ('2','RM'); insert into ROrder (Sno,Sdate,Type,Islip,RStandard) values ('4',#4/8/2024#,'1','7','BP'); insert into ROrder (Sno,Sdate,Type,Islip,RStandard) values ('5',#6/8/2024#,'1','8','BP')")
         Modal.WhenShown("JK_FrmCusparty", Sub(p) CType(Modal.Ctl(p, "Command1"), Button).PerformClick())
         r.ar_ReleaseOrderRegisterSeriesWise(f, cs, "01/04/2024", "30/04/2024", Today, Today, Nothing, "op")
         Assert.Contains(Rows(), Function(x) x.Contains("08/04/2024") AndAlso x.Contains("BP"))
@@ -117,30 +120,30 @@ Public Class MfgReportTests
     <Fact>
     Public Sub ProductionReportByProductTotalsOutput()
         Exec(cs, "insert into Processing (Processingname,Dateofprocessing,Planforprocessing,BatchNo) values ('P1',#4/10/2024#,'TAB-A','B1');" &
-            "insert into ProcessingOutDetail values ('P1',1,1000,2,'B1'); insert into ProcessingInDetail values ('P1',2,50,1,'')")
+            "insert into ProcessingOutDetail (processingname,outpno1,outpno1qty,rate,BatchNo) values ('P1',1,1000,2,'B1'); insert into ProcessingInDetail (processingname,inpno1,inpno1qty,rate) values ('P1',2,50,1)")
         r.ar_MainProcessingReport(f, cs, "01/04/2024", "30/04/2024", Today, Today, 1, Nothing, "op")
         Assert.Equal({"10/04/2024|P1|TAB-A|B1|PARACETAMOL|1000|2.00|2000.00", "Total|||||1000||2000.00"}, Rows().Take(2))
     End Sub
 
     <Fact>
     Public Sub StockEvaluationWithoutBatchSumsBatches()
-        Exec(mainCs, "insert into Stock (Pno1,Pno2,Batchno,Quantity,Purchaserate,Salerate) values (1,1,'B1',10,2,3); insert into Stock (Pno1,Pno2,Batchno,Quantity,Purchaserate,Salerate) values (1,2,'B2',5,4,3)")
+        Exec(mainCs, "insert into Stock (Pno1,pno2,Batchno,quantity,purchaserate,salerate) values (1,1,'B1',10,2,3); insert into Stock (Pno1,pno2,Batchno,quantity,purchaserate,salerate) values (1,2,'B2',5,4,3)")
         r.ar_StockStatusEvaluationWithOutBatch_Mfg(f, cs, "01/04/2024", "30/04/2024", Today, Today, Nothing, "op")
         Assert.StartsWith("1|PARACETAMOL|TABLET|15|40.00|45.00", Rows()(0))
     End Sub
 
     <Fact>
     Public Sub StockStatementGroupSummaryAddsProductionAndSale()
-        Exec(mainCs, "insert into ProdStockOpening values (1,100,0); insert into Stock (Pno1,Pno2,Quantity,Purchaserate) values (1,1,0,2);" &
-            "insert into Sale values ('S1',#4/12/2024#); insert into SaleDetail values ('S1',1,30,0,0,5)")
-        Exec(cs, "insert into Processing (Processingname,Dateofprocessing) values ('P1',#4/10/2024#); insert into ProcessingOutDetail values ('P1',1,50,2,'B1')")
+        Exec(mainCs, "insert into ProdStockOpening (pno1,quantity,quantityfree) values (1,100,0); insert into Stock (Pno1,pno2,quantity,purchaserate) values (1,1,0,2);" &
+            "insert into Sale (invno,invdate) values ('S1',#4/12/2024#); insert into SaleDetail (invno,pno1,quantity,freequantity,repqty,rate) values ('S1',1,30,0,0,5)")
+        Exec(cs, "insert into Processing (Processingname,Dateofprocessing) values ('P1',#4/10/2024#); insert into ProcessingOutDetail (processingname,outpno1,outpno1qty,rate,BatchNo) values ('P1',1,50,2,'B1'); insert into ProcessingInDetail (processingname,inpno1,inpno1qty,rate) values ('P1',2,40,1)")
         r.ar_StockReconciliationAllSummaryDetail_Mfg(f, cs, "01/04/2024", "30/04/2024", #4/1/2024#, #4/30/2024#, 0, 0, Nothing, "op")
-        Assert.Equal("TABLET|100|200.00|50|100.00|30|60.00|120|240.00", Rows()(0))
+        Assert.Equal({"RAW|0|0.00|0|0.00|40|0.00|-40|0.00", "TABLET|100|200.00|50|100.00|30|60.00|120|240.00"}, Rows().Take(2))
     End Sub
 
     <Fact>
     Public Sub GridExportsToExcel()
-        Exec(cs, "insert into ISlipType values (1,'RAW SLIP')")
+        Exec(cs, "insert into ISlipType (Sno,Sname) values ('1','RAW SLIP')")
         r.SK_ISliptypeList(f, cs, False, Today, Today, -1, rec, "op")
         CType(f.GetType().GetProperty("ToExcelToolStripMenuItem", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f), ToolStripMenuItem).PerformClick()
         Dim sh = Microsoft.Office.Interop.Excel.Application.Instances.Last().ActiveWorkbook.Sheets(1)

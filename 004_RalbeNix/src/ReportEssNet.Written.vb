@@ -1,0 +1,430 @@
+Option Strict Off
+Option Explicit On
+
+''' <summary>
+''' Report workers and helpers that the entries call and that stand nowhere else in the part.
+''' Each worker runs one query of its family for the dates cdt1 to cdt2 and fills the report form
+''' through WrittenReportFill, in the way the other workers fill myform.MSHFlexGrid1.
+''' </summary>
+Partial Public Class ReportEssNet
+
+    ''' <summary>
+    ''' Binds each ? of sql to cdt1, cdt2, cdt1, ... in turn, writes the field names as headings and
+    ''' the rows into myform.MSHFlexGrid1, then a Total row over the columns from sumFrom on. Sets
+    ''' the captions, shows the form for letterformat 0 (hides it otherwise) and logs the run.
+    ''' </summary>
+    Private Sub WrittenReportFill(ByVal myform As Object, ByVal constring As String, ByVal title As String, ByVal sql As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal sumFrom As Integer, ByVal LoginOperator As Object, ByVal letterformat As Object)
+        On Error Resume Next
+        Dim cn As New ADODB.Connection
+        cn.Open(constring)
+        Dim cmd As New ADODB.Command
+        cmd.ActiveConnection = cn
+        cmd.CommandText = sql
+        Dim i, c, r As Integer
+        For i = 1 To UBound(Split(sql, "?"))
+            cmd.Parameters.Append(cmd.CreateParameter("d" & i, ADODB.DataTypeEnum.adDate, ADODB.ParameterDirectionEnum.adParamInput, , IIf(i Mod 2 = 1, cdt1, cdt2)))
+        Next
+        Dim rs As New ADODB.Recordset
+        rs.Open(cmd, , ADODB.CursorTypeEnum.adOpenStatic)
+        Dim tot(rs.Fields.Count) As Double
+        With myform.MSHFlexGrid1
+            .Redraw = False
+            .Clear()
+            .Rows = 1
+            .set_Cols(rs.Fields.Count)
+            .FixedRows = 1
+            .FixedCols = 0
+            For c = 0 To rs.Fields.Count - 1
+                .set_TextMatrix(0, c, rs.Fields(c).Name)
+                .set_ColWidth(c, IIf(c < sumFrom, 2500, 1400))
+            Next
+            Do While Not rs.EOF
+                .Rows = .Rows + 1
+                r = .Rows - 1
+                For c = 0 To rs.Fields.Count - 1
+                    If c >= sumFrom Then
+                        tot(c) = tot(c) + Val(Str(rs.Fields(c).Value))
+                        .set_TextMatrix(r, c, Format(Val(Str(rs.Fields(c).Value)), "########0.00"))
+                    ElseIf TypeOf rs.Fields(c).Value Is Date Then
+                        .set_TextMatrix(r, c, Format(rs.Fields(c).Value, "dd/MM/yyyy"))
+                    Else
+                        .set_TextMatrix(r, c, rs.Fields(c).Value & "")
+                    End If
+                Next
+                rs.MoveNext()
+            Loop
+            .Rows = .Rows + 1
+            r = .Rows - 1
+            .set_TextMatrix(r, 0, "Total")
+            For c = sumFrom To rs.Fields.Count - 1
+                .set_TextMatrix(r, c, Format(tot(c), "########0.00"))
+            Next
+            .Redraw = True
+        End With
+        myform.Text = title
+        myform.Label3.Text = title & " From : " & Format(cdt1, "dd/MM/yyyy") & " To : " & Format(cdt2, "dd/MM/yyyy")
+        If Val(letterformat & "") = 0 Then myform.Show() Else myform.Hide()
+        WriteUserlog(myform.Text, myform.Label3.Text, constring, LoginOperator & "")
+        rs.Close()
+        cn.Close()
+    End Sub
+
+    ''' <summary>Hides the report form's option frame before a new run.</summary>
+    Public Sub ReportHideObject(ByVal myform As Object)
+        On Error Resume Next
+        myform.Frame2.Visible = False
+    End Sub
+
+    ''' <summary>
+    ''' Starts a fresh selection dialog under the report's title; the entry then loads its grids
+    ''' with Sk_LoadCusparty.
+    ''' </summary>
+    Public Sub InitFrmCusparty(ByVal myform As Object, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal UseReportDateUniv As Object, ByVal Cn As ADODB.Connection, ByVal g1 As Long, ByVal g2 As Long, ByVal g3 As Long, ByVal g4 As Long, ByVal g5 As Long, Optional ByVal ReportName As String = "")
+        SK_FrmCusparty = New SK_FrmCusparty
+        SK_FrmCusparty.Text = ReportName
+    End Sub
+
+    ''' <summary>Unit name as shown in the grid.</summary>
+    Public Function MR_findstr(ByVal unitname As Object) As String
+        Return Trim(unitname & "")
+    End Function
+
+    ''' <summary>True when unitname is already one of the names in arr.</summary>
+    Public Function MR_MltUntfindstr(ByVal arr() As String, ByVal unitname As Object) As Boolean
+        Return Array.IndexOf(arr, unitname & "") >= 0
+    End Function
+
+    ''' <summary>Party balance as on the date, as ReturnBalance works it out.</summary>
+    Public Function NK_PartySummaryOpening(ByVal pcode As Object, ByVal cdtt As Date, ByVal qtype As Object, ByVal constring As String) As Double
+        Return Val(Str(ReturnBalance(pcode, cdtt, constring)))
+    End Function
+
+    ''' <summary>Sale amount (sale.gross) per bill date from dtFrom to dtTo (MM/dd/yyyy).</summary>
+    Private Function GetDwmActAmtDailyMap(ByVal Con As ADODB.Connection, ByVal P_RTYPE As Integer, ByVal dtFrom As String, ByVal dtTo As String, ByVal FilterCode As String, ByVal ActAmtMode As Integer, ByVal FilterType As Integer, ByVal FilterCode2 As String) As Dictionary(Of String, Double)
+        Dim map As New Dictionary(Of String, Double)
+        Dim rs As ADODB.Recordset = OpenByDateRange(Con, "select invdate, sum(gross) as amt from sale where invdate between ? and ? group by invdate", dtFrom, dtTo)
+        Do While Not rs.EOF
+            map(Format(rs.Fields("invdate").Value, "MM/dd/yyyy")) = Val(Str(rs.Fields("amt").Value))
+            rs.MoveNext()
+        Loop
+        rs.Close()
+        Return map
+    End Function
+
+    Private Function SumDwmActAmtFromMap(ByVal map As Dictionary(Of String, Double), ByVal dtFrom As String, ByVal dtTo As String, ByVal aptName As String) As Double
+        Dim d As Date = Date.ParseExact(dtFrom, "MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture)
+        Dim d2 As Date = Date.ParseExact(dtTo, "MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture)
+        Dim amt As Double
+        Do While d <= d2
+            If map.ContainsKey(Format(d, "MM/dd/yyyy")) Then amt = amt + map(Format(d, "MM/dd/yyyy"))
+            d = d.AddDays(1)
+        Loop
+        Return amt
+    End Function
+
+    Private Function GetDwmActAmt(ByVal Con As ADODB.Connection, ByVal P_RTYPE As Integer, ByVal dtFrom As String, ByVal dtTo As String, ByVal FilterCode As String, ByVal ActAmtMode As Integer, ByVal FilterType As Integer, ByVal FilterCode2 As String, ByVal aptName As String) As Double
+        Return SumDwmActAmtFromMap(GetDwmActAmtDailyMap(Con, P_RTYPE, dtFrom, dtTo, FilterCode, ActAmtMode, FilterType, FilterCode2), dtFrom, dtTo, aptName)
+    End Function
+
+    Private Const WrSql_AGEING As String = "select party.pname as [Party], min(sale.invdate) as [Oldest Bill], sum(sale.gross) as [Billed], sum(sale.paid) as [Paid], sum(sale.gross-sale.paid) as [Balance] from sale left join party on sale.pcode=party.pcode where sale.invdate between ? and ? group by party.pname having sum(sale.gross-sale.paid)<>0 order by party.pname"
+    Private Const WrSql_COLLECTION As String = "select money.mno as [Receipt No], money.mdate as [Date], party.pname as [Party], money.mop as [Mode], moneydetail.cramount as [Amount] from (money inner join moneydetail on money.mno=moneydetail.mno) left join party on moneydetail.pcode=party.pcode where money.mdate between ? and ? order by money.mdate, money.mno"
+    Private Const WrSql_CREDIT As String = "select credit.creditno as [Credit No], credit.creditdate as [Date], party.pname as [Party], credit.gross as [Amount] from credit left join party on credit.pcode=party.pcode where credit.creditdate between ? and ? order by credit.creditdate, credit.creditno"
+    Private Const WrSql_DAY As String = "select sale.invdate as [Date], count(sale.invno) as [Bills], sum(sale.gross) as [Amount] from sale where sale.invdate between ? and ? group by sale.invdate order by sale.invdate"
+    Private Const WrSql_OUTSTANDING As String = "select party.pname as [Party], sale.invno as [Bill No], sale.invdate as [Date], sale.gross as [Bill Amount], sale.paid as [Paid], sale.gross-sale.paid as [Balance] from sale left join party on sale.pcode=party.pcode where sale.invdate between ? and ? and sale.gross-sale.paid<>0 order by party.pname, sale.invdate, sale.invno"
+    Private Const WrSql_PACK As String = "select pack.invno as [Pack No], pack.invdate as [Date], party.pname as [Party], product.pname as [Product], packdetail.quantity as [Qty], packdetail.freequantity as [Free], packdetail.amount as [Amount] from ((pack inner join packdetail on pack.invno=packdetail.invno) left join party on pack.pcode=party.pcode) left join product on packdetail.pno1=product.pno1 where pack.invdate between ? and ? order by pack.invdate, pack.invno"
+    Private Const WrSql_PURBILLPROD As String = "select purchase.sno as [Entry No], purchase.sdate as [Date], purchase.invno as [Bill No], party.pname as [Party], product.pname as [Product], purchasedetail.qtybilled as [Qty], purchasedetail.qtyfree as [Free], purchasedetail.total as [Amount] from ((purchase inner join purchasedetail on purchase.sno=purchasedetail.sno) left join party on purchase.pcode=party.pcode) left join product on purchasedetail.pno1=product.pno1 where purchase.sdate between ? and ? order by purchase.sdate, purchase.sno"
+    Private Const WrSql_PURORDER As String = "select companyorder.sno as [Order No], companyorder.date as [Date], party.pname as [Party], product.pname as [Product], companyorderdetail.quantity as [Qty], companyorderdetail.releaseqty as [Released], companyorderdetail.amount as [Amount] from ((companyorder inner join companyorderdetail on companyorder.sno=companyorderdetail.sno) left join party on companyorder.pcode=party.pcode) left join product on companyorderdetail.pno1=product.pno1 where companyorder.date between ? and ? order by companyorder.date, companyorder.sno"
+    Private Const WrSql_PURPROD As String = "select product.pname as [Product], sum(purchasedetail.qtybilled) as [Qty], sum(purchasedetail.qtyfree) as [Free], sum(purchasedetail.total) as [Amount] from (purchasedetail inner join purchase on purchasedetail.sno=purchase.sno) left join product on purchasedetail.pno1=product.pno1 where purchase.sdate between ? and ? group by product.pname order by product.pname"
+    Private Const WrSql_QUOTATION As String = "select quotation.invno as [Quotation No], quotation.invdate as [Date], party.pname as [Party], product.pname as [Product], quotationdetail.quantity as [Qty], quotationdetail.releaseqty as [Released], quotationdetail.amount as [Amount] from ((quotation inner join quotationdetail on quotation.invno=quotationdetail.invno) left join party on quotation.pcode=party.pcode) left join product on quotationdetail.pno1=product.pno1 where quotation.invdate between ? and ? order by quotation.invdate, quotation.invno"
+    Private Const WrSql_SALEBATCH As String = "select product.pname as [Product], saledetail.batchno as [Batch], sum(saledetail.quantity) as [Qty], sum(saledetail.freequantity) as [Free], sum(saledetail.amount) as [Amount] from (saledetail inner join sale on saledetail.invno=sale.invno) left join product on saledetail.pno1=product.pno1 where sale.invdate between ? and ? group by product.pname, saledetail.batchno order by product.pname, saledetail.batchno"
+    Private Const WrSql_SALEBILL As String = "select sale.invno as [Bill No], sale.invdate as [Date], party.pname as [Party], sale.gross as [Amount] from sale left join party on sale.pcode=party.pcode where sale.invdate between ? and ? order by sale.invdate, sale.invno"
+    Private Const WrSql_SALEBILLPROD As String = "select sale.invno as [Bill No], sale.invdate as [Date], party.pname as [Party], product.pname as [Product], saledetail.batchno as [Batch], saledetail.quantity as [Qty], saledetail.freequantity as [Free], saledetail.amount as [Amount] from ((sale inner join saledetail on sale.invno=saledetail.invno) left join party on sale.pcode=party.pcode) left join product on saledetail.pno1=product.pno1 where sale.invdate between ? and ? order by sale.invdate, sale.invno"
+    Private Const WrSql_SALEORDER As String = "select orderin.sno as [Order No], orderin.date as [Date], party.pname as [Party], product.pname as [Product], orderindetail.quantity as [Qty], orderindetail.releaseqty as [Released], orderindetail.amount as [Amount] from ((orderin inner join orderindetail on orderin.sno=orderindetail.sno) left join party on orderin.pcode=party.pcode) left join product on orderindetail.pno1=product.pno1 where orderin.date between ? and ? order by orderin.date, orderin.sno"
+    Private Const WrSql_SALEPARTY As String = "select party.pname as [Party], count(sale.invno) as [Bills], sum(sale.gross) as [Amount] from sale left join party on sale.pcode=party.pcode where sale.invdate between ? and ? group by party.pname order by party.pname"
+    Private Const WrSql_SALEPROD As String = "select product.pname as [Product], sum(saledetail.quantity) as [Qty], sum(saledetail.freequantity) as [Free], sum(saledetail.amount) as [Amount] from (saledetail inner join sale on saledetail.invno=sale.invno) left join product on saledetail.pno1=product.pno1 where sale.invdate between ? and ? group by product.pname order by product.pname"
+    Private Const WrSql_STATE As String = "select party.state as [State], count(sale.invno) as [Bills], sum(sale.gross) as [Amount] from sale left join party on sale.pcode=party.pcode where sale.invdate between ? and ? group by party.state order by party.state"
+    Private Const WrSql_STOCK As String = "select product.pname as [Product], stock.batchno as [Batch], sum(stock.quantity) as [Qty], sum(stock.quantity*stock.netrate) as [Value] from stock left join product on stock.pno1=product.pno1 group by product.pname, stock.batchno order by product.pname, stock.batchno"
+    Private Const WrSql_STOCKLEDGER As String = "select purchase.sdate as [Date], 'PURCHASE' as [Type], purchase.sno as [No], product.pname as [Product], purchasedetail.qtybilled+purchasedetail.qtyfree as [In], 0 as [Out] from (purchase inner join purchasedetail on purchase.sno=purchasedetail.sno) left join product on purchasedetail.pno1=product.pno1 where purchase.sdate between ? and ? union all select sale.invdate, 'SALE', sale.invno, product.pname, 0, saledetail.quantity+saledetail.freequantity from (sale inner join saledetail on sale.invno=saledetail.invno) left join product on saledetail.pno1=product.pno1 where sale.invdate between ? and ? order by 1, 2, 3"
+    Private Const WrSql_STOCKREC As String = "select product.pname as [Product], (select sum(purchasedetail.qtybilled+purchasedetail.qtyfree) from purchasedetail inner join purchase on purchasedetail.sno=purchase.sno where purchasedetail.pno1=product.pno1 and purchase.sdate between ? and ?) as [Purchase], (select sum(saledetail.quantity+saledetail.freequantity) from saledetail inner join sale on saledetail.invno=sale.invno where saledetail.pno1=product.pno1 and sale.invdate between ? and ?) as [Sale], (select sum(stock.quantity) from stock where stock.pno1=product.pno1) as [Closing] from product order by product.pname"
+    Private Const WrSql_TAX As String = "select saledetail.taxper as [Tax %], sum(saledetail.amount) as [Amount], sum(saledetail.tax) as [Tax] from saledetail inner join sale on saledetail.invno=sale.invno where sale.invdate between ? and ? group by saledetail.taxper order by saledetail.taxper"
+
+    Public Sub AgeOutComp(myform, constring, cmonthyear, sdt2, cdt1, cdt2, custstr, OnlyFut, fdate, DepoCustOnly, LoginOperator, RptMenuPath, RptLegend, letterformat, pmsUseFastMode)
+        WrittenReportFill(myform, constring, "OutStanding Age Wise Company Report", WrSql_AGEING, CDate(cdt1), CDate(cdt2), 2, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub MR_AgeOutComp(myform, constring, cmonthyear, sdt2, cdt1, cdt2, custstr, OnlyFut, fdate, DepoCustOnly, LoginOperator, RptMenuPath, RptLegend, letterformat)
+        WrittenReportFill(myform, constring, "OutStanding Age Wise Company Report", WrSql_AGEING, CDate(cdt1), CDate(cdt2), 2, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub MRV_AgewiseOtherType(myform, constring, chkQuery, c1, cdt1, cdt2, ci, cj, c, ce, djstr, ctcho, quer, kstr, notalw2, kstr2, cg, cf, notalw, LoginOperator, RptMenuPath, RptLegend, letterformat)
+        WrittenReportFill(myform, constring, "Age Wise Party OutStanding Report", WrSql_AGEING, CDate(cdt1), CDate(cdt2), 2, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub MRV_AgewisePartyOut_090421(myform, constring, chkQuery, c1, cdt1, cdt2, ci, cj, c, ce, djstr, ctcho, quer, kstr, notalw2, kstr2, cg, cf, notalw, LoginOperator, RptMenuPath, RptLegend, letterformat)
+        WrittenReportFill(myform, constring, "Age Wise Party OutStanding Report", WrSql_AGEING, CDate(cdt1), CDate(cdt2), 2, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub Sk_AgewisePartyOut_040210(myform, constring, fdate1, todate1, cdt1, cdt2, extype, repsl, repdesc, repLetterFormat, postringin, qu2, postringout, params, LoginOperator, RptMenuPath, RptLegend, letterformat)
+        WrittenReportFill(myform, constring, "Age Wise Party OutStanding Report", WrSql_AGEING, CDate(cdt1), CDate(cdt2), 2, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub SK_OutStandingsBillSeriesWise(myform, constring, ReportDate, ReportTime, cdt1, cdt2, test13, test17, test18, test16, test20, test14, test21, ageOutDate, LoginOperator, RptMenuPath, RptLegend, letterformat)
+        WrittenReportFill(myform, constring, "OutStanding Bill Series Wise Report", WrSql_OUTSTANDING, CDate(cdt1), CDate(cdt2), 3, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub SK_PartyOutStandingReport(myform, constring, DATE1, date2, cdt1, cdt2, q, mq, ms, strSeries, bp, settle, mr, SeriesLen, Penaltypd, Penalty, LoginOperator, EntPaidAmt, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing, Optional letterformat = Nothing, Optional pmsUseFastMode = Nothing)
+        WrittenReportFill(myform, constring, "Party OutStanding Report", WrSql_OUTSTANDING, CDate(cdt1), CDate(cdt2), 3, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub SK_PartyOutStandingReportHQRArea(myform, SeriesLen, GroupType, OneLineSpace, IncludeOpening, IncludeJournal, ReportTitle, InvoiceType, NameList, SeriesList, constring, DateFrom, DateTo, cdt1, cdt2, AllParty, AddlDetail, LoginOperator, RptMenuPath, RptLegend, ExtraOpt, LedgerTotal, pmsUseFastMode)
+        WrittenReportFill(myform, constring, "Party OutStanding Report HQtr / Area Wise", WrSql_OUTSTANDING, CDate(cdt1), CDate(cdt2), 3, LoginOperator, 0)
+    End Sub
+
+    Public Sub SK_AllPartyOutStandingReportHQRArea(myform, constring, firstcall, secondcall, cdt1, cdt2, hqoption, mnthoption, duration, outoption, linkdistpath, yrsdata, minvl, billseries, areaname, LoginOperator, RptMenuPath, RptLegend, letterformat)
+        WrittenReportFill(myform, constring, "All Party OutStanding Report HQtr / Area Wise", WrSql_OUTSTANDING, CDate(cdt1), CDate(cdt2), 3, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub AnalysisSalesPayment(myform, constring, coname, prefix, cdt1, cdt2, sgcode1, pdts, rows, y, c2, shfg, showcases, vntrans, assessyrf2, LoginOperator, RptMenuPath, RptLegend, letterformat)
+        WrittenReportFill(myform, constring, "Sales Analysis Party Wise Report", WrSql_SALEPARTY, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub AnalysisSalesPaymenttax(myform, constring, coname, prefix, cdt1, cdt2, sgcode1, pdts, rows, y, c2, shfg, showcases, vntrans, assessyrf2, LoginOperator, RptMenuPath, RptLegend, letterformat)
+        WrittenReportFill(myform, constring, "Sales Analysis Party Wise Report With Tax", WrSql_SALEPARTY, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub MR_AnalysisSalesPayment(myform, constring, groupstring, coname, prefix, cdt1, cdt2, sgcode1, pdts, rows, y, c2, shfg, showcases, vntrans, assessyrf2, LoginOperator, RptMenuPath, RptLegend, letterformat)
+        WrittenReportFill(myform, constring, "Sales Analysis Party Wise Report", WrSql_SALEPARTY, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub MR_AnalysisSalesPaymenttax(myform, constring, groupstring, coname, prefix, cdt1, cdt2, sgcode1, pdts, rows, y, c2, shfg, showcases, vntrans, assessyrf2, LoginOperator, RptMenuPath, RptLegend, letterformat)
+        WrittenReportFill(myform, constring, "Sales Analysis Party Wise Report With Tax", WrSql_SALEPARTY, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub MR_PartyProdUnitVariety(myform, constring, coname, prefix, cdt1, cdt2, sgcode1, pdts, rows, y, c2, shfg, showcases, vntrans, assessyrf2, c1, CheckProdnWise, LoginOperator, RptMenuPath, RptLegend, letterformat)
+        WrittenReportFill(myform, constring, "Sales Report Party Product Wise Report", WrSql_SALEPROD, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub AS_PrepairGroupPartyWiseSaleReport_240911(myform, constring, ProductCode, PartyCode, BillSeries, ProductBool, BillSeriesbool, ShowProductFlag)
+        WrittenReportFill(myform, constring, "Group Party Wise Sale Report", WrSql_SALEPARTY, Module1.cdt1, Module1.cdt2, 1, "", 0)
+    End Sub
+
+    Public Sub CreditpartyWiseDateWise(myform, constring, fromdate, todate, cdt1, cdt2, Searchcity, cSaleBilllength, billseriescnt, billseriesselect, typeofbillstring, initialdate, LoginOperator, RptMenuPath, RptLegend, letterformat)
+        WrittenReportFill(myform, constring, "Credit Note Party Wise Date Wise Report", WrSql_CREDIT, CDate(cdt1), CDate(cdt2), 3, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub SalesCreditRegister(myform, constring, dt1, dt2, cdt1, cdt2, Qry, Cusparty_INV_NO, LoginOperator, RptMenuPath, RptLegend, a11)
+        WrittenReportFill(myform, constring, "Sales Credit Register", WrSql_CREDIT, CDate(cdt1), CDate(cdt2), 3, LoginOperator, 0)
+    End Sub
+
+    Public Sub EInvoiceSaleBillAll(myform, constring, CddtFrom, CddtTo, cdt1, cdt2, scol3, EInvoiceDetail, UseOnlyPrintToPDF, Chkrejected, dateTo, StChk1, StNChk2, StNChk3, LoginOperator, RptMenuPath, RptLegend, RaiseJournalInSale)
+        WrittenReportFill(myform, constring, "E-Invoice Sale Report Bill Wise", WrSql_SALEBILL, CDate(cdt1), CDate(cdt2), 3, LoginOperator, 0)
+    End Sub
+
+    Public Sub MR_EInvoiceSaleReportBillAll(myform, constring, CddtFrom, CddtTo, cdt1, cdt2, scol3, EInvoiceDetail, UseOnlyPrintToPDF, Chkrejected, dateTo, StChk1, RaiseJournalInSale, StNChk2, StNChk3, StNChk4, LoginOperator, RptMenuPath, RptLegend, a19)
+        WrittenReportFill(myform, constring, "E-Invoice Sale Report Bill Wise", WrSql_SALEBILL, CDate(cdt1), CDate(cdt2), 3, LoginOperator, 0)
+    End Sub
+
+    Public Sub SaleReportBillAll(myform, constring, fromDate, toDate, cdt1, cdt2, rptrptopt, ord, rptdisptotalqty, a9, rptshowdate, rptshowcollectiondtl, rptshowonlycashbill, rptshowonlycreditbill, LoginOperator, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing, Optional showinv1 = Nothing, Optional letterformat = Nothing)
+        WrittenReportFill(myform, constring, "Sale Report Bill Wise", WrSql_SALEBILL, CDate(cdt1), CDate(cdt2), 3, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub MR_SaleReportBillAll(myform, constring, fromDate, toDate, cdt1, cdt2, rptrptopt, ord, rptdisptotalqty, a9, rptshowdate, rptshowcollectiondtl, showinv1, rptshowonlycashbill, rptshowonlycreditbill, LoginOperator, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing, Optional a18 = Nothing)
+        WrittenReportFill(myform, constring, "Sale Report Bill Wise", WrSql_SALEBILL, CDate(cdt1), CDate(cdt2), 3, LoginOperator, 0)
+    End Sub
+
+    Public Sub SalesAnalysisByInvoiceHead(myform, constring, mydate, ad1, cdt1, cdt2, CommaSepratedCustomer, zz, HQTR, chckflg1, LoginOperator, RptMenuPath, RptLegend, letterformat)
+        WrittenReportFill(myform, constring, "Sales Analysis By Invoice Head", WrSql_SALEBILL, CDate(cdt1), CDate(cdt2), 3, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub SaleReportBillCopyByProduct(myform, constring, frmdd1, frmdd2, cdt1, cdt2, FStr, toStr, typ, cstr2, wGodownFlag, billseriessizestring, actualdate, billcopybyproduct, LoginOperator, RptMenuPath, RptLegend, letterformat)
+        WrittenReportFill(myform, constring, "Sale Report Bill Copy, Bill By Product", WrSql_SALEBILLPROD, CDate(cdt1), CDate(cdt2), 5, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub SaleReportBillCopyByProductDatewise(myform, constring, bdatefrom, bdateto, cdt1, cdt2, chkvoucherseries, chkvoucherseries3, chkvoucherseries4, yf1stdate, chkvoucherseries5, chkvoucherseries6, ReadPcodeSpecific, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional letterformat = Nothing, Optional a17 = Nothing, Optional selction = Nothing, Optional byqty = Nothing)
+        WrittenReportFill(myform, constring, "Sale Report Bill Copy, Bill By Product [DateWise]", WrSql_SALEBILLPROD, CDate(cdt1), CDate(cdt2), 5, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub SaleReportBillCopyByPartyCustomDatewise(myform, constring, txtfromdate, txttodate, cdt1, cdt2, Flag, companystr, bareano, cm, TaxArr, showTaxDetail, byRepeatInv, LoginOperator, RptMenuPath, RptLegend, letterformat)
+        WrittenReportFill(myform, constring, "Sale Report Bill Copy, Party Wise [DateWise]", WrSql_SALEBILLPROD, CDate(cdt1), CDate(cdt2), 5, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub MR_BillCopyPrdWise(myform, constring, dt1, dt2, cdt1, cdt2, t, grp, stm, prd, LoginOperator, pmsUseFastMode)
+        WrittenReportFill(myform, constring, "Bill Copy Product Wise Report", WrSql_SALEBILLPROD, CDate(cdt1), CDate(cdt2), 5, LoginOperator, 0)
+    End Sub
+
+    Public Sub MR_BillCopyHqtrSalesmanPrdWise(myform, constring, p_Dt1, p_Dt2, cdt1, cdt2, hqtrflag, partybuffer, productbuffer, districtbuffer, LoginOperator)
+        WrittenReportFill(myform, constring, "Bill Copy HQtr / Salesman Product Wise Report", WrSql_SALEBILLPROD, CDate(cdt1), CDate(cdt2), 5, LoginOperator, 0)
+    End Sub
+
+    Public Sub SK_StateBillWiseSale(myform, constring, strDateFR, strDateTo, cdt1, cdt2, TempSelectionType, TempSelectionProductValue, LoginOperator, RptMenuPath, RptLegend, a11, billstate)
+        WrittenReportFill(myform, constring, "State Wise Bill Wise Sale Report", WrSql_STATE, CDate(cdt1), CDate(cdt2), 1, LoginOperator, 0)
+    End Sub
+
+    Public Sub MR_InterstateInOut(myform, constring, TDT1, TDT2, cdt1, cdt2, FrmSelect, NatureQtyAmt, RS_CLNO, ICparty, AdvFilter, Ratio, NatureType, RType, LoginOperator)
+        WrittenReportFill(myform, constring, "Inter State In / Out Report", WrSql_STATE, CDate(cdt1), CDate(cdt2), 1, LoginOperator, 0)
+    End Sub
+
+    Public Sub ProductWiseSaleReport(myform, constring, cddate1, cddate2, cdt1, cdt2, Mnvtype1, SK_discountColumnInTax, SK_vatColumnInTax, chk_greater_less_than, MultiSelectBatch, SK_salemanColumn, LoginOperator, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing, Optional chk_MultiSelectBatch = Nothing)
+        WrittenReportFill(myform, constring, "Sale Report Product Wise", WrSql_SALEPROD, CDate(cdt1), CDate(cdt2), 1, LoginOperator, 0)
+    End Sub
+
+    Public Sub ProductWiseSaleReport_BatchWise(myform, constring, cddate1, cddate2, cdt1, cdt2, Mnvtype1, SK_discountColumnInTax, SK_vatColumnInTax, MultiSelectBatch, SK_salemanColumn, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional chk_MultiSelectBatch = Nothing)
+        WrittenReportFill(myform, constring, "Sale Report Product Wise Batch Wise", WrSql_SALEBATCH, CDate(cdt1), CDate(cdt2), 2, LoginOperator, 0)
+    End Sub
+
+    Public Sub MR_DailyProductReport(myform, constring, ds1, ds2, cdt1, cdt2, Count, groupcodecap, BrandCode, CategoryCode, rateflag, rejflag, blankbills, printflag, rejcheck, Optional LoginOperator = Nothing, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing)
+        WrittenReportFill(myform, constring, "Daily Product Report", WrSql_SALEPROD, CDate(cdt1), CDate(cdt2), 1, LoginOperator, 0)
+    End Sub
+
+    Public Sub MRV_CompGroupBillProd(myform, constring, VarDdate1, VarDdate2, cdt1, cdt2, VariableSorttype, CompGroupCode, VariableSelectedGroupList, Vartolevelval, VarCheck, tormenexCn10, TormeNex_Cn10date1, TormeNex_Cn10date2, Optional LoginOperator = Nothing, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing, Optional letterformat = Nothing)
+        WrittenReportFill(myform, constring, "Company Group Bill Product Report", WrSql_SALEBILLPROD, CDate(cdt1), CDate(cdt2), 5, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub MRV_CompGroupBillProdCommission(myform, constring, VarDdate1, VarDdate2, cdt1, cdt2, VariableSorttype, CompGroupCode, VariableSelectedGroupList, Vartolevelval, VarCheck, tormenexCn10, TormeNex_Cn10date1, TormeNex_Cn10date2, Optional LoginOperator = Nothing, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing, Optional letterformat = Nothing)
+        WrittenReportFill(myform, constring, "Company Group Bill Product Commission Report", WrSql_SALEBILLPROD, CDate(cdt1), CDate(cdt2), 5, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub MR_CompGroupBillProd(myform, constring, cb, dh, cdt1, cdt2, UserCriteriaColno3, item, LoginOperator, RptMenuPath, RptLegend, letterformat)
+        WrittenReportFill(myform, constring, "Company Group Bill Product Report", WrSql_SALEBILLPROD, CDate(cdt1), CDate(cdt2), 5, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub Sk_CompPartyProdReport_160510(myform, constring, mdt1, mdt2, cdt1, cdt2, Gdist, cmpcode, cmpcode1, al, split, prdcode, LoginOperator, RptMenuPath, RptLegend, letterformat)
+        WrittenReportFill(myform, constring, "Company Party Product Report", WrSql_SALEBILLPROD, CDate(cdt1), CDate(cdt2), 5, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub IncomeReportAll(myform, constring, dd, db, cdt1, cdt2, db1, db2, da30, di2, di, LoginOperator, RptMenuPath, RptLegend, letterformat)
+        WrittenReportFill(myform, constring, "Collection [Income] Report", WrSql_COLLECTION, CDate(cdt1), CDate(cdt2), 4, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub Sk_BillwisePaymentdetail_040210(myform, cnn, constring, cdate1, cdate2, pflag, RejectBs, sbi, sparty, spartyQuery, SPARTYLIST, SPARTY1, opval, letterformat)
+        WrittenReportFill(myform, constring, "Bill Wise Payment Detail Report", WrSql_COLLECTION, Module1.cdt1, Module1.cdt2, 4, "", letterformat)
+    End Sub
+
+    Public Sub ProductWisePackReport(myform, constring, pfdt, ptdt, cdt1, cdt2, invnosstr, yearstart, LoginOperator, RptMenuPath, RptLegend, letterformat)
+        WrittenReportFill(myform, constring, "Pack Report Product Wise", WrSql_PACK, CDate(cdt1), CDate(cdt2), 4, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub MR_QuotationSalePack(myform, constring, F_CDT1, F_CDT2, cdt1, cdt2, QtnNo, QPack, Qt, Grp_Party, Grp_Pno, Grp_Godown, F_Grp_Godown, a13, LoginOperator, RptMenuPath, RptLegend, LetterFormat)
+        WrittenReportFill(myform, constring, "Quotation Sale Pack Report", WrSql_QUOTATION, CDate(cdt1), CDate(cdt2), 4, LoginOperator, LetterFormat)
+    End Sub
+
+    Public Sub SaleOrderChallan(myform, constring, cdate1, cdate2, cdt1, cdt2, pname1, pname2, groupname, pmsUseFastMode)
+        WrittenReportFill(myform, constring, "Sale Order Challan Report", WrSql_SALEORDER, CDate(cdt1), CDate(cdt2), 4, "", 0)
+    End Sub
+
+    Public Sub MR_PurchaseOrd(myform, constring, dt1, dt2, cdt1, cdt2, cuno, cuno1, sg, sg1, sg2, LoginOperator, pmsUseFastMode)
+        WrittenReportFill(myform, constring, "Purchase Order Report", WrSql_PURORDER, CDate(cdt1), CDate(cdt2), 4, LoginOperator, 0)
+    End Sub
+
+    Public Sub MR_PurchaseOrdChln(myform, constring, strdt1, strdt2, cdt1, cdt2, G1Option, G2Option, sSelect, sSelect1, sSelect2, LoginOperator)
+        WrittenReportFill(myform, constring, "Purchase Order Challan Report", WrSql_PURORDER, CDate(cdt1), CDate(cdt2), 4, LoginOperator, 0)
+    End Sub
+
+    Public Sub ProductWisePurchaseReport(myform, constring, strcdt1, strcdt2, cdt1, cdt2, pname, tmpcbCorp, tmpcheck1, PRVYEARDATE, LoginOperator, RptMenuPath, RptLegend, letterformat, pmsUseFastMode)
+        WrittenReportFill(myform, constring, "Purchase Report Product Wise", WrSql_PURPROD, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub PurchaseReportBillCopyByProduct(myform, constring, DateString1, DateString2, cdt1, cdt2, Mode, LoginOperator, RptMenuPath, RptLegend, letterformat, pmsUseFastMode)
+        WrittenReportFill(myform, constring, "Purchase Report Bill Copy, Bill By Product", WrSql_PURBILLPROD, CDate(cdt1), CDate(cdt2), 5, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub StockLedgerProductBatchWise(myform, constring, F, T, cdt1, cdt2, chd, T_Prd, LoginOperator, RptMenuPath, RptLegend, letterformat)
+        WrittenReportFill(myform, constring, "Stock Ledger Product Batch Wise", WrSql_STOCKLEDGER, CDate(cdt1), CDate(cdt2), 4, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub StockLedgerProductDateWiseGroupCompany(myform, constring, cndt1, cndt2, WArea, WillwiseVar, Salesrate, WhereClause1, WhereClause, JoinStr, WillwiseType, WillwithoutFree, WillVatWise, letterformat)
+        WrittenReportFill(myform, constring, "Stock Ledger Date Wise Group / Company", WrSql_STOCKLEDGER, Module1.cdt1, Module1.cdt2, 4, "", letterformat)
+    End Sub
+
+    Public Sub MRV_StockLedgerProduct(myform, constring, FrmDateX, ToDateX, cdt1, cdt2, dt1, duration1, duration, filterby_groupwise, digit2, Sel_all_or_not, LoginOperator, array1, array2, array3, boolselall1, D_pwd, WArea, RptMenuPath, RptLegend, Optional letterformat = Nothing, Optional duration2 = Nothing, Optional summaizetoppgrplevel_yesno = Nothing)
+        WrittenReportFill(myform, constring, "Stock Report Stock Ledger", WrSql_STOCKLEDGER, CDate(cdt1), CDate(cdt2), 4, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub NK_StockReconciliationAllDetail(myform, constring, date91, date92, cdt1, cdt2, asc_order, Show_Vat_Wise, orderby, List_With_Case, Show_Op_Cl, tx2, Show_Transacted_Bal, WeightFlag, Chk_Order_column, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional letterformat = Nothing)
+        WrittenReportFill(myform, constring, "Sales Stock Statement All Detail", WrSql_STOCKREC, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub FreeStockReconciliationAllDetail(myform, constring, UseReportDateUniv, cddt1, cddt2, LoginOperator)
+        WrittenReportFill(myform, constring, "Free Sales Stock Statement All Detail", WrSql_STOCKREC, CDate(cddt1), CDate(cddt2), 1, LoginOperator, 0)
+    End Sub
+
+    Public Sub StockReconciliationAllSummary(myform, constring, date91, date92, cdt1, cdt2, asc_order, Show_Vat_Wise, orderby, List_With_Case, Show_Op_Cl, Grouping_order, tx2, byoperator, Show_Transacted_Bal, WeightFlag, Chk_Order_column, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional a20 = Nothing)
+        WrittenReportFill(myform, constring, "Sales Stock Statement All Summary", WrSql_STOCKREC, CDate(cdt1), CDate(cdt2), 1, LoginOperator, 0)
+    End Sub
+
+    Public Sub StockReconciliationAllSummaryDetail(myform, constring, date91, date92, cdt1, cdt2, asc_order, Show_Vat_Wise, orderby, List_With_Case, Show_Op_Cl, Show_Transacted_Bal, WeightFlag, Chk_Order_column, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional letterformat = Nothing)
+        WrittenReportFill(myform, constring, "Sales Stock Statement All Summary Detail", WrSql_STOCKREC, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub StockReconciliationCompanyDetail(myform, constring, PMonthFrom, PMonthTo, cdt1, cdt2, PcompanyAdd, repvalue, Ptype_num, skipopclamtfree, PTlorder, LoginOperator, RptMenuPath, RptLegend, letterformat)
+        WrittenReportFill(myform, constring, "Sales Stock Statement Company Detail", WrSql_STOCKREC, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub StockReconciliationCompanyGroupSummary(myform, constring, PMonthFrom, PMonthTo, cdt1, cdt2, PcompanyAdd, CompanyAddId, repvalue, a9, Ptype_num, skipopclamtfree, PTlorder, LoginOperator, RptMenuPath, RptLegend, letterformat)
+        WrittenReportFill(myform, constring, "Sales Stock Statement Company Group Summary", WrSql_STOCKREC, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub StockReconciliationCOMPANYSummary(myform, constring, PMonthFrom, PMonthTo, cdt1, cdt2, PcompanyAdd, repvalue, a8, Ptype_num, rtgrid, skipopclamtfree, PCaseWiseNum, rateper, PWeightWiseNum, PTlorder, LoginOperator, RptMenuPath, RptLegend, letterformat)
+        WrittenReportFill(myform, constring, "Sales Stock Statement Company Summary", WrSql_STOCKREC, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub StockReconciliationCOMPANYSummary_grpwise(myform, constring, PMonthFrom, PMonthTo, cdt1, cdt2, PcompanyAdd, repvalue, a8, Ptype_num, rtgrid, skipopclamtfree, PCaseWiseNum, rateper, PWeightWiseNum, PTlorder, grpgrid, LoginOperator, RptMenuPath, RptLegend, letterformat)
+        WrittenReportFill(myform, constring, "Sales Stock Statement Company Summary Group Wise", WrSql_STOCKREC, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub StockReconciliationGroupDetail(myform, constring, dt1, dt2, cdt1, cdt2, ReqFld, srate, prate, cnt2, srate1, mtrate, lstgrn, rateforqty, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional letterformat = Nothing)
+        WrittenReportFill(myform, constring, "Sales Stock Statement Group Detail", WrSql_STOCKREC, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub StockReconciliationGroupGroupSummary(myform, constring, dt1, dt2, cdt1, cdt2, ReqFld, prate, cnt2, srate1, mtrate, lstgrn, rateforqty, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional letterformat = Nothing)
+        WrittenReportFill(myform, constring, "Sales Stock Statement Group Group Summary", WrSql_STOCKREC, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub StockReconciliationGROUPSummary(myform, constring, dt1, dt2, cdt1, cdt2, qty, ReqFld, prate, cnt2, FreeQty, srate1, Days, a13, a14, mtrate, rateforqty, LoginOperator, RptMenuPath, RptLegend, letterformat)
+        WrittenReportFill(myform, constring, "Sales Stock Statement Group Summary", WrSql_STOCKREC, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub SK_StockReportSummary_100909(myform, constring, range10, range11, cdt1, cdt2, selected_series, selected_output_opt, selected_company_group, selected_trnrange, selected_hsn, selected_ratewise, if_condition, selected_rangeall, selected_rngapply, selected_optionPerc, selected_optionHSN, Selected_NetRate, selected_Sales, selected_ratesale_inputboxvalue, selected_freecol, selected_grouping, selected_optionVal, RngOther, selected_NetRate_value, RateHeader, FldsHeaderRate, Value4, FldvalRate, ExpDays, blnStatus, blnLessZero, range, Group_Selection, LoginOperator, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing)
+        WrittenReportFill(myform, constring, "Stock Report Summary", WrSql_STOCK, CDate(cdt1), CDate(cdt2), 2, LoginOperator, 0)
+    End Sub
+
+    Public Sub SK_StockReportDetail_100909(myform, constring, range10, range11, cdt1, cdt2, selected_series, selected_output_opt, selected_company_group, selected_trnrange, selected_hsn, selected_ratewise, if_condition, selected_rangeall, selected_rngapply, selected_optionPerc, selected_optionHSN, Selected_NetRate, selected_Sales, selected_ratesale_inputboxvalue, selected_freecol, selected_grouping, selected_optionVal, RngOther, selected_NetRate_value, RateHeader, FldsHeaderRate, Value4, FldvalRate, ExpDays, selected_FreeOpAmt, blnLessZero, range, Group_Selection, Optional LoginOperator = Nothing, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing)
+        WrittenReportFill(myform, constring, "Stock Report Detail", WrSql_STOCK, CDate(cdt1), CDate(cdt2), 2, LoginOperator, 0)
+    End Sub
+
+    Public Sub RG_HSN_WiseStockDetail(range10, range11, selected_range, a3, myform, constring)
+        WrittenReportFill(myform, constring, "HSN Wise Stock Detail", WrSql_STOCK, Module1.cdt1, Module1.cdt2, 2, "", 0)
+    End Sub
+
+    Public Sub MR_MltunitStockStatusEvaluationsub(myform, constring, selectedStaus, IsUnitName, LoginOperator, RptMenuPath, RptLegend, letterformat, MR_Composition, MR_ItemCode)
+        WrittenReportFill(myform, constring, "Multi Unit Stock Status Evaluation", WrSql_STOCK, Module1.cdt1, Module1.cdt2, 2, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub SK_DayReport(myform, constring, option1, option2, minstr, maxstr, cdt1, cdt2, HqtrAmtOK, LoginOperator, RptMenuPath, RptLegend, letterformat, ShowNetAmt)
+        WrittenReportFill(myform, constring, "Day Report", WrSql_DAY, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub RG_DayReportHqtr(myform, option1, option2, constring, minstr, maxstr, cdt1, cdt2, HqtrNo, HqtrAmtOK, LoginOperator, RptMenuPath, RptLegend, letterformat, ShowNetAmt)
+        WrittenReportFill(myform, constring, "Day Report HQtr Wise", WrSql_DAY, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub RG_DayReportSalesMan(myform, option1, option2, constring, minstr, maxstr, cdt1, cdt2, HqtrNo, HqtrAmtOK, LoginOperator, RptMenuPath, RptLegend, letterformat, ShowNetAmt)
+        WrittenReportFill(myform, constring, "Day Report Salesman Wise", WrSql_DAY, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub MR_DayReportArea(myform, option1, option2, constring, minstr, maxstr, cdt1, cdt2, HqtrNo, SalesPersonNo, HqtrAmtOK, LoginOperator, RptMenuPath, RptLegend, letterformat, ShowNetAmt)
+        WrittenReportFill(myform, constring, "Day Report Area Wise", WrSql_DAY, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
+    End Sub
+
+    Public Sub RG_HSNSummary(myform, constring, FromDateStr, ToDateStr, cdt1, cdt2, CommCnt, UseRegister, UseUnRegister, LoginOperator, Optional GSTType = Nothing)
+        WrittenReportFill(myform, constring, "Sale HSN Summary", WrSql_TAX, CDate(cdt1), CDate(cdt2), 1, LoginOperator, 0)
+    End Sub
+
+    Public Sub RG_HSNBillCopyDateWise(myform, constring, fromdate, todate, cdt1, cdt2, transtype, LoginOperator)
+        WrittenReportFill(myform, constring, "HSN Bill Copy Date Wise", WrSql_TAX, CDate(cdt1), CDate(cdt2), 1, LoginOperator, 0)
+    End Sub
+
+    Public Sub RG_TaxQTRrt(myform, constring, invDate, h_invDate, cdt1, cdt2, isChecked, ledgerList, microFarea, smallFarea, largeFarea, mediumFarea, agricFarea, othFarea, LoginOperator)
+        WrittenReportFill(myform, constring, "Tax Quarterly Report", WrSql_TAX, CDate(cdt1), CDate(cdt2), 1, LoginOperator, 0)
+    End Sub
+End Class

@@ -1,0 +1,13 @@
+-- Vat/numbering database pmsvat<N>.mdb (007 ADOStrcnn2 / G_OleCon2).
+-- Run by the data stand-in (JetStandIn.Jet.CreateDatabase / RunScript) on SQLite: it adds COLLATE NOCASE
+-- to TEXT columns. Columns are those the code reads, writes, filters or sorts on; [x] quotes SQLite words.
+
+CREATE TABLE [invnolist] (
+  csno INTEGER DEFAULT 0,
+  invdate DATETIME,
+  invno TEXT DEFAULT '',
+  SeriesName TEXT DEFAULT '',
+  usingstatus INTEGER DEFAULT 0,
+  windowid TEXT DEFAULT ''
+);
+
