@@ -138,10 +138,15 @@ Partial Module P_ModVoucher
         On Error Resume Next
         Dim C As Object
         If frmVhr.Command1.Text = "&Modify" Then frmVhr.Command1.Text = "&Accept"
-        For Each C In New Control() {frmVhr.Text3, frmVhr.Text4, frmVhr.Text5, frmVhr.Text6, frmVhr.Text7, frmVhr.Text8, frmVhr.Text10, frmVhr.Text11, frmVhr.Text13, frmVhr.Text14, frmVhr.Text17, frmVhr.Text18, frmVhr.Text19, frmVhr.txtReverseBasisGross, frmVhr.LabelAdj, _
-                frmAdvance.txtPlaceOfSupply, frmAdvance.txtSupplyStateCode, frmAdvance.txtProductCode, frmAdvance.txtProductName, frmAdvance.txtProductDesc, frmAdvance.txtTaxPlan, frmAdvance.txtAmount, frmAdvance.txtOnAmount, frmAdvance.txtTaxAmount, frmAdvance.lblTaxDetails}
+        For Each C In New Control() {frmVhr.Text3, frmVhr.Text4, frmVhr.Text5, frmVhr.Text6, frmVhr.Text7, frmVhr.Text8, frmVhr.Text10, frmVhr.Text11, frmVhr.Text13, frmVhr.Text14, frmVhr.Text17, frmVhr.Text18, frmVhr.Text19, frmVhr.txtReverseBasisGross, frmVhr.LabelAdj}
             C.Text = ""
         Next
+        ' VoucherLoad passes no advance-payment window.
+        If frmAdvance IsNot Nothing Then
+            For Each C In New Control() {frmAdvance.txtPlaceOfSupply, frmAdvance.txtSupplyStateCode, frmAdvance.txtProductCode, frmAdvance.txtProductName, frmAdvance.txtProductDesc, frmAdvance.txtTaxPlan, frmAdvance.txtAmount, frmAdvance.txtOnAmount, frmAdvance.txtTaxAmount, frmAdvance.lblTaxDetails}
+                C.Text = ""
+            Next
+        End If
         frmVhr.Text12.Mask = ""
         frmVhr.Text12.Text = ""
         frmVhr.Text12.Mask = "##/##/####"

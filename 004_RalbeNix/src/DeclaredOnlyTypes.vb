@@ -48,4 +48,7 @@ End Enum
 
 Module ReportCodes
     Public Const Version_1 As Integer = 5
+    ' Grid alignments two report files use without the enum's name.
+    Public Const flexAlignLeftCenter = MSHierarchicalFlexGridLib.AlignmentSettings.flexAlignLeftCenter
+    Public Const flexAlignRightCenter = MSHierarchicalFlexGridLib.AlignmentSettings.flexAlignRightCenter
 End Module

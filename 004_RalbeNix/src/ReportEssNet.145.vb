@@ -260,16 +260,16 @@ Partial Public Class ReportEssNet
             Dim rsdtaBillseries As New DataTable
             Dim cm1 As New System.Data.OleDb.OleDbCommand
             Dim Sc1 As New System.Data.OleDb.OleDbConnection
-            Sc1.ConnectionString = Module1.G_con.ConnectionString
+            Sc1.ConnectionString = constring
 
             ' Once this flag row exists, the warning below is never shown again.
             SdMessage = "select FieldValue1 from InTernalPara where fieldname1= 'RptSaleOutStandingStopMsg' and FieldValue1=1"
-            Dim adinf As New System.Data.OleDb.OleDbDataAdapter(SdMessage, Module1.G_con.ConnectionString)
+            Dim adinf As New System.Data.OleDb.OleDbDataAdapter(SdMessage, constring)
             adinf.Fill(rsdtaMessage)
             If rsdtaMessage.Rows.Count = 0 Then
 
                 SdMessage = "select SeriesName from openingbalance where SeriesName = '' or SeriesName is null"
-                adinf = New System.Data.OleDb.OleDbDataAdapter(SdMessage, Module1.G_con.ConnectionString)
+                adinf = New System.Data.OleDb.OleDbDataAdapter(SdMessage, constring)
                 adinf.Fill(rsdtaBillseries)
                 If rsdtaBillseries.Rows.Count > 0 Then
                     'Pms-Message-MSG1

@@ -169,6 +169,7 @@ Partial Public Class ReportEssNet
                                 Optional ByVal RptMenuPath As String = "",
                                 Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0) As Object
         On Error Resume Next
+        ADOStrcnn = constring
 
         Dim Constr, FF As String
         Dim RetString As String

@@ -105,7 +105,7 @@ Module pms
                 'grab max date allow
                 Try
                     If BillSeries <> "" Then
-                        G_SQLCS = "SELECT  max(CSNO) , max(invdate) FROM (select csno,invdate from invnolist where invdate is not null and UCase(SeriesName)=?"
+                        G_SQLCS = "SELECT  max(CSNO) , max(invdate) FROM (select csno,invdate from invnolist where invdate is not null and UCase(SeriesName)=?)"
                     Else
                         G_SQLCS = "SELECT  max(CSNO) , max(invdate) FROM (select csno,invdate from invnolist where invdate is not null )"
                     End If

@@ -387,7 +387,7 @@ Partial Public Class pmsSeldetec
     ''' at 3: the amount at p, the location at p+1 (id in Tag, name in Value), and at p+2 the value
     ''' copied to column 3.
     ''' </summary>
-    Private Function asMakeOrderFactoryWise_Estimation() As ArrayList
+    Private Function asMakeOrderFactoryWise_Estimation() As ArrayList Handles btnUpdateWebOrder.Click
         On Error Resume Next
         Dim ord As New ArrayList, fv As Long, fvn As String, bill As ArrayList, pp(), pp1() As String, ppAmt As Double
         Dim Udid, udid1 As Integer

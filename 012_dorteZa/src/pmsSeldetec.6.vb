@@ -341,7 +341,7 @@ Partial Public Class pmsSeldetec
         oBook = oExcel.Workbooks.Add
         oSheet = oBook.Worksheets(1)
         oExcel.Visible = True
-        blink = oSheet.Range(oSheet.Cells(3, 1).value, oSheet.Cells(dg.Rows.Count + 3, dg.Columns.Count))
+        blink = oSheet.Range(oSheet.Cells(3, 1), oSheet.Cells(dg.Rows.Count + 3, dg.Columns.Count))
         For j = 0 To dg.Columns.Count - 1
             oSheet.Cells(3, j + 1).value = dg.Columns(j).HeaderText
         Next

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Date dialog of the reports (the form of 004_RalbeNix, with the JK_Close flag this part reads):
 ''' From/To boxes filled from cdt1/cdt2; Enter in the From box moves on, Enter in the To box accepts,
-''' Escape or closing the window gives JK_Close = True. A blank box ("  /  /") leaves the caller's year default.
+''' Escape closes with JK_Close = True (no close box, as in 004). A blank box ("  /  /") leaves the caller's year default.
 ''' </summary>
 Public Class SK_FrmDateDialog
     Inherits System.Windows.Forms.Form
@@ -13,6 +13,7 @@ Public Class SK_FrmDateDialog
         Me.Text = "Date Dialog"
         Me.ClientSize = New Size(240, 80)
         Me.KeyPreview = True
+        Me.ControlBox = False
         Me.StartPosition = FormStartPosition.CenterScreen
         Me.Controls.Add(New Label With {.Text = "From Date", .Location = New Point(10, 15)})
         Me.Controls.Add(New Label With {.Text = "To Date", .Location = New Point(130, 15)})
@@ -25,12 +26,9 @@ Public Class SK_FrmDateDialog
         If cdt2 <> Date.MinValue Then MaskedTextBox2.Text = Format(cdt2, "dd/MM/yyyy")
     End Sub
 
-    Private Sub SK_FrmDateDialog_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
-        JK_Close = True
-    End Sub
-
     Private Sub SK_FrmDateDialog_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.Escape Then
+            JK_Close = True
             Me.Close()
         ElseIf e.KeyCode = Keys.Enter Then
             If MaskedTextBox1.Focused Then MaskedTextBox2.Focus() Else Me.Hide()

@@ -283,8 +283,8 @@ namespace JetStandIn
                     var nt = nextTok(j);
                     if (w.Equals("TOP", StringComparison.OrdinalIgnoreCase) && (prevWordIs(lastWord, "SELECT", "DISTINCT")))
                     {
-                        var m = Regex.Match(sql.Substring(j), @"^\s*(\d+)");
-                        if (m.Success) { limits.Pop(); limits.Push(m.Groups[1].Value); i = j + m.Length; continue; }
+                        var m = Regex.Match(sql.Substring(j), @"^\s*(\d+)(\s+PERCENT\b)?", RegexOptions.IgnoreCase);
+                        if (m.Success) { if (!m.Groups[2].Success) { limits.Pop(); limits.Push(m.Groups[1].Value); } i = j + m.Length; continue; }
                     }
                     if (w.Equals("DELETE", StringComparison.OrdinalIgnoreCase))
                     {

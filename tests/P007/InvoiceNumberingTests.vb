@@ -4,6 +4,7 @@ Imports Xunit
 ' 007's invoice numbering (invnolist in the vat database, reservations in xxx, sale) run through
 ' the OleDb facade on two small database files made here.
 Public Class InvoiceNumberingTests
+    Implements IDisposable
     Private ReadOnly dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "p007" & Guid.NewGuid().ToString("N"))
     Private ReadOnly cs As String, vatCs As String
 
@@ -22,6 +23,10 @@ Public Class InvoiceNumberingTests
         JetStandIn.Jet.CreateDatabase(IO.Path.Combine(dir, name), IO.Path.Combine(top, "schema", script))
         Return "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & dir & "\" & name & ";Jet OLEDB:Database Password=x"
     End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Try : IO.Directory.Delete(dir, True) : Catch : End Try
+    End Sub
 
     Private Function Run(conStr As String, sql As String) As DataTable
         Dim t As New DataTable
@@ -45,7 +50,7 @@ Public Class InvoiceNumberingTests
         Exec(vatCs, "insert into invnolist (invno,SeriesName,csno) values ('A3','A',3)")
         Dim m As New belteRel.Main()
         Try
-            m.InitializeSession(cs, vatCs, "op1", #1/6/2024#, #10:00:00 AM#, False, 0)
+            m.InitializeSession(cs, vatCs, "op1", #6/1/2024#, #10:00:00 AM#, False, 0)
             Assert.Equal("A2", m.pmsGenerateInvoiceNoString(cs, vatCs, "A", "01/06/2024", "W1"))
             Dim r = Run(vatCs, "select usingstatus, windowid from invnolist where invno='A2'").Rows(0)
             Assert.Equal(2, CInt(r(0)))
@@ -58,7 +63,7 @@ Public Class InvoiceNumberingTests
             m.JK_AcceptSale("A2")
             r = Run(vatCs, "select usingstatus, invdate from invnolist where invno='A2'").Rows(0)
             Assert.Equal(1, CInt(r(0)))
-            Assert.Equal(#1/6/2024#, CDate(r(1)))
+            Assert.Equal(#6/1/2024#, CDate(r(1)))
             Assert.Equal(0, Run(cs, "select * from xxx").Rows.Count)
         Finally
             m.DisposeOleCon()

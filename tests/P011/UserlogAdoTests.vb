@@ -22,5 +22,6 @@ Public Class UserlogAdoTests
         Assert.Equal(Date.Today, CDate(rs.Fields("Udate").Value))
         rs.Close()
         con.Close()
+        IO.Directory.Delete(dir, True)
     End Sub
 End Class

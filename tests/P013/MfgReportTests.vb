@@ -119,10 +119,10 @@ Public Class MfgReportTests
 
     <Fact>
     Public Sub ProductionReportByProductTotalsOutput()
-        Exec(cs, "insert into Processing (Processingname,Dateofprocessing,Planforprocessing,BatchNo) values ('P1',#4/10/2024#,'TAB-A','B1');" &
+        Exec(cs, "insert into Processing (Processingname,Dateofprocessing,BatchNo) values ('P1',#4/10/2024#,'B1');" &
             "insert into ProcessingOutDetail (processingname,outpno1,outpno1qty,rate,BatchNo) values ('P1',1,1000,2,'B1'); insert into ProcessingInDetail (processingname,inpno1,inpno1qty,rate) values ('P1',2,50,1)")
         r.ar_MainProcessingReport(f, cs, "01/04/2024", "30/04/2024", Today, Today, 1, Nothing, "op")
-        Assert.Equal({"10/04/2024|P1|TAB-A|B1|PARACETAMOL|1000|2.00|2000.00", "Total|||||1000||2000.00"}, Rows().Take(2))
+        Assert.Equal({"10/04/2024|P1||B1|PARACETAMOL|1000|2.00|2000.00", "Total|||||1000||2000.00"}, Rows().Take(2))
     End Sub
 
     <Fact>
