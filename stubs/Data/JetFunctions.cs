@@ -76,8 +76,8 @@ namespace JetStandIn.Functions
 
     [SqliteFunction(Name = "J_CAT", Arguments = -1, FuncType = FunctionType.Scalar)]
     public class FCat : SqliteFunction { public override object Invoke(object[] a) => string.Concat(System.Linq.Enumerable.Select(a, x => H.S(x) ?? "")); }
-    [SqliteFunction(Name = "J_IIF", Arguments = 3, FuncType = FunctionType.Scalar)]
-    public class FIif : SqliteFunction { public override object Invoke(object[] a) => Jet.Truth(a[0]) ? a[1] : a[2]; }
+    [SqliteFunction(Name = "J_IIF", Arguments = -1, FuncType = FunctionType.Scalar)]
+    public class FIif : SqliteFunction { public override object Invoke(object[] a) => Jet.Truth(a[0]) ? a[1] : (a.Length > 2 ? a[2] : null); }
     [SqliteFunction(Name = "J_VAL", Arguments = 1, FuncType = FunctionType.Scalar)]
     public class FVal : SqliteFunction { public override object Invoke(object[] a) => H.N(a[0]) ? null : (object)(a[0] is string s ? Jet.Val(s) : Convert.ToDouble(a[0], H.Inv)); }
     [SqliteFunction(Name = "J_FORMAT", Arguments = -1, FuncType = FunctionType.Scalar)]
