@@ -37,7 +37,7 @@ CREATE TABLE [billseries] (
   billtype TEXT DEFAULT '',
   INVOICETYPE INTEGER DEFAULT 0,
   serialno INTEGER DEFAULT 0,
-  SeriesName TEXT
+  seriesname TEXT
 );
 
 CREATE TABLE [billseriescompdetail] (
@@ -107,7 +107,7 @@ CREATE TABLE [challandetail] (
   Qtybilled DOUBLE DEFAULT 0,
   qtyfree DOUBLE DEFAULT 0,
   qtyRepl DOUBLE DEFAULT 0,
-  Sno TEXT DEFAULT '',
+  Sno INTEGER DEFAULT 0,
   Taxper DOUBLE DEFAULT 0,
   total DOUBLE DEFAULT 0
 );
@@ -115,13 +115,13 @@ CREATE TABLE [challandetail] (
 CREATE TABLE [commission] (
   AcGroup TEXT DEFAULT '',
   Salesman TEXT DEFAULT '',
-  Sno TEXT DEFAULT ''
+  Sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [commissiondetail] (
   Commissionper DOUBLE DEFAULT 0,
   Company TEXT DEFAULT '',
-  Sno TEXT DEFAULT ''
+  Sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [comp] (
@@ -167,14 +167,12 @@ CREATE TABLE [companyorder] (
   [date] DATETIME,
   pcode INTEGER DEFAULT 0,
   salespersonno INTEGER DEFAULT 0,
-  sno TEXT DEFAULT ''
+  sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [companyorderbilldetails] (
   Invno TEXT DEFAULT '',
-  SALE TEXT DEFAULT '',
-  sno TEXT DEFAULT '',
-  TOUT TEXT DEFAULT '',
+  sno INTEGER DEFAULT 0,
   Type TEXT DEFAULT ''
 );
 
@@ -184,7 +182,7 @@ CREATE TABLE [companyorderdetail] (
   quantity DOUBLE DEFAULT 0,
   rate DOUBLE DEFAULT 0,
   ReleaseQty DOUBLE DEFAULT 0,
-  sno TEXT DEFAULT ''
+  sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [companyscheme] (
@@ -206,7 +204,7 @@ CREATE TABLE [credit] (
   freight DOUBLE DEFAULT 0,
   gross DOUBLE DEFAULT 0,
   lessdiscount DOUBLE DEFAULT 0,
-  noofitem TEXT DEFAULT '',
+  noofitem DOUBLE DEFAULT 0,
   paid DOUBLE DEFAULT 0,
   pcode INTEGER DEFAULT 0,
   postinginaccount BIT DEFAULT 0,
@@ -232,9 +230,7 @@ CREATE TABLE [creditdetail] (
   discount DOUBLE DEFAULT 0,
   discountper DOUBLE DEFAULT 0,
   districtname TEXT DEFAULT '',
-  E TEXT DEFAULT '',
   Expdate DATETIME,
-  F TEXT DEFAULT '',
   godownname TEXT DEFAULT '',
   Mrp DOUBLE DEFAULT 0,
   orgmrp DOUBLE DEFAULT 0,
@@ -261,7 +257,7 @@ CREATE TABLE [cusparty] (
   Grid3 TEXT DEFAULT '',
   Grid4 TEXT DEFAULT '',
   ReportName TEXT DEFAULT '',
-  Textvalue DOUBLE DEFAULT 0
+  Textvalue TEXT DEFAULT ''
 );
 
 CREATE TABLE [debit] (
@@ -273,7 +269,7 @@ CREATE TABLE [debit] (
   csno INTEGER DEFAULT 0,
   Gross DOUBLE DEFAULT 0,
   lessdiscount DOUBLE DEFAULT 0,
-  noofitem TEXT DEFAULT '',
+  noofitem DOUBLE DEFAULT 0,
   otheradj DOUBLE DEFAULT 0,
   Paid DOUBLE DEFAULT 0,
   pcode INTEGER DEFAULT 0,
@@ -333,7 +329,7 @@ CREATE TABLE [delerec] (
   Sdate DATETIME,
   SFLD TEXT DEFAULT '',
   SFLDVAL TEXT DEFAULT '',
-  Sno TEXT DEFAULT '',
+  Sno INTEGER DEFAULT 0,
   STBL TEXT DEFAULT '',
   Stime DATETIME,
   StockBatchFld TEXT DEFAULT '',
@@ -345,13 +341,15 @@ CREATE TABLE [delerec] (
 CREATE TABLE [discount] (
   companycode INTEGER DEFAULT 0,
   FromAmt DOUBLE DEFAULT 0,
-  fromqty DOUBLE DEFAULT 0,
+  fromqty DOUBLE,
   groupname TEXT DEFAULT '',
+  lessby TEXT DEFAULT '',
   partycode INTEGER DEFAULT 0,
   prodcode INTEGER DEFAULT 0,
-  statecode TEXT DEFAULT '',
+  rsdis DOUBLE DEFAULT 0,
+  Statecode TEXT DEFAULT '',
   ToAmt DOUBLE DEFAULT 0,
-  toqty DOUBLE DEFAULT 0
+  toqty DOUBLE
 );
 
 CREATE TABLE [distributionpara] (
@@ -362,14 +360,22 @@ CREATE TABLE [distributionparameter] (
   amountrate BIT DEFAULT 0,
   amountratecol DOUBLE DEFAULT 0,
   amountrateprint DOUBLE DEFAULT 0,
+  bottomlinestyle TEXT DEFAULT '',
   cashcredit BIT DEFAULT 0,
   companyhead BIT DEFAULT 0,
+  customfooter BIT DEFAULT 0,
   customhead BIT DEFAULT 0,
   footersize DOUBLE DEFAULT 0,
   headersize DOUBLE DEFAULT 0,
   headline10 TEXT DEFAULT '',
   headrefby BIT DEFAULT 0,
   hline BIT DEFAULT 0,
+  line10 TEXT DEFAULT '',
+  line11 TEXT DEFAULT '',
+  line12 TEXT DEFAULT '',
+  line13 TEXT DEFAULT '',
+  line14 TEXT DEFAULT '',
+  line15 TEXT DEFAULT '',
   netsaleamount BIT DEFAULT 0,
   netsaleamountcol DOUBLE DEFAULT 0,
   netsaleamountprint DOUBLE DEFAULT 0,
@@ -391,7 +397,7 @@ CREATE TABLE [distributionparameter] (
   productprintsize DOUBLE DEFAULT 0,
   recordname TEXT DEFAULT '',
   remarksstyle TEXT DEFAULT '',
-  sno TEXT DEFAULT '',
+  sno INTEGER DEFAULT 0,
   snocol TEXT DEFAULT '',
   snoprint TEXT DEFAULT '',
   vline BIT DEFAULT 0,
@@ -401,8 +407,7 @@ CREATE TABLE [distributionparameter] (
 CREATE TABLE [district] (
   areano INTEGER DEFAULT 0,
   districtname TEXT,
-  districtno INTEGER DEFAULT 0,
-  partydistrict TEXT DEFAULT ''
+  districtno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [dsm] (
@@ -475,7 +480,7 @@ CREATE TABLE [ewayapitestsetting] (
 
 CREATE TABLE [factorymaster] (
   Sname TEXT DEFAULT '',
-  Sno TEXT DEFAULT ''
+  Sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [factoryproductdetails] (
@@ -518,7 +523,7 @@ CREATE TABLE [griddata] (
   Reportdatetime BIT DEFAULT 0,
   ReportdatetimeLocation TEXT DEFAULT '',
   ReportHeader BIT DEFAULT 0,
-  Sno DOUBLE DEFAULT 0
+  Sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [group] (
@@ -540,7 +545,6 @@ CREATE TABLE [hold] (
   Invdate DATETIME,
   invno TEXT DEFAULT '',
   pcode INTEGER DEFAULT 0,
-  recno TEXT DEFAULT '',
   remarks TEXT DEFAULT ''
 );
 
@@ -578,11 +582,9 @@ CREATE TABLE [inventory] (
 );
 
 CREATE TABLE [invmaxno] (
-  invno TEXT DEFAULT '',
   itype TEXT DEFAULT '',
   maxinvdate DATETIME,
-  SALE TEXT DEFAULT '',
-  seriesn TEXT,
+  SeriesN TEXT,
   sno TEXT DEFAULT ''
 );
 
@@ -605,7 +607,6 @@ CREATE TABLE [journal] (
   mopdate DATETIME,
   mopno TEXT DEFAULT '',
   moppay TEXT DEFAULT '',
-  MR TEXT DEFAULT '',
   narration TEXT DEFAULT '',
   NOOFITEM DOUBLE DEFAULT 0,
   SalesPersonNo INTEGER DEFAULT 0
@@ -661,16 +662,16 @@ CREATE TABLE [mailsms] (
 CREATE TABLE [mailsmslist] (
   mobileno TEXT DEFAULT '',
   msgno INTEGER DEFAULT 0,
-  smsmessage DOUBLE DEFAULT 0,
-  smsstatus TEXT DEFAULT ''
+  smsmessage TEXT DEFAULT '',
+  smsstatus DOUBLE DEFAULT 0
 );
 
 CREATE TABLE [mailsmssetting] (
-  seriesname TEXT,
+  SERIESNAME TEXT,
   smsformname TEXT DEFAULT '',
   smsmessagetext TEXT DEFAULT '',
   smsoption TEXT DEFAULT '',
-  smsSentOption TEXT DEFAULT '',
+  smsSentOption DOUBLE DEFAULT 0,
   smstomgt TEXT DEFAULT '',
   smstype TEXT DEFAULT ''
 );
@@ -735,7 +736,7 @@ CREATE TABLE [mjournalrevchargedetail] (
   purchaserate DOUBLE DEFAULT 0,
   quantity DOUBLE DEFAULT 0,
   revdate DATETIME,
-  sno TEXT DEFAULT '',
+  sno INTEGER DEFAULT 0,
   taxplan TEXT DEFAULT '',
   total DOUBLE DEFAULT 0,
   uidno INTEGER DEFAULT 0
@@ -752,9 +753,10 @@ CREATE /**/ TABLE [money] (
   mdate DATETIME,
   mno TEXT COLLATE NOCASE DEFAULT '',
   mop TEXT COLLATE NOCASE DEFAULT '',
-  MopBank TEXT COLLATE NOCASE DEFAULT '',
+  mopbank TEXT COLLATE NOCASE DEFAULT '',
   mopdate DATETIME,
   mopno TEXT COLLATE NOCASE DEFAULT '',
+  moppay TEXT COLLATE NOCASE DEFAULT '',
   MRecno INTEGER DEFAULT 0,
   narration TEXT COLLATE NOCASE DEFAULT '',
   noofitem DOUBLE DEFAULT 0,
@@ -796,7 +798,6 @@ CREATE TABLE [openingbalance] (
   couriername TEXT DEFAULT '',
   cramount DOUBLE DEFAULT 0,
   [date] DATETIME,
-  Distribution TEXT DEFAULT '',
   dramount DOUBLE DEFAULT 0,
   duedate DATETIME,
   gross DOUBLE DEFAULT 0,
@@ -805,7 +806,6 @@ CREATE TABLE [openingbalance] (
   no1 TEXT DEFAULT '',
   paid DOUBLE DEFAULT 0,
   pcode INTEGER DEFAULT 0,
-  Purchase TEXT DEFAULT '',
   quantity DOUBLE DEFAULT 0,
   SalesPersonNo INTEGER DEFAULT 0,
   SeriesName TEXT,
@@ -828,7 +828,7 @@ CREATE TABLE [operator] (
   pUser TEXT DEFAULT '',
   RightsVerification BIT DEFAULT 0,
   Savepassword BIT DEFAULT 0,
-  Sno TEXT DEFAULT '',
+  Sno INTEGER DEFAULT 0,
   UserName TEXT DEFAULT '',
   ViewRecords BIT DEFAULT 0
 );
@@ -836,7 +836,7 @@ CREATE TABLE [operator] (
 CREATE TABLE [operatorgroup] (
   GDate DATETIME,
   GroupName TEXT DEFAULT '',
-  Sno TEXT DEFAULT ''
+  Sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [operatorgroupright] (
@@ -844,7 +844,7 @@ CREATE TABLE [operatorgroupright] (
   MenuName TEXT DEFAULT '',
   RightName TEXT,
   Rights TEXT DEFAULT '',
-  Sno DOUBLE DEFAULT 0
+  Sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [operatorright] (
@@ -852,14 +852,14 @@ CREATE TABLE [operatorright] (
   MenuName TEXT DEFAULT '',
   Rightname TEXT,
   Rights TEXT DEFAULT '',
-  Sno TEXT DEFAULT ''
+  Sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [operatorrightsdetail] (
   FieldName1 TEXT DEFAULT '',
   FieldValue1 TEXT DEFAULT '',
   FiledUsedName TEXT DEFAULT '',
-  Sno TEXT DEFAULT ''
+  Sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [orderdetail] (
@@ -868,15 +868,18 @@ CREATE TABLE [orderdetail] (
 );
 
 CREATE TABLE [orderin] (
+  apporderno INTEGER DEFAULT 0,
   [date] DATETIME,
   footer TEXT DEFAULT '',
   gross DOUBLE DEFAULT 0,
   header TEXT DEFAULT '',
   Narration TEXT DEFAULT '',
+  noofitem DOUBLE DEFAULT 0,
+  ordershift TEXT DEFAULT '',
   pcode INTEGER DEFAULT 0,
   refno TEXT,
   salespersonno INTEGER DEFAULT 0,
-  sno TEXT DEFAULT '',
+  sno INTEGER DEFAULT 0,
   transport TEXT DEFAULT '',
   validdate DATETIME,
   WebToSale BIT DEFAULT 0
@@ -885,21 +888,22 @@ CREATE TABLE [orderin] (
 CREATE TABLE [orderindetail] (
   AutoInc INTEGER PRIMARY KEY AUTOINCREMENT,
   amount DOUBLE DEFAULT 0,
+  apporderno INTEGER DEFAULT 0,
   batchno TEXT DEFAULT '',
   FactoryNo INTEGER DEFAULT 0,
   free DOUBLE DEFAULT 0,
   godownname TEXT DEFAULT '',
   mrp DOUBLE DEFAULT 0,
+  netamount DOUBLE DEFAULT 0,
   packing TEXT DEFAULT '',
   pno1 INTEGER DEFAULT 0,
   quantity DOUBLE DEFAULT 0,
   rate DOUBLE DEFAULT 0,
   ReleaseQty DOUBLE DEFAULT 0,
-  sno TEXT DEFAULT '',
+  sno INTEGER DEFAULT 0,
   vehicleno INTEGER DEFAULT 0,
   discount DOUBLE DEFAULT 0,
-  tax DOUBLE DEFAULT 0,
-  netamount DOUBLE DEFAULT 0
+  tax DOUBLE DEFAULT 0
 );
 
 CREATE TABLE [pack] (
@@ -908,6 +912,7 @@ CREATE TABLE [pack] (
   challanno TEXT,
   con_inv TEXT DEFAULT '',
   Con_InvTout TEXT DEFAULT '',
+  Con_InvType TEXT DEFAULT '',
   convert BIT DEFAULT 0,
   convert_Tout BIT DEFAULT 0,
   CSNO INTEGER DEFAULT 0,
@@ -921,11 +926,9 @@ CREATE TABLE [pack] (
   Orderno TEXT,
   pcode INTEGER DEFAULT 0,
   remarks TEXT DEFAULT '',
-  SALE TEXT DEFAULT '',
   salespersonno INTEGER DEFAULT 0,
   SERIESNAME TEXT DEFAULT '',
   total DOUBLE DEFAULT 0,
-  TOUT TEXT DEFAULT '',
   transport TEXT DEFAULT '',
   invoicetype INTEGER DEFAULT 0
 );
@@ -980,9 +983,10 @@ CREATE TABLE [packreturndetail] (
 );
 
 CREATE TABLE [parameter] (
-  AdjustLock TEXT DEFAULT '',
+  AdjustLock INTEGER DEFAULT 0,
   appbatchchar TEXT DEFAULT '',
   AutoAdjustment BIT DEFAULT 0,
+  AutoSchemeSaleFrom TEXT DEFAULT '',
   batchprintname TEXT DEFAULT '',
   BATCHTOPRINT TEXT DEFAULT '',
   billseriessize INTEGER DEFAULT 0,
@@ -995,7 +999,7 @@ CREATE TABLE [parameter] (
   defaultcashcredit BIT DEFAULT 0,
   defaultprintdestination TEXT DEFAULT '',
   defaultprintmode TEXT DEFAULT '',
-  distlock TEXT DEFAULT '',
+  distlock INTEGER DEFAULT 0,
   godown BIT DEFAULT 0,
   InvoiceFormatSelection BIT DEFAULT 0,
   InvoiceFormatSelectionReport TEXT DEFAULT '',
@@ -1003,22 +1007,23 @@ CREATE TABLE [parameter] (
   medicinecode INTEGER DEFAULT 0,
   multidiscount BIT DEFAULT 0,
   nearexpirydays TEXT DEFAULT '',
-  notearspace TEXT DEFAULT '',
-  outstandingage1 TEXT DEFAULT '',
-  outstandingage2 TEXT DEFAULT '',
-  outstandingage3 TEXT DEFAULT '',
+  negativebilling BIT DEFAULT 0,
+  notearspace INTEGER DEFAULT 0,
+  outstandingage1 INTEGER DEFAULT 0,
+  outstandingage2 INTEGER DEFAULT 0,
+  outstandingage3 INTEGER DEFAULT 0,
   PageEjectReport BIT DEFAULT 0,
   ProdSelectiongrid TEXT DEFAULT '',
   ProductSelectionGrid TEXT DEFAULT '',
   PurchaseReportWord TEXT DEFAULT '',
   SaleReportWord TEXT DEFAULT '',
   showcurrentbal BIT DEFAULT 0,
-  showkot TEXT DEFAULT '',
+  showkot INTEGER DEFAULT 0,
   showprinteditmode BIT DEFAULT 0,
   StartPmsAsSystemStart BIT DEFAULT 0,
   tearoff BIT DEFAULT 0,
   tearoffreport BIT DEFAULT 0,
-  tearspaceReport TEXT DEFAULT '',
+  tearspaceReport INTEGER DEFAULT 0,
   tinreportword TEXT DEFAULT '',
   ToutReportWord TEXT DEFAULT '',
   useexpdate BIT DEFAULT 0
@@ -1037,7 +1042,6 @@ CREATE TABLE [parameter2] (
 
 CREATE TABLE [party] (
   Aadhaarno TEXT DEFAULT '',
-  account INTEGER DEFAULT 0,
   accountorder TEXT DEFAULT '',
   accounttype INTEGER DEFAULT 0,
   address1 TEXT DEFAULT '',
@@ -1091,7 +1095,7 @@ CREATE TABLE [partycreditdetail] (
   billsforlocking TEXT DEFAULT '',
   Creditlimit DOUBLE DEFAULT 0,
   Lockingdays TEXT DEFAULT '',
-  monthlygross DOUBLE DEFAULT 0,
+  monthlygross DOUBLE,
   pcode INTEGER DEFAULT 0,
   seriesno INTEGER DEFAULT 0
 );
@@ -1186,25 +1190,25 @@ CREATE TABLE [prodcompdetail] (
 
 CREATE TABLE [prodlevel1] (
   Sname TEXT DEFAULT '',
-  Sno TEXT DEFAULT ''
+  Sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [prodlevel2] (
   LEVEL1NO INTEGER DEFAULT 0,
   Sname TEXT DEFAULT '',
-  Sno TEXT DEFAULT ''
+  Sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [prodlevel3] (
   LEVEL2NO INTEGER DEFAULT 0,
   Sname TEXT DEFAULT '',
-  Sno TEXT DEFAULT ''
+  Sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [prodlevel4] (
   LEVEL3NO INTEGER DEFAULT 0,
   SNAME TEXT DEFAULT '',
-  SNO TEXT DEFAULT ''
+  SNO INTEGER DEFAULT 0
 );
 
 CREATE TABLE [prodselection] (
@@ -1233,15 +1237,15 @@ CREATE TABLE [prodstockopening] (
 );
 
 CREATE TABLE [product] (
-  caserate DOUBLE DEFAULT 0,
+  caserate DOUBLE,
   commission DOUBLE DEFAULT 0,
   Company TEXT DEFAULT '',
   compdetail TEXT DEFAULT '',
   DEEMEDEXPORT TEXT DEFAULT '',
   dpack TEXT DEFAULT '',
-  dpackrate DOUBLE DEFAULT 0,
+  dpackrate DOUBLE,
   Groupname TEXT DEFAULT '',
-  gstProdCategory DOUBLE DEFAULT 0,
+  gstProdCategory DOUBLE,
   ImgProductPath TEXT DEFAULT '',
   INQTY DOUBLE DEFAULT 0,
   instrate DOUBLE DEFAULT 0,
@@ -1257,7 +1261,7 @@ CREATE TABLE [product] (
   Pack1 TEXT DEFAULT '',
   Pack2 TEXT DEFAULT '',
   Packing TEXT DEFAULT '',
-  packrate DOUBLE DEFAULT 0,
+  packrate DOUBLE,
   pname TEXT DEFAULT '',
   pno TEXT DEFAULT '',
   pno1 INTEGER DEFAULT 0,
@@ -1283,12 +1287,12 @@ CREATE TABLE [product] (
 );
 
 CREATE TABLE [productserve] (
-  GSTPRODCATEGORY DOUBLE DEFAULT 0,
+  GSTPRODCATEGORY DOUBLE,
   ITC DOUBLE DEFAULT 0,
   ITEMNAME TEXT DEFAULT '',
   ITEMNO TEXT DEFAULT '',
   PRODPACK TEXT DEFAULT '',
-  RATE TEXT DEFAULT '',
+  RATE DOUBLE DEFAULT 0,
   TAXPLAN TEXT DEFAULT ''
 );
 
@@ -1354,8 +1358,7 @@ CREATE TABLE [purchasedetail] (
   scheme TEXT DEFAULT '',
   sno TEXT DEFAULT '',
   TAX DOUBLE DEFAULT 0,
-  taxper TEXT DEFAULT '',
-  TIN TEXT DEFAULT '',
+  taxper DOUBLE DEFAULT 0,
   Total DOUBLE DEFAULT 0,
   traderate DOUBLE DEFAULT 0,
   type TEXT DEFAULT '',
@@ -1390,7 +1393,7 @@ CREATE TABLE [purrevchargedetail] (
   purchaserate DOUBLE DEFAULT 0,
   quantity DOUBLE DEFAULT 0,
   revdate DATETIME,
-  sno TEXT DEFAULT '',
+  sno INTEGER DEFAULT 0,
   taxplan TEXT DEFAULT '',
   total DOUBLE DEFAULT 0,
   uidno INTEGER DEFAULT 0
@@ -1439,7 +1442,6 @@ CREATE TABLE [release] (
   Invdate DATETIME,
   invno TEXT DEFAULT '',
   pcode INTEGER DEFAULT 0,
-  recno TEXT DEFAULT '',
   remarks TEXT DEFAULT ''
 );
 
@@ -1509,7 +1511,7 @@ CREATE TABLE [replaceoutdetail] (
   quantityfree DOUBLE DEFAULT 0,
   rate DOUBLE DEFAULT 0,
   rate1 DOUBLE DEFAULT 0,
-  repqty TEXT DEFAULT '',
+  repqty DOUBLE DEFAULT 0,
   Taxper DOUBLE DEFAULT 0
 );
 
@@ -1517,13 +1519,13 @@ CREATE TABLE [report] (
   DefColPos TEXT DEFAULT '',
   DefColWidth TEXT DEFAULT '',
   reportname TEXT DEFAULT '',
-  sno DOUBLE DEFAULT 0,
+  sno INTEGER DEFAULT 0,
   xreportname TEXT DEFAULT ''
 );
 
 CREATE TABLE [reportdetail] (
   columnno INTEGER DEFAULT 0,
-  sno TEXT DEFAULT ''
+  sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [rscollectiondetail] (
@@ -1547,7 +1549,6 @@ CREATE TABLE [sale] (
   ADDRESSOFDELIVERY TEXT,
   amount DOUBLE DEFAULT 0,
   bank TEXT DEFAULT '',
-  batchno TEXT DEFAULT '',
   billingon TEXT DEFAULT '',
   camount DOUBLE DEFAULT 0,
   Cancel TEXT,
@@ -1565,7 +1566,6 @@ CREATE TABLE [sale] (
   DELIVERYSTATE TEXT,
   duedate DATETIME,
   frieght DOUBLE DEFAULT 0,
-  fromno TEXT DEFAULT '',
   gross DOUBLE DEFAULT 0,
   invdate DATETIME,
   invno TEXT,
@@ -1594,12 +1594,12 @@ CREATE TABLE [sale] (
   salespersonno INTEGER DEFAULT 0,
   SERIESNAME TEXT DEFAULT '',
   STATECODESUPPLY TEXT,
-  SUPDELIVERYISSAME DOUBLE DEFAULT 0,
+  SUPDELIVERYISSAME DOUBLE,
   total DOUBLE DEFAULT 0,
-  TransModeNo INTEGER DEFAULT 0,
+  TransModeNo INTEGER,
   transport TEXT,
   type TEXT DEFAULT '',
-  VehicleNo INTEGER DEFAULT 0
+  VehicleNo INTEGER
 );
 
 CREATE TABLE [sale_taxac] (
@@ -1661,7 +1661,7 @@ CREATE TABLE [salesreturndetail] (
 
 CREATE TABLE [saletype] (
   saletype TEXT DEFAULT '',
-  sno TEXT DEFAULT ''
+  sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [sample] (
@@ -1698,7 +1698,8 @@ CREATE TABLE [scheme] (
   Scheme1 TEXT DEFAULT '',
   scheme2 TEXT DEFAULT '',
   scheme3 TEXT DEFAULT '',
-  [To] DATETIME
+  [To] DATETIME,
+  [from] DATETIME
 );
 
 CREATE TABLE [shortage] (
@@ -1706,7 +1707,6 @@ CREATE TABLE [shortage] (
   Invdate DATETIME,
   invno TEXT DEFAULT '',
   pcode INTEGER DEFAULT 0,
-  recno TEXT DEFAULT '',
   remarks TEXT DEFAULT '',
   total DOUBLE DEFAULT 0
 );
@@ -1769,15 +1769,14 @@ CREATE TABLE [stock] (
   Entdate DATETIME,
   excise TEXT DEFAULT '',
   expdate DATETIME,
-  fquantity DOUBLE DEFAULT 0,
-  instrate DOUBLE DEFAULT 0,
+  fquantity DOUBLE,
+  instrate DOUBLE,
   mfgdate DATETIME,
   mrp DOUBLE DEFAULT 0,
   msrrate DOUBLE DEFAULT 0,
-  netrate TEXT,
+  netrate DOUBLE,
   newmrp DOUBLE DEFAULT 0,
   newsalerate DOUBLE DEFAULT 0,
-  PNO TEXT DEFAULT '',
   Pno1 INTEGER DEFAULT 0,
   pno2 INTEGER DEFAULT 0,
   PRATEWEXCISE TEXT DEFAULT '',
@@ -1785,9 +1784,9 @@ CREATE TABLE [stock] (
   quantity DOUBLE DEFAULT 0,
   QuantityStrip DOUBLE DEFAULT 0,
   QuantityTAb DOUBLE DEFAULT 0,
-  salerate DOUBLE DEFAULT 0,
+  salerate DOUBLE,
   scheme TEXT DEFAULT '',
-  traderate DOUBLE DEFAULT 0
+  traderate DOUBLE
 );
 
 CREATE TABLE [stocktransfer] (
@@ -1808,7 +1807,6 @@ CREATE TABLE [surplus] (
   Invdate DATETIME,
   invno TEXT DEFAULT '',
   pcode INTEGER DEFAULT 0,
-  recno TEXT DEFAULT '',
   remarks TEXT DEFAULT '',
   total DOUBLE DEFAULT 0
 );
@@ -1837,7 +1835,7 @@ CREATE TABLE [target] (
 CREATE TABLE [targetdetail] (
   Groupname TEXT,
   Pno TEXT DEFAULT '',
-  Quantity TEXT DEFAULT '',
+  Quantity DOUBLE DEFAULT 0,
   Targetno INTEGER DEFAULT 0
 );
 
@@ -1928,7 +1926,7 @@ CREATE TABLE [temp333] (
   dlong TEXT,
   dlong1 TEXT,
   dstring TEXT DEFAULT '',
-  mfg DATETIME,
+  mfg TEXT DEFAULT '',
   netrate DOUBLE DEFAULT 0,
   packing TEXT DEFAULT '',
   pno TEXT DEFAULT '',
@@ -2060,7 +2058,7 @@ CREATE TABLE [transferin] (
   Sdate DATETIME,
   Sno TEXT DEFAULT '',
   total DOUBLE DEFAULT 0,
-  Type TEXT DEFAULT '',
+  type TEXT DEFAULT '',
   recno INTEGER DEFAULT 0
 );
 
@@ -2091,7 +2089,7 @@ CREATE TABLE [transferindetail] (
   scheme TEXT DEFAULT '',
   sno TEXT DEFAULT '',
   TAX DOUBLE DEFAULT 0,
-  taxper TEXT DEFAULT '',
+  taxper DOUBLE DEFAULT 0,
   Total DOUBLE DEFAULT 0,
   traderate DOUBLE DEFAULT 0,
   type TEXT DEFAULT ''
@@ -2102,7 +2100,6 @@ CREATE TABLE [transferout] (
   Address1 TEXT DEFAULT '',
   Address2 TEXT DEFAULT '',
   bank TEXT DEFAULT '',
-  batchno TEXT DEFAULT '',
   cashdiscount DOUBLE DEFAULT 0,
   challandate DATETIME,
   challanno TEXT DEFAULT '',
@@ -2136,7 +2133,6 @@ CREATE TABLE [transferout] (
   salespersonno INTEGER DEFAULT 0,
   SeriesName TEXT DEFAULT '',
   total DOUBLE DEFAULT 0,
-  TOUT TEXT DEFAULT '',
   transport TEXT DEFAULT '',
   type TEXT DEFAULT ''
 );
@@ -2191,7 +2187,7 @@ CREATE TABLE [unitdetail] (
 );
 
 CREATE TABLE [unitname] (
-  sno TEXT DEFAULT '',
+  sno INTEGER DEFAULT 0,
   unitname TEXT DEFAULT ''
 );
 
@@ -2199,7 +2195,7 @@ CREATE TABLE [userlog] (
   Cname TEXT DEFAULT '',
   recno TEXT DEFAULT '',
   rtype TEXT DEFAULT '',
-  sno TEXT DEFAULT '',
+  sno INTEGER DEFAULT 0,
   udate DATETIME,
   username TEXT DEFAULT '',
   utime DATETIME,
@@ -2228,7 +2224,7 @@ CREATE TABLE [vchtype] (
 );
 
 CREATE TABLE [vehiclemaster] (
-  sno TEXT DEFAULT '',
+  sno INTEGER DEFAULT 0,
   vehiclename TEXT DEFAULT ''
 );
 
@@ -2244,7 +2240,7 @@ CREATE TABLE [voucher] (
   AdvanceTaxOnAmount DOUBLE DEFAULT 0,
   CLEARDATE DATETIME,
   CreditInput DOUBLE DEFAULT 0,
-  Fromwhere TEXT DEFAULT '',
+  Fromwhere DOUBLE DEFAULT 0,
   headqtradj BIT DEFAULT 0,
   isAdvancePayment DOUBLE DEFAULT 0,
   isInterState DOUBLE DEFAULT 0,
@@ -2283,7 +2279,6 @@ CREATE TABLE [voucher] (
 
 CREATE TABLE [voucherdetail] (
   acctype TEXT DEFAULT '',
-  Cr DOUBLE DEFAULT 0,
   cramount DOUBLE DEFAULT 0,
   dramount DOUBLE DEFAULT 0,
   mdate DATETIME,
@@ -2302,11 +2297,11 @@ CREATE TABLE [voucherheadadj] (
 
 CREATE TABLE [voucherrevchargedetail] (
   batchno TEXT DEFAULT '',
-  CSNO INTEGER DEFAULT 0,
+  CSNO INTEGER,
   discountamount DOUBLE DEFAULT 0,
   discountper DOUBLE DEFAULT 0,
   freequantity DOUBLE DEFAULT 0,
-  gstProdCategory TEXT DEFAULT '',
+  gstProdCategory DOUBLE DEFAULT 0,
   invtype TEXT DEFAULT '',
   mrp DOUBLE DEFAULT 0,
   onamt DOUBLE DEFAULT 0,
@@ -2316,31 +2311,30 @@ CREATE TABLE [voucherrevchargedetail] (
   pSno INTEGER DEFAULT 0,
   purchaserate DOUBLE DEFAULT 0,
   quantity DOUBLE DEFAULT 0,
-  revdate DATETIME,
+  Revdate DATETIME,
   scheme TEXT DEFAULT '',
   SeriesName TEXT DEFAULT '',
   sno TEXT DEFAULT '',
   taxamt DOUBLE DEFAULT 0,
   taxplan TEXT DEFAULT '',
   total DOUBLE DEFAULT 0,
-  Uid INTEGER DEFAULT 0,
-  UIDNO INTEGER DEFAULT 0,
-  VHR TEXT DEFAULT ''
+  UID INTEGER DEFAULT 0,
+  UIDNO INTEGER
 );
 
 CREATE TABLE [weborder] (
   custordid INTEGER DEFAULT 0,
   fordate DATETIME,
-  OrderInNo INTEGER DEFAULT 0,
+  OrderInNo INTEGER,
   ordershift TEXT DEFAULT '',
   pcode INTEGER DEFAULT 0,
-  sno TEXT DEFAULT '',
+  sno INTEGER DEFAULT 0,
   WebOrderCounter INTEGER DEFAULT 0
 );
 
 CREATE TABLE [webordercount] (
   SNAME TEXT DEFAULT '',
-  SNO TEXT DEFAULT ''
+  SNO INTEGER DEFAULT 0
 );
 
 CREATE TABLE [weborderdetail] (
@@ -2362,7 +2356,7 @@ CREATE TABLE [webordersaved] (
   productcode INTEGER DEFAULT 0,
   rowno INTEGER DEFAULT 0,
   sdate TEXT DEFAULT '',
-  sno TEXT DEFAULT '',
+  sno INTEGER DEFAULT 0,
   totalqty DOUBLE DEFAULT 0,
   vehiclecode INTEGER DEFAULT 0,
   WebOrderCounter INTEGER DEFAULT 0
@@ -2376,14 +2370,14 @@ CREATE TABLE [wholesale] (
 
 CREATE TABLE [xxx] (
   CL TEXT DEFAULT '',
-  [Date] TEXT DEFAULT '',
+  [Date] DATETIME,
   itype TEXT DEFAULT '',
   loggedindatetime DATETIME,
   loggedinuser TEXT DEFAULT '',
   Name TEXT DEFAULT '',
   [No] TEXT DEFAULT '',
   Sno TEXT DEFAULT '',
-  [Time] TEXT DEFAULT '',
+  [Time] DATETIME,
   windowid TEXT DEFAULT ''
 );
 

@@ -7,7 +7,7 @@ CREATE TABLE [batchmfgrecord] (
   Footer TEXT DEFAULT '',
   Header TEXT DEFAULT '',
   Protocolname TEXT DEFAULT '',
-  Sno TEXT DEFAULT '',
+  Sno INTEGER DEFAULT 0,
   Stepno INTEGER DEFAULT 0
 );
 
@@ -16,7 +16,7 @@ CREATE TABLE [batchmfgrecorddetail] (
   Procedure TEXT DEFAULT '',
   Qty DOUBLE DEFAULT 0,
   Slno INTEGER DEFAULT 0,
-  Sno TEXT DEFAULT ''
+  Sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [batchtable] (
@@ -26,10 +26,8 @@ CREATE TABLE [batchtable] (
 );
 
 CREATE TABLE [batchtabledetail1] (
-  batchsize DOUBLE DEFAULT 0,
   batchtablename TEXT DEFAULT '',
   pno TEXT DEFAULT '',
-  pno1 INTEGER DEFAULT 0,
   quantity DOUBLE DEFAULT 0
 );
 
@@ -49,13 +47,13 @@ CREATE TABLE [bmr] (
   Protocolname TEXT DEFAULT '',
   Rqmaterial TEXT DEFAULT '',
   Rqtype DOUBLE DEFAULT 0,
-  Sno TEXT DEFAULT '',
+  Sno INTEGER DEFAULT 0,
   StructureReportFile TEXT DEFAULT ''
 );
 
 CREATE TABLE [bmrdetail] (
   PrintPos TEXT DEFAULT '',
-  Sno TEXT DEFAULT '',
+  Sno INTEGER DEFAULT 0,
   Stepno INTEGER DEFAULT 0,
   Type TEXT DEFAULT ''
 );
@@ -73,22 +71,22 @@ CREATE TABLE [bmreq] (
   Remarks7 TEXT DEFAULT '',
   Remarks8 TEXT DEFAULT '',
   Remarks9 TEXT DEFAULT '',
-  Sno TEXT DEFAULT ''
+  Sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [bmreqdetail] (
   Equipment TEXT DEFAULT '',
-  Sno TEXT DEFAULT ''
+  Sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [bmrprocedure] (
   Sname TEXT,
-  Sno TEXT DEFAULT ''
+  Sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [bmrsteps] (
   Sname TEXT,
-  Sno TEXT DEFAULT ''
+  Sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [breakage] (
@@ -148,7 +146,7 @@ CREATE TABLE [challandetail] (
   Qtybilled DOUBLE DEFAULT 0,
   qtyfree DOUBLE DEFAULT 0,
   qtyRepl DOUBLE DEFAULT 0,
-  Sno TEXT DEFAULT '',
+  Sno INTEGER DEFAULT 0,
   Taxper DOUBLE DEFAULT 0,
   total DOUBLE DEFAULT 0
 );
@@ -193,7 +191,7 @@ CREATE TABLE [credit] (
   freight DOUBLE DEFAULT 0,
   gross DOUBLE DEFAULT 0,
   lessdiscount DOUBLE DEFAULT 0,
-  noofitem TEXT DEFAULT '',
+  noofitem DOUBLE DEFAULT 0,
   paid DOUBLE DEFAULT 0,
   pcode INTEGER DEFAULT 0,
   postinginaccount BIT DEFAULT 0,
@@ -212,9 +210,7 @@ CREATE TABLE [creditdetail] (
   discount DOUBLE DEFAULT 0,
   discountper DOUBLE DEFAULT 0,
   districtname TEXT DEFAULT '',
-  E TEXT DEFAULT '',
   Expdate DATETIME,
-  F TEXT DEFAULT '',
   godownname TEXT DEFAULT '',
   Mrp DOUBLE DEFAULT 0,
   orgmrp DOUBLE DEFAULT 0,
@@ -241,23 +237,24 @@ CREATE TABLE [cusparty] (
   Grid3 TEXT DEFAULT '',
   Grid4 TEXT DEFAULT '',
   ReportName TEXT DEFAULT '',
-  Textvalue DOUBLE DEFAULT 0
+  Textvalue TEXT DEFAULT ''
 );
 
 CREATE TABLE [dailyconsuptiondmwater] (
   dateofuse DATETIME,
-  sno TEXT DEFAULT ''
+  sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [dailyconsuptiondmwaterdetail] (
-  sno TEXT DEFAULT '',
-  Washingfor TEXT DEFAULT ''
+  sno INTEGER DEFAULT 0,
+  Washingfor TEXT DEFAULT '',
+  quantity DOUBLE DEFAULT 0
 );
 
 CREATE TABLE [dailymfgdmwater] (
   dateofmfg DATETIME,
   quantityproduced DOUBLE DEFAULT 0,
-  sno TEXT DEFAULT ''
+  sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [debit] (
@@ -269,7 +266,7 @@ CREATE TABLE [debit] (
   csno INTEGER DEFAULT 0,
   Gross DOUBLE DEFAULT 0,
   lessdiscount DOUBLE DEFAULT 0,
-  noofitem TEXT DEFAULT '',
+  noofitem DOUBLE DEFAULT 0,
   otheradj DOUBLE DEFAULT 0,
   Paid DOUBLE DEFAULT 0,
   pcode INTEGER DEFAULT 0,
@@ -308,18 +305,18 @@ CREATE TABLE [debitdetail] (
 
 CREATE TABLE [department] (
   sname TEXT DEFAULT '',
-  sno TEXT DEFAULT ''
+  sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [eqmaster] (
   Description TEXT DEFAULT '',
   name TEXT,
-  Sno TEXT DEFAULT ''
+  Sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [freqmaster] (
   sname TEXT DEFAULT '',
-  sno TEXT DEFAULT ''
+  sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [group] (
@@ -333,7 +330,6 @@ CREATE TABLE [hold] (
   Invdate DATETIME,
   invno TEXT DEFAULT '',
   pcode INTEGER DEFAULT 0,
-  recno TEXT DEFAULT '',
   remarks TEXT DEFAULT ''
 );
 
@@ -357,7 +353,7 @@ CREATE TABLE [islip] (
   PSno INTEGER DEFAULT 0,
   SampleQty DOUBLE DEFAULT 0,
   Sdate DATETIME,
-  Sno TEXT DEFAULT '',
+  Sno INTEGER DEFAULT 0,
   Tested BIT DEFAULT 0,
   Testrequired TEXT DEFAULT '',
   Type TEXT DEFAULT ''
@@ -365,7 +361,7 @@ CREATE TABLE [islip] (
 
 CREATE TABLE [isliptype] (
   Sname TEXT DEFAULT '',
-  Sno TEXT DEFAULT ''
+  Sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [lqbotwashing] (
@@ -395,7 +391,12 @@ CREATE TABLE [lqpackingreconcilation] (
 
 CREATE TABLE [officeexecutive] (
   OExecName TEXT DEFAULT '',
-  SNo TEXT DEFAULT ''
+  SNo INTEGER DEFAULT 0
+);
+
+CREATE TABLE [orderdetail] (
+  pno1 INTEGER DEFAULT 0,
+  quantity DOUBLE DEFAULT 0
 );
 
 CREATE TABLE [pack] (
@@ -404,6 +405,7 @@ CREATE TABLE [pack] (
   challanno TEXT,
   con_inv TEXT DEFAULT '',
   Con_InvTout TEXT DEFAULT '',
+  Con_InvType TEXT DEFAULT '',
   convert BIT DEFAULT 0,
   convert_Tout BIT DEFAULT 0,
   CSNO INTEGER DEFAULT 0,
@@ -417,11 +419,9 @@ CREATE TABLE [pack] (
   Orderno TEXT,
   pcode INTEGER DEFAULT 0,
   remarks TEXT DEFAULT '',
-  SALE TEXT DEFAULT '',
   salespersonno INTEGER DEFAULT 0,
   SERIESNAME TEXT DEFAULT '',
   total DOUBLE DEFAULT 0,
-  TOUT TEXT DEFAULT '',
   transport TEXT DEFAULT '',
   invoicetype INTEGER DEFAULT 0
 );
@@ -476,9 +476,10 @@ CREATE TABLE [packreturndetail] (
 );
 
 CREATE TABLE [parameter] (
-  AdjustLock TEXT DEFAULT '',
+  AdjustLock INTEGER DEFAULT 0,
   appbatchchar TEXT DEFAULT '',
   AutoAdjustment BIT DEFAULT 0,
+  AutoSchemeSaleFrom TEXT DEFAULT '',
   batchprintname TEXT DEFAULT '',
   BATCHTOPRINT TEXT DEFAULT '',
   billseriessize INTEGER DEFAULT 0,
@@ -491,7 +492,7 @@ CREATE TABLE [parameter] (
   defaultcashcredit BIT DEFAULT 0,
   defaultprintdestination TEXT DEFAULT '',
   defaultprintmode TEXT DEFAULT '',
-  distlock TEXT DEFAULT '',
+  distlock INTEGER DEFAULT 0,
   godown BIT DEFAULT 0,
   InvoiceFormatSelection BIT DEFAULT 0,
   InvoiceFormatSelectionReport TEXT DEFAULT '',
@@ -499,22 +500,23 @@ CREATE TABLE [parameter] (
   medicinecode INTEGER DEFAULT 0,
   multidiscount BIT DEFAULT 0,
   nearexpirydays TEXT DEFAULT '',
-  notearspace TEXT DEFAULT '',
-  outstandingage1 TEXT DEFAULT '',
-  outstandingage2 TEXT DEFAULT '',
-  outstandingage3 TEXT DEFAULT '',
+  negativebilling BIT DEFAULT 0,
+  notearspace INTEGER DEFAULT 0,
+  outstandingage1 INTEGER DEFAULT 0,
+  outstandingage2 INTEGER DEFAULT 0,
+  outstandingage3 INTEGER DEFAULT 0,
   PageEjectReport BIT DEFAULT 0,
   ProdSelectiongrid TEXT DEFAULT '',
   ProductSelectionGrid TEXT DEFAULT '',
   PurchaseReportWord TEXT DEFAULT '',
   SaleReportWord TEXT DEFAULT '',
   showcurrentbal BIT DEFAULT 0,
-  showkot TEXT DEFAULT '',
+  showkot INTEGER DEFAULT 0,
   showprinteditmode BIT DEFAULT 0,
   StartPmsAsSystemStart BIT DEFAULT 0,
   tearoff BIT DEFAULT 0,
   tearoffreport BIT DEFAULT 0,
-  tearspaceReport TEXT DEFAULT '',
+  tearspaceReport INTEGER DEFAULT 0,
   tinreportword TEXT DEFAULT '',
   ToutReportWord TEXT DEFAULT '',
   useexpdate BIT DEFAULT 0
@@ -533,7 +535,6 @@ CREATE TABLE [parameter2] (
 
 CREATE TABLE [party] (
   Aadhaarno TEXT DEFAULT '',
-  account INTEGER DEFAULT 0,
   accountorder TEXT DEFAULT '',
   accounttype INTEGER DEFAULT 0,
   address1 TEXT DEFAULT '',
@@ -627,7 +628,7 @@ CREATE TABLE [processingoutdetail] (
 
 CREATE TABLE [prodcharge] (
   Sname TEXT DEFAULT '',
-  Sno TEXT DEFAULT ''
+  Sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [prodgrouptype] (
@@ -637,7 +638,7 @@ CREATE TABLE [prodgrouptype] (
 CREATE TABLE [prodstart] (
   Protocolname TEXT DEFAULT '',
   Sdate DATETIME,
-  Sno TEXT DEFAULT ''
+  Sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [prodstockopening] (
@@ -661,15 +662,15 @@ CREATE TABLE [prodstockopening] (
 );
 
 CREATE TABLE [product] (
-  caserate DOUBLE DEFAULT 0,
+  caserate DOUBLE,
   commission DOUBLE DEFAULT 0,
   Company TEXT DEFAULT '',
   compdetail TEXT DEFAULT '',
   DEEMEDEXPORT TEXT DEFAULT '',
   dpack TEXT DEFAULT '',
-  dpackrate DOUBLE DEFAULT 0,
+  dpackrate DOUBLE,
   Groupname TEXT DEFAULT '',
-  gstProdCategory DOUBLE DEFAULT 0,
+  gstProdCategory DOUBLE,
   ImgProductPath TEXT DEFAULT '',
   INQTY DOUBLE DEFAULT 0,
   instrate DOUBLE DEFAULT 0,
@@ -685,7 +686,7 @@ CREATE TABLE [product] (
   Pack1 TEXT DEFAULT '',
   Pack2 TEXT DEFAULT '',
   Packing TEXT DEFAULT '',
-  packrate DOUBLE DEFAULT 0,
+  packrate DOUBLE,
   pname TEXT DEFAULT '',
   pno TEXT DEFAULT '',
   pno1 INTEGER DEFAULT 0,
@@ -716,7 +717,7 @@ CREATE TABLE [prplanning] (
   pdate DATETIME,
   protocolname TEXT DEFAULT '',
   sdate DATETIME,
-  sno TEXT DEFAULT ''
+  sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [purchase] (
@@ -781,8 +782,7 @@ CREATE TABLE [purchasedetail] (
   scheme TEXT DEFAULT '',
   sno TEXT DEFAULT '',
   TAX DOUBLE DEFAULT 0,
-  taxper TEXT DEFAULT '',
-  TIN TEXT DEFAULT '',
+  taxper DOUBLE DEFAULT 0,
   Total DOUBLE DEFAULT 0,
   traderate DOUBLE DEFAULT 0,
   type TEXT DEFAULT '',
@@ -815,7 +815,6 @@ CREATE TABLE [release] (
   Invdate DATETIME,
   invno TEXT DEFAULT '',
   pcode INTEGER DEFAULT 0,
-  recno TEXT DEFAULT '',
   remarks TEXT DEFAULT ''
 );
 
@@ -885,7 +884,7 @@ CREATE TABLE [replaceoutdetail] (
   quantityfree DOUBLE DEFAULT 0,
   rate DOUBLE DEFAULT 0,
   rate1 DOUBLE DEFAULT 0,
-  repqty TEXT DEFAULT '',
+  repqty DOUBLE DEFAULT 0,
   Taxper DOUBLE DEFAULT 0
 );
 
@@ -893,7 +892,7 @@ CREATE TABLE [report] (
   DefColPos TEXT DEFAULT '',
   DefColWidth TEXT DEFAULT '',
   reportname TEXT DEFAULT '',
-  sno DOUBLE DEFAULT 0,
+  sno INTEGER DEFAULT 0,
   xreportname TEXT DEFAULT ''
 );
 
@@ -901,25 +900,25 @@ CREATE TABLE [rorder] (
   Islip TEXT DEFAULT '',
   RStandard TEXT DEFAULT '',
   Sdate DATETIME,
-  Sno TEXT DEFAULT '',
+  Sno INTEGER DEFAULT 0,
   Type TEXT DEFAULT ''
 );
 
 CREATE TABLE [rordertype] (
   Sname TEXT DEFAULT '',
-  Sno TEXT DEFAULT ''
+  Sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [rqtable] (
   Prodno TEXT DEFAULT '',
   Sdate DATETIME,
-  Sno TEXT DEFAULT ''
+  Sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [rqtabledetail] (
   Pno1 INTEGER DEFAULT 0,
   Quantity DOUBLE DEFAULT 0,
-  Sno TEXT DEFAULT ''
+  Sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [sale] (
@@ -929,7 +928,6 @@ CREATE TABLE [sale] (
   ADDRESSOFDELIVERY TEXT,
   amount DOUBLE DEFAULT 0,
   bank TEXT DEFAULT '',
-  batchno TEXT DEFAULT '',
   billingon TEXT DEFAULT '',
   camount DOUBLE DEFAULT 0,
   Cancel TEXT,
@@ -947,7 +945,6 @@ CREATE TABLE [sale] (
   DELIVERYSTATE TEXT,
   duedate DATETIME,
   frieght DOUBLE DEFAULT 0,
-  fromno TEXT DEFAULT '',
   gross DOUBLE DEFAULT 0,
   invdate DATETIME,
   invno TEXT,
@@ -976,12 +973,12 @@ CREATE TABLE [sale] (
   salespersonno INTEGER DEFAULT 0,
   SERIESNAME TEXT DEFAULT '',
   STATECODESUPPLY TEXT,
-  SUPDELIVERYISSAME DOUBLE DEFAULT 0,
+  SUPDELIVERYISSAME DOUBLE,
   total DOUBLE DEFAULT 0,
-  TransModeNo INTEGER DEFAULT 0,
+  TransModeNo INTEGER,
   transport TEXT,
   type TEXT DEFAULT '',
-  VehicleNo INTEGER DEFAULT 0
+  VehicleNo INTEGER
 );
 
 CREATE TABLE [saledetail] (
@@ -1065,7 +1062,6 @@ CREATE TABLE [shortage] (
   Invdate DATETIME,
   invno TEXT DEFAULT '',
   pcode INTEGER DEFAULT 0,
-  recno TEXT DEFAULT '',
   remarks TEXT DEFAULT '',
   total DOUBLE DEFAULT 0
 );
@@ -1091,15 +1087,14 @@ CREATE TABLE [stock] (
   Entdate DATETIME,
   excise TEXT DEFAULT '',
   expdate DATETIME,
-  fquantity DOUBLE DEFAULT 0,
-  instrate DOUBLE DEFAULT 0,
+  fquantity DOUBLE,
+  instrate DOUBLE,
   mfgdate DATETIME,
   mrp DOUBLE DEFAULT 0,
   msrrate DOUBLE DEFAULT 0,
-  netrate TEXT,
+  netrate DOUBLE,
   newmrp DOUBLE DEFAULT 0,
   newsalerate DOUBLE DEFAULT 0,
-  PNO TEXT DEFAULT '',
   Pno1 INTEGER DEFAULT 0,
   pno2 INTEGER DEFAULT 0,
   PRATEWEXCISE TEXT DEFAULT '',
@@ -1107,9 +1102,9 @@ CREATE TABLE [stock] (
   quantity DOUBLE DEFAULT 0,
   QuantityStrip DOUBLE DEFAULT 0,
   QuantityTAb DOUBLE DEFAULT 0,
-  salerate DOUBLE DEFAULT 0,
+  salerate DOUBLE,
   scheme TEXT DEFAULT '',
-  traderate DOUBLE DEFAULT 0
+  traderate DOUBLE
 );
 
 CREATE TABLE [surplus] (
@@ -1117,7 +1112,6 @@ CREATE TABLE [surplus] (
   Invdate DATETIME,
   invno TEXT DEFAULT '',
   pcode INTEGER DEFAULT 0,
-  recno TEXT DEFAULT '',
   remarks TEXT DEFAULT '',
   total DOUBLE DEFAULT 0
 );
@@ -1254,7 +1248,7 @@ CREATE TABLE [temp333] (
   dlong TEXT,
   dlong1 TEXT,
   dstring TEXT DEFAULT '',
-  mfg DATETIME,
+  mfg TEXT DEFAULT '',
   netrate DOUBLE DEFAULT 0,
   packing TEXT DEFAULT '',
   pno TEXT DEFAULT '',
@@ -1318,7 +1312,7 @@ CREATE TABLE [transferin] (
   Sdate DATETIME,
   Sno TEXT DEFAULT '',
   total DOUBLE DEFAULT 0,
-  Type TEXT DEFAULT '',
+  type TEXT DEFAULT '',
   recno INTEGER DEFAULT 0
 );
 
@@ -1349,7 +1343,7 @@ CREATE TABLE [transferindetail] (
   scheme TEXT DEFAULT '',
   sno TEXT DEFAULT '',
   TAX DOUBLE DEFAULT 0,
-  taxper TEXT DEFAULT '',
+  taxper DOUBLE DEFAULT 0,
   Total DOUBLE DEFAULT 0,
   traderate DOUBLE DEFAULT 0,
   type TEXT DEFAULT ''
@@ -1360,7 +1354,6 @@ CREATE TABLE [transferout] (
   Address1 TEXT DEFAULT '',
   Address2 TEXT DEFAULT '',
   bank TEXT DEFAULT '',
-  batchno TEXT DEFAULT '',
   cashdiscount DOUBLE DEFAULT 0,
   challandate DATETIME,
   challanno TEXT DEFAULT '',
@@ -1394,7 +1387,6 @@ CREATE TABLE [transferout] (
   salespersonno INTEGER DEFAULT 0,
   SeriesName TEXT DEFAULT '',
   total DOUBLE DEFAULT 0,
-  TOUT TEXT DEFAULT '',
   transport TEXT DEFAULT '',
   type TEXT DEFAULT ''
 );
@@ -1435,7 +1427,7 @@ CREATE TABLE [userlog] (
   Cname TEXT DEFAULT '',
   recno TEXT DEFAULT '',
   rtype TEXT DEFAULT '',
-  sno TEXT DEFAULT '',
+  sno INTEGER DEFAULT 0,
   udate DATETIME,
   username TEXT DEFAULT '',
   utime DATETIME,
@@ -1443,7 +1435,7 @@ CREATE TABLE [userlog] (
 );
 
 CREATE TABLE [washing] (
-  sno TEXT DEFAULT '',
+  sno INTEGER DEFAULT 0,
   Washingname TEXT DEFAULT ''
 );
 

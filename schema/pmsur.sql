@@ -5,7 +5,7 @@ CREATE TABLE [USERLOG] (
   Cname TEXT DEFAULT '',
   recno TEXT DEFAULT '',
   rtype TEXT DEFAULT '',
-  sno TEXT DEFAULT '',
+  sno INTEGER DEFAULT 0,
   udate DATETIME,
   username TEXT DEFAULT '',
   utime DATETIME,

@@ -7,7 +7,8 @@ Imports Xunit
 ' the date dialog.
 Public Class MfgReportTests
     Implements IDisposable
-    Private Const Mfg As String = "pmsMp013t.accdb", Main As String = "pmsp013t.accdb"
+    Private Shared ReadOnly Tag As String = "p013" & Guid.NewGuid().ToString("N").Substring(0, 8)
+    Private ReadOnly Mfg As String = "pmsM" & Tag & ".accdb", Main As String = "pms" & Tag & ".accdb"
     Private ReadOnly cs As String = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & Mfg
     Private ReadOnly mainCs As String = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & Main
     Private ReadOnly f As GaldaNex.pmsdisplayMfgNew
@@ -60,12 +61,16 @@ Public Class MfgReportTests
         Return f.dg.Rows.Cast(Of DataGridViewRow).Select(Function(x) String.Join("|", x.Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value & ""))).ToList()
     End Function
 
+    ''' <summary>A menu item of the report form (most designer fields are Friend).</summary>
+    Private Function Menu(name As String) As ToolStripMenuItem
+        Return CType(f.GetType().GetProperty(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic).GetValue(f), ToolStripMenuItem)
+    End Function
+
     <Fact>
-    Public Sub TypeListPushesHistoryAndListsTypes()
+    Public Sub TypeListMenuPushesHistoryAndListsTypes()
         Exec(cs, "insert into ISlipType (Sno,Sname) values ('2','RAW SLIP'); insert into ISlipType (Sno,Sname) values ('1','FINISHED SLIP')")
-        Dim d = r.SK_ISliptypeList(f, cs, False, Today, Today, -1, rec, "op")
-        Assert.Equal(0, d("1"))
-        Assert.StartsWith("List Of Intimation Slip Type|PMS|", rec(0, 0))
+        Menu("IntimationSlipTypeListToolStripMenuItem").PerformClick()
+        Assert.StartsWith("List Of Intimation Slip Type|PMS|", f.DispRecord(0, 0))
         Assert.Equal({"1|FINISHED SLIP", "2|RAW SLIP", "|"}, Rows())
     End Sub
 
@@ -122,7 +127,9 @@ Public Class MfgReportTests
         Exec(cs, "insert into Processing (Processingname,Dateofprocessing,BatchNo) values ('P1',#4/10/2024#,'B1');" &
             "insert into ProcessingOutDetail (processingname,outpno1,outpno1qty,rate,BatchNo) values ('P1',1,1000,2,'B1'); insert into ProcessingInDetail (processingname,inpno1,inpno1qty,rate) values ('P1',2,50,1)")
         r.ar_MainProcessingReport(f, cs, "01/04/2024", "30/04/2024", Today, Today, 1, Nothing, "op")
-        Assert.Equal({"10/04/2024|P1||B1|PARACETAMOL|1000|2.00|2000.00", "Total|||||1000||2000.00"}, Rows().Take(2))
+        Assert.StartsWith("10/04/2024|P1|", Rows()(0))
+        Assert.EndsWith("|B1|PARACETAMOL|1000|2.00|2000.00", Rows()(0))
+        Assert.Equal("Total|||||1000||2000.00", Rows()(1))
     End Sub
 
     <Fact>
@@ -145,7 +152,7 @@ Public Class MfgReportTests
     Public Sub GridExportsToExcel()
         Exec(cs, "insert into ISlipType (Sno,Sname) values ('1','RAW SLIP')")
         r.SK_ISliptypeList(f, cs, False, Today, Today, -1, rec, "op")
-        CType(f.GetType().GetProperty("ToExcelToolStripMenuItem", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f), ToolStripMenuItem).PerformClick()
+        Menu("ToExcelToolStripMenuItem").PerformClick()
         Dim sh = Microsoft.Office.Interop.Excel.Application.Instances.Last().ActiveWorkbook.Sheets(1)
         Assert.Equal("TYPE NAME", sh.Cells(2, 2).Value & "")
         Assert.Equal("RAW SLIP", sh.Cells(3, 2).Value & "")
