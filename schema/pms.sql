@@ -656,7 +656,8 @@ CREATE TABLE [mailsms] (
   smsurl TEXT DEFAULT '',
   Smtp_Server TEXT DEFAULT '',
   SMTPPort DOUBLE DEFAULT 0,
-  SSL DOUBLE DEFAULT 0
+  SSL DOUBLE DEFAULT 0,
+  defsms INTEGER DEFAULT 0
 );
 
 CREATE TABLE [mailsmslist] (
@@ -1155,13 +1156,20 @@ CREATE TABLE [processing] (
   invdate DATETIME,
   MfgCost DOUBLE DEFAULT 0,
   mfgdate DATETIME,
+  naration TEXT DEFAULT '',
   OtherCost DOUBLE DEFAULT 0,
+  othercostPer DOUBLE DEFAULT 0,
   planforprocessing DOUBLE DEFAULT 0,
   processingname TEXT DEFAULT '',
   ProdLoss TEXT DEFAULT '',
+  qcqty DOUBLE DEFAULT 0,
+  rejqty DOUBLE DEFAULT 0,
   remarks TEXT DEFAULT '',
+  rnopm TEXT DEFAULT '',
+  rnorm TEXT DEFAULT '',
   Sno TEXT DEFAULT '',
-  TotalCost DOUBLE DEFAULT 0
+  TotalCost DOUBLE DEFAULT 0,
+  TotalHrs DOUBLE DEFAULT 0
 );
 
 CREATE TABLE [processingindetail] (
