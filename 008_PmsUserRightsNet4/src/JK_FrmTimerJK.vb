@@ -7,11 +7,12 @@ Partial Public Class JK_FrmTimerJK
 
     ''' <summary>
     ''' Starts the watch for LoginOperator with the Operator table's IdleOutTime (for example
-    ''' "00:05" for five minutes). An operator without one is never logged out: False is returned.
+    ''' "00:05" for five minutes). An operator without one (blank, or the empty mask "  :") is
+    ''' never logged out: False is returned.
     ''' </summary>
     Public Function JK_StartTimer() As Boolean
         Dim OutTime As String = JK_GetIdleLogOutTime(LoginOperator)
-        If Trim(OutTime) = "" Then Return False
+        If Not IsDate(OutTime) Then Return False
         JK_UCTimer1.JK_LoadTimer(OutTime, "00:00:30", Me, JK_FrmLogOutIn)
         Return True
     End Function

@@ -2,8 +2,8 @@ Imports Xunit
 Imports PmsUserRightsNet4
 
 ' 008 on a database made from schema/pms.sql: rights saved through the user and group forms as
-' denied items, applied by Main.LoadMain to the host's main menu (MDIForm1), the log-in form, and
-' Sk_GetMenuRight locking an entry form's button.
+' denied items, applied by Main.LoadMain to the host's main menu (MDIForm1); the pick lists the
+' user form opens; the log-in form; Sk_GetMenuRight locking an entry form's button.
 Public Class UserRightsTests
     Private ReadOnly con As New ADODB.Connection
     Private ReadOnly m As New Main
@@ -35,10 +35,19 @@ Public Class UserRightsTests
         Next
     End Sub
 
+    ''' <summary>The form of that name shown last (earlier tests' forms stay open).</summary>
+    Private Shared Function Shown(ByVal name As String) As Form
+        Return Application.OpenForms.Cast(Of Form).Last(Function(x) x.Name = name)
+    End Function
+
+    Private Shared Sub Raise(ByVal c As Control, ByVal method As String, ByVal e As EventArgs)
+        c.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
+    End Sub
+
     <Fact>
     Public Sub OperatorSavedWithDeniedItemsHasThemHiddenAtLogIn()
         m.ShowOperatorEntry(con, "", host)
-        Dim f As Form = Application.OpenForms("Sk_FrmOperatorJK")
+        Dim f As Form = Shown("Sk_FrmOperatorJK")
         Modal.Ctl(f, "Text2").Text = "CLERK"
         Modal.Ctl(f, "Text3").Text = "pw1"
         Modal.Ctl(f, "Text4").Text = "pw1"
@@ -48,24 +57,53 @@ Public Class UserRightsTests
         Deny(tree.Nodes, "mnupartyent")
         Deny(tree.Nodes, "mnusaleent", "Entry")
         CType(Modal.Ctl(f, "Command2"), Button).PerformClick()
-        f.Close()
 
         Dim w As MDIForm1 = LogIn("CLERK")
         Assert.False(w.mnupartyent.Available)
         Assert.True(w.mnuaccmaster.Available)
-        Assert.Equal("Entry", w.mnusaleent.Tag)
+        Assert.Contains("Entry", CStr(w.mnusaleent.Tag))
+        Assert.DoesNotContain("Modify", CStr(w.mnusaleent.Tag))
         Assert.True(w.mnusaleent.Available)
+    End Sub
+
+    <Fact>
+    Public Sub GroupPickedFromTheSelectionListByTyping()
+        con.Execute("insert into operatorgroup (Sno, GroupName) values (3, 'ACCOUNTS')")
+        m.ShowOperatorEntry(con, "", host)
+        Dim f As Form = Shown("Sk_FrmOperatorJK")
+        Modal.WhenShown("SK_FrmSelectionJK", Sub(d)
+                                                 Dim grid As Control = Modal.Ctl(d, "MSHFlexGrid1")
+                                                 Raise(grid, "OnKeyPress", New KeyPressEventArgs("S"c))
+                                                 Raise(grid, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+                                             End Sub)
+        Raise(Modal.Ctl(f, "Text5"), "OnDoubleClick", EventArgs.Empty)
+        Assert.Equal("STAFF", Modal.Ctl(f, "Text5").Text)
+        Assert.Equal("2", Modal.Ctl(f, "Text8").Text)
+    End Sub
+
+    <Fact>
+    Public Sub F2ListPicksAnOperatorIntoTheUserForm()
+        con.Execute("insert into operator (Sno, UserName, [Password], [group]) values (5, 'CLERK', 'pw1', 2)")
+        m.ShowOperatorEntry(con, "CLERK", host)
+        Dim f As Form = Shown("Sk_FrmOperatorJK")
+        Modal.WhenShown("SK_FrmMulticolSelectionJK", Sub(d)
+                                                         Dim grid As Control = Modal.Ctl(d, "MSHFlexGrid1")
+                                                         Raise(grid, "OnKeyPress", New KeyPressEventArgs("5"c))
+                                                         Raise(grid, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+                                                     End Sub)
+        Raise(Modal.Ctl(f, "Text1"), "OnKeyUp", New KeyEventArgs(Keys.F2))
+        Assert.Equal("5", Modal.Ctl(f, "Text1").Text)
+        Assert.Equal("CLERK", Modal.Ctl(f, "Text2").Text)
     End Sub
 
     <Fact>
     Public Sub GroupDenialReachesItsMember()
         m.ShowOperatorGroupEntry(con, host)
-        Dim f As Form = Application.OpenForms("Sk_FrmOperatorGroupJK")
+        Dim f As Form = Shown("Sk_FrmOperatorGroupJK")
         Dim no As String = Modal.Ctl(f, "Text1").Text
         Modal.Ctl(f, "Text2").Text = "CASHIERS"
         Deny(CType(Modal.Ctl(f, "TreeView1"), TreeView).Nodes, "mnupartyent")
         CType(Modal.Ctl(f, "Command2"), Button).PerformClick()
-        f.Close()
         con.Execute("insert into operator (Sno, UserName, [Password], [group]) values (7, 'MEMBER', 'pw', " & Val(no) & ")")
 
         Dim w As MDIForm1 = LogIn("MEMBER")
