@@ -1,4 +1,5 @@
 Imports System.IO
+Imports PmsUserRightsNet4
 
 ''' <summary>
 ''' The start of the program: reads pms.settings, makes any missing database from its schema,
@@ -11,12 +12,24 @@ Public Module StartUp
     Public ADOStrcnn, VatConStr, MfgConStr As String
     Public G_Con As ADODB.Connection
     Public Db As DAO.Database
+    Public Home As String = AppDomain.CurrentDomain.BaseDirectory
+    Public LoginOperator As String
+    Public Mdi As MDIForm1
+    Public Rights As PmsUserRightsNet4.Main
+    Public RecentMenu As New PmsRmAppNet4.Main With {.AppName = "Pms"}
 
+    ''' <summary>args(0), if given, names the settings file (default: pms.settings beside the program).</summary>
     Public Sub Main(ByVal args As String())
         Application.EnableVisualStyles()
-        ReadSettings(Path.Combine(Application.StartupPath, "pms.settings"))
+        ReadSettings(If(args.Length > 0, args(0), Path.Combine(Home, "pms.settings")))
         OpenDatabases()
-        Application.Run(New Form())
+        Rights = New PmsUserRightsNet4.Main With {.G_conJK = G_Con}
+        If Not LogIn() Then Exit Sub
+        Mdi = New MDIForm1
+        StartJobs()
+        Rights.LoadMain(G_Con, Mdi, LoginOperator)
+        Call New JK_FrmTimerJK().JK_StartTimer()
+        Application.Run(Mdi)
     End Sub
 
     Public Sub ReadSettings(ByVal file As String)
@@ -24,7 +37,7 @@ Public Module StartUp
             Dim i As Integer = line.IndexOf("="c)
             If Not line.StartsWith("'") And i > 0 Then Settings(line.Substring(0, i).Trim) = line.Substring(i + 1).Trim
         Next
-        DataFolder = Path.Combine(Application.StartupPath, Settings("DataFolder"))
+        DataFolder = Path.Combine(Home, Settings("DataFolder"))
         MainFile = Path.Combine(DataFolder, Settings("MainDatabase"))
         MfgFile = Path.Combine(DataFolder, Settings("ManufacturingDatabase"))
         VatFile = Path.Combine(DataFolder, Settings("VatDatabase"))
@@ -39,7 +52,7 @@ Public Module StartUp
 
     Public Sub OpenDatabases()
         Directory.CreateDirectory(DataFolder)
-        Dim schema As String = Path.Combine(Application.StartupPath, "schema")
+        Dim schema As String = Path.Combine(Home, "schema")
         Dim files As String(,) = {{MainFile, "pms.sql"}, {MfgFile, "pmsM.sql"}, {VatFile, "pmsvat.sql"}, {UserLogFile, "pmsur.sql"}}
         For i As Integer = 0 To files.GetUpperBound(0)
             If Not File.Exists(files(i, 0)) Then JetStandIn.Jet.CreateDatabase(files(i, 0), Path.Combine(schema, files(i, 1)))
@@ -50,5 +63,70 @@ Public Module StartUp
         G_Con = New ADODB.Connection
         G_Con.Open(ADOStrcnn)
         Db = DAO.DBEngine.OpenHostDatabase(MainFile)
+    End Sub
+
+    ''' <summary>008's log-in form: True once it takes an operator's name and password.</summary>
+    Public Function LogIn() As Boolean
+        Dim f As New JK_FrmLogOutInJK
+        If f.ShowDialog() <> DialogResult.OK Then Return False
+        LoginOperator = Trim(f.Text1.Text)
+        Return True
+    End Function
+
+    ''' <summary>Sets the parts going and joins the main menu's items to their jobs (before 008 applies the rights).</summary>
+    Public Sub StartJobs()
+        Call New belteRel.Main().InitializeSession(ADOStrcnn, VatConStr, LoginOperator, Today, Now, False, 0)
+        PmsGstValidationDll.clsMainM.apiUrl = Settings("WebServices")
+        RecentMenu.LoadPro(Db.OpenRecordset("parameter"))
+        AddHandler Mdi.mnurestart.Click, AddressOf Restart
+        AddHandler Mdi.mnuutlchangeuser.Click, Sub() If LogIn() Then Rights.LoadMain(G_Con, Mdi, LoginOperator)
+        Mdi.mnuutlusernew.DropDownItems.Add(New ToolStripMenuItem("Operator Group", Nothing, Sub() Rights.ShowOperatorGroupEntry(G_Con, Mdi), "mnuutlusergroup"))
+        AddHandler Mdi.mnuaccmaster.Click, Sub() Call New PmsPartyModificationNet4.Main().jkShowPartyModification(G_Con, Mdi)
+        Mdi.mnuMoresettings.DropDownItems.Add(New ToolStripMenuItem("GST Settings", Nothing, Sub() GstSettings(), "mnugstsetting"))
+        Mdi.mnusale.DropDownItems.Add(New ToolStripMenuItem("E-Invoice", Nothing, Sub() EInvoice(), "mnusaleeinvoice"))
+        Mdi.mnusale.DropDownItems.Add(New ToolStripMenuItem("Cancel IRN", Nothing, Sub() Child(Gst().fnShowDeleteIRN(InputBox("Bill No."))), "mnusalecancelirn"))
+        AddHandler Mdi.MNUEMI.Click, Sub() Call New dorteZa.xmlUtility().pmsOpenEMIEntryNormal(ADOStrcnn, Settings("RegistrationNo"))
+        Mdi.mnusale.DropDownItems.Add(New ToolStripMenuItem("Web Orders", Nothing, Sub() Call New dorteZa.xmlUtility().pmsShowComfed(ADOStrcnn), "mnusaleweborder"))
+        Mdi.mnusaleent1.DropDownItems.Add(New ToolStripMenuItem("Convert Sale Order To Sale Invoice", Nothing, Sub() Call New dorteZa.xmlUtility().pmsShowComfed(ADOStrcnn, 1, VatConStr), "mnusaleordertosale"))
+        Mdi.mnureport.DropDownItems.Add(New ToolStripMenuItem("Manufacturing Reports", Nothing, Sub() MfgReports(), "mnurptmfg"))
+        WatchMenu(Mdi.MainMenu1.Items)
+    End Sub
+
+    ''' <summary>005's recent-menu file names the last menu item used.</summary>
+    Private Sub WatchMenu(ByVal items As ToolStripItemCollection)
+        For Each m As ToolStripMenuItem In items.OfType(Of ToolStripMenuItem)()
+            If m.HasDropDownItems Then WatchMenu(m.DropDownItems) Else AddHandler m.Click, Sub() RecentMenu.jkWriteRmwFiles(m.Text, m.Name, DataFolder, Mdi.Name)
+        Next
+    End Sub
+
+    Private Sub Child(ByVal f As Form)
+        f.MdiParent = Mdi
+        f.Show()
+    End Sub
+
+    Private Sub Restart()
+        RecentMenu.RestartPro()
+        Application.Exit()
+    End Sub
+
+    Private Function Gst() As PmsGstValidationDll.clsMain
+        Return New PmsGstValidationDll.clsMain(Settings("RegistrationNo"), ADOStrcnn, LoginOperator)
+    End Function
+
+    Private Sub GstSettings()
+        Gst()
+        Child(New PmsGstValidationDll.frmLoginGstApi)
+    End Sub
+
+    ''' <summary>010's e-invoice build for the bills asked for (an SQL IN-list, e.g. 'A1','A2') over the financial year.</summary>
+    Private Sub EInvoice()
+        Dim c As DAO.Recordset = Db.OpenRecordset("company")
+        Child(Gst().fnEInvoiceFormB(InputBox("Bill Nos. ('A1','A2')"), c.Fields("yearfrom").Value, c.Fields("yearto").Value))
+    End Sub
+
+    Private Sub MfgReports()
+        Dim r As New GaldaNex.ReportEssMfg With {.G_conJK = G_Con, .Mytable328JK = Db.OpenRecordset("parameter")}
+        r.InitializeConString(ADOStrcnn, MfgConStr)
+        Child(New GaldaNex.pmsdisplayMfgNew)
     End Sub
 End Module

@@ -107,7 +107,7 @@ CREATE TABLE [DailyConsuptiondmwaterDetail] (
 
 CREATE TABLE [Dailymfgdmwater] (
   batchno TEXT DEFAULT '', dateofmfg DATETIME, quantityproduced DOUBLE DEFAULT 0, sno INTEGER DEFAULT 0,
-  testreportdate DATETIME, testreportno INTEGER DEFAULT 0
+  testreportdate DATETIME, testreportno TEXT DEFAULT ''
 );
 
 CREATE TABLE [Debit] (

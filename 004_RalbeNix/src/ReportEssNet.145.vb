@@ -325,7 +325,7 @@ Partial Public Class ReportEssNet
         DispRecord(DispStack, 16) = CStr(Penalty)
 
 
-        Call SK_PartyOutStandingReport(myform, constring, DATE1, date2, Module1.cdt1, Module1.cdt2, q, mq, ms, strSeries, bp, settle, mr, SeriesLen, Penaltypd, Penalty, LoginOperator, EntPaidAmt, RptMenuPath, RptLegend, letterformat, pmsUseFastMode)
+        Call SK_PartyOutStandingReport_g01032019(myform, constring, DATE1, date2, Module1.cdt1, Module1.cdt2, q, mq, ms, strSeries, bp, settle, mr, SeriesLen, LoginOperator, RptMenuPath, RptLegend, letterformat)
         '--Report Form and param for Print Header,Legend & login and menu path.---
 
         retval11.Clear()

@@ -269,7 +269,7 @@ Partial Public Class ReportEssNet
 
         ' The report runs before the history pair is returned, so a replay sends these same
         ' arguments again.
-        SK_PartyOutStandingReport(myform, constring, dtstr10, dtstr11, cdt1, cdt2, OneLineSpace, _
+        SK_PartyOutStandingReport_g01032019(myform, constring, dtstr10, dtstr11, cdt1, cdt2, OneLineSpace, _
         includeOpening, includejournal, BillSeriesname, PartyStr, InvType, _
         includeCrnote, Party_Retention, LoginOperator, RptMenuPath, RptLegend, letterformat)
 

@@ -421,7 +421,7 @@ Partial Public Class ReportEssNet
                 DispRecord(DispStack, 10) = SK_discountColumnInTax
                 DispRecord(DispStack, 11) = SK_vatColumnInTax
                 DispRecord(DispStack, 12) = MultiSelectBatch
-                ProductWiseSaleReport_BatchWise(myform, constring, cddate1, cddate2, cdt1, cdt2, Mnvtype1, SK_discountColumnInTax, SK_vatColumnInTax, MultiSelectBatch, SK_salemanColumn, LoginOperator, RptMenuPath, RptLegend, chk_MultiSelectBatch)
+                ProductWiseSaleReport_BatchWise_Original210220(myform, constring, cddate1, cddate2, cdt1, cdt2, Mnvtype1, SK_discountColumnInTax, SK_vatColumnInTax, LoginOperator, RptMenuPath, RptLegend)
             Else
                 DispStack = DispStack + 1
                 DispRecord(DispStack, 0) = "Sale Report Bill Copy By Product [Party wise]|PMS|" & 5
@@ -436,7 +436,7 @@ Partial Public Class ReportEssNet
                 DispRecord(DispStack, 10) = SK_vatColumnInTax
                 DispRecord(DispStack, 11) = chk_greater_less_than
                 DispRecord(DispStack, 12) = MultiSelectBatch
-                ProductWiseSaleReport(myform, constring, cddate1, cddate2, cdt1, cdt2, Mnvtype1, SK_discountColumnInTax, SK_vatColumnInTax, chk_greater_less_than, MultiSelectBatch, SK_salemanColumn, LoginOperator, RptMenuPath, RptLegend, chk_MultiSelectBatch)
+                ProductWiseSaleReport_g25032019(myform, constring, cddate1, cddate2, cdt1, cdt2, Mnvtype1, SK_discountColumnInTax, SK_vatColumnInTax, chk_greater_less_than, LoginOperator, RptMenuPath, RptLegend)
             End If
             retval11.Clear()
             retval11.Add("1", DispStack)

@@ -145,7 +145,7 @@ Partial Public Class ReportEssNet
             DispRecord(DispStack, 9) = CStr(Selectiontype)
             DispRecord(DispStack, 10) = CStr(Locationsel)
             DispRecord(DispStack, 11) = CStr(Customersel)
-            Call ProductWiseSaleReport_BatchWise(myform, constring, CStr(Checkcdt2), CStr(Checkcdt3), cdt1, cdt2, Selectiontype, CInt(Locationsel), CInt(Customersel), CBool(Commisionpaid), LoginOperator, RptMenuPath, RptLegend)
+            Call ProductWiseSaleReport_BatchWise_Original210220(myform, constring, CStr(Checkcdt2), CStr(Checkcdt3), cdt1, cdt2, Selectiontype, CInt(Locationsel), CInt(Customersel), LoginOperator, RptMenuPath, RptLegend)
 
         Else
             DispStack = DispStack + 1
@@ -163,7 +163,7 @@ Partial Public Class ReportEssNet
             DispRecord(DispStack, 10) = CStr(Customersel)
             DispRecord(DispStack, 11) = amtstr
 
-            Call ProductWiseSaleReport(myform, constring, CStr(Checkcdt2), CStr(Checkcdt3), cdt1, cdt2, Selectiontype, CInt(Locationsel), CInt(Customersel), amtstr, CBool(Commisionpaid), LoginOperator, RptMenuPath, RptLegend)
+            Call ProductWiseSaleReport_g25032019(myform, constring, CStr(Checkcdt2), CStr(Checkcdt3), cdt1, cdt2, Selectiontype, CInt(Locationsel), CInt(Customersel), amtstr, LoginOperator, RptMenuPath, RptLegend)
         End If
         ' retval11 must already exist. It is cleared and refilled on every call.
         Call retval11.Clear()

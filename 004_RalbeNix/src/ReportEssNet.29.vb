@@ -179,7 +179,7 @@ Partial Public Class ReportEssNet
             ' Column 11 carries the amount filter in this branch only.
             DispRecord(DispStack, 11) = amtoper
 
-            ProductWiseSaleReport(Form11, constring, CStr(datefrom), CStr(dateto), cdt1, cdt2, choice2, g_Freshaipage, g_TaxWise, amtoper, LoginOperator, RptMenuPath, RptLegend)
+            ProductWiseSaleReport_g25032019(Form11, constring, CStr(datefrom), CStr(dateto), cdt1, cdt2, choice2, g_Freshaipage, g_TaxWise, amtoper, LoginOperator, RptMenuPath, RptLegend)
         End If
 
         ' retval11 is a shared field, cleared and refilled on each call. Key "1" holds the new

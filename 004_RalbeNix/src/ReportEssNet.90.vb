@@ -338,7 +338,7 @@ Partial Public Class ReportEssNet
                 DispRecord(DispStack, 12) = ProductSelect
                 DispRecord(DispStack, 13) = checkqty
                 DispRecord(DispStack, 14) = cddt1
-                MR_AnalysisSalesPaymenttax(myform, constring, ProductGno, sdate1, sdate2, cdt1, cdt2, ItemGno, TaxCheck1, CheckGrand, TaxCheck2, TaxCheck3, ProductSelect, checkqty, GroupWise, cddt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
+                MR_AnalysisSalesPaymenttax_Original(myform, constring, ProductGno, sdate1, sdate2, cdt1, cdt2, ItemGno, TaxCheck1, CheckGrand, TaxCheck2, TaxCheck3, ProductSelect, cdt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
             Else
 
                 DispStack = DispStack + 1
@@ -356,7 +356,7 @@ Partial Public Class ReportEssNet
                 DispRecord(DispStack, 11) = ProductSelect
                 DispRecord(DispStack, 12) = checkqty
                 DispRecord(DispStack, 13) = cddt1
-                AnalysisSalesPaymenttax(myform, constring, sdate1, sdate2, cdt1, cdt2, ItemGno, TaxCheck1, CheckGrand, TaxCheck2, TaxCheck3, ProductSelect, checkqty, GroupWise, cddt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
+                AnalysisSalesPaymenttax_Original(myform, constring, sdate1, sdate2, cdt1, cdt2, ItemGno, TaxCheck1, CheckGrand, TaxCheck2, TaxCheck3, ProductSelect, cdt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
             End If
         Else
             If GroupWise = 1 Then
@@ -377,7 +377,7 @@ Partial Public Class ReportEssNet
                 DispRecord(DispStack, 12) = ProductSelect
                 DispRecord(DispStack, 13) = checkqty
                 DispRecord(DispStack, 14) = cddt1
-                MR_AnalysisSalesPayment(myform, constring, ProductGno, sdate1, sdate2, cdt1, cdt2, ItemGno, TaxCheck1, CheckGrand, TaxCheck2, TaxCheck3, ProductSelect, checkqty, GroupWise, cddt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
+                MR_AnalysisSalesPayment_Original(myform, constring, ProductGno, sdate1, sdate2, cdt1, cdt2, ItemGno, TaxCheck1, CheckGrand, TaxCheck2, TaxCheck3, ProductSelect, cdt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
             Else
 
                 DispStack = DispStack + 1
@@ -395,7 +395,7 @@ Partial Public Class ReportEssNet
                 DispRecord(DispStack, 11) = ProductSelect
                 DispRecord(DispStack, 12) = checkqty
                 DispRecord(DispStack, 13) = cddt1
-                AnalysisSalesPayment(myform, constring, sdate1, sdate2, cdt1, cdt2, ItemGno, TaxCheck1, CheckGrand, TaxCheck2, TaxCheck3, ProductSelect, checkqty, GroupWise, cddt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
+                AnalysisSalesPayment_Original(myform, constring, sdate1, sdate2, cdt1, cdt2, ItemGno, TaxCheck1, CheckGrand, TaxCheck2, TaxCheck3, ProductSelect, cdt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
             End If
         End If
         cnt = 0

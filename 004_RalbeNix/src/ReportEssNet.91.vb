@@ -246,7 +246,7 @@ Partial Public Class ReportEssNet
                 DispRecord(DispStack, 12) = CStr(chk4)
                 DispRecord(DispStack, 13) = CStr(chk5)
                 DispRecord(DispStack, 14) = CStr(frmdt)
-                MR_AnalysisSalesPaymenttax(myform, constring, t, sdt1, sdt2, cdt1, cdt2, s, chk1, chk2, chk3, chk8, chk4, chk5, chk9, frmdt, LoginOperator, RptMenuPath, RptLegend, letterformat)
+                MR_AnalysisSalesPaymenttax_Original(myform, constring, t, sdt1, sdt2, cdt1, cdt2, s, chk1, chk2, chk3, chk8, chk4, cdt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
             Else
 
                 DispStack += 1
@@ -264,7 +264,7 @@ Partial Public Class ReportEssNet
                 DispRecord(DispStack, 11) = CStr(chk4)
                 DispRecord(DispStack, 12) = CStr(chk5)
                 DispRecord(DispStack, 13) = CStr(frmdt)
-                AnalysisSalesPaymenttax(myform, constring, sdt1, sdt2, cdt1, cdt2, s, chk1, chk2, chk3, chk8, chk4, chk5, chk9, frmdt, LoginOperator, RptMenuPath, RptLegend, letterformat)
+                AnalysisSalesPaymenttax_Original(myform, constring, sdt1, sdt2, cdt1, cdt2, s, chk1, chk2, chk3, chk8, chk4, cdt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
             End If
         Else
             If chk6 = 1 Then
@@ -285,7 +285,7 @@ Partial Public Class ReportEssNet
                 DispRecord(DispStack, 12) = CStr(chk4)
                 DispRecord(DispStack, 13) = CStr(chk5)
                 DispRecord(DispStack, 14) = CStr(frmdt)
-                MR_AnalysisSalesPayment(myform, constring, t, sdt1, sdt2, cdt1, cdt2, s, chk1, chk2, chk3, chk8, chk4, chk5, chk9, frmdt, LoginOperator, RptMenuPath, RptLegend, letterformat)
+                MR_AnalysisSalesPayment_Original(myform, constring, t, sdt1, sdt2, cdt1, cdt2, s, chk1, chk2, chk3, chk8, chk4, cdt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
             Else
 
                 DispStack += 1
@@ -303,7 +303,7 @@ Partial Public Class ReportEssNet
                 DispRecord(DispStack, 11) = CStr(chk4)
                 DispRecord(DispStack, 12) = CStr(chk5)
                 DispRecord(DispStack, 13) = CStr(frmdt)
-                AnalysisSalesPayment(myform, constring, sdt1, sdt2, cdt1, cdt2, s, chk1, chk2, chk3, chk8, chk4, chk5, chk9, frmdt, LoginOperator, RptMenuPath, RptLegend, letterformat)
+                AnalysisSalesPayment_Original(myform, constring, sdt1, sdt2, cdt1, cdt2, s, chk1, chk2, chk3, chk8, chk4, cdt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
             End If
         End If
 

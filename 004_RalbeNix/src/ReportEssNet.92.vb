@@ -273,7 +273,7 @@ Partial Public Class ReportEssNet
                 DispRecord(DispStack, 12) = CStr(saletype)
                 DispRecord(DispStack, 13) = CStr(checkgroup2)
                 DispRecord(DispStack, 14) = CStr(cdt1orgDate)
-                Call MR_AnalysisSalesPaymenttax(myform, constring, implodestr, dt1, dt2, cdt1, cdt2, cusparty1, oldnew, checkitemwise1, checkitemwise2, withtax, saletype, checkgroup2, checkgroup, cdt1orgDate, LoginOperator, RptMenuPath, RptLegend, letterformat)
+                Call MR_AnalysisSalesPaymenttax_Original(myform, constring, implodestr, dt1, dt2, cdt1, cdt2, cusparty1, oldnew, checkitemwise1, checkitemwise2, withtax, saletype, cdt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
             Else
                 DispStack = DispStack + 1
                 DispRecord(DispStack, 0) = "Product Wise Party Wise Sale Report|PMS|" & 5
@@ -290,7 +290,7 @@ Partial Public Class ReportEssNet
                 DispRecord(DispStack, 11) = CStr(saletype)
                 DispRecord(DispStack, 12) = CStr(checkgroup2)
                 DispRecord(DispStack, 13) = CStr(cdt1orgDate)
-                Call AnalysisSalesPaymenttax(myform, constring, dt1, dt2, cdt1, cdt2, cusparty1, oldnew, checkitemwise1, checkitemwise2, withtax, saletype, checkgroup2, checkgroup, cdt1orgDate, LoginOperator, RptMenuPath, RptLegend, letterformat)
+                Call AnalysisSalesPaymenttax_Original(myform, constring, dt1, dt2, cdt1, cdt2, cusparty1, oldnew, checkitemwise1, checkitemwise2, withtax, saletype, cdt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
             End If
         Else
             If groupwise = 1 Then
@@ -311,7 +311,7 @@ Partial Public Class ReportEssNet
                 DispRecord(DispStack, 12) = CStr(saletype)
                 DispRecord(DispStack, 13) = CStr(checkgroup2)
                 DispRecord(DispStack, 14) = CStr(cdt1orgDate)
-                Call MR_AnalysisSalesPayment(myform, constring, implodestr, dt1, dt2, cdt1, cdt2, cusparty1, oldnew, checkitemwise1, checkitemwise2, withtax, saletype, checkgroup2, checkgroup, cdt1orgDate, LoginOperator, RptMenuPath, RptLegend, letterformat)
+                Call MR_AnalysisSalesPayment_Original(myform, constring, implodestr, dt1, dt2, cdt1, cdt2, cusparty1, oldnew, checkitemwise1, checkitemwise2, withtax, saletype, cdt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
             Else
                 DispStack = DispStack + 1
                 DispRecord(DispStack, 0) = "Product Wise Party Wise Sale Report|PMS|" & 5
@@ -328,7 +328,7 @@ Partial Public Class ReportEssNet
                 DispRecord(DispStack, 11) = CStr(saletype)
                 DispRecord(DispStack, 12) = CStr(checkgroup2)
                 DispRecord(DispStack, 13) = CStr(cdt1orgDate)
-                Call AnalysisSalesPayment(myform, constring, dt1, dt2, cdt1, cdt2, cusparty1, oldnew, checkitemwise1, checkitemwise2, withtax, saletype, checkgroup2, checkgroup, cdt1orgDate, LoginOperator, RptMenuPath, RptLegend, letterformat)
+                Call AnalysisSalesPayment_Original(myform, constring, dt1, dt2, cdt1, cdt2, cusparty1, oldnew, checkitemwise1, checkitemwise2, withtax, saletype, cdt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
             End If
         End If
         ' retval11 is a shared field that each call clears and refills, so it must exist before

@@ -268,7 +268,7 @@ Partial Public Class ReportEssNet
                 DispRecord(DispStack, 13) = CStr(groupwise)
                 DispRecord(DispStack, 14) = CStr(openingaccount)
 
-                Call MR_AnalysisSalesPaymenttax(myform, constring, SearchInput, dt1, dt2, cdt1, cdt2, charge, Check3, Check4, Check5, g, T, groupwise, Check7, openingaccount, LoginOperator, RptMenuPath, RptLegend, letterformat)
+                Call MR_AnalysisSalesPaymenttax_Original(myform, constring, SearchInput, dt1, dt2, cdt1, cdt2, charge, Check3, Check4, Check5, T, groupwise, openingaccount, LoginOperator, RptMenuPath, RptLegend, letterformat)
             Else
                 DispStack = DispStack + 1
 
@@ -286,10 +286,10 @@ Partial Public Class ReportEssNet
                 DispRecord(DispStack, 11) = CStr(T)
                 DispRecord(DispStack, 12) = CStr(groupwise)
                 DispRecord(DispStack, 13) = CStr(openingaccount)
-                Call AnalysisSalesPaymenttax( _
+                Call AnalysisSalesPaymenttax_Original( _
                         myform, constring, dt1, dt2, cdt1, cdt2, charge, _
-                        Check3, Check4, Check5, g, T, _
-                        groupwise, Check7, openingaccount, LoginOperator, RptMenuPath, RptLegend, letterformat)
+                        Check3, Check4, Check5, T, _
+                        groupwise, openingaccount, LoginOperator, RptMenuPath, RptLegend, letterformat)
             End If
         Else
             If Check6 = 1 Then
@@ -311,7 +311,7 @@ Partial Public Class ReportEssNet
                 DispRecord(DispStack, 13) = CStr(groupwise)
                 DispRecord(DispStack, 14) = CStr(openingaccount)
 
-                Call MR_AnalysisSalesPayment(myform, constring, SearchInput, dt1, dt2, cdt1, cdt2, charge, Check3, Check4, Check5, g, T, groupwise, Check7, openingaccount, LoginOperator, RptMenuPath, RptLegend, letterformat)
+                Call MR_AnalysisSalesPayment_Original(myform, constring, SearchInput, dt1, dt2, cdt1, cdt2, charge, Check3, Check4, Check5, T, groupwise, openingaccount, LoginOperator, RptMenuPath, RptLegend, letterformat)
             Else
                 DispStack = DispStack + 1
 

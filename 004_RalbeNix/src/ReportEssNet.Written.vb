@@ -38,7 +38,7 @@ Partial Public Class ReportEssNet
                 .set_TextMatrix(0, c, rs.Fields(c).Name)
                 .set_ColWidth(c, IIf(c < sumFrom, 2500, 1400))
             Next
-            Do While Not rs.EOF
+            Do While rs.State = 1 AndAlso Not rs.EOF
                 .Rows = .Rows + 1
                 r = .Rows - 1
                 For c = 0 To rs.Fields.Count - 1
@@ -127,7 +127,7 @@ Partial Public Class ReportEssNet
     End Function
 
     Private Const WrSql_AGEING As String = "select party.pname as [Party], min(sale.invdate) as [Oldest Bill], sum(sale.gross) as [Billed], sum(sale.paid) as [Paid], sum(sale.gross-sale.paid) as [Balance] from sale left join party on sale.pcode=party.pcode where sale.invdate between ? and ? group by party.pname having sum(sale.gross-sale.paid)<>0 order by party.pname"
-    Private Const WrSql_COLLECTION As String = "select money.mno as [Receipt No], money.mdate as [Date], party.pname as [Party], money.mop as [Mode], moneydetail.cramount as [Amount] from (money inner join moneydetail on money.mno=moneydetail.mno) left join party on moneydetail.pcode=party.pcode where money.mdate between ? and ? order by money.mdate, money.mno"
+    Private Const WrSql_COLLECTION As String = "select moneydetail.mno as [Receipt No], moneydetail.mdate as [Date], party.pname as [Party], moneydetail.cramount as [Amount] from moneydetail left join party on moneydetail.pcode=party.pcode where moneydetail.mdate between ? and ? and moneydetail.cramount<>0 order by moneydetail.mdate, moneydetail.mno"
     Private Const WrSql_CREDIT As String = "select credit.creditno as [Credit No], credit.creditdate as [Date], party.pname as [Party], credit.gross as [Amount] from credit left join party on credit.pcode=party.pcode where credit.creditdate between ? and ? order by credit.creditdate, credit.creditno"
     Private Const WrSql_DAY As String = "select sale.invdate as [Date], count(sale.invno) as [Bills], sum(sale.gross) as [Amount] from sale where sale.invdate between ? and ? group by sale.invdate order by sale.invdate"
     Private Const WrSql_OUTSTANDING As String = "select party.pname as [Party], sale.invno as [Bill No], sale.invdate as [Date], sale.gross as [Bill Amount], sale.paid as [Paid], sale.gross-sale.paid as [Balance] from sale left join party on sale.pcode=party.pcode where sale.invdate between ? and ? and sale.gross-sale.paid<>0 order by party.pname, sale.invdate, sale.invno"
@@ -135,8 +135,6 @@ Partial Public Class ReportEssNet
     Private Const WrSql_PURBILLPROD As String = "select purchase.sno as [Entry No], purchase.sdate as [Date], purchase.invno as [Bill No], party.pname as [Party], product.pname as [Product], purchasedetail.qtybilled as [Qty], purchasedetail.qtyfree as [Free], purchasedetail.total as [Amount] from ((purchase inner join purchasedetail on purchase.sno=purchasedetail.sno) left join party on purchase.pcode=party.pcode) left join product on purchasedetail.pno1=product.pno1 where purchase.sdate between ? and ? order by purchase.sdate, purchase.sno"
     Private Const WrSql_PURORDER As String = "select companyorder.sno as [Order No], companyorder.date as [Date], party.pname as [Party], product.pname as [Product], companyorderdetail.quantity as [Qty], companyorderdetail.releaseqty as [Released], companyorderdetail.amount as [Amount] from ((companyorder inner join companyorderdetail on companyorder.sno=companyorderdetail.sno) left join party on companyorder.pcode=party.pcode) left join product on companyorderdetail.pno1=product.pno1 where companyorder.date between ? and ? order by companyorder.date, companyorder.sno"
     Private Const WrSql_PURPROD As String = "select product.pname as [Product], sum(purchasedetail.qtybilled) as [Qty], sum(purchasedetail.qtyfree) as [Free], sum(purchasedetail.total) as [Amount] from (purchasedetail inner join purchase on purchasedetail.sno=purchase.sno) left join product on purchasedetail.pno1=product.pno1 where purchase.sdate between ? and ? group by product.pname order by product.pname"
-    Private Const WrSql_QUOTATION As String = "select quotation.invno as [Quotation No], quotation.invdate as [Date], party.pname as [Party], product.pname as [Product], quotationdetail.quantity as [Qty], quotationdetail.releaseqty as [Released], quotationdetail.amount as [Amount] from ((quotation inner join quotationdetail on quotation.invno=quotationdetail.invno) left join party on quotation.pcode=party.pcode) left join product on quotationdetail.pno1=product.pno1 where quotation.invdate between ? and ? order by quotation.invdate, quotation.invno"
-    Private Const WrSql_SALEBATCH As String = "select product.pname as [Product], saledetail.batchno as [Batch], sum(saledetail.quantity) as [Qty], sum(saledetail.freequantity) as [Free], sum(saledetail.amount) as [Amount] from (saledetail inner join sale on saledetail.invno=sale.invno) left join product on saledetail.pno1=product.pno1 where sale.invdate between ? and ? group by product.pname, saledetail.batchno order by product.pname, saledetail.batchno"
     Private Const WrSql_SALEBILL As String = "select sale.invno as [Bill No], sale.invdate as [Date], party.pname as [Party], sale.gross as [Amount] from sale left join party on sale.pcode=party.pcode where sale.invdate between ? and ? order by sale.invdate, sale.invno"
     Private Const WrSql_SALEBILLPROD As String = "select sale.invno as [Bill No], sale.invdate as [Date], party.pname as [Party], product.pname as [Product], saledetail.batchno as [Batch], saledetail.quantity as [Qty], saledetail.freequantity as [Free], saledetail.amount as [Amount] from ((sale inner join saledetail on sale.invno=saledetail.invno) left join party on sale.pcode=party.pcode) left join product on saledetail.pno1=product.pno1 where sale.invdate between ? and ? order by sale.invdate, sale.invno"
     Private Const WrSql_SALEORDER As String = "select orderin.sno as [Order No], orderin.date as [Date], party.pname as [Party], product.pname as [Product], orderindetail.quantity as [Qty], orderindetail.releaseqty as [Released], orderindetail.amount as [Amount] from ((orderin inner join orderindetail on orderin.sno=orderindetail.sno) left join party on orderin.pcode=party.pcode) left join product on orderindetail.pno1=product.pno1 where orderin.date between ? and ? order by orderin.date, orderin.sno"
@@ -172,32 +170,12 @@ Partial Public Class ReportEssNet
         WrittenReportFill(myform, constring, "OutStanding Bill Series Wise Report", WrSql_OUTSTANDING, CDate(cdt1), CDate(cdt2), 3, LoginOperator, letterformat)
     End Sub
 
-    Public Sub SK_PartyOutStandingReport(myform, constring, DATE1, date2, cdt1, cdt2, q, mq, ms, strSeries, bp, settle, mr, SeriesLen, Penaltypd, Penalty, LoginOperator, EntPaidAmt, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing, Optional letterformat = Nothing, Optional pmsUseFastMode = Nothing)
-        WrittenReportFill(myform, constring, "Party OutStanding Report", WrSql_OUTSTANDING, CDate(cdt1), CDate(cdt2), 3, LoginOperator, letterformat)
-    End Sub
-
     Public Sub SK_PartyOutStandingReportHQRArea(myform, SeriesLen, GroupType, OneLineSpace, IncludeOpening, IncludeJournal, ReportTitle, InvoiceType, NameList, SeriesList, constring, DateFrom, DateTo, cdt1, cdt2, AllParty, AddlDetail, LoginOperator, RptMenuPath, RptLegend, ExtraOpt, LedgerTotal, pmsUseFastMode)
         WrittenReportFill(myform, constring, "Party OutStanding Report HQtr / Area Wise", WrSql_OUTSTANDING, CDate(cdt1), CDate(cdt2), 3, LoginOperator, 0)
     End Sub
 
     Public Sub SK_AllPartyOutStandingReportHQRArea(myform, constring, firstcall, secondcall, cdt1, cdt2, hqoption, mnthoption, duration, outoption, linkdistpath, yrsdata, minvl, billseries, areaname, LoginOperator, RptMenuPath, RptLegend, letterformat)
         WrittenReportFill(myform, constring, "All Party OutStanding Report HQtr / Area Wise", WrSql_OUTSTANDING, CDate(cdt1), CDate(cdt2), 3, LoginOperator, letterformat)
-    End Sub
-
-    Public Sub AnalysisSalesPayment(myform, constring, coname, prefix, cdt1, cdt2, sgcode1, pdts, rows, y, c2, shfg, showcases, vntrans, assessyrf2, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "Sales Analysis Party Wise Report", WrSql_SALEPARTY, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
-    End Sub
-
-    Public Sub AnalysisSalesPaymenttax(myform, constring, coname, prefix, cdt1, cdt2, sgcode1, pdts, rows, y, c2, shfg, showcases, vntrans, assessyrf2, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "Sales Analysis Party Wise Report With Tax", WrSql_SALEPARTY, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
-    End Sub
-
-    Public Sub MR_AnalysisSalesPayment(myform, constring, groupstring, coname, prefix, cdt1, cdt2, sgcode1, pdts, rows, y, c2, shfg, showcases, vntrans, assessyrf2, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "Sales Analysis Party Wise Report", WrSql_SALEPARTY, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
-    End Sub
-
-    Public Sub MR_AnalysisSalesPaymenttax(myform, constring, groupstring, coname, prefix, cdt1, cdt2, sgcode1, pdts, rows, y, c2, shfg, showcases, vntrans, assessyrf2, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "Sales Analysis Party Wise Report With Tax", WrSql_SALEPARTY, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
     End Sub
 
     Public Sub MR_PartyProdUnitVariety(myform, constring, coname, prefix, cdt1, cdt2, sgcode1, pdts, rows, y, c2, shfg, showcases, vntrans, assessyrf2, c1, CheckProdnWise, LoginOperator, RptMenuPath, RptLegend, letterformat)
@@ -264,14 +242,6 @@ Partial Public Class ReportEssNet
         WrittenReportFill(myform, constring, "Inter State In / Out Report", WrSql_STATE, CDate(cdt1), CDate(cdt2), 1, LoginOperator, 0)
     End Sub
 
-    Public Sub ProductWiseSaleReport(myform, constring, cddate1, cddate2, cdt1, cdt2, Mnvtype1, SK_discountColumnInTax, SK_vatColumnInTax, chk_greater_less_than, MultiSelectBatch, SK_salemanColumn, LoginOperator, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing, Optional chk_MultiSelectBatch = Nothing)
-        WrittenReportFill(myform, constring, "Sale Report Product Wise", WrSql_SALEPROD, CDate(cdt1), CDate(cdt2), 1, LoginOperator, 0)
-    End Sub
-
-    Public Sub ProductWiseSaleReport_BatchWise(myform, constring, cddate1, cddate2, cdt1, cdt2, Mnvtype1, SK_discountColumnInTax, SK_vatColumnInTax, MultiSelectBatch, SK_salemanColumn, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional chk_MultiSelectBatch = Nothing)
-        WrittenReportFill(myform, constring, "Sale Report Product Wise Batch Wise", WrSql_SALEBATCH, CDate(cdt1), CDate(cdt2), 2, LoginOperator, 0)
-    End Sub
-
     Public Sub MR_DailyProductReport(myform, constring, ds1, ds2, cdt1, cdt2, Count, groupcodecap, BrandCode, CategoryCode, rateflag, rejflag, blankbills, printflag, rejcheck, Optional LoginOperator = Nothing, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing)
         WrittenReportFill(myform, constring, "Daily Product Report", WrSql_SALEPROD, CDate(cdt1), CDate(cdt2), 1, LoginOperator, 0)
     End Sub
@@ -293,19 +263,15 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub IncomeReportAll(myform, constring, dd, db, cdt1, cdt2, db1, db2, da30, di2, di, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "Collection [Income] Report", WrSql_COLLECTION, CDate(cdt1), CDate(cdt2), 4, LoginOperator, letterformat)
+        WrittenReportFill(myform, constring, "Collection [Income] Report", WrSql_COLLECTION, CDate(cdt1), CDate(cdt2), 3, LoginOperator, letterformat)
     End Sub
 
     Public Sub Sk_BillwisePaymentdetail_040210(myform, cnn, constring, cdate1, cdate2, pflag, RejectBs, sbi, sparty, spartyQuery, SPARTYLIST, SPARTY1, opval, letterformat)
-        WrittenReportFill(myform, constring, "Bill Wise Payment Detail Report", WrSql_COLLECTION, Module1.cdt1, Module1.cdt2, 4, "", letterformat)
+        WrittenReportFill(myform, constring, "Bill Wise Payment Detail Report", WrSql_COLLECTION, Module1.cdt1, Module1.cdt2, 3, "", letterformat)
     End Sub
 
     Public Sub ProductWisePackReport(myform, constring, pfdt, ptdt, cdt1, cdt2, invnosstr, yearstart, LoginOperator, RptMenuPath, RptLegend, letterformat)
         WrittenReportFill(myform, constring, "Pack Report Product Wise", WrSql_PACK, CDate(cdt1), CDate(cdt2), 4, LoginOperator, letterformat)
-    End Sub
-
-    Public Sub MR_QuotationSalePack(myform, constring, F_CDT1, F_CDT2, cdt1, cdt2, QtnNo, QPack, Qt, Grp_Party, Grp_Pno, Grp_Godown, F_Grp_Godown, a13, LoginOperator, RptMenuPath, RptLegend, LetterFormat)
-        WrittenReportFill(myform, constring, "Quotation Sale Pack Report", WrSql_QUOTATION, CDate(cdt1), CDate(cdt2), 4, LoginOperator, LetterFormat)
     End Sub
 
     Public Sub SaleOrderChallan(myform, constring, cdate1, cdate2, cdt1, cdt2, pname1, pname2, groupname, pmsUseFastMode)

@@ -451,7 +451,7 @@ Partial Public Class ReportEssNet
 
         ' The godown lists and the zero-quantity option go to the report only and are not kept in
         ' DispRecord.
-        Call MR_QuotationSalePack(myform, constring, F_CDT1, F_CDT2, cdt1, cdt2, QtnNo, QPack, Qt, CStr(Grp_Party), CStr(Grp_Pno), CStr(Grp_Godown), CStr(F_Grp_Godown), CBool(CheckFor0), LoginOperator, RptMenuPath, RptLegend, LetterFormat)
+        Call MR_QuotationSalePack_g17062019(myform, constring, F_CDT1, F_CDT2, cdt1, cdt2, QtnNo, QPack, Qt, CStr(Grp_Party), CStr(Grp_Pno), LoginOperator, RptMenuPath, RptLegend, LetterFormat)
         ' The result is cleared so it carries only this call's stack depth and record.
         retval11.Clear()
         retval11.Add("1", DispStack)
