@@ -493,8 +493,8 @@ CREATE TABLE [transferoutdetail] (
 );
 
 CREATE TABLE [userlog] (
-  Cname TEXT DEFAULT '', Recno TEXT DEFAULT '', Rtype TEXT DEFAULT '', Udate DATETIME, Username TEXT DEFAULT '',
-  Utime DATETIME, ValueText TEXT DEFAULT ''
+  sno INTEGER PRIMARY KEY AUTOINCREMENT, Cname TEXT DEFAULT '', Recno TEXT DEFAULT '', Rtype TEXT DEFAULT '',
+  Udate DATETIME, Username TEXT DEFAULT '', Utime DATETIME, ValueText TEXT DEFAULT ''
 );
 
 CREATE TABLE [washing] (

@@ -2,6 +2,6 @@
 -- Run by the data stand-in (JetStandIn.Jet.CreateDatabase / RunScript) on SQLite: it adds COLLATE NOCASE
 -- to TEXT columns. Columns are those the code reads, writes, filters or sorts on; [x] quotes SQLite words.
 CREATE TABLE [USERLOG] (
-  Cname TEXT DEFAULT '', recno TEXT DEFAULT '', rtype TEXT DEFAULT '', sno INTEGER DEFAULT 0, udate DATETIME,
-  username TEXT DEFAULT '', utime DATETIME, ValueText TEXT DEFAULT ''
+  sno INTEGER PRIMARY KEY AUTOINCREMENT, Cname TEXT DEFAULT '', recno TEXT DEFAULT '', rtype TEXT DEFAULT '',
+  udate DATETIME, username TEXT DEFAULT '', utime DATETIME, ValueText TEXT DEFAULT ''
 );

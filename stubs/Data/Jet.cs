@@ -216,8 +216,8 @@ namespace JetStandIn
             script = Regex.Replace(script, @"(?im)^\s*--.*$", "");
             script = Regex.Replace(script, @"(?is)\bCREATE\s+TABLE\b.*?\)\s*;", m =>
             {
-                var s = Regex.Replace(m.Value, @"(?i)\b(REAL|FLOAT|SINGLE|CURRENCY|MONEY|NUMERIC|DECIMAL)\b(\s*\(\s*\d+\s*(,\s*\d+\s*)?\))?", "DOUBLE");
-                return Regex.Replace(s, @"(?i)\b(TEXT|VARCHAR|NVARCHAR|CHAR|NCHAR|MEMO|LONGTEXT|STRING)\b(\s*\(\s*\d+\s*\))?(?!\s*COLLATE)", "$0 COLLATE NOCASE");
+                var s = Regex.Replace(m.Value, @"(?i)(?<!\[)\b(REAL|FLOAT|SINGLE|CURRENCY|MONEY|NUMERIC|DECIMAL)\b(?!\])(\s*\(\s*\d+\s*(,\s*\d+\s*)?\))?", "DOUBLE");
+                return Regex.Replace(s, @"(?i)(?<!\[)\b(TEXT|VARCHAR|NVARCHAR|CHAR|NCHAR|MEMO|LONGTEXT|STRING)\b(?!\])(\s*\(\s*\d+\s*\))?(?!\s*COLLATE)", "$0 COLLATE NOCASE");
             });
             using (var tx = c.BeginTransaction())
             using (var cmd = c.CreateCommand())
