@@ -19,24 +19,17 @@ Partial Friend Class Form328
         Me.Text6 = New System.Windows.Forms.TextBox()
         Me.Text14 = New System.Windows.Forms.TextBox()
         Me.Combo17 = New System.Windows.Forms.ComboBox()
-        Me.TextParty.Name = "TextParty"
-        Me.TextParty.Location = New System.Drawing.Point(8, 8)
-        Me.TextParty.Size = New System.Drawing.Size(260, 20)
-        Me.Controls.Add(Me.TextParty)
-        Me.Text6.Name = "Text6"
-        Me.Text6.Location = New System.Drawing.Point(8, 36)
-        Me.Text6.Size = New System.Drawing.Size(120, 20)
-        Me.Controls.Add(Me.Text6)
-        Me.Text14.Name = "Text14"
-        Me.Text14.Location = New System.Drawing.Point(136, 36)
-        Me.Text14.Size = New System.Drawing.Size(120, 20)
-        Me.Controls.Add(Me.Text14)
-        Me.Combo17.Name = "Combo17"
-        Me.Combo17.Location = New System.Drawing.Point(264, 36)
-        Me.Combo17.Size = New System.Drawing.Size(120, 21)
-        Me.Controls.Add(Me.Combo17)
+        Place(Me.TextParty, "TextParty", "", 8, 8, 260, 20, Me)
+        Place(Me.Text6, "Text6", "", 8, 36, 120, 20, Me)
+        Place(Me.Text14, "Text14", "", 136, 36, 120, 20, Me)
+        Place(Me.Combo17, "Combo17", "", 264, 36, 120, 21, Me)
         Me.ClientSize = New System.Drawing.Size(420, 120)
         Me.Text = "Sale"
         Me.Name = "Form328"
+    End Sub
+
+    ''' <summary>Names a control, sets its caption and bounds and puts it on its container.</summary>
+    Private Sub Place(ByVal C As System.Windows.Forms.Control, ByVal Name As String, ByVal Caption As String, ByVal X As Integer, ByVal Y As Integer, ByVal W As Integer, ByVal H As Integer, ByVal Parent As System.Windows.Forms.Control)
+        C.Name = Name : C.Text = Caption : C.SetBounds(X, Y, W, H) : Parent.Controls.Add(C)
     End Sub
 End Class

@@ -30,7 +30,7 @@ Partial Module P_ModVoucher
         If VNO = "" Or Mytable11.NoMatch Then Exit Sub
         With Mytable11
             If .Fields!isAdvancePayment.Value = 1 And (P_Part = 0 Or frmAdvance.txtTaxAmount.Text = "") Then
-                frmVhr.cbAdvancePayment.Checked = True
+                frmVhr.cbAdvancePayment.CheckState = CheckState.Checked
                 frmAdvance.cbInterState.Value = (.Fields!isInterState.Value = 1)
                 frmAdvance.txtPlaceOfSupply.Text = "" & .Fields!PlaceOfSupply.Value
                 frmAdvance.txtSupplyStateCode.Text = "" & .Fields!StateOfSupply.Value
@@ -67,7 +67,7 @@ Partial Module P_ModVoucher
             frmVhr.Text15.Text = "" & .Fields!narration.Value
             frmVhr.Raddexpense.Checked = (.Fields!voucherstate.Value = 2)
             frmVhr.Radpapur.Checked = Not frmVhr.Raddexpense.Checked
-            frmVhr.ChkCreditinput.Checked = (.Fields!CreditInput.Value = 1)
+            frmVhr.ChkCreditinput.CheckState = IIf(.Fields!CreditInput.Value = 1, CheckState.Checked, CheckState.Unchecked)
             frmVhr.txtReverseBasisGross.Text = "" & .Fields!ReverseChargeBasisAmount.Value
             With pmsFrmRevChargeVHR
                 .rcmapplicable.Checked = (Mytable11.Fields!ReverseChargeBasis.Value = 1)
@@ -97,6 +97,8 @@ Partial Module P_ModVoucher
             Rs.MoveNext()
         Loop
         Rs.Close()
+        ' The Dr/Cr totals, and Accept/Modify enabled when they agree.
+        SetBalanceV(frmVhr)
 
         ' Head/district shares as Combo6 lists them: "name  number" with the share beside it.
         Rs = VoucherOpen("select district.districtname, voucherheadadj.districtno, voucherheadadj.headper from voucherheadadj left join district on voucherheadadj.districtno = district.districtno where voucherheadadj.mno=?", VNO)
@@ -157,8 +159,10 @@ Partial Module P_ModVoucher
         frmVhr.MSHFlexGrid1.Rows = 0
         frmVhr.List1.Items.Clear()
         frmVhr.List2.Items.Clear()
-        frmVhr.cbAdvancePayment.Checked = False
-        frmVhr.ChkCreditinput.Checked = False
+        ' CheckState, not Checked: Mono raises CheckStateChanged, which these boxes handle, only
+        ' for CheckState.
+        frmVhr.cbAdvancePayment.CheckState = CheckState.Unchecked
+        frmVhr.ChkCreditinput.CheckState = CheckState.Unchecked
         frmVhr.Frame8.Visible = False
     End Sub
 

@@ -92,256 +92,75 @@ Partial Friend Class PrintDialogJK
         Me.Command1 = New System.Windows.Forms.Button()
         Me.Command2 = New System.Windows.Forms.Button()
         Me.CommonDialog1Save = New System.Windows.Forms.SaveFileDialog()
-        Me.Frame1.Name = "Frame1"
-        Me.Frame1.Text = "Mode"
-        Me.Frame1.Location = New System.Drawing.Point(8, 8)
-        Me.Frame1.Size = New System.Drawing.Size(160, 70)
-        Me.Controls.Add(Me.Frame1)
-        Me.Option1.Name = "Option1"
-        Me.Option1.Text = "&Draft"
-        Me.Option1.Location = New System.Drawing.Point(8, 18)
-        Me.Option1.Size = New System.Drawing.Size(140, 20)
+        Place(Me.Frame1, "Frame1", "Mode", 8, 8, 160, 70, Me)
+        Place(Me.Option1, "Option1", "&Draft", 8, 18, 140, 20, Me.Frame1)
         Me.Option1.Checked = True
-        Me.Frame1.Controls.Add(Me.Option1)
-        Me.Option2.Name = "Option2"
-        Me.Option2.Text = "&Letter Quality"
-        Me.Option2.Location = New System.Drawing.Point(8, 42)
-        Me.Option2.Size = New System.Drawing.Size(140, 20)
-        Me.Frame1.Controls.Add(Me.Option2)
-        Me.Frame2.Name = "Frame2"
-        Me.Frame2.Text = "Range"
-        Me.Frame2.Location = New System.Drawing.Point(8, 82)
-        Me.Frame2.Size = New System.Drawing.Size(160, 120)
-        Me.Controls.Add(Me.Frame2)
-        Me.Option3.Name = "Option3"
-        Me.Option3.Text = "&All"
-        Me.Option3.Location = New System.Drawing.Point(8, 18)
-        Me.Option3.Size = New System.Drawing.Size(140, 20)
+        Place(Me.Option2, "Option2", "&Letter Quality", 8, 42, 140, 20, Me.Frame1)
+        Place(Me.Frame2, "Frame2", "Range", 8, 82, 160, 120, Me)
+        Place(Me.Option3, "Option3", "&All", 8, 18, 140, 20, Me.Frame2)
         Me.Option3.Checked = True
-        Me.Frame2.Controls.Add(Me.Option3)
-        Me.Option4.Name = "Option4"
-        Me.Option4.Text = "&Selected"
-        Me.Option4.Location = New System.Drawing.Point(8, 42)
-        Me.Option4.Size = New System.Drawing.Size(140, 20)
-        Me.Frame2.Controls.Add(Me.Option4)
-        Me.Option5.Name = "Option5"
-        Me.Option5.Text = "D&ouble"
-        Me.Option5.Location = New System.Drawing.Point(8, 66)
-        Me.Option5.Size = New System.Drawing.Size(140, 20)
-        Me.Frame2.Controls.Add(Me.Option5)
-        Me.Option12.Name = "Option12"
-        Me.Option12.Text = "&Picture"
-        Me.Option12.Location = New System.Drawing.Point(8, 90)
-        Me.Option12.Size = New System.Drawing.Size(140, 20)
-        Me.Frame2.Controls.Add(Me.Option12)
-        Me.Frame3.Name = "Frame3"
-        Me.Frame3.Text = "Destination"
-        Me.Frame3.Location = New System.Drawing.Point(176, 8)
-        Me.Frame3.Size = New System.Drawing.Size(170, 194)
-        Me.Controls.Add(Me.Frame3)
-        Me.Option6.Name = "Option6"
-        Me.Option6.Text = "&Printer"
-        Me.Option6.Location = New System.Drawing.Point(8, 18)
-        Me.Option6.Size = New System.Drawing.Size(150, 20)
-        Me.Frame3.Controls.Add(Me.Option6)
-        Me.Option7.Name = "Option7"
-        Me.Option7.Text = "&File"
-        Me.Option7.Location = New System.Drawing.Point(8, 42)
-        Me.Option7.Size = New System.Drawing.Size(150, 20)
-        Me.Frame3.Controls.Add(Me.Option7)
-        Me.Option10.Name = "Option10"
-        Me.Option10.Text = "Pre&view"
-        Me.Option10.Location = New System.Drawing.Point(8, 66)
-        Me.Option10.Size = New System.Drawing.Size(150, 20)
+        Place(Me.Option4, "Option4", "&Selected", 8, 42, 140, 20, Me.Frame2)
+        Place(Me.Option5, "Option5", "D&ouble", 8, 66, 140, 20, Me.Frame2)
+        Place(Me.Option12, "Option12", "&Picture", 8, 90, 140, 20, Me.Frame2)
+        Place(Me.Frame3, "Frame3", "Destination", 176, 8, 170, 194, Me)
+        Place(Me.Option6, "Option6", "&Printer", 8, 18, 150, 20, Me.Frame3)
+        Place(Me.Option7, "Option7", "&File", 8, 42, 150, 20, Me.Frame3)
+        Place(Me.Option10, "Option10", "Pre&view", 8, 66, 150, 20, Me.Frame3)
         Me.Option10.Checked = True
-        Me.Frame3.Controls.Add(Me.Option10)
-        Me.Option11.Name = "Option11"
-        Me.Option11.Text = "A&ppend to File"
-        Me.Option11.Location = New System.Drawing.Point(8, 90)
-        Me.Option11.Size = New System.Drawing.Size(150, 20)
-        Me.Frame3.Controls.Add(Me.Option11)
-        Me.Option13.Name = "Option13"
-        Me.Option13.Text = "&Edit"
-        Me.Option13.Location = New System.Drawing.Point(8, 114)
-        Me.Option13.Size = New System.Drawing.Size(150, 20)
-        Me.Frame3.Controls.Add(Me.Option13)
-        Me.Option14.Name = "Option14"
-        Me.Option14.Text = "&Windows Report"
-        Me.Option14.Location = New System.Drawing.Point(8, 138)
-        Me.Option14.Size = New System.Drawing.Size(150, 20)
-        Me.Frame3.Controls.Add(Me.Option14)
-        Me.Option15.Name = "Option15"
-        Me.Option15.Text = "Windows Pri&nt"
-        Me.Option15.Location = New System.Drawing.Point(8, 162)
-        Me.Option15.Size = New System.Drawing.Size(150, 20)
-        Me.Frame3.Controls.Add(Me.Option15)
-        Me.Frame7.Name = "Frame7"
-        Me.Frame7.Text = "Options"
-        Me.Frame7.Location = New System.Drawing.Point(354, 8)
-        Me.Frame7.Size = New System.Drawing.Size(158, 170)
-        Me.Controls.Add(Me.Frame7)
-        Me.Check1.Name = "Check1"
-        Me.Check1.Text = "Page &Header"
-        Me.Check1.Location = New System.Drawing.Point(8, 18)
-        Me.Check1.Size = New System.Drawing.Size(140, 20)
-        Me.Frame7.Controls.Add(Me.Check1)
-        Me.Check2.Name = "Check2"
-        Me.Check2.Text = "&Watermark"
-        Me.Check2.Location = New System.Drawing.Point(8, 42)
-        Me.Check2.Size = New System.Drawing.Size(140, 20)
-        Me.Frame7.Controls.Add(Me.Check2)
-        Me.Check5.Name = "Check5"
-        Me.Check5.Text = "Print &Shop"
-        Me.Check5.Location = New System.Drawing.Point(8, 66)
-        Me.Check5.Size = New System.Drawing.Size(140, 20)
-        Me.Frame7.Controls.Add(Me.Check5)
-        Me.Check6.Name = "Check6"
-        Me.Check6.Text = "Sa&ve Report"
-        Me.Check6.Location = New System.Drawing.Point(8, 90)
-        Me.Check6.Size = New System.Drawing.Size(140, 20)
-        Me.Frame7.Controls.Add(Me.Check6)
-        Me.Check3.Name = "Check3"
-        Me.Check3.Text = "&Reverse"
-        Me.Check3.Location = New System.Drawing.Point(8, 114)
-        Me.Check3.Size = New System.Drawing.Size(140, 20)
-        Me.Frame7.Controls.Add(Me.Check3)
-        Me.Check4.Name = "Check4"
-        Me.Check4.Text = "Rep&ort"
-        Me.Check4.Location = New System.Drawing.Point(8, 138)
-        Me.Check4.Size = New System.Drawing.Size(140, 20)
-        Me.Frame7.Controls.Add(Me.Check4)
-        Me.Frame5.Name = "Frame5"
-        Me.Frame5.Text = "File Name"
-        Me.Frame5.Location = New System.Drawing.Point(8, 206)
-        Me.Frame5.Size = New System.Drawing.Size(250, 48)
+        Place(Me.Option11, "Option11", "A&ppend to File", 8, 90, 150, 20, Me.Frame3)
+        Place(Me.Option13, "Option13", "&Edit", 8, 114, 150, 20, Me.Frame3)
+        Place(Me.Option14, "Option14", "&Windows Report", 8, 138, 150, 20, Me.Frame3)
+        Place(Me.Option15, "Option15", "Windows Pri&nt", 8, 162, 150, 20, Me.Frame3)
+        Place(Me.Frame7, "Frame7", "Options", 354, 8, 158, 170, Me)
+        Place(Me.Check1, "Check1", "Page &Header", 8, 18, 140, 20, Me.Frame7)
+        Place(Me.Check2, "Check2", "&Watermark", 8, 42, 140, 20, Me.Frame7)
+        Place(Me.Check5, "Check5", "Print &Shop", 8, 66, 140, 20, Me.Frame7)
+        Place(Me.Check6, "Check6", "Sa&ve Report", 8, 90, 140, 20, Me.Frame7)
+        Place(Me.Check3, "Check3", "&Reverse", 8, 114, 140, 20, Me.Frame7)
+        Place(Me.Check4, "Check4", "Rep&ort", 8, 138, 140, 20, Me.Frame7)
+        Place(Me.Frame5, "Frame5", "File Name", 8, 206, 250, 48, Me)
         Me.Frame5.Visible = False
-        Me.Controls.Add(Me.Frame5)
-        Me.Text1.Name = "Text1"
-        Me.Text1.Location = New System.Drawing.Point(8, 18)
-        Me.Text1.Size = New System.Drawing.Size(230, 20)
+        Place(Me.Text1, "Text1", "", 8, 18, 230, 20, Me.Frame5)
         Me.Text1.Visible = False
-        Me.Frame5.Controls.Add(Me.Text1)
-        Me.Frame9.Name = "Frame9"
-        Me.Frame9.Text = "Report"
-        Me.Frame9.Location = New System.Drawing.Point(266, 206)
-        Me.Frame9.Size = New System.Drawing.Size(246, 48)
+        Place(Me.Frame9, "Frame9", "Report", 266, 206, 246, 48, Me)
         Me.Frame9.Visible = False
-        Me.Controls.Add(Me.Frame9)
-        Me.Option8.Name = "Option8"
-        Me.Option8.Text = "&Line"
-        Me.Option8.Location = New System.Drawing.Point(8, 18)
-        Me.Option8.Size = New System.Drawing.Size(100, 20)
-        Me.Frame9.Controls.Add(Me.Option8)
-        Me.Frame8.Name = "Frame8"
-        Me.Frame8.Text = "Format"
-        Me.Frame8.Location = New System.Drawing.Point(8, 258)
-        Me.Frame8.Size = New System.Drawing.Size(250, 74)
-        Me.Controls.Add(Me.Frame8)
-        Me.Combo1.Name = "Combo1"
-        Me.Combo1.Location = New System.Drawing.Point(8, 18)
-        Me.Combo1.Size = New System.Drawing.Size(230, 21)
-        Me.Frame8.Controls.Add(Me.Combo1)
-        Me.Text5.Name = "Text5"
-        Me.Text5.Location = New System.Drawing.Point(8, 44)
-        Me.Text5.Size = New System.Drawing.Size(230, 20)
-        Me.Frame8.Controls.Add(Me.Text5)
-        Me.Label4.Name = "Label4"
-        Me.Label4.Text = "Copies"
-        Me.Label4.Location = New System.Drawing.Point(266, 262)
-        Me.Label4.Size = New System.Drawing.Size(60, 16)
-        Me.Controls.Add(Me.Label4)
-        Me.Text4.Name = "Text4"
-        Me.Text4.Text = "1"
-        Me.Text4.Location = New System.Drawing.Point(330, 260)
-        Me.Text4.Size = New System.Drawing.Size(40, 20)
-        Me.Controls.Add(Me.Text4)
-        Me.Label3.Name = "Label3"
-        Me.Label3.Location = New System.Drawing.Point(380, 262)
-        Me.Label3.Size = New System.Drawing.Size(130, 16)
-        Me.Controls.Add(Me.Label3)
-        Me.Label5.Name = "Label5"
-        Me.Label5.Location = New System.Drawing.Point(8, 338)
-        Me.Label5.Size = New System.Drawing.Size(250, 16)
-        Me.Controls.Add(Me.Label5)
-        Me.ComboBox1.Name = "ComboBox1"
-        Me.ComboBox1.Location = New System.Drawing.Point(266, 286)
-        Me.ComboBox1.Size = New System.Drawing.Size(90, 21)
-        Me.Controls.Add(Me.ComboBox1)
-        Me.Text2.Name = "Text2"
-        Me.Text2.Location = New System.Drawing.Point(362, 286)
-        Me.Text2.Size = New System.Drawing.Size(40, 20)
-        Me.Controls.Add(Me.Text2)
-        Me.Text3.Name = "Text3"
-        Me.Text3.Location = New System.Drawing.Point(408, 286)
-        Me.Text3.Size = New System.Drawing.Size(40, 20)
-        Me.Controls.Add(Me.Text3)
-        Me.ComboBox2.Name = "ComboBox2"
-        Me.ComboBox2.Location = New System.Drawing.Point(454, 286)
-        Me.ComboBox2.Size = New System.Drawing.Size(50, 21)
-        Me.Controls.Add(Me.ComboBox2)
-        Me.Combo2.Name = "Combo2"
-        Me.Combo2.Location = New System.Drawing.Point(266, 312)
-        Me.Combo2.Size = New System.Drawing.Size(150, 21)
-        Me.Controls.Add(Me.Combo2)
-        Me.Label10.Name = "Label10"
-        Me.Label10.Text = "From Page"
-        Me.Label10.Location = New System.Drawing.Point(266, 338)
-        Me.Label10.Size = New System.Drawing.Size(60, 16)
-        Me.Controls.Add(Me.Label10)
-        Me.Text6.Name = "Text6"
-        Me.Text6.Location = New System.Drawing.Point(330, 336)
-        Me.Text6.Size = New System.Drawing.Size(40, 20)
-        Me.Controls.Add(Me.Text6)
-        Me.Label11.Name = "Label11"
-        Me.Label11.Text = "To Page"
-        Me.Label11.Location = New System.Drawing.Point(376, 338)
-        Me.Label11.Size = New System.Drawing.Size(50, 16)
-        Me.Controls.Add(Me.Label11)
-        Me.Text7.Name = "Text7"
-        Me.Text7.Location = New System.Drawing.Point(430, 336)
-        Me.Text7.Size = New System.Drawing.Size(40, 20)
-        Me.Controls.Add(Me.Text7)
-        Me.Label12.Name = "Label12"
-        Me.Label12.Location = New System.Drawing.Point(8, 358)
-        Me.Label12.Size = New System.Drawing.Size(60, 16)
-        Me.Controls.Add(Me.Label12)
-        Me.Label13.Name = "Label13"
-        Me.Label13.Location = New System.Drawing.Point(70, 358)
-        Me.Label13.Size = New System.Drawing.Size(60, 16)
-        Me.Controls.Add(Me.Label13)
-        Me.Label14.Name = "Label14"
-        Me.Label14.Location = New System.Drawing.Point(132, 358)
-        Me.Label14.Size = New System.Drawing.Size(60, 16)
+        Place(Me.Option8, "Option8", "&Line", 8, 18, 100, 20, Me.Frame9)
+        Place(Me.Frame8, "Frame8", "Format", 8, 258, 250, 74, Me)
+        Place(Me.Combo1, "Combo1", "", 8, 18, 230, 21, Me.Frame8)
+        Place(Me.Text5, "Text5", "", 8, 44, 230, 20, Me.Frame8)
+        Place(Me.Label4, "Label4", "Copies", 266, 262, 60, 16, Me)
+        Place(Me.Text4, "Text4", "1", 330, 260, 40, 20, Me)
+        Place(Me.Label3, "Label3", "", 380, 262, 130, 16, Me)
+        Place(Me.Label5, "Label5", "", 8, 338, 250, 16, Me)
+        Place(Me.ComboBox1, "ComboBox1", "", 266, 286, 90, 21, Me)
+        Place(Me.Text2, "Text2", "", 362, 286, 40, 20, Me)
+        Place(Me.Text3, "Text3", "", 408, 286, 40, 20, Me)
+        Place(Me.ComboBox2, "ComboBox2", "", 454, 286, 50, 21, Me)
+        Place(Me.Combo2, "Combo2", "", 266, 312, 150, 21, Me)
+        Place(Me.Label10, "Label10", "From Page", 266, 338, 60, 16, Me)
+        Place(Me.Text6, "Text6", "", 330, 336, 40, 20, Me)
+        Place(Me.Label11, "Label11", "To Page", 376, 338, 50, 16, Me)
+        Place(Me.Text7, "Text7", "", 430, 336, 40, 20, Me)
+        Place(Me.Label12, "Label12", "", 8, 358, 60, 16, Me)
+        Place(Me.Label13, "Label13", "", 70, 358, 60, 16, Me)
+        Place(Me.Label14, "Label14", "", 132, 358, 60, 16, Me)
         Me.Label14.Visible = False
-        Me.Controls.Add(Me.Label14)
-        Me.Label15.Name = "Label15"
-        Me.Label15.Location = New System.Drawing.Point(194, 358)
-        Me.Label15.Size = New System.Drawing.Size(60, 16)
+        Place(Me.Label15, "Label15", "", 194, 358, 60, 16, Me)
         Me.Label15.Visible = False
-        Me.Controls.Add(Me.Label15)
-        Me.Label16.Name = "Label16"
-        Me.Label16.Location = New System.Drawing.Point(256, 358)
-        Me.Label16.Size = New System.Drawing.Size(60, 16)
-        Me.Controls.Add(Me.Label16)
-        Me.RadioButton1.Name = "RadioButton1"
-        Me.RadioButton1.Location = New System.Drawing.Point(476, 338)
-        Me.RadioButton1.Size = New System.Drawing.Size(30, 20)
+        Place(Me.Label16, "Label16", "", 256, 358, 60, 16, Me)
+        Place(Me.RadioButton1, "RadioButton1", "", 476, 338, 30, 20, Me)
         Me.RadioButton1.Visible = False
-        Me.Controls.Add(Me.RadioButton1)
-        Me.Command1.Name = "Command1"
-        Me.Command1.Text = "&Ok"
-        Me.Command1.Location = New System.Drawing.Point(340, 368)
-        Me.Command1.Size = New System.Drawing.Size(80, 26)
-        Me.Controls.Add(Me.Command1)
-        Me.Command2.Name = "Command2"
-        Me.Command2.Text = "&Cancel"
-        Me.Command2.Location = New System.Drawing.Point(426, 368)
-        Me.Command2.Size = New System.Drawing.Size(80, 26)
-        Me.Controls.Add(Me.Command2)
+        Place(Me.Command1, "Command1", "&Ok", 340, 368, 80, 26, Me)
+        Place(Me.Command2, "Command2", "&Cancel", 426, 368, 80, 26, Me)
         Me.ClientSize = New System.Drawing.Size(520, 400)
         Me.Text = "Print"
         Me.AcceptButton = Me.Command1
         Me.CancelButton = Me.Command2
         Me.Name = "PrintDialogJK"
+    End Sub
+
+    ''' <summary>Names a control, sets its caption and bounds and puts it on its container.</summary>
+    Private Sub Place(ByVal C As System.Windows.Forms.Control, ByVal Name As String, ByVal Caption As String, ByVal X As Integer, ByVal Y As Integer, ByVal W As Integer, ByVal H As Integer, ByVal Parent As System.Windows.Forms.Control)
+        C.Name = Name : C.Text = Caption : C.SetBounds(X, Y, W, H) : Parent.Controls.Add(C)
     End Sub
 End Class

@@ -23,36 +23,26 @@ Partial Friend Class Sk_FrmRecycleBinJK
         Me.MSHFlexGrid1 = New AxMSHierarchicalFlexGridLib.AxMSHFlexGrid()
         Me.Image1 = New System.Windows.Forms.PictureBox()
         CType(Me.MSHFlexGrid1, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.Text1.Name = "Text1"
-        Me.Text1.Location = New System.Drawing.Point(8, 8)
-        Me.Text1.Size = New System.Drawing.Size(120, 20)
-        Me.Controls.Add(Me.Text1)
-        Me.MaskEdBox1.Name = "MaskEdBox1"
-        Me.MaskEdBox1.Location = New System.Drawing.Point(136, 8)
-        Me.MaskEdBox1.Size = New System.Drawing.Size(80, 20)
+        Place(Me.Text1, "Text1", "", 8, 8, 120, 20, Me)
+        Place(Me.MaskEdBox1, "MaskEdBox1", "", 136, 8, 80, 20, Me)
         Me.MaskEdBox1.Mask = "##/##/####"
         Me.MaskEdBox1.PromptChar = " "c
         Me.MaskEdBox1.TextMaskFormat = System.Windows.Forms.MaskFormat.IncludePromptAndLiterals
-        Me.Controls.Add(Me.MaskEdBox1)
-        Me.MaskEdBox2.Name = "MaskEdBox2"
-        Me.MaskEdBox2.Location = New System.Drawing.Point(224, 8)
-        Me.MaskEdBox2.Size = New System.Drawing.Size(80, 20)
+        Place(Me.MaskEdBox2, "MaskEdBox2", "", 224, 8, 80, 20, Me)
         Me.MaskEdBox2.Mask = "##/##/####"
         Me.MaskEdBox2.PromptChar = " "c
         Me.MaskEdBox2.TextMaskFormat = System.Windows.Forms.MaskFormat.IncludePromptAndLiterals
-        Me.Controls.Add(Me.MaskEdBox2)
-        Me.MSHFlexGrid1.Name = "MSHFlexGrid1"
-        Me.MSHFlexGrid1.Location = New System.Drawing.Point(8, 36)
-        Me.MSHFlexGrid1.Size = New System.Drawing.Size(584, 356)
-        Me.Controls.Add(Me.MSHFlexGrid1)
-        Me.Image1.Name = "Image1"
-        Me.Image1.Location = New System.Drawing.Point(312, 8)
-        Me.Image1.Size = New System.Drawing.Size(16, 16)
+        Place(Me.MSHFlexGrid1, "MSHFlexGrid1", "", 8, 36, 584, 356, Me)
+        Place(Me.Image1, "Image1", "", 312, 8, 16, 16, Me)
         Me.Image1.Visible = False
-        Me.Controls.Add(Me.Image1)
         CType(Me.MSHFlexGrid1, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ClientSize = New System.Drawing.Size(600, 400)
         Me.Text = "Recycle Bin"
         Me.Name = "Sk_FrmRecycleBinJK"
+    End Sub
+
+    ''' <summary>Names a control, sets its caption and bounds and puts it on its container.</summary>
+    Private Sub Place(ByVal C As System.Windows.Forms.Control, ByVal Name As String, ByVal Caption As String, ByVal X As Integer, ByVal Y As Integer, ByVal W As Integer, ByVal H As Integer, ByVal Parent As System.Windows.Forms.Control)
+        C.Name = Name : C.Text = Caption : C.SetBounds(X, Y, W, H) : Parent.Controls.Add(C)
     End Sub
 End Class

@@ -15,13 +15,15 @@ Partial Friend Class Sk_FrmReportJK
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
         Me.CrystalReportViewer1 = New CrystalDecisions.Windows.Forms.CrystalReportViewer()
-        Me.CrystalReportViewer1.Name = "CrystalReportViewer1"
-        Me.CrystalReportViewer1.Location = New System.Drawing.Point(0, 0)
-        Me.CrystalReportViewer1.Size = New System.Drawing.Size(800, 600)
+        Place(Me.CrystalReportViewer1, "CrystalReportViewer1", "", 0, 0, 800, 600, Me)
         Me.CrystalReportViewer1.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.Controls.Add(Me.CrystalReportViewer1)
         Me.ClientSize = New System.Drawing.Size(800, 600)
         Me.Text = "Print Preview"
         Me.Name = "Sk_FrmReportJK"
+    End Sub
+
+    ''' <summary>Names a control, sets its caption and bounds and puts it on its container.</summary>
+    Private Sub Place(ByVal C As System.Windows.Forms.Control, ByVal Name As String, ByVal Caption As String, ByVal X As Integer, ByVal Y As Integer, ByVal W As Integer, ByVal H As Integer, ByVal Parent As System.Windows.Forms.Control)
+        C.Name = Name : C.Text = Caption : C.SetBounds(X, Y, W, H) : Parent.Controls.Add(C)
     End Sub
 End Class

@@ -54,95 +54,34 @@ Partial Friend Class _Frm_MailSMS
         Me.Text26 = New System.Windows.Forms.TextBox()
         Me.Text27 = New System.Windows.Forms.TextBox()
         Me.Text28 = New System.Windows.Forms.TextBox()
-        Me.invoicetypeComboBox.Name = "invoicetypeComboBox"
-        Me.invoicetypeComboBox.Location = New System.Drawing.Point(8, 8)
-        Me.invoicetypeComboBox.Size = New System.Drawing.Size(200, 21)
-        Me.Controls.Add(Me.invoicetypeComboBox)
-        Me.mailoptionComboBox.Name = "mailoptionComboBox"
-        Me.mailoptionComboBox.Location = New System.Drawing.Point(216, 8)
-        Me.mailoptionComboBox.Size = New System.Drawing.Size(150, 21)
-        Me.Controls.Add(Me.mailoptionComboBox)
-        Me.recordNameCombo.Name = "recordNameCombo"
-        Me.recordNameCombo.Location = New System.Drawing.Point(374, 8)
-        Me.recordNameCombo.Size = New System.Drawing.Size(200, 21)
-        Me.Controls.Add(Me.recordNameCombo)
-        Me.subjectRichTextBox.Name = "subjectRichTextBox"
-        Me.subjectRichTextBox.Location = New System.Drawing.Point(8, 36)
-        Me.subjectRichTextBox.Size = New System.Drawing.Size(580, 40)
-        Me.Controls.Add(Me.subjectRichTextBox)
-        Me.matterRichTextBox.Name = "matterRichTextBox"
-        Me.matterRichTextBox.Location = New System.Drawing.Point(8, 80)
-        Me.matterRichTextBox.Size = New System.Drawing.Size(580, 100)
-        Me.Controls.Add(Me.matterRichTextBox)
-        Me.footerRichTextBox.Name = "footerRichTextBox"
-        Me.footerRichTextBox.Location = New System.Drawing.Point(8, 184)
-        Me.footerRichTextBox.Size = New System.Drawing.Size(580, 40)
-        Me.Controls.Add(Me.footerRichTextBox)
-        Me.defaultsubjectRichTextBox.Name = "defaultsubjectRichTextBox"
-        Me.defaultsubjectRichTextBox.Location = New System.Drawing.Point(8, 228)
-        Me.defaultsubjectRichTextBox.Size = New System.Drawing.Size(580, 40)
-        Me.Controls.Add(Me.defaultsubjectRichTextBox)
-        Me.defaultmailRichTextBox.Name = "defaultmailRichTextBox"
-        Me.defaultmailRichTextBox.Location = New System.Drawing.Point(8, 272)
-        Me.defaultmailRichTextBox.Size = New System.Drawing.Size(580, 60)
-        Me.Controls.Add(Me.defaultmailRichTextBox)
-        Me.defaultfooterRichTextBox.Name = "defaultfooterRichTextBox"
-        Me.defaultfooterRichTextBox.Location = New System.Drawing.Point(8, 336)
-        Me.defaultfooterRichTextBox.Size = New System.Drawing.Size(580, 40)
-        Me.Controls.Add(Me.defaultfooterRichTextBox)
-        Me.footerCheck.Name = "footerCheck"
-        Me.footerCheck.Text = "Footer"
-        Me.footerCheck.Location = New System.Drawing.Point(8, 382)
-        Me.footerCheck.Size = New System.Drawing.Size(80, 20)
-        Me.Controls.Add(Me.footerCheck)
-        Me.attachmentCheck.Name = "attachmentCheck"
-        Me.attachmentCheck.Text = "Attachment"
-        Me.attachmentCheck.Location = New System.Drawing.Point(92, 382)
-        Me.attachmentCheck.Size = New System.Drawing.Size(90, 20)
-        Me.Controls.Add(Me.attachmentCheck)
-        Me.activeCheck.Name = "activeCheck"
-        Me.activeCheck.Text = "Active"
-        Me.activeCheck.Location = New System.Drawing.Point(186, 382)
-        Me.activeCheck.Size = New System.Drawing.Size(70, 20)
-        Me.Controls.Add(Me.activeCheck)
-        Me.Check2.Name = "Check2"
-        Me.Check2.Location = New System.Drawing.Point(260, 382)
-        Me.Check2.Size = New System.Drawing.Size(70, 20)
-        Me.Controls.Add(Me.Check2)
-        Me.Check4.Name = "Check4"
-        Me.Check4.Location = New System.Drawing.Point(334, 382)
-        Me.Check4.Size = New System.Drawing.Size(70, 20)
-        Me.Controls.Add(Me.Check4)
-        Me.Option5.Name = "Option5"
-        Me.Option5.Location = New System.Drawing.Point(408, 382)
-        Me.Option5.Size = New System.Drawing.Size(70, 20)
-        Me.Controls.Add(Me.Option5)
-        Me.Option6.Name = "Option6"
-        Me.Option6.Location = New System.Drawing.Point(482, 382)
-        Me.Option6.Size = New System.Drawing.Size(70, 20)
-        Me.Controls.Add(Me.Option6)
-        Me.Text2.Name = "Text2"
-        Me.Text2.Location = New System.Drawing.Point(8, 408)
-        Me.Text2.Size = New System.Drawing.Size(110, 20)
-        Me.Controls.Add(Me.Text2)
-        Me.Text25.Name = "Text25"
-        Me.Text25.Location = New System.Drawing.Point(122, 408)
-        Me.Text25.Size = New System.Drawing.Size(110, 20)
-        Me.Controls.Add(Me.Text25)
-        Me.Text26.Name = "Text26"
-        Me.Text26.Location = New System.Drawing.Point(236, 408)
-        Me.Text26.Size = New System.Drawing.Size(110, 20)
-        Me.Controls.Add(Me.Text26)
-        Me.Text27.Name = "Text27"
-        Me.Text27.Location = New System.Drawing.Point(350, 408)
-        Me.Text27.Size = New System.Drawing.Size(110, 20)
-        Me.Controls.Add(Me.Text27)
-        Me.Text28.Name = "Text28"
-        Me.Text28.Location = New System.Drawing.Point(464, 408)
-        Me.Text28.Size = New System.Drawing.Size(110, 20)
-        Me.Controls.Add(Me.Text28)
+        Place(Me.invoicetypeComboBox, "invoicetypeComboBox", "", 8, 8, 200, 21, Me)
+        Place(Me.mailoptionComboBox, "mailoptionComboBox", "", 216, 8, 150, 21, Me)
+        Place(Me.recordNameCombo, "recordNameCombo", "", 374, 8, 200, 21, Me)
+        Place(Me.subjectRichTextBox, "subjectRichTextBox", "", 8, 36, 580, 40, Me)
+        Place(Me.matterRichTextBox, "matterRichTextBox", "", 8, 80, 580, 100, Me)
+        Place(Me.footerRichTextBox, "footerRichTextBox", "", 8, 184, 580, 40, Me)
+        Place(Me.defaultsubjectRichTextBox, "defaultsubjectRichTextBox", "", 8, 228, 580, 40, Me)
+        Place(Me.defaultmailRichTextBox, "defaultmailRichTextBox", "", 8, 272, 580, 60, Me)
+        Place(Me.defaultfooterRichTextBox, "defaultfooterRichTextBox", "", 8, 336, 580, 40, Me)
+        Place(Me.footerCheck, "footerCheck", "Footer", 8, 382, 80, 20, Me)
+        Place(Me.attachmentCheck, "attachmentCheck", "Attachment", 92, 382, 90, 20, Me)
+        Place(Me.activeCheck, "activeCheck", "Active", 186, 382, 70, 20, Me)
+        Place(Me.Check2, "Check2", "", 260, 382, 70, 20, Me)
+        Place(Me.Check4, "Check4", "", 334, 382, 70, 20, Me)
+        Place(Me.Option5, "Option5", "", 408, 382, 70, 20, Me)
+        Place(Me.Option6, "Option6", "", 482, 382, 70, 20, Me)
+        Place(Me.Text2, "Text2", "", 8, 408, 110, 20, Me)
+        Place(Me.Text25, "Text25", "", 122, 408, 110, 20, Me)
+        Place(Me.Text26, "Text26", "", 236, 408, 110, 20, Me)
+        Place(Me.Text27, "Text27", "", 350, 408, 110, 20, Me)
+        Place(Me.Text28, "Text28", "", 464, 408, 110, 20, Me)
         Me.ClientSize = New System.Drawing.Size(600, 460)
         Me.Text = "Mail / SMS Setting"
         Me.Name = "_Frm_MailSMS"
+    End Sub
+
+    ''' <summary>Names a control, sets its caption and bounds and puts it on its container.</summary>
+    Private Sub Place(ByVal C As System.Windows.Forms.Control, ByVal Name As String, ByVal Caption As String, ByVal X As Integer, ByVal Y As Integer, ByVal W As Integer, ByVal H As Integer, ByVal Parent As System.Windows.Forms.Control)
+        C.Name = Name : C.Text = Caption : C.SetBounds(X, Y, W, H) : Parent.Controls.Add(C)
     End Sub
 End Class

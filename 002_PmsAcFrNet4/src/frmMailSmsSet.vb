@@ -18,21 +18,17 @@ Partial Friend Class frmMailSmsSet
         Me.txtmgtPersonNo = New System.Windows.Forms.TextBox()
         Me.dgSmsMgtPhNoSetting = New AxMSHierarchicalFlexGridLib.AxMSHFlexGrid()
         CType(Me.dgSmsMgtPhNoSetting, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.Txtmgtperson.Name = "Txtmgtperson"
-        Me.Txtmgtperson.Location = New System.Drawing.Point(8, 8)
-        Me.Txtmgtperson.Size = New System.Drawing.Size(260, 20)
-        Me.Controls.Add(Me.Txtmgtperson)
-        Me.txtmgtPersonNo.Name = "txtmgtPersonNo"
-        Me.txtmgtPersonNo.Location = New System.Drawing.Point(276, 8)
-        Me.txtmgtPersonNo.Size = New System.Drawing.Size(60, 20)
-        Me.Controls.Add(Me.txtmgtPersonNo)
-        Me.dgSmsMgtPhNoSetting.Name = "dgSmsMgtPhNoSetting"
-        Me.dgSmsMgtPhNoSetting.Location = New System.Drawing.Point(8, 36)
-        Me.dgSmsMgtPhNoSetting.Size = New System.Drawing.Size(404, 256)
-        Me.Controls.Add(Me.dgSmsMgtPhNoSetting)
+        Place(Me.Txtmgtperson, "Txtmgtperson", "", 8, 8, 260, 20, Me)
+        Place(Me.txtmgtPersonNo, "txtmgtPersonNo", "", 276, 8, 60, 20, Me)
+        Place(Me.dgSmsMgtPhNoSetting, "dgSmsMgtPhNoSetting", "", 8, 36, 404, 256, Me)
         CType(Me.dgSmsMgtPhNoSetting, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ClientSize = New System.Drawing.Size(420, 300)
         Me.Text = "SMS Setting"
         Me.Name = "frmMailSmsSet"
+    End Sub
+
+    ''' <summary>Names a control, sets its caption and bounds and puts it on its container.</summary>
+    Private Sub Place(ByVal C As System.Windows.Forms.Control, ByVal Name As String, ByVal Caption As String, ByVal X As Integer, ByVal Y As Integer, ByVal W As Integer, ByVal H As Integer, ByVal Parent As System.Windows.Forms.Control)
+        C.Name = Name : C.Text = Caption : C.SetBounds(X, Y, W, H) : Parent.Controls.Add(C)
     End Sub
 End Class

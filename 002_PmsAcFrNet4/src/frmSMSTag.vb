@@ -17,18 +17,17 @@ Partial Friend Class frmSMSTag
         Me.MSHFlexGrid1 = New AxMSHierarchicalFlexGridLib.AxMSHFlexGrid()
         CType(Me.dgSMSTag, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.MSHFlexGrid1, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.dgSMSTag.Name = "dgSMSTag"
-        Me.dgSMSTag.Location = New System.Drawing.Point(8, 8)
-        Me.dgSMSTag.Size = New System.Drawing.Size(300, 284)
-        Me.Controls.Add(Me.dgSMSTag)
-        Me.MSHFlexGrid1.Name = "MSHFlexGrid1"
-        Me.MSHFlexGrid1.Location = New System.Drawing.Point(312, 8)
-        Me.MSHFlexGrid1.Size = New System.Drawing.Size(300, 284)
-        Me.Controls.Add(Me.MSHFlexGrid1)
+        Place(Me.dgSMSTag, "dgSMSTag", "", 8, 8, 300, 284, Me)
+        Place(Me.MSHFlexGrid1, "MSHFlexGrid1", "", 312, 8, 300, 284, Me)
         CType(Me.dgSMSTag, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.MSHFlexGrid1, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ClientSize = New System.Drawing.Size(620, 300)
         Me.Text = "SMS Tags"
         Me.Name = "frmSMSTag"
+    End Sub
+
+    ''' <summary>Names a control, sets its caption and bounds and puts it on its container.</summary>
+    Private Sub Place(ByVal C As System.Windows.Forms.Control, ByVal Name As String, ByVal Caption As String, ByVal X As Integer, ByVal Y As Integer, ByVal W As Integer, ByVal H As Integer, ByVal Parent As System.Windows.Forms.Control)
+        C.Name = Name : C.Text = Caption : C.SetBounds(X, Y, W, H) : Parent.Controls.Add(C)
     End Sub
 End Class

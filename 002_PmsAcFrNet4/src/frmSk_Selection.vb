@@ -31,51 +31,28 @@ Partial Friend Class frmSk_Selection
         Me.Image1 = New System.Windows.Forms.PictureBox()
         Me.MSHFlexGrid1 = New AxMSHierarchicalFlexGridLib.AxMSHFlexGrid()
         CType(Me.MSHFlexGrid1, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.Text1.Name = "Text1"
-        Me.Text1.Location = New System.Drawing.Point(8, 8)
-        Me.Text1.Size = New System.Drawing.Size(200, 20)
-        Me.Controls.Add(Me.Text1)
-        Me.Text2.Name = "Text2"
-        Me.Text2.Location = New System.Drawing.Point(216, 8)
-        Me.Text2.Size = New System.Drawing.Size(60, 20)
+        Place(Me.Text1, "Text1", "", 8, 8, 200, 20, Me)
+        Place(Me.Text2, "Text2", "", 216, 8, 60, 20, Me)
         Me.Text2.Visible = False
-        Me.Controls.Add(Me.Text2)
-        Me.Label1.Name = "Label1"
-        Me.Label1.Location = New System.Drawing.Point(284, 10)
-        Me.Label1.Size = New System.Drawing.Size(100, 16)
-        Me.Controls.Add(Me.Label1)
-        Me.Label8.Name = "Label8"
-        Me.Label8.Location = New System.Drawing.Point(388, 10)
-        Me.Label8.Size = New System.Drawing.Size(40, 16)
-        Me.Controls.Add(Me.Label8)
-        Me.Label9.Name = "Label9"
-        Me.Label9.Location = New System.Drawing.Point(432, 10)
-        Me.Label9.Size = New System.Drawing.Size(30, 16)
+        Place(Me.Label1, "Label1", "", 284, 10, 100, 16, Me)
+        Place(Me.Label8, "Label8", "", 388, 10, 40, 16, Me)
+        Place(Me.Label9, "Label9", "", 432, 10, 30, 16, Me)
         Me.Label9.Visible = False
-        Me.Controls.Add(Me.Label9)
-        Me.Label10.Name = "Label10"
-        Me.Label10.Location = New System.Drawing.Point(466, 10)
-        Me.Label10.Size = New System.Drawing.Size(30, 16)
+        Place(Me.Label10, "Label10", "", 466, 10, 30, 16, Me)
         Me.Label10.Visible = False
-        Me.Controls.Add(Me.Label10)
-        Me.chkOrd.Name = "chkOrd"
-        Me.chkOrd.Text = "Order"
-        Me.chkOrd.Location = New System.Drawing.Point(8, 32)
-        Me.chkOrd.Size = New System.Drawing.Size(80, 20)
-        Me.Controls.Add(Me.chkOrd)
-        Me.Image1.Name = "Image1"
-        Me.Image1.Location = New System.Drawing.Point(92, 32)
-        Me.Image1.Size = New System.Drawing.Size(16, 16)
+        Place(Me.chkOrd, "chkOrd", "Order", 8, 32, 80, 20, Me)
+        Place(Me.Image1, "Image1", "", 92, 32, 16, 16, Me)
         Me.Image1.Visible = False
-        Me.Controls.Add(Me.Image1)
-        Me.MSHFlexGrid1.Name = "MSHFlexGrid1"
-        Me.MSHFlexGrid1.Location = New System.Drawing.Point(8, 56)
-        Me.MSHFlexGrid1.Size = New System.Drawing.Size(484, 296)
-        Me.Controls.Add(Me.MSHFlexGrid1)
+        Place(Me.MSHFlexGrid1, "MSHFlexGrid1", "", 8, 56, 484, 296, Me)
         CType(Me.MSHFlexGrid1, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ClientSize = New System.Drawing.Size(500, 360)
         Me.Text = "Selection"
         Me.Name = "frmSk_Selection"
+    End Sub
+
+    ''' <summary>Names a control, sets its caption and bounds and puts it on its container.</summary>
+    Private Sub Place(ByVal C As System.Windows.Forms.Control, ByVal Name As String, ByVal Caption As String, ByVal X As Integer, ByVal Y As Integer, ByVal W As Integer, ByVal H As Integer, ByVal Parent As System.Windows.Forms.Control)
+        C.Name = Name : C.Text = Caption : C.SetBounds(X, Y, W, H) : Parent.Controls.Add(C)
     End Sub
 
     Public Overloads Sub Show(ByVal Modal As Integer)

@@ -109,457 +109,131 @@ Partial Friend Class pmsFrmRevChargeVhrObjJK
         Me.lblCallerForm = New System.Windows.Forms.Label()
         Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
         CType(Me.RkFlexGrid, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.Frame16.Name = "Frame16"
-        Me.Frame16.Location = New System.Drawing.Point(0, 0)
-        Me.Frame16.Size = New System.Drawing.Size(920, 25)
-        Me.Controls.Add(Me.Frame16)
-        Me.Label12.Name = "Label12"
-        Me.Label12.Text = "Product"
-        Me.Label12.Location = New System.Drawing.Point(2, 0)
-        Me.Label12.Size = New System.Drawing.Size(253, 24)
-        Me.Frame16.Controls.Add(Me.Label12)
-        Me.Label14.Name = "Label14"
-        Me.Label14.Text = "Qty"
-        Me.Label14.Location = New System.Drawing.Point(401, 0)
-        Me.Label14.Size = New System.Drawing.Size(85, 24)
-        Me.Frame16.Controls.Add(Me.Label14)
-        Me.Label6.Name = "Label6"
-        Me.Label6.Text = "Rate"
-        Me.Label6.Location = New System.Drawing.Point(481, 0)
-        Me.Label6.Size = New System.Drawing.Size(85, 24)
-        Me.Frame16.Controls.Add(Me.Label6)
-        Me.Label22.Name = "Label22"
-        Me.Label22.Text = "Tax Plan"
-        Me.Label22.Location = New System.Drawing.Point(566, 0)
-        Me.Label22.Size = New System.Drawing.Size(85, 24)
-        Me.Frame16.Controls.Add(Me.Label22)
-        Me.Label23.Name = "Label23"
-        Me.Label23.Text = "Tax"
-        Me.Label23.Location = New System.Drawing.Point(651, 0)
-        Me.Label23.Size = New System.Drawing.Size(85, 24)
-        Me.Frame16.Controls.Add(Me.Label23)
-        Me.Label24.Name = "Label24"
-        Me.Label24.Text = "Amount"
-        Me.Label24.Location = New System.Drawing.Point(736, 0)
-        Me.Label24.Size = New System.Drawing.Size(85, 24)
-        Me.Frame16.Controls.Add(Me.Label24)
-        Me.Shape2.Name = "Shape2"
-        Me.Shape2.Location = New System.Drawing.Point(821, 0)
-        Me.Shape2.Size = New System.Drawing.Size(90, 24)
-        Me.Frame16.Controls.Add(Me.Shape2)
-        Me.Frame3.Name = "Frame3"
-        Me.Frame3.Location = New System.Drawing.Point(0, 26)
-        Me.Frame3.Size = New System.Drawing.Size(920, 50)
-        Me.Controls.Add(Me.Frame3)
-        Me.txtProductCode.Name = "txtProductCode"
-        Me.txtProductCode.Location = New System.Drawing.Point(2, 14)
-        Me.txtProductCode.Size = New System.Drawing.Size(60, 20)
+        Place(Me.Frame16, "Frame16", "", 0, 0, 920, 25, Me)
+        Place(Me.Label12, "Label12", "Product", 2, 0, 253, 24, Me.Frame16)
+        Place(Me.Label14, "Label14", "Qty", 401, 0, 85, 24, Me.Frame16)
+        Place(Me.Label6, "Label6", "Rate", 481, 0, 85, 24, Me.Frame16)
+        Place(Me.Label22, "Label22", "Tax Plan", 566, 0, 85, 24, Me.Frame16)
+        Place(Me.Label23, "Label23", "Tax", 651, 0, 85, 24, Me.Frame16)
+        Place(Me.Label24, "Label24", "Amount", 736, 0, 85, 24, Me.Frame16)
+        Place(Me.Shape2, "Shape2", "", 821, 0, 90, 24, Me.Frame16)
+        Place(Me.Frame3, "Frame3", "", 0, 26, 920, 50, Me)
+        Place(Me.txtProductCode, "txtProductCode", "", 2, 14, 60, 20, Me.Frame3)
         Me.txtProductCode.Visible = False
-        Me.Frame3.Controls.Add(Me.txtProductCode)
-        Me.txtProductName.Name = "txtProductName"
-        Me.txtProductName.Location = New System.Drawing.Point(2, 14)
-        Me.txtProductName.Size = New System.Drawing.Size(253, 20)
-        Me.Frame3.Controls.Add(Me.txtProductName)
-        Me.txthsnNo.Name = "txthsnNo"
-        Me.txthsnNo.Location = New System.Drawing.Point(258, 14)
-        Me.txthsnNo.Size = New System.Drawing.Size(80, 20)
-        Me.Frame3.Controls.Add(Me.txthsnNo)
-        Me.txtprodcat.Name = "txtprodcat"
-        Me.txtprodcat.Location = New System.Drawing.Point(340, 14)
-        Me.txtprodcat.Size = New System.Drawing.Size(58, 20)
+        Place(Me.txtProductName, "txtProductName", "", 2, 14, 253, 20, Me.Frame3)
+        Place(Me.txthsnNo, "txthsnNo", "", 258, 14, 80, 20, Me.Frame3)
+        Place(Me.txtprodcat, "txtprodcat", "", 340, 14, 58, 20, Me.Frame3)
         Me.txtprodcat.Visible = False
-        Me.Frame3.Controls.Add(Me.txtprodcat)
-        Me.txtqty.Name = "txtqty"
-        Me.txtqty.Location = New System.Drawing.Point(401, 14)
-        Me.txtqty.Size = New System.Drawing.Size(78, 20)
-        Me.Frame3.Controls.Add(Me.txtqty)
-        Me.txtRate.Name = "txtRate"
-        Me.txtRate.Location = New System.Drawing.Point(481, 14)
-        Me.txtRate.Size = New System.Drawing.Size(82, 20)
-        Me.Frame3.Controls.Add(Me.txtRate)
-        Me.txttaxplan.Name = "txttaxplan"
-        Me.txttaxplan.Location = New System.Drawing.Point(566, 14)
-        Me.txttaxplan.Size = New System.Drawing.Size(82, 20)
-        Me.Frame3.Controls.Add(Me.txttaxplan)
-        Me.txttaxamt.Name = "txttaxamt"
-        Me.txttaxamt.Location = New System.Drawing.Point(651, 14)
-        Me.txttaxamt.Size = New System.Drawing.Size(82, 20)
-        Me.Frame3.Controls.Add(Me.txttaxamt)
-        Me.txtdiscount.Name = "txtdiscount"
-        Me.txtdiscount.Location = New System.Drawing.Point(736, 14)
-        Me.txtdiscount.Size = New System.Drawing.Size(40, 20)
-        Me.Frame3.Controls.Add(Me.txtdiscount)
-        Me.txtDiscAmt.Name = "txtDiscAmt"
-        Me.txtDiscAmt.Location = New System.Drawing.Point(778, 14)
-        Me.txtDiscAmt.Size = New System.Drawing.Size(40, 20)
-        Me.Frame3.Controls.Add(Me.txtDiscAmt)
-        Me.txtAmount.Name = "txtAmount"
-        Me.txtAmount.Location = New System.Drawing.Point(821, 14)
-        Me.txtAmount.Size = New System.Drawing.Size(80, 20)
-        Me.Frame3.Controls.Add(Me.txtAmount)
-        Me.Command2.Name = "Command2"
-        Me.Command2.Text = "&Add"
-        Me.Command2.Location = New System.Drawing.Point(840, -2)
-        Me.Command2.Size = New System.Drawing.Size(60, 16)
-        Me.Command2.Visible = False
-        Me.Frame3.Controls.Add(Me.Command2)
-        Me.Text1.Name = "Text1"
-        Me.Text1.Location = New System.Drawing.Point(2, 36)
-        Me.Text1.Size = New System.Drawing.Size(40, 12)
+        Place(Me.txtqty, "txtqty", "", 401, 14, 78, 20, Me.Frame3)
+        Place(Me.txtRate, "txtRate", "", 481, 14, 82, 20, Me.Frame3)
+        Place(Me.txttaxplan, "txttaxplan", "", 566, 14, 82, 20, Me.Frame3)
+        Place(Me.txttaxamt, "txttaxamt", "", 651, 14, 82, 20, Me.Frame3)
+        Place(Me.txtdiscount, "txtdiscount", "", 736, 14, 40, 20, Me.Frame3)
+        Place(Me.txtDiscAmt, "txtDiscAmt", "", 778, 14, 40, 20, Me.Frame3)
+        Place(Me.txtAmount, "txtAmount", "", 821, 14, 80, 20, Me.Frame3)
+        Place(Me.Command2, "Command2", "&Add", 860, 36, 56, 20, Me.Frame3)
+        Place(Me.Text1, "Text1", "", 2, 36, 40, 12, Me.Frame3)
         Me.Text1.Visible = False
-        Me.Frame3.Controls.Add(Me.Text1)
-        Me.txtIndex.Name = "txtIndex"
-        Me.txtIndex.Location = New System.Drawing.Point(44, 36)
-        Me.txtIndex.Size = New System.Drawing.Size(40, 12)
+        Place(Me.txtIndex, "txtIndex", "", 44, 36, 40, 12, Me.Frame3)
         Me.txtIndex.Visible = False
-        Me.Frame3.Controls.Add(Me.txtIndex)
-        Me.Command6.Name = "Command6"
-        Me.Command6.Location = New System.Drawing.Point(86, 36)
-        Me.Command6.Size = New System.Drawing.Size(40, 12)
-        Me.Command6.Visible = False
-        Me.Frame3.Controls.Add(Me.Command6)
-        Me.Label15.Name = "Label15"
-        Me.Label15.Location = New System.Drawing.Point(130, 36)
-        Me.Label15.Size = New System.Drawing.Size(40, 12)
-        Me.Frame3.Controls.Add(Me.Label15)
-        Me.Label16.Name = "Label16"
-        Me.Label16.Location = New System.Drawing.Point(174, 36)
-        Me.Label16.Size = New System.Drawing.Size(40, 12)
-        Me.Frame3.Controls.Add(Me.Label16)
-        Me.Label17.Name = "Label17"
-        Me.Label17.Location = New System.Drawing.Point(218, 36)
-        Me.Label17.Size = New System.Drawing.Size(40, 12)
-        Me.Frame3.Controls.Add(Me.Label17)
-        Me.Label18.Name = "Label18"
-        Me.Label18.Location = New System.Drawing.Point(262, 36)
-        Me.Label18.Size = New System.Drawing.Size(40, 12)
-        Me.Frame3.Controls.Add(Me.Label18)
-        Me.Label20.Name = "Label20"
-        Me.Label20.Location = New System.Drawing.Point(306, 36)
-        Me.Label20.Size = New System.Drawing.Size(40, 12)
-        Me.Frame3.Controls.Add(Me.Label20)
-        Me.Label21.Name = "Label21"
-        Me.Label21.Location = New System.Drawing.Point(350, 36)
-        Me.Label21.Size = New System.Drawing.Size(40, 12)
-        Me.Frame3.Controls.Add(Me.Label21)
-        Me.Frame1.Name = "Frame1"
-        Me.Frame1.Location = New System.Drawing.Point(0, 76)
-        Me.Frame1.Size = New System.Drawing.Size(920, 150)
-        Me.Controls.Add(Me.Frame1)
-        Me.RkFlexGrid.Name = "RkFlexGrid"
-        Me.RkFlexGrid.Location = New System.Drawing.Point(2, 10)
-        Me.RkFlexGrid.Size = New System.Drawing.Size(914, 136)
-        Me.Frame1.Controls.Add(Me.RkFlexGrid)
-        Me.txtMover.Name = "txtMover"
-        Me.txtMover.Location = New System.Drawing.Point(2, 10)
-        Me.txtMover.Size = New System.Drawing.Size(60, 20)
+        Place(Me.Command6, "Command6", "&New", 800, 36, 56, 20, Me.Frame3)
+        Place(Me.Label15, "Label15", "", 130, 36, 40, 12, Me.Frame3)
+        Place(Me.Label16, "Label16", "", 174, 36, 40, 12, Me.Frame3)
+        Place(Me.Label17, "Label17", "", 218, 36, 40, 12, Me.Frame3)
+        Place(Me.Label18, "Label18", "", 262, 36, 40, 12, Me.Frame3)
+        Place(Me.Label20, "Label20", "", 306, 36, 40, 12, Me.Frame3)
+        Place(Me.Label21, "Label21", "", 350, 36, 40, 12, Me.Frame3)
+        Place(Me.Frame1, "Frame1", "", 0, 76, 920, 150, Me)
+        Place(Me.RkFlexGrid, "RkFlexGrid", "", 2, 10, 914, 136, Me.Frame1)
+        Place(Me.txtMover, "txtMover", "", 2, 10, 60, 20, Me.Frame1)
         Me.txtMover.Visible = False
-        Me.Frame1.Controls.Add(Me.txtMover)
-        Me.Frame2.Name = "Frame2"
-        Me.Frame2.Location = New System.Drawing.Point(0, 226)
-        Me.Frame2.Size = New System.Drawing.Size(920, 90)
-        Me.Controls.Add(Me.Frame2)
-        Me.Label1.Name = "Label1"
-        Me.Label1.Text = "Gross"
-        Me.Label1.Location = New System.Drawing.Point(4, 12)
-        Me.Label1.Size = New System.Drawing.Size(60, 16)
-        Me.Frame2.Controls.Add(Me.Label1)
-        Me.lblGross.Name = "lblGross"
-        Me.lblGross.Location = New System.Drawing.Point(66, 12)
-        Me.lblGross.Size = New System.Drawing.Size(80, 16)
-        Me.Frame2.Controls.Add(Me.lblGross)
-        Me.Label3.Name = "Label3"
-        Me.Label3.Text = "Tax"
-        Me.Label3.Location = New System.Drawing.Point(150, 12)
-        Me.Label3.Size = New System.Drawing.Size(40, 16)
-        Me.Frame2.Controls.Add(Me.Label3)
-        Me.lbltaxamt.Name = "lbltaxamt"
-        Me.lbltaxamt.Location = New System.Drawing.Point(192, 12)
-        Me.lbltaxamt.Size = New System.Drawing.Size(80, 16)
-        Me.Frame2.Controls.Add(Me.lbltaxamt)
-        Me.Label2.Name = "Label2"
-        Me.Label2.Text = "Disc."
-        Me.Label2.Location = New System.Drawing.Point(276, 12)
-        Me.Label2.Size = New System.Drawing.Size(40, 16)
-        Me.Frame2.Controls.Add(Me.Label2)
-        Me.lblproddisc.Name = "lblproddisc"
-        Me.lblproddisc.Location = New System.Drawing.Point(318, 12)
-        Me.lblproddisc.Size = New System.Drawing.Size(80, 16)
-        Me.Frame2.Controls.Add(Me.lblproddisc)
-        Me.Label13.Name = "Label13"
-        Me.Label13.Text = "Total"
-        Me.Label13.Location = New System.Drawing.Point(402, 12)
-        Me.Label13.Size = New System.Drawing.Size(40, 16)
-        Me.Frame2.Controls.Add(Me.Label13)
-        Me.lbltotAmt.Name = "lbltotAmt"
-        Me.lbltotAmt.Location = New System.Drawing.Point(444, 12)
-        Me.lbltotAmt.Size = New System.Drawing.Size(80, 16)
-        Me.Frame2.Controls.Add(Me.lbltotAmt)
-        Me.Label4.Name = "Label4"
-        Me.Label4.Location = New System.Drawing.Point(4, 32)
-        Me.Label4.Size = New System.Drawing.Size(60, 16)
-        Me.Frame2.Controls.Add(Me.Label4)
-        Me.Label5.Name = "Label5"
-        Me.Label5.Location = New System.Drawing.Point(66, 32)
-        Me.Label5.Size = New System.Drawing.Size(60, 16)
-        Me.Frame2.Controls.Add(Me.Label5)
-        Me.lbldiscounton.Name = "lbldiscounton"
-        Me.lbldiscounton.Location = New System.Drawing.Point(128, 32)
-        Me.lbldiscounton.Size = New System.Drawing.Size(60, 16)
-        Me.Frame2.Controls.Add(Me.lbldiscounton)
-        Me.Label7.Name = "Label7"
-        Me.Label7.Location = New System.Drawing.Point(190, 32)
-        Me.Label7.Size = New System.Drawing.Size(60, 16)
-        Me.Frame2.Controls.Add(Me.Label7)
-        Me.lbldiscpercent.Name = "lbldiscpercent"
-        Me.lbldiscpercent.Location = New System.Drawing.Point(252, 32)
-        Me.lbldiscpercent.Size = New System.Drawing.Size(60, 16)
-        Me.Frame2.Controls.Add(Me.lbldiscpercent)
-        Me.lblcashdiscamt.Name = "lblcashdiscamt"
-        Me.lblcashdiscamt.Location = New System.Drawing.Point(314, 32)
-        Me.lblcashdiscamt.Size = New System.Drawing.Size(60, 16)
-        Me.Frame2.Controls.Add(Me.lblcashdiscamt)
-        Me.lblcashdiscounton.Name = "lblcashdiscounton"
-        Me.lblcashdiscounton.Location = New System.Drawing.Point(376, 32)
-        Me.lblcashdiscounton.Size = New System.Drawing.Size(60, 16)
-        Me.Frame2.Controls.Add(Me.lblcashdiscounton)
-        Me.Label8.Name = "Label8"
-        Me.Label8.Location = New System.Drawing.Point(438, 32)
-        Me.Label8.Size = New System.Drawing.Size(60, 16)
-        Me.Frame2.Controls.Add(Me.Label8)
-        Me.lblexcisecs.Name = "lblexcisecs"
-        Me.lblexcisecs.Location = New System.Drawing.Point(500, 32)
-        Me.lblexcisecs.Size = New System.Drawing.Size(60, 16)
-        Me.Frame2.Controls.Add(Me.lblexcisecs)
-        Me.Label9.Name = "Label9"
-        Me.Label9.Location = New System.Drawing.Point(562, 32)
-        Me.Label9.Size = New System.Drawing.Size(60, 16)
-        Me.Frame2.Controls.Add(Me.Label9)
-        Me.lblfrieght.Name = "lblfrieght"
-        Me.lblfrieght.Location = New System.Drawing.Point(624, 32)
-        Me.lblfrieght.Size = New System.Drawing.Size(60, 16)
-        Me.Frame2.Controls.Add(Me.lblfrieght)
-        Me.Label10.Name = "Label10"
-        Me.Label10.Location = New System.Drawing.Point(686, 32)
-        Me.Label10.Size = New System.Drawing.Size(60, 16)
-        Me.Frame2.Controls.Add(Me.Label10)
-        Me.lblotherAdj.Name = "lblotherAdj"
-        Me.lblotherAdj.Location = New System.Drawing.Point(748, 32)
-        Me.lblotherAdj.Size = New System.Drawing.Size(60, 16)
-        Me.Frame2.Controls.Add(Me.lblotherAdj)
-        Me.Label11.Name = "Label11"
-        Me.Label11.Location = New System.Drawing.Point(4, 52)
-        Me.Label11.Size = New System.Drawing.Size(60, 16)
-        Me.Frame2.Controls.Add(Me.Label11)
-        Me.lblroundedoff.Name = "lblroundedoff"
-        Me.lblroundedoff.Location = New System.Drawing.Point(66, 52)
-        Me.lblroundedoff.Size = New System.Drawing.Size(60, 16)
-        Me.Frame2.Controls.Add(Me.lblroundedoff)
-        Me.Line4.Name = "Line4"
-        Me.Line4.Location = New System.Drawing.Point(128, 52)
-        Me.Line4.Size = New System.Drawing.Size(60, 2)
-        Me.Frame2.Controls.Add(Me.Line4)
-        Me.lblFocusObjIndex.Name = "lblFocusObjIndex"
-        Me.lblFocusObjIndex.Location = New System.Drawing.Point(190, 52)
-        Me.lblFocusObjIndex.Size = New System.Drawing.Size(60, 16)
+        Place(Me.Frame2, "Frame2", "", 0, 226, 920, 90, Me)
+        Place(Me.Label1, "Label1", "Gross", 4, 12, 60, 16, Me.Frame2)
+        Place(Me.lblGross, "lblGross", "", 66, 12, 80, 16, Me.Frame2)
+        Place(Me.Label3, "Label3", "Tax", 150, 12, 40, 16, Me.Frame2)
+        Place(Me.lbltaxamt, "lbltaxamt", "", 192, 12, 80, 16, Me.Frame2)
+        Place(Me.Label2, "Label2", "Disc.", 276, 12, 40, 16, Me.Frame2)
+        Place(Me.lblproddisc, "lblproddisc", "", 318, 12, 80, 16, Me.Frame2)
+        Place(Me.Label13, "Label13", "Total", 402, 12, 40, 16, Me.Frame2)
+        Place(Me.lbltotAmt, "lbltotAmt", "", 444, 12, 80, 16, Me.Frame2)
+        Place(Me.Label4, "Label4", "", 4, 32, 60, 16, Me.Frame2)
+        Place(Me.Label5, "Label5", "", 66, 32, 60, 16, Me.Frame2)
+        Place(Me.lbldiscounton, "lbldiscounton", "", 128, 32, 60, 16, Me.Frame2)
+        Place(Me.Label7, "Label7", "", 190, 32, 60, 16, Me.Frame2)
+        Place(Me.lbldiscpercent, "lbldiscpercent", "", 252, 32, 60, 16, Me.Frame2)
+        Place(Me.lblcashdiscamt, "lblcashdiscamt", "", 314, 32, 60, 16, Me.Frame2)
+        Place(Me.lblcashdiscounton, "lblcashdiscounton", "", 376, 32, 60, 16, Me.Frame2)
+        Place(Me.Label8, "Label8", "", 438, 32, 60, 16, Me.Frame2)
+        Place(Me.lblexcisecs, "lblexcisecs", "", 500, 32, 60, 16, Me.Frame2)
+        Place(Me.Label9, "Label9", "", 562, 32, 60, 16, Me.Frame2)
+        Place(Me.lblfrieght, "lblfrieght", "", 624, 32, 60, 16, Me.Frame2)
+        Place(Me.Label10, "Label10", "", 686, 32, 60, 16, Me.Frame2)
+        Place(Me.lblotherAdj, "lblotherAdj", "", 748, 32, 60, 16, Me.Frame2)
+        Place(Me.Label11, "Label11", "", 4, 52, 60, 16, Me.Frame2)
+        Place(Me.lblroundedoff, "lblroundedoff", "", 66, 52, 60, 16, Me.Frame2)
+        Place(Me.Line4, "Line4", "", 128, 52, 60, 2, Me.Frame2)
+        Place(Me.lblFocusObjIndex, "lblFocusObjIndex", "", 190, 52, 60, 16, Me.Frame2)
         Me.lblFocusObjIndex.Visible = False
-        Me.Frame2.Controls.Add(Me.lblFocusObjIndex)
-        Me.Label19.Name = "Label19"
-        Me.Label19.Location = New System.Drawing.Point(252, 52)
-        Me.Label19.Size = New System.Drawing.Size(60, 16)
-        Me.Frame2.Controls.Add(Me.Label19)
-        Me.lblstatusWithoutsave.Name = "lblstatusWithoutsave"
-        Me.lblstatusWithoutsave.Location = New System.Drawing.Point(314, 52)
-        Me.lblstatusWithoutsave.Size = New System.Drawing.Size(100, 16)
-        Me.Frame2.Controls.Add(Me.lblstatusWithoutsave)
-        Me.Command1.Name = "Command1"
-        Me.Command1.Text = "&Accept"
-        Me.Command1.Location = New System.Drawing.Point(700, 52)
-        Me.Command1.Size = New System.Drawing.Size(100, 30)
-        Me.Frame2.Controls.Add(Me.Command1)
-        Me.Command3.Name = "Command3"
-        Me.Command3.Text = "&Cancel"
-        Me.Command3.Location = New System.Drawing.Point(806, 52)
-        Me.Command3.Size = New System.Drawing.Size(100, 30)
-        Me.Frame2.Controls.Add(Me.Command3)
-        Me.GroupBox1.Name = "GroupBox1"
-        Me.GroupBox1.Location = New System.Drawing.Point(0, 316)
-        Me.GroupBox1.Size = New System.Drawing.Size(920, 100)
-        Me.Controls.Add(Me.GroupBox1)
-        Me.rcmapplicable.Name = "rcmapplicable"
-        Me.rcmapplicable.Text = "RCM Applicable"
-        Me.rcmapplicable.Location = New System.Drawing.Point(4, 12)
-        Me.rcmapplicable.Size = New System.Drawing.Size(120, 20)
-        Me.GroupBox1.Controls.Add(Me.rcmapplicable)
-        Me.Label26.Name = "Label26"
-        Me.Label26.Text = "Voucher Amt."
-        Me.Label26.Location = New System.Drawing.Point(128, 14)
-        Me.Label26.Size = New System.Drawing.Size(80, 16)
-        Me.GroupBox1.Controls.Add(Me.Label26)
-        Me.lbvoucheramt.Name = "lbvoucheramt"
-        Me.lbvoucheramt.Location = New System.Drawing.Point(210, 14)
-        Me.lbvoucheramt.Size = New System.Drawing.Size(80, 16)
-        Me.GroupBox1.Controls.Add(Me.lbvoucheramt)
-        Me.Label27.Name = "Label27"
-        Me.Label27.Text = "On Amt."
-        Me.Label27.Location = New System.Drawing.Point(294, 14)
-        Me.Label27.Size = New System.Drawing.Size(60, 16)
-        Me.GroupBox1.Controls.Add(Me.Label27)
-        Me.lbonamt.Name = "lbonamt"
-        Me.lbonamt.Location = New System.Drawing.Point(356, 14)
-        Me.lbonamt.Size = New System.Drawing.Size(80, 16)
-        Me.GroupBox1.Controls.Add(Me.lbonamt)
-        Me.txtdramt.Name = "txtdramt"
-        Me.txtdramt.Location = New System.Drawing.Point(440, 12)
-        Me.txtdramt.Size = New System.Drawing.Size(80, 20)
-        Me.GroupBox1.Controls.Add(Me.txtdramt)
-        Me.Txtonamount.Name = "Txtonamount"
-        Me.Txtonamount.Location = New System.Drawing.Point(524, 12)
-        Me.Txtonamount.Size = New System.Drawing.Size(80, 20)
-        Me.GroupBox1.Controls.Add(Me.Txtonamount)
-        Me.Label25.Name = "Label25"
-        Me.Label25.Location = New System.Drawing.Point(608, 14)
-        Me.Label25.Size = New System.Drawing.Size(60, 16)
-        Me.GroupBox1.Controls.Add(Me.Label25)
-        Me.lbqgpamt.Name = "lbqgpamt"
-        Me.lbqgpamt.Location = New System.Drawing.Point(670, 14)
-        Me.lbqgpamt.Size = New System.Drawing.Size(80, 16)
-        Me.GroupBox1.Controls.Add(Me.lbqgpamt)
-        Me.Label28.Name = "Label28"
-        Me.Label28.Location = New System.Drawing.Point(754, 14)
-        Me.Label28.Size = New System.Drawing.Size(80, 16)
+        Place(Me.Label19, "Label19", "", 252, 52, 60, 16, Me.Frame2)
+        Place(Me.lblstatusWithoutsave, "lblstatusWithoutsave", "", 314, 52, 100, 16, Me.Frame2)
+        Place(Me.Command1, "Command1", "&Accept", 700, 52, 100, 30, Me.Frame2)
+        Place(Me.Command3, "Command3", "&Cancel", 806, 52, 100, 30, Me.Frame2)
+        Place(Me.GroupBox1, "GroupBox1", "", 0, 316, 920, 100, Me)
+        Place(Me.rcmapplicable, "rcmapplicable", "RCM Applicable", 4, 12, 120, 20, Me.GroupBox1)
+        Place(Me.Label26, "Label26", "Voucher Amt.", 128, 14, 80, 16, Me.GroupBox1)
+        Place(Me.lbvoucheramt, "lbvoucheramt", "", 210, 14, 80, 16, Me.GroupBox1)
+        Place(Me.Label27, "Label27", "On Amt.", 294, 14, 60, 16, Me.GroupBox1)
+        Place(Me.lbonamt, "lbonamt", "", 356, 14, 80, 16, Me.GroupBox1)
+        Place(Me.txtdramt, "txtdramt", "", 440, 12, 80, 20, Me.GroupBox1)
+        Place(Me.Txtonamount, "Txtonamount", "", 524, 12, 80, 20, Me.GroupBox1)
+        Place(Me.Label25, "Label25", "", 608, 14, 60, 16, Me.GroupBox1)
+        Place(Me.lbqgpamt, "lbqgpamt", "", 670, 14, 80, 16, Me.GroupBox1)
+        Place(Me.Label28, "Label28", "", 754, 14, 80, 16, Me.GroupBox1)
         Me.Label28.Visible = False
-        Me.GroupBox1.Controls.Add(Me.Label28)
-        Me.Label29.Name = "Label29"
-        Me.Label29.Location = New System.Drawing.Point(838, 14)
-        Me.Label29.Size = New System.Drawing.Size(80, 16)
+        Place(Me.Label29, "Label29", "", 838, 14, 80, 16, Me.GroupBox1)
         Me.Label29.Visible = False
-        Me.GroupBox1.Controls.Add(Me.Label29)
-        Me.Label31.Name = "Label31"
-        Me.Label31.Location = New System.Drawing.Point(4, 36)
-        Me.Label31.Size = New System.Drawing.Size(60, 16)
-        Me.GroupBox1.Controls.Add(Me.Label31)
-        Me.Label32.Name = "Label32"
-        Me.Label32.Location = New System.Drawing.Point(66, 36)
-        Me.Label32.Size = New System.Drawing.Size(60, 16)
-        Me.GroupBox1.Controls.Add(Me.Label32)
-        Me.Label33.Name = "Label33"
-        Me.Label33.Location = New System.Drawing.Point(128, 36)
-        Me.Label33.Size = New System.Drawing.Size(60, 16)
-        Me.GroupBox1.Controls.Add(Me.Label33)
-        Me.lbqproddisc.Name = "lbqproddisc"
-        Me.lbqproddisc.Location = New System.Drawing.Point(190, 36)
-        Me.lbqproddisc.Size = New System.Drawing.Size(60, 16)
-        Me.GroupBox1.Controls.Add(Me.lbqproddisc)
-        Me.Label39.Name = "Label39"
-        Me.Label39.Location = New System.Drawing.Point(252, 36)
-        Me.Label39.Size = New System.Drawing.Size(60, 16)
-        Me.GroupBox1.Controls.Add(Me.Label39)
-        Me.lbqltotAmt.Name = "lbqltotAmt"
-        Me.lbqltotAmt.Location = New System.Drawing.Point(314, 36)
-        Me.lbqltotAmt.Size = New System.Drawing.Size(60, 16)
-        Me.GroupBox1.Controls.Add(Me.lbqltotAmt)
-        Me.Label41.Name = "Label41"
-        Me.Label41.Location = New System.Drawing.Point(376, 36)
-        Me.Label41.Size = New System.Drawing.Size(60, 16)
-        Me.GroupBox1.Controls.Add(Me.Label41)
-        Me.Label42.Name = "Label42"
-        Me.Label42.Location = New System.Drawing.Point(438, 36)
-        Me.Label42.Size = New System.Drawing.Size(60, 16)
-        Me.GroupBox1.Controls.Add(Me.Label42)
-        Me.Label43.Name = "Label43"
-        Me.Label43.Location = New System.Drawing.Point(500, 36)
-        Me.Label43.Size = New System.Drawing.Size(60, 16)
-        Me.GroupBox1.Controls.Add(Me.Label43)
-        Me.Label44.Name = "Label44"
-        Me.Label44.Location = New System.Drawing.Point(562, 36)
-        Me.Label44.Size = New System.Drawing.Size(60, 16)
-        Me.GroupBox1.Controls.Add(Me.Label44)
-        Me.Label45.Name = "Label45"
-        Me.Label45.Location = New System.Drawing.Point(624, 36)
-        Me.Label45.Size = New System.Drawing.Size(60, 16)
-        Me.GroupBox1.Controls.Add(Me.Label45)
-        Me.Label46.Name = "Label46"
-        Me.Label46.Location = New System.Drawing.Point(686, 36)
-        Me.Label46.Size = New System.Drawing.Size(60, 16)
-        Me.GroupBox1.Controls.Add(Me.Label46)
-        Me.Label47.Name = "Label47"
-        Me.Label47.Location = New System.Drawing.Point(748, 36)
-        Me.Label47.Size = New System.Drawing.Size(60, 16)
-        Me.GroupBox1.Controls.Add(Me.Label47)
-        Me.Label48.Name = "Label48"
-        Me.Label48.Location = New System.Drawing.Point(810, 36)
-        Me.Label48.Size = New System.Drawing.Size(60, 16)
-        Me.GroupBox1.Controls.Add(Me.Label48)
-        Me.Label49.Name = "Label49"
-        Me.Label49.Location = New System.Drawing.Point(4, 56)
-        Me.Label49.Size = New System.Drawing.Size(60, 16)
-        Me.GroupBox1.Controls.Add(Me.Label49)
-        Me.Label50.Name = "Label50"
-        Me.Label50.Location = New System.Drawing.Point(66, 56)
-        Me.Label50.Size = New System.Drawing.Size(60, 16)
-        Me.GroupBox1.Controls.Add(Me.Label50)
-        Me.Label51.Name = "Label51"
-        Me.Label51.Location = New System.Drawing.Point(128, 56)
-        Me.Label51.Size = New System.Drawing.Size(60, 16)
-        Me.GroupBox1.Controls.Add(Me.Label51)
-        Me.Label52.Name = "Label52"
-        Me.Label52.Location = New System.Drawing.Point(190, 56)
-        Me.Label52.Size = New System.Drawing.Size(60, 16)
-        Me.GroupBox1.Controls.Add(Me.Label52)
-        Me.Label53.Name = "Label53"
-        Me.Label53.Location = New System.Drawing.Point(252, 56)
-        Me.Label53.Size = New System.Drawing.Size(60, 16)
-        Me.GroupBox1.Controls.Add(Me.Label53)
-        Me.Label54.Name = "Label54"
-        Me.Label54.Location = New System.Drawing.Point(314, 56)
-        Me.Label54.Size = New System.Drawing.Size(60, 16)
-        Me.GroupBox1.Controls.Add(Me.Label54)
-        Me.Label55.Name = "Label55"
-        Me.Label55.Location = New System.Drawing.Point(376, 56)
-        Me.Label55.Size = New System.Drawing.Size(60, 16)
-        Me.GroupBox1.Controls.Add(Me.Label55)
-        Me.lbqroundedoff.Name = "lbqroundedoff"
-        Me.lbqroundedoff.Location = New System.Drawing.Point(438, 56)
-        Me.lbqroundedoff.Size = New System.Drawing.Size(60, 16)
-        Me.GroupBox1.Controls.Add(Me.lbqroundedoff)
-        Me.Label57.Name = "Label57"
-        Me.Label57.Location = New System.Drawing.Point(500, 56)
-        Me.Label57.Size = New System.Drawing.Size(60, 16)
-        Me.GroupBox1.Controls.Add(Me.Label57)
-        Me.Text2.Name = "Text2"
-        Me.Text2.Location = New System.Drawing.Point(562, 56)
-        Me.Text2.Size = New System.Drawing.Size(80, 20)
+        Place(Me.Label31, "Label31", "", 4, 36, 60, 16, Me.GroupBox1)
+        Place(Me.Label32, "Label32", "", 66, 36, 60, 16, Me.GroupBox1)
+        Place(Me.Label33, "Label33", "", 128, 36, 60, 16, Me.GroupBox1)
+        Place(Me.lbqproddisc, "lbqproddisc", "", 190, 36, 60, 16, Me.GroupBox1)
+        Place(Me.Label39, "Label39", "", 252, 36, 60, 16, Me.GroupBox1)
+        Place(Me.lbqltotAmt, "lbqltotAmt", "", 314, 36, 60, 16, Me.GroupBox1)
+        Place(Me.Label41, "Label41", "", 376, 36, 60, 16, Me.GroupBox1)
+        Place(Me.Label42, "Label42", "", 438, 36, 60, 16, Me.GroupBox1)
+        Place(Me.Label43, "Label43", "", 500, 36, 60, 16, Me.GroupBox1)
+        Place(Me.Label44, "Label44", "", 562, 36, 60, 16, Me.GroupBox1)
+        Place(Me.Label45, "Label45", "", 624, 36, 60, 16, Me.GroupBox1)
+        Place(Me.Label46, "Label46", "", 686, 36, 60, 16, Me.GroupBox1)
+        Place(Me.Label47, "Label47", "", 748, 36, 60, 16, Me.GroupBox1)
+        Place(Me.Label48, "Label48", "", 810, 36, 60, 16, Me.GroupBox1)
+        Place(Me.Label49, "Label49", "", 4, 56, 60, 16, Me.GroupBox1)
+        Place(Me.Label50, "Label50", "", 66, 56, 60, 16, Me.GroupBox1)
+        Place(Me.Label51, "Label51", "", 128, 56, 60, 16, Me.GroupBox1)
+        Place(Me.Label52, "Label52", "", 190, 56, 60, 16, Me.GroupBox1)
+        Place(Me.Label53, "Label53", "", 252, 56, 60, 16, Me.GroupBox1)
+        Place(Me.Label54, "Label54", "", 314, 56, 60, 16, Me.GroupBox1)
+        Place(Me.Label55, "Label55", "", 376, 56, 60, 16, Me.GroupBox1)
+        Place(Me.lbqroundedoff, "lbqroundedoff", "", 438, 56, 60, 16, Me.GroupBox1)
+        Place(Me.Label57, "Label57", "", 500, 56, 60, 16, Me.GroupBox1)
+        Place(Me.Text2, "Text2", "", 562, 56, 80, 20, Me.GroupBox1)
         Me.Text2.Mask = "##/##/####"
-        Me.GroupBox1.Controls.Add(Me.Text2)
-        Me.TxtVchno.Name = "TxtVchno"
-        Me.TxtVchno.Location = New System.Drawing.Point(646, 56)
-        Me.TxtVchno.Size = New System.Drawing.Size(80, 20)
-        Me.GroupBox1.Controls.Add(Me.TxtVchno)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Location = New System.Drawing.Point(730, 56)
-        Me.Button1.Size = New System.Drawing.Size(80, 26)
-        Me.GroupBox1.Controls.Add(Me.Button1)
-        Me.Button2.Name = "Button2"
-        Me.Button2.Text = "&Save"
-        Me.Button2.Location = New System.Drawing.Point(814, 56)
-        Me.Button2.Size = New System.Drawing.Size(80, 26)
-        Me.GroupBox1.Controls.Add(Me.Button2)
-        Me.Lblstatus.Name = "Lblstatus"
-        Me.Lblstatus.Location = New System.Drawing.Point(0, 400)
-        Me.Lblstatus.Size = New System.Drawing.Size(200, 16)
+        Place(Me.TxtVchno, "TxtVchno", "", 646, 56, 80, 20, Me.GroupBox1)
+        Place(Me.Button1, "Button1", "", 730, 56, 80, 26, Me.GroupBox1)
+        Place(Me.Button2, "Button2", "&Save", 814, 56, 80, 26, Me.GroupBox1)
+        Place(Me.Lblstatus, "Lblstatus", "", 0, 400, 200, 16, Me)
         Me.Lblstatus.Visible = False
-        Me.Controls.Add(Me.Lblstatus)
-        Me.lblCallerForm.Name = "lblCallerForm"
-        Me.lblCallerForm.Location = New System.Drawing.Point(204, 400)
-        Me.lblCallerForm.Size = New System.Drawing.Size(100, 16)
+        Place(Me.lblCallerForm, "lblCallerForm", "", 204, 400, 100, 16, Me)
         Me.lblCallerForm.Visible = False
-        Me.Controls.Add(Me.lblCallerForm)
         Me.Timer1.Interval = 500
         CType(Me.RkFlexGrid, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ClientSize = New System.Drawing.Size(920, 420)
         Me.Text = "Reverse Charge Detail"
         Me.Name = "pmsFrmRevChargeVhrObjJK"
+    End Sub
+
+    ''' <summary>Names a control, sets its caption and bounds and puts it on its container.</summary>
+    Private Sub Place(ByVal C As System.Windows.Forms.Control, ByVal Name As String, ByVal Caption As String, ByVal X As Integer, ByVal Y As Integer, ByVal W As Integer, ByVal H As Integer, ByVal Parent As System.Windows.Forms.Control)
+        C.Name = Name : C.Text = Caption : C.SetBounds(X, Y, W, H) : Parent.Controls.Add(C)
     End Sub
 #End Region
 End Class

@@ -9,6 +9,10 @@ Friend Class P002Db
     Public ReadOnly M As New PmsAcFrNet4.Main
 
     Public Sub New(ParamArray sql() As String)
+        ' Windows a failed test left open would block the next one.
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            f.Dispose()
+        Next
         Dim d As String = AppDomain.CurrentDomain.BaseDirectory
         Do Until IO.File.Exists(IO.Path.Combine(d, "schema", "pms.sql"))
             d = IO.Path.GetDirectoryName(d.TrimEnd("/"c))
@@ -38,6 +42,25 @@ Friend Class P002Db
     Public Shared Sub Answer(ByVal result As DialogResult)
         Modal.WhenShown("MessageBoxForm", Sub(f) f.DialogResult = result)
     End Sub
+
+    ''' <summary>Raises a key on a control as the keyboard would (KeyDown, or KeyPress for a character).</summary>
+    Public Shared Sub Key(ByVal c As Control, ByVal k As Object)
+        Dim name As String = If(TypeOf k Is Char, "OnKeyPress", "OnKeyDown")
+        Dim args As Object = If(TypeOf k Is Char, CObj(New KeyPressEventArgs(CChar(k))), New KeyEventArgs(CType(k, Keys)))
+        c.GetType().GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {args})
+    End Sub
+
+    ''' <summary>Answers every message box with the given button until the timer is stopped.</summary>
+    Public Shared Function AnswerAll(ByVal result As DialogResult) As Timer
+        Dim tm As New Timer With {.Interval = 50}
+        AddHandler tm.Tick, Sub()
+                                For Each f As Form In Application.OpenForms
+                                    If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then f.DialogResult = result
+                                Next
+                            End Sub
+        tm.Start()
+        Return tm
+    End Function
 
     Public Shared Function OpenForm(ByVal name As String) As Form
         Return Application.OpenForms.Cast(Of Form)().Last(Function(f) f.Name = name)

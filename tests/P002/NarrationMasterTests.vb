@@ -1,0 +1,27 @@
+Imports Xunit
+Imports AxMSHierarchicalFlexGridLib
+
+' The narration master from the voucher's narration box: Insert saves the text, F2 picks it back.
+Public Class NarrationMasterTests
+    <Fact>
+    Public Sub NarrationIsSavedWithInsertAndPickedWithF2()
+        Dim t As New P002Db()
+        t.M.jkShowVoucherEntry(t.Con, t.Db, "programmer")
+        Dim f As Form = P002Db.OpenForm("Form7JK")
+        Dim box As Control = Modal.Ctl(f, "Text15")
+        box.Text = "BEING FREIGHT PAID"
+        P002Db.Answer(DialogResult.Yes)
+        P002Db.Key(box, Keys.Insert)
+        Assert.Equal("BEING FREIGHT PAID", t.Value("select Ndetail from nmaster"))
+
+        box.Text = ""
+        Modal.WhenShown("Sk_FrmNmasterJK", Sub(w)
+                                                Dim g = CType(Modal.Ctl(w, "MSHFlexGrid1"), AxMSHFlexGrid)
+                                                g.Row = 1
+                                                P002Db.Key(g, ChrW(13))
+                                            End Sub)
+        P002Db.Key(box, Keys.F2)
+        Assert.Equal("BEING FREIGHT PAID", box.Text)
+        f.Dispose()
+    End Sub
+End Class
