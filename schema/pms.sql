@@ -761,7 +761,7 @@ CREATE TABLE [Sale_TaxAc] (
 );
 
 CREATE TABLE [saledetail] (
-  amount DOUBLE DEFAULT 0, batchno TEXT DEFAULT '', batchtoprint TEXT, discount DOUBLE DEFAULT 0,
+  amount DOUBLE DEFAULT 0, orderno TEXT DEFAULT '', rscalamt DOUBLE DEFAULT 0, rscalamtdis DOUBLE DEFAULT 0, batchno TEXT DEFAULT '', batchtoprint TEXT, discount DOUBLE DEFAULT 0,
   discountper DOUBLE DEFAULT 0, discountrs DOUBLE DEFAULT 0, disfornet DOUBLE DEFAULT 0, disqty DOUBLE DEFAULT 0,
   excise TEXT DEFAULT '', Expdate DATETIME, freequantity DOUBLE DEFAULT 0, godownname TEXT DEFAULT '',
   invno TEXT DEFAULT '', mrp DOUBLE DEFAULT 0, netamount DOUBLE DEFAULT 0, netrate DOUBLE DEFAULT 0,

@@ -3,7 +3,7 @@ Imports belteRel.sysCommonClassNet4
 Partial Public Class pmsSeldetec
     Inherits System.Windows.Forms.Form
 
-    Dim asCon As System.Data.OleDb.OleDbConnection
+    Dim asCon As New System.Data.OleDb.OleDbConnection
     Private MouseX As Integer
     Private MouseY As Integer
 

@@ -13,11 +13,11 @@ Partial Public Class pmsSeldetec
         End If
         Dim cmd As New OleDbCommand("select sno from " & rTableName & " where fordate=?", rcon)
         cmd.Parameters.Add("@fordate", OleDbType.Date).Value = rDate.Date
-        Dim sno As Object = cmd.ExecuteScalar()
+        Dim dr As OleDbDataReader = cmd.ExecuteReader()
+        jk_CheckForDate = dr.Read()
+        If jk_CheckForDate Then rSno = Val(dr(0) & "")
+        dr.Close()
         cmd.Dispose()
-        If sno Is Nothing OrElse IsDBNull(sno) Then Return False
-        rSno = Val(sno)
-        Return True
     End Function
 
     Private Sub JK_showSaveOrdeManipulation(ByVal refresh As Boolean)

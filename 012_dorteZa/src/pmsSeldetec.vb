@@ -3,10 +3,10 @@ Imports System.Data.OleDb
 Partial Public Class pmsSeldetec
     Inherits System.Windows.Forms.Form
 
-    Dim dtF, dtFV, dtFP, dtV, dtVParty, dtP, dtPRate As DataTable
+    Dim dtF, dtFV, dtFP, dtV, dtVParty, dtP, dtPRate As New DataTable
     Dim asConStr As String
-    Dim dtWBOrder, dtWBOrderDetail As DataTable
-    Dim dtParty As DataTable
+    Dim dtWBOrder, dtWBOrderDetail As New DataTable
+    Dim dtParty As New DataTable
 
     Friend WithEvents dg As System.Windows.Forms.DataGridView
     Friend WithEvents dtPick As System.Windows.Forms.DateTimePicker

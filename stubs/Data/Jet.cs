@@ -207,7 +207,38 @@ namespace JetStandIn
             {
                 using (var cmd = c.CreateCommand()) { cmd.CommandText = "PRAGMA journal_mode=WAL"; cmd.ExecuteNonQuery(); }
                 RunScript(c, File.ReadAllText(scriptPath));
+                DateTriggers(c);
             }
+        }
+
+        /// <summary>
+        /// Jet turns text written into a date column into a date (by the locale); SQL text such as
+        /// INSERT ... VALUES ('06/06/2024') would stay text here, so each date column gets triggers
+        /// that store such text in the one date form.
+        /// </summary>
+        static void DateTriggers(SqliteConnection c)
+        {
+            var sb = new StringBuilder();
+            var tables = new List<string>();
+            using (var cmd = c.CreateCommand())
+            {
+                cmd.CommandText = "SELECT name FROM sqlite_master WHERE type='table' AND name NOT LIKE 'sqlite_%'";
+                using (var r = cmd.ExecuteReader()) while (r.Read()) tables.Add(r.GetString(0));
+            }
+            foreach (var t in tables)
+                using (var cmd = c.CreateCommand())
+                {
+                    cmd.CommandText = "PRAGMA table_info([" + t + "])";
+                    using (var r = cmd.ExecuteReader())
+                        while (r.Read())
+                        {
+                            if (!Regex.IsMatch(Convert.ToString(r[2]), @"(?i)^(DATE|DATETIME|TIME|TIMESTAMP|SMALLDATE)\b")) continue;
+                            string col = r.GetString(1), when = " WHEN typeof(NEW.[" + col + "])='text' AND NEW.[" + col + "] NOT GLOB '[0-9][0-9][0-9][0-9]-[0-9][0-9]-[0-9][0-9]*' BEGIN UPDATE [" + t + "] SET [" + col + "]=J_DATENORM(NEW.[" + col + "]) WHERE rowid=NEW.rowid; END;";
+                            sb.Append("CREATE TRIGGER [jd_" + t + "_" + col + "_i] AFTER INSERT ON [" + t + "]" + when);
+                            sb.Append("CREATE TRIGGER [jd_" + t + "_" + col + "_u] AFTER UPDATE OF [" + col + "] ON [" + t + "]" + when);
+                        }
+                }
+            if (sb.Length > 0) using (var cmd = c.CreateCommand()) { cmd.CommandText = sb.ToString(); cmd.ExecuteNonQuery(); }
         }
 
         /// <summary>Runs an SQL script (SQLite dialect) on a database file; text columns get COLLATE NOCASE, real types DOUBLE.</summary>

@@ -120,6 +120,8 @@ namespace JetStandIn.Functions
     public class FIsNull : SqliteFunction { public override object Invoke(object[] a) => H.N(a[0]) ? 1L : 0L; }
     [SqliteFunction(Name = "J_CHR", Arguments = 1, FuncType = FunctionType.Scalar)]
     public class FChr : SqliteFunction { public override object Invoke(object[] a) => ((char)(int)Jet.Num(a[0])).ToString(); }
+    [SqliteFunction(Name = "J_DATENORM", Arguments = 1, FuncType = FunctionType.Scalar)]
+    public class FDateNorm : SqliteFunction { public override object Invoke(object[] a) { var d = a[0] is string s ? Jet.CultureDate(s) : null; return d.HasValue ? Jet.DateText(d.Value) : H.N(a[0]) || Jet.Text(a[0]).Trim().Length == 0 ? null : a[0]; } }
     [SqliteFunction(Name = "J_CDATE", Arguments = 1, FuncType = FunctionType.Scalar)]
     public class FCDate : SqliteFunction { public override object Invoke(object[] a) => H.D(Jet.ParseDate(a[0])); }
     [SqliteFunction(Name = "J_CSTR", Arguments = 1, FuncType = FunctionType.Scalar)]
