@@ -17,18 +17,26 @@ Public Module StartUp
     Public Mdi As MDIForm1
     Public Rights As PmsUserRightsNet4.Main
     Public RecentMenu As New PmsRmAppNet4.Main With {.AppName = "Pms"}
+    Public Accounts As PmsAcFrNet4.Main
+    ''' <summary>004's report entries by family: "family|item|entry routine of ReportEssNet".</summary>
+    Public Reports As String() = {"Sales|Sale Bills|SaleReportBillAll_Main", "Sales|Product Wise Sale|ProductWiseSaleReport_Main", "Pack / Challan|Pack Bills|PackReportBillAll_Main",
+        "Orders|Party Product By Order|PartyProductByOrderIn_Main", "Purchase|Purchase Bill Copy|PurchaseReportBillCopy_Main", "Outstanding|Ageing (All Parties)|AgeOutAllParty_main",
+        "Collection|Income (All)|IncomeReportAll_main", "Stock|Stock Ledger|StockLedgerProduct_MAIN", "Profit|Product Wise Profit|ProfitProductWise_Main",
+        "Day / Month|Day Report|SK_DayReport_Main", "GST / HSN|HSN Product List|MR_HSNProdList_Main", "Masters / Listings|Price List|PriceListAll_Main"}
+    Public ReportStack(100, 20) As Object
 
-    ''' <summary>args(0), if given, names the settings file (default: pms.settings beside the program).</summary>
+    ''' <summary>args(0), if it is a file, names the settings file (default: pms.settings beside the program); 005 restarts the program with "True".</summary>
     Public Sub Main(ByVal args As String())
         Application.EnableVisualStyles()
-        ReadSettings(If(args.Length > 0, args(0), Path.Combine(Home, "pms.settings")))
+        ReadSettings(If(args.Length > 0 AndAlso File.Exists(args(0)), args(0), Path.Combine(Home, "pms.settings")))
         OpenDatabases()
         Rights = New PmsUserRightsNet4.Main With {.G_conJK = G_Con}
         If Not LogIn() Then Exit Sub
         Mdi = New MDIForm1
         StartJobs()
         Rights.LoadMain(G_Con, Mdi, LoginOperator)
-        Call New JK_FrmTimerJK().JK_StartTimer()
+        ' 008's idle log-out reads the idle time through user32, which only Windows has.
+        If Environment.OSVersion.Platform = PlatformID.Win32NT Then Call New JK_FrmTimerJK().JK_StartTimer()
         Application.Run(Mdi)
     End Sub
 
@@ -78,13 +86,22 @@ Public Module StartUp
         Call New belteRel.Main().InitializeSession(ADOStrcnn, VatConStr, LoginOperator, Today, Now, False, 0)
         PmsGstValidationDll.clsMainM.apiUrl = Settings("WebServices")
         RecentMenu.LoadPro(Db.OpenRecordset("parameter"))
+        Accounts = New PmsAcFrNet4.Main
+        Accounts.main(Db, G_Con)
+        AddHandler Mdi.mnuvocmainent.Click, Sub() Accounts.jkShowVoucherEntry(G_Con, Db, LoginOperator, Mdi)
+        AddHandler Mdi.mnuprdent.Click, Sub() Accounts.pmsShowProductServeMaster(G_Con, Db, LoginOperator, Mdi)
+        For Each r As String() In Reports.Select(Function(x) x.Split("|"c))
+            Dim family As ToolStripItem = Mdi.mnuutlrptana.DropDownItems("mnurpt" & r(0))
+            If family Is Nothing Then family = New ToolStripMenuItem(r(0), Nothing, Nothing, "mnurpt" & r(0)) : Mdi.mnuutlrptana.DropDownItems.Add(family)
+            CType(family, ToolStripMenuItem).DropDownItems.Add(New ToolStripMenuItem(r(1), Nothing, Sub() RunReport(r(2)), "mnurpt" & r(2)))
+        Next
         AddHandler Mdi.mnurestart.Click, AddressOf Restart
         AddHandler Mdi.mnuutlchangeuser.Click, Sub() If LogIn() Then Rights.LoadMain(G_Con, Mdi, LoginOperator)
         Mdi.mnuutlusernew.DropDownItems.Add(New ToolStripMenuItem("Operator Group", Nothing, Sub() Rights.ShowOperatorGroupEntry(G_Con, Mdi), "mnuutlusergroup"))
         AddHandler Mdi.mnuaccmaster.Click, Sub() Call New PmsPartyModificationNet4.Main().jkShowPartyModification(G_Con, Mdi)
         Mdi.mnuMoresettings.DropDownItems.Add(New ToolStripMenuItem("GST Settings", Nothing, Sub() GstSettings(), "mnugstsetting"))
         Mdi.mnusale.DropDownItems.Add(New ToolStripMenuItem("E-Invoice", Nothing, Sub() EInvoice(), "mnusaleeinvoice"))
-        Mdi.mnusale.DropDownItems.Add(New ToolStripMenuItem("Cancel IRN", Nothing, Sub() Child(Gst().fnShowDeleteIRN(InputBox("Bill No."))), "mnusalecancelirn"))
+        Mdi.mnusale.DropDownItems.Add(New ToolStripMenuItem("Cancel IRN", Nothing, Sub() CancelIrn(), "mnusalecancelirn"))
         AddHandler Mdi.MNUEMI.Click, Sub() Call New dorteZa.xmlUtility().pmsOpenEMIEntryNormal(ADOStrcnn, Settings("RegistrationNo"))
         Mdi.mnusale.DropDownItems.Add(New ToolStripMenuItem("Web Orders", Nothing, Sub() Call New dorteZa.xmlUtility().pmsShowComfed(ADOStrcnn), "mnusaleweborder"))
         Mdi.mnusaleent1.DropDownItems.Add(New ToolStripMenuItem("Convert Sale Order To Sale Invoice", Nothing, Sub() Call New dorteZa.xmlUtility().pmsShowComfed(ADOStrcnn, 1, VatConStr), "mnusaleordertosale"))
@@ -120,8 +137,18 @@ Public Module StartUp
 
     ''' <summary>010's e-invoice build for the bills asked for (an SQL IN-list, e.g. 'A1','A2') over the financial year.</summary>
     Private Sub EInvoice()
-        Dim c As DAO.Recordset = Db.OpenRecordset("company")
-        Child(Gst().fnEInvoiceFormB(InputBox("Bill Nos. ('A1','A2')"), c.Fields("yearfrom").Value, c.Fields("yearto").Value))
+        Dim c As DAO.Recordset = Db.OpenRecordset("company"), bills As String = InputBox("Bill Nos. ('A1','A2')")
+        If bills <> "" Then Gst().fnEInvoiceFormB(bills, c.Fields("yearfrom").Value, c.Fields("yearto").Value)
+    End Sub
+
+    Private Sub CancelIrn()
+        Dim bill As String = InputBox("Bill No.")
+        If bill <> "" Then Gst().fnShowDeleteIRN(bill)
+    End Sub
+
+    ''' <summary>Runs a 004 report entry into a new 002 report form (Form11JK).</summary>
+    Private Sub RunReport(ByVal entry As String)
+        CallByName(New RalbeNix.ReportEssNet, entry, CallType.Method, New PmsAcFrNet4.Form11JK With {.MdiParent = Mdi}, ADOStrcnn, False, Today, Today, -1, ReportStack, LoginOperator)
     End Sub
 
     Private Sub MfgReports()

@@ -191,7 +191,7 @@ namespace JetStandIn
         {
             var path = PathFromConnect(connect);
             if (!File.Exists(path)) throw new FileNotFoundException("Could not find file '" + path + "'.", path);
-            var c = new SqliteConnection("Data Source=" + path + ";Version=3;FailIfMissing=True");
+            var c = new SqliteConnection("Data Source=" + path + ";Version=3;FailIfMissing=True;Journal Mode=Wal");
             c.Open();
             using (var cmd = c.CreateCommand()) { cmd.CommandText = "PRAGMA busy_timeout=5000"; cmd.ExecuteNonQuery(); }
             return c;

@@ -12,6 +12,8 @@ Public Class InvoiceNumberingTests
         IO.Directory.CreateDirectory(dir)
         cs = MakeDb("pms1.mdb", "pms.sql")
         vatCs = MakeDb("pmsvat1.mdb", "pmsvat.sql")
+        ' 007 keeps its connections open between calls: a test before this one may have left them on its own files.
+        Call New belteRel.Main().DisposeOleCon()
     End Sub
 
     ' A database file made from the project's schema script (schema/ at the top of the tree).
