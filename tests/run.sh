@@ -13,7 +13,8 @@ rm -f "$out"/results*.xml
 x=(); if [ -z "${DISPLAY:-}" ]; then x=(xvfb-run -a); fi
 classes=$(grep -l -E "<(Fact|Theory)" tests/*/*.vb | xargs grep -h -o -E "^Public Class [A-Za-z0-9_]+" | awk '{print $3}' | sort -u)
 for c in $classes; do
-  (cd "$out" && timeout 600 "${x[@]}" mono "$runner" Tests.dll -class "Tests.$c" -parallel none -noshadow -nologo -xml "results_$c.xml") || echo "$c: exit $?"
+  (cd "$out" && timeout 600 "${x[@]}" mono "$runner" Tests.dll -class "Tests.$c" -parallel none -noshadow -nologo -verbose -xml "results_$c.xml") > "$out/log_$c.txt" 2>&1 || echo "$c: exit $?"
+  grep -E "\[FAIL\]|^      " "$out/log_$c.txt" | head -40
 done
 python3 - "$out" $classes <<'PY'
 import sys, xml.etree.ElementTree as ET
@@ -23,7 +24,12 @@ for c in sys.argv[2:]:
         for a in ET.parse("%s/results_%s.xml" % (sys.argv[1], c)).getroot().iter("assembly"):
             p += int(a.get("passed", 0)); f += int(a.get("failed", 0)) + int(a.get("errors", 0))
     except Exception:
-        print("%s: no results" % c); f += 1
+        # No results file: the runner died after the tests (e.g. a form's finalizer at unload);
+        # count from its log: a test that started and did not finish has failed.
+        log = open("%s/log_%s.txt" % (sys.argv[1], c), errors="replace").read()
+        started, finished, failed = log.count("[STARTING]"), log.count("[FINISHED]"), log.count("[FAIL]")
+        print("%s: no results file; %d started, %d finished, %d failed" % (c, started, finished, failed))
+        p += finished - failed; f += failed + started - finished + (0 if started else 1)
 print("%d passed, %d failed" % (p, f))
 sys.exit(1 if f or p == 0 else 0)
 PY
