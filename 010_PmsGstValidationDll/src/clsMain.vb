@@ -9,6 +9,11 @@ Public Class clsMain
         clsMainM.RegistrationNo = RegistrationNo
         clsMainM.LoginOperator = LoginOperator
         pmsConnectionString = connString
+        ' The operator's GST API user (GstApiUser), which the API calls send; an unknown operator has none.
+        Try
+            fnLodeGstApiUser()
+        Catch ex As Exception
+        End Try
     End Sub
 
     ''' <summary>

@@ -1,0 +1,94 @@
+Imports Xunit
+Imports PmsGstValidationDll
+
+' 010's GST API jobs against the vendor web-service stand-in (stubs/Web) on this machine.
+Public Class GstApiTests
+    Implements IDisposable
+    Private ReadOnly dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "p010" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly cs As String
+    Private ReadOnly server As WebStandIn.WebServer
+    Private ReadOnly messages As New List(Of String)
+
+    Public Sub New()
+        IO.Directory.CreateDirectory(dir)
+        Dim top As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until IO.File.Exists(IO.Path.Combine(top, "schema", "pms.sql"))
+            top = IO.Path.GetDirectoryName(top.TrimEnd("/"c, "\"c))
+        Loop
+        JetStandIn.Jet.CreateDatabase(IO.Path.Combine(dir, "pms1.accdb"), IO.Path.Combine(top, "schema", "pms.sql"))
+        cs = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & dir & "\pms1.accdb"
+        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        l.Start()
+        Dim port As Integer = CType(l.LocalEndpoint, Net.IPEndPoint).Port
+        l.Stop()
+        server = New WebStandIn.WebServer("http://127.0.0.1:" & port & "/", dir)
+        clsMainM.apiUrl = "http://127.0.0.1:" & port
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        server.Stop()
+    End Sub
+
+    ' Answers every message box, keeping its text.
+    Private Function AnswerMessages() As Timer
+        Dim tm As New Timer With {.Interval = 50}
+        AddHandler tm.Tick, AddressOf Answer
+        tm.Start()
+        Return tm
+    End Function
+
+    Private Sub Answer(ByVal sender As Object, ByVal e As EventArgs)
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then
+                Dim texts = From x In f.GetType().GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) Where x.FieldType Is GetType(String) Select CStr(x.GetValue(f))
+                messages.Add(String.Join("|", texts))
+                f.DialogResult = DialogResult.OK
+            End If
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub IrnCancelThroughClsMainIsAccepted()
+        Dim m As New clsMain("REG1", cs, "programmer")
+        Assert.Equal(1, m.fnDeleteIRN("{""Irn"":""IRN123"",""CnlRsn"":""1"",""CnlRem"":""Wrong entry""}"))
+    End Sub
+
+    <Fact>
+    Public Sub SettingsFormShowsTheLicenceRefusal()
+        Dim m As New clsMain("REG1", cs, "programmer")
+        Dim tm As Timer = AnswerMessages()
+        Dim f As New frmLoginGstApi
+        f.Show()
+        Ctl(f, "txtGstin").Text = "27AAPFU0939F1ZV"
+        Ctl(f, "txtUserName").Text = "gspuser"
+        Ctl(f, "txtPassword").Text = "secret"
+        Ctl(f, "txtRePassword").Text = "secret"
+        CType(Ctl(f, "btnSaveLoginDetails"), Button).PerformClick()
+        tm.Stop()
+        f.Close()
+        Assert.Contains(messages, Function(x) x.Contains("Not Allowing For Access GST API"))
+        Assert.Contains(messages, Function(x) x.Contains("Something is Wrong."))
+    End Sub
+
+    <Fact>
+    Public Sub EWaySettingsAreSavedLocally()
+        Dim m As New clsMain("REG1", cs, "programmer")
+        Dim tm As Timer = AnswerMessages()
+        Dim f As New frmLoginGstApi With {.ApiMode = "EWAY"}
+        f.Show()
+        Ctl(f, "txtGstin").Text = "27AAPFU0939F1ZV"
+        Ctl(f, "txtUserName").Text = "ewayuser"
+        Ctl(f, "txtPassword").Text = "secret"
+        Ctl(f, "txtRePassword").Text = "secret"
+        CType(Ctl(f, "btnSaveLoginDetails"), Button).PerformClick()
+        tm.Stop()
+        f.Close()
+        Dim rs As New ADODB.Recordset
+        Dim con As New ADODB.Connection
+        con.Open(cs)
+        rs.Open("select GSTIN, UserName, TrialMode from EWayApiSetting", con, ADODB.CursorTypeEnum.adOpenStatic)
+        Assert.Equal(1, rs.RecordCount)
+        Assert.Equal("ewayuser", CStr(rs.Fields("UserName").Value))
+        Assert.Contains(messages, Function(x) x.Contains("E-Way Setting Saved."))
+    End Sub
+End Class
