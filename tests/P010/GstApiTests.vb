@@ -91,4 +91,25 @@ Public Class GstApiTests
         Assert.Equal("ewayuser", CStr(rs.Fields("UserName").Value))
         Assert.Contains(messages, Function(x) x.Contains("E-Way Setting Saved."))
     End Sub
+    <Fact>
+    Public Sub DataExceptionReportListsWrongGstinAndMissingHsn()
+        Dim con As New ADODB.Connection
+        con.Open(cs)
+        con.Execute("insert into statemaster (StateCode, StateName) values ('27', 'MAHARASHTRA')")
+        con.Execute("insert into taxplanstructure (StructureName, gsttype, AccountNo) values ('CGST', 1, 101)")
+        con.Execute("insert into taxplanstructure (StructureName, gsttype, AccountNo) values ('SGST', 1, 102)")
+        con.Execute("insert into taxplan (taxname, account, [percent], afterbefore) values ('GST 18%', 101, 9, 1)")
+        con.Execute("insert into party (pcode, pname, accounttype, bstno, statecode, city, address1, phone1, pincode) values (11, 'RAM TRADERS', 1, '27AAPFU0939', '27', 'PUNE', 'MG ROAD', '9822012345', '411001')")
+        con.Execute("insert into product (pno1, pname, unit) values (1, 'SOAP', 'NOS')")
+        con.Execute("insert into sale (invno, invdate, pcode, csno) values ('A1', #10/15/2026#, 11, 1)")
+        con.Execute("insert into saledetail (invno, pno1, quantity, rate, amount, taxper) values ('A1', 1, 10, 5, 50, 'GST 18%')")
+        Dim tm As Timer = AnswerMessages()
+        Dim f As frmGSTNew = New clsMain("REG1", cs, "programmer").fnEInvoiceFormB("'A1'", #4/1/2026#, #3/31/2027#)
+        tm.Stop()
+        Dim rows = f.dg.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("|", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value & ""))).ToList()
+        f.Close()
+        Assert.StartsWith("Exception Found In Data", clsMainM.returnData)
+        Assert.Contains(rows, Function(r) r.Contains("27AAPFU0939"))
+        Assert.Contains(rows, Function(r) r.Contains("SOAP"))
+    End Sub
 End Class
