@@ -205,7 +205,6 @@ namespace JetStandIn
             SqliteConnection.CreateFile(path);
             using (var c = Open(path))
             {
-                using (var cmd = c.CreateCommand()) { cmd.CommandText = "PRAGMA journal_mode=WAL"; cmd.ExecuteNonQuery(); }
                 RunScript(c, File.ReadAllText(scriptPath));
                 DateTriggers(c);
             }

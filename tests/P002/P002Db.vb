@@ -13,15 +13,11 @@ Friend Class P002Db
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
             f.Dispose()
         Next
-        Dim d As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until IO.File.Exists(IO.Path.Combine(d, "schema", "pms.sql"))
-            d = IO.Path.GetDirectoryName(d.TrimEnd("/"c))
-        Loop
         Dir = IO.Path.Combine(IO.Path.GetTempPath(), "p002" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(Dir)
         ' A backslash before the file name: LoadMain takes the working folder up to the last "\".
         Dim file As String = Dir & "\pms1.accdb"
-        JetStandIn.Jet.CreateDatabase(file, IO.Path.Combine(d, "schema", "pms.sql"))
+        JetStandIn.Jet.CreateDatabase(file, SchemaScript("pms.sql"))
         Con.Open("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & file)
         For Each s As String In sql
             Con.Execute(s)

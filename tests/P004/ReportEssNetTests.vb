@@ -21,11 +21,7 @@ Public Class ReportEssNetTests
     End Class
 
     Public Sub New()
-        Dim d As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until IO.File.Exists(IO.Path.Combine(d, "schema", "pms.sql"))
-            d = IO.Path.GetDirectoryName(d.TrimEnd("/"c))
-        Loop
-        JetStandIn.Jet.CreateDatabase(Db, IO.Path.Combine(d, "schema", "pms.sql"))
+        JetStandIn.Jet.CreateDatabase(Db, SchemaScript("pms.sql"))
         Exec("insert into party (pcode,pname,state) values (7,'RAM STORES','BIHAR');" &
              "insert into product (pno1,pname) values (3,'PARACETAMOL');" &
              "insert into sale (invno,invdate,pcode,gross,paid) values (11,#12/05/2026#,7,500,200);" &
@@ -81,11 +77,7 @@ Public Class ReportEssNetTests
 
     <Fact>
     Public Sub ReportRunIsWrittenToTheUserLog()
-        Dim d As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until IO.File.Exists(IO.Path.Combine(d, "schema", "pmsur.sql"))
-            d = IO.Path.GetDirectoryName(d.TrimEnd("/"c))
-        Loop
-        JetStandIn.Jet.CreateDatabase("pmsur004t.accdb", IO.Path.Combine(d, "schema", "pmsur.sql"))
+        JetStandIn.Jet.CreateDatabase("pmsur004t.accdb", SchemaScript("pmsur.sql"))
         Try
             r.SaleReportBillAll(f, cs, "12/01/2026", "12/31/2026", d1, d2, 0, 0, 0, 0, 0, 0, 0, 0, "op", "", "", 0, 1)
             Using c As New OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=pmsur004t.accdb")

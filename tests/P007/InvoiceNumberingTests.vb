@@ -18,11 +18,7 @@ Public Class InvoiceNumberingTests
 
     ' A database file made from the project's schema script (schema/ at the top of the tree).
     Private Function MakeDb(name As String, script As String) As String
-        Dim top As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until IO.File.Exists(IO.Path.Combine(top, "schema", script))
-            top = IO.Path.GetDirectoryName(top.TrimEnd("/"c, "\"c))
-        Loop
-        JetStandIn.Jet.CreateDatabase(IO.Path.Combine(dir, name), IO.Path.Combine(top, "schema", script))
+        JetStandIn.Jet.CreateDatabase(IO.Path.Combine(dir, name), SchemaScript(script))
         Return "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & dir & "\" & name & ";Jet OLEDB:Database Password=x"
     End Function
 

@@ -12,7 +12,7 @@ Public Class UserRightsTests
     Public Sub New()
         Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "p008" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(dir)
-        JetStandIn.Jet.CreateDatabase(IO.Path.Combine(dir, "pms1.mdb"), "../../../schema/pms.sql")
+        JetStandIn.Jet.CreateDatabase(IO.Path.Combine(dir, "pms1.mdb"), SchemaScript("pms.sql"))
         con.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & dir & "\pms1.mdb")
         con.Execute("insert into company (name) values ('C')")
         con.Execute("insert into parameter (comboascdsc) values (1)")

@@ -7,11 +7,7 @@ Public Class PartyModificationTests
     Public Sub EditedAddressIsWrittenBackToTheParty()
         Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "p009" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(dir)
-        Dim top As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until IO.File.Exists(IO.Path.Combine(top, "schema", "pms.sql"))
-            top = IO.Path.GetDirectoryName(top.TrimEnd("/"c, "\"c))
-        Loop
-        JetStandIn.Jet.CreateDatabase(IO.Path.Combine(dir, "pms1.accdb"), IO.Path.Combine(top, "schema", "pms.sql"))
+        JetStandIn.Jet.CreateDatabase(IO.Path.Combine(dir, "pms1.accdb"), SchemaScript("pms.sql"))
         Dim con As New ADODB.Connection
         con.Open("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & dir & "\pms1.accdb")
         con.Execute("insert into groupaccount (groupaccno, groupname) values (30, 'SUNDRY DEBTORS')")

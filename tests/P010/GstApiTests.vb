@@ -11,11 +11,7 @@ Public Class GstApiTests
 
     Public Sub New()
         IO.Directory.CreateDirectory(dir)
-        Dim top As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until IO.File.Exists(IO.Path.Combine(top, "schema", "pms.sql"))
-            top = IO.Path.GetDirectoryName(top.TrimEnd("/"c, "\"c))
-        Loop
-        JetStandIn.Jet.CreateDatabase(IO.Path.Combine(dir, "pms1.accdb"), IO.Path.Combine(top, "schema", "pms.sql"))
+        JetStandIn.Jet.CreateDatabase(IO.Path.Combine(dir, "pms1.accdb"), SchemaScript("pms.sql"))
         cs = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & dir & "\pms1.accdb"
         Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
         l.Start()

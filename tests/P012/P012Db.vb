@@ -13,11 +13,7 @@ Public Class P012Db
     End Sub
 
     Private Function MakeDb(name As String, script As String) As String
-        Dim top As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until IO.File.Exists(IO.Path.Combine(top, "schema", script))
-            top = IO.Path.GetDirectoryName(top.TrimEnd("/"c, "\"c))
-        Loop
-        JetStandIn.Jet.CreateDatabase(IO.Path.Combine(Dir, name), IO.Path.Combine(top, "schema", script))
+        JetStandIn.Jet.CreateDatabase(IO.Path.Combine(Dir, name), SchemaScript(script))
         Return "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Dir & "\" & name & ";Jet OLEDB:Database Password=x"
     End Function
 

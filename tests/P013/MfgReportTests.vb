@@ -40,11 +40,7 @@ Public Class MfgReportTests
     End Sub
 
     Private Sub MakeDb(name As String, script As String)
-        Dim d As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until IO.File.Exists(IO.Path.Combine(d, "schema", script))
-            d = IO.Path.GetDirectoryName(d.TrimEnd("/"c))
-        Loop
-        JetStandIn.Jet.CreateDatabase(name, IO.Path.Combine(d, "schema", script))
+        JetStandIn.Jet.CreateDatabase(name, SchemaScript(script))
     End Sub
 
     Private Sub Exec(conStr As String, sql As String)

@@ -5,18 +5,10 @@ Imports Dao = Microsoft.Office.Interop.Access.Dao
 ' creates opens as an ADODB recordset; the main database holds the rows the start reads, and its
 ' named indexes serve DAO Seek as 002 uses them (party1 on the code, party2 on the name).
 Public Class SchemaTests
-    Private Shared Function ScriptPath(ByVal script As String) As String
-        Dim d As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until IO.File.Exists(IO.Path.Combine(d, "schema", "pms.sql"))
-            d = IO.Directory.GetParent(d.TrimEnd("/"c, "\"c)).FullName
-        Loop
-        Return IO.Path.Combine(d, "schema", script)
-    End Function
-
     Private Shared Function NewDatabase(ByVal script As String, ByVal file As String) As String
         Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "schema" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(dir)
-        JetStandIn.Jet.CreateDatabase(IO.Path.Combine(dir, file), ScriptPath(script))
+        JetStandIn.Jet.CreateDatabase(IO.Path.Combine(dir, file), SchemaScript(script))
         Return IO.Path.Combine(dir, file)
     End Function
 
@@ -28,7 +20,7 @@ Public Class SchemaTests
     Public Sub EveryTableOfTheScriptOpens(ByVal script As String, ByVal file As String)
         Dim con As New ADODB.Connection
         con.Open("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & NewDatabase(script, file))
-        Dim names = Text.RegularExpressions.Regex.Matches(IO.File.ReadAllText(ScriptPath(script)), "CREATE (?:/\*\*/ )?(?:TABLE|VIEW) \[?(\w+)")
+        Dim names = Text.RegularExpressions.Regex.Matches(IO.File.ReadAllText(SchemaScript(script)), "CREATE (?:TABLE|VIEW) \[?(\w+)")
         Assert.NotEqual(0, names.Count)
         For Each m As Text.RegularExpressions.Match In names
             Dim rs As New ADODB.Recordset
