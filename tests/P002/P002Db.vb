@@ -46,18 +46,6 @@ Friend Class P002Db
         c.GetType().GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {args})
     End Sub
 
-    ''' <summary>Answers every message box with the given button until the timer is stopped.</summary>
-    Public Shared Function AnswerAll(ByVal result As DialogResult) As Timer
-        Dim tm As New Timer With {.Interval = 50}
-        AddHandler tm.Tick, Sub()
-                                For Each f As Form In Application.OpenForms
-                                    If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then f.DialogResult = result
-                                Next
-                            End Sub
-        tm.Start()
-        Return tm
-    End Function
-
     Public Shared Function OpenForm(ByVal name As String) As Form
         Return Application.OpenForms.Cast(Of Form)().Last(Function(f) f.Name = name)
     End Function
