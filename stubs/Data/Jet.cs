@@ -394,7 +394,48 @@ namespace JetStandIn
                     cmd.Parameters.Add(new SqliteParameter(name, ToDb(args[k].Value)));
                 }
             }
+            if (Regex.IsMatch(text, @"\(\s*SELECT\b", RegexOptions.IgnoreCase)) cmd.CommandText = DerivedColumns(cmd);
             return cmd;
+        }
+
+        /// <summary>
+        /// Jet lets a query name a column of its derived table by the table the column came from
+        /// (saledetail.quantity outside "(SELECT saledetail.quantity ... ) AS t"); SQLite knows it
+        /// only as quantity. Each such name that SQLite does not find, written in a query above the
+        /// one whose FROM holds the table, loses its table.
+        /// </summary>
+        static string DerivedColumns(SqliteCommand cmd)
+        {
+            var text = cmd.CommandText;
+            for (int tries = 0; tries < 100; tries++)
+            {
+                Match m;
+                try
+                {
+                    using (var e = (SqliteCommand)cmd.Clone()) { e.CommandText = "EXPLAIN " + text; e.ExecuteNonQuery(); }
+                    return text;
+                }
+                catch (SqliteException x) { m = Regex.Match(x.Message, @"no such column: (\w+)\.(\w+)"); }
+                if (!m.Success) return text;
+                // Depth of each position: the number of enclosing "(SELECT" parentheses.
+                var depth = new int[text.Length + 1]; var open = new Stack<bool>(); int d = 0;
+                for (int i = 0; i < text.Length; i++)
+                {
+                    char ch = text[i];
+                    if (ch == '\'' || ch == '[') { int j = text.IndexOf(ch == '[' ? ']' : '\'', i + 1); if (j < 0) j = text.Length - 1; for (; i < j; i++) depth[i] = d; }
+                    else if (ch == '(') { bool sub = Regex.IsMatch(text.Substring(i + 1, Math.Min(20, text.Length - i - 1)), @"^\s*SELECT\b", RegexOptions.IgnoreCase); open.Push(sub); if (sub) d++; }
+                    else if (ch == ')' && open.Count > 0 && open.Pop()) d--;
+                    depth[i] = d;
+                }
+                string t = Regex.Escape(m.Groups[1].Value);
+                var defs = Regex.Matches(text, @"\b(FROM|JOIN|AS)[\s(]+\[?" + t + @"\]?(?![\w.])", RegexOptions.IgnoreCase).Cast<Match>().Select(x => depth[x.Index]).ToList();
+                if (defs.Count == 0) return text;
+                int home = defs.Min();
+                var fixedText = Regex.Replace(text, @"(?<![\w.\]])\[?" + t + @"\]?\.\[?(" + Regex.Escape(m.Groups[2].Value) + @")\]?(?!\w)", x => depth[x.Index] < home ? "[" + x.Groups[1].Value + "]" : x.Value, RegexOptions.IgnoreCase);
+                if (fixedText == text) return text;
+                text = fixedText;
+            }
+            return text;
         }
 
         // ---- table information ---------------------------------------------------------------

@@ -108,4 +108,46 @@ Public Class GstApiTests
         Assert.Contains(rows, Function(r) r.Contains("27AAPFU0939"))
         Assert.Contains(rows, Function(r) r.Contains("SOAP"))
     End Sub
+
+    <Fact>
+    Public Sub FormBBuildsHeaderAndItemRowsForTwoSaleBills()
+        Dim con As New ADODB.Connection
+        con.Open(cs)
+        con.Execute("update company set name='PMS DEMO', address1='STATION ROAD', city='PUNE', pincode='411002', statecode='27', bstno='27AAPFU0939F1ZV'")
+        con.Execute("insert into statemaster (StateCode, StateName) values ('27', 'MAHARASHTRA')")
+        ' The tax accounts are parties of type 20; Sale_TaxAc has the two columns of each: [<pcode>_<name>] and [<pcode>_ON_AMT_<name>].
+        con.Execute("insert into party (pcode, pname, accounttype) values (101, 'CGST', 20)")
+        con.Execute("insert into party (pcode, pname, accounttype) values (102, 'SGST', 20)")
+        con.Execute("insert into party (pcode, pname, accounttype) values (103, 'IGST', 20)")
+        con.Execute("insert into taxplanstructure (StructureName, gsttype, AccountNo) values ('CGST', 2, 101)")
+        con.Execute("insert into taxplanstructure (StructureName, gsttype, AccountNo) values ('SGST', 0, 102)")
+        con.Execute("insert into taxplanstructure (StructureName, gsttype, AccountNo) values ('IGST', 1, 103)")
+        con.Execute("insert into taxplan (taxname, account, [percent], afterbefore, applicablefor, orderby) values ('GST 18%', 101, 9, 1, 1, 1)")
+        con.Execute("insert into taxplan (taxname, account, [percent], afterbefore, applicablefor, orderby) values ('GST 18%', 102, 9, 1, 1, 2)")
+        For Each c In {"101_CGST", "101_ON_AMT_CGST", "102_SGST", "102_ON_AMT_SGST", "103_IGST", "103_ON_AMT_IGST"}
+            con.Execute("alter table Sale_TaxAc add column [" & c & "] double")
+        Next
+        con.Execute("insert into party (pcode, pname, accounttype, bstno, statecode, city, address1, phone1, pincode) values (11, 'RAM TRADERS', 1, '27AAPFU0939F1ZV', '27', 'PUNE', 'MG ROAD', '9822012345', '411001')")
+        con.Execute("insert into product (pno1, pname, unit, prodpack, gstProdCategory, producttype) values (1, 'SOAP', 'NOS', '34011190', 1, 'G')")
+        For Each b In {"A1", "A2"}
+            con.Execute("insert into sale (invno, invdate, pcode, csno, gross) values ('" & b & "', #10/15/2026#, 11, " & b.Substring(1) & ", 118)")
+            con.Execute("insert into saledetail (invno, pno1, quantity, rate, amount, netamount, taxper, productpos) values ('" & b & "', 1, 10, 10, 100, 118, 'GST 18%', '1')")
+            con.Execute("insert into Sale_TaxAc (invno, pno1, batchno, prodpos, [101_CGST], [101_ON_AMT_CGST], [102_SGST], [102_ON_AMT_SGST]) values ('" & b & "', 1, '', '1', 9, 100, 9, 100)")
+        Next
+        Dim tm As Timer = AnswerMessages()
+        Dim f As frmGSTNew = New clsMain("REG1", cs, "programmer").fnEInvoiceFormB("'A1','A2'", #4/1/2026#, #3/31/2027#)
+        tm.Stop()
+        f.Close()
+        Assert.Equal("Ok", clsMainM.returnData)
+        ' The built tables stay in the part's (Friend) module pmsMdlGSTReports.
+        Dim built = CType(GetType(clsMain).Assembly.GetType("PmsGstValidationDll.pmsMdlGSTReports").GetField("gsthsn").GetValue(Nothing), DataSet)
+        Dim head As DataTable = built.Tables("eInvoice Detail")
+        Dim items As DataTable = built.Tables("eInvoiceItems Detail")
+        Assert.Equal({"A1", "A2"}, head.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Document Number *"))))
+        For Each r As DataRow In head.Rows
+            Assert.Equal({"100", "9", "9", "0"}, {r("Total Taxable value *"), r("Cgst Amt"), r("Sgst Amt"), r("Igst Amt")}.Select(Function(v) CStr(v)))
+        Next
+        Assert.Equal({"A1", "A2"}, items.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Document Number *"))))
+        Assert.All(items.Rows.Cast(Of DataRow), Sub(r) Assert.Equal({"SOAP", "34011190", "10", "18"}, {r("Product Description"), r("HSN code *"), r("Quantity *"), r("Rate")}.Select(Function(v) CStr(v))))
+    End Sub
 End Class
