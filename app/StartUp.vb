@@ -135,10 +135,12 @@ Public Module StartUp
         Child(New PmsGstValidationDll.frmLoginGstApi)
     End Sub
 
-    ''' <summary>010's e-invoice build for the bills asked for (an SQL IN-list, e.g. 'A1','A2') over the financial year.</summary>
+    ''' <summary>010's e-invoice build for the bills asked for (an SQL IN-list, e.g. 'A1','A2') over the financial year; shows its outcome.</summary>
     Private Sub EInvoice()
         Dim c As DAO.Recordset = Db.OpenRecordset("company"), bills As String = InputBox("Bill Nos. ('A1','A2')")
-        If bills <> "" Then Gst().fnEInvoiceFormB(bills, c.Fields("yearfrom").Value, c.Fields("yearto").Value)
+        If bills = "" Then Exit Sub
+        Gst().fnEInvoiceFormB(bills, c.Fields("yearfrom").Value, c.Fields("yearto").Value)
+        MsgBox(PmsGstValidationDll.clsMainM.returnData)
     End Sub
 
     Private Sub CancelIrn()
