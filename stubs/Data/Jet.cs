@@ -394,7 +394,7 @@ namespace JetStandIn
                     cmd.Parameters.Add(new SqliteParameter(name, ToDb(args[k].Value)));
                 }
             }
-            if (Regex.IsMatch(text, @"\(\s*SELECT\b", RegexOptions.IgnoreCase)) cmd.CommandText = DerivedColumns(cmd);
+            if (Regex.IsMatch(text, @"(\bFROM|\bJOIN|,)[\s(]*\(\s*SELECT\b", RegexOptions.IgnoreCase)) cmd.CommandText = DerivedColumns(cmd);
             return cmd;
         }
 
