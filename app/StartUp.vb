@@ -100,6 +100,8 @@ Public Module StartUp
         Mdi.mnuutlusernew.DropDownItems.Add(New ToolStripMenuItem("Operator Group", Nothing, Sub() Rights.ShowOperatorGroupEntry(G_Con, Mdi), "mnuutlusergroup"))
         AddHandler Mdi.mnuaccmaster.Click, Sub() Call New PmsPartyModificationNet4.Main().jkShowPartyModification(G_Con, Mdi)
         Mdi.mnuMoresettings.DropDownItems.Add(New ToolStripMenuItem("GST Settings", Nothing, Sub() GstSettings(), "mnugstsetting"))
+        Mdi.mnuMoresettings.DropDownItems.Add(New ToolStripMenuItem("E-Way Settings", Nothing, Sub() EWaySettings(), "mnuewaysetting"))
+        AddHandler Mdi.mnupmsclouddrive.Click, AddressOf CloudDrive
         Mdi.mnusale.DropDownItems.Add(New ToolStripMenuItem("E-Invoice", Nothing, Sub() EInvoice(), "mnusaleeinvoice"))
         Mdi.mnusale.DropDownItems.Add(New ToolStripMenuItem("Cancel IRN", Nothing, Sub() CancelIrn(), "mnusalecancelirn"))
         AddHandler Mdi.MNUEMI.Click, Sub() Call New dorteZa.xmlUtility().pmsOpenEMIEntryNormal(ADOStrcnn, Settings("RegistrationNo"))
@@ -135,6 +137,20 @@ Public Module StartUp
         Child(New PmsGstValidationDll.frmLoginGstApi)
     End Sub
 
+    Private Sub EWaySettings()
+        Gst()
+        Child(New PmsGstValidationDll.frmLoginGstApi With {.ApiMode = "EWAY"})
+    End Sub
+
+    ''' <summary>012's PMS Cloud Drive: downloads a backup (.zip) of the licence from the cloud into the data folder's PMSCLOUD and unpacks it there.</summary>
+    Private Sub CloudDrive()
+        Dim zip As String = InputBox("Backup file (.zip) on PMS Cloud Drive"), dest As String = Path.Combine(DataFolder, "PMSCLOUD")
+        If zip = "" Then Exit Sub
+        Directory.CreateDirectory(dest)
+        Dim c As New dorteZa.clsPMSCloud, st As New CloudStatus
+        If c.asDownLoadFiles(zip, dest, Settings("RegistrationNo"), st) = "OK" AndAlso c.asExtractFile(Path.Combine(dest, zip), dest) Then MsgBox(st.Caption & vbCrLf & dest) Else MsgBox("Download failed: " & zip)
+    End Sub
+
     ''' <summary>010's e-invoice build for the bills asked for (an SQL IN-list, e.g. 'A1','A2') over the financial year; shows its outcome.</summary>
     Private Sub EInvoice()
         Dim c As DAO.Recordset = Db.OpenRecordset("company"), bills As String = InputBox("Bill Nos. ('A1','A2')")
@@ -159,3 +175,8 @@ Public Module StartUp
         Child(New GaldaNex.pmsdisplayMfgNew)
     End Sub
 End Module
+
+''' <summary>The progress line that 012's cloud download writes (obj.Caption).</summary>
+Public Class CloudStatus
+    Public Property Caption As String
+End Class

@@ -505,7 +505,7 @@ Partial Class pmsFrmOderInToSale
         '
         'Column20
         '
-        Me.Column20.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.Column20.FlatStyle = System.Windows.Forms.FlatStyle.Standard
         Me.Column20.HeaderText = ""
         Me.Column20.Name = "Column20"
         Me.Column20.Width = 25
