@@ -53,6 +53,18 @@ Public Class clsMain
         Dim frm As New frmGSTNew
         frm.Show()
         MRV_EInvoicingSystemFormB(frm, invType)
+        ' The built header and item tables go to the window's two grids and, as the Form B sheets
+        ' eInvoice and Items, to the workbook wbpath; Sync and Print are then open.
+        If gsthsn.Tables.Contains("eInvoice Detail") Then
+            frm.dg.DataSource = gsthsn.Tables("eInvoice Detail")
+            frm.dg1.DataSource = gsthsn.Tables("eInvoiceItems Detail")
+            Dim xl As Object = CreateObject("Excel.Application")
+            xl.Workbooks.Add()
+            MRV_FormBEInvoiceSystemMultiSheet(frm.dg, "eInvoice", "", xl, False, 1, "", wbpath, gsthsn, False, frm, False, TAX1)
+            If returnData = "Ok" Then MRV_FormBEInvoiceSystemMultiSheet(frm.dg1, "Items", "", xl, True, 2, "", wbpath, gsthsn, False, frm, False, TAX1)
+            frm.btnSync.Enabled = returnData = "Ok"
+            frm.btnCRReport.Enabled = frm.btnSync.Enabled
+        End If
         Return frm
     End Function
 

@@ -237,7 +237,7 @@ Module mdlCommon
                         slno = slno + 1
                         udocnoo = xlSheet.Cells(j + 5, 2).Value & "" & xlSheet.Cells(j + 5, 3).Value
                         If dtMn.Rows(7).Item(1) = "Yes" Then
-                            Do Until Len(CStr(xlSheet.Cells(j + 5, 29).Value)) >= 3
+                            Do Until Len(CStr(xlSheet.Cells(j + 5, 29).Value)) >= 3 Or Len(CStr(xlSheet.Cells(j + 5, 29).Value)) = 0
                                 xlSheet.Cells(j + 5, 29).Value = CStr(xlSheet.Cells(j + 5, 29).Value) & Left(xlSheet.Cells(j + 5, 29).Value, 1)
                             Loop
                             If Len(CStr(xlSheet.Cells(j + 5, 29).Value)) > 20 Then

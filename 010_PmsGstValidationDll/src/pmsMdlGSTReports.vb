@@ -22,6 +22,8 @@ Partial Module pmsMdlGSTReports
     ''' </summary>
     Public Const PHNUM_REGEX As String = "^[0-9]{10,12}$"
     Public gsthsn As New DataSet
+    ''' <summary>The Form B workbook of the last build and its ten Yes/No options (the Form B sheet's dtMn).</summary>
+    Public wbpath As String = "", TAX1 As DataTable
     Public gbool As Boolean = False
     Public MRV_SPD As New System.Collections.Specialized.ListDictionary
     Public vldhsn As String = ""
@@ -40,7 +42,7 @@ Partial Module pmsMdlGSTReports
         End If
         ' Colons are stripped from a 12-hour "hh" time, so a name ends like
         ' ..._05Apr21031522.xlsm. Morning and afternoon runs can give the same name.
-        Dim wbpath = Application.StartupPath & "\OPERATION\GSTUPDATE" & "\" & LTrim(RTrim("FormB_Sheet_" & Format(cdt2, "ddMMMyy") & TimeOfDay.ToString("hh:mm:ss").Replace(":", ""))) + ".xlsm"
+        wbpath = Application.StartupPath & "\OPERATION\GSTUPDATE" & "\" & LTrim(RTrim("FormB_Sheet_" & Format(cdt2, "ddMMMyy") & TimeOfDay.ToString("hh:mm:ss").Replace(":", ""))) + ".xlsm"
         P_Dt1 = Format(FromDate, "yyyy/MM/dd")
         P_Dt2 = Format(ToDate, "yyyy/MM/dd")
         Dim obji As Object, IsRecordPresent As Boolean, i As Integer, StrSQLQuery As String, Dtbl As New DataTable, dtrow As DataRow, Dtbl1 As New DataTable, ds As New DataSet, ws As Object, j As Integer, ws1 As Object, k As Integer
@@ -59,7 +61,7 @@ Partial Module pmsMdlGSTReports
         Dim YY5 As Boolean
         Dim YY6 As Boolean
         Dim dtrow1 As DataRow
-        Dim TAX1 As DataTable = New DataTable
+        TAX1 = New DataTable
         Dim returnStr As String = ""
         Dim opdt As DataTable = New DataTable
         Dim IGST As DataTable = New DataTable

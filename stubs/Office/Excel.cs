@@ -31,6 +31,15 @@ namespace Microsoft.Office.Interop.Excel
         public string Version => "16.0";
         public bool Running { get; private set; } = true;
         public void Quit() { Running = false; Visible = false; }
+        /// <summary>The Excel itself, as the late-bound mExcel.application.transpose(...) reaches it.</summary>
+        public Application application => this;
+        /// <summary>Transpose of a list: one column, rows 1..n.</summary>
+        public object Transpose(object Arg)
+        {
+            var a = (Array)Arg; var t = Array.CreateInstance(typeof(object), new[] { a.Length, 1 }, new[] { 1, 1 });
+            int i = 1; foreach (var v in a) t.SetValue(v, i++, 1);
+            return t;
+        }
     }
 
     public class Workbooks
