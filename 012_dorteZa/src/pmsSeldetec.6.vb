@@ -178,7 +178,8 @@ Partial Public Class pmsSeldetec
                     Dim ProductCode As Long = Val(dg.Rows(rowCnt).Cells(1).Value)
                     Dim Qty As Double = Val(dg.Rows(rowCnt).Cells(2).Value)
                     Dim fQty As Double = Val(dg.Rows(rowCnt).Cells(lblPos).Value)
-                    If fQty > 0 Then
+                    ' Only order lines are stored: the blank and TOTAL rows have no product code.
+                    If fQty > 0 And ProductCode > 0 Then
                         Dim FacCode As Long = Val(jk_strcode("Sname", "sno", dg.Rows(rowCnt).Cells(lblPos + 1).Value, "Factorymaster", asCon))
                         Dim VehCode As Long = Val(jk_strcode("vehiclename", "sno", dg.Rows(rowCnt).Cells(lblPos + 2).Value, "VehicleMaster", asCon))
                         Dim rNo As Long = rowCnt
