@@ -25,10 +25,12 @@ Public Module StartUp
         "Day / Month|Day Report|SK_DayReport_Main", "GST / HSN|HSN Product List|MR_HSNProdList_Main", "Masters / Listings|Price List|PriceListAll_Main"}
     Public ReportStack(100, 20) As Object
 
-    ''' <summary>args(0), if it is a file, names the settings file (default: pms.settings beside the program); 005 restarts the program with "True".</summary>
+    ''' <summary>args(0), if it is a file, names the settings file (default: pms.settings beside the program); 005 restarts the program with "True", and
+    ''' the copy it starts takes the first start's file from PMS_SETTINGS and comes back to the menu item used last.</summary>
     Public Sub Main(ByVal args As String())
         Application.EnableVisualStyles()
-        ReadSettings(If(args.Length > 0 AndAlso File.Exists(args(0)), args(0), Path.Combine(Home, "pms.settings")))
+        Environment.SetEnvironmentVariable("PMS_SETTINGS", If(args.Length > 0 AndAlso File.Exists(args(0)), args(0), If(Environment.GetEnvironmentVariable("PMS_SETTINGS"), Path.Combine(Home, "pms.settings"))))
+        ReadSettings(Environment.GetEnvironmentVariable("PMS_SETTINGS"))
         OpenDatabases()
         Rights = New PmsUserRightsNet4.Main With {.G_conJK = G_Con}
         If Not LogIn() Then Exit Sub
@@ -37,6 +39,7 @@ Public Module StartUp
         Rights.LoadMain(G_Con, Mdi, LoginOperator)
         ' 008's idle log-out reads the idle time through user32, which only Windows has.
         If Environment.OSVersion.Platform = PlatformID.Win32NT Then Call New JK_FrmTimerJK().JK_StartTimer()
+        If args.Contains("True") Then AddHandler Mdi.Shown, Sub() OpenRecent(Mdi.MainMenu1.Items, RecentMenu.jkReadRmwFiles(DataFolder))
         Application.Run(Mdi)
     End Sub
 
@@ -112,7 +115,14 @@ Public Module StartUp
     ''' <summary>005's recent-menu file names the last menu item used.</summary>
     Private Sub WatchMenu(ByVal items As ToolStripItemCollection)
         For Each m As ToolStripMenuItem In items.OfType(Of ToolStripMenuItem)()
-            If m.HasDropDownItems Then WatchMenu(m.DropDownItems) Else AddHandler m.Click, Sub() RecentMenu.jkWriteRmwFiles(m.Text, m.Name, DataFolder, Mdi.Name)
+            If m.HasDropDownItems Then WatchMenu(m.DropDownItems) Else If m IsNot Mdi.mnurestart Then AddHandler m.Click, Sub() RecentMenu.jkWriteRmwFiles(m.Text, m.Name, DataFolder, Mdi.Name)
+        Next
+    End Sub
+
+    ''' <summary>Clicks the item that 005's recent-menu file names as "MDIForm1.mnuaccmaster" (it reads "0" when there is none).</summary>
+    Private Sub OpenRecent(ByVal items As ToolStripItemCollection, ByVal recent As String)
+        For Each m As ToolStripMenuItem In items.OfType(Of ToolStripMenuItem)()
+            If Mdi.Name & "." & m.Name = recent Then m.PerformClick() Else OpenRecent(m.DropDownItems, recent)
         Next
     End Sub
 

@@ -22,9 +22,9 @@ Public Class Main
         End If
 
         RemoveCurrentKey(_AppName) 'ตั้งค่าให้เปิดอัตโนมัติในคราวเริ่มระบบ
-        ' The Run value is "<assembly folder>\<AppName>.exe True", so an assembly in C:\Pms with
+        ' The Run value is "<assembly folder>/<AppName>.exe True" (the system's separator), so an assembly in C:\Pms with
         ' AppName "Pms" gives "C:\Pms\Pms.exe True".
-        Dim eString As String = String.Concat(System.Reflection.Assembly.GetExecutingAssembly.Location.Substring(0, System.Reflection.Assembly.GetExecutingAssembly.Location.LastIndexOf("\")), "\", _AppName, ".exe True")
+        Dim eString As String = String.Concat(IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location), IO.Path.DirectorySeparatorChar, _AppName, ".exe True")
         AddCurrentKey(_AppName, eString)
         Exit Sub
 ReAdd2:
@@ -40,7 +40,7 @@ ReAdd2:
         stInfo.UseShellExecute = True
         ' Same "True" argument that the logon entry passes.
         stInfo.Arguments = "True"
-        stInfo.FileName = String.Concat(System.Reflection.Assembly.GetExecutingAssembly.Location.Substring(0, System.Reflection.Assembly.GetExecutingAssembly.Location.LastIndexOf("\")), "\", _AppName, ".exe")
+        stInfo.FileName = String.Concat(IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location), IO.Path.DirectorySeparatorChar, _AppName, ".exe")
 
         oPro = Process.Start(stInfo)
         oPro.EnableRaisingEvents = True
@@ -57,13 +57,13 @@ ErrorHandle:
     End Sub
 
     Private Sub AddCurrentKey(ByVal name As String, ByVal path As String)
-        Dim key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", True)
+        Dim key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Microsoft\Windows\CurrentVersion\Run")
         key.SetValue(name, path)
         key.Close()
     End Sub
 
     Private Sub RemoveCurrentKey(ByVal name As String)
-        Dim key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", True)
+        Dim key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Microsoft\Windows\CurrentVersion\Run")
         ' False makes a missing value no error.
         key.DeleteValue(name, False)
         key.Close()

@@ -103,6 +103,8 @@ Err_F:
                 DsForm.Hide()
                 ' Style 1 opens the logout form modally.
                 VB6.ShowForm(DsFormLogOut, 1, Nothing)
+                ' The operator who logged in gets his own rights on the main window.
+                SK_LoadOperatorMenu(LoginOperator, JK_Mdiparent)
 
             Else
                 CheckIdleState = False

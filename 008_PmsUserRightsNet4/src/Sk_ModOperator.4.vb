@@ -90,6 +90,11 @@ Partial Public Module Sk_ModOperator
             End If
         End If
         dvw = dt.DefaultView
+        ' Each load starts from the menu as 008's copy of the main window (MDIForm1) holds it, so
+        ' no earlier operator's rights stay on the window.
+        For Each Cotr In P_Frm.Controls
+            If TypeOf Cotr Is MenuStrip Then SK_ResetMenu(CType(Cotr, MenuStrip).Items, SK_MenuItems(New MDIForm1().MainMenu1.Items).ToList)
+        Next
         ' FindRows searches on the sort key, so the view must stay sorted by MenuName.
         dvw.Sort = "MenuName"
         Ttc = dvw.Count - 1
@@ -230,6 +235,19 @@ Partial Public Module Sk_ModOperator
         Ck = Nothing : P_Fname2 = Nothing : Cotr = Nothing : Lm = Nothing : Lvl = Nothing : Mname = Nothing : Mname1 = Nothing : Ttc = Nothing : Qr1 = Nothing : Qr = Nothing : I = Nothing : J = Nothing : K = Nothing : L = Nothing : M = Nothing : N = Nothing : P = Nothing : Mnu = Nothing : Mc1 = Nothing : Mc2 = Nothing
         Rs = Nothing : Mnctrl = Nothing
 
+    End Function
+    ''' <summary>Shows, enables and tags each item as the copy does; an item the copy lacks is shown and enabled, untagged.</summary>
+    Private Sub SK_ResetMenu(ByVal P_Items As ToolStripItemCollection, ByVal P_Copy As List(Of ToolStripItem))
+        For Each Itm As ToolStripItem In SK_MenuItems(P_Items)
+            Dim Cp As ToolStripItem = P_Copy.FirstOrDefault(Function(c) c.Name = Itm.Name And Itm.Name <> "")
+            Itm.Available = Cp Is Nothing OrElse Cp.Available
+            Itm.Enabled = Cp Is Nothing OrElse Cp.Enabled
+            Itm.Tag = If(Cp Is Nothing, Nothing, Cp.Tag)
+        Next
+    End Sub
+    ''' <summary>The items and all the items under them.</summary>
+    Private Function SK_MenuItems(ByVal P_Items As ToolStripItemCollection) As IEnumerable(Of ToolStripItem)
+        Return P_Items.Cast(Of ToolStripItem).SelectMany(Function(i) New ToolStripItem() {i}.Concat(If(TypeOf i Is ToolStripDropDownItem, SK_MenuItems(CType(i, ToolStripDropDownItem).DropDownItems), New ToolStripItem() {})))
     End Function
     ''' <summary>
     ''' Builds the item's Tag as a comma list of the restricted rights found for it. For example,

@@ -209,6 +209,8 @@ Public Module Sk_ModOperatorGroup
         SK_AddFormMenuList(P_TreeView, Form11, P_Frm)
         SK_AddFormMenuList(P_TreeView, Extra1, P_Frm)
         SK_AddFormMenuList(P_TreeView, Form111, P_Frm)
+        ' Listing the main window's own items shows them all there: the logged-in operator's rights go back on.
+        SK_LoadOperatorMenu(LoginOperator, P_Frm)
     End Function
 
     ''' <summary>
