@@ -128,7 +128,8 @@ Partial Public Module Sk_ModOperator
                                 End If
                             End If
                             For Each P In J.DropDownItems
-                                Mnctrl = CType(P, ToolStripMenuItem)
+                                ' A separator gives Nothing and the name "", so the item before it is not matched twice.
+                                Mnctrl = TryCast(P, ToolStripMenuItem)
                                 Mname1 = ""
                                 Mname1 = Mnctrl.Name
                                 dv = dvw.FindRows(Mname1)
@@ -136,7 +137,7 @@ Partial Public Module Sk_ModOperator
                                     ApplyRightsOnMenujk(Mname1, 5, dv, Mnctrl)
                                 End If
                                 For Each M In P.DropDownItems
-                                    Mnctrl = CType(M, ToolStripMenuItem)
+                                    Mnctrl = TryCast(M, ToolStripMenuItem)
                                     Mname1 = ""
                                     Mname1 = Mnctrl.Name
                                     dv = dvw.FindRows(Mname1)
@@ -144,7 +145,7 @@ Partial Public Module Sk_ModOperator
                                         ApplyRightsOnMenujk(Mname1, 5, dv, Mnctrl)
                                     End If
                                     For Each N In M.DropDownItems
-                                        Mnctrl = CType(N, ToolStripMenuItem)
+                                        Mnctrl = TryCast(N, ToolStripMenuItem)
                                         Mname1 = ""
                                         Mname1 = Mnctrl.Name
                                         dv = dvw.FindRows(Mname1)
@@ -152,7 +153,7 @@ Partial Public Module Sk_ModOperator
                                             ApplyRightsOnMenujk(Mname1, 5, dv, Mnctrl)
                                         End If
                                         For Each L In N.DropDownItems
-                                            Mnctrl = CType(L, ToolStripMenuItem)
+                                            Mnctrl = TryCast(L, ToolStripMenuItem)
                                             Mname1 = ""
                                             Mname1 = Mnctrl.Name
                                             dv = dvw.FindRows(Mname1)
@@ -160,7 +161,7 @@ Partial Public Module Sk_ModOperator
                                                 ApplyRightsOnMenujk(Mname1, 5, dv, Mnctrl)
                                             End If
                                             For Each Mc1 In L.DropDownItems
-                                                Mnctrl = CType(Mc1, ToolStripMenuItem)
+                                                Mnctrl = TryCast(Mc1, ToolStripMenuItem)
                                                 Mname1 = ""
                                                 Mname1 = Mnctrl.Name
                                                 dv = dvw.FindRows(Mname1)
