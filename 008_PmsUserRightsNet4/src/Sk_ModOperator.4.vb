@@ -92,9 +92,11 @@ Partial Public Module Sk_ModOperator
         dvw = dt.DefaultView
         ' Each load starts from the menu as 008's copy of the main window (MDIForm1) holds it, so
         ' no earlier operator's rights stay on the window.
+        Dim Copy As New MDIForm1
         For Each Cotr In P_Frm.Controls
-            If TypeOf Cotr Is MenuStrip Then SK_ResetMenu(CType(Cotr, MenuStrip).Items, SK_MenuItems(New MDIForm1().MainMenu1.Items).ToList)
+            If TypeOf Cotr Is MenuStrip Then SK_ResetMenu(CType(Cotr, MenuStrip).Items, SK_MenuItems(Copy.MainMenu1.Items).ToList)
         Next
+        Copy.Dispose()
         ' FindRows searches on the sort key, so the view must stay sorted by MenuName.
         dvw.Sort = "MenuName"
         Ttc = dvw.Count - 1
