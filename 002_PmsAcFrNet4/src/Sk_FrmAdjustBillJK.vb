@@ -13,7 +13,7 @@ Friend Class Sk_FrmAdjustBillJK
 		
 		On Error Resume Next
 		Text1.Text = CStr(10)
-		Me.Hide()
+		HideModal(Me)
 	End Sub
 	''' <summary>
 	''' Escape on any of the three buttons sends focus back to the grid. Escape in the grid sends it
@@ -46,7 +46,7 @@ Friend Class Sk_FrmAdjustBillJK
     Private Sub Command2_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command2.Click
         On Error Resume Next
         Text1.Text = CStr(0)
-        Me.Hide()
+        HideModal(Me)
     End Sub
     Private Sub Command2_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles Command2.KeyDown
         Dim KeyCode As Short = eventArgs.KeyCode
@@ -70,7 +70,7 @@ Friend Class Sk_FrmAdjustBillJK
     Private Sub Command3_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command3.Click
         On Error Resume Next
         Text1.Text = CStr(20)
-        Me.Hide()
+        HideModal(Me)
     End Sub
     Private Sub Command3_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles Command3.KeyDown
         Dim KeyCode As Short = eventArgs.KeyCode

@@ -12,7 +12,7 @@ Public Class Sk_FrmNmasterJK
         Frame1.Visible = True
         ' A double-click sets Text2 to "0" and leaves TextBox1 unchanged, unlike Enter and Esc.
         Text2.Text = "0"
-        Me.Hide()
+        HideModal(Me)
     End Sub
 
     Private Sub MSHFlexGrid1_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MSHFlexGrid1.Enter
@@ -55,7 +55,7 @@ Public Class Sk_FrmNmasterJK
                 ' TextBox1 becomes "5" for a pick and "0" for Esc. It is set before Hide, so it is
                 ' already in place once the form is hidden.
                 TextBox1.Text = 5
-                Me.Hide()
+                HideModal(Me)
                 'CASE WHEN PRESSED BACKSPACE
             Case 8
                 SetnmastersearchText()
@@ -63,7 +63,7 @@ Public Class Sk_FrmNmasterJK
                 'CASE WHEN PRESSED ESC
             Case 27
                 TextBox1.Text = 0
-                Me.Hide()
+                HideModal(Me)
             Case Else
                 Sk_Setsearchtext(Me, Text1, Label1, e.keyAscii, Frame1)
         End Select

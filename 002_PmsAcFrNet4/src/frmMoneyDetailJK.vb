@@ -42,7 +42,7 @@ Friend Class frmMoneyDetailJK
             ' the current inter-state state.
             lbfocus.Text = "jk"
             lblStatus.Text = "0"
-            Me.Hide()
+            HideModal(Me)
             Exit Sub
         End If
 
@@ -69,11 +69,11 @@ Friend Class frmMoneyDetailJK
 
             lbfocus.Text = "jk"
             lblStatus.Text = "0"
-            Me.Hide()
+            HideModal(Me)
         Else
             lbfocus.Text = "jk"
             lblStatus.Text = "0"
-            Me.Hide()
+            HideModal(Me)
         End If
     End Sub
     Private Sub Command2_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command2.Enter

@@ -83,7 +83,7 @@ Partial Friend Class pmsFrmRevChargeVhrObjJK
 
         Lblstatus.Text = 0
         ' Hide keeps the form and its values alive for reuse.
-        Me.Hide()
+        HideModal(Me)
     End Sub
 
     Private Sub Button2_Enter(ByVal sender As Object, ByVal e As EventArgs) Handles Button2.Enter

@@ -22,12 +22,12 @@ Partial Friend Class pmsFrmRevChargeVhrObjJK
                     ' Lblstatus 1 marks the voucher as accepted. The form is hidden, not closed,
                     ' so its fields stay readable.
                     Lblstatus.Text = 1
-                    Me.Hide()
+                    HideModal(Me)
 
                 End If
             Else
                 Lblstatus.Text = 1
-                Me.Hide()
+                HideModal(Me)
 
             End If
         Else

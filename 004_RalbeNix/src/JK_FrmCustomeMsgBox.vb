@@ -27,7 +27,7 @@ Public Class JK_FrmCustomeMsgBox
         On Error Resume Next
         lblOpr.Text = 1
         ' Hide, not Close, so the form and lblOpr stay alive for the caller to read.
-        Me.Hide()
+        HideModal(Me)
     End Sub
     ''' <summary>
     ''' Shown fires only on the first display, so reusing the form with Hide and Show skips both the
@@ -59,26 +59,26 @@ Public Class JK_FrmCustomeMsgBox
         ' Escape arrives as character code 27, which equals Keys.Escape.
         If Asc(e.KeyChar) = Keys.Escape Then
             lblOpr.Text = 0
-            Hide()
+            HideModal(Me)
         End If
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         On Error Resume Next
         lblOpr.Text = 2
-        Me.Hide()
+        HideModal(Me)
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         On Error Resume Next
         lblOpr.Text = 3
-        Me.Hide()
+        HideModal(Me)
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         On Error Resume Next
         lblOpr.Text = 4
-        Me.Hide()
+        HideModal(Me)
     End Sub
 
     Private Sub Button4_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Enter

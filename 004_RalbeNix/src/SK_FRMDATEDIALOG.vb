@@ -102,7 +102,7 @@ Public Class SK_FrmDateDialog
                     End If
                     ' A successful Enter hides the form instead of closing it. Only the Escape key
                     ' sets AccessibleDescription, so that value separates a cancel from an accept.
-                    Me.Hide()
+                    HideModal(Me)
                 Else
                     MaskedTextBox2.Text = Sk_MaskDateConversion(MaskedTextBox2.Text)
                     Application.DoEvents()
@@ -152,7 +152,7 @@ Public Class SK_FrmDateDialog
                         LabErr.Tag = "1"
                         Exit Sub
                     End If
-                    Me.Hide()
+                    HideModal(Me)
                 End If
             Else
                 ' This is reached only if filling the box at 249 still left it blank.
@@ -163,7 +163,7 @@ Public Class SK_FrmDateDialog
                     LabErr.Tag = "1"
                     Exit Sub
                 End If
-                Me.Hide()
+                HideModal(Me)
             End If
         End If
     End Sub
@@ -531,7 +531,7 @@ Public Class SK_FrmDateDialog
                     MaskedTextBox2.SelectAll()
                     MaskedTextBox2.Focus()
                 Else
-                    Me.Hide()
+                    HideModal(Me)
                 End If
             Else
                 MaskedTextBox2.Text = Sk_MaskDateConversion(MaskedTextBox2.Text)
@@ -546,13 +546,13 @@ Public Class SK_FrmDateDialog
                     MaskedTextBox2.SelectAll()
                     MaskedTextBox2.Focus()
                 Else
-                    Me.Hide()
+                    HideModal(Me)
                 End If
             End If
         Else
             MaskedTextBox2.Text = eDate
             MaskedTextBox2.SelectAll()
-            Me.Hide()
+            HideModal(Me)
         End If
     End Sub
     ''' <summary>

@@ -31,7 +31,7 @@ Public Class SK_FrmCusparty
     Private Sub Command1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Command1.Click
         On Error Resume Next
 
-        Me.Hide()
+        HideModal(Me)
     End Sub
 
     ''' <summary>

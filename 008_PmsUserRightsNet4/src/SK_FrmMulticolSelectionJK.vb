@@ -17,7 +17,7 @@ Partial Class SK_FrmMulticolSelectionJK
         ElseIf KeyAscii = 27 Then
             Text1.Text = ""
             Text2.Text = "-1"
-            Me.Hide()
+            HideModal(Me)
         ElseIf KeyAscii > 31 And InStr(CStr(Label6.Tag), Chr(KeyAscii)) > 0 Then
             Label12.Text = Chr(KeyAscii)
             SK_PickRow("20")
@@ -45,7 +45,7 @@ Partial Class SK_FrmMulticolSelectionJK
     Private Sub SK_PickRow(ByVal P_Code As String)
         Text1.Text = MSHFlexGrid1.get_TextMatrix(MSHFlexGrid1.Row, Val(Label9.Text))
         Text2.Text = P_Code
-        Me.Hide()
+        HideModal(Me)
     End Sub
 
 End Class

@@ -15,7 +15,7 @@ Partial Class SK_FrmSelectionJK
                 SK_PickRow()
             Case 27
                 Text2.Text = "-1"
-                Me.Hide()
+                HideModal(Me)
             Case 8
                 If Len(Label1.Text) > 0 Then Label1.Text = Strings.Left(Label1.Text, Len(Label1.Text) - 1)
                 SK_Resetgridtext((MSHFlexGrid1), Label1.Text)
@@ -40,7 +40,7 @@ Partial Class SK_FrmSelectionJK
     Private Sub SK_PickRow()
         Text1.Text = MSHFlexGrid1.get_TextMatrix(MSHFlexGrid1.Row, 0)
         Text2.Text = "0"
-        Me.Hide()
+        HideModal(Me)
     End Sub
 
 End Class

@@ -19,7 +19,7 @@ Partial Class Sk_FrmcreteriaJK
         End If
         If KeyAscii = 13 Then
             ' Enter hides rather than closes the form so the caller can still read Text1.
-            Me.Hide()
+            HideModal(Me)
         End If
         eventArgs.KeyChar = Chr(KeyAscii)
         If KeyAscii = 0 Then

@@ -24,7 +24,7 @@ Partial Public Class Sk_DateDialog
             ' Text1 is hidden and holds the outcome: 5 for Escape, 0 for a confirmed range. Hide
             ' keeps the form and its fields readable afterwards.
             Text1.Text = 5
-            Me.Hide()
+            HideModal(Me)
         End If
     End Sub
 
@@ -81,14 +81,14 @@ Partial Public Class Sk_DateDialog
             If MaskEdBox2.Text <> "  /  /" Then
                 If IsDate(MaskEdBox2.Text) Then
                     Text1.Text = 0
-                    Me.Hide()
+                    HideModal(Me)
                 Else
                     ' The dialog stays open on an invalid date.
                     MsgBox("Not A Valid Date ???", MsgBoxStyle.OkOnly + MsgBoxStyle.Information, Nothing)
                 End If
             Else
                 Text1.Text = 0
-                Me.Hide()
+                HideModal(Me)
             End If
         End If
 

@@ -391,7 +391,7 @@ Partial Public Class asMakeEMI
             lblStatus.Text = "0"
             ' Hide rather than Close keeps the form alive, so the caller can still read lblStatus
             ' ("0" here, the serial on accept).
-            Me.Hide()
+            HideModal(Me)
             Exit Sub
         End If
         Me.Close()
@@ -407,7 +407,7 @@ Partial Public Class asMakeEMI
             ' fresh number for the next entry.
             If lblCallingType.Text = "1" Then
                 lblStatus.Text = TxtEmiSno.Text
-                Me.Hide()
+                HideModal(Me)
             Else
                 rKEmiSerialNo()
             End If

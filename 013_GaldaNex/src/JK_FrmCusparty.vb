@@ -31,7 +31,7 @@ Public Class JK_FrmCusparty
         ' Accept hides the form instead of closing it, so the form and the ticks in its grids are
         ' still there to be read afterwards.
         JK_Close = False
-        Me.Hide()
+        HideModal(Me)
     End Sub
 
     Private Sub Command2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Command2.Click

@@ -31,7 +31,7 @@ Public Class SK_FrmDateDialog
             JK_Close = True
             Me.Close()
         ElseIf e.KeyCode = Keys.Enter Then
-            If MaskedTextBox1.Focused Then MaskedTextBox2.Focus() Else Me.Hide()
+            If MaskedTextBox1.Focused Then MaskedTextBox2.Focus() Else HideModal(Me)
         End If
     End Sub
 End Class
