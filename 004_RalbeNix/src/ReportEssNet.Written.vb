@@ -126,11 +126,9 @@ Partial Public Class ReportEssNet
         Return SumDwmActAmtFromMap(GetDwmActAmtDailyMap(Con, P_RTYPE, dtFrom, dtTo, FilterCode, ActAmtMode, FilterType, FilterCode2), dtFrom, dtTo, aptName)
     End Function
 
-    Private Const WrSql_AGEING As String = "select party.pname as [Party], min(sale.invdate) as [Oldest Bill], sum(sale.gross) as [Billed], sum(sale.paid) as [Paid], sum(sale.gross-sale.paid) as [Balance] from sale left join party on sale.pcode=party.pcode where sale.invdate between ? and ? group by party.pname having sum(sale.gross-sale.paid)<>0 order by party.pname"
     Private Const WrSql_COLLECTION As String = "select moneydetail.mno as [Receipt No], moneydetail.mdate as [Date], party.pname as [Party], moneydetail.cramount as [Amount] from moneydetail left join party on moneydetail.pcode=party.pcode where moneydetail.mdate between ? and ? and moneydetail.cramount<>0 order by moneydetail.mdate, moneydetail.mno"
     Private Const WrSql_CREDIT As String = "select credit.creditno as [Credit No], credit.creditdate as [Date], party.pname as [Party], credit.gross as [Amount] from credit left join party on credit.pcode=party.pcode where credit.creditdate between ? and ? order by credit.creditdate, credit.creditno"
     Private Const WrSql_DAY As String = "select sale.invdate as [Date], count(sale.invno) as [Bills], sum(sale.gross) as [Amount] from sale where sale.invdate between ? and ? group by sale.invdate order by sale.invdate"
-    Private Const WrSql_OUTSTANDING As String = "select party.pname as [Party], sale.invno as [Bill No], sale.invdate as [Date], sale.gross as [Bill Amount], sale.paid as [Paid], sale.gross-sale.paid as [Balance] from sale left join party on sale.pcode=party.pcode where sale.invdate between ? and ? and sale.gross-sale.paid<>0 order by party.pname, sale.invdate, sale.invno"
     Private Const WrSql_PACK As String = "select pack.invno as [Pack No], pack.invdate as [Date], party.pname as [Party], product.pname as [Product], packdetail.quantity as [Qty], packdetail.freequantity as [Free], packdetail.amount as [Amount] from ((pack inner join packdetail on pack.invno=packdetail.invno) left join party on pack.pcode=party.pcode) left join product on packdetail.pno1=product.pno1 where pack.invdate between ? and ? order by pack.invdate, pack.invno"
     Private Const WrSql_PURBILLPROD As String = "select purchase.sno as [Entry No], purchase.sdate as [Date], purchase.invno as [Bill No], party.pname as [Party], product.pname as [Product], purchasedetail.qtybilled as [Qty], purchasedetail.qtyfree as [Free], purchasedetail.total as [Amount] from ((purchase inner join purchasedetail on purchase.sno=purchasedetail.sno) left join party on purchase.pcode=party.pcode) left join product on purchasedetail.pno1=product.pno1 where purchase.sdate between ? and ? order by purchase.sdate, purchase.sno"
     Private Const WrSql_PURORDER As String = "select companyorder.sno as [Order No], companyorder.date as [Date], party.pname as [Party], product.pname as [Product], companyorderdetail.quantity as [Qty], companyorderdetail.releaseqty as [Released], companyorderdetail.amount as [Amount] from ((companyorder inner join companyorderdetail on companyorder.sno=companyorderdetail.sno) left join party on companyorder.pcode=party.pcode) left join product on companyorderdetail.pno1=product.pno1 where companyorder.date between ? and ? order by companyorder.date, companyorder.sno"
@@ -141,42 +139,6 @@ Partial Public Class ReportEssNet
     Private Const WrSql_SALEPARTY As String = "select party.pname as [Party], count(sale.invno) as [Bills], sum(sale.gross) as [Amount] from sale left join party on sale.pcode=party.pcode where sale.invdate between ? and ? group by party.pname order by party.pname"
     Private Const WrSql_SALEPROD As String = "select product.pname as [Product], sum(saledetail.quantity) as [Qty], sum(saledetail.freequantity) as [Free], sum(saledetail.amount) as [Amount] from (saledetail inner join sale on saledetail.invno=sale.invno) left join product on saledetail.pno1=product.pno1 where sale.invdate between ? and ? group by product.pname order by product.pname"
     Private Const WrSql_STATE As String = "select party.state as [State], count(sale.invno) as [Bills], sum(sale.gross) as [Amount] from sale left join party on sale.pcode=party.pcode where sale.invdate between ? and ? group by party.state order by party.state"
-    Private Const WrSql_STOCK As String = "select product.pname as [Product], stock.batchno as [Batch], sum(stock.quantity) as [Qty], sum(stock.quantity*stock.netrate) as [Value] from stock left join product on stock.pno1=product.pno1 group by product.pname, stock.batchno order by product.pname, stock.batchno"
-    Private Const WrSql_STOCKLEDGER As String = "select purchase.sdate as [Date], 'PURCHASE' as [Type], purchase.sno as [No], product.pname as [Product], purchasedetail.qtybilled+purchasedetail.qtyfree as [In], 0 as [Out] from (purchase inner join purchasedetail on purchase.sno=purchasedetail.sno) left join product on purchasedetail.pno1=product.pno1 where purchase.sdate between ? and ? union all select sale.invdate, 'SALE', sale.invno, product.pname, 0, saledetail.quantity+saledetail.freequantity from (sale inner join saledetail on sale.invno=saledetail.invno) left join product on saledetail.pno1=product.pno1 where sale.invdate between ? and ? order by 1, 2, 3"
-    Private Const WrSql_STOCKREC As String = "select product.pname as [Product], (select sum(purchasedetail.qtybilled+purchasedetail.qtyfree) from purchasedetail inner join purchase on purchasedetail.sno=purchase.sno where purchasedetail.pno1=product.pno1 and purchase.sdate between ? and ?) as [Purchase], (select sum(saledetail.quantity+saledetail.freequantity) from saledetail inner join sale on saledetail.invno=sale.invno where saledetail.pno1=product.pno1 and sale.invdate between ? and ?) as [Sale], (select sum(stock.quantity) from stock where stock.pno1=product.pno1) as [Closing] from product order by product.pname"
-    Private Const WrSql_TAX As String = "select saledetail.taxper as [Tax %], sum(saledetail.amount) as [Amount], sum(saledetail.tax) as [Tax] from saledetail inner join sale on saledetail.invno=sale.invno where sale.invdate between ? and ? group by saledetail.taxper order by saledetail.taxper"
-
-    Public Sub AgeOutComp(myform, constring, cmonthyear, sdt2, cdt1, cdt2, custstr, OnlyFut, fdate, DepoCustOnly, LoginOperator, RptMenuPath, RptLegend, letterformat, pmsUseFastMode)
-        WrittenReportFill(myform, constring, "OutStanding Age Wise Company Report", WrSql_AGEING, CDate(cdt1), CDate(cdt2), 2, LoginOperator, letterformat)
-    End Sub
-
-    Public Sub MR_AgeOutComp(myform, constring, cmonthyear, sdt2, cdt1, cdt2, custstr, OnlyFut, fdate, DepoCustOnly, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "OutStanding Age Wise Company Report", WrSql_AGEING, CDate(cdt1), CDate(cdt2), 2, LoginOperator, letterformat)
-    End Sub
-
-    Public Sub MRV_AgewiseOtherType(myform, constring, chkQuery, c1, cdt1, cdt2, ci, cj, c, ce, djstr, ctcho, quer, kstr, notalw2, kstr2, cg, cf, notalw, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "Age Wise Party OutStanding Report", WrSql_AGEING, CDate(cdt1), CDate(cdt2), 2, LoginOperator, letterformat)
-    End Sub
-
-    Public Sub MRV_AgewisePartyOut_090421(myform, constring, chkQuery, c1, cdt1, cdt2, ci, cj, c, ce, djstr, ctcho, quer, kstr, notalw2, kstr2, cg, cf, notalw, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "Age Wise Party OutStanding Report", WrSql_AGEING, CDate(cdt1), CDate(cdt2), 2, LoginOperator, letterformat)
-    End Sub
-
-    Public Sub Sk_AgewisePartyOut_040210(myform, constring, fdate1, todate1, cdt1, cdt2, extype, repsl, repdesc, repLetterFormat, postringin, qu2, postringout, params, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "Age Wise Party OutStanding Report", WrSql_AGEING, CDate(cdt1), CDate(cdt2), 2, LoginOperator, letterformat)
-    End Sub
-
-    Public Sub SK_OutStandingsBillSeriesWise(myform, constring, ReportDate, ReportTime, cdt1, cdt2, test13, test17, test18, test16, test20, test14, test21, ageOutDate, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "OutStanding Bill Series Wise Report", WrSql_OUTSTANDING, CDate(cdt1), CDate(cdt2), 3, LoginOperator, letterformat)
-    End Sub
-
-    Public Sub SK_PartyOutStandingReportHQRArea(myform, SeriesLen, GroupType, OneLineSpace, IncludeOpening, IncludeJournal, ReportTitle, InvoiceType, NameList, SeriesList, constring, DateFrom, DateTo, cdt1, cdt2, AllParty, AddlDetail, LoginOperator, RptMenuPath, RptLegend, ExtraOpt, LedgerTotal, pmsUseFastMode)
-        WrittenReportFill(myform, constring, "Party OutStanding Report HQtr / Area Wise", WrSql_OUTSTANDING, CDate(cdt1), CDate(cdt2), 3, LoginOperator, 0)
-    End Sub
-
-    Public Sub SK_AllPartyOutStandingReportHQRArea(myform, constring, firstcall, secondcall, cdt1, cdt2, hqoption, mnthoption, duration, outoption, linkdistpath, yrsdata, minvl, billseries, areaname, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "All Party OutStanding Report HQtr / Area Wise", WrSql_OUTSTANDING, CDate(cdt1), CDate(cdt2), 3, LoginOperator, letterformat)
-    End Sub
 
     Public Sub MR_PartyProdUnitVariety(myform, constring, coname, prefix, cdt1, cdt2, sgcode1, pdts, rows, y, c2, shfg, showcases, vntrans, assessyrf2, c1, CheckProdnWise, LoginOperator, RptMenuPath, RptLegend, letterformat)
         WrittenReportFill(myform, constring, "Sales Report Party Product Wise Report", WrSql_SALEPROD, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
@@ -294,78 +256,6 @@ Partial Public Class ReportEssNet
         WrittenReportFill(myform, constring, "Purchase Report Bill Copy, Bill By Product", WrSql_PURBILLPROD, CDate(cdt1), CDate(cdt2), 5, LoginOperator, letterformat)
     End Sub
 
-    Public Sub StockLedgerProductBatchWise(myform, constring, F, T, cdt1, cdt2, chd, T_Prd, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "Stock Ledger Product Batch Wise", WrSql_STOCKLEDGER, CDate(cdt1), CDate(cdt2), 4, LoginOperator, letterformat)
-    End Sub
-
-    Public Sub StockLedgerProductDateWiseGroupCompany(myform, constring, cndt1, cndt2, WArea, WillwiseVar, Salesrate, WhereClause1, WhereClause, JoinStr, WillwiseType, WillwithoutFree, WillVatWise, letterformat)
-        WrittenReportFill(myform, constring, "Stock Ledger Date Wise Group / Company", WrSql_STOCKLEDGER, Module1.cdt1, Module1.cdt2, 4, "", letterformat)
-    End Sub
-
-    Public Sub MRV_StockLedgerProduct(myform, constring, FrmDateX, ToDateX, cdt1, cdt2, dt1, duration1, duration, filterby_groupwise, digit2, Sel_all_or_not, LoginOperator, array1, array2, array3, boolselall1, D_pwd, WArea, RptMenuPath, RptLegend, Optional letterformat = Nothing, Optional duration2 = Nothing, Optional summaizetoppgrplevel_yesno = Nothing)
-        WrittenReportFill(myform, constring, "Stock Report Stock Ledger", WrSql_STOCKLEDGER, CDate(cdt1), CDate(cdt2), 4, LoginOperator, letterformat)
-    End Sub
-
-    Public Sub NK_StockReconciliationAllDetail(myform, constring, date91, date92, cdt1, cdt2, asc_order, Show_Vat_Wise, orderby, List_With_Case, Show_Op_Cl, tx2, Show_Transacted_Bal, WeightFlag, Chk_Order_column, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional letterformat = Nothing)
-        WrittenReportFill(myform, constring, "Sales Stock Statement All Detail", WrSql_STOCKREC, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
-    End Sub
-
-    Public Sub FreeStockReconciliationAllDetail(myform, constring, UseReportDateUniv, cddt1, cddt2, LoginOperator)
-        WrittenReportFill(myform, constring, "Free Sales Stock Statement All Detail", WrSql_STOCKREC, CDate(cddt1), CDate(cddt2), 1, LoginOperator, 0)
-    End Sub
-
-    Public Sub StockReconciliationAllSummary(myform, constring, date91, date92, cdt1, cdt2, asc_order, Show_Vat_Wise, orderby, List_With_Case, Show_Op_Cl, Grouping_order, tx2, byoperator, Show_Transacted_Bal, WeightFlag, Chk_Order_column, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional a20 = Nothing)
-        WrittenReportFill(myform, constring, "Sales Stock Statement All Summary", WrSql_STOCKREC, CDate(cdt1), CDate(cdt2), 1, LoginOperator, 0)
-    End Sub
-
-    Public Sub StockReconciliationAllSummaryDetail(myform, constring, date91, date92, cdt1, cdt2, asc_order, Show_Vat_Wise, orderby, List_With_Case, Show_Op_Cl, Show_Transacted_Bal, WeightFlag, Chk_Order_column, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional letterformat = Nothing)
-        WrittenReportFill(myform, constring, "Sales Stock Statement All Summary Detail", WrSql_STOCKREC, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
-    End Sub
-
-    Public Sub StockReconciliationCompanyDetail(myform, constring, PMonthFrom, PMonthTo, cdt1, cdt2, PcompanyAdd, repvalue, Ptype_num, skipopclamtfree, PTlorder, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "Sales Stock Statement Company Detail", WrSql_STOCKREC, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
-    End Sub
-
-    Public Sub StockReconciliationCompanyGroupSummary(myform, constring, PMonthFrom, PMonthTo, cdt1, cdt2, PcompanyAdd, CompanyAddId, repvalue, a9, Ptype_num, skipopclamtfree, PTlorder, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "Sales Stock Statement Company Group Summary", WrSql_STOCKREC, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
-    End Sub
-
-    Public Sub StockReconciliationCOMPANYSummary(myform, constring, PMonthFrom, PMonthTo, cdt1, cdt2, PcompanyAdd, repvalue, a8, Ptype_num, rtgrid, skipopclamtfree, PCaseWiseNum, rateper, PWeightWiseNum, PTlorder, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "Sales Stock Statement Company Summary", WrSql_STOCKREC, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
-    End Sub
-
-    Public Sub StockReconciliationCOMPANYSummary_grpwise(myform, constring, PMonthFrom, PMonthTo, cdt1, cdt2, PcompanyAdd, repvalue, a8, Ptype_num, rtgrid, skipopclamtfree, PCaseWiseNum, rateper, PWeightWiseNum, PTlorder, grpgrid, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "Sales Stock Statement Company Summary Group Wise", WrSql_STOCKREC, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
-    End Sub
-
-    Public Sub StockReconciliationGroupDetail(myform, constring, dt1, dt2, cdt1, cdt2, ReqFld, srate, prate, cnt2, srate1, mtrate, lstgrn, rateforqty, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional letterformat = Nothing)
-        WrittenReportFill(myform, constring, "Sales Stock Statement Group Detail", WrSql_STOCKREC, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
-    End Sub
-
-    Public Sub StockReconciliationGroupGroupSummary(myform, constring, dt1, dt2, cdt1, cdt2, ReqFld, prate, cnt2, srate1, mtrate, lstgrn, rateforqty, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional letterformat = Nothing)
-        WrittenReportFill(myform, constring, "Sales Stock Statement Group Group Summary", WrSql_STOCKREC, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
-    End Sub
-
-    Public Sub StockReconciliationGROUPSummary(myform, constring, dt1, dt2, cdt1, cdt2, qty, ReqFld, prate, cnt2, FreeQty, srate1, Days, a13, a14, mtrate, rateforqty, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "Sales Stock Statement Group Summary", WrSql_STOCKREC, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
-    End Sub
-
-    Public Sub SK_StockReportSummary_100909(myform, constring, range10, range11, cdt1, cdt2, selected_series, selected_output_opt, selected_company_group, selected_trnrange, selected_hsn, selected_ratewise, if_condition, selected_rangeall, selected_rngapply, selected_optionPerc, selected_optionHSN, Selected_NetRate, selected_Sales, selected_ratesale_inputboxvalue, selected_freecol, selected_grouping, selected_optionVal, RngOther, selected_NetRate_value, RateHeader, FldsHeaderRate, Value4, FldvalRate, ExpDays, blnStatus, blnLessZero, range, Group_Selection, LoginOperator, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing)
-        WrittenReportFill(myform, constring, "Stock Report Summary", WrSql_STOCK, CDate(cdt1), CDate(cdt2), 2, LoginOperator, 0)
-    End Sub
-
-    Public Sub SK_StockReportDetail_100909(myform, constring, range10, range11, cdt1, cdt2, selected_series, selected_output_opt, selected_company_group, selected_trnrange, selected_hsn, selected_ratewise, if_condition, selected_rangeall, selected_rngapply, selected_optionPerc, selected_optionHSN, Selected_NetRate, selected_Sales, selected_ratesale_inputboxvalue, selected_freecol, selected_grouping, selected_optionVal, RngOther, selected_NetRate_value, RateHeader, FldsHeaderRate, Value4, FldvalRate, ExpDays, selected_FreeOpAmt, blnLessZero, range, Group_Selection, Optional LoginOperator = Nothing, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing)
-        WrittenReportFill(myform, constring, "Stock Report Detail", WrSql_STOCK, CDate(cdt1), CDate(cdt2), 2, LoginOperator, 0)
-    End Sub
-
-    Public Sub RG_HSN_WiseStockDetail(range10, range11, selected_range, a3, myform, constring)
-        WrittenReportFill(myform, constring, "HSN Wise Stock Detail", WrSql_STOCK, Module1.cdt1, Module1.cdt2, 2, "", 0)
-    End Sub
-
-    Public Sub MR_MltunitStockStatusEvaluationsub(myform, constring, selectedStaus, IsUnitName, LoginOperator, RptMenuPath, RptLegend, letterformat, MR_Composition, MR_ItemCode)
-        WrittenReportFill(myform, constring, "Multi Unit Stock Status Evaluation", WrSql_STOCK, Module1.cdt1, Module1.cdt2, 2, LoginOperator, letterformat)
-    End Sub
-
     Public Sub SK_DayReport(myform, constring, option1, option2, minstr, maxstr, cdt1, cdt2, HqtrAmtOK, LoginOperator, RptMenuPath, RptLegend, letterformat, ShowNetAmt)
         WrittenReportFill(myform, constring, "Day Report", WrSql_DAY, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
     End Sub
@@ -380,17 +270,5 @@ Partial Public Class ReportEssNet
 
     Public Sub MR_DayReportArea(myform, option1, option2, constring, minstr, maxstr, cdt1, cdt2, HqtrNo, SalesPersonNo, HqtrAmtOK, LoginOperator, RptMenuPath, RptLegend, letterformat, ShowNetAmt)
         WrittenReportFill(myform, constring, "Day Report Area Wise", WrSql_DAY, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
-    End Sub
-
-    Public Sub RG_HSNSummary(myform, constring, FromDateStr, ToDateStr, cdt1, cdt2, CommCnt, UseRegister, UseUnRegister, LoginOperator, Optional GSTType = Nothing)
-        WrittenReportFill(myform, constring, "Sale HSN Summary", WrSql_TAX, CDate(cdt1), CDate(cdt2), 1, LoginOperator, 0)
-    End Sub
-
-    Public Sub RG_HSNBillCopyDateWise(myform, constring, fromdate, todate, cdt1, cdt2, transtype, LoginOperator)
-        WrittenReportFill(myform, constring, "HSN Bill Copy Date Wise", WrSql_TAX, CDate(cdt1), CDate(cdt2), 1, LoginOperator, 0)
-    End Sub
-
-    Public Sub RG_TaxQTRrt(myform, constring, invDate, h_invDate, cdt1, cdt2, isChecked, ledgerList, microFarea, smallFarea, largeFarea, mediumFarea, agricFarea, othFarea, LoginOperator)
-        WrittenReportFill(myform, constring, "Tax Quarterly Report", WrSql_TAX, CDate(cdt1), CDate(cdt2), 1, LoginOperator, 0)
     End Sub
 End Class

@@ -112,10 +112,10 @@ Public Class ReportEssNetTests
     End Sub
 
     <Fact>
-    Public Sub HsnSummaryTotalsTaxByRate()
-        r.RG_HSNSummary(f, cs, "12/01/2026", "12/31/2026", d1, d2, 0, 0, 0, "op")
-        Assert.Equal("12", Cell(1, 0))
-        Assert.Equal("60.00", Cell(1, 2))
+    Public Sub HsnSummaryTotalsTaxByHsnCode()
+        r.RG_HSNSummary(f, cs, "12/01/2026", "12/31/2026", d1, d2, 1, 0, 0, "op")
+        Assert.Equal("BLANK HSN", Cell(1, 0))
+        Assert.Equal("60.00", Cell(1, 8))
     End Sub
 
     <Fact>
@@ -138,8 +138,8 @@ Public Class ReportEssNetTests
     <Fact>
     Public Sub OutstandingShowsUnpaidBalance()
         r.SK_AllPartyOutStandingReportHQRArea(f, cs, "12/01/2026", "12/31/2026", d1, d2, 0, 0, 0, 0, "", 0, 0, "", "", "op", "", "", 1)
-        Assert.Equal("RAM STORES", Cell(1, 0))
-        Assert.Equal("300.00", Cell(1, 5))
+        Assert.Equal("RAM STORES", Cell(1, 1))
+        Assert.Equal("300.00", Cell(2, 7))
     End Sub
 
     <Fact>
@@ -153,8 +153,8 @@ Public Class ReportEssNetTests
     Public Sub StockStatementShowsSaleAndClosing()
         r.StockReconciliationAllSummary(f, cs, "12/01/2026", "12/31/2026", d1, d2, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, "op", "", "", 1)
         Assert.Equal("PARACETAMOL", Cell(1, 0))
-        Assert.Equal("11.00", Cell(1, 2))
-        Assert.Equal("40.00", Cell(1, 3))
+        Assert.Equal("10.00", Cell(1, 5))
+        Assert.Equal("40.00", Cell(1, 7))
     End Sub
 
     <Fact>

@@ -1,0 +1,76 @@
+Imports System.Data.OleDb
+Imports Xunit
+
+' The outstanding/ageing, stock, stock reconciliation and HSN/tax report workers, each family run
+' through the entry that reaches it, with its selection dialog answered as a user would.
+Public Class StockWorkerTests
+    Implements IDisposable
+    Private Const Db As String = "pms004s.accdb"
+    Private ReadOnly cs As String = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=.\" & Db
+    Private ReadOnly f As New ReportEssNetTests.ReportForm004
+    Private ReadOnly r As New RalbeNix.ReportEssNet
+    Private ReadOnly d1 As New Date(2026, 12, 1), d2 As New Date(2026, 12, 31)
+
+    Public Sub New()
+        JetStandIn.Jet.CreateDatabase(Db, SchemaScript("pms.sql"))
+        Exec("insert into party (pcode,pname,accounttype) values (21,'ALPHA PHARMA',2);" &
+             "insert into party (pcode,pname,accounttype) values (22,'BETA LABS',2);" &
+             "insert into product (pno1,pname,company,groupname,prodpack) values (3,'PARACETAMOL','21','TAB','3004');" &
+             "insert into product (pno1,pname,company,groupname,prodpack) values (4,'CROCIN','21','TAB','3004');" &
+             "insert into product (pno1,pname,company,groupname,prodpack) values (5,'BETADINE','22','LIQ','3003');" &
+             "insert into stock (pno1,batchno,quantity,purchaserate,salerate) values (3,'B1',40,25,30);" &
+             "insert into stock (pno1,batchno,quantity,purchaserate,salerate) values (4,'C1',10,5,6);" &
+             "insert into stock (pno1,batchno,quantity,purchaserate,salerate) values (5,'D1',7,9,9)")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        f.Dispose()
+        OleDbConnection.ReleaseObjectPool()
+        IO.File.Delete(Db)
+    End Sub
+
+    Private Sub Exec(sql As String)
+        Using c As New OleDbConnection(cs)
+            c.Open()
+            For Each s As String In sql.Split(";"c)
+                Call New OleDbCommand(s, c).ExecuteNonQuery()
+            Next
+        End Using
+    End Sub
+
+    ''' <summary>Answers the next selection dialogs in turn: each "grid:row:value" of a dialog sets a tick (a name ticks that check box), then OK.</summary>
+    Private Sub Answer(ParamArray dialogs() As String)
+        Modal.WhenShown("SK_FrmCusparty", Sub(x)
+                                              For Each t As String In dialogs(0).Split(" "c)
+                                                  Dim p() As String = t.Split(":"c)
+                                                  If p.Length = 1 Then
+                                                      CType(Modal.Ctl(x, t), Object).Checked = True
+                                                      Continue For
+                                                  End If
+                                                  CType(Modal.Ctl(x, "MSHFlexGrid" & p(0)), AxMSHierarchicalFlexGridLib.AxMSHFlexGrid).set_TextMatrix(CInt(p(1)), 1, p(2))
+                                              Next
+                                              If dialogs.Length > 1 Then Answer(dialogs.Skip(1).ToArray())
+                                              CType(Modal.Ctl(x, "Command1"), Button).PerformClick()
+                                          End Sub)
+    End Sub
+
+    Private Function Row(i As Integer) As String
+        Dim g = f.MSHFlexGrid1
+        Return String.Join("|", Enumerable.Range(0, g.Cols).Select(Function(c) g.get_TextMatrix(i, c)))
+    End Function
+
+    <Fact>
+    Public Sub MultiUnitStockEvaluationKeepsTheTickedStockStates()
+        Exec("insert into unitname (sno,unitname) values (1,'BOX');update product set unit='STRIP' where pno1=3;" &
+             "insert into stock (pno1,batchno,quantity) values (4,'C2',0);" &
+             "insert into stock (pno1,batchno,quantity,purchaserate) values (5,'D2',-3,9)")
+        Answer("1:1:1 1:2:0 1:3:1 2:1:1 2:2:0 Check1")
+        r.StockStatusEvaluation(f, cs, True, d1, d2, 0, New Object(100, 20) {}, "op")
+        Assert.Equal("Group|Product|Unit|Batch|Exp Date|Qty|Pur Rate|Pur Eval|Sale Rate|Sale Eval|MRP|MRP Eval", Row(0))
+        Assert.Equal("LIQ|BETADINE||D1||7.00|9.00|63.00|9.00|63.00|0.00|0.00", Row(1))
+        Assert.Equal("Total LIQ|||||7.00||63.00||63.00||0.00", Row(2))
+        Assert.Equal("TAB|CROCIN||C2||0.00|0.00|0.00|0.00|0.00|0.00|0.00", Row(4))
+        Assert.Equal("TAB|PARACETAMOL|STRIP|B1||40.00|25.00|1000.00|30.00|1200.00|0.00|0.00", Row(5))
+        Assert.Equal("Total|||||57.00||1113.00||1323.00||0.00", Row(7))
+    End Sub
+End Class
