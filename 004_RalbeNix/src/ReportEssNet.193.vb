@@ -1070,6 +1070,7 @@ Partial Public Class ReportEssNet
                                                 DispRecord(DispStack, 6) = constring
                                                 DispRecord(DispStack, 7) = CStr(cdt1)
                                                 DispRecord(DispStack, 8) = CStr(cdt2)
+                                                Module1.LoginOperator = LoginOperator
                                                 Call RG_HSN_WiseStockDetail(range10, range11, selected_range, "", myform, constring)
 
                                                 Exit Function
@@ -1084,6 +1085,7 @@ Partial Public Class ReportEssNet
                                                 DispRecord(DispStack, 6) = constring
                                                 DispRecord(DispStack, 7) = CStr(cdt1)
                                                 DispRecord(DispStack, 8) = CStr(cdt2)
+                                                Module1.LoginOperator = LoginOperator
                                                 Call RG_HSN_WiseStockDetail(range10, range11, "", selected_group, myform, constring)
 
                                                 Exit Function

@@ -282,6 +282,8 @@ Partial Public Class ReportEssNet
         DispRecord(DispStack, 14) = CStr(cdt1)
         DispRecord(DispStack, 15) = CStr(cdt2)
 
+        ' The worker has no operator argument; it logs the run under Module1.LoginOperator.
+        Module1.LoginOperator = LoginOperator
         StockLedgerProductDateWiseGroupCompany(myform, constring, cndt1, cndt2, WArea, WillwiseVar, Salesrate, WhereClause1, WhereClause, JoinStr, WillwiseType, WillwithoutFree, WillVatWise, letterformat)
 
         ' retval11 must already exist. Key "1" returns the new stack depth, because DispStack is

@@ -5,12 +5,12 @@ Option Explicit On
 ''' Report workers of the outstanding/ageing, stock, stock reconciliation and HSN/tax families that
 ''' the entries call and that stand nowhere else in the part. Each family shares one routine; the
 ''' workers pass it their caller's selections (dates, type, series, party, HQtr/area, company/group,
-''' summary/detail) as parameters. Rows go to myform.MSHFlexGrid1 through WrGrid.
+''' summary/detail) as parameters. Rows go to myform.MSHFlexGrid1 through WsGrid.
 ''' </summary>
 Partial Public Class ReportEssNet
 
     ''' <summary>Runs sql with args bound to its ? in turn and returns the rows.</summary>
-    Private Function WrRows(ByVal constring As String, ByVal sql As String, ByVal args As List(Of Object)) As List(Of Object())
+    Private Function WsRows(ByVal constring As String, ByVal sql As String, ByVal args As List(Of Object)) As List(Of Object())
         Dim rows As New List(Of Object())
         Dim cn As New ADODB.Connection
         cn.Open(constring)
@@ -45,7 +45,7 @@ Partial Public Class ReportEssNet
     ''' The items of a list as the dialogs build it: quoted ('A','B' or Party = 'A' Or Party = 'B'),
     ''' plain (1,2) or joined by :: .
     ''' </summary>
-    Private Function WrList(ByVal list As Object) As List(Of String)
+    Private Function WsList(ByVal list As Object) As List(Of String)
         Dim s As String = Trim(list & "")
         Dim out As New List(Of String)
         If InStr(s, "'") > 0 Then
@@ -61,8 +61,8 @@ Partial Public Class ReportEssNet
     End Function
 
     ''' <summary>" and col in (?,?)" for the items of list, adding them to args; "" for no items.</summary>
-    Private Function WrIn(ByVal col As String, ByVal list As Object, ByVal args As List(Of Object), Optional ByVal numeric As Boolean = False) As String
-        Dim items As List(Of String) = WrList(list)
+    Private Function WsIn(ByVal col As String, ByVal list As Object, ByVal args As List(Of Object), Optional ByVal numeric As Boolean = False) As String
+        Dim items As List(Of String) = WsList(list)
         If items.Count = 0 Then Return ""
         For Each v As String In items
             If numeric Then args.Add(Val(v)) Else args.Add(v)
@@ -77,7 +77,7 @@ Partial Public Class ReportEssNet
     ''' with summary each group shows as that one row. Sets the captions, shows the form for
     ''' letterformat 0 and logs the run.
     ''' </summary>
-    Private Sub WrGrid(ByVal myform As Object, ByVal constring As String, ByVal title As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal heads() As String, ByVal rows As List(Of Object()), ByVal numFrom As Integer, ByVal keyCols As Integer, ByVal summary As Boolean, ByVal LoginOperator As Object, ByVal letterformat As Object)
+    Private Sub WsGrid(ByVal myform As Object, ByVal constring As String, ByVal title As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal heads() As String, ByVal rows As List(Of Object()), ByVal numFrom As Integer, ByVal keyCols As Integer, ByVal summary As Boolean, ByVal LoginOperator As Object, ByVal letterformat As Object)
         Dim n As Integer = heads.Length
         Dim tot(n - 1), sub1(n - 1) As Double
         Dim summed(n - 1) As Boolean
@@ -143,7 +143,7 @@ Partial Public Class ReportEssNet
         WriteUserlog(myform.Text, myform.Label3.Text, constring, LoginOperator & "")
     End Sub
     ''' <summary>The selections of an outstanding/ageing run.</summary>
-    Private Class WrOutSel
+    Private Class WsOutSel
         ''' <summary>1 sale, 2 transfer out, 3 (or unset) both, 4 purchase.</summary>
         Public Kind As Integer = 1
         ''' <summary>"", "HQtr", "Area" or "Series": that column comes first and groups the rows.</summary>
@@ -164,7 +164,7 @@ Partial Public Class ReportEssNet
     ''' the age brackets of the parameter table (30/60/90 when unset) for ageing, a total per party
     ''' (or group) and a grand total.
     ''' </summary>
-    Private Sub WrOutstanding(ByVal myform As Object, ByVal constring As String, ByVal title As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal s As WrOutSel, ByVal LoginOperator As Object, ByVal letterformat As Object)
+    Private Sub WsOutstanding(ByVal myform As Object, ByVal constring As String, ByVal title As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal s As WsOutSel, ByVal LoginOperator As Object, ByVal letterformat As Object)
         Dim parts As New List(Of String())
         If s.Kind < 1 Or s.Kind > 4 Then s.Kind = 3
         If s.Kind = 1 Or s.Kind = 3 Then parts.Add({"sale", "invno", "invdate", "gross", "seriesname", " and (b.cancel is null or b.cancel<>'Y')"})
@@ -177,7 +177,7 @@ Partial Public Class ReportEssNet
         If s.GroupBy = "Series" Then g = "b.seriesname"
         Dim lim() As Double = {30, 60, 90}
         If s.Ageing Then
-            Dim pr As List(Of Object()) = WrRows(constring, "select outstandingage1, outstandingage2, outstandingage3 from parameter", New List(Of Object))
+            Dim pr As List(Of Object()) = WsRows(constring, "select outstandingage1, outstandingage2, outstandingage3 from parameter", New List(Of Object))
             If pr.Count > 0 AndAlso Val(pr(0)(0) & "") > 0 Then lim = {Val(pr(0)(0) & ""), Val(pr(0)(1) & ""), Val(pr(0)(2) & "")}
         End If
         Dim rows As New List(Of Object())
@@ -189,9 +189,9 @@ Partial Public Class ReportEssNet
                 sql = sql & " and b." & p(2) & ">=?"
                 args.Add(cdt1)
             End If
-            sql = sql & WrIn("party.pname", s.Parties, args) & WrIn("b.pcode", s.PartyCodes, args, True) & WrIn("b." & p(4), s.Series, args) & WrIn("district.districtname", s.HqtrNames, args) & WrIn("district.districtno", s.HqtrNos, args, True) & WrIn("area.areaname", s.AreaNames, args)
-            If WrList(s.SaleTypes).Count > 0 Then sql = sql & " and b.pcode in (select partydetail.pcode from partydetail where partydetail.pcode>0" & WrIn("partydetail.saletype", s.SaleTypes, args) & ")"
-            For Each r As Object() In WrRows(constring, sql, args)
+            sql = sql & WsIn("party.pname", s.Parties, args) & WsIn("b.pcode", s.PartyCodes, args, True) & WsIn("b." & p(4), s.Series, args) & WsIn("district.districtname", s.HqtrNames, args) & WsIn("district.districtno", s.HqtrNos, args, True) & WsIn("area.areaname", s.AreaNames, args)
+            If WsList(s.SaleTypes).Count > 0 Then sql = sql & " and b.pcode in (select partydetail.pcode from partydetail where partydetail.pcode>0" & WsIn("partydetail.saletype", s.SaleTypes, args) & ")"
+            For Each r As Object() In WsRows(constring, sql, args)
                 Dim days As Long = DateDiff(DateInterval.Day, CDate(r(3)), s.AsOn)
                 If days < s.DueDays Then Continue For
                 Dim bal As Double = Val(Str(r(4))) - Val(Str(r(5)))
@@ -212,34 +212,34 @@ Partial Public Class ReportEssNet
         If s.ShowPaid Then heads.Add("Paid")
         heads.Add("Balance")
         If s.Ageing Then heads.AddRange({lim(0) & " DAYS", (lim(0) + 1) & "-" & lim(1) & " DAYS", (lim(1) + 1) & "-" & lim(2) & " DAYS", "> " & lim(2) & " DAYS"})
-        WrGrid(myform, constring, title, cdt1, cdt2, heads.ToArray(), rows, gc + 4, IIf(s.GroupOnly, 1, gc + 1), s.Summary, LoginOperator, letterformat)
+        WsGrid(myform, constring, title, cdt1, cdt2, heads.ToArray(), rows, gc + 4, IIf(s.GroupOnly, 1, gc + 1), s.Summary, LoginOperator, letterformat)
     End Sub
     Public Sub AgeOutComp(myform, constring, cmonthyear, sdt2, cdt1, cdt2, custstr, OnlyFut, fdate, DepoCustOnly, LoginOperator, RptMenuPath, RptLegend, letterformat, pmsUseFastMode)
-        WrAgeOutComp(myform, constring, cdt1, cdt2, custstr, DepoCustOnly, False, LoginOperator, letterformat)
+        WsAgeOutComp(myform, constring, cdt1, cdt2, custstr, DepoCustOnly, False, LoginOperator, letterformat)
     End Sub
 
     ''' <summary>AgeOutComp with the collection (paid) column the entry's first option asks for.</summary>
     Public Sub MR_AgeOutComp(myform, constring, cmonthyear, sdt2, cdt1, cdt2, custstr, OnlyFut, fdate, DepoCustOnly, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrAgeOutComp(myform, constring, cdt1, cdt2, custstr, DepoCustOnly, True, LoginOperator, letterformat)
+        WsAgeOutComp(myform, constring, cdt1, cdt2, custstr, DepoCustOnly, True, LoginOperator, letterformat)
     End Sub
 
     ''' <summary>Purchase bills unpaid as on cdt2, aged, for the ticked companies (all with DepoCustOnly 1).</summary>
-    Private Sub WrAgeOutComp(myform, constring, cdt1, cdt2, custstr, DepoCustOnly, showPaid, LoginOperator, letterformat)
-        Dim s As New WrOutSel With {.Kind = 4, .Ageing = True, .ShowPaid = showPaid, .AsOn = CDate(cdt2)}
+    Private Sub WsAgeOutComp(myform, constring, cdt1, cdt2, custstr, DepoCustOnly, showPaid, LoginOperator, letterformat)
+        Dim s As New WsOutSel With {.Kind = 4, .Ageing = True, .ShowPaid = showPaid, .AsOn = CDate(cdt2)}
         If Val(DepoCustOnly & "") = 0 Then s.PartyCodes = custstr
-        WrOutstanding(myform, constring, "Purchase OutStanding Age Wise Report", CDate(cdt1), CDate(cdt2), s, LoginOperator, letterformat)
+        WsOutstanding(myform, constring, "Purchase OutStanding Age Wise Report", CDate(cdt1), CDate(cdt2), s, LoginOperator, letterformat)
     End Sub
 
     Public Sub MRV_AgewiseOtherType(myform, constring, chkQuery, c1, cdt1, cdt2, ci, cj, c, ce, djstr, ctcho, quer, kstr, notalw2, kstr2, cg, cf, notalw, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrAgewiseParty(myform, constring, cdt1, cdt2, ci, cj, ce, djstr, quer, cg, c, LoginOperator, letterformat)
+        WsAgewiseParty(myform, constring, cdt1, cdt2, ci, cj, ce, djstr, quer, cg, c, LoginOperator, letterformat)
     End Sub
 
     Public Sub MRV_AgewisePartyOut_090421(myform, constring, chkQuery, c1, cdt1, cdt2, ci, cj, c, ce, djstr, ctcho, quer, kstr, notalw2, kstr2, cg, cf, notalw, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrAgewiseParty(myform, constring, cdt1, cdt2, ci, cj, ce, djstr, quer, "", c, LoginOperator, letterformat)
+        WsAgewiseParty(myform, constring, cdt1, cdt2, ci, cj, ce, djstr, quer, "", c, LoginOperator, letterformat)
     End Sub
 
     Public Sub Sk_AgewisePartyOut_040210(myform, constring, fdate1, todate1, cdt1, cdt2, extype, repsl, repdesc, repLetterFormat, postringin, qu2, postringout, params, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrAgewiseParty(myform, constring, cdt1, cdt2, extype, repsl, repLetterFormat, postringin, postringout, "", repdesc, LoginOperator, letterformat)
+        WsAgewiseParty(myform, constring, cdt1, cdt2, extype, repsl, repLetterFormat, postringin, postringout, "", repdesc, LoginOperator, letterformat)
     End Sub
 
     ''' <summary>
@@ -247,25 +247,25 @@ Partial Public Class ReportEssNet
     ''' party, 2 HQtr/party, 3 area/party, 4 HQtr summary, 5 area summary; summary 1 one row per party;
     ''' places the ticked HQtr or area names, parties the ticked party names, saleTypes the sale types.
     ''' </summary>
-    Private Sub WrAgewiseParty(myform, constring, cdt1, cdt2, kind, rtype, summary, places, parties, saleTypes, title, LoginOperator, letterformat)
+    Private Sub WsAgewiseParty(myform, constring, cdt1, cdt2, kind, rtype, summary, places, parties, saleTypes, title, LoginOperator, letterformat)
         Dim t As Integer = Val(rtype & "")
-        Dim s As New WrOutSel With {.Kind = Val(kind & ""), .Ageing = True, .ShowPaid = True, .AsOn = CDate(cdt2), .Summary = Val(summary & "") = 1 Or t >= 4, .GroupOnly = t >= 4, .Parties = parties, .SaleTypes = saleTypes}
+        Dim s As New WsOutSel With {.Kind = Val(kind & ""), .Ageing = True, .ShowPaid = True, .AsOn = CDate(cdt2), .Summary = Val(summary & "") = 1 Or t >= 4, .GroupOnly = t >= 4, .Parties = parties, .SaleTypes = saleTypes}
         If t = 2 Or t = 4 Then s.GroupBy = "HQtr"
         If t = 3 Or t = 5 Then s.GroupBy = "Area"
         If t = 2 Then s.HqtrNames = places
         If t = 3 Then s.AreaNames = places
-        WrOutstanding(myform, constring, IIf(title & "" = "", "Age Wise Party OutStanding Report", title), CDate(cdt1), CDate(cdt2), s, LoginOperator, letterformat)
+        WsOutstanding(myform, constring, IIf(title & "" = "", "Age Wise Party OutStanding Report", title), CDate(cdt1), CDate(cdt2), s, LoginOperator, letterformat)
     End Sub
 
     ''' <summary>Bills of the range by bill series (HQtr/series with test18 1): test13 type, test17 series, test20 HQtr numbers, test21 with opening.</summary>
     Public Sub SK_OutStandingsBillSeriesWise(myform, constring, ReportDate, ReportTime, cdt1, cdt2, test13, test17, test18, test16, test20, test14, test21, ageOutDate, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        Dim s As New WrOutSel With {.Kind = Val(test13 & ""), .GroupBy = IIf(Val(test18 & "") = 1, "HQtr", "Series"), .ShowPaid = True, .ByRange = True, .AsOn = CDate(cdt2), .Series = test17, .IncludeOpening = Val(test21 & "") = 1}
+        Dim s As New WsOutSel With {.Kind = Val(test13 & ""), .GroupBy = IIf(Val(test18 & "") = 1, "HQtr", "Series"), .ShowPaid = True, .ByRange = True, .AsOn = CDate(cdt2), .Series = test17, .IncludeOpening = Val(test21 & "") = 1}
         If Val(test18 & "") = 1 Then s.HqtrNos = test20
-        WrOutstanding(myform, constring, "OutStanding Bill Series Wise Report", CDate(cdt1), CDate(cdt2), s, LoginOperator, letterformat)
+        WsOutstanding(myform, constring, "OutStanding Bill Series Wise Report", CDate(cdt1), CDate(cdt2), s, LoginOperator, letterformat)
     End Sub
 
     Public Sub SK_PartyOutStandingReportHQRArea(myform, SeriesLen, GroupType, OneLineSpace, IncludeOpening, IncludeJournal, ReportTitle, InvoiceType, NameList, SeriesList, constring, DateFrom, DateTo, cdt1, cdt2, AllParty, AddlDetail, LoginOperator, RptMenuPath, RptLegend, ExtraOpt, LedgerTotal, pmsUseFastMode)
-        Dim s As New WrOutSel With {.Kind = Val(InvoiceType & ""), .ShowPaid = True, .ByRange = True, .AsOn = CDate(cdt2), .Series = SeriesList, .IncludeOpening = Val(IncludeOpening & "") = 1}
+        Dim s As New WsOutSel With {.Kind = Val(InvoiceType & ""), .ShowPaid = True, .ByRange = True, .AsOn = CDate(cdt2), .Series = SeriesList, .IncludeOpening = Val(IncludeOpening & "") = 1}
         If Val(GroupType & "") = 1 Then
             s.GroupBy = "HQtr"
             s.HqtrNames = NameList
@@ -273,7 +273,7 @@ Partial Public Class ReportEssNet
             s.GroupBy = "Area"
             s.AreaNames = NameList
         End If
-        WrOutstanding(myform, constring, IIf(ReportTitle & "" = "", "Party OutStanding Report HQtr / Area Wise", ReportTitle), CDate(cdt1), CDate(cdt2), s, LoginOperator, 0)
+        WsOutstanding(myform, constring, IIf(ReportTitle & "" = "", "Party OutStanding Report HQtr / Area Wise", ReportTitle), CDate(cdt1), CDate(cdt2), s, LoginOperator, 0)
     End Sub
 
     ''' <summary>
@@ -281,7 +281,7 @@ Partial Public Class ReportEssNet
     ''' days old, 3 the date range; outoption type, billseries, areaname the ticked names, yrsdata with opening.
     ''' </summary>
     Public Sub SK_AllPartyOutStandingReportHQRArea(myform, constring, firstcall, secondcall, cdt1, cdt2, hqoption, mnthoption, duration, outoption, linkdistpath, yrsdata, minvl, billseries, areaname, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        Dim s As New WrOutSel With {.Kind = Val(outoption & ""), .ShowPaid = True, .Series = billseries, .IncludeOpening = Val(yrsdata & "") = 1}
+        Dim s As New WsOutSel With {.Kind = Val(outoption & ""), .ShowPaid = True, .Series = billseries, .IncludeOpening = Val(yrsdata & "") = 1}
         s.ByRange = Val(mnthoption & "") = 3
         s.AsOn = IIf(s.ByRange, CDate(cdt2), Date.Today)
         If Val(mnthoption & "") = 2 Then s.DueDays = Val(duration & "")
@@ -292,10 +292,10 @@ Partial Public Class ReportEssNet
             s.GroupBy = "Area"
             s.AreaNames = areaname
         End If
-        WrOutstanding(myform, constring, "All Party OutStanding Report HQtr / Area Wise", CDate(cdt1), IIf(s.ByRange, CDate(cdt2), s.AsOn), s, LoginOperator, letterformat)
+        WsOutstanding(myform, constring, "All Party OutStanding Report HQtr / Area Wise", CDate(cdt1), IIf(s.ByRange, CDate(cdt2), s.AsOn), s, LoginOperator, letterformat)
     End Sub
     ''' <summary>The selections of a sales and stock statement or stock report run.</summary>
-    Private Class WrRecSel
+    Private Class WsRecSel
         ''' <summary>"", "Company" or "Group": that column comes first and totals close each one.</summary>
         Public GroupBy As String = ""
         ''' <summary>One row per company/group instead of its products.</summary>
@@ -322,7 +322,7 @@ Partial Public Class ReportEssNet
     ''' back from the stock in hand, and the closing value at the chosen rate; totals per
     ''' company/group and in all.
     ''' </summary>
-    Private Sub WrStockRec(ByVal myform As Object, ByVal constring As String, ByVal title As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal s As WrRecSel, ByVal LoginOperator As Object, ByVal letterformat As Object)
+    Private Sub WsStockRec(ByVal myform As Object, ByVal constring As String, ByVal title As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal s As WsRecSel, ByVal LoginOperator As Object, ByVal letterformat As Object)
         Dim rateCol As String = Choose(Math.Max(1, Math.Min(6, s.RateBasis)), "purchaserate", "salerate", "traderate", "instrate", "netrate", "mrp")
         Dim g As String = "''"
         If s.GroupBy = "Company" Then g = "party.pname"
@@ -347,10 +347,10 @@ Partial Public Class ReportEssNet
         Else
             sql = sql & ", (select sum(stock.quantity) from stock where stock.pno1=product.pno1), (select max(stock." & rateCol & ") from stock where stock.pno1=product.pno1) from product"
         End If
-        sql = sql & " left join party on product.company=party.pcode where product.pno1>0" & WrIn("product.company", s.Companies, args) & WrIn("party.pname", s.CompanyNames, args) & WrIn("product.groupname", s.Groups, args) & WrIn("product.prodpack", s.Hsn, args)
+        sql = sql & " left join party on product.company=party.pcode where product.pno1>0" & WsIn("product.company", s.Companies, args) & WsIn("party.pname", s.CompanyNames, args) & WsIn("product.groupname", s.Groups, args) & WsIn("product.prodpack", s.Hsn, args)
         sql = sql & " order by " & IIf(g = "''", "", g & ", ") & "product.pname" & IIf(s.ByBatch, ", stock.batchno", "")
         Dim rows As New List(Of Object())
-        For Each r As Object() In WrRows(constring, sql, args)
+        For Each r As Object() In WsRows(constring, sql, args)
             Dim q(10) As Double
             For i As Integer = 0 To 10
                 q(i) = Val(Str(r(i + 3)))
@@ -401,63 +401,63 @@ Partial Public Class ReportEssNet
             heads.Add("Closing")
             If Not s.OnlyQty Then heads.Add("Value")
         End If
-        WrGrid(myform, constring, title, cdt1, cdt2, heads.ToArray(), rows, numFrom, IIf(g <> "''", 1, 0), s.GroupSummary, LoginOperator, letterformat)
+        WsGrid(myform, constring, title, cdt1, cdt2, heads.ToArray(), rows, numFrom, IIf(g <> "''", 1, 0), s.GroupSummary, LoginOperator, letterformat)
     End Sub
 
     Public Sub NK_StockReconciliationAllDetail(myform, constring, date91, date92, cdt1, cdt2, asc_order, Show_Vat_Wise, orderby, List_With_Case, Show_Op_Cl, tx2, Show_Transacted_Bal, WeightFlag, Chk_Order_column, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional letterformat = Nothing)
-        WrStockRecAll(myform, constring, "Sales Stock Statement All Detail", cdt1, cdt2, "Group", False, orderby, Show_Vat_Wise, tx2, Show_Transacted_Bal, LoginOperator, letterformat)
+        WsStockRecAll(myform, constring, "Sales Stock Statement All Detail", cdt1, cdt2, "Group", False, orderby, Show_Vat_Wise, tx2, Show_Transacted_Bal, LoginOperator, letterformat)
     End Sub
 
     Public Sub StockReconciliationAllSummaryDetail(myform, constring, date91, date92, cdt1, cdt2, asc_order, Show_Vat_Wise, orderby, List_With_Case, Show_Op_Cl, Show_Transacted_Bal, WeightFlag, Chk_Order_column, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional letterformat = Nothing)
-        WrStockRecAll(myform, constring, "Sales Stock Statement All Group Summary", cdt1, cdt2, "Group", True, orderby, Show_Vat_Wise, 0, Show_Transacted_Bal, LoginOperator, letterformat)
+        WsStockRecAll(myform, constring, "Sales Stock Statement All Group Summary", cdt1, cdt2, "Group", True, orderby, Show_Vat_Wise, 0, Show_Transacted_Bal, LoginOperator, letterformat)
     End Sub
 
     Public Sub StockReconciliationAllSummary(myform, constring, date91, date92, cdt1, cdt2, asc_order, Show_Vat_Wise, orderby, List_With_Case, Show_Op_Cl, Grouping_order, tx2, byoperator, Show_Transacted_Bal, WeightFlag, Chk_Order_column, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional a20 = Nothing)
-        WrStockRecAll(myform, constring, "Sales Stock Statement All Summary", cdt1, cdt2, "", False, orderby, Show_Vat_Wise, tx2, Show_Transacted_Bal, LoginOperator, 0)
+        WsStockRecAll(myform, constring, "Sales Stock Statement All Summary", cdt1, cdt2, "", False, orderby, Show_Vat_Wise, tx2, Show_Transacted_Bal, LoginOperator, 0)
     End Sub
 
     ''' <summary>The all-products statements: rate basis, op/cl without free, qty less than, only transacted.</summary>
-    Private Sub WrStockRecAll(myform, constring, title, cdt1, cdt2, groupBy, groupSummary, rate, withoutFree, lessThan, onlyTransacted, LoginOperator, letterformat)
-        Dim s As New WrRecSel With {.GroupBy = groupBy, .GroupSummary = groupSummary, .RateBasis = Val(rate & ""), .WithoutFree = Val(withoutFree & "") = 1, .LessThan = Val(lessThan & ""), .OnlyTransacted = Val(onlyTransacted & "") = 1}
-        WrStockRec(myform, constring, title, CDate(cdt1), CDate(cdt2), s, LoginOperator, letterformat)
+    Private Sub WsStockRecAll(myform, constring, title, cdt1, cdt2, groupBy, groupSummary, rate, withoutFree, lessThan, onlyTransacted, LoginOperator, letterformat)
+        Dim s As New WsRecSel With {.GroupBy = groupBy, .GroupSummary = groupSummary, .RateBasis = Val(rate & ""), .WithoutFree = Val(withoutFree & "") = 1, .LessThan = Val(lessThan & ""), .OnlyTransacted = Val(onlyTransacted & "") = 1}
+        WsStockRec(myform, constring, title, CDate(cdt1), CDate(cdt2), s, LoginOperator, letterformat)
     End Sub
 
     Public Sub FreeStockReconciliationAllDetail(myform, constring, UseReportDateUniv, cddt1, cddt2, LoginOperator)
-        WrStockRec(myform, constring, "Free Sales Stock Statement All Detail", CDate(cddt1), CDate(cddt2), New WrRecSel With {.GroupBy = "Group", .FreeOnly = True, .OnlyTransacted = True}, LoginOperator, 0)
+        WsStockRec(myform, constring, "Free Sales Stock Statement All Detail", CDate(cddt1), CDate(cddt2), New WsRecSel With {.GroupBy = "Group", .FreeOnly = True, .OnlyTransacted = True}, LoginOperator, 0)
     End Sub
 
     Public Sub StockReconciliationCompanyDetail(myform, constring, PMonthFrom, PMonthTo, cdt1, cdt2, PcompanyAdd, repvalue, Ptype_num, skipopclamtfree, PTlorder, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrStockRecCompany(myform, constring, "Sales Stock Statement Company Detail", cdt1, cdt2, PcompanyAdd, "", "Company", False, Ptype_num, skipopclamtfree, LoginOperator, letterformat)
+        WsStockRecCompany(myform, constring, "Sales Stock Statement Company Detail", cdt1, cdt2, PcompanyAdd, "", "Company", False, Ptype_num, skipopclamtfree, LoginOperator, letterformat)
     End Sub
 
     Public Sub StockReconciliationCompanyGroupSummary(myform, constring, PMonthFrom, PMonthTo, cdt1, cdt2, PcompanyAdd, CompanyAddId, repvalue, a9, Ptype_num, skipopclamtfree, PTlorder, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrStockRecCompany(myform, constring, "Sales Stock Statement Company Group Summary", cdt1, cdt2, PcompanyAdd, "", "Company", True, Ptype_num, skipopclamtfree, LoginOperator, letterformat)
+        WsStockRecCompany(myform, constring, "Sales Stock Statement Company Group Summary", cdt1, cdt2, PcompanyAdd, "", "Company", True, Ptype_num, skipopclamtfree, LoginOperator, letterformat)
     End Sub
 
     Public Sub StockReconciliationCOMPANYSummary(myform, constring, PMonthFrom, PMonthTo, cdt1, cdt2, PcompanyAdd, repvalue, a8, Ptype_num, rtgrid, skipopclamtfree, PCaseWiseNum, rateper, PWeightWiseNum, PTlorder, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrStockRecCompany(myform, constring, "Sales Stock Statement Company Summary", cdt1, cdt2, PcompanyAdd, "", "", False, Ptype_num, skipopclamtfree, LoginOperator, letterformat)
+        WsStockRecCompany(myform, constring, "Sales Stock Statement Company Summary", cdt1, cdt2, PcompanyAdd, "", "", False, Ptype_num, skipopclamtfree, LoginOperator, letterformat)
     End Sub
 
     Public Sub StockReconciliationCOMPANYSummary_grpwise(myform, constring, PMonthFrom, PMonthTo, cdt1, cdt2, PcompanyAdd, repvalue, a8, Ptype_num, rtgrid, skipopclamtfree, PCaseWiseNum, rateper, PWeightWiseNum, PTlorder, grpgrid, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrStockRecCompany(myform, constring, "Sales Stock Statement Company Summary Group Wise", cdt1, cdt2, PcompanyAdd, grpgrid, "Group", False, Ptype_num, skipopclamtfree, LoginOperator, letterformat)
+        WsStockRecCompany(myform, constring, "Sales Stock Statement Company Summary Group Wise", cdt1, cdt2, PcompanyAdd, grpgrid, "Group", False, Ptype_num, skipopclamtfree, LoginOperator, letterformat)
     End Sub
 
     ''' <summary>The company statements: the ticked company codes (and groups), rate basis, op/cl without free.</summary>
-    Private Sub WrStockRecCompany(myform, constring, title, cdt1, cdt2, companies, groups, groupBy, groupSummary, rate, withoutFree, LoginOperator, letterformat)
-        Dim s As New WrRecSel With {.GroupBy = groupBy, .GroupSummary = groupSummary, .RateBasis = Val(rate & ""), .WithoutFree = Val(withoutFree & "") = 1, .Companies = companies, .Groups = groups}
-        WrStockRec(myform, constring, title, CDate(cdt1), CDate(cdt2), s, LoginOperator, letterformat)
+    Private Sub WsStockRecCompany(myform, constring, title, cdt1, cdt2, companies, groups, groupBy, groupSummary, rate, withoutFree, LoginOperator, letterformat)
+        Dim s As New WsRecSel With {.GroupBy = groupBy, .GroupSummary = groupSummary, .RateBasis = Val(rate & ""), .WithoutFree = Val(withoutFree & "") = 1, .Companies = companies, .Groups = groups}
+        WsStockRec(myform, constring, title, CDate(cdt1), CDate(cdt2), s, LoginOperator, letterformat)
     End Sub
 
     Public Sub StockReconciliationGroupDetail(myform, constring, dt1, dt2, cdt1, cdt2, ReqFld, srate, prate, cnt2, srate1, mtrate, lstgrn, rateforqty, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional letterformat = Nothing)
-        WrStockRecGroup(myform, constring, "Sales Stock Statement Group Detail", cdt1, cdt2, ReqFld, False, cnt2, prate, mtrate, 0, 0, LoginOperator, letterformat)
+        WsStockRecGroup(myform, constring, "Sales Stock Statement Group Detail", cdt1, cdt2, ReqFld, False, cnt2, prate, mtrate, 0, 0, LoginOperator, letterformat)
     End Sub
 
     Public Sub StockReconciliationGroupGroupSummary(myform, constring, dt1, dt2, cdt1, cdt2, ReqFld, prate, cnt2, srate1, mtrate, lstgrn, rateforqty, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional letterformat = Nothing)
-        WrStockRecGroup(myform, constring, "Sales Stock Statement Group Group Summary", cdt1, cdt2, ReqFld, True, cnt2, prate, mtrate, 0, 0, LoginOperator, letterformat)
+        WsStockRecGroup(myform, constring, "Sales Stock Statement Group Group Summary", cdt1, cdt2, ReqFld, True, cnt2, prate, mtrate, 0, 0, LoginOperator, letterformat)
     End Sub
 
     Public Sub StockReconciliationGROUPSummary(myform, constring, dt1, dt2, cdt1, cdt2, qty, ReqFld, prate, cnt2, FreeQty, srate1, Days, a13, a14, mtrate, rateforqty, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrStockRecGroup(myform, constring, "Sales Stock Statement Group Summary", cdt1, cdt2, ReqFld, Nothing, cnt2, prate, mtrate, Days, rateforqty, LoginOperator, letterformat)
+        WsStockRecGroup(myform, constring, "Sales Stock Statement Group Summary", cdt1, cdt2, ReqFld, Nothing, cnt2, prate, mtrate, Days, rateforqty, LoginOperator, letterformat)
     End Sub
 
     ''' <summary>
@@ -465,12 +465,12 @@ Partial Public Class ReportEssNet
     ''' products under group totals, Nothing the products alone; rate basis, op/cl without free, only
     ''' transacted, stock less than, only qty.
     ''' </summary>
-    Private Sub WrStockRecGroup(myform, constring, title, cdt1, cdt2, groups, groupSummary, rate, withoutFree, onlyTransacted, lessThan, onlyQty, LoginOperator, letterformat)
-        Dim s As New WrRecSel With {.GroupBy = IIf(groupSummary Is Nothing, "", "Group"), .GroupSummary = groupSummary IsNot Nothing AndAlso groupSummary, .RateBasis = Val(rate & ""), .WithoutFree = Val(withoutFree & "") = 1, .OnlyTransacted = Val(onlyTransacted & "") = 1, .LessThan = Val(lessThan & ""), .OnlyQty = Val(onlyQty & "") = 1, .Groups = groups}
-        WrStockRec(myform, constring, title, CDate(cdt1), CDate(cdt2), s, LoginOperator, letterformat)
+    Private Sub WsStockRecGroup(myform, constring, title, cdt1, cdt2, groups, groupSummary, rate, withoutFree, onlyTransacted, lessThan, onlyQty, LoginOperator, letterformat)
+        Dim s As New WsRecSel With {.GroupBy = IIf(groupSummary Is Nothing, "", "Group"), .GroupSummary = groupSummary IsNot Nothing AndAlso groupSummary, .RateBasis = Val(rate & ""), .WithoutFree = Val(withoutFree & "") = 1, .OnlyTransacted = Val(onlyTransacted & "") = 1, .LessThan = Val(lessThan & ""), .OnlyQty = Val(onlyQty & "") = 1, .Groups = groups}
+        WsStockRec(myform, constring, title, CDate(cdt1), CDate(cdt2), s, LoginOperator, letterformat)
     End Sub
     ''' <summary>Bill and detail tables, date, qty, free, amount and tax columns of each voucher type.</summary>
-    Private Shared ReadOnly WrHsnParts As New Dictionary(Of String, String())(StringComparer.OrdinalIgnoreCase) From {
+    Private Shared ReadOnly WsHsnParts As New Dictionary(Of String, String())(StringComparer.OrdinalIgnoreCase) From {
         {"SALE", {"sale", "saledetail", "invno", "invdate", "quantity", "freequantity", "amount", "tax", " and (h.cancel is null or h.cancel<>'Y')"}},
         {"TRANSFEROUT", {"transferout", "transferoutdetail", "invno", "invdate", "quantity", "freequantity", "amount", "tax", ""}},
         {"PURCHASE", {"purchase", "purchasedetail", "sno", "sdate", "qtybilled", "qtyfree", "total", "tax", ""}},
@@ -485,13 +485,13 @@ Partial Public Class ReportEssNet
     ''' a GST number, 2 those without; each type in less counts negative. billWise lists each bill's
     ''' HSN lines under date totals; otherwise one row per type and HSN.
     ''' </summary>
-    Private Sub WrHsn(ByVal myform As Object, ByVal constring As String, ByVal title As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal types As List(Of String), ByVal less As List(Of String), ByVal registered As Integer, ByVal lessRegisteredOnly As Boolean, ByVal billWise As Boolean, ByVal LoginOperator As Object, ByVal letterformat As Object)
-        Dim co As List(Of Object()) = WrRows(constring, "select state from company where state<>''", New List(Of Object))
+    Private Sub WsHsn(ByVal myform As Object, ByVal constring As String, ByVal title As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal types As List(Of String), ByVal less As List(Of String), ByVal registered As Integer, ByVal lessRegisteredOnly As Boolean, ByVal billWise As Boolean, ByVal LoginOperator As Object, ByVal letterformat As Object)
+        Dim co As List(Of Object()) = WsRows(constring, "select state from company where state<>''", New List(Of Object))
         Dim coState As String = ""
         If co.Count > 0 Then coState = UCase(Trim(co(0)(0) & ""))
         Dim lines As New List(Of Object())
         For Each t As String In types.Concat(less)
-            Dim p() As String = WrHsnParts(t)
+            Dim p() As String = WsHsnParts(t)
             Dim sql As String = "select h." & p(3) & ", h." & p(2) & ", party.pname, party.bstno, party.state, product.prodpack, product.unit, d." & p(4) & ", d." & p(5) & ", d." & p(6) & ", d." & p(7) &
                 " from ((" & p(0) & " h inner join " & p(1) & " d on h." & p(2) & "=d." & p(2) & ") left join party on h.pcode=party.pcode) left join product on d.pno1=product.pno1 where h." & p(3) & " between ? and ?" & p(8)
             Dim reg As Integer = registered
@@ -499,7 +499,7 @@ Partial Public Class ReportEssNet
             If reg = 1 Then sql = sql & " and party.bstno<>''"
             If reg = 2 Then sql = sql & " and (party.bstno is null or party.bstno='')"
             Dim sign As Double = IIf(less.Contains(t), -1, 1)
-            For Each r As Object() In WrRows(constring, sql, New List(Of Object)({cdt1, cdt2}))
+            For Each r As Object() In WsRows(constring, sql, New List(Of Object)({cdt1, cdt2}))
                 Dim tax As Double = sign * Val(Str(r(10)))
                 Dim inter As Boolean = coState <> "" AndAlso Trim(r(4) & "") <> "" AndAlso UCase(Trim(r(4) & "")) <> coState
                 Dim hsn As String = IIf(Trim(r(5) & "") = "", "BLANK HSN", Trim(r(5) & ""))
@@ -516,7 +516,7 @@ Partial Public Class ReportEssNet
         If billWise Then
             heads.InsertRange(0, {"Date", "Bill No", "Type", "Party", "GST No"})
             rows = lines.OrderBy(Function(r) CDate(r(0))).ThenBy(Function(r) r(2) & "").ThenBy(Function(r) Val(r(1) & "")).ThenBy(Function(r) r(5) & "").ToList()
-            WrGrid(myform, constring, title, cdt1, cdt2, heads.ToArray(), rows, 7, 1, False, LoginOperator, letterformat)
+            WsGrid(myform, constring, title, cdt1, cdt2, heads.ToArray(), rows, 7, 1, False, LoginOperator, letterformat)
             Return
         End If
         ' One row per type and HSN code, the credit types under the type they are taken from.
@@ -529,7 +529,7 @@ Partial Public Class ReportEssNet
             rows.Add(row)
         Next
         If types.Count > 1 Then heads.Insert(0, "Type") Else rows = rows.Select(Function(r) r.Skip(1).ToArray()).ToList()
-        WrGrid(myform, constring, title, cdt1, cdt2, heads.ToArray(), rows, IIf(types.Count > 1, 3, 2), IIf(types.Count > 1, 1, 0), False, LoginOperator, letterformat)
+        WsGrid(myform, constring, title, cdt1, cdt2, heads.ToArray(), rows, IIf(types.Count > 1, 3, 2), IIf(types.Count > 1, 1, 0), False, LoginOperator, letterformat)
     End Sub
 
     ''' <summary>Sale (CommCnt 1), transfer out (2) or both by HSN; GSTType Register/UnRegister; less credit notes all (UseUnRegister) or of registered parties (UseRegister).</summary>
@@ -538,24 +538,24 @@ Partial Public Class ReportEssNet
         If UCase(Trim(GSTType & "")) = "REGISTER" Then reg = 1
         If UCase(Trim(GSTType & "")) = "UNREGISTER" Then reg = 2
         Dim less As New List(Of String)
-        If WrFlag(UseRegister) Or WrFlag(UseUnRegister) Then less.AddRange({"CREDIT NOTE", "SALERETURN"})
-        WrHsn(myform, constring, "Sale HSN Summary", CDate(cdt1), CDate(cdt2), WrHsnTypes(CommCnt), less, reg, Not WrFlag(UseUnRegister), False, LoginOperator, 0)
+        If WsFlag(UseRegister) Or WsFlag(UseUnRegister) Then less.AddRange({"CREDIT NOTE", "SALERETURN"})
+        WsHsn(myform, constring, "Sale HSN Summary", CDate(cdt1), CDate(cdt2), WsHsnTypes(CommCnt), less, reg, Not WsFlag(UseUnRegister), False, LoginOperator, 0)
     End Sub
 
     ''' <summary>A date the entries pass as MM/dd/yyyy text, or dflt.</summary>
-    Private Function WrDate(ByVal v As Object, ByVal dflt As Date) As Date
+    Private Function WsDate(ByVal v As Object, ByVal dflt As Date) As Date
         Dim d As Date
         If Date.TryParseExact(Trim(v & ""), "MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, d) Then Return d
         Return dflt
     End Function
 
     ''' <summary>True for a ticked option passed as True, 1 or "1".</summary>
-    Private Function WrFlag(ByVal v As Object) As Boolean
+    Private Function WsFlag(ByVal v As Object) As Boolean
         Return Val(v & "") <> 0 Or UCase(v & "") = "TRUE"
     End Function
 
     ''' <summary>1 SALE, 2 TRANSFEROUT, 3 (or unset) both.</summary>
-    Private Function WrHsnTypes(ByVal kind As Object) As List(Of String)
+    Private Function WsHsnTypes(ByVal kind As Object) As List(Of String)
         Dim k As Integer = Val(kind & "")
         Dim t As New List(Of String)
         If k <> 2 Then t.Add("SALE")
@@ -564,7 +564,7 @@ Partial Public Class ReportEssNet
     End Function
 
     Public Sub RG_HSNBillCopyDateWise(myform, constring, fromdate, todate, cdt1, cdt2, transtype, LoginOperator)
-        WrHsn(myform, constring, "HSN Bill Copy Date Wise", CDate(cdt1), CDate(cdt2), WrHsnTypes(transtype), New List(Of String), 0, False, True, LoginOperator, 0)
+        WsHsn(myform, constring, "HSN Bill Copy Date Wise", CDate(cdt1), CDate(cdt2), WsHsnTypes(transtype), New List(Of String), 0, False, True, LoginOperator, 0)
     End Sub
 
     ''' <summary>The ticked voucher types (the six flags, in the dialog's order) by HSN.</summary>
@@ -573,10 +573,10 @@ Partial Public Class ReportEssNet
         Dim flags() As Object = {microFarea, smallFarea, largeFarea, mediumFarea, agricFarea, othFarea}
         Dim types As New List(Of String)
         For i As Integer = 0 To 5
-            If WrFlag(flags(i)) Then types.Add(names(i))
+            If WsFlag(flags(i)) Then types.Add(names(i))
         Next
         If types.Count = 0 Then types.AddRange(names)
-        WrHsn(myform, constring, "Tax Quarterly Report", CDate(cdt1), CDate(cdt2), types, New List(Of String), 0, False, False, LoginOperator, 0)
+        WsHsn(myform, constring, "Tax Quarterly Report", CDate(cdt1), CDate(cdt2), types, New List(Of String), 0, False, False, LoginOperator, 0)
     End Sub
     ''' <summary>
     ''' Stock ledger: the opening stock at cdt1 (worked back from the stock in hand), then each
@@ -584,7 +584,7 @@ Partial Public Class ReportEssNet
     ''' with byBatch) of the selected products/batches/companies/groups; dateWise gives one row per
     ''' company/group (groupBy) and date instead. withFree counts the free quantities too.
     ''' </summary>
-    Private Sub WrStockLedger(ByVal myform As Object, ByVal constring As String, ByVal title As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal groupBy As String, ByVal byBatch As Boolean, ByVal dateWise As Boolean, ByVal withFree As Boolean, ByVal products As Object, ByVal batches As Object, ByVal companies As Object, ByVal groups As Object, ByVal LoginOperator As Object, ByVal letterformat As Object)
+    Private Sub WsStockLedger(ByVal myform As Object, ByVal constring As String, ByVal title As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal groupBy As String, ByVal byBatch As Boolean, ByVal dateWise As Boolean, ByVal withFree As Boolean, ByVal products As Object, ByVal batches As Object, ByVal companies As Object, ByVal groups As Object, ByVal LoginOperator As Object, ByVal letterformat As Object)
         Dim g As String = "''"
         If groupBy = "Company" Then g = "cp.pname"
         If groupBy = "Group" Then g = "product.groupname"
@@ -596,16 +596,16 @@ Partial Public Class ReportEssNet
         Dim lines As New List(Of Object())
         For Each p As String() In parts
             args = New List(Of Object)({cdt1})
-            filt = WrIn("product.pno1", products, args, True) & WrIn("d.batchno", batches, args) & WrIn("product.company", companies, args) & WrIn("product.groupname", groups, args)
-            lines.AddRange(WrRows(constring, "select " & g & ", product.pname, " & IIf(byBatch, "d.batchno", "''") & ", h." & p(4) & ", '" & p(0) & "', h.invno, party.pname, " & p(5) & ", " & p(6) &
+            filt = WsIn("product.pno1", products, args, True) & WsIn("d.batchno", batches, args) & WsIn("product.company", companies, args) & WsIn("product.groupname", groups, args)
+            lines.AddRange(WsRows(constring, "select " & g & ", product.pname, " & IIf(byBatch, "d.batchno", "''") & ", h." & p(4) & ", '" & p(0) & "', h.invno, party.pname, " & p(5) & ", " & p(6) &
                 " from (((" & p(1) & " h inner join " & p(2) & " d on h." & p(3) & "=d." & p(3) & ") inner join product on d.pno1=product.pno1) left join party on h.pcode=party.pcode) left join party cp on product.company=cp.pcode where h." & p(4) & ">=?" & p(7) & filt, args))
         Next
         args = New List(Of Object)
-        filt = WrIn("product.pno1", products, args, True) & WrIn("d.batchno", batches, args) & WrIn("product.company", companies, args) & WrIn("product.groupname", groups, args)
+        filt = WsIn("product.pno1", products, args, True) & WsIn("d.batchno", batches, args) & WsIn("product.company", companies, args) & WsIn("product.groupname", groups, args)
         Dim stock As New Dictionary(Of String, Double)
         Dim keyOf As Func(Of Object(), String) = Function(r) r(0) & "|" & r(1) & "|" & r(2)
         If dateWise Then keyOf = Function(r) r(0) & "||"
-        For Each r As Object() In WrRows(constring, "select " & g & ", product.pname, " & IIf(byBatch, "d.batchno", "''") & ", sum(d.quantity) from (stock d inner join product on d.pno1=product.pno1) left join party cp on product.company=cp.pcode where d.pno1>0" & filt & " group by " & g & ", product.pname" & IIf(byBatch, ", d.batchno", ""), args)
+        For Each r As Object() In WsRows(constring, "select " & g & ", product.pname, " & IIf(byBatch, "d.batchno", "''") & ", sum(d.quantity) from (stock d inner join product on d.pno1=product.pno1) left join party cp on product.company=cp.pcode where d.pno1>0" & filt & " group by " & g & ", product.pname" & IIf(byBatch, ", d.batchno", ""), args)
             stock(keyOf(r)) = If(stock.ContainsKey(keyOf(r)), stock(keyOf(r)), 0) + Val(Str(r(3)))
         Next
         ' Opening = stock in hand less what came in since cdt1 plus what went out.
@@ -640,12 +640,12 @@ Partial Public Class ReportEssNet
         heads.AddRange(IIf(dateWise, New String() {"Date"}, New String() {"Date", "Type", "No", "Party"}))
         Dim numFrom As Integer = heads.Count
         heads.AddRange({"In", "Out", "Balance"})
-        WrGrid(myform, constring, title, cdt1, cdt2, heads.ToArray(), rows, numFrom, numFrom - IIf(dateWise, 1, 4), False, LoginOperator, letterformat)
+        WsGrid(myform, constring, title, cdt1, cdt2, heads.ToArray(), rows, numFrom, numFrom - IIf(dateWise, 1, 4), False, LoginOperator, letterformat)
     End Sub
 
     ''' <summary>Ledger of the ticked products (chd), batch by batch.</summary>
     Public Sub StockLedgerProductBatchWise(myform, constring, F, T, cdt1, cdt2, chd, T_Prd, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrStockLedger(myform, constring, Trim("Stock Ledger Product Batch Wise " & T_Prd), CDate(cdt1), CDate(cdt2), "", True, False, True, chd, "", "", "", LoginOperator, letterformat)
+        WsStockLedger(myform, constring, Trim("Stock Ledger Product Batch Wise " & T_Prd), CDate(cdt1), CDate(cdt2), "", True, False, True, chd, "", "", "", LoginOperator, letterformat)
     End Sub
 
     ''' <summary>
@@ -654,13 +654,13 @@ Partial Public Class ReportEssNet
     ''' </summary>
     Public Sub StockLedgerProductDateWiseGroupCompany(myform, constring, cndt1, cndt2, WArea, WillwiseVar, Salesrate, WhereClause1, WhereClause, JoinStr, WillwiseType, WillwithoutFree, WillVatWise, letterformat)
         Dim company As Boolean = Val(WillwiseType & "") <> 2
-        WrStockLedger(myform, constring, "Stock Ledger Date Wise " & IIf(company, "Company", "Group"), WrDate(cndt1, Module1.cdt1), WrDate(cndt2, Module1.cdt2), IIf(company, "Company", "Group"), False, True, Not WrFlag(WillwithoutFree), "", "", IIf(company, WhereClause, ""), IIf(company, "", WhereClause1), Module1.LoginOperator, letterformat)
+        WsStockLedger(myform, constring, "Stock Ledger Date Wise " & IIf(company, "Company", "Group"), WsDate(cndt1, Module1.cdt1), WsDate(cndt2, Module1.cdt2), IIf(company, "Company", "Group"), False, True, Not WsFlag(WillwithoutFree), "", "", IIf(company, WhereClause, ""), IIf(company, "", WhereClause1), Module1.LoginOperator, letterformat)
     End Sub
 
     ''' <summary>Ledger of the ticked products (dt1, codes) and batches (duration), product by product.</summary>
     Public Sub MRV_StockLedgerProduct(myform, constring, FrmDateX, ToDateX, cdt1, cdt2, dt1, duration1, duration, filterby_groupwise, digit2, Sel_all_or_not, LoginOperator, array1, array2, array3, boolselall1, D_pwd, WArea, RptMenuPath, RptLegend, Optional letterformat = Nothing, Optional duration2 = Nothing, Optional summaizetoppgrplevel_yesno = Nothing)
-        Dim codes As Object = IIf(WrList(dt1).All(Function(x) IsNumeric(x)), dt1, "")
-        WrStockLedger(myform, constring, "Stock Report Stock Ledger", CDate(cdt1), CDate(cdt2), "", False, False, True, codes, duration, "", "", LoginOperator, letterformat)
+        Dim codes As Object = IIf(WsList(dt1).All(Function(x) IsNumeric(x)), dt1, "")
+        WsStockLedger(myform, constring, "Stock Report Stock Ledger", CDate(cdt1), CDate(cdt2), "", False, False, True, codes, duration, "", "", LoginOperator, letterformat)
     End Sub
 
     ''' <summary>
@@ -670,9 +670,9 @@ Partial Public Class ReportEssNet
     ''' (outOpt); net (netRate 1) or sale (sales 1) rate, changed by incDec %; free columns (freeCol 1);
     ''' only nil or negative stock (lessZero).
     ''' </summary>
-    Private Sub WrStockReport(myform, constring, title, cdt1, cdt2, outOpt, companyGroup, trnRange, rangeAll, range, netRate, sales, incDec, freeCol, lessZero, closingOnly, LoginOperator)
-        Dim s As New WrRecSel With {.OutKind = Math.Max(1, Val(outOpt & "")), .GroupBy = IIf(Val(companyGroup & "") = 2, "Group", "Company"), .ByBatch = Val(trnRange & "") = 1, .GroupSummary = Val(trnRange & "") = 3,
-            .RateBasis = IIf(Val(netRate & "") = 1, 5, IIf(Val(sales & "") = 1, 2, 1)), .RatePercent = Val(incDec & ""), .WithoutFree = Val(freeCol & "") <> 1, .LessOrZero = WrFlag(lessZero), .ClosingOnly = closingOnly}
+    Private Sub WsStockReport(myform, constring, title, cdt1, cdt2, outOpt, companyGroup, trnRange, rangeAll, range, netRate, sales, incDec, freeCol, lessZero, closingOnly, LoginOperator)
+        Dim s As New WsRecSel With {.OutKind = Math.Max(1, Val(outOpt & "")), .GroupBy = IIf(Val(companyGroup & "") = 2, "Group", "Company"), .ByBatch = Val(trnRange & "") = 1, .GroupSummary = Val(trnRange & "") = 3,
+            .RateBasis = IIf(Val(netRate & "") = 1, 5, IIf(Val(sales & "") = 1, 2, 1)), .RatePercent = Val(incDec & ""), .WithoutFree = Val(freeCol & "") <> 1, .LessOrZero = WsFlag(lessZero), .ClosingOnly = closingOnly}
         If s.GroupBy = "Company" Then
             s.CompanyNames = rangeAll
             s.Groups = range
@@ -680,20 +680,20 @@ Partial Public Class ReportEssNet
             s.Groups = rangeAll
             s.CompanyNames = range
         End If
-        WrStockRec(myform, constring, title, CDate(cdt1), CDate(cdt2), s, LoginOperator, 0)
+        WsStockRec(myform, constring, title, CDate(cdt1), CDate(cdt2), s, LoginOperator, 0)
     End Sub
 
     Public Sub SK_StockReportSummary_100909(myform, constring, range10, range11, cdt1, cdt2, selected_series, selected_output_opt, selected_company_group, selected_trnrange, selected_hsn, selected_ratewise, if_condition, selected_rangeall, selected_rngapply, selected_optionPerc, selected_optionHSN, Selected_NetRate, selected_Sales, selected_ratesale_inputboxvalue, selected_freecol, selected_grouping, selected_optionVal, RngOther, selected_NetRate_value, RateHeader, FldsHeaderRate, Value4, FldvalRate, ExpDays, blnStatus, blnLessZero, range, Group_Selection, LoginOperator, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing)
-        WrStockReport(myform, constring, "Stock Report Summary", cdt1, cdt2, selected_output_opt, selected_company_group, selected_trnrange, selected_rangeall, range, Selected_NetRate, selected_Sales, selected_ratesale_inputboxvalue, selected_freecol, blnLessZero, True, LoginOperator)
+        WsStockReport(myform, constring, "Stock Report Summary", cdt1, cdt2, selected_output_opt, selected_company_group, selected_trnrange, selected_rangeall, range, Selected_NetRate, selected_Sales, selected_ratesale_inputboxvalue, selected_freecol, blnLessZero, True, LoginOperator)
     End Sub
 
     Public Sub SK_StockReportDetail_100909(myform, constring, range10, range11, cdt1, cdt2, selected_series, selected_output_opt, selected_company_group, selected_trnrange, selected_hsn, selected_ratewise, if_condition, selected_rangeall, selected_rngapply, selected_optionPerc, selected_optionHSN, Selected_NetRate, selected_Sales, selected_ratesale_inputboxvalue, selected_freecol, selected_grouping, selected_optionVal, RngOther, selected_NetRate_value, RateHeader, FldsHeaderRate, Value4, FldvalRate, ExpDays, selected_FreeOpAmt, blnLessZero, range, Group_Selection, Optional LoginOperator = Nothing, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing)
-        WrStockReport(myform, constring, "Stock Report Detail", cdt1, cdt2, selected_output_opt, selected_company_group, selected_trnrange, selected_rangeall, range, Selected_NetRate, selected_Sales, selected_ratesale_inputboxvalue, selected_freecol, blnLessZero, False, LoginOperator)
+        WsStockReport(myform, constring, "Stock Report Detail", cdt1, cdt2, selected_output_opt, selected_company_group, selected_trnrange, selected_rangeall, range, Selected_NetRate, selected_Sales, selected_ratesale_inputboxvalue, selected_freecol, blnLessZero, False, LoginOperator)
     End Sub
 
     ''' <summary>Stock of the range by HSN code for the ticked company codes or group names (range10/range11 MM/dd/yyyy).</summary>
     Public Sub RG_HSN_WiseStockDetail(range10, range11, selected_range, a3, myform, constring)
-        WrStockRec(myform, constring, "HSN Wise Stock Detail", WrDate(range10, Module1.cdt1), WrDate(range11, Module1.cdt2), New WrRecSel With {.GroupBy = "HSN", .Companies = selected_range, .Groups = a3}, Module1.LoginOperator, 0)
+        WsStockRec(myform, constring, "HSN Wise Stock Detail", WsDate(range10, Module1.cdt1), WsDate(range11, Module1.cdt2), New WsRecSel With {.GroupBy = "HSN", .Companies = selected_range, .Groups = a3}, Module1.LoginOperator, 0)
     End Sub
 
     ''' <summary>
@@ -705,15 +705,15 @@ Partial Public Class ReportEssNet
         Dim mask As Integer = Val(selectedStaus & "")
         If mask = 0 Then mask = 7
         Dim args As New List(Of Object)
-        Dim sql As String = "select product.groupname, product.pname, product.unit, stock.batchno, stock.expdate, stock.quantity, stock.purchaserate, stock.salerate, stock.mrp from stock inner join product on stock.pno1=product.pno1 where stock.pno1>0" & WrIn("product.groupname", MR_ItemCode, args)
-        If WrList(MR_Composition).Count > 0 Then sql = sql & " and stock.pno1 in (select prodcompdetail.pno from prodcompdetail where prodcompdetail.pno>0" & WrIn("prodcompdetail.compno", MR_Composition, args, True) & ")"
+        Dim sql As String = "select product.groupname, product.pname, product.unit, stock.batchno, stock.expdate, stock.quantity, stock.purchaserate, stock.salerate, stock.mrp from stock inner join product on stock.pno1=product.pno1 where stock.pno1>0" & WsIn("product.groupname", MR_ItemCode, args)
+        If WsList(MR_Composition).Count > 0 Then sql = sql & " and stock.pno1 in (select prodcompdetail.pno from prodcompdetail where prodcompdetail.pno>0" & WsIn("prodcompdetail.compno", MR_Composition, args, True) & ")"
         Dim rows As New List(Of Object())
-        For Each r As Object() In WrRows(constring, sql & " order by product.groupname, product.pname, stock.batchno", args)
+        For Each r As Object() In WsRows(constring, sql & " order by product.groupname, product.pname, stock.batchno", args)
             Dim q As Double = Val(Str(r(5)))
             If (q > 0 And (mask And 4) = 0) Or (q < 0 And (mask And 2) = 0) Or (q = 0 And (mask And 1) = 0) Then Continue For
             Dim rt() As Double = {Val(Str(r(6))), Val(Str(r(7))), Val(Str(r(8)))}
             rows.Add({r(0) & "", r(1) & "", MR_findstr(r(2)), r(3) & "", IIf(IsDate(r(4)), r(4), ""), q, Format(rt(0), "0.00"), q * rt(0), Format(rt(1), "0.00"), q * rt(1), Format(rt(2), "0.00"), q * rt(2)})
         Next
-        WrGrid(myform, constring, "Multi Unit Stock Status Evaluation", Module1.cdt1, Module1.cdt2, {"Group", "Product", "Unit", "Batch", "Exp Date", "Qty", "Pur Rate", "Pur Eval", "Sale Rate", "Sale Eval", "MRP", "MRP Eval"}, rows, 5, 1, False, LoginOperator, letterformat)
+        WsGrid(myform, constring, "Multi Unit Stock Status Evaluation", Module1.cdt1, Module1.cdt2, {"Group", "Product", "Unit", "Batch", "Exp Date", "Qty", "Pur Rate", "Pur Eval", "Sale Rate", "Sale Eval", "MRP", "MRP Eval"}, rows, 5, 1, False, LoginOperator, letterformat)
     End Sub
 End Class
