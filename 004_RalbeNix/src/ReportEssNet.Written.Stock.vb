@@ -150,7 +150,7 @@ Partial Public Class ReportEssNet
         Public GroupBy As String = ""
         ''' <summary>True: a group (HQtr/area) total rather than a party total closes the rows.</summary>
         Public GroupOnly As Boolean
-        Public Summary, Ageing, ShowPaid, IncludeOpening As Boolean
+        Public Summary, Ageing, ShowPaid, IncludeOpening, IncludeJournal As Boolean
         ''' <summary>False: every unpaid bill up to the end date; True: bills of the date range.</summary>
         Public ByRange As Boolean
         ''' <summary>Above 0: only bills at least this many days old.</summary>
@@ -171,10 +171,7 @@ Partial Public Class ReportEssNet
         If s.Kind = 2 Or s.Kind = 3 Then parts.Add({"transferout", "invno", "invdate", "gross", "seriesname", ""})
         If s.Kind = 4 Then parts.Add({"purchase", "invno", "sdate", "gross", "seriesname", ""})
         If s.IncludeOpening And s.Kind <> 4 Then parts.Add({"openingbalance", "no1", "[date]", "dramount", "seriesname", " and b.type='Distribution'"})
-        Dim g As String = "''"
-        If s.GroupBy = "HQtr" Then g = "district.districtname"
-        If s.GroupBy = "Area" Then g = "area.areaname"
-        If s.GroupBy = "Series" Then g = "b.seriesname"
+        If s.IncludeJournal And s.Kind <> 4 Then parts.Add({"journaldetail", "mno", "mdate", "dramount", "", ""})
         Dim lim() As Double = {30, 60, 90}
         If s.Ageing Then
             Dim pr As List(Of Object()) = WsRows(constring, "select outstandingage1, outstandingage2, outstandingage3 from parameter", New List(Of Object))
@@ -183,13 +180,17 @@ Partial Public Class ReportEssNet
         Dim rows As New List(Of Object())
         For Each p As String() In parts
             Dim args As New List(Of Object)
+            Dim g As String = "''"
+            If s.GroupBy = "HQtr" Then g = "district.districtname"
+            If s.GroupBy = "Area" Then g = "area.areaname"
+            If s.GroupBy = "Series" And p(4) <> "" Then g = "b." & p(4)
             Dim sql As String = "select " & g & ", party.pname, b." & p(1) & ", b." & p(2) & ", b." & p(3) & ", b.paid from ((" & p(0) & " b left join party on b.pcode=party.pcode) left join district on party.partydistrict=district.districtno) left join area on district.areano=area.areano where b.paid<b." & p(3) & p(5) & " and b." & p(2) & "<=?"
             args.Add(cdt2)
             If s.ByRange Then
                 sql = sql & " and b." & p(2) & ">=?"
                 args.Add(cdt1)
             End If
-            sql = sql & WsIn("party.pname", s.Parties, args) & WsIn("b.pcode", s.PartyCodes, args, True) & WsIn("b." & p(4), s.Series, args) & WsIn("district.districtname", s.HqtrNames, args) & WsIn("district.districtno", s.HqtrNos, args, True) & WsIn("area.areaname", s.AreaNames, args)
+            sql = sql & WsIn("party.pname", s.Parties, args) & WsIn("b.pcode", s.PartyCodes, args, True) & If(p(4) = "", "", WsIn("b." & p(4), s.Series, args)) & WsIn("district.districtname", s.HqtrNames, args) & WsIn("district.districtno", s.HqtrNos, args, True) & WsIn("area.areaname", s.AreaNames, args)
             If WsList(s.SaleTypes).Count > 0 Then sql = sql & " and b.pcode in (select partydetail.pcode from partydetail where partydetail.pcode>0" & WsIn("partydetail.saletype", s.SaleTypes, args) & ")"
             For Each r As Object() In WsRows(constring, sql, args)
                 Dim days As Long = DateDiff(DateInterval.Day, CDate(r(3)), s.AsOn)
@@ -257,15 +258,15 @@ Partial Public Class ReportEssNet
         WsOutstanding(myform, constring, IIf(title & "" = "", "Age Wise Party OutStanding Report", title), CDate(cdt1), CDate(cdt2), s, LoginOperator, letterformat)
     End Sub
 
-    ''' <summary>Bills of the range by bill series (HQtr/series with test18 1): test13 type, test17 series, test20 HQtr numbers, test21 with opening.</summary>
+    ''' <summary>Bills of the range by bill series (HQtr/series with test18 1): test13 type, test17 series, test20 HQtr numbers, test21 with opening, test14 with journal.</summary>
     Public Sub SK_OutStandingsBillSeriesWise(myform, constring, ReportDate, ReportTime, cdt1, cdt2, test13, test17, test18, test16, test20, test14, test21, ageOutDate, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        Dim s As New WsOutSel With {.Kind = Val(test13 & ""), .GroupBy = IIf(Val(test18 & "") = 1, "HQtr", "Series"), .ShowPaid = True, .ByRange = True, .AsOn = CDate(cdt2), .Series = test17, .IncludeOpening = Val(test21 & "") = 1}
+        Dim s As New WsOutSel With {.Kind = Val(test13 & ""), .GroupBy = IIf(Val(test18 & "") = 1, "HQtr", "Series"), .ShowPaid = True, .ByRange = True, .AsOn = CDate(cdt2), .Series = test17, .IncludeOpening = Val(test21 & "") = 1, .IncludeJournal = Val(test14 & "") = 1}
         If Val(test18 & "") = 1 Then s.HqtrNos = test20
         WsOutstanding(myform, constring, "OutStanding Bill Series Wise Report", CDate(cdt1), CDate(cdt2), s, LoginOperator, letterformat)
     End Sub
 
     Public Sub SK_PartyOutStandingReportHQRArea(myform, SeriesLen, GroupType, OneLineSpace, IncludeOpening, IncludeJournal, ReportTitle, InvoiceType, NameList, SeriesList, constring, DateFrom, DateTo, cdt1, cdt2, AllParty, AddlDetail, LoginOperator, RptMenuPath, RptLegend, ExtraOpt, LedgerTotal, pmsUseFastMode)
-        Dim s As New WsOutSel With {.Kind = Val(InvoiceType & ""), .ShowPaid = True, .ByRange = True, .AsOn = CDate(cdt2), .Series = SeriesList, .IncludeOpening = Val(IncludeOpening & "") = 1}
+        Dim s As New WsOutSel With {.Kind = Val(InvoiceType & ""), .ShowPaid = True, .ByRange = True, .AsOn = CDate(cdt2), .Series = SeriesList, .IncludeOpening = Val(IncludeOpening & "") = 1, .IncludeJournal = Val(IncludeJournal & "") = 1}
         If Val(GroupType & "") = 1 Then
             s.GroupBy = "HQtr"
             s.HqtrNames = NameList
