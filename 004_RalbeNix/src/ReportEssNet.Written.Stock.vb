@@ -310,7 +310,7 @@ Partial Public Class ReportEssNet
         Public RatePercent As Double
         ''' <summary>The outward column counts 1 sale, 2 transfer out, 3 both.</summary>
         Public OutKind As Integer = 3
-        Public WithoutFree, OnlyTransacted, OnlyQty, FreeOnly, LessOrZero As Boolean
+        Public WithoutFree, OnlyTransacted, OnlyQty, FreeOnly, ExcludeNil, ContinueOnly As Boolean
         ''' <summary>Above 0: only rows whose closing stock is below it.</summary>
         Public LessThan As Double
         ''' <summary>Company codes, company names, group names, HSN codes to keep (empty: all).</summary>
@@ -348,7 +348,7 @@ Partial Public Class ReportEssNet
         Else
             sql = sql & ", (select sum(stock.quantity) from stock where stock.pno1=product.pno1), (select max(stock." & rateCol & ") from stock where stock.pno1=product.pno1) from product"
         End If
-        sql = sql & " left join party on product.company=party.pcode where product.pno1>0" & WsIn("product.company", s.Companies, args) & WsIn("party.pname", s.CompanyNames, args) & WsIn("product.groupname", s.Groups, args) & WsIn("product.prodpack", s.Hsn, args)
+        sql = sql & " left join party on product.company=party.pcode where product.pno1>0" & WsIn("product.company", s.Companies, args) & WsIn("party.pname", s.CompanyNames, args) & WsIn("product.groupname", s.Groups, args) & WsIn("product.prodpack", s.Hsn, args) & IIf(s.ContinueOnly, " and ucase(ltrim(rtrim(party.status)))='CONTINUE'", "")
         sql = sql & " order by " & IIf(g = "''", "", g & ", ") & "product.pname" & IIf(s.ByBatch, ", stock.batchno", "")
         Dim rows As New List(Of Object())
         For Each r As Object() In WsRows(constring, sql, args)
@@ -363,7 +363,7 @@ Partial Public Class ReportEssNet
             Dim rate As Double = q(10) * (1 + s.RatePercent / 100)
             If s.OnlyTransacted And q(0) + q(1) + outQ + outF = 0 Then Continue For
             If s.LessThan > 0 And closing >= s.LessThan Then Continue For
-            If s.LessOrZero And closing > 0 Then Continue For
+            If s.ExcludeNil And closing <= 0 Then Continue For
             Dim row As New List(Of Object)
             If g <> "''" Then row.Add(r(0) & "")
             row.Add(r(1) & "")
@@ -669,11 +669,11 @@ Partial Public Class ReportEssNet
     ''' (companyGroup 1) or group (2), listed names in rangeAll (joined by ::) and second-level names
     ''' in range; per batch (trnRange 1), product (2) or company/group (3); sale and/or transfer out
     ''' (outOpt); net (netRate 1) or sale (sales 1) rate, changed by incDec %; free columns (freeCol 1);
-    ''' only nil or negative stock (lessZero).
+    ''' without nil or negative stock (lessZero); only continuing companies (continueOnly).
     ''' </summary>
-    Private Sub WsStockReport(myform, constring, title, cdt1, cdt2, outOpt, companyGroup, trnRange, rangeAll, range, netRate, sales, incDec, freeCol, lessZero, closingOnly, LoginOperator)
+    Private Sub WsStockReport(myform, constring, title, cdt1, cdt2, outOpt, companyGroup, trnRange, rangeAll, range, netRate, sales, incDec, freeCol, lessZero, continueOnly, closingOnly, LoginOperator)
         Dim s As New WsRecSel With {.OutKind = Math.Max(1, Val(outOpt & "")), .GroupBy = IIf(Val(companyGroup & "") = 2, "Group", "Company"), .ByBatch = Val(trnRange & "") = 1, .GroupSummary = Val(trnRange & "") = 3,
-            .RateBasis = IIf(Val(netRate & "") = 1, 5, IIf(Val(sales & "") = 1, 2, 1)), .RatePercent = Val(incDec & ""), .WithoutFree = Val(freeCol & "") <> 1, .LessOrZero = WsFlag(lessZero), .ClosingOnly = closingOnly}
+            .RateBasis = IIf(Val(netRate & "") = 1, 5, IIf(Val(sales & "") = 1, 2, 1)), .RatePercent = Val(incDec & ""), .WithoutFree = Val(freeCol & "") <> 1, .ExcludeNil = WsFlag(lessZero), .ContinueOnly = WsFlag(continueOnly), .ClosingOnly = closingOnly}
         If s.GroupBy = "Company" Then
             s.CompanyNames = rangeAll
             s.Groups = range
@@ -685,11 +685,11 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub SK_StockReportSummary_100909(myform, constring, range10, range11, cdt1, cdt2, selected_series, selected_output_opt, selected_company_group, selected_trnrange, selected_hsn, selected_ratewise, if_condition, selected_rangeall, selected_rngapply, selected_optionPerc, selected_optionHSN, Selected_NetRate, selected_Sales, selected_ratesale_inputboxvalue, selected_freecol, selected_grouping, selected_optionVal, RngOther, selected_NetRate_value, RateHeader, FldsHeaderRate, Value4, FldvalRate, ExpDays, blnStatus, blnLessZero, range, Group_Selection, LoginOperator, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing)
-        WsStockReport(myform, constring, "Stock Report Summary", cdt1, cdt2, selected_output_opt, selected_company_group, selected_trnrange, selected_rangeall, range, Selected_NetRate, selected_Sales, selected_ratesale_inputboxvalue, selected_freecol, blnLessZero, True, LoginOperator)
+        WsStockReport(myform, constring, "Stock Report Summary", cdt1, cdt2, selected_output_opt, selected_company_group, selected_trnrange, selected_rangeall, range, Selected_NetRate, selected_Sales, selected_ratesale_inputboxvalue, selected_freecol, blnLessZero, blnStatus, True, LoginOperator)
     End Sub
 
     Public Sub SK_StockReportDetail_100909(myform, constring, range10, range11, cdt1, cdt2, selected_series, selected_output_opt, selected_company_group, selected_trnrange, selected_hsn, selected_ratewise, if_condition, selected_rangeall, selected_rngapply, selected_optionPerc, selected_optionHSN, Selected_NetRate, selected_Sales, selected_ratesale_inputboxvalue, selected_freecol, selected_grouping, selected_optionVal, RngOther, selected_NetRate_value, RateHeader, FldsHeaderRate, Value4, FldvalRate, ExpDays, selected_FreeOpAmt, blnLessZero, range, Group_Selection, Optional LoginOperator = Nothing, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing)
-        WsStockReport(myform, constring, "Stock Report Detail", cdt1, cdt2, selected_output_opt, selected_company_group, selected_trnrange, selected_rangeall, range, Selected_NetRate, selected_Sales, selected_ratesale_inputboxvalue, selected_freecol, blnLessZero, False, LoginOperator)
+        WsStockReport(myform, constring, "Stock Report Detail", cdt1, cdt2, selected_output_opt, selected_company_group, selected_trnrange, selected_rangeall, range, Selected_NetRate, selected_Sales, selected_ratesale_inputboxvalue, selected_freecol, blnLessZero, False, False, LoginOperator)
     End Sub
 
     ''' <summary>Stock of the range by HSN code for the ticked company codes or group names (range10/range11 MM/dd/yyyy).</summary>
