@@ -17,13 +17,14 @@ Public Class Main
     End Sub
 
     ''' <summary>
-    ''' Stores the host's DAO database and ADODB connection in the shared globals, and any error is
-    ''' ignored.
+    ''' Stores the host's DAO database and ADODB connection in the shared globals and loads the
+    ''' company's tables as the entries do; any error is ignored.
     ''' </summary>
     Public Sub main(ByVal jkdb As DAO.Database, ByVal jkcon As ADODB.Connection)
         On Error Resume Next
         Db = jkdb
         G_Con = jkcon
+        LoadMain(jkcon, jkdb)
     End Sub
 
     Public Sub jkShowVoucherEntry(ByVal G_conx As ADODB.Connection, ByVal dbx As DAO.Database, Optional ByVal Operatorname As String = "", Optional ByVal mdiparent As Object = Nothing)

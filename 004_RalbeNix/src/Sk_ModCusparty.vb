@@ -24,8 +24,10 @@ Module Sk_ModCusparty
         On Error Resume Next
 
         ' A new form is built on every call and stored in the module-level variable. Every other
-        ' function here reads that variable, so they always act on the latest dialog.
-        SK_FrmCusparty = New SK_FrmCusparty
+        ' function here reads that variable, so they always act on the latest dialog. The entries
+        ' name the form's default instance (My.Forms): it is made the same object.
+        My.Forms.SK_FrmCusparty = Nothing
+        SK_FrmCusparty = My.Forms.SK_FrmCusparty
 
         With SK_FrmCusparty
 

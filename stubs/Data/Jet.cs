@@ -258,9 +258,32 @@ namespace JetStandIn
         }
 
         // ---- SQL translation -----------------------------------------------------------------
+        /// <summary>Jet takes a UNION's members in parentheses, (SELECT ..) UNION (SELECT ..) ORDER BY ..; SQLite takes them bare.</summary>
+        static string BareUnionMembers(string sql)
+        {
+            if (!Regex.IsMatch(sql, @"\bUNION\b", RegexOptions.IgnoreCase)) return sql;
+            var c = sql.ToCharArray(); var open = new Stack<int>(); char quote = '\0';
+            for (int i = 0; i < c.Length; i++)
+            {
+                if (quote != '\0') { if (c[i] == quote) quote = '\0'; continue; }
+                if (c[i] == '\'' || c[i] == '"') quote = c[i];
+                else if (c[i] == '(') open.Push(i);
+                else if (c[i] == ')' && open.Count > 0)
+                {
+                    int s = open.Pop();
+                    if (open.Count == 0 && Regex.IsMatch(sql.Substring(s + 1), @"^\s*SELECT\b", RegexOptions.IgnoreCase)
+                        && Regex.IsMatch(sql.Substring(0, s), @"(^|\bUNION(\s+ALL)?)\s*$", RegexOptions.IgnoreCase)
+                        && Regex.IsMatch(sql.Substring(i + 1), @"^\s*($|;|UNION\b|ORDER\b)", RegexOptions.IgnoreCase))
+                        c[s] = c[i] = ' ';
+                }
+            }
+            return new string(c);
+        }
+
         /// <summary>Jet SQL to SQLite SQL. '?' become @p1..@pn; external [;DATABASE=x].[t] tables are listed in attach.</summary>
         public static string Translate(string sql, bool dao, List<KeyValuePair<string, string>> attach)
         {
+            sql = BareUnionMembers(sql);
             sql = Regex.Replace(sql, @"^\s*PARAMETERS\b[^;]*;", "", RegexOptions.IgnoreCase);
             // Jet compares Val(x) with a numeric text literal as numbers; SQLite would compare a number with text.
             sql = Regex.Replace(sql, @"(\bval\s*\([^()]*\)\s*(?:=|<>|>=|<=|<|>)\s*)'(\s*-?\d+(?:\.\d+)?\s*)'", "$1$2", RegexOptions.IgnoreCase);
