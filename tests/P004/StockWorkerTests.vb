@@ -60,6 +60,47 @@ Public Class StockWorkerTests
     End Function
 
     <Fact>
+    Public Sub StockStatementDetailByGroupAtSaleRateListsOnlyTransactedProducts()
+        Exec("insert into purchase (sno,sdate,invno,pcode) values ('5',#12/03/2026#,'P-1',21);" &
+             "insert into purchasedetail (sno,pno1,qtybilled,qtyfree) values ('5',3,50,5);" &
+             "insert into sale (invno,invdate,pcode) values ('11',#12/05/2026#,22);" &
+             "insert into saledetail (invno,pno1,quantity,freequantity) values ('11',3,10,1);" &
+             "insert into saledetail (invno,pno1,quantity,freequantity) values ('11',5,2,0);" &
+             "insert into sale (invno,invdate,pcode) values ('12',#01/05/2027#,22);" &
+             "insert into saledetail (invno,pno1,quantity,freequantity) values ('12',3,4,0)")
+        Answer("1:1:0 1:2:0 1:3:1 2:1:0 2:2:1 3:1:0 3:2:0 3:3:1 3:4:0 3:5:0")
+        r.SalesStockStatementAll(f, cs, True, d1, d2, 0, New Object(100, 20) {}, "op")
+        Assert.Equal("Group|Product|Rate|Opening|Purchase|Free In|Sale/Tr.Out|Free Out|Closing|Value", Row(0))
+        Assert.Equal("LIQ|BETADINE|9.00|9.00|0.00|0.00|2.00|0.00|7.00|63.00", Row(1))
+        Assert.Equal("Total LIQ|||9.00|0.00|0.00|2.00|0.00|7.00|63.00", Row(2))
+        Assert.Equal("TAB|PARACETAMOL|30.00|0.00|50.00|5.00|10.00|1.00|44.00|1320.00", Row(3))
+        Assert.Equal("Total|||9.00|50.00|5.00|12.00|1.00|51.00|1383.00", Row(5))
+        Assert.Equal(6, f.MSHFlexGrid1.Rows)
+    End Sub
+
+    <Fact>
+    Public Sub HsnBillCopyOfSalesSplitsLocalAndInterStateTaxPerHsn()
+        Exec("update company set state='BIHAR';insert into company (name,state) select 'CO','BIHAR' where not exists (select * from company);" &
+             "insert into party (pcode,pname,state,bstno) values (7,'RAM STORES','BIHAR','GST7');" &
+             "insert into party (pcode,pname,state) values (8,'SHYAM MEDICALS','UP');" &
+             "insert into sale (invno,invdate,pcode) values ('11',#12/05/2026#,7);" &
+             "insert into saledetail (invno,pno1,quantity,amount,tax) values ('11',3,10,500,60);" &
+             "insert into saledetail (invno,pno1,quantity,amount,tax) values ('11',5,2,100,12);" &
+             "insert into sale (invno,invdate,pcode) values ('13',#12/05/2026#,8);" &
+             "insert into saledetail (invno,pno1,quantity,amount,tax) values ('13',4,5,50,6);" &
+             "insert into transferout (invno,invdate,pcode) values ('T1',#12/05/2026#,8);" &
+             "insert into transferoutdetail (invno,pno1,quantity,amount,tax) values ('T1',4,1,10,1)")
+        Answer("1:1:1 1:2:0")
+        r.RG_HSNBillCopyDateWise_Main(f, cs, True, d1, d2, 0, New Object(100, 20) {}, "op")
+        Assert.Equal("Date|Bill No|Type|Party|GST No|HSN Code|UQC|Qty|Free|Taxable Value|CGST|SGST|IGST|Total Tax", Row(0))
+        Assert.Equal("05/12/2026|11|SALE|RAM STORES|GST7|3003||2.00|0.00|100.00|6.00|6.00|0.00|12.00", Row(1))
+        Assert.Equal("05/12/2026|11|SALE|RAM STORES|GST7|3004||10.00|0.00|500.00|30.00|30.00|0.00|60.00", Row(2))
+        Assert.Equal("05/12/2026|13|SALE|SHYAM MEDICALS||3004||5.00|0.00|50.00|0.00|0.00|6.00|6.00", Row(3))
+        Assert.Equal("Total 05/12/2026|||||||17.00|0.00|650.00|36.00|36.00|6.00|78.00", Row(4))
+        Assert.Equal(6, f.MSHFlexGrid1.Rows)
+    End Sub
+
+    <Fact>
     Public Sub MultiUnitStockEvaluationKeepsTheTickedStockStates()
         Exec("insert into unitname (sno,unitname) values (1,'BOX');update product set unit='STRIP' where pno1=3;" &
              "insert into stock (pno1,batchno,quantity) values (4,'C2',0);" &
