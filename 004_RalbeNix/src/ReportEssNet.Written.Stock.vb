@@ -311,6 +311,8 @@ Partial Public Class ReportEssNet
         ''' <summary>The outward column counts 1 sale, 2 transfer out, 3 both.</summary>
         Public OutKind As Integer = 3
         Public WithoutFree, OnlyTransacted, OnlyQty, FreeOnly, ExcludeNil, ContinueOnly As Boolean
+        ''' <summary>Quantities in cases (product.noofcase a case); a closing cases column.</summary>
+        Public InCase, WithCase As Boolean
         ''' <summary>Above 0: only rows whose closing stock is below it.</summary>
         Public LessThan As Double
         ''' <summary>Company codes, company names, group names, HSN codes to keep (empty: all).</summary>
@@ -344,9 +346,9 @@ Partial Public Class ReportEssNet
             args.Add(cdt2)
         Next
         If s.ByBatch Then
-            sql = sql & ", stock.quantity, stock." & rateCol & " from (stock inner join product on stock.pno1=product.pno1)"
+            sql = sql & ", stock.quantity, stock." & rateCol & ", product.noofcase from (stock inner join product on stock.pno1=product.pno1)"
         Else
-            sql = sql & ", (select sum(stock.quantity) from stock where stock.pno1=product.pno1), (select max(stock." & rateCol & ") from stock where stock.pno1=product.pno1) from product"
+            sql = sql & ", (select sum(stock.quantity) from stock where stock.pno1=product.pno1), (select max(stock." & rateCol & ") from stock where stock.pno1=product.pno1), product.noofcase from product"
         End If
         sql = sql & " left join party on product.company=party.pcode where product.pno1>0" & WsIn("product.company", s.Companies, args) & WsIn("party.pname", s.CompanyNames, args) & WsIn("product.groupname", s.Groups, args) & WsIn("product.prodpack", s.Hsn, args) & IIf(s.ContinueOnly, " and ucase(ltrim(rtrim(party.status)))='CONTINUE'", "")
         sql = sql & " order by " & IIf(g = "''", "", g & ", ") & "product.pname" & IIf(s.ByBatch, ", stock.batchno", "")
@@ -361,6 +363,8 @@ Partial Public Class ReportEssNet
             Dim closing As Double = q(9) - q(6) + q(7) + q(8)
             Dim opening As Double = closing - q(0) - q(1) + q(2) + q(3) + q(4) + q(5)
             Dim rate As Double = q(10) * (1 + s.RatePercent / 100)
+            Dim perCase As Double = Val(r(14) & "")
+            Dim cq As Double = IIf(s.InCase And perCase > 0, perCase, 1)
             If s.OnlyTransacted And q(0) + q(1) + outQ + outF = 0 Then Continue For
             If s.LessThan > 0 And closing >= s.LessThan Then Continue For
             If s.ExcludeNil And closing <= 0 Then Continue For
@@ -373,12 +377,13 @@ Partial Public Class ReportEssNet
             Else
                 If Not s.OnlyQty Then row.Add(Format(rate, "0.00"))
                 If Not s.ClosingOnly Then
-                    row.AddRange({opening, q(0)})
-                    If Not s.WithoutFree Then row.Add(q(1))
-                    row.Add(outQ)
-                    If Not s.WithoutFree Then row.Add(outF)
+                    row.AddRange({opening / cq, q(0) / cq})
+                    If Not s.WithoutFree Then row.Add(q(1) / cq)
+                    row.Add(outQ / cq)
+                    If Not s.WithoutFree Then row.Add(outF / cq)
                 End If
-                row.Add(closing)
+                row.Add(closing / cq)
+                If s.WithCase Then row.Add(IIf(perCase > 0, closing / perCase, 0))
                 If Not s.OnlyQty Then row.Add(closing * rate)
             End If
             rows.Add(row.ToArray())
@@ -400,74 +405,68 @@ Partial Public Class ReportEssNet
                 If Not s.WithoutFree Then heads.Add("Free Out")
             End If
             heads.Add("Closing")
+            If s.WithCase Then heads.Add("Cases")
             If Not s.OnlyQty Then heads.Add("Value")
         End If
         WsGrid(myform, constring, title, cdt1, cdt2, heads.ToArray(), rows, numFrom, IIf(g <> "''", 1, 0), s.GroupSummary, LoginOperator, letterformat)
     End Sub
 
     Public Sub NK_StockReconciliationAllDetail(myform, constring, date91, date92, cdt1, cdt2, asc_order, Show_Vat_Wise, orderby, List_With_Case, Show_Op_Cl, tx2, Show_Transacted_Bal, WeightFlag, Chk_Order_column, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional letterformat = Nothing)
-        WsStockRecAll(myform, constring, "Sales Stock Statement All Detail", cdt1, cdt2, "Group", False, orderby, Show_Vat_Wise, tx2, Show_Transacted_Bal, LoginOperator, letterformat)
+        WsRec(myform, constring, "Sales Stock Statement All Detail", cdt1, cdt2, "Group", False, orderby, Show_Vat_Wise, Show_Transacted_Bal, tx2, 0, Show_Op_Cl, 0, "", "", LoginOperator, letterformat)
     End Sub
 
     Public Sub StockReconciliationAllSummaryDetail(myform, constring, date91, date92, cdt1, cdt2, asc_order, Show_Vat_Wise, orderby, List_With_Case, Show_Op_Cl, Show_Transacted_Bal, WeightFlag, Chk_Order_column, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional letterformat = Nothing)
-        WsStockRecAll(myform, constring, "Sales Stock Statement All Group Summary", cdt1, cdt2, "Group", True, orderby, Show_Vat_Wise, 0, Show_Transacted_Bal, LoginOperator, letterformat)
+        WsRec(myform, constring, "Sales Stock Statement All Group Summary", cdt1, cdt2, "Group", True, orderby, Show_Vat_Wise, Show_Transacted_Bal, 0, 0, Show_Op_Cl, 0, "", "", LoginOperator, letterformat)
     End Sub
 
     Public Sub StockReconciliationAllSummary(myform, constring, date91, date92, cdt1, cdt2, asc_order, Show_Vat_Wise, orderby, List_With_Case, Show_Op_Cl, Grouping_order, tx2, byoperator, Show_Transacted_Bal, WeightFlag, Chk_Order_column, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional a20 = Nothing)
-        WsStockRecAll(myform, constring, "Sales Stock Statement All Summary", cdt1, cdt2, "", False, orderby, Show_Vat_Wise, tx2, Show_Transacted_Bal, LoginOperator, 0)
-    End Sub
-
-    ''' <summary>The all-products statements: rate basis, op/cl without free, qty less than, only transacted.</summary>
-    Private Sub WsStockRecAll(myform, constring, title, cdt1, cdt2, groupBy, groupSummary, rate, withoutFree, lessThan, onlyTransacted, LoginOperator, letterformat)
-        Dim s As New WsRecSel With {.GroupBy = groupBy, .GroupSummary = groupSummary, .RateBasis = Val(rate & ""), .WithoutFree = Val(withoutFree & "") = 1, .LessThan = Val(lessThan & ""), .OnlyTransacted = Val(onlyTransacted & "") = 1}
-        WsStockRec(myform, constring, title, CDate(cdt1), CDate(cdt2), s, LoginOperator, letterformat)
+        WsRec(myform, constring, "Sales Stock Statement All Summary", cdt1, cdt2, "", False, orderby, Show_Vat_Wise, Show_Transacted_Bal, tx2, 0, Show_Op_Cl, Grouping_order, "", "", LoginOperator, 0)
     End Sub
 
     Public Sub FreeStockReconciliationAllDetail(myform, constring, UseReportDateUniv, cddt1, cddt2, LoginOperator)
         WsStockRec(myform, constring, "Free Sales Stock Statement All Detail", CDate(cddt1), CDate(cddt2), New WsRecSel With {.GroupBy = "Group", .FreeOnly = True, .OnlyTransacted = True}, LoginOperator, 0)
     End Sub
 
+    ' The company statements: repvalue is the dialog's "Op/Cl Amt With Out Free" box; skipopclamtfree,
+    ' PCaseWiseNum and PTlorder are its "Show In Case", "With Case" and "Show Only Transacted" rows.
     Public Sub StockReconciliationCompanyDetail(myform, constring, PMonthFrom, PMonthTo, cdt1, cdt2, PcompanyAdd, repvalue, Ptype_num, skipopclamtfree, PTlorder, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WsStockRecCompany(myform, constring, "Sales Stock Statement Company Detail", cdt1, cdt2, PcompanyAdd, "", "Company", False, Ptype_num, skipopclamtfree, LoginOperator, letterformat)
+        WsRec(myform, constring, "Sales Stock Statement Company Detail", cdt1, cdt2, "Company", False, Ptype_num, repvalue, PTlorder, 0, 0, skipopclamtfree, 0, PcompanyAdd, "", LoginOperator, letterformat)
     End Sub
 
     Public Sub StockReconciliationCompanyGroupSummary(myform, constring, PMonthFrom, PMonthTo, cdt1, cdt2, PcompanyAdd, CompanyAddId, repvalue, a9, Ptype_num, skipopclamtfree, PTlorder, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WsStockRecCompany(myform, constring, "Sales Stock Statement Company Group Summary", cdt1, cdt2, PcompanyAdd, "", "Company", True, Ptype_num, skipopclamtfree, LoginOperator, letterformat)
+        WsRec(myform, constring, "Sales Stock Statement Company Group Summary", cdt1, cdt2, "Company", True, Ptype_num, repvalue, PTlorder, 0, 0, skipopclamtfree, 0, PcompanyAdd, "", LoginOperator, letterformat)
     End Sub
 
     Public Sub StockReconciliationCOMPANYSummary(myform, constring, PMonthFrom, PMonthTo, cdt1, cdt2, PcompanyAdd, repvalue, a8, Ptype_num, rtgrid, skipopclamtfree, PCaseWiseNum, rateper, PWeightWiseNum, PTlorder, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WsStockRecCompany(myform, constring, "Sales Stock Statement Company Summary", cdt1, cdt2, PcompanyAdd, "", "", False, Ptype_num, skipopclamtfree, LoginOperator, letterformat)
+        WsRec(myform, constring, "Sales Stock Statement Company Summary", cdt1, cdt2, "", False, Ptype_num, repvalue, PTlorder, 0, 0, skipopclamtfree, PCaseWiseNum, PcompanyAdd, "", LoginOperator, letterformat)
     End Sub
 
     Public Sub StockReconciliationCOMPANYSummary_grpwise(myform, constring, PMonthFrom, PMonthTo, cdt1, cdt2, PcompanyAdd, repvalue, a8, Ptype_num, rtgrid, skipopclamtfree, PCaseWiseNum, rateper, PWeightWiseNum, PTlorder, grpgrid, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WsStockRecCompany(myform, constring, "Sales Stock Statement Company Summary Group Wise", cdt1, cdt2, PcompanyAdd, grpgrid, "Group", False, Ptype_num, skipopclamtfree, LoginOperator, letterformat)
+        WsRec(myform, constring, "Sales Stock Statement Company Summary Group Wise", cdt1, cdt2, "Group", False, Ptype_num, repvalue, PTlorder, 0, 0, skipopclamtfree, PCaseWiseNum, PcompanyAdd, grpgrid, LoginOperator, letterformat)
     End Sub
 
-    ''' <summary>The company statements: the ticked company codes (and groups), rate basis, op/cl without free.</summary>
-    Private Sub WsStockRecCompany(myform, constring, title, cdt1, cdt2, companies, groups, groupBy, groupSummary, rate, withoutFree, LoginOperator, letterformat)
-        Dim s As New WsRecSel With {.GroupBy = groupBy, .GroupSummary = groupSummary, .RateBasis = Val(rate & ""), .WithoutFree = Val(withoutFree & "") = 1, .Companies = companies, .Groups = groups}
-        WsStockRec(myform, constring, title, CDate(cdt1), CDate(cdt2), s, LoginOperator, letterformat)
-    End Sub
-
+    ' The group statements: ReqFld the ticked groups, cnt2 the rate, prate "Op/Cl Amt Without Free",
+    ' srate1 "With Case", mtrate "Show Only Transacted", Days "Stock Less Than", rateforqty "Show Only Qty".
     Public Sub StockReconciliationGroupDetail(myform, constring, dt1, dt2, cdt1, cdt2, ReqFld, srate, prate, cnt2, srate1, mtrate, lstgrn, rateforqty, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional letterformat = Nothing)
-        WsStockRecGroup(myform, constring, "Sales Stock Statement Group Detail", cdt1, cdt2, ReqFld, False, cnt2, prate, mtrate, 0, 0, LoginOperator, letterformat)
+        WsRec(myform, constring, "Sales Stock Statement Group Detail", cdt1, cdt2, "Group", False, cnt2, prate, mtrate, 0, 0, 0, srate1, "", ReqFld, LoginOperator, letterformat)
     End Sub
 
     Public Sub StockReconciliationGroupGroupSummary(myform, constring, dt1, dt2, cdt1, cdt2, ReqFld, prate, cnt2, srate1, mtrate, lstgrn, rateforqty, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional letterformat = Nothing)
-        WsStockRecGroup(myform, constring, "Sales Stock Statement Group Group Summary", cdt1, cdt2, ReqFld, True, cnt2, prate, mtrate, 0, 0, LoginOperator, letterformat)
+        WsRec(myform, constring, "Sales Stock Statement Group Group Summary", cdt1, cdt2, "Group", True, cnt2, prate, mtrate, 0, 0, 0, srate1, "", ReqFld, LoginOperator, letterformat)
     End Sub
 
     Public Sub StockReconciliationGROUPSummary(myform, constring, dt1, dt2, cdt1, cdt2, qty, ReqFld, prate, cnt2, FreeQty, srate1, Days, a13, a14, mtrate, rateforqty, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WsStockRecGroup(myform, constring, "Sales Stock Statement Group Summary", cdt1, cdt2, ReqFld, Nothing, cnt2, prate, mtrate, Days, rateforqty, LoginOperator, letterformat)
+        WsRec(myform, constring, "Sales Stock Statement Group Summary", cdt1, cdt2, "", False, cnt2, prate, mtrate, Days, rateforqty, 0, srate1, "", ReqFld, LoginOperator, letterformat)
     End Sub
 
     ''' <summary>
-    ''' The group statements over the ticked groups: groupSummary True one row per group, False the
-    ''' products under group totals, Nothing the products alone; rate basis, op/cl without free, only
-    ''' transacted, stock less than, only qty.
+    ''' A sales and stock statement: grouped by "Company"/"Group" (one row each with groupSummary) or
+    ''' not; rate basis; op/cl without free; only transacted; stock less than; only qty; in cases;
+    ''' with a cases column; the ticked company codes and group names.
     ''' </summary>
-    Private Sub WsStockRecGroup(myform, constring, title, cdt1, cdt2, groups, groupSummary, rate, withoutFree, onlyTransacted, lessThan, onlyQty, LoginOperator, letterformat)
-        Dim s As New WsRecSel With {.GroupBy = IIf(groupSummary Is Nothing, "", "Group"), .GroupSummary = groupSummary IsNot Nothing AndAlso groupSummary, .RateBasis = Val(rate & ""), .WithoutFree = Val(withoutFree & "") = 1, .OnlyTransacted = Val(onlyTransacted & "") = 1, .LessThan = Val(lessThan & ""), .OnlyQty = Val(onlyQty & "") = 1, .Groups = groups}
+    Private Sub WsRec(myform, constring, title, cdt1, cdt2, groupBy, groupSummary, rate, withoutFree, onlyTransacted, lessThan, onlyQty, inCase, withCase, companies, groups, LoginOperator, letterformat)
+        Dim s As New WsRecSel With {.GroupBy = groupBy, .GroupSummary = groupSummary, .RateBasis = Val(rate & ""), .WithoutFree = WsFlag(withoutFree), .OnlyTransacted = WsFlag(onlyTransacted), .LessThan = Val(lessThan & ""),
+            .OnlyQty = WsFlag(onlyQty), .InCase = WsFlag(inCase), .WithCase = WsFlag(withCase), .Companies = companies, .Groups = groups}
         WsStockRec(myform, constring, title, CDate(cdt1), CDate(cdt2), s, LoginOperator, letterformat)
     End Sub
     ''' <summary>Bill and detail tables, date, qty, free, amount and tax columns of each voucher type.</summary>
