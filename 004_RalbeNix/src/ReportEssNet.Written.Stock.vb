@@ -151,6 +151,8 @@ Partial Public Class ReportEssNet
         ''' <summary>True: a group (HQtr/area) total rather than a party total closes the rows.</summary>
         Public GroupOnly As Boolean
         Public Summary, Ageing, ShowPaid, IncludeOpening, IncludeJournal As Boolean
+        ''' <summary>The party's address, city and phone after its name.</summary>
+        Public PartyDetail As Boolean
         ''' <summary>False: every unpaid bill up to the end date; True: bills of the date range.</summary>
         Public ByRange As Boolean
         ''' <summary>Above 0: only bills at least this many days old.</summary>
@@ -184,7 +186,7 @@ Partial Public Class ReportEssNet
             If s.GroupBy = "HQtr" Then g = "district.districtname"
             If s.GroupBy = "Area" Then g = "area.areaname"
             If s.GroupBy = "Series" And p(4) <> "" Then g = "b." & p(4)
-            Dim sql As String = "select " & g & ", party.pname, b." & p(1) & ", b." & p(2) & ", b." & p(3) & ", b.paid from ((" & p(0) & " b left join party on b.pcode=party.pcode) left join district on party.partydistrict=district.districtno) left join area on district.areano=area.areano where b.paid<b." & p(3) & p(5) & " and b." & p(2) & "<=?"
+            Dim sql As String = "select " & g & ", party.pname, b." & p(1) & ", b." & p(2) & ", b." & p(3) & ", b.paid, party.address1, party.city, party.phone1 from ((" & p(0) & " b left join party on b.pcode=party.pcode) left join district on party.partydistrict=district.districtno) left join area on district.areano=area.areano where b.paid<b." & p(3) & p(5) & " and b." & p(2) & "<=?"
             args.Add(cdt2)
             If s.ByRange Then
                 sql = sql & " and b." & p(2) & ">=?"
@@ -198,7 +200,9 @@ Partial Public Class ReportEssNet
                 Dim bal As Double = Val(Str(r(4))) - Val(Str(r(5)))
                 Dim row As New List(Of Object)
                 If s.GroupBy <> "" Then row.Add(r(0) & "")
-                row.AddRange({r(1) & "", r(2) & "", r(3), days, Val(Str(r(4)))})
+                row.Add(r(1) & "")
+                If s.PartyDetail Then row.Add(Trim(Trim(r(6) & " " & r(7)) & " " & r(8)))
+                row.AddRange({r(2) & "", r(3), days, Val(Str(r(4)))})
                 If s.ShowPaid Then row.Add(Val(Str(r(5))))
                 row.Add(bal)
                 If s.Ageing Then row.AddRange({IIf(days <= lim(0), bal, 0), IIf(days > lim(0) And days <= lim(1), bal, 0), IIf(days > lim(1) And days <= lim(2), bal, 0), IIf(days > lim(2), bal, 0)})
@@ -206,14 +210,17 @@ Partial Public Class ReportEssNet
             Next
         Next
         Dim gc As Integer = IIf(s.GroupBy <> "", 1, 0)
-        rows = rows.OrderBy(Function(r) r(0) & "").ThenBy(Function(r) r(gc) & "").ThenBy(Function(r) CDate(r(gc + 2))).ThenBy(Function(r) r(gc + 1) & "").ToList()
+        Dim bc As Integer = gc + IIf(s.PartyDetail, 2, 1)
+        rows = rows.OrderBy(Function(r) r(0) & "").ThenBy(Function(r) r(gc) & "").ThenBy(Function(r) CDate(r(bc + 1))).ThenBy(Function(r) r(bc) & "").ToList()
         Dim heads As New List(Of String)
         If s.GroupBy <> "" Then heads.Add(s.GroupBy)
-        heads.AddRange({"Party", "Bill No", "Date", "Days", "Bill Amount"})
+        heads.Add("Party")
+        If s.PartyDetail Then heads.Add("Address / Phone")
+        heads.AddRange({"Bill No", "Date", "Days", "Bill Amount"})
         If s.ShowPaid Then heads.Add("Paid")
         heads.Add("Balance")
         If s.Ageing Then heads.AddRange({lim(0) & " DAYS", (lim(0) + 1) & "-" & lim(1) & " DAYS", (lim(1) + 1) & "-" & lim(2) & " DAYS", "> " & lim(2) & " DAYS"})
-        WsGrid(myform, constring, title, cdt1, cdt2, heads.ToArray(), rows, gc + 4, IIf(s.GroupOnly, 1, gc + 1), s.Summary, LoginOperator, letterformat)
+        WsGrid(myform, constring, title, cdt1, cdt2, heads.ToArray(), rows, bc + 3, IIf(s.GroupOnly, 1, gc + 1), s.Summary, LoginOperator, letterformat)
     End Sub
     Public Sub AgeOutComp(myform, constring, cmonthyear, sdt2, cdt1, cdt2, custstr, OnlyFut, fdate, DepoCustOnly, LoginOperator, RptMenuPath, RptLegend, letterformat, pmsUseFastMode)
         WsAgeOutComp(myform, constring, cdt1, cdt2, custstr, DepoCustOnly, False, LoginOperator, letterformat)
@@ -232,25 +239,26 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub MRV_AgewiseOtherType(myform, constring, chkQuery, c1, cdt1, cdt2, ci, cj, c, ce, djstr, ctcho, quer, kstr, notalw2, kstr2, cg, cf, notalw, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WsAgewiseParty(myform, constring, cdt1, cdt2, ci, cj, ce, djstr, quer, cg, c, LoginOperator, letterformat)
+        WsAgewiseParty(myform, constring, cdt1, cdt2, ci, cj, ce, djstr, quer, cg, c, notalw2, LoginOperator, letterformat)
     End Sub
 
     Public Sub MRV_AgewisePartyOut_090421(myform, constring, chkQuery, c1, cdt1, cdt2, ci, cj, c, ce, djstr, ctcho, quer, kstr, notalw2, kstr2, cg, cf, notalw, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WsAgewiseParty(myform, constring, cdt1, cdt2, ci, cj, ce, djstr, quer, "", c, LoginOperator, letterformat)
+        WsAgewiseParty(myform, constring, cdt1, cdt2, ci, cj, ce, djstr, quer, "", c, notalw2, LoginOperator, letterformat)
     End Sub
 
     Public Sub Sk_AgewisePartyOut_040210(myform, constring, fdate1, todate1, cdt1, cdt2, extype, repsl, repdesc, repLetterFormat, postringin, qu2, postringout, params, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WsAgewiseParty(myform, constring, cdt1, cdt2, extype, repsl, repLetterFormat, postringin, postringout, "", repdesc, LoginOperator, letterformat)
+        WsAgewiseParty(myform, constring, cdt1, cdt2, extype, repsl, repLetterFormat, postringin, postringout, "", repdesc, False, LoginOperator, letterformat)
     End Sub
 
     ''' <summary>
     ''' Sale/transfer-out bills unpaid as on cdt2, aged: kind 1 sale, 2 transfer out, 3 both; rtype 1
     ''' party, 2 HQtr/party, 3 area/party, 4 HQtr summary, 5 area summary; summary 1 one row per party;
-    ''' places the ticked HQtr or area names, parties the ticked party names, saleTypes the sale types.
+    ''' places the ticked HQtr or area names, parties the ticked party names, saleTypes the sale types;
+    ''' partyDetail shows the party's address.
     ''' </summary>
-    Private Sub WsAgewiseParty(myform, constring, cdt1, cdt2, kind, rtype, summary, places, parties, saleTypes, title, LoginOperator, letterformat)
+    Private Sub WsAgewiseParty(myform, constring, cdt1, cdt2, kind, rtype, summary, places, parties, saleTypes, title, partyDetail, LoginOperator, letterformat)
         Dim t As Integer = Val(rtype & "")
-        Dim s As New WsOutSel With {.Kind = Val(kind & ""), .Ageing = True, .ShowPaid = True, .AsOn = CDate(cdt2), .Summary = Val(summary & "") = 1 Or t >= 4, .GroupOnly = t >= 4, .Parties = parties, .SaleTypes = saleTypes}
+        Dim s As New WsOutSel With {.Kind = Val(kind & ""), .Ageing = True, .ShowPaid = True, .AsOn = CDate(cdt2), .Summary = Val(summary & "") = 1 Or t >= 4, .GroupOnly = t >= 4, .Parties = parties, .SaleTypes = saleTypes, .PartyDetail = WsFlag(partyDetail)}
         If t = 2 Or t = 4 Then s.GroupBy = "HQtr"
         If t = 3 Or t = 5 Then s.GroupBy = "Area"
         If t = 2 Then s.HqtrNames = places
@@ -266,7 +274,7 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub SK_PartyOutStandingReportHQRArea(myform, SeriesLen, GroupType, OneLineSpace, IncludeOpening, IncludeJournal, ReportTitle, InvoiceType, NameList, SeriesList, constring, DateFrom, DateTo, cdt1, cdt2, AllParty, AddlDetail, LoginOperator, RptMenuPath, RptLegend, ExtraOpt, LedgerTotal, pmsUseFastMode)
-        Dim s As New WsOutSel With {.Kind = Val(InvoiceType & ""), .ShowPaid = True, .ByRange = True, .AsOn = CDate(cdt2), .Series = SeriesList, .IncludeOpening = Val(IncludeOpening & "") = 1, .IncludeJournal = Val(IncludeJournal & "") = 1}
+        Dim s As New WsOutSel With {.Kind = Val(InvoiceType & ""), .ShowPaid = True, .ByRange = True, .AsOn = CDate(cdt2), .Series = SeriesList, .IncludeOpening = Val(IncludeOpening & "") = 1, .IncludeJournal = Val(IncludeJournal & "") = 1, .PartyDetail = WsFlag(AddlDetail)}
         If Val(GroupType & "") = 1 Then
             s.GroupBy = "HQtr"
             s.HqtrNames = NameList
