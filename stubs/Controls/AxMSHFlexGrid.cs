@@ -503,7 +503,7 @@ namespace AxMSHierarchicalFlexGridLib
             }
         }
 
-        // ---- data binding: header row of field names, then a row per record ----
+        // ---- data binding: header row of field names, then a row per record, the fields from column FixedCols on ----
         public object Recordset
         {
             get { return recordset; }
@@ -522,12 +522,12 @@ namespace AxMSHierarchicalFlexGridLib
                     NewLateBinding.LateCall(value, null, "MoveFirst", new object[0], null, null, null, true);
                     while (!Conversions.ToBoolean(NewLateBinding.LateGet(value, null, "EOF", new object[0], null, null, null)))
                     {
-                        var line = new string[n];
+                        var line = new string[fixedCols + n];
                         fields = Fields();
                         for (int i = 0; i < n; i++)
                         {
                             object v = NewLateBinding.LateGet(FieldAt(fields, i), null, "Value", new object[0], null, null, null);
-                            line[i] = v == null || v is DBNull ? "" : Conversions.ToString(v);
+                            line[fixedCols + i] = v == null || v is DBNull ? "" : Conversions.ToString(v);
                         }
                         data.Add(line);
                         NewLateBinding.LateCall(value, null, "MoveNext", new object[0], null, null, null, true);
@@ -536,12 +536,12 @@ namespace AxMSHierarchicalFlexGridLib
                 }
                 rows.Clear(); cols.Clear();
                 int hdr = fixedRows;
-                SetSize(hdr + Math.Max(data.Count, 1), Math.Max(n, fixedCols + 1));
+                SetSize(hdr + Math.Max(data.Count, 1), fixedCols + Math.Max(n, 1));
                 for (int i = 0; i < n; i++)
                 {
                     string name = Conversions.ToString(NewLateBinding.LateGet(FieldAt(fields, i), null, "Name", new object[0], null, null, null));
-                    cols[i].DataField = name;
-                    if (hdr > 0) set_TextMatrix(hdr - 1, i, name);
+                    cols[fixedCols + i].DataField = name;
+                    if (hdr > 0) set_TextMatrix(hdr - 1, fixedCols + i, name);
                 }
                 for (int r = 0; r < data.Count; r++) rows[hdr + r].Text = data[r];
                 row = rowSel = Math.Min(fixedRows, rows.Count - 1); col = colSel = Math.Min(fixedCols, cols.Count - 1);

@@ -1,0 +1,37 @@
+Imports System.Data.OleDb
+Imports Xunit
+
+' 004's Pack Bills entry on a database of two pack bills: the invoice pick list lays the invoice
+' numbers from column FixedCols on, takes the tick and the report shows the ticked bill only.
+Public Class Issue18PickListTests
+    <Fact>
+    Public Sub PackBillPickListListsTheBillsAndTakesTheTick()
+        Const Db As String = "pms004i18.accdb"
+        Dim cs As String = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=.\" & Db
+        JetStandIn.Jet.CreateDatabase(Db, SchemaScript("pms.sql"))
+        Using c As New OleDbConnection(cs)
+            c.Open()
+            For Each s As String In {"insert into party (pcode,pname) values (7,'RAM STORES')",
+                                     "insert into pack (invno,invdate,pcode) values (31,#12/04/2026#,7)",
+                                     "insert into pack (invno,invdate,pcode) values (32,#12/05/2026#,7)"}
+                Call New OleDbCommand(s, c).ExecuteNonQuery()
+            Next
+        End Using
+        Dim f As New ReportEssNetTests.ReportForm004, listed As String = ""
+        Modal.WhenShown("SK_FrmCusparty", Sub(d)
+                                              Dim g As AxMSHierarchicalFlexGridLib.AxMSHFlexGrid = Modal.Ctl(d, "MSHFlexGrid1")
+                                              listed = g.get_TextMatrix(1, 2) & "," & g.get_TextMatrix(2, 2)
+                                              g.Row = 2
+                                              g.GetType().GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {New KeyEventArgs(Keys.Space)})
+                                              CType(Modal.Ctl(d, "Command1"), Button).PerformClick()
+                                          End Sub)
+        Call New RalbeNix.ReportEssNet().PackReportBillAll_Main(f, cs, True, New Date(2026, 12, 1), New Date(2026, 12, 31), 0, New Object(100, 20) {}, "op", "", "", 1)
+        Assert.Equal("31,32", listed)
+        Dim shown As String = ""
+        For i As Integer = 1 To f.MSHFlexGrid1.Rows - 1
+            shown &= f.MSHFlexGrid1.get_TextMatrix(i, 0) & ";"
+        Next
+        Assert.Contains("32", shown)
+        Assert.DoesNotContain("31", shown)
+    End Sub
+End Class
