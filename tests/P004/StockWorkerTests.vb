@@ -60,6 +60,23 @@ Public Class StockWorkerTests
     End Function
 
     <Fact>
+    Public Sub AgeingOfTickedPartySaleBillsBracketsBalances()
+        Exec("insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1);" &
+             "insert into party (pcode,pname,accounttype) values (8,'SHYAM MEDICALS',1);" &
+             "insert into sale (invno,invdate,pcode,gross,paid) values ('11',#12/21/2026#,7,1000,400);" &
+             "insert into sale (invno,invdate,pcode,gross,paid) values ('12',#10/22/2026#,7,500,0);" &
+             "insert into sale (invno,invdate,pcode,gross,paid) values ('13',#12/01/2026#,8,300,0);" &
+             "insert into transferout (invno,invdate,pcode,gross,paid) values ('T1',#12/02/2026#,7,200,0)")
+        Answer("1:1:1 1:2:0 2:1:1 2:2:0 2:3:0 2:4:0 2:5:0 3:1:0", "1:1:1 1:2:0")
+        r.Sk_AgewisePartyOut_040210_Main(f, cs, True, d1, d2, 0, New Object(100, 20) {}, "op")
+        Assert.Equal("Party|Bill No|Date|Days|Bill Amount|Paid|Balance|30 DAYS|31-60 DAYS|61-90 DAYS|> 90 DAYS", Row(0))
+        Assert.Equal("RAM STORES|12|22/10/2026|70|500.00|0.00|500.00|0.00|0.00|500.00|0.00", Row(1))
+        Assert.Equal("RAM STORES|11|21/12/2026|10|1000.00|400.00|600.00|600.00|0.00|0.00|0.00", Row(2))
+        Assert.Equal("Total RAM STORES||||1500.00|400.00|1100.00|600.00|0.00|500.00|0.00", Row(3))
+        Assert.Equal(5, f.MSHFlexGrid1.Rows)
+    End Sub
+
+    <Fact>
     Public Sub StockStatementDetailByGroupAtSaleRateListsOnlyTransactedProducts()
         Exec("insert into purchase (sno,sdate,invno,pcode) values ('5',#12/03/2026#,'P-1',21);" &
              "insert into purchasedetail (sno,pno1,qtybilled,qtyfree) values ('5',3,50,5);" &
