@@ -74,10 +74,11 @@ Partial Public Class ReportEssNet
     ''' Writes heads and rows into myform.MSHFlexGrid1. Columns from numFrom on are amounts, summed
     ''' into the Total row (a text value there, such as a rate or a running balance, is shown as it is
     ''' and not summed). Rows whose first keyCols cells agree form a group closed by its total row;
-    ''' with summary each group shows as that one row. Sets the captions, shows the form for
+    ''' with summary each group shows as that one row; spaced leaves a blank line after each group.
+    ''' Sets the captions, shows the form for
     ''' letterformat 0 and logs the run.
     ''' </summary>
-    Private Sub WsGrid(ByVal myform As Object, ByVal constring As String, ByVal title As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal heads() As String, ByVal rows As List(Of Object()), ByVal numFrom As Integer, ByVal keyCols As Integer, ByVal summary As Boolean, ByVal LoginOperator As Object, ByVal letterformat As Object)
+    Private Sub WsGrid(ByVal myform As Object, ByVal constring As String, ByVal title As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal heads() As String, ByVal rows As List(Of Object()), ByVal numFrom As Integer, ByVal keyCols As Integer, ByVal summary As Boolean, ByVal LoginOperator As Object, ByVal letterformat As Object, Optional ByVal spaced As Boolean = False)
         Dim n As Integer = heads.Length
         Dim tot(n - 1), sub1(n - 1) As Double
         Dim summed(n - 1) As Boolean
@@ -108,6 +109,7 @@ Partial Public Class ReportEssNet
                         sub1(c) = 0
                     Next
                     If Not summary Then .set_TextMatrix(.Rows - 1, 0, "Total " & .get_TextMatrix(.Rows - 1, 0))
+                    If spaced Then .Rows = .Rows + 1
                 End If
                 If i = rows.Count Then Exit For
                 key = k
@@ -150,7 +152,7 @@ Partial Public Class ReportEssNet
         Public GroupBy As String = ""
         ''' <summary>True: a group (HQtr/area) total rather than a party total closes the rows.</summary>
         Public GroupOnly As Boolean
-        Public Summary, Ageing, ShowPaid, IncludeOpening, IncludeJournal As Boolean
+        Public Summary, Ageing, ShowPaid, IncludeOpening, IncludeJournal, OneLineSpace As Boolean
         ''' <summary>The party's address, city and phone after its name.</summary>
         Public PartyDetail As Boolean
         ''' <summary>False: every unpaid bill up to the end date; True: bills of the date range.</summary>
@@ -220,7 +222,7 @@ Partial Public Class ReportEssNet
         If s.ShowPaid Then heads.Add("Paid")
         heads.Add("Balance")
         If s.Ageing Then heads.AddRange({lim(0) & " DAYS", (lim(0) + 1) & "-" & lim(1) & " DAYS", (lim(1) + 1) & "-" & lim(2) & " DAYS", "> " & lim(2) & " DAYS"})
-        WsGrid(myform, constring, title, cdt1, cdt2, heads.ToArray(), rows, bc + 3, IIf(s.GroupOnly, 1, gc + 1), s.Summary, LoginOperator, letterformat)
+        WsGrid(myform, constring, title, cdt1, cdt2, heads.ToArray(), rows, bc + 3, IIf(s.GroupOnly, 1, gc + 1), s.Summary, LoginOperator, letterformat, s.OneLineSpace)
     End Sub
     Public Sub AgeOutComp(myform, constring, cmonthyear, sdt2, cdt1, cdt2, custstr, OnlyFut, fdate, DepoCustOnly, LoginOperator, RptMenuPath, RptLegend, letterformat, pmsUseFastMode)
         WsAgeOutComp(myform, constring, cdt1, cdt2, custstr, DepoCustOnly, False, LoginOperator, letterformat)
@@ -274,7 +276,7 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub SK_PartyOutStandingReportHQRArea(myform, SeriesLen, GroupType, OneLineSpace, IncludeOpening, IncludeJournal, ReportTitle, InvoiceType, NameList, SeriesList, constring, DateFrom, DateTo, cdt1, cdt2, AllParty, AddlDetail, LoginOperator, RptMenuPath, RptLegend, ExtraOpt, LedgerTotal, pmsUseFastMode)
-        Dim s As New WsOutSel With {.Kind = Val(InvoiceType & ""), .ShowPaid = True, .ByRange = True, .AsOn = CDate(cdt2), .Series = SeriesList, .IncludeOpening = Val(IncludeOpening & "") = 1, .IncludeJournal = Val(IncludeJournal & "") = 1, .PartyDetail = WsFlag(AddlDetail)}
+        Dim s As New WsOutSel With {.Kind = Val(InvoiceType & ""), .ShowPaid = True, .ByRange = True, .AsOn = CDate(cdt2), .Series = SeriesList, .IncludeOpening = Val(IncludeOpening & "") = 1, .IncludeJournal = Val(IncludeJournal & "") = 1, .PartyDetail = WsFlag(AddlDetail), .OneLineSpace = WsFlag(OneLineSpace)}
         If Val(GroupType & "") = 1 Then
             s.GroupBy = "HQtr"
             s.HqtrNames = NameList
@@ -287,10 +289,11 @@ Partial Public Class ReportEssNet
 
     ''' <summary>
     ''' All parties' unpaid bills by HQtr (hqoption 1) or area: mnthoption 1 all, 2 at least duration
-    ''' days old, 3 the date range; outoption type, billseries, areaname the ticked names, yrsdata with opening.
+    ''' days old, 3 the date range; outoption type, billseries, areaname the ticked names, yrsdata with
+    ''' opening, linkdistpath a blank line after each party.
     ''' </summary>
     Public Sub SK_AllPartyOutStandingReportHQRArea(myform, constring, firstcall, secondcall, cdt1, cdt2, hqoption, mnthoption, duration, outoption, linkdistpath, yrsdata, minvl, billseries, areaname, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        Dim s As New WsOutSel With {.Kind = Val(outoption & ""), .ShowPaid = True, .Series = billseries, .IncludeOpening = Val(yrsdata & "") = 1}
+        Dim s As New WsOutSel With {.Kind = Val(outoption & ""), .ShowPaid = True, .Series = billseries, .IncludeOpening = Val(yrsdata & "") = 1, .OneLineSpace = Val(linkdistpath & "") = 1}
         s.ByRange = Val(mnthoption & "") = 3
         s.AsOn = IIf(s.ByRange, CDate(cdt2), Date.Today)
         If Val(mnthoption & "") = 2 Then s.DueDays = Val(duration & "")
