@@ -593,9 +593,11 @@ Partial Public Class ReportEssNet
     ''' Stock ledger: the opening stock at cdt1 (worked back from the stock in hand), then each
     ''' purchase, sale and transfer out of the range with the running balance, per product (batch
     ''' with byBatch) of the selected products/batches/companies/groups; dateWise gives one row per
-    ''' company/group (groupBy) and date instead. withFree counts the free quantities too.
+    ''' company/group (groupBy) and date instead. withFree counts the free quantities too; opInIn
+    ''' counts the opening in the In total; onlyTransacted leaves out what did not move in the range;
+    ''' noTotals leaves out the totals per product or company/group.
     ''' </summary>
-    Private Sub WsStockLedger(ByVal myform As Object, ByVal constring As String, ByVal title As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal groupBy As String, ByVal byBatch As Boolean, ByVal dateWise As Boolean, ByVal withFree As Boolean, ByVal products As Object, ByVal batches As Object, ByVal companies As Object, ByVal groups As Object, ByVal LoginOperator As Object, ByVal letterformat As Object)
+    Private Sub WsStockLedger(ByVal myform As Object, ByVal constring As String, ByVal title As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal groupBy As String, ByVal byBatch As Boolean, ByVal dateWise As Boolean, ByVal withFree As Boolean, ByVal products As Object, ByVal batches As Object, ByVal companies As Object, ByVal groups As Object, ByVal LoginOperator As Object, ByVal letterformat As Object, Optional ByVal opInIn As Boolean = False, Optional ByVal onlyTransacted As Boolean = False, Optional ByVal noTotals As Boolean = False)
         Dim g As String = "''"
         If groupBy = "Company" Then g = "cp.pname"
         If groupBy = "Group" Then g = "product.groupname"
@@ -634,11 +636,12 @@ Partial Public Class ReportEssNet
         For Each k As String In stock.Keys.OrderBy(Function(x) x)
             Dim key() As String = Split(k, "|")
             Dim bal As Double = stock(k)
+            If onlyTransacted AndAlso Not ordered.Any(Function(x) keyOf(x) = k) Then Continue For
             Dim lead As New List(Of Object)
             If gc = 1 Then lead.Add(key(0))
             If Not dateWise Then lead.Add(key(1))
             If bc = 1 Then lead.Add(key(2))
-            rows.Add(lead.Concat(IIf(dateWise, New Object() {"Opening"}, New Object() {"", "Opening", "", ""})).Concat({0.0, 0.0, Format(bal, "0.00")}).ToArray())
+            rows.Add(lead.Concat(IIf(dateWise, New Object() {"Opening"}, New Object() {"", "Opening", "", ""})).Concat({IIf(opInIn, bal, 0.0), 0.0, Format(bal, "0.00")}).ToArray())
             For Each r As Object() In ordered.Where(Function(x) keyOf(x) = k)
                 bal = bal + Val(Str(r(7))) - Val(Str(r(8)))
                 rows.Add(lead.Concat(IIf(dateWise, New Object() {CDate(r(3))}, New Object() {CDate(r(3)), r(4), r(5) & "", r(6) & ""})).Concat({Val(Str(r(7))), Val(Str(r(8))), Format(bal, "0.00")}).ToArray())
@@ -651,7 +654,7 @@ Partial Public Class ReportEssNet
         heads.AddRange(IIf(dateWise, New String() {"Date"}, New String() {"Date", "Type", "No", "Party"}))
         Dim numFrom As Integer = heads.Count
         heads.AddRange({"In", "Out", "Balance"})
-        WsGrid(myform, constring, title, cdt1, cdt2, heads.ToArray(), rows, numFrom, numFrom - IIf(dateWise, 1, 4), False, LoginOperator, letterformat)
+        WsGrid(myform, constring, title, cdt1, cdt2, heads.ToArray(), rows, numFrom, IIf(noTotals, 0, numFrom - IIf(dateWise, 1, 4)), False, LoginOperator, letterformat)
     End Sub
 
     ''' <summary>Ledger of the ticked products (chd), batch by batch.</summary>
@@ -661,17 +664,21 @@ Partial Public Class ReportEssNet
 
     ''' <summary>
     ''' Date-wise stock of the ticked companies (WillwiseType 1) or groups (2), codes in WhereClause:
-    ''' in, out and balance per date; free quantities counted unless WillwithoutFree.
+    ''' in, out and balance per date; free quantities counted unless WillwithoutFree; no company/group
+    ''' totals with WillwiseVar.
     ''' </summary>
     Public Sub StockLedgerProductDateWiseGroupCompany(myform, constring, cndt1, cndt2, WArea, WillwiseVar, Salesrate, WhereClause1, WhereClause, JoinStr, WillwiseType, WillwithoutFree, WillVatWise, letterformat)
         Dim company As Boolean = Val(WillwiseType & "") <> 2
-        WsStockLedger(myform, constring, "Stock Ledger Date Wise " & IIf(company, "Company", "Group"), WsDate(cndt1, Module1.cdt1), WsDate(cndt2, Module1.cdt2), IIf(company, "Company", "Group"), False, True, Not WsFlag(WillwithoutFree), "", "", IIf(company, WhereClause, ""), IIf(company, "", WhereClause1), Module1.LoginOperator, letterformat)
+        WsStockLedger(myform, constring, "Stock Ledger Date Wise " & IIf(company, "Company", "Group"), WsDate(cndt1, Module1.cdt1), WsDate(cndt2, Module1.cdt2), IIf(company, "Company", "Group"), False, True, Not WsFlag(WillwithoutFree), "", "", IIf(company, WhereClause, ""), IIf(company, "", WhereClause1), Module1.LoginOperator, letterformat, False, False, WsFlag(WillwiseVar))
     End Sub
 
-    ''' <summary>Ledger of the ticked products (dt1, codes) and batches (duration), product by product.</summary>
+    ''' <summary>
+    ''' Ledger of the ticked products (dt1, codes) and batches (duration), product by product; digit2 counts
+    ''' the opening in the In total, Sel_all_or_not False keeps only transacted products.
+    ''' </summary>
     Public Sub MRV_StockLedgerProduct(myform, constring, FrmDateX, ToDateX, cdt1, cdt2, dt1, duration1, duration, filterby_groupwise, digit2, Sel_all_or_not, LoginOperator, array1, array2, array3, boolselall1, D_pwd, WArea, RptMenuPath, RptLegend, Optional letterformat = Nothing, Optional duration2 = Nothing, Optional summaizetoppgrplevel_yesno = Nothing)
         Dim codes As Object = IIf(WsList(dt1).All(Function(x) IsNumeric(x)), dt1, "")
-        WsStockLedger(myform, constring, "Stock Report Stock Ledger", CDate(cdt1), CDate(cdt2), "", False, False, True, codes, duration, "", "", LoginOperator, letterformat)
+        WsStockLedger(myform, constring, "Stock Report Stock Ledger", CDate(cdt1), CDate(cdt2), "", False, False, True, codes, duration, "", "", LoginOperator, letterformat, WsFlag(digit2), Not WsFlag(Sel_all_or_not))
     End Sub
 
     ''' <summary>
