@@ -94,9 +94,9 @@ Partial Public Class ReportEssNet
         Return Array.IndexOf(arr, unitname & "") >= 0
     End Function
 
-    ''' <summary>Party balance as on the date, as ReturnBalance works it out.</summary>
+    ''' <summary>Party balance carried into the date, counting sales (qtype 1), transfers out (2) or both (3).</summary>
     Public Function NK_PartySummaryOpening(ByVal pcode As Object, ByVal cdtt As Date, ByVal qtype As Object, ByVal constring As String) As Double
-        Return Val(Str(ReturnBalance(pcode, cdtt, constring)))
+        Return ReturnBalanceSingleLedger(pcode, cdtt, constring, IIf(Val(qtype & "") = 2, 0, 1), IIf(Val(qtype & "") = 1, 0, 1))
     End Function
 
     ''' <summary>Sale amount (sale.gross) per bill date from dtFrom to dtTo (MM/dd/yyyy).</summary>
