@@ -322,8 +322,8 @@ Partial Public Class ReportEssNet
         ''' <summary>The outward column counts 1 sale, 2 transfer out, 3 both.</summary>
         Public OutKind As Integer = 3
         Public WithoutFree, OnlyTransacted, OnlyQty, FreeOnly, ExcludeNil, ContinueOnly As Boolean
-        ''' <summary>Quantities in cases (product.noofcase a case); a closing cases column.</summary>
-        Public InCase, WithCase As Boolean
+        ''' <summary>Quantities in cases (product.noofcase a case); a closing cases column; a closing weight column.</summary>
+        Public InCase, WithCase, WithWeight As Boolean
         ''' <summary>Above 0: only rows whose closing stock is below it.</summary>
         Public LessThan As Double
         ''' <summary>Company codes, company names, group names, HSN codes to keep (empty: all).</summary>
@@ -357,9 +357,9 @@ Partial Public Class ReportEssNet
             args.Add(cdt2)
         Next
         If s.ByBatch Then
-            sql = sql & ", stock.quantity, stock." & rateCol & ", product.noofcase from (stock inner join product on stock.pno1=product.pno1)"
+            sql = sql & ", stock.quantity, stock." & rateCol & ", product.noofcase, product.weight from (stock inner join product on stock.pno1=product.pno1)"
         Else
-            sql = sql & ", (select sum(stock.quantity) from stock where stock.pno1=product.pno1), (select max(stock." & rateCol & ") from stock where stock.pno1=product.pno1), product.noofcase from product"
+            sql = sql & ", (select sum(stock.quantity) from stock where stock.pno1=product.pno1), (select max(stock." & rateCol & ") from stock where stock.pno1=product.pno1), product.noofcase, product.weight from product"
         End If
         sql = sql & " left join party on product.company=party.pcode where product.pno1>0" & WsIn("product.company", s.Companies, args) & WsIn("party.pname", s.CompanyNames, args) & WsIn("product.groupname", s.Groups, args) & WsIn("product.prodpack", s.Hsn, args) & IIf(s.ContinueOnly, " and ucase(ltrim(rtrim(party.status)))='CONTINUE'", "")
         sql = sql & " order by " & IIf(g = "''", "", g & ", ") & "product.pname" & IIf(s.ByBatch, ", stock.batchno", "")
@@ -395,6 +395,7 @@ Partial Public Class ReportEssNet
                 End If
                 row.Add(closing / cq)
                 If s.WithCase Then row.Add(IIf(perCase > 0, closing / perCase, 0))
+                If s.WithWeight Then row.Add(closing * Val(Str(r(15))))
                 If Not s.OnlyQty Then row.Add(closing * rate)
             End If
             rows.Add(row.ToArray())
@@ -417,6 +418,7 @@ Partial Public Class ReportEssNet
             End If
             heads.Add("Closing")
             If s.WithCase Then heads.Add("Cases")
+            If s.WithWeight Then heads.Add("Weight")
             If Not s.OnlyQty Then heads.Add("Value")
         End If
         WsGrid(myform, constring, title, cdt1, cdt2, heads.ToArray(), rows, numFrom, IIf(g <> "''", 1, 0), s.GroupSummary, LoginOperator, letterformat)
@@ -431,7 +433,7 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub StockReconciliationAllSummary(myform, constring, date91, date92, cdt1, cdt2, asc_order, Show_Vat_Wise, orderby, List_With_Case, Show_Op_Cl, Grouping_order, tx2, byoperator, Show_Transacted_Bal, WeightFlag, Chk_Order_column, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional a20 = Nothing)
-        WsRec(myform, constring, "Sales Stock Statement All Summary", cdt1, cdt2, "", False, orderby, Show_Vat_Wise, Show_Transacted_Bal, tx2, 0, Show_Op_Cl, Grouping_order, "", "", LoginOperator, 0)
+        WsRec(myform, constring, "Sales Stock Statement All Summary", cdt1, cdt2, "", False, orderby, Show_Vat_Wise, Show_Transacted_Bal, tx2, 0, Show_Op_Cl, Grouping_order, "", "", LoginOperator, 0, byoperator)
     End Sub
 
     Public Sub FreeStockReconciliationAllDetail(myform, constring, UseReportDateUniv, cddt1, cddt2, LoginOperator)
@@ -439,7 +441,8 @@ Partial Public Class ReportEssNet
     End Sub
 
     ' The company statements: repvalue is the dialog's "Op/Cl Amt With Out Free" box; skipopclamtfree,
-    ' PCaseWiseNum and PTlorder are its "Show In Case", "With Case" and "Show Only Transacted" rows.
+    ' PCaseWiseNum, PWeightWiseNum and PTlorder are its "Show In Case", "With Case", "With Weight" and
+    ' "Show Only Transacted" rows; byoperator is the all statement's "With Weight" row.
     Public Sub StockReconciliationCompanyDetail(myform, constring, PMonthFrom, PMonthTo, cdt1, cdt2, PcompanyAdd, repvalue, Ptype_num, skipopclamtfree, PTlorder, LoginOperator, RptMenuPath, RptLegend, letterformat)
         WsRec(myform, constring, "Sales Stock Statement Company Detail", cdt1, cdt2, "Company", False, Ptype_num, repvalue, PTlorder, 0, 0, skipopclamtfree, 0, PcompanyAdd, "", LoginOperator, letterformat)
     End Sub
@@ -449,11 +452,11 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub StockReconciliationCOMPANYSummary(myform, constring, PMonthFrom, PMonthTo, cdt1, cdt2, PcompanyAdd, repvalue, a8, Ptype_num, rtgrid, skipopclamtfree, PCaseWiseNum, rateper, PWeightWiseNum, PTlorder, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WsRec(myform, constring, "Sales Stock Statement Company Summary", cdt1, cdt2, "", False, Ptype_num, repvalue, PTlorder, 0, 0, skipopclamtfree, PCaseWiseNum, PcompanyAdd, "", LoginOperator, letterformat)
+        WsRec(myform, constring, "Sales Stock Statement Company Summary", cdt1, cdt2, "", False, Ptype_num, repvalue, PTlorder, 0, 0, skipopclamtfree, PCaseWiseNum, PcompanyAdd, "", LoginOperator, letterformat, PWeightWiseNum)
     End Sub
 
     Public Sub StockReconciliationCOMPANYSummary_grpwise(myform, constring, PMonthFrom, PMonthTo, cdt1, cdt2, PcompanyAdd, repvalue, a8, Ptype_num, rtgrid, skipopclamtfree, PCaseWiseNum, rateper, PWeightWiseNum, PTlorder, grpgrid, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WsRec(myform, constring, "Sales Stock Statement Company Summary Group Wise", cdt1, cdt2, "Group", False, Ptype_num, repvalue, PTlorder, 0, 0, skipopclamtfree, PCaseWiseNum, PcompanyAdd, grpgrid, LoginOperator, letterformat)
+        WsRec(myform, constring, "Sales Stock Statement Company Summary Group Wise", cdt1, cdt2, "Group", False, Ptype_num, repvalue, PTlorder, 0, 0, skipopclamtfree, PCaseWiseNum, PcompanyAdd, grpgrid, LoginOperator, letterformat, PWeightWiseNum)
     End Sub
 
     ' The group statements: ReqFld the ticked groups, cnt2 the rate, prate "Op/Cl Amt Without Free",
@@ -473,11 +476,11 @@ Partial Public Class ReportEssNet
     ''' <summary>
     ''' A sales and stock statement: grouped by "Company"/"Group" (one row each with groupSummary) or
     ''' not; rate basis; op/cl without free; only transacted; stock less than; only qty; in cases;
-    ''' with a cases column; the ticked company codes and group names.
+    ''' with a cases column; the ticked company codes and group names; with a weight column.
     ''' </summary>
-    Private Sub WsRec(myform, constring, title, cdt1, cdt2, groupBy, groupSummary, rate, withoutFree, onlyTransacted, lessThan, onlyQty, inCase, withCase, companies, groups, LoginOperator, letterformat)
+    Private Sub WsRec(myform, constring, title, cdt1, cdt2, groupBy, groupSummary, rate, withoutFree, onlyTransacted, lessThan, onlyQty, inCase, withCase, companies, groups, LoginOperator, letterformat, Optional withWeight = 0)
         Dim s As New WsRecSel With {.GroupBy = groupBy, .GroupSummary = groupSummary, .RateBasis = Val(rate & ""), .WithoutFree = WsFlag(withoutFree), .OnlyTransacted = WsFlag(onlyTransacted), .LessThan = Val(lessThan & ""),
-            .OnlyQty = WsFlag(onlyQty), .InCase = WsFlag(inCase), .WithCase = WsFlag(withCase), .Companies = companies, .Groups = groups}
+            .OnlyQty = WsFlag(onlyQty), .InCase = WsFlag(inCase), .WithCase = WsFlag(withCase), .WithWeight = WsFlag(withWeight), .Companies = companies, .Groups = groups}
         WsStockRec(myform, constring, title, CDate(cdt1), CDate(cdt2), s, LoginOperator, letterformat)
     End Sub
     ''' <summary>Bill and detail tables, date, qty, free, amount and tax columns of each voucher type.</summary>
