@@ -324,6 +324,8 @@ Partial Public Class ReportEssNet
         Public WithoutFree, OnlyTransacted, OnlyQty, FreeOnly, ExcludeNil, ContinueOnly As Boolean
         ''' <summary>Quantities in cases (product.noofcase a case); a closing cases column; a closing weight column.</summary>
         Public InCase, WithCase, WithWeight As Boolean
+        ''' <summary>Products in code order instead of name order; a blank column for a manual order entry.</summary>
+        Public ByCode, OrderColumn As Boolean
         ''' <summary>Above 0: only rows whose closing stock is below it.</summary>
         Public LessThan As Double
         ''' <summary>Company codes, company names, group names, HSN codes to keep (empty: all).</summary>
@@ -362,7 +364,7 @@ Partial Public Class ReportEssNet
             sql = sql & ", (select sum(stock.quantity) from stock where stock.pno1=product.pno1), (select max(stock." & rateCol & ") from stock where stock.pno1=product.pno1), product.noofcase, product.weight from product"
         End If
         sql = sql & " left join party on product.company=party.pcode where product.pno1>0" & WsIn("product.company", s.Companies, args) & WsIn("party.pname", s.CompanyNames, args) & WsIn("product.groupname", s.Groups, args) & WsIn("product.prodpack", s.Hsn, args) & IIf(s.ContinueOnly, " and ucase(ltrim(rtrim(party.status)))='CONTINUE'", "")
-        sql = sql & " order by " & IIf(g = "''", "", g & ", ") & "product.pname" & IIf(s.ByBatch, ", stock.batchno", "")
+        sql = sql & " order by " & IIf(g = "''", "", g & ", ") & IIf(s.ByCode, "product.pno1", "product.pname") & IIf(s.ByBatch, ", stock.batchno", "")
         Dim rows As New List(Of Object())
         For Each r As Object() In WsRows(constring, sql, args)
             Dim q(10) As Double
@@ -396,6 +398,7 @@ Partial Public Class ReportEssNet
                 row.Add(closing / cq)
                 If s.WithCase Then row.Add(IIf(perCase > 0, closing / perCase, 0))
                 If s.WithWeight Then row.Add(closing * Val(Str(r(15))))
+                If s.OrderColumn Then row.Add("")
                 If Not s.OnlyQty Then row.Add(closing * rate)
             End If
             rows.Add(row.ToArray())
@@ -419,21 +422,22 @@ Partial Public Class ReportEssNet
             heads.Add("Closing")
             If s.WithCase Then heads.Add("Cases")
             If s.WithWeight Then heads.Add("Weight")
+            If s.OrderColumn Then heads.Add("Order")
             If Not s.OnlyQty Then heads.Add("Value")
         End If
         WsGrid(myform, constring, title, cdt1, cdt2, heads.ToArray(), rows, numFrom, IIf(g <> "''", 1, 0), s.GroupSummary, LoginOperator, letterformat)
     End Sub
 
     Public Sub NK_StockReconciliationAllDetail(myform, constring, date91, date92, cdt1, cdt2, asc_order, Show_Vat_Wise, orderby, List_With_Case, Show_Op_Cl, tx2, Show_Transacted_Bal, WeightFlag, Chk_Order_column, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional letterformat = Nothing)
-        WsRec(myform, constring, "Sales Stock Statement All Detail", cdt1, cdt2, "Group", False, orderby, Show_Vat_Wise, Show_Transacted_Bal, tx2, 0, Show_Op_Cl, 0, "", "", LoginOperator, letterformat)
+        WsRec(myform, constring, "Sales Stock Statement All Detail", cdt1, cdt2, "Group", False, orderby, Show_Vat_Wise, Show_Transacted_Bal, tx2, 0, Show_Op_Cl, 0, "", "", LoginOperator, letterformat, 0, WeightFlag, Chk_Order_column)
     End Sub
 
     Public Sub StockReconciliationAllSummaryDetail(myform, constring, date91, date92, cdt1, cdt2, asc_order, Show_Vat_Wise, orderby, List_With_Case, Show_Op_Cl, Show_Transacted_Bal, WeightFlag, Chk_Order_column, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional letterformat = Nothing)
-        WsRec(myform, constring, "Sales Stock Statement All Group Summary", cdt1, cdt2, "Group", True, orderby, Show_Vat_Wise, Show_Transacted_Bal, 0, 0, Show_Op_Cl, 0, "", "", LoginOperator, letterformat)
+        WsRec(myform, constring, "Sales Stock Statement All Group Summary", cdt1, cdt2, "Group", True, orderby, Show_Vat_Wise, Show_Transacted_Bal, 0, 0, Show_Op_Cl, 0, "", "", LoginOperator, letterformat, 0, WeightFlag, Chk_Order_column)
     End Sub
 
     Public Sub StockReconciliationAllSummary(myform, constring, date91, date92, cdt1, cdt2, asc_order, Show_Vat_Wise, orderby, List_With_Case, Show_Op_Cl, Grouping_order, tx2, byoperator, Show_Transacted_Bal, WeightFlag, Chk_Order_column, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional a20 = Nothing)
-        WsRec(myform, constring, "Sales Stock Statement All Summary", cdt1, cdt2, "", False, orderby, Show_Vat_Wise, Show_Transacted_Bal, tx2, 0, Show_Op_Cl, Grouping_order, "", "", LoginOperator, 0, byoperator)
+        WsRec(myform, constring, "Sales Stock Statement All Summary", cdt1, cdt2, "", False, orderby, Show_Vat_Wise, Show_Transacted_Bal, tx2, 0, Show_Op_Cl, Grouping_order, "", "", LoginOperator, 0, byoperator, WeightFlag, Chk_Order_column)
     End Sub
 
     Public Sub FreeStockReconciliationAllDetail(myform, constring, UseReportDateUniv, cddt1, cddt2, LoginOperator)
@@ -442,7 +446,9 @@ Partial Public Class ReportEssNet
 
     ' The company statements: repvalue is the dialog's "Op/Cl Amt With Out Free" box; skipopclamtfree,
     ' PCaseWiseNum, PWeightWiseNum and PTlorder are its "Show In Case", "With Case", "With Weight" and
-    ' "Show Only Transacted" rows; byoperator is the all statement's "With Weight" row.
+    ' "Show Only Transacted" rows. In the all statements byoperator is the "With Weight" row, WeightFlag
+    ' "Order By Product", Chk_Order_column "Show Column For Manual Order Entry", Show_Op_Cl "Show In
+    ' Case" and Grouping_order "With Case".
     Public Sub StockReconciliationCompanyDetail(myform, constring, PMonthFrom, PMonthTo, cdt1, cdt2, PcompanyAdd, repvalue, Ptype_num, skipopclamtfree, PTlorder, LoginOperator, RptMenuPath, RptLegend, letterformat)
         WsRec(myform, constring, "Sales Stock Statement Company Detail", cdt1, cdt2, "Company", False, Ptype_num, repvalue, PTlorder, 0, 0, skipopclamtfree, 0, PcompanyAdd, "", LoginOperator, letterformat)
     End Sub
@@ -476,11 +482,12 @@ Partial Public Class ReportEssNet
     ''' <summary>
     ''' A sales and stock statement: grouped by "Company"/"Group" (one row each with groupSummary) or
     ''' not; rate basis; op/cl without free; only transacted; stock less than; only qty; in cases;
-    ''' with a cases column; the ticked company codes and group names; with a weight column.
+    ''' with a cases column; the ticked company codes and group names; with a weight column; by product
+    ''' name (else code); with a manual order column.
     ''' </summary>
-    Private Sub WsRec(myform, constring, title, cdt1, cdt2, groupBy, groupSummary, rate, withoutFree, onlyTransacted, lessThan, onlyQty, inCase, withCase, companies, groups, LoginOperator, letterformat, Optional withWeight = 0)
+    Private Sub WsRec(myform, constring, title, cdt1, cdt2, groupBy, groupSummary, rate, withoutFree, onlyTransacted, lessThan, onlyQty, inCase, withCase, companies, groups, LoginOperator, letterformat, Optional withWeight = 0, Optional byName = True, Optional orderColumn = False)
         Dim s As New WsRecSel With {.GroupBy = groupBy, .GroupSummary = groupSummary, .RateBasis = Val(rate & ""), .WithoutFree = WsFlag(withoutFree), .OnlyTransacted = WsFlag(onlyTransacted), .LessThan = Val(lessThan & ""),
-            .OnlyQty = WsFlag(onlyQty), .InCase = WsFlag(inCase), .WithCase = WsFlag(withCase), .WithWeight = WsFlag(withWeight), .Companies = companies, .Groups = groups}
+            .OnlyQty = WsFlag(onlyQty), .InCase = WsFlag(inCase), .WithCase = WsFlag(withCase), .WithWeight = WsFlag(withWeight), .ByCode = Not WsFlag(byName), .OrderColumn = WsFlag(orderColumn), .Companies = companies, .Groups = groups}
         WsStockRec(myform, constring, title, CDate(cdt1), CDate(cdt2), s, LoginOperator, letterformat)
     End Sub
     ''' <summary>Bill and detail tables, date, qty, free, amount and tax columns of each voucher type.</summary>
