@@ -1,5 +1,5 @@
 ' Layout of the voucher entry window: only the controls and properties its code uses. Frame5
-' holds the voucher number and date, Frame3 the Dr/Cr line entry, Frame1 the cheque and
+' holds the voucher number and date, Frame3 the Dr/Cr line entry and its Ok button, Frame1 the cheque and
 ' narration fields, Frame4 the accept/reject buttons and Frame8 the head/district split panel.
 Partial Friend Class Form7JK
     Inherits System.Windows.Forms.Form
@@ -124,6 +124,8 @@ Partial Friend Class Form7JK
         Place(Me.Text3, "Text3", "", 62, 14, 300, 20, Me.Frame3)
         Place(Me.Text4, "Text4", "", 366, 14, 100, 20, Me.Frame3)
         Place(Me.Text5, "Text5", "", 470, 14, 100, 20, Me.Frame3)
+        Place(Me.Command4, "Command4", "&Ok", 702, 12, 70, 24, Me.Frame3)
+        Me.Command4.Enabled = False
         Place(Me.Text6, "Text6", "", 574, 14, 60, 20, Me.Frame3)
         Me.Text6.ReadOnly = True
         Place(Me.Text8, "Text8", "", 638, 14, 60, 20, Me.Frame3)
@@ -147,16 +149,13 @@ Partial Friend Class Form7JK
         Place(Me.Command1, "Command1", "&Accept", 4, 4, 90, 28, Me.Frame4)
         Place(Me.Command3, "Command3", "Accept &Print", 98, 4, 90, 28, Me.Frame4)
         Place(Me.Command2, "Command2", "&Reject", 192, 4, 90, 28, Me.Frame4)
-        Place(Me.Command8, "Command8", "De&lete", 300, 420, 80, 28, Me)
-        Place(Me.Command7, "Command7", "A&djust", 384, 420, 80, 28, Me)
+        Place(Me.Command8, "Command8", "&Delete", 300, 420, 80, 28, Me)
+        Place(Me.Command7, "Command7", "Ad&just", 384, 420, 80, 28, Me)
         Me.Command7.Enabled = False
         Place(Me.Command9, "Command9", "Ad&vance", 468, 420, 80, 28, Me)
         Me.Command9.Tag = "1"
         Me.Command9.Visible = False
         Place(Me.Command10, "Command10", "Re&v. Charge", 552, 420, 80, 28, Me)
-        Me.Command10.Enabled = False
-        Place(Me.Command4, "Command4", "&Ledger", 636, 420, 70, 28, Me)
-        Me.Command4.Enabled = False
         Place(Me.Command6, "Command6", "&Close", 710, 420, 70, 28, Me)
         Place(Me.cbAdvancePayment, "cbAdvancePayment", "Advance Payment", 8, 456, 130, 20, Me)
         Place(Me.ChkCreditinput, "ChkCreditinput", "Credit Input", 142, 456, 110, 20, Me)
@@ -186,9 +185,9 @@ Partial Friend Class Form7JK
         Place(Me.Frame8, "Frame8", "Head / District", 520, 100, 270, 300, Me)
         Me.Frame8.Visible = False
         Place(Me.Label10, "Label10", "District", 8, 16, 60, 16, Me.Frame8)
-        Place(Me.Combo6, "Combo6", "", 70, 14, 120, 21, Me.Frame8)
-        Place(Me.Text17, "Text17", "", 194, 14, 40, 20, Me.Frame8)
-        Place(Me.Command5, "Command5", "&Add", 238, 12, 28, 24, Me.Frame8)
+        Place(Me.Combo6, "Combo6", "", 70, 14, 110, 21, Me.Frame8)
+        Place(Me.Text17, "Text17", "", 184, 14, 36, 20, Me.Frame8)
+        Place(Me.Command5, "Command5", "&Add", 224, 12, 42, 24, Me.Frame8)
         Place(Me.List1, "List1", "", 8, 42, 180, 200, Me.Frame8)
         Place(Me.List2, "List2", "", 192, 42, 70, 200, Me.Frame8)
         Place(Me.Text18, "Text18", "", 192, 246, 70, 20, Me.Frame8)
@@ -223,6 +222,6 @@ Partial Friend Class Form7JK
 
     ''' <summary>Names a control, sets its caption and bounds and puts it on its container.</summary>
     Private Sub Place(ByVal C As System.Windows.Forms.Control, ByVal Name As String, ByVal Caption As String, ByVal X As Integer, ByVal Y As Integer, ByVal W As Integer, ByVal H As Integer, ByVal Parent As System.Windows.Forms.Control)
-        C.Name = Name : C.Text = Caption : C.SetBounds(X, Y, W, H) : Parent.Controls.Add(C)
+        C.Name = Name : C.Text = Caption : C.SetBounds(X, Y, W, H) : Parent.Controls.Add(C) : C.BringToFront()
     End Sub
 End Class

@@ -86,4 +86,62 @@ Public Class Main
         pmsFrmProductServeMaster.Show()
     End Sub
 
+    ''' <summary>
+    ''' The same start as the entries above, for the windows below.
+    ''' </summary>
+    Private Sub LoadEntry(ByVal G_conx As ADODB.Connection, ByVal dbx As DAO.Database, ByVal Operatorname As String)
+        On Error Resume Next
+        Dim T3 As Integer, T4 As Integer
+        If IsNothing(G_conx) = False Then
+            LoadMain(G_conx, dbx)
+            LoginOperator = "programmer"
+            If Operatorname <> "" Then
+                LoginOperator = Operatorname
+            End If
+            JK_GetComputerName()
+            Sk_ProdSelectionTbl()
+            T3 = 0 : T4 = 0
+            Sk_RefreshProdSelRsd(T3, T4)
+            pmsCheckGSTActive()
+        End If
+    End Sub
+
+    ''' <summary>The recycle bin: deleted records listed, restored or purged (Sk_ModDeleRec).</summary>
+    Public Sub pmsShowRecycleBin(Optional ByVal G_conx As ADODB.Connection = Nothing, Optional ByVal dbx As DAO.Database = Nothing, Optional ByVal Operatorname As String = "", Optional ByVal mdiparent As Object = Nothing)
+        On Error Resume Next
+        LoadEntry(G_conx, dbx, Operatorname)
+        Sk_FrmRecycleBin = New Sk_FrmRecycleBinJK
+        If IsNothing(mdiparent) = False Then Sk_FrmRecycleBin.MdiParent = mdiparent
+        Sk_FrmRecycleBin.Show()
+    End Sub
+
+    ''' <summary>The voucher-type master (SK_ModVchtypeMaster).</summary>
+    Public Sub pmsShowMultiVchType(Optional ByVal G_conx As ADODB.Connection = Nothing, Optional ByVal dbx As DAO.Database = Nothing, Optional ByVal Operatorname As String = "", Optional ByVal mdiparent As Object = Nothing)
+        On Error Resume Next
+        LoadEntry(G_conx, dbx, Operatorname)
+        SK_FrmMultiVchType = New SK_FrmMultiVchTypeJK
+        If IsNothing(mdiparent) = False Then SK_FrmMultiVchType.MdiParent = mdiparent
+        SK_FrmMultiVchType.Show()
+    End Sub
+
+    ''' <summary>The mail setting window, filled from mailsms and mailtextsetting.</summary>
+    Public Sub pmsShowMailSetting(Optional ByVal G_conx As ADODB.Connection = Nothing, Optional ByVal dbx As DAO.Database = Nothing, Optional ByVal Operatorname As String = "", Optional ByVal mdiparent As Object = Nothing)
+        On Error Resume Next
+        LoadEntry(G_conx, dbx, Operatorname)
+        If IsNothing(mdiparent) = False Then _Frm_MailSMS.MdiParent = mdiparent
+        _Frm_MailSMS.Show()
+        mkm_mailsetting()
+        mkm_getmailsetting()
+    End Sub
+
+    ''' <summary>The SMS setting window: the management persons (parameter2 MGTPERSONALFORSMS).</summary>
+    Public Sub pmsShowSmsSetting(Optional ByVal G_conx As ADODB.Connection = Nothing, Optional ByVal dbx As DAO.Database = Nothing, Optional ByVal Operatorname As String = "", Optional ByVal mdiparent As Object = Nothing)
+        On Error Resume Next
+        LoadEntry(G_conx, dbx, Operatorname)
+        If IsNothing(mdiparent) = False Then frmMailSmsSet.MdiParent = mdiparent
+        frmMailSmsSet.Show()
+        rKresigeMgtGrid()
+        rkMgtLoadInGrid()
+    End Sub
+
 End Class

@@ -140,7 +140,7 @@ Partial Module P_ModVoucher
         On Error Resume Next
         Dim C As Object
         If frmVhr.Command1.Text = "&Modify" Then frmVhr.Command1.Text = "&Accept"
-        For Each C In New Control() {frmVhr.Text3, frmVhr.Text4, frmVhr.Text5, frmVhr.Text6, frmVhr.Text7, frmVhr.Text8, frmVhr.Text10, frmVhr.Text11, frmVhr.Text13, frmVhr.Text14, frmVhr.Text17, frmVhr.Text18, frmVhr.Text19, frmVhr.txtReverseBasisGross, frmVhr.LabelAdj}
+        For Each C In New Control() {frmVhr.Text3, frmVhr.Text4, frmVhr.Text5, frmVhr.Text6, frmVhr.Text7, frmVhr.Text8, frmVhr.Text10, frmVhr.Text11, frmVhr.Text13, frmVhr.Text14, frmVhr.Text15, frmVhr.Text17, frmVhr.Text18, frmVhr.Text19, frmVhr.txtReverseBasisGross, frmVhr.LabelAdj}
             C.Text = ""
         Next
         ' VoucherLoad passes no advance-payment window.
@@ -155,6 +155,7 @@ Partial Module P_ModVoucher
         frmVhr.Text20.Mask = ""
         frmVhr.Text20.Text = ""
         frmVhr.Text20.Mask = "##/##/####"
+        ' The default remarks of the message row, if there is one; without it Text15 stays empty.
         frmVhr.Text15.Text = LTrim(RTrim(Mytable327.Fields("voucherremarks").Value))
         frmVhr.MSHFlexGrid1.Rows = 0
         frmVhr.List1.Items.Clear()

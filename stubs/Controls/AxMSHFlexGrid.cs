@@ -535,15 +535,21 @@ namespace AxMSHierarchicalFlexGridLib
                     NewLateBinding.LateCall(value, null, "MoveFirst", new object[0], null, null, null, true);
                 }
                 rows.Clear(); cols.Clear();
-                int hdr = fixedRows;
-                SetSize(hdr + Math.Max(data.Count, 1), Math.Max(n, fixedCols + 1));
+                // The fields fill the columns after the fixed ones, as the control binds them.
+                int hdr = fixedRows, fc = fixedCols;
+                SetSize(hdr + Math.Max(data.Count, 1), fc + Math.Max(n, 1));
                 for (int i = 0; i < n; i++)
                 {
                     string name = Conversions.ToString(NewLateBinding.LateGet(FieldAt(fields, i), null, "Name", new object[0], null, null, null));
-                    cols[i].DataField = name;
-                    if (hdr > 0) set_TextMatrix(hdr - 1, i, name);
+                    cols[fc + i].DataField = name;
+                    if (hdr > 0) set_TextMatrix(hdr - 1, fc + i, name);
                 }
-                for (int r = 0; r < data.Count; r++) rows[hdr + r].Text = data[r];
+                for (int r = 0; r < data.Count; r++)
+                {
+                    var t = new string[fc + n];
+                    Array.Copy(data[r], 0, t, fc, n);
+                    rows[hdr + r].Text = t;
+                }
                 row = rowSel = Math.Min(fixedRows, rows.Count - 1); col = colSel = Math.Min(fixedCols, cols.Count - 1);
                 topRow = fixedRows; leftCol = fixedCols;
                 Changed();
