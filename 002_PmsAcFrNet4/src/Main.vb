@@ -139,9 +139,9 @@ Public Class Main
         On Error Resume Next
         LoadEntry(G_conx, dbx, Operatorname)
         If IsNothing(mdiparent) = False Then frmMailSmsSet.MdiParent = mdiparent
-        frmMailSmsSet.Show()
         rKresigeMgtGrid()
         rkMgtLoadInGrid()
+        frmMailSmsSet.Show()
     End Sub
 
 End Class

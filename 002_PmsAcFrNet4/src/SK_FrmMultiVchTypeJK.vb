@@ -453,7 +453,8 @@ Friend Class SK_FrmMultiVchTypeJK
         Dim CurrentNo As Object
         On Error Resume Next
         ' CurrentNo is filled by the call and shown in the message when the number cannot be used.
-        If Sk_MultiIntNoCreatable(Me.ActiveControl, "sno", "Vchname", "Vchtype", G_Con, CurrentNo) = False Then
+        ' Text1 is the box being validated; the active control is already the next one here.
+        If Sk_MultiIntNoCreatable(Text1, "sno", "Vchname", "Vchtype", G_Con, CurrentNo) = False Then
             MsgBox("Please Try Other No !!!" & Chr(13) & "No Reserved By " & CurrentNo & " ???", MsgBoxStyle.Information)
             Cancel = True
             GoTo EventExitSub

@@ -150,7 +150,9 @@ namespace AxMSHierarchicalFlexGridLib
             set
             {
                 if (value < 0 || value > rows.Count) throw new ArgumentException("Invalid FixedRows value");
-                fixedRows = value; if (topRow < value) topRow = Math.Min(value, Math.Max(0, rows.Count - 1)); Changed();
+                // The rows scrolled past stay scrolled past: fewer fixed rows show the rows they freed.
+                int off = Math.Max(0, topRow - fixedRows);
+                fixedRows = value; topRow = Math.Min(value + off, Math.Max(0, rows.Count - 1)); Changed();
             }
         }
         public int FixedCols
@@ -159,7 +161,8 @@ namespace AxMSHierarchicalFlexGridLib
             set
             {
                 if (value < 0 || value > cols.Count) throw new ArgumentException("Invalid FixedCols value");
-                fixedCols = value; if (leftCol < value) leftCol = Math.Min(value, Math.Max(0, cols.Count - 1)); Changed();
+                int off = Math.Max(0, leftCol - fixedCols);
+                fixedCols = value; leftCol = Math.Min(value + off, Math.Max(0, cols.Count - 1)); Changed();
             }
         }
 
