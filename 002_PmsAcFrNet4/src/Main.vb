@@ -130,7 +130,6 @@ Public Class Main
         LoadEntry(G_conx, dbx, Operatorname)
         If IsNothing(mdiparent) = False Then _Frm_MailSMS.MdiParent = mdiparent
         _Frm_MailSMS.Show()
-        mkm_mailsetting()
         mkm_getmailsetting()
     End Sub
 
