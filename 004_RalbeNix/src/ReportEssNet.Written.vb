@@ -99,15 +99,23 @@ Partial Public Class ReportEssNet
         Return Val(Str(ReturnBalance(pcode, cdtt, constring)))
     End Function
 
-    ''' <summary>Sale amount (sale.gross) per bill date from dtFrom to dtTo (MM/dd/yyyy).</summary>
+    ''' <summary>
+    ''' Sale amount per "area|MM/dd/yyyy" from dtFrom to dtTo (MM/dd/yyyy) of sale (P_RTYPE 1),
+    ''' transfer out (2) or both: qty * rate, less discount for ActAmtMode 2. FilterType 1 / 2 / 3
+    ''' keeps the salesmen / HQtrs of FilterCode (3 also the areas of FilterCode2, and names the area).
+    ''' </summary>
     Private Function GetDwmActAmtDailyMap(ByVal Con As ADODB.Connection, ByVal P_RTYPE As Integer, ByVal dtFrom As String, ByVal dtTo As String, ByVal FilterCode As String, ByVal ActAmtMode As Integer, ByVal FilterType As Integer, ByVal FilterCode2 As String) As Dictionary(Of String, Double)
         Dim map As New Dictionary(Of String, Double)
-        Dim rs As ADODB.Recordset = OpenByDateRange(Con, "select invdate, sum(gross) as amt from sale where invdate between ? and ? group by invdate", dtFrom, dtTo)
-        Do While Not rs.EOF
-            map(Format(rs.Fields("invdate").Value, "MM/dd/yyyy")) = Val(Str(rs.Fields("amt").Value))
-            rs.MoveNext()
-        Loop
-        rs.Close()
+        For Each t As String In WrDayTables(P_RTYPE)
+            Dim d As String = t & "detail"
+            Dim vals As New List(Of Object) From {Date.ParseExact(dtFrom, "MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture), Date.ParseExact(dtTo, "MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture)}
+            Dim rs As ADODB.Recordset = WrOpen(Con, "select " & t & ".invdate, " & d & ".quantity*" & d & ".rate" & If(ActAmtMode = 2, "-" & d & ".discount", "") & " as amt, " & WrDaySelect(t, "(" & d & " inner join " & t & " on " & t & ".invno=" & d & ".invno)", FilterType, FilterCode, FilterCode2, vals), vals)
+            Do While Not rs.EOF
+                WrAddTo(map, If(FilterType = 3, rs.Fields("areaname").Value & "", "") & "|" & Format(rs.Fields("invdate").Value, "MM/dd/yyyy"), Val(Str(rs.Fields("amt").Value)))
+                rs.MoveNext()
+            Loop
+            rs.Close()
+        Next
         Return map
     End Function
 
@@ -116,7 +124,7 @@ Partial Public Class ReportEssNet
         Dim d2 As Date = Date.ParseExact(dtTo, "MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture)
         Dim amt As Double
         Do While d <= d2
-            If map.ContainsKey(Format(d, "MM/dd/yyyy")) Then amt = amt + map(Format(d, "MM/dd/yyyy"))
+            If map.ContainsKey(aptName & "|" & Format(d, "MM/dd/yyyy")) Then amt = amt + map(aptName & "|" & Format(d, "MM/dd/yyyy"))
             d = d.AddDays(1)
         Loop
         Return amt
@@ -203,11 +211,11 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub SaleReportBillAll(myform, constring, fromDate, toDate, cdt1, cdt2, rptrptopt, ord, rptdisptotalqty, a9, rptshowdate, rptshowcollectiondtl, rptshowonlycashbill, rptshowonlycreditbill, LoginOperator, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing, Optional showinv1 = Nothing, Optional letterformat = Nothing)
-        WrittenReportFill(myform, constring, "Sale Report Bill Wise", WrSql_SALEBILL, CDate(cdt1), CDate(cdt2), 3, LoginOperator, letterformat)
+        WrSaleBills(myform, constring, CDate(cdt1), CDate(cdt2), Val(rptrptopt & ""), CBool(ord), CBool(rptdisptotalqty), CBool(a9), CBool(rptshowcollectiondtl), CBool(rptshowonlycashbill), CBool(rptshowonlycreditbill), LoginOperator, letterformat)
     End Sub
 
     Public Sub MR_SaleReportBillAll(myform, constring, fromDate, toDate, cdt1, cdt2, rptrptopt, ord, rptdisptotalqty, a9, rptshowdate, rptshowcollectiondtl, showinv1, rptshowonlycashbill, rptshowonlycreditbill, LoginOperator, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing, Optional a18 = Nothing)
-        WrittenReportFill(myform, constring, "Sale Report Bill Wise", WrSql_SALEBILL, CDate(cdt1), CDate(cdt2), 3, LoginOperator, 0)
+        WrSaleBills(myform, constring, CDate(cdt1), CDate(cdt2), Val(rptrptopt & ""), CBool(ord), CBool(rptdisptotalqty), CBool(a9), CBool(rptshowcollectiondtl), CBool(rptshowonlycashbill), CBool(rptshowonlycreditbill), LoginOperator, 0)
     End Sub
 
     Public Sub SalesAnalysisByInvoiceHead(myform, constring, mydate, ad1, cdt1, cdt2, CommaSepratedCustomer, zz, HQTR, chckflg1, LoginOperator, RptMenuPath, RptLegend, letterformat)
@@ -263,7 +271,7 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub IncomeReportAll(myform, constring, dd, db, cdt1, cdt2, db1, db2, da30, di2, di, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "Collection [Income] Report", WrSql_COLLECTION, CDate(cdt1), CDate(cdt2), 3, LoginOperator, letterformat)
+        WrIncome(myform, constring, CDate(cdt1), CDate(cdt2), Val(db1 & "") = 1, Val(db2 & "") = 1, Val(da30 & "") = 1, Val(di2 & ""), di & "", LoginOperator, letterformat)
     End Sub
 
     Public Sub Sk_BillwisePaymentdetail_040210(myform, cnn, constring, cdate1, cdate2, pflag, RejectBs, sbi, sparty, spartyQuery, SPARTYLIST, SPARTY1, opval, letterformat)
@@ -367,19 +375,19 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub SK_DayReport(myform, constring, option1, option2, minstr, maxstr, cdt1, cdt2, HqtrAmtOK, LoginOperator, RptMenuPath, RptLegend, letterformat, ShowNetAmt)
-        WrittenReportFill(myform, constring, "Day Report", WrSql_DAY, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
+        WrDayReport(myform, constring, Val(option1 & ""), Val(option2 & ""), CDate(cdt1), CDate(cdt2), 0, "", "", CBool(HqtrAmtOK), Val(ShowNetAmt & ""), "Day Report OverAll", LoginOperator, letterformat)
     End Sub
 
     Public Sub RG_DayReportHqtr(myform, option1, option2, constring, minstr, maxstr, cdt1, cdt2, HqtrNo, HqtrAmtOK, LoginOperator, RptMenuPath, RptLegend, letterformat, ShowNetAmt)
-        WrittenReportFill(myform, constring, "Day Report HQtr Wise", WrSql_DAY, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
+        WrDayReport(myform, constring, Val(option1 & ""), Val(option2 & ""), CDate(cdt1), CDate(cdt2), 2, HqtrNo & "", "", CBool(HqtrAmtOK), Val(ShowNetAmt & ""), "Day Report HQtr Wise", LoginOperator, letterformat)
     End Sub
 
     Public Sub RG_DayReportSalesMan(myform, option1, option2, constring, minstr, maxstr, cdt1, cdt2, HqtrNo, HqtrAmtOK, LoginOperator, RptMenuPath, RptLegend, letterformat, ShowNetAmt)
-        WrittenReportFill(myform, constring, "Day Report Salesman Wise", WrSql_DAY, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
+        WrDayReport(myform, constring, Val(option1 & ""), Val(option2 & ""), CDate(cdt1), CDate(cdt2), 1, HqtrNo & "", "", CBool(HqtrAmtOK), Val(ShowNetAmt & ""), "Day Report Salesman Wise", LoginOperator, letterformat)
     End Sub
 
     Public Sub MR_DayReportArea(myform, option1, option2, constring, minstr, maxstr, cdt1, cdt2, HqtrNo, SalesPersonNo, HqtrAmtOK, LoginOperator, RptMenuPath, RptLegend, letterformat, ShowNetAmt)
-        WrittenReportFill(myform, constring, "Day Report Area Wise", WrSql_DAY, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
+        WrDayReport(myform, constring, Val(option1 & ""), Val(option2 & ""), CDate(cdt1), CDate(cdt2), 3, HqtrNo & "", SalesPersonNo & "", CBool(HqtrAmtOK), Val(ShowNetAmt & ""), "Day Report Area Wise", LoginOperator, letterformat)
     End Sub
 
     Public Sub RG_HSNSummary(myform, constring, FromDateStr, ToDateStr, cdt1, cdt2, CommCnt, UseRegister, UseUnRegister, LoginOperator, Optional GSTType = Nothing)

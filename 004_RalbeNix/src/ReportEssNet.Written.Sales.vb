@@ -1,0 +1,350 @@
+Option Strict Off
+Option Explicit On
+
+''' <summary>
+''' Report workers of the sales, day/month and collection families that ReportEssNet.Written.vb
+''' hands on to: each reads the options its entry passes and fills myform.MSHFlexGrid1 through
+''' WrGridFill.
+''' </summary>
+Partial Public Class ReportEssNet
+
+    ''' <summary>Opens sql with each ? bound to the next of vals.</summary>
+    Private Function WrOpen(ByVal cn As ADODB.Connection, ByVal sql As String, ByVal vals As List(Of Object)) As ADODB.Recordset
+        Dim cmd As New ADODB.Command
+        cmd.ActiveConnection = cn
+        cmd.CommandText = sql
+        For i As Integer = 0 To vals.Count - 1
+            Dim t As ADODB.DataTypeEnum = ADODB.DataTypeEnum.adDouble
+            If TypeOf vals(i) Is Date Then t = ADODB.DataTypeEnum.adDate
+            If TypeOf vals(i) Is String Then t = ADODB.DataTypeEnum.adVarWChar
+            cmd.Parameters.Append(cmd.CreateParameter("p" & i, t, ADODB.ParameterDirectionEnum.adParamInput, , vals(i)))
+        Next
+        Dim rs As New ADODB.Recordset
+        rs.Open(cmd, , ADODB.CursorTypeEnum.adOpenStatic)
+        Return rs
+    End Function
+
+    ''' <summary>"?, ?, ..." for the codes of a comma list such as "0, 12, 15"; their values go to vals.</summary>
+    Private Function WrInList(ByVal codes As String, ByVal vals As List(Of Object)) As String
+        Dim s As String = ""
+        For Each c As String In Split(codes & "", ",")
+            If Trim(c) <> "" Then
+                s = s & If(s = "", "?", ", ?")
+                vals.Add(Val(c))
+            End If
+        Next
+        Return If(s = "", "null", s)
+    End Function
+
+    ''' <summary>
+    ''' Writes heads and rows into myform.MSHFlexGrid1. Columns sumFrom to sumTo - 1 are amounts
+    ''' (two decimals, whole numbers for Integer values) and are totalled. Where keys is given, a
+    ''' change of key closes the group with a row "subLabel key" of its sums (after a row naming
+    ''' the key when groupHead); a last row totLabel holds the sums of all rows.
+    ''' </summary>
+    Private Sub WrGridFill(ByVal myform As Object, ByVal heads As List(Of String), ByVal rows As List(Of Object()), ByVal keys As List(Of String), ByVal sumFrom As Integer, ByVal sumTo As Integer, ByVal groupHead As Boolean, ByVal subLabel As String, ByVal totLabel As String)
+        Dim n As Integer = heads.Count
+        Dim tot(n), subt(n) As Double, isInt(n) As Boolean
+        Dim c, r As Integer
+        For c = sumFrom To sumTo - 1
+            isInt(c) = True
+        Next
+        With myform.MSHFlexGrid1
+            .Redraw = False
+            .Clear()
+            .Rows = 1
+            .set_Cols(n)
+            .FixedRows = 1
+            .FixedCols = 0
+            For c = 0 To n - 1
+                .set_TextMatrix(0, c, heads(c))
+                .set_ColWidth(c, If(c >= sumFrom And c < sumTo, 1400, 2200))
+            Next
+            Dim last As String = Nothing
+            For i As Integer = 0 To rows.Count + If(keys Is Nothing, -1, 0)
+                Dim key As String = If(keys Is Nothing, "", If(i = rows.Count, ChrW(0), keys(i)))
+                If keys IsNot Nothing AndAlso last IsNot Nothing AndAlso key <> last Then
+                    .Rows = .Rows + 1
+                    r = .Rows - 1
+                    .set_TextMatrix(r, 0, subLabel & " " & last)
+                    For c = sumFrom To sumTo - 1
+                        .set_TextMatrix(r, c, Format(subt(c), If(isInt(c), "0", "########0.00")))
+                        subt(c) = 0
+                    Next
+                End If
+                If i = rows.Count Then Exit For
+                If keys IsNot Nothing AndAlso groupHead AndAlso key <> last Then
+                    .Rows = .Rows + 1
+                    .set_TextMatrix(.Rows - 1, 0, key)
+                End If
+                last = key
+                .Rows = .Rows + 1
+                r = .Rows - 1
+                For c = 0 To n - 1
+                    Dim v As Object = rows(i)(c)
+                    If c >= sumFrom And c < sumTo Then
+                        If Not (TypeOf v Is Integer) Then isInt(c) = False
+                        tot(c) = tot(c) + Val(Str(v))
+                        subt(c) = subt(c) + Val(Str(v))
+                        .set_TextMatrix(r, c, Format(Val(Str(v)), If(TypeOf v Is Integer, "0", "########0.00")))
+                    ElseIf TypeOf v Is Date Then
+                        .set_TextMatrix(r, c, Format(v, "dd/MM/yyyy"))
+                    Else
+                        .set_TextMatrix(r, c, v & "")
+                    End If
+                Next
+            Next
+            .Rows = .Rows + 1
+            r = .Rows - 1
+            .set_TextMatrix(r, 0, totLabel)
+            For c = sumFrom To sumTo - 1
+                .set_TextMatrix(r, c, Format(tot(c), If(isInt(c), "0", "########0.00")))
+            Next
+            .Redraw = True
+        End With
+    End Sub
+
+    ''' <summary>Sets the captions, shows (letterformat 0) or hides the form and logs the run.</summary>
+    Private Sub WrShow(ByVal myform As Object, ByVal constring As String, ByVal title As String, ByVal legend As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal LoginOperator As Object, ByVal letterformat As Object)
+        myform.Text = title
+        myform.Label3.Text = title & legend & " From : " & Format(cdt1, "dd/MM/yyyy") & " To : " & Format(cdt2, "dd/MM/yyyy")
+        If Val(letterformat & "") = 0 Then myform.Show() Else myform.Hide()
+        WriteUserlog(myform.Text, myform.Label3.Text, constring, LoginOperator & "")
+    End Sub
+
+    ''' <summary>
+    ''' Bill wise sale report (both entries' workers). saleType 1 sale, 2 transfer out, else both;
+    ''' dayTotal closes each date with a Day Total row; taxDetail adds taxable and tax per tax %;
+    ''' collection adds what was collected on each bill and its balance; cashOnly / creditOnly keep
+    ''' invoice type 1 / 2; addl adds total quantity, address, HQtr, mobile and sales executive.
+    ''' </summary>
+    Private Sub WrSaleBills(ByVal myform As Object, ByVal constring As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal saleType As Integer, ByVal dayTotal As Boolean, ByVal addl As Boolean, ByVal taxDetail As Boolean, ByVal collection As Boolean, ByVal cashOnly As Boolean, ByVal creditOnly As Boolean, ByVal LoginOperator As Object, ByVal letterformat As Object)
+        Dim cn As New ADODB.Connection
+        cn.Open(constring)
+        Dim tabs As New List(Of String)
+        If saleType <> 2 Then tabs.Add("sale")
+        If saleType <> 1 Then tabs.Add("transferout")
+        Dim bills As New List(Of Object())
+        Dim taxes As New SortedSet(Of Double)
+        Dim taxAmt As New Dictionary(Of String, Double)
+        Dim coll As New Dictionary(Of String, Double())
+        Dim qty As New Dictionary(Of String, Double)
+        For Each t As String In tabs
+            Dim d As String = t & "detail"
+            Dim vals As New List(Of Object) From {cdt1, cdt2}
+            Dim sql As String = "select " & t & ".invno, " & t & ".invdate, party.pname, " & t & ".gross, " & t & ".total, " & t & ".prodwisediscount, " & t & ".prodwisetax, " & t & ".cashdiscount, " & t & ".frieght, " & t & ".roundedoff, " & t & ".invoicetype, " & t & ".paid, party.address1, party.city, district.districtname, party.phone1, party1.pname as sexe from ((" & t & " left join party on party.pcode=" & t & ".pcode) left join party as party1 on party1.pcode=" & t & ".salespersonno) left join district on district.districtno=party.partydistrict where " & t & ".invdate between ? and ?"
+            If cashOnly And Not creditOnly Then sql = sql & " and " & t & ".invoicetype=1"
+            If creditOnly And Not cashOnly Then sql = sql & " and " & t & ".invoicetype=2"
+            Dim rs As ADODB.Recordset = WrOpen(cn, sql & " order by " & t & ".invdate, " & t & ".csno, " & t & ".invno", vals)
+            Do While Not rs.EOF
+                Dim gross As Double = Val(Str(rs.Fields("gross").Value))
+                Dim it As Integer = Val(rs.Fields("invoicetype").Value & "")
+                bills.Add(New Object() {rs.Fields("invno").Value & "", rs.Fields("invdate").Value, rs.Fields("pname").Value & "", gross, Val(Str(rs.Fields("total").Value)), Val(Str(rs.Fields("prodwisediscount").Value)), Val(Str(rs.Fields("prodwisetax").Value)), Val(Str(rs.Fields("cashdiscount").Value)), Val(Str(rs.Fields("frieght").Value)), Val(Str(rs.Fields("roundedoff").Value)), If(it = 1, gross, 0.0), If(it = 2, gross, 0.0), If(it = 2, Val(Str(rs.Fields("paid").Value)), 0.0), UCase(t), it, rs.Fields("address1").Value & "", rs.Fields("city").Value & "", rs.Fields("districtname").Value & "", rs.Fields("phone1").Value & "", rs.Fields("sexe").Value & ""})
+                rs.MoveNext()
+            Loop
+            rs.Close()
+            Dim k As String = "'" & UCase(t) & "|' & " & d & ".invno"
+            rs = WrOpen(cn, "select " & d & ".invno, " & d & ".taxper, sum(" & d & ".amount) as amt, sum(" & d & ".tax) as tx, sum(" & d & ".quantity+" & d & ".freequantity) as q from " & d & " inner join " & t & " on " & t & ".invno=" & d & ".invno where " & t & ".invdate between ? and ? group by " & d & ".invno, " & d & ".taxper", vals)
+            Do While Not rs.EOF
+                Dim key As String = UCase(t) & "|" & rs.Fields("invno").Value
+                Dim tp As Double = Val(Str(rs.Fields("taxper").Value))
+                taxes.Add(tp)
+                taxAmt(key & "|A" & tp) = Val(Str(rs.Fields("amt").Value))
+                taxAmt(key & "|T" & tp) = Val(Str(rs.Fields("tx").Value))
+                If qty.ContainsKey(key) Then qty(key) = qty(key) + Val(Str(rs.Fields("q").Value)) Else qty(key) = Val(Str(rs.Fields("q").Value))
+                rs.MoveNext()
+            Loop
+            rs.Close()
+            If t = "sale" Then
+                rs = WrOpen(cn, "select rscollectiondetail.invno, rscollectiondetail.transdetail, rscollectiondetail.amtreceived from rscollectiondetail inner join sale on sale.invno=rscollectiondetail.invno where sale.invdate between ? and ?", vals)
+                Do While Not rs.EOF
+                    Dim key As String = "SALE|" & rs.Fields("invno").Value
+                    If Not coll.ContainsKey(key) Then coll(key) = New Double(1) {}
+                    coll(key)(If(UCase(Left(rs.Fields("transdetail").Value & "", 4)) = "CARD", 1, 0)) += Val(Str(rs.Fields("amtreceived").Value))
+                    rs.MoveNext()
+                Loop
+                rs.Close()
+            End If
+        Next
+        cn.Close()
+
+        Dim heads As New List(Of String) From {"INV NO", "INV DATE", "PARTY", "GROSS", "AMT", "DISC", "TAX", "CASH DISC", "FREIGHT/ADJ", "ROUNDED OFF", "CASH BILL", "CREDIT BILL", "PAID BY MR"}
+        If taxDetail Then
+            For Each tp As Double In taxes
+                heads.Add("TAXABLE " & tp & "%")
+                heads.Add("TAX " & tp & "%")
+            Next
+        End If
+        If collection Then heads.AddRange({"CASH COLL", "CARD COLL", "BALANCE"})
+        If addl Then heads.Add("TOTAL QTY")
+        Dim sumTo As Integer = heads.Count
+        heads.Add("TYPE")
+        If addl Then heads.AddRange({"ADDRESS", "CITY", "HEAD QTR", "MOBILE NO", "SALES EXE"})
+
+        Dim rows As New List(Of Object())
+        Dim keys As New List(Of String)
+        For Each b As Object() In bills.OrderBy(Function(x) CDate(x(1)))
+            Dim key As String = b(13) & "|" & b(0)
+            Dim row As New List(Of Object)(b.Take(13))
+            If taxDetail Then
+                For Each tp As Double In taxes
+                    row.Add(If(taxAmt.ContainsKey(key & "|A" & tp), taxAmt(key & "|A" & tp), 0.0))
+                    row.Add(If(taxAmt.ContainsKey(key & "|T" & tp), taxAmt(key & "|T" & tp), 0.0))
+                Next
+            End If
+            If collection Then
+                Dim cc As Double() = If(coll.ContainsKey(key), coll(key), New Double(1) {})
+                row.AddRange({cc(0), cc(1), b(3) - If(b(14) = 2, b(12), cc(0) + cc(1))})
+            End If
+            If addl Then row.Add(If(qty.ContainsKey(key), qty(key), 0.0))
+            row.Add(b(13))
+            If addl Then row.AddRange(b.Skip(15))
+            rows.Add(row.ToArray())
+            keys.Add(Format(b(1), "dd/MM/yyyy"))
+        Next
+        WrGridFill(myform, heads, rows, If(dayTotal, keys, Nothing), 3, sumTo, False, "Day Total", "Total")
+        Dim legend As String = If(saleType = 1, " [Sale]", If(saleType = 2, " [Transferout]", "")) & If(cashOnly And Not creditOnly, " [Cash Bills]", "") & If(creditOnly And Not cashOnly, " [Credit Bills]", "")
+        WrShow(myform, constring, "Sale Report Bill Wise", legend, cdt1, cdt2, LoginOperator, letterformat)
+    End Sub
+
+    ''' <summary>
+    ''' Day / week / month sale report. rType 1 sale, 2 transfer out, else both; period 2 weekly,
+    ''' 3 monthly, else daily. groupType 1 salesman, 2 HQtr (one column each of codes), 3 area (HQtr
+    ''' columns of the codes under a row per area of codes2), 0 overall. showProfit adds sale less
+    ''' purchase cost; actAmtMode 1 / 2 adds the SALE AMT column of qty * rate (less discount).
+    ''' </summary>
+    Private Sub WrDayReport(ByVal myform As Object, ByVal constring As String, ByVal rType As Integer, ByVal period As Integer, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal groupType As Integer, ByVal codes As String, ByVal codes2 As String, ByVal showProfit As Boolean, ByVal actAmtMode As Integer, ByVal title As String, ByVal LoginOperator As Object, ByVal letterformat As Object)
+        Dim cn As New ADODB.Connection
+        cn.Open(constring)
+        Dim cols As New List(Of String)
+        Dim amt As New Dictionary(Of String, Double)
+        Dim rowKeys As New List(Of String)
+        For Each t As String In WrDayTables(rType)
+            Dim vals As New List(Of Object) From {cdt1, cdt2}
+            Dim rs As ADODB.Recordset = WrOpen(cn, "select " & t & ".invdate, " & t & ".gross, 0 as cost, " & WrDaySelect(t, t, groupType, codes, codes2, vals), vals)
+            WrDayAdd(rs, cdt1, period, groupType, "B", amt, cols, rowKeys)
+            If showProfit Then
+                Dim d As String = t & "detail"
+                vals = New List(Of Object) From {cdt1, cdt2}
+                rs = WrOpen(cn, "select " & t & ".invdate, " & d & ".quantity*" & d & ".rate-" & d & ".discount as gross, (" & d & ".quantity+" & d & ".freequantity)*product.purchaserate as cost, " & WrDaySelect(t, "((" & d & " inner join " & t & " on " & t & ".invno=" & d & ".invno) left join product on product.pno1=" & d & ".pno1)", groupType, codes, codes2, vals), vals)
+                WrDayAdd(rs, cdt1, period, groupType, "P", amt, cols, rowKeys)
+            End If
+        Next
+        cols.Sort()
+        Dim heads As New List(Of String) From {"PERIOD", "BILLS"}
+        heads.AddRange(cols)
+        heads.Add("TOTAL SALE")
+        If showProfit Then heads.Add("PROFIT")
+        Dim rows As New List(Of Object())
+        Dim keys As New List(Of String)
+        For Each grp As String In rowKeys.OrderBy(Function(x) x)
+            Dim p As Date = WrDayStart(cdt1, period)
+            Do While p <= cdt2
+                Dim p2 As Date = If(period = 3, p.AddMonths(1).AddDays(-1), If(period = 2, p.AddDays(6), p))
+                If p2 > cdt2 Then p2 = cdt2
+                Dim pk As String = grp & "|" & Format(p, "yyyyMMdd")
+                If amt.ContainsKey(pk & "|N") Then
+                    Dim row As New List(Of Object) From {If(period = 3, Format(p, "MMMM yyyy"), If(period = 2, Format(If(p < cdt1, cdt1, p), "dd/MM/yyyy") & " - " & Format(p2, "dd/MM/yyyy"), Format(p, "dd/MM/yyyy"))), CInt(amt(pk & "|N"))}
+                    For Each c As String In cols
+                        row.Add(If(amt.ContainsKey(pk & "|B" & c), amt(pk & "|B" & c), 0.0))
+                    Next
+                    row.Add(amt(pk & "|B"))
+                    If showProfit Then row.Add(If(amt.ContainsKey(pk & "|P"), amt(pk & "|P"), 0.0))
+                    rows.Add(row.ToArray())
+                    keys.Add(grp)
+                End If
+                p = If(period = 3, p.AddMonths(1), If(period = 2, p.AddDays(7), p.AddDays(1)))
+            Loop
+        Next
+        WrGridFill(myform, heads, rows, If(groupType = 3, keys, Nothing), 1, heads.Count, True, "TOTAL", "G TOTAL")
+        If actAmtMode > 0 Then AddDwmActAmtColumn(myform, cn, rType, If(period = 2 Or period = 3, period, 1), codes, actAmtMode, groupType, codes2)
+        FormatDwmGrandTotalRows(myform)
+        cn.Close()
+        WrShow(myform, constring, title, " [" & Choose(If(period = 2 Or period = 3, period, 1), "Daily", "Weekly", "Monthly") & ", " & Choose(If(rType = 1 Or rType = 2, rType, 3), "Sale", "Transferout", "Sale + Transferout") & "]", cdt1, cdt2, LoginOperator, letterformat)
+    End Sub
+
+    Private Function WrDayTables(ByVal rType As Integer) As List(Of String)
+        Dim tabs As New List(Of String)
+        If rType <> 2 Then tabs.Add("sale")
+        If rType <> 1 Then tabs.Add("transferout")
+        Return tabs
+    End Function
+
+    ''' <summary>The rest of a day report query on bill table t (joined in src): group fields, joins and the code filters.</summary>
+    Private Function WrDaySelect(ByVal t As String, ByVal src As String, ByVal groupType As Integer, ByVal codes As String, ByVal codes2 As String, ByVal vals As List(Of Object)) As String
+        Dim s As String = "party1.pname as sman, district.districtname, area.areaname from (((" & src & " left join party on party.pcode=" & t & ".pcode) left join party as party1 on party1.pcode=" & t & ".salespersonno) left join district on district.districtno=party.partydistrict) left join area on area.areano=district.areano where " & t & ".invdate between ? and ?"
+        If groupType = 1 Then s = s & " and " & t & ".salespersonno in (" & WrInList(codes, vals) & ")"
+        If groupType = 2 Or groupType = 3 Then s = s & " and party.partydistrict in (" & WrInList(codes, vals) & ")"
+        If groupType = 3 Then s = s & " and district.areano in (" & WrInList(codes2, vals) & ")"
+        Return s
+    End Function
+
+    Private Function WrDayStart(ByVal d As Date, ByVal period As Integer) As Date
+        If period = 3 Then Return New Date(d.Year, d.Month, 1)
+        Return d.Date
+    End Function
+
+    ''' <summary>Adds the rows of rs to amt under area|period start: kind B counts bills and sums gross per column, P sums profit.</summary>
+    Private Sub WrDayAdd(ByVal rs As ADODB.Recordset, ByVal start As Date, ByVal period As Integer, ByVal groupType As Integer, ByVal kind As String, ByVal amt As Dictionary(Of String, Double), ByVal cols As List(Of String), ByVal rowKeys As List(Of String))
+        Do While Not rs.EOF
+            Dim d As Date = rs.Fields("invdate").Value
+            Dim p As Date = If(period = 3, New Date(d.Year, d.Month, 1), If(period = 2, start.Date.AddDays(Int((d.Date - start.Date).TotalDays / 7) * 7), d.Date))
+            Dim grp As String = If(groupType = 3, rs.Fields("areaname").Value & "", "")
+            Dim col As String = Choose(Math.Max(groupType, 1), rs.Fields("sman").Value & "", rs.Fields("districtname").Value & "", rs.Fields("districtname").Value & "")
+            Dim pk As String = grp & "|" & Format(p, "yyyyMMdd")
+            Dim g As Double = Val(Str(rs.Fields("gross").Value))
+            If Not rowKeys.Contains(grp) Then rowKeys.Add(grp)
+            If kind = "B" Then
+                WrAddTo(amt, pk & "|N", 1)
+                WrAddTo(amt, pk & "|B", g)
+                If groupType > 0 Then
+                    If Not cols.Contains(col) Then cols.Add(col)
+                    WrAddTo(amt, pk & "|B" & col, g)
+                End If
+            Else
+                WrAddTo(amt, pk & "|P", g - Val(Str(rs.Fields("cost").Value)))
+            End If
+            rs.MoveNext()
+        Loop
+        rs.Close()
+    End Sub
+
+    Private Sub WrAddTo(ByVal map As Dictionary(Of String, Double), ByVal key As String, ByVal v As Double)
+        If map.ContainsKey(key) Then map(key) = map(key) + v Else map(key) = v
+    End Sub
+
+    ''' <summary>
+    ''' Collection [income] report: receipts (vouchers), party debits and party credits by journal
+    ''' as ticked (receipts when none is), kept by adjustment (1 adjusted, 2 un adjusted, 0 all) and,
+    ''' for a salesman list, only those salesmen's, grouped by salesman with a total each.
+    ''' </summary>
+    Private Sub WrIncome(ByVal myform As Object, ByVal constring As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal byVoucher As Boolean, ByVal drJournal As Boolean, ByVal crJournal As Boolean, ByVal adjusted As Integer, ByVal salesmen As String, ByVal LoginOperator As Object, ByVal letterformat As Object)
+        If Not (byVoucher Or drJournal Or crJournal) Then byVoucher = True
+        Dim cn As New ADODB.Connection
+        cn.Open(constring)
+        Dim rows As New List(Of Object())
+        Dim parts As New List(Of String())
+        If byVoucher Then parts.Add({"RECEIPT", "money", "moneydetail", "cramount"})
+        If drJournal Then parts.Add({"DR JOURNAL", "journal", "journaldetail", "dramount"})
+        If crJournal Then parts.Add({"CR JOURNAL", "journal", "journaldetail", "cramount"})
+        For Each p As String() In parts
+            Dim vals As New List(Of Object) From {cdt1, cdt2}
+            Dim sql As String = "select " & p(2) & ".mno, " & p(2) & ".mdate, party.pname, " & p(2) & "." & p(3) & " as amt, " & p(2) & ".paid, party1.pname as sman from ((" & p(2) & " left join " & p(1) & " on " & p(1) & ".mno=" & p(2) & ".mno) left join party on party.pcode=" & p(2) & ".pcode) left join party as party1 on party1.pcode=" & p(1) & ".salespersonno where " & p(2) & ".mdate between ? and ? and " & p(2) & "." & p(3) & "<>0"
+            If adjusted = 1 Then sql = sql & " and " & p(2) & ".paid<>0"
+            If adjusted = 2 Then sql = sql & " and " & p(2) & "." & p(3) & "-" & p(2) & ".paid<>0"
+            If Trim(salesmen & "") <> "" Then sql = sql & " and " & p(1) & ".salespersonno in (" & WrInList(salesmen, vals) & ")"
+            Dim rs As ADODB.Recordset = WrOpen(cn, sql, vals)
+            Do While Not rs.EOF
+                Dim a As Double = Val(Str(rs.Fields("amt").Value)), pd As Double = Val(Str(rs.Fields("paid").Value))
+                rows.Add(New Object() {rs.Fields("mno").Value & "", rs.Fields("mdate").Value, rs.Fields("pname").Value & "", a, pd, a - pd, p(0), rs.Fields("sman").Value & ""})
+                rs.MoveNext()
+            Loop
+            rs.Close()
+        Next
+        cn.Close()
+        Dim grouped As Boolean = Trim(salesmen & "") <> ""
+        Dim sorted As List(Of Object()) = rows.OrderBy(Function(x) If(grouped, x(7), "")).ThenBy(Function(x) CDate(x(1))).ThenBy(Function(x) x(0)).ToList()
+        WrGridFill(myform, New List(Of String) From {"NO", "DATE", "PARTY", "AMOUNT", "ADJUSTED", "UN ADJUSTED", "TYPE", "SALES MAN"}, sorted, If(grouped, sorted.Select(Function(x) CStr(x(7))).ToList(), Nothing), 3, 6, grouped, "Total", "Total")
+        WrShow(myform, constring, "Collection [Income] Report", If(adjusted = 1, " [Adjusted]", If(adjusted = 2, " [Un Adjusted]", "")), cdt1, cdt2, LoginOperator, letterformat)
+    End Sub
+End Class
