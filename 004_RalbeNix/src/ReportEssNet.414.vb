@@ -321,6 +321,8 @@ Partial Public Class ReportEssNet
 
 
 
+            ' The worker has no operator argument; it logs the run under Module1.LoginOperator.
+            Module1.LoginOperator = LoginOperator
             Call Sk_BillwisePaymentdetail_040210(myform, cnn, constring, cdate1, cdate2, pflag, RejectBs, sbi, sparty, spartyQuery, SPARTYLIST, SPARTY1, opval, letterformat)
             ' retval11 is a shared field, so each run replaces the previous result. It must
             ' already exist before this point.

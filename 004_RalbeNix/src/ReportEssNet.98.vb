@@ -327,6 +327,8 @@ Partial Public Class ReportEssNet
         ' These are the dates after defaults were applied, not the dates passed in.
         DispRecord(DispStack, 9) = CStr(cdt1)
         DispRecord(DispStack, 10) = CStr(cdt2)
+        ' The worker has no operator argument; it logs the run under Module1.LoginOperator.
+        Module1.LoginOperator = LoginOperator
         Call AS_PrepairGroupPartyWiseSaleReport_240911(myform, constring, ProductCode, PartyCode, BillSeries, ProductBool, BillSeriesbool, ShowProductFlag)
 
         If cn.State = ObjectStateEnum.adStateOpen Then cn.Close()

@@ -38,13 +38,13 @@ Partial Public Class ReportEssNet
 
     ''' <summary>
     ''' Writes heads and rows into myform.MSHFlexGrid1. Columns sumFrom to sumTo - 1 are amounts
-    ''' (two decimals, whole numbers for Integer values) and are totalled. Where keys is given, a
+    ''' (two decimals, whole numbers for Integer values) and are totalled; a Nothing cell stays blank. Where keys is given, a
     ''' change of key closes the group with a row "subLabel key" of its sums (after a row naming
     ''' the key when groupHead); a last row totLabel holds the sums of all rows.
     ''' </summary>
     Private Sub WrGridFill(ByVal myform As Object, ByVal heads As List(Of String), ByVal rows As List(Of Object()), ByVal keys As List(Of String), ByVal sumFrom As Integer, ByVal sumTo As Integer, ByVal groupHead As Boolean, ByVal subLabel As String, ByVal totLabel As String)
         Dim n As Integer = heads.Count
-        Dim tot(n), subt(n) As Double, isInt(n) As Boolean
+        Dim tot(n), subt(n) As Double, isInt(n), anyVal(n) As Boolean
         Dim c, r As Integer
         For c = sumFrom To sumTo - 1
             isInt(c) = True
@@ -68,7 +68,7 @@ Partial Public Class ReportEssNet
                     r = .Rows - 1
                     .set_TextMatrix(r, 0, subLabel & " " & last)
                     For c = sumFrom To sumTo - 1
-                        .set_TextMatrix(r, c, Format(subt(c), If(isInt(c), "0", "########0.00")))
+                        .set_TextMatrix(r, c, Format(subt(c), If(isInt(c) And anyVal(c), "0", "########0.00")))
                         subt(c) = 0
                     Next
                 End If
@@ -82,8 +82,11 @@ Partial Public Class ReportEssNet
                 r = .Rows - 1
                 For c = 0 To n - 1
                     Dim v As Object = rows(i)(c)
-                    If c >= sumFrom And c < sumTo Then
+                    If v Is Nothing Then
+                        .set_TextMatrix(r, c, "")
+                    ElseIf c >= sumFrom And c < sumTo Then
                         If Not (TypeOf v Is Integer) Then isInt(c) = False
+                        anyVal(c) = True
                         tot(c) = tot(c) + Val(Str(v))
                         subt(c) = subt(c) + Val(Str(v))
                         .set_TextMatrix(r, c, Format(Val(Str(v)), If(TypeOf v Is Integer, "0", "########0.00")))
@@ -98,7 +101,7 @@ Partial Public Class ReportEssNet
             r = .Rows - 1
             .set_TextMatrix(r, 0, totLabel)
             For c = sumFrom To sumTo - 1
-                .set_TextMatrix(r, c, Format(tot(c), If(isInt(c), "0", "########0.00")))
+                .set_TextMatrix(r, c, Format(tot(c), If(isInt(c) And anyVal(c), "0", "########0.00")))
             Next
             .Redraw = True
         End With
@@ -346,5 +349,125 @@ Partial Public Class ReportEssNet
         Dim sorted As List(Of Object()) = rows.OrderBy(Function(x) If(grouped, x(7), "")).ThenBy(Function(x) CDate(x(1))).ThenBy(Function(x) x(0)).ToList()
         WrGridFill(myform, New List(Of String) From {"NO", "DATE", "PARTY", "AMOUNT", "ADJUSTED", "UN ADJUSTED", "TYPE", "SALES MAN"}, sorted, If(grouped, sorted.Select(Function(x) CStr(x(7))).ToList(), Nothing), 3, 6, grouped, "Total", "Total")
         WrShow(myform, constring, "Collection [Income] Report", If(adjusted = 1, " [Adjusted]", If(adjusted = 2, " [Un Adjusted]", "")), cdt1, cdt2, LoginOperator, letterformat)
+    End Sub
+
+    ''' <summary>Values of a list such as "'A','B'" or "7,8" (quotes dropped) for WrInValues.</summary>
+    Private Function WrSplitList(ByVal list As String) As List(Of String)
+        Dim l As New List(Of String)
+        For Each c As String In Split(list & "", ",")
+            c = Trim(c)
+            If Left(c, 1) = "'" And Right(c, 1) = "'" And Len(c) >= 2 Then c = Replace(Mid(c, 2, Len(c) - 2), "''", "'")
+            If c <> "" Then l.Add(c)
+        Next
+        Return l
+    End Function
+
+    ''' <summary>" and field in (?, ...)" for the items, their values added to vals; "" for no items.</summary>
+    Private Function WrInValues(ByVal field As String, ByVal items As List(Of String), ByVal vals As List(Of Object)) As String
+        If items.Count = 0 Then Return ""
+        For Each v As String In items
+            vals.Add(v)
+        Next
+        Return " and " & field & " in (" & String.Join(", ", items.Select(Function(x) "?")) & ")"
+    End Function
+
+    ''' <summary>
+    ''' Sale of product groups to parties (entry as_GroupPartyWiseSaleReport_240911): the groups of
+    ''' groups, parties of parties and bill series of series (quoted lists), from sale ("1"), transfer
+    ''' out ("2") or both ("1:2"), a product column for showProduct, grouped by party (byParty) or by
+    ''' product group with a total each.
+    ''' </summary>
+    Private Sub WrGroupPartySale(ByVal myform As Object, ByVal constring As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal groups As String, ByVal parties As String, ByVal series As String, ByVal kinds As String, ByVal byParty As Boolean, ByVal showProduct As Boolean, ByVal LoginOperator As Object)
+        Dim cn As New ADODB.Connection
+        cn.Open(constring)
+        Dim sums As New SortedDictionary(Of String, Double())
+        For Each t As String In WrDayTables(If(kinds = "1", 1, If(kinds = "2", 2, 3)))
+            Dim d As String = t & "detail"
+            Dim vals As New List(Of Object) From {cdt1, cdt2}
+            Dim sql As String = "select party.pname as party, product.groupname, product.pname as product, " & d & ".quantity, " & d & ".freequantity, " & d & ".amount from ((" & d & " inner join " & t & " on " & t & ".invno=" & d & ".invno) left join party on party.pcode=" & t & ".pcode) left join product on product.pno1=" & d & ".pno1 where " & t & ".invdate between ? and ?" &
+                WrInValues("product.groupname", WrSplitList(groups), vals) & WrInValues(t & ".pcode", WrSplitList(parties), vals) & WrInValues(t & ".seriesname", WrSplitList(series), vals)
+            Dim rs As ADODB.Recordset = WrOpen(cn, sql, vals)
+            Do While Not rs.EOF
+                Dim a As String = rs.Fields("party").Value & "", g As String = rs.Fields("groupname").Value & ""
+                Dim key As String = If(byParty, a & vbTab & g, g & vbTab & a) & vbTab & If(showProduct, rs.Fields("product").Value & "", "")
+                If Not sums.ContainsKey(key) Then sums(key) = New Double(2) {}
+                sums(key)(0) += Val(Str(rs.Fields("quantity").Value))
+                sums(key)(1) += Val(Str(rs.Fields("freequantity").Value))
+                sums(key)(2) += Val(Str(rs.Fields("amount").Value))
+                rs.MoveNext()
+            Loop
+            rs.Close()
+        Next
+        cn.Close()
+        Dim heads As New List(Of String) From {If(byParty, "PARTY", "PRODUCT GROUP"), If(byParty, "PRODUCT GROUP", "PARTY")}
+        If showProduct Then heads.Add("PRODUCT")
+        heads.AddRange({"QTY", "FREE", "AMOUNT"})
+        Dim rows As New List(Of Object())
+        Dim keys As New List(Of String)
+        For Each kv In sums
+            Dim k() As String = Split(kv.Key, vbTab)
+            Dim row As New List(Of Object) From {k(0), k(1)}
+            If showProduct Then row.Add(k(2))
+            row.AddRange({kv.Value(0), kv.Value(1), kv.Value(2)})
+            rows.Add(row.ToArray())
+            keys.Add(k(0))
+        Next
+        WrGridFill(myform, heads, rows, keys, heads.Count - 3, heads.Count, False, "Total", "G Total")
+        WrShow(myform, constring, "Sale Report Party Group Wise", If(byParty, " [Party Wise]", " [Group Wise]"), cdt1, cdt2, LoginOperator, 0)
+    End Sub
+
+    ''' <summary>
+    ''' Bill wise payment detail: the bills of sale (billType 1), transfer out (2) or both of the
+    ''' parties named in partyList ("Party = 'A' Or Party = 'B'"), a row per receipt adjusted to
+    ''' each; byWhat 2 / 3 orders and groups the parties by HQtr / area; withOpening adds each
+    ''' party's balance before cdt1.
+    ''' </summary>
+    Private Sub WrBillPayments(ByVal myform As Object, ByVal constring As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal billType As Integer, ByVal byWhat As Integer, ByVal partyList As String, ByVal withOpening As Boolean, ByVal LoginOperator As Object, ByVal letterformat As Object)
+        Dim names As New List(Of String)
+        For Each part As String In Split(partyList & "", " Or ")
+            If InStr(part, "=") > 0 Then names.AddRange(WrSplitList(Trim(Mid(part, InStr(part, "=") + 1))))
+        Next
+        Dim by As Integer = If(byWhat = 2 Or byWhat = 3, byWhat, 1)
+        Dim cn As New ADODB.Connection
+        cn.Open(constring)
+        Dim bills As New List(Of Object())
+        For Each t As String In WrDayTables(billType)
+            Dim vals As New List(Of Object) From {cdt1, cdt2}
+            Dim rs As ADODB.Recordset = WrOpen(cn, "select " & t & ".invno, " & t & ".invdate, " & t & ".gross, " & t & ".paid, party.pcode, party.pname, district.districtname, area.areaname from ((" & t & " left join party on party.pcode=" & t & ".pcode) left join district on district.districtno=party.partydistrict) left join area on area.areano=district.areano where " & t & ".invdate between ? and ?" & WrInValues("party.pname", names, vals), vals)
+            Do While Not rs.EOF
+                bills.Add(New Object() {Choose(by, "", rs.Fields("districtname").Value & " : ", rs.Fields("areaname").Value & " : ") & rs.Fields("pname").Value, rs.Fields("invno").Value & "", rs.Fields("invdate").Value, Val(Str(rs.Fields("gross").Value)), Val(Str(rs.Fields("paid").Value)), rs.Fields("pcode").Value})
+                rs.MoveNext()
+            Loop
+            rs.Close()
+        Next
+        Dim rows As New List(Of Object())
+        Dim keys As New List(Of String)
+        Dim lastParty As String = Nothing
+        For Each b As Object() In bills.OrderBy(Function(x) CStr(x(0))).ThenBy(Function(x) CDate(x(2)))
+            If withOpening And b(0) <> lastParty Then
+                rows.Add(New Object() {"OPENING", Nothing, Val(Str(ReturnBalance(b(5), cdt1.AddDays(-1), constring))), 0.0, Nothing, Nothing, Nothing, Nothing})
+                keys.Add(b(0))
+            End If
+            lastParty = b(0)
+            Dim row As Object() = {b(1), b(2), b(3), b(4), b(3) - b(4), Nothing, Nothing, Nothing}
+            Dim rs As ADODB.Recordset = WrOpen(cn, "select adjustvalue.fromno, [money].mdate, adjustvalue.amount from adjustvalue left join [money] on [money].mno=adjustvalue.fromno where adjustvalue.type=15 and adjustvalue.tono=? order by adjustvalue.orderby", New List(Of Object) From {CStr(b(1))})
+            Do While Not rs.EOF
+                row(5) = Val(Str(rs.Fields("amount").Value))
+                row(6) = rs.Fields("fromno").Value & ""
+                row(7) = rs.Fields("mdate").Value
+                rows.Add(row)
+                keys.Add(b(0))
+                row = New Object() {Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing}
+                rs.MoveNext()
+            Loop
+            rs.Close()
+            If row(0) IsNot Nothing Then
+                rows.Add(row)
+                keys.Add(b(0))
+            End If
+        Next
+        cn.Close()
+        WrGridFill(myform, New List(Of String) From {"INV NO", "INV DATE", "BILL AMT", "PAID", "BALANCE", "RECEIVED", "RECEIPT NO", "RECEIPT DATE"}, rows, keys, 2, 6, True, "Total", "G Total")
+        WrShow(myform, constring, "Bill Wise Payment Detail", Choose(by, " [Party Wise]", " [HQtr Wise]", " [Area Wise]"), cdt1, cdt2, LoginOperator, letterformat)
     End Sub
 End Class

@@ -191,7 +191,7 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub AS_PrepairGroupPartyWiseSaleReport_240911(myform, constring, ProductCode, PartyCode, BillSeries, ProductBool, BillSeriesbool, ShowProductFlag)
-        WrittenReportFill(myform, constring, "Group Party Wise Sale Report", WrSql_SALEPARTY, Module1.cdt1, Module1.cdt2, 1, "", 0)
+        WrGroupPartySale(myform, constring, Module1.cdt1, Module1.cdt2, ProductCode & "", PartyCode & "", BillSeries & "", ProductBool & "", CBool(BillSeriesbool), Val(ShowProductFlag & "") = 1, Module1.LoginOperator)
     End Sub
 
     Public Sub CreditpartyWiseDateWise(myform, constring, fromdate, todate, cdt1, cdt2, Searchcity, cSaleBilllength, billseriescnt, billseriesselect, typeofbillstring, initialdate, LoginOperator, RptMenuPath, RptLegend, letterformat)
@@ -275,7 +275,7 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub Sk_BillwisePaymentdetail_040210(myform, cnn, constring, cdate1, cdate2, pflag, RejectBs, sbi, sparty, spartyQuery, SPARTYLIST, SPARTY1, opval, letterformat)
-        WrittenReportFill(myform, constring, "Bill Wise Payment Detail Report", WrSql_COLLECTION, Module1.cdt1, Module1.cdt2, 3, "", letterformat)
+        WrBillPayments(myform, constring, Module1.cdt1, Module1.cdt2, Val(pflag & ""), Val(sbi & ""), SPARTYLIST & "", Val(opval & "") = 1, Module1.LoginOperator, letterformat)
     End Sub
 
     Public Sub ProductWisePackReport(myform, constring, pfdt, ptdt, cdt1, cdt2, invnosstr, yearstart, LoginOperator, RptMenuPath, RptLegend, letterformat)
