@@ -335,7 +335,7 @@ Partial Public Class ReportEssNet
             Dim sql As String = "select " & p(2) & ".mno, " & p(2) & ".mdate, party.pname, " & p(2) & "." & p(3) & " as amt, " & p(2) & ".paid, party1.pname as sman from ((" & p(2) & " left join " & p(1) & " on " & p(1) & ".mno=" & p(2) & ".mno) left join party on party.pcode=" & p(2) & ".pcode) left join party as party1 on party1.pcode=" & p(1) & ".salespersonno where " & p(2) & ".mdate between ? and ? and " & p(2) & "." & p(3) & "<>0"
             If adjusted = 1 Then sql = sql & " and " & p(2) & ".paid<>0"
             If adjusted = 2 Then sql = sql & " and " & p(2) & "." & p(3) & "-" & p(2) & ".paid<>0"
-            If Trim(salesmen & "") <> "" Then sql = sql & " and " & p(1) & ".salespersonno in (" & WrInList(salesmen, vals) & ")"
+            sql = sql & WrInValues(p(1) & ".salespersonno", WrCodes(salesmen), vals)
             Dim rs As ADODB.Recordset = WrOpen(cn, sql, vals)
             Do While Not rs.EOF
                 Dim a As Double = Val(Str(rs.Fields("amt").Value)), pd As Double = Val(Str(rs.Fields("paid").Value))
@@ -345,7 +345,7 @@ Partial Public Class ReportEssNet
             rs.Close()
         Next
         cn.Close()
-        Dim grouped As Boolean = Trim(salesmen & "") <> ""
+        Dim grouped As Boolean = WrCodes(salesmen).Count > 0
         Dim sorted As List(Of Object()) = rows.OrderBy(Function(x) If(grouped, x(7), "")).ThenBy(Function(x) CDate(x(1))).ThenBy(Function(x) x(0)).ToList()
         WrGridFill(myform, New List(Of String) From {"NO", "DATE", "PARTY", "AMOUNT", "ADJUSTED", "UN ADJUSTED", "TYPE", "SALES MAN"}, sorted, If(grouped, sorted.Select(Function(x) CStr(x(7))).ToList(), Nothing), 3, 6, grouped, "Total", "Total")
         WrShow(myform, constring, "Collection [Income] Report", If(adjusted = 1, " [Adjusted]", If(adjusted = 2, " [Un Adjusted]", "")), cdt1, cdt2, LoginOperator, letterformat)
@@ -469,5 +469,70 @@ Partial Public Class ReportEssNet
         cn.Close()
         WrGridFill(myform, New List(Of String) From {"INV NO", "INV DATE", "BILL AMT", "PAID", "BALANCE", "RECEIVED", "RECEIPT NO", "RECEIPT DATE"}, rows, keys, 2, 6, True, "Total", "G Total")
         WrShow(myform, constring, "Bill Wise Payment Detail", Choose(by, " [Party Wise]", " [HQtr Wise]", " [Area Wise]"), cdt1, cdt2, LoginOperator, letterformat)
+    End Sub
+
+    ''' <summary>True for True, "True" or a number other than 0 (the callers pass flags in all three forms).</summary>
+    Private Function WrFlag(ByVal o As Object) As Boolean
+        Return UCase(Trim(o & "")) = "TRUE" OrElse Val(o & "") <> 0
+    End Function
+
+    ''' <summary>The codes of a list such as "0,5,6", leaving out the 0 the entries start their lists with.</summary>
+    Private Function WrCodes(ByVal list As Object) As List(Of String)
+        Dim l As List(Of String) = WrSplitList(list & "")
+        l.RemoveAll(Function(x) x = "0")
+        Return l
+    End Function
+
+    ''' <summary>
+    ''' Bill copy by product: each line of the sale (kind 1), transfer out (2) or both bills of the
+    ''' parties, product companies and bill series given (none given: all), with sales returns as
+    ''' negative lines when withReturns. repeatHead writes bill no, date and party on every line (else
+    ''' on the first); billTotals closes each bill with a Bill Total row; taxDetail adds tax % and tax;
+    ''' showGodown the godown; dateFmt formats the dates.
+    ''' </summary>
+    Private Sub WrBillCopy(ByVal myform As Object, ByVal constring As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal kind As Integer, ByVal parties As List(Of String), ByVal companies As List(Of String), ByVal series As List(Of String), ByVal withReturns As Boolean, ByVal repeatHead As Boolean, ByVal billTotals As Boolean, ByVal taxDetail As Boolean, ByVal showGodown As Boolean, ByVal dateFmt As String, ByVal title As String, ByVal LoginOperator As Object, ByVal letterformat As Object)
+        Dim cn As New ADODB.Connection
+        cn.Open(constring)
+        Dim lines As New List(Of Object())
+        Dim srcs As New List(Of String())
+        For Each t As String In WrDayTables(kind)
+            srcs.Add({t, t & "detail", "invno", "invdate", "quantity", "freequantity", "taxper", "tax", t & ".seriesname", UCase(t)})
+        Next
+        If withReturns Then srcs.Add({"credit", "creditdetail", "creditno", "creditdate", "quantity", "quantityfree", "taxtype", "taxamount", "credit.seriesname", "RETURN"})
+        For Each s As String() In srcs
+            Dim t As String = s(0), d As String = s(1)
+            Dim vals As New List(Of Object) From {cdt1, cdt2}
+            Dim rs As ADODB.Recordset = WrOpen(cn, "select " & t & "." & s(2) & " as no, " & t & "." & s(3) & " as dt, party.pname as party, product.pname as product, " & d & ".batchno, " & d & "." & s(4) & " as q, " & d & "." & s(5) & " as fq, " & d & ".amount, " & d & "." & s(6) & " as tp, " & d & "." & s(7) & " as tx, " & d & ".godownname from ((" & d & " inner join " & t & " on " & t & "." & s(2) & "=" & d & "." & s(2) & ") left join party on party.pcode=" & t & ".pcode) left join product on product.pno1=" & d & ".pno1 where " & t & "." & s(3) & " between ? and ?" &
+                WrInValues(t & ".pcode", parties, vals) & WrInValues("product.company", companies, vals) & WrInValues(s(8), series, vals), vals)
+            Dim sign As Double = If(s(9) = "RETURN", -1, 1)
+            Do While Not rs.EOF
+                lines.Add(New Object() {rs.Fields("no").Value & "", rs.Fields("dt").Value, rs.Fields("party").Value & "", rs.Fields("product").Value & "", rs.Fields("batchno").Value & "", sign * Val(Str(rs.Fields("q").Value)), sign * Val(Str(rs.Fields("fq").Value)), sign * Val(Str(rs.Fields("amount").Value)), Val(rs.Fields("tp").Value & ""), sign * Val(Str(rs.Fields("tx").Value)), rs.Fields("godownname").Value & "", s(9)})
+                rs.MoveNext()
+            Loop
+            rs.Close()
+        Next
+        cn.Close()
+        Dim heads As New List(Of String) From {"INV NO", "INV DATE", "PARTY", "PRODUCT", "BATCH", "QTY", "FREE", "AMOUNT"}
+        If taxDetail Then heads.Add("TAX")
+        Dim sumTo As Integer = heads.Count
+        If taxDetail Then heads.Add("TAX %")
+        If showGodown Then heads.Add("GODOWN")
+        heads.Add("TYPE")
+        Dim rows As New List(Of Object())
+        Dim keys As New List(Of String)
+        Dim last As String = Nothing
+        For Each l As Object() In lines.OrderBy(Function(x) CDate(x(1))).ThenBy(Function(x) CStr(x(11))).ThenBy(Function(x) CStr(x(0)))
+            Dim key As String = l(11) & " " & l(0)
+            Dim first As Boolean = key <> last
+            last = key
+            Dim row As New List(Of Object) From {If(first Or repeatHead, l(0), ""), If(first Or repeatHead, Format(l(1), dateFmt), ""), If(first Or repeatHead, l(2), ""), l(3), l(4), l(5), l(6), l(7)}
+            If taxDetail Then row.AddRange({l(9), l(8)})
+            If showGodown Then row.Add(l(10))
+            row.Add(l(11))
+            rows.Add(row.ToArray())
+            keys.Add(key)
+        Next
+        WrGridFill(myform, heads, rows, If(billTotals, keys, Nothing), 5, sumTo, False, "Bill Total", "Total")
+        WrShow(myform, constring, title, Choose(If(kind = 1 Or kind = 2, kind, 3), " [Sale]", " [Transferout]", ""), cdt1, cdt2, LoginOperator, letterformat)
     End Sub
 End Class

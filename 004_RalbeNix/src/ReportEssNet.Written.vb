@@ -191,7 +191,7 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub AS_PrepairGroupPartyWiseSaleReport_240911(myform, constring, ProductCode, PartyCode, BillSeries, ProductBool, BillSeriesbool, ShowProductFlag)
-        WrGroupPartySale(myform, constring, Module1.cdt1, Module1.cdt2, ProductCode & "", PartyCode & "", BillSeries & "", ProductBool & "", CBool(BillSeriesbool), Val(ShowProductFlag & "") = 1, Module1.LoginOperator)
+        WrGroupPartySale(myform, constring, Module1.cdt1, Module1.cdt2, ProductCode & "", PartyCode & "", BillSeries & "", ProductBool & "", WrFlag(BillSeriesbool), Val(ShowProductFlag & "") = 1, Module1.LoginOperator)
     End Sub
 
     Public Sub CreditpartyWiseDateWise(myform, constring, fromdate, todate, cdt1, cdt2, Searchcity, cSaleBilllength, billseriescnt, billseriesselect, typeofbillstring, initialdate, LoginOperator, RptMenuPath, RptLegend, letterformat)
@@ -211,11 +211,11 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub SaleReportBillAll(myform, constring, fromDate, toDate, cdt1, cdt2, rptrptopt, ord, rptdisptotalqty, a9, rptshowdate, rptshowcollectiondtl, rptshowonlycashbill, rptshowonlycreditbill, LoginOperator, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing, Optional showinv1 = Nothing, Optional letterformat = Nothing)
-        WrSaleBills(myform, constring, CDate(cdt1), CDate(cdt2), Val(rptrptopt & ""), CBool(ord), CBool(rptdisptotalqty), CBool(a9), CBool(rptshowcollectiondtl), CBool(rptshowonlycashbill), CBool(rptshowonlycreditbill), LoginOperator, letterformat)
+        WrSaleBills(myform, constring, CDate(cdt1), CDate(cdt2), Val(rptrptopt & ""), WrFlag(ord), WrFlag(rptdisptotalqty), WrFlag(a9), WrFlag(rptshowcollectiondtl), WrFlag(rptshowonlycashbill), WrFlag(rptshowonlycreditbill), LoginOperator, letterformat)
     End Sub
 
     Public Sub MR_SaleReportBillAll(myform, constring, fromDate, toDate, cdt1, cdt2, rptrptopt, ord, rptdisptotalqty, a9, rptshowdate, rptshowcollectiondtl, showinv1, rptshowonlycashbill, rptshowonlycreditbill, LoginOperator, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing, Optional a18 = Nothing)
-        WrSaleBills(myform, constring, CDate(cdt1), CDate(cdt2), Val(rptrptopt & ""), CBool(ord), CBool(rptdisptotalqty), CBool(a9), CBool(rptshowcollectiondtl), CBool(rptshowonlycashbill), CBool(rptshowonlycreditbill), LoginOperator, 0)
+        WrSaleBills(myform, constring, CDate(cdt1), CDate(cdt2), Val(rptrptopt & ""), WrFlag(ord), WrFlag(rptdisptotalqty), WrFlag(a9), WrFlag(rptshowcollectiondtl), WrFlag(rptshowonlycashbill), WrFlag(rptshowonlycreditbill), LoginOperator, 0)
     End Sub
 
     Public Sub SalesAnalysisByInvoiceHead(myform, constring, mydate, ad1, cdt1, cdt2, CommaSepratedCustomer, zz, HQTR, chckflg1, LoginOperator, RptMenuPath, RptLegend, letterformat)
@@ -223,11 +223,11 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub SaleReportBillCopyByProduct(myform, constring, frmdd1, frmdd2, cdt1, cdt2, FStr, toStr, typ, cstr2, wGodownFlag, billseriessizestring, actualdate, billcopybyproduct, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "Sale Report Bill Copy, Bill By Product", WrSql_SALEBILLPROD, CDate(cdt1), CDate(cdt2), 5, LoginOperator, letterformat)
+        WrBillCopy(myform, constring, CDate(cdt1), CDate(cdt2), Choose(If(Val(typ & "") = 2 Or Val(typ & "") = 3, Val(typ & ""), 1), 3, 1, 2), WrCodes(FStr), WrCodes(cstr2), New List(Of String), Val(billcopybyproduct & "") = 1, False, True, False, Val(wGodownFlag & "") = 1, "dd/MM/yyyy", "Sale Report Bill Copy, Bill By Product", LoginOperator, letterformat)
     End Sub
 
     Public Sub SaleReportBillCopyByProductDatewise(myform, constring, bdatefrom, bdateto, cdt1, cdt2, chkvoucherseries, chkvoucherseries3, chkvoucherseries4, yf1stdate, chkvoucherseries5, chkvoucherseries6, ReadPcodeSpecific, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional letterformat = Nothing, Optional a17 = Nothing, Optional selction = Nothing, Optional byqty = Nothing)
-        WrittenReportFill(myform, constring, "Sale Report Bill Copy, Bill By Product [DateWise]", WrSql_SALEBILLPROD, CDate(cdt1), CDate(cdt2), 5, LoginOperator, letterformat)
+        WrBillCopy(myform, constring, CDate(cdt1), CDate(cdt2), Choose(If(Val(chkvoucherseries & "") = 2 Or Val(chkvoucherseries & "") = 3, Val(chkvoucherseries & ""), 1), 3, 1, 2), New List(Of String), WrCodes(chkvoucherseries4), WrSplitList(chkvoucherseries3 & ""), False, WrFlag(ReadPcodeSpecific), Val(selction & "") = 1, Val(chkvoucherseries6 & "") = 1, False, If(Val(byqty & "") = 1, "dd-MMM-yy", "dd/MM/yyyy"), "Sale Report Bill Copy, Bill By Product [DateWise]", LoginOperator, letterformat)
     End Sub
 
     Public Sub SaleReportBillCopyByPartyCustomDatewise(myform, constring, txtfromdate, txttodate, cdt1, cdt2, Flag, companystr, bareano, cm, TaxArr, showTaxDetail, byRepeatInv, LoginOperator, RptMenuPath, RptLegend, letterformat)
@@ -375,19 +375,19 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub SK_DayReport(myform, constring, option1, option2, minstr, maxstr, cdt1, cdt2, HqtrAmtOK, LoginOperator, RptMenuPath, RptLegend, letterformat, ShowNetAmt)
-        WrDayReport(myform, constring, Val(option1 & ""), Val(option2 & ""), CDate(cdt1), CDate(cdt2), 0, "", "", CBool(HqtrAmtOK), Val(ShowNetAmt & ""), "Day Report OverAll", LoginOperator, letterformat)
+        WrDayReport(myform, constring, Val(option1 & ""), Val(option2 & ""), CDate(cdt1), CDate(cdt2), 0, "", "", WrFlag(HqtrAmtOK), Val(ShowNetAmt & ""), "Day Report OverAll", LoginOperator, letterformat)
     End Sub
 
     Public Sub RG_DayReportHqtr(myform, option1, option2, constring, minstr, maxstr, cdt1, cdt2, HqtrNo, HqtrAmtOK, LoginOperator, RptMenuPath, RptLegend, letterformat, ShowNetAmt)
-        WrDayReport(myform, constring, Val(option1 & ""), Val(option2 & ""), CDate(cdt1), CDate(cdt2), 2, HqtrNo & "", "", CBool(HqtrAmtOK), Val(ShowNetAmt & ""), "Day Report HQtr Wise", LoginOperator, letterformat)
+        WrDayReport(myform, constring, Val(option1 & ""), Val(option2 & ""), CDate(cdt1), CDate(cdt2), 2, HqtrNo & "", "", WrFlag(HqtrAmtOK), Val(ShowNetAmt & ""), "Day Report HQtr Wise", LoginOperator, letterformat)
     End Sub
 
     Public Sub RG_DayReportSalesMan(myform, option1, option2, constring, minstr, maxstr, cdt1, cdt2, HqtrNo, HqtrAmtOK, LoginOperator, RptMenuPath, RptLegend, letterformat, ShowNetAmt)
-        WrDayReport(myform, constring, Val(option1 & ""), Val(option2 & ""), CDate(cdt1), CDate(cdt2), 1, HqtrNo & "", "", CBool(HqtrAmtOK), Val(ShowNetAmt & ""), "Day Report Salesman Wise", LoginOperator, letterformat)
+        WrDayReport(myform, constring, Val(option1 & ""), Val(option2 & ""), CDate(cdt1), CDate(cdt2), 1, HqtrNo & "", "", WrFlag(HqtrAmtOK), Val(ShowNetAmt & ""), "Day Report Salesman Wise", LoginOperator, letterformat)
     End Sub
 
     Public Sub MR_DayReportArea(myform, option1, option2, constring, minstr, maxstr, cdt1, cdt2, HqtrNo, SalesPersonNo, HqtrAmtOK, LoginOperator, RptMenuPath, RptLegend, letterformat, ShowNetAmt)
-        WrDayReport(myform, constring, Val(option1 & ""), Val(option2 & ""), CDate(cdt1), CDate(cdt2), 3, HqtrNo & "", SalesPersonNo & "", CBool(HqtrAmtOK), Val(ShowNetAmt & ""), "Day Report Area Wise", LoginOperator, letterformat)
+        WrDayReport(myform, constring, Val(option1 & ""), Val(option2 & ""), CDate(cdt1), CDate(cdt2), 3, HqtrNo & "", SalesPersonNo & "", WrFlag(HqtrAmtOK), Val(ShowNetAmt & ""), "Day Report Area Wise", LoginOperator, letterformat)
     End Sub
 
     Public Sub RG_HSNSummary(myform, constring, FromDateStr, ToDateStr, cdt1, cdt2, CommCnt, UseRegister, UseUnRegister, LoginOperator, Optional GSTType = Nothing)
