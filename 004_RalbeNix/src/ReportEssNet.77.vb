@@ -266,6 +266,8 @@ Partial Public Class ReportEssNet
             DispRecord(DispStack, 7) = pname1
             DispRecord(DispStack, 8) = pname2
             DispRecord(DispStack, 9) = groupname
+            ' The worker has no operator argument; it logs the run under Module1.LoginOperator.
+            Module1.LoginOperator = LoginOperator
             Call SaleOrderChallan(myform, constring, cdate1, cdate2, cdt1, cdt2, pname1, pname2, groupname, pmsUseFastMode)
 
 

@@ -535,4 +535,65 @@ Partial Public Class ReportEssNet
         WrGridFill(myform, heads, rows, If(billTotals, keys, Nothing), 5, sumTo, False, "Bill Total", "Total")
         WrShow(myform, constring, title, Choose(If(kind = 1 Or kind = 2, kind, 3), " [Sale]", " [Transferout]", ""), cdt1, cdt2, LoginOperator, letterformat)
     End Sub
+
+    ''' <summary>
+    ''' Runs sql with vals and writes its rows under its field names; columns from sumFrom on are
+    ''' totalled, and a change of the value in groupCol (-1: none) closes a group with its total.
+    ''' </summary>
+    Private Sub WrQueryFill(ByVal myform As Object, ByVal constring As String, ByVal sql As String, ByVal vals As List(Of Object), ByVal sumFrom As Integer, ByVal groupCol As Integer, ByVal title As String, ByVal legend As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal LoginOperator As Object, ByVal letterformat As Object)
+        Dim cn As New ADODB.Connection
+        cn.Open(constring)
+        Dim rs As ADODB.Recordset = WrOpen(cn, sql, vals)
+        Dim heads As New List(Of String)
+        For c As Integer = 0 To rs.Fields.Count - 1
+            heads.Add(rs.Fields(c).Name)
+        Next
+        Dim rows As New List(Of Object())
+        Dim keys As New List(Of String)
+        Do While Not rs.EOF
+            Dim row(heads.Count - 1) As Object
+            For c As Integer = 0 To heads.Count - 1
+                row(c) = If(c >= sumFrom, CObj(Val(Str(rs.Fields(c).Value))), rs.Fields(c).Value)
+            Next
+            rows.Add(row)
+            If groupCol >= 0 Then keys.Add(rs.Fields(groupCol).Value & "")
+            rs.MoveNext()
+        Loop
+        rs.Close()
+        cn.Close()
+        WrGridFill(myform, heads, rows, If(groupCol >= 0, keys, Nothing), sumFrom, heads.Count, False, "Total", "Total")
+        WrShow(myform, constring, title, legend, cdt1, cdt2, LoginOperator, letterformat)
+    End Sub
+
+    ''' <summary>
+    ''' Order lines of orderin (sale orders) or companyorder (purchase orders) of the parties,
+    ''' products and product groups given (none: all), only those not fully released when
+    ''' pendingOnly, grouped by product group (groupBy 0) or party (1) or not at all (-1).
+    ''' </summary>
+    Private Sub WrOrders(ByVal myform As Object, ByVal constring As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal t As String, ByVal groupBy As Integer, ByVal pendingOnly As Boolean, ByVal parties As List(Of String), ByVal products As List(Of String), ByVal groups As List(Of String), ByVal title As String, ByVal LoginOperator As Object, ByVal letterformat As Object)
+        Dim d As String = t & "detail"
+        Dim vals As New List(Of Object) From {cdt1, cdt2}
+        Dim first As String = If(groupBy = 0, "product.groupname as [Group], ", If(groupBy = 1, "party.pname as [Group], ", ""))
+        Dim sql As String = "select " & first & t & ".sno as [Order No], " & t & ".[date] as [Date], party.pname as [Party], product.pname as [Product], " & d & ".quantity as [Qty], " & d & ".releaseqty as [Released], " & d & ".quantity-" & d & ".releaseqty as [Pending], " & d & ".amount as [Amount] from ((" & t & " inner join " & d & " on " & t & ".sno=" & d & ".sno) left join party on " & t & ".pcode=party.pcode) left join product on " & d & ".pno1=product.pno1 where " & t & ".[date] between ? and ?" &
+            WrInValues(t & ".pcode", parties, vals) & WrInValues(d & ".pno1", products, vals) & WrInValues("product.groupname", groups, vals) & If(pendingOnly, " and " & d & ".quantity-" & d & ".releaseqty>0", "") &
+            " order by " & If(first = "", "", "1, ") & t & ".[date], " & t & ".sno"
+        Dim off As Integer = If(first = "", 0, 1)
+        WrQueryFill(myform, constring, sql, vals, 4 + off, If(first = "", -1, 0), title, If(pendingOnly, " [Pending]", ""), cdt1, cdt2, LoginOperator, letterformat)
+    End Sub
+
+    ''' <summary>
+    ''' Purchase product wise: quantity, free and amount per product of purchase (kind 1), transfer
+    ''' in (2) or both, of the product companies given, per company when byCompany.
+    ''' </summary>
+    Private Sub WrPurchaseProducts(ByVal myform As Object, ByVal constring As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal kind As Integer, ByVal companies As List(Of String), ByVal byCompany As Boolean, ByVal LoginOperator As Object, ByVal letterformat As Object)
+        Dim vals As New List(Of Object)
+        Dim parts As New List(Of String)
+        For Each t As String In {"purchase", "transferin"}
+            If (t = "purchase" And kind = 2) Or (t = "transferin" And kind = 1) Then Continue For
+            vals.AddRange({cdt1, cdt2})
+            parts.Add("select company.pname as cname, product.pname as pname, " & t & "detail.qtybilled as q, " & t & "detail.qtyfree as f, " & t & "detail.total as a from ((" & t & "detail inner join " & t & " on " & t & ".sno=" & t & "detail.sno) left join product on product.pno1=" & t & "detail.pno1) left join party as company on company.pcode=product.company where " & t & ".invdate between ? and ?" & WrInValues("product.company", companies, vals))
+        Next
+        Dim sql As String = "select " & If(byCompany, "x.cname as [Company], ", "") & "x.pname as [Product], sum(x.q) as [Qty], sum(x.f) as [Free], sum(x.a) as [Amount] from (" & String.Join(" union all ", parts) & ") as x group by " & If(byCompany, "x.cname, ", "") & "x.pname order by " & If(byCompany, "x.cname, ", "") & "x.pname"
+        WrQueryFill(myform, constring, sql, vals, If(byCompany, 2, 1), If(byCompany, 0, -1), "Purchase Report Product Wise", Choose(If(kind = 1 Or kind = 2, kind, 3), " [Purchase]", " [Transfer In]", ""), cdt1, cdt2, LoginOperator, letterformat)
+    End Sub
 End Class

@@ -279,23 +279,24 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub ProductWisePackReport(myform, constring, pfdt, ptdt, cdt1, cdt2, invnosstr, yearstart, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "Pack Report Product Wise", WrSql_PACK, CDate(cdt1), CDate(cdt2), 4, LoginOperator, letterformat)
+        Dim vals As New List(Of Object) From {CDate(cdt1), CDate(cdt2)}
+        WrQueryFill(myform, constring, "select pack.invno as [Pack No], pack.invdate as [Date], party.pname as [Party], product.pname as [Product], packdetail.quantity as [Qty], packdetail.freequantity as [Free], packdetail.amount as [Amount] from ((pack inner join packdetail on pack.invno=packdetail.invno) left join party on pack.pcode=party.pcode) left join product on packdetail.pno1=product.pno1 where pack.invdate between ? and ?" & WrInValues("pack.invno", WrSplitList(invnosstr & ""), vals) & " order by product.pname, pack.invdate, pack.invno", vals, 4, 3, "Pack Report Product Wise", "", CDate(cdt1), CDate(cdt2), LoginOperator, letterformat)
     End Sub
 
     Public Sub SaleOrderChallan(myform, constring, cdate1, cdate2, cdt1, cdt2, pname1, pname2, groupname, pmsUseFastMode)
-        WrittenReportFill(myform, constring, "Sale Order Challan Report", WrSql_SALEORDER, CDate(cdt1), CDate(cdt2), 4, "", 0)
+        WrOrders(myform, constring, CDate(cdt1), CDate(cdt2), "orderin", -1, False, WrCodes(pname1), WrCodes(pname2), WrSplitList(groupname & ""), "Sale Order Challan Report", Module1.LoginOperator, 0)
     End Sub
 
     Public Sub MR_PurchaseOrd(myform, constring, dt1, dt2, cdt1, cdt2, cuno, cuno1, sg, sg1, sg2, LoginOperator, pmsUseFastMode)
-        WrittenReportFill(myform, constring, "Purchase Order Report", WrSql_PURORDER, CDate(cdt1), CDate(cdt2), 4, LoginOperator, 0)
+        WrOrders(myform, constring, CDate(cdt1), CDate(cdt2), "companyorder", Val(cuno & ""), Val(cuno1 & "") = 1, WrCodes(sg), WrCodes(sg1), WrSplitList(sg2 & ""), "Purchase Order Report", LoginOperator, 0)
     End Sub
 
     Public Sub MR_PurchaseOrdChln(myform, constring, strdt1, strdt2, cdt1, cdt2, G1Option, G2Option, sSelect, sSelect1, sSelect2, LoginOperator)
-        WrittenReportFill(myform, constring, "Purchase Order Challan Report", WrSql_PURORDER, CDate(cdt1), CDate(cdt2), 4, LoginOperator, 0)
+        WrOrders(myform, constring, CDate(cdt1), CDate(cdt2), "companyorder", Val(G1Option & ""), Val(G2Option & "") = 1, WrCodes(sSelect), WrCodes(sSelect1), WrSplitList(sSelect2 & ""), "Purchase Order Challan Report", LoginOperator, 0)
     End Sub
 
     Public Sub ProductWisePurchaseReport(myform, constring, strcdt1, strcdt2, cdt1, cdt2, pname, tmpcbCorp, tmpcheck1, PRVYEARDATE, LoginOperator, RptMenuPath, RptLegend, letterformat, pmsUseFastMode)
-        WrittenReportFill(myform, constring, "Purchase Report Product Wise", WrSql_PURPROD, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
+        WrPurchaseProducts(myform, constring, CDate(cdt1), CDate(cdt2), Choose(If(Val(tmpcbCorp & "") = 2 Or Val(tmpcbCorp & "") = 3, Val(tmpcbCorp & ""), 1), 3, 1, 2), WrCodes(pname), Val(tmpcheck1 & "") = 1, LoginOperator, letterformat)
     End Sub
 
     Public Sub PurchaseReportBillCopyByProduct(myform, constring, DateString1, DateString2, cdt1, cdt2, Mode, LoginOperator, RptMenuPath, RptLegend, letterformat, pmsUseFastMode)
