@@ -596,4 +596,58 @@ Partial Public Class ReportEssNet
         Dim sql As String = "select " & If(byCompany, "x.cname as [Company], ", "") & "x.pname as [Product], sum(x.q) as [Qty], sum(x.f) as [Free], sum(x.a) as [Amount] from (" & String.Join(" union all ", parts) & ") as x group by " & If(byCompany, "x.cname, ", "") & "x.pname order by " & If(byCompany, "x.cname, ", "") & "x.pname"
         WrQueryFill(myform, constring, sql, vals, If(byCompany, 2, 1), If(byCompany, 0, -1), "Purchase Report Product Wise", Choose(If(kind = 1 Or kind = 2, kind, 3), " [Purchase]", " [Transfer In]", ""), cdt1, cdt2, LoginOperator, letterformat)
     End Sub
+
+    ''' <summary>
+    ''' Sale bills of sale (kind 1), transfer out (2) or both grouped by the party's state, of the
+    ''' state numbers given (none: all); withParty adds address, DL no, GST no and mobile.
+    ''' </summary>
+    Private Sub WrStateBills(ByVal myform As Object, ByVal constring As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal kind As Integer, ByVal states As List(Of String), ByVal withParty As Boolean, ByVal LoginOperator As Object)
+        Dim vals As New List(Of Object)
+        Dim parts As New List(Of String)
+        For Each t As String In WrDayTables(kind)
+            vals.AddRange({cdt1, cdt2})
+            parts.Add("select party.state as [State], " & t & ".invno as [Inv No], " & t & ".invdate as [Inv Date], party.pname as [Party], party.address1 as [Address], party.dlno as [DL No], party.bstno as [GST No], party.phone1 as [Mobile], " & t & ".total as [Amount], " & t & ".prodwisetax as [Tax], " & t & ".gross as [Gross] from " & t & " left join party on party.pcode=" & t & ".pcode where " & t & ".invdate between ? and ?" &
+                If(states.Count = 0, "", " and party.state in (select statename from [state] where 1=1" & WrInValues("stateno", states, vals) & ")"))
+        Next
+        Dim sql As String = String.Join(" union all ", parts) & " order by 1, 3, 2"
+        If Not withParty Then sql = "select x.[State], x.[Inv No], x.[Inv Date], x.[Party], x.[Amount], x.[Tax], x.[Gross] from (" & String.Join(" union all ", parts) & ") as x order by 1, 3, 2"
+        WrQueryFill(myform, constring, sql, vals, If(withParty, 8, 4), 0, "Sale Report State Wise Bill Wise", Choose(If(kind = 1 Or kind = 2, kind, 3), " [Sale]", " [Transferout]", ""), cdt1, cdt2, LoginOperator, 0)
+    End Sub
+
+    ''' <summary>
+    ''' Sales / credit register: the bills of sale (kind 1), transfer out (2) or both whose number
+    ''' starts with one of the series prefixes of likeList ("INVNO LIKE 'A%' OR ..."; none: all),
+    ''' then the credit notes of the period as negative amounts.
+    ''' </summary>
+    Private Sub WrSalesCreditRegister(ByVal myform As Object, ByVal constring As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal kind As Integer, ByVal likeList As String, ByVal LoginOperator As Object)
+        Dim prefixes As New List(Of String)
+        For Each part As String In Split(likeList & "", " OR ")
+            If InStr(part, "'") > 0 Then prefixes.AddRange(WrSplitList(Trim(Mid(part, InStr(part, "'")))))
+        Next
+        Dim vals As New List(Of Object)
+        Dim parts As New List(Of String)
+        For Each t As String In WrDayTables(kind)
+            vals.AddRange({cdt1, cdt2})
+            Dim f As String = ""
+            For Each p As String In prefixes
+                f = f & If(f = "", "", " or ") & t & ".invno like ?"
+                vals.Add(p)
+            Next
+            parts.Add("select '" & UCase(t) & "' as [Type], " & t & ".invno as [No], " & t & ".invdate as [Date], party.pname as [Party], " & t & ".total as [Amount], " & t & ".prodwisetax as [Tax], " & t & ".gross as [Gross] from " & t & " left join party on party.pcode=" & t & ".pcode where " & t & ".invdate between ? and ?" & If(f = "", "", " and (" & f & ")"))
+        Next
+        vals.AddRange({cdt1, cdt2})
+        parts.Add("select 'CREDIT' as [Type], credit.creditno, credit.creditdate, party.pname, 0-credit.amount, 0-credit.prodtax, 0-credit.gross from credit left join party on party.pcode=credit.pcode where credit.creditdate between ? and ?")
+        WrQueryFill(myform, constring, String.Join(" union all ", parts) & " order by 1 desc, 3, 2", vals, 4, 0, "Sales / Credit Register", "", cdt1, cdt2, LoginOperator, 0)
+    End Sub
+
+    ''' <summary>
+    ''' Credit notes party wise, date wise: the lines of the parties named (none: all), of the
+    ''' credit series and kinds (E expiry, B breakage, P price difference, F sales return) given.
+    ''' </summary>
+    Private Sub WrCreditParty(ByVal myform As Object, ByVal constring As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal parties As List(Of String), ByVal series As List(Of String), ByVal kinds As List(Of String), ByVal LoginOperator As Object, ByVal letterformat As Object)
+        Dim vals As New List(Of Object) From {cdt1, cdt2}
+        Dim sql As String = "select party.pname as [Party], credit.creditno as [Credit No], credit.creditdate as [Date], product.pname as [Product], creditdetail.status as [Kind], creditdetail.quantity as [Qty], creditdetail.quantityfree as [Free], creditdetail.amount as [Amount] from ((credit inner join creditdetail on credit.creditno=creditdetail.creditno) left join party on party.pcode=credit.pcode) left join product on product.pno1=creditdetail.pno1 where credit.creditdate between ? and ?" &
+            WrInValues("party.pname", parties, vals) & WrInValues("credit.seriesname", series, vals) & WrInValues("creditdetail.status", kinds, vals) & " order by party.pname, credit.creditdate, credit.creditno"
+        WrQueryFill(myform, constring, sql, vals, 5, 0, "Credit Note Party Wise Date Wise Report", "", cdt1, cdt2, LoginOperator, letterformat)
+    End Sub
 End Class

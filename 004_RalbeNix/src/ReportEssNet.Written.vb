@@ -195,11 +195,11 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub CreditpartyWiseDateWise(myform, constring, fromdate, todate, cdt1, cdt2, Searchcity, cSaleBilllength, billseriescnt, billseriesselect, typeofbillstring, initialdate, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "Credit Note Party Wise Date Wise Report", WrSql_CREDIT, CDate(cdt1), CDate(cdt2), 3, LoginOperator, letterformat)
+        WrCreditParty(myform, constring, CDate(cdt1), CDate(cdt2), WrSplitList(Searchcity & ""), WrSplitList(billseriesselect & ""), WrSplitList(typeofbillstring & ""), LoginOperator, letterformat)
     End Sub
 
     Public Sub SalesCreditRegister(myform, constring, dt1, dt2, cdt1, cdt2, Qry, Cusparty_INV_NO, LoginOperator, RptMenuPath, RptLegend, a11)
-        WrittenReportFill(myform, constring, "Sales Credit Register", WrSql_CREDIT, CDate(cdt1), CDate(cdt2), 3, LoginOperator, 0)
+        WrSalesCreditRegister(myform, constring, CDate(cdt1), CDate(cdt2), Val(Qry & ""), Cusparty_INV_NO & "", LoginOperator)
     End Sub
 
     Public Sub EInvoiceSaleBillAll(myform, constring, CddtFrom, CddtTo, cdt1, cdt2, scol3, EInvoiceDetail, UseOnlyPrintToPDF, Chkrejected, dateTo, StChk1, StNChk2, StNChk3, LoginOperator, RptMenuPath, RptLegend, RaiseJournalInSale)
@@ -243,7 +243,7 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub SK_StateBillWiseSale(myform, constring, strDateFR, strDateTo, cdt1, cdt2, TempSelectionType, TempSelectionProductValue, LoginOperator, RptMenuPath, RptLegend, a11, billstate)
-        WrittenReportFill(myform, constring, "State Wise Bill Wise Sale Report", WrSql_STATE, CDate(cdt1), CDate(cdt2), 1, LoginOperator, 0)
+        WrStateBills(myform, constring, CDate(cdt1), CDate(cdt2), Val(TempSelectionType & ""), WrCodes(TempSelectionProductValue), WrFlag(billstate), LoginOperator)
     End Sub
 
     Public Sub MR_InterstateInOut(myform, constring, TDT1, TDT2, cdt1, cdt2, FrmSelect, NatureQtyAmt, RS_CLNO, ICparty, AdvFilter, Ratio, NatureType, RType, LoginOperator)
