@@ -120,8 +120,9 @@ Partial Public Class ReportEssNet
     ''' dayTotal closes each date with a Day Total row; taxDetail adds taxable and tax per tax %;
     ''' collection adds what was collected on each bill and its balance; cashOnly / creditOnly keep
     ''' invoice type 1 / 2; addl adds total quantity, address, HQtr, mobile and sales executive.
+    ''' eInvoice 1 adds each bill's IRN, 2 also keeps only the bills that have one.
     ''' </summary>
-    Private Sub WrSaleBills(ByVal myform As Object, ByVal constring As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal saleType As Integer, ByVal dayTotal As Boolean, ByVal addl As Boolean, ByVal taxDetail As Boolean, ByVal collection As Boolean, ByVal cashOnly As Boolean, ByVal creditOnly As Boolean, ByVal LoginOperator As Object, ByVal letterformat As Object)
+    Private Sub WrSaleBills(ByVal myform As Object, ByVal constring As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal saleType As Integer, ByVal dayTotal As Boolean, ByVal addl As Boolean, ByVal taxDetail As Boolean, ByVal collection As Boolean, ByVal cashOnly As Boolean, ByVal creditOnly As Boolean, ByVal LoginOperator As Object, ByVal letterformat As Object, Optional ByVal eInvoice As Integer = 0)
         Dim cn As New ADODB.Connection
         cn.Open(constring)
         Dim tabs As New List(Of String)
@@ -135,14 +136,14 @@ Partial Public Class ReportEssNet
         For Each t As String In tabs
             Dim d As String = t & "detail"
             Dim vals As New List(Of Object) From {cdt1, cdt2}
-            Dim sql As String = "select " & t & ".invno, " & t & ".invdate, party.pname, " & t & ".gross, " & t & ".total, " & t & ".prodwisediscount, " & t & ".prodwisetax, " & t & ".cashdiscount, " & t & ".frieght, " & t & ".roundedoff, " & t & ".invoicetype, " & t & ".paid, party.address1, party.city, district.districtname, party.phone1, party1.pname as sexe from ((" & t & " left join party on party.pcode=" & t & ".pcode) left join party as party1 on party1.pcode=" & t & ".salespersonno) left join district on district.districtno=party.partydistrict where " & t & ".invdate between ? and ?"
+            Dim sql As String = "select " & t & ".invno, " & t & ".invdate, party.pname, " & t & ".gross, " & t & ".total, " & t & ".prodwisediscount, " & t & ".prodwisetax, " & t & ".cashdiscount, " & t & ".frieght, " & t & ".roundedoff, " & t & ".invoicetype, " & t & ".paid, party.address1, party.city, district.districtname, party.phone1, party1.pname as sexe" & If(eInvoice > 0, ", einvoice.irn from (((", " from ((") & t & " left join party on party.pcode=" & t & ".pcode) left join party as party1 on party1.pcode=" & t & ".salespersonno) left join district on district.districtno=party.partydistrict" & If(eInvoice > 0, ") left join einvoice on einvoice.invno=" & t & ".invno", "") & " where " & t & ".invdate between ? and ?" & If(eInvoice = 2, " and einvoice.irn<>''", "")
             If cashOnly And Not creditOnly Then sql = sql & " and " & t & ".invoicetype=1"
             If creditOnly And Not cashOnly Then sql = sql & " and " & t & ".invoicetype=2"
             Dim rs As ADODB.Recordset = WrOpen(cn, sql & " order by " & t & ".invdate, " & t & ".csno, " & t & ".invno", vals)
             Do While Not rs.EOF
                 Dim gross As Double = Val(Str(rs.Fields("gross").Value))
                 Dim it As Integer = Val(rs.Fields("invoicetype").Value & "")
-                bills.Add(New Object() {rs.Fields("invno").Value & "", rs.Fields("invdate").Value, rs.Fields("pname").Value & "", gross, Val(Str(rs.Fields("total").Value)), Val(Str(rs.Fields("prodwisediscount").Value)), Val(Str(rs.Fields("prodwisetax").Value)), Val(Str(rs.Fields("cashdiscount").Value)), Val(Str(rs.Fields("frieght").Value)), Val(Str(rs.Fields("roundedoff").Value)), If(it = 1, gross, 0.0), If(it = 2, gross, 0.0), If(it = 2, Val(Str(rs.Fields("paid").Value)), 0.0), UCase(t), it, rs.Fields("address1").Value & "", rs.Fields("city").Value & "", rs.Fields("districtname").Value & "", rs.Fields("phone1").Value & "", rs.Fields("sexe").Value & ""})
+                bills.Add(New Object() {rs.Fields("invno").Value & "", rs.Fields("invdate").Value, rs.Fields("pname").Value & "", gross, Val(Str(rs.Fields("total").Value)), Val(Str(rs.Fields("prodwisediscount").Value)), Val(Str(rs.Fields("prodwisetax").Value)), Val(Str(rs.Fields("cashdiscount").Value)), Val(Str(rs.Fields("frieght").Value)), Val(Str(rs.Fields("roundedoff").Value)), If(it = 1, gross, 0.0), If(it = 2, gross, 0.0), If(it = 2, Val(Str(rs.Fields("paid").Value)), 0.0), UCase(t), it, rs.Fields("address1").Value & "", rs.Fields("city").Value & "", rs.Fields("districtname").Value & "", rs.Fields("phone1").Value & "", rs.Fields("sexe").Value & "", If(eInvoice > 0, rs.Fields("irn").Value & "", "")})
                 rs.MoveNext()
             Loop
             rs.Close()
@@ -183,6 +184,7 @@ Partial Public Class ReportEssNet
         Dim sumTo As Integer = heads.Count
         heads.Add("TYPE")
         If addl Then heads.AddRange({"ADDRESS", "CITY", "HEAD QTR", "MOBILE NO", "SALES EXE"})
+        If eInvoice > 0 Then heads.Add("IRN")
 
         Dim rows As New List(Of Object())
         Dim keys As New List(Of String)
@@ -201,13 +203,14 @@ Partial Public Class ReportEssNet
             End If
             If addl Then row.Add(If(qty.ContainsKey(key), qty(key), 0.0))
             row.Add(b(13))
-            If addl Then row.AddRange(b.Skip(15))
+            If addl Then row.AddRange(b.Skip(15).Take(5))
+            If eInvoice > 0 Then row.Add(b(20))
             rows.Add(row.ToArray())
             keys.Add(Format(b(1), "dd/MM/yyyy"))
         Next
         WrGridFill(myform, heads, rows, If(dayTotal, keys, Nothing), 3, sumTo, False, "Day Total", "Total")
         Dim legend As String = If(saleType = 1, " [Sale]", If(saleType = 2, " [Transferout]", "")) & If(cashOnly And Not creditOnly, " [Cash Bills]", "") & If(creditOnly And Not cashOnly, " [Credit Bills]", "")
-        WrShow(myform, constring, "Sale Report Bill Wise", legend, cdt1, cdt2, LoginOperator, letterformat)
+        WrShow(myform, constring, If(eInvoice > 0, "E-Invoice Sale Report Bill Wise", "Sale Report Bill Wise"), legend, cdt1, cdt2, LoginOperator, letterformat)
     End Sub
 
     ''' <summary>
@@ -649,5 +652,89 @@ Partial Public Class ReportEssNet
         Dim sql As String = "select party.pname as [Party], credit.creditno as [Credit No], credit.creditdate as [Date], product.pname as [Product], creditdetail.status as [Kind], creditdetail.quantity as [Qty], creditdetail.quantityfree as [Free], creditdetail.amount as [Amount] from ((credit inner join creditdetail on credit.creditno=creditdetail.creditno) left join party on party.pcode=credit.pcode) left join product on product.pno1=creditdetail.pno1 where credit.creditdate between ? and ?" &
             WrInValues("party.pname", parties, vals) & WrInValues("credit.seriesname", series, vals) & WrInValues("creditdetail.status", kinds, vals) & " order by party.pname, credit.creditdate, credit.creditno"
         WrQueryFill(myform, constring, sql, vals, 5, 0, "Credit Note Party Wise Date Wise Report", "", cdt1, cdt2, LoginOperator, letterformat)
+    End Sub
+
+    ''' <summary>
+    ''' Sale bills of the HQtrs given (district codes; none: all) from sale (kind 1), transfer out
+    ''' (2) or both, grouped by HQtr with a total each.
+    ''' </summary>
+    Private Sub WrInvoiceHead(ByVal myform As Object, ByVal constring As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal kind As Integer, ByVal hqtrs As List(Of String), ByVal legend As String, ByVal LoginOperator As Object, ByVal letterformat As Object)
+        Dim vals As New List(Of Object)
+        Dim parts As New List(Of String)
+        For Each t As String In WrDayTables(If(kind = 1 Or kind = 2, kind, 3))
+            vals.AddRange({cdt1, cdt2})
+            parts.Add("select district.districtname as [HQtr], " & t & ".invno as [Inv No], " & t & ".invdate as [Inv Date], party.pname as [Party], " & t & ".total as [Amount], " & t & ".prodwisediscount as [Disc], " & t & ".prodwisetax as [Tax], " & t & ".gross as [Gross], " & t & ".paid as [Paid], " & t & ".gross-" & t & ".paid as [Balance] from (" & t & " left join party on party.pcode=" & t & ".pcode) left join district on district.districtno=party.partydistrict where " & t & ".invdate between ? and ?" & WrInValues("party.partydistrict", hqtrs, vals))
+        Next
+        WrQueryFill(myform, constring, String.Join(" union all ", parts) & " order by 1, 3, 2", vals, 4, 0, "Sale Report, All By Invoice HQtr", If(legend = "", "", " " & legend), cdt1, cdt2, LoginOperator, letterformat)
+    End Sub
+
+    ''' <summary>
+    ''' Daily product report: per product (and batch when batchWise) of the product groups given,
+    ''' the quantity sold (sale kind 1, transfer out 2, both 3) on each date, the total and its value
+    ''' at the rate chosen (1 purchase, 2 sale, 3 trade, 4 inst, 5 the bill's net rate, 6 MRP).
+    ''' Sorted by name or by product no (sortByNo); only sold products unless allProducts; only dates
+    ''' with sales unless allDates; dates as day or day/month.
+    ''' </summary>
+    Private Sub WrDailyProducts(ByVal myform As Object, ByVal constring As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal kind As Integer, ByVal groups As List(Of String), ByVal sortByNo As Boolean, ByVal rateflag As Integer, ByVal batchWise As Boolean, ByVal allProducts As Boolean, ByVal allDates As Boolean, ByVal dayOnly As Boolean, ByVal LoginOperator As Object)
+        Dim rateCol As String = Choose(If(rateflag >= 1 And rateflag <= 6, rateflag, 1), "product.purchaserate", "product.salerate", "product.traderate", "product.instrate", "{d}.netrate", "product.mrp")
+        Dim cn As New ADODB.Connection
+        cn.Open(constring)
+        Dim qty As New Dictionary(Of String, Double)
+        Dim prods As New SortedDictionary(Of String, Object())
+        Dim dates As New SortedSet(Of Date)
+        If allDates Then
+            Dim dd As Date = cdt1.Date
+            Do While dd <= cdt2.Date
+                dates.Add(dd)
+                dd = dd.AddDays(1)
+            Loop
+        End If
+        For Each t As String In WrDayTables(If(kind = 1 Or kind = 2, kind, 3))
+            Dim d As String = t & "detail"
+            Dim vals As New List(Of Object) From {cdt1, cdt2}
+            Dim rs As ADODB.Recordset = WrOpen(cn, "select product.pname, product.pno, " & d & ".batchno, " & t & ".invdate, " & d & ".quantity, " & d & ".quantity*" & Replace(rateCol, "{d}", d) & " as val from (" & d & " inner join " & t & " on " & t & ".invno=" & d & ".invno) left join product on product.pno1=" & d & ".pno1 where " & t & ".invdate between ? and ?" & WrInValues("product.groupname", groups, vals), vals)
+            Do While Not rs.EOF
+                Dim key As String = If(sortByNo, rs.Fields("pno").Value & "", "") & vbTab & rs.Fields("pname").Value & vbTab & If(batchWise, rs.Fields("batchno").Value & "", "")
+                Dim dt As Date = CDate(rs.Fields("invdate").Value).Date
+                dates.Add(dt)
+                If Not prods.ContainsKey(key) Then prods(key) = New Object() {0.0, 0.0}
+                prods(key)(0) += Val(Str(rs.Fields("quantity").Value))
+                prods(key)(1) += Val(Str(rs.Fields("val").Value))
+                WrAddTo(qty, key & vbTab & Format(dt, "yyyyMMdd"), Val(Str(rs.Fields("quantity").Value)))
+                rs.MoveNext()
+            Loop
+            rs.Close()
+        Next
+        If allProducts Then
+            Dim vals As New List(Of Object)
+            Dim rs As ADODB.Recordset = WrOpen(cn, "select pname, pno from product where 1=1" & WrInValues("groupname", groups, vals), vals)
+            Do While Not rs.EOF
+                Dim key As String = If(sortByNo, rs.Fields("pno").Value & "", "") & vbTab & rs.Fields("pname").Value & vbTab
+                If Not prods.Keys.Any(Function(k) k.StartsWith(key)) Then prods(key) = New Object() {0.0, 0.0}
+                rs.MoveNext()
+            Loop
+            rs.Close()
+        End If
+        cn.Close()
+        Dim heads As New List(Of String) From {"PRODUCT"}
+        If batchWise Then heads.Add("BATCH")
+        Dim sumFrom As Integer = heads.Count
+        For Each dt As Date In dates
+            heads.Add(Format(dt, If(dayOnly, "dd", "dd/MM")))
+        Next
+        heads.AddRange({"TOTAL QTY", "VALUE"})
+        Dim rows As New List(Of Object())
+        For Each kv In prods
+            Dim k() As String = Split(kv.Key, vbTab)
+            Dim row As New List(Of Object) From {k(1)}
+            If batchWise Then row.Add(k(2))
+            For Each dt As Date In dates
+                row.Add(If(qty.ContainsKey(kv.Key & vbTab & Format(dt, "yyyyMMdd")), qty(kv.Key & vbTab & Format(dt, "yyyyMMdd")), 0.0))
+            Next
+            row.AddRange(kv.Value)
+            rows.Add(row.ToArray())
+        Next
+        WrGridFill(myform, heads, rows, Nothing, sumFrom, heads.Count, False, "", "Total")
+        WrShow(myform, constring, "Daily Product Report", Choose(If(kind = 1 Or kind = 2, kind, 3), " [Sale]", " [Transferout]", ""), cdt1, cdt2, LoginOperator, 0)
     End Sub
 End Class

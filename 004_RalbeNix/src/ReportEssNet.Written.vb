@@ -203,11 +203,11 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub EInvoiceSaleBillAll(myform, constring, CddtFrom, CddtTo, cdt1, cdt2, scol3, EInvoiceDetail, UseOnlyPrintToPDF, Chkrejected, dateTo, StChk1, StNChk2, StNChk3, LoginOperator, RptMenuPath, RptLegend, RaiseJournalInSale)
-        WrittenReportFill(myform, constring, "E-Invoice Sale Report Bill Wise", WrSql_SALEBILL, CDate(cdt1), CDate(cdt2), 3, LoginOperator, 0)
+        WrSaleBills(myform, constring, CDate(cdt1), CDate(cdt2), Val(scol3 & ""), WrFlag(EInvoiceDetail), WrFlag(UseOnlyPrintToPDF), WrFlag(Chkrejected), WrFlag(StChk1), WrFlag(StNChk2), WrFlag(StNChk3), LoginOperator, 0, 1)
     End Sub
 
     Public Sub MR_EInvoiceSaleReportBillAll(myform, constring, CddtFrom, CddtTo, cdt1, cdt2, scol3, EInvoiceDetail, UseOnlyPrintToPDF, Chkrejected, dateTo, StChk1, RaiseJournalInSale, StNChk2, StNChk3, StNChk4, LoginOperator, RptMenuPath, RptLegend, a19)
-        WrittenReportFill(myform, constring, "E-Invoice Sale Report Bill Wise", WrSql_SALEBILL, CDate(cdt1), CDate(cdt2), 3, LoginOperator, 0)
+        WrSaleBills(myform, constring, CDate(cdt1), CDate(cdt2), Val(scol3 & ""), WrFlag(EInvoiceDetail), WrFlag(UseOnlyPrintToPDF), WrFlag(Chkrejected), WrFlag(StChk1), WrFlag(StNChk2), WrFlag(StNChk3), LoginOperator, 0, If(WrFlag(StNChk4), 2, 1))
     End Sub
 
     Public Sub SaleReportBillAll(myform, constring, fromDate, toDate, cdt1, cdt2, rptrptopt, ord, rptdisptotalqty, a9, rptshowdate, rptshowcollectiondtl, rptshowonlycashbill, rptshowonlycreditbill, LoginOperator, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing, Optional showinv1 = Nothing, Optional letterformat = Nothing)
@@ -219,7 +219,7 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub SalesAnalysisByInvoiceHead(myform, constring, mydate, ad1, cdt1, cdt2, CommaSepratedCustomer, zz, HQTR, chckflg1, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "Sales Analysis By Invoice Head", WrSql_SALEBILL, CDate(cdt1), CDate(cdt2), 3, LoginOperator, letterformat)
+        WrInvoiceHead(myform, constring, CDate(cdt1), CDate(cdt2), Val(zz & ""), WrCodes(CommaSepratedCustomer), HQTR & "", LoginOperator, letterformat)
     End Sub
 
     Public Sub SaleReportBillCopyByProduct(myform, constring, frmdd1, frmdd2, cdt1, cdt2, FStr, toStr, typ, cstr2, wGodownFlag, billseriessizestring, actualdate, billcopybyproduct, LoginOperator, RptMenuPath, RptLegend, letterformat)
@@ -251,7 +251,7 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub MR_DailyProductReport(myform, constring, ds1, ds2, cdt1, cdt2, Count, groupcodecap, BrandCode, CategoryCode, rateflag, rejflag, blankbills, printflag, rejcheck, Optional LoginOperator = Nothing, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing)
-        WrittenReportFill(myform, constring, "Daily Product Report", WrSql_SALEPROD, CDate(cdt1), CDate(cdt2), 1, LoginOperator, 0)
+        WrDailyProducts(myform, constring, CDate(cdt1), CDate(cdt2), Val(Count & ""), WrSplitList(groupcodecap & ""), Val(BrandCode & "") = 2, Val(rateflag & ""), WrFlag(rejflag), Val(blankbills & "") <> 1, WrFlag(printflag), WrFlag(rejcheck), LoginOperator)
     End Sub
 
     Public Sub MRV_CompGroupBillProd(myform, constring, VarDdate1, VarDdate2, cdt1, cdt2, VariableSorttype, CompGroupCode, VariableSelectedGroupList, Vartolevelval, VarCheck, tormenexCn10, TormeNex_Cn10date1, TormeNex_Cn10date2, Optional LoginOperator = Nothing, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing, Optional letterformat = Nothing)
