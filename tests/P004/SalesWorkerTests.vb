@@ -1,0 +1,104 @@
+Imports System.Data.OleDb
+Imports Xunit
+
+' The sales, day/month and collection report workers (issue 20) on a small company database: two
+' sale bills (cash 1, credit 2) and one transfer out in December, salesmen S1 / S2, HQtrs in two
+' areas, a receipt and two journals.
+Public Class SalesWorkerTests
+    Implements IDisposable
+    Private Const Db As String = "pms004s.accdb"
+    Private ReadOnly cs As String = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=.\" & Db
+    Private ReadOnly f As New ReportEssNetTests.ReportForm004
+    Private ReadOnly r As New RalbeNix.ReportEssNet
+    Private ReadOnly d1 As New Date(2026, 11, 1), d2 As New Date(2026, 12, 31)
+
+    Public Sub New()
+        JetStandIn.Jet.CreateDatabase(Db, SchemaScript("pms.sql"))
+        Exec("insert into area (areano,areaname) values (1,'EAST');insert into area (areano,areaname) values (2,'WEST');" &
+             "insert into district (districtno,districtname,areano) values (1,'PATNA',1);insert into district (districtno,districtname,areano) values (2,'PUNE',2);" &
+             "insert into party (pcode,pname,partydistrict) values (7,'RAM STORES',1);insert into party (pcode,pname,partydistrict) values (8,'SHYAM',2);" &
+             "insert into party (pcode,pname,accounttype) values (30,'S1',30);insert into party (pcode,pname,accounttype) values (31,'S2',30);" &
+             "insert into product (pno1,pname,purchaserate,groupname) values (3,'PARACETAMOL',40,'TABLETS');insert into adjustvalue (fromno,tono,amount,type,orderby) values ('R1','12',300,15,1);" &
+             "insert into sale (invno,invdate,pcode,gross,paid,invoicetype,salespersonno) values ('11',#12/05/2026#,7,500,0,1,30);" &
+             "insert into sale (invno,invdate,pcode,gross,paid,invoicetype,salespersonno) values ('12',#12/20/2026#,8,900,300,2,31);" &
+             "insert into sale (invno,invdate,pcode,gross,paid,invoicetype,salespersonno) values ('13',#11/20/2026#,7,100,0,2,30);" &
+             "insert into transferout (invno,invdate,pcode,gross,invoicetype,salespersonno) values ('T1',#12/05/2026#,8,250,1,31);" &
+             "insert into saledetail (invno,pno1,quantity,freequantity,rate,discount,amount,taxper,tax) values ('11',3,10,0,50,20,480,5,20);" &
+             "insert into saledetail (invno,pno1,quantity,freequantity,rate,discount,amount,taxper,tax) values ('12',3,10,2,90,0,800,12,100);" &
+             "insert into saledetail (invno,pno1,quantity,freequantity,rate,discount,amount,taxper,tax) values ('13',3,2,0,50,0,100,5,0);" &
+             "insert into transferoutdetail (invno,pno1,quantity,rate,amount) values ('T1',3,5,50,250);" &
+             "insert into rscollectiondetail (invno,mno,amtreceived,transdetail) values ('11','C1',500,'CARD');" &
+             "insert into [money] (mno,mdate,salespersonno) values ('R1',#12/06/2026#,31);" &
+             "insert into moneydetail (mno,mdate,pcode,cramount,paid) values ('R1',#12/06/2026#,8,300,300);" &
+             "insert into pack (invno,invdate,pcode) values ('31',#12/04/2026#,7);insert into packdetail (invno,pno1,quantity,amount) values ('31',3,6,300);insert into pack (invno,invdate,pcode) values ('32',#12/04/2026#,8);insert into packdetail (invno,pno1,quantity,amount) values ('32',3,4,200);" &
+             "insert into companyorder (sno,[date],pcode) values (51,#12/02/2026#,8);insert into companyorderdetail (sno,pno1,quantity,releaseqty,amount) values (51,3,20,20,800);insert into companyorder (sno,[date],pcode) values (52,#12/03/2026#,7);insert into companyorderdetail (sno,pno1,quantity,releaseqty,amount) values (52,3,20,5,800);" &
+             "insert into purchase (sno,invdate,pcode) values ('5',#12/03/2026#,8);insert into purchasedetail (sno,pno1,qtybilled,qtyfree,total) values ('5',3,50,5,1250);insert into transferin (sno,invdate,pcode) values ('6',#12/03/2026#,8);insert into transferindetail (sno,pno1,qtybilled,qtyfree,total) values ('6',3,10,0,300);" &
+             "insert into journal (mno,mdate,salespersonno) values ('J1',#12/07/2026#,30);" &
+             "insert into journaldetail (mno,mdate,pcode,dramount,paid) values ('J1',#12/07/2026#,7,70,0);" &
+             "insert into journaldetail (mno,mdate,pcode,cramount,paid) values ('J1',#12/07/2026#,8,70,20)")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        f.Dispose()
+        OleDbConnection.ReleaseObjectPool()
+        IO.File.Delete(Db)
+    End Sub
+
+    Private Sub Exec(sql As String)
+        Using c As New OleDbConnection(cs)
+            c.Open()
+            For Each s As String In sql.Split(";"c)
+                Call New OleDbCommand(s, c).ExecuteNonQuery()
+            Next
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Answers the next selection dialogs in turn: for each, sets the tick flag (column 1) of the
+    ''' given "grid,row,flag" cells, then presses OK.
+    ''' </summary>
+    Private Sub Answer(ParamArray dialogs As String())
+        If dialogs.Length = 0 Then Return
+        Modal.WhenShown("SK_FrmCusparty", Sub(x)
+                                              For Each t As String In dialogs(0).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
+                                                  Dim p = t.Split(","c)
+                                                  CType(Modal.Ctl(x, "MSHFlexGrid" & p(0)), AxMSHierarchicalFlexGridLib.AxMSHFlexGrid).set_TextMatrix(CInt(p(1)), 1, p(2))
+                                              Next
+                                              CType(Modal.Ctl(x, "Command1"), Button).PerformClick()
+                                              Answer(dialogs.Skip(1).ToArray())
+                                          End Sub)
+    End Sub
+
+    ''' <summary>The grid's rows from row 1, cells joined by "|".</summary>
+    Private Function Rows() As String()
+        Dim g = f.MSHFlexGrid1
+        Return Enumerable.Range(1, g.Rows - 1).Select(Function(i) String.Join("|", Enumerable.Range(0, g.get_Cols()).Select(Function(c) g.get_TextMatrix(i, c)))).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub SaleBillsTransferoutOnlyCashBillsListsOnlyCashTransferOuts()
+        Exec("insert into transferout (invno,invdate,pcode,gross,invoicetype) values ('T2',#12/06/2026#,8,70,2)")
+        Answer("1,1,0 1,2,1 2,4,1")
+        r.SaleReportBillAll_Main(f, cs, True, d1, d2, 0, New Object(100, 20) {}, "op", "", "", 1)
+        Assert.Equal({"T1|05/12/2026|SHYAM|250.00|0.00|0.00|0.00|0.00|0.00|0.00|250.00|0.00|0.00|TRANSFEROUT",
+                      "Total|||250.00|0.00|0.00|0.00|0.00|0.00|0.00|250.00|0.00|0.00|"}, Rows())
+        Assert.StartsWith("Sale Report Bill Wise [Transferout] [Cash Bills] From : 01/11/2026", f.Label3.Text)
+    End Sub
+
+    <Fact>
+    Public Sub DayReportMonthlyOverallAddsSaleAmountLessDiscountPerMonth()
+        Answer("2,3,1", "1,1,0 1,2,1")
+        r.SK_DayReport_Main(f, cs, True, d1, d2, 0, New Object(100, 20) {}, "op", "", "", 1)
+        Assert.Equal({"PERIOD", "BILLS", "TOTAL SALE", "SALE AMT"}, Enumerable.Range(0, 4).Select(Function(c) f.MSHFlexGrid1.get_TextMatrix(0, c)))
+        Assert.Equal({"November 2026|1|100.00|100.00", "December 2026|2|1400.00|1380.00", "G TOTAL|3|1500.00|1480.00"}, Rows())
+        Assert.Equal("Day Report OverAll", f.Text)
+    End Sub
+
+    <Fact>
+    Public Sub IncomeDrToPartyByJournalUnAdjustedListsOnlyThatJournalLine()
+        Answer("1,1,0 1,2,1 2,2,1 2,3,0")
+        r.IncomeReportAll_main(f, cs, True, d1, d2, 0, New Object(100, 20) {}, "op", "", "", 1)
+        Assert.Equal({"J1|07/12/2026|RAM STORES|70.00|0.00|70.00|DR JOURNAL|S1", "Total|||70.00|0.00|70.00||"}, Rows())
+        Assert.EndsWith("[Un Adjusted] From : 01/11/2026 To : 31/12/2026", f.Label3.Text)
+    End Sub
+End Class
