@@ -571,14 +571,15 @@ Partial Public Class ReportEssNet
     ''' <summary>
     ''' Order lines of orderin (sale orders) or companyorder (purchase orders) of the parties,
     ''' products and product groups given (none: all), only those not fully released when
-    ''' pendingOnly, grouped by product group (groupBy 0) or party (1) or not at all (-1).
+    ''' pendingOnly, grouped by product group (groupBy 0), party (1), product (2) or not at all (-1); salesmen and
+    ''' hqtrs (codes) keep the orders of those salesmen and of parties of those HQtrs.
     ''' </summary>
-    Private Sub WrOrders(ByVal myform As Object, ByVal constring As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal t As String, ByVal groupBy As Integer, ByVal pendingOnly As Boolean, ByVal parties As List(Of String), ByVal products As List(Of String), ByVal groups As List(Of String), ByVal title As String, ByVal LoginOperator As Object, ByVal letterformat As Object)
+    Private Sub WrOrders(ByVal myform As Object, ByVal constring As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal t As String, ByVal groupBy As Integer, ByVal pendingOnly As Boolean, ByVal parties As List(Of String), ByVal products As List(Of String), ByVal groups As List(Of String), ByVal title As String, ByVal LoginOperator As Object, ByVal letterformat As Object, Optional ByVal salesmen As List(Of String) = Nothing, Optional ByVal hqtrs As List(Of String) = Nothing)
         Dim d As String = t & "detail"
         Dim vals As New List(Of Object) From {cdt1, cdt2}
-        Dim first As String = If(groupBy = 0, "product.groupname as [Group], ", If(groupBy = 1, "party.pname as [Group], ", ""))
+        Dim first As String = If(groupBy = 0, "product.groupname as [Group], ", If(groupBy = 1, "party.pname as [Group], ", If(groupBy = 2, "product.pname as [Group], ", "")))
         Dim sql As String = "select " & first & t & ".sno as [Order No], " & t & ".[date] as [Date], party.pname as [Party], product.pname as [Product], " & d & ".quantity as [Qty], " & d & ".releaseqty as [Released], " & d & ".quantity-" & d & ".releaseqty as [Pending], " & d & ".amount as [Amount] from ((" & t & " inner join " & d & " on " & t & ".sno=" & d & ".sno) left join party on " & t & ".pcode=party.pcode) left join product on " & d & ".pno1=product.pno1 where " & t & ".[date] between ? and ?" &
-            WrInValues(t & ".pcode", parties, vals) & WrInValues(d & ".pno1", products, vals) & WrInValues("product.groupname", groups, vals) & If(pendingOnly, " and " & d & ".quantity-" & d & ".releaseqty>0", "") &
+            WrInValues(t & ".pcode", parties, vals) & WrInValues(d & ".pno1", products, vals) & WrInValues("product.groupname", groups, vals) & WrInValues(t & ".salespersonno", If(salesmen, New List(Of String)), vals) & WrInValues("party.partydistrict", If(hqtrs, New List(Of String)), vals) & If(pendingOnly, " and " & d & ".quantity-" & d & ".releaseqty>0", "") &
             " order by " & If(first = "", "", "1, ") & t & ".[date], " & t & ".sno"
         Dim off As Integer = If(first = "", 0, 1)
         WrQueryFill(myform, constring, sql, vals, 4 + off, If(first = "", -1, 0), title, If(pendingOnly, " [Pending]", ""), cdt1, cdt2, LoginOperator, letterformat)

@@ -235,11 +235,11 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub MR_BillCopyPrdWise(myform, constring, dt1, dt2, cdt1, cdt2, t, grp, stm, prd, LoginOperator, pmsUseFastMode)
-        WrittenReportFill(myform, constring, "Bill Copy Product Wise Report", WrSql_SALEBILLPROD, CDate(cdt1), CDate(cdt2), 5, LoginOperator, 0)
+        WrOrders(myform, constring, CDate(cdt1), CDate(cdt2), "orderin", 2, Val(t & "") = 1, WrCodes(grp), WrCodes(stm), WrSplitList(prd & ""), "Pending Order Product Wise", LoginOperator, 0)
     End Sub
 
     Public Sub MR_BillCopyHqtrSalesmanPrdWise(myform, constring, p_Dt1, p_Dt2, cdt1, cdt2, hqtrflag, partybuffer, productbuffer, districtbuffer, LoginOperator)
-        WrittenReportFill(myform, constring, "Bill Copy HQtr / Salesman Product Wise Report", WrSql_SALEBILLPROD, CDate(cdt1), CDate(cdt2), 5, LoginOperator, 0)
+        WrOrders(myform, constring, CDate(cdt1), CDate(cdt2), "orderin", 2, Val(hqtrflag & "") = 1, New List(Of String), WrCodes(productbuffer), New List(Of String), "Pending Order Product Wise HQtr / Salesman", LoginOperator, 0, WrCodes(partybuffer), WrCodes(districtbuffer))
     End Sub
 
     Public Sub SK_StateBillWiseSale(myform, constring, strDateFR, strDateTo, cdt1, cdt2, TempSelectionType, TempSelectionProductValue, LoginOperator, RptMenuPath, RptLegend, a11, billstate)
