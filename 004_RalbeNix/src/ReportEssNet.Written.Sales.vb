@@ -738,4 +738,21 @@ Partial Public Class ReportEssNet
         WrGridFill(myform, heads, rows, Nothing, sumFrom, heads.Count, False, "", "Total")
         WrShow(myform, constring, "Daily Product Report", Choose(If(kind = 1 Or kind = 2, kind, 3), " [Sale]", " [Transferout]", ""), cdt1, cdt2, LoginOperator, 0)
     End Sub
+
+    ''' <summary>
+    ''' Company wise, group wise product sale of sale (kind 1), transfer out (2) or both to the
+    ''' parties given (none: all), with a total per company; withCommission adds the commission at
+    ''' each product's commission %.
+    ''' </summary>
+    Private Sub WrCompGroupProducts(ByVal myform As Object, ByVal constring As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal kind As Integer, ByVal parties As List(Of String), ByVal withCommission As Boolean, ByVal title As String, ByVal LoginOperator As Object, ByVal letterformat As Object)
+        Dim vals As New List(Of Object)
+        Dim parts As New List(Of String)
+        For Each t As String In WrDayTables(If(kind = 1 Or kind = 2, kind, 3))
+            Dim d As String = t & "detail"
+            vals.AddRange({cdt1, cdt2})
+            parts.Add("select company.pname as c, product.groupname as g, product.pname as p, " & d & ".quantity as q, " & d & ".freequantity as f, " & d & ".amount as a, product.commission as cm from ((" & d & " inner join " & t & " on " & t & ".invno=" & d & ".invno) left join product on product.pno1=" & d & ".pno1) left join party as company on company.pcode=product.company where " & t & ".invdate between ? and ?" & WrInValues(t & ".pcode", parties, vals))
+        Next
+        Dim sql As String = "select x.c as [Company], x.g as [Group], x.p as [Product], sum(x.q) as [Qty], sum(x.f) as [Free], sum(x.a) as [Amount]" & If(withCommission, ", sum(x.a*x.cm/100) as [Commission]", "") & " from (" & String.Join(" union all ", parts) & ") as x group by x.c, x.g, x.p order by x.c, x.g, x.p"
+        WrQueryFill(myform, constring, sql, vals, 3, 0, title, Choose(If(kind = 1 Or kind = 2, kind, 3), " [Distribution]", " [Transferout]", ""), cdt1, cdt2, LoginOperator, letterformat)
+    End Sub
 End Class

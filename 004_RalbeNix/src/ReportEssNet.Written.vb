@@ -255,15 +255,15 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub MRV_CompGroupBillProd(myform, constring, VarDdate1, VarDdate2, cdt1, cdt2, VariableSorttype, CompGroupCode, VariableSelectedGroupList, Vartolevelval, VarCheck, tormenexCn10, TormeNex_Cn10date1, TormeNex_Cn10date2, Optional LoginOperator = Nothing, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing, Optional letterformat = Nothing)
-        WrittenReportFill(myform, constring, "Company Group Bill Product Report", WrSql_SALEBILLPROD, CDate(cdt1), CDate(cdt2), 5, LoginOperator, letterformat)
+        WrCompGroupProducts(myform, constring, CDate(cdt1), CDate(cdt2), Val(VariableSorttype & ""), WrCodes(CompGroupCode), False, "Company Wise Group Wise Product Report", LoginOperator, letterformat)
     End Sub
 
     Public Sub MRV_CompGroupBillProdCommission(myform, constring, VarDdate1, VarDdate2, cdt1, cdt2, VariableSorttype, CompGroupCode, VariableSelectedGroupList, Vartolevelval, VarCheck, tormenexCn10, TormeNex_Cn10date1, TormeNex_Cn10date2, Optional LoginOperator = Nothing, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing, Optional letterformat = Nothing)
-        WrittenReportFill(myform, constring, "Company Group Bill Product Commission Report", WrSql_SALEBILLPROD, CDate(cdt1), CDate(cdt2), 5, LoginOperator, letterformat)
+        WrCompGroupProducts(myform, constring, CDate(cdt1), CDate(cdt2), Val(VariableSorttype & ""), WrCodes(CompGroupCode), True, "Company Wise Group Wise Product Commission Report", LoginOperator, letterformat)
     End Sub
 
     Public Sub MR_CompGroupBillProd(myform, constring, cb, dh, cdt1, cdt2, UserCriteriaColno3, item, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "Company Group Bill Product Report", WrSql_SALEBILLPROD, CDate(cdt1), CDate(cdt2), 5, LoginOperator, letterformat)
+        WrCompGroupProducts(myform, constring, CDate(cdt1), CDate(cdt2), Val(UserCriteriaColno3 & ""), WrCodes(item), False, "Company Wise Group Wise Product Report", LoginOperator, letterformat)
     End Sub
 
     Public Sub Sk_CompPartyProdReport_160510(myform, constring, mdt1, mdt2, cdt1, cdt2, Gdist, cmpcode, cmpcode1, al, split, prdcode, LoginOperator, RptMenuPath, RptLegend, letterformat)
