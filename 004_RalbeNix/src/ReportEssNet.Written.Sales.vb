@@ -491,9 +491,9 @@ Partial Public Class ReportEssNet
     ''' parties, product companies and bill series given (none given: all), with sales returns as
     ''' negative lines when withReturns. repeatHead writes bill no, date and party on every line (else
     ''' on the first); billTotals closes each bill with a Bill Total row; taxDetail adds tax % and tax;
-    ''' showGodown the godown; dateFmt formats the dates.
+    ''' showGodown the godown; dateFmt formats the dates; byParty orders by party with a Party Total each.
     ''' </summary>
-    Private Sub WrBillCopy(ByVal myform As Object, ByVal constring As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal kind As Integer, ByVal parties As List(Of String), ByVal companies As List(Of String), ByVal series As List(Of String), ByVal withReturns As Boolean, ByVal repeatHead As Boolean, ByVal billTotals As Boolean, ByVal taxDetail As Boolean, ByVal showGodown As Boolean, ByVal dateFmt As String, ByVal title As String, ByVal LoginOperator As Object, ByVal letterformat As Object)
+    Private Sub WrBillCopy(ByVal myform As Object, ByVal constring As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal kind As Integer, ByVal parties As List(Of String), ByVal companies As List(Of String), ByVal series As List(Of String), ByVal withReturns As Boolean, ByVal repeatHead As Boolean, ByVal billTotals As Boolean, ByVal taxDetail As Boolean, ByVal showGodown As Boolean, ByVal dateFmt As String, ByVal title As String, ByVal LoginOperator As Object, ByVal letterformat As Object, Optional ByVal byParty As Boolean = False)
         Dim cn As New ADODB.Connection
         cn.Open(constring)
         Dim lines As New List(Of Object())
@@ -524,7 +524,7 @@ Partial Public Class ReportEssNet
         Dim rows As New List(Of Object())
         Dim keys As New List(Of String)
         Dim last As String = Nothing
-        For Each l As Object() In lines.OrderBy(Function(x) CDate(x(1))).ThenBy(Function(x) CStr(x(11))).ThenBy(Function(x) CStr(x(0)))
+        For Each l As Object() In lines.OrderBy(Function(x) If(byParty, CStr(x(2)), "")).ThenBy(Function(x) CDate(x(1))).ThenBy(Function(x) CStr(x(11))).ThenBy(Function(x) CStr(x(0)))
             Dim key As String = l(11) & " " & l(0)
             Dim first As Boolean = key <> last
             last = key
@@ -533,9 +533,9 @@ Partial Public Class ReportEssNet
             If showGodown Then row.Add(l(10))
             row.Add(l(11))
             rows.Add(row.ToArray())
-            keys.Add(key)
+            keys.Add(If(byParty, CStr(l(2)), key))
         Next
-        WrGridFill(myform, heads, rows, If(billTotals, keys, Nothing), 5, sumTo, False, "Bill Total", "Total")
+        WrGridFill(myform, heads, rows, If(billTotals Or byParty, keys, Nothing), 5, sumTo, False, If(byParty, "Party Total", "Bill Total"), "Total")
         WrShow(myform, constring, title, Choose(If(kind = 1 Or kind = 2, kind, 3), " [Sale]", " [Transferout]", ""), cdt1, cdt2, LoginOperator, letterformat)
     End Sub
 
@@ -754,5 +754,48 @@ Partial Public Class ReportEssNet
         Next
         Dim sql As String = "select x.c as [Company], x.g as [Group], x.p as [Product], sum(x.q) as [Qty], sum(x.f) as [Free], sum(x.a) as [Amount]" & If(withCommission, ", sum(x.a*x.cm/100) as [Commission]", "") & " from (" & String.Join(" union all ", parts) & ") as x group by x.c, x.g, x.p order by x.c, x.g, x.p"
         WrQueryFill(myform, constring, sql, vals, 3, 0, title, Choose(If(kind = 1 Or kind = 2, kind, 3), " [Distribution]", " [Transferout]", ""), cdt1, cdt2, LoginOperator, letterformat)
+    End Sub
+
+    ''' <summary>
+    ''' Inter / intra state register: bills out (natureType 2: sale, transfer out, debit notes) or in
+    ''' (1: purchase, transfer in, credit notes), the kinds of the bits of frmSelect (4 first, 2
+    ''' second, 1 third); rType 1 interstate (party's state code not the company's), 2 intrastate,
+    ''' else both; icParty 1 parties with a GST no, 2 without; ratio above 0 keeps bills over it
+    ''' (advFilter 1) or up to it (2). A total per kind.
+    ''' </summary>
+    Private Sub WrInterstate(ByVal myform As Object, ByVal constring As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal frmSelect As Integer, ByVal natureType As Integer, ByVal rType As Integer, ByVal icParty As Integer, ByVal advFilter As Integer, ByVal ratio As Double, ByVal LoginOperator As Object)
+        Dim srcs()() As String
+        If natureType = 1 Then
+            srcs = {New String() {"PURCHASE", "purchase", "invno", "invdate", "total", "prodtax", "gross"}, New String() {"TRANSFERIN", "transferin", "invno", "invdate", "total", "prodtax", "gross"}, New String() {"CREDIT", "credit", "creditno", "creditdate", "amount", "prodtax", "gross"}}
+        Else
+            srcs = {New String() {"SALE", "sale", "invno", "invdate", "total", "prodwisetax", "gross"}, New String() {"TRANSFEROUT", "transferout", "invno", "invdate", "total", "prodwisetax", "gross"}, New String() {"DEBIT", "debit", "creditno", "creditdate", "amount", "prodtax", "gross"}}
+        End If
+        Dim cn As New ADODB.Connection
+        cn.Open(constring)
+        Dim rs As ADODB.Recordset = WrOpen(cn, "select statecode from company", New List(Of Object))
+        Dim ownState As String = If(rs.EOF, "", rs.Fields("statecode").Value & "")
+        rs.Close()
+        cn.Close()
+        Dim vals As New List(Of Object)
+        Dim parts As New List(Of String)
+        For i As Integer = 0 To 2
+            If (frmSelect And (4 >> i)) = 0 Then Continue For
+            Dim s() As String = srcs(i), t As String = s(1)
+            vals.AddRange({cdt1, cdt2})
+            Dim w As String = t & "." & s(3) & " between ? and ?"
+            If rType = 1 Or rType = 2 Then
+                w = w & " and party.statecode" & If(rType = 1, "<>", "=") & "?"
+                vals.Add(ownState)
+            End If
+            If icParty = 1 Then w = w & " and party.bstno<>''"
+            If icParty = 2 Then w = w & " and (party.bstno='' or party.bstno is null)"
+            If ratio > 0 Then
+                w = w & " and " & t & "." & s(6) & If(advFilter = 2, "<=?", ">?")
+                vals.Add(ratio)
+            End If
+            parts.Add("select '" & s(0) & "' as [Type], " & t & "." & s(2) & " as [Inv No], " & t & "." & s(3) & " as [Inv Date], party.pname as [Party], party.statecode as [State Code], party.bstno as [GST No], " & t & "." & s(4) & " as [Amount], " & t & "." & s(5) & " as [Tax], " & t & "." & s(6) & " as [Gross] from " & t & " left join party on party.pcode=" & t & ".pcode where " & w)
+        Next
+        If parts.Count = 0 Then Return
+        WrQueryFill(myform, constring, String.Join(" union all ", parts) & " order by 1, 3, 2", vals, 6, 0, If(natureType = 1, "Inter / Intra State In Register", "Inter / Intra State Out Register"), Choose(If(rType = 1 Or rType = 2, rType, 3), " [Interstate]", " [Intrastate]", ""), cdt1, cdt2, LoginOperator, 0)
     End Sub
 End Class

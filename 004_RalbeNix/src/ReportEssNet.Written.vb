@@ -231,7 +231,7 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub SaleReportBillCopyByPartyCustomDatewise(myform, constring, txtfromdate, txttodate, cdt1, cdt2, Flag, companystr, bareano, cm, TaxArr, showTaxDetail, byRepeatInv, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "Sale Report Bill Copy, Party Wise [DateWise]", WrSql_SALEBILLPROD, CDate(cdt1), CDate(cdt2), 5, LoginOperator, letterformat)
+        WrBillCopy(myform, constring, CDate(cdt1), CDate(cdt2), Choose(If(Val(Flag & "") = 2 Or Val(Flag & "") = 3, Val(Flag & ""), 1), 3, 1, 2), New List(Of String), WrCodes(bareano), WrSplitList(companystr & ""), False, WrFlag(byRepeatInv), False, Val(showTaxDetail & "") = 1, False, "dd/MM/yyyy", "Sale Report Bill Copy, Party Wise [DateWise]", LoginOperator, letterformat, True)
     End Sub
 
     Public Sub MR_BillCopyPrdWise(myform, constring, dt1, dt2, cdt1, cdt2, t, grp, stm, prd, LoginOperator, pmsUseFastMode)
@@ -247,7 +247,7 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub MR_InterstateInOut(myform, constring, TDT1, TDT2, cdt1, cdt2, FrmSelect, NatureQtyAmt, RS_CLNO, ICparty, AdvFilter, Ratio, NatureType, RType, LoginOperator)
-        WrittenReportFill(myform, constring, "Inter State In / Out Report", WrSql_STATE, CDate(cdt1), CDate(cdt2), 1, LoginOperator, 0)
+        WrInterstate(myform, constring, CDate(cdt1), CDate(cdt2), Val(FrmSelect & ""), Val(NatureType & ""), Val(RType & ""), Val(ICparty & ""), Val(AdvFilter & ""), Val(Ratio & ""), LoginOperator)
     End Sub
 
     Public Sub MR_DailyProductReport(myform, constring, ds1, ds2, cdt1, cdt2, Count, groupcodecap, BrandCode, CategoryCode, rateflag, rejflag, blankbills, printflag, rejcheck, Optional LoginOperator = Nothing, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing)
