@@ -24,6 +24,13 @@ Partial Public Class ReportEssNet
         Return rs
     End Function
 
+    ''' <summary>A field's value as a number; 0 for Null.</summary>
+    Private Function WrNum(ByVal v As Object) As Double
+        If v Is Nothing OrElse IsDBNull(v) Then Return 0
+        If TypeOf v Is String Then Return Val(v)
+        Return Val(Str(v))
+    End Function
+
     ''' <summary>"?, ?, ..." for the codes of a comma list such as "0, 12, 15"; their values go to vals.</summary>
     Private Function WrInList(ByVal codes As String, ByVal vals As List(Of Object)) As String
         Dim s As String = ""
@@ -87,9 +94,9 @@ Partial Public Class ReportEssNet
                     ElseIf c >= sumFrom And c < sumTo Then
                         If Not (TypeOf v Is Integer) Then isInt(c) = False
                         anyVal(c) = True
-                        tot(c) = tot(c) + Val(Str(v))
-                        subt(c) = subt(c) + Val(Str(v))
-                        .set_TextMatrix(r, c, Format(Val(Str(v)), If(TypeOf v Is Integer, "0", "########0.00")))
+                        tot(c) = tot(c) + WrNum(v)
+                        subt(c) = subt(c) + WrNum(v)
+                        .set_TextMatrix(r, c, Format(WrNum(v), If(TypeOf v Is Integer, "0", "########0.00")))
                     ElseIf TypeOf v Is Date Then
                         .set_TextMatrix(r, c, Format(v, "dd/MM/yyyy"))
                     Else
@@ -141,9 +148,9 @@ Partial Public Class ReportEssNet
             If creditOnly And Not cashOnly Then sql = sql & " and " & t & ".invoicetype=2"
             Dim rs As ADODB.Recordset = WrOpen(cn, sql & " order by " & t & ".invdate, " & t & ".csno, " & t & ".invno", vals)
             Do While Not rs.EOF
-                Dim gross As Double = Val(Str(rs.Fields("gross").Value))
+                Dim gross As Double = WrNum(rs.Fields("gross").Value)
                 Dim it As Integer = Val(rs.Fields("invoicetype").Value & "")
-                bills.Add(New Object() {rs.Fields("invno").Value & "", rs.Fields("invdate").Value, rs.Fields("pname").Value & "", gross, Val(Str(rs.Fields("total").Value)), Val(Str(rs.Fields("prodwisediscount").Value)), Val(Str(rs.Fields("prodwisetax").Value)), Val(Str(rs.Fields("cashdiscount").Value)), Val(Str(rs.Fields("frieght").Value)), Val(Str(rs.Fields("roundedoff").Value)), If(it = 1, gross, 0.0), If(it = 2, gross, 0.0), If(it = 2, Val(Str(rs.Fields("paid").Value)), 0.0), UCase(t), it, rs.Fields("address1").Value & "", rs.Fields("city").Value & "", rs.Fields("districtname").Value & "", rs.Fields("phone1").Value & "", rs.Fields("sexe").Value & "", If(eInvoice > 0, rs.Fields("irn").Value & "", "")})
+                bills.Add(New Object() {rs.Fields("invno").Value & "", rs.Fields("invdate").Value, rs.Fields("pname").Value & "", gross, WrNum(rs.Fields("total").Value), WrNum(rs.Fields("prodwisediscount").Value), WrNum(rs.Fields("prodwisetax").Value), WrNum(rs.Fields("cashdiscount").Value), WrNum(rs.Fields("frieght").Value), WrNum(rs.Fields("roundedoff").Value), If(it = 1, gross, 0.0), If(it = 2, gross, 0.0), If(it = 2, WrNum(rs.Fields("paid").Value), 0.0), UCase(t), it, rs.Fields("address1").Value & "", rs.Fields("city").Value & "", rs.Fields("districtname").Value & "", rs.Fields("phone1").Value & "", rs.Fields("sexe").Value & "", If(eInvoice > 0, rs.Fields("irn").Value & "", "")})
                 rs.MoveNext()
             Loop
             rs.Close()
@@ -151,11 +158,11 @@ Partial Public Class ReportEssNet
             rs = WrOpen(cn, "select " & d & ".invno, " & d & ".taxper, sum(" & d & ".amount) as amt, sum(" & d & ".tax) as tx, sum(" & d & ".quantity+" & d & ".freequantity) as q from " & d & " inner join " & t & " on " & t & ".invno=" & d & ".invno where " & t & ".invdate between ? and ? group by " & d & ".invno, " & d & ".taxper", vals)
             Do While Not rs.EOF
                 Dim key As String = UCase(t) & "|" & rs.Fields("invno").Value
-                Dim tp As Double = Val(Str(rs.Fields("taxper").Value))
+                Dim tp As Double = WrNum(rs.Fields("taxper").Value)
                 taxes.Add(tp)
-                taxAmt(key & "|A" & tp) = Val(Str(rs.Fields("amt").Value))
-                taxAmt(key & "|T" & tp) = Val(Str(rs.Fields("tx").Value))
-                If qty.ContainsKey(key) Then qty(key) = qty(key) + Val(Str(rs.Fields("q").Value)) Else qty(key) = Val(Str(rs.Fields("q").Value))
+                taxAmt(key & "|A" & tp) = WrNum(rs.Fields("amt").Value)
+                taxAmt(key & "|T" & tp) = WrNum(rs.Fields("tx").Value)
+                If qty.ContainsKey(key) Then qty(key) = qty(key) + WrNum(rs.Fields("q").Value) Else qty(key) = WrNum(rs.Fields("q").Value)
                 rs.MoveNext()
             Loop
             rs.Close()
@@ -164,7 +171,7 @@ Partial Public Class ReportEssNet
                 Do While Not rs.EOF
                     Dim key As String = "SALE|" & rs.Fields("invno").Value
                     If Not coll.ContainsKey(key) Then coll(key) = New Double(1) {}
-                    coll(key)(If(UCase(Left(rs.Fields("transdetail").Value & "", 4)) = "CARD", 1, 0)) += Val(Str(rs.Fields("amtreceived").Value))
+                    coll(key)(If(UCase(Left(rs.Fields("transdetail").Value & "", 4)) = "CARD", 1, 0)) += WrNum(rs.Fields("amtreceived").Value)
                     rs.MoveNext()
                 Loop
                 rs.Close()
@@ -298,7 +305,7 @@ Partial Public Class ReportEssNet
             Dim grp As String = If(groupType = 3, rs.Fields("areaname").Value & "", "")
             Dim col As String = Choose(Math.Max(groupType, 1), rs.Fields("sman").Value & "", rs.Fields("districtname").Value & "", rs.Fields("districtname").Value & "")
             Dim pk As String = grp & "|" & Format(p, "yyyyMMdd")
-            Dim g As Double = Val(Str(rs.Fields("gross").Value))
+            Dim g As Double = WrNum(rs.Fields("gross").Value)
             If Not rowKeys.Contains(grp) Then rowKeys.Add(grp)
             If kind = "B" Then
                 WrAddTo(amt, pk & "|N", 1)
@@ -308,7 +315,7 @@ Partial Public Class ReportEssNet
                     WrAddTo(amt, pk & "|B" & col, g)
                 End If
             Else
-                WrAddTo(amt, pk & "|P", g - Val(Str(rs.Fields("cost").Value)))
+                WrAddTo(amt, pk & "|P", g - WrNum(rs.Fields("cost").Value))
             End If
             rs.MoveNext()
         Loop
@@ -341,7 +348,7 @@ Partial Public Class ReportEssNet
             sql = sql & WrInValues(p(1) & ".salespersonno", WrCodes(salesmen), vals)
             Dim rs As ADODB.Recordset = WrOpen(cn, sql, vals)
             Do While Not rs.EOF
-                Dim a As Double = Val(Str(rs.Fields("amt").Value)), pd As Double = Val(Str(rs.Fields("paid").Value))
+                Dim a As Double = WrNum(rs.Fields("amt").Value), pd As Double = WrNum(rs.Fields("paid").Value)
                 rows.Add(New Object() {rs.Fields("mno").Value & "", rs.Fields("mdate").Value, rs.Fields("pname").Value & "", a, pd, a - pd, p(0), rs.Fields("sman").Value & ""})
                 rs.MoveNext()
             Loop
@@ -394,9 +401,9 @@ Partial Public Class ReportEssNet
                 Dim a As String = rs.Fields("party").Value & "", g As String = rs.Fields("groupname").Value & ""
                 Dim key As String = If(byParty, a & vbTab & g, g & vbTab & a) & vbTab & If(showProduct, rs.Fields("product").Value & "", "")
                 If Not sums.ContainsKey(key) Then sums(key) = New Double(2) {}
-                sums(key)(0) += Val(Str(rs.Fields("quantity").Value))
-                sums(key)(1) += Val(Str(rs.Fields("freequantity").Value))
-                sums(key)(2) += Val(Str(rs.Fields("amount").Value))
+                sums(key)(0) += WrNum(rs.Fields("quantity").Value)
+                sums(key)(1) += WrNum(rs.Fields("freequantity").Value)
+                sums(key)(2) += WrNum(rs.Fields("amount").Value)
                 rs.MoveNext()
             Loop
             rs.Close()
@@ -438,7 +445,7 @@ Partial Public Class ReportEssNet
             Dim vals As New List(Of Object) From {cdt1, cdt2}
             Dim rs As ADODB.Recordset = WrOpen(cn, "select " & t & ".invno, " & t & ".invdate, " & t & ".gross, " & t & ".paid, party.pcode, party.pname, district.districtname, area.areaname from ((" & t & " left join party on party.pcode=" & t & ".pcode) left join district on district.districtno=party.partydistrict) left join area on area.areano=district.areano where " & t & ".invdate between ? and ?" & WrInValues("party.pname", names, vals), vals)
             Do While Not rs.EOF
-                bills.Add(New Object() {Choose(by, "", rs.Fields("districtname").Value & " : ", rs.Fields("areaname").Value & " : ") & rs.Fields("pname").Value, rs.Fields("invno").Value & "", rs.Fields("invdate").Value, Val(Str(rs.Fields("gross").Value)), Val(Str(rs.Fields("paid").Value)), rs.Fields("pcode").Value})
+                bills.Add(New Object() {Choose(by, "", rs.Fields("districtname").Value & " : ", rs.Fields("areaname").Value & " : ") & rs.Fields("pname").Value, rs.Fields("invno").Value & "", rs.Fields("invdate").Value, WrNum(rs.Fields("gross").Value), WrNum(rs.Fields("paid").Value), rs.Fields("pcode").Value})
                 rs.MoveNext()
             Loop
             rs.Close()
@@ -448,14 +455,14 @@ Partial Public Class ReportEssNet
         Dim lastParty As String = Nothing
         For Each b As Object() In bills.OrderBy(Function(x) CStr(x(0))).ThenBy(Function(x) CDate(x(2)))
             If withOpening And b(0) <> lastParty Then
-                rows.Add(New Object() {"OPENING", Nothing, Val(Str(ReturnBalance(b(5), cdt1.AddDays(-1), constring))), 0.0, Nothing, Nothing, Nothing, Nothing})
+                rows.Add(New Object() {"OPENING", Nothing, WrNum(ReturnBalance(b(5), cdt1.AddDays(-1), constring)), 0.0, Nothing, Nothing, Nothing, Nothing})
                 keys.Add(b(0))
             End If
             lastParty = b(0)
             Dim row As Object() = {b(1), b(2), b(3), b(4), b(3) - b(4), Nothing, Nothing, Nothing}
             Dim rs As ADODB.Recordset = WrOpen(cn, "select adjustvalue.fromno, [money].mdate, adjustvalue.amount from adjustvalue left join [money] on [money].mno=adjustvalue.fromno where adjustvalue.type=15 and adjustvalue.tono=? order by adjustvalue.orderby", New List(Of Object) From {CStr(b(1))})
             Do While Not rs.EOF
-                row(5) = Val(Str(rs.Fields("amount").Value))
+                row(5) = WrNum(rs.Fields("amount").Value)
                 row(6) = rs.Fields("fromno").Value & ""
                 row(7) = rs.Fields("mdate").Value
                 rows.Add(row)
@@ -509,7 +516,7 @@ Partial Public Class ReportEssNet
                 WrInValues(t & ".pcode", parties, vals) & WrInValues("product.company", companies, vals) & WrInValues(s(8), series, vals), vals)
             Dim sign As Double = If(s(9) = "RETURN", -1, 1)
             Do While Not rs.EOF
-                lines.Add(New Object() {rs.Fields("no").Value & "", rs.Fields("dt").Value, rs.Fields("party").Value & "", rs.Fields("product").Value & "", rs.Fields("batchno").Value & "", sign * Val(Str(rs.Fields("q").Value)), sign * Val(Str(rs.Fields("fq").Value)), sign * Val(Str(rs.Fields("amount").Value)), Val(rs.Fields("tp").Value & ""), sign * Val(Str(rs.Fields("tx").Value)), rs.Fields("godownname").Value & "", s(9)})
+                lines.Add(New Object() {rs.Fields("no").Value & "", rs.Fields("dt").Value, rs.Fields("party").Value & "", rs.Fields("product").Value & "", rs.Fields("batchno").Value & "", sign * WrNum(rs.Fields("q").Value), sign * WrNum(rs.Fields("fq").Value), sign * WrNum(rs.Fields("amount").Value), Val(rs.Fields("tp").Value & ""), sign * WrNum(rs.Fields("tx").Value), rs.Fields("godownname").Value & "", s(9)})
                 rs.MoveNext()
             Loop
             rs.Close()
@@ -540,10 +547,10 @@ Partial Public Class ReportEssNet
     End Sub
 
     ''' <summary>
-    ''' Runs sql with vals and writes its rows under its field names; columns from sumFrom on are
-    ''' totalled, and a change of the value in groupCol (-1: none) closes a group with its total.
+    ''' Runs sql with vals and writes its rows under its field names; columns from sumFrom on (to
+    ''' sumTo - 1 when given) are totalled, and a change of the value in groupCol (-1: none) closes a group with its total.
     ''' </summary>
-    Private Sub WrQueryFill(ByVal myform As Object, ByVal constring As String, ByVal sql As String, ByVal vals As List(Of Object), ByVal sumFrom As Integer, ByVal groupCol As Integer, ByVal title As String, ByVal legend As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal LoginOperator As Object, ByVal letterformat As Object)
+    Private Sub WrQueryFill(ByVal myform As Object, ByVal constring As String, ByVal sql As String, ByVal vals As List(Of Object), ByVal sumFrom As Integer, ByVal groupCol As Integer, ByVal title As String, ByVal legend As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal LoginOperator As Object, ByVal letterformat As Object, Optional ByVal sumTo As Integer = -1)
         Dim cn As New ADODB.Connection
         cn.Open(constring)
         Dim rs As ADODB.Recordset = WrOpen(cn, sql, vals)
@@ -556,7 +563,7 @@ Partial Public Class ReportEssNet
         Do While Not rs.EOF
             Dim row(heads.Count - 1) As Object
             For c As Integer = 0 To heads.Count - 1
-                row(c) = If(c >= sumFrom, CObj(Val(Str(rs.Fields(c).Value))), rs.Fields(c).Value)
+                row(c) = If(c >= sumFrom And (sumTo < 0 Or c < sumTo), CObj(WrNum(rs.Fields(c).Value)), rs.Fields(c).Value)
             Next
             rows.Add(row)
             If groupCol >= 0 Then keys.Add(rs.Fields(groupCol).Value & "")
@@ -564,7 +571,7 @@ Partial Public Class ReportEssNet
         Loop
         rs.Close()
         cn.Close()
-        WrGridFill(myform, heads, rows, If(groupCol >= 0, keys, Nothing), sumFrom, heads.Count, False, "Total", "Total")
+        WrGridFill(myform, heads, rows, If(groupCol >= 0, keys, Nothing), sumFrom, If(sumTo < 0, heads.Count, sumTo), False, "Total", "Total")
         WrShow(myform, constring, title, legend, cdt1, cdt2, LoginOperator, letterformat)
     End Sub
 
@@ -699,9 +706,9 @@ Partial Public Class ReportEssNet
                 Dim dt As Date = CDate(rs.Fields("invdate").Value).Date
                 dates.Add(dt)
                 If Not prods.ContainsKey(key) Then prods(key) = New Object() {0.0, 0.0}
-                prods(key)(0) += Val(Str(rs.Fields("quantity").Value))
-                prods(key)(1) += Val(Str(rs.Fields("val").Value))
-                WrAddTo(qty, key & vbTab & Format(dt, "yyyyMMdd"), Val(Str(rs.Fields("quantity").Value)))
+                prods(key)(0) += WrNum(rs.Fields("quantity").Value)
+                prods(key)(1) += WrNum(rs.Fields("val").Value)
+                WrAddTo(qty, key & vbTab & Format(dt, "yyyyMMdd"), WrNum(rs.Fields("quantity").Value))
                 rs.MoveNext()
             Loop
             rs.Close()
@@ -797,5 +804,29 @@ Partial Public Class ReportEssNet
         Next
         If parts.Count = 0 Then Return
         WrQueryFill(myform, constring, String.Join(" union all ", parts) & " order by 1, 3, 2", vals, 6, 0, If(natureType = 1, "Inter / Intra State In Register", "Inter / Intra State Out Register"), Choose(If(rType = 1 Or rType = 2, rType, 3), " [Interstate]", " [Intrastate]", ""), cdt1, cdt2, LoginOperator, 0)
+    End Sub
+
+    ''' <summary>
+    ''' Company / party / product sale of sale (kind 1), transfer out (2) or both less credit note
+    ''' returns, for the companies, parties and products given (none: all), only lines with free
+    ''' quantity when onlyFree; split gives a row per company, party and product with a total per
+    ''' company, else one per product.
+    ''' </summary>
+    Private Sub WrCompPartyProducts(ByVal myform As Object, ByVal constring As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal kind As Integer, ByVal companies As List(Of String), ByVal parties As List(Of String), ByVal products As List(Of String), ByVal onlyFree As Boolean, ByVal split As Boolean, ByVal LoginOperator As Object, ByVal letterformat As Object)
+        Dim vals As New List(Of Object)
+        Dim parts As New List(Of String)
+        Dim srcs As New List(Of String())
+        For Each t As String In WrDayTables(If(kind = 1 Or kind = 2, kind, 3))
+            srcs.Add({t, t & "detail", "invno", "invdate", "freequantity", "1"})
+        Next
+        srcs.Add({"credit", "creditdetail", "creditno", "creditdate", "quantityfree", "-1"})
+        For Each s As String() In srcs
+            Dim t As String = s(0), d As String = s(1)
+            vals.AddRange({cdt1, cdt2})
+            parts.Add("select company.pname as c, party.pname as p, product.pname as pr, " & s(5) & "*" & d & ".quantity as q, " & s(5) & "*" & d & "." & s(4) & " as f, " & s(5) & "*" & d & ".amount as a from (((" & d & " inner join " & t & " on " & t & "." & s(2) & "=" & d & "." & s(2) & ") left join party on party.pcode=" & t & ".pcode) left join product on product.pno1=" & d & ".pno1) left join party as company on company.pcode=product.company where " & t & "." & s(3) & " between ? and ?" &
+                WrInValues("product.company", companies, vals) & WrInValues(t & ".pcode", parties, vals) & WrInValues(d & ".pno1", products, vals) & If(onlyFree, " and " & d & "." & s(4) & "<>0", ""))
+        Next
+        Dim sql As String = "select " & If(split, "x.c as [Company], x.p as [Party], ", "") & "x.pr as [Product], sum(x.q) as [Qty], sum(x.f) as [Free], sum(x.a) as [Amount] from (" & String.Join(" union all ", parts) & ") as x group by " & If(split, "x.c, x.p, ", "") & "x.pr order by " & If(split, "x.c, x.p, ", "") & "x.pr"
+        WrQueryFill(myform, constring, sql, vals, If(split, 3, 1), If(split, 0, -1), "Company Party Product Report", If(onlyFree, " [Free / Scheme]", ""), cdt1, cdt2, LoginOperator, letterformat)
     End Sub
 End Class

@@ -267,7 +267,7 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub Sk_CompPartyProdReport_160510(myform, constring, mdt1, mdt2, cdt1, cdt2, Gdist, cmpcode, cmpcode1, al, split, prdcode, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "Company Party Product Report", WrSql_SALEBILLPROD, CDate(cdt1), CDate(cdt2), 5, LoginOperator, letterformat)
+        WrCompPartyProducts(myform, constring, CDate(cdt1), CDate(cdt2), Val(Gdist & ""), WrCodes(cmpcode), WrCodes(cmpcode1), WrCodes(prdcode), WrFlag(al), Val(split & "") = 1, LoginOperator, letterformat)
     End Sub
 
     Public Sub IncomeReportAll(myform, constring, dd, db, cdt1, cdt2, db1, db2, da30, di2, di, LoginOperator, RptMenuPath, RptLegend, letterformat)
@@ -300,7 +300,15 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub PurchaseReportBillCopyByProduct(myform, constring, DateString1, DateString2, cdt1, cdt2, Mode, LoginOperator, RptMenuPath, RptLegend, letterformat, pmsUseFastMode)
-        WrittenReportFill(myform, constring, "Purchase Report Bill Copy, Bill By Product", WrSql_PURBILLPROD, CDate(cdt1), CDate(cdt2), 5, LoginOperator, letterformat)
+        ' Mode 1 purchase, 2 transfer in, else both.
+        Dim vals As New List(Of Object)
+        Dim parts As New List(Of String)
+        For Each t As String In {"purchase", "transferin"}
+            If (t = "purchase" And Val(Mode & "") = 2) Or (t = "transferin" And Val(Mode & "") = 1) Then Continue For
+            vals.AddRange({CDate(cdt1), CDate(cdt2)})
+            parts.Add("select " & t & ".sno as [Entry No], " & t & ".sdate as [Date], " & t & ".invno as [Bill No], party.pname as [Party], product.pname as [Product], " & t & "detail.qtybilled as [Qty], " & t & "detail.qtyfree as [Free], " & t & "detail.total as [Amount], '" & UCase(t) & "' as [Type] from ((" & t & " inner join " & t & "detail on " & t & ".sno=" & t & "detail.sno) left join party on " & t & ".pcode=party.pcode) left join product on " & t & "detail.pno1=product.pno1 where " & t & ".sdate between ? and ?")
+        Next
+        WrQueryFill(myform, constring, String.Join(" union all ", parts) & " order by 2, 9, 1", vals, 5, -1, "Purchase Report Bill Copy, Bill By Product", "", CDate(cdt1), CDate(cdt2), LoginOperator, letterformat, 8)
     End Sub
 
     Public Sub StockLedgerProductBatchWise(myform, constring, F, T, cdt1, cdt2, chd, T_Prd, LoginOperator, RptMenuPath, RptLegend, letterformat)
