@@ -829,4 +829,28 @@ Partial Public Class ReportEssNet
         Dim sql As String = "select " & If(split, "x.c as [Company], x.p as [Party], ", "") & "x.pr as [Product], sum(x.q) as [Qty], sum(x.f) as [Free], sum(x.a) as [Amount] from (" & String.Join(" union all ", parts) & ") as x group by " & If(split, "x.c, x.p, ", "") & "x.pr order by " & If(split, "x.c, x.p, ", "") & "x.pr"
         WrQueryFill(myform, constring, sql, vals, If(split, 3, 1), If(split, 0, -1), "Company Party Product Report", If(onlyFree, " [Free / Scheme]", ""), cdt1, cdt2, LoginOperator, letterformat)
     End Sub
+
+    ''' <summary>
+    ''' Party / product sale of sale (kind 2), transfer out (3) or both (else) to the parties given:
+    ''' quantity, free, net weight (free in it when freeInWt), amount, with credit note returns as
+    ''' negative lines when withCredit; byGroup adds the product group, withTax the tax and
+    ''' withCases the quantity in cases (product's noofcase). A total per party.
+    ''' </summary>
+    Private Sub WrPartyProducts(ByVal myform As Object, ByVal constring As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal kind As Integer, ByVal parties As List(Of String), ByVal freeInWt As Boolean, ByVal withCredit As Boolean, ByVal byGroup As Boolean, ByVal withTax As Boolean, ByVal withCases As Boolean, ByVal LoginOperator As Object, ByVal letterformat As Object)
+        Dim vals As New List(Of Object)
+        Dim parts As New List(Of String)
+        Dim srcs As New List(Of String())
+        For Each t As String In WrDayTables(If(kind = 2, 1, If(kind = 3, 2, 3)))
+            srcs.Add({t, t & "detail", "invno", "invdate", "freequantity", "tax", "1"})
+        Next
+        If withCredit Then srcs.Add({"credit", "creditdetail", "creditno", "creditdate", "quantityfree", "taxamount", "-1"})
+        For Each s As String() In srcs
+            Dim t As String = s(0), d As String = s(1), sg As String = s(6) & "*"
+            vals.AddRange({cdt1, cdt2})
+            parts.Add("select party.pname as p, product.groupname as g, product.pname as pr, " & sg & d & ".quantity as q, " & sg & d & "." & s(4) & " as f, " & sg & "(" & d & ".quantity" & If(freeInWt, "+" & d & "." & s(4), "") & ")*product.weight as w, " & sg & d & ".amount as a, " & sg & d & "." & s(5) & " as tx, " & sg & "iif(val(product.noofcase)>0, " & d & ".quantity/val(product.noofcase), 0) as cs from ((" & d & " inner join " & t & " on " & t & "." & s(2) & "=" & d & "." & s(2) & ") left join party on party.pcode=" & t & ".pcode) left join product on product.pno1=" & d & ".pno1 where " & t & "." & s(3) & " between ? and ?" & WrInValues(t & ".pcode", parties, vals))
+        Next
+        Dim sql As String = "select x.p as [Party], " & If(byGroup, "x.g as [Group], ", "") & "x.pr as [Product], sum(x.q) as [Qty], sum(x.f) as [Free], sum(x.w) as [Net Wt], sum(x.a) as [Amount]" & If(withTax, ", sum(x.tx) as [Tax]", "") & If(withCases, ", sum(x.cs) as [Cases]", "") &
+            " from (" & String.Join(" union all ", parts) & ") as x group by x.p, " & If(byGroup, "x.g, ", "") & "x.pr order by x.p, " & If(byGroup, "x.g, ", "") & "x.pr"
+        WrQueryFill(myform, constring, sql, vals, If(byGroup, 3, 2), 0, "Sales Report Party Product Wise Report", Choose(If(kind = 2 Or kind = 3, kind - 1, 3), " [Sale]", " [Transferout]", ""), cdt1, cdt2, LoginOperator, letterformat)
+    End Sub
 End Class
