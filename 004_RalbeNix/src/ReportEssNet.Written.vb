@@ -187,8 +187,8 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub MR_PartyProdUnitVariety(myform, constring, coname, prefix, cdt1, cdt2, sgcode1, pdts, rows, y, c2, shfg, showcases, vntrans, assessyrf2, c1, CheckProdnWise, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        ' The entry passes its options in this order: parties, free not in weight (pdts 1), sales return,
-        ' transfer out return, credit return (c2), sale type (shfg), cases (showcases), tax (vntrans), ..., group wise (c1).
+        ' The entry's options arrive under other names: pdts 0 = free in net weight, c2 = credit return,
+        ' shfg = sale type, showcases = cases, vntrans = with tax, c1 = group wise.
         WrPartyProducts(myform, constring, CDate(cdt1), CDate(cdt2), Val(shfg & ""), WrCodes(sgcode1), Val(pdts & "") = 0, Val(c2 & "") = 1, Val(c1 & "") = 1, Val(vntrans & "") = 1, Val(showcases & "") = 1, LoginOperator, letterformat)
     End Sub
 
