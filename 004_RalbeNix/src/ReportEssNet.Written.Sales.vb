@@ -2,9 +2,9 @@ Option Strict Off
 Option Explicit On
 
 ''' <summary>
-''' Report workers of the sales, day/month and collection families that ReportEssNet.Written.vb
-''' hands on to: each reads the options its entry passes and fills myform.MSHFlexGrid1 through
-''' WrGridFill.
+''' Report workers of the sales, purchase, pack, order, day/month and collection families that
+''' ReportEssNet.Written.vb hands on to: each reads the options its entry passes, runs its SQL with
+''' the values as parameters and fills myform.MSHFlexGrid1 through WrGridFill.
 ''' </summary>
 Partial Public Class ReportEssNet
 
@@ -45,9 +45,9 @@ Partial Public Class ReportEssNet
 
     ''' <summary>
     ''' Writes heads and rows into myform.MSHFlexGrid1. Columns sumFrom to sumTo - 1 are amounts
-    ''' (two decimals, whole numbers for Integer values) and are totalled; a Nothing cell stays blank. Where keys is given, a
-    ''' change of key closes the group with a row "subLabel key" of its sums (after a row naming
-    ''' the key when groupHead); a last row totLabel holds the sums of all rows.
+    ''' (two decimals, whole numbers for Integer values) and are totalled; a Nothing cell stays
+    ''' blank. Where keys is given, a change of key closes the group with a row "subLabel key" of its
+    ''' sums (after a row naming the key when groupHead); a last row totLabel holds all the sums.
     ''' </summary>
     Private Sub WrGridFill(ByVal myform As Object, ByVal heads As List(Of String), ByVal rows As List(Of Object()), ByVal keys As List(Of String), ByVal sumFrom As Integer, ByVal sumTo As Integer, ByVal groupHead As Boolean, ByVal subLabel As String, ByVal totLabel As String)
         Dim n As Integer = heads.Count
