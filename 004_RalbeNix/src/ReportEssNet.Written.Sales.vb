@@ -327,8 +327,9 @@ Partial Public Class ReportEssNet
     End Sub
 
     ''' <summary>
-    ''' Collection [income] report: receipts (vouchers), party debits and party credits by journal
-    ''' as ticked (receipts when none is), kept by adjustment (1 adjusted, 2 un adjusted, 0 all) and,
+    ''' Collection [income] report: receipts (Dr [cash] To Party by voucher), parties credited by
+    ''' journal (Dr To Party) and parties debited by journal (Cr To Party, as negative amounts) as
+    ''' ticked (receipts when none is), kept by adjustment (1 adjusted, 2 un adjusted, 0 all) and,
     ''' for a salesman list, only those salesmen's, grouped by salesman with a total each.
     ''' </summary>
     Private Sub WrIncome(ByVal myform As Object, ByVal constring As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal byVoucher As Boolean, ByVal drJournal As Boolean, ByVal crJournal As Boolean, ByVal adjusted As Integer, ByVal salesmen As String, ByVal LoginOperator As Object, ByVal letterformat As Object)
@@ -337,9 +338,9 @@ Partial Public Class ReportEssNet
         cn.Open(constring)
         Dim rows As New List(Of Object())
         Dim parts As New List(Of String())
-        If byVoucher Then parts.Add({"RECEIPT", "money", "moneydetail", "cramount"})
-        If drJournal Then parts.Add({"DR JOURNAL", "journal", "journaldetail", "dramount"})
-        If crJournal Then parts.Add({"CR JOURNAL", "journal", "journaldetail", "cramount"})
+        If byVoucher Then parts.Add({"RECEIPT", "money", "moneydetail", "cramount", "1"})
+        If drJournal Then parts.Add({"DR JOURNAL", "journal", "journaldetail", "cramount", "1"})
+        If crJournal Then parts.Add({"CR JOURNAL", "journal", "journaldetail", "dramount", "-1"})
         For Each p As String() In parts
             Dim vals As New List(Of Object) From {cdt1, cdt2}
             Dim sql As String = "select " & p(2) & ".mno, " & p(2) & ".mdate, party.pname, " & p(2) & "." & p(3) & " as amt, " & p(2) & ".paid, party1.pname as sman from ((" & p(2) & " left join " & p(1) & " on " & p(1) & ".mno=" & p(2) & ".mno) left join party on party.pcode=" & p(2) & ".pcode) left join party as party1 on party1.pcode=" & p(1) & ".salespersonno where " & p(2) & ".mdate between ? and ? and " & p(2) & "." & p(3) & "<>0"
@@ -349,7 +350,7 @@ Partial Public Class ReportEssNet
             Dim rs As ADODB.Recordset = WrOpen(cn, sql, vals)
             Do While Not rs.EOF
                 Dim a As Double = WrNum(rs.Fields("amt").Value), pd As Double = WrNum(rs.Fields("paid").Value)
-                rows.Add(New Object() {rs.Fields("mno").Value & "", rs.Fields("mdate").Value, rs.Fields("pname").Value & "", a, pd, a - pd, p(0), rs.Fields("sman").Value & ""})
+                rows.Add(New Object() {rs.Fields("mno").Value & "", rs.Fields("mdate").Value, rs.Fields("pname").Value & "", Val(p(4)) * a, If(pd = 0, 0.0, Val(p(4)) * pd), If(a = pd, 0.0, Val(p(4)) * (a - pd)), p(0), rs.Fields("sman").Value & ""})
                 rs.MoveNext()
             Loop
             rs.Close()

@@ -98,7 +98,7 @@ Public Class SalesWorkerTests
     Public Sub IncomeDrToPartyByJournalUnAdjustedListsOnlyThatJournalLine()
         Answer("1,1,0 1,2,1 2,2,1 2,3,0")
         r.IncomeReportAll_main(f, cs, True, d1, d2, 0, New Object(100, 20) {}, "op", "", "", 1)
-        Assert.Equal({"J1|07/12/2026|RAM STORES|70.00|0.00|70.00|DR JOURNAL|S1", "Total|||70.00|0.00|70.00||"}, Rows())
+        Assert.Equal({"J1|07/12/2026|SHYAM|70.00|20.00|50.00|DR JOURNAL|S1", "Total|||70.00|20.00|50.00||"}, Rows())
         Assert.EndsWith("[Un Adjusted] From : 01/11/2026 To : 31/12/2026", f.Label3.Text)
     End Sub
 End Class
