@@ -1,9 +1,9 @@
 Imports System.Data.OleDb
 Imports Xunit
 
-' The sales, day/month and collection report workers (issue 20) on a small company database: two
-' sale bills (cash 1, credit 2) and one transfer out in December, salesmen S1 / S2, HQtrs in two
-' areas, a receipt and two journals.
+' The sales, day/month and collection report workers (issue 20) through their entries on a small
+' company database: three sale bills (cash 11, credit 12 and 13) and a cash transfer out, a receipt
+' and a journal that credits one party and debits the other.
 Public Class SalesWorkerTests
     Implements IDisposable
     Private Const Db As String = "pms004s.accdb"
@@ -14,27 +14,15 @@ Public Class SalesWorkerTests
 
     Public Sub New()
         JetStandIn.Jet.CreateDatabase(Db, SchemaScript("pms.sql"))
-        Exec("insert into area (areano,areaname) values (1,'EAST');insert into area (areano,areaname) values (2,'WEST');" &
-             "insert into district (districtno,districtname,areano) values (1,'PATNA',1);insert into district (districtno,districtname,areano) values (2,'PUNE',2);" &
-             "insert into party (pcode,pname,partydistrict) values (7,'RAM STORES',1);insert into party (pcode,pname,partydistrict) values (8,'SHYAM',2);" &
-             "insert into party (pcode,pname,accounttype) values (30,'S1',30);insert into party (pcode,pname,accounttype) values (31,'S2',30);" &
-             "insert into product (pno1,pname,purchaserate,groupname) values (3,'PARACETAMOL',40,'TABLETS');insert into adjustvalue (fromno,tono,amount,type,orderby) values ('R1','12',300,15,1);" &
-             "insert into sale (invno,invdate,pcode,gross,paid,invoicetype,salespersonno) values ('11',#12/05/2026#,7,500,0,1,30);" &
-             "insert into sale (invno,invdate,pcode,gross,paid,invoicetype,salespersonno) values ('12',#12/20/2026#,8,900,300,2,31);" &
-             "insert into sale (invno,invdate,pcode,gross,paid,invoicetype,salespersonno) values ('13',#11/20/2026#,7,100,0,2,30);" &
-             "insert into transferout (invno,invdate,pcode,gross,invoicetype,salespersonno) values ('T1',#12/05/2026#,8,250,1,31);" &
-             "insert into saledetail (invno,pno1,quantity,freequantity,rate,discount,amount,taxper,tax) values ('11',3,10,0,50,20,480,5,20);" &
-             "insert into saledetail (invno,pno1,quantity,freequantity,rate,discount,amount,taxper,tax) values ('12',3,10,2,90,0,800,12,100);" &
-             "insert into saledetail (invno,pno1,quantity,freequantity,rate,discount,amount,taxper,tax) values ('13',3,2,0,50,0,100,5,0);" &
-             "insert into transferoutdetail (invno,pno1,quantity,rate,amount) values ('T1',3,5,50,250);" &
-             "insert into rscollectiondetail (invno,mno,amtreceived,transdetail) values ('11','C1',500,'CARD');" &
-             "insert into [money] (mno,mdate,salespersonno) values ('R1',#12/06/2026#,31);" &
+        Exec("insert into party (pcode,pname) values (7,'RAM STORES');insert into party (pcode,pname) values (8,'SHYAM');insert into party (pcode,pname,accounttype) values (30,'S1',30);" &
+             "insert into sale (invno,invdate,pcode,gross,invoicetype) values ('11',#12/05/2026#,7,500,1);" &
+             "insert into sale (invno,invdate,pcode,gross,invoicetype) values ('12',#12/20/2026#,8,900,2);" &
+             "insert into sale (invno,invdate,pcode,gross,invoicetype) values ('13',#11/20/2026#,7,100,2);" &
+             "insert into saledetail (invno,quantity,rate,discount) values ('11',10,50,20);insert into saledetail (invno,quantity,rate) values ('12',10,90);insert into saledetail (invno,quantity,rate) values ('13',2,50);" &
+             "insert into transferout (invno,invdate,pcode,gross,invoicetype) values ('T1',#12/05/2026#,8,250,1);" &
              "insert into moneydetail (mno,mdate,pcode,cramount,paid) values ('R1',#12/06/2026#,8,300,300);" &
-             "insert into pack (invno,invdate,pcode) values ('31',#12/04/2026#,7);insert into packdetail (invno,pno1,quantity,amount) values ('31',3,6,300);insert into pack (invno,invdate,pcode) values ('32',#12/04/2026#,8);insert into packdetail (invno,pno1,quantity,amount) values ('32',3,4,200);" &
-             "insert into companyorder (sno,[date],pcode) values (51,#12/02/2026#,8);insert into companyorderdetail (sno,pno1,quantity,releaseqty,amount) values (51,3,20,20,800);insert into companyorder (sno,[date],pcode) values (52,#12/03/2026#,7);insert into companyorderdetail (sno,pno1,quantity,releaseqty,amount) values (52,3,20,5,800);" &
-             "insert into purchase (sno,invdate,pcode) values ('5',#12/03/2026#,8);insert into purchasedetail (sno,pno1,qtybilled,qtyfree,total) values ('5',3,50,5,1250);insert into transferin (sno,invdate,pcode) values ('6',#12/03/2026#,8);insert into transferindetail (sno,pno1,qtybilled,qtyfree,total) values ('6',3,10,0,300);" &
              "insert into journal (mno,mdate,salespersonno) values ('J1',#12/07/2026#,30);" &
-             "insert into journaldetail (mno,mdate,pcode,dramount,paid) values ('J1',#12/07/2026#,7,70,0);" &
+             "insert into journaldetail (mno,mdate,pcode,dramount) values ('J1',#12/07/2026#,7,70);" &
              "insert into journaldetail (mno,mdate,pcode,cramount,paid) values ('J1',#12/07/2026#,8,70,20)")
     End Sub
 
