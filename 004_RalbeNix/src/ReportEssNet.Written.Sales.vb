@@ -226,6 +226,9 @@ Partial Public Class ReportEssNet
     ''' columns of the codes under a row per area of codes2), 0 overall. showProfit adds sale less
     ''' purchase cost; actAmtMode 1 / 2 adds the SALE AMT column of qty * rate (less discount).
     ''' </summary>
+    ''' <summary>The day report's period, to which GetDwmActAmtDailyMap keeps its month and week rows.</summary>
+    Private WrDwmFrom, WrDwmTo As Date
+
     Private Sub WrDayReport(ByVal myform As Object, ByVal constring As String, ByVal rType As Integer, ByVal period As Integer, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal groupType As Integer, ByVal codes As String, ByVal codes2 As String, ByVal showProfit As Boolean, ByVal actAmtMode As Integer, ByVal title As String, ByVal LoginOperator As Object, ByVal letterformat As Object)
         Dim cn As New ADODB.Connection
         cn.Open(constring)
@@ -270,6 +273,8 @@ Partial Public Class ReportEssNet
             Loop
         Next
         WrGridFill(myform, heads, rows, If(groupType = 3, keys, Nothing), 1, heads.Count, True, "TOTAL", "G TOTAL")
+        WrDwmFrom = cdt1.Date
+        WrDwmTo = cdt2.Date
         If actAmtMode > 0 Then AddDwmActAmtColumn(myform, cn, rType, If(period = 2 Or period = 3, period, 1), codes, actAmtMode, groupType, codes2)
         FormatDwmGrandTotalRows(myform)
         cn.Close()

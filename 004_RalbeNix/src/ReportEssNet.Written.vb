@@ -102,13 +102,19 @@ Partial Public Class ReportEssNet
     ''' <summary>
     ''' Sale amount per "area|MM/dd/yyyy" from dtFrom to dtTo (MM/dd/yyyy) of sale (P_RTYPE 1),
     ''' transfer out (2) or both: qty * rate, less discount for ActAmtMode 2. FilterType 1 / 2 / 3
-    ''' keeps the salesmen / HQtrs of FilterCode (3 also the areas of FilterCode2, and names the area).
+    ''' keeps the salesmen / HQtrs of FilterCode (3 also the areas of FilterCode2, and names the area);
+    ''' the dates stay within the day report's period.
     ''' </summary>
     Private Function GetDwmActAmtDailyMap(ByVal Con As ADODB.Connection, ByVal P_RTYPE As Integer, ByVal dtFrom As String, ByVal dtTo As String, ByVal FilterCode As String, ByVal ActAmtMode As Integer, ByVal FilterType As Integer, ByVal FilterCode2 As String) As Dictionary(Of String, Double)
         Dim map As New Dictionary(Of String, Double)
         For Each t As String In WrDayTables(P_RTYPE)
             Dim d As String = t & "detail"
-            Dim vals As New List(Of Object) From {Date.ParseExact(dtFrom, "MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture), Date.ParseExact(dtTo, "MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture)}
+            Dim d1 As Date = Date.ParseExact(dtFrom, "MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture), d2 As Date = Date.ParseExact(dtTo, "MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture)
+            If WrDwmTo > Date.MinValue Then
+                If d1 < WrDwmFrom Then d1 = WrDwmFrom
+                If d2 > WrDwmTo Then d2 = WrDwmTo
+            End If
+            Dim vals As New List(Of Object) From {d1, d2}
             Dim rs As ADODB.Recordset = WrOpen(Con, "select " & t & ".invdate, " & d & ".quantity*" & d & ".rate" & If(ActAmtMode = 2, "-" & d & ".discount", "") & " as amt, " & WrDaySelect(t, "(" & d & " inner join " & t & " on " & t & ".invno=" & d & ".invno)", FilterType, FilterCode, FilterCode2, vals), vals)
             Do While Not rs.EOF
                 WrAddTo(map, If(FilterType = 3, rs.Fields("areaname").Value & "", "") & "|" & Format(rs.Fields("invdate").Value, "MM/dd/yyyy"), Val(Str(rs.Fields("amt").Value)))
