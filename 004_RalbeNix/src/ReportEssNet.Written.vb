@@ -99,15 +99,29 @@ Partial Public Class ReportEssNet
         Return ReturnBalanceSingleLedger(pcode, cdtt, constring, IIf(Val(qtype & "") = 2, 0, 1), IIf(Val(qtype & "") = 1, 0, 1))
     End Function
 
-    ''' <summary>Sale amount (sale.gross) per bill date from dtFrom to dtTo (MM/dd/yyyy).</summary>
+    ''' <summary>
+    ''' Sale amount per "area|MM/dd/yyyy" from dtFrom to dtTo (MM/dd/yyyy) of sale (P_RTYPE 1),
+    ''' transfer out (2) or both: qty * rate, less discount for ActAmtMode 2. FilterType 1 / 2 / 3
+    ''' keeps the salesmen / HQtrs of FilterCode (3 also the areas of FilterCode2, and names the area);
+    ''' the dates stay within the day report's period.
+    ''' </summary>
     Private Function GetDwmActAmtDailyMap(ByVal Con As ADODB.Connection, ByVal P_RTYPE As Integer, ByVal dtFrom As String, ByVal dtTo As String, ByVal FilterCode As String, ByVal ActAmtMode As Integer, ByVal FilterType As Integer, ByVal FilterCode2 As String) As Dictionary(Of String, Double)
         Dim map As New Dictionary(Of String, Double)
-        Dim rs As ADODB.Recordset = OpenByDateRange(Con, "select invdate, sum(gross) as amt from sale where invdate between ? and ? group by invdate", dtFrom, dtTo)
-        Do While Not rs.EOF
-            map(Format(rs.Fields("invdate").Value, "MM/dd/yyyy")) = Val(Str(rs.Fields("amt").Value))
-            rs.MoveNext()
-        Loop
-        rs.Close()
+        For Each t As String In WrDayTables(P_RTYPE)
+            Dim d As String = t & "detail"
+            Dim d1 As Date = Date.ParseExact(dtFrom, "MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture), d2 As Date = Date.ParseExact(dtTo, "MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture)
+            If WrDwmTo > Date.MinValue Then
+                If d1 < WrDwmFrom Then d1 = WrDwmFrom
+                If d2 > WrDwmTo Then d2 = WrDwmTo
+            End If
+            Dim vals As New List(Of Object) From {d1, d2}
+            Dim rs As ADODB.Recordset = WrOpen(Con, "select " & t & ".invdate, " & d & ".quantity*" & d & ".rate" & If(ActAmtMode = 2, "-" & d & ".discount", "") & " as amt, " & WrDaySelect(t, "(" & d & " inner join " & t & " on " & t & ".invno=" & d & ".invno)", FilterType, FilterCode, FilterCode2, vals), vals)
+            Do While Not rs.EOF
+                WrAddTo(map, If(FilterType = 3, rs.Fields("areaname").Value & "", "") & "|" & Format(rs.Fields("invdate").Value, "MM/dd/yyyy"), Val(Str(rs.Fields("amt").Value)))
+                rs.MoveNext()
+            Loop
+            rs.Close()
+        Next
         Return map
     End Function
 
@@ -116,7 +130,7 @@ Partial Public Class ReportEssNet
         Dim d2 As Date = Date.ParseExact(dtTo, "MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture)
         Dim amt As Double
         Do While d <= d2
-            If map.ContainsKey(Format(d, "MM/dd/yyyy")) Then amt = amt + map(Format(d, "MM/dd/yyyy"))
+            If map.ContainsKey(aptName & "|" & Format(d, "MM/dd/yyyy")) Then amt = amt + map(aptName & "|" & Format(d, "MM/dd/yyyy"))
             d = d.AddDays(1)
         Loop
         Return amt
@@ -141,134 +155,145 @@ Partial Public Class ReportEssNet
     Private Const WrSql_STATE As String = "select party.state as [State], count(sale.invno) as [Bills], sum(sale.gross) as [Amount] from sale left join party on sale.pcode=party.pcode where sale.invdate between ? and ? group by party.state order by party.state"
 
     Public Sub MR_PartyProdUnitVariety(myform, constring, coname, prefix, cdt1, cdt2, sgcode1, pdts, rows, y, c2, shfg, showcases, vntrans, assessyrf2, c1, CheckProdnWise, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "Sales Report Party Product Wise Report", WrSql_SALEPROD, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
+        ' The entry's options arrive under other names: pdts 0 = free in net weight, c2 = credit return,
+        ' shfg = sale type, showcases = cases, vntrans = with tax, c1 = group wise.
+        WrPartyProducts(myform, constring, CDate(cdt1), CDate(cdt2), Val(shfg & ""), WrCodes(sgcode1), Val(pdts & "") = 0, Val(c2 & "") = 1, Val(c1 & "") = 1, Val(vntrans & "") = 1, Val(showcases & "") = 1, LoginOperator, letterformat)
     End Sub
 
     Public Sub AS_PrepairGroupPartyWiseSaleReport_240911(myform, constring, ProductCode, PartyCode, BillSeries, ProductBool, BillSeriesbool, ShowProductFlag)
-        WrittenReportFill(myform, constring, "Group Party Wise Sale Report", WrSql_SALEPARTY, Module1.cdt1, Module1.cdt2, 1, "", 0)
+        WrGroupPartySale(myform, constring, Module1.cdt1, Module1.cdt2, ProductCode & "", PartyCode & "", BillSeries & "", ProductBool & "", WrFlag(BillSeriesbool), Val(ShowProductFlag & "") = 1, Module1.LoginOperator)
     End Sub
 
     Public Sub CreditpartyWiseDateWise(myform, constring, fromdate, todate, cdt1, cdt2, Searchcity, cSaleBilllength, billseriescnt, billseriesselect, typeofbillstring, initialdate, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "Credit Note Party Wise Date Wise Report", WrSql_CREDIT, CDate(cdt1), CDate(cdt2), 3, LoginOperator, letterformat)
+        WrCreditParty(myform, constring, CDate(cdt1), CDate(cdt2), WrSplitList(Searchcity & ""), WrSplitList(billseriesselect & ""), WrSplitList(typeofbillstring & ""), LoginOperator, letterformat)
     End Sub
 
     Public Sub SalesCreditRegister(myform, constring, dt1, dt2, cdt1, cdt2, Qry, Cusparty_INV_NO, LoginOperator, RptMenuPath, RptLegend, a11)
-        WrittenReportFill(myform, constring, "Sales Credit Register", WrSql_CREDIT, CDate(cdt1), CDate(cdt2), 3, LoginOperator, 0)
+        WrSalesCreditRegister(myform, constring, CDate(cdt1), CDate(cdt2), Val(Qry & ""), Cusparty_INV_NO & "", LoginOperator)
     End Sub
 
     Public Sub EInvoiceSaleBillAll(myform, constring, CddtFrom, CddtTo, cdt1, cdt2, scol3, EInvoiceDetail, UseOnlyPrintToPDF, Chkrejected, dateTo, StChk1, StNChk2, StNChk3, LoginOperator, RptMenuPath, RptLegend, RaiseJournalInSale)
-        WrittenReportFill(myform, constring, "E-Invoice Sale Report Bill Wise", WrSql_SALEBILL, CDate(cdt1), CDate(cdt2), 3, LoginOperator, 0)
+        WrSaleBills(myform, constring, CDate(cdt1), CDate(cdt2), Val(scol3 & ""), WrFlag(EInvoiceDetail), WrFlag(UseOnlyPrintToPDF), WrFlag(Chkrejected), WrFlag(StChk1), WrFlag(StNChk2), WrFlag(StNChk3), LoginOperator, 0, 1)
     End Sub
 
     Public Sub MR_EInvoiceSaleReportBillAll(myform, constring, CddtFrom, CddtTo, cdt1, cdt2, scol3, EInvoiceDetail, UseOnlyPrintToPDF, Chkrejected, dateTo, StChk1, RaiseJournalInSale, StNChk2, StNChk3, StNChk4, LoginOperator, RptMenuPath, RptLegend, a19)
-        WrittenReportFill(myform, constring, "E-Invoice Sale Report Bill Wise", WrSql_SALEBILL, CDate(cdt1), CDate(cdt2), 3, LoginOperator, 0)
+        WrSaleBills(myform, constring, CDate(cdt1), CDate(cdt2), Val(scol3 & ""), WrFlag(EInvoiceDetail), WrFlag(UseOnlyPrintToPDF), WrFlag(Chkrejected), WrFlag(StChk1), WrFlag(StNChk2), WrFlag(StNChk3), LoginOperator, 0, If(WrFlag(StNChk4), 2, 1))
     End Sub
 
     Public Sub SaleReportBillAll(myform, constring, fromDate, toDate, cdt1, cdt2, rptrptopt, ord, rptdisptotalqty, a9, rptshowdate, rptshowcollectiondtl, rptshowonlycashbill, rptshowonlycreditbill, LoginOperator, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing, Optional showinv1 = Nothing, Optional letterformat = Nothing)
-        WrittenReportFill(myform, constring, "Sale Report Bill Wise", WrSql_SALEBILL, CDate(cdt1), CDate(cdt2), 3, LoginOperator, letterformat)
+        WrSaleBills(myform, constring, CDate(cdt1), CDate(cdt2), Val(rptrptopt & ""), WrFlag(ord), WrFlag(rptdisptotalqty), WrFlag(a9), WrFlag(rptshowcollectiondtl), WrFlag(rptshowonlycashbill), WrFlag(rptshowonlycreditbill), LoginOperator, letterformat)
     End Sub
 
     Public Sub MR_SaleReportBillAll(myform, constring, fromDate, toDate, cdt1, cdt2, rptrptopt, ord, rptdisptotalqty, a9, rptshowdate, rptshowcollectiondtl, showinv1, rptshowonlycashbill, rptshowonlycreditbill, LoginOperator, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing, Optional a18 = Nothing)
-        WrittenReportFill(myform, constring, "Sale Report Bill Wise", WrSql_SALEBILL, CDate(cdt1), CDate(cdt2), 3, LoginOperator, 0)
+        WrSaleBills(myform, constring, CDate(cdt1), CDate(cdt2), Val(rptrptopt & ""), WrFlag(ord), WrFlag(rptdisptotalqty), WrFlag(a9), WrFlag(rptshowcollectiondtl), WrFlag(rptshowonlycashbill), WrFlag(rptshowonlycreditbill), LoginOperator, 0)
     End Sub
 
     Public Sub SalesAnalysisByInvoiceHead(myform, constring, mydate, ad1, cdt1, cdt2, CommaSepratedCustomer, zz, HQTR, chckflg1, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "Sales Analysis By Invoice Head", WrSql_SALEBILL, CDate(cdt1), CDate(cdt2), 3, LoginOperator, letterformat)
+        WrInvoiceHead(myform, constring, CDate(cdt1), CDate(cdt2), Val(zz & ""), WrCodes(CommaSepratedCustomer), HQTR & "", LoginOperator, letterformat)
     End Sub
 
     Public Sub SaleReportBillCopyByProduct(myform, constring, frmdd1, frmdd2, cdt1, cdt2, FStr, toStr, typ, cstr2, wGodownFlag, billseriessizestring, actualdate, billcopybyproduct, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "Sale Report Bill Copy, Bill By Product", WrSql_SALEBILLPROD, CDate(cdt1), CDate(cdt2), 5, LoginOperator, letterformat)
+        WrBillCopy(myform, constring, CDate(cdt1), CDate(cdt2), Choose(If(Val(typ & "") = 2 Or Val(typ & "") = 3, Val(typ & ""), 1), 3, 1, 2), WrCodes(FStr), WrCodes(cstr2), New List(Of String), Val(billcopybyproduct & "") = 1, False, True, False, Val(wGodownFlag & "") = 1, "dd/MM/yyyy", "Sale Report Bill Copy, Bill By Product", LoginOperator, letterformat)
     End Sub
 
     Public Sub SaleReportBillCopyByProductDatewise(myform, constring, bdatefrom, bdateto, cdt1, cdt2, chkvoucherseries, chkvoucherseries3, chkvoucherseries4, yf1stdate, chkvoucherseries5, chkvoucherseries6, ReadPcodeSpecific, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional letterformat = Nothing, Optional a17 = Nothing, Optional selction = Nothing, Optional byqty = Nothing)
-        WrittenReportFill(myform, constring, "Sale Report Bill Copy, Bill By Product [DateWise]", WrSql_SALEBILLPROD, CDate(cdt1), CDate(cdt2), 5, LoginOperator, letterformat)
+        WrBillCopy(myform, constring, CDate(cdt1), CDate(cdt2), Choose(If(Val(chkvoucherseries & "") = 2 Or Val(chkvoucherseries & "") = 3, Val(chkvoucherseries & ""), 1), 3, 1, 2), New List(Of String), WrCodes(chkvoucherseries4), WrSplitList(chkvoucherseries3 & ""), False, WrFlag(ReadPcodeSpecific), Val(selction & "") = 1, Val(chkvoucherseries6 & "") = 1, False, If(Val(byqty & "") = 1, "dd-MMM-yy", "dd/MM/yyyy"), "Sale Report Bill Copy, Bill By Product [DateWise]", LoginOperator, letterformat)
     End Sub
 
     Public Sub SaleReportBillCopyByPartyCustomDatewise(myform, constring, txtfromdate, txttodate, cdt1, cdt2, Flag, companystr, bareano, cm, TaxArr, showTaxDetail, byRepeatInv, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "Sale Report Bill Copy, Party Wise [DateWise]", WrSql_SALEBILLPROD, CDate(cdt1), CDate(cdt2), 5, LoginOperator, letterformat)
+        WrBillCopy(myform, constring, CDate(cdt1), CDate(cdt2), Choose(If(Val(Flag & "") = 2 Or Val(Flag & "") = 3, Val(Flag & ""), 1), 3, 1, 2), New List(Of String), WrCodes(bareano), WrSplitList(companystr & ""), False, WrFlag(byRepeatInv), False, Val(showTaxDetail & "") = 1, False, "dd/MM/yyyy", "Sale Report Bill Copy, Party Wise [DateWise]", LoginOperator, letterformat, True)
     End Sub
 
     Public Sub MR_BillCopyPrdWise(myform, constring, dt1, dt2, cdt1, cdt2, t, grp, stm, prd, LoginOperator, pmsUseFastMode)
-        WrittenReportFill(myform, constring, "Bill Copy Product Wise Report", WrSql_SALEBILLPROD, CDate(cdt1), CDate(cdt2), 5, LoginOperator, 0)
+        WrOrders(myform, constring, CDate(cdt1), CDate(cdt2), "orderin", 2, Val(t & "") = 1, WrCodes(grp), WrCodes(stm), WrSplitList(prd & ""), "Pending Order Product Wise", LoginOperator, 0)
     End Sub
 
     Public Sub MR_BillCopyHqtrSalesmanPrdWise(myform, constring, p_Dt1, p_Dt2, cdt1, cdt2, hqtrflag, partybuffer, productbuffer, districtbuffer, LoginOperator)
-        WrittenReportFill(myform, constring, "Bill Copy HQtr / Salesman Product Wise Report", WrSql_SALEBILLPROD, CDate(cdt1), CDate(cdt2), 5, LoginOperator, 0)
+        WrOrders(myform, constring, CDate(cdt1), CDate(cdt2), "orderin", 2, Val(hqtrflag & "") = 1, New List(Of String), WrCodes(productbuffer), New List(Of String), "Pending Order Product Wise HQtr / Salesman", LoginOperator, 0, WrCodes(partybuffer), WrCodes(districtbuffer))
     End Sub
 
     Public Sub SK_StateBillWiseSale(myform, constring, strDateFR, strDateTo, cdt1, cdt2, TempSelectionType, TempSelectionProductValue, LoginOperator, RptMenuPath, RptLegend, a11, billstate)
-        WrittenReportFill(myform, constring, "State Wise Bill Wise Sale Report", WrSql_STATE, CDate(cdt1), CDate(cdt2), 1, LoginOperator, 0)
+        WrStateBills(myform, constring, CDate(cdt1), CDate(cdt2), Val(TempSelectionType & ""), WrCodes(TempSelectionProductValue), WrFlag(billstate), LoginOperator)
     End Sub
 
     Public Sub MR_InterstateInOut(myform, constring, TDT1, TDT2, cdt1, cdt2, FrmSelect, NatureQtyAmt, RS_CLNO, ICparty, AdvFilter, Ratio, NatureType, RType, LoginOperator)
-        WrittenReportFill(myform, constring, "Inter State In / Out Report", WrSql_STATE, CDate(cdt1), CDate(cdt2), 1, LoginOperator, 0)
+        WrInterstate(myform, constring, CDate(cdt1), CDate(cdt2), Val(FrmSelect & ""), Val(NatureType & ""), Val(RType & ""), Val(ICparty & ""), Val(AdvFilter & ""), Val(Ratio & ""), LoginOperator)
     End Sub
 
     Public Sub MR_DailyProductReport(myform, constring, ds1, ds2, cdt1, cdt2, Count, groupcodecap, BrandCode, CategoryCode, rateflag, rejflag, blankbills, printflag, rejcheck, Optional LoginOperator = Nothing, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing)
-        WrittenReportFill(myform, constring, "Daily Product Report", WrSql_SALEPROD, CDate(cdt1), CDate(cdt2), 1, LoginOperator, 0)
+        WrDailyProducts(myform, constring, CDate(cdt1), CDate(cdt2), Val(Count & ""), WrSplitList(groupcodecap & ""), Val(BrandCode & "") = 2, Val(rateflag & ""), WrFlag(rejflag), Val(blankbills & "") <> 1, WrFlag(printflag), WrFlag(rejcheck), LoginOperator)
     End Sub
 
     Public Sub MRV_CompGroupBillProd(myform, constring, VarDdate1, VarDdate2, cdt1, cdt2, VariableSorttype, CompGroupCode, VariableSelectedGroupList, Vartolevelval, VarCheck, tormenexCn10, TormeNex_Cn10date1, TormeNex_Cn10date2, Optional LoginOperator = Nothing, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing, Optional letterformat = Nothing)
-        WrittenReportFill(myform, constring, "Company Group Bill Product Report", WrSql_SALEBILLPROD, CDate(cdt1), CDate(cdt2), 5, LoginOperator, letterformat)
+        WrCompGroupProducts(myform, constring, CDate(cdt1), CDate(cdt2), Val(VariableSorttype & ""), WrCodes(CompGroupCode), False, "Company Wise Group Wise Product Report", LoginOperator, letterformat)
     End Sub
 
     Public Sub MRV_CompGroupBillProdCommission(myform, constring, VarDdate1, VarDdate2, cdt1, cdt2, VariableSorttype, CompGroupCode, VariableSelectedGroupList, Vartolevelval, VarCheck, tormenexCn10, TormeNex_Cn10date1, TormeNex_Cn10date2, Optional LoginOperator = Nothing, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing, Optional letterformat = Nothing)
-        WrittenReportFill(myform, constring, "Company Group Bill Product Commission Report", WrSql_SALEBILLPROD, CDate(cdt1), CDate(cdt2), 5, LoginOperator, letterformat)
+        WrCompGroupProducts(myform, constring, CDate(cdt1), CDate(cdt2), Val(VariableSorttype & ""), WrCodes(CompGroupCode), True, "Company Wise Group Wise Product Commission Report", LoginOperator, letterformat)
     End Sub
 
     Public Sub MR_CompGroupBillProd(myform, constring, cb, dh, cdt1, cdt2, UserCriteriaColno3, item, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "Company Group Bill Product Report", WrSql_SALEBILLPROD, CDate(cdt1), CDate(cdt2), 5, LoginOperator, letterformat)
+        WrCompGroupProducts(myform, constring, CDate(cdt1), CDate(cdt2), Val(UserCriteriaColno3 & ""), WrCodes(item), False, "Company Wise Group Wise Product Report", LoginOperator, letterformat)
     End Sub
 
     Public Sub Sk_CompPartyProdReport_160510(myform, constring, mdt1, mdt2, cdt1, cdt2, Gdist, cmpcode, cmpcode1, al, split, prdcode, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "Company Party Product Report", WrSql_SALEBILLPROD, CDate(cdt1), CDate(cdt2), 5, LoginOperator, letterformat)
+        WrCompPartyProducts(myform, constring, CDate(cdt1), CDate(cdt2), Val(Gdist & ""), WrCodes(cmpcode), WrCodes(cmpcode1), WrCodes(prdcode), WrFlag(al), Val(split & "") = 1, LoginOperator, letterformat)
     End Sub
 
     Public Sub IncomeReportAll(myform, constring, dd, db, cdt1, cdt2, db1, db2, da30, di2, di, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "Collection [Income] Report", WrSql_COLLECTION, CDate(cdt1), CDate(cdt2), 3, LoginOperator, letterformat)
+        WrIncome(myform, constring, CDate(cdt1), CDate(cdt2), Val(db1 & "") = 1, Val(db2 & "") = 1, Val(da30 & "") = 1, Val(di2 & ""), di & "", LoginOperator, letterformat)
     End Sub
 
     Public Sub Sk_BillwisePaymentdetail_040210(myform, cnn, constring, cdate1, cdate2, pflag, RejectBs, sbi, sparty, spartyQuery, SPARTYLIST, SPARTY1, opval, letterformat)
-        WrittenReportFill(myform, constring, "Bill Wise Payment Detail Report", WrSql_COLLECTION, Module1.cdt1, Module1.cdt2, 3, "", letterformat)
+        WrBillPayments(myform, constring, Module1.cdt1, Module1.cdt2, Val(pflag & ""), Val(sbi & ""), SPARTYLIST & "", Val(opval & "") = 1, Module1.LoginOperator, letterformat)
     End Sub
 
     Public Sub ProductWisePackReport(myform, constring, pfdt, ptdt, cdt1, cdt2, invnosstr, yearstart, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrittenReportFill(myform, constring, "Pack Report Product Wise", WrSql_PACK, CDate(cdt1), CDate(cdt2), 4, LoginOperator, letterformat)
+        Dim vals As New List(Of Object) From {CDate(cdt1), CDate(cdt2)}
+        WrQueryFill(myform, constring, "select pack.invno as [Pack No], pack.invdate as [Date], party.pname as [Party], product.pname as [Product], packdetail.quantity as [Qty], packdetail.freequantity as [Free], packdetail.amount as [Amount] from ((pack inner join packdetail on pack.invno=packdetail.invno) left join party on pack.pcode=party.pcode) left join product on packdetail.pno1=product.pno1 where pack.invdate between ? and ?" & WrInValues("pack.invno", WrSplitList(invnosstr & ""), vals) & " order by product.pname, pack.invdate, pack.invno", vals, 4, 3, "Pack Report Product Wise", "", CDate(cdt1), CDate(cdt2), LoginOperator, letterformat)
     End Sub
 
     Public Sub SaleOrderChallan(myform, constring, cdate1, cdate2, cdt1, cdt2, pname1, pname2, groupname, pmsUseFastMode)
-        WrittenReportFill(myform, constring, "Sale Order Challan Report", WrSql_SALEORDER, CDate(cdt1), CDate(cdt2), 4, "", 0)
+        WrOrders(myform, constring, CDate(cdt1), CDate(cdt2), "orderin", -1, False, WrCodes(pname1), WrCodes(pname2), WrSplitList(groupname & ""), "Sale Order Challan Report", Module1.LoginOperator, 0)
     End Sub
 
     Public Sub MR_PurchaseOrd(myform, constring, dt1, dt2, cdt1, cdt2, cuno, cuno1, sg, sg1, sg2, LoginOperator, pmsUseFastMode)
-        WrittenReportFill(myform, constring, "Purchase Order Report", WrSql_PURORDER, CDate(cdt1), CDate(cdt2), 4, LoginOperator, 0)
+        WrOrders(myform, constring, CDate(cdt1), CDate(cdt2), "companyorder", Val(cuno & ""), Val(cuno1 & "") = 1, WrCodes(sg), WrCodes(sg1), WrSplitList(sg2 & ""), "Purchase Order Report", LoginOperator, 0)
     End Sub
 
     Public Sub MR_PurchaseOrdChln(myform, constring, strdt1, strdt2, cdt1, cdt2, G1Option, G2Option, sSelect, sSelect1, sSelect2, LoginOperator)
-        WrittenReportFill(myform, constring, "Purchase Order Challan Report", WrSql_PURORDER, CDate(cdt1), CDate(cdt2), 4, LoginOperator, 0)
+        WrOrders(myform, constring, CDate(cdt1), CDate(cdt2), "companyorder", Val(G1Option & ""), Val(G2Option & "") = 1, WrCodes(sSelect), WrCodes(sSelect1), WrSplitList(sSelect2 & ""), "Purchase Order Challan Report", LoginOperator, 0)
     End Sub
 
     Public Sub ProductWisePurchaseReport(myform, constring, strcdt1, strcdt2, cdt1, cdt2, pname, tmpcbCorp, tmpcheck1, PRVYEARDATE, LoginOperator, RptMenuPath, RptLegend, letterformat, pmsUseFastMode)
-        WrittenReportFill(myform, constring, "Purchase Report Product Wise", WrSql_PURPROD, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
+        WrPurchaseProducts(myform, constring, CDate(cdt1), CDate(cdt2), Choose(If(Val(tmpcbCorp & "") = 2 Or Val(tmpcbCorp & "") = 3, Val(tmpcbCorp & ""), 1), 3, 1, 2), WrCodes(pname), Val(tmpcheck1 & "") = 1, LoginOperator, letterformat)
     End Sub
 
     Public Sub PurchaseReportBillCopyByProduct(myform, constring, DateString1, DateString2, cdt1, cdt2, Mode, LoginOperator, RptMenuPath, RptLegend, letterformat, pmsUseFastMode)
-        WrittenReportFill(myform, constring, "Purchase Report Bill Copy, Bill By Product", WrSql_PURBILLPROD, CDate(cdt1), CDate(cdt2), 5, LoginOperator, letterformat)
+        ' Mode 1 purchase, 2 transfer in, else both.
+        Dim vals As New List(Of Object)
+        Dim parts As New List(Of String)
+        For Each t As String In {"purchase", "transferin"}
+            If (t = "purchase" And Val(Mode & "") = 2) Or (t = "transferin" And Val(Mode & "") = 1) Then Continue For
+            vals.AddRange({CDate(cdt1), CDate(cdt2)})
+            parts.Add("select " & t & ".sno as [Entry No], " & t & ".sdate as [Date], " & t & ".invno as [Bill No], party.pname as [Party], product.pname as [Product], " & t & "detail.qtybilled as [Qty], " & t & "detail.qtyfree as [Free], " & t & "detail.total as [Amount], '" & UCase(t) & "' as [Type] from ((" & t & " inner join " & t & "detail on " & t & ".sno=" & t & "detail.sno) left join party on " & t & ".pcode=party.pcode) left join product on " & t & "detail.pno1=product.pno1 where " & t & ".sdate between ? and ?")
+        Next
+        WrQueryFill(myform, constring, String.Join(" union all ", parts) & " order by 2, 9, 1", vals, 5, -1, "Purchase Report Bill Copy, Bill By Product", "", CDate(cdt1), CDate(cdt2), LoginOperator, letterformat, 8)
     End Sub
 
     Public Sub SK_DayReport(myform, constring, option1, option2, minstr, maxstr, cdt1, cdt2, HqtrAmtOK, LoginOperator, RptMenuPath, RptLegend, letterformat, ShowNetAmt)
-        WrittenReportFill(myform, constring, "Day Report", WrSql_DAY, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
+        WrDayReport(myform, constring, Val(option1 & ""), Val(option2 & ""), CDate(cdt1), CDate(cdt2), 0, "", "", WrFlag(HqtrAmtOK), Val(ShowNetAmt & ""), "Day Report OverAll", LoginOperator, letterformat)
     End Sub
 
     Public Sub RG_DayReportHqtr(myform, option1, option2, constring, minstr, maxstr, cdt1, cdt2, HqtrNo, HqtrAmtOK, LoginOperator, RptMenuPath, RptLegend, letterformat, ShowNetAmt)
-        WrittenReportFill(myform, constring, "Day Report HQtr Wise", WrSql_DAY, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
+        WrDayReport(myform, constring, Val(option1 & ""), Val(option2 & ""), CDate(cdt1), CDate(cdt2), 2, HqtrNo & "", "", WrFlag(HqtrAmtOK), Val(ShowNetAmt & ""), "Day Report HQtr Wise", LoginOperator, letterformat)
     End Sub
 
     Public Sub RG_DayReportSalesMan(myform, option1, option2, constring, minstr, maxstr, cdt1, cdt2, HqtrNo, HqtrAmtOK, LoginOperator, RptMenuPath, RptLegend, letterformat, ShowNetAmt)
-        WrittenReportFill(myform, constring, "Day Report Salesman Wise", WrSql_DAY, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
+        WrDayReport(myform, constring, Val(option1 & ""), Val(option2 & ""), CDate(cdt1), CDate(cdt2), 1, HqtrNo & "", "", WrFlag(HqtrAmtOK), Val(ShowNetAmt & ""), "Day Report Salesman Wise", LoginOperator, letterformat)
     End Sub
 
     Public Sub MR_DayReportArea(myform, option1, option2, constring, minstr, maxstr, cdt1, cdt2, HqtrNo, SalesPersonNo, HqtrAmtOK, LoginOperator, RptMenuPath, RptLegend, letterformat, ShowNetAmt)
-        WrittenReportFill(myform, constring, "Day Report Area Wise", WrSql_DAY, CDate(cdt1), CDate(cdt2), 1, LoginOperator, letterformat)
+        WrDayReport(myform, constring, Val(option1 & ""), Val(option2 & ""), CDate(cdt1), CDate(cdt2), 3, HqtrNo & "", SalesPersonNo & "", WrFlag(HqtrAmtOK), Val(ShowNetAmt & ""), "Day Report Area Wise", LoginOperator, letterformat)
     End Sub
 End Class
