@@ -3,71 +3,9 @@ Option Explicit On
 
 ''' <summary>
 ''' Report workers and helpers that the entries call and that stand nowhere else in the part.
-''' Each worker runs one query of its family for the dates cdt1 to cdt2 and fills the report form
-''' through WrittenReportFill, in the way the other workers fill myform.MSHFlexGrid1.
+''' The workers of each family share one routine (ReportEssNet.Written.Sales.vb, .Stock.vb).
 ''' </summary>
 Partial Public Class ReportEssNet
-
-    ''' <summary>
-    ''' Binds each ? of sql to cdt1, cdt2, cdt1, ... in turn, writes the field names as headings and
-    ''' the rows into myform.MSHFlexGrid1, then a Total row over the columns from sumFrom on. Sets
-    ''' the captions, shows the form for letterformat 0 (hides it otherwise) and logs the run.
-    ''' </summary>
-    Private Sub WrittenReportFill(ByVal myform As Object, ByVal constring As String, ByVal title As String, ByVal sql As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal sumFrom As Integer, ByVal LoginOperator As Object, ByVal letterformat As Object)
-        On Error Resume Next
-        Dim cn As New ADODB.Connection
-        cn.Open(constring)
-        Dim cmd As New ADODB.Command
-        cmd.ActiveConnection = cn
-        cmd.CommandText = sql
-        Dim i, c, r As Integer
-        For i = 1 To UBound(Split(sql, "?"))
-            cmd.Parameters.Append(cmd.CreateParameter("d" & i, ADODB.DataTypeEnum.adDate, ADODB.ParameterDirectionEnum.adParamInput, , IIf(i Mod 2 = 1, cdt1, cdt2)))
-        Next
-        Dim rs As New ADODB.Recordset
-        rs.Open(cmd, , ADODB.CursorTypeEnum.adOpenStatic)
-        Dim tot(rs.Fields.Count) As Double
-        With myform.MSHFlexGrid1
-            .Redraw = False
-            .Clear()
-            .Rows = 1
-            .set_Cols(rs.Fields.Count)
-            .FixedRows = 1
-            .FixedCols = 0
-            For c = 0 To rs.Fields.Count - 1
-                .set_TextMatrix(0, c, rs.Fields(c).Name)
-                .set_ColWidth(c, IIf(c < sumFrom, 2500, 1400))
-            Next
-            Do While rs.State = 1 AndAlso Not rs.EOF
-                .Rows = .Rows + 1
-                r = .Rows - 1
-                For c = 0 To rs.Fields.Count - 1
-                    If c >= sumFrom Then
-                        tot(c) = tot(c) + Val(Str(rs.Fields(c).Value))
-                        .set_TextMatrix(r, c, Format(Val(Str(rs.Fields(c).Value)), "########0.00"))
-                    ElseIf TypeOf rs.Fields(c).Value Is Date Then
-                        .set_TextMatrix(r, c, Format(rs.Fields(c).Value, "dd/MM/yyyy"))
-                    Else
-                        .set_TextMatrix(r, c, rs.Fields(c).Value & "")
-                    End If
-                Next
-                rs.MoveNext()
-            Loop
-            .Rows = .Rows + 1
-            r = .Rows - 1
-            .set_TextMatrix(r, 0, "Total")
-            For c = sumFrom To rs.Fields.Count - 1
-                .set_TextMatrix(r, c, Format(tot(c), "########0.00"))
-            Next
-            .Redraw = True
-        End With
-        myform.Text = title
-        myform.Label3.Text = title & " From : " & Format(cdt1, "dd/MM/yyyy") & " To : " & Format(cdt2, "dd/MM/yyyy")
-        If Val(letterformat & "") = 0 Then myform.Show() Else myform.Hide()
-        WriteUserlog(myform.Text, myform.Label3.Text, constring, LoginOperator & "")
-        rs.Close()
-        cn.Close()
-    End Sub
 
     ''' <summary>Hides the report form's option frame before a new run.</summary>
     Public Sub ReportHideObject(ByVal myform As Object)
@@ -140,19 +78,6 @@ Partial Public Class ReportEssNet
         Return SumDwmActAmtFromMap(GetDwmActAmtDailyMap(Con, P_RTYPE, dtFrom, dtTo, FilterCode, ActAmtMode, FilterType, FilterCode2), dtFrom, dtTo, aptName)
     End Function
 
-    Private Const WrSql_COLLECTION As String = "select moneydetail.mno as [Receipt No], moneydetail.mdate as [Date], party.pname as [Party], moneydetail.cramount as [Amount] from moneydetail left join party on moneydetail.pcode=party.pcode where moneydetail.mdate between ? and ? and moneydetail.cramount<>0 order by moneydetail.mdate, moneydetail.mno"
-    Private Const WrSql_CREDIT As String = "select credit.creditno as [Credit No], credit.creditdate as [Date], party.pname as [Party], credit.gross as [Amount] from credit left join party on credit.pcode=party.pcode where credit.creditdate between ? and ? order by credit.creditdate, credit.creditno"
-    Private Const WrSql_DAY As String = "select sale.invdate as [Date], count(sale.invno) as [Bills], sum(sale.gross) as [Amount] from sale where sale.invdate between ? and ? group by sale.invdate order by sale.invdate"
-    Private Const WrSql_PACK As String = "select pack.invno as [Pack No], pack.invdate as [Date], party.pname as [Party], product.pname as [Product], packdetail.quantity as [Qty], packdetail.freequantity as [Free], packdetail.amount as [Amount] from ((pack inner join packdetail on pack.invno=packdetail.invno) left join party on pack.pcode=party.pcode) left join product on packdetail.pno1=product.pno1 where pack.invdate between ? and ? order by pack.invdate, pack.invno"
-    Private Const WrSql_PURBILLPROD As String = "select purchase.sno as [Entry No], purchase.sdate as [Date], purchase.invno as [Bill No], party.pname as [Party], product.pname as [Product], purchasedetail.qtybilled as [Qty], purchasedetail.qtyfree as [Free], purchasedetail.total as [Amount] from ((purchase inner join purchasedetail on purchase.sno=purchasedetail.sno) left join party on purchase.pcode=party.pcode) left join product on purchasedetail.pno1=product.pno1 where purchase.sdate between ? and ? order by purchase.sdate, purchase.sno"
-    Private Const WrSql_PURORDER As String = "select companyorder.sno as [Order No], companyorder.date as [Date], party.pname as [Party], product.pname as [Product], companyorderdetail.quantity as [Qty], companyorderdetail.releaseqty as [Released], companyorderdetail.amount as [Amount] from ((companyorder inner join companyorderdetail on companyorder.sno=companyorderdetail.sno) left join party on companyorder.pcode=party.pcode) left join product on companyorderdetail.pno1=product.pno1 where companyorder.date between ? and ? order by companyorder.date, companyorder.sno"
-    Private Const WrSql_PURPROD As String = "select product.pname as [Product], sum(purchasedetail.qtybilled) as [Qty], sum(purchasedetail.qtyfree) as [Free], sum(purchasedetail.total) as [Amount] from (purchasedetail inner join purchase on purchasedetail.sno=purchase.sno) left join product on purchasedetail.pno1=product.pno1 where purchase.sdate between ? and ? group by product.pname order by product.pname"
-    Private Const WrSql_SALEBILL As String = "select sale.invno as [Bill No], sale.invdate as [Date], party.pname as [Party], sale.gross as [Amount] from sale left join party on sale.pcode=party.pcode where sale.invdate between ? and ? order by sale.invdate, sale.invno"
-    Private Const WrSql_SALEBILLPROD As String = "select sale.invno as [Bill No], sale.invdate as [Date], party.pname as [Party], product.pname as [Product], saledetail.batchno as [Batch], saledetail.quantity as [Qty], saledetail.freequantity as [Free], saledetail.amount as [Amount] from ((sale inner join saledetail on sale.invno=saledetail.invno) left join party on sale.pcode=party.pcode) left join product on saledetail.pno1=product.pno1 where sale.invdate between ? and ? order by sale.invdate, sale.invno"
-    Private Const WrSql_SALEORDER As String = "select orderin.sno as [Order No], orderin.date as [Date], party.pname as [Party], product.pname as [Product], orderindetail.quantity as [Qty], orderindetail.releaseqty as [Released], orderindetail.amount as [Amount] from ((orderin inner join orderindetail on orderin.sno=orderindetail.sno) left join party on orderin.pcode=party.pcode) left join product on orderindetail.pno1=product.pno1 where orderin.date between ? and ? order by orderin.date, orderin.sno"
-    Private Const WrSql_SALEPARTY As String = "select party.pname as [Party], count(sale.invno) as [Bills], sum(sale.gross) as [Amount] from sale left join party on sale.pcode=party.pcode where sale.invdate between ? and ? group by party.pname order by party.pname"
-    Private Const WrSql_SALEPROD As String = "select product.pname as [Product], sum(saledetail.quantity) as [Qty], sum(saledetail.freequantity) as [Free], sum(saledetail.amount) as [Amount] from (saledetail inner join sale on saledetail.invno=sale.invno) left join product on saledetail.pno1=product.pno1 where sale.invdate between ? and ? group by product.pname order by product.pname"
-    Private Const WrSql_STATE As String = "select party.state as [State], count(sale.invno) as [Bills], sum(sale.gross) as [Amount] from sale left join party on sale.pcode=party.pcode where sale.invdate between ? and ? group by party.state order by party.state"
 
     Public Sub MR_PartyProdUnitVariety(myform, constring, coname, prefix, cdt1, cdt2, sgcode1, pdts, rows, y, c2, shfg, showcases, vntrans, assessyrf2, c1, CheckProdnWise, LoginOperator, RptMenuPath, RptLegend, letterformat)
         ' The entry's options arrive under other names: pdts 0 = free in net weight, c2 = credit return,
