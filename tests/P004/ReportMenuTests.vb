@@ -5,22 +5,33 @@ Imports Xunit
 ' start loads it.
 Public Class ReportMenuTests
     Private ReadOnly t As New P002Db(
-        "insert into party (pcode,pname,accounttype) values (8,'CIPLA LTD',2)",
-        "insert into product (pno1,pname) values (3,'PARACETAMOL')", "insert into product (pno1,pname) values (4,'CROCIN')",
+        "insert into party (pcode,pname,accounttype) values (8,'CIPLA LTD',2)", "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)",
+        "insert into product (pno1,pname,company) values (3,'PARACETAMOL','8')", "insert into product (pno1,pname) values (4,'CROCIN')",
         "insert into groupaccount (groupaccno,groupname,grouptype,groupunder) values (1,'CAPITAL','L',0)",
         "insert into purchase (sno,sdate,type,invno,invdate,pcode,invamt) values ('5',#12/03/2026#,'PUR','P-1',#12/02/2026#,8,1400)",
         "insert into purchasedetail (sno,pno1,batchno,qtybilled,total,netamount) values ('5',3,'B1',50,1250,1250)",
         "insert into purchasedetail (sno,pno1,batchno,qtybilled,total,netamount) values ('5',4,'C1',10,150,150)",
-        "insert into sale (invno,invdate,pcode,gross) values (11,#12/05/2026#,8,500)")
-    Private ReadOnly f As New PmsAcFrNet4.Form11JK
+        "insert into sale (invno,invdate,pcode,gross,paid,type) values (11,#12/05/2026#,7,500,200,'SL')",
+        "insert into saledetail (invno,pno1,batchno,quantity,freequantity,rate,amount,taxper,tax) values (11,3,'B1',10,1,50,500,12,60)",
+        "insert into stock (pno1,batchno,quantity,netrate,purchaserate) values (3,'B1',40,30,25)",
+        "insert into moneydetail (mno,mdate,pcode,cramount) values ('R1',#12/06/2026#,7,200)",
+        "insert into pack (invno,invdate,pcode) values (31,#12/04/2026#,7)", "insert into packdetail (invno,pno1,quantity,amount) values (31,3,6,300)",
+        "insert into orderin (sno,[date],pcode) values (41,#12/02/2026#,7)", "insert into orderindetail (sno,pno1,quantity,amount) values (41,3,20,1000)")
+    ' Off the screen: the window's header row sets a hand cursor through user32, which Mono lacks.
+    Private ReadOnly f As New PmsAcFrNet4.Form11JK With {.StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-3000, 0)}
 
-    ''' <summary>Runs the entry as the menu does (one dialog answer a selection dialog) and shows the window.</summary>
+    ''' <summary>Runs the entry as the menu does, each selection dialog answered in turn (accepted when no answer is given).</summary>
     Private Function Run(entry As String, ParamArray answers() As Action(Of Form)) As Object
-        For Each a In answers.Reverse()
-            Dim nextOne = a
-            Modal.WhenShown("SK_FrmCusparty", nextOne)
-        Next
+        Dim tm As New Timer With {.Interval = 50}, n As Integer = 0
+        AddHandler tm.Tick, Sub()
+                                Dim x = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(d) d.Name = "SK_FrmCusparty" AndAlso d.Visible)
+                                If x Is Nothing Then Exit Sub
+                                If n < answers.Length Then answers(n)(x) Else Accept(x)
+                                n += 1
+                            End Sub
+        tm.Start()
         Run = CallByName(New RalbeNix.ReportEssNet, entry, CallType.Method, f, t.Con.ConnectionString, True, New Date(2026, 12, 1), New Date(2026, 12, 31), 0, New Object(100, 20) {}, "op")
+        tm.Stop()
         f.Show()
     End Function
 
@@ -54,7 +65,30 @@ Public Class ReportMenuTests
     Public Sub SaleBillsRunOnAcceptAndNotOnReject()
         Run("SaleReportBillAll_Main", Sub(x) CType(Modal.Ctl(x, "Command2"), Button).PerformClick())
         Assert.True(f.MSHFlexGrid1.Rows <= 1)
-        Run("SaleReportBillAll_Main", AddressOf Accept, AddressOf Accept)
+        Run("SaleReportBillAll_Main")
         Assert.Equal("11", Cell(1, 0))
+    End Sub
+    <Fact>
+    Public Sub PurchaseBillCopyOfAllTypesShowsTheBillsProductLines()
+        Run("PurchaseReportBillCopy_Main")
+        Assert.Equal("PUR-5", Cell(1, 0))
+        Assert.Equal("PARACETAMOL", Cell(1, 5))
+        Assert.Equal("CROCIN", Cell(2, 5))
+        Assert.Equal("1400.00", Cell(3, 11))
+    End Sub
+
+    ''' <summary>One entry of each other family, its selection dialogs accepted: a cell worked out by hand from the rows above.</summary>
+    <Theory>
+    <InlineData("PackReportBillAll_Main", 5, 2, "RAM STORES")>
+    <InlineData("NK_OrderinProductwise220713_Main", 3, 1, "20.0")>
+    <InlineData("SK_PartyOutStandingReport_Main", 4, 7, "300.00")>
+    <InlineData("IncomeReportAll_main", 1, 3, "200.00")>
+    <InlineData("StockLedgerProduct_MAIN", 10, 8, "16.0")>
+    <InlineData("ProfitProductWise_Main", 3, 3, "330.00")>
+    <InlineData("SK_DayReport_Main", 1, 2, "500.00")>
+    <InlineData("RG_CommodityWiseSale_Main", 1, 2, "60.00")>
+    Public Sub FamilyReportShowsItsFigure(entry As String, row As Integer, col As Integer, expected As String)
+        Run(entry)
+        Assert.Equal(expected, Cell(row, col))
     End Sub
 End Class
