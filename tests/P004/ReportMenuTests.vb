@@ -92,3 +92,35 @@ Public Class ReportMenuTests
         Assert.Equal(expected, Cell(row, col))
     End Sub
 End Class
+
+' The Reports menu of the start itself: each line names a report entry, and its item runs the
+' report into a report window inside the main window.
+Public Class ReportMenuStartTests
+    <Fact>
+    Public Sub MenuLinesNameEntriesAndAnItemOpensItsReportWindow()
+        For Each r As String In Pms.StartUp.Reports
+            Dim entry As String = r.Split("|"c)(2)
+            Dim cls As Type = If(entry.StartsWith("ReportTelvilioNet."), GetType(RalbeNix.ReportTelvilioNet), GetType(RalbeNix.ReportEssNet))
+            Assert.True(cls.GetMethod(entry.Substring(entry.IndexOf(".") + 1), Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.IgnoreCase) IsNot Nothing, entry)
+        Next
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "pmsrpt" & Guid.NewGuid().ToString("N")), settings As String = dir & ".settings"
+        IO.File.WriteAllText(settings, IO.File.ReadAllText(IO.Path.Combine(Pms.StartUp.Home, "pms.settings")).Replace("DataFolder=data", "DataFolder=" & dir))
+        Dim title As String = Nothing
+        Modal.WhenShown("JK_FrmLogOutInJK", Sub(f)
+                                                Modal.Ctl(f, "Text1").Text = "programmer"
+                                                Modal.Ctl(f, "Text2").Text = "pms"
+                                                CType(Modal.Ctl(f, "Command1"), Button).PerformClick()
+                                            End Sub)
+        Modal.WhenShown("MDIForm1", Sub(f)
+                                        If Not f.IsMdiContainer Then Exit Sub
+                                        Dim m = CType(f, PmsUserRightsNet4.MDIForm1)
+                                        CType(m.mnuutlrptana.DropDownItems("mnurptMasters / Listings"), ToolStripMenuItem).DropDownItems("mnurptAccountGroupListing").PerformClick()
+                                        title = m.MdiChildren.OfType(Of PmsAcFrNet4.Form11JK).Single(Function(c) c.Visible).Label3.Text
+                                        f.Close()
+                                    End Sub)
+        Pms.StartUp.Main({settings})
+        Assert.Equal("List Of The Account Group", title)
+        IO.Directory.Delete(dir, True)
+        IO.File.Delete(settings)
+    End Sub
+End Class
