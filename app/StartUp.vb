@@ -283,7 +283,9 @@ Public Module StartUp
             Mdi.mnuutlcustomreport.DropDownItems.Add(New ToolStripMenuItem(name, Nothing, Sub() AdvancedReport(name), "mnuutlcustomreport" & name))
         Next
         ' 004's weekly automatic report, when its settings file is there.
-        Call New RalbeNix.AutoReportAccSetting().generate(New PmsAcFrNet4.Form11JK With {.MdiParent = Mdi}, ADOStrcnn)
+        Dim auto As New PmsAcFrNet4.Form11JK With {.MdiParent = Mdi}
+        Call New RalbeNix.AutoReportAccSetting().generate(auto, ADOStrcnn)
+        If Not auto.Visible Then auto.Dispose()
         WatchMenu(Mdi.MainMenu1.Items)
     End Sub
 

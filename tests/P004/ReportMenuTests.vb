@@ -86,7 +86,7 @@ Public Class ReportMenuTests
     <InlineData("StockLedgerProduct_MAIN", 10, 8, "16.0")>
     <InlineData("ProfitProductWise_Main", 3, 3, "330.00")>
     <InlineData("SK_DayReport_Main", 1, 2, "500.00")>
-    <InlineData("RG_CommodityWiseSale_Main", 1, 2, "60.00")>
+    <InlineData("RG_CommodityWiseSale_Main", 1, 8, "60.00")>
     Public Sub FamilyReportShowsItsFigure(entry As String, row As Integer, col As Integer, expected As String)
         Run(entry)
         Assert.Equal(expected, Cell(row, col))
