@@ -193,6 +193,9 @@ Public Module StartUp
     ''' the copy it starts takes the first start's file from PMS_SETTINGS and comes back to the menu item used last.</summary>
     Public Sub Main(ByVal args As String())
         Application.EnableVisualStyles()
+        ' Mono's masked boxes and date pickers drop KeyPress and CloseUp, which the parts' date dialogs act in.
+        Static dropped As MonoControlEvents
+        If dropped Is Nothing AndAlso Type.GetType("Mono.Runtime") IsNot Nothing Then dropped = New MonoControlEvents : Application.AddMessageFilter(dropped)
         Environment.SetEnvironmentVariable("PMS_SETTINGS", If(args.Length > 0 AndAlso File.Exists(args(0)), args(0), If(Environment.GetEnvironmentVariable("PMS_SETTINGS"), Path.Combine(Home, "pms.settings"))))
         ReadSettings(Environment.GetEnvironmentVariable("PMS_SETTINGS"))
         OpenDatabases()
@@ -283,7 +286,9 @@ Public Module StartUp
             Mdi.mnuutlcustomreport.DropDownItems.Add(New ToolStripMenuItem(name, Nothing, Sub() AdvancedReport(name), "mnuutlcustomreport" & name))
         Next
         ' 004's weekly automatic report, when its settings file is there.
-        Call New RalbeNix.AutoReportAccSetting().generate(New PmsAcFrNet4.Form11JK With {.MdiParent = Mdi}, ADOStrcnn)
+        Dim weekly As New PmsAcFrNet4.Form11JK With {.MdiParent = Mdi}
+        Call New RalbeNix.AutoReportAccSetting().generate(weekly, ADOStrcnn)
+        If Not weekly.Visible Then weekly.Dispose()
         WatchMenu(Mdi.MainMenu1.Items)
     End Sub
 

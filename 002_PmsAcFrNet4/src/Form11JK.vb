@@ -189,7 +189,7 @@ Public Class Form11JK
     Private Sub MSHFlexGrid1_MouseMoveEvent(ByVal sender As Object, ByVal e As AxMSHierarchicalFlexGridLib.DMSHFlexGridEvents_MouseMoveEvent) Handles MSHFlexGrid1.MouseMoveEvent
         With MSHFlexGrid1
             If .MouseRow = 0 Then
-                SetCursor(LoadCursor(0, IDC_HAND))
+                System.Windows.Forms.Cursor.Current = Cursors.Hand
             End If
             If mDragging Then
                 mColTo = .MouseCol

@@ -1,0 +1,45 @@
+Imports System.ComponentModel
+Imports System.Reflection
+Imports System.Runtime.CompilerServices
+
+''' <summary>
+''' Events that Mono's Windows Forms drops and the parts act in, raised as Windows raises them. The
+''' start adds this message filter under Mono only.
+''' - MaskedTextBox: Mono's OnKeyPress puts a typed character into the mask itself and never raises
+'''   KeyPress. Here a character for a masked box goes as on Windows: the form's key preview, the
+'''   box's KeyPress handlers (which may change or take the character), then the mask.
+''' - DateTimePicker: Mono hides the drop-down calendar without raising CloseUp; here it is raised
+'''   when the calendar is hidden.
+''' </summary>
+Public Class MonoControlEvents
+    Implements IMessageFilter
+    Private Const WM_CHAR As Integer = &H102
+    Private Shared ReadOnly Inst As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
+    Private Shared ReadOnly KeyPressKey As Object = GetType(Control).GetField("KeyPressEvent", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing)
+    Private Shared ReadOnly Hooked As New ConditionalWeakTable(Of DateTimePicker, Object)
+
+    Public Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
+        Dim c As Control = Control.FromHandle(m.HWnd)
+        Try
+            If TypeOf c Is DateTimePicker Then HookCloseUp(c)
+            Dim box = TryCast(c, MaskedTextBox)
+            If m.Msg <> WM_CHAR OrElse box Is Nothing OrElse box.Mask = "" OrElse GetType(Control).GetField("suppressing_key_press", Inst).GetValue(box) Then Return False
+            Dim args As Object() = {m}
+            If box.Parent IsNot Nothing AndAlso GetType(Control).GetMethod("ProcessKeyPreview", Inst).Invoke(box.Parent, args) Then Return True
+            Dim e As New KeyPressEventArgs(ChrW(CType(args(0), Message).WParam.ToInt32))
+            Dim h = TryCast(CType(GetType(Component).GetProperty("Events", Inst).GetValue(box), EventHandlerList)(KeyPressKey), KeyPressEventHandler)
+            If h IsNot Nothing Then h(box, e)
+            If Not e.Handled Then GetType(MaskedTextBox).GetMethod("OnKeyPress", Inst).Invoke(box, {e})
+        Catch ex As Exception
+            Application.OnThreadException(If(TypeOf ex Is TargetInvocationException, ex.InnerException, ex))
+        End Try
+        Return TypeOf c Is MaskedTextBox AndAlso m.Msg = WM_CHAR
+    End Function
+
+    Private Shared Sub HookCloseUp(ByVal p As DateTimePicker)
+        If Hooked.TryGetValue(p, Nothing) Then Exit Sub
+        Hooked.Add(p, Nothing)
+        Dim cal As Control = GetType(DateTimePicker).GetField("month_calendar", Inst).GetValue(p)
+        AddHandler cal.VisibleChanged, Sub() If Not cal.Visible Then GetType(DateTimePicker).GetMethod("OnCloseUp", Inst).Invoke(p, {EventArgs.Empty})
+    End Sub
+End Class
