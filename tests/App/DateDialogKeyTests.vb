@@ -4,7 +4,8 @@ Imports PmsUserRightsNet4
 
 ' From the start: Reports > Inventory/Stock & Account Report > Sales > Bill Wise Sale Report All.
 ' The dates are typed into 004's date dialog as key presses (WM_CHAR, as the keyboard sends them)
-' and Enter in the To box accepts them; the report runs for that range.
+' and Enter in the To box accepts them; the report runs for that range, and the mouse may pass over
+' its header row.
 Public Class DateDialogKeyTests
     Private ReadOnly dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "pms25" & Guid.NewGuid().ToString("N"))
     Private ReadOnly settings As String = dir & ".settings"
@@ -60,6 +61,11 @@ Public Class DateDialogKeyTests
                                         For r As Integer = 1 To g.Rows - 1
                                             rows &= g.get_TextMatrix(r, 0) & ";"
                                         Next
+                                        Try ' the mouse over the header row
+                                            GetType(Control).GetMethod("OnMouseMove", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(g, {New MouseEventArgs(MouseButtons.None, 0, 5, 5, 0)})
+                                        Catch ex As Exception
+                                            rows &= ex.InnerException.GetType().Name
+                                        End Try
                                         f.Close()
                                     End Sub)
         Pms.StartUp.Main({settings})
