@@ -52,10 +52,10 @@ Public Module StartUp
         UserLogFile = Path.Combine(DataFolder, Settings("UserLogDatabase"))
     End Sub
 
-    ''' <summary>The Jet/ACE connection string that the parts build for a file.</summary>
+    ''' <summary>The Jet/ACE connection string that the parts build for a file (with "\", as the parts cut it at the last "\").</summary>
     Public Function ConStr(ByVal file As String) As String
         Dim provider As String = If(file.ToLower.EndsWith(".mdb"), "Microsoft.Jet.OLEDB.4.0", "Microsoft.ACE.OLEDB.12.0")
-        Return "Provider=" & provider & ";Data Source=" & file & ";Persist Security Info=False"
+        Return "Provider=" & provider & ";Data Source=" & file.Replace("/", "\") & ";Persist Security Info=False"
     End Function
 
     Public Sub OpenDatabases()

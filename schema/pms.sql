@@ -565,7 +565,7 @@ CREATE TABLE [Pcopymaster] (
 CREATE TABLE [processing] (
   BatchNo TEXT DEFAULT '', BatchSizeUnit DOUBLE DEFAULT 0, dateofprocessing DATETIME, expdate DATETIME,
   invdate DATETIME, MfgCost DOUBLE DEFAULT 0, mfgdate DATETIME, naration TEXT DEFAULT '',
-  OtherCost DOUBLE DEFAULT 0, othercostPer DOUBLE DEFAULT 0, planforprocessing DOUBLE DEFAULT 0,
+  OtherCost DOUBLE DEFAULT 0, othercostPer DOUBLE DEFAULT 0, planforprocessing TEXT DEFAULT '',
   processingname TEXT DEFAULT '', ProdLoss TEXT DEFAULT '', qcqty DOUBLE DEFAULT 0, rejqty DOUBLE DEFAULT 0,
   remarks TEXT DEFAULT '', rnopm TEXT DEFAULT '', rnorm TEXT DEFAULT '', Sno TEXT DEFAULT '',
   TotalCost DOUBLE DEFAULT 0, TotalHrs DOUBLE DEFAULT 0
@@ -614,13 +614,14 @@ CREATE TABLE [prodstockopening] (
 );
 
 CREATE TABLE [product] (
-  caserate DOUBLE, commission DOUBLE DEFAULT 0, Company TEXT DEFAULT '', compdetail TEXT DEFAULT '',
-  DEEMEDEXPORT TEXT DEFAULT '', dpack TEXT DEFAULT '', dpackrate DOUBLE, Groupname TEXT DEFAULT '',
+  pno TEXT DEFAULT '', pno1 INTEGER DEFAULT 0, Company TEXT DEFAULT '', Groupname TEXT DEFAULT '', pname TEXT DEFAULT '',
+  caserate DOUBLE, commission DOUBLE DEFAULT 0, compdetail TEXT DEFAULT '',
+  DEEMEDEXPORT TEXT DEFAULT '', dpack TEXT DEFAULT '', dpackrate DOUBLE,
   gstProdCategory DOUBLE, ImgProductPath TEXT DEFAULT '', INQTY DOUBLE DEFAULT 0, instrate DOUBLE DEFAULT 0,
   ITC TEXT DEFAULT '', maximum TEXT DEFAULT '', mfg TEXT DEFAULT '', minimum DOUBLE DEFAULT 0,
   Mrp DOUBLE DEFAULT 0, msrrate DOUBLE DEFAULT 0, noofcase TEXT DEFAULT '', OQTY DOUBLE DEFAULT 0,
   OUTQTY DOUBLE DEFAULT 0, Pack1 TEXT DEFAULT '', Pack2 TEXT DEFAULT '', Packing TEXT DEFAULT '',
-  packrate DOUBLE, pname TEXT DEFAULT '', pno TEXT DEFAULT '', pno1 INTEGER DEFAULT 0, Potancil TEXT DEFAULT '',
+  packrate DOUBLE, Potancil TEXT DEFAULT '',
   prdblock BIT DEFAULT 0, prodpack TEXT, productprintname TEXT DEFAULT '', producttype TEXT,
   Purchaserate DOUBLE DEFAULT 0, Purchasetax DOUBLE DEFAULT 0, PURTAXRETAIL TEXT DEFAULT '', rack TEXT,
   saleable BIT DEFAULT 0, saleableno INTEGER DEFAULT 0, Salerate DOUBLE DEFAULT 0, SALETAX DOUBLE DEFAULT 0,

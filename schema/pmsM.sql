@@ -14,7 +14,7 @@ CREATE TABLE [BatchMfgrecorddetail] (
 );
 
 CREATE TABLE [batchtable] (
-  BatchSizeLt TEXT DEFAULT '', BatchSizeUnit TEXT DEFAULT '', batchtablename TEXT DEFAULT ''
+  batchtablename TEXT DEFAULT '', BatchSizeLt TEXT DEFAULT '', BatchSizeUnit DOUBLE DEFAULT 0
 );
 
 CREATE TABLE [batchtabledetail1] (
@@ -217,7 +217,7 @@ CREATE TABLE [party] (
 CREATE TABLE [processing] (
   BatchNo TEXT DEFAULT '', BatchSizeUnit DOUBLE DEFAULT 0, dateofprocessing DATETIME, expdate DATETIME,
   invdate DATETIME, MfgCost DOUBLE DEFAULT 0, mfgdate DATETIME, naration TEXT DEFAULT '',
-  OtherCost DOUBLE DEFAULT 0, othercostPer DOUBLE DEFAULT 0, planforprocessing DOUBLE DEFAULT 0,
+  OtherCost DOUBLE DEFAULT 0, othercostPer DOUBLE DEFAULT 0, planforprocessing TEXT DEFAULT '',
   processingname TEXT DEFAULT '', ProdLoss TEXT DEFAULT '', qcqty DOUBLE DEFAULT 0, rejqty DOUBLE DEFAULT 0,
   remarks TEXT DEFAULT '', rnopm TEXT DEFAULT '', rnorm TEXT DEFAULT '', Sno TEXT DEFAULT '',
   TotalCost DOUBLE DEFAULT 0, TotalHrs DOUBLE DEFAULT 0
@@ -333,6 +333,10 @@ CREATE TABLE [Rordertype] (
 
 CREATE TABLE [Rqtable] (
   Prodno TEXT DEFAULT '', Sdate DATETIME, Sno INTEGER DEFAULT 0
+);
+
+CREATE TABLE [RqTableType] (
+  Sname TEXT DEFAULT '', Sno INTEGER DEFAULT 0
 );
 
 CREATE TABLE [Rqtabledetail] (

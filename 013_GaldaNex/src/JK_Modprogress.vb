@@ -101,9 +101,7 @@ Module JK_Modprogress
             bgw.WorkerReportsProgress = True
             bgw.WorkerSupportsCancellation = True
             If bgw.IsBusy <> True Then
-                Dim oThread As Thread = New Thread(AddressOf ShowWait)
-                oThread.SetApartmentState(ApartmentState.STA)
-                oThread.Start()
+                JK_FrmProgress.Show()
                 ' Start the asynchronous operation.
                 MsxPrg = JK_FrmProgress.MaxPrgLenthjk
                 CurrPrg = JK_FrmProgress.CurentPrgLenthjk

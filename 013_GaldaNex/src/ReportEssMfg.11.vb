@@ -25,7 +25,7 @@ Partial Public Class ReportEssMfg
         ' The # delimiters mark date literals in the OleDb SQL, and the range comes from
         ' JK_ModCommonForAll.cdt1 and cdt2. Rows are ordered by date, then sno, and are listed in
         ' that order.
-        sql = "select Dailymfgdmwater.* from Dailymfgdmwater where dateofmfg between #" & JK_ModCommonForAll.cdt1 & "# and #" & JK_ModCommonForAll.cdt2 & "# order by dateofmfg,sno"
+        sql = "select Dailymfgdmwater.* from Dailymfgdmwater where dateofmfg between #" & Format(JK_ModCommonForAll.cdt1, "MM/dd/yyyy") & "# and #" & Format(JK_ModCommonForAll.cdt2, "MM/dd/yyyy") & "# order by dateofmfg,sno"
 
         adp.SelectCommand = New OleDb.OleDbCommand(sql, conn)
         adp.Fill(dt)

@@ -42,13 +42,13 @@ Partial Public Class ReportEssMfg
         ' ToUpper comes first because Replace is case sensitive. For example, "pmsmxyz.mdb"
         ' becomes "PMSMXYZ.MDB", then "XYZ.MDB", and finally "pmsxyz.mdb".
         prodcode = "pms" & company.ToUpper.Replace("PMSM", "").ToLower
-        ' P_Dt1 and P_Dt2 go between Access # date delimiters, so they must already be in a date
+        ' P_Dt1 and P_Dt2 (dd/MM/yyyy) go between Access # date delimiters as MM/dd/yyyy, the
         ' form Access reads. Between includes both end dates. The inner join drops start records
         ' with no batchtabledetail2 match, and one start record is listed once for each match. The
         ' left join keeps batches with no product row.
         Mysql = "SELECT batchtabledetail2.Pno AS Pno1, Prodstart.Sno AS Sno, Prodstart.Sdate AS Sdate, Prodstart.protocolname, product.pname " & _
                 "FROM (Prodstart INNER JOIN batchtabledetail2 ON Prodstart.Protocolname = batchtabledetail2.batchtablename) LEFT JOIN product ON batchtabledetail2.pno = product.pno1 " & _
-                "WHERE (((Prodstart.Sdate) Between #" & P_Dt1 & "# And #" & P_Dt2 & "# )) ORDER BY Prodstart.Sdate, Prodstart.Sno;"
+                "WHERE (((Prodstart.Sdate) Between #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# And #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "# )) ORDER BY Prodstart.Sdate, Prodstart.Sno;"
         mydataadapter.SelectCommand = New OleDb.OleDbCommand(Mysql, cnReport)
         mydataadapter.Fill(DtStart)
         Dim Pcnt As Integer = DtStart.Rows.Count

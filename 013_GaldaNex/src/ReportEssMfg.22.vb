@@ -77,7 +77,7 @@ Partial Public Class ReportEssMfg
         dtMain.Columns.Add(New DataColumn("S NO/INV NO", GetType(String)))
         dtMain.Columns.Add(New DataColumn("S DATE/INV DATE", GetType(String)))
 
-        myform.lblGSTR.Text = "Untested/Pending Raw Materials From : " & Format(cddt1, "dd/MM/yy") & " To " & Format(cddt2, "dd/MM/yy")
+        myform.lblGSTR.Text = "Untested/Pending Raw Materials From : " & Format(MfgDate(P_Dt1), "dd/MM/yy") & " To " & Format(MfgDate(P_Dt2), "dd/MM/yy")
         myform.text = "Untested/Pending Raw Materials"
 
         myform.show()
@@ -111,10 +111,10 @@ Partial Public Class ReportEssMfg
         For k As Integer = 0 To alst.Count - 1
             DA.SelectCommand.Parameters.AddWithValue("Groupname" & k, CStr(alst(k)))
         Next
-        ' The dates are parsed with the invariant culture, whatever the machine's regional
+        ' The dd/MM/yyyy dates are parsed as such, whatever the machine's regional
         ' settings.
-        DA.SelectCommand.Parameters.Add("Dt1", OleDb.OleDbType.Date).Value = Date.Parse(P_Dt1, System.Globalization.CultureInfo.InvariantCulture)
-        DA.SelectCommand.Parameters.Add("Dt2", OleDb.OleDbType.Date).Value = Date.Parse(P_Dt2, System.Globalization.CultureInfo.InvariantCulture)
+        DA.SelectCommand.Parameters.Add("Dt1", OleDb.OleDbType.Date).Value = Date.ParseExact(P_Dt1, "dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
+        DA.SelectCommand.Parameters.Add("Dt2", OleDb.OleDbType.Date).Value = Date.ParseExact(P_Dt2, "dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
 
         dt1 = New DataTable
         DA.Fill(dt1)

@@ -79,7 +79,7 @@ Partial Public Class ReportEssMfg
         dtMain.Columns.Add(New DataColumn("S NO/INV NO", GetType(String)))
         dtMain.Columns.Add(New DataColumn("S DATE/INV DATE", GetType(String)))
 
-        myform.lblGSTR.Text = "Untested/Pending Packing Materials From : " + Format(cddt1, "dd/MM/yy") + " To " + Format(cddt2, "dd/MM/yy")
+        myform.lblGSTR.Text = "Untested/Pending Packing Materials From : " + Format(MfgDate(P_Dt1), "dd/MM/yy") + " To " + Format(MfgDate(P_Dt2), "dd/MM/yy")
         myform.text = "Untested/Pending Packing Materials"
         myform.show()
 

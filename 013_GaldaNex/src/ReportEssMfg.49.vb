@@ -51,8 +51,8 @@ Partial Public Class ReportEssMfg
         cmdocno = " SELECT processingoutdetail.processingname, processingoutdetail.outpno1, processingoutdetail.outpno1qty, processingoutdetail.BatchNo, processing.dateofprocessing, stock.mrp, product.pname  FROM((processing LEFT JOIN processingoutdetail ON processing.processingname = processingoutdetail.processingname) LEFT JOIN product On processingoutdetail.outpno1 = product.pno1) LEFT JOIN stock On (processingoutdetail.outpno1 = stock.pno1) And (processingoutdetail.BatchNo = stock.batchno)  WHERE(((processing.dateofprocessing) Between ? And ?)) ORDER BY processing.dateofprocessing, Int(processingoutdetail.processingname) "
 
         daMain.SelectCommand = New OleDbCommand(cmdocno, cnt1)
-        daMain.SelectCommand.Parameters.Add("@Dt1", OleDbType.Date).Value = DateTime.Parse(P_Dt1, Globalization.CultureInfo.InvariantCulture)
-        daMain.SelectCommand.Parameters.Add("@Dt2", OleDbType.Date).Value = DateTime.Parse(P_Dt2, Globalization.CultureInfo.InvariantCulture)
+        daMain.SelectCommand.Parameters.Add("@Dt1", OleDbType.Date).Value = DateTime.ParseExact(P_Dt1, "dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture)
+        daMain.SelectCommand.Parameters.Add("@Dt2", OleDbType.Date).Value = DateTime.ParseExact(P_Dt2, "dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture)
         daMain.Fill(DtMain1)
         Dim rno1 As Object = DtMain1.Rows.Count
 

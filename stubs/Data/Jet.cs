@@ -149,8 +149,8 @@ namespace JetStandIn
         }
 
         // ---- connection strings and files ----------------------------------------------------
-        /// <summary>The file a Jet/ACE connection string (or a plain path) names, with '\' turned into '/'.</summary>
-        public static string PathFromConnect(string cs)
+        /// <summary>The file a Jet/ACE connection string (or a plain path) names, with '\' turned into '/' (asGiven: as written, like OleDbConnection.DataSource).</summary>
+        public static string PathFromConnect(string cs, bool asGiven = false)
         {
             if (cs == null) return "";
             string path = cs;
@@ -161,7 +161,7 @@ namespace JetStandIn
                 if (k.Equals("Data Source", StringComparison.OrdinalIgnoreCase) || k.Equals("DATABASE", StringComparison.OrdinalIgnoreCase) || k.Equals("DBQ", StringComparison.OrdinalIgnoreCase))
                     path = part.Substring(i + 1).Trim();
             }
-            return ResolvePath(path.Trim().Trim('"', '\''));
+            return asGiven ? path.Trim().Trim('"', '\'') : ResolvePath(path.Trim().Trim('"', '\''));
         }
 
         /// <summary>Backslashes to '/', and each part of the path matched without case when the exact name is missing.</summary>
@@ -378,9 +378,9 @@ namespace JetStandIn
                 using (var chk = c.CreateCommand())
                 {
                     chk.CommandText = "PRAGMA database_list";
-                    bool have = false;
-                    using (var r = chk.ExecuteReader()) while (r.Read()) if (r.GetString(1) == a.Key) have = true;
-                    if (!have) { chk.CommandText = "ATTACH DATABASE '" + a.Value.Replace("'", "''") + "' AS " + a.Key; chk.ExecuteNonQuery(); }
+                    bool have = false; string file = a.Value;
+                    using (var r = chk.ExecuteReader()) while (r.Read()) { if (r.GetString(1) == a.Key) have = true; if (r.GetString(1) == "main" && !File.Exists(file) && !Path.IsPathRooted(file)) file = ResolvePath(Path.Combine(Path.GetDirectoryName(r.GetString(2)), file)); }
+                    if (!have) { chk.CommandText = "ATTACH DATABASE '" + file.Replace("'", "''") + "' AS " + a.Key; chk.ExecuteNonQuery(); }
                 }
             }
             var cmd = c.CreateCommand();

@@ -18,7 +18,7 @@ namespace JetStandIn
         public JetConnection(string connectionString) { cs = connectionString ?? ""; }
         public override string ConnectionString { get => cs; set => cs = value ?? ""; }
         public override string Database => "";
-        public override string DataSource => Jet.PathFromConnect(cs);
+        public override string DataSource => Jet.PathFromConnect(cs, true);
         public override string ServerVersion => "04.00.0000";
         public override ConnectionState State => Inner != null ? ConnectionState.Open : ConnectionState.Closed;
         public override void ChangeDatabase(string databaseName) { }
