@@ -73,7 +73,7 @@ Partial Public Class ReportEssMfg
         ' to each other.
         qry = " Select stock.pno1,product.pname,stock.expdate,product.noofcase,product.groupname," & _
         "stock.Batchno,stock.Mfgdate,stock.quantity  From [; PWD=" & vpass & ";DATABASE=" & vDatabasename & "].stock left join [; PWD=" & vpass & ";DATABASE=" & vDatabasename & "].Product on stock.pno1" & _
-        " = product.pno1  Where quantity>0 order by [stock.pno1] ,[stock.expdate]"
+        " = product.pno1  Where quantity>0 order by stock.pno1 ,stock.expdate"
         da.SelectCommand = New OleDb.OleDbCommand(qry, cn)
         Dim dtMain1 As New DataTable
         da.Fill(dtMain1)

@@ -49,7 +49,7 @@ Partial Public Class ReportEssMfg
 
         Dim i_Lop As Integer, tc As Integer
 
-        myform.lblGSTR.Text = "Stock In/Out Detail From : " & Format(cddt1, "dd/MM/yy") & " To " & Format(cddt2, "dd/MM/yy")
+        myform.lblGSTR.Text = "Stock In/Out Detail From : " & Format(MfgDate(P_Dt1), "dd/MM/yy") & " To " & Format(MfgDate(P_Dt2), "dd/MM/yy")
         myform.text = "Stock Group Wise"
         myform.show()
 
@@ -222,6 +222,7 @@ Partial Public Class ReportEssMfg
         End If
 
         rs = "" & rs & " UNION " & Tquery1 & " UNION " & tquery2 & ""
+        rs = "Select * From (" & rs & ") Where Company In (" & P_TComp & ")"
 
         adotemp.SelectCommand = New OleDbCommand(rs, conn)
         Mdt = New DataTable

@@ -55,7 +55,6 @@ Partial Public Class ReportEssMfg
         ' The selection dialog was closed, so no report is built and the stack is unchanged.
         If SK_FrmCusparty.JK_Close = True Then Exit Function
 
-        If SK_FrmCusparty.DataGridView1.Rows(1).Cells(0).Value = True Then Exit Function
         If SK_FrmCusparty.DataGridView1.Rows(0).Cells(0).Value = True Then
 
         ElseIf SK_FrmCusparty.DataGridView1.Rows(1).Cells(0).Value = True Then

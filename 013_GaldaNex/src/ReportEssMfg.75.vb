@@ -107,6 +107,9 @@ Partial Public Class ReportEssMfg
         Dim R_Qty As Object = 0
         Dim R_Amt As Object = 0
         Dim R_Batchno As Object = ""
+        Dim cnMain As New OleDb.OleDbConnection(ADOStrcnn)
+        cnMain.Open()
+        Call New OleDb.OleDbCommand("delete from temp3", cnMain).ExecuteNonQuery()
         For c1 = 0 To rsStkOp.Rows.Count - 1
             L1 = rsStkOp.Rows(c1)("PNO1")
             R_Rate = rsStkOp.Rows(c1)("RATE1")
@@ -114,6 +117,7 @@ Partial Public Class ReportEssMfg
             R_Amt = rsStkOp.Rows(c1)("OAMT")
             R_Batchno = rsStkOp.Rows(c1)("BatchNo")
             Qry = "insert into temp3(pcode,double1,qty,amount,InvNo)values(" & L1 & "," & R_Rate & "," & R_Qty & "," & R_Amt & ",'" & R_Batchno & "')"
+            Call New OleDb.OleDbCommand(Qry, cnMain).ExecuteNonQuery()
         Next c1
         strTemp = "SELECT LAST(STOCK.purchaserate) AS RATE,LAST(STOCK.MRP) AS MRP,LAST(STOCK.SALERATE) AS SALERATE,LAST(STOCK.PURCHASERATE) AS PURCHASERATE,PRODUCT.PNAME,PRODUCT.PNO1,PRODUCT.PACK1,PRODUCT.PACK2, sum(temp3.qty) AS OQTY, sum(temp3.amount) AS OAMT, 0 AS INQTY, 0 AS INAMT, 0 AS OUTQTY, 0 AS OUTAMT FROM ([; PWD=" & PWD & ";DATABASE=" & CurDB & "].temp3 LEFT JOIN [; PWD=" & PWD & ";DATABASE=" & CurDB & "].stock ON (temp3.pcode = stock.pno1) AND (temp3.InvNo = stock.batchno)) LEFT JOIN [; PWD=" & PWD & ";DATABASE=" & CurDB & "].product ON temp3.pcode = product.pno1 GROUP BY PRODUCT.PNAME,PRODUCT.PNO1,PRODUCT.PACK1,PRODUCT.PACK2 "
         strOpening = sqlsrt2 & " UNION ALL " & msdb & " UNION ALL " & mstr1 & " UNION ALL " & mstr2 & " UNION ALL " & mstr3 & " UNION ALL " & desc2 & " UNION ALL " & strTout & " UNION ALL " & strSample & " UNION ALL " & strDebit & " UNION ALL " & strShortage & " UNION ALL " & strBreakage & " UNION ALL " & strHold & " UNION ALL " & strChallan & " UNION ALL " & strSalesRet & " UNION ALL " & strToutRet & " UNION ALL " & strRelease & " UNION ALL " & strReplaceIn & " UNION ALL " & strPack & " UNION ALL " & strReplaceOut & " UNION ALL " & strTinRet & " UNION ALL " & strPurRet & " UNION ALL " & strPackRet & " UNION ALL " & strTemp
@@ -155,6 +159,7 @@ Partial Public Class ReportEssMfg
         R_Batchno = ""
         Dim R_OUTQty As Object = 0
         Dim R_OUTAmt As Object = 0
+        Call New OleDb.OleDbCommand("delete from temp333", cnMain).ExecuteNonQuery()
         For i As Integer = 0 To rsStkOp.Rows.Count - 1
             L1 = rsStkOp.Rows(i)("PNO1")
             R_Rate = rsStkOp.Rows(i)("RATE1")
@@ -164,6 +169,7 @@ Partial Public Class ReportEssMfg
             R_OUTAmt = rsStkOp.Rows(i)("OUTAMT")
             R_Batchno = rsStkOp.Rows(i)("BatchNo")
             Qry = "insert into temp333(dlong1,dlong,ddouble,ddouble1,barcodepno,NetRate,PurchaseRate)values(" & L1 & "," & R_Rate & "," & R_Qty & "," & R_Amt & ",'" & R_Batchno & "'," & R_OUTQty & "," & R_OUTAmt & ")"
+            Call New OleDb.OleDbCommand(Qry, cnMain).ExecuteNonQuery()
         Next i
         strTemp = " SELECT  LAST(STOCK.purchaserate) AS RATE,LAST(STOCK.MRP) AS MRP,LAST(STOCK.SALERATE) AS SALERATE,LAST(STOCK.PURCHASERATE) AS PURCHASERATE,PRODUCT.PNAME,PRODUCT.PNO1,PRODUCT.PACK1,PRODUCT.PACK2, 0 AS OQTY, 0 AS OAMT, sum(temp333.ddouble) AS INQTY, sum(temp333.ddouble1) AS INAMT, sum(temp333.netrate) AS OUTQTY, sum(temp333.purchaserate) AS OUTAMT " & _
                 " FROM ([; PWD=" & PWD & ";DATABASE=" & CurDB & "].temp333 LEFT JOIN [; PWD=" & PWD & ";DATABASE=" & CurDB & "].stock ON (temp333.dlong1 = stock.pno1) AND (temp333.barcodepno = stock.batchno)) LEFT JOIN [; PWD=" & PWD & ";DATABASE=" & CurDB & "].product ON temp333.dlong1 = product.pno1 GROUP BY PRODUCT.PNAME,PRODUCT.PNO1,PRODUCT.PACK1,PRODUCT.PACK2 "
@@ -671,6 +677,7 @@ Partial Public Class ReportEssMfg
 
         rsMain.Dispose()
         RsTemp.Dispose()
+        cnMain.Close()
         cn.Close()
 PussOffLoop:
     End Sub

@@ -109,10 +109,6 @@ Partial Public Class ReportEssMfg
 
         JK_ModCusparty.JK_LoadCusparty(column1, 1, column2, column3, title, 2, conReport, 0, "", "", maintitle, 1, SCal, chkmfgloc, ConsolidateInvoice, 1, conReport, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, reportCaption)
         If common.SK_FrmCusparty.JK_Close Then GoTo ExitProc
-        ' This exits when row 1 is ticked, so the chain below never sets Optregister to 1.
-        If common.SK_FrmCusparty.DataGridView1.Rows.Item(1).Cells(0).Value = True Then
-            GoTo ExitProc
-        End If
 
         Dim Optregister As Integer
 

@@ -1,0 +1,131 @@
+Imports System.Data.OleDb
+Imports Xunit
+
+' Issue 24: 013's reports run from the menus of the report window pmsdisplayMfgNew, on a
+' manufacturing file and its company file made in a folder of their own, named in the connection
+' string with "\" as the start names them.
+Public Class Issue24MfgWindowTests
+    Implements IDisposable
+    Private Shared ReadOnly Dir As String = IO.Path.GetFullPath("i24" & Guid.NewGuid().ToString("N").Substring(0, 8))
+    Private ReadOnly cs As String = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & (Dir & "/pmsM1.accdb").Replace("/", "\")
+    Private ReadOnly mainCs As String = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & (Dir & "/pms1.accdb").Replace("/", "\")
+    Private ReadOnly f As GaldaNex.pmsdisplayMfgNew
+
+    Public Sub New()
+        IO.Directory.CreateDirectory(Dir)
+        JetStandIn.Jet.CreateDatabase(Dir & "/pmsM1.accdb", SchemaScript("pmsM.sql"))
+        JetStandIn.Jet.CreateDatabase(Dir & "/pms1.accdb", SchemaScript("pms.sql"))
+        Exec(mainCs, "insert into Product (pno1,pname,Groupname) values (1,'PARACETAMOL','TABLET'); insert into Product (pno1,pname,Groupname) values (2,'STARCH','RAW')")
+        Call New GaldaNex.ReportEssMfg().InitializeConString(mainCs, cs)
+        f = New GaldaNex.pmsdisplayMfgNew
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        f.Dispose()
+        OleDbConnection.ReleaseObjectPool()
+        IO.Directory.Delete(Dir, True)
+    End Sub
+
+    Private Sub Exec(conStr As String, sql As String)
+        Using c As New OleDbConnection(conStr)
+            c.Open()
+            For Each s As String In sql.Split(";"c)
+                Call New OleDbCommand(s, c).ExecuteNonQuery()
+            Next
+        End Using
+    End Sub
+
+    Private Function Rows() As List(Of String)
+        Return f.dg.Rows.Cast(Of DataGridViewRow).Select(Function(x) String.Join("|", x.Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value & ""))).ToList()
+    End Function
+
+    ''' <summary>Clicks a menu item of the report window, answering its date dialog (when dates are given) and pick lists (rows to tick, by text; Nothing: none).</summary>
+    Private Sub Run(item As String, d1 As String, d2 As String, ParamArray ticks() As String)
+        If d1 IsNot Nothing Then Modal.WhenShown("SK_FrmDateDialog", Sub(d)
+                                                                       Modal.Ctl(d, "MaskedTextBox1").Text = d1
+                                                                       Modal.Ctl(d, "MaskedTextBox2").Text = d2
+                                                                       d.Hide()
+                                                                   End Sub)
+        If ticks.Length > 0 Then Modal.WhenShown("JK_FrmCusparty", Sub(p)
+                                                                     For Each g As String In {"DataGridView1", "DataGridView2", "DataGridView3"}
+                                                                         For Each r As DataGridViewRow In CType(Modal.Ctl(p, g), DataGridView).Rows
+                                                                             If ticks.Contains(r.Cells(1).Value & "") Then r.Cells(0).Value = True
+                                                                         Next
+                                                                     Next
+                                                                     CType(Modal.Ctl(p, "Command1"), Button).PerformClick()
+                                                                 End Sub)
+        CType(f.GetType().GetProperty(item, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic).GetValue(f), ToolStripMenuItem).PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub CompanyFileIsReadBesideTheMfgFile()
+        Exec(mainCs, "insert into Stock (Pno1,pno2,Batchno,quantity,purchaserate,salerate) values (1,1,'B1',10,2,3)")
+        Run("EvaluationAllWithoutItemWiseToolStripMenuItem", Nothing, Nothing)
+        Assert.StartsWith("1|PARACETAMOL|TABLET|10|20.00|30.00", Rows()(0))
+    End Sub
+    <Fact>
+    Public Sub ProgressWindowShowsOnTheWindowsThread()
+        Exec(cs, "insert into FreqMaster (sno,sname) values (1,'DAILY')")
+        Dim otherThread As Boolean = True
+        Modal.WhenShown("JK_FrmProgressBar", Sub(p) otherThread = p.InvokeRequired)
+        Run("TestFrequencyListToolStripMenuItem", Nothing, Nothing)
+        Assert.False(otherThread)
+        Assert.Contains(Rows(), Function(x) x.Contains("DAILY"))
+    End Sub
+
+    <Fact>
+    Public Sub SchemaHoldsWhatTheListsRead()
+        Exec(cs, "insert into RqTableType (Sno,Sname) values (1,'GENERAL'); insert into Batchtable (batchtablename,BatchSizeLt,BatchSizeUnit) values ('TAB-A','100',1000); insert into Batchtabledetail1 (batchtablename,pno,quantity) values ('TAB-A','2',50)")
+        Run("RequisitionSlipTypeProductionToolStripMenuItem", Nothing, Nothing)
+        Assert.Equal("1|GENERAL", Rows()(0))
+        Run("ProductionListToolStripMenuItem", Nothing, Nothing, "TAB-A")
+        Assert.Contains("BATCH SIZE (UNIT)|1000.00", Rows())
+        Assert.Contains("STARCH|50.00", Rows())
+        Run("ProductionPlanStockStatusToolStripMenuItem", Nothing, Nothing, "TAB-A")
+        Assert.Equal({"TAB-A|1000||", "   STARCH|50|0|50"}, Rows().Take(2))
+    End Sub
+
+    <Fact>
+    Public Sub PlanForProcessingKeepsTheProtocolName()
+        Exec(cs, "insert into Processing (Processingname,Dateofprocessing,Planforprocessing,BatchNo) values ('P1',#4/10/2024#,'TAB-A','B1'); insert into ProcessingOutDetail (processingname,outpno1,outpno1qty,rate,BatchNo) values ('P1',1,1000,2,'B1')")
+        Run("ProductionReportToolStripMenuItem", "01/04/2024", "30/04/2024", "By Date")
+        Assert.StartsWith("10/04/2024|P1|TAB-A|B1|PARACETAMOL|1000", Rows()(0))
+    End Sub
+
+    <Fact>
+    Public Sub DailyMfgRegisterReadsDayMonthDates()
+        Exec(cs, "insert into DailyMfgDMWater (sno,dateofmfg,batchno,quantityproduced) values (1,#4/5/2024#,'W1',500); insert into DailyMfgDMWater (sno,dateofmfg,batchno,quantityproduced) values (2,#5/4/2024#,'W2',300)")
+        Run("DailyMfgRegisterToolStripMenuItem", "05/04/2024", "30/04/2024")
+        Assert.Contains(Rows(), Function(x) x.StartsWith("1|05/04/2024|W1|500"))
+        Assert.DoesNotContain(Rows(), Function(x) x.Contains("W2"))
+    End Sub
+
+    <Fact>
+    Public Sub AllStockItemWiseTotalsTheBatches()
+        Exec(mainCs, "insert into Stock (Pno1,pno2,Batchno,quantity) values (1,1,'B1',10); insert into Stock (Pno1,pno2,Batchno,quantity) values (1,2,'B2',5)")
+        Run("AllStockItemWiseToolStripMenuItem", Nothing, Nothing)
+        Assert.Contains(Rows(), Function(x) x.Contains("G Total : 2"))
+    End Sub
+    <Fact>
+    Public Sub StartProcessReadsDayMonthDates()
+        Exec(cs, "insert into Product (pno1,pname) values (1,'PARACETAMOL'); insert into Prodstart (Sno,Sdate,Protocolname) values (1,#4/20/2024#,'TAB-A'); insert into Batchtabledetail2 (batchtablename,Pno,quantity) values ('TAB-A','1',10)")
+        Run("ProductionStartProcessToolStripMenuItem", "05/04/2024", "30/04/2024")
+        Assert.Contains(Rows(), Function(x) x.Contains("PARACETAMOL"))
+    End Sub
+
+    <Fact>
+    Public Sub UntestedRawShowsItsOwnPeriodAfterDayTwelve()
+        Exec(cs, "insert into ProdGroupType (Type,Groupname) values ('R','RAW'); insert into Product (pno1,pname,Groupname) values (2,'STARCH','RAW'); insert into Party (pcode,pname) values (5,'ACME');" &
+            "insert into Purchase (sno,invno,pcode,sdate,Invdate) values ('3','I3',5,#4/20/2024#,#4/20/2024#); insert into Purchasedetail (sno,pno1,Batchno,qtybilled) values ('3',2,'B7',25)")
+        Run("RawMaterialToolStripMenuItem", "05/04/2024", "30/04/2024", "UNTESTED")
+        Assert.StartsWith("STARCH|B7|25.00", Rows()(0))
+        Assert.EndsWith("From : 05/04/24 To 30/04/24", f.lblGSTR.Text)
+    End Sub
+
+    <Fact>
+    Public Sub ProductionDetailReadsDayMonthDates()
+        Exec(cs, "insert into Product (pno1,pname) values (1,'PARACETAMOL'); insert into Processing (Processingname,Dateofprocessing) values ('1',#4/20/2024#); insert into ProcessingOutDetail (processingname,outpno1,outpno1qty,BatchNo) values ('1',1,1000,'B1')")
+        Run("ProductionDetailToolStripMenuItem", "05/04/2024", "30/04/2024")
+        Assert.Contains(Rows(), Function(x) x.Contains("PARACETAMOL") AndAlso x.Contains("1000"))
+    End Sub
+End Class
