@@ -623,7 +623,7 @@ CREATE TABLE [product] (
   OUTQTY DOUBLE DEFAULT 0, Pack1 TEXT DEFAULT '', Pack2 TEXT DEFAULT '', Packing TEXT DEFAULT '',
   packrate DOUBLE, Potancil TEXT DEFAULT '',
   prdblock BIT DEFAULT 0, prodpack TEXT, productprintname TEXT DEFAULT '', producttype TEXT,
-  Purchaserate DOUBLE DEFAULT 0, Purchasetax DOUBLE DEFAULT 0, PURTAXRETAIL TEXT DEFAULT '', rack TEXT,
+  Purchaserate DOUBLE DEFAULT 0, Purchasetax TEXT DEFAULT '', PURTAXRETAIL TEXT DEFAULT '', rack TEXT,
   saleable BIT DEFAULT 0, saleableno INTEGER DEFAULT 0, Salerate DOUBLE DEFAULT 0, SALETAX DOUBLE DEFAULT 0,
   SaleTaxRetail TEXT DEFAULT '', tintax DOUBLE DEFAULT 0, touttax DOUBLE DEFAULT 0, traderate DOUBLE DEFAULT 0,
   unit TEXT DEFAULT '', weight DOUBLE DEFAULT 0

@@ -168,9 +168,9 @@ Partial Public Class ReportEssMfg
         ' this order to close each group's subtotal.
         cmd.SelectCommand = New OleDbCommand(qry7, ocnn)
         ' OLE DB parameters are positional: one per SELECT in the UNION, in the same order.
-        cmd.SelectCommand.Parameters.AddWithValue("?", Val(P_Processingname))
-        cmd.SelectCommand.Parameters.AddWithValue("?", Val(P_Processingname))
-        cmd.SelectCommand.Parameters.AddWithValue("?", Val(P_Processingname))
+        cmd.SelectCommand.Parameters.AddWithValue("?", Replace(P_Processingname, "'", ""))
+        cmd.SelectCommand.Parameters.AddWithValue("?", Replace(P_Processingname, "'", ""))
+        cmd.SelectCommand.Parameters.AddWithValue("?", Replace(P_Processingname, "'", ""))
         dt = New DataTable
         cmd.Fill(dt)
         rowcnt = dt.Rows.Count

@@ -262,8 +262,9 @@ namespace JetStandIn
         public static string Translate(string sql, bool dao, List<KeyValuePair<string, string>> attach)
         {
             sql = Regex.Replace(sql, @"^\s*PARAMETERS\b[^;]*;", "", RegexOptions.IgnoreCase);
-            // Jet compares Val(x) with a numeric text literal as numbers; SQLite would compare a number with text.
-            sql = Regex.Replace(sql, @"(\bval\s*\([^()]*\)\s*(?:=|<>|>=|<=|<|>)\s*)'(\s*-?\d+(?:\.\d+)?\s*)'", "$1$2", RegexOptions.IgnoreCase);
+            // Jet compares Val(x) with numeric text (a literal, an IN list, a text parameter) as numbers; SQLite
+            // would compare a number with text, unless Val(x) has numeric affinity.
+            sql = Regex.Replace(sql, @"\bval\s*\([^()]*\)(?=\s*(?:=|<>|>=|<=|<|>|(?:not\s+)?in\b))", "CAST($0 AS NUMERIC)", RegexOptions.IgnoreCase);
             var sb = new StringBuilder();
             var limits = new Stack<string>(); limits.Push(null);
             // Jet's & treats Null as "": a chain a & b & c becomes J_CAT(a, b, c). cat holds, per
