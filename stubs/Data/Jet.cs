@@ -285,6 +285,7 @@ namespace JetStandIn
                     var v = lit.ToString();
                     if (dao && Regex.IsMatch(lastWord, "^like$", RegexOptions.IgnoreCase)) v = v.Replace('*', '%').Replace('?', '_');
                     sb.Append('\'').Append(v.Replace("'", "''")).Append("' COLLATE NOCASE");
+                    if (j + 1 < len && (char.IsLetterOrDigit(sql[j + 1]) || sql[j + 1] == '_')) sb.Append(' '); // 'F'and: Jet needs no space there
                     i = j + 1; lastTok = "'"; continue;
                 }
                 if (ch == '[')

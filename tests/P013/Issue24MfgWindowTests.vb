@@ -39,7 +39,7 @@ Public Class Issue24MfgWindowTests
         Return f.dg.Rows.Cast(Of DataGridViewRow).Select(Function(x) String.Join("|", x.Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value & ""))).ToList()
     End Function
 
-    ''' <summary>Clicks a menu item of the report window, answering its date dialog (when dates are given) and pick lists (rows to tick, by text; Nothing: none).</summary>
+    ''' <summary>Clicks a menu item of the report window, answering its date dialog (when dates are given) and pick lists (ticking just the rows of these texts).</summary>
     Private Sub Run(item As String, d1 As String, d2 As String, ParamArray ticks() As String)
         If d1 IsNot Nothing Then Modal.WhenShown("SK_FrmDateDialog", Sub(d)
                                                                        Modal.Ctl(d, "MaskedTextBox1").Text = d1
@@ -49,7 +49,7 @@ Public Class Issue24MfgWindowTests
         If ticks.Length > 0 Then Modal.WhenShown("JK_FrmCusparty", Sub(p)
                                                                      For Each g As String In {"DataGridView1", "DataGridView2", "DataGridView3"}
                                                                          For Each r As DataGridViewRow In CType(Modal.Ctl(p, g), DataGridView).Rows
-                                                                             If ticks.Contains(r.Cells(1).Value & "") Then r.Cells(0).Value = True
+                                                                             r.Cells(0).Value = ticks.Contains(r.Cells(1).Value & "")
                                                                          Next
                                                                      Next
                                                                      CType(Modal.Ctl(p, "Command1"), Button).PerformClick()
@@ -127,5 +127,42 @@ Public Class Issue24MfgWindowTests
         Exec(cs, "insert into Product (pno1,pname) values (1,'PARACETAMOL'); insert into Processing (Processingname,Dateofprocessing) values ('1',#4/20/2024#); insert into ProcessingOutDetail (processingname,outpno1,outpno1qty,BatchNo) values ('1',1,1000,'B1')")
         Run("ProductionDetailToolStripMenuItem", "05/04/2024", "30/04/2024")
         Assert.Contains(Rows(), Function(x) x.Contains("PARACETAMOL") AndAlso x.Contains("1000"))
+    End Sub
+    <Fact>
+    Public Sub ProductionCostCalculationListsThePickedProtocol()
+        Exec(cs, "insert into Batchtable (batchtablename,BatchSizeUnit) values ('TAB-A',1000); insert into Batchtabledetail2 (batchtablename,Pno,quantity) values ('TAB-A','1',1000); insert into Batchtabledetail1 (batchtablename,pno,quantity) values ('TAB-A','2',50); insert into RateType (Rtypename,Ratetype) values ('PURCHASE','purchaserate')")
+        Run("ProductionCostCalculationToolStripMenuItem", "01/04/2024", "30/04/2024", "TAB-A", "PURCHASE")
+        Assert.Contains(Rows(), Function(x) x.StartsWith("PARACETAMOL|1000.00"))
+        Assert.Contains(Rows(), Function(x) x.StartsWith("STARCH|50.00"))
+    End Sub
+
+    <Fact>
+    Public Sub ProductionCostListsThePickedSerial()
+        Exec(cs, "insert into ProdGroupType (Type,Groupname) values ('P','PACK'); insert into Batchtable (batchtablename) values ('TAB-A'); insert into Processing (Processingname,Dateofprocessing,Planforprocessing) values ('12',#4/20/2024#,'TAB-A'); insert into ProcessingInDetail (processingname,inpno1,inpno1qty,rate) values ('12',2,40,1.5)")
+        Run("ProductionCostToolStripMenuItem", "13/04/2024", "30/04/2024", "12")
+        Assert.Contains(Rows(), Function(x) x.Contains("STARCH") AndAlso x.Contains("60.00"))
+    End Sub
+    <Fact>
+    Public Sub GroupSummaryAddsTheProductionOfThePeriod()
+        Exec(mainCs, "insert into [group] (gno,groupname) values (1,'TABLET'); insert into Stock (Pno1,pno2,Batchno,quantity,purchaserate) values (1,1,'B1',0,2)")
+        Exec(cs, "insert into Processing (Processingname,Dateofprocessing) values ('P1',#4/20/2024#); insert into ProcessingOutDetail (processingname,outpno1,outpno1qty,rate,BatchNo) values ('P1',1,50,2,'B1')")
+        Run("SummaryToolStripMenuItem", "13/04/2024", "30/04/2024", "TABLET")
+        Assert.Contains(Rows(), Function(x) x.Contains("PARACETAMOL") AndAlso x.Contains("|50|"))
+    End Sub
+
+    <Fact>
+    Public Sub SaleRatePickedRunsTheAllSummary()
+        Exec(mainCs, "insert into ProdStockOpening (pno1,quantity,quantityfree) values (1,100,0); insert into Stock (Pno1,pno2,quantity,purchaserate,salerate) values (1,1,0,2,5)")
+        Run("SummaryToolStripMenuItem1", "13/04/2024", "30/04/2024", "SALE RATE")
+        Assert.Contains(Rows(), Function(x) x.Contains("PARACETAMOL") AndAlso x.Contains("|100|500.00|"))
+    End Sub
+
+    <Fact>
+    Public Sub StockGroupWiseKeepsThePickedGroupAndPeriod()
+        Exec(mainCs, "update Product set Company='7'; insert into Party (pcode,pname) values (7,'ACME'); insert into ProdStockOpening (pno1,Batchno,quantity,quantityfree) values (1,'B1',100,0); insert into ProdStockOpening (pno1,Batchno,quantity,quantityfree) values (2,'B2',40,0)")
+        Run("StockGroupWiseToolStripMenuItem", "13/04/2024", "30/04/2024", "RAW")
+        Assert.Contains(Rows(), Function(x) x.Contains("STARCH"))
+        Assert.DoesNotContain(Rows(), Function(x) x.Contains("PARACETAMOL"))
+        Assert.Equal("Stock In/Out Detail From : 13/04/24 To 30/04/24", f.lblGSTR.Text)
     End Sub
 End Class
