@@ -165,4 +165,10 @@ Public Class Issue24MfgWindowTests
         Assert.DoesNotContain(Rows(), Function(x) x.Contains("PARACETAMOL"))
         Assert.Equal("Stock In/Out Detail From : 13/04/24 To 30/04/24", f.lblGSTR.Text)
     End Sub
+    <Fact>
+    Public Sub ToolbarCloseClosesTheWindow()
+        f.Show()
+        Run("ToolStripBtnClose", Nothing, Nothing)
+        Assert.False(f.Visible)
+    End Sub
 End Class
