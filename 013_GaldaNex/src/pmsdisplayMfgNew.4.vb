@@ -405,7 +405,7 @@ Partial Public Class pmsdisplayMfgNew
 		End If
 	End Sub
 	
-	Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click, ToolStripBtnClose.Click
+	Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click, ToolStripBtnClose.Click, ToolStripBtnExit.Click
 		On Error Resume Next
 		'UPGRADE_WARNING: Couldn't resolve default property of object sender. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 		Command1_Click(sender, e)

@@ -168,7 +168,7 @@ Public Class Issue24MfgWindowTests
     <Fact>
     Public Sub ToolbarCloseClosesTheWindow()
         f.Show()
-        Run("ToolStripBtnClose", Nothing, Nothing)
+        Run("ToolStripBtnExit", Nothing, Nothing)
         Assert.False(f.Visible)
     End Sub
 End Class
