@@ -139,7 +139,7 @@ Public Class Issue24MfgWindowTests
     <Fact>
     Public Sub ProductionCostListsThePickedSerial()
         Exec(cs, "insert into ProdGroupType (Type,Groupname) values ('P','PACK'); insert into Batchtable (batchtablename) values ('TAB-A'); insert into Processing (Processingname,Dateofprocessing,Planforprocessing) values ('12',#4/20/2024#,'TAB-A'); insert into ProcessingInDetail (processingname,inpno1,inpno1qty,rate) values ('12',2,40,1.5)")
-        Run("ProductionCostToolStripMenuItem", "13/04/2024", "30/04/2024", "12")
+        Run("ProductionCostToolStripMenuItem", "05/04/2024", "30/04/2024", "12")
         Assert.Contains(Rows(), Function(x) x.Contains("STARCH") AndAlso x.Contains("60.00"))
     End Sub
     <Fact>
