@@ -149,8 +149,8 @@ namespace JetStandIn
         }
 
         // ---- connection strings and files ----------------------------------------------------
-        /// <summary>The file a Jet/ACE connection string (or a plain path) names, with '\' turned into '/'.</summary>
-        public static string PathFromConnect(string cs)
+        /// <summary>The file a Jet/ACE connection string (or a plain path) names, with '\' turned into '/' (asGiven: as written, like OleDbConnection.DataSource).</summary>
+        public static string PathFromConnect(string cs, bool asGiven = false)
         {
             if (cs == null) return "";
             string path = cs;
@@ -161,7 +161,7 @@ namespace JetStandIn
                 if (k.Equals("Data Source", StringComparison.OrdinalIgnoreCase) || k.Equals("DATABASE", StringComparison.OrdinalIgnoreCase) || k.Equals("DBQ", StringComparison.OrdinalIgnoreCase))
                     path = part.Substring(i + 1).Trim();
             }
-            return ResolvePath(path.Trim().Trim('"', '\''));
+            return asGiven ? path.Trim().Trim('"', '\'') : ResolvePath(path.Trim().Trim('"', '\''));
         }
 
         /// <summary>Backslashes to '/', and each part of the path matched without case when the exact name is missing.</summary>
@@ -285,8 +285,9 @@ namespace JetStandIn
         {
             sql = BareUnionMembers(sql);
             sql = Regex.Replace(sql, @"^\s*PARAMETERS\b[^;]*;", "", RegexOptions.IgnoreCase);
-            // Jet compares Val(x) with a numeric text literal as numbers; SQLite would compare a number with text.
-            sql = Regex.Replace(sql, @"(\bval\s*\([^()]*\)\s*(?:=|<>|>=|<=|<|>)\s*)'(\s*-?\d+(?:\.\d+)?\s*)'", "$1$2", RegexOptions.IgnoreCase);
+            // Jet compares Val(x) with numeric text (a literal, an IN list, a text parameter) as numbers; SQLite
+            // would compare a number with text, unless Val(x) has numeric affinity.
+            sql = Regex.Replace(sql, @"\bval\s*\([^()]*\)(?=\s*(?:=|<>|>=|<=|<|>|(?:not\s+)?in\b))", "CAST($0 AS NUMERIC)", RegexOptions.IgnoreCase);
             var sb = new StringBuilder();
             var limits = new Stack<string>(); limits.Push(null);
             // Jet's & treats Null as "": a chain a & b & c becomes J_CAT(a, b, c). cat holds, per
@@ -307,6 +308,7 @@ namespace JetStandIn
                     var v = lit.ToString();
                     if (dao && Regex.IsMatch(lastWord, "^like$", RegexOptions.IgnoreCase)) v = v.Replace('*', '%').Replace('?', '_');
                     sb.Append('\'').Append(v.Replace("'", "''")).Append("' COLLATE NOCASE");
+                    if (j + 1 < len && (char.IsLetterOrDigit(sql[j + 1]) || sql[j + 1] == '_')) sb.Append(' '); // 'F'and: Jet needs no space there
                     i = j + 1; lastTok = "'"; continue;
                 }
                 if (ch == '[')
@@ -401,9 +403,9 @@ namespace JetStandIn
                 using (var chk = c.CreateCommand())
                 {
                     chk.CommandText = "PRAGMA database_list";
-                    bool have = false;
-                    using (var r = chk.ExecuteReader()) while (r.Read()) if (r.GetString(1) == a.Key) have = true;
-                    if (!have) { chk.CommandText = "ATTACH DATABASE '" + a.Value.Replace("'", "''") + "' AS " + a.Key; chk.ExecuteNonQuery(); }
+                    bool have = false; string file = a.Value;
+                    using (var r = chk.ExecuteReader()) while (r.Read()) { if (r.GetString(1) == a.Key) have = true; if (r.GetString(1) == "main" && !File.Exists(file) && !Path.IsPathRooted(file)) file = ResolvePath(Path.Combine(Path.GetDirectoryName(r.GetString(2)), file)); }
+                    if (!have) { chk.CommandText = "ATTACH DATABASE '" + file.Replace("'", "''") + "' AS " + a.Key; chk.ExecuteNonQuery(); }
                 }
             }
             var cmd = c.CreateCommand();
