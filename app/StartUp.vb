@@ -173,6 +173,7 @@ Public Module StartUp
         "Day / Month|Monthly Analysis,Monthly Sale/Purchase Report|SK_MonthlyReport_Main",
         "Day / Month|Monthly Comparison (All Company)|CompProductWiseSaleReportCompany_All_Main",
         "GST / HSN|HSN BILL COPY|RG_HSNBillCopyDateWise_Main",
+        "GST / HSN|Tax Quarterly Report|RG_TaxQTRreport",
         "GST / HSN|HSN BILL COPY (Purchase)|RG_HSNPurcahseCopyDateWise_Main",
         "GST / HSN|PRODUCT LIST WITH TAXPLAN|MR_HSNProdList_Main",
         "GST / HSN|Purchase HSN Summary Report|RG_PurchaseHSNSummary_Main",
@@ -354,6 +355,8 @@ Public Module StartUp
 
     ''' <summary>Runs a 004 report entry into a new 002 report form (Form11JK).</summary>
     Private Sub RunReport(ByVal entry As String)
+        ' The tax quarterly entry takes only the window, the connection and the dates.
+        If entry = "RG_TaxQTRreport" Then CallByName(New RalbeNix.ReportEssNet, entry, CallType.Method, New PmsAcFrNet4.Form11JK With {.MdiParent = Mdi}, ADOStrcnn, Today, Today) : Exit Sub
         Dim telvilio As Boolean = entry.StartsWith("ReportTelvilioNet.")
         CallByName(If(telvilio, CObj(New RalbeNix.ReportTelvilioNet), New RalbeNix.ReportEssNet), If(telvilio, entry.Substring(18), entry), CallType.Method, New PmsAcFrNet4.Form11JK With {.MdiParent = Mdi}, ADOStrcnn, False, Today, Today, -1, ReportStack, LoginOperator)
     End Sub

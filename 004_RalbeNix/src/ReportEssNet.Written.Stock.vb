@@ -74,12 +74,14 @@ Partial Public Class ReportEssNet
     ''' Writes heads and rows into myform.MSHFlexGrid1. Columns from numFrom on are amounts, summed
     ''' into the Total row (a text value there, such as a rate or a running balance, is shown as it is
     ''' and not summed). Rows whose first keyCols cells agree form a group closed by its total row;
-    ''' with summary each group shows as that one row; spaced leaves a blank line after each group.
+    ''' with summary each group shows as that one row; spaced leaves a blank line after each group;
+    ''' without oneRecordTotal a group of one row gets no total row.
     ''' Sets the captions, shows the form for
     ''' letterformat 0 and logs the run.
     ''' </summary>
-    Private Sub WsGrid(ByVal myform As Object, ByVal constring As String, ByVal title As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal heads() As String, ByVal rows As List(Of Object()), ByVal numFrom As Integer, ByVal keyCols As Integer, ByVal summary As Boolean, ByVal LoginOperator As Object, ByVal letterformat As Object, Optional ByVal spaced As Boolean = False)
+    Private Sub WsGrid(ByVal myform As Object, ByVal constring As String, ByVal title As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal heads() As String, ByVal rows As List(Of Object()), ByVal numFrom As Integer, ByVal keyCols As Integer, ByVal summary As Boolean, ByVal LoginOperator As Object, ByVal letterformat As Object, Optional ByVal spaced As Boolean = False, Optional ByVal oneRecordTotal As Boolean = True)
         Dim n As Integer = heads.Length
+        Dim inGroup As Integer = 0
         Dim tot(n - 1), sub1(n - 1) As Double
         Dim summed(n - 1) As Boolean
         Dim key As String = Nothing, keyRow() As Object = Nothing
@@ -98,7 +100,10 @@ Partial Public Class ReportEssNet
             For i As Integer = 0 To rows.Count
                 Dim k As String = Nothing
                 If i < rows.Count Then k = String.Join("|", rows(i).Take(keyCols).Select(Function(x) x & ""))
-                If keyCols > 0 AndAlso key IsNot Nothing AndAlso k <> key Then
+                If keyCols > 0 AndAlso key IsNot Nothing AndAlso k <> key AndAlso Not oneRecordTotal AndAlso Not summary AndAlso inGroup = 1 Then
+                    sub1 = New Double(n - 1) {}
+                    If spaced Then .Rows = .Rows + 1
+                ElseIf keyCols > 0 AndAlso key IsNot Nothing AndAlso k <> key Then
                     .Rows = .Rows + 1
                     For c = 0 To n - 1
                         If c >= numFrom And summed(c) Then
@@ -112,6 +117,7 @@ Partial Public Class ReportEssNet
                     If spaced Then .Rows = .Rows + 1
                 End If
                 If i = rows.Count Then Exit For
+                inGroup = IIf(k = key, inGroup + 1, 1)
                 key = k
                 keyRow = rows(i)
                 If Not summary OrElse keyCols = 0 Then .Rows = .Rows + 1
@@ -153,9 +159,15 @@ Partial Public Class ReportEssNet
         ''' <summary>True: a group (HQtr/area) total rather than a party total closes the rows.</summary>
         Public GroupOnly As Boolean
         Public Summary, Ageing, ShowPaid, IncludeOpening, IncludeJournal, OneLineSpace As Boolean
+        ''' <summary>Purchase payments by cheque not cleared by AsOn do not count as paid.</summary>
+        Public ClearDate As Boolean
+        ''' <summary>A party (or group) with one bill gets its total row too.</summary>
+        Public OneRecordTotal As Boolean = True
+        ''' <summary>Parties (accounttype 1) of the selection with no unpaid bill get a nil row.</summary>
+        Public AllParties As Boolean
         ''' <summary>The party's address, city and phone after its name.</summary>
         Public PartyDetail As Boolean
-        ''' <summary>False: every unpaid bill up to the end date; True: bills of the date range.</summary>
+        ''' <summary>False: every unpaid bill up to the end date; True: bills of the date range (and the opening bills brought forward).</summary>
         Public ByRange As Boolean
         ''' <summary>Above 0: only bills at least this many days old.</summary>
         Public DueDays As Integer
@@ -188,9 +200,14 @@ Partial Public Class ReportEssNet
             If s.GroupBy = "HQtr" Then g = "district.districtname"
             If s.GroupBy = "Area" Then g = "area.areaname"
             If s.GroupBy = "Series" And p(4) <> "" Then g = "b." & p(4)
-            Dim sql As String = "select " & g & ", party.pname, b." & p(1) & ", b." & p(2) & ", b." & p(3) & ", b.paid, party.address1, party.city, party.phone1 from ((" & p(0) & " b left join party on b.pcode=party.pcode) left join district on party.partydistrict=district.districtno) left join area on district.areano=area.areano where b.paid<b." & p(3) & p(5) & " and b." & p(2) & "<=?"
+            Dim unc As String = "0"
+            If s.ClearDate And p(0) = "purchase" Then
+                unc = "(select sum(adjustvalue.amount) from adjustvalue inner join voucher on adjustvalue.fromno=voucher.mno where adjustvalue.type=4 and adjustvalue.totype='Purchase' and adjustvalue.tono=b.sno and voucher.mop<>'C' and (voucher.cleardate is null or voucher.cleardate>?))"
+                args.Add(s.AsOn)
+            End If
+            Dim sql As String = "select " & g & ", party.pname, b." & p(1) & ", b." & p(2) & ", b." & p(3) & ", b.paid, party.address1, party.city, party.phone1, " & unc & " from ((" & p(0) & " b left join party on b.pcode=party.pcode) left join district on party.partydistrict=district.districtno) left join area on district.areano=area.areano where " & IIf(unc = "0", "b.paid<b." & p(3), "b.pcode>0") & p(5) & " and b." & p(2) & "<=?"
             args.Add(cdt2)
-            If s.ByRange Then
+            If s.ByRange And p(0) <> "openingbalance" Then
                 sql = sql & " and b." & p(2) & ">=?"
                 args.Add(cdt1)
             End If
@@ -199,13 +216,15 @@ Partial Public Class ReportEssNet
             For Each r As Object() In WsRows(constring, sql, args)
                 Dim days As Long = DateDiff(DateInterval.Day, CDate(r(3)), s.AsOn)
                 If days < s.DueDays Then Continue For
-                Dim bal As Double = Val(Str(r(4))) - Val(Str(r(5)))
+                Dim paid As Double = Val(Str(r(5))) - Val(Str(r(9)))
+                Dim bal As Double = Val(Str(r(4))) - paid
+                If bal <= 0 Then Continue For
                 Dim row As New List(Of Object)
                 If s.GroupBy <> "" Then row.Add(r(0) & "")
                 row.Add(r(1) & "")
                 If s.PartyDetail Then row.Add(Trim(Trim(r(6) & " " & r(7)) & " " & r(8)))
                 row.AddRange({r(2) & "", r(3), days, Val(Str(r(4)))})
-                If s.ShowPaid Then row.Add(Val(Str(r(5))))
+                If s.ShowPaid Then row.Add(paid)
                 row.Add(bal)
                 If s.Ageing Then row.AddRange({IIf(days <= lim(0), bal, 0), IIf(days > lim(0) And days <= lim(1), bal, 0), IIf(days > lim(1) And days <= lim(2), bal, 0), IIf(days > lim(2), bal, 0)})
                 rows.Add(row.ToArray())
@@ -213,7 +232,23 @@ Partial Public Class ReportEssNet
         Next
         Dim gc As Integer = IIf(s.GroupBy <> "", 1, 0)
         Dim bc As Integer = gc + IIf(s.PartyDetail, 2, 1)
-        rows = rows.OrderBy(Function(r) r(0) & "").ThenBy(Function(r) r(gc) & "").ThenBy(Function(r) CDate(r(bc + 1))).ThenBy(Function(r) r(bc) & "").ToList()
+        If s.AllParties Then
+            Dim args As New List(Of Object)
+            Dim sql As String = "select " & IIf(s.GroupBy = "HQtr", "district.districtname", IIf(s.GroupBy = "Area", "area.areaname", "''")) & ", party.pname, party.address1, party.city, party.phone1 from (party left join district on party.partydistrict=district.districtno) left join area on district.areano=area.areano where party.accounttype=1"
+            sql = sql & WsIn("party.pname", s.Parties, args) & WsIn("district.districtname", s.HqtrNames, args) & WsIn("area.areaname", s.AreaNames, args)
+            For Each r As Object() In WsRows(constring, sql, args)
+                If rows.Any(Function(x) x(gc) & "" = r(1) & "") Then Continue For
+                Dim row As New List(Of Object)
+                If s.GroupBy <> "" Then row.Add(r(0) & "")
+                row.Add(r(1) & "")
+                If s.PartyDetail Then row.Add(Trim(Trim(r(2) & " " & r(3)) & " " & r(4)))
+                row.AddRange({"", "", "", 0.0})
+                If s.ShowPaid Then row.Add(0.0)
+                row.Add(0.0)
+                rows.Add(row.ToArray())
+            Next
+        End If
+        rows = rows.OrderBy(Function(r) r(0) & "").ThenBy(Function(r) r(gc) & "").ThenBy(Function(r) If(TypeOf r(bc + 1) Is Date, CDate(r(bc + 1)), Date.MinValue)).ThenBy(Function(r) r(bc) & "").ToList()
         Dim heads As New List(Of String)
         If s.GroupBy <> "" Then heads.Add(s.GroupBy)
         heads.Add("Party")
@@ -222,20 +257,20 @@ Partial Public Class ReportEssNet
         If s.ShowPaid Then heads.Add("Paid")
         heads.Add("Balance")
         If s.Ageing Then heads.AddRange({lim(0) & " DAYS", (lim(0) + 1) & "-" & lim(1) & " DAYS", (lim(1) + 1) & "-" & lim(2) & " DAYS", "> " & lim(2) & " DAYS"})
-        WsGrid(myform, constring, title, cdt1, cdt2, heads.ToArray(), rows, bc + 3, IIf(s.GroupOnly, 1, gc + 1), s.Summary, LoginOperator, letterformat, s.OneLineSpace)
+        WsGrid(myform, constring, title, cdt1, cdt2, heads.ToArray(), rows, bc + 3, IIf(s.GroupOnly, 1, gc + 1), s.Summary, LoginOperator, letterformat, s.OneLineSpace, s.OneRecordTotal)
     End Sub
     Public Sub AgeOutComp(myform, constring, cmonthyear, sdt2, cdt1, cdt2, custstr, OnlyFut, fdate, DepoCustOnly, LoginOperator, RptMenuPath, RptLegend, letterformat, pmsUseFastMode)
-        WsAgeOutComp(myform, constring, cdt1, cdt2, custstr, DepoCustOnly, False, LoginOperator, letterformat)
+        WsAgeOutComp(myform, constring, cdt1, cdt2, custstr, DepoCustOnly, False, OnlyFut, LoginOperator, letterformat)
     End Sub
 
     ''' <summary>AgeOutComp with the collection (paid) column the entry's first option asks for.</summary>
     Public Sub MR_AgeOutComp(myform, constring, cmonthyear, sdt2, cdt1, cdt2, custstr, OnlyFut, fdate, DepoCustOnly, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WsAgeOutComp(myform, constring, cdt1, cdt2, custstr, DepoCustOnly, True, LoginOperator, letterformat)
+        WsAgeOutComp(myform, constring, cdt1, cdt2, custstr, DepoCustOnly, True, OnlyFut, LoginOperator, letterformat)
     End Sub
 
-    ''' <summary>Purchase bills unpaid as on cdt2, aged, for the ticked companies (all with DepoCustOnly 1).</summary>
-    Private Sub WsAgeOutComp(myform, constring, cdt1, cdt2, custstr, DepoCustOnly, showPaid, LoginOperator, letterformat)
-        Dim s As New WsOutSel With {.Kind = 4, .Ageing = True, .ShowPaid = showPaid, .AsOn = CDate(cdt2)}
+    ''' <summary>Purchase bills unpaid as on cdt2, aged, for the ticked companies (all with DepoCustOnly 1); clearDate ("Effected By Clear Date") counts a cheque payment only once cleared.</summary>
+    Private Sub WsAgeOutComp(myform, constring, cdt1, cdt2, custstr, DepoCustOnly, showPaid, clearDate, LoginOperator, letterformat)
+        Dim s As New WsOutSel With {.Kind = 4, .Ageing = True, .ShowPaid = showPaid, .AsOn = CDate(cdt2), .ClearDate = WsFlag(clearDate)}
         If Val(DepoCustOnly & "") = 0 Then s.PartyCodes = custstr
         WsOutstanding(myform, constring, "Purchase OutStanding Age Wise Report", CDate(cdt1), CDate(cdt2), s, LoginOperator, letterformat)
     End Sub
@@ -275,8 +310,9 @@ Partial Public Class ReportEssNet
         WsOutstanding(myform, constring, "OutStanding Bill Series Wise Report", CDate(cdt1), CDate(cdt2), s, LoginOperator, letterformat)
     End Sub
 
+    ''' <summary>Unpaid bills by HQtr (GroupType 1) or area: "All Party" adds the parties with none, "Ledger &amp; Total For One Record" a total row under a party's single bill too.</summary>
     Public Sub SK_PartyOutStandingReportHQRArea(myform, SeriesLen, GroupType, OneLineSpace, IncludeOpening, IncludeJournal, ReportTitle, InvoiceType, NameList, SeriesList, constring, DateFrom, DateTo, cdt1, cdt2, AllParty, AddlDetail, LoginOperator, RptMenuPath, RptLegend, ExtraOpt, LedgerTotal, pmsUseFastMode)
-        Dim s As New WsOutSel With {.Kind = Val(InvoiceType & ""), .ShowPaid = True, .ByRange = True, .AsOn = CDate(cdt2), .Series = SeriesList, .IncludeOpening = Val(IncludeOpening & "") = 1, .IncludeJournal = Val(IncludeJournal & "") = 1, .PartyDetail = WsFlag(AddlDetail), .OneLineSpace = WsFlag(OneLineSpace)}
+        Dim s As New WsOutSel With {.Kind = Val(InvoiceType & ""), .ShowPaid = True, .ByRange = True, .AsOn = CDate(cdt2), .Series = SeriesList, .IncludeOpening = Val(IncludeOpening & "") = 1, .IncludeJournal = Val(IncludeJournal & "") = 1, .PartyDetail = WsFlag(AddlDetail), .OneLineSpace = WsFlag(OneLineSpace), .OneRecordTotal = WsFlag(LedgerTotal), .AllParties = WsFlag(AllParty)}
         If Val(GroupType & "") = 1 Then
             s.GroupBy = "HQtr"
             s.HqtrNames = NameList
@@ -328,6 +364,10 @@ Partial Public Class ReportEssNet
         Public ByCode, OrderColumn As Boolean
         ''' <summary>Above 0: only rows whose closing stock is below it.</summary>
         Public LessThan As Double
+        ''' <summary>The total rows show the quantities too, not only the values ("Include Qty Total").</summary>
+        Public QtyTotal As Boolean = True
+        ''' <summary>Above 0: only batches (products with batches) expiring within so many days of cdt2.</summary>
+        Public NearExpiryDays As Double
         ''' <summary>Company codes, company names, group names, HSN codes to keep (empty: all).</summary>
         Public Companies, CompanyNames, Groups, Hsn As Object
     End Class
@@ -363,7 +403,12 @@ Partial Public Class ReportEssNet
         Else
             sql = sql & ", (select sum(stock.quantity) from stock where stock.pno1=product.pno1), (select max(stock." & rateCol & ") from stock where stock.pno1=product.pno1), product.noofcase, product.weight from product"
         End If
-        sql = sql & " left join party on product.company=party.pcode where product.pno1>0" & WsIn("product.company", s.Companies, args) & WsIn("party.pname", s.CompanyNames, args) & WsIn("product.groupname", s.Groups, args) & WsIn("product.prodpack", s.Hsn, args) & IIf(s.ContinueOnly, " and ucase(ltrim(rtrim(party.status)))='CONTINUE'", "")
+        sql = sql & " left join party on product.company=party.pcode where product.pno1>0"
+        If s.NearExpiryDays > 0 Then
+            sql = sql & IIf(s.ByBatch, " and stock.expdate<=?", " and product.pno1 in (select stock.pno1 from stock where stock.expdate<=?)")
+            args.Add(cdt2.AddDays(s.NearExpiryDays))
+        End If
+        sql = sql & WsIn("product.company", s.Companies, args) & WsIn("party.pname", s.CompanyNames, args) & WsIn("product.groupname", s.Groups, args) & WsIn("product.prodpack", s.Hsn, args) & IIf(s.ContinueOnly, " and ucase(ltrim(rtrim(party.status)))='CONTINUE'", "")
         sql = sql & " order by " & IIf(g = "''", "", g & ", ") & IIf(s.ByCode, "product.pno1", "product.pname") & IIf(s.ByBatch, ", stock.batchno", "")
         Dim rows As New List(Of Object())
         For Each r As Object() In WsRows(constring, sql, args)
@@ -426,18 +471,27 @@ Partial Public Class ReportEssNet
             If Not s.OnlyQty Then heads.Add("Value")
         End If
         WsGrid(myform, constring, title, cdt1, cdt2, heads.ToArray(), rows, numFrom, IIf(g <> "''", 1, 0), s.GroupSummary, LoginOperator, letterformat)
+        If s.QtyTotal Then Return
+        With myform.MSHFlexGrid1
+            For i As Integer = 1 To .Rows - 1
+                If Not .get_TextMatrix(i, 0).StartsWith("Total") Then Continue For
+                For c As Integer = numFrom To heads.Count - 1
+                    If heads(c) <> "Value" Then .set_TextMatrix(i, c, "")
+                Next
+            Next
+        End With
     End Sub
 
     Public Sub NK_StockReconciliationAllDetail(myform, constring, date91, date92, cdt1, cdt2, asc_order, Show_Vat_Wise, orderby, List_With_Case, Show_Op_Cl, tx2, Show_Transacted_Bal, WeightFlag, Chk_Order_column, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional letterformat = Nothing)
-        WsRec(myform, constring, "Sales Stock Statement All Detail", cdt1, cdt2, "Group", False, orderby, Show_Vat_Wise, Show_Transacted_Bal, tx2, 0, Show_Op_Cl, 0, "", "", LoginOperator, letterformat, 0, WeightFlag, Chk_Order_column)
+        WsRec(myform, constring, "Sales Stock Statement All Detail", cdt1, cdt2, "Group", False, orderby, Show_Vat_Wise, Show_Transacted_Bal, tx2, 0, Show_Op_Cl, 0, "", "", LoginOperator, letterformat, 0, WeightFlag, Chk_Order_column, List_With_Case)
     End Sub
 
     Public Sub StockReconciliationAllSummaryDetail(myform, constring, date91, date92, cdt1, cdt2, asc_order, Show_Vat_Wise, orderby, List_With_Case, Show_Op_Cl, Show_Transacted_Bal, WeightFlag, Chk_Order_column, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional letterformat = Nothing)
-        WsRec(myform, constring, "Sales Stock Statement All Group Summary", cdt1, cdt2, "Group", True, orderby, Show_Vat_Wise, Show_Transacted_Bal, 0, 0, Show_Op_Cl, 0, "", "", LoginOperator, letterformat, 0, WeightFlag, Chk_Order_column)
+        WsRec(myform, constring, "Sales Stock Statement All Group Summary", cdt1, cdt2, "Group", True, orderby, Show_Vat_Wise, Show_Transacted_Bal, 0, 0, Show_Op_Cl, 0, "", "", LoginOperator, letterformat, 0, WeightFlag, Chk_Order_column, List_With_Case)
     End Sub
 
     Public Sub StockReconciliationAllSummary(myform, constring, date91, date92, cdt1, cdt2, asc_order, Show_Vat_Wise, orderby, List_With_Case, Show_Op_Cl, Grouping_order, tx2, byoperator, Show_Transacted_Bal, WeightFlag, Chk_Order_column, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional a20 = Nothing)
-        WsRec(myform, constring, "Sales Stock Statement All Summary", cdt1, cdt2, "", False, orderby, Show_Vat_Wise, Show_Transacted_Bal, tx2, 0, Show_Op_Cl, Grouping_order, "", "", LoginOperator, 0, byoperator, WeightFlag, Chk_Order_column)
+        WsRec(myform, constring, "Sales Stock Statement All Summary", cdt1, cdt2, "", False, orderby, Show_Vat_Wise, Show_Transacted_Bal, tx2, 0, Show_Op_Cl, Grouping_order, "", "", LoginOperator, 0, byoperator, WeightFlag, Chk_Order_column, List_With_Case)
     End Sub
 
     Public Sub FreeStockReconciliationAllDetail(myform, constring, UseReportDateUniv, cddt1, cddt2, LoginOperator)
@@ -466,39 +520,40 @@ Partial Public Class ReportEssNet
     End Sub
 
     ' The group statements: ReqFld the ticked groups, cnt2 the rate, prate "Op/Cl Amt Without Free",
-    ' srate1 "With Case", mtrate "Show Only Transacted", Days "Stock Less Than", rateforqty "Show Only Qty".
+    ' srate1 "With Case", mtrate "Show Only Transacted", Days "Stock Less Than", rateforqty "Show Only Qty",
+    ' lstgrn (FreeQty in the summary) "Include Qty Total"; List_With_Case is that box in the all statements.
     Public Sub StockReconciliationGroupDetail(myform, constring, dt1, dt2, cdt1, cdt2, ReqFld, srate, prate, cnt2, srate1, mtrate, lstgrn, rateforqty, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional letterformat = Nothing)
-        WsRec(myform, constring, "Sales Stock Statement Group Detail", cdt1, cdt2, "Group", False, cnt2, prate, mtrate, 0, 0, 0, srate1, "", ReqFld, LoginOperator, letterformat)
+        WsRec(myform, constring, "Sales Stock Statement Group Detail", cdt1, cdt2, "Group", False, cnt2, prate, mtrate, 0, 0, 0, srate1, "", ReqFld, LoginOperator, letterformat, 0, True, False, lstgrn)
     End Sub
 
     Public Sub StockReconciliationGroupGroupSummary(myform, constring, dt1, dt2, cdt1, cdt2, ReqFld, prate, cnt2, srate1, mtrate, lstgrn, rateforqty, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional letterformat = Nothing)
-        WsRec(myform, constring, "Sales Stock Statement Group Group Summary", cdt1, cdt2, "Group", True, cnt2, prate, mtrate, 0, 0, 0, srate1, "", ReqFld, LoginOperator, letterformat)
+        WsRec(myform, constring, "Sales Stock Statement Group Group Summary", cdt1, cdt2, "Group", True, cnt2, prate, mtrate, 0, 0, 0, srate1, "", ReqFld, LoginOperator, letterformat, 0, True, False, lstgrn)
     End Sub
 
     Public Sub StockReconciliationGROUPSummary(myform, constring, dt1, dt2, cdt1, cdt2, qty, ReqFld, prate, cnt2, FreeQty, srate1, Days, a13, a14, mtrate, rateforqty, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WsRec(myform, constring, "Sales Stock Statement Group Summary", cdt1, cdt2, "", False, cnt2, prate, mtrate, Days, rateforqty, 0, srate1, "", ReqFld, LoginOperator, letterformat)
+        WsRec(myform, constring, "Sales Stock Statement Group Summary", cdt1, cdt2, "", False, cnt2, prate, mtrate, Days, rateforqty, 0, srate1, "", ReqFld, LoginOperator, letterformat, 0, True, False, FreeQty)
     End Sub
 
     ''' <summary>
     ''' A sales and stock statement: grouped by "Company"/"Group" (one row each with groupSummary) or
     ''' not; rate basis; op/cl without free; only transacted; stock less than; only qty; in cases;
     ''' with a cases column; the ticked company codes and group names; with a weight column; by product
-    ''' name (else code); with a manual order column.
+    ''' name (else code); with a manual order column; quantities in the total rows ("Include Qty Total").
     ''' </summary>
-    Private Sub WsRec(myform, constring, title, cdt1, cdt2, groupBy, groupSummary, rate, withoutFree, onlyTransacted, lessThan, onlyQty, inCase, withCase, companies, groups, LoginOperator, letterformat, Optional withWeight = 0, Optional byName = True, Optional orderColumn = False)
-        Dim s As New WsRecSel With {.GroupBy = groupBy, .GroupSummary = groupSummary, .RateBasis = Val(rate & ""), .WithoutFree = WsFlag(withoutFree), .OnlyTransacted = WsFlag(onlyTransacted), .LessThan = Val(lessThan & ""),
+    Private Sub WsRec(myform, constring, title, cdt1, cdt2, groupBy, groupSummary, rate, withoutFree, onlyTransacted, lessThan, onlyQty, inCase, withCase, companies, groups, LoginOperator, letterformat, Optional withWeight = 0, Optional byName = True, Optional orderColumn = False, Optional qtyTotal = True)
+        Dim s As New WsRecSel With {.QtyTotal = WsFlag(qtyTotal), .GroupBy = groupBy, .GroupSummary = groupSummary, .RateBasis = Val(rate & ""), .WithoutFree = WsFlag(withoutFree), .OnlyTransacted = WsFlag(onlyTransacted), .LessThan = Val(lessThan & ""),
             .OnlyQty = WsFlag(onlyQty), .InCase = WsFlag(inCase), .WithCase = WsFlag(withCase), .WithWeight = WsFlag(withWeight), .ByCode = Not WsFlag(byName), .OrderColumn = WsFlag(orderColumn), .Companies = companies, .Groups = groups}
         WsStockRec(myform, constring, title, CDate(cdt1), CDate(cdt2), s, LoginOperator, letterformat)
     End Sub
-    ''' <summary>Bill and detail tables, date, qty, free, amount and tax columns of each voucher type.</summary>
+    ''' <summary>Bill and detail tables, date, qty, free, amount, tax, filter and tax name columns of each voucher type.</summary>
     Private Shared ReadOnly WsHsnParts As New Dictionary(Of String, String())(StringComparer.OrdinalIgnoreCase) From {
-        {"SALE", {"sale", "saledetail", "invno", "invdate", "quantity", "freequantity", "amount", "tax", " and (h.cancel is null or h.cancel<>'Y')"}},
-        {"TRANSFEROUT", {"transferout", "transferoutdetail", "invno", "invdate", "quantity", "freequantity", "amount", "tax", ""}},
-        {"PURCHASE", {"purchase", "purchasedetail", "sno", "sdate", "qtybilled", "qtyfree", "total", "tax", ""}},
-        {"CREDIT NOTE", {"credit", "creditdetail", "creditno", "creditdate", "quantity", "quantityfree", "amount", "taxamount", ""}},
-        {"DEBIT NOTE", {"debit", "debitdetail", "creditno", "creditdate", "quantity", "quantityfree", "amount", "taxamount", ""}},
-        {"SALERETURN", {"credit", "salesreturndetail", "creditno", "creditdate", "quantity", "quantityfree", "amount", "taxamount", ""}},
-        {"PURCHASERETURN", {"debit", "purreturndetail", "creditno", "creditdate", "quantity", "quantityfree", "amount", "taxamount", ""}}}
+        {"SALE", {"sale", "saledetail", "invno", "invdate", "quantity", "freequantity", "amount", "tax", " and (h.cancel is null or h.cancel<>'Y')", "taxper"}},
+        {"TRANSFEROUT", {"transferout", "transferoutdetail", "invno", "invdate", "quantity", "freequantity", "amount", "tax", "", "taxper"}},
+        {"PURCHASE", {"purchase", "purchasedetail", "sno", "sdate", "qtybilled", "qtyfree", "total", "tax", "", "taxper"}},
+        {"CREDIT NOTE", {"credit", "creditdetail", "creditno", "creditdate", "quantity", "quantityfree", "amount", "taxamount", "", "taxtype"}},
+        {"DEBIT NOTE", {"debit", "debitdetail", "creditno", "creditdate", "quantity", "quantityfree", "amount", "taxamount", "", "taxtype"}},
+        {"SALERETURN", {"credit", "salesreturndetail", "creditno", "creditdate", "quantity", "quantityfree", "amount", "taxamount", "", "taxtype"}},
+        {"PURCHASERETURN", {"debit", "purreturndetail", "creditno", "creditdate", "quantity", "quantityfree", "amount", "taxamount", "", "taxtype"}}}
 
     ''' <summary>
     ''' Taxable value and tax by HSN code (product.prodpack) of the given voucher types in the range:
@@ -506,7 +561,7 @@ Partial Public Class ReportEssNet
     ''' a GST number, 2 those without; each type in less counts negative. billWise lists each bill's
     ''' HSN lines under date totals; otherwise one row per type and HSN.
     ''' </summary>
-    Private Sub WsHsn(ByVal myform As Object, ByVal constring As String, ByVal title As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal types As List(Of String), ByVal less As List(Of String), ByVal registered As Integer, ByVal lessRegisteredOnly As Boolean, ByVal billWise As Boolean, ByVal LoginOperator As Object, ByVal letterformat As Object)
+    Private Sub WsHsn(ByVal myform As Object, ByVal constring As String, ByVal title As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal types As List(Of String), ByVal less As List(Of String), ByVal registered As Integer, ByVal lessRegisteredOnly As Boolean, ByVal billWise As Boolean, ByVal LoginOperator As Object, ByVal letterformat As Object, Optional ByVal taxAccounts As Object = "", Optional ByVal journal As Boolean = False)
         Dim co As List(Of Object()) = WsRows(constring, "select state from company where state<>''", New List(Of Object))
         Dim coState As String = ""
         If co.Count > 0 Then coState = UCase(Trim(co(0)(0) & ""))
@@ -520,7 +575,10 @@ Partial Public Class ReportEssNet
             If reg = 1 Then sql = sql & " and party.bstno<>''"
             If reg = 2 Then sql = sql & " and (party.bstno is null or party.bstno='')"
             Dim sign As Double = IIf(less.Contains(t), -1, 1)
-            For Each r As Object() In WsRows(constring, sql, New List(Of Object)({cdt1, cdt2}))
+            Dim args As New List(Of Object)({cdt1, cdt2})
+            Dim plan As String = WsIn("taxplan.account", taxAccounts, args, True)
+            If plan <> "" Then sql = sql & " and d." & p(9) & " in (select taxplan.taxname from taxplan where taxplan.account>0" & plan & ")"
+            For Each r As Object() In WsRows(constring, sql, args)
                 Dim tax As Double = sign * Val(Str(r(10)))
                 Dim inter As Boolean = coState <> "" AndAlso Trim(r(4) & "") <> "" AndAlso UCase(Trim(r(4) & "")) <> coState
                 Dim hsn As String = IIf(Trim(r(5) & "") = "", "BLANK HSN", Trim(r(5) & ""))
@@ -532,6 +590,17 @@ Partial Public Class ReportEssNet
                 End If
             Next
         Next
+        If journal Then
+            ' Journal entries on the tax accounts: credit less debit as tax, under the account's name.
+            Dim args As New List(Of Object)({cdt1, cdt2})
+            Dim sql As String = "select j.mdate, j.mno, party.pname, j.cramount-j.dramount from journaldetail j inner join party on j.pcode=party.pcode where j.mdate between ? and ?" & WsIn("j.pcode", taxAccounts, args, True)
+            For Each r As Object() In WsRows(constring, sql, args)
+                Dim v As Object() = {r(2) & "", "", 0.0, 0.0, 0.0, 0.0, 0.0, 0.0, Val(Str(r(3)))}
+                Dim head As Object() = IIf(billWise, New Object() {CDate(r(0)), r(1) & "", "JOURNAL", "", ""}, New Object() {"JOURNAL"})
+                lines.Add(head.Concat(v).ToArray())
+            Next
+            types = types.Concat({"JOURNAL"}).ToList()
+        End If
         Dim heads As New List(Of String)({"HSN Code", "UQC", "Qty", "Free", "Taxable Value", "CGST", "SGST", "IGST", "Total Tax"})
         Dim rows As New List(Of Object())
         If billWise Then
@@ -570,6 +639,13 @@ Partial Public Class ReportEssNet
         Return dflt
     End Function
 
+    ''' <summary>" and product.saletax in (tax names of the tax plan for these accounts)", or "" for no accounts.</summary>
+    Private Function WsTaxIn(ByVal accounts As Object, ByVal args As List(Of Object)) As String
+        Dim inList As String = WsIn("taxplan.account", accounts, args, True)
+        If inList = "" Then Return ""
+        Return " and product.saletax in (select taxplan.taxname from taxplan where taxplan.account>0" & inList & ")"
+    End Function
+
     ''' <summary>True for a ticked option passed as True, 1 or "1".</summary>
     Private Function WsFlag(ByVal v As Object) As Boolean
         Return Val(v & "") <> 0 Or UCase(v & "") = "TRUE"
@@ -588,7 +664,7 @@ Partial Public Class ReportEssNet
         WsHsn(myform, constring, "HSN Bill Copy Date Wise", CDate(cdt1), CDate(cdt2), WsHsnTypes(transtype), New List(Of String), 0, False, True, LoginOperator, 0)
     End Sub
 
-    ''' <summary>The ticked voucher types (the six flags, in the dialog's order) by HSN.</summary>
+    ''' <summary>The ticked voucher types (the six flags, in the dialog's order) by HSN, of the lines whose tax the tax plan carries to the ticked tax accounts (ledgerList); isChecked ("Include Journal") adds the journal entries on those accounts.</summary>
     Public Sub RG_TaxQTRrt(myform, constring, invDate, h_invDate, cdt1, cdt2, isChecked, ledgerList, microFarea, smallFarea, largeFarea, mediumFarea, agricFarea, othFarea, LoginOperator)
         Dim names() As String = {"SALE", "PURCHASE", "CREDIT NOTE", "DEBIT NOTE", "SALERETURN", "PURCHASERETURN"}
         Dim flags() As Object = {microFarea, smallFarea, largeFarea, mediumFarea, agricFarea, othFarea}
@@ -597,7 +673,7 @@ Partial Public Class ReportEssNet
             If WsFlag(flags(i)) Then types.Add(names(i))
         Next
         If types.Count = 0 Then types.AddRange(names)
-        WsHsn(myform, constring, "Tax Quarterly Report", CDate(cdt1), CDate(cdt2), types, New List(Of String), 0, False, False, LoginOperator, 0)
+        WsHsn(myform, constring, "Tax Quarterly Report", CDate(cdt1), CDate(cdt2), types, New List(Of String), 0, False, False, LoginOperator, 0, ledgerList, WsFlag(isChecked))
     End Sub
     ''' <summary>
     ''' Stock ledger: the opening stock at cdt1 (worked back from the stock in hand), then each
@@ -605,12 +681,17 @@ Partial Public Class ReportEssNet
     ''' with byBatch) of the selected products/batches/companies/groups; dateWise gives one row per
     ''' company/group (groupBy) and date instead. withFree counts the free quantities too; opInIn
     ''' counts the opening in the In total; onlyTransacted leaves out what did not move in the range;
-    ''' noTotals leaves out the totals per product or company/group.
+    ''' noTotals leaves out the totals per product or company/group; taxAccounts keeps the products
+    ''' whose sale tax the tax plan carries to those accounts; vatWise splits the groups by sale tax;
+    ''' rateCol (a stock rate column) adds in, out and balance values at that rate.
     ''' </summary>
-    Private Sub WsStockLedger(ByVal myform As Object, ByVal constring As String, ByVal title As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal groupBy As String, ByVal byBatch As Boolean, ByVal dateWise As Boolean, ByVal withFree As Boolean, ByVal products As Object, ByVal batches As Object, ByVal companies As Object, ByVal groups As Object, ByVal LoginOperator As Object, ByVal letterformat As Object, Optional ByVal opInIn As Boolean = False, Optional ByVal onlyTransacted As Boolean = False, Optional ByVal noTotals As Boolean = False)
+    Private Sub WsStockLedger(ByVal myform As Object, ByVal constring As String, ByVal title As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal groupBy As String, ByVal byBatch As Boolean, ByVal dateWise As Boolean, ByVal withFree As Boolean, ByVal products As Object, ByVal batches As Object, ByVal companies As Object, ByVal groups As Object, ByVal LoginOperator As Object, ByVal letterformat As Object, Optional ByVal opInIn As Boolean = False, Optional ByVal onlyTransacted As Boolean = False, Optional ByVal noTotals As Boolean = False, Optional ByVal taxAccounts As Object = "", Optional ByVal vatWise As Boolean = False, Optional ByVal rateCol As String = "")
         Dim g As String = "''"
         If groupBy = "Company" Then g = "cp.pname"
         If groupBy = "Group" Then g = "product.groupname"
+        If vatWise Then g = IIf(g = "''", "product.saletax", g & " & ' / ' & product.saletax")
+        If Not {"PURCHASERATE", "SALERATE", "TRADERATE", "INSTRATE", "NETRATE", "MRP"}.Contains(UCase(Trim(rateCol))) Then rateCol = ""
+        Dim rateOf As String = IIf(rateCol = "", "0", "(select max(s2." & Trim(rateCol) & ") from stock s2 where s2.pno1=product.pno1)")
         Dim parts()() As String = {
             New String() {"PURCHASE", "purchase", "purchasedetail", "sno", "sdate", IIf(withFree, "d.qtybilled+d.qtyfree", "d.qtybilled"), "0", ""},
             New String() {"SALE", "sale", "saledetail", "invno", "invdate", "0", IIf(withFree, "d.quantity+d.freequantity", "d.quantity"), " and (h.cancel is null or h.cancel<>'Y')"},
@@ -619,25 +700,28 @@ Partial Public Class ReportEssNet
         Dim lines As New List(Of Object())
         For Each p As String() In parts
             args = New List(Of Object)({cdt1})
-            filt = WsIn("product.pno1", products, args, True) & WsIn("d.batchno", batches, args) & WsIn("product.company", companies, args) & WsIn("product.groupname", groups, args)
-            lines.AddRange(WsRows(constring, "select " & g & ", product.pname, " & IIf(byBatch, "d.batchno", "''") & ", h." & p(4) & ", '" & p(0) & "', h.invno, party.pname, " & p(5) & ", " & p(6) &
+            filt = WsIn("product.pno1", products, args, True) & WsIn("d.batchno", batches, args) & WsIn("product.company", companies, args) & WsIn("product.groupname", groups, args) & WsTaxIn(taxAccounts, args)
+            lines.AddRange(WsRows(constring, "select " & g & ", product.pname, " & IIf(byBatch, "d.batchno", "''") & ", h." & p(4) & ", '" & p(0) & "', h.invno, party.pname, " & p(5) & ", " & p(6) & ", " & rateOf &
                 " from (((" & p(1) & " h inner join " & p(2) & " d on h." & p(3) & "=d." & p(3) & ") inner join product on d.pno1=product.pno1) left join party on h.pcode=party.pcode) left join party cp on product.company=cp.pcode where h." & p(4) & ">=?" & p(7) & filt, args))
         Next
         args = New List(Of Object)
-        filt = WsIn("product.pno1", products, args, True) & WsIn("d.batchno", batches, args) & WsIn("product.company", companies, args) & WsIn("product.groupname", groups, args)
-        Dim stock As New Dictionary(Of String, Double)
+        filt = WsIn("product.pno1", products, args, True) & WsIn("d.batchno", batches, args) & WsIn("product.company", companies, args) & WsIn("product.groupname", groups, args) & WsTaxIn(taxAccounts, args)
+        Dim stock As New Dictionary(Of String, Double), stockV As New Dictionary(Of String, Double)
         Dim keyOf As Func(Of Object(), String) = Function(r) r(0) & "|" & r(1) & "|" & r(2)
         If dateWise Then keyOf = Function(r) r(0) & "||"
-        For Each r As Object() In WsRows(constring, "select " & g & ", product.pname, " & IIf(byBatch, "d.batchno", "''") & ", sum(d.quantity) from (stock d inner join product on d.pno1=product.pno1) left join party cp on product.company=cp.pcode where d.pno1>0" & filt & " group by " & g & ", product.pname" & IIf(byBatch, ", d.batchno", ""), args)
+        For Each r As Object() In WsRows(constring, "select " & g & ", product.pname, " & IIf(byBatch, "d.batchno", "''") & ", sum(d.quantity), sum(d.quantity*" & rateOf & ") from (stock d inner join product on d.pno1=product.pno1) left join party cp on product.company=cp.pcode where d.pno1>0" & filt & " group by " & g & ", product.pname" & IIf(byBatch, ", d.batchno", ""), args)
             stock(keyOf(r)) = If(stock.ContainsKey(keyOf(r)), stock(keyOf(r)), 0) + Val(Str(r(3)))
+            stockV(keyOf(r)) = If(stockV.ContainsKey(keyOf(r)), stockV(keyOf(r)), 0) + Val(Str(r(4)))
         Next
-        ' Opening = stock in hand less what came in since cdt1 plus what went out.
+        ' Opening = stock in hand less what came in since cdt1 plus what went out (the values at the chosen rate likewise).
+        lines = lines.Select(Function(r) r.Take(9).Concat(New Object() {Val(Str(r(7))) * Val(Str(r(9))), Val(Str(r(8))) * Val(Str(r(9)))}).ToArray()).ToList()
         For Each r As Object() In lines
             stock(keyOf(r)) = If(stock.ContainsKey(keyOf(r)), stock(keyOf(r)), 0) - Val(Str(r(7))) + Val(Str(r(8)))
+            stockV(keyOf(r)) = If(stockV.ContainsKey(keyOf(r)), stockV(keyOf(r)), 0) - r(9) + r(10)
         Next
         Dim inRange = lines.Where(Function(r) CDate(r(3)) <= cdt2)
         If dateWise Then
-            inRange = inRange.GroupBy(Function(r) r(0) & "|" & Format(CDate(r(3)), "yyyyMMdd")).Select(Function(x) New Object() {x.First()(0), "", "", CDate(x.First()(3)), "", "", "", x.Sum(Function(r) Val(Str(r(7)))), x.Sum(Function(r) Val(Str(r(8))))})
+            inRange = inRange.GroupBy(Function(r) r(0) & "|" & Format(CDate(r(3)), "yyyyMMdd")).Select(Function(x) New Object() {x.First()(0), "", "", CDate(x.First()(3)), "", "", "", x.Sum(Function(r) Val(Str(r(7)))), x.Sum(Function(r) Val(Str(r(8)))), x.Sum(Function(r) CDbl(r(9))), x.Sum(Function(r) CDbl(r(10)))})
         End If
         Dim ordered = inRange.OrderBy(Function(r) keyOf(r)).ThenBy(Function(r) CDate(r(3))).ThenBy(Function(r) r(4) & "").ThenBy(Function(r) Val(r(5) & "")).ToList()
         Dim rows As New List(Of Object())
@@ -645,25 +729,29 @@ Partial Public Class ReportEssNet
         Dim bc As Integer = IIf(byBatch And Not dateWise, 1, 0)
         For Each k As String In stock.Keys.OrderBy(Function(x) x)
             Dim key() As String = Split(k, "|")
-            Dim bal As Double = stock(k)
+            Dim bal As Double = stock(k), balV As Double = If(stockV.ContainsKey(k), stockV(k), 0)
             If onlyTransacted AndAlso Not ordered.Any(Function(x) keyOf(x) = k) Then Continue For
             Dim lead As New List(Of Object)
             If gc = 1 Then lead.Add(key(0))
             If Not dateWise Then lead.Add(key(1))
             If bc = 1 Then lead.Add(key(2))
-            rows.Add(lead.Concat(IIf(dateWise, New Object() {"Opening"}, New Object() {"", "Opening", "", ""})).Concat({IIf(opInIn, bal, 0.0), 0.0, Format(bal, "0.00")}).ToArray())
+            Dim vals As Object() = IIf(rateCol = "", New Object() {}, New Object() {IIf(opInIn, balV, 0.0), 0.0, Format(balV, "0.00")})
+            rows.Add(lead.Concat(IIf(dateWise, New Object() {"Opening"}, New Object() {"", "Opening", "", ""})).Concat({IIf(opInIn, bal, 0.0), 0.0, Format(bal, "0.00")}).Concat(vals).ToArray())
             For Each r As Object() In ordered.Where(Function(x) keyOf(x) = k)
                 bal = bal + Val(Str(r(7))) - Val(Str(r(8)))
-                rows.Add(lead.Concat(IIf(dateWise, New Object() {CDate(r(3))}, New Object() {CDate(r(3)), r(4), r(5) & "", r(6) & ""})).Concat({Val(Str(r(7))), Val(Str(r(8))), Format(bal, "0.00")}).ToArray())
+                balV = balV + r(9) - r(10)
+                vals = IIf(rateCol = "", New Object() {}, New Object() {CDbl(r(9)), CDbl(r(10)), Format(balV, "0.00")})
+                rows.Add(lead.Concat(IIf(dateWise, New Object() {CDate(r(3))}, New Object() {CDate(r(3)), r(4), r(5) & "", r(6) & ""})).Concat({Val(Str(r(7))), Val(Str(r(8))), Format(bal, "0.00")}).Concat(vals).ToArray())
             Next
         Next
         Dim heads As New List(Of String)
-        If gc = 1 Then heads.Add(groupBy)
+        If gc = 1 Then heads.Add(Trim(groupBy & IIf(vatWise, " / Tax", "")))
         If Not dateWise Then heads.Add("Product")
         If bc = 1 Then heads.Add("Batch")
         heads.AddRange(IIf(dateWise, New String() {"Date"}, New String() {"Date", "Type", "No", "Party"}))
         Dim numFrom As Integer = heads.Count
         heads.AddRange({"In", "Out", "Balance"})
+        If rateCol <> "" Then heads.AddRange({"In Value", "Out Value", "Value Balance"})
         WsGrid(myform, constring, title, cdt1, cdt2, heads.ToArray(), rows, numFrom, IIf(noTotals, 0, numFrom - IIf(dateWise, 1, 4)), False, LoginOperator, letterformat)
     End Sub
 
@@ -674,12 +762,14 @@ Partial Public Class ReportEssNet
 
     ''' <summary>
     ''' Date-wise stock of the ticked companies (WillwiseType 1) or groups (2), codes in WhereClause:
-    ''' in, out and balance per date; free quantities counted unless WillwithoutFree; no company/group
-    ''' totals with WillwiseVar.
+    ''' in, out and balance per date, valued at the chosen rate (Salesrate); the dialog's "With Free"
+    ''' row (WillwiseVar) counts free quantities, its "Do Not Display Row For Total Column" box
+    ''' (WillwithoutFree) leaves out the totals; the ticked tax accounts (JoinStr) keep the products
+    ''' whose sale tax they carry; "Vat Wise" (WillVatWise) splits each company/group by tax.
     ''' </summary>
     Public Sub StockLedgerProductDateWiseGroupCompany(myform, constring, cndt1, cndt2, WArea, WillwiseVar, Salesrate, WhereClause1, WhereClause, JoinStr, WillwiseType, WillwithoutFree, WillVatWise, letterformat)
         Dim company As Boolean = Val(WillwiseType & "") <> 2
-        WsStockLedger(myform, constring, "Stock Ledger Date Wise " & IIf(company, "Company", "Group"), WsDate(cndt1, Module1.cdt1), WsDate(cndt2, Module1.cdt2), IIf(company, "Company", "Group"), False, True, Not WsFlag(WillwithoutFree), "", "", IIf(company, WhereClause, ""), IIf(company, "", WhereClause1), Module1.LoginOperator, letterformat, False, False, WsFlag(WillwiseVar))
+        WsStockLedger(myform, constring, "Stock Ledger Date Wise " & IIf(company, "Company", "Group"), WsDate(cndt1, Module1.cdt1), WsDate(cndt2, Module1.cdt2), IIf(company, "Company", "Group"), False, True, WsFlag(WillwiseVar), "", "", IIf(company, WhereClause, ""), IIf(company, "", WhereClause1), Module1.LoginOperator, letterformat, False, False, WsFlag(WillwithoutFree), JoinStr, WsFlag(WillVatWise), Salesrate & "")
     End Sub
 
     ''' <summary>
@@ -696,11 +786,15 @@ Partial Public Class ReportEssNet
     ''' (companyGroup 1) or group (2), listed names in rangeAll (joined by ::) and second-level names
     ''' in range; per batch (trnRange 1), product (2) or company/group (3); sale and/or transfer out
     ''' (outOpt); net (netRate 1) or sale (sales 1) rate, changed by incDec %; free columns (freeCol 1);
-    ''' without nil or negative stock (lessZero); only continuing companies (continueOnly).
+    ''' without nil or negative stock (lessZero); only continuing companies (continueOnly); the rate
+    ''' ticked in the range dialog (rateName, e.g. "SALE RATE") decides the value; expDays (the
+    ''' dialog's "Near Expiry Stock Days") keeps only stock expiring within so many days of cdt2.
     ''' </summary>
-    Private Sub WsStockReport(myform, constring, title, cdt1, cdt2, outOpt, companyGroup, trnRange, rangeAll, range, netRate, sales, incDec, freeCol, lessZero, continueOnly, closingOnly, LoginOperator)
-        Dim s As New WsRecSel With {.OutKind = Math.Max(1, Val(outOpt & "")), .GroupBy = IIf(Val(companyGroup & "") = 2, "Group", "Company"), .ByBatch = Val(trnRange & "") = 1, .GroupSummary = Val(trnRange & "") = 3,
+    Private Sub WsStockReport(myform, constring, title, cdt1, cdt2, outOpt, companyGroup, trnRange, rangeAll, range, netRate, sales, incDec, freeCol, lessZero, continueOnly, closingOnly, LoginOperator, rateName, expDays)
+        Dim s As New WsRecSel With {.NearExpiryDays = Val(expDays & ""), .OutKind = Math.Max(1, Val(outOpt & "")), .GroupBy = IIf(Val(companyGroup & "") = 2, "Group", "Company"), .ByBatch = Val(trnRange & "") = 1, .GroupSummary = Val(trnRange & "") = 3,
             .RateBasis = IIf(Val(netRate & "") = 1, 5, IIf(Val(sales & "") = 1, 2, 1)), .RatePercent = Val(incDec & ""), .WithoutFree = Val(freeCol & "") <> 1, .ExcludeNil = WsFlag(lessZero), .ContinueOnly = WsFlag(continueOnly), .ClosingOnly = closingOnly}
+        Dim named As Integer = Array.IndexOf({"PUR RATE", "SALE RATE", "TRADE RATE", "INST RATE", "NET RATE", "M.R.P."}, UCase(Trim(rateName & "")))
+        If named >= 0 Then s.RateBasis = named + 1
         If s.GroupBy = "Company" Then
             s.CompanyNames = rangeAll
             s.Groups = range
@@ -712,11 +806,11 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub SK_StockReportSummary_100909(myform, constring, range10, range11, cdt1, cdt2, selected_series, selected_output_opt, selected_company_group, selected_trnrange, selected_hsn, selected_ratewise, if_condition, selected_rangeall, selected_rngapply, selected_optionPerc, selected_optionHSN, Selected_NetRate, selected_Sales, selected_ratesale_inputboxvalue, selected_freecol, selected_grouping, selected_optionVal, RngOther, selected_NetRate_value, RateHeader, FldsHeaderRate, Value4, FldvalRate, ExpDays, blnStatus, blnLessZero, range, Group_Selection, LoginOperator, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing)
-        WsStockReport(myform, constring, "Stock Report Summary", cdt1, cdt2, selected_output_opt, selected_company_group, selected_trnrange, selected_rangeall, range, Selected_NetRate, selected_Sales, selected_ratesale_inputboxvalue, selected_freecol, blnLessZero, blnStatus, True, LoginOperator)
+        WsStockReport(myform, constring, "Stock Report Summary", cdt1, cdt2, selected_output_opt, selected_company_group, selected_trnrange, selected_rangeall, range, Selected_NetRate, selected_Sales, selected_ratesale_inputboxvalue, selected_freecol, blnLessZero, blnStatus, True, LoginOperator, RateHeader, selected_ratewise)
     End Sub
 
     Public Sub SK_StockReportDetail_100909(myform, constring, range10, range11, cdt1, cdt2, selected_series, selected_output_opt, selected_company_group, selected_trnrange, selected_hsn, selected_ratewise, if_condition, selected_rangeall, selected_rngapply, selected_optionPerc, selected_optionHSN, Selected_NetRate, selected_Sales, selected_ratesale_inputboxvalue, selected_freecol, selected_grouping, selected_optionVal, RngOther, selected_NetRate_value, RateHeader, FldsHeaderRate, Value4, FldvalRate, ExpDays, selected_FreeOpAmt, blnLessZero, range, Group_Selection, Optional LoginOperator = Nothing, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing)
-        WsStockReport(myform, constring, "Stock Report Detail", cdt1, cdt2, selected_output_opt, selected_company_group, selected_trnrange, selected_rangeall, range, Selected_NetRate, selected_Sales, selected_ratesale_inputboxvalue, selected_freecol, blnLessZero, False, False, LoginOperator)
+        WsStockReport(myform, constring, "Stock Report Detail", cdt1, cdt2, selected_output_opt, selected_company_group, selected_trnrange, selected_rangeall, range, Selected_NetRate, selected_Sales, selected_ratesale_inputboxvalue, selected_freecol, blnLessZero, False, False, LoginOperator, RateHeader, selected_ratewise)
     End Sub
 
     ''' <summary>Stock of the range by HSN code for the ticked company codes or group names (range10/range11 MM/dd/yyyy).</summary>

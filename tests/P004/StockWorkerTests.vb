@@ -89,9 +89,9 @@ Public Class StockWorkerTests
         r.SalesStockStatementAll(f, cs, True, d1, d2, 0, New Object(100, 20) {}, "op")
         Assert.Equal("Group|Product|Rate|Opening|Purchase|Free In|Sale/Tr.Out|Free Out|Closing|Value", Row(0))
         Assert.Equal("LIQ|BETADINE|9.00|9.00|0.00|0.00|2.00|0.00|7.00|63.00", Row(1))
-        Assert.Equal("Total LIQ|||9.00|0.00|0.00|2.00|0.00|7.00|63.00", Row(2))
+        Assert.Equal("Total LIQ|||||||||63.00", Row(2))
         Assert.Equal("TAB|PARACETAMOL|30.00|0.00|50.00|5.00|10.00|1.00|44.00|1320.00", Row(3))
-        Assert.Equal("Total|||9.00|50.00|5.00|12.00|1.00|51.00|1383.00", Row(5))
+        Assert.Equal("Total|||||||||1383.00", Row(5))
         Assert.Equal(6, f.MSHFlexGrid1.Rows)
     End Sub
 
@@ -114,6 +114,24 @@ Public Class StockWorkerTests
         Assert.Equal("05/12/2026|11|SALE|RAM STORES|GST7|3004||10.00|0.00|500.00|30.00|30.00|0.00|60.00", Row(2))
         Assert.Equal("05/12/2026|13|SALE|SHYAM MEDICALS||3004||5.00|0.00|50.00|0.00|0.00|6.00|6.00", Row(3))
         Assert.Equal("Total 05/12/2026|||||||17.00|0.00|650.00|36.00|36.00|6.00|78.00", Row(4))
+        Assert.Equal(6, f.MSHFlexGrid1.Rows)
+    End Sub
+
+    <Fact>
+    Public Sub TaxQuarterlyKeepsTheTickedTaxAccountAndAddsItsJournal()
+        Exec("update company set state='BIHAR';insert into company (name,state) select 'CO','BIHAR' where not exists (select * from company);" &
+             "insert into party (pcode,pname,accounttype) values (31,'GST 12%',20);insert into taxplan (taxname,account) values ('12',31);" &
+             "insert into party (pcode,pname,state) values (7,'RAM STORES','BIHAR');" &
+             "insert into sale (invno,invdate,pcode) values ('11',#12/05/2026#,7);" &
+             "insert into saledetail (invno,pno1,quantity,amount,tax,taxper) values ('11',3,10,500,60,12);" &
+             "insert into saledetail (invno,pno1,quantity,amount,tax,taxper) values ('11',5,2,100,5,5);" &
+             "insert into journaldetail (mno,mdate,pcode,cramount,dramount) values ('J1',#12/15/2026#,31,10,0)")
+        GetType(RalbeNix.ReportEssNet).Assembly.GetType("RalbeNix.Module1").GetField("UseReportDateUniv").SetValue(Nothing, True)
+        Answer("1:1:1 1:2:0 2:1:1 Check1")
+        r.RG_TaxQTRreport(f, cs, d1, d2)
+        Assert.Equal("Type|HSN Code|UQC|Qty|Free|Taxable Value|CGST|SGST|IGST|Total Tax", Row(0))
+        Assert.Equal("JOURNAL|GST 12%||0.00|0.00|0.00|0.00|0.00|0.00|10.00", Row(1))
+        Assert.Equal("SALE|3004||10.00|0.00|500.00|30.00|30.00|0.00|60.00", Row(3))
         Assert.Equal(6, f.MSHFlexGrid1.Rows)
     End Sub
 
