@@ -136,6 +136,24 @@ Public Class StockWorkerTests
     End Sub
 
     <Fact>
+    Public Sub DateWiseLedgerCountsFreeAndTotalsAsTheDialogRowsSay()
+        Exec("insert into party (pcode,pname,accounttype) values (31,'GST 0%',20);insert into taxplan (taxname,account) values ('0',31);" &
+             "insert into sale (invno,invdate,pcode) values ('11',#12/05/2026#,22);" &
+             "insert into saledetail (invno,pno1,quantity,freequantity) values ('11',3,10,1)")
+        Dim m As Type = GetType(RalbeNix.ReportEssNet).Assembly.GetType("RalbeNix.Module1")
+        m.GetField("cdt1").SetValue(Nothing, d1)
+        m.GetField("cdt2").SetValue(Nothing, d2)
+        ' Sale rate; "With Free" unticked; "Do Not Display Row For Total Column" ticked.
+        Answer("1:1:1", "1:1:0 1:2:1 4:1:0 Check1")
+        r.SalesStockStatementGroupCompanyDateWise(f, cs, True, d1, d2, 0, New Object(100, 20) {}, "op")
+        Assert.Equal("Company|Date|In|Out|Balance|In Value|Out Value|Value Balance", Row(0))
+        Assert.Equal("ALPHA PHARMA|Opening|0.00|0.00|60.00|0.00|0.00|1560.00", Row(1))
+        Assert.Equal("ALPHA PHARMA|05/12/2026|0.00|10.00|50.00|0.00|300.00|1260.00", Row(2))
+        Assert.Equal("BETA LABS|Opening|0.00|0.00|7.00|0.00|0.00|63.00", Row(3))
+        Assert.Equal(5, f.MSHFlexGrid1.Rows)
+    End Sub
+
+    <Fact>
     Public Sub MultiUnitStockEvaluationKeepsTheTickedStockStates()
         Exec("insert into unitname (sno,unitname) values (1,'BOX');update product set unit='STRIP' where pno1=3;" &
              "insert into stock (pno1,batchno,quantity) values (4,'C2',0);" &
