@@ -559,7 +559,8 @@ Partial Public Class ReportEssNet
     ''' Taxable value and tax by HSN code (product.prodpack) of the given voucher types in the range:
     ''' CGST/SGST for parties of the company's state, IGST for others. registered 1 keeps parties with
     ''' a GST number, 2 those without; each type in less counts negative. billWise lists each bill's
-    ''' HSN lines under date totals; otherwise one row per type and HSN.
+    ''' HSN lines under date totals; otherwise one row per type and HSN. taxAccounts keeps the lines
+    ''' whose tax the tax plan carries to those accounts; journal adds the journal entries on them.
     ''' </summary>
     Private Sub WsHsn(ByVal myform As Object, ByVal constring As String, ByVal title As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal types As List(Of String), ByVal less As List(Of String), ByVal registered As Integer, ByVal lessRegisteredOnly As Boolean, ByVal billWise As Boolean, ByVal LoginOperator As Object, ByVal letterformat As Object, Optional ByVal taxAccounts As Object = "", Optional ByVal journal As Boolean = False)
         Dim co As List(Of Object()) = WsRows(constring, "select state from company where state<>''", New List(Of Object))
