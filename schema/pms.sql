@@ -648,7 +648,7 @@ CREATE TABLE [Purchase] (
 CREATE TABLE [purchasedetail] (
   AutoInc INTEGER PRIMARY KEY AUTOINCREMENT, actualrate DOUBLE DEFAULT 0, Batchno TEXT DEFAULT '',
   batchtoprint TEXT DEFAULT '', discountamount DOUBLE DEFAULT 0, discountper DOUBLE DEFAULT 0,
-  excise TEXT DEFAULT '', ExciseCstAmt DOUBLE DEFAULT 0, Expdate DATETIME, godownname TEXT DEFAULT '',
+  excise DOUBLE DEFAULT 0, ExciseCstAmt DOUBLE DEFAULT 0, Expdate DATETIME, godownname TEXT DEFAULT '',
   instrate DOUBLE DEFAULT 0, mfgdate DATETIME, Mrp DOUBLE DEFAULT 0, msrrate DOUBLE DEFAULT 0,
   NETAMOUNT DOUBLE DEFAULT 0, netrate DOUBLE DEFAULT 0, orgmrp DOUBLE DEFAULT 0, pno1 INTEGER DEFAULT 0,
   purchaserate DOUBLE DEFAULT 0, qtybilled DOUBLE DEFAULT 0, qtyfree DOUBLE DEFAULT 0, qtyrepl DOUBLE DEFAULT 0,
@@ -967,7 +967,7 @@ CREATE TABLE [Transferin] (
 CREATE TABLE [transferindetail] (
   AutoInc INTEGER PRIMARY KEY AUTOINCREMENT, actualrate DOUBLE DEFAULT 0, amount DOUBLE DEFAULT 0,
   Batchno TEXT DEFAULT '', batchtoprint TEXT DEFAULT '', CstSuffered TEXT DEFAULT '', discount DOUBLE DEFAULT 0,
-  discountamount DOUBLE DEFAULT 0, discountper DOUBLE DEFAULT 0, excise TEXT DEFAULT '',
+  discountamount DOUBLE DEFAULT 0, discountper DOUBLE DEFAULT 0, excise DOUBLE DEFAULT 0,
   ExciseCstAmt DOUBLE DEFAULT 0, Expdate DATETIME, godownname TEXT DEFAULT '', Mrp DOUBLE DEFAULT 0,
   netamount DOUBLE DEFAULT 0, netrate DOUBLE DEFAULT 0, orgmrp DOUBLE DEFAULT 0, pno1 INTEGER DEFAULT 0,
   ProdDetail TEXT DEFAULT '', purchaserate DOUBLE DEFAULT 0, qtybilled DOUBLE DEFAULT 0,

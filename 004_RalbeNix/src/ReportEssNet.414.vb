@@ -145,6 +145,7 @@ Partial Public Class ReportEssNet
 
             If SK_FrmCusparty.Check1.Checked = True Then
                 CP = " 1"
+                RejectBs = True
             Else
                 CP = "2"
             End If

@@ -268,7 +268,7 @@ Partial Public Class ReportEssNet
             DispRecord(DispStack, 9) = groupname
             ' The worker has no operator argument; it logs the run under Module1.LoginOperator.
             Module1.LoginOperator = LoginOperator
-            Call SaleOrderChallan(myform, constring, cdate1, cdate2, cdt1, cdt2, pname1, pname2, groupname, pmsUseFastMode)
+            Call SaleOrderChallan(myform, constring, cdate1, cdate2, cdt1, cdt2, pname1, pname2, groupname, pmsUseFastMode, pn)
 
 
             ' retval11 is one shared member that is cleared and refilled on each call, so a result

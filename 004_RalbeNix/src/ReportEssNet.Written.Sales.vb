@@ -436,9 +436,9 @@ Partial Public Class ReportEssNet
     ''' Bill wise payment detail: the bills of sale (billType 1), transfer out (2) or both of the
     ''' parties named in partyList ("Party = 'A' Or Party = 'B'"), a row per receipt adjusted to
     ''' each; byWhat 2 / 3 orders and groups the parties by HQtr / area; withOpening adds each
-    ''' party's balance before cdt1.
+    ''' party's balance before cdt1; dueOnly keeps the bills not fully paid.
     ''' </summary>
-    Private Sub WrBillPayments(ByVal myform As Object, ByVal constring As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal billType As Integer, ByVal byWhat As Integer, ByVal partyList As String, ByVal withOpening As Boolean, ByVal LoginOperator As Object, ByVal letterformat As Object)
+    Private Sub WrBillPayments(ByVal myform As Object, ByVal constring As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal billType As Integer, ByVal byWhat As Integer, ByVal partyList As String, ByVal withOpening As Boolean, ByVal LoginOperator As Object, ByVal letterformat As Object, ByVal dueOnly As Boolean)
         Dim names As New List(Of String)
         For Each part As String In Split(partyList & "", " Or ")
             If InStr(part, "=") > 0 Then names.AddRange(WrSplitList(Trim(Mid(part, InStr(part, "=") + 1))))
@@ -449,7 +449,7 @@ Partial Public Class ReportEssNet
         Dim bills As New List(Of Object())
         For Each t As String In WrDayTables(billType)
             Dim vals As New List(Of Object) From {cdt1, cdt2}
-            Dim rs As ADODB.Recordset = WrOpen(cn, "select " & t & ".invno, " & t & ".invdate, " & t & ".gross, " & t & ".paid, party.pcode, party.pname, district.districtname, area.areaname from ((" & t & " left join party on party.pcode=" & t & ".pcode) left join district on district.districtno=party.partydistrict) left join area on area.areano=district.areano where " & t & ".invdate between ? and ?" & WrInValues("party.pname", names, vals), vals)
+            Dim rs As ADODB.Recordset = WrOpen(cn, "select " & t & ".invno, " & t & ".invdate, " & t & ".gross, " & t & ".paid, party.pcode, party.pname, district.districtname, area.areaname from ((" & t & " left join party on party.pcode=" & t & ".pcode) left join district on district.districtno=party.partydistrict) left join area on area.areano=district.areano where " & t & ".invdate between ? and ?" & WrInValues("party.pname", names, vals) & If(dueOnly, " and " & t & ".gross-" & t & ".paid>0", ""), vals)
             Do While Not rs.EOF
                 bills.Add(New Object() {Choose(by, "", rs.Fields("districtname").Value & " : ", rs.Fields("areaname").Value & " : ") & rs.Fields("pname").Value, rs.Fields("invno").Value & "", rs.Fields("invdate").Value, WrNum(rs.Fields("gross").Value), WrNum(rs.Fields("paid").Value), rs.Fields("pcode").Value})
                 rs.MoveNext()
@@ -484,7 +484,7 @@ Partial Public Class ReportEssNet
         Next
         cn.Close()
         WrGridFill(myform, New List(Of String) From {"INV NO", "INV DATE", "BILL AMT", "PAID", "BALANCE", "RECEIVED", "RECEIPT NO", "RECEIPT DATE"}, rows, keys, 2, 6, True, "Total", "G Total")
-        WrShow(myform, constring, "Bill Wise Payment Detail", Choose(by, " [Party Wise]", " [HQtr Wise]", " [Area Wise]"), cdt1, cdt2, LoginOperator, letterformat)
+        WrShow(myform, constring, "Bill Wise Payment Detail", Choose(by, " [Party Wise]", " [HQtr Wise]", " [Area Wise]") & If(dueOnly, " [Due Invoices]", ""), cdt1, cdt2, LoginOperator, letterformat)
     End Sub
 
     ''' <summary>True for True, "True" or a number other than 0 (the callers pass flags in all three forms).</summary>

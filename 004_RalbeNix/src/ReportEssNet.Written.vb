@@ -18,7 +18,8 @@ Partial Public Class ReportEssNet
     ''' with Sk_LoadCusparty.
     ''' </summary>
     Public Sub InitFrmCusparty(ByVal myform As Object, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal UseReportDateUniv As Object, ByVal Cn As ADODB.Connection, ByVal g1 As Long, ByVal g2 As Long, ByVal g3 As Long, ByVal g4 As Long, ByVal g5 As Long, Optional ByVal ReportName As String = "")
-        SK_FrmCusparty = New SK_FrmCusparty
+        My.Forms.SK_FrmCusparty = Nothing
+        Sk_ModCusparty.SK_FrmCusparty = My.Forms.SK_FrmCusparty
         SK_FrmCusparty.Text = ReportName
     End Sub
 
@@ -170,7 +171,7 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub Sk_BillwisePaymentdetail_040210(myform, cnn, constring, cdate1, cdate2, pflag, RejectBs, sbi, sparty, spartyQuery, SPARTYLIST, SPARTY1, opval, letterformat)
-        WrBillPayments(myform, constring, Module1.cdt1, Module1.cdt2, Val(pflag & ""), Val(sbi & ""), SPARTYLIST & "", Val(opval & "") = 1, Module1.LoginOperator, letterformat)
+        WrBillPayments(myform, constring, Module1.cdt1, Module1.cdt2, Val(pflag & ""), Val(sbi & ""), SPARTYLIST & "", Val(opval & "") = 1, Module1.LoginOperator, letterformat, WrFlag(RejectBs))
     End Sub
 
     Public Sub ProductWisePackReport(myform, constring, pfdt, ptdt, cdt1, cdt2, invnosstr, yearstart, LoginOperator, RptMenuPath, RptLegend, letterformat)
@@ -178,8 +179,8 @@ Partial Public Class ReportEssNet
         WrQueryFill(myform, constring, "select pack.invno as [Pack No], pack.invdate as [Date], party.pname as [Party], product.pname as [Product], packdetail.quantity as [Qty], packdetail.freequantity as [Free], packdetail.amount as [Amount] from ((pack inner join packdetail on pack.invno=packdetail.invno) left join party on pack.pcode=party.pcode) left join product on packdetail.pno1=product.pno1 where pack.invdate between ? and ?" & WrInValues("pack.invno", WrSplitList(invnosstr & ""), vals) & " order by product.pname, pack.invdate, pack.invno", vals, 4, 3, "Pack Report Product Wise", "", CDate(cdt1), CDate(cdt2), LoginOperator, letterformat)
     End Sub
 
-    Public Sub SaleOrderChallan(myform, constring, cdate1, cdate2, cdt1, cdt2, pname1, pname2, groupname, pmsUseFastMode)
-        WrOrders(myform, constring, CDate(cdt1), CDate(cdt2), "orderin", -1, False, WrCodes(pname1), WrCodes(pname2), WrSplitList(groupname & ""), "Sale Order Challan Report", Module1.LoginOperator, 0)
+    Public Sub SaleOrderChallan(myform, constring, cdate1, cdate2, cdt1, cdt2, pname1, pname2, groupname, pmsUseFastMode, Optional pn = 0)
+        WrOrders(myform, constring, CDate(cdt1), CDate(cdt2), "orderin", -1, Val(pn & "") = 1, WrCodes(pname1), WrCodes(pname2), WrSplitList(groupname & ""), "Sale Order Challan Report", Module1.LoginOperator, 0)
     End Sub
 
     Public Sub MR_PurchaseOrd(myform, constring, dt1, dt2, cdt1, cdt2, cuno, cuno1, sg, sg1, sg2, LoginOperator, pmsUseFastMode)

@@ -9,8 +9,8 @@ Public Class ReportMenuTests
         "insert into product (pno1,pname,company) values (3,'PARACETAMOL','8')", "insert into product (pno1,pname) values (4,'CROCIN')",
         "insert into groupaccount (groupaccno,groupname,grouptype,groupunder) values (1,'CAPITAL','L',0)",
         "insert into purchase (sno,sdate,type,invno,invdate,pcode,invamt) values ('5',#12/03/2026#,'PUR','P-1',#12/02/2026#,8,1400)",
-        "insert into purchasedetail (sno,pno1,batchno,qtybilled,total,netamount) values ('5',3,'B1',50,1250,1250)",
-        "insert into purchasedetail (sno,pno1,batchno,qtybilled,total,netamount) values ('5',4,'C1',10,150,150)",
+        "insert into purchasedetail (sno,pno1,batchno,qtybilled,purchaserate,total,netamount) values ('5',3,'B1',50,25,1250,1250)",
+        "insert into purchasedetail (sno,pno1,batchno,qtybilled,purchaserate,total,netamount) values ('5',4,'C1',10,15,150,150)",
         "insert into sale (invno,invdate,pcode,gross,paid,type) values (11,#12/05/2026#,7,500,200,'SL')",
         "insert into saledetail (invno,pno1,batchno,quantity,freequantity,rate,amount,taxper,tax) values (11,3,'B1',10,1,50,500,12,60)",
         "insert into stock (pno1,batchno,quantity,netrate,purchaserate) values (3,'B1',40,30,25)",
@@ -74,6 +74,7 @@ Public Class ReportMenuTests
         Assert.Equal("PUR-5", Cell(1, 0))
         Assert.Equal("PARACETAMOL", Cell(1, 5))
         Assert.Equal("CROCIN", Cell(2, 5))
+        Assert.Equal("25.00", Cell(1, 10)) ' purchase rate plus excise, a number (schema)
         Assert.Equal("1400.00", Cell(3, 11))
     End Sub
 
