@@ -308,7 +308,7 @@ Partial Public Class ReportEssNet
                 DispRecord(DispStack, 12) = CStr(ActiveRecordcount4)
                 DispRecord(DispStack, 13) = CStr(farr)
                 DispRecord(DispStack, 14) = CStr(CNT4xyz)
-                MR_AnalysisSalesPaymenttax_Original(myform, constring, comma2, invdate1, invdate2, cdt1, cdt2, comma, WithRate, WithTax, ShowCases, l1, ActiveRecordcount4, cdt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
+                MR_AnalysisSalesPaymenttax_Original(myform, constring, comma2, invdate1, invdate2, cdt1, cdt2, comma, WithRate, WithTax, ShowCases, ActiveRecordcount4, farr, cdt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
             Else
                 DispStack = DispStack + 1
                 ' Entries without groups have no comma2, so they end at slot 13.
@@ -326,7 +326,7 @@ Partial Public Class ReportEssNet
                 DispRecord(DispStack, 11) = CStr(ActiveRecordcount4)
                 DispRecord(DispStack, 12) = CStr(farr)
                 DispRecord(DispStack, 13) = CStr(CNT4xyz)
-                AnalysisSalesPaymenttax_Original(myform, constring, invdate1, invdate2, cdt1, cdt2, comma, WithRate, WithTax, ShowCases, l1, ActiveRecordcount4, cdt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
+                AnalysisSalesPaymenttax_Original(myform, constring, invdate1, invdate2, cdt1, cdt2, comma, WithRate, WithTax, ShowCases, ActiveRecordcount4, farr, cdt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
             End If
         Else
             If l2 = 1 Then
@@ -346,7 +346,7 @@ Partial Public Class ReportEssNet
                 DispRecord(DispStack, 12) = CStr(ActiveRecordcount4)
                 DispRecord(DispStack, 13) = CStr(farr)
                 DispRecord(DispStack, 14) = CStr(CNT4xyz)
-                MR_AnalysisSalesPayment_Original(myform, constring, comma2, invdate1, invdate2, cdt1, cdt2, comma, WithRate, WithTax, ShowCases, l1, ActiveRecordcount4, cdt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
+                MR_AnalysisSalesPayment_Original(myform, constring, comma2, invdate1, invdate2, cdt1, cdt2, comma, WithRate, WithTax, ShowCases, ActiveRecordcount4, farr, cdt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
             Else
                 DispStack = DispStack + 1
                 DispRecord(DispStack, 0) = "Product Wise Party Wise Sale Report|PMS|" & SubReports.SUB_ANALYSISSALEPAYMENT
@@ -363,7 +363,7 @@ Partial Public Class ReportEssNet
                 DispRecord(DispStack, 11) = CStr(ActiveRecordcount4)
                 DispRecord(DispStack, 12) = CStr(farr)
                 DispRecord(DispStack, 13) = CStr(CNT4xyz)
-                AnalysisSalesPayment_Original(myform, constring, invdate1, invdate2, cdt1, cdt2, comma, WithRate, WithTax, ShowCases, l1, ActiveRecordcount4, cdt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
+                AnalysisSalesPayment_Original(myform, constring, invdate1, invdate2, cdt1, cdt2, comma, WithRate, WithTax, ShowCases, ActiveRecordcount4, farr, cdt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
             End If
         End If
         retval11.Clear()

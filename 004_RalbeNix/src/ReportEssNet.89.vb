@@ -307,7 +307,7 @@ Partial Public Class ReportEssNet
                         DispRecord(DispStack, 12) = CStr(shfg)
                         DispRecord(DispStack, 13) = CStr(showcases)
                         DispRecord(DispStack, 14) = CStr(assessyrf2)
-                        Call MR_AnalysisSalesPaymenttax_Original(myform, constring, groupstring, coname, prefix, cdt1, cdt2, sgcode1, pdts, rows, y, c2, shfg, cdt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
+                        Call MR_AnalysisSalesPaymenttax_Original(myform, constring, groupstring, coname, prefix, cdt1, cdt2, sgcode1, pdts, rows, y, shfg, showcases, cdt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
                     Else
 
                         DispStack = DispStack + 1
@@ -326,7 +326,7 @@ Partial Public Class ReportEssNet
                         DispRecord(DispStack, 11) = CStr(shfg)
                         DispRecord(DispStack, 12) = CStr(showcases)
                         DispRecord(DispStack, 13) = CStr(assessyrf2)
-                        Call AnalysisSalesPaymenttax_Original(myform, constring, coname, prefix, cdt1, cdt2, sgcode1, pdts, rows, y, c2, shfg, cdt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
+                        Call AnalysisSalesPaymenttax_Original(myform, constring, coname, prefix, cdt1, cdt2, sgcode1, pdts, rows, y, shfg, showcases, cdt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
                     End If
                 Else
 
@@ -348,7 +348,7 @@ Partial Public Class ReportEssNet
                         DispRecord(DispStack, 12) = CStr(shfg)
                         DispRecord(DispStack, 13) = CStr(showcases)
                         DispRecord(DispStack, 14) = CStr(assessyrf2)
-                        Call MR_AnalysisSalesPayment_Original(myform, constring, groupstring, coname, prefix, cdt1, cdt2, sgcode1, pdts, rows, y, c2, shfg, cdt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
+                        Call MR_AnalysisSalesPayment_Original(myform, constring, groupstring, coname, prefix, cdt1, cdt2, sgcode1, pdts, rows, y, shfg, showcases, cdt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
                     Else
 
                         DispStack = DispStack + 1
@@ -368,7 +368,7 @@ Partial Public Class ReportEssNet
                         DispRecord(DispStack, 12) = CStr(showcases)
                         DispRecord(DispStack, 13) = CStr(assessyrf2)
 
-                        Call AnalysisSalesPayment_Original(myform, constring, coname, prefix, cdt1, cdt2, sgcode1, pdts, rows, y, c2, shfg, cdt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
+                        Call AnalysisSalesPayment_Original(myform, constring, coname, prefix, cdt1, cdt2, sgcode1, pdts, rows, y, shfg, showcases, cdt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
                     End If
                 End If
             End If

@@ -487,6 +487,28 @@ Partial Public Class ReportEssNet
         WrShow(myform, constring, "Bill Wise Payment Detail", Choose(by, " [Party Wise]", " [HQtr Wise]", " [Area Wise]") & If(dueOnly, " [Due Invoices]", ""), cdt1, cdt2, LoginOperator, letterformat)
     End Sub
 
+    ''' <summary>The tax accounts (accounttype 20) of a list such as "0,101,205"; none when it names them all.</summary>
+    Private Function WrTaxAccounts(ByVal constring As String, ByVal list As Object) As List(Of String)
+        Dim codes As List(Of String) = WrCodes(list)
+        Dim all As Boolean = True
+        Dim cn As New ADODB.Connection
+        cn.Open(constring)
+        Dim rs As ADODB.Recordset = WrOpen(cn, "select pcode from party where accounttype=20", New List(Of Object))
+        Do While Not rs.EOF
+            If Not codes.Contains(rs.Fields("pcode").Value & "") Then all = False
+            rs.MoveNext()
+        Loop
+        rs.Close()
+        cn.Close()
+        Return If(all, New List(Of String), codes)
+    End Function
+
+    ''' <summary>" and taxCol in (the tax plans posting to those accounts)", their codes added to vals; "" for none.</summary>
+    Private Function WrTaxIn(ByVal taxCol As String, ByVal accounts As List(Of String), ByVal vals As List(Of Object)) As String
+        If accounts.Count = 0 Then Return ""
+        Return " and " & taxCol & " in (select taxname from taxplan where 1=1" & WrInValues("account", accounts, vals) & ")"
+    End Function
+
     ''' <summary>True for True, "True" or a number other than 0 (the callers pass flags in all three forms).</summary>
     Private Function WrFlag(ByVal o As Object) As Boolean
         Return UCase(Trim(o & "")) = "TRUE" OrElse Val(o & "") <> 0
@@ -504,9 +526,10 @@ Partial Public Class ReportEssNet
     ''' parties, product companies and bill series given (none given: all), with sales returns as
     ''' negative lines when withReturns. repeatHead writes bill no, date and party on every line (else
     ''' on the first); billTotals closes each bill with a Bill Total row; taxDetail adds tax % and tax;
-    ''' showGodown the godown; dateFmt formats the dates; byParty orders by party with a Party Total each.
+    ''' showGodown the godown; dateFmt formats the dates; byParty orders by party with a Party Total each;
+    ''' taxAccounts keeps the lines whose tax plan (taxper / taxtype) posts to one of those tax accounts.
     ''' </summary>
-    Private Sub WrBillCopy(ByVal myform As Object, ByVal constring As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal kind As Integer, ByVal parties As List(Of String), ByVal companies As List(Of String), ByVal series As List(Of String), ByVal withReturns As Boolean, ByVal repeatHead As Boolean, ByVal billTotals As Boolean, ByVal taxDetail As Boolean, ByVal showGodown As Boolean, ByVal dateFmt As String, ByVal title As String, ByVal LoginOperator As Object, ByVal letterformat As Object, Optional ByVal byParty As Boolean = False)
+    Private Sub WrBillCopy(ByVal myform As Object, ByVal constring As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal kind As Integer, ByVal parties As List(Of String), ByVal companies As List(Of String), ByVal series As List(Of String), ByVal withReturns As Boolean, ByVal repeatHead As Boolean, ByVal billTotals As Boolean, ByVal taxDetail As Boolean, ByVal showGodown As Boolean, ByVal dateFmt As String, ByVal title As String, ByVal LoginOperator As Object, ByVal letterformat As Object, Optional ByVal byParty As Boolean = False, Optional ByVal taxAccounts As List(Of String) = Nothing)
         Dim cn As New ADODB.Connection
         cn.Open(constring)
         Dim lines As New List(Of Object())
@@ -519,7 +542,7 @@ Partial Public Class ReportEssNet
             Dim t As String = s(0), d As String = s(1)
             Dim vals As New List(Of Object) From {cdt1, cdt2}
             Dim rs As ADODB.Recordset = WrOpen(cn, "select " & t & "." & s(2) & " as no, " & t & "." & s(3) & " as dt, party.pname as party, product.pname as product, " & d & ".batchno, " & d & "." & s(4) & " as q, " & d & "." & s(5) & " as fq, " & d & ".amount, " & d & "." & s(6) & " as tp, " & d & "." & s(7) & " as tx, " & d & ".godownname from ((" & d & " inner join " & t & " on " & t & "." & s(2) & "=" & d & "." & s(2) & ") left join party on party.pcode=" & t & ".pcode) left join product on product.pno1=" & d & ".pno1 where " & t & "." & s(3) & " between ? and ?" &
-                WrInValues(t & ".pcode", parties, vals) & WrInValues("product.company", companies, vals) & WrInValues(s(8), series, vals), vals)
+                WrInValues(t & ".pcode", parties, vals) & WrInValues("product.company", companies, vals) & WrInValues(s(8), series, vals) & WrTaxIn(d & "." & s(6), If(taxAccounts, New List(Of String)), vals), vals)
             Dim sign As Double = If(s(9) = "RETURN", -1, 1)
             Do While Not rs.EOF
                 lines.Add(New Object() {rs.Fields("no").Value & "", rs.Fields("dt").Value, rs.Fields("party").Value & "", rs.Fields("product").Value & "", rs.Fields("batchno").Value & "", sign * WrNum(rs.Fields("q").Value), sign * WrNum(rs.Fields("fq").Value), sign * WrNum(rs.Fields("amount").Value), Val(rs.Fields("tp").Value & ""), sign * WrNum(rs.Fields("tx").Value), rs.Fields("godownname").Value & "", s(9)})
@@ -774,14 +797,15 @@ Partial Public Class ReportEssNet
     ''' (1: purchase, transfer in, credit notes), the kinds of the bits of frmSelect (4 first, 2
     ''' second, 1 third); rType 1 interstate (party's state code not the company's), 2 intrastate,
     ''' else both; icParty 1 parties with a GST no, 2 without; ratio above 0 keeps bills over it
-    ''' (advFilter 1) or up to it (2). A total per kind.
+    ''' (advFilter 1) or up to it (2); taxAccounts keeps the bills with a line of those tax accounts.
+    ''' A total per kind.
     ''' </summary>
-    Private Sub WrInterstate(ByVal myform As Object, ByVal constring As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal frmSelect As Integer, ByVal natureType As Integer, ByVal rType As Integer, ByVal icParty As Integer, ByVal advFilter As Integer, ByVal ratio As Double, ByVal LoginOperator As Object)
+    Private Sub WrInterstate(ByVal myform As Object, ByVal constring As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal frmSelect As Integer, ByVal natureType As Integer, ByVal rType As Integer, ByVal icParty As Integer, ByVal advFilter As Integer, ByVal ratio As Double, ByVal LoginOperator As Object, ByVal taxAccounts As List(Of String))
         Dim srcs()() As String
         If natureType = 1 Then
-            srcs = {New String() {"PURCHASE", "purchase", "invno", "invdate", "total", "prodtax", "gross"}, New String() {"TRANSFERIN", "transferin", "invno", "invdate", "total", "prodtax", "gross"}, New String() {"CREDIT", "credit", "creditno", "creditdate", "amount", "prodtax", "gross"}}
+            srcs = {New String() {"PURCHASE", "purchase", "invno", "invdate", "total", "prodtax", "gross", "purchasedetail", "sno", "taxper"}, New String() {"TRANSFERIN", "transferin", "invno", "invdate", "total", "prodtax", "gross", "transferindetail", "sno", "taxper"}, New String() {"CREDIT", "credit", "creditno", "creditdate", "amount", "prodtax", "gross", "creditdetail", "creditno", "taxtype"}}
         Else
-            srcs = {New String() {"SALE", "sale", "invno", "invdate", "total", "prodwisetax", "gross"}, New String() {"TRANSFEROUT", "transferout", "invno", "invdate", "total", "prodwisetax", "gross"}, New String() {"DEBIT", "debit", "creditno", "creditdate", "amount", "prodtax", "gross"}}
+            srcs = {New String() {"SALE", "sale", "invno", "invdate", "total", "prodwisetax", "gross", "saledetail", "invno", "taxper"}, New String() {"TRANSFEROUT", "transferout", "invno", "invdate", "total", "prodwisetax", "gross", "transferoutdetail", "invno", "taxper"}, New String() {"DEBIT", "debit", "creditno", "creditdate", "amount", "prodtax", "gross", "debitdetail", "creditno", "taxtype"}}
         End If
         Dim cn As New ADODB.Connection
         cn.Open(constring)
@@ -806,6 +830,7 @@ Partial Public Class ReportEssNet
                 w = w & " and " & t & "." & s(6) & If(advFilter = 2, "<=?", ">?")
                 vals.Add(ratio)
             End If
+            If taxAccounts.Count > 0 Then w = w & " and " & t & "." & s(8) & " in (select " & s(7) & "." & s(8) & " from " & s(7) & " where 1=1" & WrTaxIn(s(7) & "." & s(9), taxAccounts, vals) & ")"
             parts.Add("select '" & s(0) & "' as [Type], " & t & "." & s(2) & " as [Inv No], " & t & "." & s(3) & " as [Inv Date], party.pname as [Party], party.statecode as [State Code], party.bstno as [GST No], " & t & "." & s(4) & " as [Amount], " & t & "." & s(5) & " as [Tax], " & t & "." & s(6) & " as [Gross] from " & t & " left join party on party.pcode=" & t & ".pcode where " & w)
         Next
         If parts.Count = 0 Then Return
@@ -838,25 +863,28 @@ Partial Public Class ReportEssNet
 
     ''' <summary>
     ''' Party / product sale of sale (kind 2), transfer out (3) or both (else) to the parties given:
-    ''' quantity, free, net weight (free in it when freeInWt), amount, with credit note returns as
-    ''' negative lines when withCredit; byGroup adds the product group, withTax the tax and
-    ''' withCases the quantity in cases (product's noofcase). A total per party.
+    ''' quantity, free, net weight (free in it when freeInWt), amount, with credit note, sales return
+    ''' and transfer out return lines (returns not of status P) as negative lines when withCredit,
+    ''' withSReturn, withTReturn; byGroup adds the product group, byUnit the product's unit, withTax
+    ''' the tax and withCases the quantity in cases (product's noofcase). A total per party.
     ''' </summary>
-    Private Sub WrPartyProducts(ByVal myform As Object, ByVal constring As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal kind As Integer, ByVal parties As List(Of String), ByVal freeInWt As Boolean, ByVal withCredit As Boolean, ByVal byGroup As Boolean, ByVal withTax As Boolean, ByVal withCases As Boolean, ByVal LoginOperator As Object, ByVal letterformat As Object)
+    Private Sub WrPartyProducts(ByVal myform As Object, ByVal constring As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal kind As Integer, ByVal parties As List(Of String), ByVal freeInWt As Boolean, ByVal withCredit As Boolean, ByVal byGroup As Boolean, ByVal withTax As Boolean, ByVal withCases As Boolean, ByVal LoginOperator As Object, ByVal letterformat As Object, ByVal withSReturn As Boolean, ByVal withTReturn As Boolean, ByVal byUnit As Boolean)
         Dim vals As New List(Of Object)
         Dim parts As New List(Of String)
         Dim srcs As New List(Of String())
         For Each t As String In WrDayTables(If(kind = 2, 1, If(kind = 3, 2, 3)))
-            srcs.Add({t, t & "detail", "invno", "invdate", "freequantity", "tax", "1"})
+            srcs.Add({t, t & "detail", "invno", "invdate", "freequantity", "tax", "1", "invno", ""})
         Next
-        If withCredit Then srcs.Add({"credit", "creditdetail", "creditno", "creditdate", "quantityfree", "taxamount", "-1"})
+        If withCredit Then srcs.Add({"credit", "creditdetail", "creditno", "creditdate", "quantityfree", "taxamount", "-1", "creditno", ""})
+        If withSReturn Then srcs.Add({"sale", "salesreturndetail", "invno", "invdate", "quantityfree", "taxamount", "-1", "creditno", " and salesreturndetail.status<>'P'"})
+        If withTReturn Then srcs.Add({"transferout", "toutreturndetail", "invno", "invdate", "quantityfree", "taxamount", "-1", "creditno", " and toutreturndetail.status<>'P'"})
         For Each s As String() In srcs
             Dim t As String = s(0), d As String = s(1), sg As String = s(6) & "*"
             vals.AddRange({cdt1, cdt2})
-            parts.Add("select party.pname as p, product.groupname as g, product.pname as pr, " & sg & d & ".quantity as q, " & sg & d & "." & s(4) & " as f, " & sg & "(" & d & ".quantity" & If(freeInWt, "+" & d & "." & s(4), "") & ")*product.weight as w, " & sg & d & ".amount as a, " & sg & d & "." & s(5) & " as tx, " & sg & "iif(val(product.noofcase)>0, " & d & ".quantity/val(product.noofcase), 0) as cs from ((" & d & " inner join " & t & " on " & t & "." & s(2) & "=" & d & "." & s(2) & ") left join party on party.pcode=" & t & ".pcode) left join product on product.pno1=" & d & ".pno1 where " & t & "." & s(3) & " between ? and ?" & WrInValues(t & ".pcode", parties, vals))
+            parts.Add("select party.pname as p, product.groupname as g, product.pname as pr, product.unit as u, " & sg & d & ".quantity as q, " & sg & d & "." & s(4) & " as f, " & sg & "(" & d & ".quantity" & If(freeInWt, "+" & d & "." & s(4), "") & ")*product.weight as w, " & sg & d & ".amount as a, " & sg & d & "." & s(5) & " as tx, " & sg & "iif(val(product.noofcase)>0, " & d & ".quantity/val(product.noofcase), 0) as cs from ((" & d & " inner join " & t & " on " & t & "." & s(2) & "=" & d & "." & s(7) & ") left join party on party.pcode=" & t & ".pcode) left join product on product.pno1=" & d & ".pno1 where " & t & "." & s(3) & " between ? and ?" & s(8) & WrInValues(t & ".pcode", parties, vals))
         Next
-        Dim sql As String = "select x.p as [Party], " & If(byGroup, "x.g as [Group], ", "") & "x.pr as [Product], sum(x.q) as [Qty], sum(x.f) as [Free], sum(x.w) as [Net Wt], sum(x.a) as [Amount]" & If(withTax, ", sum(x.tx) as [Tax]", "") & If(withCases, ", sum(x.cs) as [Cases]", "") &
-            " from (" & String.Join(" union all ", parts) & ") as x group by x.p, " & If(byGroup, "x.g, ", "") & "x.pr order by x.p, " & If(byGroup, "x.g, ", "") & "x.pr"
-        WrQueryFill(myform, constring, sql, vals, If(byGroup, 3, 2), 0, "Sales Report Party Product Wise Report", Choose(If(kind = 2 Or kind = 3, kind - 1, 3), " [Sale]", " [Transferout]", ""), cdt1, cdt2, LoginOperator, letterformat)
+        Dim sql As String = "select x.p as [Party], " & If(byGroup, "x.g as [Group], ", "") & "x.pr as [Product], " & If(byUnit, "x.u as [Unit], ", "") & "sum(x.q) as [Qty], sum(x.f) as [Free], sum(x.w) as [Net Wt], sum(x.a) as [Amount]" & If(withTax, ", sum(x.tx) as [Tax]", "") & If(withCases, ", sum(x.cs) as [Cases]", "") &
+            " from (" & String.Join(" union all ", parts) & ") as x group by x.p, " & If(byGroup, "x.g, ", "") & "x.pr" & If(byUnit, ", x.u", "") & " order by x.p, " & If(byGroup, "x.g, ", "") & "x.pr"
+        WrQueryFill(myform, constring, sql, vals, If(byGroup, 3, 2) + If(byUnit, 1, 0), 0, "Sales Report Party Product Wise Report", Choose(If(kind = 2 Or kind = 3, kind - 1, 3), " [Sale]", " [Transferout]", ""), cdt1, cdt2, LoginOperator, letterformat)
     End Sub
 End Class

@@ -82,8 +82,9 @@ Partial Public Class ReportEssNet
 
     Public Sub MR_PartyProdUnitVariety(myform, constring, coname, prefix, cdt1, cdt2, sgcode1, pdts, rows, y, c2, shfg, showcases, vntrans, assessyrf2, c1, CheckProdnWise, LoginOperator, RptMenuPath, RptLegend, letterformat)
         ' The entry's options arrive under other names: pdts 0 = free in net weight, c2 = credit return,
-        ' shfg = sale type, showcases = cases, vntrans = with tax, c1 = group wise.
-        WrPartyProducts(myform, constring, CDate(cdt1), CDate(cdt2), Val(shfg & ""), WrCodes(sgcode1), Val(pdts & "") = 0, Val(c2 & "") = 1, Val(c1 & "") = 1, Val(vntrans & "") = 1, Val(showcases & "") = 1, LoginOperator, letterformat)
+        ' rows = sales return, y = transfer out return, shfg = sale type, showcases = cases,
+        ' vntrans = with tax, c1 = group wise, CheckProdnWise = unit variety.
+        WrPartyProducts(myform, constring, CDate(cdt1), CDate(cdt2), Val(shfg & ""), WrCodes(sgcode1), Val(pdts & "") = 0, Val(c2 & "") = 1, Val(c1 & "") = 1, Val(vntrans & "") = 1, Val(showcases & "") = 1, LoginOperator, letterformat, Val(rows & "") = 1, Val(y & "") = 1, WrFlag(CheckProdnWise))
     End Sub
 
     Public Sub AS_PrepairGroupPartyWiseSaleReport_240911(myform, constring, ProductCode, PartyCode, BillSeries, ProductBool, BillSeriesbool, ShowProductFlag)
@@ -123,11 +124,11 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub SaleReportBillCopyByProductDatewise(myform, constring, bdatefrom, bdateto, cdt1, cdt2, chkvoucherseries, chkvoucherseries3, chkvoucherseries4, yf1stdate, chkvoucherseries5, chkvoucherseries6, ReadPcodeSpecific, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional letterformat = Nothing, Optional a17 = Nothing, Optional selction = Nothing, Optional byqty = Nothing)
-        WrBillCopy(myform, constring, CDate(cdt1), CDate(cdt2), Choose(If(Val(chkvoucherseries & "") = 2 Or Val(chkvoucherseries & "") = 3, Val(chkvoucherseries & ""), 1), 3, 1, 2), New List(Of String), WrCodes(chkvoucherseries4), WrSplitList(chkvoucherseries3 & ""), False, WrFlag(ReadPcodeSpecific), Val(selction & "") = 1, Val(chkvoucherseries6 & "") = 1, False, If(Val(byqty & "") = 1, "dd-MMM-yy", "dd/MM/yyyy"), "Sale Report Bill Copy, Bill By Product [DateWise]", LoginOperator, letterformat)
+        WrBillCopy(myform, constring, CDate(cdt1), CDate(cdt2), Choose(If(Val(chkvoucherseries & "") = 2 Or Val(chkvoucherseries & "") = 3, Val(chkvoucherseries & ""), 1), 3, 1, 2), New List(Of String), WrCodes(chkvoucherseries4), WrSplitList(chkvoucherseries3 & ""), False, WrFlag(ReadPcodeSpecific), Val(selction & "") = 1, Val(chkvoucherseries6 & "") = 1, False, If(Val(byqty & "") = 1, "dd-MMM-yy", "dd/MM/yyyy"), "Sale Report Bill Copy, Bill By Product [DateWise]", LoginOperator, letterformat, taxAccounts:=WrTaxAccounts(constring, chkvoucherseries5))
     End Sub
 
     Public Sub SaleReportBillCopyByPartyCustomDatewise(myform, constring, txtfromdate, txttodate, cdt1, cdt2, Flag, companystr, bareano, cm, TaxArr, showTaxDetail, byRepeatInv, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrBillCopy(myform, constring, CDate(cdt1), CDate(cdt2), Choose(If(Val(Flag & "") = 2 Or Val(Flag & "") = 3, Val(Flag & ""), 1), 3, 1, 2), New List(Of String), WrCodes(bareano), WrSplitList(companystr & ""), False, WrFlag(byRepeatInv), False, Val(showTaxDetail & "") = 1, False, "dd/MM/yyyy", "Sale Report Bill Copy, Party Wise [DateWise]", LoginOperator, letterformat, True)
+        WrBillCopy(myform, constring, CDate(cdt1), CDate(cdt2), Choose(If(Val(Flag & "") = 2 Or Val(Flag & "") = 3, Val(Flag & ""), 1), 3, 1, 2), New List(Of String), WrCodes(bareano), WrSplitList(companystr & ""), False, WrFlag(byRepeatInv), False, Val(showTaxDetail & "") = 1, False, "dd/MM/yyyy", "Sale Report Bill Copy, Party Wise [DateWise]", LoginOperator, letterformat, True, WrTaxAccounts(constring, TaxArr))
     End Sub
 
     Public Sub MR_BillCopyPrdWise(myform, constring, dt1, dt2, cdt1, cdt2, t, grp, stm, prd, LoginOperator, pmsUseFastMode)
@@ -143,7 +144,7 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub MR_InterstateInOut(myform, constring, TDT1, TDT2, cdt1, cdt2, FrmSelect, NatureQtyAmt, RS_CLNO, ICparty, AdvFilter, Ratio, NatureType, RType, LoginOperator)
-        WrInterstate(myform, constring, CDate(cdt1), CDate(cdt2), Val(FrmSelect & ""), Val(NatureType & ""), Val(RType & ""), Val(ICparty & ""), Val(AdvFilter & ""), Val(Ratio & ""), LoginOperator)
+        WrInterstate(myform, constring, CDate(cdt1), CDate(cdt2), Val(FrmSelect & ""), Val(NatureType & ""), Val(RType & ""), Val(ICparty & ""), Val(AdvFilter & ""), Val(Ratio & ""), LoginOperator, WrTaxAccounts(constring, RS_CLNO))
     End Sub
 
     Public Sub MR_DailyProductReport(myform, constring, ds1, ds2, cdt1, cdt2, Count, groupcodecap, BrandCode, CategoryCode, rateflag, rejflag, blankbills, printflag, rejcheck, Optional LoginOperator = Nothing, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing)

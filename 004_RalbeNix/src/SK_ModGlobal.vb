@@ -457,6 +457,8 @@ Function Sk_Fulldate(ByVal P_Dbox As MaskedTextBox) As Integer
     ''' for an id that is no longer running.
     ''' </summary>
     Function pmsProcessStatus(ByVal procId As Integer, Optional ByVal Details As String = "") As Boolean
+        ' Id 0, a helper never started, is Windows' idle process (no window title); Linux has none.
+        If procId = 0 Then Return False
         Dim PList As New Process
         PList = Process.GetProcessById(procId)
         If PList.MainWindowTitle = "X" Then
