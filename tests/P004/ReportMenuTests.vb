@@ -6,7 +6,7 @@ Imports Xunit
 Public Class ReportMenuTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype) values (8,'CIPLA LTD',2)", "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)",
-        "insert into product (pno1,pname,company) values (3,'PARACETAMOL','8')", "insert into product (pno1,pname) values (4,'CROCIN')",
+        "insert into product (pno1,pname,company,saleable) values (3,'PARACETAMOL','8',1)", "insert into product (pno1,pname) values (4,'CROCIN')",
         "insert into groupaccount (groupaccno,groupname,grouptype,groupunder) values (1,'CAPITAL','L',0)",
         "insert into purchase (sno,sdate,type,invno,invdate,pcode,invamt) values ('5',#12/03/2026#,'PUR','P-1',#12/02/2026#,8,1400)",
         "insert into purchasedetail (sno,pno1,batchno,qtybilled,purchaserate,total,netamount) values ('5',3,'B1',50,25,1250,1250)",
@@ -88,6 +88,7 @@ Public Class ReportMenuTests
     <InlineData("ProfitProductWise_Main", 3, 3, "330.00")>
     <InlineData("SK_DayReport_Main", 1, 2, "500.00")>
     <InlineData("RG_CommodityWiseSale_Main", 1, 8, "60.00")>
+    <InlineData("AnalysisSalesPayment_Main", 5, 3, "10")>
     Public Sub FamilyReportShowsItsFigure(entry As String, row As Integer, col As Integer, expected As String)
         Run(entry)
         Assert.Equal(expected, Cell(row, col))

@@ -89,4 +89,22 @@ Public Class SalesWorkerTests
         Assert.Equal({"J1|07/12/2026|SHYAM|70.00|20.00|50.00|DR JOURNAL|S1", "Total|||70.00|20.00|50.00||"}, Rows())
         Assert.EndsWith("[Un Adjusted] From : 01/11/2026 To : 31/12/2026", f.Label3.Text)
     End Sub
+
+    <Fact>
+    Public Sub OrderChallanPendingAndBillPaymentsDueOnlyLeaveOutSettledLines()
+        Exec("insert into orderin (sno,[date],pcode) values (1,#12/02/2026#,7);insert into orderindetail (sno,pno1,quantity,releaseqty) values (1,1,10,10);insert into orderindetail (sno,pno1,quantity,releaseqty) values (1,2,5,0)")
+        Answer("", "")
+        r.MR_SaleOrderChalan(f, cs, True, d1, d2, 0, New Object(100, 20) {}, "op", "", "", 1)
+        Assert.Equal({"1|02/12/2026|RAM STORES||5.00|0.00|5.00|0.00", "Total||||5.00|0.00|5.00|0.00"}, Rows())
+        ' Bill Wise Payment Detail with "Show Only Due Invoice" ticked: the paid bill 12 is left out.
+        Exec("update party set accounttype=1;update sale set paid=900 where invno='12'")
+        Modal.WhenShown("SK_FrmCusparty", Sub(x)
+                                              CType(Modal.Ctl(x, "Check1"), CheckBox).Checked = True
+                                              Answer("")
+                                              CType(Modal.Ctl(x, "Command1"), Button).PerformClick()
+                                          End Sub)
+        r.Sk_BillwisePaymentdetail_040210_Main(f, cs, True, d1, d2, 0, New Object(100, 20) {}, "op", "", "", 1)
+        Assert.Equal({"RAM STORES", "13", "11"}, Rows().Select(Function(x) x.Split("|"c)(0)).Take(3))
+        Assert.DoesNotContain(Rows(), Function(x) x.StartsWith("12|"))
+    End Sub
 End Class
