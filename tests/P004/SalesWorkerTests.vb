@@ -107,4 +107,13 @@ Public Class SalesWorkerTests
         Assert.Equal({"RAM STORES", "13", "11"}, Rows().Select(Function(x) x.Split("|"c)(0)).Take(3))
         Assert.DoesNotContain(Rows(), Function(x) x.StartsWith("12|"))
     End Sub
+
+    <Fact>
+    Public Sub BillCopyDateWiseKeepsTheLinesOfTheTickedTaxAccount()
+        Exec("insert into party (pcode,pname,accounttype) values (401,'GST 12',20);insert into party (pcode,pname,accounttype) values (402,'GST 0',20);" &
+             "insert into taxplan (taxname,account) values ('12',401);insert into taxplan (taxname,account) values ('0',402);update saledetail set taxper=12 where invno='12'")
+        Answer("4,2,1", "")
+        r.SaleReportBillCopyByProductDatewise_Main(f, cs, True, d1, d2, 0, New Object(100, 20) {}, "op", "", "", 1)
+        Assert.Equal({"12", "Bill Total SALE 12", "Total"}, Rows().Select(Function(x) x.Split("|"c)(0)))
+    End Sub
 End Class
