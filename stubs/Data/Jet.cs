@@ -513,7 +513,7 @@ namespace JetStandIn
             }
         }
 
-        static readonly Regex SingleTable = new Regex(@"^\s*SELECT\s+(?!DISTINCT\b)(?<cols>.*?)\s+FROM\s+(?<t>\[[^\]]+\]|\w+)(\s+(AS\s+)?(?<a>(?!WHERE|ORDER|GROUP)\w+))?\s*(?<rest>(WHERE|ORDER)\b.*)?$", RegexOptions.IgnoreCase | RegexOptions.Singleline);
+        static readonly Regex SingleTable = new Regex(@"^\s*SELECT\s+(?!\s|DISTINCT\b)(?<cols>.*?)\s+FROM\s+(?<t>\[[^\]]+\]|\w+)(\s+(AS\s+)?(?<a>(?!WHERE|ORDER|GROUP)\w+))?\s*(?<rest>(WHERE|ORDER)\b.*)?$", RegexOptions.IgnoreCase | RegexOptions.Singleline);
 
         public static RowSet Open(SqliteConnection c, string source, IList<KeyValuePair<string, object>> args, bool dao)
         {
