@@ -18,7 +18,8 @@ Partial Public Class ReportEssNet
     ''' with Sk_LoadCusparty.
     ''' </summary>
     Public Sub InitFrmCusparty(ByVal myform As Object, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal UseReportDateUniv As Object, ByVal Cn As ADODB.Connection, ByVal g1 As Long, ByVal g2 As Long, ByVal g3 As Long, ByVal g4 As Long, ByVal g5 As Long, Optional ByVal ReportName As String = "")
-        SK_FrmCusparty = New SK_FrmCusparty
+        My.Forms.SK_FrmCusparty = Nothing
+        Sk_ModCusparty.SK_FrmCusparty = My.Forms.SK_FrmCusparty
         SK_FrmCusparty.Text = ReportName
     End Sub
 
@@ -81,8 +82,9 @@ Partial Public Class ReportEssNet
 
     Public Sub MR_PartyProdUnitVariety(myform, constring, coname, prefix, cdt1, cdt2, sgcode1, pdts, rows, y, c2, shfg, showcases, vntrans, assessyrf2, c1, CheckProdnWise, LoginOperator, RptMenuPath, RptLegend, letterformat)
         ' The entry's options arrive under other names: pdts 0 = free in net weight, c2 = credit return,
-        ' shfg = sale type, showcases = cases, vntrans = with tax, c1 = group wise.
-        WrPartyProducts(myform, constring, CDate(cdt1), CDate(cdt2), Val(shfg & ""), WrCodes(sgcode1), Val(pdts & "") = 0, Val(c2 & "") = 1, Val(c1 & "") = 1, Val(vntrans & "") = 1, Val(showcases & "") = 1, LoginOperator, letterformat)
+        ' rows = sales return, y = transfer out return, shfg = sale type, showcases = cases,
+        ' vntrans = with tax, c1 = group wise, CheckProdnWise = unit variety.
+        WrPartyProducts(myform, constring, CDate(cdt1), CDate(cdt2), Val(shfg & ""), WrCodes(sgcode1), Val(pdts & "") = 0, Val(c2 & "") = 1, Val(c1 & "") = 1, Val(vntrans & "") = 1, Val(showcases & "") = 1, LoginOperator, letterformat, Val(rows & "") = 1, Val(y & "") = 1, WrFlag(CheckProdnWise))
     End Sub
 
     Public Sub AS_PrepairGroupPartyWiseSaleReport_240911(myform, constring, ProductCode, PartyCode, BillSeries, ProductBool, BillSeriesbool, ShowProductFlag)
@@ -122,11 +124,11 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub SaleReportBillCopyByProductDatewise(myform, constring, bdatefrom, bdateto, cdt1, cdt2, chkvoucherseries, chkvoucherseries3, chkvoucherseries4, yf1stdate, chkvoucherseries5, chkvoucherseries6, ReadPcodeSpecific, LoginOperator, RptMenuPath, Optional RptLegend = Nothing, Optional letterformat = Nothing, Optional a17 = Nothing, Optional selction = Nothing, Optional byqty = Nothing)
-        WrBillCopy(myform, constring, CDate(cdt1), CDate(cdt2), Choose(If(Val(chkvoucherseries & "") = 2 Or Val(chkvoucherseries & "") = 3, Val(chkvoucherseries & ""), 1), 3, 1, 2), New List(Of String), WrCodes(chkvoucherseries4), WrSplitList(chkvoucherseries3 & ""), False, WrFlag(ReadPcodeSpecific), Val(selction & "") = 1, Val(chkvoucherseries6 & "") = 1, False, If(Val(byqty & "") = 1, "dd-MMM-yy", "dd/MM/yyyy"), "Sale Report Bill Copy, Bill By Product [DateWise]", LoginOperator, letterformat)
+        WrBillCopy(myform, constring, CDate(cdt1), CDate(cdt2), Choose(If(Val(chkvoucherseries & "") = 2 Or Val(chkvoucherseries & "") = 3, Val(chkvoucherseries & ""), 1), 3, 1, 2), New List(Of String), WrCodes(chkvoucherseries4), WrSplitList(chkvoucherseries3 & ""), False, WrFlag(ReadPcodeSpecific), Val(selction & "") = 1, Val(chkvoucherseries6 & "") = 1, False, If(Val(byqty & "") = 1, "dd-MMM-yy", "dd/MM/yyyy"), "Sale Report Bill Copy, Bill By Product [DateWise]", LoginOperator, letterformat, taxAccounts:=WrTaxAccounts(constring, chkvoucherseries5))
     End Sub
 
     Public Sub SaleReportBillCopyByPartyCustomDatewise(myform, constring, txtfromdate, txttodate, cdt1, cdt2, Flag, companystr, bareano, cm, TaxArr, showTaxDetail, byRepeatInv, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        WrBillCopy(myform, constring, CDate(cdt1), CDate(cdt2), Choose(If(Val(Flag & "") = 2 Or Val(Flag & "") = 3, Val(Flag & ""), 1), 3, 1, 2), New List(Of String), WrCodes(bareano), WrSplitList(companystr & ""), False, WrFlag(byRepeatInv), False, Val(showTaxDetail & "") = 1, False, "dd/MM/yyyy", "Sale Report Bill Copy, Party Wise [DateWise]", LoginOperator, letterformat, True)
+        WrBillCopy(myform, constring, CDate(cdt1), CDate(cdt2), Choose(If(Val(Flag & "") = 2 Or Val(Flag & "") = 3, Val(Flag & ""), 1), 3, 1, 2), New List(Of String), WrCodes(bareano), WrSplitList(companystr & ""), False, WrFlag(byRepeatInv), False, Val(showTaxDetail & "") = 1, False, "dd/MM/yyyy", "Sale Report Bill Copy, Party Wise [DateWise]", LoginOperator, letterformat, True, WrTaxAccounts(constring, TaxArr))
     End Sub
 
     Public Sub MR_BillCopyPrdWise(myform, constring, dt1, dt2, cdt1, cdt2, t, grp, stm, prd, LoginOperator, pmsUseFastMode)
@@ -142,7 +144,7 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub MR_InterstateInOut(myform, constring, TDT1, TDT2, cdt1, cdt2, FrmSelect, NatureQtyAmt, RS_CLNO, ICparty, AdvFilter, Ratio, NatureType, RType, LoginOperator)
-        WrInterstate(myform, constring, CDate(cdt1), CDate(cdt2), Val(FrmSelect & ""), Val(NatureType & ""), Val(RType & ""), Val(ICparty & ""), Val(AdvFilter & ""), Val(Ratio & ""), LoginOperator)
+        WrInterstate(myform, constring, CDate(cdt1), CDate(cdt2), Val(FrmSelect & ""), Val(NatureType & ""), Val(RType & ""), Val(ICparty & ""), Val(AdvFilter & ""), Val(Ratio & ""), LoginOperator, WrTaxAccounts(constring, RS_CLNO))
     End Sub
 
     Public Sub MR_DailyProductReport(myform, constring, ds1, ds2, cdt1, cdt2, Count, groupcodecap, BrandCode, CategoryCode, rateflag, rejflag, blankbills, printflag, rejcheck, Optional LoginOperator = Nothing, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing)
@@ -170,7 +172,7 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub Sk_BillwisePaymentdetail_040210(myform, cnn, constring, cdate1, cdate2, pflag, RejectBs, sbi, sparty, spartyQuery, SPARTYLIST, SPARTY1, opval, letterformat)
-        WrBillPayments(myform, constring, Module1.cdt1, Module1.cdt2, Val(pflag & ""), Val(sbi & ""), SPARTYLIST & "", Val(opval & "") = 1, Module1.LoginOperator, letterformat)
+        WrBillPayments(myform, constring, Module1.cdt1, Module1.cdt2, Val(pflag & ""), Val(sbi & ""), SPARTYLIST & "", Val(opval & "") = 1, Module1.LoginOperator, letterformat, WrFlag(RejectBs))
     End Sub
 
     Public Sub ProductWisePackReport(myform, constring, pfdt, ptdt, cdt1, cdt2, invnosstr, yearstart, LoginOperator, RptMenuPath, RptLegend, letterformat)
@@ -178,8 +180,8 @@ Partial Public Class ReportEssNet
         WrQueryFill(myform, constring, "select pack.invno as [Pack No], pack.invdate as [Date], party.pname as [Party], product.pname as [Product], packdetail.quantity as [Qty], packdetail.freequantity as [Free], packdetail.amount as [Amount] from ((pack inner join packdetail on pack.invno=packdetail.invno) left join party on pack.pcode=party.pcode) left join product on packdetail.pno1=product.pno1 where pack.invdate between ? and ?" & WrInValues("pack.invno", WrSplitList(invnosstr & ""), vals) & " order by product.pname, pack.invdate, pack.invno", vals, 4, 3, "Pack Report Product Wise", "", CDate(cdt1), CDate(cdt2), LoginOperator, letterformat)
     End Sub
 
-    Public Sub SaleOrderChallan(myform, constring, cdate1, cdate2, cdt1, cdt2, pname1, pname2, groupname, pmsUseFastMode)
-        WrOrders(myform, constring, CDate(cdt1), CDate(cdt2), "orderin", -1, False, WrCodes(pname1), WrCodes(pname2), WrSplitList(groupname & ""), "Sale Order Challan Report", Module1.LoginOperator, 0)
+    Public Sub SaleOrderChallan(myform, constring, cdate1, cdate2, cdt1, cdt2, pname1, pname2, groupname, pmsUseFastMode, Optional pn = 0)
+        WrOrders(myform, constring, CDate(cdt1), CDate(cdt2), "orderin", -1, Val(pn & "") = 1, WrCodes(pname1), WrCodes(pname2), WrSplitList(groupname & ""), "Sale Order Challan Report", Module1.LoginOperator, 0)
     End Sub
 
     Public Sub MR_PurchaseOrd(myform, constring, dt1, dt2, cdt1, cdt2, cuno, cuno1, sg, sg1, sg2, LoginOperator, pmsUseFastMode)
