@@ -485,7 +485,7 @@ CREATE TABLE [Packreturndetail] (
 CREATE TABLE [parameter] (
   AdjustLock INTEGER DEFAULT 0, appbatchchar TEXT DEFAULT '', AutoAdjustment BIT DEFAULT 0,
   AutoSchemeSaleFrom TEXT DEFAULT '', batchprintname TEXT DEFAULT '', BATCHTOPRINT TEXT DEFAULT '',
-  billseriessize INTEGER DEFAULT 0, bookno INTEGER DEFAULT 0, CentralTaxName TEXT DEFAULT '',
+  billseriessize INTEGER DEFAULT 2, bookno INTEGER DEFAULT 0, CentralTaxName TEXT DEFAULT '',
   comboascdsc BIT DEFAULT 0, CustomHeadReport BIT DEFAULT 0, datafile TEXT DEFAULT '',
   decimalupto INTEGER DEFAULT 0, defaultcashcredit BIT DEFAULT 0, defaultprintdestination TEXT DEFAULT '',
   defaultprintmode TEXT DEFAULT '', distlock INTEGER DEFAULT 0, godown BIT DEFAULT 0,

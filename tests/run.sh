@@ -13,7 +13,7 @@ rm -f "$out"/results*.xml
 x=(); if [ -z "${DISPLAY:-}" ]; then x=(xvfb-run -a); fi
 classes=$(grep -l -E "<(Fact|Theory)" tests/*/*.vb | xargs grep -h -o -E "^Public Class [A-Za-z0-9_]+" | awk '{print $3}' | sort -u)
 for c in $classes; do
-  (cd "$out" && timeout 600 "${x[@]}" mono "$runner" Tests.dll -class "Tests.$c" -parallel none -noshadow -nologo -verbose -xml "results_$c.xml") > "$out/log_$c.txt" 2>&1 || echo "$c: exit $?"
+  (cd "$out" && timeout -k 15 300 "${x[@]}" mono "$runner" Tests.dll -class "Tests.$c" -parallel none -noshadow -nologo -verbose -xml "results_$c.xml") > "$out/log_$c.txt" 2>&1 || echo "$c: exit $?"
   grep -E "\[FAIL\]|^      " "$out/log_$c.txt" | head -40
 done
 python3 - "$out" $classes <<'PY'
