@@ -171,4 +171,21 @@ Public Class Issue24MfgWindowTests
         Run("ToolStripBtnExit", Nothing, Nothing)
         Assert.False(f.Visible)
     End Sub
+    <Fact>
+    Public Sub ReportsReadDayMonthPeriodsInDateLiterals()
+        Exec(mainCs, "update Product set Company='7'; insert into Party (pcode,pname) values (7,'ACME'); insert into [group] (gno,groupname) values (1,'TABLET'); insert into Stock (Pno1,pno2,Batchno,quantity,purchaserate,Entdate) values (1,1,'B1',0,2,#4/1/2024#);" &
+            "insert into ProdStockOpening (pno1,Batchno,quantity,quantityfree) values (1,'B1',100,0); insert into Sale (invno,invdate,pcode) values (11,#4/20/2024#,7); insert into Saledetail (invno,pno1,batchno,quantity,freequantity,repqty,rate,amount,discount) values (11,1,'B1',5,0,0,3,15,0)")
+        Exec(cs, "insert into ISliptype (Sno,Sname) values (1,'QC'); insert into ISliptype (Sno,Sname) values (2,'RM'); insert into ISlip (Sno,Sdate,Pno1,SampleQty,Type) values (4,#4/20/2024#,1,2,'1'); insert into PrPlanning (sno,Protocolname,Pdate,batchsize) values (1,'TAB-A',#4/20/2024#,1000);" &
+            "insert into Processing (Processingname,Dateofprocessing,BatchNo) values ('P1',#4/20/2024#,'B1'); insert into ProcessingOutDetail (processingname,outpno1,outpno1qty,rate,BatchNo) values ('P1',1,50,2,'B1')")
+        Run("IntimationSlipToolStripMenuItem1", "05/04/2024", "30/04/2024", "QC")
+        Assert.Contains("4|20/04/2024|PARACETAMOL|2.00|", Rows())
+        Run("IntimationSlipPendingCompletedToolStripMenuItem", "05/04/2024", "30/04/2024", "QC")
+        Assert.Contains("4|20/04/2024|PARACETAMOL|2.00|", Rows())
+        Run("MonthlyPlanningToolStripMenuItem", "05/04/2024", "30/04/2024", "TAB-A")
+        Assert.Contains("TAB-A|1000.00|20/04/2024", Rows())
+        Run("SummaryToolStripMenuItem", "05/04/2024", "30/04/2024", "TABLET")
+        Assert.Contains(Rows(), Function(x) x.StartsWith("1|PARACETAMOL|X|100|200.00|50|100.00|150|300|5|15.00|145|"))
+        Run("StockGroupWiseToolStripMenuItem", "05/04/2024", "30/04/2024", "TABLET")
+        Assert.Contains("PARACETAMOL|B1||100|0.00|0|0.00|5|15.00|95|0.00|0.00", Rows())
+    End Sub
 End Class
