@@ -10,10 +10,14 @@ Imports System.Runtime.CompilerServices
 '''   box's KeyPress handlers (which may change or take the character), then the mask.
 ''' - DateTimePicker: Mono hides the drop-down calendar without raising CloseUp; here it is raised
 '''   when the calendar is hidden.
+''' - DataGridView: Mono's check box cell ticks itself on a click even where the grid's EditMode is
+'''   EditProgrammatically (Windows leaves it to the code, whose MouseClick handlers tick it); here
+'''   such a grid is read-only while it handles the button's press and release.
 ''' </summary>
 Public Class MonoControlEvents
     Implements IMessageFilter
     Private Const WM_CHAR As Integer = &H102
+    Private Const WM_LBUTTONDOWN As Integer = &H201, WM_LBUTTONUP As Integer = &H202
     Private Shared ReadOnly Inst As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
     Private Shared ReadOnly KeyPressKey As Object = GetType(Control).GetField("KeyPressEvent", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing)
     Private Shared ReadOnly Hooked As New ConditionalWeakTable(Of DateTimePicker, Object)
@@ -22,6 +26,11 @@ Public Class MonoControlEvents
         Dim c As Control = Control.FromHandle(m.HWnd)
         Try
             If TypeOf c Is DateTimePicker Then HookCloseUp(c)
+            Dim g = TryCast(c, DataGridView)
+            If (m.Msg = WM_LBUTTONDOWN OrElse m.Msg = WM_LBUTTONUP) AndAlso g IsNot Nothing AndAlso g.EditMode = DataGridViewEditMode.EditProgrammatically AndAlso Not g.ReadOnly Then
+                g.ReadOnly = True
+                g.BeginInvoke(New MethodInvoker(Sub() g.ReadOnly = False))
+            End If
             Dim box = TryCast(c, MaskedTextBox)
             If m.Msg <> WM_CHAR OrElse box Is Nothing OrElse box.Mask = "" OrElse GetType(Control).GetField("suppressing_key_press", Inst).GetValue(box) Then Return False
             Dim args As Object() = {m}
