@@ -707,6 +707,8 @@ namespace AxMSHierarchicalFlexGridLib
             {
                 if ((ModifierKeys & Keys.Shift) != 0) MoveTo(row, col, r, c); else MoveTo(r, c, r, c);
             }
+            // A click on a fixed column's cell selects the whole row, as the control's AllowBigSelection (on by default) does.
+            else if (e.Button == MouseButtons.Left && HitTest(e.Location, out r, out c) && r >= fixedRows && c < fixedCols && Cols > fixedCols) MoveTo(r, fixedCols, r, Cols - 1);
             base.OnMouseDown(e);
             MouseDownEvent?.Invoke(this, new DMSHFlexGridEvents_MouseDownEvent(Button(e.Button), Shift(ModifierKeys), e.X * Twips, e.Y * Twips));
         }
