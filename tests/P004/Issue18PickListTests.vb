@@ -2,7 +2,7 @@ Imports System.Data.OleDb
 Imports Xunit
 
 ' 004's Pack Bills entry on a database of two pack bills: the invoice pick list lays the invoice
-' numbers from column FixedCols on, takes the tick and the report shows the ticked bill only.
+' numbers from column FixedCols on, takes a mouse click on a tick box and the report shows the ticked bill only.
 Public Class Issue18PickListTests
     <Fact>
     Public Sub PackBillPickListListsTheBillsAndTakesTheTick()
@@ -21,8 +21,11 @@ Public Class Issue18PickListTests
         Modal.WhenShown("SK_FrmCusparty", Sub(d)
                                               Dim g As AxMSHierarchicalFlexGridLib.AxMSHFlexGrid = Modal.Ctl(d, "MSHFlexGrid1")
                                               listed = g.get_TextMatrix(1, 2) & "," & g.get_TextMatrix(2, 2)
-                                              g.Row = 2
-                                              g.GetType().GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {New KeyEventArgs(Keys.Space)})
+                                              ' A click on row 2's tick box (column 0, a fixed column) ticks row 2, not the current row 1.
+                                              Dim fl = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+                                              Dim y As Integer = (g.get_RowHeight(0) + g.get_RowHeight(1) + g.get_RowHeight(2) \ 2) \ 15
+                                              g.GetType().GetMethod("OnMouseDown", fl).Invoke(g, {New MouseEventArgs(MouseButtons.Left, 1, 2, y, 0)})
+                                              g.GetType().GetMethod("OnClick", fl).Invoke(g, {EventArgs.Empty})
                                               CType(Modal.Ctl(d, "Command1"), Button).PerformClick()
                                           End Sub)
         Call New RalbeNix.ReportEssNet().PackReportBillAll_Main(f, cs, True, New Date(2026, 12, 1), New Date(2026, 12, 31), 0, New Object(100, 20) {}, "op", "", "", 1)
