@@ -17,7 +17,7 @@ Partial Public Class ReportEssNet
             Dim t As ADODB.DataTypeEnum = ADODB.DataTypeEnum.adDouble
             If TypeOf vals(i) Is Date Then t = ADODB.DataTypeEnum.adDate
             If TypeOf vals(i) Is String Then t = ADODB.DataTypeEnum.adVarWChar
-            cmd.Parameters.Append(cmd.CreateParameter("p" & i, t, ADODB.ParameterDirectionEnum.adParamInput, , vals(i)))
+            cmd.Parameters.Append(cmd.CreateParameter("p" & i, t, ADODB.ParameterDirectionEnum.adParamInput, If(TypeOf vals(i) Is String, Math.Max(Len(vals(i)), 1), 0), vals(i)))
         Next
         Dim rs As New ADODB.Recordset
         rs.Open(cmd, , ADODB.CursorTypeEnum.adOpenStatic)

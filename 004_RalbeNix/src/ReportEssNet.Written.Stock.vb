@@ -14,20 +14,7 @@ Partial Public Class ReportEssNet
         Dim rows As New List(Of Object())
         Dim cn As New ADODB.Connection
         cn.Open(constring)
-        Dim cmd As New ADODB.Command
-        cmd.ActiveConnection = cn
-        cmd.CommandText = sql
-        For Each v As Object In args
-            If TypeOf v Is Date Then
-                cmd.Parameters.Append(cmd.CreateParameter("", ADODB.DataTypeEnum.adDate, ADODB.ParameterDirectionEnum.adParamInput, , v))
-            ElseIf TypeOf v Is String Then
-                cmd.Parameters.Append(cmd.CreateParameter("", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, Math.Max(Len(v), 1), v))
-            Else
-                cmd.Parameters.Append(cmd.CreateParameter("", ADODB.DataTypeEnum.adDouble, ADODB.ParameterDirectionEnum.adParamInput, , CDbl(v)))
-            End If
-        Next
-        Dim rs As New ADODB.Recordset
-        rs.Open(cmd, , ADODB.CursorTypeEnum.adOpenStatic)
+        Dim rs As ADODB.Recordset = WrOpen(cn, sql, args)
         Do While Not rs.EOF
             Dim r(rs.Fields.Count - 1) As Object
             For c As Integer = 0 To rs.Fields.Count - 1
@@ -145,10 +132,7 @@ Partial Public Class ReportEssNet
             Next
             .Redraw = True
         End With
-        myform.Text = title
-        myform.Label3.Text = title & " From : " & Format(cdt1, "dd/MM/yyyy") & " To : " & Format(cdt2, "dd/MM/yyyy")
-        If Val(letterformat & "") = 0 Then myform.Show() Else myform.Hide()
-        WriteUserlog(myform.Text, myform.Label3.Text, constring, LoginOperator & "")
+        WrShow(myform, constring, title, "", cdt1, cdt2, LoginOperator, letterformat)
     End Sub
     ''' <summary>The selections of an outstanding/ageing run.</summary>
     Private Class WsOutSel
