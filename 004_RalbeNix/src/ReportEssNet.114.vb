@@ -155,7 +155,7 @@ Partial Public Class ReportEssNet
 	''' Asks for sale type and states, records the request on the navigation history, then runs the
 	''' bill-wise state report.
 	''' </summary>
-	Public Function SK_StateBillWiseSale_main(ByVal myform As Object, ByVal constring As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal UseReportDateUniv As Object, ByVal DispStack As Object, ByVal DispRecord As Object, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0) As Object
+	Public Function SK_StateBillWiseSale_main(ByVal myform As Object, ByVal constring As String, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal UseReportDateUniv As Object, ByVal DispStack As Object, ByVal DispRecord As Object, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0) As Object
 		On Error Resume Next
 
 		Dim retval As Object
