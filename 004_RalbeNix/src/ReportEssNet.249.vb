@@ -239,7 +239,7 @@ Partial Public Class ReportEssNet
             End If
 sk1:
             '-----------------------------------
-            pmsrsChallanEssReport = StrBuilder
+            pmsrsChallanEssReport = "(" & StrBuilder & ")"
             ' The manual-pick path adds district and series filters only when they are non-empty.
             ' The left join to party is needed only when the district filter is used.
             If k1 = 1 Then
