@@ -87,7 +87,7 @@ Partial Public Class ReportEssNet
                         End If
 
                     End If
-                    mRet = mrs1!party
+                    mRet = mrs1!party.Value
                     If mRet <> mparty Then
                         If mtotalqty > 1 Then
                             myform.MSHFlexGrid1.set_TextMatrix(mRno, 0, "TOTAL: " & Val(mtotalqty))
@@ -127,7 +127,7 @@ Partial Public Class ReportEssNet
                         myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
                         mRno = mRno + 1
                     End If
-                    mparty = mrs1!party
+                    mparty = mrs1!party.Value
                     mcol = 0
                     myform.MSHFlexGrid1.set_TextMatrix(mRno, mcol, mrs1!product)
                     mcol = mcol + 1
