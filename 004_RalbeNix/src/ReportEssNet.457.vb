@@ -187,6 +187,8 @@ Partial Public Class ReportEssNet
                     If SQLS1 <> TmpStr Then
                         If TotQty > 1 Then
                             PrevLine = CurrLine - 1
+                            CurrLine = .MSHFlexGrid1.rows
+                            .MSHFlexGrid1.rows = .MSHFlexGrid1.rows + 1
                             .MSHFlexGrid1.row = CurrLine
                             .MSHFlexGrid1.col = 7
                             .MSHFlexGrid1.CellFontBold = True
@@ -194,9 +196,7 @@ Partial Public Class ReportEssNet
                             .MSHFlexGrid1.row = CurrLine
                             .MSHFlexGrid1.col = 8
                             .MSHFlexGrid1.CellFontBold = True
-                            .MSHFlexGrid1.set_TextMatrix(CurrLine, 8, Format(Val(TotRems3), "########0.00"))
-                            CurrLine = .MSHFlexGrid1.rows
-                            .MSHFlexGrid1.rows = .MSHFlexGrid1.rows + 1
+                            .MSHFlexGrid1.set_TextMatrix(CurrLine, 8, Format(Val(TotRemA3), "########0.00"))
                         Else
                             If CurrLine > 1 Then
                                 PrevLine = CurrLine - 1
