@@ -211,7 +211,7 @@ Partial Public Class ReportEssNet
                             If rs2.Fields("type").Value = "SALE" Then
                                 .MSHFlexGrid1.set_TextMatrix(i, 0, ("Sale-" & LTrim(RTrim(rs2.Fields("invno").Value))))
                             ElseIf rs2.Fields("type").Value = "TOUT" Then
-                                .MSHFlexGrid1.set_TextMatrix(i, 0, (rs11.Fields("toutreportword").Value + "-" + LTrim(RTrim(Str(rs2.Fields("invno").Value)))))
+                                .MSHFlexGrid1.set_TextMatrix(i, 0, (rs11.Fields("toutreportword").Value + "-" + LTrim(RTrim(rs2.Fields("invno").Value))))
                             End If
                             .MSHFlexGrid1.set_TextMatrix(i, 1, Format(rs2.Fields("invdate").Value, "dd/MM/yy"))
 
