@@ -1134,8 +1134,9 @@ CREATE INDEX username ON [operator](UserName);
 -- Dt: the financial year as 011 (DateDialog) and 004 read it: a view over company.
 CREATE VIEW Dt AS SELECT yearfrom AS YearFrom, yearto AS YearTo FROM company;
 
--- Rows the program reads unconditionally. company: the year of the books (no company data).
+-- Rows the program reads unconditionally. company: the year of the books (no company data);
+-- parameter: the bill words that 004's reports also write out ('SALE-', 'TOUT-', 'PUR-', 'TIN-').
 INSERT INTO company (yearfrom, yearto) VALUES ('2026-04-01', '2027-03-31');
-INSERT INTO parameter DEFAULT VALUES;
+INSERT INTO parameter (SaleReportWord, ToutReportWord, PurchaseReportWord, tinreportword) VALUES ('SALE', 'TOUT', 'PUR', 'TIN');
 -- The login the code defaults to (002 Main / 013 MDIParent1: "programmer"); password: pms.
 INSERT INTO operator (Sno, UserName, [Password], ViewRecords) VALUES (1, 'programmer', 'pms', 1);
