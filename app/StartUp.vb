@@ -286,10 +286,12 @@ Public Module StartUp
         For Each name As String In New RalbeNix.AdvancedReport.AdvancedReportMasterCreator().AvailableReports()
             Mdi.mnuutlcustomreport.DropDownItems.Add(New ToolStripMenuItem(name, Nothing, Sub() AdvancedReport(name), "mnuutlcustomreport" & name))
         Next
-        ' 004's weekly automatic report, when its settings file is there.
-        Dim auto As New PmsAcFrNet4.Form11JK With {.MdiParent = Mdi}
-        Call New RalbeNix.AutoReportAccSetting().generate(auto, ADOStrcnn)
-        If Not auto.Visible Then auto.Dispose()
+        ' 004's weekly automatic report, when its settings file is there, once the main window is shown (a child of a hidden one is not Visible).
+        AddHandler Mdi.Shown, Sub()
+                                  Dim auto As New PmsAcFrNet4.Form11JK With {.MdiParent = Mdi}
+                                  Call New RalbeNix.AutoReportAccSetting().generate(auto, ADOStrcnn)
+                                  If Not auto.Visible Then auto.Dispose()
+                              End Sub
         WatchMenu(Mdi.MainMenu1.Items)
     End Sub
 
