@@ -380,8 +380,8 @@ Partial Public Class ReportEssNet
                     rs2 = Nothing
                 End If
                 ' This writes the date group still pending after the loop, using dt3 and st1 from
-                ' the last row. It runs only when more than one group was closed inside the loop.
-                If cnt > 1 Then
+                ' the last row. It is pending when the loop's last date check found no change.
+                If st1 = st2 Then
 
 
                     If qtype = 2 Then
