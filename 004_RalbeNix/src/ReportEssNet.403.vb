@@ -218,13 +218,13 @@ Partial Public Class ReportEssNet
 
 
                     If qtype = 1 Then
-                        pinvounot = "SELECT  sum((quantity*rate)-discount) AS m11,sum(tax) as m6 FROM ((saledetail LEFT JOIN sale ON sale.invno=saledetail.invno)LEFT JOIN product ON product.pno1=saledetail.pno1) where SALE.invdate between # " & p_Dt1 & "# And # " & p_Dt2 & " # And product.groupname ='" & prod & " '"
-                        strstr = "SELECT sum((quantity*rate)-discount) AS m11,sum(tax) as m6 FROM ((transferoutdetail LEFT JOIN transferout ON transferout.invno=transferoutdetail.invno)LEFT JOIN product ON product.pno1=transferoutdetail.pno1) WHERE transferout.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & " #  and product.groupname ='" & prod & " '"
+                        pinvounot = "SELECT  sum((quantity*rate)-discount) AS m11,sum(tax) as m6 FROM ((saledetail LEFT JOIN sale ON sale.invno=saledetail.invno)LEFT JOIN product ON product.pno1=saledetail.pno1) where SALE.invdate between # " & p_Dt1 & "# And # " & p_Dt2 & " # And product.groupname ='" & prod & "'"
+                        strstr = "SELECT sum((quantity*rate)-discount) AS m11,sum(tax) as m6 FROM ((transferoutdetail LEFT JOIN transferout ON transferout.invno=transferoutdetail.invno)LEFT JOIN product ON product.pno1=transferoutdetail.pno1) WHERE transferout.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & " #  and product.groupname ='" & prod & "'"
                         pinvounot = pinvounot & " UNION " & strstr
                     ElseIf qtype = 2 Then
-                        pinvounot = "SELECT  sum((quantity*rate)-discount) AS m11,sum(tax) as m6 FROM ((saledetail LEFT JOIN sale ON sale.invno=saledetail.invno)LEFT JOIN product ON product.pno1=saledetail.pno1)where SALE.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & " # and product.groupname ='" & prod & " ' "
+                        pinvounot = "SELECT  sum((quantity*rate)-discount) AS m11,sum(tax) as m6 FROM ((saledetail LEFT JOIN sale ON sale.invno=saledetail.invno)LEFT JOIN product ON product.pno1=saledetail.pno1)where SALE.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & " # and product.groupname ='" & prod & "' "
                     ElseIf qtype = 3 Then
-                        pinvounot = "SELECT  sum((quantity*rate)-discount) AS m11,sum(tax) as m6 FROM ((transferoutdetail LEFT JOIN transferout ON transferout.invno=transferoutdetail.invno)LEFT JOIN product ON product.pno1=transferoutdetail.pno1) WHERE transferout.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & " #  and product.groupname ='" & prod & " ' "
+                        pinvounot = "SELECT  sum((quantity*rate)-discount) AS m11,sum(tax) as m6 FROM ((transferoutdetail LEFT JOIN transferout ON transferout.invno=transferoutdetail.invno)LEFT JOIN product ON product.pno1=transferoutdetail.pno1) WHERE transferout.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & " #  and product.groupname ='" & prod & "' "
                     End If
 
 
@@ -256,14 +256,14 @@ Partial Public Class ReportEssNet
                     If m11 > 0 Then
                         m1 = 0
                         If qtype = 2 Then
-                            str1 = "SELECT saledetail.QUANTITY, SALEDETAIL.FREEQUANTITY, stock.netrate , saledetail.recpos FROM (((saledetail LEFT JOIN sale ON sale.invno=saledetail.invno) LEFT JOIN stock ON (stock.PNO1=SALEDETAIL.PNO1 and saledetail.batchno=stock.batchno))LEFT JOIN product ON product.pno1=saledetail.pno1 ) where product.groupname ='" & prod & " ' AND SALE.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & " # "
+                            str1 = "SELECT saledetail.QUANTITY, SALEDETAIL.FREEQUANTITY, stock.netrate , saledetail.recpos FROM (((saledetail LEFT JOIN sale ON sale.invno=saledetail.invno) LEFT JOIN stock ON (stock.PNO1=SALEDETAIL.PNO1 and saledetail.batchno=stock.batchno))LEFT JOIN product ON product.pno1=saledetail.pno1 ) where product.groupname ='" & prod & "' AND SALE.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & " # "
                         ElseIf qtype = 3 Then
-                            str1 = "SELECT transferoutdetail.QUANTITY, transferoutDETAIL.FREEQUANTITY, stock.netrate , transferoutdetail.recpos FROM (((transferoutdetail LEFT JOIN transferout ON transferout.invno=transferoutdetail.invno) LEFT JOIN stock ON (stock.PNO1=transferoutDETAIL.PNO1 and stock.batchno=transferoutdetail.batchno))LEFT JOIN product ON product.pno1=transferoutdetail.pno1 )   where product.groupname ='" & prod & " ' AND TRANSFEROUT.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & " # "
+                            str1 = "SELECT transferoutdetail.QUANTITY, transferoutDETAIL.FREEQUANTITY, stock.netrate , transferoutdetail.recpos FROM (((transferoutdetail LEFT JOIN transferout ON transferout.invno=transferoutdetail.invno) LEFT JOIN stock ON (stock.PNO1=transferoutDETAIL.PNO1 and stock.batchno=transferoutdetail.batchno))LEFT JOIN product ON product.pno1=transferoutdetail.pno1 )   where product.groupname ='" & prod & "' AND TRANSFEROUT.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & " # "
                         Else
-                            str1 = "SELECT saledetail.QUANTITY, SALEDETAIL.FREEQUANTITY, stock.netrate , saledetail.recpos FROM (((saledetail LEFT JOIN sale ON sale.invno=saledetail.invno) LEFT JOIN stock ON (stock.PNO1=SALEDETAIL.PNO1 and saledetail.batchno=stock.batchno))LEFT JOIN product ON product.pno1=saledetail.pno1 )  where product.groupname ='" & prod & " ' AND SALE.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & " # "
+                            str1 = "SELECT saledetail.QUANTITY, SALEDETAIL.FREEQUANTITY, stock.netrate , saledetail.recpos FROM (((saledetail LEFT JOIN sale ON sale.invno=saledetail.invno) LEFT JOIN stock ON (stock.PNO1=SALEDETAIL.PNO1 and saledetail.batchno=stock.batchno))LEFT JOIN product ON product.pno1=saledetail.pno1 )  where product.groupname ='" & prod & "' AND SALE.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & " # "
 
 
-                            strstr2 = "SELECT transferoutdetail.QUANTITY, transferoutDETAIL.FREEQUANTITY, stock.netrate , transferoutdetail.recpos FROM (((transferoutdetail LEFT JOIN transferout ON transferout.invno=transferoutdetail.invno) LEFT JOIN stock ON (stock.PNO1=transferoutDETAIL.PNO1 and stock.batchno=transferoutdetail.batchno))LEFT JOIN product ON product.pno1=transferoutdetail.pno1 )   where  product.groupname ='" & prod & " ' AND TRANSFEROUT.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & " # "
+                            strstr2 = "SELECT transferoutdetail.QUANTITY, transferoutDETAIL.FREEQUANTITY, stock.netrate , transferoutdetail.recpos FROM (((transferoutdetail LEFT JOIN transferout ON transferout.invno=transferoutdetail.invno) LEFT JOIN stock ON (stock.PNO1=transferoutDETAIL.PNO1 and stock.batchno=transferoutdetail.batchno))LEFT JOIN product ON product.pno1=transferoutdetail.pno1 )   where  product.groupname ='" & prod & "' AND TRANSFEROUT.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & " # "
                             str1 = str1 & " UNION " & strstr2
 
                         End If
