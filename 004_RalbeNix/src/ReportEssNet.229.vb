@@ -74,6 +74,7 @@ Partial Public Class ReportEssNet
         ' Under On Error Resume Next, a non-numeric entry or Cancel fails the conversion and
         ' leaves NoOfSup at 0, which selects the count-only layout.
         NoOfSup = InputBox("No. Of Product Column :", "PMS", 5)
+        myform.Show()
         Dim Isline, IsNew As Integer
         ' The first option in the second list is all products. Any other choice lists only
         ' products having stock.
