@@ -37,7 +37,7 @@ Partial Public Class ReportEssNet
         Dim out As New List(Of String)
         If InStr(s, "'") > 0 Then
             For Each m As System.Text.RegularExpressions.Match In System.Text.RegularExpressions.Regex.Matches(s, "'((?:[^']|'')*)'")
-                out.Add(Replace(m.Groups(1).Value, "''", "'"))
+                out.Add(Replace(m.Groups(1).Value, "''", "'") & "")
             Next
         ElseIf s <> "" Then
             For Each p As String In Split(Replace(s, "::", ","), ",")
@@ -309,10 +309,11 @@ Partial Public Class ReportEssNet
 
     ''' <summary>
     ''' All parties' unpaid bills by HQtr (hqoption 1) or area: mnthoption 1 all, 2 at least duration
-    ''' days old, 3 the date range; outoption type, billseries, areaname the ticked names, yrsdata with
-    ''' opening, linkdistpath a blank line after each party.
+    ''' days old, 3 the date range; outoption type, areaname the ticked HQtr/area names and billseries
+    ''' the ticked series (the entry reads them from its dialog's second and fourth grids and passes
+    ''' them in that order), yrsdata with opening, linkdistpath a blank line after each party.
     ''' </summary>
-    Public Sub SK_AllPartyOutStandingReportHQRArea(myform, constring, firstcall, secondcall, cdt1, cdt2, hqoption, mnthoption, duration, outoption, linkdistpath, yrsdata, minvl, billseries, areaname, LoginOperator, RptMenuPath, RptLegend, letterformat)
+    Public Sub SK_AllPartyOutStandingReportHQRArea(myform, constring, firstcall, secondcall, cdt1, cdt2, hqoption, mnthoption, duration, outoption, linkdistpath, yrsdata, minvl, areaname, billseries, LoginOperator, RptMenuPath, RptLegend, letterformat)
         Dim s As New WsOutSel With {.Kind = Val(outoption & ""), .ShowPaid = True, .Series = billseries, .IncludeOpening = Val(yrsdata & "") = 1, .OneLineSpace = Val(linkdistpath & "") = 1}
         s.ByRange = Val(mnthoption & "") = 3
         s.AsOn = IIf(s.ByRange, CDate(cdt2), Date.Today)
@@ -372,13 +373,14 @@ Partial Public Class ReportEssNet
         Dim pur As String = " from purchasedetail d inner join purchase h on d.sno=h.sno" & key & " and h.sdate"
         Dim sal As String = " from saledetail d inner join sale h on d.invno=h.invno" & key & " and (h.cancel is null or h.cancel<>'Y') and h.invdate"
         Dim tro As String = " from transferoutdetail d inner join transferout h on d.invno=h.invno" & key & " and h.invdate"
+        Dim crn As String = " from creditdetail d inner join credit h on d.creditno=h.creditno" & key & " and d.status='F' and h.creditdate"
         Dim args As New List(Of Object)
         Dim sql As String = "select " & g & ", product.pname, " & IIf(s.ByBatch, "stock.batchno", "''")
-        For Each q As String In {"(select sum(d.qtybilled)" & pur, "(select sum(d.qtyfree)" & pur, "(select sum(d.quantity)" & sal, "(select sum(d.freequantity)" & sal, "(select sum(d.quantity)" & tro, "(select sum(d.freequantity)" & tro}
+        For Each q As String In {"(select sum(d.qtybilled)" & pur, "(select sum(d.qtyfree)" & pur, "(select sum(d.quantity)" & sal, "(select sum(d.freequantity)" & sal, "(select sum(d.quantity)" & tro, "(select sum(d.freequantity)" & tro, "(select sum(d.quantity)" & crn, "(select sum(d.quantityfree)" & crn}
             sql = sql & ", " & q & " between ? and ?)"
             args.AddRange({cdt1, cdt2})
         Next
-        For Each q As String In {"(select sum(d.qtybilled+d.qtyfree)" & pur, "(select sum(d.quantity+d.freequantity)" & sal, "(select sum(d.quantity+d.freequantity)" & tro}
+        For Each q As String In {"(select sum(d.qtybilled+d.qtyfree)" & pur, "(select sum(d.quantity+d.freequantity)" & sal, "(select sum(d.quantity+d.freequantity)" & tro, "(select sum(d.quantity+d.quantityfree)" & crn}
             sql = sql & ", " & q & ">?)"
             args.Add(cdt2)
         Next
@@ -396,16 +398,18 @@ Partial Public Class ReportEssNet
         sql = sql & " order by " & IIf(g = "''", "", g & ", ") & IIf(s.ByCode, "product.pno1", "product.pname") & IIf(s.ByBatch, ", stock.batchno", "")
         Dim rows As New List(Of Object())
         For Each r As Object() In WsRows(constring, sql, args)
-            Dim q(10) As Double
-            For i As Integer = 0 To 10
+            Dim q(13) As Double
+            For i As Integer = 0 To 13
                 q(i) = Val(Str(r(i + 3)))
             Next
             Dim outQ As Double = IIf(s.OutKind <> 2, q(2), 0) + IIf(s.OutKind <> 1, q(4), 0)
             Dim outF As Double = IIf(s.OutKind <> 2, q(3), 0) + IIf(s.OutKind <> 1, q(5), 0)
-            Dim closing As Double = q(9) - q(6) + q(7) + q(8)
+            ' Credit notes' fresh lines (status F) come back into stock, counted in with the purchases as the original reports do.
+            q(0) = q(0) + q(6) : q(1) = q(1) + q(7)
+            Dim closing As Double = q(12) - q(8) + q(9) + q(10) - q(11)
             Dim opening As Double = closing - q(0) - q(1) + q(2) + q(3) + q(4) + q(5)
-            Dim rate As Double = q(10) * (1 + s.RatePercent / 100)
-            Dim perCase As Double = Val(r(14) & "")
+            Dim rate As Double = q(13) * (1 + s.RatePercent / 100)
+            Dim perCase As Double = Val(r(17) & "")
             Dim cq As Double = IIf(s.InCase And perCase > 0, perCase, 1)
             If s.OnlyTransacted And q(0) + q(1) + outQ + outF = 0 Then Continue For
             If s.LessThan > 0 And closing >= s.LessThan Then Continue For
@@ -426,7 +430,7 @@ Partial Public Class ReportEssNet
                 End If
                 row.Add(closing / cq)
                 If s.WithCase Then row.Add(IIf(perCase > 0, closing / perCase, 0))
-                If s.WithWeight Then row.Add(closing * Val(Str(r(15))))
+                If s.WithWeight Then row.Add(closing * Val(Str(r(18))))
                 If s.OrderColumn Then row.Add("")
                 If Not s.OnlyQty Then row.Add(closing * rate)
             End If
@@ -479,6 +483,12 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub FreeStockReconciliationAllDetail(myform, constring, UseReportDateUniv, cddt1, cddt2, LoginOperator)
+        ' As the original entries: unless the given dates are to be used, the date dialog gives the range (5: cancelled).
+        If Not WsFlag(UseReportDateUniv) Then
+            Module1.cdt1 = CDate(cddt1) : Module1.cdt2 = CDate(cddt2)
+            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Sub
+            cddt1 = Module1.cdt1 : cddt2 = Module1.cdt2
+        End If
         WsStockRec(myform, constring, "Free Sales Stock Statement All Detail", CDate(cddt1), CDate(cddt2), New WsRecSel With {.GroupBy = "Group", .FreeOnly = True, .OnlyTransacted = True}, LoginOperator, 0)
     End Sub
 
@@ -662,8 +672,8 @@ Partial Public Class ReportEssNet
     End Sub
     ''' <summary>
     ''' Stock ledger: the opening stock at cdt1 (worked back from the stock in hand), then each
-    ''' purchase, sale and transfer out of the range with the running balance, per product (batch
-    ''' with byBatch) of the selected products/batches/companies/groups; dateWise gives one row per
+    ''' purchase, sale, transfer out and credit note (its fresh lines) of the range with the running
+    ''' balance, per product (batch with byBatch) of the selected products/batches/companies/groups; dateWise gives one row per
     ''' company/group (groupBy) and date instead. withFree counts the free quantities too; opInIn
     ''' counts the opening in the In total; onlyTransacted leaves out what did not move in the range;
     ''' noTotals leaves out the totals per product or company/group; taxAccounts keeps the products
@@ -680,13 +690,14 @@ Partial Public Class ReportEssNet
         Dim parts()() As String = {
             New String() {"PURCHASE", "purchase", "purchasedetail", "sno", "sdate", IIf(withFree, "d.qtybilled+d.qtyfree", "d.qtybilled"), "0", ""},
             New String() {"SALE", "sale", "saledetail", "invno", "invdate", "0", IIf(withFree, "d.quantity+d.freequantity", "d.quantity"), " and (h.cancel is null or h.cancel<>'Y')"},
-            New String() {"TRANSFEROUT", "transferout", "transferoutdetail", "invno", "invdate", "0", IIf(withFree, "d.quantity+d.freequantity", "d.quantity"), ""}}
+            New String() {"TRANSFEROUT", "transferout", "transferoutdetail", "invno", "invdate", "0", IIf(withFree, "d.quantity+d.freequantity", "d.quantity"), ""},
+            New String() {"CREDIT NOTE", "credit", "creditdetail", "creditno", "creditdate", IIf(withFree, "d.quantity+d.quantityfree", "d.quantity"), "0", " and d.status='F'"}}
         Dim filt As String, args As New List(Of Object)
         Dim lines As New List(Of Object())
         For Each p As String() In parts
             args = New List(Of Object)({cdt1})
             filt = WsIn("product.pno1", products, args, True) & WsIn("d.batchno", batches, args) & WsIn("product.company", companies, args) & WsIn("product.groupname", groups, args) & WsTaxIn(taxAccounts, args)
-            lines.AddRange(WsRows(constring, "select " & g & ", product.pname, " & IIf(byBatch, "d.batchno", "''") & ", h." & p(4) & ", '" & p(0) & "', h.invno, party.pname, " & p(5) & ", " & p(6) & ", " & rateOf &
+            lines.AddRange(WsRows(constring, "select " & g & ", product.pname, " & IIf(byBatch, "d.batchno", "''") & ", h." & p(4) & ", '" & p(0) & "', h." & IIf(p(3) = "creditno", "creditno", "invno") & ", party.pname, " & p(5) & ", " & p(6) & ", " & rateOf &
                 " from (((" & p(1) & " h inner join " & p(2) & " d on h." & p(3) & "=d." & p(3) & ") inner join product on d.pno1=product.pno1) left join party on h.pcode=party.pcode) left join party cp on product.company=cp.pcode where h." & p(4) & ">=?" & p(7) & filt, args))
         Next
         args = New List(Of Object)
