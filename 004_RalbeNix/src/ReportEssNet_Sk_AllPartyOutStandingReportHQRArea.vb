@@ -190,8 +190,8 @@ Partial Public Class ReportEssNet
         End If
 
 
-        ' If any bill-series row is ticked, selectedgrp becomes 5 and the next loop takes only
-        ' ticked rows. If none is ticked, it stays 0 and every series is taken. With rows A, B, C
+        ' If any HQtr/area row (grid 2) is ticked, selectedgrp becomes 5 and the next loop takes only
+        ' ticked rows. If none is ticked, it stays 0 and every HQtr/area is taken. With rows A, B, C
         ' and only B ticked, billseries is 'B'; with none ticked it is 'A','B','C'.
         For i = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
             If SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(i, 1) = 1 Then
@@ -224,7 +224,7 @@ Partial Public Class ReportEssNet
         For i = 1 To SK_FrmCusparty.MSHFlexGrid4.Rows - 1
             If SK_FrmCusparty.MSHFlexGrid4.get_TextMatrix(i, 1) = 1 Then
                 ' minvl is overwritten on each taken row, so it ends as the length of the last
-                ' area name taken. A last name of NORTH gives 5.
+                ' series name taken (grid 4 holds the bill series). A last name of NORTH gives 5.
                 minvl = Len(SK_FrmCusparty.MSHFlexGrid4.get_TextMatrix(i, 2))
                 If areaname = "" Then
                     areaname = "'" + SK_FrmCusparty.MSHFlexGrid4.get_TextMatrix(i, 2) + "'"
@@ -235,7 +235,7 @@ Partial Public Class ReportEssNet
             End If
         Next
 
-        ' No area ticked means every listed area is used, the same rule as for bill series.
+        ' No series ticked means every listed series is used, the same rule as for the HQtrs/areas.
         If retcityarea = 0 Then
             For i = 1 To SK_FrmCusparty.MSHFlexGrid4.Rows - 1
                 minvl = Len(SK_FrmCusparty.MSHFlexGrid4.get_TextMatrix(i, 2))
