@@ -16,13 +16,13 @@ Public Class Issue28WorkerTests
         CallByName(New RalbeNix.ReportEssNet, entry, CallType.Method, f, t.Con.ConnectionString, useDates, If(useDates, New Date(2026, 12, 1), Today), If(useDates, New Date(2026, 12, 31), Today), 0, New Object(100, 20) {}, "op")
     End Sub
 
-    ''' <summary>Answers the next selection dialogs in turn: each "grid:row:value" sets a tick (a name ticks that check box, "-name" unticks it), then OK.</summary>
+    ''' <summary>Answers the next selection dialogs in turn: each "grid:row:value" sets a tick (a name ticks that check box), then OK.</summary>
     Private Sub Answer(ParamArray dialogs() As String)
         Modal.WhenShown("SK_FrmCusparty", Sub(x)
-                                              For Each s As String In dialogs(0).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
+                                              For Each s As String In dialogs(0).Split(" "c)
                                                   Dim p() As String = s.Split(":"c)
                                                   If p.Length = 1 Then
-                                                      CType(Modal.Ctl(x, s.TrimStart("-"c)), CheckBox).Checked = Not s.StartsWith("-")
+                                                      CType(Modal.Ctl(x, s), CheckBox).Checked = True
                                                       Continue For
                                                   End If
                                                   CType(Modal.Ctl(x, "MSHFlexGrid" & p(0)), AxMSHierarchicalFlexGridLib.AxMSHFlexGrid).set_TextMatrix(CInt(p(1)), 1, p(2))
