@@ -17,7 +17,7 @@ Module SK_ModVchtypeMaster
         On Error Resume Next
 
         With Mform
-            .Option1.Value = True
+            .Option1.Checked = True
             .Text6.Text = 1
             SKP_AddShortcutKeys(.Combo1)
             ' Text1 starts at the next free serial from vchtype.
@@ -304,9 +304,9 @@ Sk_VchtypeSave:
                 If SV_Rs.Fields("startno").Value <> "" Then .Text4.Text = SV_Rs.Fields("startno").Value
                 ' Entype 1, 2 and 3 select Option1, Option2 and Option3. Any other value leaves
                 ' the option buttons as they were.
-                If SV_Rs.Fields("Entype").Value = 1 Then .Option1.Value = True
-                If SV_Rs.Fields("Entype").Value = 2 Then .Option2.Value = True
-                If SV_Rs.Fields("Entype").Value = 3 Then .Option3.Value = True
+                If SV_Rs.Fields("Entype").Value = 1 Then .Option1.Checked = True
+                If SV_Rs.Fields("Entype").Value = 2 Then .Option2.Checked = True
+                If SV_Rs.Fields("Entype").Value = 3 Then .Option3.Checked = True
                 ' Text5 keeps the party code that is saved back as "type", and Text10 shows that
                 ' code's party name.
                 If SV_Rs.Fields("type").Value <> "" Then .Text10.Text = SK_CodeStr("pname", "pcode", SV_Rs.Fields("Type").Value, "Party", G_Con)
@@ -595,11 +595,11 @@ Sk_DelVchT:
 
         With Mform
             SK_ValidAcCount = True
-            If .Option1.Value = True Then
+            If .Option1.Checked = True Then
                 If .Text10.Text = "" Then
                     SK_ValidAcCount = False
                 End If
-            ElseIf .Option2.Value = True Then
+            ElseIf .Option2.Checked = True Then
                 If .Text10.Text = "" Then
                     SK_ValidAcCount = False
                 End If
