@@ -487,7 +487,7 @@ ErrorHandler:
                     rst.Fields("SEZTYPE").Value = 0
                 End If
 
-                If .DataGridView1.Rows(CurrentRow).Cells(27).Value > 0 Then
+                If Val(.DataGridView1.Rows(CurrentRow).Cells(27).Value.ToString) > 0 Then
                     rst.Fields("partydistrict").Value = .DataGridView1.Rows(CurrentRow).Cells(27).Value
                 Else
                     rst.Fields("partydistrict").Value = System.DBNull.Value
