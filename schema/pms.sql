@@ -624,7 +624,7 @@ CREATE TABLE [product] (
   packrate DOUBLE, Potancil TEXT DEFAULT '',
   prdblock BIT DEFAULT 0, prodpack TEXT, productprintname TEXT DEFAULT '', producttype TEXT,
   Purchaserate DOUBLE DEFAULT 0, Purchasetax TEXT DEFAULT '', PURTAXRETAIL TEXT DEFAULT '', rack TEXT,
-  saleable BIT DEFAULT 0, saleableno INTEGER DEFAULT 0, Salerate DOUBLE DEFAULT 0, SALETAX DOUBLE DEFAULT 0,
+  saleable BIT DEFAULT 0, saleableno INTEGER DEFAULT 0, Salerate DOUBLE DEFAULT 0, SALETAX TEXT DEFAULT '',
   SaleTaxRetail TEXT DEFAULT '', tintax DOUBLE DEFAULT 0, touttax DOUBLE DEFAULT 0, traderate DOUBLE DEFAULT 0,
   unit TEXT DEFAULT '', weight DOUBLE DEFAULT 0
 );
@@ -768,7 +768,7 @@ CREATE TABLE [saledetail] (
   invno TEXT DEFAULT '', mrp DOUBLE DEFAULT 0, netamount DOUBLE DEFAULT 0, netrate DOUBLE DEFAULT 0,
   orgmrp DOUBLE DEFAULT 0, orgrate DOUBLE DEFAULT 0, pno1 INTEGER DEFAULT 0, ProdDetail TEXT DEFAULT '',
   productpos TEXT, quantity DOUBLE DEFAULT 0, rate DOUBLE DEFAULT 0, recpos TEXT DEFAULT '',
-  repqty DOUBLE DEFAULT 0, scheme TEXT DEFAULT '', tax DOUBLE DEFAULT 0, taxper DOUBLE DEFAULT 0,
+  repqty DOUBLE DEFAULT 0, scheme TEXT DEFAULT '', tax DOUBLE DEFAULT 0, taxper TEXT DEFAULT '',
   type TEXT DEFAULT '', batchtoprint2 TEXT DEFAULT ''
 );
 
