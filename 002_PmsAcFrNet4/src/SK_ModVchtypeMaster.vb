@@ -167,25 +167,25 @@ Sk_P1:
                 End If
                 SV_Rs.Close()
                 'SAVE ACCOUNT
-                If .List1.ListCount > 0 Then
-                    For Fc = 0 To (.List1.ListCount) - 1
-                        If LTrim(RTrim(.List1.List(Fc))) <> "" Then
+                If .List1.Items.Count > 0 Then
+                    For Fc = 0 To (.List1.Items.Count) - 1
+                        If LTrim(RTrim(VB6.GetItemString(.List1, Fc))) <> "" Then
                             SV_Rs.Open("Select * From VchCrtypedetail", G_Con, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockPessimistic)
                             SV_Rs.AddNew()
                             SV_Rs.Fields("Sno").Value = .Text1.Text
-                            SV_Rs.Fields("Account").Value = .List1.ItemData(Fc)
+                            SV_Rs.Fields("Account").Value = VB6.GetItemData(.List1, Fc)
                             SV_Rs.Update()
                             SV_Rs.Close()
                         End If
                     Next
                 End If
-                If .List2.ListCount > 0 Then
-                    For Fc = 0 To (.List2.ListCount) - 1
-                        If LTrim(RTrim(.List2.List(Fc))) <> "" Then
+                If .List2.Items.Count > 0 Then
+                    For Fc = 0 To (.List2.Items.Count) - 1
+                        If LTrim(RTrim(VB6.GetItemString(.List2, Fc))) <> "" Then
                             SV_Rs.Open("Select * From VchDrtypedetail", G_Con, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockPessimistic)
                             SV_Rs.AddNew()
                             SV_Rs.Fields("Sno").Value = .Text1.Text
-                            SV_Rs.Fields("Account").Value = .List2.ItemData(Fc)
+                            SV_Rs.Fields("Account").Value = VB6.GetItemData(.List2, Fc)
                             SV_Rs.Update()
                             SV_Rs.Close()
                         End If
@@ -208,7 +208,7 @@ Sk_P1:
                 If .Combo1.Text <> "(None)" Then SV_Rs.Fields("Shortcut").Value = .Combo1.Text
                 If .Text5.Text <> "" Then SV_Rs.Fields("type").Value = .Text5.Text
                 ' Check3 unchecked saves Askmop as False; any other check state saves True.
-                If .Check3.Value = 0 Then
+                If .Check3.CheckState = 0 Then
                     SV_Rs.Fields("Askmop").Value = False
                 Else
                     SV_Rs.Fields("Askmop").Value = True
@@ -254,10 +254,10 @@ Sk_VchtypeSave:
             .Text2.Text = ""
             .Text3.Text = ""
             .Text4.Text = "1"
-            .List1.Clear()
-            .List2.Clear()
-            .Check3.Value = 1
-            .Check1.Value = 0
+            .List1.Items.Clear()
+            .List2.Items.Clear()
+            .Check3.CheckState = 1
+            .Check1.CheckState = 0
             SV_Rs = New Recordset
             ' The number is quoted with single quotes doubled so that a quote typed in Text1 stays
             ' inside the SQL literal.
@@ -272,8 +272,8 @@ Sk_VchtypeSave:
                     If LTrim(RTrim(Fx)) <> "" Then
                         ' Fs counts only added items, keeping list positions and ItemData aligned
                         ' when links are skipped.
-                        .List1.AddItem(Fx, Fs)
-                        .List1.ItemData(Fs) = SV_Rs.Fields("Account").Value
+                        .List1.Items.Insert(Fs, Fx)
+                        VB6.SetItemData(.List1, Fs, SV_Rs.Fields("Account").Value)
                         Fs = Fs + 1
                     End If
                     SV_Rs.MoveNext()
@@ -287,8 +287,8 @@ Sk_VchtypeSave:
                 Do While Not SV_Rs.EOF
                     Fx = SK_CodeStr("groupname", "groupaccno", SV_Rs.Fields("Account").Value, "groupaccount", G_Con)
                     If LTrim(RTrim(Fx)) <> "" Then
-                        .List2.AddItem(Fx, Fs)
-                        .List2.ItemData(Fs) = SV_Rs.Fields("Account").Value
+                        .List2.Items.Insert(Fs, Fx)
+                        VB6.SetItemData(.List2, Fs, SV_Rs.Fields("Account").Value)
                         Fs = Fs + 1
                     End If
                     SV_Rs.MoveNext()
@@ -312,9 +312,9 @@ Sk_VchtypeSave:
                 If SV_Rs.Fields("type").Value <> "" Then .Text10.Text = SK_CodeStr("pname", "pcode", SV_Rs.Fields("Type").Value, "Party", G_Con)
                 If SV_Rs.Fields("type").Value <> "" Then .Text5.Text = SV_Rs.Fields("type").Value
                 If SV_Rs.Fields("Askmop").Value = True Then
-                    .Check3.Value = 1
+                    .Check3.CheckState = 1
                 Else
-                    .Check3.Value = 0
+                    .Check3.CheckState = 0
                 End If
                 .Command2.text = "&Modify"
             Else
