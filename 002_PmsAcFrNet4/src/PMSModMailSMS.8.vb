@@ -19,30 +19,30 @@ Partial Module PMSModMailSMS
         lCon.Open()
         Dim lSmsformname, lSmsMsg, lSqlStr, lSmsfield, lstrSql, lstrSmsupdate, lstrtelephone As String
         Dim lSmsfield2, lx As Short
-        Dim frmSmsMailSetting40OE As Object
+        Dim frmSmsMailSetting40OE As Object = frmMailSmsSet
         Dim rsSmsUpdate As New ADODB.Recordset
         Dim rsSMSMailFields As New ADODB.Recordset
 
         With frmSmsMailSetting40OE
-            If .Check5.Value = 1 Then
+            If .Check5.CheckState = 1 Then
                 lSmsmgttosms = "YES"
             Else
                 lSmsmgttosms = "NO"
             End If
 
-            If .Check6.Value = 1 Then
+            If .Check6.CheckState = 1 Then
                 lSmsmgttomail = "YES"
             Else
                 lSmsmgttomail = "NO"
             End If
 
-            If .Check7.Value = 1 Then
+            If .Check7.CheckState = 1 Then
                 lSpouseAutoDelete = "YES"
             Else
                 lSpouseAutoDelete = "NO"
             End If
 
-            If .Check8.Value = 1 Then
+            If .Check8.CheckState = 1 Then
                 lDOJ = "YES"
             Else
                 lDOJ = "NO"

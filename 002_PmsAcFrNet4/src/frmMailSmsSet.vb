@@ -1,4 +1,5 @@
-' The SMS management-person window that PMSModMailSMS.14 fills (default instance).
+' The SMS setting window (default instance): PMSModMailSMS.14 fills its management-person grid and
+' asSaveSMSSetting261113 saves it; the message and tag grids stay hidden, as nothing here fills them.
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Friend Class frmMailSmsSet
     Inherits System.Windows.Forms.Form
@@ -11,18 +12,52 @@ Partial Friend Class frmMailSmsSet
     Public WithEvents Txtmgtperson As System.Windows.Forms.TextBox
     Public WithEvents txtmgtPersonNo As System.Windows.Forms.TextBox
     Public WithEvents dgSmsMgtPhNoSetting As AxMSHierarchicalFlexGridLib.AxMSHFlexGrid
+    Public WithEvents txtSMSProviderUrl As System.Windows.Forms.TextBox
+    Public WithEvents Text18 As System.Windows.Forms.TextBox
+    Public WithEvents TxtMgt As System.Windows.Forms.TextBox
+    Public WithEvents Check5 As System.Windows.Forms.CheckBox
+    Public WithEvents Check6 As System.Windows.Forms.CheckBox
+    Public WithEvents Check7 As System.Windows.Forms.CheckBox
+    Public WithEvents Check8 As System.Windows.Forms.CheckBox
+    Public WithEvents dgSMSMsgSetting As AxMSHierarchicalFlexGridLib.AxMSHFlexGrid
+    Public WithEvents dgSMSTag As AxMSHierarchicalFlexGridLib.AxMSHFlexGrid
+    Public WithEvents Command1 As System.Windows.Forms.Button
 
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
         Me.Txtmgtperson = New System.Windows.Forms.TextBox()
         Me.txtmgtPersonNo = New System.Windows.Forms.TextBox()
         Me.dgSmsMgtPhNoSetting = New AxMSHierarchicalFlexGridLib.AxMSHFlexGrid()
+        Me.txtSMSProviderUrl = New System.Windows.Forms.TextBox()
+        Me.Text18 = New System.Windows.Forms.TextBox()
+        Me.TxtMgt = New System.Windows.Forms.TextBox()
+        Me.Check5 = New System.Windows.Forms.CheckBox()
+        Me.Check6 = New System.Windows.Forms.CheckBox()
+        Me.Check7 = New System.Windows.Forms.CheckBox()
+        Me.Check8 = New System.Windows.Forms.CheckBox()
+        Me.dgSMSMsgSetting = New AxMSHierarchicalFlexGridLib.AxMSHFlexGrid()
+        Me.dgSMSTag = New AxMSHierarchicalFlexGridLib.AxMSHFlexGrid()
+        Me.Command1 = New System.Windows.Forms.Button()
         CType(Me.dgSmsMgtPhNoSetting, System.ComponentModel.ISupportInitialize).BeginInit()
         Place(Me.Txtmgtperson, "Txtmgtperson", "", 8, 8, 260, 20, Me)
         Place(Me.txtmgtPersonNo, "txtmgtPersonNo", "", 276, 8, 60, 20, Me)
         Place(Me.dgSmsMgtPhNoSetting, "dgSmsMgtPhNoSetting", "", 8, 36, 404, 256, Me)
         CType(Me.dgSmsMgtPhNoSetting, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.ClientSize = New System.Drawing.Size(420, 300)
+        Place(Me.txtSMSProviderUrl, "txtSMSProviderUrl", "", 8, 300, 404, 20, Me)
+        Place(Me.Text18, "Text18", "", 8, 328, 200, 20, Me)
+        Place(Me.TxtMgt, "TxtMgt", "", 212, 328, 200, 20, Me)
+        Place(Me.Check5, "Check5", "SMS To Mgt.", 8, 356, 100, 20, Me)
+        Place(Me.Check6, "Check6", "Mail To Mgt.", 108, 356, 100, 20, Me)
+        Place(Me.Check7, "Check7", "Spouse Auto Delete", 208, 356, 130, 20, Me)
+        Place(Me.Check8, "Check8", "DOJ", 338, 356, 74, 20, Me)
+        Place(Me.dgSMSMsgSetting, "dgSMSMsgSetting", "", 0, 0, 0, 0, Me)
+        Me.dgSMSMsgSetting.Rows = 1
+        Me.dgSMSMsgSetting.Visible = False
+        Place(Me.dgSMSTag, "dgSMSTag", "", 0, 0, 0, 0, Me)
+        Me.dgSMSTag.Rows = 0
+        Me.dgSMSTag.Visible = False
+        Place(Me.Command1, "Command1", "&Accept", 332, 384, 80, 26, Me)
+        Me.ClientSize = New System.Drawing.Size(420, 418)
         Me.Text = "SMS Setting"
         Me.Name = "frmMailSmsSet"
     End Sub
