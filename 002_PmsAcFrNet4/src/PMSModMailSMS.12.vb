@@ -77,29 +77,29 @@ Partial Module PMSModMailSMS
             frm.Text2.Text = IIf(IsDBNull(rs.Fields("SMTPPort").Value), "", rs.Fields("SMTPPort").Value)
             ' "XLS" selects Option6 and "PDF" selects Option5. Any other value clears both.
             If rs.Fields("AttachType").Value = "XLS" Then
-                frm.Option6.Value = True
-                frm.Option5.Value = False
+                frm.Option6.Checked = True
+                frm.Option5.Checked = False
             ElseIf rs.Fields("AttachType").Value = "PDF" Then
-                frm.Option6.Value = False
-                frm.Option5.Value = True
+                frm.Option6.Checked = False
+                frm.Option5.Checked = True
             Else
-                frm.Option6.Value = False
-                frm.Option5.Value = False
+                frm.Option6.Checked = False
+                frm.Option5.Checked = False
             End If
             ' Only a stored value of 1 ticks Check2, and sendfooter sets Check4 the same way.
             If rs.Fields("SSL").Value = 1 Then
-                frm.Check2.Value = 1
+                frm.Check2.CheckState = 1
             Else
-                frm.Check2.Value = 0
+                frm.Check2.CheckState = 0
             End If
 
             frm.defaultsubjectRichTextBox.Text = IIf(IsDBNull(rs.Fields("defaultsubject").Value), "", rs.Fields("defaultsubject").Value)
             frm.defaultmailRichTextBox.Text = IIf(IsDBNull(rs.Fields("defaultmailtext").Value), "", rs.Fields("defaultmailtext").Value)
             frm.defaultfooterRichTextBox.Text = IIf(IsDBNull(rs.Fields("defaultfooter").Value), "", rs.Fields("defaultfooter").Value)
             If rs.Fields("sendfooter").Value = 1 Then
-                frm.Check4.Value = 1
+                frm.Check4.CheckState = 1
             Else
-                frm.Check4.Value = 0
+                frm.Check4.CheckState = 0
             End If
         Else
             frm.Text25.Text = ""

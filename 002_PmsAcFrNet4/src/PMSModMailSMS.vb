@@ -12,7 +12,7 @@ Partial Module PMSModMailSMS
         Dim FrmMailPd As Object
         Dim FrmMailSMSDetail As Object
         Dim Rcnt As Object
-        FrmMailPd = FrmMailSMSDetail
+        FrmMailPd = _Frm_MailSMS
         ' The mailsms table holds one settings row. With no row a new one is added; otherwise the
         ' current row is edited.
         RecX = Db.OpenRecordset("Select * From mailsms", Dao.RecordsetTypeEnum.dbOpenDynaset)
@@ -34,16 +34,16 @@ Partial Module PMSModMailSMS
         ' blank box stores 0.
         RecX.Fields("SMTPPort").Value = Val(LTrim(RTrim(FrmMailPd.Text2.Text)))
         ' Only a value of 1 counts as ticked; any other check state is stored as 0.
-        If FrmMailPd.Check2.Value = 1 Then
+        If FrmMailPd.Check2.CheckState = 1 Then
             RecX.Fields("SSL").Value = 1
         Else
             RecX.Fields("ssl").Value = 0
         End If
         ' XLS is stored when neither option is selected. MailDefault turns this value into the
         ' attachment's file extension.
-        If FrmMailPd.Option6.Value = True Then
+        If FrmMailPd.Option6.Checked = True Then
             RecX.Fields("Attachtype").Value = "XLS"
-        ElseIf FrmMailPd.Option5.Value = True Then
+        ElseIf FrmMailPd.Option5.Checked = True Then
             RecX.Fields("Attachtype").Value = "PDF"
         Else
             RecX.Fields("Attachtype").Value = "XLS"
@@ -51,7 +51,7 @@ Partial Module PMSModMailSMS
         RecX.Fields("defaultsubject").Value = FrmMailPd.defaultsubjectRichTextBox.Text
         RecX.Fields("defaultmailtext").Value = FrmMailPd.defaultmailRichTextBox.Text
         RecX.Fields("defaultfooter").Value = FrmMailPd.defaultfooterRichTextBox.Text
-        If FrmMailPd.Check4.Value = 1 Then
+        If FrmMailPd.Check4.CheckState = 1 Then
             RecX.Fields("sendfooter").Value = 1
         Else
             RecX.Fields("sendfooter").Value = 0

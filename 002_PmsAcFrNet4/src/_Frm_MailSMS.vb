@@ -1,5 +1,5 @@
-' The mail-template settings window that PMSModMailSMS.mkm_getmailsetting fills (default
-' instance): only the controls that code reads and writes.
+' The mail-template settings window that PMSModMailSMS.mkm_getmailsetting fills and MailSMSAccept
+' saves (default instance): only the controls that code reads and writes, and its Accept.
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Friend Class _Frm_MailSMS
     Inherits System.Windows.Forms.Form
@@ -30,6 +30,7 @@ Partial Friend Class _Frm_MailSMS
     Public WithEvents Text26 As System.Windows.Forms.TextBox
     Public WithEvents Text27 As System.Windows.Forms.TextBox
     Public WithEvents Text28 As System.Windows.Forms.TextBox
+    Public WithEvents Command1 As System.Windows.Forms.Button
 
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
@@ -54,6 +55,7 @@ Partial Friend Class _Frm_MailSMS
         Me.Text26 = New System.Windows.Forms.TextBox()
         Me.Text27 = New System.Windows.Forms.TextBox()
         Me.Text28 = New System.Windows.Forms.TextBox()
+        Me.Command1 = New System.Windows.Forms.Button()
         Place(Me.invoicetypeComboBox, "invoicetypeComboBox", "", 8, 8, 200, 21, Me)
         Place(Me.mailoptionComboBox, "mailoptionComboBox", "", 216, 8, 150, 21, Me)
         Place(Me.recordNameCombo, "recordNameCombo", "", 374, 8, 200, 21, Me)
@@ -75,7 +77,8 @@ Partial Friend Class _Frm_MailSMS
         Place(Me.Text26, "Text26", "", 236, 408, 110, 20, Me)
         Place(Me.Text27, "Text27", "", 350, 408, 110, 20, Me)
         Place(Me.Text28, "Text28", "", 464, 408, 110, 20, Me)
-        Me.ClientSize = New System.Drawing.Size(600, 460)
+        Place(Me.Command1, "Command1", "&Accept", 508, 434, 80, 26, Me)
+        Me.ClientSize = New System.Drawing.Size(600, 468)
         Me.Text = "Mail / SMS Setting"
         Me.Name = "_Frm_MailSMS"
     End Sub
@@ -83,5 +86,10 @@ Partial Friend Class _Frm_MailSMS
     ''' <summary>Names a control, sets its caption and bounds and puts it on its container.</summary>
     Private Sub Place(ByVal C As System.Windows.Forms.Control, ByVal Name As String, ByVal Caption As String, ByVal X As Integer, ByVal Y As Integer, ByVal W As Integer, ByVal H As Integer, ByVal Parent As System.Windows.Forms.Control)
         C.Name = Name : C.Text = Caption : C.SetBounds(X, Y, W, H) : Parent.Controls.Add(C)
+    End Sub
+
+    Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
+        On Error Resume Next
+        Call MailSMSAccept()
     End Sub
 End Class
