@@ -1,0 +1,61 @@
+Imports Xunit
+Imports AxMSHierarchicalFlexGridLib
+
+' Issue 30: the voucher-type master's entry types, and the SMS and mail setting windows' Accept,
+' each opened through its Main entry as the start opens it.
+Public Class Issue30SettingsTests
+    <Fact>
+    Public Sub CrDrBothTypeWithTwoAccountsIsSavedAndReadBackTicked()
+        Dim t As New P002Db("insert into groupaccount (groupaccno,groupname) values (16,'CASH IN HAND')",
+                            "insert into groupaccount (groupaccno,groupname) values (30,'SUNDRY DEBTORS')")
+        t.M.pmsShowMultiVchType(t.Con, t.Db, "programmer")
+        Dim v As Form = P002Db.OpenForm("SK_FrmMultiVchType")
+        Dim sno As String = Modal.Ctl(v, "Text1").Text
+        CType(Modal.Ctl(v, "Option3"), RadioButton).Checked = True
+        Modal.Ctl(v, "Text2").Text = "CONTRA"
+        Modal.Ctl(v, "Text3").Text = "CN"
+        Modal.Ctl(v, "Text11").Text = "CASH IN HAND" : Modal.Ctl(v, "Text7").Text = "16"
+        CType(Modal.Ctl(v, "Command4"), Button).PerformClick()
+        Modal.Ctl(v, "Text12").Text = "SUNDRY DEBTORS" : Modal.Ctl(v, "Text8").Text = "30"
+        CType(Modal.Ctl(v, "Command5"), Button).PerformClick()
+        P002Db.Answer(DialogResult.Yes)
+        CType(Modal.Ctl(v, "Command2"), Button).PerformClick()
+        Assert.Equal("CONTRA|3|16|30", t.Value("select vchname & '|' & entype & '|' & (select account from vchcrtypedetail where sno=v.sno) & '|' & (select account from vchdrtypedetail where sno=v.sno) from vchtype v where sno='" & sno & "'"))
+        Modal.Ctl(v, "Text1").Text = sno
+        Assert.True(CType(Modal.Ctl(v, "Option3"), RadioButton).Checked)
+        Dim first = Function(n As String) CType(Modal.Ctl(v, n), ListBox).GetItemText(CType(Modal.Ctl(v, n), ListBox).Items(0))
+        Assert.Equal("CASH IN HAND|SUNDRY DEBTORS", first("List1") & "|" & first("List2"))
+        v.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub SmsAndMailSettingsAcceptSaveWhatTheyShowOnReopening()
+        Dim t As New P002Db("insert into party (pcode,pname) values (11,'RAM TRADERS')", "insert into party (pcode,pname) values (12,'SHYAM')")
+        t.M.pmsShowSmsSetting(t.Con, t.Db, "programmer")
+        Dim s As Form = P002Db.OpenForm("frmMailSmsSet")
+        For Each p As String() In {({"RAM TRADERS", "11"}), ({"SHYAM", "12"})}
+            Modal.Ctl(s, "Txtmgtperson").Text = p(0)
+            Modal.Ctl(s, "txtmgtPersonNo").Text = p(1)
+            P002Db.Key(Modal.Ctl(s, "txtmgtPersonNo"), ChrW(13))
+        Next
+        Modal.Ctl(s, "txtSMSProviderUrl").Text = "http://sms.example.com/send"
+        CType(Modal.Ctl(s, "Check5"), CheckBox).Checked = True
+        P002Db.Answer(DialogResult.OK)
+        CType(Modal.Ctl(s, "Command1"), Button).PerformClick()
+        s.Close()
+        Assert.Equal("http://sms.example.com/send|YES,NO,NO,NO", t.Value("select smsurl & '|' & smstomgt from mailsms"))
+        t.M.pmsShowSmsSetting(t.Con, t.Db, "programmer")
+        Dim g = CType(Modal.Ctl(P002Db.OpenForm("frmMailSmsSet"), "dgSmsMgtPhNoSetting"), AxMSHFlexGrid)
+        Assert.Equal("RAM TRADERS|SHYAM", g.get_TextMatrix(1, 0) & "|" & g.get_TextMatrix(2, 0))
+        t.M.pmsShowMailSetting(t.Con, t.Db, "programmer")
+        Dim m As Form = P002Db.OpenForm("_Frm_MailSMS")
+        Modal.Ctl(m, "Text28").Text = "ac@example.com"
+        CType(Modal.Ctl(m, "Option5"), RadioButton).Checked = True
+        CType(Modal.Ctl(m, "Command1"), Button).PerformClick()
+        m.Close()
+        t.M.pmsShowMailSetting(t.Con, t.Db, "programmer")
+        m = P002Db.OpenForm("_Frm_MailSMS")
+        Assert.Equal("ac@example.com|True", Modal.Ctl(m, "Text28").Text & "|" & CType(Modal.Ctl(m, "Option5"), RadioButton).Checked)
+        m.Close()
+    End Sub
+End Class
