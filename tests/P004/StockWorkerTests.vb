@@ -137,7 +137,7 @@ Public Class StockWorkerTests
 
     <Fact>
     Public Sub DateWiseLedgerCountsFreeAndTotalsAsTheDialogRowsSay()
-        Exec("insert into party (pcode,pname,accounttype) values (31,'GST 0%',20);insert into taxplan (taxname,account) values ('0',31);" &
+        Exec("insert into party (pcode,pname,accounttype) values (31,'GST 0%',20);insert into taxplan (taxname,account) values ('0',31);update product set saletax='0';" &
              "insert into sale (invno,invdate,pcode) values ('11',#12/05/2026#,22);" &
              "insert into saledetail (invno,pno1,quantity,freequantity) values ('11',3,10,1)")
         Dim m As Type = GetType(RalbeNix.ReportEssNet).Assembly.GetType("RalbeNix.Module1")
