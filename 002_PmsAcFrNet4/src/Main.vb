@@ -134,13 +134,14 @@ Public Class Main
         mkm_getmailsetting()
     End Sub
 
-    ''' <summary>The SMS setting window: the management persons (parameter2 MGTPERSONALFORSMS).</summary>
+    ''' <summary>The SMS setting window: the management persons (parameter2 MGTPERSONALFORSMS) and mailsms's SMS fields.</summary>
     Public Sub pmsShowSmsSetting(Optional ByVal G_conx As ADODB.Connection = Nothing, Optional ByVal dbx As DAO.Database = Nothing, Optional ByVal Operatorname As String = "", Optional ByVal mdiparent As Object = Nothing)
         On Error Resume Next
         LoadEntry(G_conx, dbx, Operatorname)
         If IsNothing(mdiparent) = False Then frmMailSmsSet.MdiParent = mdiparent
         rKresigeMgtGrid()
         rkMgtLoadInGrid()
+        asReadSMSSetting261113()
         frmMailSmsSet.Show()
     End Sub
 

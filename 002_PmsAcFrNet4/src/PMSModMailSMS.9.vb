@@ -19,7 +19,7 @@ Partial Module PMSModMailSMS
         Dim m As Short
         Dim strSql As String
         Dim rSMSSetting As New ADODB.Recordset
-        Dim ln As Object
+        Dim ln As Object = frmMailSmsSet
         Dim mLn() As String : Dim mGrp() As String
 
         Dim mSMSType As String
@@ -43,33 +43,33 @@ Partial Module PMSModMailSMS
             ln.TxtMgt.Text = mmstr
             ' The query turns null into "" so this comparison also covers a missing value.
             If rSMSSetting.Fields("smsMGT").Value = "" Then
-                ln.Check5.Value = 0
-                ln.Check6.Value = 0
-                ln.Check7.Value = 0
-                ln.Check8.Value = 0
+                ln.Check5.CheckState = 0
+                ln.Check6.CheckState = 0
+                ln.Check7.CheckState = 0
+                ln.Check8.CheckState = 0
             Else
                 ' There are four comma-separated flags, in order Check5 to Check8. For example,
                 ' "YES,NO,YES,NO" gives 1,0,1,0.
                 mGrp = Split(rSMSSetting.Fields("smsMGT").Value, ",")
                 If mGrp(0) = "YES" Then
-                    ln.Check5.Value = 1
+                    ln.Check5.CheckState = 1
                 Else
-                    ln.Check5.Value = 0
+                    ln.Check5.CheckState = 0
                 End If
                 If mGrp(1) = "YES" Then
-                    ln.Check6.Value = 1
+                    ln.Check6.CheckState = 1
                 Else
-                    ln.Check6.Value = 0
+                    ln.Check6.CheckState = 0
                 End If
                 If mGrp(2) = "YES" Then
-                    ln.Check7.Value = 1
+                    ln.Check7.CheckState = 1
                 Else
-                    ln.Check7.Value = 0
+                    ln.Check7.CheckState = 0
                 End If
                 If mGrp(3) = "YES" Then
-                    ln.Check8.Value = 1
+                    ln.Check8.CheckState = 1
                 Else
-                    ln.Check8.Value = 0
+                    ln.Check8.CheckState = 0
                 End If
             End If
         Else

@@ -1,5 +1,6 @@
-' The SMS setting window (default instance): PMSModMailSMS.14 fills its management-person grid and
-' asSaveSMSSetting261113 saves it; the message and tag grids stay hidden, as nothing here fills them.
+' The SMS setting window (default instance): PMSModMailSMS.14 fills its management-person grid,
+' asReadSMSSetting261113 its SMS fields, and asSaveSMSSetting261113 saves it; the message and tag
+' grids stay hidden, as nothing here fills them.
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Friend Class frmMailSmsSet
     Inherits System.Windows.Forms.Form
@@ -41,23 +42,23 @@ Partial Friend Class frmMailSmsSet
         CType(Me.dgSmsMgtPhNoSetting, System.ComponentModel.ISupportInitialize).BeginInit()
         Place(Me.Txtmgtperson, "Txtmgtperson", "", 8, 8, 260, 20, Me)
         Place(Me.txtmgtPersonNo, "txtmgtPersonNo", "", 276, 8, 60, 20, Me)
-        Place(Me.dgSmsMgtPhNoSetting, "dgSmsMgtPhNoSetting", "", 8, 36, 404, 256, Me)
+        Place(Me.dgSmsMgtPhNoSetting, "dgSmsMgtPhNoSetting", "", 8, 36, 404, 200, Me)
         CType(Me.dgSmsMgtPhNoSetting, System.ComponentModel.ISupportInitialize).EndInit()
-        Place(Me.txtSMSProviderUrl, "txtSMSProviderUrl", "", 8, 300, 404, 20, Me)
-        Place(Me.Text18, "Text18", "", 8, 328, 200, 20, Me)
-        Place(Me.TxtMgt, "TxtMgt", "", 212, 328, 200, 20, Me)
-        Place(Me.Check5, "Check5", "SMS To Mgt.", 8, 356, 100, 20, Me)
-        Place(Me.Check6, "Check6", "Mail To Mgt.", 108, 356, 100, 20, Me)
-        Place(Me.Check7, "Check7", "Spouse Auto Delete", 208, 356, 130, 20, Me)
-        Place(Me.Check8, "Check8", "DOJ", 338, 356, 74, 20, Me)
+        Place(Me.txtSMSProviderUrl, "txtSMSProviderUrl", "", 8, 244, 404, 20, Me)
+        Place(Me.Text18, "Text18", "", 8, 272, 200, 20, Me)
+        Place(Me.TxtMgt, "TxtMgt", "", 212, 272, 200, 20, Me)
+        Place(Me.Check5, "Check5", "SMS To Mgt.", 8, 300, 96, 20, Me)
+        Place(Me.Check6, "Check6", "Mail To Mgt.", 104, 300, 96, 20, Me)
+        Place(Me.Check7, "Check7", "Spouse Auto Delete", 200, 300, 150, 20, Me)
+        Place(Me.Check8, "Check8", "DOJ", 350, 300, 62, 20, Me)
         Place(Me.dgSMSMsgSetting, "dgSMSMsgSetting", "", 0, 0, 0, 0, Me)
         Me.dgSMSMsgSetting.Rows = 1
         Me.dgSMSMsgSetting.Visible = False
         Place(Me.dgSMSTag, "dgSMSTag", "", 0, 0, 0, 0, Me)
         Me.dgSMSTag.Rows = 0
         Me.dgSMSTag.Visible = False
-        Place(Me.Command1, "Command1", "&Accept", 332, 384, 80, 26, Me)
-        Me.ClientSize = New System.Drawing.Size(420, 418)
+        Place(Me.Command1, "Command1", "&Accept", 332, 328, 80, 26, Me)
+        Me.ClientSize = New System.Drawing.Size(420, 362)
         Me.Text = "SMS Setting"
         Me.Name = "frmMailSmsSet"
     End Sub

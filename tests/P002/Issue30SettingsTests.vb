@@ -45,8 +45,9 @@ Public Class Issue30SettingsTests
         s.Close()
         Assert.Equal("http://sms.example.com/send|YES,NO,NO,NO", t.Value("select smsurl & '|' & smstomgt from mailsms"))
         t.M.pmsShowSmsSetting(t.Con, t.Db, "programmer")
-        Dim g = CType(Modal.Ctl(P002Db.OpenForm("frmMailSmsSet"), "dgSmsMgtPhNoSetting"), AxMSHFlexGrid)
-        Assert.Equal("RAM TRADERS|SHYAM", g.get_TextMatrix(1, 0) & "|" & g.get_TextMatrix(2, 0))
+        s = P002Db.OpenForm("frmMailSmsSet")
+        Dim g = CType(Modal.Ctl(s, "dgSmsMgtPhNoSetting"), AxMSHFlexGrid)
+        Assert.Equal("RAM TRADERS|SHYAM|http://sms.example.com/send|True", g.get_TextMatrix(1, 0) & "|" & g.get_TextMatrix(2, 0) & "|" & Modal.Ctl(s, "txtSMSProviderUrl").Text & "|" & CType(Modal.Ctl(s, "Check5"), CheckBox).Checked)
         t.M.pmsShowMailSetting(t.Con, t.Db, "programmer")
         Dim m As Form = P002Db.OpenForm("_Frm_MailSMS")
         Modal.Ctl(m, "Text28").Text = "ac@example.com"
