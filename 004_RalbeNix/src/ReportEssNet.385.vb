@@ -306,10 +306,10 @@ Partial Public Class ReportEssNet
 
                             grid.MSHFlexGrid1.set_TextMatrix(row, 10, Format((rs1.Fields("Amt").Value), "########0.00"))
 
-                            ttamt = Val(ttamt) + Val(grid.MSHFlexGrid1.get_TextMatrix(row, 9))
+                            ttamt = Val(ttamt) + Val(grid.MSHFlexGrid1.get_TextMatrix(row, 10))
 
                             ttrate = Val(ttrate) + Val(grid.MSHFlexGrid1.get_TextMatrix(row, 9))
-                            grid.MSHFlexGrid1.set_TextMatrix(row, 10, Format(Val(grid.MSHFlexGrid1.get_TextMatrix(row, 9)), "########0.00"))
+                            grid.MSHFlexGrid1.set_TextMatrix(row, 10, Format(Val(grid.MSHFlexGrid1.get_TextMatrix(row, 10)), "########0.00"))
                             grid.MSHFlexGrid1.set_TextMatrix(row, 11, Format((rs1.Fields("scheme").Value), ""))
 
                             grid.MSHFlexGrid1.set_TextMatrix(row, 12, Format((rs1.Fields("disc").Value), "########0.00"))
