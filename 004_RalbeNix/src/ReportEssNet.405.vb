@@ -53,7 +53,7 @@ Partial Public Class ReportEssNet
                 myform.Label3.Text = "User Log Modify Report Record Type Wise From : " & Format(cdt1, "dd/MM/yy") & " To " & Format(cdt2, "dd/MM/yy")
                 myform.Text = "|| User Log Modify Report Record Type Wise ||"
             End If
-        ElseIf mdfy = 0 Then
+        Else
             If s_type = 0 Then
                 myform.Label3.Text = "User Log Delete Report Date Wise From : " & Format(cdt1, "dd/MM/yy") & " To " & Format(cdt2, "dd/MM/yy")
                 myform.Text = "|| User Log Delete Report Date Wise ||"
@@ -65,6 +65,8 @@ Partial Public Class ReportEssNet
                 myform.Text = "|| User Log Delete Report Record Type Wise ||"
             End If
         End If
+        ' mdfy 2 is the User Log itself (ReportTelvilioNet): every row of the chosen users and record types.
+        If mdfy = 2 Then myform.Label3.Text = Replace(myform.Label3.Text, "Delete ", "") : myform.Text = Replace(myform.Text, "Delete ", "")
 
         dcount = 0
 
@@ -169,7 +171,7 @@ Partial Public Class ReportEssNet
                     sql = "Select * FROM userlog where udate between #" & p_Dt1 & "# And #" & p_Dt2 & "# " & _
                             "and username in(" & P_Type & ") and rtype in (" & p_type2 & ") and (instr(rtype,'Entry') > 0 or instr(rtype,'Edit') > 0 or instr(rtype,'Delete') > 0)  order by rtype,udate desc,utime desc,username"
                 End If
-            ElseIf mdfy = 0 Then
+            Else
                 If s_type = 0 Then
                     sql = "Select * FROM userlog where udate between #" & p_Dt1 & "# And #" & p_Dt2 & "# " & _
                             "and username in(" & P_Type & ") and rtype in (" & p_type2 & ") and instr(rtype,'Delete') > 0  order by udate desc,utime desc,username,rtype"
@@ -181,6 +183,7 @@ Partial Public Class ReportEssNet
                             "and username in(" & P_Type & ") and rtype in (" & p_type2 & ") and instr(rtype,'Delete') > 0   order by rtype,udate desc,utime desc,username"
                 End If
             End If
+            If mdfy = 2 Then sql = Replace(sql, " and instr(rtype,'Delete') > 0", "")
 
 
             rs = Nothing

@@ -318,7 +318,8 @@ Partial Public Class ReportTelvilioNet
         DispRecord(DispStack, 8) = searchrtype
         DispRecord(DispStack, 9) = CStr(sort2)
 
-        MR_USL_UserlogrecordRectype(myform, constring, ADDate, EDate, cdt1, cdt2, searchuser, searchrtype, sort2, 0, LoginOperator, RptMenuPath, RptLegend, letterformat, orgConStr)
+        ' The User Log lists every row (mdfy 2); 0 would list only the deletions, as Modified User Log's Deleted does.
+        MR_USL_UserlogrecordRectype(myform, constring, ADDate, EDate, cdt1, cdt2, searchuser, searchrtype, sort2, 2, LoginOperator, RptMenuPath, RptLegend, letterformat, orgConStr)
         ' Keys "1" and "2" return the stack depth and the record array to the caller.
         retval11.Add("1", DispStack)
         retval11.Add("2", DispRecord)
