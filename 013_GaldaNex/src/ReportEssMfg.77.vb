@@ -5,8 +5,8 @@ Imports System.Data.OleDb
 Partial Public Class ReportEssMfg
 	''' <summary>
 	''' Opening stock of product pco at the start of cdtt. It is the recorded opening quantity, plus
-	''' stock coming in and minus stock going out between cdt1 and the day before cdtt. The Double
-	''' result is returned as an Object.
+	''' stock coming in and minus stock going out from the financial year's start (Company.YearFrom)
+	''' to the day before cdtt. The Double result is returned as an Object.
 	''' </summary>
 	Public Function ReturnOpeningStock_Mfg(ByVal pco As Long, ByVal cdtt As Date) As Object
 		' With this in force, a query that raises an error adds nothing and the next statement
@@ -78,10 +78,10 @@ Partial Public Class ReportEssMfg
 
 		'..Purchase
 		cm2 = DateAdd("d", -1, cdtt)
-		cm1 = cdt1
+		cm1 = KE_as_TableDataListInDataTable("Select * From Company", mcon).Rows(0).Item("YearFrom")
 		' Movements run from cm1 through cm2, with both ends inclusive under between. When cdtt is
-		' on or before cdt1 there is no window, and only the recorded opening quantity is
-		' returned.
+		' on or before the year's start there is no window, and only the recorded opening quantity
+		' is returned.
 		If cm2 < cm1 Then
 			ReturnOpeningStock_Mfg = mOS
 		Else

@@ -49,11 +49,11 @@ Partial Public Class ReportEssMfg
         If Not IsDBNull(M4Table.Rows(0).Item("Temp")) Then
             tproductionopening = tproductionopening + M4Table.Rows(0).Item("Temp")
         End If
-        ' Movements run from cdt1 to the day before cdtt, and BETWEEN includes both ends. If that
-        ' day falls before cdt1, nothing has moved yet, so only the recorded opening quantity is
-        ' returned.
+        ' Movements run from the financial year's start (Company.YearFrom) to the day before cdtt,
+        ' and BETWEEN includes both ends. If that day falls before the year's start, nothing has
+        ' moved yet, so only the recorded opening quantity is returned.
         mcdt = DateAdd("d", -1, cdtt)
-        xcdt = cdt1
+        xcdt = KE_as_TableDataListInDataTable("Select * From Company", M1Connection).Rows(0).Item("YearFrom")
         If mcdt < xcdt Then
             Return tproductionopening
         Else
