@@ -59,9 +59,7 @@ Partial Public Class ReportEssMfg
         dtMain.Columns.Add(New DataColumn("PRODUCT / PROCESS NAME", GetType(String)))
         dtMain.Columns.Add(New DataColumn("DATE OF PROCESS", GetType(String)))
         dtMain.Columns.Add(New DataColumn("PROCESS NO", GetType(String)))
-        ' The caption uses cddt1 and cddt2, while the query uses P_Dt1 and P_Dt2, so the caller
-        ' must pass the same range in both forms.
-        myform.lblGSTR.Text = "Product Wise MFG Process Detail From : " & Format(cddt1, "dd/MM/yy") & " To " & Format(cddt2, "dd/MM/yy")
+        myform.lblGSTR.Text = "Product Wise MFG Process Detail From : " & Format(cdt1, "dd/MM/yy") & " To " & Format(cdt2, "dd/MM/yy")
 
         ' The form is shown before the loop so the progress bar has a visible owner while the rows
         ' are built.

@@ -85,7 +85,7 @@ Partial Public Class ReportEssMfg
         dtMain.Columns.Add(New DataColumn("SAMPLE QTY", GetType(String)))
         dtMain.Columns.Add(New DataColumn("TEST REQUIRED", GetType(String)))
 
-        myform.lblGSTR.Text = "INTIMATION SLIP REGISTER From : " & Format(cddt1, "dd/MM/yyyy") & " To " & Format(cddt2, "dd/MM/yyyy")
+        myform.lblGSTR.Text = "INTIMATION SLIP REGISTER From : " & Format(cdt1, "dd/MM/yyyy") & " To " & Format(cdt2, "dd/MM/yyyy")
 
         myform.text = "INTIMATION SLIP REGISTER"
         myform.show()

@@ -8,8 +8,8 @@ Partial Public Class ReportEssMfg
 #Region "Production Cost Analysis Report"
     ''' <summary>
     ''' Builds the production cost report into myform.dg, reached late-bound, so myform must expose
-    ''' dg, text and lblGSTR. P_Dt1 and P_Dt2 filter the query, while cddt1 and cddt2 only feed the
-    ''' heading.
+    ''' dg, text and lblGSTR. P_Dt1 and P_Dt2 filter the query, while the heading shows the date
+    ''' dialog's period (cdt1, cdt2).
     ''' </summary>
     Public Sub ar_ProductionCostAnalysisReport(ByVal myform As Object, ByVal constring As String, ByVal P_Dt1 As String, ByVal P_Dt2 As String, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal dtMain As DataTable, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
 
@@ -113,7 +113,7 @@ Partial Public Class ReportEssMfg
 
 
         myform.text = "Production Product Cost Analysis"
-        myform.lblGSTR.text = "Product Cost Analysis From :" & Format(cddt1, "dd/MM/yy") & " To " & Format(cddt2, "dd/MM/yy")
+        myform.lblGSTR.text = "Product Cost Analysis From :" & Format(cdt1, "dd/MM/yy") & " To " & Format(cdt2, "dd/MM/yy")
         JK_ShowProgressbar("Product Cost Analysis", "Preparing...", myform, 0, 0, "")
 
         ' Rows must come back sorted by plan first, because the loop starts a new group whenever

@@ -23,7 +23,7 @@ Partial Public Class ReportEssMfg
         Dim DtMain2 As New DataTable
         Dim font As Font
         Dim arl As New ArrayList
-        myform.lblGSTR.Text = "PRODCUTION DETAIL REPORT FROM : " & Format(cddt1, "dd/MM/yy") & " To " & Format(cddt2, "dd/MM/yy")
+        myform.lblGSTR.Text = "PRODCUTION DETAIL REPORT FROM : " & Format(cdt1, "dd/MM/yy") & " To " & Format(cdt2, "dd/MM/yy")
         myform.text = "PRODCUTION DETAIL REPORT"
         myform.show()
 
