@@ -93,6 +93,7 @@ Partial Public Class ReportEssMfg
             Tquery = "" & rs & " UNION " & rs2 & " UNION " & rs5 & " UNION " & rs6 & " Order By Pno1,Batchno"
             adotemp.SelectCommand = New OleDbCommand(Tquery, conn)
             adotemp.Fill(Mdt)
+            Call New OleDbCommand("delete from [; PWD=" & tpw & ";DATABASE=" & cmpfile & "].[Temp]", conn).ExecuteNonQuery()
 
             Totalarr = Mdt.Rows.Count
 
@@ -144,6 +145,12 @@ Partial Public Class ReportEssMfg
                     ComparePnoBatch = "PNO" & rs3 & "BATCH" & rs4
 
                     Item5 = rs4 & ":$:" & ORate & ":$:" & StrMrp
+                    adotemp.InsertCommand = New OleDbCommand("insert into [; PWD=" & tpw & ";DATABASE=" & cmpfile & "].[Temp] (Dlong,Dinteger,Ddouble,Dstring) values (?,?,?,?)", conn)
+                    adotemp.InsertCommand.Parameters.AddWithValue("@Dlong", Mdt.Rows(i_Lop1).Item("Pno1"))
+                    adotemp.InsertCommand.Parameters.AddWithValue("@Dinteger", Mdt.Rows(i_Lop1).Item("Type"))
+                    adotemp.InsertCommand.Parameters.AddWithValue("@Ddouble", Mdt.Rows(i_Lop1).Item("Qty"))
+                    adotemp.InsertCommand.Parameters.AddWithValue("@Dstring", Item5)
+                    adotemp.InsertCommand.ExecuteNonQuery()
 
                 Next i_Lop1
             End If
