@@ -799,8 +799,8 @@ Err_Handler:
         K_OpenInExplorer(strFileName)
     End Sub
     ''' <summary>
-    ''' Builds three lists, one entry per column in grid index order: column ToString joined with
-    ''' ":RDCW:", widths joined with commas, and row-0 OLE colours joined with commas. DefColWidth
+    ''' Builds three lists, one entry per column: column ToString in display order joined with
+    ''' ":RDCW:", widths and row-0 OLE colours in grid index order joined with commas. DefColWidth
     ''' stores the widths, then the "|P|M|S|" separator, then the colours. For example, widths 100
     ''' and 80 with the first column red give "100,80|P|M|S|255,...".
     ''' </summary>
@@ -822,7 +822,9 @@ Err_Handler:
             BGCol = ""
             BGColors = ""
             CHWIDTH = ""
-            BGColors = P_Tgt.Columns(I).ToString
+            For Each DCol As DataGridViewColumn In P_Tgt.Columns
+                If DCol.DisplayIndex = I Then BGColors = DCol.ToString
+            Next
             CHWIDTH = P_Tgt.Columns(I).Width
             If TmpDefColPos = "" Then
                 TmpDefColPos = BGColors
