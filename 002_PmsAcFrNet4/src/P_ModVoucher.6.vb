@@ -301,6 +301,8 @@ Partial Module P_ModVoucher
         Dim C As System.Windows.Forms.Control
         Dim tmpModify As Object
         For Each C In P_Frm.Controls
+            ' A frame's buttons (the voucher's Accept / Modify in Frame4) are reached through it.
+            If TypeOf C Is Panel Or TypeOf C Is GroupBox Then Sk_GetMenuRight(P_Menu, (C), P_OkLock, P_GridLock)
             '*******************************************************************************************
             'UPTO STAGE OK LOCK
             '*******************************************************************************************

@@ -24,6 +24,8 @@ Function Sk_SetModifyRights(ByRef P_Frm As Object, Optional ByRef P_Type As Inte
     Dim DfdDt As String
     Dim RelDays As Date
     For Each c In P_Frm.Controls
+        ' A frame's buttons (the voucher's Accept / Modify in Frame4) are reached through it.
+        If TypeOf c Is System.Windows.Forms.Panel Or TypeOf c Is System.Windows.Forms.GroupBox Then Sk_SetModifyRights((c), P_Type, R_LastModify, invDate, Dfd, Tbl, B_LastModify)
         If TypeOf c Is System.Windows.Forms.Button Then   '' Version v4
             ctrlTag = c.Tag
             InvDt = c.text

@@ -1,0 +1,81 @@
+Imports Xunit
+
+' Issue 31: the rights that 008 writes into a menu item's Tag reach the window the start opens from
+' that item. CLERK1 lacks Payment Voucher's Modify and Delete and Product's Entry; programmer lacks
+' nothing.
+Public Class Issue31RightsTests
+    Private ReadOnly dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "pms31" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly con As New ADODB.Connection
+
+    ''' <summary>Through the start's menu items as user: enters a voucher (narration RENT), opens it again to
+    ''' modify its narration, then to delete it, and offers a new product. Gives the narration after Modify,
+    ''' the voucher's rows after Delete and the products saved.</summary>
+    Private Function Run(ByVal user As String, ByVal pwd As String) As String
+        Dim settings As String = dir & ".settings", vno As String = "", seen As String = ""
+        IO.File.WriteAllText(settings, IO.File.ReadAllText(IO.Path.Combine(Pms.StartUp.Home, "pms.settings")).Replace("DataFolder=data", "DataFolder=" & dir))
+        Dim yes As New Timer With {.Interval = 50}
+        AddHandler yes.Tick, Sub()
+                                 For Each m As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm" AndAlso x.Visible).ToList()
+                                     m.DialogResult = DialogResult.Yes
+                                 Next
+                             End Sub
+        Modal.WhenShown("JK_FrmLogOutInJK", Sub(f)
+                                                Modal.Ctl(f, "Text1").Text = user
+                                                Modal.Ctl(f, "Text2").Text = pwd
+                                                CType(Modal.Ctl(f, "Command1"), Button).PerformClick()
+                                            End Sub)
+        Modal.WhenShown("MDIForm1", Sub(f)
+                                        Dim w = CType(f, PmsUserRightsNet4.MDIForm1)
+                                        yes.Start()
+                                        w.mnuvocmainent.PerformClick()
+                                        Dim v As Form = w.ActiveMdiChild
+                                        vno = Modal.Ctl(v, "Text1").Text
+                                        For Each l As String() In {New String() {"Dr", "RAM TRADERS", "Text4"}, New String() {"Cr", "CASH", "Text5"}}
+                                            Modal.Ctl(v, "Combo3").Text = l(0)
+                                            Modal.Ctl(v, "Text3").Text = l(1)
+                                            Modal.Ctl(v, l(2)).Text = "500"
+                                            CType(Modal.Ctl(v, "Command4"), Button).PerformClick()
+                                        Next
+                                        Modal.Ctl(v, "Text15").Text = "RENT"
+                                        CType(Modal.Ctl(v, "Command1"), Button).PerformClick()
+                                        Modal.Ctl(v, "Text1").Text = vno
+                                        Modal.Ctl(v, "Text15").Text = "RENT PAID"
+                                        CType(Modal.Ctl(v, "Command1"), Button).PerformClick()
+                                        seen = Value("select narration from voucher where mno='" & vno & "'")
+                                        Modal.Ctl(v, "Text1").Text = vno
+                                        CType(Modal.Ctl(v, "Command8"), Button).PerformClick()
+                                        w.mnuprdent.PerformClick()
+                                        For Each t As String() In {New String() {"txtSname", "FREIGHT INWARD"}, New String() {"txtHsnNo", "996511"}, New String() {"txttaxplanName", "GST 18"}, New String() {"txtItc", "ITC NOT ELIGIBLE"}, New String() {"txtpcat", "GST APPLICABLE"}}
+                                            Modal.Ctl(w.ActiveMdiChild, t(0)).Text = t(1)
+                                        Next
+                                        CType(Modal.Ctl(w.ActiveMdiChild, "BtnAccept"), Button).PerformClick()
+                                        yes.Stop()
+                                        Array.ForEach(w.MdiChildren, Sub(c) c.Dispose())
+                                        f.Close()
+                                    End Sub)
+        Pms.StartUp.Main({settings})
+        Return seen & "|" & Value("select count(*) from voucher where mno='" & vno & "'") & "|" & Value("select count(*) from productserve")
+    End Function
+
+    Private Function Value(ByVal sql As String) As String
+        Dim rs As New ADODB.Recordset
+        rs.Open(sql, con, ADODB.CursorTypeEnum.adOpenStatic)
+        Return If(rs.EOF, "", rs.Fields(0).Value & "")
+    End Function
+
+    <Fact>
+    Public Sub ClerkEntersButCannotModifyOrDeleteAVoucherNorAddAProductAndProgrammerCan()
+        IO.Directory.CreateDirectory(dir)
+        JetStandIn.Jet.CreateDatabase(IO.Path.Combine(dir, "pms1.accdb"), SchemaScript("pms.sql"))
+        con.Open("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & dir & "\pms1.accdb")
+        For Each s As String In {"insert into groupaccount (groupaccno,groupname) values (16,'CASH IN HAND')", "insert into party (pcode,pname,accounttype) values (11,'RAM TRADERS',2)", "insert into party (pcode,pname,accounttype) values (12,'CASH',16)",
+                                 "insert into operator (Sno, UserName, [Password], [group]) values (2, 'CLERK1', 'c1', 0)",
+                                 "insert into operatorright (Sno, Rights, FormName, MenuName, RightName) values (2, 'MDIForm1\ACcount\Payment Voucher\Modify', 'MDIForm1', 'mnuvocmainent', 'Modify')",
+                                 "insert into operatorright (Sno, Rights, FormName, MenuName, RightName) values (2, 'MDIForm1\ACcount\Payment Voucher\Delete', 'MDIForm1', 'mnuvocmainent', 'Delete')",
+                                 "insert into operatorright (Sno, Rights, FormName, MenuName, RightName) values (2, 'MDIForm1\Master CreatioN\Product\Product\Entry', 'MDIForm1', 'mnuprdent', 'Entry')"}
+            con.Execute(s)
+        Next
+        Assert.Equal("RENT|1|0", Run("CLERK1", "c1"))
+        Assert.Equal("RENT PAID|0|1", Run("programmer", "pms"))
+    End Sub
+End Class
