@@ -14,11 +14,7 @@ Public Class Issue31RightsTests
         Dim settings As String = dir & ".settings", vno As String = "", seen As String = ""
         IO.File.WriteAllText(settings, IO.File.ReadAllText(IO.Path.Combine(Pms.StartUp.Home, "pms.settings")).Replace("DataFolder=data", "DataFolder=" & dir))
         Dim yes As New Timer With {.Interval = 50}
-        AddHandler yes.Tick, Sub()
-                                 For Each m As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm" AndAlso x.Visible).ToList()
-                                     m.DialogResult = DialogResult.Yes
-                                 Next
-                             End Sub
+        AddHandler yes.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(m) m.GetType().Name = "MessageBoxForm").ToList().ForEach(Sub(m) m.DialogResult = DialogResult.Yes)
         Modal.WhenShown("JK_FrmLogOutInJK", Sub(f)
                                                 Modal.Ctl(f, "Text1").Text = user
                                                 Modal.Ctl(f, "Text2").Text = pwd
@@ -30,10 +26,8 @@ Public Class Issue31RightsTests
                                         w.mnuvocmainent.PerformClick()
                                         Dim v As Form = w.ActiveMdiChild
                                         vno = Modal.Ctl(v, "Text1").Text
-                                        For Each l As String() In {New String() {"Dr", "RAM TRADERS", "Text4"}, New String() {"Cr", "CASH", "Text5"}}
-                                            Modal.Ctl(v, "Combo3").Text = l(0)
-                                            Modal.Ctl(v, "Text3").Text = l(1)
-                                            Modal.Ctl(v, l(2)).Text = "500"
+                                        For Each l As String() In {"Combo3|Dr|Text3|RAM TRADERS|Text4|500", "Combo3|Cr|Text3|CASH|Text5|500"}.Select(Function(x) x.Split("|"c))
+                                            Fill(v, l)
                                             CType(Modal.Ctl(v, "Command4"), Button).PerformClick()
                                         Next
                                         Modal.Ctl(v, "Text15").Text = "RENT"
@@ -45,9 +39,7 @@ Public Class Issue31RightsTests
                                         Modal.Ctl(v, "Text1").Text = vno
                                         CType(Modal.Ctl(v, "Command8"), Button).PerformClick()
                                         w.mnuprdent.PerformClick()
-                                        For Each t As String() In {New String() {"txtSname", "FREIGHT INWARD"}, New String() {"txtHsnNo", "996511"}, New String() {"txttaxplanName", "GST 18"}, New String() {"txtItc", "ITC NOT ELIGIBLE"}, New String() {"txtpcat", "GST APPLICABLE"}}
-                                            Modal.Ctl(w.ActiveMdiChild, t(0)).Text = t(1)
-                                        Next
+                                        Fill(w.ActiveMdiChild, "txtSname|FREIGHT INWARD|txtHsnNo|996511|txttaxplanName|GST 18|txtItc|ITC NOT ELIGIBLE|txtpcat|GST APPLICABLE".Split("|"c))
                                         CType(Modal.Ctl(w.ActiveMdiChild, "BtnAccept"), Button).PerformClick()
                                         yes.Stop()
                                         Array.ForEach(w.MdiChildren, Sub(c) c.Dispose())
@@ -56,6 +48,13 @@ Public Class Issue31RightsTests
         Pms.StartUp.Main({settings})
         Return seen & "|" & Value("select count(*) from voucher where mno='" & vno & "'") & "|" & Value("select count(*) from productserve")
     End Function
+
+    ''' <summary>Types the values into the boxes: name, value, name, value...</summary>
+    Private Shared Sub Fill(ByVal f As Form, ByVal pairs As String())
+        For i As Integer = 0 To pairs.Length - 1 Step 2
+            Modal.Ctl(f, pairs(i)).Text = pairs(i + 1)
+        Next
+    End Sub
 
     Private Function Value(ByVal sql As String) As String
         Dim rs As New ADODB.Recordset
@@ -69,10 +68,8 @@ Public Class Issue31RightsTests
         JetStandIn.Jet.CreateDatabase(IO.Path.Combine(dir, "pms1.accdb"), SchemaScript("pms.sql"))
         con.Open("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & dir & "\pms1.accdb")
         For Each s As String In {"insert into groupaccount (groupaccno,groupname) values (16,'CASH IN HAND')", "insert into party (pcode,pname,accounttype) values (11,'RAM TRADERS',2)", "insert into party (pcode,pname,accounttype) values (12,'CASH',16)",
-                                 "insert into operator (Sno, UserName, [Password], [group]) values (2, 'CLERK1', 'c1', 0)",
-                                 "insert into operatorright (Sno, Rights, FormName, MenuName, RightName) values (2, 'MDIForm1\ACcount\Payment Voucher\Modify', 'MDIForm1', 'mnuvocmainent', 'Modify')",
-                                 "insert into operatorright (Sno, Rights, FormName, MenuName, RightName) values (2, 'MDIForm1\ACcount\Payment Voucher\Delete', 'MDIForm1', 'mnuvocmainent', 'Delete')",
-                                 "insert into operatorright (Sno, Rights, FormName, MenuName, RightName) values (2, 'MDIForm1\Master CreatioN\Product\Product\Entry', 'MDIForm1', 'mnuprdent', 'Entry')"}
+                                 "insert into operator (Sno, UserName, [Password], [group]) values (2, 'CLERK1', 'c1', 0)"}.Concat(
+                                 {"mnuvocmainent|Modify", "mnuvocmainent|Delete", "mnuprdent|Entry"}.Select(Function(r) "insert into operatorright (Sno, Rights, FormName, MenuName, RightName) values (2, 'MDIForm1\" & r.Replace("|", "\") & "', 'MDIForm1', '" & r.Replace("|", "', '") & "')"))
             con.Execute(s)
         Next
         Assert.Equal("RENT|1|0", Run("CLERK1", "c1"))
