@@ -261,9 +261,10 @@ Public Module StartUp
         Accounts.main(Db, G_Con)
         AddHandler Mdi.mnuvocmainent.Click, Sub() Accounts.jkShowVoucherEntry(G_Con, Db, LoginOperator, Mdi)
         AddHandler Mdi.mnuprdent.Click, Sub() Accounts.pmsShowProductServeMaster(G_Con, Db, LoginOperator, Mdi)
-        ' The rights that 008 wrote into the item's Tag go on to the window it opened, through 002's own hand-on (a Friend of its part).
-        For Each item As ToolStripMenuItem In {Mdi.mnuvocmainent, Mdi.mnuprdent}
-            AddHandler item.Click, Sub() GetType(PmsAcFrNet4.Main).Assembly.GetType("PmsAcFrNet4.P_ModVoucher").GetMethod("Sk_GetMenuRight").Invoke(Nothing, {item, Mdi.ActiveMdiChild, 0, 0})
+        ' The rights that 008 wrote into the item's Tag go on to the window it opened (002's field for it), through 002's own hand-on (a Friend of its part).
+        Dim voucher As Type = GetType(PmsAcFrNet4.Main).Assembly.GetType("PmsAcFrNet4.P_ModVoucher")
+        For Each item As Object() In {New Object() {Mdi.mnuvocmainent, "Form7"}, New Object() {Mdi.mnuprdent, "pmsFrmProductServeMaster"}}
+            AddHandler CType(item(0), ToolStripMenuItem).Click, Sub() voucher.GetMethod("Sk_GetMenuRight").Invoke(Nothing, {item(0), voucher.GetField(item(1)).GetValue(Nothing), 0, 0})
         Next
         AddHandler Mdi.mnuservicerecyclebin.Click, Sub() Accounts.pmsShowRecycleBin(G_Con, Db, LoginOperator, Mdi)
         AddHandler Mdi.ToolStripMenuItem22.Click, Sub() Accounts.pmsShowMultiVchType(G_Con, Db, LoginOperator, Mdi)
