@@ -53,13 +53,13 @@ namespace JetStandIn
         public static string DateText(DateTime d) =>
             d.TimeOfDay == TimeSpan.Zero ? d.ToString("yyyy-MM-dd", Inv) : d.ToString("yyyy-MM-dd HH:mm:ss", Inv);
 
-        /// <summary>Value as stored in SQLite (dates as text, booleans as 1/0).</summary>
+        /// <summary>Value as stored in SQLite (dates as text, booleans as Jet's -1/0).</summary>
         public static object ToDb(object v)
         {
             if (v is IValueHolder h) v = h.RawValue;
             if (v == null || v is DBNull) return DBNull.Value;
             if (v is DateTime d) return DateText(d);
-            if (v is bool b) return b ? 1L : 0L;
+            if (v is bool b) return b ? -1L : 0L;
             if (v is decimal m) return (double)m;
             if (v is Enum) return Convert.ToInt64(v);
             if (v is float f) return (double)f;
@@ -290,11 +290,14 @@ namespace JetStandIn
             sql = Regex.Replace(sql, @"\bval\s*\([^()]*\)(?=\s*(?:=|<>|>=|<=|<|>|(?:not\s+)?in\b))", "CAST($0 AS NUMERIC)", RegexOptions.IgnoreCase);
             var sb = new StringBuilder();
             var limits = new Stack<string>(); limits.Push(null);
-            // Jet's & treats Null as "": a chain a & b & c becomes J_CAT(a, b, c). cat holds, per
-            // parenthesis level, where the current operand began and whether a J_CAT is open.
-            var cat = new Stack<int[]>(); cat.Push(new[] { 0, 0 });
-            Action close = () => { var f = cat.Peek(); if (f[1] == 1) { sb.Append(") COLLATE NOCASE "); f[1] = 0; } };
-            Action mark = () => { cat.Peek()[0] = sb.Length; };
+            // Jet's & treats Null as "": a chain a & b & c becomes J_CAT(a, b, c). Jet's + joins two
+            // texts and adds the rest: a chain a + b + c becomes J_ADD(a, b, c). cat holds, per
+            // parenthesis level, where the current operand of & and of + began and whether a J_CAT
+            // and a J_ADD are open.
+            var cat = new Stack<int[]>(); cat.Push(new[] { 0, 0, 0, 0 });
+            Action closeAdd = () => { var f = cat.Peek(); if (f[3] == 1) { sb.Append(')'); f[3] = 0; } };
+            Action close = () => { closeAdd(); var f = cat.Peek(); if (f[1] == 1) { sb.Append(") COLLATE NOCASE "); f[1] = 0; } };
+            Action mark = () => { cat.Peek()[0] = cat.Peek()[2] = sb.Length; };
             int n = 0, i = 0, len = sql.Length, q = 0;
             string lastTok = "", lastWord = "", prevWord = "";
             Func<int, string> nextTok = k => { while (k < len && char.IsWhiteSpace(sql[k])) k++; return k < len ? sql[k].ToString() : ""; };
@@ -349,6 +352,7 @@ namespace JetStandIn
                         if (m.Success) { sb.Append(w); i = j + m.Length; lastWord = w; continue; }
                     }
                     if (nt == "(" && Funcs.Contains(w) && lastTok != ".") sb.Append("J_").Append(w.ToUpperInvariant());
+                    else if (nt != "(" && lastTok != "." && nt != "." && (w.Equals("True", StringComparison.OrdinalIgnoreCase) || w.Equals("False", StringComparison.OrdinalIgnoreCase))) sb.Append(w.Length == 4 ? "(-1)" : "0");
                     else if (nt != "(" && (SqliteOnly.Contains(w) || (j < len && sql[j] == '.' && Reserved.Contains(w)))) sb.Append('[').Append(w).Append(']');
                     else if (w.Equals("Mod", StringComparison.OrdinalIgnoreCase)) sb.Append('%');
                     else if (CatStop.Contains(w)) { close(); sb.Append(w); mark(); }
@@ -364,17 +368,19 @@ namespace JetStandIn
                 if (ch == '/') { sb.Append("*1.0/"); i++; lastTok = "/"; continue; }  // Jet '/' never truncates
                 if (ch == '&')
                 {
-                    var f = cat.Peek();
+                    closeAdd(); var f = cat.Peek();
                     if (f[1] == 0) { sb.Insert(f[0], " J_CAT("); f[1] = 1; }
-                    sb.Append(','); i++; lastTok = "&"; continue;
+                    sb.Append(','); f[2] = sb.Length; i++; lastTok = "&"; continue;
                 }
                 if (ch == ',' || ch == '=' || ch == '<' || ch == '>') { close(); sb.Append(ch); mark(); i++; lastTok = ch.ToString(); lastWord = ""; continue; }
                 if (ch == '+')
                 {
-                    var nt = nextTok(i + 1);
-                    sb.Append(lastTok == "'" || nt == "'" || nt == "\"" ? "||" : "+"); i++; lastTok = "+"; continue;
+                    var nt = nextTok(i + 1); var f = cat.Peek();
+                    if (lastTok == "'" || nt == "'" || nt == "\"" || !(lastTok == "x" || lastTok == ")" || lastTok.Length == 1 && char.IsDigit(lastTok[0]) || lastTok == "w" && !CatStop.Contains(lastWord))) sb.Append(lastTok == "'" || nt == "'" || nt == "\"" ? "||" : "+");
+                    else { if (f[3] == 0) { sb.Insert(f[2], " J_ADD("); f[3] = 1; } sb.Append(','); }
+                    i++; lastTok = "+"; continue;
                 }
-                if (ch == '(') { limits.Push(null); sb.Append(ch); cat.Push(new[] { sb.Length, 0 }); i++; lastTok = "("; lastWord = ""; continue; }
+                if (ch == '(') { limits.Push(null); sb.Append(ch); cat.Push(new[] { sb.Length, 0, sb.Length, 0 }); i++; lastTok = "("; lastWord = ""; continue; }
                 if (ch == ')')
                 {
                     close(); if (cat.Count > 1) cat.Pop();
@@ -419,8 +425,191 @@ namespace JetStandIn
                     cmd.Parameters.Add(new SqliteParameter(name, ToDb(args[k].Value)));
                 }
             }
-            if (Regex.IsMatch(text, @"(\bFROM|\bJOIN|,)[\s(]*\(\s*SELECT\b", RegexOptions.IgnoreCase)) cmd.CommandText = DerivedColumns(cmd);
+            if (Regex.IsMatch(text, @"(\bFROM|\bJOIN|,)[\s(]*\(\s*SELECT\b|\bUNION\b", RegexOptions.IgnoreCase) || ReusesAlias(text)) cmd.CommandText = Prepared(cmd);
+            if (Regex.IsMatch(cmd.CommandText, @"^\s*SELECT\b[\s\S]*\bUNION\b", RegexOptions.IgnoreCase)) cmd.CommandText = UnionText(cmd);
             return cmd;
+        }
+
+        static bool ReusesAlias(string text) =>
+            Regex.Matches(text, @"\bAS\s+(\w+)", RegexOptions.IgnoreCase).Cast<Match>().Any(a => Regex.Matches(text, @"(?<![\w.\[])" + a.Groups[1].Value + @"(?![\w.(])", RegexOptions.IgnoreCase).Count > 1);
+
+        /// <summary>
+        /// Jet SQL that SQLite refuses as written, rewritten by what SQLite says, one error at a time:
+        /// a derived table's column named by its table (DerivedColumns), a calculated column's alias
+        /// used again in its own SELECT list (AliasColumns), ORDER BY in a UNION's members and after
+        /// a UNION (UnionOrder).
+        /// </summary>
+        static string Prepared(SqliteCommand cmd)
+        {
+            var text = cmd.CommandText;
+            for (int tries = 0; tries < 100; tries++)
+            {
+                string err;
+                try
+                {
+                    using (var e = (SqliteCommand)cmd.Clone()) { e.CommandText = "EXPLAIN " + text; e.ExecuteNonQuery(); }
+                    return text;
+                }
+                catch (SqliteException x) { err = x.Message; }
+                var fixedText = DerivedColumns(text, err) ?? AliasColumns(text, err) ?? UnionOrder(text, err);
+                if (fixedText == null || fixedText == text) return text;
+                text = fixedText;
+            }
+            return text;
+        }
+
+        /// <summary>Parenthesis depth of each position; -1 inside a text literal or a [name].</summary>
+        static int[] Levels(string text)
+        {
+            var lv = new int[text.Length + 1]; int d = 0;
+            for (int i = 0; i < text.Length; i++)
+            {
+                char ch = text[i];
+                if (ch == '\'' || ch == '[') { int j = text.IndexOf(ch == '[' ? ']' : '\'', i + 1); if (j < 0) j = text.Length - 1; lv[i] = d; for (i++; i < j; i++) lv[i] = -1; lv[i] = d; continue; }
+                if (ch == ')') d--;
+                lv[i] = d;
+                if (ch == '(') d++;
+            }
+            lv[text.Length] = d;
+            return lv;
+        }
+
+        /// <summary>Start of the list (after SELECT/DISTINCT, or a comma) that holds position p at depth d.</summary>
+        static int ItemStart(string text, int[] lv, int p, bool whole)
+        {
+            var kw = Regex.Matches(text.Substring(0, p), @"\bSELECT(\s+DISTINCT\b)?|\bDISTINCT\b", RegexOptions.IgnoreCase).Cast<Match>().Select(m => m.Index + m.Length).ToList();
+            int d = lv[p];
+            for (int s = p - 1; s >= 0; s--)
+                if (lv[s] < d && lv[s] >= 0 || lv[s] == d && (!whole && text[s] == ',' || kw.Contains(s + 1))) return s + 1;
+            return 0;
+        }
+
+        /// <summary>End of the SELECT list (its FROM, or the end of its level) from position p.</summary>
+        static int ListEnd(string text, int[] lv, int p)
+        {
+            int d = lv[p];
+            for (int s = p; s < text.Length; s++)
+                if (lv[s] < d && lv[s] >= 0 || lv[s] == d && Regex.IsMatch(text.Substring(s, Math.Min(6, text.Length - s)), @"^FROM\b", RegexOptions.IgnoreCase) && (s == 0 || !char.IsLetterOrDigit(text[s - 1]))) return s;
+            return text.Length;
+        }
+
+        /// <summary>Jet lets a SELECT list use a calculated column's alias again ((amt-dis) AS net after SUM(..) AS amt): the alias stands for its expression.</summary>
+        static string AliasColumns(string text, string err)
+        {
+            var m = Regex.Match(err, @"no such column: (\w+)(?![\w.])");
+            if (!m.Success) return null;
+            var lv = Levels(text); var a = m.Groups[1].Value;
+            foreach (Match def in Regex.Matches(text, @"\bAS\s+\[?" + a + @"\]?(?![\w.])", RegexOptions.IgnoreCase))
+            {
+                int p = def.Index; if (lv[p] < 0) continue;
+                int s = ItemStart(text, lv, p, false), from = ItemStart(text, lv, p, true), to = ListEnd(text, lv, p);
+                var expr = "(" + text.Substring(s, p - s).Trim() + ")";
+                var head = Regex.Replace(text.Substring(from, s - from), @"(?<![\w.\[])" + a + @"(?![\w.(])", x => lv[from + x.Index] < 0 ? x.Value : expr, RegexOptions.IgnoreCase);
+                var tail = Regex.Replace(text.Substring(p + def.Length, to - p - def.Length), @"(?<![\w.\[])" + a + @"(?![\w.(])", x => lv[p + def.Length + x.Index] < 0 ? x.Value : expr, RegexOptions.IgnoreCase);
+                var fixedText = text.Substring(0, from) + head + text.Substring(s, p + def.Length - s) + tail + text.Substring(to);
+                if (fixedText != text) return fixedText;
+            }
+            return null;
+        }
+
+        /// <summary>
+        /// Jet takes an ORDER BY in a UNION's member (the last one sorts the whole) and, after a UNION,
+        /// a term that names a column of the first member by its expression or its column name; SQLite
+        /// takes one ORDER BY at the end, with terms that name output columns, so the members' ORDER BY
+        /// go and such a term becomes the column's number.
+        /// </summary>
+        static string UnionOrder(string text, string err)
+        {
+            var lv = Levels(text);
+            var unions = Regex.Matches(text, @"\bUNION\b", RegexOptions.IgnoreCase).Cast<Match>().Where(u => lv[u.Index] >= 0).ToList();
+            var orders = Regex.Matches(text, @"\bORDER\s+BY\b", RegexOptions.IgnoreCase).Cast<Match>().Where(o => lv[o.Index] >= 0).ToList();
+            Func<int, int, bool> sameLevel = (x, y) => Enumerable.Range(x, y - x).All(k => lv[k] >= lv[x] || lv[k] < 0);
+            if (err.Contains("ORDER BY clause should come after UNION"))
+            {
+                foreach (var o in Enumerable.Reverse(orders))
+                {
+                    var u = unions.FirstOrDefault(x => x.Index > o.Index && lv[x.Index] == lv[o.Index] && sameLevel(o.Index, x.Index));
+                    if (u != null) text = text.Substring(0, o.Index) + " " + text.Substring(u.Index);
+                }
+                return text;
+            }
+            if (!err.Contains("ORDER BY term does not match any column")) return null;
+            foreach (var o in Enumerable.Reverse(orders))
+            {
+                int d = lv[o.Index];
+                var u = unions.FirstOrDefault(x => x.Index < o.Index && lv[x.Index] == d && sameLevel(x.Index, o.Index));
+                if (u == null) continue;
+                int start = u.Index; while (start > 0 && (lv[start - 1] >= d || lv[start - 1] < 0)) start--;
+                var first = Regex.Match(text.Substring(start), @"\bSELECT\b(\s+DISTINCT\b)?", RegexOptions.IgnoreCase);
+                int ls = start + first.Index + first.Length, le = ListEnd(text, lv, ls);
+                var items = Split(text, lv, ls, le).Select(x =>
+                {
+                    var am = Regex.Match(x, @"^(?<e>[\s\S]*?)\s+AS\s+\[?(?<a>[^\]]+?)\]?\s*$", RegexOptions.IgnoreCase);
+                    var e = am.Success ? am.Groups["e"].Value : x;
+                    var cm = Regex.Match(e, @"^\s*(\[?\w+\]?\.)?\[?(?<c>\w+)\]?\s*$");
+                    return new[] { Norm(e), am.Success ? Norm(am.Groups["a"].Value) : null, cm.Success ? Norm(cm.Groups["c"].Value) : null };
+                }).ToList();
+                int ts = o.Index + o.Length, te = ts; while (te < text.Length && (lv[te] >= d || lv[te] < 0)) te++;
+                var terms = Split(text, lv, ts, te).Select(t =>
+                {
+                    var tm = Regex.Match(t, @"^(?<e>[\s\S]*?)(?<dir>\s+(ASC|DESC))?\s*$", RegexOptions.IgnoreCase);
+                    var e = Norm(tm.Groups["e"].Value); var c = Regex.Replace(e, @"^\w+\.", "");
+                    int k = items.FindIndex(x => x[1] == e); if (k < 0) k = items.FindIndex(x => x[0] == e); if (k < 0) k = items.FindIndex(x => x[2] != null && x[2] == c);
+                    return k < 0 ? t : " " + (k + 1) + tm.Groups["dir"].Value;
+                });
+                text = text.Substring(0, ts) + string.Join(",", terms) + text.Substring(te);
+            }
+            return text;
+        }
+
+        static string Norm(string s) => Regex.Replace(s, @"[\s\[\]]", "").ToLowerInvariant();
+
+        /// <summary>The comma-separated parts of text[from..to) at the depth of from.</summary>
+        static List<string> Split(string text, int[] lv, int from, int to)
+        {
+            var l = new List<string>(); int d = lv[from], s = from;
+            for (int k = from; k < to; k++) if (text[k] == ',' && lv[k] == d) { l.Add(text.Substring(s, k - s)); s = k + 1; }
+            l.Add(text.Substring(s, to - s));
+            return l;
+        }
+
+        /// <summary>
+        /// Jet types a UNION's column as text where a member gives text; SQLite types it by the first
+        /// member's column, so text under a number column would read as 0. Such columns are cast to
+        /// text in each member.
+        /// </summary>
+        static string UnionText(SqliteCommand cmd)
+        {
+            var text = cmd.CommandText; var names = new List<string>(); var num = new List<int>(); var mixed = new List<int>();
+            try
+            {
+                using (var e = (SqliteCommand)cmd.Clone())
+                using (var r = e.ExecuteReader(CommandBehavior.SchemaOnly))
+                    for (int k = 0; k < r.FieldCount; k++) { names.Add(r.GetName(k)); if (Regex.IsMatch(r.GetDataTypeName(k) ?? "", @"(?i)INT|DOUBLE|REAL|FLOAT|NUM|DEC|BIT|BOOL|CURRENCY")) num.Add(k); }
+                if (num.Count == 0) return text;
+                using (var e = (SqliteCommand)cmd.Clone())
+                {
+                    e.CommandText = "WITH q(" + string.Join(",", names.Select((n, k) => "c" + k)) + ") AS (" + text + ") SELECT " + string.Join(",", num.Select(k => "max(typeof(c" + k + ")='text')")) + " FROM q";
+                    using (var r = e.ExecuteReader()) if (r.Read()) mixed = num.Where((k, x) => !r.IsDBNull(x) && Convert.ToInt64(r.GetValue(x)) == 1).ToList();
+                }
+            }
+            catch (SqliteException) { return text; }
+            if (mixed.Count == 0) return text;
+            var lv = Levels(text);
+            var selects = Regex.Matches(text, @"\bSELECT\b(\s+DISTINCT\b)?", RegexOptions.IgnoreCase).Cast<Match>()
+                .Where(m => lv[m.Index] == 0 && (m.Index == 0 || Regex.IsMatch(text.Substring(0, m.Index), @"(^|\bUNION(\s+ALL)?)\s*$", RegexOptions.IgnoreCase))).ToList();
+            foreach (var m in Enumerable.Reverse(selects))
+            {
+                int ls = m.Index + m.Length, le = ListEnd(text, lv, ls);
+                var items = Split(text, lv, ls, le);
+                foreach (int k in mixed.Where(k => k < items.Count))
+                {
+                    var am = Regex.Match(items[k], @"^(?<e>[\s\S]*?)\s+AS\s+(?<a>\[[^\]]+\]|\w+)\s*$", RegexOptions.IgnoreCase);
+                    items[k] = " CAST(" + (am.Success ? am.Groups["e"].Value : items[k]) + " AS TEXT) AS " + (am.Success ? am.Groups["a"].Value : "[" + names[k] + "]");
+                }
+                text = text.Substring(0, ls) + string.Join(",", items) + text.Substring(le);
+            }
+            return text;
         }
 
         /// <summary>
@@ -429,38 +618,25 @@ namespace JetStandIn
         /// only as quantity. Each such name that SQLite does not find, written in a query above the
         /// one whose FROM holds the table, loses its table.
         /// </summary>
-        static string DerivedColumns(SqliteCommand cmd)
+        static string DerivedColumns(string text, string err)
         {
-            var text = cmd.CommandText;
-            for (int tries = 0; tries < 100; tries++)
+            var m = Regex.Match(err, @"no such column: (\w+)\.(\w+)");
+            if (!m.Success) return null;
+            // Depth of each position: the number of enclosing "(SELECT" parentheses.
+            var depth = new int[text.Length + 1]; var open = new Stack<bool>(); int d = 0;
+            for (int i = 0; i < text.Length; i++)
             {
-                Match m;
-                try
-                {
-                    using (var e = (SqliteCommand)cmd.Clone()) { e.CommandText = "EXPLAIN " + text; e.ExecuteNonQuery(); }
-                    return text;
-                }
-                catch (SqliteException x) { m = Regex.Match(x.Message, @"no such column: (\w+)\.(\w+)"); }
-                if (!m.Success) return text;
-                // Depth of each position: the number of enclosing "(SELECT" parentheses.
-                var depth = new int[text.Length + 1]; var open = new Stack<bool>(); int d = 0;
-                for (int i = 0; i < text.Length; i++)
-                {
-                    char ch = text[i];
-                    if (ch == '\'' || ch == '[') { int j = text.IndexOf(ch == '[' ? ']' : '\'', i + 1); if (j < 0) j = text.Length - 1; for (; i < j; i++) depth[i] = d; }
-                    else if (ch == '(') { bool sub = Regex.IsMatch(text.Substring(i + 1, Math.Min(20, text.Length - i - 1)), @"^\s*SELECT\b", RegexOptions.IgnoreCase); open.Push(sub); if (sub) d++; }
-                    else if (ch == ')' && open.Count > 0 && open.Pop()) d--;
-                    depth[i] = d;
-                }
-                string t = Regex.Escape(m.Groups[1].Value);
-                var defs = Regex.Matches(text, @"\b(FROM|JOIN|AS)[\s(]+\[?" + t + @"\]?(?![\w.])", RegexOptions.IgnoreCase).Cast<Match>().Select(x => depth[x.Index]).ToList();
-                if (defs.Count == 0) return text;
-                int home = defs.Min();
-                var fixedText = Regex.Replace(text, @"(?<![\w.\]])\[?" + t + @"\]?\.\[?(" + Regex.Escape(m.Groups[2].Value) + @")\]?(?!\w)", x => depth[x.Index] < home ? "[" + x.Groups[1].Value + "]" : x.Value, RegexOptions.IgnoreCase);
-                if (fixedText == text) return text;
-                text = fixedText;
+                char ch = text[i];
+                if (ch == '\'' || ch == '[') { int j = text.IndexOf(ch == '[' ? ']' : '\'', i + 1); if (j < 0) j = text.Length - 1; for (; i < j; i++) depth[i] = d; }
+                else if (ch == '(') { bool sub = Regex.IsMatch(text.Substring(i + 1, Math.Min(20, text.Length - i - 1)), @"^\s*SELECT\b", RegexOptions.IgnoreCase); open.Push(sub); if (sub) d++; }
+                else if (ch == ')' && open.Count > 0 && open.Pop()) d--;
+                depth[i] = d;
             }
-            return text;
+            string t = Regex.Escape(m.Groups[1].Value);
+            var defs = Regex.Matches(text, @"\b(FROM|JOIN|AS)[\s(]+\[?" + t + @"\]?(?![\w.])", RegexOptions.IgnoreCase).Cast<Match>().Select(x => depth[x.Index]).ToList();
+            if (defs.Count == 0) return null;
+            int home = defs.Min();
+            return Regex.Replace(text, @"(?<![\w.\]])\[?" + t + @"\]?\.\[?(" + Regex.Escape(m.Groups[2].Value) + @")\]?(?!\w)", x => depth[x.Index] < home ? "[" + x.Groups[1].Value + "]" : x.Value, RegexOptions.IgnoreCase);
         }
 
         // ---- table information ---------------------------------------------------------------

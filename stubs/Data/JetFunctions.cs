@@ -76,6 +76,20 @@ namespace JetStandIn.Functions
 
     [SqliteFunction(Name = "J_CAT", Arguments = -1, FuncType = FunctionType.Scalar)]
     public class FCat : SqliteFunction { public override object Invoke(object[] a) => string.Concat(System.Linq.Enumerable.Select(a, x => H.S(x) ?? "")); }
+    [SqliteFunction(Name = "J_ADD", Arguments = -1, FuncType = FunctionType.Scalar)]
+    public class FAdd : SqliteFunction
+    {
+        public override object Invoke(object[] a)
+        {
+            object r = a[0];
+            for (int k = 1; k < a.Length; k++)
+                if (H.N(r) || H.N(a[k])) return null;
+                else if (r is string && a[k] is string) r = (string)r + a[k];
+                else if (r is long x && a[k] is long y) r = x + y;
+                else r = Jet.Num(r) + Jet.Num(a[k]);
+            return r;
+        }
+    }
     [SqliteFunction(Name = "J_IIF", Arguments = -1, FuncType = FunctionType.Scalar)]
     public class FIif : SqliteFunction { public override object Invoke(object[] a) => Jet.Truth(a[0]) ? a[1] : (a.Length > 2 ? a[2] : null); }
     [SqliteFunction(Name = "J_VAL", Arguments = 1, FuncType = FunctionType.Scalar)]
@@ -117,7 +131,7 @@ namespace JetStandIn.Functions
     [SqliteFunction(Name = "J_STR", Arguments = 1, FuncType = FunctionType.Scalar)]
     public class FStr : SqliteFunction { public override object Invoke(object[] a) { if (H.N(a[0])) return null; var d = Jet.Num(a[0]); return (d >= 0 ? " " : "") + d.ToString("R", H.Inv); } }
     [SqliteFunction(Name = "J_ISNULL", Arguments = 1, FuncType = FunctionType.Scalar)]
-    public class FIsNull : SqliteFunction { public override object Invoke(object[] a) => H.N(a[0]) ? 1L : 0L; }
+    public class FIsNull : SqliteFunction { public override object Invoke(object[] a) => H.N(a[0]) ? -1L : 0L; }
     [SqliteFunction(Name = "J_CHR", Arguments = 1, FuncType = FunctionType.Scalar)]
     public class FChr : SqliteFunction { public override object Invoke(object[] a) => ((char)(int)Jet.Num(a[0])).ToString(); }
     [SqliteFunction(Name = "J_DATENORM", Arguments = 1, FuncType = FunctionType.Scalar)]
@@ -133,9 +147,9 @@ namespace JetStandIn.Functions
     [SqliteFunction(Name = "J_CINT", Arguments = 1, FuncType = FunctionType.Scalar)]
     public class FCInt : SqliteFunction { public override object Invoke(object[] a) => (long)Math.Round(Jet.Num(a[0]), MidpointRounding.ToEven); }
     [SqliteFunction(Name = "J_ISNUMERIC", Arguments = 1, FuncType = FunctionType.Scalar)]
-    public class FIsNumeric : SqliteFunction { public override object Invoke(object[] a) { double d; return !H.N(a[0]) && (!(a[0] is string) || double.TryParse((string)a[0], NumberStyles.Any, H.Inv, out d)) ? 1L : 0L; } }
+    public class FIsNumeric : SqliteFunction { public override object Invoke(object[] a) { double d; return !H.N(a[0]) && (!(a[0] is string) || double.TryParse((string)a[0], NumberStyles.Any, H.Inv, out d)) ? -1L : 0L; } }
     [SqliteFunction(Name = "J_ISDATE", Arguments = 1, FuncType = FunctionType.Scalar)]
-    public class FIsDate : SqliteFunction { public override object Invoke(object[] a) => a[0] is string && Jet.ParseDate(a[0]).HasValue ? 1L : 0L; }
+    public class FIsDate : SqliteFunction { public override object Invoke(object[] a) => a[0] is string && Jet.ParseDate(a[0]).HasValue ? -1L : 0L; }
     [SqliteFunction(Name = "J_INT", Arguments = 1, FuncType = FunctionType.Scalar)]
     public class FInt : SqliteFunction { public override object Invoke(object[] a) => H.N(a[0]) ? null : (object)Math.Floor(Jet.Num(a[0])); }
     [SqliteFunction(Name = "J_FIX", Arguments = 1, FuncType = FunctionType.Scalar)]
