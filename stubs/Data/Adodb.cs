@@ -248,7 +248,7 @@ namespace ADODB
         public void Delete(AffectEnum AffectRecords = AffectEnum.adAffectCurrent) { base.Delete(); }
 
         public string GetString(StringFormatEnum StringFormat = StringFormatEnum.adClipString, int NumRows = -1, string ColumnDelimeter = "\t", string RowDelimeter = "\r", string NullExpr = "")
-            => Clip(NumRows, ColumnDelimeter ?? "\t", RowDelimeter ?? "\r", NullExpr ?? "");
+            => Clip(NumRows, string.IsNullOrEmpty(ColumnDelimeter) ? "\t" : ColumnDelimeter, string.IsNullOrEmpty(RowDelimeter) ? "\r" : RowDelimeter, NullExpr ?? "");  // ADO takes "" as the default
 
         /// <summary>Saves the rows to an ADODB.Stream (any persist format); Open(stream) reads them back.</summary>
         public void Save([Optional] object Destination, PersistFormatEnum PersistFormat = PersistFormatEnum.adPersistADTG)

@@ -213,7 +213,8 @@ namespace JetStandIn
         /// <summary>
         /// Jet turns text written into a date column into a date (by the locale); SQL text such as
         /// INSERT ... VALUES ('06/06/2024') would stay text here, so each date column gets triggers
-        /// that store such text in the one date form.
+        /// that store such text in the one date form. Jet stores Yes as -1 whatever non-zero value is
+        /// written to a Yes/No column (INSERT ... VALUES (1)); such columns get triggers that do the same.
         /// </summary>
         static void DateTriggers(SqliteConnection c)
         {
@@ -231,8 +232,14 @@ namespace JetStandIn
                     using (var r = cmd.ExecuteReader())
                         while (r.Read())
                         {
+                            string col = r.GetString(1), yes = " WHEN NEW.[" + col + "]<>0 AND NEW.[" + col + "]<>-1 BEGIN UPDATE [" + t + "] SET [" + col + "]=-1 WHERE rowid=NEW.rowid; END;";
+                            if (Regex.IsMatch(Convert.ToString(r[2]), @"(?i)^(BIT|YESNO|BOOL|BOOLEAN|LOGICAL)\b"))
+                            {
+                                sb.Append("CREATE TRIGGER [jy_" + t + "_" + col + "_i] AFTER INSERT ON [" + t + "]" + yes);
+                                sb.Append("CREATE TRIGGER [jy_" + t + "_" + col + "_u] AFTER UPDATE OF [" + col + "] ON [" + t + "]" + yes);
+                            }
                             if (!Regex.IsMatch(Convert.ToString(r[2]), @"(?i)^(DATE|DATETIME|TIME|TIMESTAMP|SMALLDATE)\b")) continue;
-                            string col = r.GetString(1), when = " WHEN typeof(NEW.[" + col + "])='text' AND NEW.[" + col + "] NOT GLOB '[0-9][0-9][0-9][0-9]-[0-9][0-9]-[0-9][0-9]*' BEGIN UPDATE [" + t + "] SET [" + col + "]=J_DATENORM(NEW.[" + col + "]) WHERE rowid=NEW.rowid; END;";
+                            string when = " WHEN typeof(NEW.[" + col + "])='text' AND NEW.[" + col + "] NOT GLOB '[0-9][0-9][0-9][0-9]-[0-9][0-9]-[0-9][0-9]*' BEGIN UPDATE [" + t + "] SET [" + col + "]=J_DATENORM(NEW.[" + col + "]) WHERE rowid=NEW.rowid; END;";
                             sb.Append("CREATE TRIGGER [jd_" + t + "_" + col + "_i] AFTER INSERT ON [" + t + "]" + when);
                             sb.Append("CREATE TRIGGER [jd_" + t + "_" + col + "_u] AFTER UPDATE OF [" + col + "] ON [" + t + "]" + when);
                         }
@@ -614,29 +621,31 @@ namespace JetStandIn
 
         /// <summary>
         /// Jet lets a query name a column of its derived table by the table the column came from
-        /// (saledetail.quantity outside "(SELECT saledetail.quantity ... ) AS t"); SQLite knows it
-        /// only as quantity. Each such name that SQLite does not find, written in a query above the
-        /// one whose FROM holds the table, loses its table.
+        /// (saledetail.quantity outside "(SELECT saledetail.quantity ... ) AS t", aliased or not);
+        /// SQLite knows it only as quantity. Each such name that SQLite does not find, written in a
+        /// query (a UNION member) that neither holds the table in its FROM nor lies inside one that
+        /// does, loses its table.
         /// </summary>
         static string DerivedColumns(string text, string err)
         {
             var m = Regex.Match(err, @"no such column: (\w+)\.(\w+)");
             if (!m.Success) return null;
-            // Depth of each position: the number of enclosing "(SELECT" parentheses.
-            var depth = new int[text.Length + 1]; var open = new Stack<bool>(); int d = 0;
+            // Query of each position: a new one at each "(SELECT" and at each UNION; parent holds the enclosing query.
+            var scope = new int[text.Length + 1]; var parent = new List<int> { -1 }; var open = new Stack<bool>(); var cur = new Stack<int>(); cur.Push(0);
             for (int i = 0; i < text.Length; i++)
             {
                 char ch = text[i];
-                if (ch == '\'' || ch == '[') { int j = text.IndexOf(ch == '[' ? ']' : '\'', i + 1); if (j < 0) j = text.Length - 1; for (; i < j; i++) depth[i] = d; }
-                else if (ch == '(') { bool sub = Regex.IsMatch(text.Substring(i + 1, Math.Min(20, text.Length - i - 1)), @"^\s*SELECT\b", RegexOptions.IgnoreCase); open.Push(sub); if (sub) d++; }
-                else if (ch == ')' && open.Count > 0 && open.Pop()) d--;
-                depth[i] = d;
+                if (ch == '\'' || ch == '[') { int j = text.IndexOf(ch == '[' ? ']' : '\'', i + 1); if (j < 0) j = text.Length - 1; for (; i < j; i++) scope[i] = cur.Peek(); }
+                else if (ch == '(') { bool sub = Regex.IsMatch(text.Substring(i + 1, Math.Min(20, text.Length - i - 1)), @"^\s*SELECT\b", RegexOptions.IgnoreCase); open.Push(sub); if (sub) { parent.Add(cur.Peek()); cur.Push(parent.Count - 1); } }
+                else if (ch == ')' && open.Count > 0 && open.Pop()) cur.Pop();
+                else if ((ch == 'U' || ch == 'u') && (i == 0 || !char.IsLetterOrDigit(text[i - 1])) && Regex.IsMatch(text.Substring(i, Math.Min(6, text.Length - i)), @"^UNION\b", RegexOptions.IgnoreCase)) { parent.Add(parent[cur.Pop()]); cur.Push(parent.Count - 1); }
+                scope[i] = cur.Peek();
             }
             string t = Regex.Escape(m.Groups[1].Value);
-            var defs = Regex.Matches(text, @"\b(FROM|JOIN|AS)[\s(]+\[?" + t + @"\]?(?![\w.])", RegexOptions.IgnoreCase).Cast<Match>().Select(x => depth[x.Index]).ToList();
-            if (defs.Count == 0) return null;
-            int home = defs.Min();
-            return Regex.Replace(text, @"(?<![\w.\]])\[?" + t + @"\]?\.\[?(" + Regex.Escape(m.Groups[2].Value) + @")\]?(?!\w)", x => depth[x.Index] < home ? "[" + x.Groups[1].Value + "]" : x.Value, RegexOptions.IgnoreCase);
+            var homes = new HashSet<int>(Regex.Matches(text, @"\b(FROM|JOIN|AS)[\s(]+\[?" + t + @"\]?(?![\w.])", RegexOptions.IgnoreCase).Cast<Match>().Select(x => scope[x.Index]));
+            if (homes.Count == 0) return null;
+            Func<int, bool> inHome = q => { for (; q >= 0; q = parent[q]) if (homes.Contains(q)) return true; return false; };
+            return Regex.Replace(text, @"(?<![\w.\]])\[?" + t + @"\]?\.\[?(" + Regex.Escape(m.Groups[2].Value) + @")\]?(?!\w)", x => inHome(scope[x.Index]) ? x.Value : "[" + x.Groups[1].Value + "]", RegexOptions.IgnoreCase);
         }
 
         // ---- table information ---------------------------------------------------------------
