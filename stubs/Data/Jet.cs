@@ -4,9 +4,9 @@
 // Mono.Data.Sqlite. The ADODB, DAO, ADOX and OleDb facades all use it.
 // Date convention (all facades): text 'yyyy-MM-dd' for a date without time, else 'yyyy-MM-dd HH:mm:ss'.
 // Declared column types read back as DateTime: DATE, DATETIME, TIME, TIMESTAMP, SMALLDATE;
-// as Boolean: BIT, YESNO, BOOL, BOOLEAN, LOGICAL; CreateDatabase turns REAL/FLOAT/SINGLE/CURRENCY/
-// MONEY/NUMERIC/DECIMAL into DOUBLE and adds COLLATE NOCASE to text columns (Jet compares text
-// without case).
+// as Boolean: BIT, YESNO, BOOL, BOOLEAN, LOGICAL (Yes stored as -1, as Jet stores it);
+// CreateDatabase turns REAL/FLOAT/SINGLE/CURRENCY/MONEY/NUMERIC/DECIMAL into DOUBLE and adds
+// COLLATE NOCASE to text columns (Jet compares text without case).
 using System;
 using System.Collections.Generic;
 using System.Data;
