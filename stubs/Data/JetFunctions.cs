@@ -86,7 +86,7 @@ namespace JetStandIn.Functions
                 if (H.N(r) || H.N(a[k])) return null;
                 else if (r is string && a[k] is string) r = (string)r + a[k];
                 else if (r is long x && a[k] is long y) r = x + y;
-                else r = Jet.Num(r) + Jet.Num(a[k]);
+                else { double d = Jet.Num(r) + Jet.Num(a[k]); r = r is double || a[k] is double || d != Math.Floor(d) ? (object)d : (long)d; }
             return r;
         }
     }
