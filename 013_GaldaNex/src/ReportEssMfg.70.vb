@@ -1011,8 +1011,6 @@ Partial Public Class ReportEssMfg
 				dRow(tColcnt - 1) = VB.Format(Val(lRate), "########0.00")
 				dRow(tColcnt) = VB.Format(Val(lAmt), "########0.00")
 				
-				ClQty = 0
-				ClAmt = 0
 				lRate = 0
 				lAmt = 0
 			Next

@@ -80,10 +80,10 @@ Public Class Issue27MfgTests
              "insert into Sale (invno,invdate,pcode,type) values ('2',#5/10/2024#,8,'SALE'); insert into Saledetail (invno,pno1,batchno,quantity,amount) values ('2',1,'B1',20,60); insert into Saledetail (invno,pno1,batchno,quantity,amount) values ('2',2,'C1',10,40)")
         Exec(cs, "insert into Processing (Processingname,Dateofprocessing) values ('P1',#4/20/2024#); insert into ProcessingOutDetail (processingname,outpno1,outpno1qty,rate,BatchNo) values ('P1',2,40,3,'C1')")
         Run("BankStockReportToolStripMenuItem", "01/04/2024", "30/04/2024", 2)
-        Assert.Contains(Rows(), Function(x) x.StartsWith("CROCIN|C1||50|150.00|40|120.00|0|0.00|"))
-        Assert.Contains(Rows(), Function(x) x.StartsWith("PARACETAMOL|B1||100|200.00|0|0.00|30|90.00|"))
+        Assert.Contains(Rows(), Function(x) x.StartsWith("CROCIN|C1||50|150.00|40|120.00|0|0.00|90|270.00|"))
+        Assert.Contains(Rows(), Function(x) x.StartsWith("PARACETAMOL|B1||100|200.00|0|0.00|30|90.00|70|140.00|"))
         Run("BankStockReportToolStripMenuItem", "01/05/2024", "31/05/2024", 2)
-        Assert.Contains(Rows(), Function(x) x.StartsWith("PARACETAMOL|B1||70|140.00|0|0.00|20|60.00|"))
-        Assert.Contains(Rows(), Function(x) x.StartsWith("CROCIN|C1||90|270.00|0|0.00|10|40.00|"))
+        Assert.Contains(Rows(), Function(x) x.StartsWith("PARACETAMOL|B1||70|140.00|0|0.00|20|60.00|50|100.00|"))
+        Assert.Contains(Rows(), Function(x) x.StartsWith("CROCIN|C1||90|270.00|0|0.00|10|40.00|80|240.00|"))
     End Sub
 End Class
