@@ -12,7 +12,9 @@ Imports System.Runtime.CompilerServices
 '''   when the calendar is hidden.
 ''' - DataGridView: Mono's check box cell ticks itself on a click even where the grid's EditMode is
 '''   EditProgrammatically (Windows leaves it to the code, whose MouseClick handlers tick it); here
-'''   such a grid is read-only while it handles the button's press and release.
+'''   such a grid is read-only while it handles the button's press and release. Mono also draws a
+'''   check box cell whose value is a number as unticked; Windows converts it to a Boolean (non-zero
+'''   ticks), so here such a cell is drawn ticked.
 ''' </summary>
 Public Class MonoControlEvents
     Implements IMessageFilter
@@ -20,13 +22,14 @@ Public Class MonoControlEvents
     Private Const WM_LBUTTONDOWN As Integer = &H201, WM_LBUTTONUP As Integer = &H202
     Private Shared ReadOnly Inst As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
     Private Shared ReadOnly KeyPressKey As Object = GetType(Control).GetField("KeyPressEvent", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing)
-    Private Shared ReadOnly Hooked As New ConditionalWeakTable(Of DateTimePicker, Object)
+    Private Shared ReadOnly Hooked As New ConditionalWeakTable(Of Control, Object)
 
     Public Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
         Dim c As Control = Control.FromHandle(m.HWnd)
         Try
             If TypeOf c Is DateTimePicker Then HookCloseUp(c)
             Dim g = TryCast(c, DataGridView)
+            If g IsNot Nothing Then HookTicks(g)
             If (m.Msg = WM_LBUTTONDOWN OrElse m.Msg = WM_LBUTTONUP) AndAlso g IsNot Nothing AndAlso g.EditMode = DataGridViewEditMode.EditProgrammatically AndAlso Not g.ReadOnly Then
                 g.ReadOnly = True
                 g.BeginInvoke(New MethodInvoker(Sub() g.ReadOnly = False))
@@ -50,5 +53,18 @@ Public Class MonoControlEvents
         Hooked.Add(p, Nothing)
         Dim cal As Control = GetType(DateTimePicker).GetField("month_calendar", Inst).GetValue(p)
         AddHandler cal.VisibleChanged, Sub() If Not cal.Visible Then GetType(DateTimePicker).GetMethod("OnCloseUp", Inst).Invoke(p, {EventArgs.Empty})
+    End Sub
+
+    Private Shared Sub HookTicks(ByVal g As DataGridView)
+        If Hooked.TryGetValue(g, Nothing) Then Exit Sub
+        Hooked.Add(g, Nothing)
+        AddHandler g.CellPainting, Sub(s, e)
+                                       Dim b = If(e.RowIndex < 0 OrElse e.ColumnIndex < 0, Nothing, TryCast(g(e.ColumnIndex, e.RowIndex), DataGridViewCheckBoxCell))
+                                       If b Is Nothing OrElse b.EditingCellValueChanged OrElse e.Value Is Nothing OrElse Not e.Value.GetType().IsPrimitive OrElse TypeOf e.Value Is Boolean OrElse CDbl(e.Value) = 0 Then Exit Sub
+                                       e.Paint(e.ClipBounds, e.PaintParts And Not DataGridViewPaintParts.ContentForeground)
+                                       CheckBoxRenderer.DrawCheckBox(e.Graphics, New Point(e.CellBounds.X + (e.CellBounds.Width - 13) \ 2, e.CellBounds.Y + (e.CellBounds.Height - 13) \ 2), VisualStyles.CheckBoxState.CheckedNormal)
+                                       e.Handled = True
+                                   End Sub
+        g.Invalidate()
     End Sub
 End Class
