@@ -295,6 +295,8 @@ namespace JetStandIn
             // Jet compares Val(x) with numeric text (a literal, an IN list, a text parameter) as numbers; SQLite
             // would compare a number with text, unless Val(x) has numeric affinity.
             sql = Regex.Replace(sql, @"\bval\s*\([^()]*\)(?=\s*(?:=|<>|>=|<=|<|>|(?:not\s+)?in\b))", "CAST($0 AS NUMERIC)", RegexOptions.IgnoreCase);
+            // Jet compares the text of LTrim/RTrim/Trim(x) with a number (or a list of numbers) as a number too.
+            sql = Regex.Replace(sql, @"\b[lr]?trim\s*\((?>[^()]+|\((?<d>)|\)(?<-d>))*(?(d)(?!))\)(?=\s*(?:=|<>|>=|<=|<|>|(?:not\s+)?in\s*\()\s*[-+]?\d)", "CAST($0 AS NUMERIC)", RegexOptions.IgnoreCase);
             var sb = new StringBuilder();
             var limits = new Stack<string>(); limits.Push(null);
             // Jet's & treats Null as "": a chain a & b & c becomes J_CAT(a, b, c). Jet's + joins two
