@@ -179,6 +179,7 @@ Partial Public Class ReportEssNet
                     TotQty = 0
                     TotFree = 0
                     TotAmt = 0
+                    LsType = ""
                     Lcnt = Lcnt + 1
                     Vlcnt = 1
                     For its = 3 To form1.MSHFlexGrid1.GET_Cols - 1
@@ -202,7 +203,7 @@ Partial Public Class ReportEssNet
                     Svf_Free = 0
                     Svf_Total = 0
                 End If
-                [Ctype] = rs.Fields("Type").Value
+                LsType = [Ctype]
                 If IsDBNull(rs.Fields("Type").Value) = False Then
                     I_Value = Val(rs.Fields("Type").Value)
                 Else
@@ -245,7 +246,7 @@ Partial Public Class ReportEssNet
                 Else
                     form1.MSHFlexGrid1.SET_TextMatrix(Lflag, F_Col, Val(Svf_Qty))
                 End If
-                form1.MSHFlexGrid1.SET_TextMatrix(Lflag, F_Col + 1) = Format(Val(Svf_Total), "########0.00")
+                form1.MSHFlexGrid1.SET_TextMatrix(Lflag, F_Col + 1, Format(Val(Svf_Total), "########0.00"))
                 'Keep Total of all Coloum
                 Lsgrp = VB.Split(form1.MSHFlexGrid1.GET_ColHeaderCaption(0, F_Col), ",")
                 Tot_Qty = Val(Lsgrp(0))

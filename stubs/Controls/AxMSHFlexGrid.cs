@@ -41,7 +41,8 @@ namespace AxMSHierarchicalFlexGridLib
         {
             public int Width = -1, Data;
             public short Align = 9, AlignFixed = -1;
-            public string Header = "", DataField = "";
+            public string DataField = "";
+            public readonly Dictionary<int, string> Header = new Dictionary<int, string>();
         }
 
         readonly List<RowData> rows = new List<RowData>();
@@ -343,8 +344,8 @@ namespace AxMSHierarchicalFlexGridLib
         public bool get_MergeRow(int Index) { return RowAt(Index).Merge; }
         public void set_MergeRow(int Index, bool Value) { RowAt(Index).Merge = Value; Changed(); }
         public Indexed2<string> ColHeaderCaption { get; private set; }
-        public string get_ColHeaderCaption(int BandNumber, int BandColIndex) { return Column(BandColIndex).Header; }
-        public void set_ColHeaderCaption(int BandNumber, int BandColIndex, string Value) { Column(BandColIndex).Header = Value ?? ""; }
+        public string get_ColHeaderCaption(int BandNumber, int BandColIndex) { string v; return Column(BandColIndex).Header.TryGetValue(BandNumber, out v) ? v : ""; }
+        public void set_ColHeaderCaption(int BandNumber, int BandColIndex, string Value) { Column(BandColIndex).Header[BandNumber] = Value ?? ""; }
         public Indexed2<string> DataField { get; private set; }
         public string get_DataField(int BandNumber, int BandColIndex) { return Column(BandColIndex).DataField; }
 
