@@ -21,4 +21,29 @@ Public Module Modal
     Public Function Ctl(ByVal f As Control, ByVal name As String) As Control
         Return f.Controls.Find(name, True)(0)
     End Function
+
+    ''' <summary>Answers the next date dialog with the period.</summary>
+    Public Sub Dates(ByVal d1 As String, ByVal d2 As String)
+        WhenShown("SK_FrmDateDialog", Sub(d)
+                                          Ctl(d, "MaskedTextBox1").Text = d1
+                                          Ctl(d, "MaskedTextBox2").Text = d2
+                                          d.Hide()
+                                      End Sub)
+    End Sub
+
+    ''' <summary>Answers the next selection dialogs (004's SK_FrmCusparty) in turn: each "grid:row:value" sets a tick (a name ticks that check box), then OK.</summary>
+    Public Sub Picks(ByVal ParamArray dialogs() As String)
+        WhenShown("SK_FrmCusparty", Sub(x)
+                                        For Each s As String In dialogs(0).Split(" "c)
+                                            Dim p() As String = s.Split(":"c)
+                                            If p.Length = 1 Then
+                                                CType(Ctl(x, s), CheckBox).Checked = True
+                                                Continue For
+                                            End If
+                                            CType(Ctl(x, "MSHFlexGrid" & p(0)), AxMSHierarchicalFlexGridLib.AxMSHFlexGrid).set_TextMatrix(CInt(p(1)), 1, p(2))
+                                        Next
+                                        If dialogs.Length > 1 Then Picks(dialogs.Skip(1).ToArray())
+                                        CType(Ctl(x, "Command1"), Button).PerformClick()
+                                    End Sub)
+    End Sub
 End Module

@@ -12,33 +12,8 @@ Public Class Issue28WorkerTests
 
     ''' <summary>Runs the entry as the menu does (the start's dates unless given), answering the selection dialogs in turn.</summary>
     Private Sub Run(entry As String, Optional useDates As Boolean = True, Optional dialogs As String() = Nothing)
-        If dialogs IsNot Nothing Then Answer(dialogs)
+        If dialogs IsNot Nothing Then Modal.Picks(dialogs)
         CallByName(New RalbeNix.ReportEssNet, entry, CallType.Method, f, t.Con.ConnectionString, useDates, If(useDates, New Date(2026, 12, 1), Today), If(useDates, New Date(2026, 12, 31), Today), 0, New Object(100, 20) {}, "op")
-    End Sub
-
-    ''' <summary>Answers the next selection dialogs in turn: each "grid:row:value" sets a tick (a name ticks that check box), then OK.</summary>
-    Private Sub Answer(ParamArray dialogs() As String)
-        Modal.WhenShown("SK_FrmCusparty", Sub(x)
-                                              For Each s As String In dialogs(0).Split(" "c)
-                                                  Dim p() As String = s.Split(":"c)
-                                                  If p.Length = 1 Then
-                                                      CType(Modal.Ctl(x, s), CheckBox).Checked = True
-                                                      Continue For
-                                                  End If
-                                                  CType(Modal.Ctl(x, "MSHFlexGrid" & p(0)), AxMSHierarchicalFlexGridLib.AxMSHFlexGrid).set_TextMatrix(CInt(p(1)), 1, p(2))
-                                              Next
-                                              If dialogs.Length > 1 Then Answer(dialogs.Skip(1).ToArray())
-                                              CType(Modal.Ctl(x, "Command1"), Button).PerformClick()
-                                          End Sub)
-    End Sub
-
-    ''' <summary>Answers the next date dialog with the period.</summary>
-    Private Shared Sub Dates(d1 As String, d2 As String)
-        Modal.WhenShown("SK_FrmDateDialog", Sub(d)
-                                                Modal.Ctl(d, "MaskedTextBox1").Text = d1
-                                                Modal.Ctl(d, "MaskedTextBox2").Text = d2
-                                                d.Hide()
-                                            End Sub)
     End Sub
 
     Private Function Row(i As Integer) As String
@@ -80,7 +55,7 @@ Public Class Issue28WorkerTests
         Moves()
         t.Con.Execute("update purchasedetail set qtyfree=5")
         t.Con.Execute("update saledetail set freequantity=1")
-        Dates("01/12/2026", "31/12/2026")
+        Modal.Dates("01/12/2026", "31/12/2026")
         Run("FreeSalesStockStatement", False, {"1:1:1"})
         Assert.Equal({"Group|Product|Free In|Free Out", "TABLET|PARACETAMOL|5.00|1.00", "Total TABLET||5.00|1.00", "Total||5.00|1.00"}, Rows())
     End Sub
@@ -112,7 +87,7 @@ Public Class Issue28WorkerTests
     Public Sub AllPartyOutstandingByDueDateKeepsTheTickedHQtr()
         t.Con.Execute("insert into sale (invno,invdate,pcode,gross,paid) values ('11',#12/05/2026#,7,100,0)")
         t.Con.Execute("insert into sale (invno,invdate,pcode,gross,paid) values ('12',#12/10/2026#,8,80,0)")
-        Dates("01/12/2026", "31/12/2026")
+        Modal.Dates("01/12/2026", "31/12/2026")
         ' HQtr wise, due date wise; then GAYA of the HQtrs (row 1), every bill series (none in the company: one blank row).
         Run("SK_AllPartyOutStandingReportHQRArea_Main", False, {"1:1:1 2:1:0 2:3:1", "2:1:1"})
         Assert.Equal({"HQtr|Party|Bill No|Date|Days|Bill Amount|Paid|Balance", "GAYA|SHYAM|12|10/12/2026|21|80.00|0.00|80.00", "Total GAYA|SHYAM||||80.00|0.00|80.00", "Total|||||80.00|0.00|80.00"}, Rows())

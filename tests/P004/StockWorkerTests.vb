@@ -38,22 +38,6 @@ Public Class StockWorkerTests
         End Using
     End Sub
 
-    ''' <summary>Answers the next selection dialogs in turn: each "grid:row:value" of a dialog sets a tick (a name ticks that check box), then OK.</summary>
-    Private Sub Answer(ParamArray dialogs() As String)
-        Modal.WhenShown("SK_FrmCusparty", Sub(x)
-                                              For Each t As String In dialogs(0).Split(" "c)
-                                                  Dim p() As String = t.Split(":"c)
-                                                  If p.Length = 1 Then
-                                                      CType(Modal.Ctl(x, t), Object).Checked = True
-                                                      Continue For
-                                                  End If
-                                                  CType(Modal.Ctl(x, "MSHFlexGrid" & p(0)), AxMSHierarchicalFlexGridLib.AxMSHFlexGrid).set_TextMatrix(CInt(p(1)), 1, p(2))
-                                              Next
-                                              If dialogs.Length > 1 Then Answer(dialogs.Skip(1).ToArray())
-                                              CType(Modal.Ctl(x, "Command1"), Button).PerformClick()
-                                          End Sub)
-    End Sub
-
     Private Function Row(i As Integer) As String
         Dim g = f.MSHFlexGrid1
         Return String.Join("|", Enumerable.Range(0, g.Cols).Select(Function(c) g.get_TextMatrix(i, c)))
@@ -67,7 +51,7 @@ Public Class StockWorkerTests
              "insert into sale (invno,invdate,pcode,gross,paid) values ('12',#10/22/2026#,7,500,0);" &
              "insert into sale (invno,invdate,pcode,gross,paid) values ('13',#12/01/2026#,8,300,0);" &
              "insert into transferout (invno,invdate,pcode,gross,paid) values ('T1',#12/02/2026#,7,200,0)")
-        Answer("1:1:1 1:2:0 2:1:1 2:2:0 2:3:0 2:4:0 2:5:0 3:1:0", "1:1:1 1:2:0")
+        Modal.Picks("1:1:1 1:2:0 2:1:1 2:2:0 2:3:0 2:4:0 2:5:0 3:1:0", "1:1:1 1:2:0")
         r.Sk_AgewisePartyOut_040210_Main(f, cs, True, d1, d2, 0, New Object(100, 20) {}, "op")
         Assert.Equal("Party|Bill No|Date|Days|Bill Amount|Paid|Balance|30 DAYS|31-60 DAYS|61-90 DAYS|> 90 DAYS", Row(0))
         Assert.Equal("RAM STORES|12|22/10/2026|70|500.00|0.00|500.00|0.00|0.00|500.00|0.00", Row(1))
@@ -85,7 +69,7 @@ Public Class StockWorkerTests
              "insert into saledetail (invno,pno1,quantity,freequantity) values ('11',5,2,0);" &
              "insert into sale (invno,invdate,pcode) values ('12',#01/05/2027#,22);" &
              "insert into saledetail (invno,pno1,quantity,freequantity) values ('12',3,4,0)")
-        Answer("1:1:0 1:2:0 1:3:1 2:1:0 2:2:1 3:1:0 3:2:0 3:3:1 3:4:0 3:5:0")
+        Modal.Picks("1:1:0 1:2:0 1:3:1 2:1:0 2:2:1 3:1:0 3:2:0 3:3:1 3:4:0 3:5:0")
         r.SalesStockStatementAll(f, cs, True, d1, d2, 0, New Object(100, 20) {}, "op")
         Assert.Equal("Group|Product|Rate|Opening|Purchase|Free In|Sale/Tr.Out|Free Out|Closing|Value", Row(0))
         Assert.Equal("LIQ|BETADINE|9.00|9.00|0.00|0.00|2.00|0.00|7.00|63.00", Row(1))
@@ -107,7 +91,7 @@ Public Class StockWorkerTests
              "insert into saledetail (invno,pno1,quantity,amount,tax) values ('13',4,5,50,6);" &
              "insert into transferout (invno,invdate,pcode) values ('T1',#12/05/2026#,8);" &
              "insert into transferoutdetail (invno,pno1,quantity,amount,tax) values ('T1',4,1,10,1)")
-        Answer("1:1:1 1:2:0")
+        Modal.Picks("1:1:1 1:2:0")
         r.RG_HSNBillCopyDateWise_Main(f, cs, True, d1, d2, 0, New Object(100, 20) {}, "op")
         Assert.Equal("Date|Bill No|Type|Party|GST No|HSN Code|UQC|Qty|Free|Taxable Value|CGST|SGST|IGST|Total Tax", Row(0))
         Assert.Equal("05/12/2026|11|SALE|RAM STORES|GST7|3003||2.00|0.00|100.00|6.00|6.00|0.00|12.00", Row(1))
@@ -127,7 +111,7 @@ Public Class StockWorkerTests
              "insert into saledetail (invno,pno1,quantity,amount,tax,taxper) values ('11',5,2,100,5,5);" &
              "insert into journaldetail (mno,mdate,pcode,cramount,dramount) values ('J1',#12/15/2026#,31,10,0)")
         GetType(RalbeNix.ReportEssNet).Assembly.GetType("RalbeNix.Module1").GetField("UseReportDateUniv").SetValue(Nothing, True)
-        Answer("1:1:1 1:2:0 2:1:1 Check1")
+        Modal.Picks("1:1:1 1:2:0 2:1:1 Check1")
         r.RG_TaxQTRreport(f, cs, d1, d2)
         Assert.Equal("Type|HSN Code|UQC|Qty|Free|Taxable Value|CGST|SGST|IGST|Total Tax", Row(0))
         Assert.Equal("JOURNAL|GST 12%||0.00|0.00|0.00|0.00|0.00|0.00|10.00", Row(1))
@@ -144,7 +128,7 @@ Public Class StockWorkerTests
         m.GetField("cdt1").SetValue(Nothing, d1)
         m.GetField("cdt2").SetValue(Nothing, d2)
         ' Sale rate; "With Free" unticked; "Do Not Display Row For Total Column" ticked.
-        Answer("1:1:1", "1:1:0 1:2:1 4:1:0 Check1")
+        Modal.Picks("1:1:1", "1:1:0 1:2:1 4:1:0 Check1")
         r.SalesStockStatementGroupCompanyDateWise(f, cs, True, d1, d2, 0, New Object(100, 20) {}, "op")
         Assert.Equal("Company|Date|In|Out|Balance|In Value|Out Value|Value Balance", Row(0))
         Assert.Equal("ALPHA PHARMA|Opening|0.00|0.00|60.00|0.00|0.00|1560.00", Row(1))
@@ -158,7 +142,7 @@ Public Class StockWorkerTests
         Exec("insert into unitname (sno,unitname) values (1,'BOX');update product set unit='STRIP' where pno1=3;" &
              "insert into stock (pno1,batchno,quantity) values (4,'C2',0);" &
              "insert into stock (pno1,batchno,quantity,purchaserate) values (5,'D2',-3,9)")
-        Answer("1:1:1 1:2:0 1:3:1 2:1:1 2:2:0 Check1")
+        Modal.Picks("1:1:1 1:2:0 1:3:1 2:1:1 2:2:0 Check1")
         r.StockStatusEvaluation(f, cs, True, d1, d2, 0, New Object(100, 20) {}, "op")
         Assert.Equal("Group|Product|Unit|Batch|Exp Date|Qty|Pur Rate|Pur Eval|Sale Rate|Sale Eval|MRP|MRP Eval", Row(0))
         Assert.Equal("LIQ|BETADINE||D1||7.00|9.00|63.00|9.00|63.00|0.00|0.00", Row(1))

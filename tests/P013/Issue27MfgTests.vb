@@ -1,51 +1,18 @@
-Imports System.Data.OleDb
 Imports Xunit
 
 ' Issue 27: 013's reports whose SQL the data stand-in runs as Jet does, from the report window's
 ' menus on a manufacturing file and its company file of their own.
 Public Class Issue27MfgTests
-    Implements IDisposable
-    Private Shared ReadOnly Dir As String = IO.Path.GetFullPath("i27" & Guid.NewGuid().ToString("N").Substring(0, 8))
-    Private ReadOnly cs As String = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & (Dir & "/pmsM1.accdb").Replace("/", "\")
-    Private ReadOnly mainCs As String = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & (Dir & "/pms1.accdb").Replace("/", "\")
-    Private ReadOnly f As GaldaNex.pmsdisplayMfgNew
+    Inherits MfgWindowTest
 
     Public Sub New()
-        IO.Directory.CreateDirectory(Dir)
-        JetStandIn.Jet.CreateDatabase(Dir & "/pmsM1.accdb", SchemaScript("pmsM.sql"))
-        JetStandIn.Jet.CreateDatabase(Dir & "/pms1.accdb", SchemaScript("pms.sql"))
-        Call New GaldaNex.ReportEssMfg().InitializeConString(mainCs, cs)
-        f = New GaldaNex.pmsdisplayMfgNew
+        MyBase.New(False)
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        f.Dispose()
-        OleDbConnection.ReleaseObjectPool()
-        IO.Directory.Delete(Dir, True)
-    End Sub
-
-    Private Shared Sub Exec(conStr As String, sql As String)
-        Using c As New OleDbConnection(conStr)
-            c.Open()
-            For Each s As String In sql.Split(";"c)
-                Call New OleDbCommand(s, c).ExecuteNonQuery()
-            Next
-        End Using
-    End Sub
-
-    Private Function Rows() As List(Of String)
-        Return f.dg.Rows.Cast(Of DataGridViewRow).Select(Function(x) String.Join("|", x.Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value & ""))).ToList()
-    End Function
-
-    ''' <summary>Clicks a menu item, answers its date dialog and accepts its pick lists (n of them), ticking the rows of these texts.</summary>
-    Private Sub Run(item As String, d1 As String, d2 As String, n As Integer, ParamArray ticks() As String)
-        Modal.WhenShown("SK_FrmDateDialog", Sub(d)
-                                                Modal.Ctl(d, "MaskedTextBox1").Text = d1
-                                                Modal.Ctl(d, "MaskedTextBox2").Text = d2
-                                                d.Hide()
-                                            End Sub)
+    Private Overloads Sub Run(item As String, d1 As String, d2 As String, n As Integer, ParamArray ticks() As String)
+        Modal.Dates(d1, d2)
         Pick(n, ticks)
-        CType(f.GetType().GetProperty(item, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic).GetValue(f), ToolStripMenuItem).PerformClick()
+        Click(item)
     End Sub
 
     Private Sub Pick(n As Integer, ticks() As String)

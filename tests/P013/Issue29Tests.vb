@@ -2,61 +2,9 @@ Imports System.Data.OleDb
 Imports Xunit
 
 ' Issue 29: 013's openings of a later period, legends, Stock Group Wise processing and the saved
-' column position, through the menus of the report window pmsdisplayMfgNew (files as in Issue24MfgWindowTests).
+' column position, through the menus of the report window pmsdisplayMfgNew (MfgWindowTest).
 Public Class Issue29Tests
-    Implements IDisposable
-    Private Shared ReadOnly Dir As String = IO.Path.GetFullPath("i29" & Guid.NewGuid().ToString("N").Substring(0, 8))
-    Private ReadOnly cs As String = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & (Dir & "/pmsM1.accdb").Replace("/", "\")
-    Private ReadOnly mainCs As String = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & (Dir & "/pms1.accdb").Replace("/", "\")
-    Private ReadOnly f As GaldaNex.pmsdisplayMfgNew
-    Private Processing As Boolean
-
-    Public Sub New()
-        IO.Directory.CreateDirectory(Dir)
-        JetStandIn.Jet.CreateDatabase(Dir & "/pmsM1.accdb", SchemaScript("pmsM.sql"))
-        JetStandIn.Jet.CreateDatabase(Dir & "/pms1.accdb", SchemaScript("pms.sql"))
-        Exec(mainCs, "insert into Product (pno1,pname,Groupname) values (1,'PARACETAMOL','TABLET'); insert into Product (pno1,pname,Groupname) values (2,'STARCH','RAW')")
-        Call New GaldaNex.ReportEssMfg().InitializeConString(mainCs, cs)
-        f = New GaldaNex.pmsdisplayMfgNew
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        f.Dispose()
-        OleDbConnection.ReleaseObjectPool()
-        IO.Directory.Delete(Dir, True)
-    End Sub
-
-    Private Sub Exec(conStr As String, sql As String)
-        Using c As New OleDbConnection(conStr)
-            c.Open()
-            For Each s As String In sql.Split(";"c)
-                Call New OleDbCommand(s, c).ExecuteNonQuery()
-            Next
-        End Using
-    End Sub
-
-    Private Function Rows() As List(Of String)
-        Return f.dg.Rows.Cast(Of DataGridViewRow).Select(Function(x) String.Join("|", x.Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value & ""))).ToList()
-    End Function
-
-    ''' <summary>Clicks a menu item of the report window, answering its date dialog and pick lists (ticking the rows of these texts, and the processing box when Processing).</summary>
-    Private Sub Run(item As String, d1 As String, d2 As String, ParamArray ticks() As String)
-        If d1 IsNot Nothing Then Modal.WhenShown("SK_FrmDateDialog", Sub(d)
-                                                                       Modal.Ctl(d, "MaskedTextBox1").Text = d1
-                                                                       Modal.Ctl(d, "MaskedTextBox2").Text = d2
-                                                                       d.Hide()
-                                                                   End Sub)
-        If ticks.Length > 0 Then Modal.WhenShown("JK_FrmCusparty", Sub(p)
-                                                                     For Each g As String In {"DataGridView1", "DataGridView2", "DataGridView3"}
-                                                                         For Each r As DataGridViewRow In CType(Modal.Ctl(p, g), DataGridView).Rows
-                                                                             r.Cells(0).Value = ticks.Contains(r.Cells(1).Value & "")
-                                                                         Next
-                                                                     Next
-                                                                     CType(Modal.Ctl(p, "Check1"), CheckBox).Checked = Processing
-                                                                     CType(Modal.Ctl(p, "Command1"), Button).PerformClick()
-                                                                 End Sub)
-        CType(f.GetType().GetProperty(item, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic).GetValue(f), ToolStripMenuItem).PerformClick()
-    End Sub
+    Inherits MfgWindowTest
 
     <Fact>
     Public Sub GroupSummaryOfMayOpensWithAprilsMovements()
