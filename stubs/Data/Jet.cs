@@ -385,7 +385,10 @@ namespace JetStandIn
                 if (ch == '+')
                 {
                     var nt = nextTok(i + 1); var f = cat.Peek();
-                    if (lastTok == "'" || nt == "'" || nt == "\"" || !(lastTok == "x" || lastTok == ")" || lastTok.Length == 1 && char.IsDigit(lastTok[0]) || lastTok == "w" && !CatStop.Contains(lastWord))) sb.Append(lastTok == "'" || nt == "'" || nt == "\"" ? "||" : "+");
+                    bool literal = lastTok == "'" || nt == "'" || nt == "\"";
+                    bool operand = lastTok == "x" || lastTok == ")" || lastTok.Length == 1 && char.IsDigit(lastTok[0]) || lastTok == "w" && !CatStop.Contains(lastWord);
+                    if (literal) sb.Append("||");
+                    else if (!operand) sb.Append('+');  // a sign, not an operator between two operands
                     else { if (f[3] == 0) { sb.Insert(f[2], " J_ADD("); f[3] = 1; } sb.Append(','); }
                     i++; lastTok = "+"; continue;
                 }
