@@ -195,7 +195,7 @@ Partial Module pmsMdlGSTReports
                     tstr99SQL = "(" & tstr99SQL & ") AS " & txStr8SQL : tstr3 = "SUM(" & txStr8SQL & ")"
                 End If
                 If IGSTSQL = "" Then
-                    IGSTSQL = "0 AS " & tstr11SQL : tstr4 = 0
+                    IGSTSQL = "0 AS " & tstr11SQL : tstr4 = 0 : IGSTSQLVAL = "0>0"
                 Else
                     IGSTSQL = "(" & IGSTSQL & ") AS " & tstr11SQL : tstr4 = "SUM(" & tstr11SQL & ")"
                 End If

@@ -290,7 +290,7 @@ CR:
                                                     Less = dtbDiscount.Rows(0).Item("lessby") : Dis = dtbDiscount.Rows(0).Item("cash") : Dis1 = dtbDiscount.Rows(0).Item("credit") : Dis2 = dtbDiscount.Rows(0).Item("credit2") : Dis3 = dtbDiscount.Rows(0).Item("credit3")
                                                     RsDis = dtbDiscount.Rows(0).Item("rsdis") : RsDisAmt = dtbDiscount.Rows(0).Item("disamt")
                                                 Else
-                                                    Query1 = "select discount.* from " & An & ".discount where partycode=0 and companycode=0 and prodcode=0 and (LEN(LTRIM(RTRIM(groupname)))=0 or Groupname=Null) And Statecode =0 And FromAmt=0 And ToAmt=0 "
+                                                    Query1 = "select discount.* from discount where partycode=0 and companycode=0 and prodcode=0 and (LEN(LTRIM(RTRIM(groupname)))=0 or Groupname=Null) And Statecode =0 And FromAmt=0 And ToAmt=0 "
                                                     dtbDiscount.Dispose()
                                                     dtbDiscount.Clear()
                                                     dtbDiscount = New DataTable
@@ -311,11 +311,11 @@ CR:
             End If
         End If
 Donothing:
-        ' ListDictionary compares keys exactly, so callers must use this casing: less, dis, Dis1,
-        ' dis2, dis3, RsDis, disamt.
+        ' ListDictionary compares keys exactly, so callers must use this casing: less, dis, dis1,
+        ' dis2, dis3, rsdis, disamt.
         Dim DVal, ValDV As Collections.Specialized.ListDictionary
         DVal = New Collections.Specialized.ListDictionary : ValDV = New Collections.Specialized.ListDictionary
-        DVal.Add("less", Less) : DVal.Add("dis", Dis) : DVal.Add("Dis1", Dis1) : DVal.Add("dis2", Dis2) : DVal.Add("dis3", Dis3) : DVal.Add("RsDis", RsDis) : DVal.Add("disamt", RsDisAmt)
+        DVal.Add("less", Less) : DVal.Add("dis", Dis) : DVal.Add("dis1", Dis1) : DVal.Add("dis2", Dis2) : DVal.Add("dis3", Dis3) : DVal.Add("rsdis", RsDis) : DVal.Add("disamt", RsDisAmt)
         Return DVal
     End Function
 End Class
