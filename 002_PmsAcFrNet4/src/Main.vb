@@ -43,9 +43,6 @@ Public Class Main
             Sk_RefreshProdSelRsd(T3, T4)
             pmsCheckGSTActive()
         End If
-        ' A fresh instance is built before the scan only so its Name can be read; it is not shown
-        ' yet, so it never matches itself in OpenForms.
-        Form7 = New Form7JK
         If UseMultiWindow = True Then
         Else
             ' This runs only when multi-window mode is off. Any open form with the same name
@@ -59,6 +56,7 @@ Public Class Main
                 End If
             Next
         End If
+        Form7 = New Form7JK
         If IsNothing(mdiparent) = False Then Form7.MdiParent = mdiparent
         VoucherLoad(Form7, Nothing, Nothing, "")
         Form7.Text2.Text = Format(Date.Now, "dd/MM/yyyy")
