@@ -166,6 +166,7 @@ Partial Public Class ReportEssNet
                         form1.MSHFlexGrid1.SET_ColHeaderCaption(0, its, "0,0")
                     Next
                     Lcnt = 0
+                    LsProduct = ""
                     TotalCount = TotalCount + 1
                 End If
                 LsPcode = rs.Fields("Party").Value

@@ -728,10 +728,11 @@ namespace JetStandIn
             using (var r = cmd.ExecuteReader())
             {
                 int first = rs.Table != null ? 1 : 0;
+                var dates = AggregateDates(cmd, r);
                 for (int k = first; k < r.FieldCount; k++)
                 {
                     rs.Names.Add(r.GetName(k));
-                    Type t; try { t = r.GetFieldType(k); } catch { t = typeof(object); }
+                    Type t; try { t = dates.Contains(k) ? typeof(DateTime) : r.GetFieldType(k); } catch { t = typeof(object); }
                     rs.Types.Add(t);
                     var dt = ""; try { dt = r.GetDataTypeName(k) ?? ""; } catch { }
                     var sm = Regex.Match(dt, @"\((\d+)"); rs.Sizes.Add(sm.Success ? int.Parse(sm.Groups[1].Value) : t == typeof(string) ? 255 : 8);
@@ -744,6 +745,7 @@ namespace JetStandIn
                         object v; try { v = r.GetValue(k); } catch { v = r.IsDBNull(k) ? DBNull.Value : (object)r.GetString(k); }
                         if (v is float f) v = (double)f;
                         if (v is long l && rs.Types[k - first] == typeof(int) && l >= int.MinValue && l <= int.MaxValue) v = (int)l;
+                        if (v is string s && dates.Contains(k)) v = Jet.ParseDate(s) ?? (object)s;
                         row[k - first] = v;
                     }
                     rs.Rows.Add(row);
@@ -751,6 +753,30 @@ namespace JetStandIn
                 }
             }
             return rs;
+        }
+
+        /// <summary>
+        /// Columns that Jet types as a date and SQLite leaves without a declared type: First, Last,
+        /// Min or Max over a date column, also read through a derived table. SQLite declares a column
+        /// of a derived table as its source column, so the query is prepared again without these
+        /// aggregates and a column then declared as a date is one.
+        /// </summary>
+        static HashSet<int> AggregateDates(SqliteCommand cmd, SqliteDataReader r)
+        {
+            var dates = new HashSet<int>(); var agg = new Regex(@"\b(J_FIRST|J_LAST|MIN|MAX)\s*\(", RegexOptions.IgnoreCase);
+            try
+            {
+                if (!agg.IsMatch(cmd.CommandText) || Enumerable.Range(0, r.FieldCount).All(k => (r.GetDataTypeName(k) ?? "") != "")) return dates;
+                using (var e = (SqliteCommand)cmd.Clone())
+                {
+                    e.CommandText = agg.Replace(cmd.CommandText, "(");
+                    using (var p = e.ExecuteReader(CommandBehavior.SchemaOnly))
+                        for (int k = 0; k < Math.Min(p.FieldCount, r.FieldCount); k++)
+                            if ((r.GetDataTypeName(k) ?? "") == "" && Regex.IsMatch(p.GetDataTypeName(k) ?? "", @"(?i)^(DATE|DATETIME|TIME|TIMESTAMP|SMALLDATE)\b")) dates.Add(k);
+                }
+            }
+            catch { }
+            return dates;
         }
 
         public int Ordinal(string name)

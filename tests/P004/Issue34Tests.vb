@@ -1,0 +1,41 @@
+Imports Xunit
+
+' Issue 34: two of 004's report entries as the start's Reports menu runs them into 002's report window,
+' over December 2026, their selection dialogs accepted as a user would.
+Public Class Issue34Tests
+    Private ReadOnly f As New PmsAcFrNet4.Form11JK With {.StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-3000, 0)}
+
+    Private Function Shown() As String
+        Shown = ""
+        For i As Integer = 1 To f.MSHFlexGrid1.Rows - 1
+            For j As Integer = 0 To f.MSHFlexGrid1.Cols - 1
+                Shown &= f.MSHFlexGrid1.get_TextMatrix(i, j) & "|"
+            Next
+            Shown &= vbLf
+        Next
+    End Function
+
+    ''' <summary>Company/Product Wise Debit Register: SHYAM's first product is RAM's last (PARACETAMOL), and still gets its own row (20 / 200.00) under his name.</summary>
+    <Fact>
+    Public Sub DebitRegisterStartsTheProductsAgainForTheNextParty()
+        Dim t As New P002Db("insert into party (pcode,pname,accounttype) values (8,'CIPLA LTD',2)", "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)",
+            "insert into party (pcode,pname,accounttype) values (9,'SHYAM MEDICALS',1)", "insert into product (pno1,pname,company,groupname) values (3,'PARACETAMOL','8','TABLET')",
+            "insert into sale (invno,invdate,pcode,type) values (11,#12/05/2026#,7,'SALE')", "insert into saledetail (invno,pno1,batchno,quantity,rate,discount) values (11,3,'B1',10,10,0)",
+            "insert into sale (invno,invdate,pcode,type) values (12,#12/07/2026#,9,'SALE')", "insert into saledetail (invno,pno1,batchno,quantity,rate,discount) values (12,3,'B1',20,10,0)")
+        Modal.Picks("3:2:1")
+        Call New RalbeNix.ReportEssNet().SK_MonthlyPartyReportnew_Main(f, t.Con.ConnectionString, True, New Date(2026, 12, 1), New Date(2026, 12, 31), 0, New Object(100, 20) {}, "op")
+        Assert.Contains("SHYAM MEDICALS||||||||" & vbLf & "PARACETAMOL|TABLET|CIPLA LTD|20|200.00|", Shown())
+    End Sub
+
+    ''' <summary>Sale Report Product Wise: PUR DATE is the batch's last purchase date (Last over a date column, read through a derived table).</summary>
+    <Fact>
+    Public Sub SaleReportProductWiseShowsTheLastPurchaseDate()
+        Dim t As New P002Db("insert into party (pcode,pname,accounttype) values (8,'CIPLA LTD',2)", "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)",
+            "insert into product (pno1,pname,company,saleable) values (3,'PARACETAMOL','8',1)",
+            "insert into purchase (sno,sdate,type,invno,invdate,pcode) values ('5',#11/25/2026#,'PUR','P-1',#11/25/2026#,8)", "insert into purchasedetail (sno,pno1,batchno,qtybilled) values ('5',3,'B1',50)",
+            "insert into sale (invno,invdate,pcode,type) values ('11',#12/05/2026#,7,'SALE')", "insert into saledetail (invno,pno1,batchno,quantity,rate,amount) values ('11',3,'B1',10,50,500)")
+        Modal.Picks("3:2:1", "1:1:0")
+        Call New RalbeNix.ReportEssNet().PartyProductByInvoice_mAIN(f, t.Con.ConnectionString, True, New Date(2026, 12, 1), New Date(2026, 12, 31), 0, New Object(100, 20) {}, "op")
+        Assert.Contains("SALE-11|05/12/26|PARACETAMOL|B1 []|10|0|50.00|500.00|0.00||0.00||||25/11/26|", Shown())
+    End Sub
+End Class
