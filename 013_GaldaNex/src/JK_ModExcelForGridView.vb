@@ -539,7 +539,7 @@ ErrHnd:
 
     ''' <summary>
     ''' Slot 0 of SArr holds the header row, and grid row n goes to slot n + 1. For example,
-    ''' RowCount 5 gives slots 0 to 6, writes grid rows 0 to 3 into slots 1 to 4, and prints slots 0
+    ''' RowCount 5 gives slots 0 to 6, writes grid rows 0 to 4 into slots 1 to 5, and prints slots 0
     ''' to 5.
     ''' </summary>
     Public Sub ExportToHTMLKOnDgv(ByVal target As DataGridView)
@@ -601,8 +601,7 @@ ErrHnd:
         RltRow = -1
         CRow = 0
         colY = 1
-        ' The loop runs RRw - 1 times, so the last grid row is not exported.
-        For I = 0 To RRw - (2 - ColV)
+        For I = 0 To RRw - (1 - ColV)
 
             colY = RW + XLtRow + Xr
             RltRow = -1
@@ -699,7 +698,7 @@ Err_Handler:
         RltRow = -1
         CRow = 0
         colY = 1
-        For K = 0 To RRw - (2 - ColV)
+        For K = 0 To RRw - (1 - ColV)
 
             colY = RW + XLtRow + Xr
             RltRow = -1
@@ -772,7 +771,7 @@ Err_Handler:
         RltRow = -1
         CRow = 0
         colY = 1
-        For K = 0 To RRw - (2 - ColV)
+        For K = 0 To RRw - (1 - ColV)
 
             colY = RW + XLtRow + Xr
             RltRow = -1

@@ -104,18 +104,18 @@ Partial Public Class ReportEssMfg
                         Exit Sub
                     End If
 
-                    If Mdt.Rows(i_Lop1).Item("Pno1") = False Then
+                    If IsDBNull(Mdt.Rows(i_Lop1).Item("Pno1")) = False Then
                         rs3 = Mdt.Rows(i_Lop1).Item("Pno1")
                     Else
                         rs3 = ""
                     End If
-                    If Mdt.Rows(i_Lop1).Item("Rate") = False Then
+                    If IsDBNull(Mdt.Rows(i_Lop1).Item("Rate")) = False Then
                         ORate = Format(Mdt.Rows(i_Lop1).Item("Rate"), "########0.00")
                     Else
                         ORate = "0.00"
                     End If
 
-                    If Mdt.Rows(i_Lop1).Item("Batchno") = False Then
+                    If IsDBNull(Mdt.Rows(i_Lop1).Item("Batchno")) = False Then
                         rs4 = Mdt.Rows(i_Lop1).Item("Batchno")
                     Else
                         rs4 = ""
@@ -130,12 +130,13 @@ Partial Public Class ReportEssMfg
                         adotemp.SelectCommand = New OleDbCommand(rs, conn)
                         adotemp.SelectCommand.Parameters.AddWithValue("@Pno1", rs3 & "")
                         adotemp.SelectCommand.Parameters.AddWithValue("@Batchno", LTrim(RTrim(rs4)))
+                        Pdt = New DataTable
                         adotemp.Fill(Pdt)
 
                         RS1 = Pdt.Rows.Count
                         If RS1 > 0 Then
 
-                            If Pdt.Rows(0).Item("Strate") = False Then
+                            If IsDBNull(Pdt.Rows(0).Item("Strate")) = False Then
                                 StrMrp = Format(Pdt.Rows(0).Item("Strate"), "########0.00")
                             Else
                                 StrMrp = "0.00"
@@ -229,7 +230,7 @@ Partial Public Class ReportEssMfg
         End If
 
         rs = "" & rs & " UNION " & Tquery1 & " UNION " & tquery2 & ""
-        rs = "Select * From (" & rs & ") Where Company In (" & P_TComp & ")"
+        rs = "Select * From (" & rs & ") Where Company In (" & P_TComp & ") Order By Company,Product,Batchno,Type1,Type"
 
         adotemp.SelectCommand = New OleDbCommand(rs, conn)
         Mdt = New DataTable

@@ -391,9 +391,9 @@ Partial Public Class ReportEssMfg
 								For J = 3 To dtMain.Columns.Count - 5
 									If Val(dtMain.Columns(J).Caption) > 0 Then
 										rateNo = Val(dtMain.Columns(J).Caption) - 1
+										dRow(J) = l_RateWise_QtyB(rateNo)
+										dRow(J + 1) = VB.Format(Val(l_RateWise_AmountB(rateNo)), "########0.00")
 									End If
-									dRow(J) = l_RateWise_QtyB(rateNo)
-									dRow(J + 1) = VB.Format(Val(l_RateWise_AmountB(rateNo)), "########0.00")
 								Next
 							End If
 							tColcnt = dtMain.Columns.Count - 1
@@ -444,9 +444,9 @@ Partial Public Class ReportEssMfg
 							For J = 3 To dtMain.Columns.Count - 5
 								If Val(dtMain.Columns(J).Caption) > 0 Then
 									rateNo = Val(dtMain.Columns(J).Caption) - 1
+									dRow(J) = l_RateWise_QtyG(rateNo)
+									dRow(J + 1) = VB.Format(Val(l_RateWise_AmountG(rateNo)), "########0.00")
 								End If
-								dRow(J) = l_RateWise_QtyG(rateNo)
-								dRow(J + 1) = VB.Format(Val(l_RateWise_AmountG(rateNo)), "########0.00")
 							Next
 						End If
 						tColcnt = dtMain.Columns.Count - 1
