@@ -108,6 +108,9 @@ namespace JetStandIn
             double r; return double.TryParse(t, NumberStyles.Float, Inv, out r) ? r : 0;
         }
 
+        /// <summary>A declared column type that holds dates.</summary>
+        public static readonly Regex DateType = new Regex(@"(?i)^(DATE|DATETIME|TIME|TIMESTAMP|SMALLDATE)\b");
+
         /// <summary>Parses a date the way Jet reads #literals#: ISO, else month/day/year (day/month when the month is over 12).</summary>
         public static DateTime? ParseDate(object o)
         {
@@ -238,7 +241,7 @@ namespace JetStandIn
                                 sb.Append("CREATE TRIGGER [jy_" + t + "_" + col + "_i] AFTER INSERT ON [" + t + "]" + yes);
                                 sb.Append("CREATE TRIGGER [jy_" + t + "_" + col + "_u] AFTER UPDATE OF [" + col + "] ON [" + t + "]" + yes);
                             }
-                            if (!Regex.IsMatch(Convert.ToString(r[2]), @"(?i)^(DATE|DATETIME|TIME|TIMESTAMP|SMALLDATE)\b")) continue;
+                            if (!DateType.IsMatch(Convert.ToString(r[2]))) continue;
                             string when = " WHEN typeof(NEW.[" + col + "])='text' AND NEW.[" + col + "] NOT GLOB '[0-9][0-9][0-9][0-9]-[0-9][0-9]-[0-9][0-9]*' BEGIN UPDATE [" + t + "] SET [" + col + "]=J_DATENORM(NEW.[" + col + "]) WHERE rowid=NEW.rowid; END;";
                             sb.Append("CREATE TRIGGER [jd_" + t + "_" + col + "_i] AFTER INSERT ON [" + t + "]" + when);
                             sb.Append("CREATE TRIGGER [jd_" + t + "_" + col + "_u] AFTER UPDATE OF [" + col + "] ON [" + t + "]" + when);
@@ -755,6 +758,8 @@ namespace JetStandIn
             return rs;
         }
 
+        static readonly Regex Aggregates = new Regex(@"\b(J_FIRST|J_LAST|MIN|MAX)\s*\(", RegexOptions.IgnoreCase);
+
         /// <summary>
         /// Columns that Jet types as a date and SQLite leaves without a declared type: First, Last,
         /// Min or Max over a date column, also read through a derived table. SQLite declares a column
@@ -763,16 +768,16 @@ namespace JetStandIn
         /// </summary>
         static HashSet<int> AggregateDates(SqliteCommand cmd, SqliteDataReader r)
         {
-            var dates = new HashSet<int>(); var agg = new Regex(@"\b(J_FIRST|J_LAST|MIN|MAX)\s*\(", RegexOptions.IgnoreCase);
+            var dates = new HashSet<int>();
             try
             {
-                if (!agg.IsMatch(cmd.CommandText) || Enumerable.Range(0, r.FieldCount).All(k => (r.GetDataTypeName(k) ?? "") != "")) return dates;
+                if (!Aggregates.IsMatch(cmd.CommandText) || Enumerable.Range(0, r.FieldCount).All(k => (r.GetDataTypeName(k) ?? "") != "")) return dates;
                 using (var e = (SqliteCommand)cmd.Clone())
                 {
-                    e.CommandText = agg.Replace(cmd.CommandText, "(");
+                    e.CommandText = Aggregates.Replace(cmd.CommandText, "(");
                     using (var p = e.ExecuteReader(CommandBehavior.SchemaOnly))
                         for (int k = 0; k < Math.Min(p.FieldCount, r.FieldCount); k++)
-                            if ((r.GetDataTypeName(k) ?? "") == "" && Regex.IsMatch(p.GetDataTypeName(k) ?? "", @"(?i)^(DATE|DATETIME|TIME|TIMESTAMP|SMALLDATE)\b")) dates.Add(k);
+                            if ((r.GetDataTypeName(k) ?? "") == "" && Jet.DateType.IsMatch(p.GetDataTypeName(k) ?? "")) dates.Add(k);
                 }
             }
             catch { }

@@ -12,30 +12,7 @@ Public Class Issue30ConvertTests
 
     <Fact>
     Public Sub OrderOfAGstProductBecomesAnInvoiceLineWithItsTax()
-        db.Exec("update parameter set multidiscount=0,negativebilling=0,defaultcashcredit=0,decimalupto=2,AutoSchemeSaleFrom='0',nearexpirydays='0'",
-                "insert into billseries (billtype,invoicetype,serialno,seriesname) values ('SALE',1,1,'A')",
-                "insert into party (pcode,pname,accounttype) values (20,'RAM STORES',1)",
-                "insert into taxplan (taxname,account,[percent],taxsur,afterbefore,taxonrate,taxonfree,calculateon,orderby) values ('GST 18%',101,9,1,1,1,0,2,1)",
-                "insert into taxplan (taxname,account,[percent],taxsur,afterbefore,taxonrate,taxonfree,calculateon,orderby) values ('GST 18%',102,9,1,1,1,0,2,2)",
-                "insert into product (pno1,pname,salerate,mrp,saletax) values (1,'SOAP',25,30,'GST 18%')",
-                "insert into stock (pno1,batchno,quantity,salerate,mrp,entdate) values (1,'B1',50,25,30,#01/01/2024#)",
-                "insert into orderin (sno,[date],pcode,noofitem,gross) values ('7',#06/10/2024#,20,1,250)",
-                "insert into orderindetail (sno,pno1,quantity,rate,releaseqty,batchno) values ('7',1,10,25,0,'B1')")
-        Using c As New OleDb.OleDbConnection(db.VatCs)
-            c.Open()
-            Call New OleDb.OleDbCommand("insert into invnolist (invno,SeriesName,csno,usingstatus) values ('A1','A',1,0)", c).ExecuteNonQuery()
-        End Using
-        Call New belteRel.Main().InitializeSession(db.Cs, db.VatCs, "op1", #6/10/2024#, #10:00:00 AM#, False, 0)
-        Call New dorteZa.xmlUtility().pmsShowComfed(db.Cs, 1, db.VatCs)
-        Dim f As Form = Application.OpenForms.Cast(Of Form).Last(Function(x) x.GetType().Name = "pmsFrmOderInToSale")
-        CType(Ctl(f, "dtp"), DateTimePicker).Value = #6/10/2024#
-        CType(Ctl(f, "dtf"), DateTimePicker).Value = #6/10/2024#
-        CType(Ctl(f, "btnShow"), Button).PerformClick()
-        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Ctl(f, "dgParty"), {New KeyEventArgs(Keys.F3)})
-        WhenShown("MessageBoxForm", Sub(m) m.DialogResult = DialogResult.No)
-        CType(Ctl(f, "btnExportToSale"), Button).PerformClick()
-        f.Close()
-        Dim sd = db.Rows("select taxper, tax from saledetail where invno='A1'")
-        Assert.Equal("GST 18%|45", sd.Rows(0)(0) & "|" & sd.Rows(0)(1))
+        Dim sd = db.ConvertOrder()
+        Assert.Equal("GST 18%|45", sd("taxper") & "|" & sd("tax"))
     End Sub
 End Class

@@ -45,18 +45,6 @@ Public Class Issue35Tests
         Assert.Equal({"250", "600.00", "40", "120.00"}, {"OP QTY", "OP AMT", "PR In", "PR In AMT"}.Select(Function(c) Cell("COMPANY TOTAL", c)))
     End Sub
 
-    Private Sub Pick(n As Integer, ParamArray ticks() As String)
-        Modal.WhenShown("JK_FrmCusparty", Sub(p)
-                                              For Each g As String In {"DataGridView1", "DataGridView2", "DataGridView3", "DataGridView4"}
-                                                  For Each r As DataGridViewRow In CType(Modal.Ctl(p, g), DataGridView).Rows
-                                                      r.Cells(0).Value = ticks.Contains(r.Cells(1).Value & "")
-                                                  Next
-                                              Next
-                                              If n > 1 Then Pick(n - 1, ticks)
-                                              CType(Modal.Ctl(p, "Command1"), Button).PerformClick()
-                                          End Sub)
-    End Sub
-
     <Fact>
     Public Sub ToHtmlWritesTheLastRow()
         f.GetType().Assembly.GetType("GaldaNex.common").GetField("WArea").SetValue(Nothing, Dir)

@@ -47,18 +47,24 @@ Public MustInherit Class MfgWindowTest
         CType(f.GetType().GetProperty(item, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic).GetValue(f), ToolStripMenuItem).PerformClick()
     End Sub
 
-    ''' <summary>Clicks a menu item, answering its date dialog (when dates are given) and pick lists (ticking just the rows of these texts, and the processing box when Processing).</summary>
+    ''' <summary>Answers the next n nested pick lists: ticks just the rows of these texts, and the processing box when Processing.</summary>
+    Protected Sub Pick(n As Integer, ParamArray ticks() As String)
+        Modal.WhenShown("JK_FrmCusparty", Sub(p)
+                                              For Each g As String In {"DataGridView1", "DataGridView2", "DataGridView3", "DataGridView4"}
+                                                  For Each r As DataGridViewRow In CType(Modal.Ctl(p, g), DataGridView).Rows
+                                                      r.Cells(0).Value = ticks.Contains(r.Cells(1).Value & "")
+                                                  Next
+                                              Next
+                                              CType(Modal.Ctl(p, "Check1"), CheckBox).Checked = Processing
+                                              If n > 1 Then Pick(n - 1, ticks)
+                                              CType(Modal.Ctl(p, "Command1"), Button).PerformClick()
+                                          End Sub)
+    End Sub
+
+    ''' <summary>Clicks a menu item, answering its date dialog (when dates are given) and its pick list (when texts to tick are given, see Pick).</summary>
     Protected Sub Run(item As String, d1 As String, d2 As String, ParamArray ticks() As String)
         If d1 IsNot Nothing Then Modal.Dates(d1, d2)
-        If ticks.Length > 0 Then Modal.WhenShown("JK_FrmCusparty", Sub(p)
-                                                                     For Each g As String In {"DataGridView1", "DataGridView2", "DataGridView3"}
-                                                                         For Each r As DataGridViewRow In CType(Modal.Ctl(p, g), DataGridView).Rows
-                                                                             r.Cells(0).Value = ticks.Contains(r.Cells(1).Value & "")
-                                                                         Next
-                                                                     Next
-                                                                     CType(Modal.Ctl(p, "Check1"), CheckBox).Checked = Processing
-                                                                     CType(Modal.Ctl(p, "Command1"), Button).PerformClick()
-                                                                 End Sub)
+        If ticks.Length > 0 Then Pick(1, ticks)
         Click(item)
     End Sub
 End Class
