@@ -365,6 +365,8 @@ Partial Public Class ReportEssNet
             If UCase(LTrim(RTrim(form1.MSHFlexGrid1.GET_TextMatrix(G, 0)))) = "TOTAL" Then
                 form1.MSHFlexGrid1.SET_TextMatrix(G, F_In, Format(I_Total1, "########0.00"))
                 I_Total1 = 0
+            ElseIf LTrim(RTrim(form1.MSHFlexGrid1.GET_TextMatrix(G, 0))) = "" Then
+                I_Total1 = 0
             Else
                 I_Total1 = I_Total1 + Val(form1.MSHFlexGrid1.GET_TextMatrix(G, F_In))
             End If

@@ -1,0 +1,51 @@
+Imports Xunit
+
+' Issue 40: two of 004's report entries as the start's Reports menu runs them into 002's report window,
+' their selection dialogs accepted as a user would.
+Public Class Issue40Tests
+    Private ReadOnly f As New PmsAcFrNet4.Form11JK With {.StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-3000, 0)}
+
+    Private Function Shown() As String
+        Shown = ""
+        For i As Integer = 1 To f.MSHFlexGrid1.Rows - 1
+            For j As Integer = 0 To f.MSHFlexGrid1.Cols - 1
+                Shown &= f.MSHFlexGrid1.get_TextMatrix(i, j) & "|"
+            Next
+            Shown &= vbLf
+        Next
+    End Function
+
+    ''' <summary>Stock Dump Report Detail, 3-month steps: Z1 bought 6 days ago shows 6 DUMP DAYS and its amount under 3 MONTH, as does Z3 (2 months);
+    ''' Z2 (7 months) goes under 9 MONTH, and CIPLA's TOTAL sums each column (340 / 0 / 100).</summary>
+    <Fact>
+    Public Sub StockDumpDetailShowsEachBatchsDaysAndAgeColumn()
+        Dim ins As New List(Of String) From {"insert into party (pcode,pname,accounttype) values (8,'CIPLA LTD',2)", "insert into product (pno1,pname,company,pack1,pack2) values (3,'PARACETAMOL','8',1,10)"}
+        For Each b In {New With {.Sno = "10", .Batch = "Z1", .Sdate = Today.AddDays(-6), .Qty = 12}, New With {.Sno = "11", .Batch = "Z2", .Sdate = Today.AddMonths(-7), .Qty = 5}, New With {.Sno = "12", .Batch = "Z3", .Sdate = Today.AddMonths(-2), .Qty = 5}}
+            ins.Add("insert into purchase (sno,sdate,type,invno,invdate,pcode) values ('" & b.Sno & "',#" & Format(b.Sdate, "MM/dd/yyyy") & "#,'PUR','P-1" & b.Sno & "',#" & Format(b.Sdate, "MM/dd/yyyy") & "#,8)")
+            ins.Add("insert into purchasedetail (sno,pno1,batchno,qtybilled) values ('" & b.Sno & "',3,'" & b.Batch & "'," & b.Qty & ")")
+            ins.Add("insert into stock (pno1,batchno,quantity,purchaserate,expdate) values (3,'" & b.Batch & "'," & b.Qty & ",20,#06/30/2028#)")
+        Next
+        Dim t As New P002Db(ins.ToArray())
+        Modal.Picks("2:1:1 3:1:1")
+        Call New RalbeNix.ReportEssNet().SK_StockDumpReport_MAIN(f, t.Con.ConnectionString, True, New Date(2026, 12, 1), New Date(2026, 12, 31), 0, New Object(100, 20) {}, "op")
+        Assert.Equal("9 MONTH", f.MSHFlexGrid1.get_TextMatrix(0, f.MSHFlexGrid1.Cols - 1))
+        Dim s As String = Shown()
+        Assert.Contains("|Z1|30/06/28|12|20.00|240.00|PUR-10 : P-110|" & Format(Today.AddDays(-6), "dd/MM/yy") & " : " & Format(Today.AddDays(-6), "dd/MM/yy") & "|6||0.00|240.00|||" & vbLf, s)
+        Assert.Contains("|Z2|30/06/28|5|20.00|100.00|PUR-11 : P-111|" & Format(Today.AddMonths(-7), "dd/MM/yy") & " : " & Format(Today.AddMonths(-7), "dd/MM/yy") & "|" & (Today - Today.AddMonths(-7)).Days & "||0.00|||100.00|" & vbLf, s)
+        Assert.Contains("TOTAL : ||||||440.00|||||0.00|340.00|0.00|100.00|" & vbLf, s)
+    End Sub
+
+    ''' <summary>Company/Product Wise Debit Register over December: RAM's TOTAL AVG(Q) is his own products' (5 + 10), though MOHAN's one product (3) comes before him.</summary>
+    <Fact>
+    Public Sub DebitRegisterTotalAvgIsThePartysOwn()
+        Dim t As New P002Db("insert into party (pcode,pname,accounttype) values (8,'CIPLA LTD',2)", "insert into party (pcode,pname,accounttype) values (6,'MOHAN MEDICALS',1)",
+            "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)", "insert into product (pno1,pname,company,groupname) values (3,'PARACETAMOL','8','TABLET')",
+            "insert into product (pno1,pname,company,groupname) values (4,'CROCIN','8','TABLET')",
+            "insert into sale (invno,invdate,pcode,type) values (21,#12/03/2026#,6,'SALE')", "insert into saledetail (invno,pno1,batchno,quantity,rate,discount) values (21,3,'Z1',3,10,0)",
+            "insert into sale (invno,invdate,pcode,type) values (22,#12/05/2026#,7,'SALE')", "insert into saledetail (invno,pno1,batchno,quantity,rate,discount) values (22,4,'Z3',5,10,0)",
+            "insert into saledetail (invno,pno1,batchno,quantity,rate,discount) values (22,3,'Z1',10,10,0)")
+        Modal.Picks("3:2:1")
+        Call New RalbeNix.ReportEssNet().SK_MonthlyPartyReportnew_Main(f, t.Con.ConnectionString, True, New Date(2026, 12, 1), New Date(2026, 12, 31), 0, New Object(100, 20) {}, "op")
+        Assert.Contains("RAM STORES||||||||" & vbLf & "CROCIN|TABLET|CIPLA LTD|5|50.00|5|50.00|5|" & vbLf & "PARACETAMOL|TABLET|CIPLA LTD|10|100.00|10|100.00|10|" & vbLf & "TOTAL|||15|150.00|15|150.00|15.00|", Shown())
+    End Sub
+End Class
