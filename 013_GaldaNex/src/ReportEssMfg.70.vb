@@ -316,6 +316,10 @@ Partial Public Class ReportEssMfg
 			' all rows of the first query and would open extra company and product breaks.
 			dtTemp = dtTemp.DefaultView.ToTable()
 		End If
+		' Only the rows of both queries for the ticked companies or groups are kept: P_TName is
+		' their Or chain, e.g. "Company = 'A' Or Company = 'B'", read here as a row filter.
+		dtTemp.DefaultView.RowFilter = P_TName
+		dtTemp = dtTemp.DefaultView.ToTable()
 		
 		Dim z As Integer
 		z = dtTemp.Rows.Count
