@@ -748,7 +748,7 @@ namespace JetStandIn
                         object v; try { v = r.GetValue(k); } catch { v = r.IsDBNull(k) ? DBNull.Value : (object)r.GetString(k); }
                         if (v is float f) v = (double)f;
                         if (v is long l && rs.Types[k - first] == typeof(int) && l >= int.MinValue && l <= int.MaxValue) v = (int)l;
-                        if (v is string s && dates.Contains(k)) v = Jet.ParseDate(s) ?? (object)s;
+                        v = AggregateDate(dates, k, v);
                         row[k - first] = v;
                     }
                     rs.Rows.Add(row);
@@ -766,7 +766,7 @@ namespace JetStandIn
         /// of a derived table as its source column, so the query is prepared again without these
         /// aggregates and a column then declared as a date is one.
         /// </summary>
-        static HashSet<int> AggregateDates(SqliteCommand cmd, SqliteDataReader r)
+        internal static HashSet<int> AggregateDates(SqliteCommand cmd, SqliteDataReader r)
         {
             var dates = new HashSet<int>();
             try
@@ -783,6 +783,9 @@ namespace JetStandIn
             catch { }
             return dates;
         }
+
+        /// <summary>The value of column k, a date where AggregateDates found it one.</summary>
+        internal static object AggregateDate(HashSet<int> dates, int k, object v) => v is string s && dates.Contains(k) ? Jet.ParseDate(s) ?? (object)s : v;
 
         public int Ordinal(string name)
         {

@@ -135,13 +135,15 @@ namespace JetStandIn
         {
             var c = Make();
             var inner = c.ExecuteReader(behavior & ~CommandBehavior.CloseConnection);
-            return NewReader(inner, (behavior & CommandBehavior.CloseConnection) != 0 ? conn : null);
+            var rd = NewReader(inner, (behavior & CommandBehavior.CloseConnection) != 0 ? conn : null);
+            rd.dates = RowSet.AggregateDates(c, inner);
+            return rd;
         }
     }
 
     public class JetDataReader : DbDataReader
     {
-        readonly DbDataReader r; readonly JetConnection closeWith;
+        readonly DbDataReader r; readonly JetConnection closeWith; internal HashSet<int> dates = new HashSet<int>();
         public JetDataReader(DbDataReader inner, JetConnection closeWith) { r = inner; this.closeWith = closeWith; }
         public override object this[int ordinal] => GetValue(ordinal);
         public override object this[string name] => GetValue(GetOrdinal(name));
@@ -160,7 +162,7 @@ namespace JetStandIn
         public override decimal GetDecimal(int i) => Convert.ToDecimal(GetValue(i));
         public override double GetDouble(int i) => Convert.ToDouble(GetValue(i));
         public override IEnumerator GetEnumerator() => new DbEnumerator(this);
-        public override Type GetFieldType(int i) { var t = r.GetFieldType(i); return t == typeof(float) ? typeof(double) : t; }
+        public override Type GetFieldType(int i) { var t = dates.Contains(i) ? typeof(DateTime) : r.GetFieldType(i); return t == typeof(float) ? typeof(double) : t; }
         public override float GetFloat(int i) => Convert.ToSingle(GetValue(i));
         public override Guid GetGuid(int i) => r.GetGuid(i);
         public override short GetInt16(int i) => Convert.ToInt16(GetValue(i));
@@ -174,7 +176,7 @@ namespace JetStandIn
             object v;
             try { v = r.GetValue(i); } catch (FormatException) { v = DBNull.Value; }
             if (v is float f) return (double)f;
-            return v;
+            return RowSet.AggregateDate(dates, i, v);
         }
         public override int GetValues(object[] values) { int n = Math.Min(values.Length, FieldCount); for (int i = 0; i < n; i++) values[i] = GetValue(i); return n; }
         public override bool IsDBNull(int i) => r.IsDBNull(i);

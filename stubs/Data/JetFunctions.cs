@@ -21,7 +21,7 @@ namespace JetStandIn.Functions
             bool dateFmt = System.Text.RegularExpressions.Regex.IsMatch(fmt, "[dmyhnsDMYHNS]") && !fmt.Contains("#") && !fmt.Contains("0");
             if (dateFmt)
             {
-                var d = Jet.ParseDate(v is string ? v : (object)Convert.ToDouble(v, Inv));
+                var d = v is string ? Jet.CultureDate((string)v) : Jet.ParseDate(Convert.ToDouble(v, Inv));
                 if (!d.HasValue) return S(v);
                 return d.Value.ToString(NetDate(fmt), Inv);
             }
