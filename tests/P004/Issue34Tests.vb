@@ -15,16 +15,19 @@ Public Class Issue34Tests
         Next
     End Function
 
-    ''' <summary>Company/Product Wise Debit Register: SHYAM's first product is RAM's last (PARACETAMOL), and still gets its own row (20 / 200.00) under his name.</summary>
+    ''' <summary>Company/Product Wise Debit Register: RAM's first product is MOHAN's last (PARACETAMOL), and still gets its own row (10 / 100.00)
+    ''' under his name; RAM's TOTAL AVG(Q) is his own products' (10 + 5), though MOHAN's one product (3) comes before him (issue 40).</summary>
     <Fact>
-    Public Sub DebitRegisterStartsTheProductsAgainForTheNextParty()
-        Dim t As New P002Db("insert into party (pcode,pname,accounttype) values (8,'CIPLA LTD',2)", "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)",
-            "insert into party (pcode,pname,accounttype) values (9,'SHYAM MEDICALS',1)", "insert into product (pno1,pname,company,groupname) values (3,'PARACETAMOL','8','TABLET')",
-            "insert into sale (invno,invdate,pcode,type) values (11,#12/05/2026#,7,'SALE')", "insert into saledetail (invno,pno1,batchno,quantity,rate,discount) values (11,3,'B1',10,10,0)",
-            "insert into sale (invno,invdate,pcode,type) values (12,#12/07/2026#,9,'SALE')", "insert into saledetail (invno,pno1,batchno,quantity,rate,discount) values (12,3,'B1',20,10,0)")
+    Public Sub DebitRegisterStartsTheProductsAndTheirAverageAgainForTheNextParty()
+        Dim t As New P002Db("insert into party (pcode,pname,accounttype) values (8,'CIPLA LTD',2)", "insert into party (pcode,pname,accounttype) values (6,'MOHAN MEDICALS',1)",
+            "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)", "insert into product (pno1,pname,company,groupname) values (3,'PARACETAMOL','8','TABLET')",
+            "insert into product (pno1,pname,company,groupname) values (4,'SARIDON','8','TABLET')",
+            "insert into sale (invno,invdate,pcode,type) values (21,#12/03/2026#,6,'SALE')", "insert into saledetail (invno,pno1,batchno,quantity,rate,discount) values (21,3,'B1',3,10,0)",
+            "insert into sale (invno,invdate,pcode,type) values (22,#12/05/2026#,7,'SALE')", "insert into saledetail (invno,pno1,batchno,quantity,rate,discount) values (22,3,'B1',10,10,0)",
+            "insert into saledetail (invno,pno1,batchno,quantity,rate,discount) values (22,4,'S1',5,10,0)")
         Modal.Picks("3:2:1")
         Call New RalbeNix.ReportEssNet().SK_MonthlyPartyReportnew_Main(f, t.Con.ConnectionString, True, New Date(2026, 12, 1), New Date(2026, 12, 31), 0, New Object(100, 20) {}, "op")
-        Assert.Contains("SHYAM MEDICALS||||||||" & vbLf & "PARACETAMOL|TABLET|CIPLA LTD|20|200.00|", Shown())
+        Assert.Contains("RAM STORES||||||||" & vbLf & "PARACETAMOL|TABLET|CIPLA LTD|10|100.00|10|100.00|10|" & vbLf & "SARIDON|TABLET|CIPLA LTD|5|50.00|5|50.00|5|" & vbLf & "TOTAL|||15|150.00|15|150.00|15.00|", Shown())
     End Sub
 
     ''' <summary>Sale Report Product Wise: PUR DATE is the batch's last purchase date (Last over a date column, read through a derived table).</summary>

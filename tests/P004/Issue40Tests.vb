@@ -1,7 +1,7 @@
 Imports Xunit
 
-' Issue 40: two of 004's report entries as the start's Reports menu runs them into 002's report window,
-' their selection dialogs accepted as a user would.
+' Issue 40: 004's Stock Dump Report Detail as the start's Reports menu runs it into 002's report window,
+' its selection dialog accepted as a user would.
 Public Class Issue40Tests
     Private ReadOnly f As New PmsAcFrNet4.Form11JK With {.StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-3000, 0)}
 
@@ -33,19 +33,5 @@ Public Class Issue40Tests
         Assert.Contains("|Z1|30/06/28|12|20.00|240.00|PUR-10 : P-110|" & Format(Today.AddDays(-6), "dd/MM/yy") & " : " & Format(Today.AddDays(-6), "dd/MM/yy") & "|6||0.00|240.00|||" & vbLf, s)
         Assert.Contains("|Z2|30/06/28|5|20.00|100.00|PUR-11 : P-111|" & Format(Today.AddMonths(-7), "dd/MM/yy") & " : " & Format(Today.AddMonths(-7), "dd/MM/yy") & "|" & (Today - Today.AddMonths(-7)).Days & "||0.00|||100.00|" & vbLf, s)
         Assert.Contains("TOTAL : ||||||440.00|||||0.00|340.00|0.00|100.00|" & vbLf, s)
-    End Sub
-
-    ''' <summary>Company/Product Wise Debit Register over December: RAM's TOTAL AVG(Q) is his own products' (5 + 10), though MOHAN's one product (3) comes before him.</summary>
-    <Fact>
-    Public Sub DebitRegisterTotalAvgIsThePartysOwn()
-        Dim t As New P002Db("insert into party (pcode,pname,accounttype) values (8,'CIPLA LTD',2)", "insert into party (pcode,pname,accounttype) values (6,'MOHAN MEDICALS',1)",
-            "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)", "insert into product (pno1,pname,company,groupname) values (3,'PARACETAMOL','8','TABLET')",
-            "insert into product (pno1,pname,company,groupname) values (4,'CROCIN','8','TABLET')",
-            "insert into sale (invno,invdate,pcode,type) values (21,#12/03/2026#,6,'SALE')", "insert into saledetail (invno,pno1,batchno,quantity,rate,discount) values (21,3,'Z1',3,10,0)",
-            "insert into sale (invno,invdate,pcode,type) values (22,#12/05/2026#,7,'SALE')", "insert into saledetail (invno,pno1,batchno,quantity,rate,discount) values (22,4,'Z3',5,10,0)",
-            "insert into saledetail (invno,pno1,batchno,quantity,rate,discount) values (22,3,'Z1',10,10,0)")
-        Modal.Picks("3:2:1")
-        Call New RalbeNix.ReportEssNet().SK_MonthlyPartyReportnew_Main(f, t.Con.ConnectionString, True, New Date(2026, 12, 1), New Date(2026, 12, 31), 0, New Object(100, 20) {}, "op")
-        Assert.Contains("RAM STORES||||||||" & vbLf & "CROCIN|TABLET|CIPLA LTD|5|50.00|5|50.00|5|" & vbLf & "PARACETAMOL|TABLET|CIPLA LTD|10|100.00|10|100.00|10|" & vbLf & "TOTAL|||15|150.00|15|150.00|15.00|", Shown())
     End Sub
 End Class

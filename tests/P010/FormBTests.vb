@@ -1,11 +1,12 @@
 Imports Xunit
 Imports PmsGstValidationDll
 
-' Issue 42: Form B's header rows show each bill's own date (its query formats the text of a
-' dd/MM/yyyy date again, which Jet reads as VB's CDate does, by the locale).
-Public Class Issue42FormBTests
+' Form B of a company whose tax accounts are CGST and SGST only (no IGST account, issue 36); each
+' header row shows its bill's own date (the query formats a dd/MM/yyyy text again, which Jet reads
+' by the locale, issue 42).
+Public Class FormBTests
     <Fact>
-    Public Sub FormBHeaderRowsShowEachBillsOwnDate()
+    Public Sub FormBOfACgstSgstOnlyCompanyGivesItsHeaderRows()
         Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "p010" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(dir)
         JetStandIn.Jet.CreateDatabase(IO.Path.Combine(dir, "pms1.accdb"), SchemaScript("pms.sql"))
@@ -31,8 +32,8 @@ Public Class Issue42FormBTests
         Next
         WhenShown("MessageBoxForm", Sub(m) m.DialogResult = DialogResult.OK)
         Dim f As frmGSTNew = New clsMain("REG1", cs, "programmer").fnEInvoiceFormB("'C1','C2'", #4/1/2026#, #3/31/2027#)
-        Dim heads = f.dg.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("Document Number *").Value & "|" & r.Cells("Document Date (DD/MM/YYYY) *").Value).ToList()
+        Dim heads = f.dg.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("|", {"Document Number *", "Document Date (DD/MM/YYYY) *", "Total Taxable value *", "Cgst Amt", "Sgst Amt", "Total Invoice value *"}.Select(Function(c) r.Cells(c).Value & ""))).ToList()
         f.Close()
-        Assert.Equal({"C1|10/12/2026", "C2|11/12/2026"}, heads)
+        Assert.Equal({"C1|10/12/2026|100|9|9|118", "C2|11/12/2026|100|9|9|118"}, heads)
     End Sub
 End Class
