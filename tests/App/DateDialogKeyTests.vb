@@ -34,11 +34,7 @@ Public Class DateDialogKeyTests
     <Fact>
     Public Sub TypedDatesAreAcceptedByEnterInTheToBox()
         Dim typed As String = "", rows As String = ""
-        Modal.WhenShown("JK_FrmLogOutInJK", Sub(f)
-                                                Modal.Ctl(f, "Text1").Text = "programmer"
-                                                Modal.Ctl(f, "Text2").Text = "pms"
-                                                CType(Modal.Ctl(f, "Command1"), Button).PerformClick()
-                                            End Sub)
+        Modal.LogIn("programmer", "pms")
         Modal.WhenShown("SK_FrmDateDialog", Sub(d)
                                                 Type(Modal.Ctl(d, "MaskedTextBox1"), "01122026")
                                                 Application.DoEvents()

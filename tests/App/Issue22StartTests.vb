@@ -24,11 +24,7 @@ Public Class Issue22StartTests
 
     ''' <summary>Answers the next log-in form with that operator.</summary>
     Private Shared Sub LogInAs(ByVal user As String, ByVal pwd As String)
-        Modal.WhenShown("JK_FrmLogOutInJK", Sub(f)
-                                                Modal.Ctl(f, "Text1").Text = user
-                                                Modal.Ctl(f, "Text2").Text = pwd
-                                                CType(Modal.Ctl(f, "Command1"), Button).PerformClick()
-                                            End Sub)
+        Modal.LogIn(user, pwd)
     End Sub
 
     ''' <summary>Starts the program logged in as user; act runs on the main window, which then closes.</summary>

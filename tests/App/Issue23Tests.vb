@@ -34,11 +34,7 @@ Public Class Issue23Tests
         Dim settings As String = IO.Path.Combine(db.Dir, "pms.settings")
         IO.File.WriteAllText(settings, "DataFolder=" & IO.Path.Combine(db.Dir, "data") & vbLf & "MainDatabase=pms1.accdb" & vbLf & "ManufacturingDatabase=pmsM1.accdb" & vbLf &
                              "VatDatabase=pmsvat1.mdb" & vbLf & "UserLogDatabase=pmsur1.accdb" & vbLf & "WebServices=" & url & vbLf & "RegistrationNo=REG1")
-        WhenShown("JK_FrmLogOutInJK", Sub(f)
-                                          Ctl(f, "Text1").Text = "programmer"
-                                          Ctl(f, "Text2").Text = "pms"
-                                          Click(f, "Command1")
-                                      End Sub)
+        LogIn("programmer", "pms")
         WhenShown("MDIForm1", Sub(f)
                                   job(CType(f, PmsUserRightsNet4.MDIForm1))
                                   f.Close()

@@ -17,11 +17,7 @@ Public Class Issue28StartTests
         con.Execute("insert into sale (invno,invdate,pcode,gross) values (21," & Date.Today.AddDays(-3).ToString("#MM\/dd\/yyyy#") & ",7,80)")
         con.Execute("insert into saledetail (invno,pno1,quantity,amount) values (21,3,2,80)")
         con.Close()
-        Modal.WhenShown("JK_FrmLogOutInJK", Sub(f)
-                                                Modal.Ctl(f, "Text1").Text = "programmer"
-                                                Modal.Ctl(f, "Text2").Text = "pms"
-                                                CType(Modal.Ctl(f, "Command1"), Button).PerformClick()
-                                            End Sub)
+        Modal.LogIn("programmer", "pms")
         Modal.WhenShown("MDIForm1", Sub(f)
                                         If Not f.IsMdiContainer Then Exit Sub
                                         seen = String.Join(",", f.MdiChildren.OfType(Of PmsAcFrNet4.Form11JK).Where(Function(c) c.Visible).Select(Function(c) c.MSHFlexGrid1.get_TextMatrix(1, 0)))

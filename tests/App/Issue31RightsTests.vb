@@ -15,11 +15,7 @@ Public Class Issue31RightsTests
         IO.File.WriteAllText(settings, IO.File.ReadAllText(IO.Path.Combine(Pms.StartUp.Home, "pms.settings")).Replace("DataFolder=data", "DataFolder=" & dir))
         Dim yes As New Timer With {.Interval = 50}
         AddHandler yes.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(m) m.GetType().Name = "MessageBoxForm").ToList().ForEach(Sub(m) m.DialogResult = DialogResult.Yes)
-        Modal.WhenShown("JK_FrmLogOutInJK", Sub(f)
-                                                Modal.Ctl(f, "Text1").Text = user
-                                                Modal.Ctl(f, "Text2").Text = pwd
-                                                CType(Modal.Ctl(f, "Command1"), Button).PerformClick()
-                                            End Sub)
+        Modal.LogIn(user, pwd)
         Modal.WhenShown("MDIForm1", Sub(f)
                                         Dim w = CType(f, PmsUserRightsNet4.MDIForm1)
                                         yes.Start()

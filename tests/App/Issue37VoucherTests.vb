@@ -15,11 +15,7 @@ Public Class Issue37VoucherTests
         con.Execute("insert into party (pcode,pname,accounttype) values (12,'CASH',16)")
         Dim yes As New Timer With {.Interval = 50}
         AddHandler yes.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(m) m.GetType().Name = "MessageBoxForm").ToList().ForEach(Sub(m) m.DialogResult = DialogResult.Yes)
-        Modal.WhenShown("JK_FrmLogOutInJK", Sub(f)
-                                                Modal.Ctl(f, "Text1").Text = "programmer"
-                                                Modal.Ctl(f, "Text2").Text = "pms"
-                                                CType(Modal.Ctl(f, "Command1"), Button).PerformClick()
-                                            End Sub)
+        Modal.LogIn("programmer", "pms")
         Modal.WhenShown("MDIForm1", Sub(f)
                                         Dim w = CType(f, PmsUserRightsNet4.MDIForm1)
                                         yes.Start()

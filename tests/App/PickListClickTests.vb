@@ -31,11 +31,7 @@ Public Class PickListClickTests
     <Fact>
     Public Sub MouseClickTicksThePickListBoxOnce()
         Dim rows As String = ""
-        Modal.WhenShown("JK_FrmLogOutInJK", Sub(f)
-                                                Modal.Ctl(f, "Text1").Text = "programmer"
-                                                Modal.Ctl(f, "Text2").Text = "pms"
-                                                CType(Modal.Ctl(f, "Command1"), Button).PerformClick()
-                                            End Sub)
+        Modal.LogIn("programmer", "pms")
         Modal.WhenShown("SK_FrmDateDialog", Sub(d)
                                                 Modal.Ctl(d, "MaskedTextBox1").Text = "05/04/2024"
                                                 Modal.Ctl(d, "MaskedTextBox2").Text = "30/04/2024"

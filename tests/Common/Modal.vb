@@ -22,6 +22,15 @@ Public Module Modal
         Return f.Controls.Find(name, True)(0)
     End Function
 
+    ''' <summary>Answers the start's next log-in window as user, with password pwd.</summary>
+    Public Sub LogIn(ByVal user As String, ByVal pwd As String)
+        WhenShown("JK_FrmLogOutInJK", Sub(f)
+                                          Ctl(f, "Text1").Text = user
+                                          Ctl(f, "Text2").Text = pwd
+                                          CType(Ctl(f, "Command1"), Button).PerformClick()
+                                      End Sub)
+    End Sub
+
     ''' <summary>Answers the next date dialog with the period.</summary>
     Public Sub Dates(ByVal d1 As String, ByVal d2 As String)
         WhenShown("SK_FrmDateDialog", Sub(d)

@@ -37,13 +37,7 @@ Public Class Issue27ReportTests
         tm.Start()
         CallByName(New RalbeNix.ReportEssNet, entry, CallType.Method, f, t.Con.ConnectionString, True, New Date(2026, 12, 1), New Date(2026, 12, 31), 0, New Object(100, 20) {}, "op")
         tm.Stop()
-        Run = ""
-        For i As Integer = 1 To f.MSHFlexGrid1.Rows - 1
-            For j As Integer = 0 To f.MSHFlexGrid1.Cols - 1
-                Run &= f.MSHFlexGrid1.get_TextMatrix(i, j) & "|"
-            Next
-            Run &= vbLf
-        Next
+        Run = Shown(f)
     End Function
 
     <Fact>

@@ -5,16 +5,6 @@ Imports Xunit
 Public Class Issue34Tests
     Private ReadOnly f As New PmsAcFrNet4.Form11JK With {.StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-3000, 0)}
 
-    Private Function Shown() As String
-        Shown = ""
-        For i As Integer = 1 To f.MSHFlexGrid1.Rows - 1
-            For j As Integer = 0 To f.MSHFlexGrid1.Cols - 1
-                Shown &= f.MSHFlexGrid1.get_TextMatrix(i, j) & "|"
-            Next
-            Shown &= vbLf
-        Next
-    End Function
-
     ''' <summary>Company/Product Wise Debit Register: RAM's first product is MOHAN's last (PARACETAMOL), and still gets its own row (10 / 100.00)
     ''' under his name; RAM's TOTAL AVG(Q) is his own products' (10 + 5), though MOHAN's one product (3) comes before him (issue 40).</summary>
     <Fact>
@@ -27,7 +17,7 @@ Public Class Issue34Tests
             "insert into saledetail (invno,pno1,batchno,quantity,rate,discount) values (22,4,'S1',5,10,0)")
         Modal.Picks("3:2:1")
         Call New RalbeNix.ReportEssNet().SK_MonthlyPartyReportnew_Main(f, t.Con.ConnectionString, True, New Date(2026, 12, 1), New Date(2026, 12, 31), 0, New Object(100, 20) {}, "op")
-        Assert.Contains("RAM STORES||||||||" & vbLf & "PARACETAMOL|TABLET|CIPLA LTD|10|100.00|10|100.00|10|" & vbLf & "SARIDON|TABLET|CIPLA LTD|5|50.00|5|50.00|5|" & vbLf & "TOTAL|||15|150.00|15|150.00|15.00|", Shown())
+        Assert.Contains("RAM STORES||||||||" & vbLf & "PARACETAMOL|TABLET|CIPLA LTD|10|100.00|10|100.00|10|" & vbLf & "SARIDON|TABLET|CIPLA LTD|5|50.00|5|50.00|5|" & vbLf & "TOTAL|||15|150.00|15|150.00|15.00|", Shown(f))
     End Sub
 
     ''' <summary>Sale Report Product Wise: PUR DATE is the batch's last purchase date (Last over a date column, read through a derived table).</summary>
@@ -39,6 +29,6 @@ Public Class Issue34Tests
             "insert into sale (invno,invdate,pcode,type) values ('11',#12/05/2026#,7,'SALE')", "insert into saledetail (invno,pno1,batchno,quantity,rate,amount) values ('11',3,'B1',10,50,500)")
         Modal.Picks("3:2:1", "1:1:0")
         Call New RalbeNix.ReportEssNet().PartyProductByInvoice_mAIN(f, t.Con.ConnectionString, True, New Date(2026, 12, 1), New Date(2026, 12, 31), 0, New Object(100, 20) {}, "op")
-        Assert.Contains("SALE-11|05/12/26|PARACETAMOL|B1 []|10|0|50.00|500.00|0.00||0.00||||25/11/26|", Shown())
+        Assert.Contains("SALE-11|05/12/26|PARACETAMOL|B1 []|10|0|50.00|500.00|0.00||0.00||||25/11/26|", Shown(f))
     End Sub
 End Class

@@ -5,16 +5,6 @@ Imports Xunit
 Public Class Issue40Tests
     Private ReadOnly f As New PmsAcFrNet4.Form11JK With {.StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-3000, 0)}
 
-    Private Function Shown() As String
-        Shown = ""
-        For i As Integer = 1 To f.MSHFlexGrid1.Rows - 1
-            For j As Integer = 0 To f.MSHFlexGrid1.Cols - 1
-                Shown &= f.MSHFlexGrid1.get_TextMatrix(i, j) & "|"
-            Next
-            Shown &= vbLf
-        Next
-    End Function
-
     ''' <summary>Stock Dump Report Detail, 3-month steps: Z1 bought 6 days ago shows 6 DUMP DAYS and its amount under 3 MONTH, as does Z3 (2 months);
     ''' Z2 (7 months) goes under 9 MONTH, and CIPLA's TOTAL sums each column (340 / 0 / 100).</summary>
     <Fact>
@@ -29,7 +19,7 @@ Public Class Issue40Tests
         Modal.Picks("2:1:1 3:1:1")
         Call New RalbeNix.ReportEssNet().SK_StockDumpReport_MAIN(f, t.Con.ConnectionString, True, New Date(2026, 12, 1), New Date(2026, 12, 31), 0, New Object(100, 20) {}, "op")
         Assert.Equal("9 MONTH", f.MSHFlexGrid1.get_TextMatrix(0, f.MSHFlexGrid1.Cols - 1))
-        Dim s As String = Shown()
+        Dim s As String = Shown(f)
         Assert.Contains("|Z1|30/06/28|12|20.00|240.00|PUR-10 : P-110|" & Format(Today.AddDays(-6), "dd/MM/yy") & " : " & Format(Today.AddDays(-6), "dd/MM/yy") & "|6||0.00|240.00|||" & vbLf, s)
         Assert.Contains("|Z2|30/06/28|5|20.00|100.00|PUR-11 : P-111|" & Format(Today.AddMonths(-7), "dd/MM/yy") & " : " & Format(Today.AddMonths(-7), "dd/MM/yy") & "|" & (Today - Today.AddMonths(-7)).Days & "||0.00|||100.00|" & vbLf, s)
         Assert.Contains("TOTAL : ||||||440.00|||||0.00|340.00|0.00|100.00|" & vbLf, s)

@@ -108,11 +108,7 @@ Public Class ReportMenuStartTests
         Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "pmsrpt" & Guid.NewGuid().ToString("N")), settings As String = dir & ".settings"
         IO.File.WriteAllText(settings, IO.File.ReadAllText(IO.Path.Combine(Pms.StartUp.Home, "pms.settings")).Replace("DataFolder=data", "DataFolder=" & dir))
         Dim title As String = Nothing
-        Modal.WhenShown("JK_FrmLogOutInJK", Sub(f)
-                                                Modal.Ctl(f, "Text1").Text = "programmer"
-                                                Modal.Ctl(f, "Text2").Text = "pms"
-                                                CType(Modal.Ctl(f, "Command1"), Button).PerformClick()
-                                            End Sub)
+        Modal.LogIn("programmer", "pms")
         Modal.WhenShown("MDIForm1", Sub(f)
                                         If Not f.IsMdiContainer Then Exit Sub
                                         Dim m = CType(f, PmsUserRightsNet4.MDIForm1)

@@ -19,11 +19,7 @@ Public Class Issue22IdleLogOutTests
         Dim before As Boolean = host.mnupartyent.Available
         ' The idle time comes from user32, which Mono reports missing in a message box.
         Modal.WhenShown("MessageBoxForm", Sub(f) f.Close())
-        Modal.WhenShown("JK_FrmLogOutInJK", Sub(f)
-                                                Modal.Ctl(f, "Text1").Text = "CLERK"
-                                                Modal.Ctl(f, "Text2").Text = "pw1"
-                                                CType(Modal.Ctl(f, "Command1"), Button).PerformClick()
-                                            End Sub)
+        Modal.LogIn("CLERK", "pw1")
         Dim timer As New JK_FrmTimerJK
         Assert.True(timer.JK_StartTimer())
         Dim limit As Date = Now.AddSeconds(10)
