@@ -612,8 +612,8 @@ Partial Public Class ReportEssNet
                 p_pint = Val(p_pint) + Val(myform.MSHFlexGrid1.get_TextMatrix(i1, 12))
 
                 If Val(P_nmon1) > 11 Then
-                    myform.MSHFlexGrid1.set_TextMatrix(i1, P_nmon1, Format(Val(myform.MSHFlexGrid1.get_TextMatrix(i1, 7)), "########0.00"))
-                    myform.MSHFlexGrid1.set_ColData(P_nmon1, 10)
+                    myform.MSHFlexGrid1.set_TextMatrix(i1, P_nmon1 + 1, Format(Val(myform.MSHFlexGrid1.get_TextMatrix(i1, 7)), "########0.00"))
+                    myform.MSHFlexGrid1.set_ColData(P_nmon1 + 1, 10)
 
                     P_Pname1(p_pmon1) = CStr(Val(P_Pname1(p_pmon1)) + Val(myform.MSHFlexGrid1.get_TextMatrix(i1, 7)))
                     p_Pname11(p_pmon1) = CStr(Val(p_Pname11(p_pmon1)) + Val(myform.MSHFlexGrid1.get_TextMatrix(i1, 7)))

@@ -385,9 +385,9 @@ Module mdlCommon
         Return Not ustr.IndexOfAny(SpecialChars.ToCharArray()) = -1
     End Function
     Public Function MRV_EInvoicesearchstr(ByVal ustr As String)
-        Dim Strsrch() As String = {"BAGS", "BALE", "BUNDLES", "BUCKLES", "BILLION OF UNITS", "BOX", "BOTTLES", "BUNCHES", "CANS", "CUBIC METERS", "CUBIC CENTIMETERS", "CENTIMETERS", "CARTONS", "DOZENS", "DRUMS", "GREAT GROSS", "GRAMMES", "GROSS", "GROSS YARDS", "KILOGRAMS", "KILOLITRE", "KILOMETRE", "MILILITRE", "METERS", "METRIC TON", "NUMBERS", "PACKS", "PIECES", "PAIRS", "QUINTAL", "ROLLS", "SETS", "SQUARE FEET", "SQUARE METERS", "SQUARE YARDS", "TABLETS", "TEN GROSS", "THOUSANDS", "TONNES", "TUBES", "US GALLONS", "UNITS", "YARDS", "OTHERS"}
+        Dim Strsrch() As String = {"BAGS", "BALE", "BUNDLES", "BUCKLES", "BILLION OF UNITS", "BOX", "BOTTLES", "BUNCHES", "CANS", "CUBIC METERS", "CUBIC CENTIMETERS", "CENTIMETERS", "CARTONS", "DOZENS", "DRUMS", "GREAT GROSS", "GRAMMES", "GROSS", "GROSS YARDS", "KILOGRAMS", "KILOLITRE", "KILOMETRE", "LITRES", "MILILITRE", "METERS", "METRIC TON", "NUMBERS", "PACKS", "PIECES", "PAIRS", "QUINTAL", "ROLLS", "SETS", "SQUARE FEET", "SQUARE METERS", "SQUARE YARDS", "TABLETS", "TEN GROSS", "THOUSANDS", "TONNES", "TUBES", "US GALLONS", "UNITS", "YARDS", "OTHERS"}
         Dim rslt As String = "PIECES"
-        rslt = System.Array.Find(Strsrch, Function(s As String) s.ToString().Contains(ustr))
+        rslt = If(System.Array.IndexOf(Strsrch, ustr) >= 0, ustr, System.Array.Find(Strsrch, Function(s As String) s.ToString().Contains(ustr)))
 
         If rslt = "" Then
             Return "PIECES"

@@ -3,7 +3,7 @@ Imports PmsGstValidationDll
 
 ' Form B of a company whose tax accounts are CGST and SGST only (no IGST account, issue 36); each
 ' header row shows its bill's own date (the query formats a dd/MM/yyyy text again, which Jet reads
-' by the locale, issue 42).
+' by the locale, issue 42); the workbook's Items sheet gives each product's own unit name (issue 46).
 Public Class FormBTests
     <Fact>
     Public Sub FormBOfACgstSgstOnlyCompanyGivesItsHeaderRows()
@@ -22,18 +22,23 @@ Public Class FormBTests
                        "alter table Sale_TaxAc add column [101_CGST] double", "alter table Sale_TaxAc add column [101_ON_AMT_CGST] double",
                        "alter table Sale_TaxAc add column [102_SGST] double", "alter table Sale_TaxAc add column [102_ON_AMT_SGST] double",
                        "insert into party (pcode, pname, accounttype, bstno, statecode, city, address1, phone1, pincode) values (11, 'RAM TRADERS', 1, '27AAPFU0939F1ZV', '27', 'PUNE', 'MG ROAD', '9822012345', '411001')",
-                       "insert into product (pno1, pname, unit, prodpack, gstProdCategory, producttype) values (1, 'SOAP', 'NOS', '34011190', 1, 'G')"}
+                       "insert into unit (unitno, unitname) values (5, 'METERS')", "insert into unit (unitno, unitname) values (6, 'LITRES')",
+                       "insert into product (pno1, pname, unit, prodpack, gstProdCategory, producttype) values (1, 'SOAP', '5', '34011190', 1, 'G')",
+                       "insert into product (pno1, pname, unit, prodpack, gstProdCategory, producttype) values (2, 'OIL', '6', '34011190', 1, 'G')"}
             con.Execute(s)
         Next
         For Each b In {"C1", "C2"}
             con.Execute("insert into sale (invno, invdate, pcode, csno, gross) values ('" & b & "', #12/" & 9 + Val(b.Substring(1)) & "/2026#, 11, " & b.Substring(1) & ", 118)")
-            con.Execute("insert into saledetail (invno, pno1, quantity, rate, amount, netamount, taxper, productpos) values ('" & b & "', 1, 10, 10, 100, 118, 'GST 18%', '1')")
-            con.Execute("insert into Sale_TaxAc (invno, pno1, batchno, prodpos, [101_CGST], [101_ON_AMT_CGST], [102_SGST], [102_ON_AMT_SGST]) values ('" & b & "', 1, '', '1', 9, 100, 9, 100)")
+            con.Execute("insert into saledetail (invno, pno1, quantity, rate, amount, netamount, taxper, productpos) values ('" & b & "', " & b.Substring(1) & ", 10, 10, 100, 118, 'GST 18%', '1')")
+            con.Execute("insert into Sale_TaxAc (invno, pno1, batchno, prodpos, [101_CGST], [101_ON_AMT_CGST], [102_SGST], [102_ON_AMT_SGST]) values ('" & b & "', " & b.Substring(1) & ", '', '1', 9, 100, 9, 100)")
         Next
         WhenShown("MessageBoxForm", Sub(m) m.DialogResult = DialogResult.OK)
         Dim f As frmGSTNew = New clsMain("REG1", cs, "programmer").fnEInvoiceFormB("'C1','C2'", #4/1/2026#, #3/31/2027#)
         Dim heads = f.dg.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("|", {"Document Number *", "Document Date (DD/MM/YYYY) *", "Total Taxable value *", "Cgst Amt", "Sgst Amt", "Total Invoice value *"}.Select(Function(c) r.Cells(c).Value & ""))).ToList()
         f.Close()
         Assert.Equal({"C1|10/12/2026|100|9|9|118", "C2|11/12/2026|100|9|9|118"}, heads)
+        Dim book = Microsoft.Office.Interop.Excel.Application.Instances.Last(Function(x) x.Opened.Count > 0).Opened(0)
+        IO.File.Delete(book.FullName)
+        Assert.Equal({"METERS", "LITRES"}, {book.Sheets("Items").Cells(5, 11).Value, book.Sheets("Items").Cells(6, 11).Value})
     End Sub
 End Class
