@@ -38,6 +38,7 @@ Public Class Form11JK
             PrintDialog.Label14.Text = rr
             PrintDialog.Label15.Text = uu
             PrintDialog.ShowDialog()
+            Me.TopMost = True
             Exit Sub
         End If
         If (e.Control And e.KeyCode = Keys.D) Then
@@ -107,6 +108,7 @@ Public Class Form11JK
         PrintDialog.Label14.Text = rr
         PrintDialog.Label15.Text = uu
         PrintDialog.ShowDialog()
+        Me.TopMost = True
         PrintDialog.Option14.Tag = "REPORT"
 
         Exit Sub
@@ -131,6 +133,7 @@ Public Class Form11JK
             ElseIf MSHFlexGrid1.CellBackColor = Color.White Then
                 MSHFlexGrid1.CellBackColor = Color.Red
             End If
+            MSHFlexGrid1.Row = uu
             Exit Sub
         ElseIf e.keyCode = 32 Then
             GrdPrintnew = GrdPrintnew + 1
@@ -143,6 +146,7 @@ Public Class Form11JK
             ElseIf MSHFlexGrid1.CellBackColor = Color.White Then
                 MSHFlexGrid1.CellBackColor = Color.Magenta
             End If
+            MSHFlexGrid1.Row = uu
             Exit Sub
         End If
 
