@@ -259,7 +259,7 @@ Partial Friend Class Form7JK
 
     Private Sub Combo3_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles Combo3.KeyDown
         On Error Resume Next
-        If eventArgs.KeyCode = Keys.A And eventArgs.Shift = 2 Or eventArgs.KeyCode = Keys.F9 And eventArgs.Shift = 0 Then
+        If eventArgs.KeyCode = Keys.A And eventArgs.Modifiers = Keys.Control Or eventArgs.KeyCode = Keys.F9 And eventArgs.Shift = 0 Then
             MSHFlexGrid1.Focus()
 
         End If
