@@ -255,7 +255,7 @@ Partial Friend Class Form7JK
 		List1.SelectedIndex = tmp
 		List2.SelectedIndex = tmp
 		Combo6.Text = List1.Text
-		Text1.Text = List2.Text
+		Text17.Text = List2.Text
 		' Text19 holds the pending count and Text18 the sum of the List2 amounts. Removing an item
 		' worth 120 from a total of 500 leaves 380.
 		Text19.Text = Val(Text19.Text) - 1
@@ -301,7 +301,7 @@ Partial Friend Class Form7JK
 				List1.SelectedIndex = tmp
 				List2.SelectedIndex = tmp
 				Combo6.Text = List1.Text
-				' Enter puts the List2 value into Text17, while a double-click puts it into Text1.
+				' Enter puts the List2 value into Text17, as a double-click does.
 				Text17.Text = List2.Text
 				Text19.Text = Val(Text19.Text) - 1
 				Text18.Text = Val(Text18.Text) - Val(List2.Text)
