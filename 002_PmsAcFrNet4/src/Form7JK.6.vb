@@ -19,7 +19,7 @@ Partial Friend Class Form7JK
 Dim Cancel As Boolean = eventArgs.Cancel
         Dim bl As Object
         Dim Check As Object
-        Dim StrStr As Date
+        Dim StrStr As String
         On Error Resume Next
         ' Converts the mask text first so that IsDate below checks the converted form.
         Text2.Text = Sk_MaskDateConversion(Text2.Text)
@@ -40,7 +40,7 @@ Dim Cancel As Boolean = eventArgs.Cancel
             ' each voucher date. A maximum that is not above zero gives "1".
             If Mytable1000.Fields("prodid").Value = 2 Then
                 mytemp = Db.OpenRecordset("select max(numberd) as pw from voucher", Access.Dao.RecordsetTypeEnum.dbOpenDynaset)
-                If mytemp.Fields("pw").Value > 0 Then
+                If Not IsDBNull(mytemp.Fields("pw").Value) AndAlso mytemp.Fields("pw").Value > 0 Then
                     Text10.Text = mytemp.Fields("pw").Value + 1
                 Else
                     Text10.Text = "1"
@@ -55,7 +55,7 @@ Dim Cancel As Boolean = eventArgs.Cancel
                 ' The month comes first in the # literal because Jet reads # dates in
                 ' month-day-year order. The dd/MM/yyyy text is reordered to MM-dd-yyyy.
                 mytemp = Db.OpenRecordset("select max(numberd) as pw from voucher where mdate=#" & Mid(StrStr, 4, 2) & "-" & Mid(StrStr, 1, 2) & "-" & Mid(StrStr, 7, 4) & "#", Access.Dao.RecordsetTypeEnum.dbOpenDynaset)
-                If mytemp.Fields("pw").Value > 0 Then
+                If Not IsDBNull(mytemp.Fields("pw").Value) AndAlso mytemp.Fields("pw").Value > 0 Then
                     Text10.Text = mytemp.Fields("pw").Value + 1
                 Else
                     Text10.Text = "1"
@@ -292,7 +292,7 @@ Dim Cancel As Boolean = eventArgs.Cancel
                     Text5.Enabled = True
                     Text4.Enabled = False
                 Case "DR"
-                    mystring2 = Db.OpenRecordset("select party.* from party where accounttype in (select groupaccount.groupaccno from groupaccount where ((groupaccno <> 16 or groupunder <> 16) or (groupaccno <> 17 or groupunder <> 17))) order by pname ", Access.Dao.RecordsetTypeEnum.dbOpenDynaset)
+                    mystring2 = Db.OpenRecordset("select party.* from party where accounttype in (select groupaccount.groupaccno from groupaccount where (groupaccno not in (16, 17) and (groupunder is null or groupunder not in (16, 17)))) order by pname ", Access.Dao.RecordsetTypeEnum.dbOpenDynaset)
                     Text5.Enabled = False
                     Text4.Enabled = True
             End Select
