@@ -17,7 +17,7 @@ Partial Module Module3
         If Mytable328.Fields("tearoff").Value = True Then
             Select Case Mytable328.Fields("notearspace").Value
                 Case 0
-                    Print(1, Chr(27) + "j")
+                    Print(1, Chr(27) + "j" + Chr(0))
                 Case 1
                     Print(1, Chr(27) + "j" + "$")
                 Case 2
@@ -30,7 +30,7 @@ Partial Module Module3
                 Case 5
                     Print(1, Chr(27) + "j" + Chr(180))
                 Case 6
-                    Print(1, Chr(27) + "j" + Chr(216) + Chr(27) + "j")
+                    Print(1, Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(0))
                 Case 7
                     Print(1, Chr(27) + "j" + Chr(216) + Chr(27) + "j" + "$")
                 Case 8
@@ -42,7 +42,7 @@ Partial Module Module3
                 Case 11
                     Print(1, Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(180))
                 Case 12
-                    Print(1, Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(216) + Chr(27) + "j")
+                    Print(1, Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(0))
                 Case 13
                     Print(1, Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(216) + Chr(27) + "j" + "$")
                 Case 14
@@ -54,7 +54,7 @@ Partial Module Module3
                 Case 17
                     Print(1, Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(180))
                 Case 18
-                    Print(1, Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(216) + Chr(27) + "j")
+                    Print(1, Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(0))
                 Case 19
                     Print(1, Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(216) + Chr(27) + "j" + "$")
                 Case 20
@@ -81,7 +81,7 @@ Partial Module Module3
         ' printed.
         Print(1, Chr(18))
 
-        st = LTrim(RTrim(target.Label3.Caption))
+        st = LTrim(RTrim(target.Label3.Text))
         Num = 0
         If PrintSize = 1 Then
             If Len(st) > 0 Then
@@ -150,7 +150,9 @@ Partial Module Module3
         Dim Result
         Dim filename
         filename = InputBox("Enter ")
+        Err.Clear()
         FileOpen(1, filename, OpenMode.Input)
+        If Err.Number <> 0 Then Exit Function
         FileOpen(2, WArea + "\print.txt", OpenMode.Output)
         While Not EOF(1)
             lineItem = LineInput(1)
@@ -160,5 +162,6 @@ Partial Module Module3
 
             End If
         End While
+        FileClose(1, 2)
     End Function
 End Module
