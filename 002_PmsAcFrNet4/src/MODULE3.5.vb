@@ -10,7 +10,7 @@ Partial Module Module3
     Function AlignJustify(ByRef txt As String, ByRef pos As Short)
         Dim r_i, ch, contr, i, r_j As Object
         r_i = Len(txt) : r_j = (pos - r_i) : ch = txt
-        Do While contr < r_j
+        Do While contr < r_j And Len(ch) > 0
             For i = 1 To Len(ch)
                 r_i = Mid(ch, i, 1)
                 If r_i = " " Then
@@ -74,17 +74,17 @@ Partial Module Module3
             Print(1, TAB(align), buf)
         End If
         buf = "" : LineWidth = 80
-        ' Address parts are joined with no separator between them.
+        ' Address parts are joined with ", " between them.
         buf = Mytable1000.Fields("address1").Value
         If Len(LTrim(RTrim(Mytable1000.Fields("address2").Value))) > 0 Then
-            buf = buf & LTrim(RTrim(Mytable1000.Fields("address2").Value))
+            buf = LTrim(RTrim(buf)) & IIf(Len(LTrim(RTrim(buf))) > 0, ", ", "") & LTrim(RTrim(Mytable1000.Fields("address2").Value))
         End If
         If Len(LTrim(RTrim(Mytable1000.Fields("city").Value))) > 0 Then
-            buf = buf & LTrim(RTrim(Mytable1000.Fields("city").Value))
+            buf = LTrim(RTrim(buf)) & IIf(Len(LTrim(RTrim(buf))) > 0, ", ", "") & LTrim(RTrim(Mytable1000.Fields("city").Value))
         End If
 
         If Len(LTrim(RTrim(Mytable1000.Fields("pincode").Value))) > 0 Then
-            buf = buf & LTrim(RTrim(Mytable1000.Fields("pincode").Value))
+            buf = LTrim(RTrim(buf)) & IIf(Len(LTrim(RTrim(buf))) > 0, ", ", "") & LTrim(RTrim(Mytable1000.Fields("pincode").Value))
         End If
         buf = LTrim(RTrim(buf))
         r_i = Len(buf)
