@@ -169,6 +169,7 @@ ErrorHandler:
         myfile = CreateObject("Scripting.FileSystemObject")
         ' Mode 1 opens for reading; format 0 reads ASCII.
         mystream = myfile.OpenTextFile(fname, 1, 0)
+        If mystream Is Nothing Then Exit Sub
         s1 = myfile.createTextFile(fname1, True)
         Dim strBuffer As Object
         Do While Not mystream.AtEndOfStream = True
@@ -217,6 +218,8 @@ ErrorHandler:
             End If
             K_Invalid_Char.MoveNext()
         Loop
+        K_Invalid_Char.Close()
+        RS2.Close()
         ' Drops the trailing comma left by the loop, so "AB,CD," becomes "AB,CD".
         If Len(KStr) > 2 Then
             If InStr(KStr, ",") > 0 Then
@@ -243,11 +246,12 @@ ErrorHandler:
         For K = LBound(C) To UBound(C)
             For I = 1 To Len(K_Valid_Chars)
                 L = UCase(Mid(K_Valid_Chars, I, 2))
-                If UCase(C(K)) = L Then
+                If C2 = 1 Then
+                    C2 = 0
+                ElseIf UCase(C(K)) = L Then
                     C2 = 1
                 Else
-                    K_Valid_Char = K_Valid_Char & Mid(K_Valid_Chars, I + C2, 1)
-                    C2 = 0
+                    K_Valid_Char = K_Valid_Char & Mid(K_Valid_Chars, I, 1)
                 End If
             Next I
             K_Valid_Chars = K_Valid_Char
@@ -325,7 +329,7 @@ ErrorHandler:
                     ' Column width in characters is the grid width divided by font size times 12;
                     ' a width of 1200 at font 10 gives 10 characters.
                     K = CWd / (L * 12)
-                    Wd = Fix(Val(Wd)) : PW = Val(PW) + Val(Wd)
+                    Wd = Fix(Val(K)) : PW = Val(PW) + Val(Wd)
                     ' A group closes at M when the running total equals the page width. If the
                     ' total goes past it, the group closes at M-1 and the next one starts at M.
                     If Val(PW) = Val(ColW) Then
@@ -615,6 +619,8 @@ ErrorHandler:
             ' dismissed.
             .ShowDialog()
             .SK_Report.Close()
+            REC1.Close()
+            REC2.Close()
         End With
         P_ModVoucher.Sk_FrmReport.Close()
     End Function
