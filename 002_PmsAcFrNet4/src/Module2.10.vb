@@ -20,6 +20,7 @@ Partial Module Module2
         Mytable = Db.OpenRecordset("select taxplan.* from taxplan where (taxname ='" & Replace(LTrim(RTrim(TaxPlan1)), "'", "''") & "') order by orderby", Microsoft.Office.Interop.Access.Dao.RecordsetTypeEnum.dbOpenDynaset)
         ' A plan with no rows gives zero tax.
         If Mytable.RecordCount <= 0 Then
+            Mytable.Close()
             TaxCal = 0
             Exit Function
         End If
@@ -33,6 +34,7 @@ Partial Module Module2
                 Mytable.MoveNext()
             Loop
             If NoOfRecords = 0 Then
+                Mytable.Close()
                 TaxCal = 0
                 Exit Function
             End If
@@ -211,6 +213,7 @@ Partial Module Module2
         Else
             TaxCal = k2
         End If
+        Mytable.Close()
     End Function
     
     Public Function SchemeCheck(ByRef target As Object) As Object
