@@ -69,6 +69,7 @@ Partial Module Module2
                 mRecordset.MoveNext()
             Loop
         End If
+        mRecordset.Close()
         If Val(Rate3) > 0 Then
             Rate1 = P_Rate - Val(Rate3)
         Else
