@@ -98,6 +98,7 @@ Partial Module Module2
             I.MoveFirst()
             ComboTarget.Text = I.Fields("pname").Value + "   " + LTrim(RTrim(Str(I.Fields("pno1").Value)))
         End If
+        I.Close()
     End Function
 
     Public Function MrpInclusiveRate(ByRef QMrp As Object, ByRef QTax As Object) As Object
@@ -110,17 +111,19 @@ Partial Module Module2
         If QTax = "" Then Exit Function
         If QMrp <= 0 Then Exit Function
         Tx = Db.OpenRecordset("select taxplan.* from taxplan where taxname='" & Replace(LTrim(RTrim(QTax)), "'", "''") & "' order by orderby desc", Access.Dao.RecordsetTypeEnum.dbOpenDynaset)
+        If Tx.RecordCount = 0 Then Tx.Close() : Exit Function
 
         ' Returns a value only for tax plans marked as inclusive in the MRP.
         If Tx.Fields("InclusiveInMrp").Value = True Then
             Val1 = QMrp
-            If Val1 <= 0 Then Exit Function
+            If Val1 <= 0 Then Tx.Close() : Exit Function
             Vpc = Val1
             If Tx.RecordCount > 0 Then
                 Tx.MoveFirst()
                 While Tx.EOF = False
                     X = 0
                     X = Tx.Fields("percent").Value
+                    K = Vpc
                     If X > 0 Then
                         ' Strips each tax slab in turn. For example, MRP 118 at 18% gives 100.
                         K = Vpc * 100 / (100 + X)
@@ -132,6 +135,7 @@ Partial Module Module2
 
             MrpInclusiveRate = DecimalUpto24Num(Vpc)
         End If
+        Tx.Close()
     End Function
 
     Public Function GodownValidTrue(ByRef target As Object) As Boolean
