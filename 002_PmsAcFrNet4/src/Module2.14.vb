@@ -181,8 +181,8 @@ Partial Module Module2
         Exit Function
 errHand:
         MsgBox(Err.Number & ",  " & Err.Description)
-        ' After the message is closed, Resume runs the failing statement again.
-        Resume
+        ' After the message is closed, the function returns without retrying.
+        Exit Function
     End Function
     Function SK_SaveInvMaxNoForSale(ByRef P_Type As String, ByRef P_Series As String, ByRef P_Sno As Object, ByRef P_Cnn As ADODB.Connection, ByRef invDate As Object) As Boolean
         ' Any error is skipped, so a failure returns False or leaves the row partly set.
