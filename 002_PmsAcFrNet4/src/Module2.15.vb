@@ -95,9 +95,11 @@ L0:
                         strQry = "Update invmaxno set sno=" & mRs.Fields("invno").Value & ",maxinvdate=#" & VB6.Format(mRs.Fields("idate").Value, "MM/dd/yyyy") & "# where iif(SERIESN is null,'',seriesn)='" & Replace(BillSeries, "'", "''") & "' and itype='SALE'"
                         Db.Execute(strQry)
                     End If
+                    mRs.Close()
                 End If
             End If
         End If
+        invRs.Close()
     End Function
     ''' <summary>
     ''' Applies the quantity in grid columns 4 and 5 to the order lines whose Pno1 is in column 23.
@@ -136,8 +138,8 @@ L0:
 
                         ' A line's release is capped at its quantity, and whatever is left over
                         ' goes to the next record.
-                        If Val(V_VRemQty) <= Val(V_RemQty) Then
-                            V_ReleaseQty = Val(V_ReleaseQty) + Val(V_VRemQty)
+                        If Val(V_VRemQty) - Val(Vpqty) <= Val(V_RemQty) Then
+                            V_ReleaseQty = Val(V_ReleaseQty) + Val(V_VRemQty) - Val(Vpqty)
                             oRs.Fields("ReleaseQty").Value = Val(V_ReleaseQty)
                             Vpqty = Val(V_VRemQty)
                         Else
@@ -148,14 +150,14 @@ L0:
                     Else
                         V_ReleaseQty = oRs.Fields("ReleaseQty").Value
                         ' Taking back never drops ReleaseQty below zero.
-                        If Val(V_VRemQty) <= Val(V_ReleaseQty) Then
-                            V_ReleaseQty = Val(V_ReleaseQty) - Val(V_VRemQty)
+                        If Val(V_VRemQty) - Val(Vpqty) <= Val(V_ReleaseQty) Then
+                            V_ReleaseQty = Val(V_ReleaseQty) - (Val(V_VRemQty) - Val(Vpqty))
                             oRs.Fields("ReleaseQty").Value = Val(V_ReleaseQty)
                             Vpqty = Val(V_VRemQty)
                         Else
+                            Vpqty = Val(Vpqty) + Val(V_ReleaseQty)
                             V_ReleaseQty = 0
                             oRs.Fields("ReleaseQty").Value = Val(V_ReleaseQty)
-                            Vpqty = Val(Vpqty) + Val(V_ReleaseQty)
                         End If
                     End If
                     oRs.UpdateBatch(ADODB.AffectEnum.adAffectCurrent)
