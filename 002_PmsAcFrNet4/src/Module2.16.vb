@@ -6,7 +6,7 @@ Imports DAO = Microsoft.Office.Interop.Access.Dao
 
 Partial Module Module2
 Public Function Sk_DelCompOrderDiffDate(ByRef P_Invno, ByRef P_Type)
-    On Error Resume Next
+    On Error GoTo Sk_DelCompOrderDiffDate_Err
     Dim Recs1 As New ADODB.Recordset
     Dim Recs2 As New ADODB.Recordset
 
@@ -31,6 +31,7 @@ Public Function Sk_DelCompOrderDiffDate(ByRef P_Invno, ByRef P_Type)
     Call Recs1.Close()
     Exit Function
 
+Sk_DelCompOrderDiffDate_Err:
     MsgBox(Err.Description)
 Resume Next
 End Function
@@ -97,6 +98,7 @@ Public Function Sk_RateWithTax(ByRef P_Rate, ByRef P_TaxPlan, ByRef P_Mrp)
 
         Loop
     End If
+    Call Recs1.Close()
     ' Example: rate 100, a 10% row on the rate gives 10, then a 5% surcharge on that gives 0.50,
     ' so the result is "110.50".
     Sk_RateWithTax = Val(P_Rate) + Val(Cvat)
@@ -117,7 +119,7 @@ Function SK_MissingStrSnoDAO(ByRef P_Date As Object, ByRef Dfd As String, ByRef 
     Md = Len(Trim(P_Prf))
     Md = Md + 1
     'Added On 21/11/2007
-    TstiVuTb = LTrim(RTrim(Tbl)) & "*"
+    TstiVuTb = LTrim(RTrim(Tbl)) & LTrim(RTrim(P_Prf)) & "*"
     TstiVuUp = Len(Trim(Tbl))
     ' Start of the number in XXX.Sno, which holds the table name, then the prefix, then the
     ' number.
