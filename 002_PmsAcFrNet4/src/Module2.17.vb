@@ -9,7 +9,7 @@ Partial Module Module2
     ''' range has no gap.
     ''' </summary>
     Public Function SK_MissingStrSnoDAOWD(ByRef P_Prf As String, ByRef Fd As String, ByRef Tbl As String, ByRef P_Db As Microsoft.Office.Interop.Access.Dao.Database) As String
-        On Error Resume Next
+        On Error GoTo 0
         Dim Tbl1 As String
         Dim Fd1 As String
         Dim NN As String
@@ -38,12 +38,12 @@ Partial Module Module2
         Fd1 = LTrim(RTrim(P_Prf)) & "*"
         LFd = Len(Trim(P_Prf))
         LFd = LFd + 1
-        Tbl1 = LTrim(RTrim(Tbl)) & "*"
+        Tbl1 = LTrim(RTrim(Tbl)) & LTrim(RTrim(P_Prf)) & "*"
         LPrf = Len(Trim(Tbl))
         LPrf = LFd + LPrf
 
         MCb = P_Db.OpenRecordset("Select Min(Val(Mid(" & Fd & "," & LFd & "))) as sv,Max(Val(Mid(" & Fd & "," & LFd & "))) as sv1 From " & Tbl & " Where " & Fd & " Like '" & Replace(Fd1, "'", "''") & "'")
-        If MCb.Fields(0).Value <> "" Then
+        If Not IsDBNull(MCb.Fields(0).Value) Then
             CP = MCb.Fields(0).Value
             FP = MCb.Fields(1).Value
         Else
@@ -53,7 +53,7 @@ Partial Module Module2
         MCb.Close()
         MDivMx = Val(FP) - Val(CP) + 1
         MCb = P_Db.OpenRecordset("Select Count(" & Fd & ") As Cvb From " & Tbl & " Where " & Fd & " Like '" & Replace(Fd1, "'", "''") & "' And Val(Mid(" & Fd & "," & LFd & ")) Between " & CP & " And " & FP & "", Microsoft.Office.Interop.Access.Dao.RecordsetTypeEnum.dbOpenDynaset)
-        If MCb.Fields("Cvb").Value <> "" Then
+        If Not IsDBNull(MCb.Fields("Cvb").Value) Then
             MxFP = MCb.Fields("Cvb").Value
         Else
             MxFP = 0
@@ -73,14 +73,14 @@ Partial Module Module2
             tblFdU = Val(CP) + Val(tblFdU)
             MDivMx = Val(tblFdU) - Val(CU) + 1
             MCb = P_Db.OpenRecordset("Select Count(" & Fd & ") As Cvb From " & Tbl & " Where " & Fd & " Like '" & Replace(Fd1, "'", "''") & "' And Val(Mid(" & Fd & "," & LFd & ")) Between " & CU & " And " & tblFdU & "", Microsoft.Office.Interop.Access.Dao.RecordsetTypeEnum.dbOpenDynaset)
-            If MCb.Fields("Cvb").Value <> "" Then
+            If Not IsDBNull(MCb.Fields("Cvb").Value) Then
                 xcntr = MCb.Fields("Cvb").Value
             Else
                 xcntr = 0
             End If
             MCb.Close()
             MCb = P_Db.OpenRecordset("Select Count(Sno) As Cvb From XXX Where Sno Like '" & Replace(Tbl1, "'", "''") & "' And Val(Mid(Sno," & LPrf & ")) Between " & CU & " And " & tblFdU & "", Microsoft.Office.Interop.Access.Dao.RecordsetTypeEnum.dbOpenDynaset)
-            If MCb.Fields("Cvb").Value <> "" Then
+            If Not IsDBNull(MCb.Fields("Cvb").Value) Then
                 Ucntr = MCb.Fields("Cvb").Value
             Else
                 Ucntr = 0
@@ -119,7 +119,7 @@ Partial Module Module2
 
 
     Public Function SK_StrSnoExistDAO(ByRef P_No As Object, ByRef Fd As String, ByRef Tbl As String, ByRef P_Db As Microsoft.Office.Interop.Access.Dao.Database) As Boolean
-        On Error Resume Next
+        On Error GoTo 0
         Dim Mytr As Microsoft.Office.Interop.Access.Dao.Recordset
         Dim Entries As Object
         ' Appending "" makes a Null number compare as an empty string.
