@@ -44,12 +44,12 @@ Partial Module Module2
                     If P_Fraction > 0 Then
                         ' Access SQL reads # date literals month-first, hence the fixed mm/dd/yyyy
                         ' format rather than the machine's locale.
-                        RSR.Open("Select * From scheme Where Pcode = (" & Val(P_PCODE) & ") And Pnoon = (" & Val(P_Pno) & ") And [from] <= #" & VB6.Format(P_Date, "mm/dd/yyyy") & "# And [To] >= #" & VB6.Format(P_Date, "mm/dd/yyyy") & "# Order By Scheme1 DESC", G_Con, ADODB.CursorTypeEnum.adOpenStatic)
+                        RSR.Open("Select * From scheme Where Pcode = (" & Val(P_PCODE) & ") And Pnoon = (" & Val(P_Pno) & ") And [from] <= #" & CDate(P_Date).ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "# And [To] >= #" & CDate(P_Date).ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "# Order By Scheme1 DESC", G_Con, ADODB.CursorTypeEnum.adOpenStatic)
                     Else
                         ' Ordering by Scheme1 descending under the Scheme1 <= quantity filter puts
                         ' the largest slab the quantity reaches first, and only that first row is
                         ' read. For example, slabs 1, 2 and 12 with quantity 5 pick 2.
-                        RSR.Open("Select * From scheme Where Pcode = (" & Val(P_PCODE) & ") And Pnoon = (" & Val(P_Pno) & ") And [from] <= #" & VB6.Format(P_Date, "mm/dd/yyyy") & "# And [To] >= #" & VB6.Format(P_Date, "mm/dd/yyyy") & "# And Scheme1 <= (" & Val(P_Qty) & ") Order By Scheme1 DESC", G_Con, ADODB.CursorTypeEnum.adOpenStatic)
+                        RSR.Open("Select * From scheme Where Pcode = (" & Val(P_PCODE) & ") And Pnoon = (" & Val(P_Pno) & ") And [from] <= #" & CDate(P_Date).ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "# And [To] >= #" & CDate(P_Date).ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "# And Scheme1 <= (" & Val(P_Qty) & ") Order By Scheme1 DESC", G_Con, ADODB.CursorTypeEnum.adOpenStatic)
                     End If
 
                     ' A static cursor is opened because it reports a real RecordCount, which the
@@ -82,7 +82,7 @@ Partial Module Module2
                             TQty_rate = (((Val(TQty_rate) / V_SCH1)) * Val(P_Qty))
                             ' Rounded to one decimal as text. Val turns it back into a number when
                             ' the result is stored, so 3.0 comes back as 3.
-                            TQty_rate = VB6.Format(Val(TQty_rate), "########0.0")
+                            TQty_rate = Val(TQty_rate).ToString("########0.0", System.Globalization.CultureInfo.InvariantCulture)
                         Else
                             av = Val(P_Qty) / Val(V_SCH1)
                             ' Only whole slabs count here: quantity 25 on a 12+6 scheme gives
@@ -130,7 +130,7 @@ Partial Module Module2
                         QtyV = TQty_rate
                         If P_Fraction > 0 Then
                             TQty_rate = (((Val(TQty_rate) / V_SCH1)) * Val(P_Qty))
-                            TQty_rate = VB6.Format(Val(TQty_rate), "########0.0")
+                            TQty_rate = Val(TQty_rate).ToString("########0.0", System.Globalization.CultureInfo.InvariantCulture)
                         Else
                             av = Val(P_Qty) / Val(V_SCH1)
                             av = Fix(Val(av))
@@ -171,7 +171,7 @@ Partial Module Module2
                     QtyV = TQty_rate
                     If P_Fraction > 0 Then
                         TQty_rate = (((Val(TQty_rate) / V_SCH1)) * Val(P_Qty))
-                        TQty_rate = VB6.Format(Val(TQty_rate), "########0.0")
+                        TQty_rate = Val(TQty_rate).ToString("########0.0", System.Globalization.CultureInfo.InvariantCulture)
                     Else
                         av = Val(P_Qty) / Val(V_SCH1)
                         av = Fix(Val(av))
@@ -197,9 +197,9 @@ Partial Module Module2
                     If P_Fraction > 0 Then
                         ' Same dated-then-undated order as the product-code stage, restricted to
                         ' rows with no product code.
-                        RSR.Open("Select * From scheme Where Pnoon = (" & Val(P_Pno) & ") And [from] <= #" & VB6.Format(P_Date, "mm/dd/yyyy") & "# And [To] >= #" & VB6.Format(P_Date, "mm/dd/yyyy") & "# And Pcode = (0) Order By Scheme1 DESC", G_Con, ADODB.CursorTypeEnum.adOpenStatic)
+                        RSR.Open("Select * From scheme Where Pnoon = (" & Val(P_Pno) & ") And [from] <= #" & CDate(P_Date).ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "# And [To] >= #" & CDate(P_Date).ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "# And Pcode = (0) Order By Scheme1 DESC", G_Con, ADODB.CursorTypeEnum.adOpenStatic)
                     Else
-                        RSR.Open("Select * From scheme Where Pnoon = (" & Val(P_Pno) & ") And [from] <= #" & VB6.Format(P_Date, "mm/dd/yyyy") & "# And [To] >= #" & VB6.Format(P_Date, "mm/dd/yyyy") & "# And Scheme1 <= (" & Val(P_Qty) & ") And Pcode = (0) Order By Scheme1 DESC", G_Con, ADODB.CursorTypeEnum.adOpenStatic)
+                        RSR.Open("Select * From scheme Where Pnoon = (" & Val(P_Pno) & ") And [from] <= #" & CDate(P_Date).ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "# And [To] >= #" & CDate(P_Date).ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "# And Scheme1 <= (" & Val(P_Qty) & ") And Pcode = (0) Order By Scheme1 DESC", G_Con, ADODB.CursorTypeEnum.adOpenStatic)
                     End If
                     V_RCOUNT = RSR.RecordCount
                     If V_RCOUNT > 0 Then
@@ -218,7 +218,7 @@ Partial Module Module2
                         QtyV = TQty_rate
                         If P_Fraction > 0 Then
                             TQty_rate = (((Val(TQty_rate) / V_SCH1)) * Val(P_Qty))
-                            TQty_rate = VB6.Format(Val(TQty_rate), "########0.0")
+                            TQty_rate = Val(TQty_rate).ToString("########0.0", System.Globalization.CultureInfo.InvariantCulture)
                         Else
                             av = Val(P_Qty) / Val(V_SCH1)
                             av = Fix(Val(av))
@@ -257,7 +257,7 @@ Partial Module Module2
                         QtyV = TQty_rate
                         If P_Fraction > 0 Then
                             TQty_rate = (((Val(TQty_rate) / V_SCH1)) * Val(P_Qty))
-                            TQty_rate = VB6.Format(Val(TQty_rate), "########0.0")
+                            TQty_rate = Val(TQty_rate).ToString("########0.0", System.Globalization.CultureInfo.InvariantCulture)
                         Else
                             av = Val(P_Qty) / Val(V_SCH1)
                             av = Fix(Val(av))
@@ -295,7 +295,7 @@ Partial Module Module2
                     QtyV = TQty_rate
                     If P_Fraction > 0 Then
                         TQty_rate = (((Val(TQty_rate) / V_SCH1)) * Val(P_Qty))
-                        TQty_rate = VB6.Format(Val(TQty_rate), "########0.0")
+                        TQty_rate = Val(TQty_rate).ToString("########0.0", System.Globalization.CultureInfo.InvariantCulture)
                     Else
                         av = Val(P_Qty) / Val(V_SCH1)
                         av = Fix(Val(av))
