@@ -213,7 +213,7 @@ Partial Module Module2
             ElseIf Val(.Text2.Text) = "10" And Len(Trim(.Text1.Text)) > 0 Then
                 P_Fbox.TabStop = True
                 P_Nbox.Text = .Text1.Text
-                P_Fbox.SetFocus()
+                P_Fbox.Focus()
             ElseIf Val(.Text2.Text) = "20" And Len(Trim(.Text1.Text)) > 0 Then
                 P_Nbox.Text = .Text1.Text
                 P_Nbox.Focus()
@@ -226,6 +226,7 @@ Partial Module Module2
             P_Nbox.Tag = CurCol & SortSplit & .Label11.Text
             Sk_MultiColSelectionWindow = Val(.Text2.Text)
             .Close()
+            .Dispose()
             If Sk_MultiColSelectionWindow = -1 Then
                 P_Nbox.SelectAll()
                 P_Nbox.Focus()
