@@ -210,8 +210,8 @@ Partial Module Module2
             P_Frm.EXCISE.text = ""
             P_Frm.DISCOUNT.text = ""
             P_Frm.PWEXCISE.text = ""
-            P_Frm.PTAX.text = P_Frm.MSHFlexGrid1.TextMatrix(FrmRset, 6)
-            P_Frm.STAX.text = P_Frm.MSHFlexGrid1.TextMatrix(FrmRset, 7)
+            P_Frm.PTAX.text = P_Frm.MSHFlexGrid1.TextMatrix(FrmRset, 7)
+            P_Frm.STAX.text = P_Frm.MSHFlexGrid1.TextMatrix(FrmRset, 8)
             P_Frm.Text1.Text = Val(P_Frm.MSHFlexGrid1.TextMatrix(FrmRset, 0))
 
             P_Frm.Label1.text = ""
@@ -233,7 +233,7 @@ Partial Module Module2
                 P_Fbox.TabStop = True
                 P_Tbox.Text = P_Frm.Text1.Text
                 P_Nbox.Text = P_Frm.MSHFlexGrid1.TextMatrix(RetVal, 1)
-                P_Fbox.SetFocus()
+                P_Fbox.Focus()
             ElseIf Val(P_Frm.Text2.Text) = "20" And Val(P_Frm.Text1.Text) > 0 Then
                 P_Tbox.Text = P_Frm.Text1.Text
                 P_Nbox.Text = P_Frm.MSHFlexGrid1.TextMatrix(RetVal, 1)
