@@ -315,7 +315,7 @@ Partial Module Module2
                     P_Fbox.TabStop = True
                     P_Tbox.Text = .Text1.Text
                     P_Nbox.Text = .MSHFlexGrid1.TextMatrix(RowPosition, 1)
-                    P_Fbox.SetFocus()
+                    P_Fbox.Focus()
                 ElseIf Val(.Text2.Text) = "20" And Val(.Text1.Text) > 0 Then
                     P_Tbox.Text = .Text1.Text
                     P_Nbox.Text = .MSHFlexGrid1.TextMatrix(RowPosition, 1)
