@@ -28,7 +28,9 @@ Partial Module Module2
         NetTaxPer = 0
 
 
+        On Error GoTo 0
         TaxrsTemp.Open("Select * From Taxplan Where Taxname = '" & Replace(CStr(P_TaxPlan), "'", "''") & "'", G_Con, ADODB.CursorTypeEnum.adOpenStatic)
+        On Error Resume Next
 
         b = TaxrsTemp.RecordCount
 
@@ -87,6 +89,7 @@ Partial Module Module2
             Loop
 
         End If
+        TaxrsTemp.Close()
         PurRate = Val(P_Rate) - Val(NetTaxPer)
         Sk_RateWithoutTax = VB6.Format(Val(PurRate), "########0.00")
 
@@ -206,8 +209,8 @@ Partial Module Module2
         Dim DisAmt As Object
 
         ' And binds tighter than Or here, so a row matches on the quantity range, or on both
-        ' amount bounds. Only the first matching row is read.
-        StrSql = "Select * From PartyProdRate Where Pcode = (" & Val(P_PCODE) & ") And Pno1 = (" & Val(P_Pno) & ") And ((FromQty <= (" & Val(P_Qty) & ") And ToQty >= (" & Val(P_Qty) & ")) Or (FromAmt <= (" & Val(P_Amt) & ")) And (ToAmt >= (" & Val(P_Amt) & ")))"
+        ' amount bounds when ToAmt is above zero. Only the first matching row is read.
+        StrSql = "Select * From PartyProdRate Where Pcode = (" & Val(P_PCODE) & ") And Pno1 = (" & Val(P_Pno) & ") And ((FromQty <= (" & Val(P_Qty) & ") And ToQty >= (" & Val(P_Qty) & ")) Or (FromAmt <= (" & Val(P_Amt) & ")) And (ToAmt >= (" & Val(P_Amt) & ")) And (ToAmt > (0)))"
 
         PartyProdRateRSTmp.Open(StrSql, G_Con, ADODB.CursorTypeEnum.adOpenStatic)
         b = PartyProdRateRSTmp.RecordCount
@@ -239,7 +242,7 @@ Partial Module Module2
         End If
 
         If Val(DisOnPcs) = 0 And Val(P_DisOnPcs) = 0 And P_DisAmt = 0 Then
-            StrSql = "Select * From PartyProdRate Where Pcode = (0) And Pno1 = (" & Val(P_Pno) & ") And ((FromQty <= (" & Val(P_Qty) & ") And ToQty >= (" & Val(P_Qty) & ")) Or (FromAmt <= (" & Val(P_Amt) & ")) And (ToAmt >= (" & Val(P_Amt) & ")))"
+            StrSql = "Select * From PartyProdRate Where Pcode = (0) And Pno1 = (" & Val(P_Pno) & ") And ((FromQty <= (" & Val(P_Qty) & ") And ToQty >= (" & Val(P_Qty) & ")) Or (FromAmt <= (" & Val(P_Amt) & ")) And (ToAmt >= (" & Val(P_Amt) & ")) And (ToAmt > (0)))"
             PartyProdRateRSTmp.Open(StrSql, G_Con, ADODB.CursorTypeEnum.adOpenStatic)
             b = PartyProdRateRSTmp.RecordCount
 
