@@ -41,6 +41,7 @@ Partial Module Module2
                 ' clears the original-MRP box.
                 If V_OpPl = 2 Or V_OpPl = 3 Then
                     V_SchSt = InStr(P_Scheme, "+") : V_Fil = Len(LTrim(RTrim(P_Scheme)))
+                    If V_SchSt = 0 Then V_SchSt = Len(P_Scheme) + 1
                     ' The text before "+" is the paid count and the text after it is the free
                     ' count. Mid with length V_Fil simply takes the rest of the string.
                     V_MinVal = Val(Mid(P_Scheme, 1, V_SchSt - 1)) : V_MaxVal = Val(Mid(P_Scheme, V_SchSt + 1, V_Fil))
@@ -55,6 +56,7 @@ Partial Module Module2
                     P_OrgMrpTBox.Text = ""
                 End If
             End If
+            V_Rs_Tab.Close()
         End If
     End Function
     Public Function Sk_GetBillPaymentDetail(ByRef P_Invno As Object, ByRef P_Invtype As Object, ByRef P_Tgt As AxMSHierarchicalFlexGridLib.AxMSHFlexGrid)
@@ -71,6 +73,7 @@ Partial Module Module2
         P_Tgt.Cols = 6
         P_Tgt.FixedRows = 1
         P_Tgt.FixedCols = 0
+        For V_C = 0 To 5 : P_Tgt.set_TextMatrix(1, V_C, "") : Next
 
         P_Tgt.set_TextMatrix(0, 0, "INV NO")
         P_Tgt.set_ColWidth(0, 1500)
