@@ -31,7 +31,7 @@ Partial Module Module2
         ' digits), f_len "105". The query then compares Val(Mid(Fd1, 4)) with 105.
         Inner_Cnt = VB.Len(VB.Trim(P_Prf)) + 1
         Challan = VB.Len(VB.Trim(P_Nbox.Text))
-        f_len = VB.Right(P_Nbox.Text, Challan - P_Len)
+        f_len = VB.Right(P_Nbox.Text, IIf(Challan > P_Len, Challan - P_Len, 0))
         If KeyCode = System.Windows.Forms.Keys.PageUp Or KeyCode = System.Windows.Forms.Keys.Up Then
             If VB.LTrim(VB.RTrim(P_Prf)) <> "" Or P_SearchAll = 0 Then
                 If VB.LTrim(VB.RTrim(Dfd)) <> "" Then
@@ -45,7 +45,7 @@ Partial Module Module2
                 If KeyCode = System.Windows.Forms.Keys.PageUp Then
                     ' PageUp jumps to the 10th (or last) row, up to ten numbers back. Up stays on
                     ' the first row, one number back.
-                    Rssno.MoveLast(0)
+                    If Not Rssno.EOF Then Rssno.MoveLast(0)
                 End If
             Else
                 If VB.LTrim(VB.RTrim(Dfd)) <> "" Then
@@ -83,7 +83,7 @@ Partial Module Module2
             End If
 
             ' When no row is current, the box keeps its text.
-            If Not Rssno.EOF Then
+            If Not Rssno.EOF And Not Rssno.BOF Then
                 If VB.LTrim(VB.RTrim(Dfd)) <> "" Then
                     Inv_Dt = Rssno.Fields("" & Dfd & "").Value
                     Mdt = Rssno.Fields("Mdt").Value
@@ -126,7 +126,7 @@ AA:
                     Rssno = P_Db.OpenRecordset("Select Top 10 [" & Fd1 & "] From " & Tbl & " Where [" & Fd1 & "] Like '" & sno & "' And Val(mid([" & Fd1 & "]," & Inner_Cnt & "))" & " > (" & (VB.Val(f_len)) & ") And [" & Fd1 & "] is not null Order By Len([" & Fd1 & "]),[" & Fd1 & "]")
                 End If
                 If KeyCode = System.Windows.Forms.Keys.PageDown Then
-                    Rssno.MoveLast(0)
+                    If Not Rssno.EOF Then Rssno.MoveLast(0)
                 End If
             Else
                 If VB.LTrim(VB.RTrim(Dfd)) <> "" Then
