@@ -60,6 +60,7 @@ Partial Module Module2
         Else
             PartySeriesSelection = M_SrR
         End If
+        RsSry.Close()
     End Function
     ''' <summary>
     ''' Looks up the party's tax plan from the most specific row: first one for this exact product,
@@ -72,19 +73,23 @@ Partial Module Module2
         Rs_Partydetailtax = Db.OpenRecordset("select * from partydetailtax where pcode=" & LTrim(Str(Val(K_Pcode))) & " and product=" & LTrim(Str(Val(K_Pno1))), Microsoft.Office.Interop.Access.dao.RecordsetTypeEnum.dbOpenDynaset)
         If Rs_Partydetailtax.RecordCount > 0 Then
             K_Return_TaxPlan = Rs_Partydetailtax.Fields("tax").Value
+            Rs_Partydetailtax.Close()
             Exit Function
         End If
+        Rs_Partydetailtax.Close()
         Rs_Partydetailtax = Db.OpenRecordset("select * from partydetailtax where pcode=" & LTrim(Str(Val(K_Pcode))) & " and (product=0 or product is NULL) And groupname in (select Groupname from product where pno1 = " & LTrim(Str(Val(K_Pno1))) & " )", Microsoft.Office.Interop.Access.dao.RecordsetTypeEnum.dbOpenDynaset)
         If Rs_Partydetailtax.RecordCount > 0 Then
             K_Return_TaxPlan = Rs_Partydetailtax.Fields("tax").Value
         Else
-            Rs_Partydetailtax = Db.OpenRecordset("select * from partydetailtax where pcode=" & LTrim(Str(Val(K_Pcode))) & " and (product=0 or product is NULL) And (GroupName = Null or Len(ltrim(rtrim(groupname)))=0)", Microsoft.Office.Interop.Access.dao.RecordsetTypeEnum.dbOpenDynaset)
+            Rs_Partydetailtax.Close()
+            Rs_Partydetailtax = Db.OpenRecordset("select * from partydetailtax where pcode=" & LTrim(Str(Val(K_Pcode))) & " and (product=0 or product is NULL) And (GroupName is Null or Len(ltrim(rtrim(groupname)))=0)", Microsoft.Office.Interop.Access.dao.RecordsetTypeEnum.dbOpenDynaset)
             If Rs_Partydetailtax.RecordCount > 0 Then
                 K_Return_TaxPlan = Rs_Partydetailtax.Fields("tax").Value
             Else
                 K_Return_TaxPlan = ""
             End If
         End If
+        Rs_Partydetailtax.Close()
     End Function
     ''' <summary>
     ''' Every output argument is set to zero; no rows are read.
