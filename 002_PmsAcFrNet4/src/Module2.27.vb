@@ -80,7 +80,7 @@ Partial Module Module2
                     End If
 
                     ' The second bonus product uses Scheme3 against the same Scheme1 slab.
-                    If RSS.Fields("pnofrom1").Value > 0 And RSS.Fields("pnofrom1").Value <> Val(P_Pno) Then
+                    If Not IsDBNull(RSS.Fields("pnofrom1").Value) AndAlso RSS.Fields("pnofrom1").Value > 0 And RSS.Fields("pnofrom1").Value <> Val(P_Pno) Then
                         PRNUM2 = RSS.Fields("pnofrom1").Value
                         Tr_Amt = Val(S3)
                         'CODE FRACTION
@@ -151,7 +151,7 @@ Partial Module Module2
                         SChmHint = PRNUM1 & "-" & Val(Tr_Amt)
                     End If
 
-                    If RSS.Fields("pnofrom1").Value > 0 And RSS.Fields("pnofrom1").Value <> Val(P_Pno) Then
+                    If Not IsDBNull(RSS.Fields("pnofrom1").Value) AndAlso RSS.Fields("pnofrom1").Value > 0 And RSS.Fields("pnofrom1").Value <> Val(P_Pno) Then
                         PRNUM2 = RSS.Fields("pnofrom1").Value
                         Tr_Amt = Val(S3)
                         'CODE FRACTION
@@ -219,7 +219,7 @@ Partial Module Module2
                     SChmHint = PRNUM1 & "-" & Val(Tr_Amt)
                 End If
 
-                If RSS.Fields("pnofrom1").Value > 0 And RSS.Fields("pnofrom1").Value <> Val(P_Pno) Then
+                If Not IsDBNull(RSS.Fields("pnofrom1").Value) AndAlso RSS.Fields("pnofrom1").Value > 0 And RSS.Fields("pnofrom1").Value <> Val(P_Pno) Then
                     PRNUM2 = RSS.Fields("pnofrom1").Value
                     Tr_Amt = Val(S3)
                     'CODE FRACTION
