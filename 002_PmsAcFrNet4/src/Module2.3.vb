@@ -20,6 +20,7 @@ Partial Module Module2
         Dim Utcode As String
 
         If Val(P_Nbox.Text) > 0 Then
+            Err.Clear()
             Rset = New ADODB.Recordset
             If LTrim(RTrim(P_MTbl)) <> "" Then
                 Rset.Open("Select * From  " & P_MTbl & " Where " & P_Fd1 & " = (" & Val(P_Nbox.Text) & ")", P_Cnn, 3)
@@ -29,6 +30,7 @@ Partial Module Module2
 
             RecFound = Rset.RecordCount
             Rset.Close()
+            If Err.Number <> 0 Then Return False
             If RecFound = 0 Then
                 ' The lock key joins table name and box text, e.g. table "Bill" with box "15"
                 ' gives Sno "Bill15".
@@ -36,6 +38,7 @@ Partial Module Module2
                 ' Cursor type 3 is static, so RecordCount is filled in; quotes are doubled to keep
                 ' the key inside the SQL literal.
                 Rset.Open("Select * From  XXX Where Sno = '" & Replace(Utcode, "'", "''") & "'", P_Cnn, 3)
+                If Err.Number <> 0 Then Return False
                 RecFound = Rset.RecordCount
                 If RecFound > 0 Then
                     If Rset.Fields("CL").Value <> "" Then
@@ -54,6 +57,7 @@ Partial Module Module2
                 ' Lock type 2 is pessimistic, which the Delete calls below need to remove the
                 ' stale lock row.
                 Rset.Open("Select * From  XXX Where Sno = '" & Replace(Utcode, "'", "''") & "'", P_Cnn, 3, 2)
+                If Err.Number <> 0 Then Return False
                 RecFound = Rset.RecordCount
                 If RecFound > 0 Then
                     If Rset.Fields("CL").Value <> "" Then
