@@ -35,10 +35,16 @@ Partial Module Module2
         Dim t_P_Sb As Object
         t_ComputerName = ComputerName
         Sk_MultiIntNoCreatable_No = True
-        If Val(t_P_Sb.Text) > 0 Then
+        If Val(P_Nb) > 0 Then
             t_rs = New Recordset
+            Err.Clear()
             t_rs.Open("Select * From  " & P_Tbl & " Where VAl(" & P_Fd1 & ") = '" & Replace(CStr(P_Nb), "'", "''") & "'", G_Con, CursorTypeEnum.adOpenStatic)
             t_MultiRecordCount = t_rs.RecordCount
+            If Err.Number <> 0 Then
+                t_rs.Close()
+                Sk_MultiIntNoCreatable_No = False
+                Exit Function
+            End If
             t_rs.Close()
             ' A number already stored in the table skips the reservation check, and the function
             ' returns True.
@@ -48,6 +54,11 @@ Partial Module Module2
                 t_split = P_Tbl & P_Nb
                 t_rs.Open("Select * From  XXX Where Sno = '" & Replace(CStr(t_split), "'", "''") & "'", G_Con, CursorTypeEnum.adOpenStatic)
                 t_MultiRecordCount = t_rs.RecordCount
+                If Err.Number <> 0 Then
+                    t_rs.Close()
+                    Sk_MultiIntNoCreatable_No = False
+                    Exit Function
+                End If
                 If t_MultiRecordCount > 0 Then
                     If t_rs.Fields("CL").Value <> "" Then
                         t_Cl = t_rs.Fields("CL").Value
