@@ -44,7 +44,7 @@ Partial Module Module2
             GetWindowRect(P_Nbox.Handle.ToInt32, GetRect)
             VD = (GetRect.top * Compatibility.VB6.Support.TwipsPerPixelY)
             A = (GetRect.Left_Renamed * Compatibility.VB6.Support.TwipsPerPixelX())
-            SS = (GetRect.bottom * Compatibility.VB6.Support.TwipsPerPixelX())
+            SS = (GetRect.bottom * Compatibility.VB6.Support.TwipsPerPixelY())
             ' The dialog opens above the quantity box when there is room above it, and below the
             ' box's bottom edge otherwise.
             If VD > F123.Height Then
@@ -166,11 +166,12 @@ Partial Module Module2
                         SKP_ReturnCpack = Val(F123.Text1.Text) & "-" & Val(F123.Text2.Text) & "-" & Val(F123.Text3.Text)
                     End If
                 End If
-                RS.Close()
-                P.Close()
                 F123.close()
             End If
+            RS.Close()
+            P.Close()
         End If
+        RsTemp1.Close()
 
     End Function
 End Module
