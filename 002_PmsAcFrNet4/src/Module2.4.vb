@@ -140,7 +140,7 @@ Do_it:
         ' A Sno that already exists loops back to try another number.
         GoTo Do_it
 SaveErr2:
-		' Only this error number retries; any other error resumes after the failing statement.
+		' Only this error number retries; any other error is raised to the caller.
 		If Err.Number = -2147217887 Then
             myrs.CancelUpdate()
             myrs.Close()
@@ -206,7 +206,7 @@ SaveErr2:
             End If
             GoTo Do_it
 		End If
-		Resume Next
+		Err.Raise(Err.Number, Err.Source, Err.Description)
 	End Function
 
 	''' <summary>
@@ -282,7 +282,7 @@ SaveErr2:
             For y = 1 To row - 1
                 X = Len(Trim(tx))
                 CellText = Tgt.get_TextMatrix(y, Col)
-                i = tx
+                i = Trim(tx)
                 CellText = Left(CellText, X)
                 If UCase(i) = UCase(CellText) Then
                     Tgt.TopRow = y
