@@ -92,6 +92,8 @@ Partial Module Module2
                             Tgt.TextMatrix(j, Tgt.Cols - 1) = Val(StrReverse(REVSTR))
                         Next j
                         Tgt.Col = Tgt.Cols - 1
+                        Tgt.Sort = 1 ' Sort data
+                        Tgt.Refresh()
                         Tgt.Cols = Tgt.Cols - 1
                         Tgt.Col = P_Col
                     Else
