@@ -51,10 +51,19 @@ Partial Module Module2
         Mytable3.Index = "party1"
 
         Mytable3.Seek("=", CShort(npcode))
-        Ntotalcreditlimit = Mytable3.Fields("creditlimit").Value
-        Nlockingdays = Mytable3.Fields("LockingDays").Value
+        If Not Mytable3.NoMatch Then
+            Ntotalcreditlimit = Mytable3.Fields("creditlimit").Value
+            Nlockingdays = Mytable3.Fields("LockingDays").Value
+        Else
+            Ntotalcreditlimit = 0
+            Nlockingdays = 0
+        End If
         Nbbspl = 0
-        Nocinvoice = Mytable3.Fields("billsforlock").Value
+        If Not Mytable3.NoMatch Then
+            Nocinvoice = Mytable3.Fields("billsforlock").Value
+        Else
+            Nocinvoice = 0
+        End If
         ' A partycreditdetail row for the chosen series and party overrides the party's credit
         ' limit, locking days and bill count; only the first row is read.
         If Len(LTrim(RTrim(asFrm.Combo17.Text))) > 0 Then
@@ -80,7 +89,7 @@ Partial Module Module2
                 ' Series outstanding is gross minus paid over sales whose invoice number starts
                 ' with the series name ("*" is the DAO wildcard).
                 Mtable1 = Db.OpenRecordset("select sum(gross-paid) as cr1 from sale where pcode = " & LTrim(Str(npcode)) & " and invno like '" & Replace(LTrim(Strr), "'", "''") & "*'", DAO.RecordsetTypeEnum.dbOpenDynaset)
-                If Not IsDBNull(Mtable1.cr1) Then NSBARef = Mtable1.cr1
+                If Not IsDBNull(Mtable1.Fields("cr1").Value) Then NSBARef = Mtable1.Fields("cr1").Value
             End If
             ' In distlock, 1 ignores the credit limit, 2 only warns, and 3 or 6 blocks.
             If NSBARef > Ntotalcreditlimit Then
