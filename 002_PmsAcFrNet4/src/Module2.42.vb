@@ -62,9 +62,8 @@ Partial Module Module2
         iMyIndex = -1
         Dim NewColumnIndex1() As String
         NewColumnIndex1 = VB.Split(NewColumnIndex, ":")
-        ' The final header is never compared, so a name found only in the last column returns -1,
-        ' the same as a name that is absent.
-        For iCount = 0 To UBound(NewColumnIndex1) - 1
+        ' Every header is compared, and a name that is absent returns -1.
+        For iCount = 0 To UBound(NewColumnIndex1)
             If NewColumnIndex1(iCount) = TextToSearch Then
                 iMyIndex = iCount
                 Exit For
@@ -205,6 +204,7 @@ Partial Module Module2
         If SmallRsTemp.RecordCount > 0 Then
             asReturnVal = SmallRsTemp.Fields("retVal").Value
         End If
+        SmallRsTemp.Close()
         asSmallPendingOrders = asReturnVal
     End Function
 
