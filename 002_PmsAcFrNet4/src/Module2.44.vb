@@ -120,6 +120,7 @@ Partial Module Module2
         Exit Function
 pit:
         ' Any error, including an unparsable invoice date, lets the invoice through with 0.
+        If Not asRs Is Nothing AndAlso asRs.State = 1 Then asRs.Close()
         asValidateDLNo = 0
     End Function
     Public Function ChangeToUCase(ByRef tar As Short) As Short
@@ -151,7 +152,7 @@ pit:
             End If
 
         Else
-            asChkDisc = " credit+credit "
+            asChkDisc = " credit+credit2 "
             asInvField = " credit, credit2 "
             ' Both values join with a comma to fill the credit and credit2 columns in the insert.
             asKeyValue = asDisc1 & "," & asDisc2
@@ -200,8 +201,11 @@ pit:
         Else
             asSql = "Update stock set fQuantity=fquantity-" & Trim(quantity) & " where pno1=" & Trim(ProductCode) & " and batchno='" & Replace(BatchNo, "'", "''") & "'"
         End If
-        asCon.Execute(asSql)
-        asCon.Close()
+        Try
+            asCon.Execute(asSql)
+        Finally
+            asCon.Close()
+        End Try
     End Sub
     Public Function asStockQuantityBasis() As String
         On Error Resume Next
