@@ -58,9 +58,13 @@ Partial Module Module2
                         rstUsers.MoveNext()
                         ' Leaves the company loop too, so only the first row of the first matching
                         ' database is used.
+                        rstUsers.Close()
+                        DbCompany.Close()
                         Exit For
                     Loop
                 End If
+                rstUsers.Close()
+                DbCompany.Close()
             Next
         End If
         rsCompany.Close()
@@ -79,6 +83,7 @@ err_asGetDataFromCompanyList:
         Access.Dao.RecordsetTypeEnum.dbOpenDynaset)
         Dim StDate As Object
         If IsDBNull(rst.Fields("stdate").Value) = False Then StDate = rst.Fields("stdate").Value
+        rst.Close()
         GetStartDateFrom = CDate(StDate)
     End Function
 
