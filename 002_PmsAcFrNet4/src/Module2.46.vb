@@ -125,6 +125,7 @@ Partial Module Module2
             P_Nbox.SelectionStart = W_Add + 1
         ElseIf KeyCode = 27 Then
             Fo.Timer1.Enabled = False
+            P_Nbox.Tag = ""
             Fo.close()
             W_Add = Len(P_Nbox.Text)
             P_Nbox.SelectionStart = W_Add + 1
