@@ -34,7 +34,7 @@ Partial Module Module2
 				ln = Len(Trim(tx))
 				tmptx = Tgt.TextMatrix(i, tc)
 				
-				Ltx = tx
+				Ltx = Trim(tx)
 				
 				chk = Left(tmptx, ln)
 				If UCase(Ltx) = UCase(chk) Then
