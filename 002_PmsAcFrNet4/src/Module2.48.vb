@@ -107,8 +107,7 @@ Partial Module Module2
                 If QtyshowcfgType1 = 2 Then
                     QtyshowcfgType2 = "select 'SALE' AS iType,s.invno,s.invdate,s.pcode,sd.scheme,sd.quantity,sd.freequantity,sd.orgrate,sd.rate," & _
                         " sd.batchtoprint,sd.discountper,sd.taxper,sd.mrp,sd.disqty,sd.discountrs,sd.disfornet,sd.recpos,sd.netrate  from sale s" & _
-                        " inner join saledetail sd on s.invno=sd.invno where s.pcode =" & Trim(Str(pF1)) & " and sd.pno1=" & Trim(Str(PTyp)) & " order by" & _
-                        " s.invdate desc " & _
+                        " inner join saledetail sd on s.invno=sd.invno where s.pcode =" & Trim(Str(pF1)) & " and sd.pno1=" & Trim(Str(PTyp)) & _
                         " union " & _
                         " select 'TOUT' AS iType,s.invno,s.invdate,s.pcode,sd.scheme,sd.quantity,sd.freequantity,sd.orgrate,sd.rate," & _
                         " sd.batchtoprint,sd.discountper,sd.taxper,sd.mrp,sd.disqty,sd.discountrs,sd.disfornet,sd.recpos,sd.netrate  from transferout s" & _
@@ -146,6 +145,7 @@ Partial Module Module2
                     ' WArea plus the entry plus ".accdb", from the last index to the first. The
                     ' first database with rows supplies rs. If none has rows, the sub exits and
                     ' the popup is not shown.
+                    rs.Close()
                     tempV = 0
                     For i = AreaList To 1 Step -1
                         k = AreaList(i)
@@ -153,33 +153,32 @@ Partial Module Module2
                         xHndl = DAODBEngine.Workspaces(0).OpenDatabase(k + ".accdb", False, False, ";pwd=" & pwd)
                         If QtyshowcfgType1 = 2 Then
 
-                            ' The table name is prefixed with k, so the query reads from that
-                            ' earlier database.
+                            ' The query is opened on xHndl, so it reads from that earlier
+                            ' database.
                             QtyshowcfgType2 = "select 'SALE' AS iType,s.invno,s.invdate,s.pcode,sd.scheme,sd.quantity,sd.freequantity,sd.orgrate,sd.rate," & _
-                                " sd.batchtoprint,sd.discountper,sd.taxper,sd.mrp,sd.disqty,sd.discountrs,sd.disfornet,sd.recpos,sd.netrate  from " & k & ".sale s" & _
-                                " inner join saledetail sd on s.invno=sd.invno where s.pcode =" & Trim(Str(pF1)) & " and sd.pno1=" & Trim(Str(PTyp)) & " order by" & _
-                                " s.invdate desc " & _
+                                " sd.batchtoprint,sd.discountper,sd.taxper,sd.mrp,sd.disqty,sd.discountrs,sd.disfornet,sd.recpos,sd.netrate  from sale s" & _
+                                " inner join saledetail sd on s.invno=sd.invno where s.pcode =" & Trim(Str(pF1)) & " and sd.pno1=" & Trim(Str(PTyp)) & _
                                 " union " & _
                                 " select 'TOUT' AS iType,s.invno,s.invdate,s.pcode,sd.scheme,sd.quantity,sd.freequantity,sd.orgrate,sd.rate," & _
                                 " sd.batchtoprint,sd.discountper,sd.taxper,sd.mrp,sd.disqty,sd.discountrs,sd.disfornet,sd.recpos,sd.netrate " & _
-                                " from " & k & ".transferout s" & _
+                                " from transferout s" & _
                                 " inner join transferoutdetail sd on s.invno=sd.invno where s.pcode =" & Trim(Str(pF1)) & " and sd.pno1=" & Trim(Str(PTyp)) & " order by" & _
                                 " s.invdate desc,sd.recpos desc"
 
                         ElseIf QtyshowcfgType1 = 1 Then
                             If iFromP = "SALE" Then
                                 QtyshowcfgType2 = "select 'SALE' AS iType,s.invno,s.invdate,s.pcode,sd.scheme,sd.quantity,sd.freequantity,sd.orgrate,sd.rate," & _
-                                " sd.batchtoprint,sd.discountper,sd.taxper,sd.mrp,sd.disqty,sd.discountrs,sd.disfornet,sd.recpos,sd.netrate  from " & k & ".sale s" & _
+                                " sd.batchtoprint,sd.discountper,sd.taxper,sd.mrp,sd.disqty,sd.discountrs,sd.disfornet,sd.recpos,sd.netrate  from sale s" & _
                                 " inner join saledetail sd on s.invno=sd.invno where s.pcode =" & Trim(Str(pF1)) & " and sd.pno1=" & Trim(Str(PTyp)) & " order by" & _
                                 " s.invdate desc,sd.recpos desc"
                             ElseIf iFromP = "TOUT" Then
                                 QtyshowcfgType2 = " select 'TOUT' AS iType,s.invno,s.invdate,s.pcode,sd.scheme,sd.quantity,sd.freequantity,sd.orgrate,sd.rate," & _
-                                " sd.batchtoprint,sd.discountper,sd.taxper,sd.mrp,sd.disqty,sd.discountrs,sd.disfornet,sd.recpos,sd.netrate  from " & k & ".transferout s" & _
+                                " sd.batchtoprint,sd.discountper,sd.taxper,sd.mrp,sd.disqty,sd.discountrs,sd.disfornet,sd.recpos,sd.netrate  from transferout s" & _
                                 " inner join transferoutdetail sd on s.invno=sd.invno where s.pcode =" & Trim(Str(pF1)) & " and sd.pno1=" & Trim(Str(PTyp)) & " order by" & _
                                 " s.invdate desc,sd.recpos desc"
                             ElseIf iFromP = "PACK" Then
                                 QtyshowcfgType2 = " select 'PACK' AS iType,s.invno,s.invdate,s.pcode,sd.scheme,sd.quantity,sd.freequantity,sd.orgrate,sd.rate," & _
-                               " sd.batchtoprint,sd.discountper,sd.taxper,sd.mrp,0 AS disqty,sd.discountrs,0 AS disfornet,sd.recpos,sd.netrate  from " & k & ".PACK s" & _
+                               " sd.batchtoprint,sd.discountper,sd.taxper,sd.mrp,0 AS disqty,sd.discountrs,0 AS disfornet,sd.recpos,sd.netrate  from PACK s" & _
                                " inner join packdetail sd on s.invno=sd.invno where s.pcode =" & Trim(Str(pF1)) & " and sd.pno1=" & Trim(Str(PTyp)) & " order by" & _
                                " s.invdate desc,sd.recpos desc"
                             End If
@@ -189,6 +188,8 @@ Partial Module Module2
                             tempV = 1
                             Exit For
                         End If
+                        rs.Close()
+                        xHndl.Close()
                     Next i
                     If tempV = 0 Then Exit Sub
                 End If
@@ -247,12 +248,11 @@ Partial Module Module2
                                     Mainrec2 = temp2
                                     l = 2
                                     ' Each divisor from 2 up to the smaller of the two numbers is
-                                    ' tried once, dividing both when it fits.
+                                    ' tried repeatedly, dividing both while it fits.
                                     While l <= k
                                         If Mainrec1 Mod l = 0 And Mainrec2 Mod l = 0 Then
                                             Mainrec1 = Mainrec1 / l
                                             Mainrec2 = Mainrec2 / l
-                                            l = l + 1
                                         Else
                                             l = l + 1
                                         End If
@@ -304,6 +304,8 @@ Partial Module Module2
                         asF2Form.asGrid.TextMatrix(3, 2) = VB6.Format(rs.Fields("netrate").Value, "#######0.00")
                     End If
                 End If
+                rs.Close()
+                If Not xHndl Is Nothing Then xHndl.Close()
 
                 ' In MSHFlexGrid, alignment 1 is left-centre and 7 is right-centre, so labels sit
                 ' left and values right.
@@ -350,6 +352,7 @@ sp1:        well = sender.Handle
                 wHeight = RP.bottom - GP.Top
                 wdt = RP.Left_Renamed - GP.Left_Renamed
                 y = VB6.PixelsToTwipsX(sender.Width) / VB6.TwipsPerPixelX
+                u = VB6.PixelsToTwipsY(sender.Height + 115)
                 t = Val(u) / VB6.TwipsPerPixelX
                 r = wdt * VB6.TwipsPerPixelX
                 s = wHeight * VB6.TwipsPerPixelX
