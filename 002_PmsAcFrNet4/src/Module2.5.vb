@@ -54,9 +54,9 @@ Partial Module Module2
                 Lrowst = Val(Lscnd) - Val(Lfrst) + 1
             End If
         End While
-        ' Linear scan of the last few values. Lscnd itself is not tested; the loop stops once
-        ' Lfrst reaches it.
-        While Val(Lfrst) <> Val(Lscnd)
+        ' Linear scan of the last few values, Lscnd included. A serial is taken as used when it
+        ' stands on any date, as serials run on across days.
+        While Val(Lfrst) <= Val(Lscnd)
             Sk_RsTbl.Open("Select * From " & Tbl & " Where Val(" & Fd & ") = '" & Lfrst & "'", P_Cnn, CursorTypeEnum.adOpenStatic)
             Lstrt = Sk_RsTbl.RecordCount
             If Lstrt = 0 Then
