@@ -129,7 +129,7 @@ Partial Module Module2
 			
 			
 			If SchemeShow = 2 Then
-				OpenStr = "select 'SALE' AS iType,s.invno,s.invdate,s.pcode,sd.scheme,sd.quantity,sd.freequantity,sd.orgrate,sd.rate, sd.batchtoprint,sd.discountper,sd.taxper,sd.mrp,sd.disqty,sd.discountrs,sd.disfornet,sd.recpos,sd.netrate  from sale s inner join saledetail sd on s.invno=sd.invno where s.pcode =" & Trim(Str(PidValue)) & " and sd.pno1=" & Trim(Str(PrdPid)) & " order by s.invdate desc " & " union " & " select 'TOUT' AS iType,s.invno,s.invdate,s.pcode,sd.scheme,sd.quantity,sd.freequantity,sd.orgrate,sd.rate, sd.batchtoprint,sd.discountper,sd.taxper,sd.mrp,sd.disqty,sd.discountrs,sd.disfornet,sd.recpos,sd.netrate  from transferout s inner join transferoutdetail sd on s.invno=sd.invno where s.pcode =" & Trim(Str(PidValue)) & " and sd.pno1=" & Trim(Str(PrdPid)) & " order by s.invdate desc,sd.recpos desc"
+				OpenStr = "select 'SALE' AS iType,s.invno,s.invdate,s.pcode,sd.scheme,sd.quantity,sd.freequantity,sd.orgrate,sd.rate, sd.batchtoprint,sd.discountper,sd.taxper,sd.mrp,sd.disqty,sd.discountrs,sd.disfornet,sd.recpos,sd.netrate  from sale s inner join saledetail sd on s.invno=sd.invno where s.pcode =" & Trim(Str(PidValue)) & " and sd.pno1=" & Trim(Str(PrdPid)) & " union " & " select 'TOUT' AS iType,s.invno,s.invdate,s.pcode,sd.scheme,sd.quantity,sd.freequantity,sd.orgrate,sd.rate, sd.batchtoprint,sd.discountper,sd.taxper,sd.mrp,sd.disqty,sd.discountrs,sd.disfornet,sd.recpos,sd.netrate  from transferout s inner join transferoutdetail sd on s.invno=sd.invno where s.pcode =" & Trim(Str(PidValue)) & " and sd.pno1=" & Trim(Str(PrdPid)) & " order by s.invdate desc,sd.recpos desc"
 			ElseIf SchemeShow = 1 Then 
 				If [GetType] = "SALE" Then
 					OpenStr = "select 'SALE' AS iType,s.invno,s.invdate,s.pcode,sd.scheme,sd.quantity,sd.freequantity,sd.orgrate,sd.rate, sd.batchtoprint,sd.discountper,sd.taxper,sd.mrp,sd.disqty,sd.discountrs,sd.disfornet,sd.recpos,sd.netrate  from sale s inner join saledetail sd on s.invno=sd.invno where s.pcode =" & Trim(Str(PidValue)) & " and sd.pno1=" & Trim(Str(PrdPid)) & " order by s.invdate desc,sd.recpos desc"
@@ -159,14 +159,14 @@ Partial Module Module2
 					rsDataBaseName = dbNames(LenForBlank)
 					RsData = DAODBEngine.Workspaces(0).OpenDatabase(WArea & rsDataBaseName & ".accdb", False, False, DbSetPassword)
 					If SchemeShow = 2 Then
-						OpenStr = "" & "select 'SALE' AS iType,s.invno,s.invdate,s.pcode,sd.scheme,sd.quantity,sd.freequantity,sd.orgrate,sd.rate, sd.batchtoprint,sd.discountper,sd.taxper,sd.mrp,sd.disqty,sd.discountrs,sd.disfornet,sd.recpos,sd.netrate  " & "from " & rsDataBaseName & ".sale s inner join saledetail sd on s.invno=sd.invno" & " where s.pcode =" & Trim(Str(PidValue)) & " and sd.pno1=" & Trim(Str(PrdPid)) & " order by s.invdate desc " & " union " & " select 'TOUT' AS iType,s.invno,s.invdate,s.pcode,sd.scheme,sd.quantity,sd.freequantity,sd.orgrate,sd.rate," & " sd.batchtoprint,sd.discountper,sd.taxper,sd.mrp,sd.disqty,sd.discountrs,sd.disfornet,sd.recpos,sd.netrate " & " from " & rsDataBaseName & ".transferout s inner join transferoutdetail sd on s.invno=sd.invno" & " where s.pcode =" & Trim(Str(PidValue)) & " and sd.pno1=" & Trim(Str(PrdPid)) & " order by s.invdate desc,sd.recpos desc"
+						OpenStr = "" & "select 'SALE' AS iType,s.invno,s.invdate,s.pcode,sd.scheme,sd.quantity,sd.freequantity,sd.orgrate,sd.rate, sd.batchtoprint,sd.discountper,sd.taxper,sd.mrp,sd.disqty,sd.discountrs,sd.disfornet,sd.recpos,sd.netrate  " & "from sale s inner join saledetail sd on s.invno=sd.invno" & " where s.pcode =" & Trim(Str(PidValue)) & " and sd.pno1=" & Trim(Str(PrdPid)) & " union " & " select 'TOUT' AS iType,s.invno,s.invdate,s.pcode,sd.scheme,sd.quantity,sd.freequantity,sd.orgrate,sd.rate," & " sd.batchtoprint,sd.discountper,sd.taxper,sd.mrp,sd.disqty,sd.discountrs,sd.disfornet,sd.recpos,sd.netrate " & " from transferout s inner join transferoutdetail sd on s.invno=sd.invno" & " where s.pcode =" & Trim(Str(PidValue)) & " and sd.pno1=" & Trim(Str(PrdPid)) & " order by s.invdate desc,sd.recpos desc"
 					ElseIf SchemeShow = 1 Then 
 						If [GetType] = "SALE" Then
-							OpenStr = "" & "select 'SALE' AS iType,s.invno,s.invdate,s.pcode,sd.scheme,sd.quantity,sd.freequantity,sd.orgrate,sd.rate, sd.batchtoprint,sd.discountper,sd.taxper,sd.mrp,sd.disqty,sd.discountrs,sd.disfornet,sd.recpos,sd.netrate  " & "from " & rsDataBaseName & ".sale s inner join saledetail sd on s.invno=sd.invno" & " where s.pcode =" & Trim(Str(PidValue)) & " and sd.pno1=" & Trim(Str(PrdPid)) & " order by s.invdate desc,sd.recpos desc"
+							OpenStr = "" & "select 'SALE' AS iType,s.invno,s.invdate,s.pcode,sd.scheme,sd.quantity,sd.freequantity,sd.orgrate,sd.rate, sd.batchtoprint,sd.discountper,sd.taxper,sd.mrp,sd.disqty,sd.discountrs,sd.disfornet,sd.recpos,sd.netrate  " & "from sale s inner join saledetail sd on s.invno=sd.invno" & " where s.pcode =" & Trim(Str(PidValue)) & " and sd.pno1=" & Trim(Str(PrdPid)) & " order by s.invdate desc,sd.recpos desc"
 						ElseIf [GetType] = "TOUT" Then 
-							OpenStr = "" & " select 'TOUT' AS iType,s.invno,s.invdate,s.pcode,sd.scheme,sd.quantity,sd.freequantity,sd.orgrate,sd.rate, sd.batchtoprint,sd.discountper,sd.taxper,sd.mrp,sd.disqty,sd.discountrs,sd.disfornet,sd.recpos,sd.netrate " & " from " & rsDataBaseName & ".transferout s inner join transferoutdetail sd on s.invno=sd.invno" & " where s.pcode =" & Trim(Str(PidValue)) & " and sd.pno1=" & Trim(Str(PrdPid)) & " order by s.invdate desc,sd.recpos desc"
+							OpenStr = "" & " select 'TOUT' AS iType,s.invno,s.invdate,s.pcode,sd.scheme,sd.quantity,sd.freequantity,sd.orgrate,sd.rate, sd.batchtoprint,sd.discountper,sd.taxper,sd.mrp,sd.disqty,sd.discountrs,sd.disfornet,sd.recpos,sd.netrate " & " from transferout s inner join transferoutdetail sd on s.invno=sd.invno" & " where s.pcode =" & Trim(Str(PidValue)) & " and sd.pno1=" & Trim(Str(PrdPid)) & " order by s.invdate desc,sd.recpos desc"
 						ElseIf [GetType] = "PACK" Then 
-							OpenStr = "" & " select 'PACK' AS iType,s.invno,s.invdate,s.pcode,sd.scheme,sd.quantity,sd.freequantity,sd.orgrate,sd.rate, sd.batchtoprint,sd.discountper,sd.taxper,sd.mrp,0 AS disqty,sd.discountrs,0 AS disfornet,sd.recpos,sd.netrate " & " from " & rsDataBaseName & ".PACK s inner join packdetail sd on s.invno=sd.invno" & " where s.pcode =" & Trim(Str(PidValue)) & " and sd.pno1=" & Trim(Str(PrdPid)) & " order by s.invdate desc,sd.recpos desc"
+							OpenStr = "" & " select 'PACK' AS iType,s.invno,s.invdate,s.pcode,sd.scheme,sd.quantity,sd.freequantity,sd.orgrate,sd.rate, sd.batchtoprint,sd.discountper,sd.taxper,sd.mrp,0 AS disqty,sd.discountrs,0 AS disfornet,sd.recpos,sd.netrate " & " from PACK s inner join packdetail sd on s.invno=sd.invno" & " where s.pcode =" & Trim(Str(PidValue)) & " and sd.pno1=" & Trim(Str(PrdPid)) & " order by s.invdate desc,sd.recpos desc"
 						End If
 					End If
 					rsProcess = RsData.OpenRecordset(OpenStr, DAO.RecordsetTypeEnum.dbOpenDynaset)
@@ -175,6 +175,8 @@ Partial Module Module2
 						mValue = 1
 						Exit For
 					End If
+					rsProcess.Close()
+					RsData.Close()
 				Next
 				If mValue = 0 Then Exit Sub
 			End If
@@ -240,11 +242,10 @@ Partial Module Module2
 							strPartFree = q2
 							
 							For k = 2 To l
-								If strPart Mod k = 0 And strPartFree Mod k = 0 Then
+								Do While strPart Mod k = 0 And strPartFree Mod k = 0
 									strPart = strPart / k
 									strPartFree = strPartFree / k
-								Else
-								End If
+								Loop
 							Next
 							
 						Else
@@ -286,6 +287,8 @@ Partial Module Module2
 					asGrid.set_TextMatrix(3, 2, VB6.Format(rsTemp.Fields("netrate").Value, "#######0.00"))
 				End If
 			End If
+			rsTemp.Close()
+			If mValue = 1 Then RsData.Close()
 			' In MSHFlexGrid, alignment 1 is left-centre for the label columns and 7 is
 			' right-centre for the value columns.
 			asGrid.set_ColAlignment(0, 1)
