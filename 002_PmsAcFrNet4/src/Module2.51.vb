@@ -124,13 +124,13 @@ ErrorHandler:
             ' Jet reads #...# date literals as month/day/year, so dates are formatted MM/dd/yyyy
             ' whatever the locale. fromWhere=1 tags the receipt so the next run deletes it, and
             ' noofitem=2 matches the debit and credit rows added below.
-            str = "Insert into [money] (mno, mdate, mop, narration,noofitem,fromWhere)values('" & mno & "',#" & VB6.Format(Mytable.Fields("invdate").Value, "MM/dd/yyyy") & "#," & "'C','SALE INVNO=" & Replace(Mytable.Fields("INVNO").Value & "", "'", "''") & "',2,1)"
+            str = "Insert into [money] (mno, mdate, mop, narration,noofitem,fromWhere)values('" & mno & "',#" & VB6.Format(Mytable.Fields("invdate").Value, "MM\/dd\/yyyy") & "#," & "'C','SALE INVNO=" & Replace(Mytable.Fields("INVNO").Value & "", "'", "''") & "',2,1)"
             Db.Execute(str)
             'debit
-            str = "Insert into moneydetail (mno, mdate,acctype,pcode,dramount,cramount )values('" & mno & "',#" & VB6.Format(Mytable.Fields("invdate").Value, "MM/dd/yyyy") & "#,'Dr',1," & VB6.Format(Mytable.Fields("gross").Value, "#######0.00") & ",0)"
+            str = "Insert into moneydetail (mno, mdate,acctype,pcode,dramount,cramount )values('" & mno & "',#" & VB6.Format(Mytable.Fields("invdate").Value, "MM\/dd\/yyyy") & "#,'Dr',1," & VB6.Format(Mytable.Fields("gross").Value, "#######0.00") & ",0)"
             Db.Execute(str)
             'credit
-            str = "Insert into moneydetail (mno, mdate,acctype,pcode,dramount,cramount )values('" & mno & "',#" & VB6.Format(Mytable.Fields("invdate").Value, "MM/dd/yyyy") & "#,'Cr'," & Trim(Mytable.Fields("pcode").Value) & ",0," & VB6.Format(Mytable.Fields("gross").Value, "#######0.00") & ")"
+            str = "Insert into moneydetail (mno, mdate,acctype,pcode,dramount,cramount )values('" & mno & "',#" & VB6.Format(Mytable.Fields("invdate").Value, "MM\/dd\/yyyy") & "#,'Cr'," & Trim(Mytable.Fields("pcode").Value) & ",0," & VB6.Format(Mytable.Fields("gross").Value, "#######0.00") & ")"
             Db.Execute(str)
 
             'create adjust value
@@ -143,6 +143,7 @@ ErrorHandler:
             Db.Execute(str)
             Mytable.MoveNext()
         End While
+        Mytable.Close()
 
     End Sub
 
