@@ -280,13 +280,15 @@ Partial Module Module2
 
                 ' LessPerOnAmt is a percentage taken off the base before tax. For example, a base
                 ' of 1000 at 35 leaves 650, plus any P_SurTaxAmt carried from an earlier charge of
-                ' the same line. This replaces any abatement worked out inside mode 3.
+                ' the same line unless CalculateOn is 2. This replaces any abatement worked out
+                ' inside mode 3.
                 If Val(P_LessPerOnAmt) > 0 Then
                     P_Height = Val(P_TaxOnAmt) * Val(P_LessPerOnAmt) / 100
                     P_Height = VB6.Format(Val(P_Height), "########0.00####")
                 End If
                 If Not P_Rs.Fields("TaxOnRate").Value = "3" Then
-                    P_TaxOnAmt = Val(P_TaxOnAmt) - Val(P_Height) + Val(P_SurTaxAmt)
+                    P_TaxOnAmt = Val(P_TaxOnAmt) - Val(P_Height)
+                    If Not P_Rs.Fields("CalculateOn").Value = "2" Then P_TaxOnAmt = Val(P_TaxOnAmt) + Val(P_SurTaxAmt)
                 End If
                 ' Rows with taxsur = 2 pick their base by CalculateOn. Value 2 uses the
                 ' before-discount base. Value 3 uses the before-discount base plus the surcharge
@@ -304,7 +306,7 @@ Partial Module Module2
                 ElseIf P_Rs.Fields("CalculateOn").Value = "3" Then
                     P_TaxOnAmt = Val(P_TaxOnAmt) + Val(P_SurTaxOnAmt)
                 Else
-                    P_TaxOnAmt = Val(P_TaxOnAmt) + Val(P_TaxOnAmt)
+                    P_TaxOnAmt = Val(P_TaxOnAmt)
                 End If
 
                 ' Tax = base × percent / 100, rounded to 2 decimals. For example, 650 at 5% gives
@@ -319,7 +321,7 @@ Partial Module Module2
                 If Not P_Rs.Fields("taxsur").Value = 2 And Not P_SurCalcualteOn = 3 Then
                     ' This carried amount is added into the base of the next charge on the same
                     ' line, at the abatement step above. It is cleared only when RecPos changes.
-                    P_SurTaxAmt = Val(P_tmpTaxonrate)
+                    P_SurTaxAmt = Val(P_TaxAmt)
                 End If
                 ' Keeps one summary row per document, type and account. Because the old rows were
                 ' deleted first, the first charge for an account inserts the row and later charges
