@@ -41,9 +41,10 @@ Partial Module Module2
         Db.Execute(strSql)
 
         If WhatToDo = "ADD" Then
-            ' The loop ends only when a row for this invno and type exists, whether it was
-            ' inserted here or was already there.
+            ' The loop ends when a row for this invno and type exists, whether it was inserted
+            ' here or was already there, or when a step of the pass failed.
             Do
+                Err.Clear()
                 ' Quotes are doubled so a quote inside the number stays in the SQL literal.
                 strSql = "select * from tempInvoice where invno='" & Replace(invno, "'", "''") & "' and itype='" & Replace(InvType, "'", "''") & "'"
                 MyNo = 0
@@ -64,7 +65,7 @@ Partial Module Module2
                 MyNo = 0
                 MyNo = RecTempBill.RecordCount
                 RecTempBill.Close()
-            Loop Until MyNo > 0
+            Loop Until MyNo > 0 Or Err.Number <> 0
         Else
             ' Any WhatToDo other than "ADD" releases the reservation.
             strSql = "DELETE * FROM tempInvoice WHERE INVNO='" & Replace(invno, "'", "''") & "' AND ITYPE='" & Replace(InvType, "'", "''") & "'"
