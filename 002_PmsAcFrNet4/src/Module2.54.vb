@@ -70,8 +70,8 @@ Partial Module Module2
                 ' The sum is null when the series has no sales, so the total falls back to Text14
                 ' alone.
                 rsbal = Db.OpenRecordset("select sum(gross-paid) as cr1 from sale where pcode = " & VB.LTrim(Str(pcode)) & " and invno like '" & VB.LTrim(Locking3) & "*'", Microsoft.Office.Interop.Access.Dao.RecordsetTypeEnum.dbOpenDynaset)
-                If IsDBNull(rsbal.cr1) = False Then
-                    r1 = rsbal.cr1 + Val(frm.Text14.Text)
+                If IsDBNull(rsbal.Fields("cr1").Value) = False Then
+                    r1 = rsbal.Fields("cr1").Value + Val(frm.Text14.Text)
                 Else
                     r1 = Val(frm.Text14.Text)
                 End If
@@ -86,6 +86,7 @@ Partial Module Module2
                 ElseIf (Mytable328.Fields("distlock").Value = 3) Or (Mytable328.Fields("distlock").Value = 6) Then
                     MsgBox("Credit Limit Of The Party Has Been Exceeded. It Has Been Locked.")
                     frm.TextParty.SetFocus()
+                    CloseLockSets(r4, rsbal, rs, r2)
                     Exit Function
                 End If
 
@@ -114,18 +115,20 @@ Partial Module Module2
                 If rs.RecordCount > 0 Then
                     rs.MoveFirst()
                     If IsDBNull(rs.Fields("duedate").Value) = False Then
-                        duedate = VB6.Format(rs.Fields("duedate").Value, "dd/MM/yyyy")
+                        duedate = CDate(rs.Fields("duedate").Value)
                     Else
-                        duedate = VB6.Format(rs.Fields("invdate").Value, "dd/MM/yyyy")
+                        duedate = CDate(rs.Fields("invdate").Value)
                     End If
 
                     If invdate.ToOADate - duedate.ToOADate >= r3 And r3 <> 0 Then
                         MsgBox("Locking Days Of The Party Has Been Exceeded. It Has Been Locked.")
                         frm.TextParty.SetFocus()
+                        CloseLockSets(r4, rsbal, rs, r2)
                         Exit Function
                     End If
                 End If
             End If
+            CloseLockSets(rs)
 
 
 
@@ -158,6 +161,7 @@ Partial Module Module2
                 If r1 >= r3 And r3 > 0 Then
                     MsgBox("No. Of Bills In Credit Of The Party Has Been Exceeded. It Has Been Locked.")
                     frm.TextParty.SetFocus()
+                    CloseLockSets(r4, rsbal, rs, r2)
                     Exit Function
                 End If
             End If
@@ -165,9 +169,17 @@ Partial Module Module2
 
 
 
+        CloseLockSets(r4, rsbal, rs, r2)
         PartyLockAmtCheck = 1
 
     End Function
+
+    Private Sub CloseLockSets(ByVal ParamArray sets() As Object)
+        On Error Resume Next
+        For Each s As Object In sets
+            If s IsNot Nothing Then s.Close()
+        Next
+    End Sub
 
 
     ''' <summary>
