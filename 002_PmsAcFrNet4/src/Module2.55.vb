@@ -18,6 +18,7 @@ Partial Module Module2
         Dim PurchaseSql, TransferInSql As Object
         Dim BatchSql As String
         Dim PrevBatchNo, NextBatchNo As Object
+        Dim NextPno As Object
         Dim ExtraFilter, ExtraOption As Object
         Dim FetchType, cmbgroup, cmbcombi, cmbsign As Object
         Dim StockFreeFlag, ValueFreeFlag, ProductTotals, BatchTotals, AmtWithFree, ShowZero As Object
@@ -172,7 +173,7 @@ Partial Module Module2
         End If
         ' The expiry date is appended as a sixth part only when the batch has one. The parser
         ' below therefore treats part 5 as optional.
-        RateField = "iif(First(Stock.expdate)<>null," & RateExpr & " + ':$:' + Format(First(Stock.expdate),'dd/MM/yyyy')," & RateExpr & ")"
+        RateField = "iif(Not IsNull(First(Stock.expdate))," & RateExpr & " + ':$:' + Format(First(Stock.expdate),'dd/MM/yyyy')," & RateExpr & ")"
         ExpDaysNeg = 0 - Val(DateFormatDllClass1_definst.cusParty.Text1.Text)
         SaleTo = VB6.Format(cdt2, "mm/dd/yyyy")
         SaleFrom = DateAdd(DateInterval.Day, Val(ExpDaysNeg), cdt2)
@@ -1018,18 +1019,21 @@ Partial Module Module2
                 ' The product number is taken before MoveNext, because after the move the current
                 ' row already belongs to the next batch or product.
                 LastPno = RsRep1.Fields("Pno1").Value
+                PrevBatchNo = RsRep1.Fields("BatchNo").Value
                 RsRep1.MoveNext()
                 ' This is the look-ahead write-back. After moving, the next row's batch number is
                 ' compared with the batch of the row just processed. When they differ, the
                 ' finished batch's BClQty and BFree are written now, before the next row's batch
-                ' break resets them. The comparison is exact and looks at batch number only. A
-                ' batch whose number is empty is never written.
+                ' break resets them. The comparison is exact and looks at batch number and
+                ' product. A batch whose number is empty is never written.
                 If RsRep1.EOF Then
                     NextBatchNo = ""
+                    NextPno = 0
                 Else
                     NextBatchNo = RsRep1.Fields("BatchNo").Value
+                    NextPno = RsRep1.Fields("Pno1").Value
                 End If
-                If PrevBatchNo <> NextBatchNo And PrevBatchNo <> "" Then
+                If (PrevBatchNo <> NextBatchNo Or NextPno <> LastPno) And PrevBatchNo <> "" Then
                     ' Only the first stock row for this product and batch is updated. It is opened
                     ' on G_Con with a pessimistic lock, separately from the report connection.
                     rsstock.Open("select * from stock where pno1 =" & LTrim(Str(LastPno)) & " And Batchno ='" & Replace(LTrim(PrevBatchNo), "'", "''") & "'", G_Con, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockPessimistic)
@@ -1100,7 +1104,7 @@ Partial Module Module2
                 Mytable319.Fields("expdate").Value = rsstock.Fields("expdate").Value
                 ' Every carried-forward row is dated at the start of the year read from
                 ' Mytable1000.
-                Mytable319.Fields("openingdate").Value = VB6.Format(YearFrom, "dd/MM/yyyy")
+                Mytable319.Fields("openingdate").Value = Mytable1000.Fields("yearfrom").Value
                 Dim Tmpopq As Double = 0
                 Dim tmpopfree As Double = 0
                 If FgOpFree Then
@@ -1124,7 +1128,7 @@ Partial Module Module2
                 Mytable319.Update()
                 rsstock.MoveNext()
             End While
-            rsstock.Close()
         End If
+        rsstock.Close()
     End Sub
 End Module
