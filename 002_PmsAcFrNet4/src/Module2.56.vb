@@ -205,6 +205,9 @@ Partial Module Module2
         ' money credit 20 = 350.
         frtrunbal = Val(mtotdr) + Val(vtotdr) + Val(jtotdr) + Val(fdtotdr1) + Val(mjtotdr) + Val(openfreight) + Val(dronadb) + Val(rjavfrt) + Val(ravfrt1) + Val(cronfrt) - (Val(mfromcr) + Val(vfromcr) + Val(jfromcr) + Val(fdfromcr1) + Val(mjfromcr) + Val(ravfrt) + Val(cronadb) + Val(tfrom_res) + Val(dronfrt))
 		
+		avfrt.Close() : javfrt.Close() : transfer.Close() : transfer12.Close() : wholesale.Close() : credit.Close() : debit.Close()
+		moneyc.Close() : moneyd.Close() : voucher.Close() : voucherd.Close() : journal.Close() : journald.Close()
+		fnr.Close() : fnd.Close() : mvoucher.Close() : mvoucherd.Close()
 		' The result is always a two-decimal string, and so is the early return above it.
 		ReturnFreightBalance = VB6.Format(frtrunbal, "########0.00")
 	End Function
