@@ -207,6 +207,9 @@ Partial Module Module2
         Else
             ftcramt = VB6.Format(ttorecord.vtotot, "#########0.00")
         End If
+        rs.Close() : pvanum.Close() : txt.Close() : a1.Close() : wholers.Close() : f6.Close() : f5.Close()
+        fromrs.Close() : torecord.Close() : costrs.Close() : costorecord.Close() : gjfromrs.Close() : gjtorecord.Close()
+        mjfromrs.Close() : mjtorecord.Close() : tfromrs.Close() : ttorecord.Close()
         ' Opening balance, money/voucher/journal/mjournal/footer debit totals, credit notes,
         ' purchases and transfers in add. Credit totals, sales, wholesale, transfers out and debit
         ' notes subtract. Example: opening 10.50, purchases 0.30, sales 0.45 gives 10.35.
