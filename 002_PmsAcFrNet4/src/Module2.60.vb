@@ -48,6 +48,8 @@ Partial Module Module2
                 ' and a base of 950.
                 amt1 = Val(Tax) * Val(LessPerON) / 100
                 amt1 = Format(Val(amt1), "########0.00")
+            Else
+                amt1 = 0
             End If
             Tax = Val(Tax) - Val(amt1)
             If rsD2.Fields("afterbefore").Value = 1 And rsD2.Fields("TaxonRate").Value = "1" Then Tax = Val(Tax) - Val(TaxMrp)
@@ -76,6 +78,8 @@ Partial Module Module2
         If InvType = "SALE" Then
             ' Jet reads # date literals in month/day order, hence MM/dd/yyyy.
             mlsSql = "select '" & Replace(InvType, "'", "''") & "' as invtype, invno, seriesname, csno,invdate  from sale where invdate=#" & VB6.Format(Now(), "MM/dd/yyyy") & "#"
+        Else
+            Exit Sub
         End If
 
         adsT = Db.OpenRecordset(mlsSql, Microsoft.Office.Interop.Access.Dao.RecordsetTypeEnum.dbOpenDynaset)
@@ -94,6 +98,7 @@ Partial Module Module2
             Db.Execute(mlsSql)
             adsT.MoveNext()
         Loop
+        adsT.Close()
     End Sub
     ''' <summary>
     ''' Takes a removed invoice line's quantity back off the pack conversion, then clears the pack's
@@ -126,6 +131,7 @@ Partial Module Module2
             End If
 
         End If
+        rs434.Close()
     End Sub
     Private Sub asBrowsProduct(ByRef asInvType As String)
         Dim alsSql As String
@@ -177,6 +183,8 @@ Partial Module Module2
 
             Dim arRcNoteFld() As String = Split(aliFld(2), ",")
             Dim arRcNoteWid() As String = Split(aliFld(3), ",")
+            alsFldLen = ""
+            alsFld = ""
             For X = LBound(arRcNoteFld) To UBound(arRcNoteFld)
                 If alsFldLen = "" Then
                     ' Saved values are scaled by 100, e.g. 10 becomes 1000.
@@ -205,9 +213,9 @@ Partial Module Module2
             End If
             alsSql = "SELECT " & alsSQlField & " FROM product as a left join party as b on a.company =b.pcode  left join [unit] as u on a.[unit]=u.unitno order by " & alsSql
         Else
-            alsHd = "P.CODE,PARTY NAME,CITY,DL NO,ADDRESS1,ADDRESS2,DISTRICT,STATE,PINCODE,LST NO,CST NO,REF BY,PHONE1,PHONE2,PHONE3,FAX NO,EMAIL,GROUP UNDER,CONTACT PERSON"
-            alsFldLen = "1000,3000,1500,3000,2000,2000,2000,2000,1500,1500,1500,2000,2000,2000,2000,2000,2000,2000,3000"
-            alsFld = "1,1,1,1,1,1,1,1,1,1,1,1,1,1,1,1,1,1,1"
+            alsHd = "NO,PRODUCT NAME,PNO,PACKING,COMPANY,GROUP,P.TAX,S.TAX,CASES"
+            alsFldLen = "1000,3000,1000,1000,3000,1500,1500,1500,1000"
+            alsFld = "1,1,1,3,1,1,1,1"
         End If
 
         adsConnRset.Close()
