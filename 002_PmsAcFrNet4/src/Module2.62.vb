@@ -64,6 +64,7 @@ Partial Module Module2
                         ad.MovePrevious()
                         If FoundRec = 10 Then Exit Do
                     Loop
+                    If ad.BOF Then ad.MoveFirst()
                 Else
                     ad.MovePrevious()
                 End If
@@ -110,11 +111,12 @@ Partial Module Module2
                 Pre_S1 = Replace(P_Nbox.Text, "'", "''") & "%"
                 ad.Find("" & Fd1 & " Like '" & Pre_S1 & "'", 0, 1)
                 If KeyCode = 34 Then
-                    Do While Not ad.BOF
+                    Do While Not ad.EOF
                         FoundRec = FoundRec + 1
                         ad.MoveNext()
                         If FoundRec = 10 Then Exit Do
                     Loop
+                    If ad.EOF Then ad.MoveLast()
                 Else
                     ad.MoveNext()
                 End If
@@ -160,6 +162,7 @@ Partial Module Module2
                 Else
                     Call Sk_SetModifyRights((P_Nbox.FindForm), 1, False, #12:00:00 AM#, "", "", False)
                 End If
+                ad.Close()
             End If
         End If
     End Function
