@@ -162,7 +162,7 @@ Partial Module Module2
                     ' get focus.
                     If UCase(System.Windows.Forms.Form.ActiveForm.Name) = UCase(frm.Name) Then
                     Else
-                        frm.SetFocus()
+                        frm.Activate()
                     End If
                 End If
             End If
