@@ -234,9 +234,12 @@ SL3:
             GoTo SL3
         End If
 
-' Only this one error code is retried here; any other error falls through to Resume Next.
+' Only this one error code is retried here; any other error is raised to the caller unless the
+' serial has already been reserved.
 RData:
         If Err.Number = -2147217887 Then
+            On Error GoTo -1
+            On Error Resume Next
             rs.CancelUpdate()
             rs.Close()
 
@@ -296,6 +299,7 @@ RData:
                 GoTo SL3
             End If
         End If
+        If IsNothing(SK_NewMultiIntSNo) Then Err.Raise(Err.Number, Err.Source, Err.Description)
         Resume Next
 
 
