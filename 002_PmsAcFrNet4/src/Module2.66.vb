@@ -26,6 +26,7 @@ Partial Module Module2
                 If vCRecord > 0 Then
                     P_Tbox.Text = rstAccounts.Fields(0).Value
                     P_Nbox.Text = rstAccounts.Fields(1).Value
+                    rstAccounts.Close()
                     vResult = True
                     SK_Strvalidate = vResult
                     Exit Function
@@ -38,6 +39,7 @@ Partial Module Module2
                 If vCRecord > 0 Then
                     P_Tbox.Text = rstAccounts.Fields(0).Value
                     P_Nbox.Text = rstAccounts.Fields(0).Value
+                    rstAccounts.Close()
                     vResult = True
                     SK_Strvalidate = vResult
                     Exit Function
@@ -52,6 +54,7 @@ Partial Module Module2
         If vCRecord > 0 Then
             P_Tbox.Text = rstAccounts.Fields(0).Value
             P_Nbox.Text = rstAccounts.Fields(1).Value
+            rstAccounts.Close()
             vResult = True
             SK_Strvalidate = vResult
             Exit Function
@@ -66,6 +69,7 @@ Partial Module Module2
             If vCRecord > 0 Then
                 P_Tbox.Text = rstAccounts.Fields(0).Value
                 P_Nbox.Text = rstAccounts.Fields(1).Value
+                rstAccounts.Close()
                 vResult = True
                 SK_Strvalidate = vResult
             Else
