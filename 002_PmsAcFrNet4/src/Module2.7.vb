@@ -443,6 +443,8 @@ Partial Module Module2
 
             rs10.MoveNext()
         Loop
+        rs.Close() : rs1.Close() : rs2.Close() : rs3.Close() : rs4.Close() : rs5.Close() : rs6.Close() : rs7.Close() : rs8.Close() : rs9.Close() : rs10.Close()
+        rs11.Close() : rs12.Close() : rs13.Close() : rs14.Close() : rs15.Close() : rs16.Close() : rs17.Close() : rs20a.Close() : rstocktrn.Close() : rstocktrn1.Close()
 
         ' The balance can be negative when recorded issues exceed receipts. No floor is applied.
         StockPno1BatchGodown = totopeing
