@@ -12,8 +12,8 @@ Partial Module Module2
     ''' issue buckets (Type 'B'). P_Pno, P_Godown and P_Date are only read.
     ''' </summary>
     Public Function Sk_ProdGodownQty(ByRef P_Pno As Object, ByRef P_Godown As Object, ByRef P_Date As Object) As Object
-        ' An error in any step is passed over, and the total built up to that point is returned.
-        On Error Resume Next
+        ' An error in any step ends the count, and the total built up to that point is returned.
+        On Error GoTo Sk_Err
         Dim dbStkReport1 As ADODB.Connection
         Dim Q_Date As Object, Rec_Q As ADODB.Recordset, Rec_Field As Object, Q_Type As Object, Q_Type1 As Object
         Dim Q_Qty As Object, TQty As Object
@@ -170,7 +170,7 @@ Partial Module Module2
         ' Order By Type only groups receipts before issues. The sum does not depend on row order.
         Do While Rec_Q.EOF = False
             ' A Qty that is empty or Null takes the Else branch and counts as 0.
-            If Rec_Q.Fields("Qty").Value <> "" Then
+            If Rec_Q.Fields("Qty").Value & "" <> "" Then
                 ' Each bucket is rounded to two decimals before it is added or subtracted, e.g.
                 ' 3.456 becomes "3.46". The format has no thousands separator, so Val reads the
                 ' whole number.
@@ -191,8 +191,13 @@ Partial Module Module2
             Rec_Q.MoveNext()
         Loop
         Rec_Q.Close()
+        dbStkReport1.Close()
         ' The result can be negative when issues exceed opening stock plus receipts. It is 0 when
         ' no bucket has any rows.
+        Return Val(TQty)
+Sk_Err:
+        If Not Rec_Q Is Nothing AndAlso Rec_Q.State <> ADODB.ObjectStateEnum.adStateClosed Then Rec_Q.Close()
+        If Not dbStkReport1 Is Nothing AndAlso dbStkReport1.State <> ADODB.ObjectStateEnum.adStateClosed Then dbStkReport1.Close()
         Return Val(TQty)
     End Function
 
