@@ -124,15 +124,21 @@ Partial Module Module2
                             P_Cl = P_RecCl
                             Sk_MultiStrNoCreatable = False
                         Else
+                            Err.Clear()
                             RstTmp1.Delete(AffectEnum.adAffectCurrent)
-                            If SK_SavemultiStrSno(P_Nbox, P_Fd1, P_Tbl, P_Cnn) = True Then
-                                Sk_MultiStrNoCreatable = True
+                            If Err.Number = 0 AndAlso SK_SavemultiStrSno(P_Nbox, P_Fd1, P_Tbl, P_Cnn) = True Then
+                                Sk_MultiStrNoCreatable = Sk_MultiStrNoCreatable(P_Nbox, P_Fd1, P_Fd2, P_Tbl, P_Cnn, P_Cl, P_MTbl)
+                            Else
+                                Sk_MultiStrNoCreatable = False
                             End If
                         End If
                     Else
+                        Err.Clear()
                         RstTmp1.Delete(AffectEnum.adAffectCurrent)
-                        If SK_SavemultiStrSno(P_Nbox, P_Fd1, P_Tbl, P_Cnn) = True Then
-                            Sk_MultiStrNoCreatable = True
+                        If Err.Number = 0 AndAlso SK_SavemultiStrSno(P_Nbox, P_Fd1, P_Tbl, P_Cnn) = True Then
+                            Sk_MultiStrNoCreatable = Sk_MultiStrNoCreatable(P_Nbox, P_Fd1, P_Fd2, P_Tbl, P_Cnn, P_Cl, P_MTbl)
+                        Else
+                            Sk_MultiStrNoCreatable = False
                         End If
                     End If
                 End If
@@ -253,7 +259,7 @@ L0:
                 If yyyystr <> "0" Then
                     ' A year that is not four digits goes through DateSerial, so the result is a
                     ' Date rather than text.
-                    If Len(yyyystr) = 4 Then
+                    If Len(CStr(yyyystr)) = 4 Then
                         RTxt = ddstr & "/" & mmstr & "/" & yyyystr
                     Else
                         RTxt = DateSerial(yyyystr, mmstr, ddstr)
