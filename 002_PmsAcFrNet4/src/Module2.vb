@@ -39,7 +39,7 @@ Partial Module Module2
 
 
 
-    Public Declare Function putfocus Lib "user32" Alias "SetFocus" (ByVal hwnd As Long) As Long
+    Public Declare Function putfocus Lib "user32" Alias "SetFocus" (ByVal hwnd As Integer) As Integer
     Public Declare Function SendMessage Lib "user32" Alias "SendMessageA" (ByVal hwnd As Long, ByVal wMsg As Long, ByVal wParam As Long, ByVal lParam As Long) As Long
     ''' <summary>
     ''' A bound of 10 gives 11 slots, indexes 0 to 10, in each array.
