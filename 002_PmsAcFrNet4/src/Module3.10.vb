@@ -161,6 +161,8 @@ Partial Module Module3
 							OUTT = AlignCentre(Chr(27) & "!" & Chr(1) & P & Chr(27) & "!" & Chr(0), A)
 					End Select
 					Print(1, TAB(O), OUTT)
+				Else
+					Exit Do
 				End If
 			Loop
 		Next
@@ -188,6 +190,7 @@ Partial Module Module3
 				End If
 				mytemp.MoveNext()
 			Loop
+			mytemp.Close()
 			' With no referrers this prints "***" alone.
 			E = E + "*"
 			Q = (135 - Len(LTrim(RTrim(E)))) / 2
