@@ -34,6 +34,8 @@ Partial Module Module3
         ElseIf P_ModVoucher.PrintDialog.Option5.Checked = True Then
             PrintSize = 3
         End If
+        arcnt = tgrd.Row
+        crow = tgrd.RowSel
         If PrintSize = 1 Then
             For Prtsiz = 0 To tgrd.Cols - 1
                 tgrd.Row = 1
@@ -97,6 +99,8 @@ Partial Module Module3
         End If
 
 
+        tgrd.Row = arcnt
+        tgrd.RowSel = crow
         ' GrdPrint is shared at module level, so it is cleared after use.
         GrdPrint = 0
 
@@ -223,7 +227,9 @@ Partial Module Module3
         TmpPfile = WArea + TxFile
         K_Change_Text_File(TmpPfile)
         ' Uses file number 4, so no other open file may hold that number.
+        Err.Clear()
         FileOpen(4, WArea + TxFile, OpenMode.Input, OpenAccess.Default, OpenShare.Default, -1)
+        If Err.Number <> 0 Then Exit Function
             CntLine = 1
             Do While Not EOF(4)
                 pUdfLine = LineInput(4)
@@ -235,6 +241,7 @@ Partial Module Module3
                     End If
                 End If
             Loop
+            FileClose(4)
     End Function
     ''' <summary>
     ''' Maps PrintDialog.Tag, trimmed and compared case-insensitively, to a print-format code. This
@@ -296,6 +303,7 @@ Partial Module Module3
             ElseIf UCase(LTrim(RTrim(P_ModVoucher.PrintDialog.Tag))) = "CHECKOUT" Then
                 CmqTmp = 53
             End If
+            PrintDialogLoad = CmqTmp
         End If
     End Function
 End Module
