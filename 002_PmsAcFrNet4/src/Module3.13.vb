@@ -168,6 +168,7 @@ Partial Module Module3
             Else
                 pFrm.Combo1.Text = "Select Report Type"
             End If
+            RsReport.Close()
 
         Else
             ' When no format matches the prefix, WinReport is shown anyway.
@@ -197,7 +198,7 @@ Partial Module Module3
         CmPr = New System.Diagnostics.Process()
         ' The arguments go as one raw command line with no quoting, so values that contain spaces
         ' are not kept together by quotes.
-        System.Diagnostics.Process.Start(CmLn, CmArgs)
+        CmPr = System.Diagnostics.Process.Start(CmLn, CmArgs)
         CmPr.WaitForExit()
         CmPr.Kill()
 
@@ -311,6 +312,7 @@ Partial Module Module3
                 Case 72011
             End Select
         End If
+        RsReport.Close()
 
     End Function
 
