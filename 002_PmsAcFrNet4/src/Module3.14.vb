@@ -47,6 +47,8 @@ Partial Module Module3
             T_ArrPrintStr = P_Tgt.Col
             T_AllColSel = P_Tgt.ColSel
             T_NxtPage = 0
+            If (Val(t_CumRowIdx) > Val(T_Lastpage)) Then T_Tmp = t_CumRowIdx : t_CumRowIdx = T_Lastpage : T_Lastpage = T_Tmp
+            If (Val(T_ArrPrintStr) > Val(T_AllColSel)) Then T_Tmp = T_ArrPrintStr : T_ArrPrintStr = T_AllColSel : T_AllColSel = T_Tmp
             If (Val(t_CumRowIdx) = Val(T_Lastpage)) Then
                 t_CumRowIdx = 1
                 T_Lastpage = P_Tgt.Rows - 1
@@ -76,6 +78,8 @@ Partial Module Module3
             Next
         End If
         T_YellowSt = 0
+        T_PrvVal = T_ArrPrintStr
+        If (Val(T_ArrPrintStr) > 0) Then T_ColorStr = Mid(Replace(Space(Val(T_ArrPrintStr)), " ", ",DEFAULT"), 2)
         For T_CurCol = T_ArrPrintStr To T_AllColSel Step 1
             P_Tgt.Row = 1
             P_Tgt.Col = T_CurCol
@@ -86,11 +90,11 @@ Partial Module Module3
                 T_ColAdj = P_Tgt.get_ColWidth(T_CurCol)
                 If (T_ColAdj <= -1) Then T_ColAdj = 1000
                 ' Width is in twips; 135 twips make one character. For example, 1350 twips
-                ' gives 10 characters. This pass sums fractional widths, but rendering pads
-                ' each column to Int(width)+1. A default 1000-twip column counts as 7.4 here
-                ' and prints as 8, so a printed strip can be wider than this sum.
+                ' gives 10 characters. This pass sums each column as Int(width)+1, the same
+                ' width rendering pads it to. A default 1000-twip column counts as 8 here
+                ' and prints as 8.
                 t_getcolwdth = T_ColAdj / 135
-                t_prvcol = t_getcolwdth
+                t_prvcol = Int(Val(t_getcolwdth)) + 1
                 T_TotLen = Val(T_TotLen) + Val(t_prvcol)
                 ' When the total hits the line width exactly, this column closes the strip and
                 ' the next column starts a fresh total of zero. When it overshoots, the strip
@@ -211,7 +215,7 @@ Partial Module Module3
                 T_Tempstr = Left(P_RHeaderText, 80)
                 T_RhLen = Len(T_Tempstr)
                 T_RhLen = Len(P_RHeaderText)
-                For T_CurCol = T_RhLen To 1 Step 1
+                For T_CurCol = T_RhLen To 1 Step -1
                     T_Tmp = Mid(T_Tempstr, T_CurCol, 1)
                     If (T_Tmp = " ") Then
                         T_CHead = Left(P_RHeaderText, T_CurCol)
@@ -224,7 +228,7 @@ Partial Module Module3
                         T_RightSp = Fix(Val(T_RightSp))
                         T_LeftSp = Val(T_NoofSpaces) - Val(T_RightSp)
                         T_CHead = Space(Val(T_RightSp)) & T_CHead
-                        T_CHead1 = Right(P_RHeaderText, T_TtProb - T_CurCol)
+                        T_CHead1 = Right(P_RHeaderText, T_RhLen - T_CurCol)
                         T_CHead1 = LTrim(RTrim(T_CHead1))
                         T_NoofSpaces = 0
                         T_RightSp = 0
@@ -234,6 +238,7 @@ Partial Module Module3
                         T_RightSp = Fix(Val(T_RightSp))
                         T_LeftSp = Val(T_NoofSpaces) - Val(T_RightSp)
                         T_CHead1 = Space(Val(T_RightSp)) & T_CHead1
+                        Exit For
                     End If
                 Next
                 T_CHead = "|~|" & T_CHead
@@ -314,7 +319,7 @@ Partial Module Module3
             T_AllColSel = Val(T_ArrRh(1))
             T_PrnLineCntPage = 0
             T_SumStr = ""
-            T_PrnPage = Val(T_PrnPage) + 1
+            If (T_Mcol = LBound(T_ArrRLine)) Then T_PrnPage = Val(T_PrnPage) + 1
             T_PrnStr = ""
             T_SpcCol = ""
             T_RLine = ""
@@ -407,9 +412,9 @@ Partial Module Module3
                 T_PrnStr = T_PrnStr & "|P|M|S|"
             Next
             T_PrnStr = T_PrnStr & T_RLine
-            ' The body starts after as many rows past the first selected row as there are
-            ' heading rows, so heading rows are not printed twice.
-            For T_CurCol = t_CumRowIdx + T_TmpRline To T_Lastpage Step 1
+            ' The body starts at the first selected row, or after the heading rows if those
+            ' reach further, so heading rows are not printed twice.
+            For T_CurCol = IIf(Val(t_CumRowIdx) > Val(T_TmpRline), t_CumRowIdx, T_TmpRline + 1) To T_Lastpage Step 1
                 P_Tgt.Col = P_Tgt.FixedCols
                 P_Tgt.Row = T_CurCol
                 T_RowIdx = 0
@@ -755,7 +760,7 @@ Partial Module Module3
                 End If
             Next
             ' This closes the strip's partly filled last page with a full-width rule. The page
-            ' number is not advanced here; the next strip advances it when it starts.
+            ' number is advanced after the page is added, so the next strip continues from it.
             If (Val(T_PrnLineCntPage) > 0) Then
                 T_SumStr = T_SumStr & "|P|M|S|" & New String("-"c, Val(T_MaxLineLen))
                 T_SumStr = T_PrnStr & "|P|M|S|" & T_SumStr
@@ -812,6 +817,7 @@ Partial Module Module3
                 End If
                 T_SumStr = ""
                 T_PrnLineCntPage = 0
+                T_PrnPage = Val(T_PrnPage) + 1
             End If
         Next
         ' Returns the joined pages. If no page falls in the requested range, the result holds
