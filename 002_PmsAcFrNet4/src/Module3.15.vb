@@ -10,6 +10,7 @@ Partial Module Module3
         Dim t_totalprintcols, t_fromcolpos, t_tocolpos, t_chrpos, t_ColRow, t_symbolcode As Object
         Dim P_WIDTH, t_width1, t_array, t_array1 As Object
         Dim t_ltrim As Object
+        Dim t_swap, t_startcol As Object
         Dim t_pageno, t_cheaderlines, t_pagelines, t_allcolsel, t_NoOfPages, t_pheader As Object
         Dim t_ColRange, t_linecount, t_rowtext, t_ColorList, t_colcount, t_ColArray, t_magentacode, t_rowsize, t_rowlist As Object
 
@@ -31,6 +32,16 @@ Partial Module Module3
             t_colpos = P_Tgt.col
             t_chrpos = P_Tgt.ColSel
             t_symbolcode = 0
+            If Val(t_rowpos) > Val(t_lastpos) Then
+                t_swap = t_rowpos
+                t_rowpos = t_lastpos
+                t_lastpos = t_swap
+            End If
+            If Val(t_colpos) > Val(t_chrpos) Then
+                t_swap = t_colpos
+                t_colpos = t_chrpos
+                t_chrpos = t_swap
+            End If
             If Val(t_rowpos) = Val(t_lastpos) Then
                 t_rowpos = 1
                 t_lastpos = P_Tgt.Rows - 1
@@ -61,6 +72,8 @@ Partial Module Module3
         End If
 
         t_cols = 0
+        t_startcol = t_colpos
+        t_totalcolpos = t_colpos
         For I = t_colpos To t_chrpos
             P_Tgt.row = 1
             P_Tgt.col = I
@@ -218,7 +231,7 @@ Partial Module Module3
                 ' When red columns are filtered, a band holding a magenta column costs each row
                 ' one extra line.
                 For t_ltrim = t_colpos To t_chrpos
-                    If (t_array1(t_ltrim) = "MAGENTA") And (t_symbolcode > 0) Then
+                    If (t_array1(t_ltrim - Val(t_startcol)) = "MAGENTA") And (t_symbolcode > 0) Then
                         t_magentacode = 5
                     End If
                 Next t_ltrim
@@ -268,7 +281,7 @@ Partial Module Module3
 
                 If Val(P_LineSpacing) > 0 Then
                     t_linecount = t_linecount + Val(P_LineSpacing)
-                    If Val(t_linecount) = Val(t_pagelines) Then
+                    If Val(t_linecount) >= Val(t_pagelines) Then
                         If Val(P_PageNo) > 0 Then
                             If Val(t_pheader) = 0 Then
                                 t_pheader = 5
