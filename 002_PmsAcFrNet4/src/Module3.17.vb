@@ -10,7 +10,7 @@ Partial Module Module3
                 Case 0 ' NO TEAR OFF
                     ' Every case sends ESC "j" followed by one count byte. "$", "H" and "l" are
                     ' characters 36, 72 and 108, so the counts step by 36 up to Chr(216).
-                    Print(1, Chr(27) & "j")
+                    Print(1, Chr(27) & "j" & Chr(0))
                 Case 1 ' QUARTER INCH TEAROFF
                     Print(1, Chr(27) & "j" & "$")
                 Case 2 ' EIGHTH INCH TEAR OFF
@@ -25,9 +25,8 @@ Partial Module Module3
                     Print(1, Chr(27) & "j" & Chr(180))
                 Case 6 ' BACK UP 1 INCH ADVANCE BACKUP ADVANCE DOT36 TIMES WILL CREATE A 1 INCH TOF
                     ' From here, ESC "j" Chr(216) sequences are chained. For example, case 8 sends
-                    ' counts 216 then 72. A string ending in a bare ESC "j" takes its count from
-                    ' the next byte written to file 1.
-                    Print(1, Chr(27) & "j" & Chr(216) & Chr(27) & "j")
+                    ' counts 216 then 72.
+                    Print(1, Chr(27) & "j" & Chr(216) & Chr(27) & "j" & Chr(0))
                 Case 7 ' 1.25 INCH TEAR OFF BACKUP ADVANCE QUARTER INCH
                     Print(1, Chr(27) & "j" & Chr(216) & Chr(27) & "j" & "$")
                 Case 8 ' 1.125 INCH TEAR OFF BACKUP ADVANCE EIGHTH INCH
@@ -39,7 +38,7 @@ Partial Module Module3
                 Case 11 ' 1.5 INCH TEAR OFF BACKUP ADVANCE TWO INCH TEAR OFF
                     Print(1, Chr(27) & "j" & Chr(216) & Chr(27) & "j" & Chr(180))
                 Case 12 '1.5 TEAR OFF TWO INCH TEAR OFF
-                    Print(1, Chr(27) & "j" & Chr(216) & Chr(27) & "j" & Chr(216) & Chr(27) & "j")
+                    Print(1, Chr(27) & "j" & Chr(216) & Chr(27) & "j" & Chr(216) & Chr(27) & "j" & Chr(0))
                 Case 13 '1.5 TEAR OFF 1.25 INCH TEAR OFF
                     Print(1, Chr(27) & "j" & Chr(216) & Chr(27) & "j" & Chr(216) & Chr(27) & "j" & "$")
                 Case 14 '1.5 TEAR OFF 1.125 INCH TEAR OFF
@@ -51,7 +50,7 @@ Partial Module Module3
                 Case 17 '1.5 TEAR OFF 1.50 INCH TEAR OFF
                     Print(1, Chr(27) & "j" & Chr(216) & Chr(27) & "j" & Chr(216) & Chr(27) & "j" & Chr(180))
                 Case 18 '1.5 TEAR OFF 2 INCH TEAR OFF (ONE)
-                    Print(1, Chr(27) & "j" & Chr(216) & Chr(27) & "j" & Chr(216) & Chr(27) & "j" & Chr(216) & Chr(27) & "j")
+                    Print(1, Chr(27) & "j" & Chr(216) & Chr(27) & "j" & Chr(216) & Chr(27) & "j" & Chr(216) & Chr(27) & "j" & Chr(0))
                 Case 19 '1.5 TEAR OFF 2 INCH TEAR OFF 1/4 INCH TEAR OFF
                     Print(1, Chr(27) & "j" & Chr(216) & Chr(27) & "j" & Chr(216) & Chr(27) & "j" & Chr(216) & Chr(27) & "j" & "$")
                 Case 20 '1.5 TEAR OFF 2 INCH TEAR OFF 1/8 INCH TEAR OFF
