@@ -74,13 +74,13 @@ Partial Module Module3
             tStr1 = mytable1000.Fields("address1").Value
 
             If Len(LTrim(RTrim(mytable1000.Fields("address2").Value))) > 0 Then
-                tStr1 = tStr1 & LTrim(RTrim(mytable1000.Fields("address2").Value))
+                tStr1 = LTrim(RTrim(tStr1)) & IIf(Len(LTrim(RTrim(tStr1))) > 0, ", ", "") & LTrim(RTrim(mytable1000.Fields("address2").Value))
             End If
             If Len(LTrim(RTrim(mytable1000.Fields("city").Value))) > 0 Then
-                tStr1 = tStr1 & LTrim(RTrim(mytable1000.Fields("city").Value))
+                tStr1 = LTrim(RTrim(tStr1)) & IIf(Len(LTrim(RTrim(tStr1))) > 0, ", ", "") & LTrim(RTrim(mytable1000.Fields("city").Value))
             End If
             If Len(LTrim(RTrim(mytable1000.Fields("pincode").Value))) > 0 Then
-                tStr1 = tStr1 & LTrim(RTrim(mytable1000.Fields("pincode").Value))
+                tStr1 = LTrim(RTrim(tStr1)) & IIf(Len(LTrim(RTrim(tStr1))) > 0, ", ", "") & LTrim(RTrim(mytable1000.Fields("pincode").Value))
             End If
             tStr1 = LTrim(RTrim(tStr1))
 
@@ -188,13 +188,13 @@ Partial Module Module3
             tStr1 = mytable1000.Fields("address1").Value
 
             If Len(LTrim(RTrim(mytable1000.Fields("address2").Value))) > 0 Then
-                tStr1 = tStr1 & LTrim(RTrim(mytable1000.Fields("address2").Value))
+                tStr1 = LTrim(RTrim(tStr1)) & IIf(Len(LTrim(RTrim(tStr1))) > 0, ", ", "") & LTrim(RTrim(mytable1000.Fields("address2").Value))
             End If
             If Len(LTrim(RTrim(mytable1000.Fields("city").Value))) > 0 Then
-                tStr1 = tStr1 & LTrim(RTrim(mytable1000.Fields("city").Value))
+                tStr1 = LTrim(RTrim(tStr1)) & IIf(Len(LTrim(RTrim(tStr1))) > 0, ", ", "") & LTrim(RTrim(mytable1000.Fields("city").Value))
             End If
             If Len(LTrim(RTrim(mytable1000.Fields("pincode").Value))) > 0 Then
-                tStr1 = tStr1 & LTrim(RTrim(mytable1000.Fields("pincode").Value))
+                tStr1 = LTrim(RTrim(tStr1)) & IIf(Len(LTrim(RTrim(tStr1))) > 0, ", ", "") & LTrim(RTrim(mytable1000.Fields("pincode").Value))
             End If
             tStr1 = LTrim(RTrim(tStr1))
 
