@@ -37,6 +37,7 @@ Partial Module Module3
                 ' Long remarks split at the first space at or after position 70. For example, with
                 ' a space at 73, l3 gets characters 1-72 and l4 gets everything after that space.
                 brk = InStr(70, remarks, " ")
+                If brk = 0 Then brk = Len(remarks) + 1
                 l3 = Mid(remarks, 1, brk - 1)
                 l4 = Mid(remarks, brk + 1, Len(remarks))
             Else
@@ -110,7 +111,7 @@ Partial Module Module3
                 CType(tar, AxMSHierarchicalFlexGridLib.AxMSHFlexGrid).Col = k
                 c = CType(tar, AxMSHierarchicalFlexGridLib.AxMSHFlexGrid).CellBackColor
                 ' A blue cell marks a separator row. It prints one dash run as wide as all columns
-                ' plus one per column, then skips the rest of the row and the page-break check.
+                ' plus one per column, then skips the rest of the row and goes to the page-break check.
                 ' For example, widths 1350 and 2700 give 1 + 11 + 21 = 33 dashes.
                 If c.Equals(System.Drawing.Color.Blue) Then
                     blueline = 1
@@ -118,7 +119,7 @@ Partial Module Module3
                         blueline = blueline + VB.Int(CType(tar, AxMSHierarchicalFlexGridLib.AxMSHFlexGrid).get_ColWidth(cr) / 135) + 1
                     Next
                     PrintLine(1, Tab(1), StrDup(CInt(blueline), "-"))
-                    GoTo aa
+                    GoTo pagecheck
                 End If
                 back = 0
                 c = CType(tar, AxMSHierarchicalFlexGridLib.AxMSHFlexGrid).CellBackColor
@@ -198,9 +199,9 @@ Partial Module Module3
                 End If
 
                 If back = 1 Then
-                    ' Bold cells advance two extra columns, so the next Tab target stays ahead of
+                    ' Bold cells advance four extra columns, so the next Tab target stays ahead of
                     ' the bold escape bytes already written on the line.
-                    ch = ch + (l6 + 3)
+                    ch = ch + (l6 + 5)
                 Else
                     ch = ch + (l6 + 1)
                 End If
@@ -227,6 +228,7 @@ Partial Module Module3
             ' A page breaks when rows plus extra blank lines so far reach a multiple of nh. For
             ' example, with nh 50 and linespace 2, row 25 plus 25 blanks breaks. The last row
             ' never breaks here, so the closing footer prints only once.
+pagecheck:
             If (rw + c1) Mod nh = 0 And rw < dpl Then
                 Print(1, Chr(18))
                 PrintLine(1, Tab(1), StrDup(CInt(i4), "-"))
