@@ -73,6 +73,7 @@ Partial Module Module3
 			' a space at 74, rem1 gets characters 1-73 and [rem] gets the rest.
 			If g1 > 70 Then
 				rn = InStr(70, remarks, " ")
+				If rn = 0 Then rn = g1 + 1
 				rem1 = Mid(remarks, 1, rn - 1)
 				[rem] = Mid(remarks, rn + 1, Len(remarks))
 			Else
@@ -90,6 +91,7 @@ Partial Module Module3
 		If Not tgrid.Row = tgrid.RowSel Then
 			gw = tgrid.Row
 			utot = tgrid.RowSel
+			If gw > utot Then temp23 = gw : gw = utot : utot = temp23
 		Else
 			GridPrintSelected = 0
 			Exit Function
@@ -161,7 +163,7 @@ Partial Module Module3
 		red = 0
 		Dim i1 As Object
 		Dim col As System.Drawing.Color
-		For i1 = 0 To tgrid.Cols - 1
+		For i1 = tgrid.FixedCols To tgrid.Cols - 1
 			tgrid.Row = 1
 			tgrid.Col = i1
 			
@@ -189,6 +191,7 @@ Partial Module Module3
 		
 		Dim fj As Object
 		fj = 0
+		zz = 1
 		For fj = 1 To GrdPrint
 			q = arr(fj)
 
@@ -239,6 +242,7 @@ Partial Module Module3
 		Dim color1 As System.Drawing.Color
 		For rc = gw To utot Step 1
 			zz = 1
+			ovl = ovl + 1
 			spcnt = 0
 			
 			For gcol = 1 To GrdPrint
@@ -251,8 +255,8 @@ Partial Module Module3
 				Dim col1 As System.Drawing.Color
 				Dim bcheck As Object
 				bcheck = 0
-				' A row whose column-0 cell is blue prints as a rule line. GoTo skips its cells,
-				' its blank lines and the page-break check.
+				' A row whose column-0 cell is blue prints as a rule line. GoTo skips its cells
+				' and its blank lines, then goes to the page-break check.
 				For bc = 0 To 0
 					tgrid.Col = 0
 					col1 = tgrid.CellBackColor
@@ -265,7 +269,7 @@ Partial Module Module3
 				' End of blue checking
 				If bcheck = 1 Then
 					PrintLine(1, TAB(1), New String("-", ps))
-					GoTo LN10
+					GoTo LN9
 				End If
 				
 				tgrid.Col = t
@@ -273,8 +277,8 @@ Partial Module Module3
 				
 				' check for frozen column
 				col1 = tgrid.CellBackColor
-				' Yellow cells are wrapped in ESC G / ESC H and advance zz by sx + 3 instead of sx
-				' + 1.
+				' Yellow cells are wrapped in ESC G / ESC H and advance zz by sx + 5 instead of sx
+				' + 1, for the four escape bytes.
 				If col1.Equals(System.Drawing.Color.Yellow) Then
 					flag = 1
 				End If
@@ -345,7 +349,7 @@ Partial Module Module3
 				End If
 				
 				If flag = 1 Then
-					zz = zz + sx + 3
+					zz = zz + sx + 5
 				Else
 					zz = zz + sx + 1
 				End If
@@ -374,11 +378,13 @@ Partial Module Module3
 				PrintLine(1, TAB(1), " ")
 			Next ln
 			
-			' rc is the grid row index, not a count from gw, so where breaks fall depends on the
-			' first selected row. The rc < nol test stops a break after the last grid row.
-			If ((rc + ovl) Mod ltot = 0) And (rc < nol) Then
+			' ovl counts the lines printed on the current page, so a break comes once it reaches
+			' ltot. The rc < utot test stops a break after the last selected row.
+LN9: 
+			If (ovl >= ltot) And (rc < utot) Then
 				PrintLine(1, TAB(1), Chr(18) & New String("-", ps))
 				zz = 1
+				ovl = 0
 				
 				If footer = True Then
 					If note = 1 Then
@@ -414,13 +420,13 @@ Partial Module Module3
 				
 				spcnt = 0
 				
-				' While GrdPrint > 0, the loop variable is replaced by dclick(spcnt), and the loop
+				' While GrdPrint > 0, the loop variable is replaced by arr(spcnt), and the loop
 				' stops after GrdPrint columns.
 				For p = 0 To nog - 1
 					If GrdPrint > 0 Then
 						If spcnt = GrdPrint Then Exit For
 						spcnt = spcnt + 1
-						p = dclick(spcnt)
+						p = arr(spcnt)
 					End If
 					
 					tgrid.Row = 0
