@@ -49,6 +49,7 @@ Partial Module Module3
                 ' The remark splits at the first space from position 70 on, giving two footer
                 ' lines that break between words.
                 d = InStr(70, remarks, " ")
+                If d = 0 Then d = lenremark + 1
                 gb = Mid(remarks, 1, d - 1)
                 str2 = Mid(remarks, d + 1, Len(remarks))
             Else
@@ -153,8 +154,8 @@ Partial Module Module3
                         y1 = y1 + Int(gf1.ColWidth(v1) / 135) + 1
                     Next w1
                     PrintLine(1, TAB(1), New String("-"c, y1))
-                    ' Divider rows skip the spacer lines and the page-break check.
-                    GoTo outerloop
+                    ' Divider rows skip the spacer lines.
+                    GoTo pagecheck
                 End If
                 gf1.Row = j - 1
                 gf1.Col = i
@@ -246,10 +247,10 @@ Partial Module Module3
 
                 End If
 
-                ' A yellow column moves z two more places than a plain one. Example: lenv 10 moves
-                ' z by 13 instead of 11.
+                ' A yellow column moves z four more places than a plain one, for the escape bytes.
+                ' Example: lenv 10 moves z by 15 instead of 11.
                 If l1 = 1 Then
-                    z = z + (lenv + 3)
+                    z = z + (lenv + 5)
                 Else
                     z = z + (lenv + 1)
                 End If
@@ -273,6 +274,7 @@ Partial Module Module3
                 tot = tot + 1
                 PrintLine(1, TAB(1), " ")
             Next j1
+pagecheck:
             ' A break comes when rows plus spacer lines reach a multiple of linecount, never after
             ' the last row.
             If ((j + tot) Mod linecount = 0) And (j < rowtot) Then
