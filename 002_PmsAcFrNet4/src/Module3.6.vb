@@ -56,9 +56,9 @@ Partial Module Module3
             strname = ""
             maxcolumn = 80
             strname = CStr(Mytable1000.Fields("address1").Value)
-            If Len(LTrim(RTrim(CStr(Mytable1000.Fields("address2").Value)))) > 0 Then strname = strname & LTrim(RTrim(CStr(Mytable1000.Fields("address2").Value)))
-            If Len(LTrim(RTrim(CStr(Mytable1000.Fields("city").Value)))) > 0 Then strname = strname & LTrim(RTrim(CStr(Mytable1000.Fields("city").Value)))
-            If Len(LTrim(RTrim(CStr(Mytable1000.Fields("pincode").Value)))) > 0 Then strname = strname & LTrim(RTrim(CStr(Mytable1000.Fields("pincode").Value)))
+            If Len(LTrim(RTrim(CStr(Mytable1000.Fields("address2").Value)))) > 0 Then strname = strname & ", " & LTrim(RTrim(CStr(Mytable1000.Fields("address2").Value)))
+            If Len(LTrim(RTrim(CStr(Mytable1000.Fields("city").Value)))) > 0 Then strname = strname & ", " & LTrim(RTrim(CStr(Mytable1000.Fields("city").Value)))
+            If Len(LTrim(RTrim(CStr(Mytable1000.Fields("pincode").Value)))) > 0 Then strname = strname & ", " & LTrim(RTrim(CStr(Mytable1000.Fields("pincode").Value)))
             strname = LTrim(RTrim(strname))
             temp = Len(strname)
             If temp > maxcolumn Then strname = LTrim(RTrim(Mid(strname, 1, maxcolumn)))
@@ -114,9 +114,9 @@ Partial Module Module3
             strname = ""
             maxcolumn = 136
             strname = CStr(Mytable1000.Fields("address1").Value)
-            If Len(LTrim(RTrim(CStr(Mytable1000.Fields("address2").Value)))) > 0 Then strname = strname & LTrim(RTrim(CStr(Mytable1000.Fields("address2").Value)))
-            If Len(LTrim(RTrim(CStr(Mytable1000.Fields("city").Value)))) > 0 Then strname = strname & LTrim(RTrim(CStr(Mytable1000.Fields("city").Value)))
-            If Len(LTrim(RTrim(CStr(Mytable1000.Fields("pincode").Value)))) > 0 Then strname = strname & LTrim(RTrim(CStr(Mytable1000.Fields("pincode").Value)))
+            If Len(LTrim(RTrim(CStr(Mytable1000.Fields("address2").Value)))) > 0 Then strname = strname & ", " & LTrim(RTrim(CStr(Mytable1000.Fields("address2").Value)))
+            If Len(LTrim(RTrim(CStr(Mytable1000.Fields("city").Value)))) > 0 Then strname = strname & ", " & LTrim(RTrim(CStr(Mytable1000.Fields("city").Value)))
+            If Len(LTrim(RTrim(CStr(Mytable1000.Fields("pincode").Value)))) > 0 Then strname = strname & ", " & LTrim(RTrim(CStr(Mytable1000.Fields("pincode").Value)))
             strname = LTrim(RTrim(strname))
             temp = Len(strname)
             If temp > maxcolumn Then strname = LTrim(RTrim(Mid(strname, 1, maxcolumn)))
