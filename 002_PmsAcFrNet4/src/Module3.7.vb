@@ -38,15 +38,15 @@ Partial Module Module3
         Print(1, Chr(14))
         PrintLine(1, TAB(SpaceRequired), stringx)
         MyLen = 80
-        stringx = Mytable1000.Fields.Item("address1").Value
+        stringx = LTrim(RTrim(Mytable1000.Fields.Item("address1").Value))
         If Len(LTrim(RTrim(Mytable1000.Fields.Item("address2").Value))) > 0 Then
-            stringx = stringx & LTrim(RTrim(Mytable1000.Fields.Item("address2").Value))
+            stringx = stringx & IIf(Len(stringx) > 0, ", ", "") & LTrim(RTrim(Mytable1000.Fields.Item("address2").Value))
         End If
         If Len(LTrim(RTrim(Mytable1000.Fields.Item("city").Value))) > 0 Then
-            stringx = stringx & LTrim(RTrim(Mytable1000.Fields.Item("city").Value))
+            stringx = stringx & IIf(Len(stringx) > 0, ", ", "") & LTrim(RTrim(Mytable1000.Fields.Item("city").Value))
         End If
         If Len(LTrim(RTrim(Mytable1000.Fields.Item("pincode").Value))) > 0 Then
-            stringx = stringx & LTrim(RTrim(Mytable1000.Fields.Item("pincode").Value))
+            stringx = stringx & IIf(Len(stringx) > 0, " - ", "") & LTrim(RTrim(Mytable1000.Fields.Item("pincode").Value))
         End If
         stringx = LTrim(RTrim(stringx))
         lenx = Len(stringx)
@@ -143,10 +143,10 @@ Partial Module Module3
             stringx = stringx & LTrim(RTrim(Mytable1000.Fields.Item("address2").Value))
         End If
         If Len(LTrim(RTrim(Mytable1000.Fields.Item("city").Value))) > 0 Then
-            stringx = stringx & LTrim(RTrim(Mytable1000.Fields.Item("city").Value))
+            stringx = stringx & IIf(Len(stringx) > 0, ", ", "") & LTrim(RTrim(Mytable1000.Fields.Item("city").Value))
         End If
         If Len(LTrim(RTrim(Mytable1000.Fields.Item("pincode").Value))) > 0 Then
-            stringx = stringx & LTrim(RTrim(Mytable1000.Fields.Item("pincode").Value))
+            stringx = stringx & IIf(Len(stringx) > 0, " - ", "") & LTrim(RTrim(Mytable1000.Fields.Item("pincode").Value))
         End If
         If Len(LTrim(RTrim(stringx))) > 0 Then
             PrintLine(1, TAB(1), stringx)
