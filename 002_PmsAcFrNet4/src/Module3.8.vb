@@ -31,10 +31,11 @@ Partial Module Module3
             Print(1, TAB(21), AlignCentre(LTrim(RTrim(Mytable1000.Fields("address1").Value)), 40))
         End If
         tempLine = ""
-        If LTrim(RTrim(Mytable1000.Fields("phone1").Value)) > 0 Then
+        If Len(LTrim(RTrim(Mytable1000.Fields("phone1").Value))) > 0 Then
             tempLine = LTrim(RTrim(Mytable1000.Fields("phone1").Value))
         End If
-        If LTrim(RTrim(Mytable1000.Fields("phone2").Value)) > 0 Then
+        If Len(LTrim(RTrim(Mytable1000.Fields("phone2").Value))) > 0 Then
+            If Len(tempLine) > 0 Then tempLine = tempLine + ", "
             tempLine = tempLine + LTrim(RTrim(Mytable1000.Fields("phone2").Value))
         End If
 
