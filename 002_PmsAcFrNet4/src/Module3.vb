@@ -43,11 +43,13 @@ Partial Module Module3
                         RsDet.MoveNext()
                     Loop
                 End If
+                RsDet.Close()
                 rs.Delete()
                 rs.MoveNext()
             Loop
 
         End If
+        rs.Close()
 
         MaxSno = 0
         mx = Db.OpenRecordset("select max(report.sno) as mx from report ", RecordsetTypeEnum.dbOpenDynaset)
@@ -128,9 +130,11 @@ Err_Handler:
                         RsDet.MoveNext()
                     Loop
                 End If
+                RsDet.Close()
                 rs.MoveNext()
             Loop
         End If
+        rs.Close()
 
         Exit Function
 Err_Handler:
