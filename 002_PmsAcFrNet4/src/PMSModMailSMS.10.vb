@@ -260,7 +260,7 @@ Partial Module PMSModMailSMS
                     End If
                 End If
 
-                If rscompInfo.Fields("asmPcode").Value > 0 Then
+                If Not IsDBNull(rscompInfo.Fields("asmPcode").Value) AndAlso rscompInfo.Fields("asmPcode").Value > 0 Then
                     mytable3.Index = "party1"
                     mytable3.Seek("=", rscompInfo.Fields("asmPcode").Value)
                     If mytable3.NoMatch = False Then
@@ -268,7 +268,7 @@ Partial Module PMSModMailSMS
                     End If
                 End If
 
-                If rscompInfo.Fields("rsmPcode").Value > 0 Then
+                If Not IsDBNull(rscompInfo.Fields("rsmPcode").Value) AndAlso rscompInfo.Fields("rsmPcode").Value > 0 Then
                     mytable3.Index = "party1"
                     mytable3.Seek("=", rscompInfo.Fields("rsmPcode").Value)
                     If mytable3.NoMatch = False Then
@@ -276,7 +276,7 @@ Partial Module PMSModMailSMS
                     End If
                 End If
 
-                If rscompInfo.Fields("dsmPcode").Value > 0 Then
+                If Not IsDBNull(rscompInfo.Fields("dsmPcode").Value) AndAlso rscompInfo.Fields("dsmPcode").Value > 0 Then
                     mytable3.Index = "party1"
                     mytable3.Seek("=", rscompInfo.Fields("dsmPcode").Value)
                     If mytable3.NoMatch = False Then
@@ -284,6 +284,7 @@ Partial Module PMSModMailSMS
                     End If
                 End If
             End If
+            rscompInfo.Close()
         End If
 
         ' Placeholders are replaced literally and case-sensitively. A placeholder not listed stays
@@ -368,6 +369,17 @@ Partial Module PMSModMailSMS
             SMSText1 = Replace(SMSText1, "<COMPANYNAME>", VB.Trim(mytable1000.Fields("shortname").Value))
         End If
 
+        ' The cash/credit filter for entries comes before any send, so it stops every recipient.
+        If UCase(SMSCategory) = "ENTRY" And CashCredit1 = "CASH" Then
+            If InvCashCredit = "CREDIT" Then
+                GoTo EndPart
+            End If
+        ElseIf UCase(SMSCategory) = "ENTRY" And CashCredit1 = "CREDIT" Then
+            If InvCashCredit = "CASH" Then
+                GoTo EndPart
+            End If
+        End If
+
         ' The form phone is skipped when it equals the party phone, because the party phone may be
         ' messaged again under the all-entry rules below.
         If FormPhoneNo <> "" Then
@@ -427,7 +439,7 @@ Partial Module PMSModMailSMS
                 Query = "select " & PhoneField & " from party where pcode in(" & rsvalue.Fields("vl").Value & ")"
                 rsPPhone.Open(Query, G_Con, CursorTypeEnum.adOpenStatic)
                 While rsPPhone.EOF = False
-                    MgtPhone = rsPPhone.Fields(PhoneField).Value
+                    MgtPhone = IIf(IsDBNull(rsPPhone.Fields(PhoneField).Value), "", rsPPhone.Fields(PhoneField).Value)
                     ' Management phones are sent only when exactly 10 characters long.
                     If Len(MgtPhone) = 10 Then
                         asMdlXML.asSMSXMLFile(MgtPhone, SMSText1)
@@ -459,7 +471,7 @@ Partial Module PMSModMailSMS
                 Query = "select " & PhoneField & " from party where pcode in(" & rsvalue.Fields("vl").Value & ")"
                 rsPPhone.Open(Query, G_Con, CursorTypeEnum.adOpenStatic)
                 While rsPPhone.EOF = False
-                    MgtPhone = rsPPhone.Fields(PhoneField).Value
+                    MgtPhone = IIf(IsDBNull(rsPPhone.Fields(PhoneField).Value), "", rsPPhone.Fields(PhoneField).Value)
                     If Len(MgtPhone) = 10 Then
                         asMdlXML.asSMSXMLFile(MgtPhone, SMSText1)
                     End If
@@ -470,18 +482,6 @@ Partial Module PMSModMailSMS
             End If
             rsvalue.Close()
 
-        End If
-
-        ' The cash/credit filter applies only when SMSCategory is exactly "ENTRY". Because it runs
-        ' after the sales-chain, BOTH and YES sends, it can only stop the party-only sends below.
-        If SMSCategory = "ENTRY" And CashCredit1 = "CASH" Then
-            If InvCashCredit = "CREDIT" Then
-                GoTo EndPart
-            End If
-        ElseIf SMSCategory = "ENTRY" And CashCredit1 = "CREDIT" Then
-            If InvCashCredit = "CASH" Then
-                GoTo EndPart
-            End If
         End If
 
         ' NO sends to the party phone only. A cash/credit flag other than CASH, CREDIT or ALL
