@@ -109,7 +109,7 @@ Partial Module PMSModMailSMS
         End If
 
         rs1 = New ADODB.Recordset
-        sqlstring = "Select * from mailtextsetting where transaction='" & strSMSMAILCATEGORY & "' AND [active]=1 and (mailsendoption <>NULL OR mailsendoption<>'' OR  mailsendoption<>'NEVER')"
+        sqlstring = "Select * from mailtextsetting where transaction='" & strSMSMAILCATEGORY & "' AND [active]=1 and (mailsendoption IS NOT NULL AND mailsendoption<>'' AND  mailsendoption<>'NEVER')"
         rs1.Open(sqlstring, G_Con, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
         ' Only the first matching active template row is used. With no row, the send option stays
         ' empty and the function exits below.
@@ -123,14 +123,15 @@ Partial Module PMSModMailSMS
             strFooter = UCase(IIf(IsDBNull(rs1.Fields("footer").Value), "", rs1.Fields("footer").Value))
             strmailsendoption = UCase(IIf(IsDBNull(rs1.Fields("mailsendoption").Value), "", rs1.Fields("mailsendoption").Value))
             intAttachment = IIf(IsDBNull(rs1.Fields("attachment").Value), 0, rs1.Fields("attachment").Value)
-            strPrintRecordSet = IIf(IsDBNull(rs1.Fields("printrecordname").Value), 0, rs1.Fields("printrecordname").Value)
+            strPrintRecordSet = IIf(IsDBNull(rs1.Fields("printrecordname").Value), "", rs1.Fields("printrecordname").Value)
 
             ' A template can switch the footer on but never off. With both the default and the
             ' template at 0, no footer is sent.
-            If rs1.Fields("sendfooter").Value > 0 Then
+            If IsDBNull(rs1.Fields("sendfooter").Value) = False AndAlso rs1.Fields("sendfooter").Value > 0 Then
                 intSendFooter = 1
             End If
         End If
+        rs1.Close()
         ' An empty template footer falls back to the default footer. It is then cleared if footers
         ' are off, so the order of these two lines matters.
         If strFooter = "" Then strFooter = strDefaultMailFooter
