@@ -34,7 +34,7 @@ Partial Module PMSModMailSMS
         ' "Invoice" gives size 7.
         cmd.Parameters.Append(cmd.CreateParameter("transaction", DataTypeEnum.adVarWChar, ParameterDirectionEnum.adParamInput, Math.Max(1, Len(mtransaction)), mtransaction))
         rs.Open(cmd, , CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
-        If rs.RecordCount > 0 Then
+        If Not rs.EOF Then
             frm.invoicetypeComboBox.Text = IIf(IsDBNull(rs.Fields("transaction").Value), "", rs.Fields("transaction").Value)
             If IsDBNull(rs.Fields("mailsendoption").Value) Then
                 frm.mailoptionComboBox.ListIndex = 0
@@ -68,7 +68,7 @@ Partial Module PMSModMailSMS
         ' Only the first row of MailSMS is read into the form.
         rs.Open(mstr, db, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
 
-        If rs.RecordCount > 0 Then
+        If Not rs.EOF Then
             frm.Text28.Text = IIf(IsDBNull(rs.Fields("Email_Id").Value), "", rs.Fields("Email_Id").Value)
             ' The stored password goes through pmsDecrypt before it is shown.
             frm.Text27.Text = IIf(IsDBNull(rs.Fields("Password").Value), "", pmsDecrypt(CStr(rs.Fields("Password").Value)))
@@ -87,7 +87,7 @@ Partial Module PMSModMailSMS
                 frm.Option5.Checked = False
             End If
             ' Only a stored value of 1 ticks Check2, and sendfooter sets Check4 the same way.
-            If rs.Fields("SSL").Value = 1 Then
+            If Not IsDBNull(rs.Fields("SSL").Value) AndAlso rs.Fields("SSL").Value = 1 Then
                 frm.Check2.CheckState = 1
             Else
                 frm.Check2.CheckState = 0
@@ -96,7 +96,7 @@ Partial Module PMSModMailSMS
             frm.defaultsubjectRichTextBox.Text = IIf(IsDBNull(rs.Fields("defaultsubject").Value), "", rs.Fields("defaultsubject").Value)
             frm.defaultmailRichTextBox.Text = IIf(IsDBNull(rs.Fields("defaultmailtext").Value), "", rs.Fields("defaultmailtext").Value)
             frm.defaultfooterRichTextBox.Text = IIf(IsDBNull(rs.Fields("defaultfooter").Value), "", rs.Fields("defaultfooter").Value)
-            If rs.Fields("sendfooter").Value = 1 Then
+            If Not IsDBNull(rs.Fields("sendfooter").Value) AndAlso rs.Fields("sendfooter").Value = 1 Then
                 frm.Check4.CheckState = 1
             Else
                 frm.Check4.CheckState = 0
