@@ -80,6 +80,7 @@ Partial Module PMSModMailSMS
                     rssub2.MoveNext()
                 Loop
             End If
+            rssub2.Close()
 
         End With
     End Sub
