@@ -61,7 +61,11 @@ Partial Module PMSModMailSMS
             c = .dgSmsMgtPhNoSetting.Row
             .Txtmgtperson.Text = .dgSmsMgtPhNoSetting.TextMatrix(c, 0)
             .txtmgtPersonNo.Text = .dgSmsMgtPhNoSetting.TextMatrix(c, 1)
-            .dgSmsMgtPhNoSetting.Rows = .dgSmsMgtPhNoSetting.Rows - 1
+            If c = .dgSmsMgtPhNoSetting.Rows - 1 Then
+                .dgSmsMgtPhNoSetting.Rows = .dgSmsMgtPhNoSetting.Rows - 1
+            Else
+                .dgSmsMgtPhNoSetting.RemoveItem(c)
+            End If
 
             .Txtmgtperson.Focus()
         End With
@@ -96,7 +100,8 @@ Partial Module PMSModMailSMS
         With frmMailSmsSet
             con.ConnectionString = G_Con.ConnectionString
             con.Open()
-            .dgSmsMgtPhNoSetting.Clear()
+            Try
+            rKresigeMgtGrid()
             .dgSmsMgtPhNoSetting.ColWidth(0) = 4000
             .dgSmsMgtPhNoSetting.ColWidth(1) = 1
             strData2 = "select FieldName1,FiledValue2 from Parameter2 where FieldName1='MGTPERSONALFORSMS'"
@@ -116,6 +121,7 @@ Partial Module PMSModMailSMS
                         pcodeList = pcodeList & IIf(pcodeList = "", "", ",") & Trim(pcodePart)
                     End If
                 Next
+                If pcodeList <> "" Then
                 strData2 = "select pname,pcode from party where pcode in(" & pcodeList & ")"
                 rKTempRs2.Open(strData2, con, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
                 Do While Not rKTempRs2.EOF
@@ -127,11 +133,15 @@ Partial Module PMSModMailSMS
                     rKTempRs2.MoveNext()
                 Loop
                 rKTempRs2.Close()
+                End If
             End If
 
 
-            rKTempRs.Close()
-            con.Close()
+            Finally
+                If rKTempRs2.State = ADODB.ObjectStateEnum.adStateOpen Then rKTempRs2.Close()
+                If rKTempRs.State = ADODB.ObjectStateEnum.adStateOpen Then rKTempRs.Close()
+                con.Close()
+            End Try
         End With
     End Sub
 

@@ -230,6 +230,13 @@ namespace AxMSHierarchicalFlexGridLib
             Changed();
         }
 
+        public void RemoveItem(int Index)
+        {
+            if (Index < 0 || Index >= rows.Count) throw new ArgumentOutOfRangeException("Index", "Subscript out of range");
+            rows.RemoveAt(Index);
+            SetSize(rows.Count, cols.Count);
+        }
+
         // Clears text and cell formatting; the size stays.
         public void Clear()
         {
