@@ -246,21 +246,21 @@ Partial Module PMSModMailSMS
                         smsDealerEntry = IIf(IsDBNull(Mytable3.Fields(SmsFieldName).Value) = True, "", Mytable3.Fields(SmsFieldName).Value)
                     End If
                 End If
-                If rsSMS.Fields("asmPcode").Value > 0 Then
+                If Not IsDBNull(rsSMS.Fields("asmPcode").Value) AndAlso rsSMS.Fields("asmPcode").Value > 0 Then
                     Mytable3.Index = "party1"
                     Mytable3.Seek(("="), rsSMS.Fields("asmPcode").Value)
                     If Not Mytable3.NoMatch Then
                         SMSUndlerDealer = IIf(IsDBNull(Mytable3.Fields(SmsFieldName).Value) = True, "", Mytable3.Fields(SmsFieldName).Value)
                     End If
                 End If
-                If rsSMS.Fields("rsmPcode").Value > 0 Then
+                If Not IsDBNull(rsSMS.Fields("rsmPcode").Value) AndAlso rsSMS.Fields("rsmPcode").Value > 0 Then
                     Mytable3.Index = "party1"
                     Mytable3.Seek(("="), rsSMS.Fields("rsmPcode").Value)
                     If Not Mytable3.NoMatch Then
                         smsDealer2 = IIf(IsDBNull(Mytable3.Fields(SmsFieldName).Value) = True, "", Mytable3.Fields(SmsFieldName).Value)
                     End If
                 End If
-                If rsSMS.Fields("dsmPcode").Value > 0 Then
+                If Not IsDBNull(rsSMS.Fields("dsmPcode").Value) AndAlso rsSMS.Fields("dsmPcode").Value > 0 Then
                     Mytable3.Index = "party1"
                     Mytable3.Seek(("="), rsSMS.Fields("dsmPcode").Value)
                     If Not Mytable3.NoMatch Then
@@ -369,6 +369,18 @@ Partial Module PMSModMailSMS
         smsText = Replace(smsText, "<EMIFROMTO>", EMIFROMTO)
         smsText = Replace(smsText, "<EMISNO>", EMISNO)
 
+        'cash/credit filter for entries
+        If UCase(SMSCategory) = "ENTRY" And CustF3 = "CASH" Then
+            If InvCashCredit = "CREDIT" Then
+                Exit Function
+            End If
+        ElseIf UCase(SMSCategory) = "ENTRY" And CustF3 = "CREDIT" Then
+            If InvCashCredit = "CASH" Then
+                Exit Function
+            End If
+
+        End If
+
         If FormPhoneNo <> "" Then
             ' The form number is skipped when it equals the party's own number, so the party is
             ' not messaged twice when a later branch also sends to it.
@@ -427,7 +439,7 @@ Partial Module PMSModMailSMS
                     rsPhones.Open(phnoEnroll, G_Con, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
 
                     While rsPhones.EOF = False
-                        FF1 = rsPhones.Fields(P1).Value
+                        FF1 = IIf(IsDBNull(rsPhones.Fields(P1).Value), "", rsPhones.Fields(P1).Value)
                         ' Manager numbers that are not exactly 10 characters are skipped one at a
                         ' time; the rest of the list is still sent.
                         If Len(FF1) = 10 Then asSMSXMLFile(FF1, smsText, "", "", "", "", "SMS")
@@ -465,7 +477,7 @@ Partial Module PMSModMailSMS
                     rsPhones.Open(phnoEnroll, G_Con, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
 
                     While rsPhones.EOF = False
-                        FF1 = rsPhones.Fields(P1).Value
+                        FF1 = IIf(IsDBNull(rsPhones.Fields(P1).Value), "", rsPhones.Fields(P1).Value)
                         If Len(FF1) = 10 Then asSMSXMLFile(FF1, smsText, "", "", "", "", "SMS")
                         rsPhones.MoveNext()
                     End While
@@ -475,18 +487,6 @@ Partial Module PMSModMailSMS
 
             End If
             rs55.Close()
-        End If
-
-        'cash/credit filter for entries
-        If SMSCategory = "ENTRY" And CustF3 = "CASH" Then
-            If InvCashCredit = "CREDIT" Then
-                Exit Function
-            End If
-        ElseIf SMSCategory = "ENTRY" And CustF3 = "CREDIT" Then
-            If InvCashCredit = "CASH" Then
-                Exit Function
-            End If
-
         End If
 
         ' NO sends only to the party. After the filter above, the CASH and CREDIT cases differ
