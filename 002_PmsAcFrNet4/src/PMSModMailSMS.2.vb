@@ -72,8 +72,8 @@ Partial Module PMSModMailSMS
 
                                 RsPh.MoveNext()
                             Loop
-                            RsPh.Close()
                         End If
+                        RsPh.Close()
 
                     Next
                     RsFldsDet.Close()
@@ -85,13 +85,19 @@ Partial Module PMSModMailSMS
 
         If SMS_Mobileno <> "" Then
 
+            If SMS_Type = "SMSURL" Then
+                RsFldsDet.Open("Select * From mailsms", G_Con, ADODB.CursorTypeEnum.adOpenStatic)
+                If RsFldsDet.RecordCount > 0 Then SMS_URL = RsFldsDet.Fields("SMSURL").Value
+                RsFldsDet.Close()
+            End If
+
             If Ahmv > 0 Then
                 Dim Rs1 As Object
                 Rs1 = Split(SMS_Mobileno, ",")
                 For X = 0 To UBound(Rs1)
                     SmsCommand = Rs1(X)
                     If SMS_Type = "SMSURL" Then
-                        SendUrl = "|PMS|SMSURL" & ">>" & "01" & SmsCommand & ">>" & "02" & Sms_Message & ">>" & LTrim(SMS_URL.Text)
+                        SendUrl = "|PMS|SMSURL" & ">>" & "01" & SmsCommand & ">>" & "02" & Sms_Message & ">>" & LTrim(SMS_URL)
                         TotLimit = " ," & SendUrl
                         Shell(WArea & "\download.exe " & TotLimit, vbMinimizedNoFocus)
                     Else
@@ -102,7 +108,7 @@ Partial Module PMSModMailSMS
                 Next
             Else
                 If SMS_Type = "SMSURL" Then
-                    SendUrl = "|PMS|SMSURL" & ">>" & "01" & SMS_Mobileno & ">>" & "02" & Sms_Message & ">>" & LTrim(SMS_URL.Text)
+                    SendUrl = "|PMS|SMSURL" & ">>" & "01" & SMS_Mobileno & ">>" & "02" & Sms_Message & ">>" & LTrim(SMS_URL)
                     TotLimit = " ," & SendUrl
                     Shell(WArea & "\download.exe " & TotLimit, vbMinimizedNoFocus)
                 Else
