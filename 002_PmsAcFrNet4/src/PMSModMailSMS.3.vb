@@ -106,6 +106,8 @@ Partial Module PMSModMailSMS
             SmsMessageText = IIf(IsDBNull(Rec.Fields("smsmessagetext").Value), "", Rec.Fields("smsmessagetext").Value)
             SmsOption = UCase(IIf(IsDBNull(Rec.Fields("smsoption").Value), "", Rec.Fields("smsoption").Value))
         End If
+        Rec.Close()
+        Rec = Nothing
 
 
         ' An empty option is treated as BOTH, which passes without further checks.
@@ -120,11 +122,11 @@ Partial Module PMSModMailSMS
         If UCase(SmsOption) = "BOTH" Then
 
         ElseIf UCase(SmsOption) = "ACCEPT" Then
-            If Not (SmsOption = "BOTH" Or SmsOption = "ENTRY") Then
+            If Not (UCase(SMSCategory) = "BOTH" Or UCase(SMSCategory) = "ENTRY") Then
                 Exit Function
             End If
         ElseIf UCase(SmsOption) = "MODIFY" Then
-            If Not (SmsOption = "BOTH" Or SmsOption = "MODIFY") Then
+            If Not (UCase(SMSCategory) = "BOTH" Or UCase(SMSCategory) = "MODIFY") Then
                 Exit Function
             End If
         End If
@@ -158,7 +160,7 @@ Partial Module PMSModMailSMS
                     CrAmount = Rs.Fields("cramount").Value
 
                     Pname = LTrim(RTrim(Rs.Fields("pname").Value))
-                    MobileField = Rs.Fields(SmsFieldName).Value
+                    MobileField = IIf(IsDBNull(Rs.Fields(SmsFieldName).Value), "", Rs.Fields(SmsFieldName).Value)
                     tmpSMSStatusReq1 = 1
 
                 End If
@@ -178,6 +180,7 @@ Partial Module PMSModMailSMS
                         PayMode = "CH/DD"
                         Mopno = Rs.Fields("mopno").Value & ","
                         dt = VB6.Format(Rs.Fields("mopdate").Value, "DD/MM/YY")
+                        MopDate = VB6.Format(Rs.Fields("mopdate").Value, "dd/MM/yy")
                     End If
 
 
@@ -185,7 +188,7 @@ Partial Module PMSModMailSMS
                     CrAmount = Rs.Fields("cramount").Value
 
                     Pname = LTrim(RTrim(Rs.Fields("pname").Value))
-                    MobileField = Rs.Fields(SmsFieldName).Value
+                    MobileField = IIf(IsDBNull(Rs.Fields(SmsFieldName).Value), "", Rs.Fields(SmsFieldName).Value)
                     tmpSMSStatusReq1 = 1
 
                 End If
@@ -205,8 +208,8 @@ Partial Module PMSModMailSMS
                         PayMode = "CREDIT"
                     End If
 
-                    Pname = LTrim(RTrim(Rs.Fields("pname").Value))
-                    MobileField = Rs.Fields(SmsFieldName).Value
+                    Pname = LTrim(RTrim(IIf(IsDBNull(Rs.Fields("pname").Value), "", Rs.Fields("pname").Value)))
+                    MobileField = IIf(IsDBNull(Rs.Fields(SmsFieldName).Value), "", Rs.Fields(SmsFieldName).Value)
                     ' This writes back through the ByRef parameter, so the caller's variable holds
                     ' the number as stored. The same value fills <INVNO>.
                     invno = Rs.Fields("invno").Value
@@ -218,7 +221,7 @@ Partial Module PMSModMailSMS
                     Totreqd = Rs.Fields("noitem").Value
                     prodtot = VB6.Format(Rs.Fields("prodwisetax").Value, "#######0.##")
                     Inputdis = VB6.Format(Rs.Fields("prodwisediscount").Value, "#######0.##")
-                    MobileField = Rs.Fields(SmsFieldName).Value
+                    MobileField = IIf(IsDBNull(Rs.Fields(SmsFieldName).Value), "", Rs.Fields(SmsFieldName).Value)
                     tmpSMSStatusReq1 = 1
 
                 End If
@@ -236,8 +239,8 @@ Partial Module PMSModMailSMS
                         PayMode = "CREDIT"
                     End If
 
-                    Pname = LTrim(RTrim(Rs.Fields("pname").Value))
-                    MobileField = Rs.Fields(SmsFieldName).Value
+                    Pname = LTrim(RTrim(IIf(IsDBNull(Rs.Fields("pname").Value), "", Rs.Fields("pname").Value)))
+                    MobileField = IIf(IsDBNull(Rs.Fields(SmsFieldName).Value), "", Rs.Fields(SmsFieldName).Value)
                     invno = Rs.Fields("invno").Value
                     mdate = VB6.Format(Rs.Fields("invdate").Value, "dd/MM/yy")
                     Gross = VB6.Format(Rs.Fields("gross").Value, "#######0.##")
@@ -245,7 +248,7 @@ Partial Module PMSModMailSMS
                     Totreqd = Rs.Fields("noitem").Value
                     prodtot = VB6.Format(Rs.Fields("prodwisetax").Value, "#######0.##")
                     Inputdis = VB6.Format(Rs.Fields("prodwisediscount").Value, "#######0.##")
-                    MobileField = Rs.Fields(SmsFieldName).Value
+                    MobileField = IIf(IsDBNull(Rs.Fields(SmsFieldName).Value), "", Rs.Fields(SmsFieldName).Value)
                     tmpSMSStatusReq1 = 1
 
                 End If
@@ -259,8 +262,8 @@ Partial Module PMSModMailSMS
                 If Rs.RecordCount > 0 Then
 
 
-                    Pname = LTrim(RTrim(Rs.Fields("pname").Value))
-                    MobileField = Rs.Fields(SmsFieldName).Value
+                    Pname = LTrim(RTrim(IIf(IsDBNull(Rs.Fields("pname").Value), "", Rs.Fields("pname").Value)))
+                    MobileField = IIf(IsDBNull(Rs.Fields(SmsFieldName).Value), "", Rs.Fields(SmsFieldName).Value)
                     invno = Rs.Fields("creditno").Value
                     mdate = VB6.Format(Rs.Fields("creditdate").Value, "dd/MM/yy")
                     Gross = VB6.Format(Rs.Fields("gross").Value, "#######0.##")
@@ -268,7 +271,7 @@ Partial Module PMSModMailSMS
                     Totreqd = Rs.Fields("noofitem").Value
                     prodtot = VB6.Format(Rs.Fields("prodtax").Value, "#######0.##")
                     Inputdis = VB6.Format(Rs.Fields("lessdiscount").Value, "#######0.##")
-                    MobileField = Rs.Fields(SmsFieldName).Value
+                    MobileField = IIf(IsDBNull(Rs.Fields(SmsFieldName).Value), "", Rs.Fields(SmsFieldName).Value)
                     tmpSMSStatusReq1 = 1
 
                 End If
@@ -282,8 +285,8 @@ Partial Module PMSModMailSMS
                 If Rs.RecordCount > 0 Then
 
 
-                    Pname = LTrim(RTrim(Rs.Fields("pname").Value))
-                    MobileField = Rs.Fields(SmsFieldName).Value
+                    Pname = LTrim(RTrim(IIf(IsDBNull(Rs.Fields("pname").Value), "", Rs.Fields("pname").Value)))
+                    MobileField = IIf(IsDBNull(Rs.Fields(SmsFieldName).Value), "", Rs.Fields(SmsFieldName).Value)
                     invno = Rs.Fields("creditno").Value
                     mdate = VB6.Format(Rs.Fields("creditdate").Value, "dd/MM/yy")
                     Gross = VB6.Format(Rs.Fields("gross").Value, "#######0.##")
@@ -291,7 +294,7 @@ Partial Module PMSModMailSMS
                     Totreqd = Rs.Fields("noofitem").Value
                     prodtot = VB6.Format(Rs.Fields("prodtax").Value, "#######0.##")
                     Inputdis = VB6.Format(Rs.Fields("lessdiscount").Value, "#######0.##")
-                    MobileField = Rs.Fields(SmsFieldName).Value
+                    MobileField = IIf(IsDBNull(Rs.Fields(SmsFieldName).Value), "", Rs.Fields(SmsFieldName).Value)
                     tmpSMSStatusReq1 = 1
 
                 End If
@@ -310,8 +313,8 @@ Partial Module PMSModMailSMS
                         PayMode = "CREDIT"
                     End If
 
-                    Pname = LTrim(RTrim(Rs.Fields("pname").Value))
-                    MobileField = Rs.Fields(SmsFieldName).Value
+                    Pname = LTrim(RTrim(IIf(IsDBNull(Rs.Fields("pname").Value), "", Rs.Fields("pname").Value)))
+                    MobileField = IIf(IsDBNull(Rs.Fields(SmsFieldName).Value), "", Rs.Fields(SmsFieldName).Value)
                     invno = Rs.Fields("sno").Value
                     mdate = VB6.Format(Rs.Fields("sdate").Value, "dd/MM/yy")
                     Gross = VB6.Format(Rs.Fields("gross").Value, "#######0.##")
@@ -319,7 +322,7 @@ Partial Module PMSModMailSMS
                     Totreqd = Rs.Fields("noitem").Value
                     prodtot = VB6.Format(Rs.Fields("prodtax").Value, "#######0.##")
                     Inputdis = VB6.Format(Rs.Fields("proddis").Value, "#######0.##")
-                    MobileField = Rs.Fields(SmsFieldName).Value
+                    MobileField = IIf(IsDBNull(Rs.Fields(SmsFieldName).Value), "", Rs.Fields(SmsFieldName).Value)
                     tmpSMSStatusReq1 = 1
 
                 End If
@@ -338,8 +341,8 @@ Partial Module PMSModMailSMS
                         PayMode = "CREDIT"
                     End If
 
-                    Pname = LTrim(RTrim(Rs.Fields("pname").Value))
-                    MobileField = Rs.Fields(SmsFieldName).Value
+                    Pname = LTrim(RTrim(IIf(IsDBNull(Rs.Fields("pname").Value), "", Rs.Fields("pname").Value)))
+                    MobileField = IIf(IsDBNull(Rs.Fields(SmsFieldName).Value), "", Rs.Fields(SmsFieldName).Value)
                     invno = Rs.Fields("sno").Value
                     mdate = VB6.Format(Rs.Fields("sdate").Value, "dd/MM/yy")
                     Gross = VB6.Format(Rs.Fields("gross").Value, "#######0.##")
@@ -352,6 +355,10 @@ Partial Module PMSModMailSMS
                 End If
 
         End Select
+        If Not Rs Is Nothing Then
+            Rs.Close()
+            Rs = Nothing
+        End If
 
 
         ''''''''' Update SMS Variables
