@@ -179,7 +179,7 @@ Partial Module PMSModMailSMS
 		' The old text file is deleted first so this run's report does not follow an earlier run's
 		' lines.
 		If RepLines.FileExists(Printing_FileName) = True Then RepLines.DeleteFile((Printing_FileName), False)
-		RepLines.CreateTextFile((Printing_FileName), -1)
+		RepLines.CreateTextFile((Printing_FileName), -1).Close()
 		
 		fpr = PDFDoc
 		' Each chunk between "|P|M|S|" separators becomes one line of the intermediate text file.
@@ -201,7 +201,7 @@ Partial Module PMSModMailSMS
 			End If
 			' The progress maximum is the last chunk index. A positive result from Sk_SetProgress
 			' hides the window and stops before the PDF is made.
-			X = UBound(MultiString) : Page_No = pii : Fobj = "" : Temp = "Please Wait !!! Preparing Report....." : PageSize = Nothing : OnlyTitles = True : TopMarginprinter = 1 : FirstPrintPage = 6 : filetobemailed = "&H8000000F" : Sk_ShowProgressWnd(X, Page_No, Temp, Fobj, PageSize, OnlyTitles, TopMarginprinter, FirstPrintPage, filetobemailed) : MailString = "Processing ....." : OnlyTitles = True : progressResult = Sk_SetProgress(MailString, X, Page_No, OnlyTitles) : If Val(progressResult) > 0 Then Sk_HideProgressWnd() : Exit Function
+			X = UBound(MultiString) : Page_No = pii : Fobj = "" : Temp = "Please Wait !!! Preparing Report....." : PageSize = Nothing : OnlyTitles = True : TopMarginprinter = 1 : FirstPrintPage = 6 : filetobemailed = "&H8000000F" : Sk_ShowProgressWnd(X, Page_No, Temp, Fobj, PageSize, OnlyTitles, TopMarginprinter, FirstPrintPage, filetobemailed) : MailString = "Processing ....." : OnlyTitles = True : progressResult = Sk_SetProgress(MailString, X, Page_No, OnlyTitles) : If Val(progressResult) > 0 Then Sk_HideProgressWnd() : FileClose(5) : Exit Function
 			'======================= Show Progress Bar =================================<
 		Next pii
 		
@@ -247,7 +247,7 @@ Partial Module PMSModMailSMS
 			
 			' After the For loop, pii is one past the last index. With chunks 0 to 4, the maximum
 			' shown here is 5.
-			X = pii : Page_No = linespacing : Fobj = "" : OnlyTitles = "Please Wait !!! Preparing Report....." : PageSize = Nothing : TopMarginprinter = True : FirstPrintPage = 1 : filetobemailed = 6 : mailcount = "&H8000000F" : Sk_ShowProgressWnd(X, Page_No, OnlyTitles, Fobj, PageSize, TopMarginprinter, FirstPrintPage, filetobemailed, mailcount) : Temp = "Processing  ...." : OnlyTitles = True : progressResult = Sk_SetProgress(Temp, X, Page_No, OnlyTitles) : If Val(progressResult) > 0 Then Sk_HideProgressWnd() : Exit Function
+			X = pii : Page_No = linespacing : Fobj = "" : OnlyTitles = "Please Wait !!! Preparing Report....." : PageSize = Nothing : TopMarginprinter = True : FirstPrintPage = 1 : filetobemailed = 6 : mailcount = "&H8000000F" : Sk_ShowProgressWnd(X, Page_No, OnlyTitles, Fobj, PageSize, TopMarginprinter, FirstPrintPage, filetobemailed, mailcount) : Temp = "Processing  ...." : OnlyTitles = True : progressResult = Sk_SetProgress(Temp, X, Page_No, OnlyTitles) : If Val(progressResult) > 0 Then Sk_HideProgressWnd() : FileClose(5) : PDFDoc.PDFEndDoc() : Exit Function
 			'======================= Show Progress Bar =================================<
 		Loop 
 		
