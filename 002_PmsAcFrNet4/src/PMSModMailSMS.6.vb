@@ -116,6 +116,7 @@ Partial Module PMSModMailSMS
                     .dgSMSTag.TextMatrix(.dgSMSTag.Rows - 1, 2) = sColVval(2)
                     .dgSMSTag.TextMatrix(.dgSMSTag.Rows - 1, 3) = sColVval(3)
                 End If
+                bMissed = False
                 For K = 0 To .MSHFlexGrid1.Rows - 1
                     If UCase$(sColVval(0)) = UCase$(Trim(.MSHFlexGrid1.TextMatrix(K, 0))) Then
                         bMissed = True
