@@ -211,5 +211,6 @@ Partial Module PMSModMailSMS
                 Loop
             End If
         End With
+        rs.Close()
     End Function
 End Module
