@@ -5,9 +5,6 @@ Partial Module PMSModMailSMS
 
     Public Sub MailSMSAccept()
         On Error GoTo ErrHand
-        ' This replaces the earlier handler, so from here any failing statement is skipped and the
-        ' next one runs.
-        On Error Resume Next
         Dim RecX As Dao.Recordset
         Dim FrmMailPd As Object
         Dim FrmMailSMSDetail As Object
@@ -185,6 +182,8 @@ ErrHand:
                 End If
             End If
         End If
+        RecLdgr.Close()
+        If RecDr.State = ADODB.ObjectStateEnum.adStateOpen Then RecDr.Close()
         If LTrim(RTrim(P_Nbox.Text)) <> "" Then
         End If
     End Function
@@ -210,7 +209,7 @@ ErrHand:
         Rec = RecLdgr.RecordCount
         If Rec > 0 Then
             FrmMailSMS.Text11.Text = RecLdgr.Fields("comport").Value
-            If RecX.Fields("defsms") = 1 Then
+            If RecLdgr.Fields("defsms").Value = 1 Then
                 FrmMailSMS.Option4.Value = True
             Else
                 FrmMailSMS.Option3.Value = True
