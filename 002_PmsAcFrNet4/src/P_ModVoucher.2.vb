@@ -11,9 +11,8 @@ Partial Module P_ModVoucher
     ''' headquarter shares.
     ''' </summary>
     Public Sub VoucherAdd(ByRef frmVhr As Form7JK, ByRef frmAdvance As frmMoneyDetailJK, ByRef pmsFrmRevChargeVHR As pmsFrmRevChargeVhrObjJK)
-        ' With Resume Next, a failing statement is skipped and the save carries on. A failed CDate
-        ' leaves that field as it was.
-        On Error Resume Next
+        ' A failing statement goes to the handler at bye, which shows the error message.
+        On Error GoTo bye
         Dim VNO As String
         Dim VNO2 As String
         Dim moption As Object = ""
@@ -92,7 +91,7 @@ Partial Module P_ModVoucher
         End If
         Mytable11.Fields!mop.Value = moption
         ' Instrument number, dates, payee and bank are written only for non-cash modes. For cash
-        ' they are not written, so in modify mode earlier values stay.
+        ' they are cleared, so in modify mode earlier values do not stay.
         If moption = "H" Or moption = "D" Or moption = "E" Or moption = "R" Then
             Mytable11.Fields!mopno.Value = frmVhr.Text11.Text
             If DateFormatDllClass1_definst.IsMaskDateBlank(frmVhr.Text12) = True Then
@@ -108,6 +107,12 @@ Partial Module P_ModVoucher
             End If
             Mytable11.Fields!moppay.Value = frmVhr.Text14.Text
             Mytable11.Fields!mopbank.Value = frmVhr.Text13.Text
+        ElseIf moption = "C" Then
+            Mytable11.Fields!mopno.Value = ""
+            Mytable11.Fields!mopdate.Value = Nothing
+            Mytable11.Fields!cleardate.Value = Nothing
+            Mytable11.Fields!moppay.Value = ""
+            Mytable11.Fields!mopbank.Value = ""
         End If
         Mytable11.Fields!noofitem.Value = Val(frmVhr.Text7.Text)
         Mytable11.Fields!narration.Value = frmVhr.Text15.Text
