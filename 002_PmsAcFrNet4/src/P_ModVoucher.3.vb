@@ -251,7 +251,7 @@ Partial Module P_ModVoucher
                 ' This numbering mode continues from the highest numberd across all vouchers. For
                 ' example, a maximum of 41 gives 42; otherwise numbering starts at 1.
                 mytemp = Db.OpenRecordset("select max(numberd) as pw from voucher", 2)
-                If mytemp.Fields("pw").Value > 0 Then
+                If Not IsDBNull(mytemp.Fields("pw").Value) AndAlso mytemp.Fields("pw").Value > 0 Then
                     frmVhr.Text10.Text = mytemp.Fields("pw").Value + 1
                 Else
                     frmVhr.Text10.Text = "1"
@@ -269,7 +269,7 @@ Partial Module P_ModVoucher
                 ' # date literal. Numbering restarts for each voucher date.
                 mytemp = Db.OpenRecordset("select max(numberd) as pw from voucher where (mdate=#" & Mid(sdate2, 4, 2) & "-" & Mid(sdate2, 1, 2) & "-" & Mid(sdate2, 7, 4) & "#)", 2)
 
-                If mytemp.Fields("pw").Value > 0 Then
+                If Not IsDBNull(mytemp.Fields("pw").Value) AndAlso mytemp.Fields("pw").Value > 0 Then
                     frmVhr.Text10.Text = mytemp.Fields("pw").Value + 1
                 Else
                     frmVhr.Text10.Text = "1"
