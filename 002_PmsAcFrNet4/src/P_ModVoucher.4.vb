@@ -39,6 +39,7 @@ Partial Module P_ModVoucher
                 If MyTempRs.RecordCount > 0 Then
                     otherpartyflag = 1
                 End If
+                MyTempRs.Close()
             End If
             tdrx = tdrx + drx
             ' tdrx is the net of debits minus credits; Balx and tcrx keep the separate debit and
@@ -49,7 +50,7 @@ Partial Module P_ModVoucher
             drx = 0
             CrX = 0
         Next
-        If tdrx <> 0 Then
+        If Math.Round(CDbl(tdrx), 2) <> 0 Then
             If ccode = "DR" Then 'DR
                 ' A DR side is filled only when credits exceed debits. For example, debits of 100
                 ' and credits of 150 give -50, so Text4 shows "50.00".
@@ -69,7 +70,7 @@ Partial Module P_ModVoucher
         frmVhr.Text6.Text = VB6.Format(Balx, "#########0.00")
         frmVhr.Text8.Text = VB6.Format(tcrx, "#########0.00")
         ' An empty or all-zero grid leaves both totals at 0, which keeps saving disabled.
-        If Balx = tcrx And Balx > 0 Then
+        If Math.Round(CDbl(Balx), 2) = Math.Round(CDbl(tcrx), 2) And Balx > 0 Then
             frmVhr.Command1.Enabled = True
             frmVhr.Command3.Enabled = True
         Else
