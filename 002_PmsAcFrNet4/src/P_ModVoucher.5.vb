@@ -252,7 +252,7 @@ Partial Module P_ModVoucher
 				If openingbalance2.Fields("mdate").Value = rfh Then
 					If openingbalance2.Fields("pcode").Value = pcode Then
 						frmVhr.MSHFlexGrid3.Rows = frmVhr.MSHFlexGrid3.Rows + 1
-						frmVhr.MSHFlexGrid3.set_TextMatrix(ii, 3, VB6.Format(rfh, "DD/MM/YYYY"))
+						frmVhr.MSHFlexGrid3.set_TextMatrix(ii, 2, VB6.Format(rfh, "DD/MM/YYYY"))
 						Dim kkm As Object
 						kkm = openingbalance2.Fields("mno").Value
 						frmVhr.MSHFlexGrid3.set_TextMatrix(ii, 0, "Journal - " & LTrim(openingbalance2.Fields("mno").Value))
@@ -266,7 +266,6 @@ Partial Module P_ModVoucher
 							dramount = openingbalance2.Fields("cramount").Value
 							frmVhr.MSHFlexGrid3.set_TextMatrix(ii, 1, VB6.Format(dramount, "########0.00"))
 						End If
-						frmVhr.MSHFlexGrid3.Rows = frmVhr.MSHFlexGrid3.Rows + 1
 						Dim opbal As Object
 						opbal = 0
 						opbal = opdebt + dramount
@@ -296,6 +295,12 @@ Partial Module P_ModVoucher
 		If frmVhr.Frame3.Enabled = True Then frmVhr.Frame3.Enabled = False
 		If frmVhr.Frame5.Enabled = True Then frmVhr.Frame5.Enabled = False
 		If frmVhr.Frame1.Enabled = True Then frmVhr.Frame1.Enabled = False
+		openingbalance22.Close()
+		mytemp.Close()
+		debit2.Close()
+		transferin2.Close()
+		mod_que.Close()
+		openingbalance2.Close()
 	End Sub
 	
 End Module
