@@ -219,25 +219,28 @@ Partial Module P_ModVoucher
         Dim Tmpcount As Short
         Tmpcount = 0
         If TmpstrCount = 0 Then
-            ' The marker is written before any row is changed. If the loop stops partway under
-            ' Resume Next, the remaining rows are not retried on the next run.
-            Db.Execute("INSERT INTO PARAMETER2 (FIELDNAME1,FiledValue2)VALUES('VRCM',1)")
+            ' The marker is written only after every row converts without an error, so a run
+            ' that stops partway is retried on the next run.
             Tmpcount = 1
         End If
         IMPRs.Close()
         If Tmpcount = 1 Then
+            Dim tmpAllDone As Boolean
 
             tmpString = "select * from voucherrevchargedetail"
 
 
+            Err.Clear()
             imprs2 = Db.OpenRecordset(tmpString, RecordsetTypeEnum.dbOpenDynaset)
             TmpWFoundCount = imprs2.RecordCount
+            tmpAllDone = (Err.Number = 0)
             If TmpWFoundCount > 0 Then
                 Do While Not imprs2.EOF
+                    Err.Clear()
                     imprs2.Edit()
                     Dim tmpstring1 As String
                     tmpstring1 = imprs2.Fields("Uidno").Value
-                    tmpstring1 = tmpSerName & tmpstring1
+                    If Left(tmpstring1, Len(tmpSerName)) <> tmpSerName Then tmpstring1 = tmpSerName & tmpstring1
                     imprs2.Fields("Uidno").Value = tmpstring1
                     ' Uid and Uidno always receive the same prefixed value.
                     imprs2.Fields("Uid").Value = tmpstring1
@@ -246,12 +249,17 @@ Partial Module P_ModVoucher
                     ' CSNO keeps only the numeric part after the series prefix. For example, Uidno
                     ' "125" becomes "VRCM125", Mid from position 5 gives "125", and CSNO is 125.
                     imprs2.Fields("CSNO").Value = Val(Mid(LTrim(RTrim(tmpstring1)), Len(Trim(tmpSerName)) + 1))
-                    imprs2.Update()
+                    If Err.Number = 0 Then imprs2.Update()
+                    If Err.Number <> 0 Then
+                        tmpAllDone = False
+                        imprs2.CancelUpdate()
+                    End If
                     imprs2.MoveNext()
                     If imprs2.EOF Then Exit Do
 
                 Loop
             End If
+            If tmpAllDone Then Db.Execute("INSERT INTO PARAMETER2 (FIELDNAME1,FiledValue2)VALUES('VRCM',1)")
             imprs2.Close()
 
 
@@ -273,6 +281,7 @@ Partial Module P_ModVoucher
             imprs.MoveFirst()
             tmppL = imprs.Fields("FiledValue2").Value
         End If
+        imprs.Close()
         ' A zero or missing length leaves the full name in place. With a length of 10,
         ' "ABCDEFGHIJKL" becomes "ABCDEFGHIJ...".
         If Val(tmppL) > 0 Then
@@ -380,10 +389,12 @@ Partial Module P_ModVoucher
             TmpCmd.Parameters.Append(TmpCmd.CreateParameter("windowid", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 255, windid & ""))
             TmpCmd.Parameters.Append(TmpCmd.CreateParameter("cl", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 255, ComputerName & ""))
 
+            Err.Clear()
             impRs.Open(TmpCmd, , 3)
             TmpFoundCount = impRs.RecordCount
-            If TmpFoundCount > 0 Then
+            If TmpFoundCount > 0 Or Err.Number <> 0 Then
                 asCheckUsedInvoice = True
+                impRs.Close()
                 Exit Function
             Else
                 impRs.Close()
@@ -395,13 +406,15 @@ Partial Module P_ModVoucher
             TmpCmd.CommandText = TmpConsiderQry
             TmpCmd.Parameters.Append(TmpCmd.CreateParameter("sno", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 255, invno & ""))
             TmpCmd.Parameters.Append(TmpCmd.CreateParameter("cl", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 255, ComputerName & ""))
+            Err.Clear()
             impRs.Open(TmpCmd, , 3)
-            ' If a query fails under Resume Next, the count stays zero, so an error reports the
-            ' invoice as not in use.
+            ' If a query fails under Resume Next, the count stays zero, so the error number is
+            ' checked as well and an error reports the invoice as in use.
             TmpFoundCount = 0
             TmpFoundCount = impRs.RecordCount
-            If TmpFoundCount > 0 Then
+            If TmpFoundCount > 0 Or Err.Number <> 0 Then
                 asCheckUsedInvoice = True
+                impRs.Close()
                 Exit Function
             Else
                 impRs.Close()
