@@ -97,8 +97,8 @@ Partial Module P_ModVoucher
             ' Details are read from the first match on mno while mno stays equal, so one voucher's
             ' lines must sit together in voucherdetail1 order.
             Mytable13.Seek("=", Mytable11.Fields("mno").Value)
-            item = 0 : closequantity = 0 : totaldis = 0 : totalmrp = 0
-            Do While Mytable13.Fields("mno").Value = Mytable11.Fields("mno").Value
+            item = 0 : closequantity = 0 : totaldis = 0 : totalmrp = 0 : adjustment = 0
+            Do While Mytable13.NoMatch = False AndAlso Mytable13.Fields("mno").Value = Mytable11.Fields("mno").Value
                 slaccount = Mytable13.Fields("pcode").Value
                 Mytable3.Index = "party1"
                 Mytable3.Seek("=", slaccount)
@@ -191,6 +191,7 @@ Partial Module P_ModVoucher
                         mytemp.MoveNext()
                     Loop
                 End If
+                mytemp.Close()
             End If
 
             PrintLine(1, " ")
