@@ -523,7 +523,7 @@ SKIPHEADE:
                         ' fill a whole page. For example, with pagelength 36 and footersize 5 it
                         ' breaks at r = 30, because 30 + 5 + 1 = 36. The MoveNext above has
                         ' already run, so the next page starts at the first row not yet printed.
-                        If ((r + Mytable900.Fields("footersize").Value + 1) Mod Nvariable = 0) And Nvariable > 0 Then
+                        If Nvariable > 0 AndAlso Not rsDetail.EOF AndAlso ((r + Mytable900.Fields("footersize").Value + 1) Mod Nvariable = 0) Then
                             PrintLine(1, TAB(60), "Cont.. on Next Page")
                             GoTo SKIPEU
                         End If
@@ -619,10 +619,6 @@ SKIPHEADE:
 
 SKIPEU:
 
-                    If Mytable900.Fields("pagewithoutheader").Value = 0 Then
-                        r = r + q
-                    End If
-
                     ' If rows remain and pages repeat the heading, control leaves the inner loop
                     ' and the company heading is printed again. Otherwise only the column header
                     ' and the rows continue.
@@ -656,8 +652,11 @@ xx:
                 Next i1
             End If
 ENDDDDDD:
+            rsDetail.Close()
             rssales.MoveNext()
         Loop
+        rssales.Close()
+        rssetting.Close()
 
         TearOffPrint()
         aln = 0
