@@ -108,12 +108,12 @@ L0:
             End If
 
             If StopMsgForCurr = False Then
-                If jkmsg.Trim() = "" Then Exit Function
+                If jkmsg.Trim() = "" Then GoTo L2
                 jkmsg = jkmsg & vbCr & "Would You Like To Apply Check To True For Self Invoice Applicable For This Transaction?"
                 jkresult = MsgBox(jkmsg, MsgBoxStyle.Information + MsgBoxStyle.YesNo, "PMS")
             Else
                 ' With nothing listed, no box is shown and jkresult keeps the caller's value.
-                If jkmsg.Trim() = "" Then Exit Function
+                If jkmsg.Trim() = "" Then GoTo L2
                 jkresult = MsgBox(jkmsg, MsgBoxStyle.Information, "PMS")
                 ' The Ok of an information box is mapped to No, so the mark is not applied.
                 If jkresult = MsgBoxResult.Ok Then
@@ -121,6 +121,8 @@ L0:
                 End If
             End If
         End If
+L2:
+        If Mytable_s.State = 1 Then Mytable_s.Close()
         Exit Function
 L1:
         MsgBox(Err.Description, MsgBoxStyle.Information)
