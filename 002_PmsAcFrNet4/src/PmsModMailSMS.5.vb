@@ -43,6 +43,7 @@ Partial Module PMSModMailSMS
 					AdoSms.MoveNext()
 				End While
 			End If
+			AdoSms.Close()
 			Dim irow As Integer
 			For irow = 0 To .dgSMSTag.Rows - 1
 				' CellFontBold applies to the current cell, so Col and Row are set first.
