@@ -397,6 +397,10 @@ Partial Public Class PmsproductserveMaster
 
         Call Sk_ModGlobalForDAO.KeyF(e)
 
+        e.KeyChar = Chr(KeyValue)
+
+        If KeyValue = 0 Then e.Handled = True
+
     End Sub
 
     Private Sub txtRate_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtRate.LostFocus
@@ -440,7 +444,7 @@ Partial Public Class PmsproductserveMaster
                 MsgBox("Please Enter The ProductServe Name ???", MsgBoxStyle.Information)
                 .txtSname.Focus()
                 Exit Sub
-            ElseIf Len(.txtSname.Text) = "60" Then
+            ElseIf Len(.txtSname.Text) > 60 Then
                 MsgBox("ProductServe Name Cannot Be More Than 60 Characters ???", MsgBoxStyle.Information)
                 .txtSname.Focus()
                 Exit Sub
@@ -460,7 +464,12 @@ Partial Public Class PmsproductserveMaster
 
             ' The static cursor is what makes RecordCount a real count. A count of 0 means the
             ' number is new and a row is added.
+            Err.Clear()
             Rsty.Open(SqlStatement, G_Con, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockPessimistic)
+            If Err.Number <> 0 Then
+                MsgBox("ProductServe Could Not Be Saved ???" & Chr(13) & Err.Description, MsgBoxStyle.Information)
+                Exit Sub
+            End If
             RecordCount = Rsty.RecordCount
             If RecordCount = 0 Then Rsty.AddNew()
 
@@ -502,6 +511,8 @@ Partial Public Class PmsproductserveMaster
                 Rsty("GSTPRODCATEGORY").Value = 1
             End If
 
+            Err.Clear()
+
 
             If RecordCount = 0 Then
                 Rsty.Update()
@@ -514,6 +525,13 @@ Partial Public Class PmsproductserveMaster
                 Rsty.Update()
             Else
                 Rsty.UpdateBatch(ADODB.AffectEnum.adAffectCurrent)
+            End If
+
+            If Err.Number <> 0 Then
+                MsgBox("ProductServe Could Not Be Saved ???" & Chr(13) & Err.Description, MsgBoxStyle.Information)
+                Rsty.CancelUpdate()
+                Rsty.Close()
+                Exit Sub
             End If
 
             Rsty.Close()
