@@ -49,10 +49,10 @@ Partial Friend Class PreviewJK
         Me.Width = VB6.TwipsToPixelsX(VB6.PixelsToTwipsX(System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Width) - 100)
         Me.Height = VB6.TwipsToPixelsY(VB6.PixelsToTwipsY(System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Height) - 900)
 
-        RichTextBox1.Top = Me.Top
-        RichTextBox1.Left = Me.Left
-        RichTextBox1.Width = Me.Width
-        RichTextBox1.Height = Me.Height
+        RichTextBox1.Top = 0
+        RichTextBox1.Left = 0
+        RichTextBox1.Width = Me.ClientSize.Width
+        RichTextBox1.Height = Me.ClientSize.Height
         RichTextBox1.ScrollBars = System.Windows.Forms.RichTextBoxScrollBars.ForcedBoth
     End Sub
 
