@@ -182,19 +182,22 @@ Partial Friend Class PrintDialogJK
                         rs.MoveNext()
                     Loop
                 End If
+                rs.Close()
                 mytemp.Delete()
                 mytemp.MoveNext()
             Loop
         End If
+        mytemp.Close()
         i = 0
         ' The new sno is the table maximum plus one. An empty table gives a null maximum, so the
         ' first sno is 1.
         rs1 = Db.OpenRecordset("select max(report.sno) as mx from report ", Microsoft.Office.Interop.Access.Dao.RecordsetTypeEnum.dbOpenDynaset)
-        If IsDBNull(rs1.mx) = False Then
-            i = rs1.mx
+        If IsDBNull(rs1.Fields("mx").Value) = False Then
+            i = rs1.Fields("mx").Value
         Else
             i = 0
         End If
+        rs1.Close()
         i = i + 1
         rn = LTrim(Str(i)) & "," & "'" & Replace(rn, "'", "''") & "','" & Replace(rn, "'", "''") & "')"
         st = "insert into report values (" & rn
