@@ -58,6 +58,7 @@ Partial Friend Class PrintDialogJK
             ' If that space is at 72, REMARK1 holds characters 1 to 71.
             If templen > 70 Then
                 im = InStr(70, remarks, " ")
+                If im = 0 Then im = templen + 1
                 REMARK1 = Mid(remarks, 1, im - 1)
                 REMARK2 = Mid(remarks, im + 1, Len(remarks))
             Else
@@ -120,15 +121,15 @@ Partial Friend Class PrintDialogJK
                 Flexall.Row = i - 1
                 Flexall.Col = k
                 ' A blue cell in any column prints the whole row as a ruler. Columns of 1350 and
-                ' 2700 twips give 1 + 11 + 21 = 33 dashes. The jump also skips that row's blank
-                ' lines and the page-break test.
+                ' 2700 twips give 1 + 11 + 21 = 33 dashes. The jump skips that row's blank
+                ' lines and goes to the page-break test.
                 If Flexall.CellBackColor.Equals(System.Drawing.Color.Blue) Then
                     fmtlv = 1
                     For l = 0 To ph - 1 Step 1
                         fmtlv = fmtlv + Int(Flexall.ColWidth(l) / 135) + 1
                     Next l
                     PrintLine(1, TAB(4), New String("-", fmtlv))
-                    GoTo Line1
+                    GoTo pagecheck
                 End If
                 sp = 0
                 If Flexall.CellBackColor.Equals(System.Drawing.Color.Yellow) Then
@@ -153,16 +154,16 @@ Partial Friend Class PrintDialogJK
                         End If
                     Else
                         If sp = 1 Then
-                            Print(1, TAB(tv), Chr(27) & "G" & Mid(fstr8.Value, Len(fstr8.Value), fg))
+                            Print(1, TAB(tv), Chr(27) & "G" & VB.Right(fstr8.Value, fg))
                             Print(1, Chr(27) & "H")
                         Else
-                            Print(1, TAB(tv), Mid(fstr8.Value, Len(fstr8.Value), fg))
+                            Print(1, TAB(tv), VB.Right(fstr8.Value, fg))
                         End If
                     End If
                 ElseIf Flexall.ColAlignment(k) = 6 Then
                     fstr5.Value = RSet(vstr, Len(fstr5.Value))
                     If i = 1 Then
-                        p = Len(Mid(LTrim(fstr8.Value), 1, fg))
+                        p = Len(Mid(LTrim(fstr5.Value), 1, fg))
                         If sp = 1 Then
                             Print(1, TAB(tv + (fg - p)), Chr(27) & "G" & Mid(LTrim(fstr5.Value), 1, fg))
                             Print(1, Chr(27) & "H")
@@ -171,10 +172,10 @@ Partial Friend Class PrintDialogJK
                         End If
                     Else
                         If sp = 1 Then
-                            Print(1, TAB(tv), Chr(27) & "G" & Mid(fstr5.Value, Len(fstr8.Value), fg))
+                            Print(1, TAB(tv), Chr(27) & "G" & VB.Right(fstr5.Value, fg))
                             Print(1, Chr(27) & "H")
                         Else
-                            Print(1, TAB(tv), Mid(fstr5.Value, Len(fstr8.Value), fg))
+                            Print(1, TAB(tv), VB.Right(fstr5.Value, fg))
                         End If
                     End If
                 ElseIf Flexall.ColAlignment(k) = 8 Then
@@ -188,10 +189,10 @@ Partial Friend Class PrintDialogJK
                         End If
                     Else
                         If sp = 1 Then
-                            Print(1, TAB(tv), Chr(27) & "G" & Mid(fstr4.Value, Len(fstr8.Value), fg))
+                            Print(1, TAB(tv), Chr(27) & "G" & VB.Right(fstr4.Value, fg))
                             Print(1, Chr(27) & "H")
                         Else
-                            Print(1, TAB(tv), Mid(fstr4.Value, Len(fstr8.Value), fg))
+                            Print(1, TAB(tv), VB.Right(fstr4.Value, fg))
                         End If
                     End If
                 Else
@@ -204,10 +205,10 @@ Partial Friend Class PrintDialogJK
                         Print(1, TAB(tv), vstr)
                     End If
                 End If
-                ' After a highlighted cell the next column starts fg + 3 along, otherwise fg + 1.
-                ' For tv 4 and fg 10 that gives 17 or 15.
+                ' After a highlighted cell the next column starts fg + 5 along (its four escape
+                ' bytes count), otherwise fg + 1. For tv 4 and fg 10 that gives 19 or 15.
                 If sp = 1 Then
-                    tv = tv + fg + 3
+                    tv = tv + fg + 5
                 Else
                     tv = tv + fg + 1
                 End If
@@ -230,6 +231,7 @@ Partial Friend Class PrintDialogJK
                 c1 = c1 + 1
                 PrintLine(1, TAB(4), " ")
             Next
+pagecheck:
             ' The first page loses pX body lines.
             If pagenumb = 1 Then
                 tempstr = startupl - pX
