@@ -85,6 +85,7 @@ Partial Friend Class PrintDialogJK
 		If tbval > 0 Then
 			If tbval > 70 Then
 				intv28 = InStr(70, remarks, " ")
+				If intv28 = 0 Then intv28 = tbval + 1
 				intv26 = Mid(remarks, 1, intv28 - 1)
 				intv27 = Mid(remarks, intv28 + 1, Len(remarks))
 			Else
@@ -169,6 +170,7 @@ Partial Friend Class PrintDialogJK
         Next
 
         pageval = 1
+        intv4 = pagecount - pX
         ' Report row i prints grid row i - 1, so the first pass prints the column headings from
         ' grid row 0.
         For i = 1 To row Step 1
@@ -198,8 +200,8 @@ Partial Friend Class PrintDialogJK
                         chkcount = chkcount + Int(grd.ColWidth(CInt(s)) / 135) + 1
                     Next
                     PrintLine(1, Tab(4), New String("-", chkcount))
-                    ' The jump skips line spacing and the page-break test for a separator row.
-                    GoTo mellerex
+                    ' The jump skips line spacing for a separator row.
+                    GoTo sepline
                 End If
                 ''UPGRADE_WARNING: Couldn't resolve default property of object i. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
                 grd.Row = i - 1
@@ -234,10 +236,10 @@ Partial Friend Class PrintDialogJK
                     Else
                         If chk = 1 Then
                             ''UPGRADE_WARNING: Couldn't resolve default property of object alignl. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                            Print(1, Tab(CShort(alignl)), "" & Chr(27) & "G" & Mid(p.Value, Len(p.Value), CInt(intv1)) & Chr(27) & "H")
+                            Print(1, Tab(CShort(alignl)), "" & Chr(27) & "G" & Microsoft.VisualBasic.Strings.Right(p.Value, CInt(intv1)) & Chr(27) & "H")
                         Else
                             ''UPGRADE_WARNING: Couldn't resolve default property of object alignl. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                            Print(1, Tab(CShort(alignl)), Mid(p.Value, Len(p.Value), CInt(intv1)))
+                            Print(1, Tab(CShort(alignl)), Microsoft.VisualBasic.Strings.Right(p.Value, CInt(intv1)))
                         End If
                     End If
                 Else
@@ -258,10 +260,10 @@ Partial Friend Class PrintDialogJK
                         Else
                             If chk = 1 Then
                                 ''UPGRADE_WARNING: Couldn't resolve default property of object alignl. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                                Print(1, Tab(CShort(alignl)), "" & Chr(27) & "G" & Mid(p1.Value, Len(p1.Value), CInt(intv1)) & Chr(27) & "H")
+                                Print(1, Tab(CShort(alignl)), "" & Chr(27) & "G" & Microsoft.VisualBasic.Strings.Right(p1.Value, CInt(intv1)) & Chr(27) & "H")
                             Else
                                 ''UPGRADE_WARNING: Couldn't resolve default property of object alignl. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                                Print(1, Tab(CShort(alignl)), Mid(p1.Value, Len(p1.Value), CInt(intv1)))
+                                Print(1, Tab(CShort(alignl)), Microsoft.VisualBasic.Strings.Right(p1.Value, CInt(intv1)))
                             End If
                         End If
                     Else
@@ -282,10 +284,10 @@ Partial Friend Class PrintDialogJK
                             Else
                                 If chk = 1 Then
                                     ''UPGRADE_WARNING: Couldn't resolve default property of object alignl. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                                    Print(1, Tab(CShort(alignl)), "" & Chr(27) & "G" & Mid(p2.Value, Len(p2.Value), CInt(intv1)) & Chr(27) & "H")
+                                    Print(1, Tab(CShort(alignl)), "" & Chr(27) & "G" & Microsoft.VisualBasic.Strings.Right(p2.Value, CInt(intv1)) & Chr(27) & "H")
                                 Else
                                     ''UPGRADE_WARNING: Couldn't resolve default property of object alignl. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                                    Print(1, Tab(CShort(alignl)), Mid(p2.Value, Len(p2.Value), CInt(intv1)))
+                                    Print(1, Tab(CShort(alignl)), Microsoft.VisualBasic.Strings.Right(p2.Value, CInt(intv1)))
                                 End If
                             End If
                         Else
@@ -303,10 +305,10 @@ Partial Friend Class PrintDialogJK
                         End If
                     End If
                 End If
-                ' After a bold cell, the following cells in the row move two columns further right
-                ' than after a plain cell.
+                ' After a bold cell, the following cells in the row move four columns further right
+                ' than after a plain cell, past its escape bytes.
                 If chk = 1 Then
-                    alignl = alignl + intv1 + 3
+                    alignl = alignl + intv1 + 5
                 Else
                     ''UPGRADE_WARNING: Couldn't resolve default property of object alignl. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
                     alignl = alignl + intv1 + 1
@@ -336,6 +338,7 @@ Partial Friend Class PrintDialogJK
                 PrintLine(1, Tab(4), " ")
             Next
 
+sepline:
             ' Only the first page loses the pX lines.
             If pageval = 1 Then
                 count = pagecount - pX
@@ -343,7 +346,7 @@ Partial Friend Class PrintDialogJK
                 count = pagecount
             End If
             ''UPGRADE_WARNING: Couldn't resolve default property of object count. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-            If ((i + tvar13) Mod count = 0 And i < row) Then
+            If ((i + tvar13 + linespace > intv4) And i < row) Then
                 PrintLine(1, Tab(4), "" & Chr(18) & "" & New String("-", length))
                 ''UPGRADE_WARNING: Couldn't resolve default property of object alignl. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
                 alignl = 4
@@ -368,6 +371,7 @@ Partial Friend Class PrintDialogJK
                 PrintLine(1, Tab(length - 10), " Contd...")
                 ' The number printed above belongs to the page just finished.
                 pageval = pageval + 1
+                intv4 = i + tvar13 + pagecount
                 If comphead = True Then
                     CompanyHeadDosGeneralReport(cgh1)
                     PrintLine(1, Tab(4), New String("-", length))
