@@ -26,6 +26,7 @@ Partial Friend Class PrintDialogJK
         Dim pagenoL As Object
         Dim linecntr As Object
         Dim rowlinecntr As Object
+        Dim pageline As Object
         Dim sizex As Object
         Dim remlen As Object
         Dim sizeadd As Object
@@ -66,6 +67,7 @@ Partial Friend Class PrintDialogJK
         If remlen > 0 Then
             If remlen > 70 Then
                 sizeadd = InStr(70, remarks, " ")
+                If sizeadd = 0 Then sizeadd = remlen + 1
                 rem1 = Mid(remarks, 1, sizeadd - 1)
                 rem2 = Mid(remarks, sizeadd + 1, Len(remarks))
             Else
@@ -198,7 +200,9 @@ Partial Friend Class PrintDialogJK
         If printmode = 1 Then Print(1, Chr(18))
         If printmode = 2 Then Print(1, Chr(15))
         noofprint = 1
+        pageline = 0
         For index = tempcnt To flgColSelected
+            pageline = pageline + 1
             startpos = 1
             rowlinecntr = 0
             For colcntr = 1 To GrdPrint
@@ -208,7 +212,7 @@ Partial Friend Class PrintDialogJK
                 rowflag = 1
                 brkflag = 0
                 ' A blue cell in column 0 marks a break row. It prints only a dash line and skips
-                ' the rest of the row, the line spacing and the page-break test.
+                ' the rest of the row and the line spacing, and goes to the page-break test.
                 For colscan = 0 To 0
 
                     GridCtl.Col = 0
@@ -220,7 +224,7 @@ Partial Friend Class PrintDialogJK
                 Next
                 If brkflag = 1 Then
                     PrintLine(1, TAB(4), New String("-", sizex))
-                    GoTo Printbrk
+                    GoTo pagecheck
                 End If
                 GridCtl.Col = CInt(tempalign)
                 condensed = 0
@@ -240,7 +244,7 @@ Partial Friend Class PrintDialogJK
                         If condensed = 1 Then Print(1, TAB(startpos + (alloted - NewAllotted)), Chr(27) & "G" & Mid(LTrim(alloted_temp.Value), 1, alloted) & Chr(27) & "H") Else Print(1, TAB(startpos + (alloted - NewAllotted)), Mid(LTrim(alloted_temp.Value), 1, alloted))
                     Else
 
-                        If condensed = 1 Then Print(1, TAB(startpos), Chr(27) & "G" & Mid(alloted_temp.Value, Len(alloted_temp.Value), alloted) & Chr(27) & "H") Else Print(1, TAB(startpos), Mid(alloted_temp.Value, Len(alloted_temp.Value), alloted))
+                        If condensed = 1 Then Print(1, TAB(startpos), Chr(27) & "G" & Microsoft.VisualBasic.Right(alloted_temp.Value, alloted) & Chr(27) & "H") Else Print(1, TAB(startpos), Microsoft.VisualBasic.Right(alloted_temp.Value, alloted))
                     End If
                 ElseIf GridCtl.get_ColAlignment(tempalign) = 6 Then
                     alloted_temp1.Value = RSet(tempstr1, Len(alloted_temp1.Value))
@@ -248,7 +252,7 @@ Partial Friend Class PrintDialogJK
                         NewAllotted = Len(Mid(LTrim(alloted_temp1.Value), 1, alloted))
                         If condensed = 1 Then Print(1, TAB(startpos + (alloted - NewAllotted)), Chr(27) & "G" & Mid(LTrim(alloted_temp1.Value), 1, alloted) & Chr(27) & "H") Else Print(1, TAB(startpos + (alloted - NewAllotted)), Mid(LTrim(alloted_temp1.Value), 1, alloted))
                     Else
-                        If condensed = 1 Then Print(1, TAB(startpos), Chr(27) & "G" & Mid(alloted_temp1.Value, Len(alloted_temp1.Value), alloted) & Chr(27) & "H") Else Print(1, TAB(startpos), Mid(alloted_temp1.Value, Len(alloted_temp1.Value), alloted))
+                        If condensed = 1 Then Print(1, TAB(startpos), Chr(27) & "G" & Microsoft.VisualBasic.Right(alloted_temp1.Value, alloted) & Chr(27) & "H") Else Print(1, TAB(startpos), Microsoft.VisualBasic.Right(alloted_temp1.Value, alloted))
                     End If
                 ElseIf GridCtl.get_ColAlignment(tempalign) = 8 Then
                     alloted_temp2.Value = RSet(tempstr1, Len(alloted_temp2.Value))
@@ -257,14 +261,14 @@ Partial Friend Class PrintDialogJK
                         If condensed = 1 Then Print(1, TAB(startpos + (alloted - NewAllotted)), Chr(27) & "G" & Mid(LTrim(alloted_temp2.Value), 1, alloted) & Chr(27) & "H") Else Print(1, TAB(startpos + (alloted - NewAllotted)), Mid(LTrim(alloted_temp2.Value), 1, alloted))
                     Else
 
-                        If condensed = 1 Then Print(1, TAB(startpos), Chr(27) & "G" & Mid(alloted_temp2.Value, Len(alloted_temp2.Value), alloted) & Chr(27) & "H") Else Print(1, TAB(startpos), Mid(alloted_temp2.Value, Len(alloted_temp2.Value), alloted))
+                        If condensed = 1 Then Print(1, TAB(startpos), Chr(27) & "G" & Microsoft.VisualBasic.Right(alloted_temp2.Value, alloted) & Chr(27) & "H") Else Print(1, TAB(startpos), Microsoft.VisualBasic.Right(alloted_temp2.Value, alloted))
                     End If
                 Else
                     tempstr1 = Mid(GridCtl.get_TextMatrix(index, tempalign), 1, alloted) & " "
                     If condensed = 1 Then Print(1, TAB(startpos), Chr(27) & "G" & tempstr1 & Chr(27) & "H") Else Print(1, TAB(startpos), tempstr1)
                 End If
 
-                If condensed = 1 Then startpos = startpos + (alloted + 3) Else startpos = startpos + (alloted + 1)
+                If condensed = 1 Then startpos = startpos + (alloted + 5) Else startpos = startpos + (alloted + 1)
                 If GridCtl.CellBackColor.Equals(System.Drawing.Color.Yellow) Then condensed = 0
 
             Next
@@ -275,13 +279,15 @@ Partial Friend Class PrintDialogJK
                 If printmode = 1 Then Print(1, Chr(18))
                 If printmode = 2 Then Print(1, Chr(15))
             End If
-            ' Blank lines from line spacing go into pagetot so the page-break test counts them.
-            ' With linespace 2, each row adds one.
+            ' Blank lines from line spacing go into pagetot and pageline so the page-break test
+            ' counts them. With linespace 2, each row adds one.
             For spcresetter = 1 To linespace - 1
                 pagetot = pagetot + 1
+                pageline = pageline + 1
                 PrintLine(1, TAB(4), " ")
             Next
 
+pagecheck:
             ' The first page's body is shortened by pX lines.
             If noofprint = 1 Then
                 newfilelen = linecntr - pX
@@ -289,11 +295,11 @@ Partial Friend Class PrintDialogJK
                 newfilelen = linecntr
             End If
 
-            ' A page breaks when (index + pagetot) is a multiple of the body length and rows
-            ' remain. With newfilelen 51, index 40 and pagetot 11, the result is 51 Mod 51 = 0, so
-            ' the page breaks.
-            If ((index + pagetot) Mod newfilelen = 0 And index < rowcnt) Then
+            ' A page breaks when another row with its spacing would not fit in the body length
+            ' and rows remain. With newfilelen 51 and 51 lines on the page, the page breaks.
+            If ((pageline + linespace > newfilelen Or pageline >= newfilelen) And index < flgColSelected) Then
                 PrintLine(1, TAB(4), Chr(18) & New String("-", sizex))
+                pageline = 0
                 startpos = 1
 
                 If footer = True Then
@@ -329,13 +335,13 @@ Partial Friend Class PrintDialogJK
                 If printmode = 2 Then Print(1, Chr(15))
 
                 scancntr = 0
-                ' Continuation headings take their column numbers from dclick in order 1 to
-                ' GrdPrint, not from strarry.
+                ' Continuation headings take their column numbers from strarry in order 1 to
+                ' GrdPrint, as the rows below do.
                 For tfg = 0 To colcnt - 1
                     If GrdPrint > 0 Then
                         If scancntr = GrdPrint Then Exit For 'order 1 to colcnt
                         scancntr = scancntr + 1
-                        tfg = dclick(scancntr)
+                        tfg = strarry(scancntr)
                     End If
 
                     GridCtl.Row = 0
