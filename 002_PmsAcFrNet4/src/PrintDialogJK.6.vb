@@ -17,7 +17,7 @@ Partial Friend Class PrintDialogJK
         Dim s As String
         Dim s1 As Object, s2 As Object
         Print(1, Chr(18))
-        s = LTrim(RTrim(target.Label3.Caption))
+        s = LTrim(RTrim(target.Label3.Text))
         c = 0
         If PrintSize = 1 Then
             If Len(s) > 0 Then
