@@ -242,7 +242,12 @@ DontWriteDataToFile:
                 ' Cancelling the save dialog leaves FileName empty; PFile is cleared and Exit Sub
                 ' skips Me.Close, so the dialog stays open for another choice.
                 If PFile1 <> "" Then
+                    Err.Clear()
                     FileCopy(WArea & PFile, PFile1)
+                    If Err.Number <> 0 Then
+                        MsgBox(Err.Description)
+                        Exit Sub
+                    End If
                 Else
                     PFile = ""
                     Exit Sub
@@ -290,6 +295,7 @@ DontWriteDataToFile:
                         ' is used.
                         ShortsRelated = LsReport.Fields("InvoiceFormatSelectionReport").Value
                     End If
+                    LsReport.Close()
                     If ShortsRelated = True Then
                         ' "WinReport" uses GRID.rpt; any other name is looked up in
                         ' distributionparameter, whose headline10 holds the report file to use.
@@ -314,6 +320,7 @@ DontWriteDataToFile:
                             Else
                                 MsgBox("Setting Should Not Be Blank!!!!!", MsgBoxStyle.Information)
                             End If
+                            X.Close()
                         End If
                     Else
                         Sk_GridPrintPreview("GRID.rpt", PTempController, SalesTitle, WWin1, WaterMark, 0, PrintShop, 0, "", 10, 2)
