@@ -72,6 +72,15 @@ Module RG_PrintFunction
             taxOnAmount = 0
             HSNNO = ""
             Do While Rs3.EOF = False
+                VatTaxNo = Rs3.Fields("mno").Value
+                If VatTaxNo <> ss Then
+                    If jklll > 0 Then
+                        Cn.Execute("insert into temp4(InvNo,string1,string2,string3,string4,string5,double1,double2,string6) values('" & Replace(mno, "'", "''") & "','" & Replace(p_gst, "'", "''") & "','" & Replace(p_sgst, "'", "''") & "','" & Replace(p_igst, "'", "''") & "','" & Replace(ProductName, "'", "''") & "','" & Replace(StateName, "'", "''") & "'," & TaxableAmt & "," & StructureName & ",'" & Replace(HSNNO, "'", "''") & "')")
+                        p_gst = ""
+                        p_sgst = ""
+                        p_igst = ""
+                    End If
+                End If
                 TaxableAmt = Rs3.Fields("OnAmount").Value
                 taxOnAmount = Rs3.Fields("TaxAmount").Value
                 ProductName = Rs3.Fields("product").Value
@@ -87,18 +96,13 @@ Module RG_PrintFunction
                     p_igst = CStr(TaxableAmt) & "|PMS|" & CStr(taxOnAmount) & "|PMS|" & Rs3.Fields("TaxPercent").Value & "|PMS|" & Rs3.Fields("pname").Value & "|PMS|" & Rs3.Fields("StructureName").Value
                 End If
                 jklll = jklll + 1
-                VatTaxNo = Rs3.Fields("mno").Value
-                If VatTaxNo <> ss Then
-                    If jklll > 1 Then
-                        Cn.Execute("insert into temp4(InvNo,string1,string2,string3,string4,string5,double1,double2,string6) values('" & Replace(mno, "'", "''") & "','" & Replace(p_gst, "'", "''") & "','" & Replace(p_sgst, "'", "''") & "','" & Replace(p_igst, "'", "''") & "','" & Replace(ProductName, "'", "''") & "','" & Replace(StateName, "'", "''") & "'," & TaxableAmt & "," & StructureName & ",'" & Replace(HSNNO, "'", "''") & "')")
-                    End If
-                End If
                 ss = Rs3.Fields("mno").Value
                 Rs3.MoveNext()
             Loop
-            If jklll > 1 Then
+            If jklll > 0 Then
                 Cn.Execute("insert into temp4(InvNo,string1,string2,string3,string4,string5,double1,double2,string6) values('" & Replace(mno, "'", "''") & "','" & Replace(p_gst, "'", "''") & "','" & Replace(p_sgst, "'", "''") & "','" & Replace(p_igst, "'", "''") & "','" & Replace(ProductName, "'", "''") & "','" & Replace(StateName, "'", "''") & "'," & TaxableAmt & "," & StructureName & ",'" & Replace(HSNNO, "'", "''") & "')")
             End If
+            Cn.Close()
             Exit Sub
         ElseIf Form_no = 8 Then
             reverseform = "select invno,batchno,pno1,amount,discount,taxper, quantity,freequantity,rate, discountper,0 as disfornet ,0 as  discountrs, orgmrp,mrp,RecPos from packdetail where invno in (" & InvNo & ") "
@@ -117,6 +121,9 @@ Module RG_PrintFunction
             p_gstamt = 0
             amount = 0
             p_gsttype = ""
+            Itaxamt = 0
+            ITaxOnAmt = 0
+            TaxOnSchemeAmt = 0
             amount = Rs3.Fields("amount").Value
             Disper = Rs3.Fields("discount").Value
             babdis = 0
@@ -136,7 +143,10 @@ Module RG_PrintFunction
             End If
             If Rs.State = 1 Then Rs.Close()
             Rs.Open("select taxplan.*,taxplanstructure.GSTTYPE from taxplan left join taxplanstructure on taxplan.account=taxplanstructure.AccountNo where taxname ='" & Replace(TTaxP, "'", "''") & "' order by orderby", Cn, 3, -1)
-            If Rs.RecordCount <= 0 Then Exit Sub
+            If Rs.RecordCount <= 0 Then
+                Rs3.MoveNext()
+                Continue Do
+            End If
             If Rs.RecordCount > 0 Then Rs.MoveFirst()
             Do While Rs.EOF = False
                 Dim Tsur As Double, applyon As Double, coston As Double, onfree As Double, Calculateon As Double, lessonamt As Double, Tot As Double
@@ -284,7 +294,7 @@ Module RG_PrintFunction
     End Sub
 
     Public Function RG_Voucher_RCM(P_Invno As String, P_RptName As String)
-        On Error Resume Next
+        On Error GoTo ErrHandler
         Dim Cn As ADODB.Connection, Rs() As ADODB.Recordset
         Dim RsJVMaster As ADODB.Recordset, RsJVDetail As ADODB.Recordset
         Dim RsProduct As ADODB.Recordset
@@ -342,5 +352,25 @@ Module RG_PrintFunction
             .CrystalReportViewer1.Zoom(75)
             .ShowDialog()
         End With
+CleanUp:
+        On Error Resume Next
+        If Not Rs Is Nothing Then
+            For i = 0 To UBound(Rs)
+                If Not Rs(i) Is Nothing Then
+                    If Rs(i).State = 1 Then Rs(i).Close()
+                End If
+            Next i
+        End If
+        If Not Rpt Is Nothing Then
+            Rpt.Close()
+            Rpt.Dispose()
+        End If
+        If Not Cn Is Nothing Then
+            If Cn.State = 1 Then Cn.Close()
+        End If
+        Exit Function
+ErrHandler:
+        MsgBox(Err.Description)
+        Resume CleanUp
     End Function
 End Module
