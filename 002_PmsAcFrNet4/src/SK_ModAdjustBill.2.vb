@@ -7,9 +7,9 @@ Partial Module SK_ModAdjustBill
     ' Returns the adjusted bill numbers, amounts, types and target types of the adjustments,
     ' each list comma separated and the lists joined by "::"
     Public Function Sk_GetBillAdjDetail(ByRef P_Sno As Object, ByRef P_AdType As ADJ_TYPE) As Object
-        ' Any failing step is skipped and execution carries on, so a failed query ends with an
-        ' empty result rather than an error.
-        On Error Resume Next
+        ' Errors are not trapped here, so a failed query raises an error to the caller instead of
+        ' returning an empty result.
+        On Error GoTo 0
         Dim Query As Object, RsTemp As ADODB.Recordset
         RsTemp = New ADODB.Recordset
         Dim RowStr As Object = "", Amount As Object, Amt As Object, VNo As Object, ToTypeA As Object, ToType As Object
@@ -66,7 +66,7 @@ Partial Module SK_ModAdjustBill
                 VNo = RsTemp.Fields("Type").Value
                 ' A blank Totype becomes a single space so every row still adds one entry to each
                 ' list, keeping positions aligned across the four lists.
-                If LTrim(RTrim(RsTemp.Fields("Totype").Value)) <> "" Then
+                If LTrim(RTrim(RsTemp.Fields("Totype").Value & "")) <> "" Then
                     ToType = RsTemp.Fields("Totype").Value
                 Else
                     ToType = " "
@@ -75,12 +75,12 @@ Partial Module SK_ModAdjustBill
                 ' The first value is stored without a leading comma; later values are appended
                 ' after one.
                 If TypeStr = "" Then
-                    TypeStr = Amt
+                    TypeStr = "" & Amt
                 Else
                     TypeStr = TypeStr & "," & Amt
                 End If
                 If ToTypeStr = "" Then
-                    ToTypeStr = VNo
+                    ToTypeStr = "" & VNo
                 Else
                     ToTypeStr = ToTypeStr & "," & VNo
                 End If
@@ -107,8 +107,8 @@ Partial Module SK_ModAdjustBill
     End Function
     ' Delete Bill Adjustment Detail
     Public Function Sk_DeleteBillAdjDetail(ByRef P_Sno As Object, ByRef P_AdType As ADJ_TYPE) As Object
-        ' Errors are skipped here too, so a failed delete is not reported to the caller.
-        On Error Resume Next
+        ' Errors are not trapped here either, so a failed read, update or delete is reported to the caller.
+        On Error GoTo 0
         ' The detail must be read before the rows below are deleted, because afterwards the same
         ' query finds nothing and an empty string would be passed on.
         Dim ToTypeA As Object = Sk_GetBillAdjDetail(P_Sno, P_AdType)
