@@ -93,7 +93,7 @@ Partial Module SK_ModAdjustBill
         Rssent.Open(S, G_Con, 3, -1)
         ' Only a non-empty sum is used. Anything else counts as zero, so a document with no
         ' matching rows reads as not adjusted.
-        If Rssent.Fields("NF").Value <> "" Then
+        If Not IsDBNull(Rssent.Fields("NF").Value) AndAlso Rssent.Fields("NF").Value <> "" Then
             NfValue = Rssent.Fields("NF").Value
         Else
             NfValue = 0
