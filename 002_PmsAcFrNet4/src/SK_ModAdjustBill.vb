@@ -114,6 +114,7 @@ Partial Module SK_ModAdjustBill
                 If LTrim(RTrim(B_Slno)) <> "" And Val(B_Amnt) > 0 Then
                     ' The recordset is reopened for every entry because it is closed after each
                     ' Update.
+                    On Error GoTo 0
                     Z_Rs.Open("Select * From Adjustvalue Where Fromno = '" & Q_Sno & "'", G_Con, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockOptimistic)
                     Z_Rs.AddNew()
                     Z_Rs.Fields("Fromno").Value = P_Sno
@@ -126,6 +127,7 @@ Partial Module SK_ModAdjustBill
                     End If
                     Z_Rs.Update()
                     Z_Rs.Close()
+                    On Error Resume Next
                 End If
             Next
             ' Adjusted bills are updated only after every row has been written, and receive the
