@@ -65,13 +65,13 @@ Partial Module SK_ModAdjustBillDAO
                 ' These locals start as Empty, which equals "", so the first value starts each
                 ' list without a leading comma.
                 If L_AllAmt = "" Then
-                    L_AllAmt = L_Adjustment
+                    L_AllAmt = "" & L_Adjustment
                 Else
                     L_AllAmt = L_AllAmt & "," & L_Adjustment
                 End If
 
                 If L_AllTyd = "" Then
-                    L_AllTyd = L_Type
+                    L_AllTyd = "" & L_Type
                 Else
                     L_AllTyd = L_AllTyd & "," & L_Type
                 End If
