@@ -11,8 +11,8 @@ Partial Module SK_ModAdjustBillDAO
     ''' listed in its branch.
     ''' </summary>
     Function Sk_DeleteBillAdjDetailDAO(ByRef P_Sno As Object, ByRef P_AdType As SK_ModAdjustBill.ADJ_TYPE, ByRef P_Db As Database) As Object
-        ' With errors ignored, a failed statement is skipped and the remaining deletes still run;
-        ' the caller gets the same result either way.
+        ' Errors are ignored while the current settlement is read and the bills are updated; a
+        ' failed delete is raised to the caller.
         On Error Resume Next
 
         Dim Entrystr As Object
@@ -29,6 +29,7 @@ Partial Module SK_ModAdjustBillDAO
         ' These two calls run before any delete, so they see the settlement rows as they stood.
         Entrystr = Sk_GetBillAdjDetailDAO(P_Sno, P_AdType, P_Db)
         SK_UPDATETADJBILLSDAO(P_Sno, Entrystr, P_AdType, 1, P_Db)
+        On Error GoTo 0
 
 
         If P_AdType = SK_ModAdjustBill.ADJ_TYPE.ADJ_SALE Then
@@ -73,7 +74,7 @@ Partial Module SK_ModAdjustBillDAO
             P_Db.Execute("Delete * From Adjustvalue Where Fromno = '" & SafeSno & "' And ToType In (" & EntrySnos & ") And Type = (21)")
         End If
 
-        ' The return value is always an empty string, whatever the deletes did.
+        ' The return value is an empty string once the deletes have run.
         Sk_DeleteBillAdjDetailDAO = ""
     End Function
 
@@ -161,6 +162,13 @@ Partial Module SK_ModAdjustBillDAO
         End If
         ' The kind must match a branch above for Q1 to hold a query.
         Rs = P_Db.OpenRecordset("" & Q1 & "")
+        FVal = Rs.Fields("NF").Value
+        If Err.Number <> 0 And "" & Q1 <> "" Then
+            Dim QueryError As Exception = Err.GetException()
+            Rs.Close()
+            On Error GoTo 0
+            Throw QueryError
+        End If
         ' Sum over no matching rows gives Null, which ends as 0 and a False result.
         If Not IsDBNull(Rs.Fields("NF").Value) Then
             If Rs.Fields("NF").Value <> "" Then
