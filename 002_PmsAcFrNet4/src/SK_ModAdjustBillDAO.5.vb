@@ -310,6 +310,7 @@ Partial Module SK_ModAdjustBillDAO
                     vRecCnt = vRs.RecordCount
                     If vRecCnt > 0 Then 'rec cnt
                         vOldPaid = vRs.Fields("Paid").Value
+                        If IsDBNull(vOldPaid) Then vOldPaid = 0
                         If P_UpdType = 0 Then
                             ' Example: with an old Paid of 200 and an amount of 50, adding gives
                             ' 250 and reversing gives 150. Reversing 250 from 200 gives 0 after
@@ -371,17 +372,17 @@ Partial Module SK_ModAdjustBillDAO
             vFdName = vRs.Fields("Adjustment").Name
             vFdpName = vRs.Fields("padjustment").Name
             ' A blank stored value counts as zero.
-            If vRs.Fields("Paid").Value <> "" Then
+            If "" & vRs.Fields("Paid").Value <> "" Then
                 vOldPaid = vRs.Fields("Paid").Value
             Else
                 vOldPaid = 0
             End If
-            If vRs.Fields("Adjustment").Value <> "" Then
+            If "" & vRs.Fields("Adjustment").Value <> "" Then
                 vOldAdjMon = vRs.Fields("Adjustment").Value
             Else
                 vOldAdjMon = 0
             End If
-            If vRs.Fields("padjustment").Value <> "" Then
+            If "" & vRs.Fields("padjustment").Value <> "" Then
                 vOldPAdjMon = vRs.Fields("padjustment").Value
             Else
                 vOldPAdjMon = 0
