@@ -326,7 +326,7 @@ HeaderA:
                                         Else
                                             Print(1, TAB(PreColumn + ArrProdColumn(i)), ArrProdColheaderCol(j))
                                         End If
-                                        ZProdColNO = ArrProdColumn(PreColumn + i) + Len(ArrProdColheaderCol(j)) + 1
+                                        ZProdColNO = PreColumn + ArrProdColumn(i) + Len(ArrProdColheaderCol(j)) + 1
                                         Exit For
                                     End If
                                 Next
@@ -354,7 +354,7 @@ HeaderA:
                         ' A continuation page starts when used lines plus footer plus one reach a
                         ' multiple of pagelength. With pagelength 33 and footersize 4, this
                         ' happens at CompHead 28 (28 + 4 + 1 = 33).
-                        If (((CompHead + Module2.Mytable900.Fields("footersize").Value + 1) Mod pagelength) = 0 And pagelength > 0) Then
+                        If pagelength > 0 AndAlso (((CompHead + Module2.Mytable900.Fields("footersize").Value + 1) Mod pagelength) = 0) Then
                             PrintLine(1, TAB(60), "Cont.. on Next Page")
                             GoTo L10
                         Else
@@ -440,7 +440,7 @@ L10:
             ' Pads the voucher to the next multiple of pagelength so the next one starts on a new
             ' form. With pagelength 33 and CompHead 40, 40 Mod 33 = 7, giving 26 blank lines.
             If Module2.Mytable900.Fields("pagelength").Value > 0 Then
-                If (Module2.Mytable900.Fields("pagelength").Value Mod CompHead) = 0 Then
+                If (CompHead Mod Module2.Mytable900.Fields("pagelength").Value) = 0 Then
                 Else
                     i = CompHead Mod Module2.Mytable900.Fields("pagelength").Value
                     For lst = 1 To Module2.Mytable900.Fields("pagelength").Value - i
@@ -449,8 +449,11 @@ L10:
                 End If
             End If
 10:
+            myrsJournal2.Close()
             myrsJournal.MoveNext()
         Loop
+        rsgroup.Close()
+        myrsJournal.Close()
         ' Closing the file first writes all output before the print form opens.
         FileClose(1)
         frmJournalEntry.Show(1)
