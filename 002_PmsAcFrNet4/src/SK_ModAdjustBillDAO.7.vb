@@ -68,7 +68,7 @@ Partial Module SK_ModAdjustBillDAO
 
                 P_Sn = P_Ctl.Text
 
-                P_Ent = Len(Trim(P_Sn))
+                P_Ent = Len(RTrim(P_Sn))
 
                 P_Prow = Left(P_Sn, P_St)
 
@@ -84,7 +84,7 @@ Partial Module SK_ModAdjustBillDAO
                 ' text.
                 If P_Cnt < 0 Then P_Cnt = 0
 
-                P_Rest = Right(P_Sn, P_Cnt)
+                P_Rest = Right(RTrim(P_Sn), P_Cnt)
 
                 P_Ctl.Text = P_Prow & P_Sel & P_Rest
 
@@ -130,7 +130,7 @@ Partial Module SK_ModAdjustBillDAO
 
                 P_Sn = P_Ctl.Text
 
-                P_Ent = Len(Trim(P_Sn))
+                P_Ent = Len(RTrim(P_Sn))
 
                 P_Prow = Left(P_Sn, P_St)
 
@@ -142,7 +142,7 @@ Partial Module SK_ModAdjustBillDAO
 
                 If P_Cnt < 0 Then P_Cnt = 0
 
-                P_Rest = Right(P_Sn, P_Cnt)
+                P_Rest = Right(RTrim(P_Sn), P_Cnt)
 
                 P_Ctl.Text = P_Prow & P_Sel & P_Rest
 
