@@ -70,7 +70,7 @@ Sk_P1:
                 .Text1.SetFocus()
                 GoTo Sk_VchtypeSave
             End If
-            If .Text1.Text = "" Then
+            If Val(.Text1.Text) = 0 Then
                 MsgBox("No. Cannot Be Zero ???", MsgBoxStyle.Exclamation)
                 .Text1.SetFocus()
                 GoTo Sk_VchtypeSave
