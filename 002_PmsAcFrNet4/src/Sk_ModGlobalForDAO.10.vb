@@ -63,11 +63,13 @@ Partial Module Sk_ModGlobalForDAO
             I = Val(Sv) + Val(I)
             Rc = Val(I) - Val(Cn) + 1
             Rs = P_Db.OpenRecordset("Select * From " & Tbl & " Where Val(" & Fd & ") Between " & Cn & " And " & I & "", DAO.RecordsetTypeEnum.dbOpenDynaset)
+            Rs.MoveLast()
             Sc = Rs.RecordCount()
             Rs.Close()
             ' XXX keys each reservation as the table name followed by the number, and Tc is where
             ' the number starts. Example: Tbl "Bill" gives Tc 5, so Mid("Bill12", 5) is "12".
             Rs = P_Db.OpenRecordset("Select * From XXX Where Sno Like '" & Ks & "' And Val(Mid(Sno," & Tc & ")) Between " & Cn & " And " & I & "", DAO.RecordsetTypeEnum.dbOpenDynaset)
+            Rs.MoveLast()
             Sn = Rs.RecordCount
             Rs.Close()
             Dv = Val(Sc) + Val(Sn)
@@ -87,7 +89,7 @@ Partial Module Sk_ModGlobalForDAO
             Sno = Tbl & Sv
             Cn = 0
             Sn = 0
-            Rs = P_Db.OpenRecordset("Select * From " & Tbl & " Where Val(" & Fd & ") = '" & Sv & "'", DAO.RecordsetTypeEnum.dbOpenDynaset)
+            Rs = P_Db.OpenRecordset("Select * From " & Tbl & " Where Val(" & Fd & ") = " & Sv & "", DAO.RecordsetTypeEnum.dbOpenDynaset)
             Cn = Rs.RecordCount()
             Rs.Close()
 
@@ -275,7 +277,7 @@ ErrHnd:
         ComputerName = PmsAcFrNet4.ComputerName
         Sk_MultiIntNoCreatableDAO_1 = True
         If Val(P_Nbox.Text) > 0 Then
-            Rs = P_Db.OpenRecordset("Select * From  " & P_Tbl & " Where VAl(" & P_Fd1 & ") = '" & Replace(P_Nbox.Text, "'", "''") & "'", DAO.RecordsetTypeEnum.dbOpenDynaset)
+            Rs = P_Db.OpenRecordset("Select * From  " & P_Tbl & " Where VAl(" & P_Fd1 & ") = (" & Val(P_Nbox.Text) & ")", DAO.RecordsetTypeEnum.dbOpenDynaset)
             RecCnt = Rs.RecordCount
             Rs.Close()
             If RecCnt = 0 Then
