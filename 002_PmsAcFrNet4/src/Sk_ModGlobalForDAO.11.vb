@@ -38,7 +38,7 @@ Partial Module Sk_ModGlobalForDAO
                 If (LTrim(RTrim(Dfd)) <> "") Then
                     ' With a date field, rows sort by date first and by number second, and only
                     ' the first row is read.
-                    P_Rs = P_Db.OpenRecordset("Select Top 2 [" & Fd1 & "]," & Dfd & " From " & Tbl & " Where [" & Fd1 & "] < (" & Val(y) & ") Order By " & Dfd & ",[" & Fd1 & "] DESC")
+                    P_Rs = P_Db.OpenRecordset("Select Top 2 [" & Fd1 & "]," & Dfd & " From " & Tbl & " Where [" & Fd1 & "] < (" & Val(y) & ") Order By " & Dfd & " DESC,[" & Fd1 & "] DESC")
                 Else
                     ' With "15" in the box, rows below 15 are read in descending order, so the box
                     ' moves to 14 if that number exists.
@@ -144,6 +144,8 @@ Partial Module Sk_ModGlobalForDAO
         Exit Function
 
 Sk1:
+        Cursor.Current = Cursors.Default
+        If P_Rs Is Nothing Then Exit Function
         ' Repeats the move from the current row but never calls Sk_SetModifyRights, so the edit
         ' state stays unchanged.
         If P_Rs.EOF = False Then
