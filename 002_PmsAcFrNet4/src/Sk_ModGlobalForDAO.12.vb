@@ -5,7 +5,7 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 Module Sk_ModGlobalForDAO
 	
 	Function SK_NewMultiSeriesNoDAO_Series(ByRef P_Prf As String, ByRef Fd As String, ByRef Tbl As String, ByRef P_Db As Database, ByRef P_Date As Object, ByRef Dfd As String, ByRef Fd2 As String, Optional ByRef P_Startno As Integer = 0, Optional ByRef WindowId As String = "") As Object
-		' Errors are ignored until an insert is attempted; from then on a failed Update jumps to
+		' Errors are ignored except while a row is saved; a failed Update jumps to
 		' ErrorHandler.
 		On Error Resume Next
 		
@@ -112,6 +112,7 @@ Module Sk_ModGlobalForDAO
 		End If
 		
 RepeatPoint:
+		On Error Resume Next
 		' With FoundFlag 0, the next number comes from the table's highest value. Otherwise it
 		' counts up from SV past keys already in the register.
 		If Val(FoundFlag) = 0 Then
@@ -182,6 +183,9 @@ ErrorHandler:
 		If Err.Number = "3022" Then
 			ReS.CancelUpdate(1)
 			ReS.Close()
+			Resume RetryPoint
+RetryPoint:
+			On Error Resume Next
 			
 			If Val(FoundFlag) = 0 Then
 				ReS = P_Db.OpenRecordset("Select Max(Val(Mid(" & Fd & "," & Ln_Pos & "))) as sv From " & Tbl & " Where " & Fd & " Like '" & Replace(Ln_Str, "'", "''") & "'")
@@ -243,8 +247,11 @@ ErrorHandler:
 				GoTo RepeatPoint
 			End If
 		End If
-		' Any other error carries on at the statement after the one that failed.
-		Resume Next
+		' Any other error means the row was not saved, so the pending row is dropped and the
+		' error is passed to the caller.
+		ReS.CancelUpdate(1)
+		ReS.Close()
+		Err.Raise(Err.Number, Err.Source, Err.Description)
 		
 	End Function
 	
