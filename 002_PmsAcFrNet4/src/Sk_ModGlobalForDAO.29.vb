@@ -19,7 +19,7 @@ Partial Module Sk_ModGlobalForDAO
             Select Case Mytable328.Fields("notearspace").Value
 
                 Case 0
-                    Print(1, Chr(27) + "j")
+                    Print(1, Chr(27) + "j" + Chr(0))
                 ' Each notearspace step adds 36 to the feed count. Counts above 216 repeat the
                 ' command, e.g. 8 sends 216 and then 72.
                 Case 1
@@ -33,7 +33,7 @@ Partial Module Sk_ModGlobalForDAO
                 Case 5
                     Print(1, Chr(27) + "j" + Chr(180))
                 Case 6
-                    Print(1, Chr(27) + "j" + Chr(216) + Chr(27) + "j")
+                    Print(1, Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(0))
                 Case 7
                     Print(1, Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(36))
                 Case 8
@@ -45,7 +45,7 @@ Partial Module Sk_ModGlobalForDAO
                 Case 11
                     Print(1, Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(180))
                 Case 12
-                    Print(1, Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(216) + Chr(27) + "j")
+                    Print(1, Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(0))
                 Case 13
                     Print(1, Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(36))
                 Case 14
@@ -57,7 +57,7 @@ Partial Module Sk_ModGlobalForDAO
                 Case 17
                     Print(1, Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(180))
                 Case 18
-                    Print(1, Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(216) + Chr(27) + "j")
+                    Print(1, Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(0))
                 Case 19
                     Print(1, Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(216) + Chr(27) + "j" + Chr(36))
                 Case 20
