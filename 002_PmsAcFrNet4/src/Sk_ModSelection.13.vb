@@ -233,8 +233,8 @@ Partial Module Sk_ModSelection
 
             I = L_Frm.MSHFlexGrid1.Row
             L_Frm.SCHEME.Text = "" : L_Frm.EXCISE.Text = "" : L_Frm.DISCOUNT.Text = "" : L_Frm.PWEXCISE.Text = ""
-            L_Frm.PTAX.Text = L_Frm.MSHFlexGrid1.TextMatrix(I, 6)
-            L_Frm.STAX.Text = L_Frm.MSHFlexGrid1.TextMatrix(I, 7)
+            L_Frm.PTAX.Text = L_Frm.MSHFlexGrid1.TextMatrix(I, 7)
+            L_Frm.STAX.Text = L_Frm.MSHFlexGrid1.TextMatrix(I, 8)
             ' Column 0 holds Pno1, which is preloaded as the default selection.
             L_Frm.Text1.Text = Val(L_Frm.MSHFlexGrid1.TextMatrix(I, 0))
             L_Frm.Label1.Text = ""
@@ -263,7 +263,7 @@ Partial Module Sk_ModSelection
                 P_Tbox.Text = L_Frm.Text1.Text
 
                 P_Nbox.Text = L_Frm.MSHFlexGrid1.TextMatrix(REC, 1)
-                P_Fbox.SetFocus()
+                P_Fbox.Focus()
             ElseIf Val(L_Frm.Text2.Text) = "20" And Val(L_Frm.Text1.Text) > 0 Then
                 P_Tbox.Text = L_Frm.Text1.Text
 
