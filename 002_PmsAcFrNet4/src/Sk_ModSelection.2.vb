@@ -213,7 +213,7 @@ Partial Module Sk_ModSelection
             ElseIf (Val(.Text2.Text) = "10") And (Len(Trim(.Text1.Text)) > 0) Then
                 P_Fbox.TabStop = True
                 P_Nbox.Text = .Text1.Text
-                P_Fbox.SetFocus()
+                P_Fbox.Focus()
             ElseIf (Val(.Text2.Text) = "20") And (Len(Trim(.Text1.Text)) > 0) Then
                 P_Nbox.Text = .Text1.Text
                 P_Nbox.Focus()
