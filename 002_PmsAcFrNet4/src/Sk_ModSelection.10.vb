@@ -245,7 +245,7 @@ Partial Module Sk_ModSelection
                     P_Fbox.TabStop = True
                     P_Tbox.Text = .Text1.Text
                     P_Nbox.Text = .MSHFlexGrid1.TextMatrix(FLAG, 1)
-                    P_Fbox.SetFocus()
+                    P_Fbox.Focus()
                 End If
                 ' The tags are updated even when nothing was taken.
                 P_Nbox.Tag = .MSHFlexGrid1.TextMatrix(FLAG, 1)
