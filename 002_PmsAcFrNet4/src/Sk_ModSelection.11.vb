@@ -348,7 +348,7 @@ Partial Module Sk_ModSelection
                 P_Fbox.TabStop = True
                 P_Tbox.Text = P_Frm.Text1.Text  'replaced text1 to tbox
                 P_Nbox.Text = P_Frm.MSHFlexGrid1.TextMatrix(Buttonindex, 1)
-                P_Fbox.SetFocus()
+                P_Fbox.Focus()
 
             ElseIf Val(P_Frm.Text2.Text) = 20 And Val(P_Frm.Text1.Text) > 0 Then
                 P_Tbox.Text = P_Frm.Text1.Text
