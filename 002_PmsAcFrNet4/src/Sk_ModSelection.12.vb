@@ -243,7 +243,7 @@ Partial Module Sk_ModSelection
                 P_Fbox.TabStop = True
                 P_Tbox.Text = P_Frm.Text1.text
                 P_Nbox.Text = P_Frm.MSHFlexGrid1.TextMatrix(SelRow, 1)
-                P_Fbox.SetFocus()
+                P_Fbox.Focus()
             ElseIf Val(P_Frm.Text2.text) = "20" And Val(P_Frm.Text1.text) > 0 Then
                 P_Tbox.Text = P_Frm.Text1.text
                 P_Nbox.Text = P_Frm.MSHFlexGrid1.TextMatrix(SelRow, 1)
