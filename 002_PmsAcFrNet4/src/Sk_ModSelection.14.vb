@@ -276,7 +276,7 @@ Partial Module Sk_ModSelection
                     P_Tbox.Text = .Text1.Text
                     P_Nbox.Text = .MSHFlexGrid1.TextMatrix(VRow, 1)
 
-                    P_Fbox.SetFocus()
+                    P_Fbox.Focus()
                 End If
                 ' The tags are set from the current row even when nothing was returned, so the
                 ' next call resumes at this product.
