@@ -118,9 +118,11 @@ Module Sk_ModSelection
                 Rs.MoveNext()
             Loop
             PartySeriesSelection = (Li)
+            Rs.Close()
             Exit Function
         Else
             PartySeriesSelection = (Li)
+            Rs.Close()
             Exit Function
         End If
 
