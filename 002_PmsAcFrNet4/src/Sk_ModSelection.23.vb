@@ -132,6 +132,7 @@ Partial Module Sk_ModSelection
             P_Nbox.SelectionStart = Trow + 1
         ElseIf KeyCode = 27 Then
             xslist.Timer1.Enabled = False
+            P_Nbox.Tag = ""
             xslist.close()
             Trow = Len(P_Nbox.Text)
             P_Nbox.SelectionStart = Trow + 1
