@@ -22,7 +22,7 @@ Partial Module Sk_ModSelection
             For CC = 0 To Rx - 1
                 tlen = Len(Trim(tx))
                 tx1 = Tgt.get_TextMatrix(CC, CX)
-                tx2 = tx
+                tx2 = Trim(tx)
                 tt = Left(tx1, tlen)
                 If UCase(tx2) = UCase(tt) Then
                     Tgt.TopRow = CC
