@@ -100,13 +100,13 @@ Module Sk_ModSelection
             'Start Comparing data..
             For x = 1 To Tgt.Rows - 1
                 selcol = Tgt.Col
-                ' Only the first Len(TX) characters of each cell are compared. For example, "AB"
-                ' matches "ABC" but not "XAB".
+                ' Only the first Len(Trim(TX)) characters of each cell are compared. For example,
+                ' "AB" matches "ABC" but not "XAB".
                 lensrt = Len(Trim(TX))
 
                 Tstr = Tgt.get_TextMatrix(x, selcol)
 
-                Estr1 = TX
+                Estr1 = Trim(TX)
                 Estr2 = Left(Tstr, lensrt)
                 If UCase(Estr1) = UCase(Estr2) Then
                     ' TopRow scrolls the match into view. If nothing matches, the current row
