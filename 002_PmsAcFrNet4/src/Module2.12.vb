@@ -196,6 +196,8 @@ NextNo:
         End If
 ErrorHandler:
         If Err.Number = "-2147217887" Then 'Duplicate Entry of Keys
+            On Error GoTo -1
+            On Error Resume Next
             ' The pending new row must be cancelled before the recordset can be closed and opened
             ' again for the next candidate.
             Pprint.CancelUpdate()
@@ -254,6 +256,7 @@ ErrorHandler:
                 GoTo NextNo
             End If
         End If
+        If IsNothing(SK_NewMultiSeriesNo) Then Err.Raise(Err.Number, Err.Source, Err.Description)
         Resume Next
     End Function
 
