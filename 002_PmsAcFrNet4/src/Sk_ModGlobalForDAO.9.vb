@@ -144,6 +144,8 @@ GoTo_Sec:
         GoTo GoTo_Sec
 GoTo_err:
         If Err.Number = "3022" Then
+            On Error GoTo -1
+            On Error Resume Next
             Rs.CancelUpdate()
             Rs.Close()
             If Val(No) = 0 Then
@@ -200,6 +202,7 @@ GoTo_err:
             End If
             GoTo GoTo_Sec
         End If
+        If IsNothing(SK_NewMultiIntSNoDAO) Then Err.Raise(Err.Number, Err.Source, Err.Description)
         Resume Next
     End Function
     ''' <summary>
