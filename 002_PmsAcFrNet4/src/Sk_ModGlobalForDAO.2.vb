@@ -184,9 +184,11 @@ L0:
 
 L1:
         ' 3022 is the Jet duplicate-key error: another workstation booked this Sno between the
-        ' check and Update. The code then retries with a later number. Any other error resumes
-        ' after the failing statement.
+        ' check and Update. The code then retries with a later number. Any other error is raised
+        ' to the caller unless the number has already been reserved.
         If Err.Number = 3022 Then
+            On Error GoTo -1
+            On Error Resume Next
             Rs.CancelUpdate()
             Rs.Close()
             If Val(Sealed) = 0 Then
@@ -252,6 +254,7 @@ L1:
                 GoTo L0
             End If
         Else
+            If IsNothing(SK_NewMultiSeriesNoDAO) Then Err.Raise(Err.Number, Err.Source, Err.Description)
             Resume Next
         End If
     End Function
