@@ -137,7 +137,12 @@ Loop2:
 Loop1:
         ' Error 3022 means the key was taken first, so the reservation is retried with the next
         ' number.
-        If Err.Number = "3022" Then bb.CancelUpdate() : bb.Close() : GoTo Loop2
+        If Err.Number = "3022" Then
+            On Error GoTo -1
+            On Error Resume Next
+            bb.CancelUpdate() : bb.Close() : GoTo Loop2
+        End If
+        If IsNothing(SK_NewMultiSeriesNoDAO_SALE) Then Err.Raise(Err.Number, Err.Source, Err.Description)
         Resume Next
     End Function
 
