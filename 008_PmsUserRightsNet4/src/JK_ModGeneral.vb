@@ -1019,9 +1019,11 @@ Int_New:
             GoTo Int_New
         End If
 Err1:
-        ' Only this error number is retried, by the same rule as Int_New. Any other error resumes
-        ' at the statement after the one that raised it.
+        ' Only this error number is retried, by the same rule as Int_New. Any other error is raised
+        ' to the caller unless the number has already been reserved.
         If Err.Number = "-2147217887" Then
+            On Error GoTo -1
+            On Error Resume Next
             Rs.CancelUpdate()
             Rs.Close()
             If Val(Ct) = 0 Then
@@ -1085,6 +1087,7 @@ Err1:
                 GoTo Int_New
             End If
         Else
+            If IsNothing(SK_NewMultiIntSNo) Then Err.Raise(Err.Number, Err.Source, Err.Description)
             Resume Next
         End If
         Count = 0
@@ -1164,9 +1167,8 @@ Err1:
                     Movestep = Val(Vno2) - Val(Vno1) + 1
                 End If
             End While
-            ' A final linear scan of the narrowed range checks Vno1 up to, but not including,
-            ' Vno2.
-            While Val(Vno1) <> Val(Vno2)
+            ' A final linear scan of the narrowed range checks Vno1 up to and including Vno2.
+            While Val(Vno1) <= Val(Vno2)
                 Rs.Open("Select * From " & Tbl & " Where Val(" & Fd & ") = '" & Vno1 & "'", P_Cnn, ADODB.CursorTypeEnum.adOpenDynamic)
                 Cnt = Rs.RecordCount
                 If Cnt = 0 Then
@@ -1582,6 +1584,7 @@ Err1:
         UID1 = N.ComputerName
         Sk_MultiIntNoCreatable = True
         If Val(P_Nbox.Text) > 0 Then
+            Err.Clear()
             RS_N = New ADODB.Recordset
             ' When P_MTbl is given, the saved record is looked for there, while the key in XXX is
             ' still built from P_Tbl. P_Fd1 is compared with a bare number, so it must be a
@@ -1595,12 +1598,14 @@ Err1:
             End If
             T_Rcn = RS_N.RecordCount
             If Not RS_N Is Nothing Then RS_N.Close()
+            If Err.Number <> 0 Then Return False
 
             ' Number not saved yet: a reservation by any other workstation blocks it, whatever its
             ' age.
             If T_Rcn = 0 Then
                 T_Sno = P_Tbl & P_Nbox.Text
                 RS_N.Open("Select * From  XXX Where Sno = '" & Replace(T_Sno, "'", "''") & "'", P_Cnn, ADODB.CursorTypeEnum.adOpenDynamic)
+                If Err.Number <> 0 Then Return False
                 T_Rcn = RS_N.RecordCount
                 If T_Rcn > 0 Then
                     If RS_N.Fields("CL").Value.ToString <> "" Then
@@ -1615,6 +1620,7 @@ Err1:
             Else
                 T_Sno = P_Tbl & P_Nbox.Text
                 RS_N.Open("Select * From  XXX Where Sno = '" & Replace(T_Sno, "'", "''") & "'", P_Cnn, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
+                If Err.Number <> 0 Then Return False
                 T_Rcn = RS_N.RecordCount
                 If T_Rcn > 0 Then
                     If RS_N.Fields("CL").Value.ToString <> "" Then
@@ -1960,6 +1966,8 @@ Int_Retry:
         End If
 Err:
         If Err.Number = "-2147217887" Then
+            On Error GoTo -1
+            On Error Resume Next
             Rs.CancelUpdate()
             If Not Rs Is Nothing Then
                 Rs.Close()
@@ -2031,6 +2039,7 @@ Err:
                 GoTo Int_Retry
             End If
         Else
+            If IsNothing(SK_NewMultiSeriesNo) Then Err.Raise(Err.Number, Err.Source, Err.Description)
             Resume Next
         End If
         Count = 0
