@@ -46,7 +46,7 @@ Partial Public Class ReportEssNet
 		
 		
 		
-		If rs.RecordCount <= 0 Then Exit Function
+		If rs.RecordCount <= 0 Then cn.Close() : Exit Function
 		
 		'check acname
 		If acname > 0 Then
@@ -59,7 +59,7 @@ Partial Public Class ReportEssNet
 				Loop 
 			End If
 			' The account has no row in this plan, so its share is 0.
-			If rows = 0 Then TaxCal = 0 : Exit Function
+			If rows = 0 Then TaxCal = 0 : cn.Close() : Exit Function
 		End If
 		
 		
