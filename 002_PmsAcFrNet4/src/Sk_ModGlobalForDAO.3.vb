@@ -40,7 +40,7 @@ Partial Module Sk_ModGlobalForDAO
         MidVal = Len(Trim(P_Prf))
         MidVal = MidVal + 1
 
-        Dim Tbl_SC As Object = Replace(LTrim(RTrim(Tbl)) & "*", "'", "''")
+        Dim Tbl_SC As Object = Replace(LTrim(RTrim(Tbl)) & LTrim(RTrim(P_Prf)) & "*", "'", "''")
         V5 = Len(Trim(Tbl))
         ' Deleted numbers are stored as table name, then prefix, then number. For table "Bills"
         ' and prefix "INV", the digits start at 9.
@@ -177,7 +177,7 @@ Partial Module Sk_ModGlobalForDAO
         MidVal = Len(Trim(P_Prf))
         MidVal = MidVal + 1
 
-        Dim Tbl_SC As Object = Replace(LTrim(RTrim(Tbl)) & "*", "'", "''")
+        Dim Tbl_SC As Object = Replace(LTrim(RTrim(Tbl)) & LTrim(RTrim(P_Prf)) & "*", "'", "''")
         V5 = Len(Trim(Tbl))
         V5 = MidVal + V5
 
