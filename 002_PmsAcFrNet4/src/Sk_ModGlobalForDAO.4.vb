@@ -22,7 +22,7 @@ Partial Module Sk_ModGlobalForDAO
         SrNo1 = SrNo1 + 1
         Dim xTbl As Object
 
-        xTbl = LTrim(RTrim(Tbl)) & "*"
+        xTbl = LTrim(RTrim(Tbl)) & LTrim(RTrim(P_Prf)) & "*"
         Dim xFld As Object
         xFld = Len(Trim(Tbl))
 
