@@ -35,7 +35,7 @@ Partial Module Sk_ModGlobalForDAO
 
         Dim Fd1c, P_Prfc As Object
 
-        P_Prfc = LTrim(RTrim(Tbl)) & "*"
+        P_Prfc = LTrim(RTrim(Tbl)) & LTrim(RTrim(P_Prf)) & "*"
         Fd2c = Len(Trim(Tbl))
         ' Register entries are stored as table name & prefix & number, so their number starts
         ' later, e.g. Tbl "Sale" with prefix "INV" gives 8.
