@@ -158,4 +158,31 @@ Public Class Issue21VoucherScreenTests
         Dim g = CType(Modal.Ctl(P002Db.OpenForm("frmMailSmsSet"), "dgSmsMgtPhNoSetting"), AxMSHFlexGrid)
         Assert.Equal("RAM TRADERS|11|0", g.get_TextMatrix(1, 0) & "|" & g.get_TextMatrix(1, 1) & "|" & g.LeftCol)
     End Sub
+
+    <Fact>
+    Public Sub AVoucherBalancedInPaiseCanBeAccepted()
+        Dim t As New P002Db()
+        Dim f As Form = Open(t)
+        Line(f, "Dr", "RAM TRADERS", "0.10")
+        Line(f, "Dr", "RAM TRADERS", "0.20")
+        Line(f, "Cr", "CASH", "0.30")
+        Assert.Equal("0.30|0.30", Modal.Ctl(f, "Text6").Text & "|" & Modal.Ctl(f, "Text8").Text)
+        Assert.True(Modal.Ctl(f, "Command1").Enabled)
+        f.Dispose()
+    End Sub
+
+    ' Sk_MaskDateConversion (Module2.9) on the voucher date: a day past the month's end is
+    ' refused with a warning, not rolled over into the next month.
+    <Fact>
+    Public Sub VoucherDatePastTheMonthEndIsRefusedNotRolledOver()
+        Dim f As Form = Open(New P002Db())
+        Dim d As Control = Modal.Ctl(f, "Text2")
+        d.Text = "31/04/2026"
+        Dim e As New System.ComponentModel.CancelEventArgs()
+        P002Db.Answer(DialogResult.OK)
+        d.GetType().GetMethod("OnValidating", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(d, {e})
+        Assert.Equal("31/04/2026", d.Text)
+        Assert.True(e.Cancel)
+        f.Close()
+    End Sub
 End Class

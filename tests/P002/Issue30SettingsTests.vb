@@ -1,9 +1,14 @@
 Imports Xunit
 Imports AxMSHierarchicalFlexGridLib
 
-' Issue 30: the voucher-type master's entry types, and the SMS and mail setting windows' Accept,
-' each opened through its Main entry as the start opens it.
+' Issue 30: the voucher-type master's entry types, and the SMS and mail setting windows' Accept
+' and the SMS window's management persons, each opened through its Main entry as the start opens it.
 Public Class Issue30SettingsTests
+    Private Shared Function OpenSms(ByVal t As P002Db) As Form
+        t.M.pmsShowSmsSetting(t.Con, t.Db, "programmer")
+        Return P002Db.OpenForm("frmMailSmsSet")
+    End Function
+
     <Fact>
     Public Sub CrDrBothTypeWithTwoAccountsIsSavedAndReadBackTicked()
         Dim t As New P002Db("insert into groupaccount (groupaccno,groupname) values (16,'CASH IN HAND')",
@@ -31,8 +36,7 @@ Public Class Issue30SettingsTests
     <Fact>
     Public Sub SmsAndMailSettingsAcceptSaveWhatTheyShowOnReopening()
         Dim t As New P002Db("insert into party (pcode,pname) values (11,'RAM TRADERS')", "insert into party (pcode,pname) values (12,'SHYAM')")
-        t.M.pmsShowSmsSetting(t.Con, t.Db, "programmer")
-        Dim s As Form = P002Db.OpenForm("frmMailSmsSet")
+        Dim s As Form = OpenSms(t)
         For Each p As String() In {({"RAM TRADERS", "11"}), ({"SHYAM", "12"})}
             Modal.Ctl(s, "Txtmgtperson").Text = p(0)
             Modal.Ctl(s, "txtmgtPersonNo").Text = p(1)
@@ -44,8 +48,7 @@ Public Class Issue30SettingsTests
         CType(Modal.Ctl(s, "Command1"), Button).PerformClick()
         s.Close()
         Assert.Equal("http://sms.example.com/send|YES,NO,NO,NO", t.Value("select smsurl & '|' & smstomgt from mailsms"))
-        t.M.pmsShowSmsSetting(t.Con, t.Db, "programmer")
-        s = P002Db.OpenForm("frmMailSmsSet")
+        s = OpenSms(t)
         Dim g = CType(Modal.Ctl(s, "dgSmsMgtPhNoSetting"), AxMSHFlexGrid)
         Assert.Equal("RAM TRADERS|SHYAM|http://sms.example.com/send|True", g.get_TextMatrix(1, 0) & "|" & g.get_TextMatrix(2, 0) & "|" & Modal.Ctl(s, "txtSMSProviderUrl").Text & "|" & CType(Modal.Ctl(s, "Check5"), CheckBox).Checked)
         t.M.pmsShowMailSetting(t.Con, t.Db, "programmer")
@@ -58,5 +61,23 @@ Public Class Issue30SettingsTests
         m = P002Db.OpenForm("_Frm_MailSMS")
         Assert.Equal("ac@example.com|True", Modal.Ctl(m, "Text28").Text & "|" & CType(Modal.Ctl(m, "Option5"), RadioButton).Checked)
         m.Close()
+    End Sub
+
+    <Fact>
+    Public Sub DoubleClickOnAManagementPersonTakesThatRowOutNotTheLast()
+        Dim t As New P002Db("insert into party (pcode,pname) values (11,'RAM TRADERS')", "insert into party (pcode,pname) values (12,'SHYAM')",
+                            "insert into party (pcode,pname) values (13,'MOHAN')",
+                            "insert into parameter2 (fieldname1,filedvalue2) values ('MGTPERSONALFORSMS','11,12,13')")
+        Dim s As Form = OpenSms(t)
+        Dim g = CType(Modal.Ctl(s, "dgSmsMgtPhNoSetting"), AxMSHFlexGrid)
+        Dim rows = Function() String.Join("|", Enumerable.Range(1, g.Rows - 1).Select(Function(r) g.get_TextMatrix(r, 0)))
+        Assert.Equal("RAM TRADERS|SHYAM|MOHAN", rows())
+        ' A click on the first person, then the double-click takes it back into the boxes.
+        g.Row = 1
+        g.GetType().GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {EventArgs.Empty})
+        Assert.Equal("RAM TRADERS|11|SHYAM|MOHAN", Modal.Ctl(s, "Txtmgtperson").Text & "|" & Modal.Ctl(s, "txtmgtPersonNo").Text & "|" & rows())
+        P002Db.Key(Modal.Ctl(s, "txtmgtPersonNo"), ChrW(13))
+        Assert.Equal("SHYAM|MOHAN|RAM TRADERS", rows())
+        s.Close()
     End Sub
 End Class

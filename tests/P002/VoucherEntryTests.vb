@@ -26,6 +26,24 @@ Public Class VoucherEntryTests
         Return P002Db.OpenForm("Form7JK")
     End Function
 
+    ''' <summary>Ctrl+F opens the head/district split panel; the district and share go in with its Add button.</summary>
+    Private Shared Sub Split(ByVal f As Form, ByVal district As String, ByVal share As String)
+        P002Db.Key(f, Keys.Control Or Keys.F)
+        Modal.Ctl(f, "Combo6").Text = district
+        Modal.Ctl(f, "Text17").Text = share
+        CType(Modal.Ctl(f, "Command5"), Button).PerformClick()
+    End Sub
+
+    ''' <summary>Two open purchase bills of RAM TRADERS, 300 and 400.</summary>
+    Private Shared ReadOnly Bills() As String = {"insert into purchase (sno,sdate,gross,paid,pcode) values ('P1','2026-05-01',300,0,11)", "insert into purchase (sno,sdate,gross,paid,pcode) values ('P2','2026-06-01',400,0,11)"}
+
+    ''' <summary>Adjust All in the bill window of the Adjust button.</summary>
+    Private Shared Sub AdjustAll(ByVal f As Form)
+        Modal.WhenShown("Sk_FrmAdjustBillJK", Sub(w) CType(Modal.Ctl(w, "Command3"), Button).PerformClick())
+        Modal.Ctl(f, "Command7").Enabled = True
+        CType(Modal.Ctl(f, "Command7"), Button).PerformClick()
+    End Sub
+
     <Fact>
     Public Sub VoucherIsAddedReadBackModifiedAndDeletedIntoTheRecycleBin()
         Dim t As New P002Db()
@@ -58,18 +76,34 @@ Public Class VoucherEntryTests
 
     <Fact>
     Public Sub AdjustButtonSpreadsThePaymentOverTheOpenPurchaseBills()
-        Dim t As New P002Db("insert into purchase (sno,sdate,gross,paid,pcode) values ('P1','2026-05-01',300,0,11)", "insert into purchase (sno,sdate,gross,paid,pcode) values ('P2','2026-06-01',400,0,11)")
+        Dim t As New P002Db(Bills)
         Dim f As Form = Open(t)
         Dim vno As String = Modal.Ctl(f, "Text1").Text
         Lines(f, "500")
-        ' Adjust All in the bill window, then Accept.
-        Modal.WhenShown("Sk_FrmAdjustBillJK", Sub(w) CType(Modal.Ctl(w, "Command3"), Button).PerformClick())
-        Modal.Ctl(f, "Command7").Enabled = True
-        CType(Modal.Ctl(f, "Command7"), Button).PerformClick()
+        AdjustAll(f)
         Assert.Equal("P1,P2::300,200::4,4::Purchase,Purchase", Modal.Ctl(f, "LabelAdj").Text)
         Click(f, "Command1")
         Assert.Equal("200", t.Value("select amount from adjustvalue where fromno='" & vno & "' and tono='P2' and type=4"))
         Assert.Equal("300", t.Value("select paid from purchase where sno='P1'"))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub VoucherReadBackKeepsEveryAdjustedBillAmount()
+        Dim t As New P002Db(Bills)
+        Dim f As Form = Open(t)
+        Dim vno As String = Modal.Ctl(f, "Text1").Text
+        Lines(f, "500")
+        AdjustAll(f)
+        Click(f, "Command1")
+        ' The number typed again reads the voucher back with both bills and their amounts.
+        Modal.Ctl(f, "Text1").Text = vno
+        Assert.Equal("&Modify", Modal.Ctl(f, "Command1").Text)
+        Assert.Equal("P1,P2::300,200::4,4::Purchase,Purchase", Modal.Ctl(f, "LabelAdj").Text)
+        ' Modify reverses and saves the same adjustments again: the bills stay as they were.
+        Click(f, "Command1")
+        Assert.Equal("300|200", t.Value("select paid from purchase where sno='P1'") & "|" & t.Value("select paid from purchase where sno='P2'"))
+        Assert.Equal("300", t.Value("select amount from adjustvalue where fromno='" & vno & "' and tono='P1' and type=4"))
         f.Close()
     End Sub
 
@@ -79,17 +113,28 @@ Public Class VoucherEntryTests
         Dim f As Form = Open(t)
         Dim vno As String = Modal.Ctl(f, "Text1").Text
         Lines(f, "500")
-        ' Ctrl+F opens the split panel; the district and share go in with its Add button.
-        P002Db.Key(f, Keys.Control Or Keys.F)
-        Modal.Ctl(f, "Combo6").Text = "NORTH  5"
-        Modal.Ctl(f, "Text17").Text = "60"
-        CType(Modal.Ctl(f, "Command5"), Button).PerformClick()
+        Split(f, "NORTH  5", "60")
         Assert.Equal("60", Modal.Ctl(f, "Text18").Text)
         Click(f, "Command1")
         Assert.Equal("60", t.Value("select headper from voucherheadadj where mno='" & vno & "' and districtno=5"))
         Modal.Ctl(f, "Text1").Text = vno
         Assert.Equal("NORTH  5", CType(Modal.Ctl(f, "List1"), ListBox).Items(0))
         f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub DoubleClickOnASplitLineTakesItBackAndKeepsTheVoucherNumber()
+        Dim t As New P002Db("insert into district (districtno,districtname) values (5,'NORTH')")
+        Dim f As Form = Open(t)
+        Dim vno As String = Modal.Ctl(f, "Text1").Text
+        Split(f, "NORTH  5", "60")
+        Modal.Ctl(f, "Text17").Text = ""
+        Dim l As ListBox = CType(Modal.Ctl(f, "List1"), ListBox)
+        l.SelectedIndex = 0
+        GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(l, {EventArgs.Empty})
+        Assert.Equal(vno, Modal.Ctl(f, "Text1").Text)
+        Assert.Equal("60|NORTH  5|0", Modal.Ctl(f, "Text17").Text & "|" & Modal.Ctl(f, "Combo6").Text & "|" & l.Items.Count)
+        f.Dispose()
     End Sub
 
     <Fact>
