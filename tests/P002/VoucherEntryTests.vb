@@ -85,17 +85,6 @@ Public Class VoucherEntryTests
         Click(f, "Command1")
         Assert.Equal("200", t.Value("select amount from adjustvalue where fromno='" & vno & "' and tono='P2' and type=4"))
         Assert.Equal("300", t.Value("select paid from purchase where sno='P1'"))
-        f.Close()
-    End Sub
-
-    <Fact>
-    Public Sub VoucherReadBackKeepsEveryAdjustedBillAmount()
-        Dim t As New P002Db(Bills)
-        Dim f As Form = Open(t)
-        Dim vno As String = Modal.Ctl(f, "Text1").Text
-        Lines(f, "500")
-        AdjustAll(f)
-        Click(f, "Command1")
         ' The number typed again reads the voucher back with both bills and their amounts.
         Modal.Ctl(f, "Text1").Text = vno
         Assert.Equal("&Modify", Modal.Ctl(f, "Command1").Text)
