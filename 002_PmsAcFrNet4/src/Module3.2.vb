@@ -300,7 +300,6 @@ pagecheck:
                 End If
 
             End If
-aa:
         Next
 
         ' After printing, entries 1 to GrdPrint of dclick are set to -1.

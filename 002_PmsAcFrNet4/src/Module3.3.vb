@@ -465,7 +465,6 @@ LN9:
 					Print(1, Chr(15))
 				End If
 			End If
-LN10: 
 		Next rc
 		PrintLine(1, TAB(1), Chr(18) & New String("-", ps))
 		Print(1, Chr(18))

@@ -348,7 +348,6 @@ pagecheck:
                 End If
 
             End If
-outerloop:
         Next j
 
         PrintLine(1, TAB(1), Chr(18) & New String("-"c, y))

@@ -305,7 +305,7 @@ pagecheck:
                     Print(1, Chr(15))
                 End If
             End If
-Line1:  Next i
+        Next i
         For J = 1 To Module2.GrdPrint Step 1
             dclick(J) = True
         Next J

@@ -437,7 +437,6 @@ sepline:
                     Print(1, Chr(15))
                 End If
             End If
-mellerex:
         Next
         ' The closing rule and the footer are printed in normal pitch.
         PrintLine(1, Tab(4), "" & Chr(18) & "" & New String("-", length))

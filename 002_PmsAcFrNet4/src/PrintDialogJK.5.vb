@@ -374,7 +374,6 @@ pagecheck:
                 If printmode = 1 Then Print(1, Chr(18))
                 If printmode = 2 Then Print(1, Chr(15))
             End If
-Printbrk:
         Next
         PrintLine(1, TAB(4), Chr(18) & New String("-", sizex))
         Print(1, Chr(18))
