@@ -180,7 +180,7 @@ Public Class Issue21VoucherScreenTests
         d.Text = "31/04/2026"
         Dim e As New System.ComponentModel.CancelEventArgs()
         P002Db.Answer(DialogResult.OK)
-        d.GetType().GetMethod("OnValidating", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(d, {e})
+        P002Db.Raise(d, "OnValidating", e)
         Assert.Equal("31/04/2026", d.Text)
         Assert.True(e.Cancel)
         f.Close()

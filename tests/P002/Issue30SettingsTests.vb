@@ -74,7 +74,7 @@ Public Class Issue30SettingsTests
         Assert.Equal("RAM TRADERS|SHYAM|MOHAN", rows())
         ' A click on the first person, then the double-click takes it back into the boxes.
         g.Row = 1
-        g.GetType().GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {EventArgs.Empty})
+        P002Db.Raise(g, "OnDoubleClick", EventArgs.Empty)
         Assert.Equal("RAM TRADERS|11|SHYAM|MOHAN", Modal.Ctl(s, "Txtmgtperson").Text & "|" & Modal.Ctl(s, "txtmgtPersonNo").Text & "|" & rows())
         P002Db.Key(Modal.Ctl(s, "txtmgtPersonNo"), ChrW(13))
         Assert.Equal("SHYAM|MOHAN|RAM TRADERS", rows())

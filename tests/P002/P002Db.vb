@@ -43,7 +43,12 @@ Friend Class P002Db
     Public Shared Sub Key(ByVal c As Control, ByVal k As Object)
         Dim name As String = If(TypeOf k Is Char, "OnKeyPress", "OnKeyDown")
         Dim args As Object = If(TypeOf k Is Char, CObj(New KeyPressEventArgs(CChar(k))), New KeyEventArgs(CType(k, Keys)))
-        c.GetType().GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {args})
+        Raise(c, name, args)
+    End Sub
+
+    ''' <summary>Calls a control's protected On... method, as the event would (OnDoubleClick, OnValidating, ...).</summary>
+    Public Shared Sub Raise(ByVal c As Control, ByVal method As String, ByVal args As Object)
+        c.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {args})
     End Sub
 
     Public Shared Function OpenForm(ByVal name As String) As Form

@@ -34,16 +34,6 @@ Public Class VoucherEntryTests
         CType(Modal.Ctl(f, "Command5"), Button).PerformClick()
     End Sub
 
-    ''' <summary>Two open purchase bills of RAM TRADERS, 300 and 400.</summary>
-    Private Shared ReadOnly Bills() As String = {"insert into purchase (sno,sdate,gross,paid,pcode) values ('P1','2026-05-01',300,0,11)", "insert into purchase (sno,sdate,gross,paid,pcode) values ('P2','2026-06-01',400,0,11)"}
-
-    ''' <summary>Adjust All in the bill window of the Adjust button.</summary>
-    Private Shared Sub AdjustAll(ByVal f As Form)
-        Modal.WhenShown("Sk_FrmAdjustBillJK", Sub(w) CType(Modal.Ctl(w, "Command3"), Button).PerformClick())
-        Modal.Ctl(f, "Command7").Enabled = True
-        CType(Modal.Ctl(f, "Command7"), Button).PerformClick()
-    End Sub
-
     <Fact>
     Public Sub VoucherIsAddedReadBackModifiedAndDeletedIntoTheRecycleBin()
         Dim t As New P002Db()
@@ -76,11 +66,14 @@ Public Class VoucherEntryTests
 
     <Fact>
     Public Sub AdjustButtonSpreadsThePaymentOverTheOpenPurchaseBills()
-        Dim t As New P002Db(Bills)
+        Dim t As New P002Db("insert into purchase (sno,sdate,gross,paid,pcode) values ('P1','2026-05-01',300,0,11)", "insert into purchase (sno,sdate,gross,paid,pcode) values ('P2','2026-06-01',400,0,11)")
         Dim f As Form = Open(t)
         Dim vno As String = Modal.Ctl(f, "Text1").Text
         Lines(f, "500")
-        AdjustAll(f)
+        ' Adjust All in the bill window, then Accept.
+        Modal.WhenShown("Sk_FrmAdjustBillJK", Sub(w) CType(Modal.Ctl(w, "Command3"), Button).PerformClick())
+        Modal.Ctl(f, "Command7").Enabled = True
+        CType(Modal.Ctl(f, "Command7"), Button).PerformClick()
         Assert.Equal("P1,P2::300,200::4,4::Purchase,Purchase", Modal.Ctl(f, "LabelAdj").Text)
         Click(f, "Command1")
         Assert.Equal("200", t.Value("select amount from adjustvalue where fromno='" & vno & "' and tono='P2' and type=4"))
@@ -120,7 +113,7 @@ Public Class VoucherEntryTests
         Modal.Ctl(f, "Text17").Text = ""
         Dim l As ListBox = CType(Modal.Ctl(f, "List1"), ListBox)
         l.SelectedIndex = 0
-        GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(l, {EventArgs.Empty})
+        P002Db.Raise(l, "OnDoubleClick", EventArgs.Empty)
         Assert.Equal(vno, Modal.Ctl(f, "Text1").Text)
         Assert.Equal("60|NORTH  5|0", Modal.Ctl(f, "Text17").Text & "|" & Modal.Ctl(f, "Combo6").Text & "|" & l.Items.Count)
         f.Dispose()
