@@ -89,9 +89,8 @@ Partial Module Sk_ModGlobalForDAO
                 TempDate = "Select SNO as sv FROM INVMAXNO where itype='SALE'"
                 rs = P_Db.OpenRecordset(TempDate, DAO.RecordsetTypeEnum.dbOpenDynaset)
             Else
-                ' The trailing "*" makes Like match every series that starts with BillSeries. "A"
-                ' matches both "A" and "AB", and only the first row's sno is read.
-                TempDate = "Select sno as sv From invmaxno Where ITYPE='SALE' AND seriesn Like '" & Replace(MySeriesNoBillS, "'", "''") & "'"
+                ' Only the row of this exact series is read, so "A" does not match "AB".
+                TempDate = "Select sno as sv From invmaxno Where ITYPE='SALE' AND seriesn = '" & Replace(BillSeries, "'", "''") & "'"
                 rs = P_Db.OpenRecordset(TempDate, DAO.RecordsetTypeEnum.dbOpenDynaset)
             End If
 
@@ -150,9 +149,9 @@ Partial Module Sk_ModGlobalForDAO
                 End If
 
                 If EditFlag = False Then
-                    ' This deletes temporary invoices whose number is neither reserved in XXX nor
-                    ' saved in sale on Dt. The # date literal must be in MM/dd/yyyy form.
-                    TempDate = "delete * from tempinvoice where invno not in (select no from xxx where itype='SALE') and invno not in (select invno from sale where invdate=#" & VB6.Format(Dt, "MM/dd/yyyy") & "#)"
+                    ' This deletes temporary sale invoices whose number is neither reserved in XXX
+                    ' nor saved in sale.
+                    TempDate = "delete * from tempinvoice where itype='SALE' and invno not in (select no from xxx where name='" & Tbl & "') and invno not in (select invno from sale)"
                     P_Db.Execute(TempDate)
                 End If
                 asPrepairTempInvoice("SALE", CStr(Sno), BillSeries, (P_Date), "ADD")
@@ -172,7 +171,7 @@ L3:
         '*****This part Adds Series NO in XXX if that Series no is already editied in
         '*****Sale or RS SALE
         If Val(MSeriesEdit) = 0 Then
-            TempDate = "Select sno as sv from invmaxno Where itype='SALE' AND SERIESN Like '" & Replace(MySeriesNoBillS, "'", "''") & "'"
+            TempDate = "Select sno as sv from invmaxno Where itype='SALE' AND SERIESN = '" & Replace(BillSeries, "'", "''") & "'"
             rs = P_Db.OpenRecordset(TempDate, DAO.RecordsetTypeEnum.dbOpenDynaset)
             If rs.Fields(0).Value <> "" Then
                 myseriresNO = rs.Fields(0).Value
@@ -245,7 +244,7 @@ Error_Handler:
                 '*****This part Adds Series NO in XXX if that Series no is already editied in
                 '*****Sale or RS SALE
                 If Val(MSeriesEdit) = 0 Then
-                    TempDate = "Select SNO as sv From invmaxno Where itype='SALE' AND seriesn Like '" & Replace(MySeriesNoBillS, "'", "''") & "'"
+                    TempDate = "Select SNO as sv From invmaxno Where itype='SALE' AND seriesn = '" & Replace(BillSeries, "'", "''") & "'"
                     rs = P_Db.OpenRecordset(TempDate, DAO.RecordsetTypeEnum.dbOpenDynaset)
                     If rs.Fields("sv").Value <> "" Then
                         myseriresNO = rs.Fields("sv").Value
@@ -288,6 +287,7 @@ Error_Handler:
                     rs.Fields("loggedinuser").Value = LoginOperator 'To Save Logged In User In DataBase Field
                     rs.Fields("windowid").Value = asWindowID 'To Save Window ID
                     If SK_StrSnoExistDAO(MySeriesNo, "Sno", "XXX", P_Db) = False Then
+                        On Error GoTo -1
                         On Error GoTo Error_Handler
                         rs.Update()
                         SK_NewMultiSeriesNoDAO_SeriesSALE = LTrim(RTrim(CStr(Sno)))
@@ -301,11 +301,11 @@ Error_Handler:
                     Else
                         rs.CancelUpdate()
                         rs.Close()
-                        GoTo L3
+                        Resume L3
                     End If
                 Else
                     rs.Close()
-                    GoTo L3
+                    Resume L3
                 End If
             Case 3159
                 ' Resume runs the failing statement again.
@@ -358,9 +358,9 @@ Error_Handler:
                 rs.Delete()
             End If
             If TS = False Then
-                ' This removes the temporary invoice for the released number, but only when that
-                ' number is neither reserved in XXX nor saved in sale.
-                S = "delete * from tempinvoice where invno not in (select no from xxx where itype='SALE') and invno not in (select invno from sale where INVNO='" & Replace(SnoV, "'", "''") & "') AND INVNO='" & Replace(SnoV, "'", "''") & "'"
+                ' This removes the temporary sale invoice for the released number, but only when
+                ' that number is neither reserved in XXX nor saved in sale.
+                S = "delete * from tempinvoice where itype='SALE' and invno not in (select no from xxx where name='" & Replace(Tbl, "'", "''") & "') and invno not in (select invno from sale where INVNO='" & Replace(SnoV, "'", "''") & "') AND INVNO='" & Replace(SnoV, "'", "''") & "'"
                 P_Db.Execute(S)
             End If
         End If
