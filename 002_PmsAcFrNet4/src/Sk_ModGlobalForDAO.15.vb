@@ -92,6 +92,7 @@ Partial Module Sk_ModGlobalForDAO
 
         Dim oldRecCnt As Object
         oldRecCnt = rsTOUT.RecordCount
+        rsTOUT.Close()
 
         ' At most two rows come back, so this only exits when the span is that small. For example,
         ' 5 and 6 give a span of 2 with two rows, which leaves no number in between to scan.
@@ -117,6 +118,7 @@ Partial Module Sk_ModGlobalForDAO
 			
 			RsXXX = Db.OpenRecordset(strSQL)
 			myRecCount = RsXXX.RecordCount
+			RsXXX.Close()
 			
 			
 			' The counter moves on before the lock check, but mmyStr still holds the candidate
@@ -139,6 +141,7 @@ Partial Module Sk_ModGlobalForDAO
                         Exit Function
                     End If
                 End If
+                myRStemp.Close()
 			End If
 		End While
 		
@@ -249,7 +252,7 @@ Partial Module Sk_ModGlobalForDAO
                 SnoQuery = "Select SNO as sv FROM INVMAXNO where itype='TOUT'"
                 rsSno = P_Db.OpenRecordset(SnoQuery)
             Else
-                SnoQuery = "Select sno as sv From invmaxno Where ITYPE='TOUT' AND seriesn Like '" & Replace(strQuery, "'", "''") & "'"
+                SnoQuery = "Select sno as sv From invmaxno Where ITYPE='TOUT' AND seriesn = '" & Replace(BillSeries, "'", "''") & "'"
                 rsSno = P_Db.OpenRecordset(SnoQuery)
             End If
             If rsSno.Fields(0).Value <> "" Then
@@ -271,12 +274,13 @@ Partial Module Sk_ModGlobalForDAO
 
         mTempStrSno = "transferout" & MyCstr
 
-        ' Numbers already held as temporary invoices are skipped. "TO42" has "TO" removed, leaving
+        ' Numbers already held as temporary invoices or already issued are skipped. "TO42" has "TO" removed, leaving
         ' 42, and becomes "TO43".
         While True
-            rsQuery = "select csno from tempinvoicetout where invno ='" & Replace(CStr(MyCstr), "'", "''") & "'"
+            rsQuery = "select csno from tempinvoicetout where invno ='" & Replace(CStr(MyCstr), "'", "''") & "' union select csno from transferout where invno ='" & Replace(CStr(MyCstr), "'", "''") & "'"
             rsTOUT = Db.OpenRecordset(rsQuery)
             myCount = rsTOUT.RecordCount
+            rsTOUT.Close()
 
             If myCount > 0 Then
                 mgetNumbr = Val(Replace(MyCstr, BillSeries, "")) + 1
@@ -347,7 +351,7 @@ R1:
 
         If Val(mNumbr) = 0 Then
 
-            SnoQuery = "Select sno as sv from invmaxno Where itype='TOUT' AND SERIESN Like '" & Replace(strQuery, "'", "''") & "'"
+            SnoQuery = "Select sno as sv from invmaxno Where itype='TOUT' AND SERIESN = '" & Replace(BillSeries, "'", "''") & "'"
             rsSno = P_Db.OpenRecordset(SnoQuery)
 
             If rsSno.Fields(0).Value <> "" Then
@@ -440,13 +444,14 @@ DuplicateError:
         ' Only duplicate-key failures are retried. Any other error carries on with the statement
         ' after the one that failed.
         If Err.Number <> "3022" Then Resume Next
+        On Error GoTo -1
         RsXXX.CancelUpdate()
 
         RsXXX.Close()
 
         If Val(mNumbr) = 0 Then
 
-            SnoQuery = "Select SNO as sv From invmaxno Where itype='TOUT' AND seriesn Like '" & Replace(strQuery, "'", "''") & "'"
+            SnoQuery = "Select SNO as sv From invmaxno Where itype='TOUT' AND seriesn = '" & Replace(BillSeries, "'", "''") & "'"
             rsSno = P_Db.OpenRecordset(SnoQuery)
 
             If rsSno.Fields("sv").Value <> "" Then
