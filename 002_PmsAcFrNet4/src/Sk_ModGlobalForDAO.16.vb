@@ -82,12 +82,15 @@ Partial Module Sk_ModGlobalForDAO
                     Loop
                 Else
                     ' If the current number was not found, the last record is used.
-                    If Not rs.EOF Then
+                    If Not rs.NoMatch Then
                         rs.MovePrevious()
                     Else
                         rs.MoveLast()
                     End If
                 End If
+            End If
+            If rs.BOF And Not rs.EOF Then
+                rs.MoveFirst()
             End If
             If Not rs.EOF = True Then
                 If LTrim(RTrim(Dfd)) = "" Then
@@ -246,6 +249,11 @@ Partial Module Sk_ModGlobalForDAO
 ' Any error above lands here. The last row of rs becomes the target and the same date rule is
 ' applied, so Dfd must be checked before reading the Mdt column.
 L4:
+        If rs Is Nothing Then Exit Function
+        If rs.BOF And rs.EOF Then
+            rs.Close()
+            Exit Function
+        End If
         rs.MoveLast()
         If Not rs.EOF = True Then
             If Not LTrim(RTrim(Dfd)) = "" Then
