@@ -152,7 +152,7 @@ ErrPart:
                   "WHERE Format(" & Dfd & ",'dd/MM/yyyy') = '" & Replace(P_Date & "", "'", "''") & "' And " & Fd & " Like '" & Msno & "' ) union all select 1 as gapstart,1 as gapstart1 from " & Tbl & " WHERE not EXISTS ( select Val(Mid(" & Fd & "," & Pfx & ")) from " & Tbl & " Where " & Fd & " Like '" & Msno & "' AND Val(Mid(" & Fd & "," & Pfx & "))=1))  AS gaps", P_Cnn, 3, -1)
             ' With no candidate on P_Date, the date moves to the latest one holding this prefix
             ' and the query is retried. With no dated row at all, scanning starts from 1.
-            If xRsc.Fields(0).Value <> "" Then
+            If IsDBNull(xRsc.Fields(0).Value) = False Then
                 L = xRsc.Fields(0).Value
                 XStr1 = xRsc.Fields(1).Value
                 GoTo NoMissingFoundOrStartFromThisNo
