@@ -78,7 +78,7 @@ Function Sk_SetModifyRights(ByRef P_Frm As Object, Optional ByRef P_Type As Inte
                 ElseIf ctrlTag = "" And VB.InStr(c.text, "Delete") > 0 Then
                     c.Enabled = True
                 End If
-                If InStr(ctrlTag, "ok") > 0 And InStr(c.text, "ok") > 0 Then
+                If InStr(ctrlTag, "ok") > 0 And InStr(1, c.text, "ok", VB.CompareMethod.Text) > 0 Then
                     If VB.InStr(ctrlTag, "ok") > 0 Then
                         If P_Type = 0 Then
                             c.Enabled = False
@@ -176,8 +176,8 @@ Function Sk_SetModifyRights(ByRef P_Frm As Object, Optional ByRef P_Type As Inte
                                 End If
                             End If
                         End If
-                        rsDaysModify.Close()
                     End If
+                    rsDaysModify.Close()
                 End If
             End If
         ElseIf TypeOf c Is AxMSHierarchicalFlexGridLib.AxMSHFlexGrid Then
