@@ -22,17 +22,20 @@ Partial Module Sk_ModGlobalForDAO
             varb = Rs1.RecordCount
             If varb > 0 Then
                 value = Rs1.Fields("pcode").Value
-                Rs1.Close()
-                ' val() compares numerically, so "10" beats "9".
-                Rs1 = Db.OpenRecordset("SELECT max(val(mopno))as MN FROM voucher INNER JOIN voucherdetail ON voucher.mno = voucherdetail.mno WHERE voucherdetail.pcode = " & LTrim(Str(Val(value))) & " and acctype = 'Cr'", 2)
-                varb = 0
-                varb = Rs1.RecordCount
-                If varb > 0 Then
-                    ' For example, a highest cheque of 105 returns 106.
-                    ReturnCheQueNoForVoucher = Val(Rs1.Fields("Mn").Value)
-                    ReturnCheQueNoForVoucher = ReturnCheQueNoForVoucher + 1
-                End If
             End If
+            Rs1.Close()
+        End If
+        If Not IsNothing(value) Then
+            ' val() compares numerically, so "10" beats "9".
+            Rs1 = Db.OpenRecordset("SELECT max(val(mopno))as MN FROM voucher INNER JOIN voucherdetail ON voucher.mno = voucherdetail.mno WHERE voucherdetail.pcode = " & LTrim(Str(Val(value))) & " and acctype = 'Cr'", 2)
+            varb = 0
+            varb = Rs1.RecordCount
+            If varb > 0 Then
+                ' For example, a highest cheque of 105 returns 106.
+                ReturnCheQueNoForVoucher = Val(Rs1.Fields("Mn").Value)
+                ReturnCheQueNoForVoucher = ReturnCheQueNoForVoucher + 1
+            End If
+            Rs1.Close()
         End If
     End Function
 End Module
