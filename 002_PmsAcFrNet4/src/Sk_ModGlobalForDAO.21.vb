@@ -192,7 +192,7 @@ Partial Module Sk_ModGlobalForDAO
 		End If
 		' Row 0 holds the headings, row 1 the opening balance, and row 2 the first entry. Each
 		' entry adds a row before writing, so Rows always stays Ro + 1.
-		CO = 8
+		CO = 9
 		TargetGrid.Rows = 3
 		TargetGrid.Cols = CO
 		TargetGrid.FixedCols = 0
@@ -234,6 +234,7 @@ Partial Module Sk_ModGlobalForDAO
 		TargetGrid.set_ColWidth(5, 2000)
 		TargetGrid.set_ColWidth(6, 3000)
 		TargetGrid.set_ColWidth(7, 3000)
+		TargetGrid.set_TextMatrix(0, 8, "Payment Detail")
 		' The opening balance is dropening minus cropening, with a positive value meaning debit.
 		' The sum is Null when either column is Null, and that case gives 0.
 		OpeningRec = Db.OpenRecordset("select sum(dropening-cropening) as pp1 from party where pcode = " & LTrim(RTrim(Str(Party))), RecordsetTypeEnum.dbOpenDynaset)
@@ -327,9 +328,9 @@ Partial Module Sk_ModGlobalForDAO
                         Mytable3.Seek("=", 6)
                         TargetGrid.set_TextMatrix(Ro, 1, "To -  " & LTrim(RTrim(Mytable3.Fields("pname").Value)) & " " & VB6.Format(Str(.Fields("gross").Value), "#########0.00"))
                         TargetGrid.set_TextMatrix(Ro, 2, "DBT - " & LTrim(RTrim(Str(.Fields("creditno").Value))))
-                        TargetGrid.set_TextMatrix(Ro, 4, VB6.Format(.Fields("gross").Value, "########0.00"))
+                        TargetGrid.set_TextMatrix(Ro, 3, VB6.Format(.Fields("gross").Value, "########0.00"))
                         GrndTot2 = GrndTot2 + .Fields("gross").Value
-                        TargetGrid.set_TextMatrix(Ro, 3, "")
+                        TargetGrid.set_TextMatrix(Ro, 4, "")
                         ' A debit note adds its gross to the running balance and to GrndTot2.
                         TopBal = TopBal + .Fields("gross").Value
                         If TopBal > 0 Then
@@ -496,6 +497,7 @@ Partial Module Sk_ModGlobalForDAO
                                     ' If no line matches, PartyRec has no current row, the read
                                     ' fails, and Particulars stays blank.
                                     TargetGrid.set_TextMatrix(Ro, 1, "To " + PartyRec.p2str)
+                                    PartyRec.Close()
                                     TargetGrid.set_TextMatrix(Ro, 4, "")
                                     GrndTot2 = GrndTot2 + .Fields("dramount").Value
                                     TargetGrid.set_TextMatrix(Ro, 3, VB6.Format(.Fields("dramount").Value, "########0.00"))
@@ -511,6 +513,7 @@ Partial Module Sk_ModGlobalForDAO
                                             PartyRec = Db.OpenRecordset("select " + Temp3 + ".partycode,party.pname as p2str from " + [file] + "." + Temp3 + " inner join party on " + Temp3 + ".partycode = party.pcode where mno ='" + Replace(LTrim(tmpStr), "'", "''") + "' and ucase(acctype) = 'CR' order by autoinc ", RecordsetTypeEnum.dbOpenDynaset)
                                         End If
                                         TargetGrid.set_TextMatrix(Ro, 1, "By " + PartyRec.p2str)
+                                        PartyRec.Close()
                                         TargetGrid.set_TextMatrix(Ro, 4, VB6.Format(.Fields("cramount").Value, "########0.00"))
                                         GrndTot1 = GrndTot1 + .Fields("cramount").Value
                                         TargetGrid.set_TextMatrix(Ro, 3, "")
@@ -535,6 +538,7 @@ Partial Module Sk_ModGlobalForDAO
                                             TargetGrid.set_TextMatrix(Ro, 8, "No. " & LTrim(RTrim(NarrRec.Fields("mopno").Value)) & " Dt." & VB6.Format(NarrRec.Fields("mopdate").Value, "DD/MM/YY") & ", " & LTrim(RTrim(NarrRec.Fields("moppay").Value)) & ", " & LTrim(RTrim(NarrRec.Fields("mopbank").Value)) & " C. Dt." & VB6.Format(NarrRec.Fields("cleardate").Value, "DD/mm/YY"))
                                         End If
                                     End If
+                                    NarrRec.Close()
                                 Else
                                     ' Footer lines have no header table, so their own remarks
                                     ' field serves as the narration.
@@ -568,6 +572,7 @@ Partial Module Sk_ModGlobalForDAO
                                             TmpRec4.MoveNext()
                                         Loop 
                                     End If
+                                    TmpRec4.Close()
                                     TmpRec4 = Db.OpenRecordset("select adjustvalue.* from adjustvalue where (type = 15 ) and totype = 'Opening' and fromno ='" & Replace(LTrim(.Fields("mno").Value), "'", "''") & "'", RecordsetTypeEnum.dbOpenDynaset)
                                     If TmpRec4.RecordCount > 0 Then
                                         TmpRec4.MoveFirst()
@@ -580,6 +585,7 @@ Partial Module Sk_ModGlobalForDAO
                                             TmpRec4.MoveNext()
                                         Loop 
                                     End If
+                                    TmpRec4.Close()
                                     TmpRec4 = Db.OpenRecordset("select adjustvalue.* from adjustvalue where (type = 15 ) and totype = 'TransferOut' and fromno ='" & Replace(LTrim(.Fields("mno").Value), "'", "''") & "'", RecordsetTypeEnum.dbOpenDynaset)
                                     If TmpRec4.RecordCount > 0 Then
                                         TmpRec4.MoveFirst()
@@ -593,6 +599,7 @@ Partial Module Sk_ModGlobalForDAO
                                         Loop 
                                     End If
                                     'Adjust received From This
+                                    TmpRec4.Close()
                                     TmpRec4 = Db.OpenRecordset("select adjustvalue.* from adjustvalue where (type = 11)  and tono ='" & Replace(LTrim(.Fields("mno").Value), "'", "''") & "'", RecordsetTypeEnum.dbOpenDynaset)
                                     ' This group works the other way round: it finds rows whose
                                     ' tono is this receipt and lists their fromno.
@@ -621,6 +628,7 @@ Partial Module Sk_ModGlobalForDAO
                                             TmpRec4.MoveNext()
                                         Loop 
                                     End If
+                                    TmpRec4.Close()
                                     TmpRec4 = Db.OpenRecordset("select adjustvalue.* from adjustvalue where (type = 4 ) and totype = 'TransferIn' and fromno ='" & Replace(LTrim(.Fields("mno").Value), "'", "''") & "'", RecordsetTypeEnum.dbOpenDynaset)
                                     If TmpRec4.RecordCount > 0 Then
                                         TmpRec4.MoveFirst()
@@ -633,6 +641,7 @@ Partial Module Sk_ModGlobalForDAO
                                             TmpRec4.MoveNext()
                                         Loop 
                                     End If
+                                    TmpRec4.Close()
                                     TmpRec4 = Db.OpenRecordset("select adjustvalue.* from adjustvalue where (type = 4 ) and totype = 'Journal' and fromno ='" & Replace(LTrim(.Fields("mno").Value), "'", "''") & "'", RecordsetTypeEnum.dbOpenDynaset)
                                     If TmpRec4.RecordCount > 0 Then
                                         TmpRec4.MoveFirst()
@@ -645,6 +654,7 @@ Partial Module Sk_ModGlobalForDAO
                                             TmpRec4.MoveNext()
                                         Loop 
                                     End If
+                                    TmpRec4.Close()
                                     TmpRec4 = Db.OpenRecordset("select adjustvalue.* from adjustvalue where (type = 4 ) and totype = 'Opening' and fromno ='" & Replace(LTrim(.Fields("mno").Value), "'", "''") & "'", RecordsetTypeEnum.dbOpenDynaset)
                                     If TmpRec4.RecordCount > 0 Then
                                         TmpRec4.MoveFirst()
@@ -671,6 +681,7 @@ Partial Module Sk_ModGlobalForDAO
                                             TmpRec4.MoveNext()
                                         Loop 
                                     End If
+                                    TmpRec4.Close()
                                     TmpRec4 = Db.OpenRecordset("select adjustvalue.* from adjustvalue where (type = 21 ) and totype = 'TransferIn' and fromno ='" & Replace(LTrim(.Fields("mno").Value), "'", "''") & "'", RecordsetTypeEnum.dbOpenDynaset)
                                     If TmpRec4.RecordCount > 0 Then
                                         TmpRec4.MoveFirst()
@@ -684,6 +695,7 @@ Partial Module Sk_ModGlobalForDAO
                                             TmpRec4.MoveNext()
                                         Loop 
                                     End If
+                                    TmpRec4.Close()
                                     TmpRec4 = Db.OpenRecordset("select adjustvalue.* from adjustvalue where (type = 21 ) and totype = 'OpeningCR' and fromno ='" & Replace(LTrim(.Fields("mno").Value), "'", "''") & "'", RecordsetTypeEnum.dbOpenDynaset)
                                     If TmpRec4.RecordCount > 0 Then
                                         TmpRec4.MoveFirst()
@@ -696,6 +708,7 @@ Partial Module Sk_ModGlobalForDAO
                                             TmpRec4.MoveNext()
                                         Loop 
                                     End If
+                                    TmpRec4.Close()
                                     TmpRec4 = Db.OpenRecordset("select adjustvalue.* from adjustvalue where (type = 21 ) and totype = 'CreditNote' and fromno ='" & Replace(LTrim(.Fields("mno").Value), "'", "''") & "'", RecordsetTypeEnum.dbOpenDynaset)
                                     If TmpRec4.RecordCount > 0 Then
                                         TmpRec4.MoveFirst()
@@ -709,6 +722,7 @@ Partial Module Sk_ModGlobalForDAO
                                         Loop 
                                     End If
 
+                                    TmpRec4.Close()
                                     TmpRec4 = Db.OpenRecordset("select adjustvalue.* from adjustvalue where (type = 21 ) and totype = 'Journal' and fromno ='" & Replace(LTrim(.Fields("mno").Value), "'", "''") & "'", RecordsetTypeEnum.dbOpenDynaset)
                                     If TmpRec4.RecordCount > 0 Then
                                         TmpRec4.MoveFirst()
@@ -722,6 +736,7 @@ Partial Module Sk_ModGlobalForDAO
                                         Loop 
                                     End If
 
+                                    TmpRec4.Close()
                                     TmpRec4 = Db.OpenRecordset("select adjustvalue.* from adjustvalue where (type = 20 ) and totype = 'Distribution' and fromno ='" & Replace(LTrim(.Fields("mno").Value), "'", "''") & "'", RecordsetTypeEnum.dbOpenDynaset)
                                     If TmpRec4.RecordCount > 0 Then
                                         TmpRec4.MoveFirst()
@@ -734,6 +749,7 @@ Partial Module Sk_ModGlobalForDAO
                                             TmpRec4.MoveNext()
                                         Loop 
                                     End If
+                                    TmpRec4.Close()
                                     TmpRec4 = Db.OpenRecordset("select adjustvalue.* from adjustvalue where type = 20  and totype = 'Opening' and fromno ='" & Replace(LTrim(.Fields("mno").Value), "'", "''") & "'", RecordsetTypeEnum.dbOpenDynaset)
                                     If TmpRec4.RecordCount > 0 Then
                                         TmpRec4.MoveFirst()
@@ -746,6 +762,7 @@ Partial Module Sk_ModGlobalForDAO
                                             TmpRec4.MoveNext()
                                         Loop 
                                     End If
+                                    TmpRec4.Close()
                                     TmpRec4 = Db.OpenRecordset("select adjustvalue.* from adjustvalue where (type = 20 ) and totype = 'TransferOut' and fromno ='" & Replace(LTrim(.Fields("mno").Value), "'", "''") & "'", RecordsetTypeEnum.dbOpenDynaset)
                                     If TmpRec4.RecordCount > 0 Then
                                         TmpRec4.MoveFirst()
@@ -761,7 +778,8 @@ Partial Module Sk_ModGlobalForDAO
                                     ' This group also looks for rows that point at this journal
                                     ' through tono, rather than through fromno like the groups
                                     ' above.
-                                    TmpRec4 = Db.OpenRecordset("select tono,amount,type,totype from adjustvalue where (type = 4)  and totype = 'Journal' and tono ='" & Replace(LTrim(.Fields("mno").Value), "'", "''") & "'", RecordsetTypeEnum.dbOpenDynaset)
+                                    TmpRec4.Close()
+                                    TmpRec4 = Db.OpenRecordset("select tono,fromno,amount,type,totype from adjustvalue where (type = 4)  and totype = 'Journal' and tono ='" & Replace(LTrim(.Fields("mno").Value), "'", "''") & "'", RecordsetTypeEnum.dbOpenDynaset)
                                     If TmpRec4.RecordCount > 0 Then
                                         TmpRec4.MoveFirst()
                                         Temp2 = Temp2 + 1
@@ -769,12 +787,13 @@ Partial Module Sk_ModGlobalForDAO
                                             If TmpRec4.Fields("type").Value = 4 Then
                                                 Temp5 = Temp5 + "VHR/"
                                             End If
-                                            Temp5 = Temp5 + LTrim(RTrim(TmpRec4.Fields("tono").Value)) + ", Amt." + LTrim(RTrim(Str(TmpRec4.Fields("amount").Value))) + ","
+                                            Temp5 = Temp5 + LTrim(RTrim(TmpRec4.Fields("fromno").Value)) + ", Amt." + LTrim(RTrim(Str(TmpRec4.Fields("amount").Value))) + ","
                                             TmpRec4.MoveNext()
                                         Loop 
                                     End If
 
                                 End If
+                                TmpRec4.Close()
                                 If Temp2 > 0 Then
                                     Temp5 = Temp5 + ")"
                                     TargetGrid.set_TextMatrix(Ro, 7, Temp5)
