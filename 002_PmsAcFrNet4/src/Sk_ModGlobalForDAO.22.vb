@@ -75,6 +75,8 @@ Partial Module Sk_ModGlobalForDAO
                 End If
                 Rst.MoveNext()
             Loop
+            Rst.Close()
+            Cnn.Close()
             ' An empty result still gets one blank data row, so FixedRows = 1 and Row = 1 stay
             ' valid.
             If .MSHFlexGrid1.Rows > 1 Then
@@ -120,7 +122,7 @@ Partial Module Sk_ModGlobalForDAO
         Frmname = frm
         Ctlname = Ctl
         With Sk_FrmNmaster
-            Dim t As Long
+            Dim t As Object
             t = Ttx
             SK_NM_NmasterGridform()
             SK_Resetgridtext(Sk_FrmNmaster.MSHFlexGrid1, t, 0)
