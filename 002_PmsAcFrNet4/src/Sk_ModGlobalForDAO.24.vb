@@ -38,7 +38,7 @@ Partial Module Sk_ModGlobalForDAO
       t4 = Db.OpenRecordset("select taxplan.* from taxplan where (taxname ='" & Replace(LTrim(RTrim(TaxPlan1)), "'", "''") & "') order by orderby", DAO.RecordsetTypeEnum.dbOpenDynaset)
       ' With no plan rows, the function exits without setting a value, so the caller gets Nothing
       ' rather than an empty string.
-      If t4.RecordCount <= 0 Then Exit Function
+      If t4.RecordCount <= 0 Then t4.Close() : Exit Function
       If acname > 0 Then
          rssCMP = 0
          If t4.RecordCount > 0 Then
@@ -52,7 +52,7 @@ Partial Module Sk_ModGlobalForDAO
          End If
          ' The caller asked for one account, but no row posts to it, so an empty string is
          ' returned.
-         If rssCMP = 0 Then Return ""
+         If rssCMP = 0 Then t4.Close() : Return ""
       End If
 
       ' Rate1 is ByRef, so the caller also sees the scheme rate.
@@ -212,6 +212,7 @@ Partial Module Sk_ModGlobalForDAO
          End If
          t4.MoveNext()
       End While
+      t4.Close()
       Return AccountOne
    End Function
    Public Function CheckForSMS(ByRef SMSLocation As Object, ByRef P_Inv As Object, ByRef EntryOnly As Object)
