@@ -42,7 +42,7 @@ Partial Module Sk_ModGlobalForDAO
         If fs.FileExists(txtfile) = True Then
             fs.DeleteFile(txtfile)
         End If
-        Call fs.CreateTextFile(txtfile, True)
+        Call fs.CreateTextFile(txtfile, True).Close()
 
         Dim myPrint As Object
         ' "|P|M|S|" separates the report lines.
@@ -78,6 +78,7 @@ Partial Module Sk_ModGlobalForDAO
             ' before the text file is deleted.
             If Val(Nfreight) > 0 Then
                 Call Sk_HideProgressWnd()
+                FileClose((5))
                 Exit Function
             End If
         Next indx
@@ -126,6 +127,8 @@ Partial Module Sk_ModGlobalForDAO
                 Nfreight = Sk_SetProgress(P_Message1, GridRowPos, NtxtKey)
                 If Val(Nfreight) > 0 Then
                     Call Sk_HideProgressWnd()
+                    FileClose((5))
+                    Kill(txtfile)
                     Exit Function
                 End If
 
@@ -197,8 +200,10 @@ Partial Module Sk_ModGlobalForDAO
             MNo = MRs.RecordCount
             If MNo > 0 Then
                 If MRs.Fields("Lastmodify").Value = True Then
-                    If CDate(P_Date) = CDate(Md) Then _
-                      Sk_DateWiseRightsDAO = True
+                    If IsDate(P_Date) And IsDate(Md) Then
+                        If CDate(P_Date) = CDate(Md) Then _
+                          Sk_DateWiseRightsDAO = True
+                    End If
                 End If
                 If MRs.Fields("Lastmodify").Value = False Then _
                   Sk_DateWiseRightsDAO = True
