@@ -39,6 +39,7 @@ Partial Module Sk_ModGlobalForDAO
                 K_Rows = K_Rows + 1
             Loop
         End If
+        Rs.Close()
         ' OLE colour &HFF00 is pure green; it only affects the current cell.
         frm.MSHFlexGrid1.CellBackColor = ColorTranslator.FromOle(&HFF00&)
     End Sub
@@ -73,9 +74,10 @@ Partial Module Sk_ModGlobalForDAO
         ' rather than alphabetically.
         Rs.Open("Select max(val(sno)) From Nmaster WHERE val(sno) <=50000", G_Con, ADODB.CursorTypeEnum.adOpenStatic)
         K_Sno = Rs.Fields(0).Value
+        Rs.Close()
         ' The next serial is the highest plus one, e.g. 120 gives 121; a result of zero or less
         ' starts numbering at 1.
-        If K_Sno > 0 Then
+        If Not IsDBNull(K_Sno) AndAlso K_Sno > 0 Then
             NDsno = K_Sno + 1
         Else
             NDsno = 1
@@ -212,10 +214,13 @@ Partial Module Sk_ModGlobalForDAO
                     Loop
                 End If
             Next
+            Rs.Close()
             For V = 0 To UBound(ODb)
                 ODb(V).Close()
                 ODb(V) = Nothing
             Next
+        Else
+            Rs.Close()
         End If
         ' At least one data row is kept because FixedRows = 1 needs more than one row.
         If target.Rows = 1 Then target.Rows = 2
