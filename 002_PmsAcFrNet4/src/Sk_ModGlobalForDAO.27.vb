@@ -191,7 +191,7 @@ Partial Module Sk_ModGlobalForDAO
                 P_Marray(CI, 0) = rsTemp2.Fields("Party").Value
 
                 P_Marray_SMan(CI, 0) = rsTemp2.Fields("Party").Value
-                P_Marray_SMan(CI, 0) = rsTemp2.Fields("Party").Value
+                P_Marray_GTot(CI, 0) = rsTemp2.Fields("Party").Value
 
                 P_Marray_Day(CI, 0) = rsTemp2.Fields("Party").Value
                 P_Marray_Tot(CI, 0) = rsTemp2.Fields("Party").Value
@@ -395,6 +395,7 @@ Partial Module Sk_ModGlobalForDAO
         A1 = Len(LTrim(RTrim(TXT)))
         A2 = within - A1
         A3 = Int(A2 / 2)
+        If A3 < 0 Then A3 = 0
 
         AlignCentre = Space(A3) & TXT & Space(A3)
 
