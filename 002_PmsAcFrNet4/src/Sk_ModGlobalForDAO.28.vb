@@ -62,13 +62,13 @@ Partial Module Sk_ModGlobalForDAO
 
         tmpstr = CStr(Mytable1000.Fields("address1").Value)
         If Len(LTrim(RTrim(CStr(Mytable1000.Fields("address2").Value)))) > 0 Then
-            tmpstr = tmpstr + LTrim(RTrim(CStr(Mytable1000.Fields("address2").Value)))
+            tmpstr = tmpstr & " " & LTrim(RTrim(CStr(Mytable1000.Fields("address2").Value)))
         End If
         If Len(LTrim(RTrim(CStr(Mytable1000.Fields("city").Value)))) > 0 Then
-            tmpstr = tmpstr + LTrim(RTrim(CStr(Mytable1000.Fields("city").Value)))
+            tmpstr = tmpstr & " " & LTrim(RTrim(CStr(Mytable1000.Fields("city").Value)))
         End If
         If Len(LTrim(RTrim(CStr(Mytable1000.Fields("pincode").Value)))) > 0 Then
-            tmpstr = tmpstr + LTrim(RTrim(CStr(Mytable1000.Fields("pincode").Value)))
+            tmpstr = tmpstr & " " & LTrim(RTrim(CStr(Mytable1000.Fields("pincode").Value)))
         End If
         tmpstr = LTrim(RTrim(tmpstr))
         SpcLeft = Len(tmpstr)
