@@ -159,6 +159,8 @@ Partial Module Sk_ModGlobalForDAO
             End While
         End If
         Sk_InvSummaryAsString = return_string
+        Rs.Close()
+        OraCon.Close()
         Exit Function
     End Function
 
