@@ -59,14 +59,15 @@ Partial Module Sk_ModGlobalForDAO
 
             If k > 0 Then
                 If kj = 1 Then
-                    Vitem(kplineCntr) = Mid(LTrim(RTrim(kHeadLine)), kj, k - (kj - 2))
+                    Vitem(kplineCntr) = Mid(kHeadLine, kj, k - kj)
                 Else
-                    Vitem(kplineCntr) = Mid(LTrim(RTrim(kHeadLine)), kj, k - (kj - 2))
+                    Vitem(kplineCntr) = Mid(kHeadLine, kj, k - kj)
                 End If
 
                 kj = k + 2
                 kplineCntr = kplineCntr + 1
             Else
+                Vitem(kplineCntr) = Mid(kHeadLine, kj)
                 Exit Do
             End If
         Loop
