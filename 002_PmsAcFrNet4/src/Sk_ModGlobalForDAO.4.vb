@@ -65,6 +65,7 @@ Partial Module Sk_ModGlobalForDAO
             RsMinMax1 = .OpenRecordset("Select * From " & Tbl & " Where " & Fd & " Like " & "'" & Replace(xPP, "'", "''") & "'" & " And Val(Mid(" & Fd & "," & SrNo1 & "))" & " Between " & SrNo & " And " & MaxNoX & "",
              Type:=Microsoft.Office.Interop.Access.Dao.RecordsetTypeEnum.dbOpenDynaset _
             )
+            If Not RsMinMax1.EOF Then RsMinMax1.MoveLast()
             X = RsMinMax1.RecordCount
             RsMinMax1.Close()
             ' If the row count equals that count, every number in the range is used once, so there
@@ -86,12 +87,14 @@ Partial Module Sk_ModGlobalForDAO
                 RsMinMax1 = .OpenRecordset("Select * From " & Tbl & " Where " & Fd & " Like " & "'" & Replace(xPP, "'", "''") & "'" & " And Val(Mid(" & Fd & "," & SrNo1 & "))" & " Between " & LowNoX & " And " & MiddleNoX & "",
              Type:=Microsoft.Office.Interop.Access.Dao.RecordsetTypeEnum.dbOpenDynaset _
             )
+                If Not RsMinMax1.EOF Then RsMinMax1.MoveLast()
                 Z = RsMinMax1.RecordCount
                 RsMinMax1.Close()
 
                 RsMinMax1 = .OpenRecordset("Select * From XXX Where Sno Like '" & Replace(xTbl, "'", "''") & "'" & " And Val(Mid(Sno," & xFld & "))" & " Between " & LowNoX & " And " & MiddleNoX & "",
              Type:=Microsoft.Office.Interop.Access.Dao.RecordsetTypeEnum.dbOpenDynaset _
             )
+                If Not RsMinMax1.EOF Then RsMinMax1.MoveLast()
                 xNo2 = RsMinMax1.RecordCount
                 RsMinMax1.Close()
 
@@ -217,7 +220,7 @@ Partial Module Sk_ModGlobalForDAO
                 If LTrim(RTrim(No31)) = LTrim(RTrim(No)) Then
                     Rs2.Delete()
                 End If
-                Do While Rs2.StillExecuting : Loop
+                Do While SK_RsStillExecuting(Rs2) : Loop
             End If
 
 
@@ -225,6 +228,14 @@ Partial Module Sk_ModGlobalForDAO
 
         End With
 
+    End Function
+
+    Private Function SK_RsStillExecuting(ByVal Rs As Microsoft.Office.Interop.Access.Dao.Recordset) As Boolean
+        Try
+            Return Rs.StillExecuting
+        Catch
+            Return False
+        End Try
     End Function
 
     ''' <summary>
