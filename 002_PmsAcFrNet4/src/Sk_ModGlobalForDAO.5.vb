@@ -16,7 +16,7 @@ Partial Module Sk_ModGlobalForDAO
 
         Dim P1CMn As Object, P1XName As Object, P1CCl As Object, P1CDate As Object, P1CTime As Object, P1CXDate As Object
         Dim P1CZTime As Object, P1Sno As Object, P1Rs As Recordset
-        ' The result starts True; only a claim held by another workstation turns it False.
+        ' The result starts True; a claim held by another workstation or a failed lookup turns it False.
         P1XName = Module2.ComputerName: sk_multistrnocreatabledao_1 = True
 
         If LTrim(RTrim(P_Nbox.Text)) = "" Then
@@ -24,14 +24,18 @@ Partial Module Sk_ModGlobalForDAO
         End If
 
         ' Single quotes are doubled so the typed text stays one SQL literal.
+        Err.Clear()
         P1Rs = P_Db.OpenRecordset("Select * From  " & P_Tbl & " Where " & P_Fd1 & " = '" & Replace(P_Nbox.Text, "'", "''") & "'", 2)
+        If Err.Number <> 0 Then sk_multistrnocreatabledao_1 = False : Exit Function
         P1CMn = P1Rs.RecordCount
         P1Rs.Close()
         ' With no row in P_Tbl holding this value, only the claim table is checked and nothing is
         ' saved.
         If P1CMn = 0 Then
             P1Sno = P_Tbl & P_Nbox.Text
+            Err.Clear()
             P1Rs = P_Db.OpenRecordset("Select * From  XXX Where Sno = '" & Replace(P1Sno, "'", "''") & "'", 2)
+            If Err.Number <> 0 Then sk_multistrnocreatabledao_1 = False : Exit Function
             P1CMn = P1Rs.RecordCount
             If P1CMn > 0 Then
                 If P1Rs.Fields("CL").Value <> "" Then P1CCl = P1Rs.Fields("CL").Value
@@ -46,7 +50,9 @@ Partial Module Sk_ModGlobalForDAO
             Exit Function
         End If
         P1Sno = P_Tbl & P_Nbox.Text
+        Err.Clear()
         P1Rs = P_Db.OpenRecordset("Select * From  XXX Where Sno = '" & Replace(P1Sno, "'", "''") & "'", 2)
+        If Err.Number <> 0 Then sk_multistrnocreatabledao_1 = False : Exit Function
         P1CMn = P1Rs.RecordCount
         If P1CMn > 0 Then
             If P1Rs.Fields("CL").Value <> "" Then P1CCl = P1Rs.Fields("CL").Value
