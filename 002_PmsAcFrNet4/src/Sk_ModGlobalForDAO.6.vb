@@ -146,7 +146,7 @@ Nextend:
                 End If
                 WhileFinderx = Replace(P_Nbox.Text, "'", "''") & "*"
                 rs.FindFirst("" & Fd1 & " Like '" & WhileFinderx & "'")
-                If KeyCode = 33 Then
+                If KeyCode = 34 Then
                     While rs.EOF = False
                         MoveCount += 1
                         rs.MoveNext()
@@ -241,6 +241,13 @@ Fromend:
 ' after stepping past BOF. The last row of the open recordset is then shown, using the same rights
 ' rules.
 CheckDeleted:
+        If rs Is Nothing Then
+            Exit Function
+        End If
+        If rs.BOF And rs.EOF Then
+            rs.Close()
+            Exit Function
+        End If
         rs.MoveLast()
         If rs.EOF = False Then
             If Ltrim(Rtrim(Dfd)) <> "" Then
