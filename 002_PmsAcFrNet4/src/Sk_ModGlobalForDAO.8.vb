@@ -54,6 +54,7 @@ Partial Module Sk_ModGlobalForDAO
             Dfieldmaxdate = Rs.Fields("maxinvdate").Value
         End If
         Rs.Close()
+        Rs = Nothing
 
         ' Page keys read up to ten rows; arrow keys read one.
         If KeyCode = Keys.PageUp Or KeyCode = Keys.PageDown Then
@@ -173,6 +174,8 @@ ResultFound:    If asTotalItem = 0 Then
 ' The error path reads the current row through the Fd1 and Dfd field names. It checks the prefix
 ' with Left over tempPval characters instead of the series column.
 ERR_Renamed:
+        On Error GoTo -1
+        On Error GoTo ERR_Close
         If Not Rs.EOF Then
             If LTrim(RTrim(Dfd)) <> "" Then
                 tempDfield = Rs.Fields("" & Dfd & "").Value
@@ -200,7 +203,8 @@ ERR_Renamed:
                 End If
             End If
         End If
-        Rs.Close()
+ERR_Close:
+        If Not Rs Is Nothing Then Rs.Close()
     End Function
 
 End Module
