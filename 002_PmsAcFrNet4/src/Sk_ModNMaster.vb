@@ -205,7 +205,7 @@ Module Sk_ModNMaster
 
                     Filltext = P_Ctl.Text
 
-                    C1 = Len(Trim(Filltext))
+                    C1 = Len(Filltext)
                     ' Keeps the first P_St characters, inserts the phrase, then keeps what follows
                     ' the next P_Sl characters. Example: text "ABCDEFGH", P_St=3, P_Sl=2 gives
                     ' Lt="ABC", C4=8-5=3, Rt="FGH", so the result is "ABC"+phrase+"FGH".
@@ -245,8 +245,8 @@ Module Sk_ModNMaster
 
             Else
 
-                ' Mid is 1-based, so this takes P_Sl characters starting at character P_St.
-                Str1 = Mid(P_Ctl.Text, P_St, P_Sl)
+                ' Mid is 1-based, so this takes P_Sl characters following the first P_St characters.
+                Str1 = Mid(P_Ctl.Text, P_St + 1, P_Sl)
 
             End If
 
@@ -283,7 +283,7 @@ Module Sk_ModNMaster
 
         ' Matches a grid row whose leading characters equal Tx, ignoring case. For example, "ab"
         ' matches "Abcd". Only the first matching row is selected.
-        For K = 1 To Tgt.Rows - 2
+        For K = 1 To Tgt.Rows - 1
 
             Glen = Len(Trim(Tx))
             Stx = Tgt.get_TextMatrix(K, 0)
@@ -665,21 +665,11 @@ Module Sk_ModNMaster
 
 
         ' Clears any stored undo for this row, so a deleted phrase cannot be restored by Undo.
-        ' This runs before the confirmation below.
+        ' The clearing runs only after the confirmation below.
         Nna1 = "Previous" & Mrow & Nam1 & Nam2
         Nam11 = "Now" & Mrow & Nam1 & Nam2
         Nam12 = "Row" & Mrow & Nam1 & Nam2
         Ityp = GetSetting("NMasterdetail", "Saved", Nam12, "No")
-
-        If Ityp = "Yes" Then
-
-            DeleteSetting("NMasterdetail", "Saved", Nam12)
-
-            DeleteSetting("NMasterdetail", "NMEdit", Nna1)
-
-            DeleteSetting("NMasterdetail", "NMEdit", Nam11)
-
-        End If
 
         With Sk_FrmNmaster
 
@@ -692,6 +682,16 @@ Module Sk_ModNMaster
                 Rsv1 = MsgBox("Delete ???" & Chr(13) & "Are You Sure ?", MsgBoxStyle.YesNo + MsgBoxStyle.Question)
 
                 If Rsv1 = vbYes Then
+
+                    If Ityp = "Yes" Then
+
+                        DeleteSetting("NMasterdetail", "Saved", Nam12)
+
+                        DeleteSetting("NMasterdetail", "NMEdit", Nna1)
+
+                        DeleteSetting("NMasterdetail", "NMEdit", Nam11)
+
+                    End If
 
                     Ppnam = .MSHFlexGrid1.get_TextMatrix(Pdetl, 0)
 
@@ -915,7 +915,7 @@ Module Sk_ModNMaster
 
         For K1 = K To P_Tgt.Rows - 1
 
-            ' The start column Rwval applies to every row scanned, not only the first.
+            ' The start column Rwval applies to the first row scanned only.
             For K2 = Rwval To P_Tgt.Cols - 1
 
                 Durgtxt = P_Tgt.get_TextMatrix(K1, K2)
@@ -933,7 +933,7 @@ Module Sk_ModNMaster
                         ' Advances the stored position past the match. Example: with 3 columns, a
                         ' match at row 4, column 2 stores row 5, column 0; a match at row 4,
                         ' column 1 stores row 4, column 2.
-                        If K2 = P_Tgt.Cols - 1 Then
+                        If K2 = P_Tgt.Cols - 1 Or P_Cbox Is Nothing Then
 
                             P_Rbox.Text = K1 + 1
                             P_Cbox.Text = 0
@@ -958,6 +958,8 @@ Module Sk_ModNMaster
                 Next K4
 
             Next K2
+
+            Rwval = 0
 
         Next K1
 
