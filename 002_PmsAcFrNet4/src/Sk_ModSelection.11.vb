@@ -116,6 +116,7 @@ Partial Module Sk_ModSelection
                 newwidth = Plen.Fields("plen").Value * 125
 
             End If
+            Plen.Close()
 
             ' The grid is sized to the cached row and column count first. The whole grid is then
             ' selected so that Clip pastes the tab- and CR-delimited product string across every
@@ -284,7 +285,7 @@ Partial Module Sk_ModSelection
             GetWindowRect(P_Nbox.Handle.ToInt32, RT)
             top = RT.top * Compatibility.VB6.TwipsPerPixelY
             left = RT.left_Renamed * Compatibility.VB6.TwipsPerPixelX
-            bottom = RT.bottom * Compatibility.VB6.TwipsPerPixelX
+            bottom = RT.bottom * Compatibility.VB6.TwipsPerPixelY
             right = RT.right_Renamed * Compatibility.VB6.TwipsPerPixelX
 
             F1 = left + Compatibility.VB6.PixelsToTwipsX(P_Frm.Width)
