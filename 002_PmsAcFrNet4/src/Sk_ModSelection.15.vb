@@ -63,10 +63,10 @@ Module Sk_ModSelection
             Else
                 Rs.Open("Select Count(Stock.Batchno) As Nbatch,0 As Mrp, 0 As SRate, 0 As PRate, '' As Scheme, 0 As Discount, 0 As Excise, 0 As PWexcise,Sum(Stock.Quantity) As Qty From Stock Where Stock.Pno1 = " & Val(P_No) & "", G_Con, 3, -1)
                 If Rs.Fields("Qty").Value <> "" Then
-                    ' A quantity that differs from its CShort rounding is fractional, so it is
+                    ' A quantity that differs from its whole part is fractional, so it is
                     ' shown with up to four decimals. For example, 2.5 shows as "2.5" and 3 shows
                     ' as "3".
-                    If Rs.Fields("Qty").Value <> CShort(Rs.Fields("Qty").Value) Then
+                    If Rs.Fields("Qty").Value <> Fix(Rs.Fields("Qty").Value) Then
                         v = VB6.Format(Rs.Fields("Qty").Value, "########0.0###")
                     Else
                         v = VB6.Format(Rs.Fields("Qty").Value, "########0")
@@ -91,7 +91,7 @@ Module Sk_ModSelection
     End Function
 
     Public Function PartySeriesSelection(ByRef BillSeries As Object) As Object
-        On Error Resume Next
+        On Error GoTo 0
         Dim Rs As ADODB.Recordset
         Dim Sql As Object
         Dim Li As Object
@@ -133,7 +133,7 @@ Module Sk_ModSelection
     ''' the grid unchanged when the series has none.
     ''' </summary>
     Public Function ProDSeriesSelection(ByRef BillSeries As Object, ByRef P_ProdForm As Object) As Object
-        On Error Resume Next
+        On Error GoTo 0
         Dim Rs As ADODB.Recordset
         Dim Sql As Object
         Dim Li As Object
@@ -155,6 +155,7 @@ Module Sk_ModSelection
                 End If
                 Rs.MoveNext()
             Loop
+            Rs.Close()
             k = 0
             k2 = 0
             With P_ProdForm
@@ -164,6 +165,7 @@ Module Sk_ModSelection
 
             Exit Function
         Else
+            Rs.Close()
             ProDSeriesSelection = 0
 
             Exit Function
