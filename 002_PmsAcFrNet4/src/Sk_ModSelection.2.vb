@@ -229,6 +229,7 @@ Partial Module Sk_ModSelection
             Sk_MultiColSelectionWindow_1 = Val(.Text2.Text)
 
             SK_FrmMulticolSelection.Close()
+            SK_FrmMulticolSelection.Dispose()
         End With
 
     End Function
