@@ -28,7 +28,7 @@ Partial Module Sk_ModSelection
         P_VbForm.Label10.text = P_MSQL
         BTop = WinRect.Top * VB6.TwipsPerPixelY
         BLeft = WinRect.Left_Renamed * VB6.TwipsPerPixelX
-        BBottom = WinRect.Bottom * VB6.TwipsPerPixelX
+        BBottom = WinRect.Bottom * VB6.TwipsPerPixelY
         BRight = WinRect.Right_Renamed * VB6.TwipsPerPixelX
         TotWid = P_VbForm.Width + BLeft
         TotHt = P_VbForm.Height + BTop
