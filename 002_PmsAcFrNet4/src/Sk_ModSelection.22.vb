@@ -125,6 +125,7 @@ Partial Module Sk_ModSelection
 			P_Nbox.SelectionStart = Itxt + 1
 		ElseIf KeyCode = System.Windows.Forms.Keys.Escape Then 
 			CR.Timer1.Enabled = False
+			P_Nbox.Tag = ""
 			CR.close()
 			Itxt = Len(P_Nbox.Text)
 			P_Nbox.SelectionStart = Itxt + 1
