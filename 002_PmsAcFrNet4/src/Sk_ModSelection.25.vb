@@ -134,6 +134,8 @@ Partial Module Sk_ModSelection
 			Tgt.Sort = CShort(1)
 			Tgt.Refresh()
 			Tgt.set_ColData(P_Col, 10)
+			P_Lbl2.Text = ""
+			P_Lbl2.Tag = ""
 		End If
 		Tgt.TopRow = 1
 		Tgt.Row = 1
@@ -308,7 +310,7 @@ Partial Module Sk_ModSelection
 			' aligned to the box's right or bottom edge instead.
 			Pt = aRect.Top * VB6.TwipsPerPixelY
 			PL = aRect.Left_Renamed * VB6.TwipsPerPixelX
-			PB = aRect.bottom * VB6.TwipsPerPixelX
+			PB = aRect.bottom * VB6.TwipsPerPixelY
 			Pr = aRect.Right_Renamed * VB6.TwipsPerPixelX
 			vTw = PL + VB6.PixelsToTwipsX(SK_FrmSelection.Width)
 			vTh = Pt + VB6.PixelsToTwipsY(SK_FrmSelection.Height)
@@ -355,6 +357,7 @@ Partial Module Sk_ModSelection
 				JK_Selectionwindow = 1
 			End If
 			P_ModVoucher.SK_FrmSelection.Close()
+			P_ModVoucher.SK_FrmSelection.Dispose()
 		End With    'Sk_FrmSelection
 	End Function
 End Module
