@@ -116,10 +116,9 @@ Partial Module Sk_ModSelection
             'Opens the resultset
             rsResult.Open((lsSql), asCon, 3)
             If rsResult.RecordCount > 0 Then
-                ' Rows is read before the grid is rebound below, so asStatus takes the grid's
-                ' existing row count rather than the product count. If that count is zero, the
-                ' popup block further down is skipped.
-                G_PRSDCOUNT = asProductForm.MSHFlexGrid1.Rows
+                ' asStatus takes the product count. If that count is zero, the popup block
+                ' further down is skipped.
+                G_PRSDCOUNT = Val(rsResult.Fields("Tot").Value)
                 asStatus = G_PRSDCOUNT
                 RowCount = asProductForm.MSHFlexGrid1.Rows
             End If
@@ -209,6 +208,7 @@ Partial Module Sk_ModSelection
                 .Label1.text = ""
             End With
 
+            rsTemp.Close()
             ' -1 tells the caller that the grid was loaded in this call.
             asShowProductWindow = -1
         End If
@@ -265,6 +265,7 @@ Partial Module Sk_ModSelection
             asProductForm.DISCOUNT.text = ""
             asProductForm.PWEXCISE.text = ""
 
+            lnCodeRow = asProductForm.MSHFlexGrid1.Row
             'fetch and display the record on the form
             asProductForm.Text1.Text = Val(asProductForm.MSHFlexGrid1.TextMatrix(lnCodeRow, 0)) 'Key code(productcode)
 
