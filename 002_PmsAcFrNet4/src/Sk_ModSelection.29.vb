@@ -137,6 +137,7 @@ Partial Module Sk_ModSelection
                 .MSHFlexGrid1.Tag = asMainQuery
                 .Label1.text = ""
             End With
+            tmpRs.Close()
             ' A return of -1 remains only if the display block below does not run.
             asShowProductWindow_111114 = -1
         End If
@@ -178,7 +179,7 @@ Partial Module Sk_ModSelection
             asProductForm.EXCISE.text = ""
             asProductForm.DISCOUNT.text = ""
             asProductForm.PWEXCISE.text = ""
-            asProductForm.Text1.Text = Val(asProductForm.MSHFlexGrid1.TextMatrix(lsPrevRow, 0))
+            asProductForm.Text1.Text = Val(asProductForm.MSHFlexGrid1.TextMatrix(asProductForm.MSHFlexGrid1.Row, 0))
             asProductForm.Label1.text = ""
             asProductForm.Frame1.Visible = True
             asProductForm.Label8.text = (asKeyDStr)
