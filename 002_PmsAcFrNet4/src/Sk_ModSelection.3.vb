@@ -49,6 +49,7 @@ Partial Module Sk_ModSelection
                         P_Tgt.Redraw = True
 
                         Sk_MSQL = Sk_Crit
+                        Err.Clear()
                         Sk_Rs.Open(Sk_Str2, G_Con, ADODB.CursorTypeEnum.adOpenDynamic)
                         ' Each F2 reopens the unfiltered query kept in Tag and filters it on the
                         ' client, so successive searches replace each other rather than narrowing
@@ -58,6 +59,7 @@ Partial Module Sk_ModSelection
                         ' same layout the grid's Clip property takes, so the whole result can be
                         ' pasted in one assignment.
                         Sk_RowNo = Sk_Rs.GetString(ADODB.StringFormatEnum.adClipString, , Chr(9), Chr(13))
+                        Sk_OkFlag = Err.Number
                         'Check Record count 0
                         Sk_SplVch = Split(Sk_RowNo, Chr(13))
                         ' The carriage return after the last row leaves an empty final piece, so
@@ -96,8 +98,8 @@ Partial Module Sk_ModSelection
                         Next
                         ' The label keeps the query and the criteria joined by "[::]", so Alt+F2
                         ' can split off the query and reload the full list.
-                        If P_Type = 1 Then P_Lbl.Text = Sk_Str2 & "[::]" & Sk_Crit
-                        Sk_ResetSelectionWnd = Sk_Crit
+                        If P_Type = 1 And Val(Sk_OkFlag) = 0 Then P_Lbl.Text = Sk_Str2 & "[::]" & Sk_Crit
+                        If Val(Sk_OkFlag) = 0 Then Sk_ResetSelectionWnd = Sk_Crit
                         P_Tgt.Tag = Sk_Str2
                         For Sk_I = 0 To P_Tgt.Cols - 1
                             P_Tgt.ColData(Sk_I) = 0 'Unlock Cols
@@ -112,7 +114,7 @@ Partial Module Sk_ModSelection
                     End If
                 End If
             ElseIf Shift = 4 Then
-                If P_Type = 1 And Not LTrim(RTrim(P_Lbl.Text)) = "" Then
+                If P_Type = 1 AndAlso Not LTrim(RTrim(P_Lbl.Text)) = "" Then
                     Sk_NewStr = Split(P_Lbl.Text, "[::]")
                     Sk_Str2 = Sk_NewStr(0)
                     P_Lbl.Text = ""
@@ -152,13 +154,13 @@ Partial Module Sk_ModSelection
                         P_Tgt.ColData(Sk_I) = 0 'Unlock Cols
                     Next
                     Sk_ResetSelectionWnd = ""
+                    For Sk_I = 0 To P_Tgt.Cols - 1
+                        P_Tgt.ColData(Sk_I) = 0 'Unlock Cols
+                    Next
                     If Val(Sk_OkFlag) > 0 Then
                         P_Tgt.ColData(13) = 120
                         P_Tgt.ColWidth(13) = 1500
                     End If
-                    For Sk_I = 0 To P_Tgt.Cols - 1
-                        P_Tgt.ColData(Sk_I) = 0 'Unlock Cols
-                    Next
                     P_Tgt.Tag = Sk_Str2
                     P_Tgt.Col = Sk_Col
                     P_Tgt.Row = 1
@@ -181,6 +183,7 @@ Partial Module Sk_ModSelection
         Dim Sk_Str1 As Object
         Dim Sk_Frmcreteria As Object
         Sk_Str1 = P_Tgt.Tag
+        Sk_Col = P_Tgt.Col
         If LTrim(RTrim(CStr(Sk_Str1))) <> "" Then
             Sk_Frmcreteria.Show(1)
             Sk_Count = P_Tgt.Cols - 1
@@ -229,6 +232,7 @@ Partial Module Sk_ModSelection
         P_ModVoucher.Sk_Frmcreteria.ShowDialog()
         Sk_Str = LTrim(RTrim(P_ModVoucher.Sk_Frmcreteria.Text1.Text))
         P_ModVoucher.Sk_Frmcreteria.Close()
+        P_ModVoucher.Sk_Frmcreteria.Dispose()
         If LTrim(RTrim(CStr(Sk_Str))) <> "" Then
             Sk_Sp = Split(Sk_Str, ":")
             For Sk_I = LBound(Sk_Sp) To UBound(Sk_Sp)
