@@ -211,7 +211,7 @@ Partial Module Sk_ModSelection
         End If
         RsFetch.Close()
         Dim lsArrOrgSize() As String
-        Dim llOrderByIndex As Short
+        Dim llOrderByIndex As Short = -1
         ' With no stored layout, llOrginalField is empty and the loop finds no a.pname.
         lsArrOrgSize = Split(llOrginalField, ",", , )
         Dim k As Short
@@ -221,9 +221,8 @@ Partial Module Sk_ModSelection
                 Exit For
             End If
         Next k
-        ' For a Short, comparing with Nothing tests for 0. So 1 is used whenever the index is
-        ' still 0.
-        If llOrderByIndex = Nothing Then
+        ' The index starts at -1. So 1 is used whenever a.pname was not found.
+        If llOrderByIndex = -1 Then
             llOrderByIndex = 1
         End If
         Dim liReturnValue As Object
