@@ -86,8 +86,8 @@ Partial Module Sk_ModSelection
                 rs.Open(lndefProdSearchVal, G_Con, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockUnspecified)
 
                 If (lsReturnVal <> "") Then
-                    lsTransferKey = Replace(Replace(lsReturnVal, "a.", ""), "u.", "")
-                    lsTransferKey = Replace(lsTransferKey, "pack1", "packing")
+                    lsTransferKey = Replace(Replace(lsReturnVal, "a.", "", , , CompareMethod.Text), "u.", "", , , CompareMethod.Text)
+                    lsTransferKey = Replace(lsTransferKey, "pack1", "packing", , , CompareMethod.Text)
                     rs.Filter = lsTransferKey
                 End If
 
@@ -127,6 +127,7 @@ Partial Module Sk_ModSelection
                 lndefProdSearchVal = asQuery
                 rs.Open(lndefProdSearchVal, G_Con, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockUnspecified)
                 P_Tgt.Recordset = rs
+                rs.Close()
                 P_Tgt.Rows = P_Tgt.Rows + 1
 
                 P_Tgt.set_RowPosition(P_Tgt.Rows - 1, 0)
