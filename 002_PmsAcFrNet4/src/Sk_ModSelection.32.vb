@@ -29,7 +29,7 @@ Partial Module Sk_ModSelection
         GetWindowRect(P_Nbox.Handle.ToInt32, i)
         f = i.Top * VB6.TwipsPerPixelY
         d = i.Left_Renamed * VB6.TwipsPerPixelX
-        c = i.bottom * VB6.TwipsPerPixelX
+        c = i.bottom * VB6.TwipsPerPixelY
         e = i.Right_Renamed * VB6.TwipsPerPixelX
 
         h = F_Sel.Width + d
@@ -114,7 +114,7 @@ Partial Module Sk_ModSelection
             End If
         End With
         ' The form is shown modally, so the field is filled only after it closes.
-        F_Rtn.Show(1)
+        F_Rtn.ShowDialog()
         P_Nbox.Text = F_Rtn.Text1.Text
         If Val(F_Rtn.Text2.Text) = 0 Then P_Sbox.Focus()
         F_Sel.Close()
