@@ -67,6 +67,7 @@ Partial Module Sk_ModSelection
             P_Nbox.Text = cVal
             zzz = True
             SK_MultiStrvalidate = zzz
+            rs.Close()
             Exit Function
         End If
         rs.Close()
