@@ -35,7 +35,7 @@ Partial Module Sk_ModSelection
             ' pixel, a left edge of 100 px becomes 1500 twips.
             tOFF = rc.Top * Compatibility.VB6.TwipsPerPixelY()
             lOFF = rc.Left_Renamed * Compatibility.VB6.TwipsPerPixelX()
-            bOFF = rc.bottom * Compatibility.VB6.TwipsPerPixelX()
+            bOFF = rc.bottom * Compatibility.VB6.TwipsPerPixelY()
             rOFF = rc.Right_Renamed * Compatibility.VB6.TwipsPerPixelX()
 
             Y1 = Form1.Width + lOFF
