@@ -13,7 +13,7 @@ Partial Module Sk_ModSelection
         Dim ArrRet2 As Object
         Dim ArrStr As Object
         Dim Txt As Object
-        If LTrim(RTrim(Txt.Text)) = "" Then
+        If LTrim(RTrim(ValueToValidate)) = "" Then
             SK_MultiStrvalidateForOthers = ""
             Exit Function
         End If
@@ -50,6 +50,7 @@ Partial Module Sk_ModSelection
             Loop
             ' Only the codes from the second selected column are returned.
             SK_MultiStrvalidateForOthers = ArrRet2
+            Rs.Close()
         Else
             Rs.Close()
         End If
