@@ -55,7 +55,7 @@ Partial Module Sk_ModSelection
         If LTrim(RTrim(P_ColAlignment)) <> "" Then
             GArrColsAlign = Split(P_ColAlignment, ",")
         End If
-        If Not IsReference(recSet) Then
+        If recSet Is Nothing Then
             RSO = New ADODB.Recordset
             RSO.Open(P_Sql, P_Con, 2)
         Else
