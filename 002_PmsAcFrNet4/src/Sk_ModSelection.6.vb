@@ -25,7 +25,7 @@ Partial Module Sk_ModSelection
 			
 			'height of the cursle control P_NBox
 			GetWindowRect(P_Nbox.Handle.ToInt32, a_rect)
-			' GetWindowRect returns screen pixels, while the form is placed in twips.
+			' GetWindowRect returns screen pixels, while positions here are worked out in twips.
 			xTop = a_rect.Top * VB6.TwipsPerPixelY
 			
 			xLeft = a_rect.Left_Renamed * VB6.TwipsPerPixelX
@@ -33,21 +33,21 @@ Partial Module Sk_ModSelection
 			xWidth = a_rect.Right_Renamed * VB6.TwipsPerPixelX
 			
 			'maximising the form witdh or height more than the screen size
-			xFormRight = UserName.Width + xLeft
-			xFormBottom = UserName.Height + xTop
+			xFormRight = VB6.PixelsToTwipsX(UserName.Width) + xLeft
+			xFormBottom = VB6.PixelsToTwipsY(UserName.Height) + xTop
 			' If the popup would run past the right edge of the primary screen, its right edge is
 			' lined up with the field's right edge instead.
 			If xFormRight > VB6.PixelsToTwipsX(System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width) Then
-				xLeft = xWidth - UserName.Width
+				xLeft = xWidth - VB6.PixelsToTwipsX(UserName.Width)
 			End If
 			
 			' If the popup would run past the bottom of the screen, its bottom edge is lined up
 			' with the field's bottom instead.
 			If xFormBottom > VB6.PixelsToTwipsY(System.Windows.Forms.Screen.PrimaryScreen.Bounds.Height) Then
-				xTop = xHeight - UserName.Height
+				xTop = xHeight - VB6.PixelsToTwipsY(UserName.Height)
 			End If
-			UserName.Top = xTop
-			UserName.Left = xLeft
+			UserName.Top = VB6.TwipsToPixelsY(xTop)
+			UserName.Left = VB6.TwipsToPixelsX(xLeft)
 			
 			' One header row plus one data row lets the headings be written even when no recordset
 			' is bound.
