@@ -90,7 +90,7 @@ Partial Module Sk_ModSelection
                     vLen_n1 = vMatch_n1 - 1
                     ' A keystroke with no match is dropped. For example, "PENX" becomes "PEN" and
                     ' is uppercased.
-                    P_Lbl.Text = Left(P_Lbl.Text, vLen_n1)
+                    P_Lbl.Text = Left(Trim(P_Lbl.Text), vLen_n1)
                     P_Lbl.Text = UCase(P_Lbl.Text)
                 End If
                 ' The current cell is re-highlighted so a failed keystroke leaves the previous
@@ -170,7 +170,7 @@ Partial Module Sk_ModSelection
                 vMatch_n1 = Len(Trim(P_Lbl.Text))
                 If vMatch_n1 > 0 Then
                     vLen_n1 = vMatch_n1 - 1
-                    P_Lbl.Text = Left(P_Lbl.Text, vLen_n1)
+                    P_Lbl.Text = Left(Trim(P_Lbl.Text), vLen_n1)
                     P_Lbl.Text = UCase(P_Lbl.Text)
                 End If
                 P_Tgt.CellBackColor = ColorTranslator.FromOle(&HFF00)
