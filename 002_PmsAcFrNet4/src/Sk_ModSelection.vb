@@ -139,10 +139,10 @@ Partial Module Sk_ModSelection
 			.MSHFlexGrid1.Row = 1
 			' The first data row is highlighted in green.
 			.MSHFlexGrid1.CellBackColor = System.Drawing.ColorTranslator.FromOle(RGB(0, 255, 0))
-			If .MSHFlexGrid1.Rows > 18 Then
+			If .MSHFlexGrid1.Rows > 13 Then
 				.Label2.Visible = True
 				.Label3.Visible = True
-				Sk_Str = .MSHFlexGrid1.Rows - 12
+				Sk_Str = .MSHFlexGrid1.Rows - 13
 				.Label3.Text = Sk_Str & " MORE RECORDS"
 			End If
 			P_ModVoucher.SK_FrmSelection.ShowDialog()
@@ -205,7 +205,7 @@ Partial Module Sk_ModSelection
 					.MSHFlexGrid1.Rows = SK_Str + 1
 					.MSHFlexGrid1.TextMatrix(SK_Str, 0) = LTrim(RTrim(Txt_Col_Bat))
 					Txt_Col_Bat = ""
-				Else
+				ElseIf L_I > L_Len Then
 					SK_Str = .MSHFlexGrid1.Rows
 					.MSHFlexGrid1.Rows = SK_Str + 1
 					.MSHFlexGrid1.TextMatrix(SK_Str, 0) = LTrim(RTrim(P_VouStr))
