@@ -56,6 +56,22 @@ Module mdlToolTip
                                                    ByVal wParam As Integer, _
                                                    ByRef lParam As Object _
                                                    ) As Integer
+    Private Declare Function SendMessage _
+                             Lib "user32" _
+                             Alias "SendMessageA" ( _
+                                                   ByVal hwnd As Integer, _
+                                                   ByVal wMsg As Integer, _
+                                                   ByVal wParam As Integer, _
+                                                   ByRef lParam As TOOLINFO _
+                                                   ) As Integer
+    Private Declare Function SendMessage _
+                             Lib "user32" _
+                             Alias "SendMessageA" ( _
+                                                   ByVal hwnd As Integer, _
+                                                   ByVal wMsg As Integer, _
+                                                   ByVal wParam As Integer, _
+                                                   ByVal lParam As IntPtr _
+                                                   ) As Integer
 
     Private Declare Function DestroyWindow _
                              Lib "user32" ( _
@@ -185,9 +201,12 @@ Module mdlToolTip
         ' The rect is in client coordinates, so the whole client area of the control is the hot
         ' region.
         m_ToolTipInfo.lpRect = mrect
+        m_ToolTipInfo.lpStr = Marshal.StringToHGlobalUni(mToolTipText).ToInt32
 
         ' register mot_ToolTipInfo as a tooltip
         SendMessage(m_ToolTipHwnd, TTM_ADDTOOLW, 0, m_ToolTipInfo)
+        Marshal.FreeHGlobal(New IntPtr(m_ToolTipInfo.lpStr))
+        m_ToolTipInfo.lpStr = 0
 
         ' -1 means keep the default colour, so TranslateColor's failure value of -1 also falls
         ' back to the default.
@@ -202,7 +221,9 @@ Module mdlToolTip
 
         If mToolTipHead <> vbNullString Then
             ' The icon index follows ToolTipTypeEnum: 0 none, 1 info, 2 warning, 3 error.
-            SendMessage(m_ToolTipHwnd, TTM_SETTITLEW, mToolTipType, mToolTipHead.GetTypeCode)
+            Dim mlngHead As IntPtr = Marshal.StringToHGlobalUni(mToolTipHead)
+            SendMessage(m_ToolTipHwnd, TTM_SETTITLEW, mToolTipType, mlngHead)
+            Marshal.FreeHGlobal(mlngHead)
         End If
         ' Each pass records the last reading, then reads again, and any change ends the wait.
         Do
@@ -224,7 +245,7 @@ Module mdlToolTip
     Private Sub RemoveToolTip()
         ' remove and destroy tooltip
         If m_ToolTipHwnd <> 0 Then
-            SendMessage(m_ToolTipInfo.lHwnd, TTM_DELTOOLW, 0, m_ToolTipInfo)
+            SendMessage(m_ToolTipHwnd, TTM_DELTOOLW, 0, m_ToolTipInfo)
             DestroyWindow(m_ToolTipHwnd)
             ' Zeroing the handle makes a second call do nothing.
             m_ToolTipHwnd = 0
