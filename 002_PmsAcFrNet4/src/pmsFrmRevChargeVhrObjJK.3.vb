@@ -204,6 +204,8 @@ Partial Friend Class pmsFrmRevChargeVhrObjJK
             ' A row with a blank name has already been pulled out. Exiting here stops its amount
             ' from being subtracted twice.
             If RkFlexGrid.get_TextMatrix(i, 0) = "" Then Exit Sub
+            ' A line already pulled out must be added back before another is pulled out.
+            If txtIndex.Text <> "" Then Exit Sub
             txtProductName.Text = RkFlexGrid.get_TextMatrix(i, 0)
             txthsnNo.Text = RkFlexGrid.get_TextMatrix(i, 2)
             txtRate.Text = RkFlexGrid.get_TextMatrix(i, 3)
@@ -327,7 +329,7 @@ Partial Friend Class pmsFrmRevChargeVhrObjJK
         Dim ReturnCount As Integer = 0
         With Me
             If Val(.RkFlexGrid.Rows) > 0 Then
-                For i = 1 To .RkFlexGrid.Rows
+                For i = 1 To .RkFlexGrid.Rows - 1
                     ' Rows blanked by editing, or given code 0, are skipped.
                     If Val(.RkFlexGrid.get_TextMatrix(i, 12)) = 0 Then Continue For
                     J = J + 1
