@@ -126,11 +126,13 @@ Partial Friend Class pmsFrmRevChargeVhrObjJK
     Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Timer1.Tick
         On Error Resume Next
         ' The size cycles 12, 14, 16, then back to 12, which makes the label pulse.
+        Dim oldFont As System.Drawing.Font = Label29.Font
         If Label29.Font.Size >= 16 Then
             Label29.Font = New System.Drawing.Font("Courier New", 12, FontStyle.Bold)
         Else
             Label29.Font = New System.Drawing.Font("Courier New", Label29.Font.Size + 2, FontStyle.Bold)
         End If
+        If oldFont IsNot Label29.Font AndAlso oldFont IsNot Label29.Parent.Font Then oldFont.Dispose()
     End Sub
 
     Private Sub Label28_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Label28.Click
