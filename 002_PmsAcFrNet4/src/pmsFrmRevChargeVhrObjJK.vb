@@ -6,7 +6,7 @@ Partial Friend Class pmsFrmRevChargeVhrObjJK
 
     Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
 
-        On Error Resume Next
+        On Error GoTo ERR1
 
         ' Starts as No, so the form closes with status 1 unless RG_RCMFunction leaves another
         ' answer in Intres.
@@ -39,7 +39,9 @@ Partial Friend Class pmsFrmRevChargeVhrObjJK
                 Lblstatus.Text = 0
             End If
         End If
-
+        Exit Sub
+ERR1:
+        MsgBox(Err.Description)
     End Sub
 
     Private Sub Command1_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Enter
