@@ -149,8 +149,13 @@ Friend Class pmsFrmReverseChargePurchaseObj
         Dim X As Object, Shift As Short
         Shift = eventArgs.KeyData \ &H10000
         On Error Resume Next
-        ' Down and Up write the edit back into the current cell before moving; on the last row
-        ' Down keeps the row, and on row 0 Up does nothing.
+        ' Down and Up apply a valid tax plan as Enter does and write it back into the current
+        ' cell before moving; an unrecognised one keeps the editor open. On the last row
+        ' Down keeps the row, and on the first data row Up does nothing.
+        If (KeyCode = System.Windows.Forms.Keys.Down Or KeyCode = System.Windows.Forms.Keys.Up) And RkFlexGrid.Col = 6 Then
+            If LTrim(RTrim(txtMover.Text)) = "" Or SK_SNamevalidate(txtMover, "Taxname", "Taxplan", G_Con) = False Then Exit Sub
+            txtMover_KeyPress(txtMover, New System.Windows.Forms.KeyPressEventArgs(Chr(13)))
+        End If
         If KeyCode = System.Windows.Forms.Keys.Down Then
             X = RkFlexGrid.Row
             If X < RkFlexGrid.Rows - 1 Then
@@ -168,7 +173,7 @@ Friend Class pmsFrmReverseChargePurchaseObj
             End If
         ElseIf KeyCode = System.Windows.Forms.Keys.Up Then
             X = RkFlexGrid.Row
-            If X > 0 Then
+            If X > 1 Then
                 RkFlexGrid.Text = txtMover.Text
                 RkFlexGrid.Row = X - 1
                 txtMover.Text = ""
