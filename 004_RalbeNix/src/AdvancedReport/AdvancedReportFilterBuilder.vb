@@ -80,6 +80,7 @@ Public Class AdvancedReportFilterBuilder
         Dim value As String = FormatValue(filter.Values(0), filter.ValueKind)
 
         If comparison = AdvancedReportComparison.EqualTo Then
+            If value = "Null" Then Return field & " Is Null"
             Return field & " = " & value
         ElseIf comparison = AdvancedReportComparison.NotEqualTo Then
             Return field & " <> " & value
@@ -94,6 +95,7 @@ Public Class AdvancedReportFilterBuilder
     End Function
 
     Private Function QualifiedField(filter As AdvancedReportFilter) As String
+        If filter.FieldName Is Nothing Then Return ""
         If filter.TableAlias IsNot Nothing AndAlso filter.TableAlias.Trim() <> "" Then
             Return filter.TableAlias.Trim() & "." & filter.FieldName.Trim()
         End If
