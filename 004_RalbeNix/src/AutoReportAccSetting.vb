@@ -118,9 +118,10 @@ Public Class AutoReportAccSetting
     ''' </summary>
     Public Function SaveSettings(ByVal ADOStrcnnCon As String, ByVal SettingName As String, ByVal ReportName As String)
         Dim errlog As New clsDorlelioErrorLog
+        Dim con As New ADODB.Connection
         Try
 
-            Dim con As New ADODB.Connection, ADOStrcnn As String
+            Dim ADOStrcnn As String
             con.Open(ADOStrcnnCon)
             ADOStrcnn = ADOStrcnnCon
             cdt1 = cdt1
@@ -310,6 +311,8 @@ Public Class AutoReportAccSetting
             End If
         Catch ex As Exception
             Call errlog.dorlelioRuntimeExceptionTracker(Err, "Error in Saving Operation", True)
+        Finally
+            If con.State <> ObjectStateEnum.adStateClosed Then con.Close()
         End Try
     End Function
 
