@@ -1674,14 +1674,16 @@ Public Class CustomRendererjk
     ''' Draw the button of combobox
     ''' </summary>
     Public Overridable Sub StealDrawComboBoxButton(ByVal sender As Object, ByVal g As System.Drawing.Graphics, ByVal rect As System.Drawing.Rectangle)
-        Dim arrowImage As Object
+        Dim arrowImage As Object = cbBitmap
         Dim brush As LinearGradientBrush = Nothing
         ' The button face uses the highlight colours and angle; the pressed and disabled colours
         ' are not read here.
         brush = New LinearGradientBrush(rect, cbHighlightColor1, cbHighlightColor2, cbHighlightAngle)
         g.FillRectangle(brush, rect)
         g.DrawRectangle(New Pen(cbBColor), rect)
-        g.DrawImage(arrowImage, rect)
+        If arrowImage IsNot Nothing Then
+            g.DrawImage(arrowImage, rect)
+        End If
         brush.Dispose()
     End Sub
 
@@ -1698,11 +1700,15 @@ Public Class CustomRendererjk
                 bg = New LinearGradientBrush(tabRect, Themed_Tab_Color1, Themed_Tab_Color2, Themed_Tab_Angle)
                 g.FillRectangle(bg, tabRect)
                 'Gradient background
-                g.DrawRectangle(New Pen(Themed_Tab_BorderColor), tabRect)
+                Using borderPen As New Pen(Themed_Tab_BorderColor)
+                    g.DrawRectangle(borderPen, tabRect)
+                End Using
                 ' The font takes its name from Themed_Tab_FontName and its size, style and
                 ' character set from the tab page, with the size read as points. Text starts at
                 ' the tab's top-left corner, not centred.
-                g.DrawString(tp.Text, New Font(Themed_Tab_FontName, tp.Font.Size, tp.Font.Style, GraphicsUnit.Point, tp.Font.GdiCharSet, tp.Font.GdiVerticalFont), New SolidBrush(Themed_Tab_ForeColor), tabRect.X, tabRect.Y)
+                Using tabFont As New Font(Themed_Tab_FontName, tp.Font.Size, tp.Font.Style, GraphicsUnit.Point, tp.Font.GdiCharSet, tp.Font.GdiVerticalFont), textBrush As New SolidBrush(Themed_Tab_ForeColor)
+                    g.DrawString(tp.Text, tabFont, textBrush, tabRect.X, tabRect.Y)
+                End Using
 
             Case State.hot
 
@@ -1712,8 +1718,12 @@ Public Class CustomRendererjk
                 bg = New LinearGradientBrush(tabRect, Themed_Tab_HighlightColor1, Themed_Tab_HighlightColor2, Themed_Tab_HighlightAngle)
                 g.FillRectangle(bg, tabRect)
                 'Gradient background
-                g.DrawRectangle(New Pen(Themed_Tab_HighlightBorderColor), tabRect)
-                g.DrawString(tp.Text, New Font(Themed_Tab_FontName, tp.Font.Size, tp.Font.Style, GraphicsUnit.Point, tp.Font.GdiCharSet, tp.Font.GdiVerticalFont), New SolidBrush(Themed_Tab_ForeColor), tabRect.X, tabRect.Y)
+                Using borderPen As New Pen(Themed_Tab_HighlightBorderColor)
+                    g.DrawRectangle(borderPen, tabRect)
+                End Using
+                Using tabFont As New Font(Themed_Tab_FontName, tp.Font.Size, tp.Font.Style, GraphicsUnit.Point, tp.Font.GdiCharSet, tp.Font.GdiVerticalFont), textBrush As New SolidBrush(Themed_Tab_ForeColor)
+                    g.DrawString(tp.Text, tabFont, textBrush, tabRect.X, tabRect.Y)
+                End Using
         End Select
         If bg IsNot Nothing Then
             bg.Dispose()
