@@ -151,6 +151,7 @@ Module JK_ModCustomeMsgBox
 
             ShowCustomeMsgBoxJK = CShort(.lblOpr.Text)
             .Close()
+            .Dispose()
         End With
         btCount = 0
         astButtoncap = Nothing
