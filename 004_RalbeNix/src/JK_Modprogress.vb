@@ -221,8 +221,8 @@ Module JK_Modprogress
             Control.CheckForIllegalCrossThreadCalls = False
             If JK_FrmProgress.ProgressBar1.InvokeRequired Then
                 JK_FrmProgress.ProgressBar1.Invoke(Sub()
-                                                    JK_FrmProgress.ProgressBar1.Value = e.ProgressPercentage
-                                                    JK_FrmProgress.CurentPrgVal = e.ProgressPercentage
+                                                    JK_FrmProgress.ProgressBar1.Value = Math.Min(e.ProgressPercentage, 100)
+                                                    JK_FrmProgress.CurentPrgVal = Math.Min(e.ProgressPercentage, 100)
                                                 End Sub)
             Else
                 ' ProgressBar.Value above Maximum (100) throws, so the value is capped here.
@@ -252,9 +252,9 @@ Module JK_Modprogress
                     Else
                         If JK_FrmProgress.LabPercent.InvokeRequired Then
                             JK_FrmProgress.LabPercent.Invoke(Sub()
-                                                                JK_FrmProgress.LabPercent.Text = CType(e.Result, Integer).ToString & "%"
-                                                                JK_FrmProgress.ProgressBar1.Value = CType(e.Result, Integer)
-                                                                JK_FrmProgress.CurentPrgVal = CType(e.Result, Integer)
+                                                                JK_FrmProgress.LabPercent.Text = Math.Min(CType(e.Result, Integer), 100).ToString & "%"
+                                                                JK_FrmProgress.ProgressBar1.Value = Math.Min(CType(e.Result, Integer), 100)
+                                                                JK_FrmProgress.CurentPrgVal = Math.Min(CType(e.Result, Integer), 100)
                                                             End Sub)
                         Else
                             ' Same cap at 100 as in ProgressChanged. The result arrives as a
@@ -683,6 +683,8 @@ Module JK_Modprogress
                 ' the server sends no length, which never equals a local size, so that file is
                 ' downloaded.
                 If ContLengthDest = ContLengthSrc Then
+                    PrgDisplayFilejk.Add(Doc.Name.ToString)
+                    PrgDisplayTimejk.Add(Doc.Value.ToString)
                     Continue For
                 End If
 
