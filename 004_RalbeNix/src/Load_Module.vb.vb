@@ -51,7 +51,7 @@ Partial Public Class JK_FrmProgressBar
                 If System.IO.Directory.Exists(My.Application.Info.DirectoryPath & "\Operation\PrgImage") Then
                     stw.Stop()
                     ts = stw.Elapsed
-                    DisplayTime = ts.TotalMilliseconds
+                    DisplayTime = ts.TotalMilliseconds + DisplayTimePrev
                     ' The record is written as "index,milliseconds" and overwrites any previous
                     ' record.
                     My.Computer.FileSystem.WriteAllText(My.Application.Info.DirectoryPath & "\Operation\PrgImage\Record.txt", DisplayIndex & "," & DisplayTime, False)
@@ -133,6 +133,7 @@ Partial Public Class JK_FrmProgressBar
                         If JK_Modprogress.PrgDisplayFilejk.Count - 1 >= DisplayIndex + 1 Then
                             PictureBox2.Image = System.Drawing.Image.FromFile(My.Application.Info.DirectoryPath & "\Operation\PrgImage\" & JK_Modprogress.PrgDisplayFilejk(DisplayIndex + 1))
                             DisplayIndex = DisplayIndex + 1
+                            DisplayTime = 0
                             stw.Stop()
                             stw = New System.Diagnostics.Stopwatch()
                             stw.Start()
@@ -140,6 +141,7 @@ Partial Public Class JK_FrmProgressBar
                             stw.Stop()
                             stw = New System.Diagnostics.Stopwatch()
                             DisplayIndex = 0
+                            DisplayTime = 0
                             PictureBox2.Image = System.Drawing.Image.FromFile(My.Application.Info.DirectoryPath & "\Operation\PrgImage\" & JK_Modprogress.PrgDisplayFilejk(DisplayIndex))
                             stw.Start()
                         End If
@@ -180,6 +182,7 @@ Partial Public Class JK_FrmProgressBar
             OP.ts = ts
             ' Time already spent on this image in an earlier run. The worker adds it to the
             ' stopwatch's elapsed time, so a resumed image does not start again from zero.
+            DisplayTimePrev = DisplayTime
             OP.DisplayTimePrev = DisplayTime
             BackgroundWorker1.RunWorkerAsync(OP)
         Else
@@ -262,7 +265,7 @@ Partial Public Class JK_FrmProgressBar
             If sender.CancellationPending Then
                 If Arg.ShowPicture Then
                     Arg.ts = Arg.stw.Elapsed
-                    Arg.DisplayTime = Arg.ts.TotalMilliseconds
+                    Arg.DisplayTime = Arg.ts.TotalMilliseconds + Arg.DisplayTimePrev
                     My.Computer.FileSystem.WriteAllText(My.Application.Info.DirectoryPath & "\Operation\PrgImage\Record.txt", Arg.DisplayIndex & "," & Arg.DisplayTime, False)
                 End If
                 e.Cancel = True
@@ -296,6 +299,7 @@ Partial Public Class JK_FrmProgressBar
                                 Arg.DisplayIndex = 0
                                 Arg.DisplayTime = 0
                                 Arg.DisplayTimePrev = 0
+                                Arg.stw.Start()
                             End If
                         Else
                             ' The image is not yet due to change. Restart the stopwatch that was
@@ -343,7 +347,9 @@ Partial Public Class JK_FrmProgressBar
                 stw = Arg.stw
                 DisplayTimePrev = Arg.DisplayTimePrev
                 ' The image is loaded here, on the UI thread, from the index the worker chose.
+                Dim OldImage As System.Drawing.Image = PictureBox2.Image
                 PictureBox2.Image = System.Drawing.Image.FromFile(My.Application.Info.DirectoryPath & "\Operation\PrgImage\" & JK_Modprogress.PrgDisplayFilejk(DisplayIndex))
+                If OldImage IsNot Nothing Then OldImage.Dispose()
                 ' The timer restarts only after the worker has finished, so a tick never calls
                 ' RunWorkerAsync while the worker is busy.
                 Timer1.Start()
