@@ -34,7 +34,13 @@ Sub LoadMain()
     G_con = New ADODB.Connection
     G_con.ConnectionString = ADOStrcnn
 
+    Err.Clear()
     G_con.Open()
+    If Err.Number <> 0 Then
+        Dim openErr As Exception = Err.GetException()
+        On Error GoTo 0
+        Throw openErr
+    End If
 
 End Sub
 Public Function asDatabaseDetailForCrystalReport() As ArrayList
