@@ -147,6 +147,7 @@ Partial Public Class ReportEssNet
             rs = New Recordset
             ' Cursor type 3 is a static cursor, which gives RecordCount a real count.
             rs.Open(ofilter, cn, 3, LockTypeEnum.adLockUnspecified)
+            If rs.State <> 1 Then JK_CloseProgressbar() : cn.Close() : Exit Sub
 
             ' MoveFirst is called only when rows exist, so an empty result goes straight past the
             ' loop.
@@ -161,7 +162,7 @@ Partial Public Class ReportEssNet
             While Not rs.EOF
                 ' A True return ends the report at once, with no subtotal or grand total rows
                 ' drawn.
-                If JK_ReSetProgressbar("List Of Opening Account ", "Preparing...", 0, 0, "", -1) Then Exit Sub
+                If JK_ReSetProgressbar("List Of Opening Account ", "Preparing...", 0, 0, "", -1) Then rs.Close() : rs2.Close() : cn.Close() : JK_CloseProgressbar() : Exit Sub
                 nRow = .MSHFlexGrid1.Rows
                 .MSHFlexGrid1.Rows = nRow + 1
 
@@ -268,7 +269,7 @@ Partial Public Class ReportEssNet
                     End If
                 End If
 
-                If JK_ReSetProgressbar("List Of Opening Account ", "Preparing...", 0, 0, "", -1) Then Exit Sub
+                If JK_ReSetProgressbar("List Of Opening Account ", "Preparing...", 0, 0, "", -1) Then rs.Close() : rs2.Close() : cn.Close() : JK_CloseProgressbar() : Exit Sub
                 stock = rs.Fields("Party").Value
 
                 mhqr = IsDBNull(rs.Fields("Hqr").Value)
@@ -354,13 +355,13 @@ Partial Public Class ReportEssNet
                 End If
                 .MSHFlexGrid1.set_TextMatrix(nRow, 8, mvl)
 
-                .MSHFlexGrid1.set_TextMatrix(nRow, 9, rs.Fields("duedate").Value)
+                .MSHFlexGrid1.set_TextMatrix(nRow, 9, rs.Fields("DUE DATE").Value)
 
 
                 .MSHFlexGrid1.set_TextMatrix(nRow, 10, rs.Fields("narration").Value.ToString)
 
-                If Not IsDBNull(rs.Fields("party").Value) Then
-                    .MSHFlexGrid1.set_TextMatrix(nRow, 11, rs.Fields("party").Value)
+                If Not IsDBNull(rs.Fields(10).Value) Then
+                    .MSHFlexGrid1.set_TextMatrix(nRow, 11, rs.Fields(10).Value)
                 Else
                     ftype = "select party.pname from (party  left join msr on msr.msrno=party.msrno)where party.msrno " & rs.Fields("party").Value & ""
                     rs2 = Nothing
@@ -372,7 +373,48 @@ Partial Public Class ReportEssNet
                 mc = Val(mc) + 1
                 rs.MoveNext()
             End While
-            If JK_ReSetProgressbar("List Of Opening Account ", "Preparing...", 0, 0, "", -1) Then Exit Sub
+            If JK_ReSetProgressbar("List Of Opening Account ", "Preparing...", 0, 0, "", -1) Then rs.Close() : rs2.Close() : cn.Close() : JK_CloseProgressbar() : Exit Sub
+            If qtype = 1 And Val(mc) > 1 Then
+                nRow = .MSHFlexGrid1.Rows
+                .MSHFlexGrid1.Rows = nRow + 1
+                If P_RTYPE = "HQtr Wise" Then
+                    .MSHFlexGrid1.set_TextMatrix(nRow, 1, "TOTAL : ")
+                Else
+                    .MSHFlexGrid1.set_TextMatrix(nRow, 0, "TOTAL : ")
+                End If
+                .MSHFlexGrid1.set_TextMatrix(nRow, 5, Format(Val(mhqcr), "########0.00"))
+                .MSHFlexGrid1.set_TextMatrix(nRow, 6, Format(Val(mhqdr), "########0.00"))
+                .MSHFlexGrid1.set_TextMatrix(nRow, 7, Format(Val(mhqty), "########0.00"))
+                mhq = Val(.MSHFlexGrid1.get_TextMatrix(nRow, 5))
+                mhq1 = Val(.MSHFlexGrid1.get_TextMatrix(nRow, 6))
+                mhq2 = Val(.MSHFlexGrid1.get_TextMatrix(nRow, 7))
+                If Val(mhq) > Val(mhq1) Then
+                    mhqvl3 = Val(mhq) - Val(mhq1)
+                    mhqvl4 = 0
+                Else
+                    mhqvl4 = Val(mhq1) - Val(mhq)
+                    mhqvl3 = 0
+                End If
+                If Val(mhqvl3) > 0 Then
+                    If Val(mhqvl3) < Val(mhq2) Then
+                        mvl = Format(Val(mhq2) - Val(mhqvl3), "########0.00") & " Dr"
+                    Else
+                        mvl = Format(Val(mhqvl3) - Val(mhq2), "########0.00") & " Cr"
+                    End If
+                Else
+                    If Val(mhqvl4) < Val(mhq2) Then
+                        mvl = Format(Val(mhq2) - Val(mhqvl4), "########0.00") & " Cr"
+                    Else
+                        mvl = Format(Val(mhqvl4) - Val(mhq2), "########0.00") & " Dr"
+                    End If
+                End If
+                .MSHFlexGrid1.set_TextMatrix(nRow, 8, mvl)
+                For Each bc As Integer In New Integer() {0, 1, 6, 7, 8}
+                    .MSHFlexGrid1.row = nRow
+                    .MSHFlexGrid1.col = bc
+                    .MSHFlexGrid1.cellfontbold = True
+                Next
+            End If
             If Val(mpcount) > 1 Then
                 ' The first appended row stays blank as a spacer. The grand total goes in the
                 ' second.
