@@ -126,7 +126,7 @@ Partial Public Class ReportEssNet
         ''....... Selection.
         If P_RT = 1 Or P_RT = 3 Then
 
-            If JK_ReSetProgressbar("D W M Party Wise Report", "Preparing...", 0, 0, "", -1) Then Exit Sub
+            If JK_ReSetProgressbar("D W M Party Wise Report", "Preparing...", 0, 0, "", -1) Then p.Close() : Exit Sub
 
             If P_RT = 1 Then
 
@@ -435,7 +435,7 @@ Partial Public Class ReportEssNet
 
 
             ElseIf P_RT = 3 And CB = 1 Then
-                If JK_ReSetProgressbar("D W M Party Wise Report", "Preparing...", 0, 0, "", -1) Then Exit Sub
+                If JK_ReSetProgressbar("D W M Party Wise Report", "Preparing...", 0, 0, "", -1) Then p.Close() : Exit Sub
 
                 If zfigure = False Then
                     sqlstring11 = "Select area.areaname as aname,district.districtname as dname,Format(Sale.Invdate,'MMM yy') As sMonth,Sum(Sale.Gross) As Amt1,SUM(SALE.GROSS-sale.prodwisediscount) AS NAMT1,PARTY.PCODE,PARTY.PNAME,PARTY.CITY,party.phone1 as phne" & _
@@ -551,13 +551,25 @@ Partial Public Class ReportEssNet
             pnm = trs5.Fields("pname").Value
             ad7 = 1
 
-            If JK_ReSetProgressbar("D W M Party Wise Report", "Preparing...", 0, 0, "", -1) Then Exit Sub
+            If JK_ReSetProgressbar("D W M Party Wise Report", "Preparing...", 0, 0, "", -1) Then p.Close() : Exit Sub
             While Not trs5.EOF
 
                 If P_RT = 3 And CB = 1 Then
                     s14 = trs5.Fields("aname").Value
                     If s14 <> recdate Then
                         j2 = 2
+                        If recdate <> "PMS" Then
+                            myform.MSHFlexGrid1.set_TextMatrix(K1, l - 4, Format(ad3, "########0.00"))
+                            arr(l - 4) = arr(l - 4) + Val(ad3)
+                            row(l - 4) = row(l - 4) + Val(ad3)
+                            myform.MSHFlexGrid1.set_TextMatrix(K1, l - 3, Format(ad4, "########0.00"))
+                            arr(l - 3) = arr(l - 3) + Val(ad4)
+                            row(l - 3) = row(l - 3) + Val(ad4)
+                            ad3 = 0
+                            ad4 = 0
+                            pnm = trs5.Fields("pname").Value
+                            recdate = "PMS"
+                        End If
 
                         If ad7 > 1 Then
 
@@ -632,7 +644,7 @@ Partial Public Class ReportEssNet
                 If trs.RecordCount > 0 Then
                     trs.MoveFirst()
                 End If
-                If JK_ReSetProgressbar("D W M Party Wise Report", "Preparing...", 0, 0, "", -1) Then Exit Sub
+                If JK_ReSetProgressbar("D W M Party Wise Report", "Preparing...", 0, 0, "", -1) Then p.Close() : Exit Sub
                 While Not trs.EOF
                     If P_RT = 1 Then
                         If IsDate(trs5.Fields("sDate").Value) Then
@@ -750,7 +762,7 @@ Partial Public Class ReportEssNet
 
             myform.MSHFlexGrid1.fixedRows = 1
             '.... selection start
-            If JK_ReSetProgressbar("D W M Party Wise Report", "Preparing...", 0, 0, "", -1) Then Exit Sub
+            If JK_ReSetProgressbar("D W M Party Wise Report", "Preparing...", 0, 0, "", -1) Then p.Close() : Exit Sub
 
             If zfigure = False Then
                 sqlstring11 = "Select '1' As Type1,'1' As Type,Format(Sale.Invdate,'MMM yy') As sMonth,Sale.Invdate As sDate,Sum(Sale.Gross) As Amt " & _
@@ -830,7 +842,7 @@ Partial Public Class ReportEssNet
             trs1 = New ADODB.Recordset
             trs1.Open(sqlstring4, p, ADODB.CursorTypeEnum.adOpenStatic)
             '.. Abort operation.
-            If pmsProcessStatus(entry, "") Then Exit Sub
+            If pmsProcessStatus(entry, "") Then p.Close() : Exit Sub
 
             myform.MSHFlexGrid1.set_TextMatrix(0, 0, "PARTY")
             myform.MSHFlexGrid1.set_TextMatrix(0, 1, "CITY")
@@ -868,7 +880,7 @@ Partial Public Class ReportEssNet
 
                     trs.MoveFirst()
                     While Not trs.EOF
-                        If JK_ReSetProgressbar("D W M Party Wise Report", "Preparing...", 0, 0, "", -1) Then Exit Sub
+                        If JK_ReSetProgressbar("D W M Party Wise Report", "Preparing...", 0, 0, "", -1) Then p.Close() : Exit Sub
 
                         recdate = Format(trs.Fields("sDate").Value, "dd/MM/yy")
 
@@ -998,7 +1010,7 @@ Partial Public Class ReportEssNet
 
                             End If
                         End If
-                        ADATE = trs.Fields("sDate").Value
+                        ADATE = Format(trs.Fields("sDate").Value, "dd/MM/yy")
                         prevday = Weekday(trs.Fields("sDate").Value, FirstDayOfWeek.Sunday)
                         ad2 = Format(trs.Fields("sDate").Value, "dd/MM/yy")
                         dm = Format(trs.Fields("sDate").Value, "MM/dd/yy")
@@ -1032,7 +1044,7 @@ Partial Public Class ReportEssNet
 
                         trs.MoveNext()
                     End While
-                    If JK_ReSetProgressbar("D W M Party Wise Report", "Preparing...", 0, 0, "", -1) Then Exit Sub
+                    If JK_ReSetProgressbar("D W M Party Wise Report", "Preparing...", 0, 0, "", -1) Then p.Close() : Exit Sub
 
                     If P_RT = 2 Then
                         pro = pro + 2
