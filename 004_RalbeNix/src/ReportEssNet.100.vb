@@ -135,7 +135,13 @@ Partial Public Class ReportEssNet
         If Val(d) = 1 Then
           r = pmsSetProcess("Please Wait !!! Preparing Report.....", Typence)
         Else
-          If pmsProcessStatus(r, "") Then Exit Sub
+          If pmsProcessStatus(r, "") Then
+            pmsCloseProcess(r)
+            RS.Close()
+            Rs_tot.Close()
+            Conn.Close()
+            Exit Sub
+          End If
         End If
         p_msg = "Gathering Information....."
         p_pname = RS.Fields("pname").Value
