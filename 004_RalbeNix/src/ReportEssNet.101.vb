@@ -59,6 +59,7 @@ Partial Public Class ReportEssNet
 
             ' A result of 5 ends the report before anything is pushed on the report stack.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                cn5.Close()
                 Exit Function
             End If
 
@@ -66,6 +67,7 @@ Partial Public Class ReportEssNet
         Else
             If (Not IsDate(cdt1) = True) Or (cdt1 = "12:00:00 AM") Or (Not IsDate(cdt2) = True) Or (cdt2 = "12:00:00 AM") Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    cn5.Close()
                     Exit Function
                 End If
             End If
@@ -76,8 +78,8 @@ Partial Public Class ReportEssNet
         Dim dt2 As String
         ' The dates go between # marks in the queries below, so they are always written month
         ' first, whatever the user's locale is.
-        dt1 = Format(cdt1, "MM/dd/yyyy")
-        dt2 = Format(cdt2, "MM/dd/yyyy")
+        dt1 = Format(cdt1, "MM'/'dd'/'yyyy")
+        dt2 = Format(cdt2, "MM'/'dd'/'yyyy")
 
         cddt1 = cdt1
         cddt2 = cdt2
@@ -140,7 +142,7 @@ Partial Public Class ReportEssNet
 
         Call Sk_LoadCusparty(sqlstr, 1, SqlQcode, FieldLength, FieldDecimal, 1, cn5, 0, _
                    "", "", SqlStrDialog, 0, Sqlstr2, Sqlstr3, Sqlstr4, _
-                   1, cn5, SqlStrDialog_150208, 0, Sqlstr2_150208, FieldLength, FieldDecimal, 1, cn5, "", 0, _
+                   1, cn5, SqlStrDialog_150208, 0, Sqlstr2_150208, Sqlstr3_150208, Sqlstr4_150208, 1, cn5, "", 0, _
                    "", "", "", 0, _
                     Nothing, "", 0, _
                    0, 0, 0, 0, 0, 0, False, Subtitle, "", "", False)
@@ -172,6 +174,7 @@ Partial Public Class ReportEssNet
 
 
                 If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+                    cn5.Close()
                     Exit Function
                 End If
                 ' Ticked codes are quoted and joined with commas, for example 'A1','B2', ready for
@@ -203,6 +206,7 @@ Partial Public Class ReportEssNet
 
                 RowInput = 0
                 If SK_FrmCusparty.MSHFlexGrid3.Rows = 1 Then
+                    cn5.Close()
                     Exit Function
                 End If
                 For RowOutput = 1 To SK_FrmCusparty.MSHFlexGrid3.Rows - 1
@@ -256,6 +260,7 @@ Partial Public Class ReportEssNet
             End If
         End If
 
+        cn5.Close()
 
     End Function
 
