@@ -68,6 +68,7 @@ Partial Public Class ReportEssNet
             Rs.Close()
             ' A dialog result of 5 ends the routine without a report.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                cn.Close()
                 Exit Function
             End If
         Else
@@ -75,14 +76,15 @@ Partial Public Class ReportEssNet
             ' With the universal report date, the dialog opens only when a date is missing.
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    cn.Close()
                     Exit Function
                 End If
             End If
         End If
         ' Dates are fixed to month-first so the # date literals in the queries below read the same
         ' whatever the regional settings.
-        cd1 = Format(cdt1, "MM/dd/yyyy")
-        cd2 = Format(cdt2, "MM/dd/yyyy")
+        cd1 = Format(cdt1, "MM\/dd\/yyyy")
+        cd2 = Format(cdt2, "MM\/dd\/yyyy")
         cddt1 = cdt1
         cddt2 = cdt2
 
@@ -110,6 +112,7 @@ Partial Public Class ReportEssNet
         Sk_LoadCusparty(a, 1, d, E, g, 1, cn, 0, "", "", m, 0, n, o, p, 1, cn, l, 0, i, E, g, 1, cn, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, B, "", "", False)
         ' Rejecting the selection ends the routine with no report.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            cn.Close()
             Exit Function
         End If
         ' Rows 1 and 2 are the two invoice types. Only row 1 ticked gives 1 and only row 2 gives
@@ -131,6 +134,7 @@ Partial Public Class ReportEssNet
         intcomp = 0
         ' A single row is only the header, so no company had sales or transfers in the range.
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+            cn.Close()
             Exit Function
         End If
         ' The ticked rows' column 3 codes are joined with commas; ticked codes 12 and 40 give
@@ -159,6 +163,7 @@ Partial Public Class ReportEssNet
         End If
         intcomp = 0
         If SK_FrmCusparty.MSHFlexGrid3.Rows = 1 Then
+            cn.Close()
             Exit Function
         End If
         For myRow = 1 To SK_FrmCusparty.MSHFlexGrid3.Rows - 1
@@ -220,6 +225,7 @@ Partial Public Class ReportEssNet
 
             End If
         End If
+        cn.Close()
 
     End Function
 End Class
