@@ -147,6 +147,9 @@ Partial Public Class ReportEssNet
                 J = pmsSetProcess("Please Wait !!! Preparing Report.....", Co2)
             Else
                 If pmsProcessStatus(J, "") Then
+                    SK_ModGlobal.pmsCloseProcess(J)
+                    rs.Close()
+                    MyCon.Close()
                     Exit Sub
                 End If
             End If
