@@ -49,11 +49,13 @@ Partial Public Class ReportEssNet
 			' A dialog result of 5 ends the method before the selection dialog opens and before
 			' anything is added to the stack.
 			If Sk_CallDateDialog(constring, 0) = 5 Then
+				db.Close()
 				Exit Function
 			End If
 		Else
 			If Not IsDate(cdt1) Or cdt1 = CDate("12:00:00 AM") Or Not IsDate(cdt2) Or cdt2 = CDate("12:00:00 AM") Then
 				If Sk_CallDateDialog(constring, 0) = 5 Then
+					db.Close()
 					Exit Function
 				End If
 			End If
@@ -89,11 +91,13 @@ Partial Public Class ReportEssNet
 		 (field1size), 1, db, 0, "", "", (sql1), 0, (caption), (itemname), (itemwidth), 1, db, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select Invoice Type / Area (Product) Wise Report", "", "", False)
 		' Ticking reject ends the method with no report and no stack entry.
 		If SK_FrmCusparty.cbCheckReject.Checked = True Then
+			db.Close()
 			Exit Function
 		End If
 		Dim SalesType As Int32
 		' A single row means only the header is present, so there is nothing to select.
 		If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+			db.Close()
 			Exit Function
 		End If
 		'UPGRADE_WARNING: Couldn't resolve default property of object SK_FrmCusparty.MSHFlexGrid1.TextMatrix(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
@@ -109,6 +113,7 @@ Partial Public Class ReportEssNet
 			SalesType = 3
 		End If
 		If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+			db.Close()
 			Exit Function
 		End If
 
