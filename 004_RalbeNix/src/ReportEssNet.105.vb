@@ -27,7 +27,7 @@ Partial Public Class ReportEssNet
 		ElseIf qtype = 2 Then
 			SqlInvsale = SqlInvprcde1 & " UNION " & SqlCreditdist1 & " Order By Area,Product,Type"
 		ElseIf qtype = 3 Then
-			SqlInvsale = SqlInvsale1 & " UNION " & SqlInvprcde1 & " UNION " & SqlCreditdist1 & " Order By Area,Product,Type"
+			SqlInvsale = SqlInvsale1 & " UNION ALL " & SqlInvprcde1 & " UNION ALL " & SqlCreditdist1 & " Order By Area,Product,Type"
 		End If
 
 		myform.Text = "|| Sale Report, Area Product Wise ||"
@@ -123,6 +123,8 @@ Partial Public Class ReportEssNet
         Dim recsr As Integer
 		Dim TotalAreaAmt As Double
         Dim TotalAreaNetAmt As Double
+        Dim TotalAreaNetQty As Double
+        Dim TotalgrandNetQty As Double
 
 		Dim RecordCt As Integer
 
@@ -146,6 +148,9 @@ Partial Public Class ReportEssNet
                     iprocessno = pmsSetProcess("Please Wait !!! Preparing Report.....", sProcessingData)
                 Else
                     If pmsProcessStatus(iprocessno, "") Then
+                        rs.Close()
+                        cn.Close()
+                        Call pmsCloseProcess(iprocessno)
                         Exit Sub
                     End If
                 End If
@@ -188,7 +193,7 @@ Partial Public Class ReportEssNet
                     Letter.MSHFlexGrid1.row = colno
                     Letter.MSHFlexGrid1.col = 9
                     Letter.MSHFlexGrid1.cellfontbold = True
-                    Letter.MSHFlexGrid1.set_TextMatrix(colno, 9, Val(Letter.MSHFlexGrid1.get_TextMatrix(colno, 1)) + Val(Letter.MSHFlexGrid1.get_TextMatrix(colno, 2)) + Val(Letter.MSHFlexGrid1.get_TextMatrix(colno, 3)) - Val(Letter.MSHFlexGrid1.get_TextMatrix(colno, 7)))
+                    Letter.MSHFlexGrid1.set_TextMatrix(colno, 9, TotalAreaNetQty)
 
                     Letter.MSHFlexGrid1.row = colno
                     Letter.MSHFlexGrid1.col = 10
@@ -215,6 +220,7 @@ Partial Public Class ReportEssNet
                 TotalAreaAmt = 0
                 SumDiscount = 0
                 TotalAreaNetAmt = 0
+                TotalAreaNetQty = 0
 
                 RecordCt = 0
 
@@ -288,6 +294,8 @@ Partial Public Class ReportEssNet
                 Letter.MSHFlexGrid1.set_TextMatrix(colno, 4, Format(Val(Letter.MSHFlexGrid1.get_TextMatrix(colno, 4)), "########0.00"))
 
                 TotalAreaAmt = Val(TotalAreaAmt) + Val(Amount)
+                TotalAreaNetQty = TotalAreaNetQty + Val(Qty) + Val(Free) + Val(Rpl)
+                TotalgrandNetQty = TotalgrandNetQty + Val(Qty) + Val(Free) + Val(Rpl)
                 TotalgrandAmt = Val(TotalgrandAmt) + Val(Amount)
 
                 Letter.MSHFlexGrid1.set_TextMatrix(colno, 5, Val(Letter.MSHFlexGrid1.get_TextMatrix(colno, 5)) + Val(Discount))
@@ -311,6 +319,8 @@ Partial Public Class ReportEssNet
                 Letter.MSHFlexGrid1.set_TextMatrix(colno, 8, Format(Val(Letter.MSHFlexGrid1.get_TextMatrix(colno, 8)), "########0.00"))
 
                 TotalAreaNetAmt = Val(TotalAreaNetAmt) + (Val(Amount) - Val(Discount))
+                TotalAreaNetQty = TotalAreaNetQty - Val(Qty)
+                TotalgrandNetQty = TotalgrandNetQty - Val(Qty)
                 Totalgrandnetamt = Val(Totalgrandnetamt) + (Val(Amount) - Val(Discount))
 
                 Letter.MSHFlexGrid1.set_TextMatrix(colno, 9, Val(Letter.MSHFlexGrid1.get_TextMatrix(colno, 1)) + Val(Letter.MSHFlexGrid1.get_TextMatrix(colno, 2)) + Val(Letter.MSHFlexGrid1.get_TextMatrix(colno, 3)) - Val(Letter.MSHFlexGrid1.get_TextMatrix(colno, 7)))
@@ -359,7 +369,7 @@ Partial Public Class ReportEssNet
 			Letter.mshflexgrid1.row = colno
 			Letter.mshflexgrid1.col = 9
 			Letter.mshflexgrid1.cellbackcolor = Color.Yellow
-			Letter.MSHFlexGrid1.set_TextMatrix(colno, 9, Val(Letter.MSHFlexGrid1.get_TextMatrix(colno, 1)) + Val(Letter.MSHFlexGrid1.get_TextMatrix(colno, 2)) + Val(Letter.MSHFlexGrid1.get_TextMatrix(colno, 3)) - Val(Letter.MSHFlexGrid1.get_TextMatrix(colno, 7)))
+			Letter.MSHFlexGrid1.set_TextMatrix(colno, 9, TotalAreaNetQty)
 
 			Letter.MSHFlexGrid1.set_TextMatrix(colno, 10, Val(Letter.MSHFlexGrid1.get_TextMatrix(colno, 6)) - Val(Letter.MSHFlexGrid1.get_TextMatrix(colno, 8)))
 
@@ -405,7 +415,7 @@ Partial Public Class ReportEssNet
 			Letter.mshflexgrid1.row = colno
 			Letter.mshflexgrid1.col = 9
 			Letter.mshflexgrid1.cellbackcolor = Color.Yellow
-			Letter.MSHFlexGrid1.set_TextMatrix(colno, 9, Val(Letter.MSHFlexGrid1.get_TextMatrix(colno, 1)) + Val(Letter.MSHFlexGrid1.get_TextMatrix(colno, 2)) + Val(Letter.MSHFlexGrid1.get_TextMatrix(colno, 3)) - Val(Letter.MSHFlexGrid1.get_TextMatrix(colno, 7)))
+			Letter.MSHFlexGrid1.set_TextMatrix(colno, 9, TotalgrandNetQty)
 
 			Letter.MSHFlexGrid1.set_TextMatrix(colno, 10, Val(Letter.MSHFlexGrid1.get_TextMatrix(colno, 6)) - Val(Letter.MSHFlexGrid1.get_TextMatrix(colno, 8)))
 
