@@ -56,11 +56,13 @@ Partial Public Class ReportEssNet
             End If
             rs4.Close()
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                db3.Close()
                 Exit Function
             End If
         Else
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    db3.Close()
                     Exit Function
                 End If
             End If
@@ -91,9 +93,12 @@ Partial Public Class ReportEssNet
         Dim i As Object, tmparea1 As Integer
         Dim calcresult As Object
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
-
+            SK_FrmCusparty.Close()
+            db3.Close()
         Else
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                SK_FrmCusparty.Close()
+                db3.Close()
                 Exit Function
             End If
             For i = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
