@@ -132,7 +132,7 @@ Partial Public Class ReportEssNet
             "Sum(saledetail.discount) AS sssdis,area.areaname AS areaname,product.Pno1 as Pno1,product.pname AS ProductName, party_1.pname as Company1 FROM (((((sale LEFT JOIN saledetail ON sale.invno = saledetail.invno) LEFT JOIN party ON sale.pcode = party.pcode) LEFT JOIN district ON party.partydistrict = district.districtno) LEFT JOIN area ON district.areano = area.areano)LEFT JOIN product ON saledetail.pno1 = product.pno1) LEFT JOIN party AS party_1 ON product.company = party_1.pcode " & _
             "where area.areano IN(" & p_Area & ") and product.company IN (" & P_Comp & ") and sale.invdate between #" & p_Dt1 & "# and #" & p_Dt2 & "# " & _
             "GROUP BY area.areaname,party.pname,product.Pno1,product.pname,party_1.pname " & _
-            "UNION SELECT Sum(transferoutdetail.quantity) AS ss, Sum(transferoutdetail.freequantity) AS ssfree, Sum(transferoutdetail.repqty) AS ssrepl, Sum(quantity*rate) AS sss, " & _
+            "UNION ALL SELECT Sum(transferoutdetail.quantity) AS ss, Sum(transferoutdetail.freequantity) AS ssfree, Sum(transferoutdetail.repqty) AS ssrepl, Sum(quantity*rate) AS sss, " & _
             "Sum(transferoutdetail.discount) AS sssdis,area.areaname AS areaname,product.Pno1 as Pno1,product.pname AS ProductName, party_1.pname as Company1 FROM (((((transferout LEFT JOIN transferoutdetail ON transferout.invno = transferoutdetail.invno) LEFT JOIN party ON transferout.pcode = party.pcode) LEFT JOIN district ON party.partydistrict = district.districtno) LEFT JOIN area ON district.areano = area.areano)LEFT JOIN product ON transferoutdetail.pno1 = product.pno1) LEFT JOIN party AS party_1 ON product.company = party_1.pcode " & _
             "where area.areano IN(" & p_Area & ") and product.company IN (" & P_Comp & ") and transferout.invdate between #" & p_Dt1 & "# and #" & p_Dt2 & "# " & _
             "GROUP BY area.areaname,party.pname,product.Pno1,product.pname,party_1.pname " & _
@@ -153,6 +153,9 @@ Partial Public Class ReportEssNet
                 initval = pmsSetProcess("Please Wait !!! Preparing Report.....", av)
             Else
                 If pmsProcessStatus(initval, "") Then
+                If rst.State = 1 Then rst.Close()
+                pmsCloseProcess(initval)
+                cnx.Close()
                 Exit Sub
                 End If
             End If
@@ -163,6 +166,21 @@ Partial Public Class ReportEssNet
             jk = rst.Fields("Company1").Value
 
             If LTrim(RTrim(io)) <> LTrim(RTrim(lastarea)) Then
+                If C_Group = True Then
+                    If rcnt > 1 Then
+                        Dim ctot() As Object = {"C.Total : " & rcnt, tcx, tcf, tcr, Format(gs, "########0.00"), Format(gsd, "########0.00"), Format(tcnet, "######0.00")}
+                        For c As Integer = 1 To 7
+                            F_Grid.MSHFlexGrid1.Row = rowno
+                            F_Grid.MSHFlexGrid1.Col = c
+                            F_Grid.MSHFlexGrid1.CellFontBold = True
+                            F_Grid.MSHFlexGrid1.TextMatrix(rowno, c) = ctot(c - 1)
+                        Next c
+                        rowno = rowno + 1
+                        F_Grid.MSHFlexGrid1.Rows = F_Grid.MSHFlexGrid1.Rows + 1
+                    End If
+                    rcnt = 0
+                    sll = ""
+                End If
                 If areacnt > 1 Then
 
                     F_Grid.MSHFlexGrid1.Row = rowno
