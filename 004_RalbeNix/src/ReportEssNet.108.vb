@@ -65,11 +65,13 @@ Partial Public Class ReportEssNet
 
             ' A dialog result of 5 ends the step with no report and no history entry.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                mycon.Close()
                 Exit Function
             End If
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    mycon.Close()
                     Exit Function
                 End If
             End If
@@ -101,10 +103,12 @@ Partial Public Class ReportEssNet
         Dim CheckRe As Boolean
         ' Reject ends the step before anything is recorded or run.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            mycon.Close()
             Exit Function
         End If
         ' One row means only the header, so there are no areas to pick from.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            mycon.Close()
             Exit Function
         End If
         ' Column 1 = 1 marks a ticked row. Column 3 of each ticked row is joined into a comma
