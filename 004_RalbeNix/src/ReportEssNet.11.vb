@@ -514,6 +514,9 @@ Partial Public Class ReportEssNet
                         pProcKey = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", mCaption)
                     Else
                         If SK_ModGlobal.pmsProcessStatus(pProcKey, "") Then
+                            p_Rs.Close()
+                            p_Con.Close()
+                            SK_ModGlobal.pmsCloseProcess(pProcKey)
                             Exit Sub
                         End If
                     End If
@@ -704,9 +707,9 @@ Partial Public Class ReportEssNet
                 mPTotNAmount = Val(mPTotNAmount) + Val(mNAmt)
                 pFtot = Val(pFtot) + Val(mNAmt)
 
-                mPAmt(pcol - 2) = Val(mPAmt(pcol - 2)) + myform.MSHFlexGrid1.get_TextMatrix(ptotRow, pcol)
+                mPAmt(pcol - 2) = Val(mPAmt(pcol - 2)) + Val(mAmt)
 
-                mPAmt(pcol - 1) = Val(mPAmt(pcol - 1)) + myform.MSHFlexGrid1.get_TextMatrix(ptotRow, pcol + 1)
+                mPAmt(pcol - 1) = Val(mPAmt(pcol - 1)) + Val(mNAmt)
 
                 movefrom(pcol - 2) = Val(movefrom(pcol - 2)) + Val(mAmt)
 
@@ -831,6 +834,7 @@ Partial Public Class ReportEssNet
                 p_Rs.MoveFirst()
             End If
             mCol = myform.MSHFlexGrid1.get_Cols
+            myform.MSHFlexGrid1.set_Cols(mCol + 1)
             mRows = myform.MSHFlexGrid1.Rows
             ptotRow = 2
             Do While Not p_Rs.EOF
@@ -851,6 +855,7 @@ Partial Public Class ReportEssNet
                 p_Rs.MoveFirst()
             End If
             mCol = myform.MSHFlexGrid1.get_Cols
+            myform.MSHFlexGrid1.set_Cols(mCol + 1)
             mRows = myform.MSHFlexGrid1.Rows
             ptotRow = 2
             Do While Not p_Rs.EOF
