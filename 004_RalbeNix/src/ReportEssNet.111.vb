@@ -24,7 +24,7 @@ Partial Public Class ReportEssNet
         Dim Grand_Amount_Total As Double
 
 
-        If p_tprod = "" Then MsgBox("No Data In Selected Period") : Exit Function
+        If p_tprod = "" Then MsgBox("No Data In Selected Period") : con.Close() : Exit Function
 
         qstr = "SELECT * From Parameter"
         rs1 = Nothing
@@ -241,6 +241,9 @@ Partial Public Class ReportEssNet
 
         Else
             MsgBox("Selection Empty !!!")
+            rs1.Close()
+            con.Close()
+            Exit Function
         End If
 
         rs = Nothing
@@ -261,7 +264,7 @@ Partial Public Class ReportEssNet
             If VB.Val(rpos) = 1 Then
                 process_flg = pmsSetProcess("Please Wait !!! Preparing Report.....", msg1)
             Else
-                If pmsProcessStatus(process_flg, "") = True Then Exit Function
+                If pmsProcessStatus(process_flg, "") = True Then rs.Close() : rs1.Close() : pmsCloseProcess(process_flg) : con.Close() : Exit Function
             End If
 
             m_promotionstr = "Gathering Information....."
