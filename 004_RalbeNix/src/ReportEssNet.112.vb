@@ -49,16 +49,16 @@ Partial Public Class ReportEssNet
             End If
             cb.Close()
             ' A return of 5 ends the function before any report is built.
-            If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then conn.Close() : Exit Function
         Else
             If IsDate(Module1.cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(Module1.cdt2) = False Or cdt2 = "12:00:00 AM" Then
-                If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then conn.Close() : Exit Function
             End If
         End If
         ' The # date literals in the query read as month/day/year, so both ends are fixed to
         ' MM/dd/yyyy.
-        cfdt1 = Format(Module1.cdt1, "MM/dd/yyyy")
-        cfdt2 = Format(Module1.cdt2, "MM/dd/yyyy")
+        cfdt1 = Format(Module1.cdt1, "MM\/dd\/yyyy")
+        cfdt2 = Format(Module1.cdt2, "MM\/dd\/yyyy")
         cddt1 = cdt1
         cddt2 = cdt2
         Dim fldsname As String
@@ -70,9 +70,10 @@ Partial Public Class ReportEssNet
         zoomcaption = "Select Invoice Type / Product Wise"
         Call Sk_LoadCusparty(fldsname, 1, , 3000, "1,1", 1, conn, , , , qrystrs, , "Product Name,Code", "3000,1000", "1,1", 1, conn, , , , , , , , , , , , , , , , , , , , , , , , zoomcaption)
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            conn.Close()
         Else
             ' One row is only the header, so there is nothing to pick.
-            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then conn.Close() : Exit Function
             If SK_FrmCusparty.MSHFlexGrid1.TextMatrix(1, 1) = 1 Then
                 typ = 1
             End If
@@ -84,7 +85,7 @@ Partial Public Class ReportEssNet
             If SK_FrmCusparty.MSHFlexGrid1.TextMatrix(1, 1) = 1 And SK_FrmCusparty.MSHFlexGrid1.TextMatrix(2, 1) = 1 Or SK_FrmCusparty.MSHFlexGrid1.TextMatrix(1, 1) = 0 And SK_FrmCusparty.MSHFlexGrid1.TextMatrix(2, 1) = 0 Then
                 typ = 3
             End If
-            If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then conn.Close() : Exit Function
             Dim ccode As String
             Dim cnam As String
             ' Names are joined as "A,B". A code is kept only when exactly one product is checked.
@@ -113,7 +114,7 @@ Partial Public Class ReportEssNet
                     End If
                 Next
             End If
-            If cnam = "" Then Exit Function
+            If cnam = "" Then conn.Close() : Exit Function
             Call SK_FrmCusparty.Close()
             ' The ten slots keep all inputs so the report can be rerun from the stack.
             DispStack = DispStack + 1
