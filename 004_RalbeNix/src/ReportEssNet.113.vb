@@ -283,7 +283,12 @@ Partial Public Class ReportEssNet
                     If Val(RowCount3) = 1 Then
                         prgbartitle = pmsSetProcess("Please Wait !!! Preparing Report.....", ProgressBar1)
                     Else
-                        If pmsProcessStatus(prgbartitle, "") = True Then Exit Sub
+                        If pmsProcessStatus(prgbartitle, "") = True Then
+                            pmsCloseProcess(prgbartitle)
+                            rs.Close()
+                            cn.Close()
+                            Exit Sub
+                        End If
                     End If
                     StrMsg = "Gathering Information....."
                 End If
