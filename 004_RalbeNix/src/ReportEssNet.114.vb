@@ -62,12 +62,14 @@ Partial Public Class ReportEssNet
 			' in. A result of 5 ends the call, returning Nothing with no report run and nothing
 			' recorded.
 			If Sk_CallDateDialog(constring, 0) = 5 Then
+				cn.Close()
 				Exit Function
 			End If
 		Else
 			If IsDate(cdt1) = False Or cdt1 = CDate("12:00:00 AM") Or IsDate(cdt2) = False Or cdt2 = CDate("12:00:00 AM") Then
 
 				If Sk_CallDateDialog(constring, 0) = 5 Then
+					cn.Close()
 					Exit Function
 				End If
 			End If
@@ -113,7 +115,7 @@ Partial Public Class ReportEssNet
 						  sSelectionFieldTitle)
 
 		' A rejected dialog returns Nothing and leaves retval11 untouched.
-		If SK_FrmCusparty.cbCheckReject.Checked = True Then Exit Function
+		If SK_FrmCusparty.cbCheckReject.Checked = True Then cn.Close() : Exit Function
 
 		' If both rows are checked, only bill-wise runs. If neither is checked, no report runs,
 		' yet the current stack and record are still returned.
@@ -176,8 +178,8 @@ Partial Public Class ReportEssNet
 		myform.label3.text = ""
 		myform.text = ""
 
-		cdt1 = DateFR
-		cdt2 = DateTo
+		DateFR = cdt1
+		DateTo = cdt2
 
 		If UseReportDateUniv = False Then
 
@@ -210,12 +212,14 @@ Partial Public Class ReportEssNet
 
 
 			If Sk_CallDateDialog(constring, 0) = 5 Then
+				cn.Close()
 				Exit Function
 			End If
 		Else
 			If IsDate(cdt1) = False Or cdt1 = CDate("12:00:00 AM") Or IsDate(cdt2) = False Or cdt2 = CDate("12:00:00 AM") Then
 
 				If Sk_CallDateDialog(constring, 0) = 5 Then
+					cn.Close()
 					Exit Function
 				End If
 			End If
@@ -260,7 +264,7 @@ Partial Public Class ReportEssNet
 						  "INCLUDE ADDRESS,DLNO,GSTNO AND MOBNO", msMasterTable1, 0, msMasterTable2, MSHFlexGrid3Captions, msHeaderCheckList, 1, cn, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, _
 						  MSHFlexGrid3Values)
 
-		If SK_FrmCusparty.cbCheckReject.Checked = True Then Exit Function
+		If SK_FrmCusparty.cbCheckReject.Checked = True Then cn.Close() : Exit Function
 
 		Dim billstate As Boolean = False
 
@@ -285,6 +289,7 @@ Partial Public Class ReportEssNet
 		tempgridCounter = 0
 		' A grid holding only its header row has no states, so nothing is run or returned.
 		If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+			cn.Close()
 			Exit Function
 		End If
 
