@@ -46,11 +46,13 @@ Partial Public Class ReportEssNet
 			' A dialog result of 5 ends the launch before any selection is shown or any stack
 			' entry is written.
 			If Sk_CallDateDialog(constring, 0) = 5 Then
+				Call cn.Close()
 				Exit Function
 			End If
 		Else
 			If (IsDate(cdt1) = False Or cdt1 = CDate("12:00:00 AM")) Or (IsDate(cdt2) = False Or cdt2 = CDate("12:00:00 AM")) Then
 				If Sk_CallDateDialog(constring, 0) = 5 Then
+					Call cn.Close()
 					Exit Function
 				End If
 			End If
@@ -76,9 +78,11 @@ Partial Public Class ReportEssNet
 
 		' A rejected selection ends here, so nothing is pushed on the report history.
 		If SK_FrmCusparty.cbCheckReject.Checked = True Then
+			Call cn.Close()
 			Exit Function
 		End If
 		If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+			Call cn.Close()
 			Exit Function
 		Else
 			' Row 1 is SALE and row 2 is TRANSFEROUT. Both ticked or neither ticked gives 3; one
@@ -93,6 +97,7 @@ Partial Public Class ReportEssNet
 		End If
 		count = 0
 		If (SK_FrmCusparty.MSHFlexGrid2.Rows = 1) Then
+			Call cn.Close()
 			Exit Function
 		Else
 
