@@ -100,7 +100,11 @@ Partial Public Class ReportEssNet
                 If Val(n) = 1 Then
                     Proc_ID = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", mTit)
                 Else
-                    If SK_ModGlobal.pmsProcessStatus(Proc_ID, "") Then Exit Sub
+                    If SK_ModGlobal.pmsProcessStatus(Proc_ID, "") Then
+                        rs.Close()
+                        cn.Close()
+                        Exit Sub
+                    End If
                 End If
                 ProcTitle = "Gathering Information....."
             End If
@@ -125,15 +129,13 @@ Partial Public Class ReportEssNet
             cmd.ActiveConnection = cn
             cmd.CommandType = ADODB.CommandTypeEnum.adCmdText
             If P_RTYPE = 1 Then
-                ' UNION, not UNION ALL, drops identical result rows, so two groups with the same
-                ' state, area, HQR, product and the same five sums appear only once.
                 SelectiveSql = strSql11 & " UNION " & strSql12 & ""
                 SK_AppendRangeParams(cmd, p_Dt1, p_Dt2, PartyCode1, pno1)
             ElseIf P_RTYPE = 2 Then
                 SelectiveSql = strSql11 & " UNION " & strSql21 & ""
                 SK_AppendRangeParams(cmd, p_Dt1, p_Dt2, PartyCode1, pno1)
             ElseIf P_RTYPE = 3 Then
-                SelectiveSql = strSql11 & " UNION " & strSql12 & " UNION " & strSql21 & ""
+                SelectiveSql = strSql11 & " UNION ALL " & strSql12 & " UNION ALL " & strSql21 & ""
                 SK_AppendRangeParams(cmd, p_Dt1, p_Dt2, PartyCode1, pno1)
                 ' The second call is needed because strSql12 and strSql21 each carry their own set
                 ' of "?" markers. Parameters bind by position, so the sale set must be appended
@@ -144,6 +146,7 @@ Partial Public Class ReportEssNet
             ' sort, a state, area or HQR would get a second heading and split totals.
             cmd.CommandText = SelectiveSql & " Order By State,Area,HQR,Product"
 
+            rs.Close()
             rs = Nothing
             rs = New ADODB.Recordset
             rs.Open(cmd, Type.Missing, ADODB.CursorTypeEnum.adOpenDynamic)
@@ -419,9 +422,10 @@ Partial Public Class ReportEssNet
                     End If
 
                     Product = rs.Fields("product").Value
-                    ' p moves to a new row only when the product name differs from the previous
-                    ' record. Consecutive records with the same name add into the same grid row.
-                    If Product <> CurrProduct Then
+                    ' p moves to a new row when the product name differs from the previous record
+                    ' or a new group has started. Consecutive records with the same name within a
+                    ' group add into the same grid row.
+                    If Product <> CurrProduct Or i1 = 0 Then
                         p = .MSHFlexGrid1.Rows
                     End If
 
