@@ -81,11 +81,11 @@ Partial Public Class ReportEssNet
             mrs.Close()
             replaceDate = Sk_CallDateDialog(constring, 0)
             ' A dialog result of 5 ends the report with no grid output and no stack entry.
-            If replaceDate = 5 Then Exit Function
+            If replaceDate = 5 Then mcon.Close() : Exit Function
         Else
             If Not IsDate(cdt1) Or cdt1 = CDate("12:00:00 AM") Or Not IsDate(cdt2) Or cdt2 = CDate("12:00:00 AM") Then
                 replaceDate = Sk_CallDateDialog(constring, 0)
-                If replaceDate = 5 Then Exit Function
+                If replaceDate = 5 Then mcon.Close() : Exit Function
             End If
         End If
 
@@ -122,6 +122,7 @@ Partial Public Class ReportEssNet
         '***************************************************************
        If SK_FrmCusparty.cbCheckReject.Checked = True Then
             '**********
+            mcon.Close()
             Exit Function
         End If
         'TO FIND TYPE
@@ -138,6 +139,7 @@ Partial Public Class ReportEssNet
         'TO FIND NOTHING IS SELECTED THEN RETURN
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
             'do nothing and exit
+            mcon.Close()
             Exit Function
         Else
             ' Column 1 is the check flag. Column 3 builds FStr and column 2 builds toStr, so both
@@ -244,6 +246,7 @@ Partial Public Class ReportEssNet
         ' FStr is empty only when the selected party rows carry no code in column 3.
         If FStr = "" Then
             MsgBox("Data Not Found...!!!")
+            mcon.Close()
             Exit Function
         Else
             SaleReportBillCopyByProduct(myform, constring, frmdd1, frmdd2, cdt1, cdt2, FStr, toStr, typ, cstr2, wGodownFlag, billseriessizestring, actualdate, billcopybyproduct, LoginOperator, RptMenuPath, RptLegend, letterformat)
