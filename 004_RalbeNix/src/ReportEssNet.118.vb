@@ -52,13 +52,13 @@ Partial Public Class ReportEssNet
 			' report and Nothing returned.
 			Dim calldateret As Integer
 			calldateret = Sk_CallDateDialog(constring, 0)
-			If calldateret = 5 Then Exit Function
+			If calldateret = 5 Then myconnect.Close() : Exit Function
 		Else
 			' With the universal report date, the dialog is shown only when a bound is missing.
 			If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
 				Dim calldateret As Integer
 				calldateret = Sk_CallDateDialog(constring, 0)
-				If calldateret = 5 Then Exit Function
+				If calldateret = 5 Then myconnect.Close() : Exit Function
 			End If
 		End If
 
@@ -104,8 +104,8 @@ Partial Public Class ReportEssNet
 
 		' A rejected dialog, or an option grid with only its header row, ends the call with
 		' Nothing.
-		If SK_FrmCusparty.cbCheckReject.Checked = True Then Exit Function
-		If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+		If SK_FrmCusparty.cbCheckReject.Checked = True Then myconnect.Close() : Exit Function
+		If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then myconnect.Close() : Exit Function
 
 		Dim Flag As Integer
 		Dim byRepeatInv As Boolean
@@ -131,7 +131,7 @@ Partial Public Class ReportEssNet
 			byRepeatInv = False
 		End If
 
-		If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then Exit Function
+		If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then myconnect.Close() : Exit Function
 		Dim k As Object
 		Dim cnt2 As Integer
 		Dim tRecCnt As Integer
