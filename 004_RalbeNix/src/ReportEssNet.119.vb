@@ -55,11 +55,13 @@ Partial Public Class ReportEssNet
             rs.Close()
             ' A dialog result of 5 ends the report with no grid output and nothing returned.
             If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then
+                cn.Close()
                 Exit Function
             End If
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then
+                    cn.Close()
                     Exit Function
                 End If
             End If
@@ -108,9 +110,11 @@ Partial Public Class ReportEssNet
         ' A rejected filter dialog, or one whose first grid has only its header row, returns
         ' nothing.
         If SK_FrmCusParty.cbCheckReject.Checked Then
+            cn.Close()
             Exit Function
         Else
             If SK_FrmCusParty.MSHFlexGrid1.Rows = 1 Then
+                cn.Close()
                 Exit Function
             End If
             ' Both type rows ticked, or neither ticked, gives 1. Only row 1 ticked gives 2, and
@@ -134,6 +138,7 @@ Partial Public Class ReportEssNet
             End If
 
             If SK_FrmCusParty.MSHFlexGrid2.Rows = 1 Then
+                cn.Close()
                 Exit Function
             End If
             Dim I1 As Object
@@ -247,6 +252,7 @@ Partial Public Class ReportEssNet
             byqty = 0
 
             If SK_FrmCusParty.cbCheckReject.Checked Then
+                cn.Close()
                 Exit Function
             Else
                 If SK_FrmCusParty.MSHFlexGrid1.TextMatrix(1, 1) = 1 Then
