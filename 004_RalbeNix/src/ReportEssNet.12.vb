@@ -62,11 +62,13 @@ Partial Public Class ReportEssNet
             ' A result of 5 ends the function before the report runs and before the history
             ' changes.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                CN.Close()
                 Exit Function
             End If
         Else
             If IsDate(cdt1) = False Or cdt1 = CDate("12:00:00 AM") Or (IsDate(cdt2) = False Or cdt2 = CDate("12:00:00 AM")) Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    CN.Close()
                     Exit Function
                 End If
             End If
@@ -85,11 +87,13 @@ Partial Public Class ReportEssNet
         MsgTitle = "Select Invoice Type / Period Report"
         Call SK_LoadCusparty(cshow, 1, Q, totpe, Vethod, 1, CN, 0, "", "Show Net Amt.", Gc, 1, "", "2000", "1", 2, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, MsgTitle, "", "", False)
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            CN.Close()
             Exit Function
         End If
 
         ' A single row is only the header, so nothing was chosen.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            CN.Close()
             Exit Function
         End If
 
