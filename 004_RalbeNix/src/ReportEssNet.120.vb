@@ -46,12 +46,14 @@ Partial Public Class ReportEssNet
             ' A return of 5 ends the function without running the report.
             cnt4 = Sk_CallDateDialog(constring, 0)
             If cnt4 = 5 Then
+                db.Close()
                 Exit Function
             End If
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 cnt4 = Sk_CallDateDialog(constring, 0)
                 If cnt4 = 5 Then
+                    db.Close()
                     Exit Function
                 End If
             End If
@@ -81,13 +83,16 @@ Partial Public Class ReportEssNet
 
         ' Ticking the reject box jumps past the report run.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
-
+            SK_FrmCusparty.Close()
+            db.Close()
             GoTo skipck
         End If
 
 
         ' A single row means the grid holds only its header, so there is nothing to pick.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            SK_FrmCusparty.Close()
+            db.Close()
             Exit Function
         End If
 
@@ -144,6 +149,8 @@ Partial Public Class ReportEssNet
         End If
 
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+            SK_FrmCusparty.Close()
+            db.Close()
             Exit Function
         End If
         Dim cntseries1, cntseries2 As Integer
