@@ -186,6 +186,9 @@ Partial Public Class ReportEssNet
             Do While Not (rs1.EOF)
 
                 If JK_Modprogress.JK_ReSetProgressbar("Sale Report Bill Copy, Party wise (Custom) II... ", "Preparing...Plz Wait...", rs1.RecordCount, i, "", -1) = True Then
+                    rs1.Close()
+                    rs2.Close()
+                    conn.Close()
                     Exit Function
                 End If
 
@@ -272,6 +275,9 @@ Partial Public Class ReportEssNet
 
             .MSHFlexGrid1.set_Cols(var1)
         End With
+        rs1.Close()
+        rs2.Close()
+        conn.Close()
         Call JK_Modprogress.JK_CloseProgressbar()
         GC.Collect()
     End Function
