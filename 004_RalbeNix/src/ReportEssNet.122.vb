@@ -28,6 +28,7 @@ Partial Public Class ReportEssNet
             RS = New ADODB.Recordset
             st1 = "SELECT yearfrom, yearto,prefix From company"
             RS.Open(st1, mcn, ADODB.CursorTypeEnum.adOpenStatic)
+            MRs = rs.Fields("yearfrom").Value
             ' An unset Date compares equal to "12:00:00 AM", so a blank period from the caller
             ' falls back to the company's year range.
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
@@ -45,6 +46,10 @@ Partial Public Class ReportEssNet
             RS.Close()
             Sk_CallDateDialog(constring, 0)
         Else
+            rs = New ADODB.Recordset
+            rs.Open("SELECT yearfrom From company", mcn, ADODB.CursorTypeEnum.adOpenStatic)
+            MRs = rs.Fields("yearfrom").Value
+            rs.Close()
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 Sk_CallDateDialog(constring, 0)
             End If
@@ -73,10 +78,16 @@ Partial Public Class ReportEssNet
         Sk_LoadCusparty(st1, 1, cp, ch, ci, 1, mcn, 0, "", "", ck, 0, cl, ch, ci, 1, mcn, cm, 0, cq, cn, co, 1, mcn, cr, 0, "Select Tax,Code", "4000,1000", "1,1", 1, mcn, "", 0, 0, 0, 0, 0, 0, 0, False, cj, "", "", False)
         ' Rejecting the dialog ends the run with no history entry and no report.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            SK_FrmCusparty.Close()
+            mcn.Close()
             Exit Function
         End If
         ' A grid holding only its header row means there is nothing to filter on.
-        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            SK_FrmCusparty.Close()
+            mcn.Close()
+            Exit Function
+        End If
         ' Ticking both of the first two rows, or neither, gives m = 1. Only row 1 ticked gives 2,
         ' and only row 2 ticked gives 3.
         If SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(1, 1) = 1 And SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(2, 1) = 1 Or SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(1, 1) = 0 And SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(2, 1) = 0 Then
@@ -89,7 +100,11 @@ Partial Public Class ReportEssNet
             End If
         End If
 
-        If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then Exit Function
+        If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+            SK_FrmCusparty.Close()
+            mcn.Close()
+            Exit Function
+        End If
         ' Ticked bill series become a quoted list, for example 'A','B'. If nothing is ticked,
         ' every row is used instead.
         For j = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
