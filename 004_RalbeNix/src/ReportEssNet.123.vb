@@ -146,6 +146,7 @@ Partial Public Class ReportEssNet
             retval12 = Sk_CallDateDialog(constring)
             If retval12 = 5 Then
                 CreditpartyWiseDateWise_Main = Nothing
+                constr1.Close()
                 Exit Function
             End If
         Else
@@ -153,6 +154,7 @@ Partial Public Class ReportEssNet
             If Not IsDate(cdt1) Or cdt1 = #12:00:00 AM# Or Not IsDate(cdt2) Or cdt2 = #12:00:00 AM# Then
                 retval12 = Sk_CallDateDialog(constring)
                 If retval12 = 5 Then
+                    constr1.Close()
                     Exit Function
                 End If
             End If
@@ -222,6 +224,7 @@ Partial Public Class ReportEssNet
         ' A ticked reject box means the user cancelled the dialog, and the report returns Nothing.
         If SK_FrmCusparty.cbCheckReject.Checked Then
             CreditpartyWiseDateWise_Main = Nothing
+            constr1.Close()
             Exit Function
         End If
 
@@ -244,6 +247,7 @@ Partial Public Class ReportEssNet
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
             MsgBox("No cities available for selection!", MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "Filter List")
             CreditpartyWiseDateWise_Main = Nothing
+            constr1.Close()
             Exit Function
         End If
 
@@ -280,6 +284,7 @@ Partial Public Class ReportEssNet
 
             ' Without a series to choose from, the report stops and returns Nothing.
             If SK_FrmCusparty.MSHFlexGrid3.Rows = 1 Then
+                constr1.Close()
 
                 If SK_FrmCusparty.MSHFlexGrid3.Rows = 1 Then
                     MsgBox("No Bill Series available for selection!", MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "Filter List")
@@ -322,6 +327,7 @@ Partial Public Class ReportEssNet
                     MsgBox("No Bill Series available for selection!", MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "Filter List")
                 End If
                 CreditpartyWiseDateWise_Main = Nothing
+                constr1.Close()
                 Exit Function
             End If
             For j = 1 To SK_FrmCusparty.MSHFlexGrid3.Rows - 1
@@ -441,6 +447,7 @@ Partial Public Class ReportEssNet
         ' An empty party list ends the report with Nothing and pushes nothing onto DispStack.
         If Searchcity = "" Then
             CreditpartyWiseDateWise_Main = Nothing
+            constr1.Close()
             Exit Function
         Else
 
