@@ -128,6 +128,7 @@ Partial Public Class ReportEssNet
             ' A dialog result of 5 ends the report and returns Nothing.
             If Not Sk_CallDateDialog(constring, 0) = 5 Then
             Else
+                cn.Close()
                 RG_PendingChallanPartyWise_Main = Nothing
                 Exit Function
             End If
@@ -138,6 +139,7 @@ Partial Public Class ReportEssNet
                 Dim hd As FrmSelDate
                 If Not Sk_CallDateDialog(constring, 0) = 5 Then
                 Else
+                    cn.Close()
                     RG_PendingChallanPartyWise_Main = Nothing
                     Exit Function
                 End If
@@ -183,10 +185,12 @@ Partial Public Class ReportEssNet
 
         ' When this box is ticked, everything below is skipped and the function returns Nothing.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then  '--THIS CONTROL HAS NO LIMITATIONS
-
+            SK_FrmCusparty.Close()
+            cn.Close()
         Else
             ' One row means only the header row is present, so there is nothing to choose.
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                cn.Close()
                 RG_PendingChallanPartyWise_Main = Nothing
                 Exit Function
             End If
@@ -199,6 +203,7 @@ Partial Public Class ReportEssNet
 
 
             If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+                cn.Close()
                 RG_PendingChallanPartyWise_Main = Nothing
                 Exit Function
             End If
