@@ -315,6 +315,9 @@ Partial Public Class ReportEssNet
         rs.Open(sql, clscon, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
 
         If rs.RecordCount = 0 Then
+            rs.Close()
+            rsParam.Close()
+            clscon.Close()
             Exit Function
         End If
 
@@ -335,7 +338,12 @@ Partial Public Class ReportEssNet
             If (Val(varPartySrNo1) = 1) Then
                 varProcess = pmsSetProcess("Please Wait !!! Preparing Report.....", varRptTitle)
             Else
-                If pmsProcessStatus(varProcess, "") = True Then Exit Function
+                If pmsProcessStatus(varProcess, "") = True Then
+                    rs.Close()
+                    rsParam.Close()
+                    clscon.Close()
+                    Exit Function
+                End If
             End If
 
             q1pp = "Gathering Information....."
@@ -377,7 +385,7 @@ Partial Public Class ReportEssNet
                 End If
                 myform.MSHFlexGrid1.set_TextMatrix(i, 3, varDistName)
 
-                If rs.Fields("prefby").Value <> "" Then
+                If Not IsDBNull(rs.Fields("prefby").Value) AndAlso rs.Fields("prefby").Value <> "" Then
                     myform.MSHFlexGrid1.Row = i
                     myform.MSHFlexGrid1.col = 1
                     myform.MSHFlexGrid1.CellBackColor = Color.Yellow
