@@ -42,10 +42,16 @@ Partial Public Class ReportEssNet
             End If
             sjd.Close()
             ' If the date dialog returns 5, the routine ends without running a report.
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then
+                conpms.Close()
+                Exit Function
+            End If
         Else
             If (IsDate(cdt1) = False Or cdt1 = CDate("12:00:00 AM")) Or (IsDate(cdt2) = False Or cdt2 = CDate("12:00:00 AM")) Then
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then
+                    conpms.Close()
+                    Exit Function
+                End If
             End If
         End If
         ' For example, 1 April 2023 becomes "04/01/2023".
@@ -84,10 +90,14 @@ Partial Public Class ReportEssNet
         checkc = "Select Company Wise / Produt Detail"
         Sk_LoadCusparty(sql, 0, fldn, fldw, colmn, 1, conpms, 0, "", "", ctitle, 1, fcolor, fw1, bcolor, 1, conpms, "", 0, "", "", "", False, Nothing, "", False, "", "", "", False, Nothing, "", False, 0, 0, 0, 0, 0, 0, False, checkc, "", "", False)
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            conpms.Close()
         Else
 
             ' A single row means the grid has only its header and no companies to pick.
-            If SK_FrmCusparty.MSHFlexGrid1.rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid1.rows = 1 Then
+                conpms.Close()
+                Exit Function
+            End If
             totflg = 0
             Dim row
             ' Column 1 holds the tick (1 means selected) and column 3 holds the party code. Ticked
@@ -152,6 +162,8 @@ Partial Public Class ReportEssNet
                 retval11.Clear()
                 retval11.Add("1", DispStack)
                 retval11.Add("2", DispRecord)
+
+                conpms.Close()
 
                 Return retval11
 
