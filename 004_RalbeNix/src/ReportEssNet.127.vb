@@ -130,7 +130,12 @@ Partial Public Class ReportEssNet
             If Val(chk) = 1 Then
                 J = pmsSetProcess("Please Wait !!! Preparing Report.....", tem)
             Else
-                If pmsProcessStatus(J, "") = True Then Exit Sub
+                If pmsProcessStatus(J, "") = True Then
+                    rs.Close()
+                    rs = Nothing
+                    CN.Close()
+                    Exit Sub
+                End If
             End If
             msg = "Gathering Information....."
             K = 0
