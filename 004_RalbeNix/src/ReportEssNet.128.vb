@@ -130,7 +130,12 @@ Partial Public Class ReportEssNet
             If Val(arlng) = 1 Then
                 mCaption = pmsSetProcess("Please Wait !!! Preparing Report.....", mProcessTitle)
             Else
-                If pmsProcessStatus(mCaption, "") = True Then Exit Sub
+                If pmsProcessStatus(mCaption, "") = True Then
+                    If rst.State = 1 Then rst.Close()
+                    rst = Nothing
+                    mCon.Close()
+                    Exit Sub
+                End If
             End If
             mTitle = "Gathering Information....."
             j = 0
