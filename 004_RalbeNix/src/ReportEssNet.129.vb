@@ -65,6 +65,7 @@ Partial Public Class ReportEssNet
 			
 			' A dialog result of 5 ends the report without showing anything.
 			If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then
+				d_master.Close()
 				Exit Function
 			End If
 			
@@ -72,6 +73,7 @@ Partial Public Class ReportEssNet
 			
 			If Not IsDate(cdt1) Or cdt1 = CDate("12:00:00 AM") Or (Not IsDate(cdt2) Or cdt2 = CDate("12:00:00 AM")) Then
 				If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then
+					d_master.Close()
 					Exit Function
 				End If
 			End If
@@ -99,16 +101,19 @@ Partial Public Class ReportEssNet
 		
 		' Rejecting the picker exits before any stack entry is pushed.
 		If Sk_ModCusparty.SK_FrmCusparty.cbCheckReject.Checked = True Then
+			d_master.Close()
 			Exit Function
 		End If
 		
 		' One row means only the header, so the period has no invoices.
 		If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+			d_master.Close()
 			Exit Function
 		End If
 		
 		Dim lotNoGrid As Integer = 0
 		If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+			d_master.Close()
 			Exit Function
 		End If
 		
