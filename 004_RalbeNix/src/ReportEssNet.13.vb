@@ -61,6 +61,7 @@ Partial Public Class ReportEssNet
 
         ' A True result ends the report before any query runs.
         If JK_ReSetProgressbar("D-W-M Daily Company Report ", "Preparing...", 0, 0) = True Then
+            cnmain.Close()
             Exit Sub
         End If
 
@@ -92,15 +93,15 @@ Partial Public Class ReportEssNet
         If P_RTYPE = 1 Then
             ' Ordering by Party then sDate lets the row loop start a new grid row on each change
             ' of name. It also gives dates in rising order.
-            sql = sql1 & " UNION " & sql3 & " Order By Party,sDate"
+            sql = sql3 & " Order By Party,sDate"
             sqlDates = sql2 & " UNION " & sql5 & " Order By sDate"
         Else
             If P_RTYPE = 2 Then
-                sql = sql1 & " UNION " & sql4 & " Order By Party,sDate"
+                sql = sql1 & " UNION ALL " & sql4 & " Order By Party,sDate"
                 sqlDates = sql2 & " UNION " & Str & " Order By sDate"
             Else
                 If P_RTYPE = 3 Then
-                    sql = sql1 & " UNION " & sql3 & " UNION " & sql4 & " Order By Party,sDate"
+                    sql = sql3 & " UNION ALL " & sql4 & " Order By Party,sDate"
                     sqlDates = sql2 & " UNION " & sql5 & " UNION " & Str & " Order By sDate"
                 End If
             End If
@@ -170,7 +171,7 @@ Partial Public Class ReportEssNet
                         If P_RT = 2 Then
                             ' WDay is empty before the first date, so Val gives 0 and the first
                             ' date always opens a week column. After that, a new column starts
-                            ' only on a date whose Weekday is 2.
+                            ' on the first date of each Monday-to-Sunday week.
                             If Val(WDay) = 0 Then
                                 p_Cols = .MSHFlexGrid1.get_Cols()
                                 .MSHFlexGrid1.set_Cols(p_Cols + 1)
@@ -180,7 +181,7 @@ Partial Public Class ReportEssNet
                                 .MSHFlexGrid1.set_ColAlignmentFixed(p_Cols, 7)
                                 emptyfldlen = emptyfldlen + 1
                             Else
-                                If Val(NxtCols) = 2 Then
+                                If DateDiff(DateInterval.WeekOfYear, CDate(oldT2), CDate(Pdate1), FirstDayOfWeek.Monday) <> 0 Then
                                     p_Cols = .MSHFlexGrid1.get_Cols()
                                     .MSHFlexGrid1.set_Cols(p_Cols + 1)
                                     OldSdate = Format(rsSelect.Fields("sDate").Value, "dd/MM/yy")
@@ -277,6 +278,8 @@ Partial Public Class ReportEssNet
                     ' Checked once per record, so the report can stop partway with a partly filled
                     ' grid.
                     If JK_ReSetProgressbar("D-W-M Daily Company Report ", "Preparing...", 0, 0) = True Then
+                        rsSelect.Close()
+                        cnmain.Close()
                         Exit Sub
                     End If
 
