@@ -170,7 +170,7 @@ Partial Public Class ReportEssNet
             .MSHFlexGrid1.Rows = .MSHFlexGrid1.Rows + 2
 
             icnt = Rec1.RecordCount
-            Do While Rec1.EOF = False
+            Do While Rec1.State = 1 AndAlso Rec1.EOF = False
 
                 If letterformat = 0 Then
 
@@ -185,6 +185,8 @@ Partial Public Class ReportEssNet
                         mhandle = pmsSetProcess("Please Wait !!! Preparing Report.....", sOtp)
                     Else
                         If pmsProcessStatus(mhandle, "") = True Then
+                            Rec1.Close()
+                            cn.Close()
                             Exit Sub
                         End If
                     End If
