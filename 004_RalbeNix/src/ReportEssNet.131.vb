@@ -46,11 +46,13 @@ Partial Public Class ReportEssNet
             ' With the company year branch the date dialog is always shown; a return of 5 ends the
             ' call without a report, returning Nothing and leaving the stack unchanged.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                cn.Close()
                 Exit Function
             End If
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    cn.Close()
                     Exit Function
                 End If
             End If
@@ -78,11 +80,13 @@ Partial Public Class ReportEssNet
         Sk_LoadCusparty(Queryinv, 0, strlist, strw, strh, 1, cn, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, StrCap, "", "", False)
 
         If Sk_FrmCusparty.cbCheckReject.Checked = True Then
+            cn.Close()
             Exit Function
         Else
             ' A grid with only its header row means the range has no invoices, so there is nothing
             ' to report.
             If Sk_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                cn.Close()
                 Exit Function
             End If
             Dim Productws, i, invnosstr1 As Integer
@@ -176,11 +180,13 @@ Partial Public Class ReportEssNet
             End If
             rs.Close()
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                cn.Close()
                 Exit Function
             End If
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    cn.Close()
                     Exit Function
                 End If
             End If
@@ -204,9 +210,11 @@ Partial Public Class ReportEssNet
         Sk_LoadCusparty(Str3, 0, strlist, strw, strh, 1, cn, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, StrCap, "", "", False)
 
         If Sk_FrmCusparty.cbCheckReject.Checked = True Then
+            cn.Close()
             Exit Function
         Else
             If Sk_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                cn.Close()
                 Exit Function
             End If
             Dim Productws, i, HQstr3 As Integer
@@ -235,6 +243,8 @@ Partial Public Class ReportEssNet
             End If
             ' Only this variant stops when every chosen row gave an empty district number.
             If HQstr1 = "" Then
+                Sk_FrmCusparty.Close()
+                cn.Close()
                 Exit Function
             End If
             Sk_FrmCusparty.Close()
