@@ -101,6 +101,11 @@ Partial Public Class ReportEssNet
                     If Val(testing_value) = 1 Then
                         MsgRes = pmsSetProcess("Please Wait !!! Preparing Report.....", title1)
                     ElseIf pmsProcessStatus(MsgRes, "") Then
+                        If rs.State = 1 Then
+                            rs.Close()
+                        End If
+                        rs = Nothing
+                        cn.Close()
                         Exit Sub
                     End If
                     Dim I_File_Title As String = "Gathering Information....."
