@@ -74,12 +74,14 @@ Partial Public Class ReportEssNet
             Dim pppp As Integer = Sk_CallDateDialog(constring, 0)
             ' A dialog result of 5 ends the routine without a report.
             If pppp = 5 Then
+                PPPDF.Close()
                 Exit Function
             End If
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 Dim pppp As Integer = Sk_CallDateDialog(constring, 0)
                 If pppp = 5 Then
+                    PPPDF.Close()
                     Exit Function
                 End If
             End If
@@ -105,11 +107,12 @@ Partial Public Class ReportEssNet
 
         ' A ticked reject box runs nothing.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
-
+            SK_FrmCusparty.Close()
+            PPPDF.Close()
         Else
             ' One row is the header only, so no district had sales.
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
-
+                PPPDF.Close()
                 Exit Function
             End If
 
