@@ -137,6 +137,7 @@ Partial Public Class ReportEssNet
             ' stops with a message and adds no data rows.
             If P_TCOM = "" OrElse DistrictNoList(P_TCOM) = "" Then
                 MsgBox("No Record")
+                cn.Close()
                 Exit Sub
             Else
                 strsql = "SELECT DISTRICT.DISTRICTNAME,DISTRICT.DISTRICTNO FROM DISTRICT WHERE DISTRICTNO IN(" & DistrictNoList(P_TCOM) & ") ORDER BY DISTRICTNAME"
@@ -149,7 +150,7 @@ Partial Public Class ReportEssNet
 
                 If Rs6.RecordCount > 0 Then Rs6.MoveFirst()
                 ActChn = Rs6.RecordCount
-                Do Until Rs6.EOF
+                Do Until RsDone(Rs6)
                     If letterformat = 0 Then
                         ' AbsolutePosition is 1-based, so the progress dialog is created only for
                         ' the first district. Each later district polls it and leaves the routine
@@ -163,7 +164,11 @@ Partial Public Class ReportEssNet
 
                             q = pmsSetProcess("Please Wait !!! Preparing Report.....", By)
                         Else
-                            If pmsProcessStatus(q, "") Then Exit Sub
+                            If pmsProcessStatus(q, "") Then
+                                Rs6.Close()
+                                cn.Close()
+                                Exit Sub
+                            End If
                         End If
                         PDT = "Gathering Information....."
                     End If
@@ -199,7 +204,7 @@ Partial Public Class ReportEssNet
                     Rs1.Open(strsql, cn, 3)
                     If Rs1.RecordCount > 0 Then Rs1.MoveFirst()
 
-                    Do Until Rs1.EOF
+                    Do Until RsDone(Rs1)
                         pc = Rs1.Fields("pcode").Value
 
                         strsql = "Select pack.*,party.pname from pack LEFT JOIN party On party.pcode=pack.pcode where " & _
@@ -214,7 +219,7 @@ Partial Public Class ReportEssNet
                         ' line.
                         If Rs2.RecordCount > 0 Then
 
-                            Do Until Rs2.EOF
+                            Do Until RsDone(Rs2)
 
                                 m = Rs2.Fields("invno").Value
 
@@ -226,7 +231,7 @@ Partial Public Class ReportEssNet
                                 Rs3.Open(strsql, cn, 3)
                                 If Rs3.RecordCount > 0 Then Rs3.MoveFirst()
 
-                                Do Until Rs3.EOF
+                                Do Until RsDone(Rs3)
                                     ' The challan number, date and party name are written only on
                                     ' the first detail line of each challan. PrevInv is cleared
                                     ' for each party.
@@ -443,7 +448,7 @@ Partial Public Class ReportEssNet
 
                     ' Credits are summed across all parties of the district and shown only as two
                     ' district rows, never per party.
-                    Do Until Rs1.EOF
+                    Do Until RsDone(Rs1)
                         pc = Rs1.Fields("pcode").Value
 
                         strsql = "select credit.* from credit where creditdate between ? and ?  and pcode=" & LTrim(RTrim(Str(pc)))
@@ -453,7 +458,7 @@ Partial Public Class ReportEssNet
                         PrevInv = ""
                         If Rs2.RecordCount > 0 Then Rs2.MoveFirst()
 
-                        Do Until Rs2.EOF
+                        Do Until RsDone(Rs2)
                             m = Rs2.Fields("creditno").Value
 
                             ' Lines with status B or E go into the "Less Br / Exp Amt" row and
@@ -623,5 +628,9 @@ Partial Public Class ReportEssNet
         ' them move back to the first row.
         rs.Open(cmd, , 3)
         Return rs
+    End Function
+
+    Private Function RsDone(ByVal rs As ADODB.Recordset) As Boolean
+        Return rs Is Nothing OrElse rs.State <> 1 OrElse rs.EOF
     End Function
 End Class
