@@ -61,10 +61,10 @@ Partial Public Class ReportEssNet
             End If
             rsyear.Close()
             ' A return of 5 ends the routine without pushing anything on the stack.
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then rsreport.Close() : Exit Function
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then rsreport.Close() : Exit Function
             End If
         End If
         ' The dates are built in MM/dd/yyyy order because the SQL below puts them between #
@@ -105,6 +105,9 @@ Partial Public Class ReportEssNet
         End If
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
             MsgBox("User has aborted report preparation!", MsgBoxStyle.Information, "Report Prepation Cancel")
+            rsheading.Close()
+            SK_FrmCusparty.Close()
+            rsreport.Close()
             Exit Function
         End If
         ' If the first option row is ticked, only challans with both convert flags at 0 are kept,
@@ -124,7 +127,7 @@ Partial Public Class ReportEssNet
         cnt = 0
         ' A grid holding only its header row ends the routine before anything is pushed on the
         ' stack.
-        If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then Exit Function
+        If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then rsheading.Close() : SK_FrmCusparty.Close() : rsreport.Close() : Exit Function
         For cnt = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
             If SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(cnt, 1) = 1 Then
                 If cbparty = "" Then
@@ -156,7 +159,7 @@ Partial Public Class ReportEssNet
         ' Salesman filters are read only when salesmen exist in range. Otherwise cbsela stays
         ' empty and IsSalesman stays False.
         If rsheading.RecordCount > 0 Then
-            If SK_FrmCusparty.MSHFlexGrid3.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid3.Rows = 1 Then rsheading.Close() : SK_FrmCusparty.Close() : rsreport.Close() : Exit Function
             For cnt = 1 To SK_FrmCusparty.MSHFlexGrid3.Rows - 1
                 If SK_FrmCusparty.MSHFlexGrid3.get_TextMatrix(cnt, 1) = 1 Then
                     If cbsela = "" Then
