@@ -68,6 +68,8 @@ Partial Public Class ReportEssNet
             RsReport.Open(V_str, Scon, 3, -1)
 
             If RsReport.RecordCount = 0 Then
+                RsReport.Close()
+                Scon.Close()
                 Exit Sub
             End If
             RsReport.MoveFirst()
@@ -209,7 +211,11 @@ Partial Public Class ReportEssNet
                             If Val(TCtr) = 1 Then
                                 TotCtr = pmsSetProcess("Please Wait !!! Preparing Report.....", RptLegend)
                             Else
-                                If pmsProcessStatus(TotCtr, "") = True Then Exit Sub
+                                If pmsProcessStatus(TotCtr, "") = True Then
+                                    RsReport.Close()
+                                    Scon.Close()
+                                    Exit Sub
+                                End If
                             End If
                             TRNSNAME = "Gathering Information....."
                         End If
