@@ -145,6 +145,7 @@ Partial Public Class ReportEssNet
 		Sk_LoadCusparty(vstring, , Declaration, Totalling_Amount, Assigning_Declaration, , constr, , "", "SHOW BATCH SELECTION", Sqlstring,  , "SELECT PARTY,PCODE", "3000", "", , constr, "SELECT pname,pcode from party where accounttype=2 order by pname", , "SELECT COMPANY,CODE", "4000,1000", "1,1", 1, constr, "INCLUDE OP QTY IN [IN TOTAL]", , "", "3000", "1", 1, constr, "", , , , , , , , , False, title)
 		
 		If SK_FrmCusparty.cbCheckReject.Checked = True Then
+			constr.Close()
 			Exit Function
 		End If
 		
@@ -239,6 +240,7 @@ Partial Public Class ReportEssNet
 		End If
 		
 		If PNO11 = "" Then
+			constr.Close()
 			Exit Function
 		End If
 		
@@ -278,6 +280,7 @@ Partial Public Class ReportEssNet
 				Sk_LoadCusparty(Sqlstring, , TITLE, Totalling_Amount, Assigning_Declaration, , constr, 1, "", , , , , , , , constr, , , , , , , , , , , , , , , , , , , , , , , False, title)
 				
 				If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+					constr.Close()
 					Exit Function
 				End If
 				
@@ -285,6 +288,7 @@ Partial Public Class ReportEssNet
 				PNO11 = ""
 				
 				If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+					constr.Close()
 					Exit Function
 				End If
 				
@@ -328,6 +332,7 @@ Partial Public Class ReportEssNet
 				
 				
 				If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+					constr.Close()
 					Exit Function
 				End If
 				
@@ -335,6 +340,7 @@ Partial Public Class ReportEssNet
 				
 				
 				If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+					constr.Close()
 					Exit Function
 				End If
 				
@@ -370,9 +376,10 @@ Partial Public Class ReportEssNet
 				SK_FrmCusparty.MSHFlexGrid1.Clear()
 				title = "Select Product Wise Report"
 				Sk_LoadCusparty(Sqlstring, , TITLE, Totalling_Amount, Assigning_Declaration, , constr, 1, "", "", "", , , , , , , , , , , , , , , , , , , , , , , , , , , False, title)
-				If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+				If SK_FrmCusparty.MSHFlexGrid1.Rows >= 1 Then
 					PNO11 = ""
 					If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+						constr.Close()
 						Exit Function
 					End If
 					
@@ -391,6 +398,7 @@ Partial Public Class ReportEssNet
 			If PNO11 = "" Then
 				MsgBox("Please Select Product !", MsgBoxStyle.Information)
 				SK_FrmCusparty.Close()
+				constr.Close()
 				Exit Function
 			End If
 			
