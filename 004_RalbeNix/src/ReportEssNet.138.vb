@@ -147,13 +147,13 @@ Partial Public Class ReportEssNet
 
             Dim RetVal As Int32
             RetVal = Sk_CallDateDialog(constring, 1)
-            If RetVal = 5 Then Exit Function
+            If RetVal = 5 Then CloseStockLedgerConnections(con, array1) : Exit Function
         Else
             '16/04/2021
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 Dim RetVal As Int32
                 RetVal = Sk_CallDateDialog(constring, 1)
-                If RetVal = 5 Then Exit Function
+                If RetVal = 5 Then CloseStockLedgerConnections(con, array1) : Exit Function
             End If
         End If
 
@@ -243,7 +243,7 @@ Partial Public Class ReportEssNet
         End If
 
         ' A ticked cbCheckReject means the dialog was dismissed, so no report is run.
-        If SK_FrmCusparty.cbCheckReject.Checked = True Then Exit Function
+        If SK_FrmCusparty.cbCheckReject.Checked = True Then CloseStockLedgerConnections(con, array1) : Exit Function
 
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
             digit2 = 0
@@ -271,6 +271,7 @@ Partial Public Class ReportEssNet
         Dim is_product_sel As Int32 = 0
 
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            CloseStockLedgerConnections(con, array1)
             Exit Function
         End If
 
@@ -304,6 +305,7 @@ Partial Public Class ReportEssNet
         is_product_sel = 0
 
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+            CloseStockLedgerConnections(con, array1)
             Exit Function
         End If
 
@@ -422,6 +424,7 @@ Partial Public Class ReportEssNet
         End If
 
         If dt1 = "" Then
+            CloseStockLedgerConnections(con, array1)
             Exit Function
         End If
 
@@ -474,9 +477,10 @@ Partial Public Class ReportEssNet
 
             Sk_LoadCusparty(fr5, 0, fr5_2, str5, Fo5, 1, con, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, caption33, "", "", False)
 
-            If SK_FrmCusparty.cbCheckReject.Checked = True Then Exit Function
+            If SK_FrmCusparty.cbCheckReject.Checked = True Then CloseStockLedgerConnections(con, array1) : Exit Function
 
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                CloseStockLedgerConnections(con, array1)
                 Exit Function
             End If
 
@@ -595,12 +599,14 @@ Partial Public Class ReportEssNet
                 Sk_LoadCusparty(selectqry, 0, i0, s, To1, 1, con, 1, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, caption1, "", "", False)
 
                 If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                    CloseStockLedgerConnections(con, array1)
                     Exit Function
                 End If
 
                 dt1 = ""
 
                 If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                    CloseStockLedgerConnections(con, array1)
                     Exit Function
                 End If
 
@@ -656,12 +662,14 @@ Partial Public Class ReportEssNet
                 Sk_LoadCusparty(selectqry, 0, i0, s, k, 1, con, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, batchwisestockledgercaption, "", "", False)
 
                 If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                    CloseStockLedgerConnections(con, array1)
                     Exit Function
                 End If
 
                 is_product_sel = 0
 
                 If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                    CloseStockLedgerConnections(con, array1)
                     Exit Function
                 End If
 
@@ -694,7 +702,7 @@ Partial Public Class ReportEssNet
 
                 Sk_LoadCusparty(selectqry, 0, i0, s, To1, 1, con, 1, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, caption1, "", "", False)
 
-                If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                If SK_FrmCusparty.MSHFlexGrid1.Rows > 1 Then
 
                     dt1 = ""
 
@@ -721,6 +729,7 @@ Partial Public Class ReportEssNet
             If dt1 = "" Then
                 MsgBox("Please Select Product !", MsgBoxStyle.Information)
                 SK_FrmCusparty.Close()
+                CloseStockLedgerConnections(con, array1)
                 Exit Function
             End If
 
@@ -762,5 +771,13 @@ Partial Public Class ReportEssNet
         Return retval11
 
     End Function
+
+    Private Sub CloseStockLedgerConnections(ByVal con As ADODB.Connection, ByVal conns() As ADODB.Connection)
+        If con IsNot Nothing AndAlso con.State = 1 Then con.Close()
+        If conns Is Nothing Then Exit Sub
+        For Each c As ADODB.Connection In conns
+            If c IsNot Nothing AndAlso c.State = 1 Then c.Close()
+        Next
+    End Sub
 
 End Class
