@@ -153,14 +153,14 @@ Partial Public Class ReportEssNet
             recs1.Close()
 
             ' A dialog result of 5 ends the routine before any selection list is shown.
-            If Sk_CallDateDialog(constring, 1) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 1) = 5 Then CloseStockLedgerConnections(myrptcon, tmpSelectedYear) : Exit Function
 
 
         Else
             ' With the shared report dates, the dialog appears only when one of the dates is
             ' missing.
             If Not (IsDate(cdt1) = True) Or cdt1 = "12:00:00 AM" Or Not (IsDate(cdt2) = True) Or cdt2 = "12:00:00 AM" Then
-                If Sk_CallDateDialog(constring, 1) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 1) = 5 Then CloseStockLedgerConnections(myrptcon, tmpSelectedYear) : Exit Function
             End If
 
         End If
@@ -229,6 +229,7 @@ Partial Public Class ReportEssNet
 
         ' A checked cbCheckReject ends the routine with nothing built and Nothing returned.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            CloseStockLedgerConnections(myrptcon, tmpSelectedYear)
             Exit Function
 
         Else
@@ -245,6 +246,7 @@ Partial Public Class ReportEssNet
             tmpAllcompany = 0
 
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                CloseStockLedgerConnections(myrptcon, tmpSelectedYear)
                 Exit Function
 
             End If
@@ -291,6 +293,7 @@ Partial Public Class ReportEssNet
             ' A header-only party grid ends the routine. Unlike products, ticking no party leaves
             ' sqlstrparty empty, with no fallback to all parties.
             If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+                CloseStockLedgerConnections(myrptcon, tmpSelectedYear)
                 Exit Function
 
             End If
@@ -412,6 +415,7 @@ Partial Public Class ReportEssNet
 
             End If
             If tmpSelectedProduct = "" Then
+                CloseStockLedgerConnections(myrptcon, tmpSelectedYear)
                 Exit Function
 
             Else
@@ -470,10 +474,12 @@ Partial Public Class ReportEssNet
                     Call Sk_LoadCusparty(AllProduct, 0, FilterPartyWise, TopAll, AllDatesCondition, 1, myrptcon, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, tmpOrgSelector, "", "", False)
 
                     If SK_FrmCusparty.cbCheckReject.Checked = True Then
+                        CloseStockLedgerConnections(myrptcon, tmpSelectedYear)
                         Exit Function
 
                     Else
                         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                            CloseStockLedgerConnections(myrptcon, tmpSelectedYear)
                             Exit Function
 
                         End If
@@ -535,8 +541,8 @@ Partial Public Class ReportEssNet
                                 ' ticked earlier year. It uses the year bounds read at 403.
                                 tmpSelectedYear(tmpCountermulti12) = New ADODB.ConnectionClass
                                 tmpSelectedYear(tmpCountermulti12).Open(myrptcon.ConnectionString, "", "", -1)
-                                tmp1(tmpCountermulti12) = datefrom
-                                tmp2(tmpCountermulti12) = dateto
+                                tmp1(tmpCountermulti12) = DateTime.ParseExact(datefrom, "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture)
+                                tmp2(tmpCountermulti12) = DateTime.ParseExact(dateto, "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture)
 
                             Else
                                 ' With no year ticked, the single slot holds a fresh connection to
@@ -601,6 +607,7 @@ Partial Public Class ReportEssNet
                     Call Sk_LoadCusparty(AllProduct, 0, PRODUCTCODE, TOPSTR, tmpAllProductProperty, 1, myrptcon, 1, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, FilterNameSource, "", "", False)
                     If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
 
+                        CloseStockLedgerConnections(myrptcon, tmpSelectedYear)
                         Exit Function
                     End If
 
@@ -634,6 +641,13 @@ Partial Public Class ReportEssNet
                         End If
                     Next 'i
 
+                    If tmpSelectedProduct = "" Then
+                        MsgBox("Please Select Product !", MsgBoxStyle.Information)
+                        SK_FrmCusparty.Close()
+                        CloseStockLedgerConnections(myrptcon, tmpSelectedYear)
+                        Exit Function
+                    End If
+
                 Else
                     ' Batches come from stock and four detail tables for the chosen products.
                     ' UNION removes repeats, so a batch seen in several tables appears once.
@@ -649,6 +663,7 @@ Partial Public Class ReportEssNet
                     Call Sk_LoadCusparty(strSQL, 0, PRODUCTCODE, TOPSTR, tmpAllProductProperty, 1, myrptcon, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, FilterNameSource, "", "", False)
                     If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
 
+                        CloseStockLedgerConnections(myrptcon, tmpSelectedYear)
                         Exit Function
                     End If
                     tmpAllcompany = 0
@@ -690,6 +705,7 @@ Partial Public Class ReportEssNet
 
                     tmpSelectedProduct = ""
                     If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                        CloseStockLedgerConnections(myrptcon, tmpSelectedYear)
                         Exit Function
 
                     End If
@@ -712,6 +728,7 @@ Partial Public Class ReportEssNet
                 If tmpSelectedProduct = "" Then
                     MsgBox("Please Select Product !", MsgBoxStyle.Information)
                     SK_FrmCusparty.Close()
+                    CloseStockLedgerConnections(myrptcon, tmpSelectedYear)
 
                     Exit Function
 
@@ -759,4 +776,5 @@ Partial Public Class ReportEssNet
         End If
 
     End Function
+
 End Class
