@@ -56,13 +56,13 @@ Partial Public Class ReportEssNet
             ' A return of 5 from the date dialog ends the function with no report and no history
             ' entry.
             k = sk_CallDateDialog(constring, 0)
-            If k = 5 Then Exit Function
+            If k = 5 Then Scn.Close() : Exit Function
         Else
             ' With the shared report date, the dialog is shown only when a bound is unset.
             ' Otherwise the passed period is used without asking.
             If Not IsDate(cdt1) Or cdt1 = CDate("12:00:00 AM") Or Not IsDate(cdt2) Or cdt2 = CDate("12:00:00 AM") Then
                 k = sk_CallDateDialog(constring, 0)
-                If k = 5 Then Exit Function
+                If k = 5 Then Scn.Close() : Exit Function
 
             End If
         End If
@@ -71,8 +71,8 @@ Partial Public Class ReportEssNet
 
         ' The SQL below wraps these strings in # literals, which read month first whatever the
         ' locale. Day 5 of month 3 becomes "03/05/" followed by the year.
-        cdt01 = Format(cdt1, "MM/dd/yyyy")
-        cdt02 = Format(cdt2, "MM/dd/yyyy")
+        cdt01 = Format(cdt1, "MM\/dd\/yyyy")
+        cdt02 = Format(cdt2, "MM\/dd\/yyyy")
         ' These are ByRef, so the caller keeps the period that was actually used.
         cddt1 = cdt1
         cddt2 = cdt2
@@ -116,9 +116,10 @@ Partial Public Class ReportEssNet
         ' companies from squery. In each grid, column 1 carries the tick flag.
         sk_LoadCusparty(ssql, 0L, slhead, ss1, sf1, 1L, Scn, 0L, "", "SHOW BATCH SELECTION", slcust, 0L, hcol, hcol1, sf2, 1L, Scn, squery, 0L, bhcol, bcol, bsquery, 1L, Scn, "INCLUDE OP QTY IN [IN TOTAL]", 1L, "", "3000", CStr(1), 1L, Scn, "", 0L, 0L, 0L, 0L, 0L, 0L, 0L, False, slLabel, "", "", False)
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            Scn.Close()
         Else
             Dim proloop As Integer
-            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            If SK_FrmCusparty.MSHFlexGrid4.Rows > 1 Then
                 proloop = 0
                 If SK_FrmCusparty.MSHFlexGrid4.TextMatrix(1, 1) = 1 Then
                     proloop = 1
@@ -127,7 +128,7 @@ Partial Public Class ReportEssNet
             Dim a As Integer = 0
 
             ' A grid with only its header row means nothing is listed, so no report is built.
-            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Scn.Close() : Exit Function
             For i = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
                 If SK_FrmCusparty.MSHFlexGrid1.TextMatrix(i, 1) = 1 Then
                     If selproduct = "" Then
@@ -161,7 +162,7 @@ Partial Public Class ReportEssNet
 
             a = 0
             ' Unlike products, no tick here leaves selcom empty rather than taking every row.
-            If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then Scn.Close() : Exit Function
             For i = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
                 If SK_FrmCusparty.MSHFlexGrid2.TextMatrix(i, 1) = 1 Then
                     If selcom = "" Then
@@ -181,6 +182,7 @@ Partial Public Class ReportEssNet
             Else : BatchEnabled = 0
             End If
             If selproduct = "" Then
+                Scn.Close()
                 Exit Function
             End If
             Dim ComEnabled As Integer = 0
@@ -209,7 +211,7 @@ Partial Public Class ReportEssNet
                     SK_FrmCusparty.MSHFlexGrid1.Clear()
                     slLabel = "Select Product Wise Report"
                     sk_LoadCusparty(ssql, 0L, slhead, ss1, sf1, 1L, Scn, 1L, "", "", "", 0L, "", "", "", 0L, Nothing, "", 0L, "", "", "", 0L, Nothing, "", 0L, "", "", "", 0L, Nothing, "", 0L, 0L, 0L, 0L, 0L, 0L, 0L, False, slLabel, "", "", False)
-                    If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+                    If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Scn.Close() : Exit Function
                     ' Only rows ticked in the second grid count from here. The first selection is
                     ' discarded.
                     selproduct = ""
@@ -248,7 +250,7 @@ Partial Public Class ReportEssNet
                     slLabel = "Select Batch Wise Report"
                     sk_LoadCusparty(ssql, 0L, slhead, ss1, sf1, 1L, Scn, 0L, "", "", "", 0L, "", "", "", 0L, Nothing, "", 0L, "", "", "", 0L, Nothing, "", 0L, "", "", "", 0L, Nothing, "", 0L, 0L, 0L, 0L, 0L, 0L, 0L, False, slLabel, "", "", False)
 
-                    If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+                    If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Scn.Close() : Exit Function
                     a = 0
                     If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
                     For i = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
@@ -275,7 +277,7 @@ Partial Public Class ReportEssNet
                     SK_FrmCusparty.MSHFlexGrid1.Clear()
                     slLabel = "Select Product Wise Report"
                     sk_LoadCusparty(ssql, 0L, slhead, ss1, sf1, 1L, Scn, 1L, "", "", "", 0L, "", "", "", 0L, Nothing, "", 0L, "", "", "", 0L, Nothing, "", 0L, "", "", "", 0L, Nothing, "", 0L, 0L, 0L, 0L, 0L, 0L, 0L, False, slLabel, "", "", False)
-                    If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+                    If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Scn.Close() : Exit Function
                     ' Only rows ticked in the company-filtered grid count from here. The first
                     ' selection is discarded.
                     selproduct = ""
@@ -294,6 +296,7 @@ Partial Public Class ReportEssNet
                 If selproduct = "" Then
                     MsgBox("Please Select Product !", MsgBoxStyle.Information)
                     SK_FrmCusparty.Close()
+                    Scn.Close()
                     Exit Function
                 End If
             End If 'If batchenabled=1 then
