@@ -57,12 +57,12 @@ Partial Public Class ReportEssNet
             rs.Close()
             ' In this branch the date dialog is always shown, even when both dates were given.
             ' A result of 5 ends the function with no report.
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then Cn.Close() : Exit Function
 
         Else
             ' With the shared report dates, the dialog opens only when a date is unset.
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then Cn.Close() : Exit Function
             End If
         End If
 
@@ -109,7 +109,7 @@ Partial Public Class ReportEssNet
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
         Else
 
-            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            If SK_FrmCusparty.MSHFlexGrid4.Rows > 1 Then
                 IncludeOpQty = 0
                 If SK_FrmCusparty.MSHFlexGrid4.TextMatrix(1, 1) = 1 Then IncludeOpQty = 1
             End If
@@ -162,6 +162,7 @@ Partial Public Class ReportEssNet
             If SK_FrmCusparty.Check1.Checked = True Then CkRate = 1 Else CkRate = 0
 
             If bpno = "" Then
+                Cn.Close()
                 Exit Function
             End If
 
@@ -212,6 +213,11 @@ Partial Public Class ReportEssNet
                             End If
                         End If
                     Next
+                    If bpno = "" Then
+                        MsgBox("Please Select Product !", MsgBoxStyle.Information)
+                        SK_FrmCusparty.Close()
+                        GoTo Ext
+                    End If
                 Else
                     ' UNION removes repeated batch numbers found across stock and the detail
                     ' tables. Column 2 of the grid is the batch.
@@ -266,6 +272,7 @@ Partial Public Class ReportEssNet
                 If bpno = "" Then
                     MsgBox("Please Select Product !", MsgBoxStyle.Information)
                     SK_FrmCusparty.Close()
+                    Cn.Close()
                     Exit Function
 
                 End If
@@ -304,6 +311,7 @@ Partial Public Class ReportEssNet
             Return retval11
         End If
 Ext:
+        Cn.Close()
 
     End Function
 
