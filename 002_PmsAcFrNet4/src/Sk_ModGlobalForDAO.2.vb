@@ -117,7 +117,8 @@ Partial Module Sk_ModGlobalForDAO
             Rs.Close()
         End If
 ' This is the retry path. If the number came from a gap or start value (Sealed = 0), it takes the
-' column maximum plus one once. After that it steps Sv past numbers already booked in XXX.
+' column maximum plus one once, or the start value while the series is empty. After that it steps
+' Sv past numbers already booked in XXX.
 L0:
         If Val(Sealed) = 0 Then
 
@@ -128,6 +129,7 @@ L0:
                 Sv = 0
             End If
             Sv = Sv + 1
+            If Sv = 1 And P_Startno > 0 Then Sv = P_Startno
             Rs.Close()
             Sealed = 1
         Else
@@ -199,6 +201,7 @@ L1:
                     Sv = 0
                 End If
                 Sv = Sv + 1
+                If Sv = 1 And P_Startno > 0 Then Sv = P_Startno
                 Rs.Close()
                 Sealed = 1
             Else
