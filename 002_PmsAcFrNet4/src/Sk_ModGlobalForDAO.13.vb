@@ -35,14 +35,14 @@ Partial Module Sk_ModGlobalForDAO
 
         Dim Fd1c, P_Prfc As Object
 
-        P_Prfc = LTrim(RTrim(Tbl)) & LTrim(RTrim(P_Prf)) & "*"
+        P_Prfc = Replace(LTrim(RTrim(Tbl)) & LTrim(RTrim(P_Prf)), "'", "''") & "*"
         Fd2c = Len(Trim(Tbl))
         ' Register entries are stored as table name & prefix & number, so their number starts
         ' later, e.g. Tbl "Sale" with prefix "INV" gives 8.
         Fd2c = fs + Fd2c
 
         'agr hm kisi or tbl ka serial check krenge  
-        SvNo1 = "Select Min(" & Fd & ") as sv,Max(" & Fd & ") as sv1 From " & Tbl & " Where " & Dfd & "= #" & VB6.Format(P_Date, "mm/dd/yyyy") & "# And " & Fd & " like '" & tmpPrf & "'"
+        SvNo1 = "Select Min(Val(Mid(" & Fd & "," & fs & "))) & '' as sv,Max(Val(Mid(" & Fd & "," & fs & "))) & '' as sv1 From " & Tbl & " Where " & Dfd & "= #" & VB6.Format(P_Date, "mm/dd/yyyy") & "# And " & Fd & " like '" & tmpPrf & "'"
 
         Rst = P_Db.OpenRecordset(SvNo1)
 
@@ -59,7 +59,7 @@ Partial Module Sk_ModGlobalForDAO
         ' Tt is how many serials the Min..Max range should hold.
         Tt = Val(SvNo1) - Val(SvNo) + 1
 
-        Rst = P_Db.OpenRecordset("Select Count(" & Dfd & ") As Cvb From " & Tbl & " Where Format(" & Dfd & ",'dd/MM/yyyy') = '" & P_Date & "' And " & Fd & " Like '" & tmpPrf & "' And Val(Mid(" & Fd & ",'" & fs & "')) Between (" & SvNo & ") And (" & SvNo1 & ")", Microsoft.Office.Interop.Access.Dao.RecordsetTypeEnum.dbOpenDynaset)
+        Rst = P_Db.OpenRecordset("Select Count(" & Dfd & ") As Cvb From " & Tbl & " Where " & Dfd & " = #" & VB6.Format(P_Date, "mm/dd/yyyy") & "# And " & Fd & " Like '" & tmpPrf & "' And Val(Mid(" & Fd & ",'" & fs & "')) Between (" & SvNo & ") And (" & SvNo1 & ")", Microsoft.Office.Interop.Access.Dao.RecordsetTypeEnum.dbOpenDynaset)
 
         If Rst.Fields("Cvb").Value <> "" Then
             Cvb = Rst.Fields("Cvb").Value
@@ -86,7 +86,7 @@ Partial Module Sk_ModGlobalForDAO
             f2 = Val(SvNo) + Val(f2)
             Tt = Val(f2) - Val(f1) + 1
 
-            Rst = P_Db.OpenRecordset("Select Count(" & Dfd & ") As Cvb From " & Tbl & " Where Format(" & Dfd & ",'dd/MM/yyyy') = '" & P_Date & "' And " & Fd & " Like '" & tmpPrf & "' And Val(Mid(" & Fd & "," & fs & ")) Between " & f1 & " And " & f2 & "", Microsoft.Office.Interop.Access.Dao.RecordsetTypeEnum.dbOpenDynaset)
+            Rst = P_Db.OpenRecordset("Select Count(" & Dfd & ") As Cvb From " & Tbl & " Where " & Dfd & " = #" & VB6.Format(P_Date, "mm/dd/yyyy") & "# And " & Fd & " Like '" & tmpPrf & "' And Val(Mid(" & Fd & "," & fs & ")) Between " & f1 & " And " & f2 & "", Microsoft.Office.Interop.Access.Dao.RecordsetTypeEnum.dbOpenDynaset)
 
             If Rst.Fields("Cvb").Value <> "" Then
                 Cvb = Rst.Fields("Cvb").Value
@@ -219,6 +219,7 @@ Partial Module Sk_ModGlobalForDAO
 
         tNum = Val(SvNo1) - Val(SvNo) + 1
         MxNum = Rst1.RecordCount
+        Rst1.Close()
         If Val(MxNum) = Val(tNum) Then
             Exit Function
         End If
@@ -230,6 +231,7 @@ Nr:
             fs = "select invno from sale where invno='" & Replace(InvNo, "'", "''") & "'"
             Rst1 = Db.OpenRecordset(fs, Microsoft.Office.Interop.Access.Dao.RecordsetTypeEnum.dbOpenDynaset)
             RecCount = Rst1.RecordCount
+            Rst1.Close()
             ' Incrementing before the checks makes the loop advance on every serial.
             SvNo += 1
             XTra += 1
@@ -245,6 +247,7 @@ Nr:
                         Exit Function
                     End If
                 End If
+                Rst1.Close()
             End If
         Loop
 
