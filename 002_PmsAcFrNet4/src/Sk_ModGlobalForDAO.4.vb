@@ -335,6 +335,7 @@ jrr:  '20090827
         Else
             ' P_MTbl, when given, replaces P_Tbl only for the record lookup. The XXX key is always
             ' built from P_Tbl.
+            Err.Clear()
             If LTrim(RTrim(P_MTbl)) <> "" Then
 
                 Rs2 = P_Db.OpenRecordset("Select * From  " & P_MTbl & " Where " & _
@@ -349,6 +350,7 @@ jrr:  '20090827
             End If
 
 
+            If Err.Number <> 0 Then Sk_MultiStrNoCreatableDAO = False : Exit Function
             No1 = Rs2.RecordCount
             Rs2.Close()
 
@@ -356,9 +358,11 @@ jrr:  '20090827
             If No1 = 0 Then
 
                 No2 = P_Tbl & P_Nbox.Text
+                Err.Clear()
                 Rs2 = P_Db.OpenRecordset("Select * From  XXX Where Sno = '" & Replace(No2, "'", "''") & "'",
                                              Type:=Microsoft.Office.Interop.Access.Dao.RecordsetTypeEnum.dbOpenDynaset _
                                             )
+                If Err.Number <> 0 Then Sk_MultiStrNoCreatableDAO = False : Exit Function
                 No1 = Rs2.RecordCount
 
                 If No1 > 0 Then
@@ -378,9 +382,11 @@ jrr:  '20090827
             Else
 
                 No2 = P_Tbl & P_Nbox.Text
+                Err.Clear()
                 Rs2 = P_Db.OpenRecordset("Select * From  XXX Where Sno = '" & Replace(No2, "'", "''") & "'",
                                              Type:=Microsoft.Office.Interop.Access.Dao.RecordsetTypeEnum.dbOpenDynaset _
                                             )
+                If Err.Number <> 0 Then Sk_MultiStrNoCreatableDAO = False : Exit Function
                 No1 = Rs2.RecordCount
                 If No1 > 0 Then
                     If Rs2.Fields("CL").Value <> "" Then
