@@ -301,6 +301,13 @@ ErrF:
 
 		' After an error, this falls back to the last row of Rs and applies the same fill and
 		' rights rules.
+		If Rs Is Nothing Then
+			Exit Function
+		End If
+		If Rs.BOF And Rs.EOF Then
+			Rs.Close()
+			Exit Function
+		End If
 		Rs.MoveLast()
 		If Not Rs.EOF Then
 
