@@ -92,13 +92,14 @@ Partial Module Sk_ModGlobalForDAO
         End If
 
 Loop2:
-        ' The first retry recomputes the highest number plus one; later retries step forward from
-        ' the last number tried.
+        ' The first retry recomputes the highest number plus one, or takes the start number while
+        ' the series is empty; later retries step forward from the last number tried.
         If Val(I2) = 0 Then
             'Ajout
             bb = P_Db.OpenRecordset("Select Max(Val(Mid(" & Fd & "," & prf2 & "))) as sv From " & Tbl & " Where " & Fd & " Like '" & Replace(MS, "'", "''") & "'")
             If bb.Fields(0).Value <> "" Then No2 = bb.Fields(0).Value Else No2 = 0
             No2 = No2 + 1
+            If No2 = 1 And P_Startno > 0 Then No2 = P_Startno
             bb.Close()
             I2 = 1
         Else
