@@ -120,6 +120,7 @@ RepeatPoint:
 			
 			If ReS.Fields(0).Value <> "" Then SV = ReS.Fields(0).Value Else SV = 0
 			SV = SV + 1
+			If SV = 1 And P_Startno > 0 Then SV = P_Startno
 			ReS.Close()
 			
 			FoundFlag = 1
@@ -192,6 +193,7 @@ RetryPoint:
 				
 				If ReS.Fields(0).Value <> "" Then SV = ReS.Fields(0).Value Else SV = 0
 				SV = SV + 1
+				If SV = 1 And P_Startno > 0 Then SV = P_Startno
 				ReS.Close()
 				
 				FoundFlag = 1
