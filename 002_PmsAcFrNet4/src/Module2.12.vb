@@ -146,6 +146,7 @@ NextNo:
                 NNo = 0
             End If
             NNo = NNo + 1
+            If NNo = 1 And P_Startno > 0 Then NNo = P_Startno
             Pprint.Close()
             ChkN = 1
         Else
@@ -210,6 +211,7 @@ ErrorHandler:
                     NNo = 0
                 End If
                 NNo = NNo + 1
+                If NNo = 1 And P_Startno > 0 Then NNo = P_Startno
                 Pprint.Close()
                 ChkN = 1
             Else
