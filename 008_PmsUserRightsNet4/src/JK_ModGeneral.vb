@@ -1897,7 +1897,8 @@ Err1:
         End If
 
 ' Retry point, with the same rule as Int_New in SK_NewMultiIntSNo: after a failed gap or start
-' number switch to max + 1, otherwise walk up to the first free key.
+' number switch to max + 1 (the start number while the series is empty), otherwise walk up to the
+' first free key.
 Int_Retry:
         If Val(Ct) = 0 Then
             Rs.Open("Select Max(Val(Mid(" & Fd & "," & Posi & "))) as sv From " & Tbl & " Where " & Fd & " Like '" & Prfs & "'", P_Cnn, ADODB.CursorTypeEnum.adOpenDynamic)
@@ -1909,6 +1910,7 @@ Int_Retry:
                 End If
             End If
             VNum = VNum + 1
+            If VNum = 1 And P_Startno > 0 Then VNum = P_Startno
             If Not Rs Is Nothing Then
                 Rs.Close()
             End If
@@ -1984,6 +1986,7 @@ Err:
                     VNum = 0
                 End If
                 VNum = VNum + 1
+                If VNum = 1 And P_Startno > 0 Then VNum = P_Startno
                 If Not Rs Is Nothing Then
                     Rs.Close()
                 End If
