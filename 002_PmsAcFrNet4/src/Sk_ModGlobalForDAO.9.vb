@@ -228,6 +228,7 @@ GoTo_err:
         ' Size of the day's range: min 10 and max 19 give 10 numbers.
         T_Rec = Val(E_Date) - Val(S_Date) + 1
         Rs = P_Db.OpenRecordset("Select * From " & Tbl & " Where Format(" & Dfd & ",'dd/MM/yyyy') = '" & Replace(P_Date, "'", "''") & "' And Val(" & Fd & ") Between " & S_Date & " And " & E_Date & "", Dao.RecordsetTypeEnum.dbOpenDynaset)
+        If Not Rs.EOF Then Rs.MoveLast()
         Mis_Rec = Rs.RecordCount
         Rs.Close()
         If Val(Mis_Rec) = Val(T_Rec) Then
@@ -247,12 +248,14 @@ GoTo_err:
             D_Fg = Val(S_Date) + Val(D_Fg)
             T_Rec = Val(D_Fg) - Val(X_Val) + 1
             Rs = P_Db.OpenRecordset("Select * From " & Tbl & " Where Format(" & Dfd & ",'dd/MM/yyyy') = '" & Replace(P_Date, "'", "''") & "' And Val(" & Fd & ") Between " & X_Val & " And " & D_Fg & "", Dao.RecordsetTypeEnum.dbOpenDynaset)
+            If Not Rs.EOF Then Rs.MoveLast()
             Mis_Rec = Rs.RecordCount
             Rs.Close()
             ' Reservations are matched by the Tbl prefix and the numeric tail after it. For "Inv",
             ' Mid starts at 4, so "Inv42" gives 42.
             Rs = P_Db.OpenRecordset("Select * From XXX Where Sno Like '" & Replace(P1, "'", "''") & "' And Val(Mid(Sno," & part3 & ")) Between " & X_Val & " And " & D_Fg & "", Dao.RecordsetTypeEnum.dbOpenDynaset)
             Dim Mis_Sno1 As Object
+            If Not Rs.EOF Then Rs.MoveLast()
             Mis_Sno1 = Rs.RecordCount
             Rs.Close()
             Mis_Rec = Val(Mis_Rec) + Val(Mis_Sno1)
