@@ -39,6 +39,7 @@ Partial Module Sk_ModGlobalForDAO
 
         Rs = P_Db.OpenRecordset("Select * From " & Tbl & " Where Val(" & Fd & ") Between " & Sv & " And " & Sv1 & "", DAO.RecordsetTypeEnum.dbOpenDynaset)
 
+        If Not Rs.EOF Then Rs.MoveLast()
         Dv = Rs.RecordCount
         Rs.Close()
         ' Every number from min to max is already in Tbl, so 0 is returned without looking at
