@@ -311,7 +311,9 @@ Error_Handler:
                 ' Resume runs the failing statement again.
                 Resume
             Case Else
-                ' Any other error continues with the statement after the one that failed.
+                ' Any other error is raised to the caller unless the number has already been
+                ' reserved; after that it continues with the statement after the one that failed.
+                If IsNothing(SK_NewMultiSeriesNoDAO_SeriesSALE) Then Err.Raise(Err.Number, Err.Source, Err.Description)
                 Resume Next
         End Select
 
