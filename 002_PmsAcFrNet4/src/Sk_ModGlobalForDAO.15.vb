@@ -441,9 +441,12 @@ EXITINUPDATEEve1:
         ' END OF PROGRAMME
 DuplicateError: 
 
-        ' Only duplicate-key failures are retried. Any other error carries on with the statement
-        ' after the one that failed.
-        If Err.Number <> "3022" Then Resume Next
+        ' Only duplicate-key failures are retried. Any other error is raised to the caller unless
+        ' the number has already been reserved; after that it carries on with the next statement.
+        If Err.Number <> "3022" Then
+            If asReturnStr = "" Then Err.Raise(Err.Number, Err.Source, Err.Description)
+            Resume Next
+        End If
         On Error GoTo -1
         RsXXX.CancelUpdate()
 
