@@ -174,4 +174,17 @@ Public Class VoucherEntryTests
         Assert.Equal("ADVANCE FOR GOODS|76.27", shown)
         f.Dispose()
     End Sub
+
+    <Fact>
+    Public Sub PartyLedgerShowsADebitNoteUnderDebit()
+        Dim t As New P002Db("insert into debit (creditno,creditdate,gross,pcode) values ('7','2026-05-01',250,11)")
+        Dim f As Form = Open(t)
+        ' Ctrl+E on the account shows its ledger up to the voucher date.
+        Modal.Ctl(f, "Text3").Text = "RAM TRADERS"
+        P002Db.Key(Modal.Ctl(f, "Text3"), Keys.Control Or Keys.E)
+        Dim g = CType(Modal.Ctl(f, "MSHFlexGrid2"), AxMSHFlexGrid)
+        Dim r As Integer = Enumerable.Range(0, g.Rows).First(Function(i) g.get_TextMatrix(i, 2) = "DBT - 7")
+        Assert.Equal("250.00||250.00 Dr.", g.get_TextMatrix(r, 3) & "|" & g.get_TextMatrix(r, 4) & "|" & g.get_TextMatrix(r, 5))
+        f.Dispose()
+    End Sub
 End Class
