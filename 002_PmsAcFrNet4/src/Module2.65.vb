@@ -67,7 +67,9 @@ Partial Module Module2
             TRC = Rs_Temp.RecordCount
             If TRC > 0 Then
                 If Rs_Temp.Fields("Lastmodify").Value = True Then
-                    If CDate(P_Date) = CDate(TMAXDATE) Then Sk_DateWiseRights = True
+                    If IsDate(TMAXDATE) Then
+                        If CDate(P_Date) = CDate(TMAXDATE) Then Sk_DateWiseRights = True
+                    End If
                 End If
                 If Rs_Temp.Fields("Lastmodify").Value = False Then Sk_DateWiseRights = True
             End If

@@ -234,8 +234,10 @@ Partial Public Module Sk_ModOperator
 
             If P_Count > 0 Then
                 If P_Rst.Fields("Lastmodify").Value = True Then
-                    If CDate(P_Date) = CDate(P_Mdt) Then
-                        Sk_DateWiseRights = True
+                    If IsDate(P_Mdt) Then
+                        If CDate(P_Date) = CDate(P_Mdt) Then
+                            Sk_DateWiseRights = True
+                        End If
                     End If
                 End If
                 If P_Rst.Fields("Lastmodify").Value = False Then
@@ -281,8 +283,10 @@ Partial Public Module Sk_ModOperator
 
             If P_Count > 0 Then
                 If P_Rst.Fields("Lastmodify").Value = True Then
-                    If CDate(P_Date) = CDate(P_Mdt) Then
-                        Sk_DateWiseRightsDAO = True
+                    If IsDate(P_Mdt) Then
+                        If CDate(P_Date) = CDate(P_Mdt) Then
+                            Sk_DateWiseRightsDAO = True
+                        End If
                     End If
                 End If
                 If P_Rst.Fields("Lastmodify").Value = False Then
