@@ -324,9 +324,9 @@ Module JK_ModUserRightGlobalfunction
                                 End If
                             End If
 
-                            ' InStr compares case-sensitively here, so only a lowercase "ok" in
-                            ' both Tag and caption takes part.
-                            If InStr(JK_Rights_b, "ok") > 0 And InStr(ctl1.text, "ok") > 0 Then
+                            ' The Tag must hold a lowercase "ok"; the caption matches in any
+                            ' case, so "Ok" and "&Ok" take part.
+                            If InStr(JK_Rights_b, "ok") > 0 And InStr(1, ctl1.text, "ok", CompareMethod.Text) > 0 Then
                                 If InStr(JK_Rights_b, "ok") > 0 Then
                                     If P_Type = 0 Then
                                         ctl1.Enabled = False

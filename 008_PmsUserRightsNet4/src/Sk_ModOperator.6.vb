@@ -112,8 +112,9 @@ Public Function Sk_SetModifyRights(ByRef P_Frm As Object, Optional ByRef P_Type 
                                 End If
                             Else
                                 If (Xsubctl.text = "&Modify") Or (Xsubctl.text = "Modify") Or (Xsubctl.text = "&Ok") Or (Xsubctl.text = "Ok") Or UCase(Left(Xsubctl.text, 6)) = "MODIFY" Or InStr(UCase(Xsubctl.text), "PRINT") > 0 Or InStr(Xsubctl.text, "PRINT") > 0 Or InStr(UCase(Xsubctl.text), "DELETE") > 0 Then
-                                    ' InStr uses binary comparison here, so "Modify", "Delete" and
-                                    ' "ok" must match in case in both the tag and the caption.
+                                    ' InStr uses binary comparison here, so "Modify" and "Delete"
+                                    ' must match in case in both the tag and the caption; "ok"
+                                    ' matches the caption in any case.
                                     If InStr(XctlName, "Modify") > 0 And (InStr(Xsubctl.text, "Modify") > 0) Then
                                         If InStr(XctlName, "Modify") > 0 Then
                                             If P_Type = 0 Then
@@ -140,7 +141,7 @@ Public Function Sk_SetModifyRights(ByRef P_Frm As Object, Optional ByRef P_Type 
                                         End If
                                     End If
 
-                                    If InStr(XctlName, "ok") > 0 And (InStr(Xsubctl.text, "ok") > 0) Then
+                                    If InStr(XctlName, "ok") > 0 And (InStr(1, Xsubctl.text, "ok", CompareMethod.Text) > 0) Then
                                         If InStr(XctlName, "ok") > 0 Then
                                             If P_Type = 0 Then
                                                 Xsubctl.Enabled = False
