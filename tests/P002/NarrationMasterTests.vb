@@ -24,4 +24,20 @@ Public Class NarrationMasterTests
         Assert.Equal("BEING FREIGHT PAID", box.Text)
         f.Dispose()
     End Sub
+
+    <Fact>
+    Public Sub CtrlF2LooksUpTheSelectedTextInTheFormsEntries()
+        Dim t As New P002Db("insert into nmaster (fname,lname,ndetail,sno) values ('Form7','Text15','ADVANCE PAID',1)",
+                            "insert into nmaster (fname,lname,ndetail,sno) values ('Form7','Text15','BEING FREIGHT PAID',2)")
+        t.M.jkShowVoucherEntry(t.Con, t.Db, "programmer")
+        Dim f As Form = P002Db.OpenForm("Form7JK")
+        Dim box As TextBox = CType(Modal.Ctl(f, "Text15"), TextBox)
+        box.Text = "BEING"
+        box.SelectAll()
+        ' Enter takes the row the lookup went to.
+        Modal.WhenShown("Sk_FrmNmasterJK", Sub(w) P002Db.Key(Modal.Ctl(w, "MSHFlexGrid1"), ChrW(13)))
+        P002Db.Key(box, Keys.Control Or Keys.F2)
+        Assert.Equal("BEING FREIGHT PAID", box.Text)
+        f.Dispose()
+    End Sub
 End Class
