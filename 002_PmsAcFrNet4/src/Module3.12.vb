@@ -129,14 +129,15 @@ Partial Module Module3
 
     ''' <summary>
     ''' Pads on the right to within columns. The padding uses the trimmed length, but the untrimmed
-    ''' text is kept, so "ab", 5 gives "ab   ". If the trimmed text is longer than within, Space
-    ''' fails and the result is Nothing.
+    ''' text is kept, so "ab", 5 gives "ab   ". If the trimmed text is longer than within, the
+    ''' text comes back unpadded.
     ''' </summary>
     Public Function AlignLeft(ByRef txt As String, ByRef within As Short) As Object
         Dim withinC, expString As String
         Dim i As Short
         On Error Resume Next
         expString = txt & VB.Space(within - Len(LTrim(RTrim(txt))))
+        If within < Len(LTrim(RTrim(txt))) Then expString = txt
         AlignLeft = expString
     End Function
 
@@ -216,6 +217,7 @@ Partial Module Module3
         Next ii
         ' Same padding as AlignLeft, but placed in front, so "12.50", 8 gives "   12.50".
         expString = VB.Space(within - Len(LTrim(RTrim(txt)))) & txt
+        If within < Len(LTrim(RTrim(txt))) Then expString = txt
         AlignRight = expString
     End Function
     Public Function WindowsPrinting(ByRef TxFile As Object) As Object
