@@ -196,7 +196,7 @@ Partial Module Sk_ModSelection
             GetWindowRect(P_Nbox.Handle.ToInt32, myRect)
             ATop = (myRect.Top * TwipsPerPixelY)
             ALeft = (myRect.Left_Renamed * TwipsPerPixelX)
-            ABottom = (myRect.bottom * TwipsPerPixelX)
+            ABottom = (myRect.bottom * TwipsPerPixelY)
             ARight = (myRect.Right_Renamed * TwipsPerPixelX)
             NewRight = PixelsToTwipsX(P_Frm.Width) + ALeft
             NewBottom = PixelsToTwipsY(P_Frm.Height) + ATop
