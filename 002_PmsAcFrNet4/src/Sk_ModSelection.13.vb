@@ -205,7 +205,7 @@ Partial Module Sk_ModSelection
             Call GetWindowRect(P_Nbox.Handle.ToInt32, L_Rect)
             L_x2 = L_Rect.Top * Support.TwipsPerPixelY
             L_X1 = L_Rect.Left_Renamed * Support.TwipsPerPixelX
-            L_y2 = L_Rect.bottom * Support.TwipsPerPixelX
+            L_y2 = L_Rect.bottom * Support.TwipsPerPixelY
             L_RowNo = L_Rect.Right_Renamed * Support.TwipsPerPixelX
 
 
