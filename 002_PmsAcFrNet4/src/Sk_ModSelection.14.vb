@@ -201,7 +201,7 @@ Partial Module Sk_ModSelection
                 Call GetWindowRect(P_Nbox.Handle.ToInt32, Rect)
                 vTop = Rect.Top * VB6.TwipsPerPixelY()
                 vLeft = Rect.Left_Renamed * VB6.TwipsPerPixelX()
-                vBottom = Rect.bottom * VB6.TwipsPerPixelX()
+                vBottom = Rect.bottom * VB6.TwipsPerPixelY()
                 vRight = Rect.Right_Renamed * VB6.TwipsPerPixelX()
 
                 ' This is the form's right edge if its left edge lines up with the box.
