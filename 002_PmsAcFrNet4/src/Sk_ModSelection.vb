@@ -35,7 +35,7 @@ Partial Module Sk_ModSelection
 			' compare with the form size, which is also converted to twips.
 			Sr = (Sk_Rct.Top * VB6.TwipsPerPixelY)
 			Sc = (Sk_Rct.Left_Renamed * VB6.TwipsPerPixelX)
-			Rtop = (Sk_Rct.Bottom * VB6.TwipsPerPixelX)
+			Rtop = (Sk_Rct.Bottom * VB6.TwipsPerPixelY)
 			Rleft = (Sk_Rct.Right_Renamed * VB6.TwipsPerPixelX)
 			Wc = VB6.PixelsToTwipsX(P_ModVoucher.SK_FrmSelection.Width) + Sc
 			Wn = VB6.PixelsToTwipsY(P_ModVoucher.SK_FrmSelection.Height) + Sr
@@ -107,7 +107,7 @@ Partial Module Sk_ModSelection
 			GetWindowRect(Sk_Hwd, Sk_Rct)
 			Sr = (Sk_Rct.Top * VB6.TwipsPerPixelY)
 			Sc = (Sk_Rct.Left_Renamed * VB6.TwipsPerPixelX)
-			Rtop = (Sk_Rct.Bottom * VB6.TwipsPerPixelX)
+			Rtop = (Sk_Rct.Bottom * VB6.TwipsPerPixelY)
 			Rleft = (Sk_Rct.Right_Renamed * VB6.TwipsPerPixelX)
 			Wc = VB6.PixelsToTwipsX(P_ModVoucher.SK_FrmSelection.Width) + Sc
 			Wn = VB6.PixelsToTwipsY(P_ModVoucher.SK_FrmSelection.Height) + Sr
@@ -166,7 +166,7 @@ Partial Module Sk_ModSelection
 			GetWindowRect(Sk_Hwd, Sk_Rct)
 			Sr = (Sk_Rct.Top * VB6.TwipsPerPixelY)
 			Sc = (Sk_Rct.Left_Renamed * VB6.TwipsPerPixelX)
-			Rtop = (Sk_Rct.Bottom * VB6.TwipsPerPixelX)
+			Rtop = (Sk_Rct.Bottom * VB6.TwipsPerPixelY)
 			Rleft = (Sk_Rct.Right_Renamed * VB6.TwipsPerPixelX)
 			Wc = VB6.PixelsToTwipsX(P_ModVoucher.SK_FrmSelection.Width) + Sc
 			Wn = VB6.PixelsToTwipsY(P_ModVoucher.SK_FrmSelection.Height) + Sr
