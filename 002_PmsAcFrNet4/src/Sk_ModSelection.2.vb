@@ -60,7 +60,7 @@ Partial Module Sk_ModSelection
                 GetWindowRect(P_Nbox.Handle.ToInt32(), KR)
                 Ftop = KR.Top * Support.TwipsPerPixelY()
                 Fleft = KR.Left_Renamed * Support.TwipsPerPixelX()
-                Fbottom = KR.bottom * Support.TwipsPerPixelX()
+                Fbottom = KR.bottom * Support.TwipsPerPixelY()
                 Fright = KR.Right_Renamed * Support.TwipsPerPixelX()
             End With
 
