@@ -30,7 +30,7 @@ Module Sk_ModSelection
         Dim Right As Object
         top = r.Top * TwipsPerPixelY()
         Left = r.Left_Renamed * TwipsPerPixelX()
-        Bottom = r.bottom * TwipsPerPixelX()
+        Bottom = r.bottom * TwipsPerPixelY()
         Right = r.Right_Renamed * TwipsPerPixelX()
         Dim Rcol As Object
         Dim Rrow As Object
