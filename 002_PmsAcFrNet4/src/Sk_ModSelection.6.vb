@@ -29,7 +29,7 @@ Partial Module Sk_ModSelection
 			xTop = a_rect.Top * VB6.TwipsPerPixelY
 			
 			xLeft = a_rect.Left_Renamed * VB6.TwipsPerPixelX
-			xHeight = a_rect.bottom * VB6.TwipsPerPixelX
+			xHeight = a_rect.bottom * VB6.TwipsPerPixelY
 			xWidth = a_rect.Right_Renamed * VB6.TwipsPerPixelX
 			
 			'maximising the form witdh or height more than the screen size
