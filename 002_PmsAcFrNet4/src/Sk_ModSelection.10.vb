@@ -186,7 +186,7 @@ Partial Module Sk_ModSelection
                 GetWindowRect(P_Nbox.Handle.ToInt32, L)
                 P_twips = (L.Top * TwipsPerPixelY)
                 P_twipsL = (L.Left_Renamed * TwipsPerPixelX)
-                P_twipsB = (L.bottom * TwipsPerPixelX)
+                P_twipsB = (L.bottom * TwipsPerPixelY)
                 P_twipsR = (L.Right_Renamed * TwipsPerPixelX)
 
                 P_twipsTo = PixelsToTwipsX(P_Frm.Width) + P_twipsL
