@@ -234,7 +234,7 @@ Partial Module Sk_ModSelection
 
             lngTop = rectW.Top * TwipsPerPixelY
             lngLeft = rectW.Left_Renamed * TwipsPerPixelX
-            lngBottom = rectW.bottom * TwipsPerPixelX
+            lngBottom = rectW.bottom * TwipsPerPixelY
             lngRight = rectW.Right_Renamed * TwipsPerPixelX
 
             ScreenWidth = PixelsToTwipsX(asProductForm.Width) + lngLeft
