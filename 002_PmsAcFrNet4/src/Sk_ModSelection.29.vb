@@ -154,7 +154,7 @@ Partial Module Sk_ModSelection
             GetWindowRect(asProductTextBox.Handle.ToInt32, yyy)
             lnTop = yyy.Top * VB6.TwipsPerPixelY
             lnLeft = yyy.Left_Renamed * VB6.TwipsPerPixelX
-            Ilf = yyy.bottom * VB6.TwipsPerPixelX
+            Ilf = yyy.bottom * VB6.TwipsPerPixelY
             IWW = yyy.Right_Renamed * VB6.TwipsPerPixelX
 
             'The following code checks if the YYY.right is Bigger than width of screen
