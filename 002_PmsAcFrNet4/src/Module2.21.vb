@@ -185,7 +185,7 @@ Partial Module Module2
             GetWindowRect(P_Nbox.Handle.ToInt32, myRect)
             TopPos = myRect.Top * VB6.TwipsPerPixelY
             LeftPos = myRect.Left_Renamed * VB6.TwipsPerPixelX
-            BottomPos = myRect.bottom * VB6.TwipsPerPixelX
+            BottomPos = myRect.bottom * VB6.TwipsPerPixelY
             RightPos = myRect.Right_Renamed * VB6.TwipsPerPixelX
             SYLEFT = VB6.PixelsToTwipsX(P_Frm.Width) + LeftPos
             SYTOP = VB6.PixelsToTwipsY(P_Frm.Height) + TopPos
