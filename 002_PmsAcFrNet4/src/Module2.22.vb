@@ -254,7 +254,7 @@ Partial Module Module2
                 ' the popup opens at the box's top-left corner.
                 Width = T7.Top * TwipsPerPixelY
                 Height = T7.Left_Renamed * TwipsPerPixelX
-                T4 = T7.bottom * TwipsPerPixelX
+                T4 = T7.bottom * TwipsPerPixelY
                 T6 = T7.Right_Renamed * TwipsPerPixelX
 
                 ' If the popup would run past the right or bottom screen edge, its right or bottom
