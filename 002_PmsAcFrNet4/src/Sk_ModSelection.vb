@@ -91,6 +91,7 @@ Partial Module Sk_ModSelection
 				End If
 			End If
 			P_ModVoucher.SK_FrmSelection.Close()
+			P_ModVoucher.SK_FrmSelection.Dispose()
 		End With
 	End Function
 	
@@ -148,6 +149,7 @@ Partial Module Sk_ModSelection
 			P_ModVoucher.SK_FrmSelection.ShowDialog()
 			P_Nbox.Text = .Text1.Text
 			P_ModVoucher.SK_FrmSelection.Close()
+			P_ModVoucher.SK_FrmSelection.Dispose()
 		End With
 	End Function
 	
@@ -237,6 +239,7 @@ Partial Module Sk_ModSelection
 				P_Sbox.Focus()
 			End If
 			P_ModVoucher.SK_FrmSelection.Close()
+			P_ModVoucher.SK_FrmSelection.Dispose()
 		End With
 	End Function
 End Module
