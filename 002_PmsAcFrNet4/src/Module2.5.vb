@@ -135,6 +135,7 @@ Partial Module Module2
         Dim Lstr As Object, Lf, Lk, Lk1
         Lstr = LTrim(RTrim(Sk_Frmcreteria.Text1.Text))
         Sk_Frmcreteria.Close()
+        Sk_Frmcreteria.Dispose()
         If LTrim(RTrim(Lstr)) <> "" Then
             Dim p As Object, Ipctr As Object
             ' Each colon-separated piece matches exactly or as a prefix. For "A:B" the result is
