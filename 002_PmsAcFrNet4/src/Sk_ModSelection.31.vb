@@ -195,6 +195,7 @@ Partial Module Sk_ModSelection
 
         lsSearchCriteria = (LTrim(RTrim(Sk_Frmcreteria.Text1.Text)))
         Sk_Frmcreteria.Close()
+        Sk_Frmcreteria.Dispose()
         If (LTrim(RTrim(lsSearchCriteria))) <> "" Then
             asSearchlist = Split(lsSearchCriteria, ":")
             For liIndex = LBound(asSearchlist) To UBound(asSearchlist)
