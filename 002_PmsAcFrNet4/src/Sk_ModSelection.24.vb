@@ -286,7 +286,7 @@ Partial Module Sk_ModSelection
             rsE.Open("Select Sum(Stock.Quantity) As Qty From Stock" & " Where Stock.Pno1 = (" & Val(P_No) & ")", G_Con, adOpenStatic)
             If rsE.Fields("Qty").Value <> "" Then
                 ' Whole quantities are shown without decimals, fractional ones with one or two.
-                If rsE.Fields("Qty").Value = CShort(rsE.Fields("Qty").Value) Then
+                If rsE.Fields("Qty").Value = Fix(rsE.Fields("Qty").Value) Then
                     XQA = VB6.Format(rsE.Fields("Qty").Value, "########0")
                 Else
                     XQA = VB6.Format(rsE.Fields("Qty").Value, "########0.0#")
