@@ -102,8 +102,8 @@ Partial Module Sk_ModSelection
         End With
         SK_Resetgridtext(P_VbForm.MSHFlexGrid1, P_VbForm.Label1.text, 0)
         P_VbForm.Label8.text = P_VbForm.MSHFlexGrid1.Rows - 1
-        ' Show(1) is modal, so the lines below run only after the picker closes.
-        P_VbForm.Show(1)
+        ' The picker is shown modally, so the lines below run only after it closes.
+        P_VbForm.ShowDialog()
         P_Nbox.Text = P_VbForm.Text1.Text
         If Val(P_VbForm.Text2.Text) = 0 Then
             P_Sbox.Focus()
