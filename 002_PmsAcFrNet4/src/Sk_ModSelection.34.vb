@@ -122,7 +122,7 @@ Partial Module Sk_ModSelection
 
 
             ' Modal, so the result is read only after the form is hidden.
-            .Show(1)
+            .ShowDialog()
 
             Sk_MultiSelectionwindowForOthers = .Text1.Text
 
