@@ -52,7 +52,7 @@ Partial Module SK_ModAdjustBillDAO
 
                 ' The dialog is shown modally, so the grid row is read only after the user closes
                 ' it.
-                .Show(1)
+                .ShowDialog()
 
             End With
 
@@ -113,7 +113,7 @@ Partial Module SK_ModAdjustBillDAO
 
                     SK_Resetgridtext(Ctlvr7.MSHFlexGrid1, P_Sn, 0)
 
-                    .Show(1)
+                    .ShowDialog()
 
                 End If
 
