@@ -128,7 +128,7 @@ Partial Module Module2
                     End If
                 End If
             End If
-            F123.Show(1)
+            F123.ShowDialog()
             If Val(F123.Text4.Text) > 0 Then
                 If RPACK > 0 Then
                     If F123.Text1.Text <> "" Then BB = Val(F123.Text1.Text) * Val(NOFCASE) Else BB = 0
