@@ -185,7 +185,7 @@ Partial Module Sk_ModSelection
         Sk_Str1 = P_Tgt.Tag
         Sk_Col = P_Tgt.Col
         If LTrim(RTrim(CStr(Sk_Str1))) <> "" Then
-            Sk_Frmcreteria.Show(1)
+            Sk_Frmcreteria.ShowDialog()
             Sk_Count = P_Tgt.Cols - 1
             ReDim Sk_NewWidth(Sk_Count)
             ReDim Sk_NewAlign(Sk_Count)
