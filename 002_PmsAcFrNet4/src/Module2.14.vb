@@ -119,6 +119,8 @@ Partial Module Module2
                 Tgt.Sort = 0 : Tgt.Refresh()
                 Tgt.Sort = 1 : Tgt.Refresh()
                 Tgt.set_ColData(P_Col, 10)
+                P_Lbl2.Text = ""
+                P_Lbl2.Tag = ""
             End If
             Tgt.TopRow = 1
             Tgt.Row = 1
