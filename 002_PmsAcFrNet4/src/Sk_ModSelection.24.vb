@@ -134,7 +134,7 @@ Partial Module Sk_ModSelection
             For CC = rG To Rx - 1
                 tlen = Len(Trim(tx))
                 TX1 = Tgt.get_TextMatrix(CC, CX)
-                tx2 = tx
+                tx2 = Trim(tx)
                 tt = Left(TX1, tlen)
                 If UCase(tx2) = UCase(tt) Then
                     Tgt.TopRow = CC
@@ -213,7 +213,7 @@ Partial Module Sk_ModSelection
             For CC = rG To Rx - 1
                 tlen = Len(Trim(tx))
                 TX1 = Tgt.get_TextMatrix(CC, CX)
-                tx2 = tx
+                tx2 = Trim(tx)
                 tt = Left(TX1, tlen)
                 If UCase(tx2) = UCase(tt) Then
                     Tgt.TopRow = CC
