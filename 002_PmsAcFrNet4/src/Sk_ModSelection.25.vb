@@ -114,7 +114,7 @@ Partial Module Sk_ModSelection
 			For r = vFstRow To I - 1
 				vLen = Len(Trim(f))
 				K = Tgt.get_TextMatrix(r, COL)
-				j = f
+				j = Trim(f)
 				TR = Left(K, vLen)
 				If UCase(j) = UCase(TR) Then
 					Tgt.TopRow = r
