@@ -98,7 +98,7 @@ Partial Module Module2
             For I = MatchFoundAt To TotRows - 1
                 SearchLen = Len(Trim(Srch))
                 S2 = Tgt.get_TextMatrix(I, SrchCol)
-                CompareS1 = Srch
+                CompareS1 = Trim(Srch)
                 CompareS2 = Left(S2, SearchLen)
                 ' The match is a case-insensitive prefix match. The first hit scrolls to that row,
                 ' selects it and highlights it, then leaves.
