@@ -287,7 +287,7 @@ Module Sk_ModNMaster
 
             Glen = Len(Trim(Tx))
             Stx = Tgt.get_TextMatrix(K, 0)
-            Ctx = Tx
+            Ctx = Trim(Tx)
             Ltr = Left(Stx, Glen)
 
             If UCase(Ctx) = UCase(Ltr) Then
