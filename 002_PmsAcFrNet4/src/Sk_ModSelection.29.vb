@@ -77,8 +77,8 @@ Partial Module Sk_ModSelection
             ' The count query returns one row whenever it succeeds, so this branch runs on any
             ' successful open.
             If actRs.RecordCount > 0 Then
-                ' This is the grid's row count from before this call refills it.
-                G_PRSDCOUNT = asProductForm.MSHFlexGrid1.Rows
+                ' This is the product count.
+                G_PRSDCOUNT = Val(actRs.Fields("Tot").Value)
                 asStatus = G_PRSDCOUNT
                 lnData = asProductForm.MSHFlexGrid1.Rows
             End If
