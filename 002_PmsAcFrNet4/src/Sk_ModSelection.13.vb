@@ -70,9 +70,9 @@ Partial Module Sk_ModSelection
             L_Sql = "select count(*) as Tot from product"
             L_Rec.Open(L_Sql, P_Con, 3, -1)
             If L_Rec.RecordCount > 0 Then
-                ' G_PRSDCOUNT keeps the grid's row count from before the reload, and it is handed
-                ' back through P_Status at the end.
-                G_PRSDCOUNT = L_Frm.MSHFlexGrid1.Rows
+                ' G_PRSDCOUNT takes the product count, and it is handed back through P_Status at
+                ' the end.
+                G_PRSDCOUNT = Val(L_Rec.Fields("Tot").Value)
                 I = L_Frm.MSHFlexGrid1.Rows
             End If
             L_Rec.Close()
