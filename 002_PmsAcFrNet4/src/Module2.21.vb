@@ -49,9 +49,8 @@ Partial Module Module2
 
             RSet.Open(bS, P_Con, ADODB.CursorTypeEnum.adOpenStatic)
             If RSet.RecordCount > 0 Then
-                ' This keeps the grid's row count from before the refill, not the query's count.
-                ' The caller gets this value back through P_Status.
-                G_PRSDCOUNT = P_Frm.MSHFlexGrid1.Rows()
+                ' This keeps the product count. The caller gets this value back through P_Status.
+                G_PRSDCOUNT = Val(RSet.Fields("Tot").Value)
                 CurrentRow = P_Frm.MSHFlexGrid1.Rows()
             End If
             RSet.Close()
