@@ -42,7 +42,7 @@ Partial Module Sk_ModSelection
         Dim asShowWsaleField As Object, asShowDiscountField As String, asShowCompositionField As String
         Dim asShowPktForScheme As String, asShowShop As Object
         Dim asShowCaseWithPack As String, asShowRateInPackets As String
-        Dim asShowPurSchemeField As Short, asShowSaleSchemeField As String
+        Dim asShowPurSchemeField As Short = -1, asShowSaleSchemeField As String
         Dim asShowMRPField As String
         Dim asShowExtraValues() As String, asShowExtraChecked() As String
         Dim asShowExtraFieldCaption As String, asShowExtraFieldWidth As String
@@ -311,9 +311,9 @@ ENDSUB:
             End If
         Next
 
-        ' When a.pname is missing or first, position 1 is used, which is the name column of the
-        ' default query.
-        If asShowPurSchemeField = 0 Then
+        ' When a.pname is missing, position 1 is used, which is the name column of the default
+        ' query.
+        If asShowPurSchemeField = -1 Then
             asShowPurSchemeField = 1
         End If
 
