@@ -185,6 +185,7 @@ Partial Module Sk_ModSelection
             L_Frm.MSHFlexGrid1.Tag = L_RowPosition
             L_Frm.Label1.Text = ""
             SK_ResetgridtextProdSelWnd(L_Frm.MSHFlexGrid1, L_Frm.Label1, 1, L_Frm.Label14)
+            L_Jrec.Close()
             Sk_ProdSelectionWindowUnv_Optional = -1
         End If
 
