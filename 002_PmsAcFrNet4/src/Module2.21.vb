@@ -169,6 +169,7 @@ Partial Module Module2
                 .Label1.text = ""
                 SK_ResetgridtextProdSelWnd(.MSHFlexGrid1, .Label1, 1, .Label14)
             End With
+            RSet1.Close()
             Sk_ProdSelectionWindowUnv_Optional = -1
         End If
         If P_Status > 0 Then
