@@ -136,6 +136,7 @@ Partial Public Class ReportEssNet
 			rs = New ADODB.Recordset
 			' A static cursor is used so RecordCount holds the real row count.
 			rs.Open(bs, k, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
+			If rs.State <> 1 Then JK_CloseProgressbar() : k.Close() : Exit Sub
 			If rs.RecordCount > 0 Then
 				rs.MoveFirst()
 			End If
@@ -143,7 +144,7 @@ Partial Public Class ReportEssNet
 			dp = ""
 			Do While rs.EOF = False
 				' A true result ends the report at once, leaving the grid as filled so far.
-				If JK_ReSetProgressbar("List Of Opening Account ", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+				If JK_ReSetProgressbar("List Of Opening Account ", "Preparing...", 0, 0, "", -1) = True Then rs.Close() : rs1.Close() : k.Close() : JK_CloseProgressbar() : Exit Sub
 				i = .MSHFlexGrid1.Rows
 				.MSHFlexGrid1.Rows = i + 1
 				ac = rs.Fields("Party").Value
@@ -232,7 +233,7 @@ Partial Public Class ReportEssNet
 						.MSHFlexGrid1.set_TextMatrix(i, 1, rs.Fields("Hqr").Value.ToString)
 					End If
 				End If
-				If JK_ReSetProgressbar("List Of Opening Account ", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+				If JK_ReSetProgressbar("List Of Opening Account ", "Preparing...", 0, 0, "", -1) = True Then rs.Close() : rs1.Close() : k.Close() : JK_CloseProgressbar() : Exit Sub
 				dp = rs.Fields("Party").Value
 				rec = IsDBNull(rs.Fields("Hqr").Value)
 				c = ""
@@ -300,10 +301,10 @@ Partial Public Class ReportEssNet
 					End If
 				End If
 				.MSHFlexGrid1.set_TextMatrix(i, 8, dmm)
-				.MSHFlexGrid1.set_TextMatrix(i, 9, rs.Fields("duedate").Value)
+				.MSHFlexGrid1.set_TextMatrix(i, 9, rs.Fields("DUE DATE").Value)
 				.MSHFlexGrid1.set_TextMatrix(i, 10, rs.Fields("narration").Value.ToString)
-				If IsDBNull(rs.Fields("party").Value) = False Then
-					.MSHFlexGrid1.set_TextMatrix(i, 11, rs.Fields("party").Value)
+				If IsDBNull(rs.Fields(10).Value) = False Then
+					.MSHFlexGrid1.set_TextMatrix(i, 11, rs.Fields(10).Value)
 				Else
 					srcmp = "select party.pname from (party  left join msr on msr.msrno=party.msrno)where party.msrno " & rs.Fields("party").Value & ""
 					rs1 = Nothing
@@ -314,7 +315,48 @@ Partial Public Class ReportEssNet
 				r1 = Val(r1) + 1
 				rs.MoveNext()
 			Loop
-			If JK_ReSetProgressbar("List Of Opening Account ", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+			If JK_ReSetProgressbar("List Of Opening Account ", "Preparing...", 0, 0, "", -1) = True Then rs.Close() : rs1.Close() : k.Close() : JK_CloseProgressbar() : Exit Sub
+			If qtype = 1 And Val(r1) > 1 Then
+				i = .MSHFlexGrid1.Rows
+				.MSHFlexGrid1.Rows = i + 1
+				If P_RTYPE = "HQtr Wise" Then
+					.MSHFlexGrid1.set_TextMatrix(i, 1, "TOTAL : ")
+				Else
+					.MSHFlexGrid1.set_TextMatrix(i, 0, "TOTAL : ")
+				End If
+				.MSHFlexGrid1.set_TextMatrix(i, 5, Format(Val(opc), "########0.00"))
+				.MSHFlexGrid1.set_TextMatrix(i, 6, Format(Val(pop), "########0.00"))
+				.MSHFlexGrid1.set_TextMatrix(i, 7, Format(Val(pacc), "########0.00"))
+				bl1 = Val(.MSHFlexGrid1.get_TextMatrix(i, 5))
+				pka = Val(.MSHFlexGrid1.get_TextMatrix(i, 6))
+				p1 = Val(.MSHFlexGrid1.get_TextMatrix(i, 7))
+				If Val(bl1) > Val(pka) Then
+					tc = Val(bl1) - Val(pka)
+					dd = 0
+				Else
+					dd = Val(pka) - Val(bl1)
+					tc = 0
+				End If
+				If Val(tc) > 0 Then
+					If Val(tc) < Val(p1) Then
+						bv = Format(Val(p1) - Val(tc), "########0.00") & " Dr"
+					Else
+						bv = Format(Val(tc) - Val(p1), "########0.00") & " Cr"
+					End If
+				Else
+					If Val(dd) < Val(p1) Then
+						bv = Format(Val(p1) - Val(dd), "########0.00") & " Cr"
+					Else
+						bv = Format(Val(dd) - Val(p1), "########0.00") & " Dr"
+					End If
+				End If
+				.MSHFlexGrid1.set_TextMatrix(i, 8, bv)
+				For Each bc As Integer In New Integer() {0, 1, 6, 7, 8}
+					.MSHFlexGrid1.row = i
+					.MSHFlexGrid1.col = bc
+					.MSHFlexGrid1.cellfontbold = True
+				Next
+			End If
 			' The grand total appears only when more than one party group was listed.
 			If Val(ar) > 1 Then
 				' Two rows are appended: a blank separator, then the grand total row.
