@@ -78,6 +78,20 @@ Public Class ReportMenuTests
         Assert.Equal("1400.00", Cell(3, 11))
     End Sub
 
+    <Fact>
+    Public Sub OpeningBalanceShowsDueDateSalesPersonAndTheLastPartysTotal()
+        t.Con.Execute("insert into party (pcode,pname,accounttype) values (9,'MOHAN',5)")
+        t.Con.Execute("insert into openingbalance (pcode,type,no1,[date],dramount,duedate,SalesPersonNo) values (7,'SL','A1',#04/01/2026#,300,#04/30/2026#,9)")
+        t.Con.Execute("insert into openingbalance (pcode,type,no1,[date],dramount,duedate,SalesPersonNo) values (7,'SL','A2',#04/02/2026#,200,#05/02/2026#,9)")
+        ' The second dialog's report type: Party Wise.
+        Run("SK_OpeningReport_Main", AddressOf Accept, Sub(x)
+                                                           CType(Modal.Ctl(x, "MSHFlexGrid2"), AxMSHierarchicalFlexGridLib.AxMSHFlexGrid).set_TextMatrix(1, 1, "1")
+                                                           Accept(x)
+                                                       End Sub)
+        Assert.Equal("A1|30/04/2026|MOHAN", Cell(2, 3) & "|" & Cell(2, 9) & "|" & Cell(2, 11))
+        Assert.Equal("TOTAL : |500.00|500.00 Dr", Cell(4, 0) & "|" & Cell(4, 6) & "|" & Cell(4, 8))
+    End Sub
+
     ''' <summary>One entry of each other family, its selection dialogs accepted: a cell worked out by hand from the rows above.</summary>
     <Theory>
     <InlineData("PackReportBillAll_Main", 5, 2, "RAM STORES")>
