@@ -147,6 +147,40 @@ Public Class VoucherEntryTests
     End Sub
 
     <Fact>
+    Public Sub ReverseChargeLinePulledOutIsNotLostWhenAnotherIsPulledOut()
+        Dim t As New P002Db("insert into productserve (ITEMNO,ITEMNAME,PRODPACK,TAXPLAN) values ('1','FREIGHT','996511','NIL')",
+                            "insert into productserve (ITEMNO,ITEMNAME,PRODPACK,TAXPLAN) values ('2','LOADING','996719','NIL')")
+        Dim f As Form = Open(t)
+        Lines(f, "500")
+        CType(Modal.Ctl(f, "Raddexpense"), RadioButton).Checked = True
+        Dim shown As String = ""
+        Modal.WhenShown("pmsFrmRevChargeVhrObjJK", Sub(w)
+                                                       For Each l In {"1|FREIGHT|300", "2|LOADING|200"}
+                                                           Dim v() As String = l.Split("|"c)
+                                                           Modal.Ctl(w, "txtProductCode").Text = v(0)
+                                                           Modal.Ctl(w, "txtProductName").Text = v(1)
+                                                           Modal.Ctl(w, "txtRate").Text = v(2)
+                                                           Modal.Ctl(w, "txtqty").Text = "1"
+                                                           Modal.Ctl(w, "txttaxplan").Text = "NIL"
+                                                           Modal.Ctl(w, "txtAmount").Text = v(2)
+                                                           CType(Modal.Ctl(w, "Command2"), Button).PerformClick()
+                                                       Next
+                                                       ' Enter on line 1 pulls it out for editing; Enter on line 2 before adding it back.
+                                                       Dim g = CType(Modal.Ctl(w, "RkFlexGrid"), AxMSHFlexGrid)
+                                                       g.Row = 1
+                                                       P002Db.Key(g, ChrW(13))
+                                                       g.Row = 2
+                                                       P002Db.Key(g, ChrW(13))
+                                                       CType(Modal.Ctl(w, "Command2"), Button).PerformClick()
+                                                       shown = g.get_TextMatrix(1, 0) & "|" & g.get_TextMatrix(2, 0)
+                                                       CType(Modal.Ctl(w, "Button2"), Button).PerformClick()
+                                                   End Sub)
+        Click(f, "Command1")
+        Assert.Equal("FREIGHT|LOADING", shown)
+        f.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub AdvancePaymentDetailIsSavedWithTheVoucherAndShownAgain()
         Dim t As New P002Db("insert into parameter2 (fieldname1,fieldvalue1) values ('GSTACTIVE',1)")
         Dim f As Form = Open(t)
