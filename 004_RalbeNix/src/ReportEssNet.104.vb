@@ -62,8 +62,8 @@ Partial Public Class ReportEssNet
 		End If
 
 		' Example: 31 March 2024 becomes "03/31/2024".
-		cd1 = (VB.Format(cdt1, "MM/dd/yyyy"))
-		cd2 = (VB.Format(cdt2, "MM/dd/yyyy"))
+		cd1 = (VB.Format(cdt1, "MM\/dd\/yyyy"))
+		cd2 = (VB.Format(cdt2, "MM\/dd\/yyyy"))
 		cddt1 = cdt1
 		cddt2 = cdt2
 
