@@ -71,8 +71,8 @@ Partial Public Class ReportEssNet
 
         ' Month first, then day, then a four-digit year; these strings are both stored and passed
         ' on.
-        reportingdate1 = Format(cdt1, "MM/dd/yyyy")
-        reportingdate2 = Format(cdt2, "MM/dd/yyyy")
+        reportingdate1 = Format(cdt1, "MM\/dd\/yyyy")
+        reportingdate2 = Format(cdt2, "MM\/dd\/yyyy")
         cddt1 = cdt1
         cddt2 = cdt2
 
