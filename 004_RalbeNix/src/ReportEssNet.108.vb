@@ -78,8 +78,8 @@ Partial Public Class ReportEssNet
         End If
         ' Despite their names, Area and Company hold the period bounds as MM/dd/yyyy text. For
         ' example, 1 April 2024 becomes "04/01/2024".
-        Area = Format(cdt1, "MM/dd/yyyy")
-        Company = Format(cdt2, "MM/dd/yyyy")
+        Area = Format(cdt1, "MM\/dd\/yyyy")
+        Company = Format(cdt2, "MM\/dd\/yyyy")
         cddt1 = cdt1
         cddt2 = cdt2
         cs1 = "SELECT areaname,areano from area order by areaname"
