@@ -77,8 +77,8 @@ Partial Public Class ReportEssNet
 
 		' A fixed MM/dd/yyyy text is used whatever the machine's culture, e.g. 1 April 2023
 		' becomes "04/01/2023".
-		strDateFR = VB.Format(cdt1, "MM/dd/yyyy")
-		strDateTo = VB.Format(cdt2, "MM/dd/yyyy")
+		strDateFR = VB.Format(cdt1, "MM\/dd\/yyyy")
+		strDateTo = VB.Format(cdt2, "MM\/dd\/yyyy")
 
 		cddt1 = cdt1
 		cddt2 = cdt2
@@ -225,8 +225,8 @@ Partial Public Class ReportEssNet
 			End If
 		End If
 
-		strDateFR = VB.Format(cdt1, "MM/dd/yyyy")
-		strDateTo = VB.Format(cdt2, "MM/dd/yyyy")
+		strDateFR = VB.Format(cdt1, "MM\/dd\/yyyy")
+		strDateTo = VB.Format(cdt2, "MM\/dd\/yyyy")
 
 		DateFR = cdt1
 		DateTo = cdt2
