@@ -109,7 +109,7 @@ Partial Public Class ReportEssNet
         J = "3000,2000"
         k = "1,1"
         B = "Select Invoice Type Company / HQtr "
-        Sk_LoadCusparty(a, 1, d, E, g, 1, cn, 0, "", "", m, 0, n, o, p, 1, cn, l, 0, i, E, g, 1, cn, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, B, "", "", False)
+        Sk_LoadCusparty(a, 1, d, E, g, 1, cn, 0, "", "", m, 0, n, o, p, 1, cn, l, 0, i, J, k, 1, cn, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, B, "", "", False)
         ' Rejecting the selection ends the routine with no report.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
             cn.Close()
