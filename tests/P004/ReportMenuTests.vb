@@ -107,6 +107,48 @@ Public Class ReportMenuTests
         Run(entry)
         Assert.Equal(expected, Cell(row, col))
     End Sub
+
+    ' Area reports: RAM STORES (area NORTH) buys and is transferred the same 10 + 1 PARACETAMOL at 50,
+    ' is transferred 5 CROCIN and returns 2 PARACETAMOL on a credit note.
+    <Fact>
+    Public Sub AreaProductWiseCountsEqualSaleAndTransferAndTotalsTheNetQuantity()
+        For Each s In {"insert into area (areaname,areano) values ('NORTH',1)", "insert into district (districtname,districtno,areano) values ('PATNA',1,1)",
+                       "update party set partydistrict=1 where pcode=7",
+                       "insert into transferout (invno,invdate,pcode,type) values ('T1',#12/06/2026#,7,'TOUT')",
+                       "insert into transferoutdetail (invno,pno1,quantity,freequantity,rate) values ('T1',3,10,1,50)",
+                       "insert into transferoutdetail (invno,pno1,quantity,rate) values ('T1',4,5,10)",
+                       "insert into credit (creditno,creditdate,pcode) values ('C1',#12/07/2026#,7)", "insert into creditdetail (creditno,pno1,quantity,amount) values ('C1',3,2,100)"}
+            t.Con.Execute(s)
+        Next
+        Run("SK_SaleReportAreaProductWise_Main", Sub(x)
+                                                     CType(Modal.Ctl(x, "MSHFlexGrid1"), AxMSHierarchicalFlexGridLib.AxMSHFlexGrid).set_TextMatrix(2, 1, "1")
+                                                     Accept(x)
+                                                 End Sub)
+        Dim shown As String = ReportWindow.Shown(f)
+        Assert.Contains("PARACETAMOL|20|2|0|1000.00|0.00|1000.00|2|100.00|20|900.00|", shown)
+        Assert.Contains("TOTAL : ||||1050.00|0.00|1050.00||100.00|25|950.00|", shown)
+    End Sub
+
+    ' Area company summary grouped by company: CIPLA's products sold in NORTH (RAM STORES) and SOUTH (SHYAM).
+    <Fact>
+    Public Sub AreaCompanySummaryTotalsEachCompanyUnderItsArea()
+        For Each s In {"insert into area (areaname,areano) values ('NORTH',1)", "insert into area (areaname,areano) values ('SOUTH',2)",
+                       "insert into district (districtname,districtno,areano) values ('PATNA',1,1)", "insert into district (districtname,districtno,areano) values ('GAYA',2,2)",
+                       "update party set partydistrict=1 where pcode=7", "insert into party (pcode,pname,partydistrict,accounttype) values (9,'SHYAM',2,1)",
+                       "update product set company='8' where pno1=4",
+                       "insert into saledetail (invno,pno1,quantity,rate) values (11,4,4,10)",
+                       "insert into sale (invno,invdate,pcode,gross,type) values (12,#12/08/2026#,9,90,'SL')",
+                       "insert into saledetail (invno,pno1,quantity,rate) values (12,3,1,50)", "insert into saledetail (invno,pno1,quantity,rate) values (12,4,4,10)"}
+            t.Con.Execute(s)
+        Next
+        Run("SaleReportDistrictProductCompanyArea_Main", Sub(x)
+                                                             CType(Modal.Ctl(x, "Check1"), CheckBox).Checked = True
+                                                             Accept(x)
+                                                         End Sub)
+        Dim shown As String = ReportWindow.Shown(f)
+        Assert.Contains("3|PARACETAMOL|10|1|0|500.00|0.00|500.00|" & vbLf & "|C.Total : 2|14|1|0|540.00|0.00|540.00|" & vbLf & "|A.Total : 2|14|1|0|540.00|0.00|540.00|", shown)
+        Assert.Contains("|SOUTH|||||||" & vbLf & "|CIPLA LTD|||||||", shown)
+    End Sub
 End Class
 
 ' The Reports menu of the start itself: each line names a report entry, and its item runs the
