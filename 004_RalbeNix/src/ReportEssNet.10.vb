@@ -501,7 +501,7 @@ Partial Public Class ReportEssNet
 
 
                 ElseIf P_RTYPE = 3 Then
-                    sqlstring10 = "Select sum(Amt1) as Amt,sum(NAMT1) as NAMT,sMonth,pcode,pname,city From(" & sqlstring11 & " UNION " & sqlstring13 & " Order By PARTY.PNAME) group by sMonth,pcode,pname,city order by pname"
+                    sqlstring10 = "Select sum(Amt1) as Amt,sum(NAMT1) as NAMT,sMonth,pcode,pname,city From(" & sqlstring11 & " UNION ALL " & sqlstring13 & " Order By PARTY.PNAME) group by sMonth,pcode,pname,city order by pname"
 
                 End If
             ElseIf P_RT = 3 And CB = 1 Then
@@ -518,7 +518,7 @@ Partial Public Class ReportEssNet
                         sqlstring10 = "Select aname,dname,sum(Amt1) as Amt,sum(NAMT1) as NAMT,sMonth,pcode,pname,city,phne From(" & sqlstring13 & " Order By aname,dname,PARTY.PNAME,sMonth) group by aname,dname,sMonth,pcode,pname,city,phne order by aname,pname,dname"
                     End If
                 ElseIf P_RTYPE = 3 Then
-                    sqlstring10 = "Select aname,dname,sum(Amt1) as Amt,sum(NAMT1) as NAMT,sMonth,pcode,pname,city,phne From(" & sqlstring11 & " UNION " & sqlstring13 & " Order By aname,dname,PARTY.PNAME) group by aname,dname,sMonth,pcode,pname,city,phne order by aname,pname,dname"
+                    sqlstring10 = "Select aname,dname,sum(Amt1) as Amt,sum(NAMT1) as NAMT,sMonth,pcode,pname,city,phne From(" & sqlstring11 & " UNION ALL " & sqlstring13 & " Order By aname,dname,PARTY.PNAME) group by aname,dname,sMonth,pcode,pname,city,phne order by aname,pname,dname"
 
                 End If
             End If
@@ -935,7 +935,7 @@ Partial Public Class ReportEssNet
                                         ElseIf P_RTYPE = 2 Then
                                             sqlstring10 = "select party,city,sum(amt) as amtt,sum(namt) as namtt from (" & sqlstring11 & " UNION " & sqlstring2 & " Order By Party) group by party,city"
                                         ElseIf P_RTYPE = 3 Then
-                                            sqlstring10 = "select party,city,sum(amt) as amtt,sum(namt) as namtt from (" & sqlstring11 & " UNION " & sqlstring1 & " UNION " & sqlstring2 & " Order By Party) group by party,city"
+                                            sqlstring10 = "select party,city,sum(amt) as amtt,sum(namt) as namtt from (" & sqlstring11 & " UNION ALL " & sqlstring1 & " UNION ALL " & sqlstring2 & " Order By Party) group by party,city"
                                         End If
 
                                         trs6 = Nothing
@@ -994,7 +994,7 @@ Partial Public Class ReportEssNet
                                             ElseIf P_RTYPE = 2 Then
                                                 sqlstring10 = "select party,city,sum(amt) as amtt,sum(namt) as namtt from (" & sqlstring11 & " UNION " & sqlstring2 & " Order By Party) group by party,city"
                                             ElseIf P_RTYPE = 3 Then
-                                                sqlstring10 = "select party,city,sum(amt) as amtt,sum(namt) as namtt from (" & sqlstring11 & " UNION " & sqlstring1 & " UNION " & sqlstring2 & " Order By Party) group by party,city"
+                                                sqlstring10 = "select party,city,sum(amt) as amtt,sum(namt) as namtt from (" & sqlstring11 & " UNION ALL " & sqlstring1 & " UNION ALL " & sqlstring2 & " Order By Party) group by party,city"
                                             End If
 
                                             trs6 = Nothing
@@ -1090,7 +1090,7 @@ Partial Public Class ReportEssNet
                         ElseIf P_RTYPE = 2 Then
                             sqlstring10 = "select party,city,sum(amt) as amtt,sum(namt) as namtt from (" & sqlstring11 & " UNION " & sqlstring2 & " Order By Party) group by party,city"
                         ElseIf P_RTYPE = 3 Then
-                            sqlstring10 = "select party,city,sum(amt) as amtt,sum(namt) as namtt from (" & sqlstring11 & " UNION " & sqlstring1 & " UNION " & sqlstring2 & " Order By Party) group by party,city"
+                            sqlstring10 = "select party,city,sum(amt) as amtt,sum(namt) as namtt from (" & sqlstring11 & " UNION ALL " & sqlstring1 & " UNION ALL " & sqlstring2 & " Order By Party) group by party,city"
                         End If
 
                         trs6 = Nothing
