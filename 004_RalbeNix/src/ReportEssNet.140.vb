@@ -232,6 +232,12 @@ Partial Public Class ReportEssNet
                             End If
                         End If
                     Next i
+                    If selproduct = "" Then
+                        MsgBox("Please Select Product !", MsgBoxStyle.Information)
+                        SK_FrmCusparty.Close()
+                        Scn.Close()
+                        Exit Function
+                    End If
                 Else 'If comenabled = 1 Then
                     ' Without companies, batches are gathered from stock and four detail tables
                     ' for the chosen products. UNION keeps each batch once.
