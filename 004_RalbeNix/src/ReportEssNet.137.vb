@@ -315,6 +315,12 @@ Partial Public Class ReportEssNet
 						
 					End If
 				Next 
+				If PNO11 = "" Then
+					MsgBox("Please Select Product !", MsgBoxStyle.Information)
+					SK_FrmCusparty.Close()
+					constr.Close()
+					Exit Function
+				End If
 				
 			Else
 				
