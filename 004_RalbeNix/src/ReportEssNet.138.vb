@@ -245,7 +245,7 @@ Partial Public Class ReportEssNet
         ' A ticked cbCheckReject means the dialog was dismissed, so no report is run.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then CloseStockLedgerConnections(con, array1) : Exit Function
 
-        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+        If SK_FrmCusparty.MSHFlexGrid4.Rows > 1 Then
             digit2 = 0
             If SK_FrmCusparty.MSHFlexGrid4.TextMatrix(1, 1) = 1 Then
                 digit2 = 1
