@@ -236,7 +236,7 @@ Partial Public Class ReportEssNet
 
 
 
-            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            If SK_FrmCusparty.MSHFlexGrid4.Rows > 1 Then
                 strcheckproductAll = 0
                 If SK_FrmCusparty.MSHFlexGrid4.TextMatrix(1, 1) = 1 Then
                     strcheckproductAll = 1
