@@ -149,6 +149,22 @@ Public Class ReportMenuTests
         Assert.Contains("3|PARACETAMOL|10|1|0|500.00|0.00|500.00|" & vbLf & "|C.Total : 2|14|1|0|540.00|0.00|540.00|" & vbLf & "|A.Total : 2|14|1|0|540.00|0.00|540.00|", shown)
         Assert.Contains("|SOUTH|||||||" & vbLf & "|CIPLA LTD|||||||", shown)
     End Sub
+
+    ''' <summary>Sale and transfer out, weekly: a transfer equal to the sale of the same day adds to it, and a week with no Monday opens its own column.</summary>
+    <Fact>
+    Public Sub CompanyWeeklyReportKeepsEqualSaleAndTransferAndSplitsWeeks()
+        t.Con.Execute("insert into transferout (invno,invdate,pcode) values ('T1',#12/05/2026#,7)")
+        t.Con.Execute("insert into transferoutdetail (invno,pno1,quantity,rate) values ('T1',3,10,50)")
+        t.Con.Execute("insert into sale (invno,invdate,pcode) values (12,#12/09/2026#,7)")
+        t.Con.Execute("insert into saledetail (invno,pno1,quantity,rate) values (12,3,2,50)")
+        Run("SK_DailyCompanyReport_Main", Sub(d)
+                                               CType(Modal.Ctl(d, "MSHFlexGrid1"), AxMSHierarchicalFlexGridLib.AxMSHFlexGrid).set_TextMatrix(1, 1, "1")
+                                               CType(Modal.Ctl(d, "MSHFlexGrid1"), AxMSHierarchicalFlexGridLib.AxMSHFlexGrid).set_TextMatrix(2, 1, "1")
+                                               CType(Modal.Ctl(d, "MSHFlexGrid2"), AxMSHierarchicalFlexGridLib.AxMSHFlexGrid).set_TextMatrix(2, 1, "1")
+                                               Accept(d)
+                                           End Sub)
+        Assert.StartsWith("CIPLA LTD||1000.00|100.00|1100.00|", ReportWindow.Shown(f))
+    End Sub
 End Class
 
 ' The Reports menu of the start itself: each line names a report entry, and its item runs the
