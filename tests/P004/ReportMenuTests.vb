@@ -165,6 +165,43 @@ Public Class ReportMenuTests
                                            End Sub)
         Assert.StartsWith("CIPLA LTD||1000.00|100.00|1100.00|", ReportWindow.Shown(f))
     End Sub
+
+    ''' <summary>The stock ledger's "INCLUDE OP QTY IN [IN TOTAL]" tick adds the opening 5 to the purchase's 50.</summary>
+    <Fact>
+    Public Sub StockLedgerTakesTheIncludeOpeningQtyTick()
+        t.Con.Execute("insert into prodstockopening (pno1,batchno,quantity) values (3,'B1',5)")
+        Run("StockLedgerProduct_MAIN", Sub(d)
+                                            CType(Modal.Ctl(d, "MSHFlexGrid4"), AxMSHierarchicalFlexGridLib.AxMSHFlexGrid).set_TextMatrix(1, 1, "1")
+                                            Accept(d)
+                                        End Sub)
+        Assert.Equal("55.0", Cell(10, 4))
+    End Sub
+
+    ''' <summary>So does the multi-year ledger's: PARACETAMOL's opening 1 (stock 40 less the purchase's 50, plus the sale's 11) goes into IN.</summary>
+    <Fact>
+    Public Sub MultiYearStockLedgerTakesTheIncludeOpeningQtyTick()
+        Run("MRV_StockLedgerProduct_MAIN", Sub(d)
+                                                CType(Modal.Ctl(d, "MSHFlexGrid4"), AxMSHierarchicalFlexGridLib.AxMSHFlexGrid).set_TextMatrix(1, 1, "1")
+                                                Accept(d)
+                                            End Sub)
+        Assert.Equal("Total PARACETAMOL", Cell(7, 0))
+        Assert.Equal("51.00", Cell(7, 5))
+    End Sub
+
+    ''' <summary>With a company ticked, the multi-year ledger lists that company's products and reports the one ticked there.</summary>
+    <Fact>
+    Public Sub MultiYearStockLedgerReportsTheProductTickedForTheCompany()
+        Run("MRV_StockLedgerProduct_MAIN", Sub(d)
+                                                CType(Modal.Ctl(d, "MSHFlexGrid3"), AxMSHierarchicalFlexGridLib.AxMSHFlexGrid).set_TextMatrix(1, 1, "1")
+                                                Accept(d)
+                                            End Sub,
+                                        Sub(d)
+                                            CType(Modal.Ctl(d, "MSHFlexGrid1"), AxMSHierarchicalFlexGridLib.AxMSHFlexGrid).set_TextMatrix(1, 1, "1")
+                                            Accept(d)
+                                        End Sub)
+        Assert.DoesNotContain("CROCIN", ReportWindow.Shown(f))
+        Assert.Equal("Total PARACETAMOL", Cell(4, 0))
+    End Sub
 End Class
 
 ' The Reports menu of the start itself: each line names a report entry, and its item runs the
