@@ -92,6 +92,42 @@ Public Class ReportMenuTests
         Assert.Equal("TOTAL : |500.00|500.00 Dr", Cell(4, 0) & "|" & Cell(4, 6) & "|" & Cell(4, 8))
     End Sub
 
+    ''' <summary>Ticks the given rows of the dialog's first grid (all others unticked), then OK.</summary>
+    Private Shared Function Tick(ParamArray rows() As Integer) As Action(Of Form)
+        Return Sub(x)
+                   Dim g = CType(Modal.Ctl(x, "MSHFlexGrid1"), AxMSHierarchicalFlexGridLib.AxMSHFlexGrid)
+                   For i As Integer = 1 To g.Rows - 1
+                       g.set_TextMatrix(i, 1, If(rows.Contains(i), "1", "0"))
+                   Next
+                   Accept(x)
+               End Sub
+    End Function
+
+    <Fact>
+    Public Sub HQtrProductWiseOfSaleAndTransferOutAddsBothAndHeadsEachHQtr()
+        For Each s As String In {"insert into [state] (statename,stateno) values ('UP',1)", "insert into area (areaname,areano,stateno) values ('EAST',1,1)",
+                                 "insert into district (districtname,districtno,areano) values ('AGRA',1,1)", "insert into district (districtname,districtno,areano) values ('BALLIA',2,1)",
+                                 "update party set partydistrict=1 where pcode=7", "insert into party (pcode,pname,accounttype,partydistrict) values (9,'SHYAM',1,2)",
+                                 "insert into transferout (invno,invdate,pcode) values ('T1',#12/05/2026#,7)",
+                                 "insert into transferoutdetail (invno,pno1,quantity,freequantity,rate) values ('T1',3,10,1,50)",
+                                 "insert into sale (invno,invdate,pcode,type) values (12,#12/06/2026#,9,'SL')", "insert into saledetail (invno,pno1,quantity,rate) values (12,3,2,50)"}
+            t.Con.Execute(s)
+        Next
+        ' Product wise; then sale and transfer out, all states and products.
+        Run("MR_AnalysisProductParty_Main", Tick(2), Tick(1, 2))
+        Assert.Equal({"", "STATE : UP", "AREA : EAST", "HQtr : AGRA", "PARACETAMOL|20.0|2.0|0.0|1000.00|0.00", "HQtr Total : |20.0|2.0|0.0|1000.00|0.00",
+                      "HQtr : BALLIA", "PARACETAMOL|2.0|0.0|0.0|100.00|0.00", "", "AREA TOTAL : |22.0|2.0|0.0|1100.00|0.00", ""},
+                     ReportWindow.Shown(f).TrimEnd(ChrW(10)).Split(ChrW(10)).Select(Function(x) x.TrimEnd("|"c)))
+    End Sub
+
+    <Fact>
+    Public Sub ChallanBillCopyOfAPartyWithNoReferrerShowsNoReferrer()
+        t.Con.Execute("update party set prefby=NULL where pcode=7")
+        Run("RG_PendingChallanPartyWise_Main")
+        Assert.Equal("RAM STORES", Cell(2, 2))
+        Assert.Equal("", Cell(2, 1))
+    End Sub
+
     ''' <summary>One entry of each other family, its selection dialogs accepted: a cell worked out by hand from the rows above.</summary>
     <Theory>
     <InlineData("PackReportBillAll_Main", 5, 2, "RAM STORES")>
