@@ -176,72 +176,9 @@ Partial Public Class ReportEssNet
                         ' had more than one entry. mc is 0 on the first record, so no total
                         ' appears before the first group.
                         If Val(mc) > 1 Then
-                            If P_RTYPE = "HQtr Wise" Then
-                                ' The subtotal takes the row just added for the current record. A
-                                ' further row is then appended, and the record itself goes there.
-                                .MSHFlexGrid1.set_TextMatrix(nRow, 1, "TOTAL : ")
-                            Else
-                                .MSHFlexGrid1.set_TextMatrix(nRow, 0, "TOTAL : ")
-                            End If
-                            .MSHFlexGrid1.row = nRow
-                            .MSHFlexGrid1.col = 0
-                            .MSHFlexGrid1.cellfontbold = True
-                            .MSHFlexGrid1.row = nRow
-                            .MSHFlexGrid1.col = 1
-                            .MSHFlexGrid1.cellfontbold = True
-
-                            .MSHFlexGrid1.set_TextMatrix(nRow, 5, Format(Val(mhqcr), "########0.00"))
-                            .MSHFlexGrid1.row = nRow
-                            .MSHFlexGrid1.col = 6
-                            .MSHFlexGrid1.cellfontbold = True
-                            .MSHFlexGrid1.set_TextMatrix(nRow, 6, Format(Val(mhqdr), "########0.00"))
-                            .MSHFlexGrid1.row = nRow
-                            .MSHFlexGrid1.col = 7
-                            .MSHFlexGrid1.cellfontbold = True
-                            .MSHFlexGrid1.set_TextMatrix(nRow, 7, Format(Val(mhqty), "########0.00"))
-
-                            ' Totals are read back from the formatted cell text, so the balance
-                            ' uses the same two-decimal figures the user sees.
-                            mhq = Val(.MSHFlexGrid1.get_TextMatrix(nRow, 5))
-                            mhq1 = Val(.MSHFlexGrid1.get_TextMatrix(nRow, 6))
-                            mhq2 = Val(.MSHFlexGrid1.get_TextMatrix(nRow, 7))
-
-
-                            ' The balance is the net of credit and debit, with paid set against
-                            ' whichever side is larger. Example: cr 500, dr 200, paid 100 gives
-                            ' 300 - 100 = "200.00 Cr", while paid 400 gives "100.00 Dr". With cr
-                            ' 200, dr 500 and paid 100 it gives "200.00 Dr". Equal cr and dr with
-                            ' nothing paid gives "0.00 Dr".
-                            If Val(mhq) > Val(mhq1) Then
-                                mhqvl3 = Val(mhq) - Val(mhq1)
-                                mhqvl4 = 0
-                            Else
-                                mhqvl4 = Val(mhq1) - Val(mhq)
-                                mhqvl3 = 0
-                            End If
-
-                            If Val(mhqvl3) > 0 Then
-                                If Val(mhqvl3) < Val(mhq2) Then
-                                    mvl = Val(mhq2) - Val(mhqvl3)
-                                    mvl = Format(Val(mvl), "########0.00") & " Dr"
-                                Else
-                                    mvl = Val(mhqvl3) - Val(mhq2)
-                                    mvl = Format(Val(mvl), "########0.00") & " Cr"
-                                End If
-                            Else
-                                If Val(mhqvl4) < Val(mhq2) Then
-                                    mvl = Val(mhq2) - Val(mhqvl4)
-                                    mvl = Format(Val(mvl), "########0.00") & " Cr"
-                                Else
-                                    mvl = Val(mhqvl4) - Val(mhq2)
-                                    mvl = Format(Val(mvl), "########0.00") & " Dr"
-                                End If
-
-                            End If
-                            .MSHFlexGrid1.row = nRow
-                            .MSHFlexGrid1.col = 8
-                            .MSHFlexGrid1.cellfontbold = True
-                            .MSHFlexGrid1.set_TextMatrix(nRow, 8, mvl)
+                            ' The subtotal takes the row just added for the current record. A further row is
+                            ' then appended, and the record itself goes there.
+                            SK_OpeningReportPartyTotal(.MSHFlexGrid1, nRow, P_RTYPE, mhqcr, mhqdr, mhqty)
                             nRow = .MSHFlexGrid1.Rows
                             .MSHFlexGrid1.Rows = nRow + 1
                         End If
@@ -377,43 +314,7 @@ Partial Public Class ReportEssNet
             If qtype = 1 And Val(mc) > 1 Then
                 nRow = .MSHFlexGrid1.Rows
                 .MSHFlexGrid1.Rows = nRow + 1
-                If P_RTYPE = "HQtr Wise" Then
-                    .MSHFlexGrid1.set_TextMatrix(nRow, 1, "TOTAL : ")
-                Else
-                    .MSHFlexGrid1.set_TextMatrix(nRow, 0, "TOTAL : ")
-                End If
-                .MSHFlexGrid1.set_TextMatrix(nRow, 5, Format(Val(mhqcr), "########0.00"))
-                .MSHFlexGrid1.set_TextMatrix(nRow, 6, Format(Val(mhqdr), "########0.00"))
-                .MSHFlexGrid1.set_TextMatrix(nRow, 7, Format(Val(mhqty), "########0.00"))
-                mhq = Val(.MSHFlexGrid1.get_TextMatrix(nRow, 5))
-                mhq1 = Val(.MSHFlexGrid1.get_TextMatrix(nRow, 6))
-                mhq2 = Val(.MSHFlexGrid1.get_TextMatrix(nRow, 7))
-                If Val(mhq) > Val(mhq1) Then
-                    mhqvl3 = Val(mhq) - Val(mhq1)
-                    mhqvl4 = 0
-                Else
-                    mhqvl4 = Val(mhq1) - Val(mhq)
-                    mhqvl3 = 0
-                End If
-                If Val(mhqvl3) > 0 Then
-                    If Val(mhqvl3) < Val(mhq2) Then
-                        mvl = Format(Val(mhq2) - Val(mhqvl3), "########0.00") & " Dr"
-                    Else
-                        mvl = Format(Val(mhqvl3) - Val(mhq2), "########0.00") & " Cr"
-                    End If
-                Else
-                    If Val(mhqvl4) < Val(mhq2) Then
-                        mvl = Format(Val(mhq2) - Val(mhqvl4), "########0.00") & " Cr"
-                    Else
-                        mvl = Format(Val(mhqvl4) - Val(mhq2), "########0.00") & " Dr"
-                    End If
-                End If
-                .MSHFlexGrid1.set_TextMatrix(nRow, 8, mvl)
-                For Each bc As Integer In New Integer() {0, 1, 6, 7, 8}
-                    .MSHFlexGrid1.row = nRow
-                    .MSHFlexGrid1.col = bc
-                    .MSHFlexGrid1.cellfontbold = True
-                Next
+                SK_OpeningReportPartyTotal(.MSHFlexGrid1, nRow, P_RTYPE, mhqcr, mhqdr, mhqty)
             End If
             If Val(mpcount) > 1 Then
                 ' The first appended row stays blank as a spacer. The grand total goes in the

@@ -9,7 +9,6 @@ Partial Public Class ReportEssNet
 		Dim g As New clsPmsErrorLog
 		Dim k As New ADODB.Connection
 		k.Open(constring)
-		Dim tc As Double
 		Dim i As Integer
 		Dim r1 As Integer
 		Dim opc As Double
@@ -36,12 +35,7 @@ Partial Public Class ReportEssNet
 		Dim t9 As Double
 		Dim spd As Double
 		Dim d1 As Object
-		Dim p1 As Double
-		Dim bl1 As Double
 		Dim pt As Double
-		Dim dd As Double
-		Dim bv As Object
-		Dim pka As Double
 		Dim w As Long
 		Dim rs As New ADODB.Recordset
 		Dim rs1 As New ADODB.Recordset
@@ -155,63 +149,7 @@ Partial Public Class ReportEssNet
 						' A subtotal row is added only with qtype 1 and only when the previous
 						' party had more than one row.
 						If Val(r1) > 1 Then
-							If P_RTYPE = "HQtr Wise" Then
-								.MSHFlexGrid1.set_TextMatrix(i, 1, "TOTAL : ")
-							Else
-								.MSHFlexGrid1.set_TextMatrix(i, 0, "TOTAL : ")
-							End If
-							.MSHFlexGrid1.row = i
-							.MSHFlexGrid1.col = 0
-							.MSHFlexGrid1.cellfontbold = True
-							.MSHFlexGrid1.row = i
-							.MSHFlexGrid1.col = 1
-							.MSHFlexGrid1.cellfontbold = True
-							.MSHFlexGrid1.set_TextMatrix(i, 5, Format(Val(opc), "########0.00"))
-							.MSHFlexGrid1.row = i
-							.MSHFlexGrid1.col = 6
-							.MSHFlexGrid1.cellfontbold = True
-							.MSHFlexGrid1.set_TextMatrix(i, 6, Format(Val(pop), "########0.00"))
-							.MSHFlexGrid1.row = i
-							.MSHFlexGrid1.col = 7
-							.MSHFlexGrid1.cellfontbold = True
-							.MSHFlexGrid1.set_TextMatrix(i, 7, Format(Val(pacc), "########0.00"))
-							' The totals are read back from the formatted cells, so the balance
-							' uses values rounded to 2 decimals.
-							bl1 = Val(.MSHFlexGrid1.get_TextMatrix(i, 5))
-							pka = Val(.MSHFlexGrid1.get_TextMatrix(i, 6))
-							p1 = Val(.MSHFlexGrid1.get_TextMatrix(i, 7))
-							' Credit and debit are netted first, and then paid is applied against
-							' the net. For example, cr 500 and dr 200 give 300; paid 100 gives
-							' "200.00 Cr" and paid 400 gives "100.00 Dr". On the debit side, dr
-							' 500 and cr 200 with paid 100 give "200.00 Dr".
-							If Val(bl1) > Val(pka) Then
-								tc = Val(bl1) - Val(pka)
-								dd = 0
-							Else
-								dd = Val(pka) - Val(bl1)
-								tc = 0
-							End If
-							If Val(tc) > 0 Then
-								If Val(tc) < Val(p1) Then
-									bv = Val(p1) - Val(tc)
-									bv = Format(Val(bv), "########0.00") & " Dr"
-								Else
-									bv = Val(tc) - Val(p1)
-									bv = Format(Val(bv), "########0.00") & " Cr"
-								End If
-							Else
-								If Val(dd) < Val(p1) Then
-									bv = Val(p1) - Val(dd)
-									bv = Format(Val(bv), "########0.00") & " Cr"
-								Else
-									bv = Val(dd) - Val(p1)
-									bv = Format(Val(bv), "########0.00") & " Dr"
-								End If
-							End If
-							.MSHFlexGrid1.row = i
-							.MSHFlexGrid1.col = 8
-							.MSHFlexGrid1.cellfontbold = True
-							.MSHFlexGrid1.set_TextMatrix(i, 8, bv)
+							SK_OpeningReportPartyTotal(.MSHFlexGrid1, i, P_RTYPE, opc, pop, pacc)
 							' After a subtotal, one more row is appended so the new party's first
 							' record goes below the total.
 							i = .MSHFlexGrid1.Rows
@@ -319,43 +257,7 @@ Partial Public Class ReportEssNet
 			If qtype = 1 And Val(r1) > 1 Then
 				i = .MSHFlexGrid1.Rows
 				.MSHFlexGrid1.Rows = i + 1
-				If P_RTYPE = "HQtr Wise" Then
-					.MSHFlexGrid1.set_TextMatrix(i, 1, "TOTAL : ")
-				Else
-					.MSHFlexGrid1.set_TextMatrix(i, 0, "TOTAL : ")
-				End If
-				.MSHFlexGrid1.set_TextMatrix(i, 5, Format(Val(opc), "########0.00"))
-				.MSHFlexGrid1.set_TextMatrix(i, 6, Format(Val(pop), "########0.00"))
-				.MSHFlexGrid1.set_TextMatrix(i, 7, Format(Val(pacc), "########0.00"))
-				bl1 = Val(.MSHFlexGrid1.get_TextMatrix(i, 5))
-				pka = Val(.MSHFlexGrid1.get_TextMatrix(i, 6))
-				p1 = Val(.MSHFlexGrid1.get_TextMatrix(i, 7))
-				If Val(bl1) > Val(pka) Then
-					tc = Val(bl1) - Val(pka)
-					dd = 0
-				Else
-					dd = Val(pka) - Val(bl1)
-					tc = 0
-				End If
-				If Val(tc) > 0 Then
-					If Val(tc) < Val(p1) Then
-						bv = Format(Val(p1) - Val(tc), "########0.00") & " Dr"
-					Else
-						bv = Format(Val(tc) - Val(p1), "########0.00") & " Cr"
-					End If
-				Else
-					If Val(dd) < Val(p1) Then
-						bv = Format(Val(p1) - Val(dd), "########0.00") & " Cr"
-					Else
-						bv = Format(Val(dd) - Val(p1), "########0.00") & " Dr"
-					End If
-				End If
-				.MSHFlexGrid1.set_TextMatrix(i, 8, bv)
-				For Each bc As Integer In New Integer() {0, 1, 6, 7, 8}
-					.MSHFlexGrid1.row = i
-					.MSHFlexGrid1.col = bc
-					.MSHFlexGrid1.cellfontbold = True
-				Next
+				SK_OpeningReportPartyTotal(.MSHFlexGrid1, i, P_RTYPE, opc, pop, pacc)
 			End If
 			' The grand total appears only when more than one party group was listed.
 			If Val(ar) > 1 Then
@@ -458,4 +360,75 @@ Partial Public Class ReportEssNet
 		Next
 		Return String.Join(",", items.ToArray())
 	End Function
+
+	''' <summary>
+	''' Writes a party's TOTAL row i in bold: its credit, debit and paid totals, and the balance
+	''' that nets them.
+	''' </summary>
+	Private Sub SK_OpeningReportPartyTotal(ByVal grid As Object, ByVal i As Integer, ByVal P_RTYPE As String, ByVal opc As Double, ByVal pop As Double, ByVal pacc As Double)
+		On Error Resume Next
+		Dim tc As Double
+		Dim p1 As Double
+		Dim bl1 As Double
+		Dim dd As Double
+		Dim bv As Object
+		Dim pka As Double
+		If P_RTYPE = "HQtr Wise" Then
+			grid.set_TextMatrix(i, 1, "TOTAL : ")
+		Else
+			grid.set_TextMatrix(i, 0, "TOTAL : ")
+		End If
+		grid.row = i
+		grid.col = 0
+		grid.cellfontbold = True
+		grid.row = i
+		grid.col = 1
+		grid.cellfontbold = True
+		grid.set_TextMatrix(i, 5, Format(Val(opc), "########0.00"))
+		grid.row = i
+		grid.col = 6
+		grid.cellfontbold = True
+		grid.set_TextMatrix(i, 6, Format(Val(pop), "########0.00"))
+		grid.row = i
+		grid.col = 7
+		grid.cellfontbold = True
+		grid.set_TextMatrix(i, 7, Format(Val(pacc), "########0.00"))
+		' The totals are read back from the formatted cells, so the balance
+		' uses values rounded to 2 decimals.
+		bl1 = Val(grid.get_TextMatrix(i, 5))
+		pka = Val(grid.get_TextMatrix(i, 6))
+		p1 = Val(grid.get_TextMatrix(i, 7))
+		' Credit and debit are netted first, and then paid is applied against
+		' the net. For example, cr 500 and dr 200 give 300; paid 100 gives
+		' "200.00 Cr" and paid 400 gives "100.00 Dr". On the debit side, dr
+		' 500 and cr 200 with paid 100 give "200.00 Dr".
+		If Val(bl1) > Val(pka) Then
+			tc = Val(bl1) - Val(pka)
+			dd = 0
+		Else
+			dd = Val(pka) - Val(bl1)
+			tc = 0
+		End If
+		If Val(tc) > 0 Then
+			If Val(tc) < Val(p1) Then
+				bv = Val(p1) - Val(tc)
+				bv = Format(Val(bv), "########0.00") & " Dr"
+			Else
+				bv = Val(tc) - Val(p1)
+				bv = Format(Val(bv), "########0.00") & " Cr"
+			End If
+		Else
+			If Val(dd) < Val(p1) Then
+				bv = Val(p1) - Val(dd)
+				bv = Format(Val(bv), "########0.00") & " Cr"
+			Else
+				bv = Val(dd) - Val(p1)
+				bv = Format(Val(bv), "########0.00") & " Dr"
+			End If
+		End If
+		grid.row = i
+		grid.col = 8
+		grid.cellfontbold = True
+		grid.set_TextMatrix(i, 8, bv)
+	End Sub
 End Class
