@@ -48,7 +48,7 @@ Partial Public Class ReportEssNet
         Dim strParam As String = "SELECT fieldname1, fieldvalue1, filedvalue2 FROM parameter2 WHERE fieldname1 in('ConvInReportWord','ConvOutReportWord')"
         Dim rc_param As ADODB.Recordset = Nothing
         rc_param = New ADODB.Recordset
-        rc_param.Open(strParam, cn)
+        rc_param.Open(strParam, cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
         If rc_param.RecordCount > 0 Then
             rc_param.MoveFirst()
             Do Until rc_param.EOF
@@ -184,16 +184,16 @@ Partial Public Class ReportEssNet
             st17 = "select  product.pname as product,'' AS PRODDETAIL,'' as batchtoprint,RELEASEdetail.batchno as batchno,'REL IN-' + STR(RELEASE.INVNO) as invno,RELEASE.INVDATE as invdate,party.pname as pname,RELEASEdetail.quantity as quantity,RELEASEdetail.freequantity as free,0 as repl, RELEASEdetail.rate as rate,  RELEASEdetail.quantity+RELEASEdetail.freequantity as b_qty, RELEASEdetail.amount as amt,RELEASE.remarks as remarks,RELEASEdetail.godownname AS GODOWN from  ( ((RELEASEdetail inner join RELEASE on RELEASEdetail.INVNO = RELEASE.INVNO)left join party on party.pcode=RELEASE.pcode)left join product on product.pno1=RELEASEdetail.pno1)left join party as compp on product.company=compp.pcode  where invdate  between #" & p_Dt1 & "# and #" & p_Dt2 & "#   AND PARTY.PCODE IN (" & P_TPROD2 & ")" & batchstring
             st18 = "select product.pname as product,'' AS PRODDETAIL,batchtoprint2 as batchtoprint,packdetail.batchno as batchno,'SCHA-' + STR(pack.INVNO) as invno,pack.INVDATE as invdate,party.pname as pname,packdetail.quantity as quantity,packdetail.freequantity as free,repqty as repl, packdetail.rate as rate,  quantity+freequantity+repqty-convqty as b_qty, packdetail.amount as amt,pack.remarks as remarks,packdetail.godownname AS GODOWN from  ( ((packdetail inner join pack on packdetail.INVNO = pack.INVNO)left join party on party.pcode=pack.pcode)left join product on product.pno1=packdetail.pno1)left join party as compp on product.company=compp.pcode where invdate  between #" & p_Dt1 & "# and #" & p_Dt2 & "#   and convert=false and Convert_Tout=false AND PARTY.PCODE IN (" & P_TPROD2 & ")" & batchstring
             st19 = "select  product.pname as product,'' AS PRODDETAIL,'' as batchtoprint,CHALLANdetail.batchno as batchno,'CH-' + STR(CHALLAN.SNO) as SNO,CHALLAN.INVDATE as invdate,party.pname as pname,CHALLANdetail.qtybilled as quantity,CHALLANdetail.qtyfree as free,challandetail.qtyrepl as repl, challandetail.actualrate as rate,qtybilled+qtyfree+qtyrepl-convqty as b_qty, CHALLANdetail.total as amt,CHALLAN.remarks as remarks,challandetail.godownname AS GODOWN from  ( ((CHALLANdetail inner join CHALLAN on CHALLANdetail.SNO = CHALLAN.SNO)left join party on party.pcode=CHALLAN.pcode)left join product on product.pno1=CHALLANdetail.pno1)left join party as compp on product.company=compp.pcode where sdate  between #" & p_Dt1 & "# and #" & p_Dt2 & "#    and convert=false AND PARTY.PCODE IN (" & P_TPROD2 & ")" & batchstring
-            st20 = "select  product.pname as product,'' AS PRODDETAIL,'' as batchtoprint,salesreturndetail.batchno as batchno,'SALE R-' + SALE.INVNO as invno,SALE.INVDATE as invdate,party.pname as pname,salesreturndetail.quantity as quantity,salesreturndetail.quantityfree as free,0 as repl, salesreturndetail.rate1 as rate,  salesreturndetail.quantity+salesreturndetail.quantityfree as b_qty, salesreturndetail.amount as amt,SALE.remarks as remarks,salesreturndetail.godownname AS GODOWN from  ( ((salesreturndetail inner join SALE on salesreturndetail.creditno = SALE.INVNO)left join party on party.pcode=SALE.pcode)left join product on product.pno1=salesreturndetail.pno1)left join party as compp on product.company=compp.pcode where (creditno in (select sale.invno from  ( sale where invdate  between #" & p_Dt1 & "# and #" & p_Dt2 & "#  ) and (salesreturndetail.status='F' )) AND PARTY.PCODE IN (" & P_TPROD2 & ")" & batchstring
-            st21 = "select  product.pname as product,'' AS PRODDETAIL,'' as batchtoprint,toutreturndetail.batchno as batchno,'TOUT R-' + STR(TRANSFEROUT.INVNO) as invno,TRANSFEROUT.INVDATE as invdate,party.pname as pname,toutreturndetail.quantity as quantity,toutreturndetail.quantityfree as free,0 as repl, toutreturndetail.rate1 as rate,  toutreturndetail.quantity+toutreturndetail.quantityfree as b_qty, toutreturndetail.amount as amt,TRANSFEROUT.remarks as remarks,TOUTreturndetail.godownname AS GODOWN from  ( ((toutreturndetail inner join TRANSFEROUT on toutreturndetail.creditno = TRANSFEROUT.INVNO)left join party on party.pcode=TRANSFEROUT.pcode)left join product on product.pno1=toutreturndetail.pno1)left join party as compp on product.company=compp.pcode where (creditno in (select TRANSFEROUT.invno from  ( TRANSFEROUT where invdate  between #" & p_Dt1 & "# and #" & p_Dt2 & "#  ) and (toutreturndetail.status='F' )) AND PARTY.PCODE IN (" & P_TPROD2 & ")" & batchstring
-            st22 = "select  product.pname as product,'' AS PRODDETAIL,'' as batchtoprint,PACKreturndetail.batchno as batchno,'PACK RT-' + STR(PACK.INVNO) as invno,PACK.INVDATE as invdate,party.pname as pname,PACKreturndetail.quantity as quantity,PACKreturndetail.quantityfree as free,0 as repl, PACKreturndETAIL.rate1 as rate,PACKreturndetail.quantity+PACKreturndetail.quantityfree as b_qty, PACKreturndetail.amount as amt,PACK.remarks as remarks,PackReturnDetail.godownname AS GODOWN from  ( ((PACKreturndetail inner join PACK on PACKreturndetail.creditno = PACK.INVNO)left join party on party.pcode=PACK.pcode)left join product on product.pno1=PACKreturndetail.pno1)left join party as compp on product.company=compp.pcode where (creditno in (select PACK.invno from  ( PACK where invdate  between #" & p_Dt1 & "# and #" & p_Dt2 & "#  ) and (PACKreturndetail.status='F' )) AND PACK.PCODE IN (" & P_TPROD2 & ") " & batchstring
+            st20 = "select  product.pname as product,'' AS PRODDETAIL,'' as batchtoprint,salesreturndetail.batchno as batchno,'SALE R-' + SALE.INVNO as invno,SALE.INVDATE as invdate,party.pname as pname,salesreturndetail.quantity as quantity,salesreturndetail.quantityfree as free,0 as repl, salesreturndetail.rate1 as rate,  salesreturndetail.quantity+salesreturndetail.quantityfree as b_qty, salesreturndetail.amount as amt,SALE.remarks as remarks,salesreturndetail.godownname AS GODOWN from  ( ((salesreturndetail inner join SALE on salesreturndetail.creditno = SALE.INVNO)left join party on party.pcode=SALE.pcode)left join product on product.pno1=salesreturndetail.pno1)left join party as compp on product.company=compp.pcode where (creditno in (select sale.invno from sale where invdate  between #" & p_Dt1 & "# and #" & p_Dt2 & "#  ) and (salesreturndetail.status='F' )) AND PARTY.PCODE IN (" & P_TPROD2 & ")" & batchstring
+            st21 = "select  product.pname as product,'' AS PRODDETAIL,'' as batchtoprint,toutreturndetail.batchno as batchno,'TOUT R-' + STR(TRANSFEROUT.INVNO) as invno,TRANSFEROUT.INVDATE as invdate,party.pname as pname,toutreturndetail.quantity as quantity,toutreturndetail.quantityfree as free,0 as repl, toutreturndetail.rate1 as rate,  toutreturndetail.quantity+toutreturndetail.quantityfree as b_qty, toutreturndetail.amount as amt,TRANSFEROUT.remarks as remarks,TOUTreturndetail.godownname AS GODOWN from  ( ((toutreturndetail inner join TRANSFEROUT on toutreturndetail.creditno = TRANSFEROUT.INVNO)left join party on party.pcode=TRANSFEROUT.pcode)left join product on product.pno1=toutreturndetail.pno1)left join party as compp on product.company=compp.pcode where (creditno in (select TRANSFEROUT.invno from TRANSFEROUT where invdate  between #" & p_Dt1 & "# and #" & p_Dt2 & "#  ) and (toutreturndetail.status='F' )) AND PARTY.PCODE IN (" & P_TPROD2 & ")" & batchstring
+            st22 = "select  product.pname as product,'' AS PRODDETAIL,'' as batchtoprint,PACKreturndetail.batchno as batchno,'PACK RT-' + STR(PACK.INVNO) as invno,PACK.INVDATE as invdate,party.pname as pname,PACKreturndetail.quantity as quantity,PACKreturndetail.quantityfree as free,0 as repl, PACKreturndETAIL.rate1 as rate,PACKreturndetail.quantity+PACKreturndetail.quantityfree as b_qty, PACKreturndetail.amount as amt,PACK.remarks as remarks,PackReturnDetail.godownname AS GODOWN from  ( ((PACKreturndetail inner join PACK on PACKreturndetail.creditno = PACK.INVNO)left join party on party.pcode=PACK.pcode)left join product on product.pno1=PACKreturndetail.pno1)left join party as compp on product.company=compp.pcode where (creditno in (select PACK.invno from PACK where invdate  between #" & p_Dt1 & "# and #" & p_Dt2 & "#  ) and (PACKreturndetail.status='F' )) AND PACK.PCODE IN (" & P_TPROD2 & ") " & batchstring
             st23 = "select  product.pname as product,'' AS PRODDETAIL,'' as batchtoprint,processingoutdetail.batchno as batchno,'" & ConvOutReportWord & "'+ STR(processing.processingname) as invno,Processing.dateofprocessing as invdate,product.pname as pname,processingoutdetail.outpno1qty as quantity,0 as free,0 as repl, processingoutdetail.rate as rate,processingoutdetail.outpno1qty as b_qty, processingoutdetail.outpno1qty*processingoutdetail.rate as amt,PROCESSING.remarks as remarks,processingoutdetail.godownname AS GODOWN from  ( (processingoutdetail inner join PROCESSING on processingoutdetail.processingname = PROCESSING.processingname)left join product on product.pno1=processingoutdetail.outpno1)left join party as compp on product.company=compp.pcode where  PROCESSING.dateofprocessing  between #" & p_Dt1 & "# and #" & p_Dt2 & "#  " & batchstring2 & " "
             st24 = "select product.pname as product,'' AS PRODDETAIL,'' as batchtoprint,processingINdetail.batchno as batchno,'" & ConvInReportWord & "' +STR(processing.processingname) as invno,Processing.dateofprocessing as invdate,product.pname as pname,processingINdetail.INpno1qty as quantity,0 as free,0 as repl, processingINdetail.rate as rate,processingINdetail.INpno1qty as b_qty, processingINdetail.INpno1qty*processingINdetail.rate as amt,PROCESSING.remarks as remarks,processingINdetail.godownname AS GODOWN from ((processingINdetail inner join PROCESSING on processingINdetail.processingname = PROCESSING.processingname)left join product on product.pno1=processingINdetail.INpno1)left join party as compp on product.company=compp.pcode where  PROCESSING.dateofprocessing  between #" & p_Dt1 & "# and #" & p_Dt2 & "#  " & batchstring1 & " "
         End If
         If ProcessingDBExists = True Then
             st = st1 + Chr(13) + " Union ALL " + Chr(13) + st2 + Chr(13) + " Union ALL " + Chr(13) + st3 + Chr(13) + " Union ALL " + Chr(13) + st4 + Chr(13) + " Union ALL " + Chr(13) + st5 + Chr(13) + " Union ALL " + Chr(13) + st6 + Chr(13) + " Union ALL " + Chr(13) + st7 + Chr(13) + " Union ALL " + Chr(13) + st8 + Chr(13) + " Union ALL " + Chr(13) + st9 + Chr(13) + " Union ALL " + Chr(13) + st11 + Chr(13) + " Union ALL " + Chr(13) + st12 + Chr(13) + " Union ALL " + Chr(13) + st13 + Chr(13) + " Union ALL " + Chr(13) + st14 + Chr(13) + " Union ALL " + Chr(13) + st15 + Chr(13) + " Union ALL " + Chr(13) + st16 + Chr(13) + " Union ALL " + Chr(13) + st17 + Chr(13) + " Union ALL " + Chr(13) + st18 + Chr(13) + " Union ALL " + Chr(13) + st19 + Chr(13) + " Union ALL " + Chr(13) + st20 + Chr(13) + " Union ALL " + Chr(13) + st21 + Chr(13) + " Union ALL " + Chr(13) + st22 + Chr(13) + " Union ALL " + Chr(13) + st23 + Chr(13) + " Union ALL " + Chr(13) + st24 + "  order by product,[Date],[PARTY NAME]"
         Else
-            st = st1 + Chr(13) + " Union ALL " + Chr(13) + st2 + Chr(13) + " Union ALL " + Chr(13) + st3 + Chr(13) + " Union ALL " + Chr(13) + st4 + Chr(13) + " Union ALL " + Chr(13) + st5 + Chr(13) + " Union ALL " + Chr(13) + st6 + Chr(13) + " Union ALL " + Chr(13) + st7 + Chr(13) + " Union ALL " + Chr(13) + st8 + Chr(13) + " Union ALL " + Chr(13) + st9 + Chr(13) + " Union ALL " + Chr(13) + st11 + Chr(13) + " Union ALL " + Chr(13) + st12 + Chr(13) + " Union ALL " + Chr(13) + st13 + Chr(13) + " Union ALL " + Chr(13) + st14 + Chr(13) + " Union ALL " + Chr(13) + st15 + Chr(13) + " Union ALL " + Chr(13) + st16 + Chr(13) + " Union ALL " + Chr(13) + st17 + Chr(13) + " Union ALL " + Chr(13) + st18 + Chr(13) + " Union ALL " + Chr(13) + st19 + Chr(13) + " Union ALL " + Chr(13) + st20 + Chr(13) + " Union ALL " + Chr(13) + st21 + Chr(13) + " Union ALL " + Chr(13) + st22 + " order by invdate,Type1"
+            st = st1 + Chr(13) + " Union ALL " + Chr(13) + st2 + Chr(13) + " Union ALL " + Chr(13) + st3 + Chr(13) + " Union ALL " + Chr(13) + st4 + Chr(13) + " Union ALL " + Chr(13) + st5 + Chr(13) + " Union ALL " + Chr(13) + st6 + Chr(13) + " Union ALL " + Chr(13) + st7 + Chr(13) + " Union ALL " + Chr(13) + st8 + Chr(13) + " Union ALL " + Chr(13) + st9 + Chr(13) + " Union ALL " + Chr(13) + st11 + Chr(13) + " Union ALL " + Chr(13) + st12 + Chr(13) + " Union ALL " + Chr(13) + st13 + Chr(13) + " Union ALL " + Chr(13) + st14 + Chr(13) + " Union ALL " + Chr(13) + st15 + Chr(13) + " Union ALL " + Chr(13) + st16 + Chr(13) + " Union ALL " + Chr(13) + st17 + Chr(13) + " Union ALL " + Chr(13) + st18 + Chr(13) + " Union ALL " + Chr(13) + st19 + Chr(13) + " Union ALL " + Chr(13) + st20 + Chr(13) + " Union ALL " + Chr(13) + st21 + Chr(13) + " Union ALL " + Chr(13) + st22 + "  order by product,[Date],[PARTY NAME]"
         End If
 
         Dim baseQuery As String
@@ -435,7 +435,16 @@ Partial Public Class ReportEssNet
                 counter = counter + 1         ' variable used for progress bar
                 progressNo = counter
                 progressTitle = "Stock Report, Product Ledger From - " + Format(cdt1, "dd/MM/yy") + " To " + Format(cdt2, "dd/MM/yy")
-                If Val(progressNo) = 1 Then p = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", progressTitle) Else If SK_ModGlobal.pmsProcessStatus(p, "") Then Exit Sub
+                If Val(progressNo) = 1 Then
+                    p = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", progressTitle)
+                ElseIf SK_ModGlobal.pmsProcessStatus(p, "") Then
+                    rs_opening.Close()
+                    rs7.Close()
+                    rs8t.Close()
+                    SK_ModGlobal.pmsCloseProcess(p)
+                    cn.Close()
+                    Exit Sub
+                End If
                 progressText = "Gathering Information....."
             End If
             opening_tot = 0
@@ -461,12 +470,12 @@ Partial Public Class ReportEssNet
             End If
             prodName = rs_opening.Fields("prodname").Value
             If prodName <> nm Then
-                rs7.Filter = "product='" & nm & "'"
+                rs7.Filter = "product='" & nm.Replace("'", "''") & "'"
                 rs1 = rs1 + Val(rs7.Fields("prodcnt").Value)
                 rs1 = rs1 + 1
                 myform.MSHFlexGrid1.AddItem(" ", rs1)
                 myform.MSHFlexGrid1.Row = rs1
-                rs8t.Filter = "product='" & nm & "'"
+                rs8t.Filter = "product='" & nm.Replace("'", "''") & "'"
                 myform.MSHFlexGrid1.Col = 2
                 myform.MSHFlexGrid1.CellBackColor = Color.Yellow
                 myform.MSHFlexGrid1.set_TextMatrix(rs1, 2, "Total:")
@@ -530,12 +539,12 @@ Partial Public Class ReportEssNet
             rs_opening.MoveNext()
         Loop
 
-        rs7.Filter = "product='" & nm & "'"
+        rs7.Filter = "product='" & nm.Replace("'", "''") & "'"
         rs1 = rs1 + Val(rs7.Fields("prodcnt").Value)
         rs1 = rs1 + 1
         myform.MSHFlexGrid1.AddItem(" ", rs1)
         myform.MSHFlexGrid1.Row = rs1
-        rs8t.Filter = "product='" & nm & "'"
+        rs8t.Filter = "product='" & nm.Replace("'", "''") & "'"
         myform.MSHFlexGrid1.Col = 2
         myform.MSHFlexGrid1.CellBackColor = Color.Yellow
         myform.MSHFlexGrid1.set_TextMatrix(rs1, 2, "Total:")
@@ -579,7 +588,7 @@ Partial Public Class ReportEssNet
         myform.MSHFlexGrid1.Row = rs1
         myform.MSHFlexGrid1.Col = 11
         myform.MSHFlexGrid1.CellBackColor = Color.Yellow
-        o_total = rs8t.Fields("intotal").Value - rs8t.Fields("outtotal").Value
+        o_total = opening_tot + (rs8t.Fields("intotal").Value - rs8t.Fields("outtotal").Value)
         myform.MSHFlexGrid1.set_TextMatrix(rs1, 13, Format(Val(o_total), "########0.0##"))
         myform.MSHFlexGrid1.Row = rs1
         myform.MSHFlexGrid1.Col = 13
