@@ -20,7 +20,7 @@ Partial Public Class ReportEssNet
     ''' the returned dictionary.
     ''' </summary>
     Public Function SK_PartyOutStandingReport_Main(ByVal myform As Object, ByVal constring As String, ByVal UseReportDateUniv As Boolean, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispRecord(,) As Object, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0, Optional ByVal pmsUseFastMode As Boolean = False) As Object
-        On Error Resume Next
+        On Error GoTo ErrorExit
         Dim i As Object
         Dim pmsMessageReturn As Object
         Dim ErrLog As New clsPmsErrorLog
@@ -63,11 +63,13 @@ Partial Public Class ReportEssNet
             rscomp.Close()
             ' A dialog result of 5 stops the report before any options are shown.
             If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then
+                conn.Close()
                 Exit Function
             End If
         Else
             If Not IsDate(Module1.cdt1) Or Module1.cdt1 = CDate("12:00:00 AM") Or (Not IsDate(Module1.cdt2) Or Module1.cdt2 = CDate("12:00:00 AM")) Then
                 If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then
+                    conn.Close()
                     Exit Function
                 End If
             End If
@@ -126,11 +128,13 @@ Partial Public Class ReportEssNet
 
         Call Sk_LoadCusparty(Pstr1, 1, Pstr2, Pstr3, Pstr4, 1, conn, 0, "PENALTY AMT / DAY:", "", Pstr5, 0, Pstr6, Pcaption1, pcaption2, 1, conn, pstr8, 1, pstr9, pstr10, pstr11, 1, conn, mj, 0, cst, qid, m, 1, conn, "Sale Outstandings Party Wise Report", 1, 1, 0, 1, 0, 1, 0, False, bj, "", "", False)
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            conn.Close()
             Exit Function
         End If
 
         ' One row is only the header row, so there is nothing to report on.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            conn.Close()
             Exit Function
         End If
         bp = ""
@@ -147,6 +151,7 @@ Partial Public Class ReportEssNet
                 Penalty = Val(SK_FrmCusparty.Text1.Text)
             Else
                 MsgBox("Penalty Amount Should Be Greater Than Zero.!!")
+                conn.Close()
                 Exit Function
             End If
         Else
@@ -175,6 +180,7 @@ Partial Public Class ReportEssNet
         Dim cselect As Integer
         cselect = 0
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+            conn.Close()
             Exit Function
         End If
 
@@ -282,6 +288,7 @@ Partial Public Class ReportEssNet
                     pmsMessageReturn = ShowCustomeMsgBoxJK(ldMessage, "&Yes,&I Know,&Cancel", ("Bill Series Not Found In Opening."), "", ("1"), JK_ModCustomeMsgBox.enmMsgBoxStyle.MsgInfo, 0, Nothing, Nothing)
 
                     If pmsMessageReturn = 3 Then
+                        conn.Close()
                         Exit Function
                     Else
                         If pmsMessageReturn = 2 Then
@@ -334,5 +341,10 @@ Partial Public Class ReportEssNet
         retval11.Add("2", DispRecord)
         conn.Close()
         Return retval11
+ErrorExit:
+        If conn.State = 1 Then
+            conn.Close()
+        End If
+        Return Nothing
     End Function
 End Class
