@@ -11,7 +11,8 @@ Partial Public Class ReportEssNet
         ' Any failing statement is skipped and execution continues, so a failed query leaves its
         ' recordset or table empty instead of stopping the report.
         On Error Resume Next
-        Dim OpCtr As Object, Skf_CallDateDialog, Skf_CallDateDialog1, rsPara As Object, _
+        Static Skf_CallDateDialog As Object, Skf_CallDateDialog1 As Object
+        Dim OpCtr As Object, rsPara As Object, _
             BOLpms, Bill_SeriesNotFoundInOpening, rsSet As Object, FLCRDramount As Object, _
             WithHeldTaxStrSale As Object, WithHeldTaxStrTout As Object, rsGrS As Object, _
             sltParty, sltSale, sltTout, sltPrty, Select_Qry As Object
@@ -51,10 +52,10 @@ Partial Public Class ReportEssNet
             End If
             Rst_23.Close()
             ' A dialog result of 5 ends the function before any report is built.
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then G_Con1.Close() : Exit Function
         Else
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or (Not IsDate(cdt2) Or cdt2 = "12:00:00 AM") Then
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then G_Con1.Close() : Exit Function
             End If
         End If
 
@@ -116,9 +117,11 @@ Partial Public Class ReportEssNet
 
         ' When the dialog is rejected, nothing below runs and the function returns Nothing.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            G_Con1.Close()
         Else
             ' A grid with only its header row has nothing to read, so the function ends.
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                G_Con1.Close()
                 Exit Function
             End If
 
@@ -135,6 +138,7 @@ Partial Public Class ReportEssNet
                     PenaltyCol = Val(SK_FrmCusparty.Text1.Text)
                 Else
                     MsgBox("Penalty Amount Should Be Greater Than Zero.!!")
+                    G_Con1.Close()
                     Exit Function
                 End If
             Else
@@ -161,6 +165,7 @@ Partial Public Class ReportEssNet
             SelCnt = False
 
             If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+                G_Con1.Close()
                 Exit Function
             End If
 
@@ -286,6 +291,7 @@ Partial Public Class ReportEssNet
                         ' (I Know) stores the flag so the warning is not shown again, and 1
                         ' continues.
                         If Bill_SeriesNotFoundInOpening = 3 Then
+                            G_Con1.Close()
                             Exit Function
                         ElseIf Bill_SeriesNotFoundInOpening = 2 Then
                             crStr = "insert into InTernalPara (fieldname1,FieldValue1)values('RptSaleOutStandingStopMsg',1)"
@@ -422,7 +428,7 @@ Partial Public Class ReportEssNet
                 & " In (" & str22 & ") And Sale.Gross > Sale.Paid And (Sale.Cancel Is Null Or Sale.Cancel <> 'Y')"
             End If
 
-            ' sltTout is built only when some transfer-out row carries one of the chosen series.
+            ' sltTout returns transfer-out rows only when some transfer-out row carries one of the chosen series.
             If LTrim(RTrim(str4)) <> "" Then
                 str = "Select SeriesName From transferout where SeriesName in(" & str4 & ") "
                 rsPara = Nothing
@@ -437,6 +443,12 @@ Partial Public Class ReportEssNet
                     & " FROM Transferout INNER JOIN party ON Transferout.Pcode = party.pcode" _
                     & " Where Transferout.Invdate Between #" & P_Dt1 & "# And #" & P_Dt2 & "# And Ltrim(Rtrim(party.pname)) In (" & str22 & ")" _
                     & " And Transferout.Gross > Transferout.Paid and seriesname in (" & str4 & ")"
+                Else
+                    sltTout = "SELECT party.pcode,party.pname As Party,Party.City As City,Party.Phone1 As Ph1,Party.Phone2 As Ph2,Party.Phone3 As Ph3,Party.Address1," _
+                    & "Party.Address2," & WithHeldTaxStrTout & " + Transferout.Invno As Invno,Transferout.Address1 as add1,Transferout.Address2 as add2,Transferout.Invno As Invnoo," _
+                    & "Len(Transferout.Invno) As Linv, Transferout.Invdate As Invdate,Transferout.Lrdate As Lrdate,Transferout.duedate,Transferout.gross As gross," _
+                    & "Transferout.Paid As Paid,Transferout.remarks As Remarks,TRANSFEROUT.SERIESNAME AS SERIESNAME" _
+                    & " FROM Transferout INNER JOIN party ON Transferout.Pcode = party.pcode Where 1 = 0"
                 End If
 
                 If Not IsNothing(rsPara) Then
