@@ -6,9 +6,9 @@ Partial Public Class ReportEssNet
 #Region "PartyOutStanding"
 
     Function SK_PartyOutStandingReport_Main_g20072019(ByVal myform As Object, ByVal constring As String, ByVal UseReportDateUniv As Boolean, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispRecord As Object(,), ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
-        ' On Error Resume Next skips any failing statement and carries on, so a failed connection
-        ' or query does not stop the later steps.
-        On Error Resume Next
+        ' A failing statement jumps to the handler at the end, which closes the connection and
+        ' passes the error on to the caller.
+        On Error GoTo PartyOutStandingError
         Dim CnGlobal As New ADODB.Connection
         CnGlobal.Open(constring)
 
@@ -69,10 +69,10 @@ Partial Public Class ReportEssNet
 
             ' A dialog result of 5 leaves without a report or history entry, and the function
             ' returns Nothing.
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then CnGlobal.Close() : Exit Function
         Else
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or (Not IsDate(cdt2) Or cdt2 = "12:00:00 AM") Then
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then CnGlobal.Close() : Exit Function
             End If
         End If
         ' Both the MM/dd/yyyy strings and the Date values are passed on and kept in the history
@@ -123,10 +123,10 @@ Partial Public Class ReportEssNet
                         1, CnGlobal, Sqlstr4, 0, GridHead3, COL4, GridWidth4, 1, CnGlobal, "Party Outstandings", 1, 1, 0, 1, 0, 0, 0, False, filtstr1, "", "", False)
 
         ' 2,1
-        If Sk_FrmCusparty.cbCheckReject.Checked = True Then Exit Function
+        If Sk_FrmCusparty.cbCheckReject.Checked = True Then CnGlobal.Close() : Exit Function
 
         ' A single row means only the header is there and no invoice type can be read.
-        If Sk_FrmCusparty.MSHFlexGrid1.rows = 1 Then Exit Function
+        If Sk_FrmCusparty.MSHFlexGrid1.rows = 1 Then CnGlobal.Close() : Exit Function
 
         PartyStr = ""
         PartyStrf1 = ""
@@ -149,7 +149,7 @@ Partial Public Class ReportEssNet
         ''6,1
         partycount = 0
 
-        If Sk_FrmCusparty.MSHFlexGrid2.rows = 1 Then Exit Function
+        If Sk_FrmCusparty.MSHFlexGrid2.rows = 1 Then CnGlobal.Close() : Exit Function
 
         ' Ticked rows build PartyStr as a quoted list such as 'A01','B07', and PartyStrf1 as the
         ' unquoted column 3 values.
@@ -282,6 +282,10 @@ Partial Public Class ReportEssNet
         CnGlobal.Close()
         SK_PartyOutStandingReport_Main_g20072019 = retVAL11
         Exit Function
+PartyOutStandingError:
+        Dim errNum As Integer = Err.Number, errSrc As String = Err.Source, errDesc As String = Err.Description
+        If CnGlobal.State <> ObjectStateEnum.adStateClosed Then CnGlobal.Close()
+        Err.Raise(errNum, errSrc, errDesc)
     End Function
 
 
