@@ -252,6 +252,11 @@ Partial Public Class ReportEssNet
                         "FROM Transferout INNER JOIN party ON Transferout.Pcode = party.pcode" & _
                         " Where Transferout.Invdate Between #" & p_Dt1 & "# And #" & p_Dt2 & "# And Ltrim(Rtrim(party.pname)) In (" & P_TParty & ") And Transferout.Gross > Transferout.Paid and seriesname in (" & P_TBSr & ")"
 
+            Else
+                esql1 = "SELECT party.pcode,party.pname As Party,Party.City As City,Party.Phone1 As Ph1,Party.Phone2 As Ph2,Party.Phone3 As Ph3,Party.Address1,Party.Address2," & firm5 & " + Transferout.Invno As Invno,Transferout.Address1 as add1,Transferout.Address2 as add2,Transferout.Invno As Invnoo," & _
+                        "Len(Transferout.Invno) As Linv, Transferout.Invdate As Invdate,Transferout.Lrdate As Lrdate,Transferout.duedate,Transferout.gross As gross,Transferout.Paid As Paid,Transferout.remarks As Remarks,TRANSFEROUT.SERIESNAME AS SERIESNAME " & _
+                        "FROM Transferout INNER JOIN party ON Transferout.Pcode = party.pcode" & _
+                        " Where party.pcode = (0) And Transferout.pcode = (0) And Transferout.gross = (0)"
             End If
             If Not IsNothing(rs3) Then
                 If rs3.State = 1 Then
@@ -312,6 +317,11 @@ Partial Public Class ReportEssNet
                     acnt = pmsSetProcess("Please Wait !!! Preparing Report.....", ef)
                 Else
                     If pmsProcessStatus(acnt, "") Then
+                        If rs.State = 1 Then
+                            rs.Close()
+                        End If
+                        Call pmsCloseProcess(acnt)
+                        db.Close()
                         Exit Sub
                     End If
                 End If
@@ -341,7 +351,7 @@ Partial Public Class ReportEssNet
 
                     End If
                     sdues = 0
-                    If IN_CDT = 1 And chk > 1 Then
+                    If IN_CDT = 1 And chk > 0 Then
                         rs2 = Nothing
                         rs2 = New ADODB.Recordset
                         lsql2 = "SELECT party.pname, * FROM credit LEFT JOIN party ON credit.pcode = party.pcode WHERE ((([gross]-[paid])>0)) and party.pname='" & Replace(lpname, "'", "''") & "'"
@@ -414,7 +424,7 @@ Partial Public Class ReportEssNet
                             firm1 = firm1 & "," & rs.Fields("Ph3").Value
                         End If
                     End If
-                    If Not IsDBNull(LTrim(RTrim(firm1))) Then
+                    If LTrim(RTrim(firm1)) <> "" Then
                         firm2 = "PH : " & firm1
                     End If
 
@@ -539,6 +549,9 @@ Partial Public Class ReportEssNet
                     rs1 = New ADODB.Recordset
                     rs1.Open(esql7, db, 3, -1)
                 ElseIf P_RTYPE = 3 Then
+                    rs1 = Nothing
+                    rs1 = New ADODB.Recordset
+                    rs1.Open(esql8, db, 3, -1)
                 End If
                 If rs1.RecordCount > 0 Then
                     If UCase(LTrim(RTrim(rs1.Fields("mop").Value.ToString))) = "H" Then
