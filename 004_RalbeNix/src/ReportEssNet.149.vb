@@ -41,6 +41,7 @@ Partial Public Class ReportEssNet
 
             ' A dialog result of 5 ends the function without a report.
             If (Sk_CallDateDialog(constring, 0) = 5) Then
+                cn.Close()
                 Exit Function
             End If
 
@@ -49,6 +50,7 @@ Partial Public Class ReportEssNet
             ' Here the dialog appears only when a date is missing.
             If (IsDate(cdt1) = False Or cdt1 = "12:00:00 AM") Or (IsDate(cdt2) = False Or cdt2 = "12:00:00 AM") Then
                 If (Sk_CallDateDialog(constring, 0) = 5) Then
+                    cn.Close()
                     Exit Function
                 End If
             End If
@@ -71,12 +73,14 @@ Partial Public Class ReportEssNet
         With SK_FrmCusparty
             ' A checked reject box means the selection was cancelled.
             If (.cbCheckReject.Checked = True) Then
+                cn.Close()
                 Exit Function
             End If
 
 
             ' A grid holding only its header row has nothing to choose, so the report is skipped.
             If (.MSHFlexGrid1.Rows = 1) Then
+                cn.Close()
                 Exit Function
             End If
 
@@ -108,6 +112,7 @@ Partial Public Class ReportEssNet
             p_id = 0
 
             If .MSHFlexGrid2.Rows = 1 Then
+                cn.Close()
                 Exit Function
             End If
             Dim chk1 As Integer
@@ -236,9 +241,8 @@ Partial Public Class ReportEssNet
             retval11.Clear()
             retval11.Add("1", DispStack)
             retval11.Add("2", DispRecord)
-            Return retval11
-
             cn.Close()
+            Return retval11
         End With
     End Function
 End Class
