@@ -143,6 +143,8 @@ Partial Public Class ReportEssNet
             End With
             If Rs4.RecordCount > 0 Then
                 QTEXt02 = "SELECT party.pcode,party.pname As Party,Party.City As City,Party.Phone1 As Ph1,Party.Phone2 As Ph2,Party.Phone3 As Ph3,Party.Address1,Party.Address2," & QTEXT3 & " + Transferout.Invno As Invno,Transferout.Address1 as add1,Transferout.Address2 as add2,Transferout.Invno As Invnoo,Len(Transferout.Invno) As Linv, Transferout.Invdate As Invdate,Transferout.Lrdate As Lrdate,Transferout.duedate,Transferout.gross As gross,Transferout.Paid As Paid,Transferout.remarks As Remarks,TRANSFEROUT.SERIESNAME AS SERIESNAME FROM Transferout INNER JOIN party ON Transferout.Pcode = party.pcode Where Transferout.Invdate Between #" & p_Dt1 & "# And #" & p_Dt2 & "# And Ltrim(Rtrim(party.pname)) In (" & P_TParty & ") And Transferout.Gross > Transferout.Paid and seriesname in (" & P_TBSr & ")"
+            Else
+                QTEXt02 = "SELECT party.pcode,party.pname As Party,Party.City As City,Party.Phone1 As Ph1,Party.Phone2 As Ph2,Party.Phone3 As Ph3,Party.Address1,Party.Address2," & QTEXT3 & " + Transferout.Invno As Invno,Transferout.Address1 as add1,Transferout.Address2 as add2,Transferout.Invno As Invnoo,Len(Transferout.Invno) As Linv, Transferout.Invdate As Invdate,Transferout.Lrdate As Lrdate,Transferout.duedate,Transferout.gross As gross,Transferout.Paid As Paid,Transferout.remarks As Remarks,TRANSFEROUT.SERIESNAME AS SERIESNAME FROM Transferout INNER JOIN party ON Transferout.Pcode = party.pcode Where party.pcode = (0) And Transferout.pcode = (0) And Transferout.gross = (0)"
             End If
             If IsNothing(Rs4) = False Then
                 If Rs4.State = 1 Then Rs4.Close()
@@ -190,6 +192,9 @@ Partial Public Class ReportEssNet
                     dj = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", tmp)
                 Else
                     If SK_ModGlobal.pmsProcessStatus(dj, "") Then
+                        If Rs1.State = 1 Then Rs1.Close()
+                        cnn.Close()
+                        SK_ModGlobal.pmsCloseProcess(dj)
                         Exit Sub
                     End If
                 End If
@@ -220,7 +225,7 @@ Partial Public Class ReportEssNet
                         myform.MSHFlexGrid1.set_TextMatrix(J1, 7, Format(Val(by1), "########0.00"))
                     End If
                     K = 0
-                    If IN_CDT = 1 And Sn > 1 Then
+                    If IN_CDT = 1 And Sn > 0 Then
                         Rs2 = Nothing
                         Rs2 = New ADODB.Recordset
                         QTEXt03 = "SELECT party.pname, * FROM credit LEFT JOIN party ON credit.pcode = party.pcode WHERE ((([gross]-[paid])>0)) and party.pname='" & Replace(DTParty, "'", "''") & "'"
@@ -292,7 +297,7 @@ Partial Public Class ReportEssNet
                             Qtext2 = Qtext2 & "," & Rs1.Fields("Ph3").Value
                         End If
                     End If
-                    If IsDBNull(LTrim(RTrim(Qtext2))) = False Then
+                    If LTrim(RTrim(Qtext2)) <> "" Then
                         phoneno = "PH : " & Qtext2
                     End If
                     J1 = myform.MSHFlexGrid1.Rows
@@ -418,6 +423,11 @@ Partial Public Class ReportEssNet
                         .Open(MopQtext2, cnn, CursorTypeEnum.adOpenStatic)
                     End With
                 ElseIf P_RTYPE = 3 Then
+                    Rs3 = Nothing
+                    Rs3 = New ADODB.Recordset
+                    With Rs3
+                        .Open(letterprintstr, cnn, CursorTypeEnum.adOpenStatic)
+                    End With
                 End If
                 If Rs3.RecordCount > 0 Then
                     If UCase(LTrim(RTrim(Rs3.Fields("mop").Value.ToString))) = "H" Then
@@ -426,15 +436,15 @@ Partial Public Class ReportEssNet
                         End If
                     ElseIf UCase(LTrim(RTrim(Rs3.Fields("mop").Value.ToString))) = "D" Then
                         If IsDBNull(Rs3.Fields("mopno").Value) = False Then
-                            myform.MSHFlexGrid1.set_TextMatrix(J1, 13, Rs3.Fields("mopno").Value & " :: Dt-" & Rs3.Fields("mopdate").Value & " :: Bank-" & Rs3.Fields("mopbank").Value)
+                            myform.MSHFlexGrid1.set_TextMatrix(J1, 12, Rs3.Fields("mopno").Value & " :: Dt-" & Rs3.Fields("mopdate").Value & " :: Bank-" & Rs3.Fields("mopbank").Value)
                         End If
                     ElseIf UCase(LTrim(RTrim(Rs3.Fields("mop").Value.ToString))) = "E" Then
                         If IsDBNull(Rs3.Fields("mopno").Value) = False Then
-                            myform.MSHFlexGrid1.set_TextMatrix(J1, 14, Rs3.Fields("mopno").Value & " :: Dt-" & Rs3.Fields("mopdate").Value & " :: Bank-" & Rs3.Fields("mopbank").Value)
+                            myform.MSHFlexGrid1.set_TextMatrix(J1, 12, Rs3.Fields("mopno").Value & " :: Dt-" & Rs3.Fields("mopdate").Value & " :: Bank-" & Rs3.Fields("mopbank").Value)
                         End If
                     ElseIf UCase(LTrim(RTrim(Rs3.Fields("mop").Value.ToString))) = "R" Then
                         If IsDBNull(Rs3.Fields("mopno").Value) = False Then
-                            myform.MSHFlexGrid1.set_TextMatrix(J1, 15, Rs3.Fields("mopno").Value & " :: Dt-" & Rs3.Fields("mopdate").Value & " :: Bank-" & Rs3.Fields("mopbank").Value)
+                            myform.MSHFlexGrid1.set_TextMatrix(J1, 12, Rs3.Fields("mopno").Value & " :: Dt-" & Rs3.Fields("mopdate").Value & " :: Bank-" & Rs3.Fields("mopbank").Value)
                         End If
                     End If
                 End If
