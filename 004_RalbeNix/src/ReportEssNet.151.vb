@@ -13,8 +13,8 @@ Partial Public Class ReportEssNet
     End Function
 
     Public Function AgeOutArea_main(ByVal myform As Object, ByVal constring As String, ByVal UseReportDateUniv As Object, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispRecord(,) As Object, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0, Optional ByVal pmsUseFastMode As Boolean = False)
-        ' Any failing statement is skipped and execution carries on with the next one.
-        On Error Resume Next
+        ' Any failing statement closes the connection and passes the error to the caller.
+        On Error GoTo ErrHandler
 
         Dim obja As New clsPmsErrorLog
 
@@ -56,11 +56,13 @@ Partial Public Class ReportEssNet
             rsd.Close()
             ' A dialog result of 5 ends the report with no output.
             If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then
+                cnn13.Close()
                 Exit Function
             End If
         Else
             If (((Not IsDate(cdt1)) Or (cdt1 = "12:00:00 AM")) Or ((Not IsDate(cdt2)) Or (cdt2 = "12:00:00 AM"))) Then
                 If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then
+                    cnn13.Close()
                     Exit Function
                 End If
             End If
@@ -91,11 +93,13 @@ Partial Public Class ReportEssNet
         Dim areas As String
         ' Rejecting the picker produces no report and returns Nothing.
         If SK_ModCusparty.SK_FrmCusparty.cbCheckReject.Checked = True Then
+            cnn13.Close()
         Else
             Dim nr As Integer
             nr = 0
             ' Only the header row is present, so there are no areas to choose from.
             If SK_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                cnn13.Close()
                 Exit Function
             End If
             For i = 1 To SK_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows - 1
@@ -146,5 +150,10 @@ Partial Public Class ReportEssNet
             Return retval11
         End If
 
+        Exit Function
+ErrHandler:
+        Dim pmsErr As Exception = Err.GetException()
+        If cnn13 IsNot Nothing AndAlso cnn13.State <> ADODB.ObjectStateEnum.adStateClosed Then cnn13.Close()
+        Throw pmsErr
     End Function
 End Class
