@@ -181,7 +181,8 @@ Partial Public Class ReportEssNet
         RSAREA.MoveFirst()
         Do While RSAREA.EOF = False
             ' The progress bar is created on the first area. On later areas a True status ends the
-            ' report at once, without area or grand totals and without the closing steps below.
+            ' report at once, without area or grand totals, after closing the progress bar, the
+            ' open recordsets and the connection.
             PROCESSID = RSAREA.AbsolutePosition
             TOTALrecords = PROCESSID
             Key = "Area Wise AgeOutstanding From : " & Format(cdt1, "dd/MM/yy") & " To " & Format(cdt2, "dd/MM/yy")
@@ -192,6 +193,11 @@ Partial Public Class ReportEssNet
             Else
                 If SK_ModGlobal.pmsProcessStatus(PPBARKEY, "") = True Then
                     If pmsUseFastMode = True Then myform.MSHFlexGrid1.Redraw = True
+                    SK_ModGlobal.pmsCloseProcess(PPBARKEY)
+                    If Not IsNothing(RSDIST) Then If RSDIST.State = 1 Then RSDIST.Close()
+                    If RSAREA.State = 1 Then RSAREA.Close()
+                    If RSPARAM1.State = 1 Then RSPARAM1.Close()
+                    Cn.Close()
                     Exit Sub
                 End If
             End If
@@ -794,6 +800,15 @@ skiptest:
                     FLXROW = FLXROW + 2
                     GROW = FLXROW
 
+                Else
+                    If RSOPDIST.State = 1 Then RSOPDIST.Close()
+                    If RSCREDIT.State = 1 Then RSCREDIT.Close()
+                    If RSSALE.State = 1 Then RSSALE.Close()
+                    If RSSECOND.State = 1 Then RSSECOND.Close()
+                    If RSTRANSFER.State = 1 Then RSTRANSFER.Close()
+                    If RSMONEY.State = 1 Then RSMONEY.Close()
+                    If RSJOURNAL.State = 1 Then RSJOURNAL.Close()
+                    If RSMJOURNAL.State = 1 Then RSMJOURNAL.Close()
                 End If 'For Check Record Aviavility.
 
                 RSDIST.MoveNext()
@@ -804,6 +819,7 @@ skiptest:
             End If
 
             ' The area total lands on the separator row after the last printed party's total.
+            If FLXROW < 2 Then FLXROW = 2
             myform.MSHFlexGrid1.row = FLXROW - 1
             myform.MSHFlexGrid1.col = 3
             myform.MSHFlexGrid1.cellfontbold = True
