@@ -27,6 +27,7 @@ Partial Public Class ReportEssNet
         Dim POConn As ADODB.Connection
         POConn = New ADODB.Connection
         POConn.Open(constring)
+        If Err.Number <> 0 Then Exit Function
         Dim df As Date
         '
         myform.mshflexgrid1.rows = 0
@@ -51,6 +52,10 @@ Partial Public Class ReportEssNet
             t = New ADODB.Recordset
             sSQLOutstandingCf = "SELECT yearfrom, yearto,prefix From company"
             t.Open(sSQLOutstandingCf, POConn, CursorTypeEnum.adOpenStatic)
+            If Err.Number <> 0 Then
+                POConn.Close()
+                Exit Function
+            End If
             ' CDate("12:00:00 AM") equals the default Date value, so a date still holding it
             ' counts as not supplied.
             If IsDate(cdt1) = False Or cdt1 = CDate("12:00:00 AM") Or IsDate(cdt2) = False Or cdt2 = CDate("12:00:00 AM") Then
@@ -69,10 +74,10 @@ Partial Public Class ReportEssNet
             End If
             t.Close()
             ' A dialog result of 5 ends the step with no report and nothing recorded.
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then POConn.Close() : Exit Function
         Else
             If IsDate(cdt1) = False Or cdt1 = CDate("12:00:00 AM") Or IsDate(cdt2) = False Or cdt2 = CDate("12:00:00 AM") Then
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then POConn.Close() : Exit Function
             End If
         End If
 
@@ -91,6 +96,7 @@ Partial Public Class ReportEssNet
         Call Sk_LoadCusparty(strSQL, 0, gridheader, gencolumn, dispcolumn, 1, POConn, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, RptTitle, "", "", False)
         ' Rejecting the picker exits before any display record is written.
         If SK_FrmCusparty.cbCheckReject.Checked Then
+            POConn.Close()
             Exit Function
         Else
 
@@ -99,6 +105,7 @@ Partial Public Class ReportEssNet
             flg1 = 0
             ' A single row means the grid has no districts to pick from.
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                POConn.Close()
                 Exit Function
             Else
                 For Z = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
