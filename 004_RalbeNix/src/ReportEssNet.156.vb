@@ -123,7 +123,7 @@ Partial Public Class ReportEssNet
         Dim outstandingage1 As String
         Dim outstandingage2 As String
         Dim outstandingage3 As String
-        ' The three limits go into the column headers and into the opening credit bands. For
+        ' The three limits go into the column headers and into the age bands. For
         ' example, limits of 30, 45 and 60 give "30 DAYS", "30-45 DAYS", "45-60 DAYS" and "> 60
         ' DAYS".
         outstandingage1 = RsParameter.Fields("outstandingage1").Value
@@ -219,6 +219,7 @@ Partial Public Class ReportEssNet
                 Else
                     ' A cancel ends the report at once, with no area total row and no log entry.
                     If pmsProcessStatus(MyProcess, "") = True Then
+                        ADOCn.Close()
                         Exit Sub
                     End If
                 End If
@@ -239,6 +240,7 @@ Partial Public Class ReportEssNet
                 pcode = RsParty.Fields("pcode").Value
                 query = "select openingbalance.* from openingbalance " + _
                         "where paid < dramount and type = 'Distribution' and pcode = " + LTrim(Str(pcode)) + " order by [no1]"
+                If Not IsNothing(RsOpeningBalance) AndAlso RsOpeningBalance.State = 1 Then RsOpeningBalance.Close()
                 RsOpeningBalance = Nothing
                 RsOpeningBalance = New ADODB.Recordset
                 RsOpeningBalance.Open(query, ADOCn, ADODB.CursorTypeEnum.adOpenStatic)
@@ -247,12 +249,11 @@ Partial Public Class ReportEssNet
                 If RsOpeningBalance.RecordCount > 0 Then rechecks = rechecks + 1 : RsOpeningBalance.MoveFirst()
                 query = "select openingbalance.* from openingbalance " + _
                         "where paid < cramount and type = 'Credit' and pcode = " + LTrim(Str(pcode)) + " order by date,no1"
+                If Not IsNothing(RsOpeningCredit) AndAlso RsOpeningCredit.State = 1 Then RsOpeningCredit.Close()
                 RsOpeningCredit = Nothing
                 RsOpeningCredit = New ADODB.Recordset
                 RsOpeningCredit.Open(query, ADOCn, ADODB.CursorTypeEnum.adOpenStatic)
-                ' Opening credits are not added to rechecks, so a party whose only open items are
-                ' opening credits is left out of every total.
-                If RsOpeningCredit.RecordCount > 0 Then RsOpeningCredit.MoveFirst()
+                If RsOpeningCredit.RecordCount > 0 Then rechecks = rechecks + 1 : RsOpeningCredit.MoveFirst()
                 'Sale
                 If rPtype = 1 Then
                     If SrName = "" Then
@@ -271,6 +272,7 @@ Partial Public Class ReportEssNet
                                "where paid < gross And (Sale.Cancel Is Null Or Sale.Cancel <> 'Y') and pcode = " + LTrim(Str(pcode)) + " and SeriesName in (" + seriesInList + ") order by [invdate],autoinc"
                     End If
                 End If
+                If Not IsNothing(RsSale) AndAlso RsSale.State = 1 Then RsSale.Close()
                 RsSale = Nothing
                 RsSale = New ADODB.Recordset
                 RsSale.Open(query, ADOCn, ADODB.CursorTypeEnum.adOpenStatic)
@@ -278,6 +280,7 @@ Partial Public Class ReportEssNet
                 'Creditcheck here
                 query = "select credit.* from credit " + _
                           "where paid <> gross and pcode = " + LTrim(Str(pcode)) + " order by [creditdate],val(creditno)"
+                If Not IsNothing(RsCredit) AndAlso RsCredit.State = 1 Then RsCredit.Close()
                 RsCredit = Nothing
                 RsCredit = New ADODB.Recordset
                 RsCredit.Open(query, ADOCn, ADODB.CursorTypeEnum.adOpenStatic)
@@ -290,6 +293,7 @@ Partial Public Class ReportEssNet
                     query = "select transferout.* from transferout " + _
                                 "where paid < gross and pcode = " + LTrim(Str(pcode)) + " Order by [invdate],val(invno)"
                 End If
+                If Not IsNothing(RsTransferOut) AndAlso RsTransferOut.State = 1 Then RsTransferOut.Close()
                 RsTransferOut = Nothing
                 RsTransferOut = New ADODB.Recordset
                 RsTransferOut.Open(query, ADOCn, ADODB.CursorTypeEnum.adOpenStatic)
@@ -297,18 +301,21 @@ Partial Public Class ReportEssNet
                 'MoneyDetail Check
                 query = "select moneydetail.* from moneydetail " + _
                         "where paid < cramount and pcode = " + LTrim(Str(pcode)) + " order by [mdate],val(mno)"
+                If Not IsNothing(RsMoneyDetail) AndAlso RsMoneyDetail.State = 1 Then RsMoneyDetail.Close()
                 RsMoneyDetail = Nothing
                 RsMoneyDetail = New ADODB.Recordset
                 RsMoneyDetail.Open(query, ADOCn, ADODB.CursorTypeEnum.adOpenStatic)
                 If RsMoneyDetail.RecordCount > 0 Then rechecks = rechecks + 1 : RsMoneyDetail.MoveFirst()
                 query = "select journaldetail.* from journaldetail " + _
                         "where (paid < dramount or paid < cramount) and pcode = " + LTrim(Str(pcode)) + " order by [mdate],val(mno)"
+                If Not IsNothing(RsJournaldetail) AndAlso RsJournaldetail.State = 1 Then RsJournaldetail.Close()
                 RsJournaldetail = Nothing
                 RsJournaldetail = New ADODB.Recordset
                 RsJournaldetail.Open(query, ADOCn, ADODB.CursorTypeEnum.adOpenStatic)
                 If RsJournaldetail.RecordCount > 0 Then rechecks = rechecks + 1 : RsJournaldetail.MoveFirst()
                 query = "select mjournaldetail.* from mjournaldetail " + _
                         "where (paid < dramount or paid < cramount) and pcode = " + LTrim(Str(pcode)) + " order by [mdate],val(mno)"
+                If Not IsNothing(RsMJournaldetail) AndAlso RsMJournaldetail.State = 1 Then RsMJournaldetail.Close()
                 RsMJournaldetail = Nothing
                 RsMJournaldetail = New ADODB.Recordset
                 RsMJournaldetail.Open(query, ADOCn, ADODB.CursorTypeEnum.adOpenStatic)
@@ -345,13 +352,13 @@ Partial Public Class ReportEssNet
                         ' than to cdt2, so the same data lands in older bands on later days.
                         sale_amount = DateDiff(DateInterval.Day, RsOpeningBalance.Fields("date").Value, Date.Today)
                         'Writing Heads
-                        If sale_amount <= 30 Then  '0-30days
+                        If sale_amount <= CDbl(outstandingage1) Then
                             ao2 = ao2 + (RsOpeningBalance.Fields("dramount").Value - RsOpeningBalance.Fields("paid").Value)
                             GtCodeA = GtCodeA + (RsOpeningBalance.Fields("dramount").Value - RsOpeningBalance.Fields("paid").Value)
-                        ElseIf sale_amount > 30 And sale_amount <= 45 Then
+                        ElseIf sale_amount > CDbl(outstandingage1) And sale_amount <= CDbl(outstandingage2) Then
                             ao3 = ao3 + (RsOpeningBalance.Fields("dramount").Value - RsOpeningBalance.Fields("paid").Value)
                             GtItemA = GtItemA + (RsOpeningBalance.Fields("dramount").Value - RsOpeningBalance.Fields("paid").Value)
-                        ElseIf sale_amount > 45 And sale_amount <= 60 Then
+                        ElseIf sale_amount > CDbl(outstandingage2) And sale_amount <= CDbl(outstandingage3) Then
                             ao4 = ao4 + (RsOpeningBalance.Fields("dramount").Value - RsOpeningBalance.Fields("paid").Value)
                             AmountR = AmountR + (RsOpeningBalance.Fields("dramount").Value - RsOpeningBalance.Fields("paid").Value)
                         Else
@@ -393,13 +400,13 @@ Partial Public Class ReportEssNet
                             If RsSale.Fields("invdate").Value = tDate Then
                                 sale_amount = 0
                                 sale_amount = DateDiff(DateInterval.Day, RsSale.Fields("invdate").Value, Date.Today)
-                                If sale_amount <= 30 Then
+                                If sale_amount <= CDbl(outstandingage1) Then
                                     ao2 = ao2 + RsSale.Fields("gross").Value - RsSale.Fields("paid").Value
                                     GtCodeA = GtCodeA + RsSale.Fields("gross").Value - RsSale.Fields("paid").Value
-                                ElseIf sale_amount > 30 And sale_amount <= 45 Then
+                                ElseIf sale_amount > CDbl(outstandingage1) And sale_amount <= CDbl(outstandingage2) Then
                                     ao3 = ao3 + RsSale.Fields("gross").Value - RsSale.Fields("paid").Value
                                     GtItemA = GtItemA + RsSale.Fields("gross").Value - RsSale.Fields("paid").Value
-                                ElseIf sale_amount > 45 And sale_amount <= 60 Then
+                                ElseIf sale_amount > CDbl(outstandingage2) And sale_amount <= CDbl(outstandingage3) Then
                                     ao4 = ao4 + RsSale.Fields("gross").Value - RsSale.Fields("paid").Value
                                     AmountR = AmountR + RsSale.Fields("gross").Value - RsSale.Fields("paid").Value
                                 Else
@@ -417,13 +424,13 @@ Partial Public Class ReportEssNet
                             If RsTransferOut.Fields("invdate").Value = tDate Then
                                 sale_amount = 0
                                 sale_amount = DateDiff(DateInterval.Day, RsTransferOut.Fields("invdate").Value, Date.Today)
-                                If sale_amount <= 30 Then
+                                If sale_amount <= CDbl(outstandingage1) Then
                                     ao2 = ao2 + RsTransferOut.Fields("gross").Value - RsTransferOut.Fields("paid").Value
                                     GtCodeA = GtCodeA + RsTransferOut.Fields("gross").Value - RsTransferOut.Fields("paid").Value
-                                ElseIf sale_amount > 30 And sale_amount <= 45 Then
+                                ElseIf sale_amount > CDbl(outstandingage1) And sale_amount <= CDbl(outstandingage2) Then
                                     ao3 = ao3 + RsTransferOut.Fields("gross").Value - RsTransferOut.Fields("paid").Value
                                     GtItemA = GtItemA + RsTransferOut.Fields("gross").Value - RsTransferOut.Fields("paid").Value
-                                ElseIf sale_amount > 45 And sale_amount <= 60 Then
+                                ElseIf sale_amount > CDbl(outstandingage2) And sale_amount <= CDbl(outstandingage3) Then
                                     ao4 = ao4 + RsTransferOut.Fields("gross").Value - RsTransferOut.Fields("paid").Value
                                     AmountR = AmountR + RsTransferOut.Fields("gross").Value - RsTransferOut.Fields("paid").Value
                                 Else
