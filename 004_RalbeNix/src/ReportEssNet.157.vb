@@ -118,6 +118,10 @@ Partial Public Class ReportEssNet
                         ProcId = pmsSetProcess("Please Wait !!! Preparing Report.....", msg1)
                     Else
                         If pmsProcessStatus(ProcId, "") Then
+                            pmsCloseProcess(ProcId)
+                            If Not IsNothing(rsta) AndAlso rsta.State = 1 Then rsta.Close()
+                            If Not IsNothing(rstemp) AndAlso rstemp.State = 1 Then rstemp.Close()
+                            con.Close()
                             Exit Sub
                         End If
                     End If
@@ -155,6 +159,7 @@ Partial Public Class ReportEssNet
                         '-----------------------------dramount-----------------------------
 
                         psname = "select openingbalance.* from openingbalance where paid < dramount and type = 'Distribution' and pcode = " + LTrim(Str(pcode)) + " order by [no1]"
+                        If Not IsNothing(rstemp1) AndAlso rstemp1.State = 1 Then rstemp1.Close()
                         rstemp1 = Nothing
                         rstemp1 = New ADODB.Recordset
                         rstemp1.Open(psname, con, 3)
@@ -164,6 +169,7 @@ Partial Public Class ReportEssNet
                         End If
 
                         psname = "select openingbalance.* from openingbalance where paid < cramount and type = 'Credit' and pcode = " + LTrim(Str(pcode)) + " order by date,no1"
+                        If Not IsNothing(rstemp9) AndAlso rstemp9.State = 1 Then rstemp9.Close()
                         rstemp9 = Nothing
                         rstemp9 = New ADODB.Recordset
                         rstemp9.Open(psname, con, 3)
@@ -182,6 +188,7 @@ Partial Public Class ReportEssNet
                                 psname = "select sale.* from sale where paid < gross  and pcode = " & LTrim(Str(pcode)) + " and SeriesName in (" & SrName & ") order by [invdate],autoinc"
                             End If
                         End If
+                        If Not IsNothing(rstemp4) AndAlso rstemp4.State = 1 Then rstemp4.Close()
                         rstemp4 = Nothing
                         rstemp4 = New ADODB.Recordset
                         rstemp4.Open(psname, con, 3)
@@ -191,6 +198,7 @@ Partial Public Class ReportEssNet
                         End If
 
                         psname = "select credit.* from credit where paid <> gross and pcode = " + LTrim(Str(pcode)) + " order by [creditdate],val(creditno)"
+                        If Not IsNothing(rstemp10) AndAlso rstemp10.State = 1 Then rstemp10.Close()
                         rstemp10 = Nothing
                         rstemp10 = New ADODB.Recordset
                         rstemp10.Open(psname, con, 3)
@@ -204,6 +212,7 @@ Partial Public Class ReportEssNet
                         Else
                             psname = "select transferout.* from transferout where paid < gross and pcode = " + LTrim(Str(pcode)) + " Order by [invdate],val(invno)"
                         End If
+                        If Not IsNothing(rstemp5) AndAlso rstemp5.State = 1 Then rstemp5.Close()
                         rstemp5 = Nothing
                         rstemp5 = New ADODB.Recordset
                         rstemp5.Open(psname, con, 3)
@@ -213,6 +222,7 @@ Partial Public Class ReportEssNet
                         End If
 
                         psname = "select moneydetail.* from moneydetail where paid < cramount and pcode = " + LTrim(Str(pcode)) + " order by [mdate],val(mno)"
+                        If Not IsNothing(rstemp6) AndAlso rstemp6.State = 1 Then rstemp6.Close()
                         rstemp6 = Nothing
                         rstemp6 = New ADODB.Recordset
                         rstemp6.Open(psname, con, 3)
@@ -222,6 +232,7 @@ Partial Public Class ReportEssNet
                         End If
 
                         psname = "select journaldetail.* from journaldetail where (paid < dramount or paid < cramount) and pcode = " + LTrim(Str(pcode)) + " order by [mdate],val(mno)"
+                        If Not IsNothing(rstemp2) AndAlso rstemp2.State = 1 Then rstemp2.Close()
                         rstemp2 = Nothing
                         rstemp2 = New ADODB.Recordset
                         rstemp2.Open(psname, con, 3)
@@ -231,6 +242,7 @@ Partial Public Class ReportEssNet
                         End If
 
                         psname = "select mjournaldetail.* from mjournaldetail where (paid < dramount or paid < cramount) and pcode = " + LTrim(Str(pcode)) + " order by [mdate],val(mno)"
+                        If Not IsNothing(rstemp3) AndAlso rstemp3.State = 1 Then rstemp3.Close()
                         rstemp3 = Nothing
                         rstemp3 = New ADODB.Recordset
                         rstemp3.Open(psname, con, 3)
@@ -268,13 +280,13 @@ Partial Public Class ReportEssNet
                                 days1 = 0
                                 days1 = DateDiff(DateInterval.Day, rstemp1.Fields("date").Value, Date.Today)
 
-                                If days1 <= 30 Then
+                                If days1 <= CDbl(fistage1) Then
                                     FinAmt2 = FinAmt2 + (rstemp1.Fields("dramount").Value - rstemp1.Fields("paid").Value)
                                     ageamt2 = ageamt2 + (rstemp1.Fields("dramount").Value - rstemp1.Fields("paid").Value)
-                                ElseIf days1 > 30 And days1 <= 45 Then
+                                ElseIf days1 > CDbl(fistage1) And days1 <= CDbl(fistage2) Then
                                     FinAmt3 = FinAmt3 + (rstemp1.Fields("dramount").Value - rstemp1.Fields("paid").Value)
                                     ageamt3 = ageamt3 + (rstemp1.Fields("dramount").Value - rstemp1.Fields("paid").Value)
-                                ElseIf days1 > 45 And days1 <= 60 Then
+                                ElseIf days1 > CDbl(fistage2) And days1 <= CDbl(fistage3) Then
                                     FinAmt4 = FinAmt4 + (rstemp1.Fields("dramount").Value - rstemp1.Fields("paid").Value)
                                     ageamt4 = ageamt4 + (rstemp1.Fields("dramount").Value - rstemp1.Fields("paid").Value)
                                 Else
@@ -317,13 +329,13 @@ Partial Public Class ReportEssNet
                                         days1 = 0
                                         days1 = DateDiff(DateInterval.Day, rstemp4.Fields("invdate").Value, Date.Today)
 
-                                        If days1 <= 30 Then
+                                        If days1 <= CDbl(fistage1) Then
                                             FinAmt2 = FinAmt2 + rstemp4.Fields("gross").Value - rstemp4.Fields("paid").Value
                                             ageamt2 = ageamt2 + rstemp4.Fields("gross").Value - rstemp4.Fields("paid").Value
-                                        ElseIf days1 > 30 And days1 <= 45 Then
+                                        ElseIf days1 > CDbl(fistage1) And days1 <= CDbl(fistage2) Then
                                             FinAmt3 = FinAmt3 + rstemp4.Fields("gross").Value - rstemp4.Fields("paid").Value
                                             ageamt3 = ageamt3 + rstemp4.Fields("gross").Value - rstemp4.Fields("paid").Value
-                                        ElseIf days1 > 45 And days1 <= 60 Then
+                                        ElseIf days1 > CDbl(fistage2) And days1 <= CDbl(fistage3) Then
                                             FinAmt4 = FinAmt4 + rstemp4.Fields("gross").Value - rstemp4.Fields("paid").Value
                                             ageamt4 = ageamt4 + rstemp4.Fields("gross").Value - rstemp4.Fields("paid").Value
                                         Else
@@ -342,13 +354,13 @@ Partial Public Class ReportEssNet
                                         Dim days1 As Double
                                         days1 = 0
                                         days1 = DateDiff(DateInterval.Day, rstemp5.Fields("invdate").Value, Date.Today)
-                                        If days1 <= 30 Then
+                                        If days1 <= CDbl(fistage1) Then
                                             FinAmt2 = FinAmt2 + rstemp5.Fields("gross").Value - rstemp5.Fields("paid").Value
                                             ageamt2 = ageamt2 + rstemp5.Fields("gross").Value - rstemp5.Fields("paid").Value
-                                        ElseIf days1 > 30 And days1 <= 45 Then
+                                        ElseIf days1 > CDbl(fistage1) And days1 <= CDbl(fistage2) Then
                                             FinAmt3 = FinAmt3 + rstemp5.Fields("gross").Value - rstemp5.Fields("paid").Value
                                             ageamt3 = ageamt3 + rstemp5.Fields("gross").Value - rstemp5.Fields("paid").Value
-                                        ElseIf days1 > 45 And days1 <= 60 Then
+                                        ElseIf days1 > CDbl(fistage2) And days1 <= CDbl(fistage3) Then
                                             FinAmt4 = FinAmt4 + rstemp5.Fields("gross").Value - rstemp5.Fields("paid").Value
                                             ageamt4 = ageamt4 + rstemp5.Fields("gross").Value - rstemp5.Fields("paid").Value
                                         Else
