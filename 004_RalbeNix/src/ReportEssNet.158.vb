@@ -54,7 +54,7 @@ Partial Public Class ReportEssNet
         rs1 = Nothing
         rs1 = New ADODB.Recordset
         ' The first row of the parameter table supplies the age limits op1 to op3 used for the
-        ' column headings and for credit opening balances.
+        ' column headings and for the age buckets.
         rs1.Open("select * from parameter", p_cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
 
         du1 = 0
@@ -148,12 +148,15 @@ Partial Public Class ReportEssNet
                     msg1 = "OutStandingAge Wise, ALL HQtr From : " & Format(cdt1, "dd/MM/yy") & " To " & Format(cdt2, "dd/MM/yy")
                     ' AbsolutePosition is 1-based, so the first area opens the progress window.
                     ' Each later area asks pmsProcessStatus, and a True result leaves the routine
-                    ' at once. That exit skips the closing, logging and cleanup steps at the end.
+                    ' at once. That exit closes the progress window and the connection, and skips
+                    ' the logging at the end.
                     If Val(prg) = 1 Then
                         eq = pmsSetProcess("Please Wait !!! Preparing Report....." _
                                             , msg1)
                     Else
                         If pmsProcessStatus(eq, "") = True Then
+                            pmsCloseProcess(eq)
+                            p_cn.Close()
                             Exit Sub
 
                         End If
@@ -188,6 +191,7 @@ Partial Public Class ReportEssNet
                         ' Only opening balances of type 'Distribution' that still have an unpaid
                         ' debit are taken.
                         sele1 = "select openingbalance.* from openingbalance where paid < dramount and type = 'Distribution' and pcode = " & LTrim(Str(p_pcode)) & " order by [no1]"
+                        If Not IsNothing(rs2) AndAlso rs2.State = ADODB.ObjectStateEnum.adStateOpen Then rs2.Close()
                         rs2 = Nothing
                         rs2 = New ADODB.Recordset
                         rs2.Open(sele1, p_cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
@@ -198,16 +202,19 @@ Partial Public Class ReportEssNet
 
 
                         sele1 = "select openingbalance.* from openingbalance where paid < cramount and type = 'Credit' and pcode = " & LTrim(Str(p_pcode)) & " order by date,no1"
+                        If Not IsNothing(rs7) AndAlso rs7.State = ADODB.ObjectStateEnum.adStateOpen Then rs7.Close()
                         rs7 = Nothing
                         rs7 = New ADODB.Recordset
                         rs7.Open(sele1, p_cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
                         If rs7.RecordCount > 0 Then
+                            ltb = ltb + 1
                             rs7.MoveFirst()
                         End If
 
                         ' A null Cancel would make Cancel <> 'Y' unknown in SQL, so null is tested
                         ' on its own to keep those invoices in.
                         sele1 = "select sale.* from sale where paid < gross And (Sale.Cancel Is Null Or Sale.Cancel <> 'Y') and pcode = " & LTrim(Str(p_pcode)) & " order by [invdate],autoinc"
+                        If Not IsNothing(rsd) AndAlso rsd.State = ADODB.ObjectStateEnum.adStateOpen Then rsd.Close()
                         rsd = Nothing
                         rsd = New ADODB.Recordset
                         rsd.Open(sele1, p_cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
@@ -219,6 +226,7 @@ Partial Public Class ReportEssNet
                         ' Credit notes are picked by paid <> gross, unlike the other documents,
                         ' which use paid < amount.
                         sele1 = "select credit.* from credit where paid <> gross and pcode = " & LTrim(Str(p_pcode)) & " order by [creditdate],val(creditno)"
+                        If Not IsNothing(rsh) AndAlso rsh.State = ADODB.ObjectStateEnum.adStateOpen Then rsh.Close()
                         rsh = Nothing
                         rsh = New ADODB.Recordset
                         rsh.Open(sele1, p_cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
@@ -228,6 +236,7 @@ Partial Public Class ReportEssNet
                         End If
 
                         sele1 = "select transferout.* from transferout where paid < gross and pcode = " & LTrim(Str(p_pcode)) & " Order by [invdate],val(invno)"
+                        If Not IsNothing(rs3) AndAlso rs3.State = ADODB.ObjectStateEnum.adStateOpen Then rs3.Close()
                         rs3 = Nothing
                         rs3 = New ADODB.Recordset
                         rs3.Open(sele1, p_cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
@@ -237,6 +246,7 @@ Partial Public Class ReportEssNet
                         End If
 
                         sele1 = "select moneydetail.* from moneydetail where paid < cramount and pcode = " & LTrim(Str(p_pcode)) & " order by [mdate],val(mno)"
+                        If Not IsNothing(rsa) AndAlso rsa.State = ADODB.ObjectStateEnum.adStateOpen Then rsa.Close()
                         rsa = Nothing
                         rsa = New ADODB.Recordset
                         rsa.Open(sele1, p_cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
@@ -247,6 +257,7 @@ Partial Public Class ReportEssNet
 
                         ' Journal rows are taken when either side is not fully paid.
                         sele1 = "select journaldetail.* from journaldetail where (paid < dramount or paid < cramount) and pcode = " & LTrim(Str(p_pcode)) & " order by [mdate],val(mno)"
+                        If Not IsNothing(rs8) AndAlso rs8.State = ADODB.ObjectStateEnum.adStateOpen Then rs8.Close()
                         rs8 = Nothing
                         rs8 = New ADODB.Recordset
                         rs8.Open(sele1, p_cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
@@ -256,6 +267,7 @@ Partial Public Class ReportEssNet
                         End If
 
                         sele1 = "select mjournaldetail.* from mjournaldetail where (paid < dramount or paid < cramount) and pcode = " & LTrim(Str(p_pcode)) & " order by [mdate],val(mno)"
+                        If Not IsNothing(rsb) AndAlso rsb.State = ADODB.ObjectStateEnum.adStateOpen Then rsb.Close()
                         rsb = Nothing
                         rsb = New ADODB.Recordset
                         rsb.Open(sele1, p_cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
@@ -264,8 +276,8 @@ Partial Public Class ReportEssNet
                             rsb.MoveFirst()
                         End If
 
-                        ' ltb counts how many of the document recordsets, other than rs7, returned
-                        ' rows. At zero the party adds nothing to the HQ or area figures.
+                        ' ltb counts how many of the document recordsets returned rows. At zero the
+                        ' party adds nothing to the HQ or area figures.
                         If ltb > 0 Then
                             If rsd.RecordCount > 0 Then rsd.MoveFirst()
                             If rsa.RecordCount > 0 Then rsa.MoveFirst()
@@ -273,10 +285,10 @@ Partial Public Class ReportEssNet
                             ' Every party restarts the day walk at cdt1.
                             postdate = cdt1
 
-                            outstandingage1 = 0  ''<30
-                            outstandingage2 = 0            '>30 <=45
-                            outstandingage3 = 0            '>45 <=60
-                            outstandingage4 = 0            '>60
+                            outstandingage1 = 0
+                            outstandingage2 = 0
+                            outstandingage3 = 0
+                            outstandingage4 = 0
                             wramount = 0
                             Dim k_name As String
                             k_name = ""
@@ -295,13 +307,13 @@ Partial Public Class ReportEssNet
 
                                 diff = 0
                                 diff = DateDiff(DateInterval.Day, CDate(rs2.Fields("date").Value), Date.Today)
-                                If diff <= 30 Then
+                                If diff <= op1 Then
                                     outstandingage1 = outstandingage1 + (rs2.Fields("dramount").Value - rs2.Fields("paid").Value)
                                     du1 = du1 + (rs2.Fields("dramount").Value - rs2.Fields("paid").Value)
-                                ElseIf diff > 30 And diff <= 45 Then
+                                ElseIf diff > op1 And diff <= op2 Then
                                     outstandingage2 = outstandingage2 + (rs2.Fields("dramount").Value - rs2.Fields("paid").Value)
                                     du2 = du2 + (rs2.Fields("dramount").Value - rs2.Fields("paid").Value)
-                                ElseIf diff > 45 And diff <= 60 Then
+                                ElseIf diff > op2 And diff <= op3 Then
                                     outstandingage3 = outstandingage3 + (rs2.Fields("dramount").Value - rs2.Fields("paid").Value)
                                     du3 = du3 + (rs2.Fields("dramount").Value - rs2.Fields("paid").Value)
                                 Else
@@ -359,13 +371,13 @@ Partial Public Class ReportEssNet
                                         ' dated 40 days before today falls in the second bucket
                                         ' whatever range was chosen.
                                         diff = DateDiff(DateInterval.Day, CDate(rsd.Fields("invdate").Value), Date.Today)
-                                        If diff <= 30 Then
+                                        If diff <= op1 Then
                                             outstandingage1 = outstandingage1 + rsd.Fields("gross").Value - rsd.Fields("paid").Value
                                             du1 = du1 + rsd.Fields("gross").Value - rsd.Fields("paid").Value
-                                        ElseIf diff > 30 And diff <= 45 Then
+                                        ElseIf diff > op1 And diff <= op2 Then
                                             outstandingage2 = outstandingage2 + rsd.Fields("gross").Value - rsd.Fields("paid").Value
                                             du2 = du2 + rsd.Fields("gross").Value - rsd.Fields("paid").Value
-                                        ElseIf diff > 45 And diff <= 60 Then
+                                        ElseIf diff > op2 And diff <= op3 Then
                                             outstandingage3 = outstandingage3 + rsd.Fields("gross").Value - rsd.Fields("paid").Value
                                             du3 = du3 + rsd.Fields("gross").Value - rsd.Fields("paid").Value
                                         Else
@@ -384,13 +396,13 @@ Partial Public Class ReportEssNet
                                     If rs3.Fields("invdate").Value = postdate Then
                                         diff = 0
                                         diff = DateDiff(DateInterval.Day, CDate(rs3.Fields("invdate").Value), Date.Today)
-                                        If diff <= 30 Then
+                                        If diff <= op1 Then
                                             outstandingage1 = outstandingage1 + rs3.Fields("gross").Value - rs3.Fields("paid").Value
                                             du1 = du1 + rs3.Fields("gross").Value - rs3.Fields("paid").Value
-                                        ElseIf diff > 30 And diff <= 45 Then
+                                        ElseIf diff > op1 And diff <= op2 Then
                                             outstandingage2 = outstandingage2 + rs3.Fields("gross").Value - rs3.Fields("paid").Value
                                             du2 = du2 + rs3.Fields("gross").Value - rs3.Fields("paid").Value
-                                        ElseIf diff > 45 And diff <= 60 Then
+                                        ElseIf diff > op2 And diff <= op3 Then
                                             outstandingage3 = outstandingage3 + rs3.Fields("gross").Value - rs3.Fields("paid").Value
                                             du3 = du3 + rs3.Fields("gross").Value - rs3.Fields("paid").Value
                                         Else
@@ -629,6 +641,7 @@ Partial Public Class ReportEssNet
                 .MSHFlexGrid1.col = 5
                 .MSHFlexGrid1.cellbackcolor = Color.Yellow
                 .MSHFlexGrid1.set_TextMatrix(mr, 5, Format(du5, "########0.00"))
+                mr = mr + 1
 
                 rs4.MoveNext()
                 ' The area totals are cleared only after they are written, so each area row holds
