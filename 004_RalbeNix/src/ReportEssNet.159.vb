@@ -47,11 +47,13 @@ Partial Public Class ReportEssNet
 
             ' A dialog result of 5 ends the report without any output.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                mcn1.Close()
                 Exit Function
             End If
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    mcn1.Close()
                     Exit Function
                 End If
             End If
@@ -77,6 +79,7 @@ Partial Public Class ReportEssNet
         dlgtitle = "Select Purchase OR Sale Wise Report"
         Call SK_LoadCusparty(SK_SQL, 1, SKstr1, SKstr2, SKstr3, 2, mcn1, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, dlgtitle, "", "", False)
         If Sk_ModCusparty.SK_FrmCusparty.cbCheckReject.Checked = True Then
+            mcn1.Close()
             Exit Function
         Else
             ' Row 1 wins if both rows are ticked. If neither is ticked, sgrp stays empty and the
@@ -95,7 +98,7 @@ Partial Public Class ReportEssNet
                 ' invoice date. A non-date invoice date falls back to the entry date. Transfers-in
                 ' match on Sdate only, and UNION drops duplicate group names.
                 SK_SQL1 = "Select Distinct Product.Groupname As Grp From Product ,Purchasedetail,Purchase Where Purchase.Sno = Purchasedetail.Sno And Purchasedetail.Pno1 = Product.pno1 And (Purchase.Sdate between #" & frmdate & "# And #" & todate & "# Or IIf(IsDate(Purchase.Invdate), Purchase.Invdate, Purchase.Sdate) between #" & frmdate & "# And #" & todate & "#)  Union Select Distinct Product.Groupname As Grp From Product ,transferIndetail,transferIn Where transferIn.Sno = transferIndetail.Sno And transferIndetail.Pno1 = Product.pno1 And transferIn.Sdate between #" & frmdate & "# And #" & todate & "#"
-            ElseIf sgrp = "Sale" Then
+            Else
                 SK_SQL = "|SL|SALE, TRANSFEROUT"
                 SK_SQL1 = "Select Distinct Product.Groupname As Grp From Product ,Saledetail,Sale Where Sale.Invno = Saledetail.Invno And Saledetail.Pno1 = Product.pno1 And Sale.Invdate between #" & frmdate & "# And #" & todate & "#  Union Select Distinct Product.Groupname As Grp From Product ,transferoutdetail,transferout Where transferout.Invno = transferoutdetail.Invno And transferoutdetail.Pno1 = Product.pno1 And transferout.Invdate between #" & frmdate & "# And #" & todate & "#"
             End If
@@ -112,10 +115,11 @@ Partial Public Class ReportEssNet
             End If
 
             If Sk_ModCusparty.SK_FrmCusparty.cbCheckReject.Checked = True Then
+                mcn1.Close()
                 Exit Function
             End If
             ' One row means only the header row, so there are no groups to pick.
-            If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+            If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then mcn1.Close() : Exit Function
             Dim Sk_Fdt As Date = cdt1
             entrygrp = "ENTRY"
             If sgrp = "Purchase" Then
@@ -162,6 +166,7 @@ Partial Public Class ReportEssNet
 #Region "Over Selection"
             Sk_Cnt = 0
             If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+                mcn1.Close()
                 Exit Function
             Else
                 ' Builds a quoted, comma-separated list from column 2 of the ticked rows. For
@@ -169,9 +174,9 @@ Partial Public Class ReportEssNet
                 For Sk_tmp1 = 1 To Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid2.Rows - 1
                     If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid2.TextMatrix(Sk_tmp1, 1) = 1 Then
                         If SKstr6 = "" Then
-                            SKstr6 = "'" & Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid2.TextMatrix(Sk_tmp1, 2) & "'"
+                            SKstr6 = "'" & Replace(Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid2.TextMatrix(Sk_tmp1, 2), "'", "''") & "'"
                         Else
-                            SKstr6 = SKstr6 & "," & "'" & Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid2.TextMatrix(Sk_tmp1, 2) & "'"
+                            SKstr6 = SKstr6 & "," & "'" & Replace(Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid2.TextMatrix(Sk_tmp1, 2), "'", "''") & "'"
                         End If
                         Sk_tmp = Sk_tmp + 1
                         Sk_Cnt = Sk_Cnt + 1
@@ -181,14 +186,14 @@ Partial Public Class ReportEssNet
                 If Sk_Cnt = 0 Then
                     For Sk_tmp1 = 1 To Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid2.Rows - 1
                         If SKstr6 = "" Then
-                            SKstr6 = "'" & Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid2.TextMatrix(Sk_tmp1, 2) & "'"
+                            SKstr6 = "'" & Replace(Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid2.TextMatrix(Sk_tmp1, 2), "'", "''") & "'"
                         Else
-                            SKstr6 = SKstr6 & "," & "'" & Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid2.TextMatrix(Sk_tmp1, 2) & "'"
+                            SKstr6 = SKstr6 & "," & "'" & Replace(Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid2.TextMatrix(Sk_tmp1, 2), "'", "''") & "'"
                         End If
                         Sk_tmp = Sk_tmp + 1
                     Next
                 End If
-                If SKstr6 = "" Then Exit Function
+                If SKstr6 = "" Then mcn1.Close() : Exit Function
             End If
 #End Region
 
@@ -213,6 +218,7 @@ Partial Public Class ReportEssNet
             ' The record is already written when this exit is taken, but no report runs and
             ' Nothing is returned.
             If SKstr6 = "''" Then
+                mcn1.Close()
                 Exit Function
             End If
             Call SK_PurchSaleReportGrpProduct(myform, constring, frmdate, todate, cdt1, cdt2, sgrp, SKstr6, headtitle, Sk_Str11, chkdate, LoginOperator, RptMenuPath, RptLegend, letterformat, entrygrp)
