@@ -11,9 +11,8 @@ Partial Public Class ReportEssNet
     ''' </summary>
     Function SaleReportBillAll_Main(ByVal myform As Object, ByVal constring As String, ByVal UseReportDateUniv As Object, ByVal cddt1 As Date, ByVal cddt2 As Date, _
                                   ByVal DispStack As Object, ByVal DispRecord(,) As Object, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
-        ' Errors do not stop the run; a failed step leaves its values as they were and execution
-        ' carries on.
-        On Error Resume Next
+        ' An error stops the run; the connection is closed and the error is passed to the caller.
+        On Error GoTo ErrorHandler
         Dim PLogErr As New clsPmsErrorLog
 
         Dim CompanyName As String
@@ -61,10 +60,10 @@ Partial Public Class ReportEssNet
             End If
             rsacountingdate.Close()
             ' A return of 5 from the date dialog ends the run with no report.
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then cnncompname.Close() : Exit Function
         Else
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then cnncompname.Close() : Exit Function
             End If
         End If
 
@@ -86,12 +85,13 @@ Partial Public Class ReportEssNet
         Dim caption As String = "Select Invoice Type Sale Report"
         Sk_LoadCusparty(header, 1, headertitle, headerwidth2, headerwidth, 1, cnncompname, 0, "", "Show Additional Detail", option3, 1, option3title, "2300", headerwidth, 1, cnncompname, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, caption, "", "", False)
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            cnncompname.Close()
             Exit Function
         End If
         Dim rptrptopt As Integer
 
         ' Only the header row means there are no sale types to choose from.
-        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then cnncompname.Close() : Exit Function
         ' And binds tighter than Or, so Sale and Transferout both ticked or both unticked give 3,
         ' Sale alone gives 1, and Transferout alone gives 2.
         If SK_FrmCusparty.MSHFlexGrid1.TextMatrix(1, 1) = 1 And SK_FrmCusparty.MSHFlexGrid1.TextMatrix(2, 1) = 1 Or SK_FrmCusparty.MSHFlexGrid1.TextMatrix(1, 1) = 0 And SK_FrmCusparty.MSHFlexGrid1.TextMatrix(2, 1) = 0 Then
@@ -184,9 +184,9 @@ Partial Public Class ReportEssNet
             DispRecord(DispStack, 12) = CStr(rptshowcollectiondtl)
             DispRecord(DispStack, 13) = rptshowonlycashbill
             DispRecord(DispStack, 14) = rptshowonlycreditbill
-            DispRecord(DispStack, 15) = CBool(LoginOperator)
-            DispRecord(DispStack, 16) = CBool(RptMenuPath)
-            DispRecord(DispStack, 17) = CBool(RptLegend)
+            DispRecord(DispStack, 15) = LoginOperator
+            DispRecord(DispStack, 16) = RptMenuPath
+            DispRecord(DispStack, 17) = RptLegend
             DispRecord(DispStack, 18) = showinv1
 
 
@@ -229,6 +229,11 @@ Partial Public Class ReportEssNet
         retval11.Add("1", DispStack)
         retval11.Add("2", DispRecord)
         Return retval11
+
+ErrorHandler:
+        Dim handlerEx As Exception = Err.GetException()
+        If cnncompname.State <> ObjectStateEnum.adStateClosed Then cnncompname.Close()
+        Throw handlerEx
 
     End Function
 End Class
