@@ -94,6 +94,9 @@ Partial Public Class ReportEssNet
                         loopid = pmsSetProcess("Please Wait !!! Preparing Report.....", versionvalue)
                     Else
                         If pmsProcessStatus(loopid, "") = True Then
+                            rs_Report.Close()
+                            dbConn16.Close()
+                            pmsCloseProcess(loopid)
                             Exit Sub
                         End If
                     End If
