@@ -39,11 +39,13 @@ Partial Public Class ReportEssNet
             ors.Close()
             ' A return of 5 ends the report without output.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                oconn.Close()
                 Exit Function
             End If
         Else
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    oconn.Close()
                     Exit Function
                 End If
             End If
@@ -85,6 +87,7 @@ Partial Public Class ReportEssNet
         Call sk_LoadCusparty(tables3, 1, fields3, WidthValue3, PrimaryKey3, 1, oconn, 0, "", refcaption, InitialValue3, 1, fields3, WidthValue3, PrimaryKey3, 2, oconn, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select The Range", "", "", False)
 
         If SK_FrmCusparty.cbCheckReject.Checked Then
+            oconn.Close()
             Exit Function
         End If
 
@@ -93,6 +96,7 @@ Partial Public Class ReportEssNet
         Dim dn As Integer
         ' A grid with a single row holds only the header, so there is nothing to read.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            oconn.Close()
             Exit Function
         End If
         ' Column 1 holds 1 for a ticked row. The first grid's rows fill db1, db2 and da30 in that
@@ -143,10 +147,12 @@ Partial Public Class ReportEssNet
             Call sk_LoadCusparty(strsql, 0, Captions3, WidthValue3, PrimaryKey3, 1, oconn, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select The Range", "", "", False)
 
             If SK_FrmCusparty.cbCheckReject.Checked Then
+                oconn.Close()
                 Exit Function
             End If
             dn = 0
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                oconn.Close()
                 Exit Function
             End If
             ' Column 3 holds the pcode. Ticked rows are joined with commas, for example "S01,S04".
