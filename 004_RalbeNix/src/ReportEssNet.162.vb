@@ -48,12 +48,14 @@ Partial Public Class ReportEssNet
             rstconfig.Close()
             Dim CallDateDialog2 = Sk_CallDateDialog(constring, 0)
             If CallDateDialog2 = 5 Then
+                db.Close()
                 Exit Function
             End If
         Else
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
                 Dim CallDateDialog1 = Sk_CallDateDialog(constring, 0)
                 If CallDateDialog1 = 5 Then
+                    db.Close()
                     Exit Function
                 End If
             End If
@@ -75,6 +77,7 @@ Partial Public Class ReportEssNet
 
         'Checking that User is not viwing the report which another is processing 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            db.Close()
             Exit Function
         End If
         'Checking ends
@@ -84,6 +87,7 @@ Partial Public Class ReportEssNet
         ' A single row is only the header, so with no districts listed nothing is recorded or
         ' built.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            db.Close()
             Exit Function
         Else
             For I = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
@@ -114,6 +118,7 @@ Partial Public Class ReportEssNet
         End If
         ' Exiting here leaves the navigation stack untouched, because the push comes after.
         If _CusPartyList = "" Then
+            db.Close()
             Exit Function
         End If
 
