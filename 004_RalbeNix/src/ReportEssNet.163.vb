@@ -44,7 +44,7 @@ Partial Public Class ReportEssNet
         Dim sno As Long
         Dim we As Long
         Dim amount As Double
-        Dim recamt As Double
+        Dim recamt As String
         Dim procStatus As Boolean
         Dim pid1 As Long
         Dim progressMsg As String
@@ -166,7 +166,13 @@ Partial Public Class ReportEssNet
                     mih = pmsSetProcess("Please Wait !!! Preparing Report.....", progressMsg)
                 Else
                     procStatus = pmsProcessStatus(mih, "")
-                    If procStatus = True Then Exit Sub
+                    If procStatus = True Then
+                        Call pmsCloseProcess(mih)
+                        If rsSale.State = 1 Then rsSale.Close()
+                        If rsdistrict.State = 1 Then rsdistrict.Close()
+                        cn.Close()
+                        Exit Sub
+                    End If
                 End If
                 progressMsg = "Gathering Information....."
                 t = rsdistrict.Fields("districtno").Value
@@ -193,9 +199,10 @@ Partial Public Class ReportEssNet
                         myform.MSHFlexGrid1.set_TextMatrix(Cmn, 0, Format(rsSale.Fields("mdate").Value, "dd/MM/yy"))
                         myform.MSHFlexGrid1.set_TextMatrix(Cmn, 1, rsSale.Fields("pname").Value)
 
-                        recamt = rsSale.Fields("mno").Value
+                        recamt = rsSale.Fields("mno").Value & ""
 
                         insertstr = "select sum(dramount) as qa from moneydetail where (mdate between # " & p_Dt1 & "# And # " & p_Dt2 & "#  And (pcode in (select party.pcode from party where (accounttype=16 Or accounttype=17)) And mno='" & VB.LTrim(VB.RTrim(recamt)) & "'))"
+                        If Not IsNothing(rs) AndAlso rs.State = 1 Then rs.Close()
                         rs = Nothing
                         rs = New ADODB.Recordset
                         rs.Open(insertstr, cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
@@ -237,6 +244,7 @@ Partial Public Class ReportEssNet
                             FField = ""
 
                             insertstr = "select adjustvalue.* from adjustvalue where ((tono ='" & VB.LTrim(VB.RTrim(recamt)) & "' and type=11) or (fromno ='" & VB.LTrim(VB.RTrim(recamt)) & "' and type=15)) order by orderby"
+                            If Not IsNothing(rsingl) AndAlso rsingl.State = 1 Then rsingl.Close()
                             rsingl = Nothing
                             rsingl = New ADODB.Recordset
                             rsingl.Open(insertstr, cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
@@ -256,6 +264,7 @@ Partial Public Class ReportEssNet
                                         tno = rsingl.Fields("fromno").Value
                                         insertstr = "select openingbalance.* from openingbalance where no1='" & VB.LTrim(VB.RTrim(tno)) & "' and type='Distribution'"
 
+                                        If Not IsNothing(rsOpBal) AndAlso rsOpBal.State = 1 Then rsOpBal.Close()
                                         rsOpBal = Nothing
                                         rsOpBal = New ADODB.Recordset
                                         rsOpBal.Open(insertstr, cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
@@ -269,6 +278,7 @@ Partial Public Class ReportEssNet
                                             F = F & SaleReportWord & VB.LTrim(VB.RTrim(rsingl.Fields("fromno").Value))
                                             insertstr = "SELECT SALE.* FROM SALE WHERE SALE.INVNO='" & Replace(rsingl.Fields("fromno").Value & "", "'", "''") & "'"
 
+                                            If Not IsNothing(rsDis) AndAlso rsDis.State = 1 Then rsDis.Close()
                                             rsDis = Nothing
                                             rsDis = New ADODB.Recordset
                                             rsDis.Open(insertstr, cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
@@ -281,6 +291,7 @@ Partial Public Class ReportEssNet
                                                 F = F & ToutReportWord & VB.LTrim(VB.RTrim(rsingl.Fields("fromno").Value))
                                                 insertstr = "SELECT TRANSFEROUT.* FROM TRANSFEROUT WHERE TRANSFEROUT.INVNO='" & Replace(rsingl.Fields("fromno").Value & "", "'", "''") & "'"
 
+                                                If Not IsNothing(rsDis) AndAlso rsDis.State = 1 Then rsDis.Close()
                                                 rsDis = Nothing
                                                 rsDis = New ADODB.Recordset
                                                 rsDis.Open(insertstr, cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
@@ -310,6 +321,7 @@ Partial Public Class ReportEssNet
                                             tno = rsingl.Fields("tono").Value
 
                                             insertstr = "select openingbalance.* from openingbalance where no1='" & VB.LTrim(VB.RTrim(tno)) & "' and type='Distribution'"
+                                            If Not IsNothing(rsOpBal) AndAlso rsOpBal.State = 1 Then rsOpBal.Close()
                                             rsOpBal = Nothing
                                             rsOpBal = New ADODB.Recordset
                                             rsOpBal.Open(insertstr, cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
@@ -322,6 +334,7 @@ Partial Public Class ReportEssNet
                                             If UCase(rsingl.Fields("totype").Value) = UCase("Distribution") Then
                                                 F = F & SaleReportWord & VB.LTrim(VB.RTrim(rsingl.Fields("tono").Value))
                                                 insertstr = "SELECT SALE.* FROM SALE WHERE SALE.INVNO='" & Replace(rsingl.Fields("tono").Value & "", "'", "''") & "'"
+                                                If Not IsNothing(rsDis) AndAlso rsDis.State = 1 Then rsDis.Close()
                                                 rsDis = Nothing
                                                 rsDis = New ADODB.Recordset
                                                 rsDis.Open(insertstr, cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
@@ -333,6 +346,7 @@ Partial Public Class ReportEssNet
                                                 If UCase(rsingl.Fields("totype").Value) = UCase("TRANSFEROUT") Then
                                                     F = F & ToutReportWord & VB.LTrim(VB.RTrim(rsingl.Fields("tono").Value))
                                                     insertstr = "SELECT TRANSFEROUT.* FROM TRANSFEROUT WHERE TRANSFEROUT.INVNO='" & Replace(rsingl.Fields("tono").Value & "", "'", "''") & "'"
+                                                    If Not IsNothing(rsDis) AndAlso rsDis.State = 1 Then rsDis.Close()
                                                     rsDis = Nothing
                                                     rsDis = New ADODB.Recordset
                                                     rsDis.Open(insertstr, cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
@@ -365,6 +379,7 @@ Partial Public Class ReportEssNet
                             myform.MSHFlexGrid1.set_TextMatrix(Cmn, 10, rsSale.Fields("narration").Value)
                         End If
                         insertstr = "select moneydetail.*,PARTY.PNAME from (moneydetail LEFT JOIN PARTY ON PARTY.PCODE=MONEYDETAIL.PCODE) where (mno ='" & VB.LTrim(VB.RTrim(recamt)) & "' and moneydetail.pcode in (select party.pcode from party where accounttype=17))"
+                        If Not IsNothing(rsdis) AndAlso rsdis.State = 1 Then rsdis.Close()
                         rsdis = Nothing
                         rsdis = New ADODB.Recordset
                         rsdis.Open(insertstr, cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
