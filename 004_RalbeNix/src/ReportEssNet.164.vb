@@ -72,6 +72,8 @@ Partial Public Class ReportEssNet
 
         ' When the reject box is ticked, nothing is recorded or shown.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            SK_FrmCusparty.Close()
+            GenTable.Close()
         Else
             ' One row means only the header row, so there is no company to choose.
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
