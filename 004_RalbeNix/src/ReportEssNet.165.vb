@@ -71,6 +71,7 @@ Partial Public Class ReportEssNet
         ' the run stops before the grid is touched.
         If R_Col = 0 Then
             MsgBox("No. Of Columns Not Defined ???", MsgBoxStyle.Information)
+            MyConn.Close()
             Exit Sub
         End If
 
@@ -177,6 +178,10 @@ Partial Public Class ReportEssNet
                 s = pmsSetProcess("Please Wait !!! Preparing Report.....", V_Name)
             Else
                 If pmsProcessStatus(s, "") = True Then
+                    Call pmsCloseProcess(s)
+                    If RSet1.State = ObjectStateEnum.adStateOpen Then RSet1.Close()
+                    If RSet.State = ObjectStateEnum.adStateOpen Then RSet.Close()
+                    MyConn.Close()
                     Exit Sub
                 End If
             End If
@@ -203,13 +208,14 @@ Partial Public Class ReportEssNet
                 myform.MSHFlexGrid1.CellBackColor = System.Drawing.Color.Yellow
 
                 Dim C As Integer = 7
+                P_PRODUCT = ""
 
                 Do While Not RSet1.EOF
 
                     I_PRODUCT = RSet1.Fields("Product").Value
 
                     ' A new product is detected by a case-insensitive change of name from the
-                    ' previous row. P_PRODUCT carries over between companies.
+                    ' previous row. P_PRODUCT is reset for each company.
                     If (UCase(I_PRODUCT) <> UCase(P_PRODUCT)) Then
 
                         RowNo = myform.MSHFlexGrid1.Rows()
