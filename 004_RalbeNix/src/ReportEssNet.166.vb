@@ -31,6 +31,7 @@ Partial Public Class ReportEssNet
         Dim debug1 As New clsPmsErrorLog
         Dim con As New ADODB.Connection
         con.Open(constring)
+        If con.State <> 1 Then GoTo ExitPath
         myform.mshflexgrid1.rows = 0
         myform.mshflexgrid1.set_cols(0)
         myform.Label3.Text = ""
@@ -44,6 +45,7 @@ Partial Public Class ReportEssNet
             Dim pvarstring_cmp As String
             pvarstring_cmp = "SELECT yearfrom, yearto,prefix From company"
             rs_company.Open(pvarstring_cmp, con, 3, -1)
+            If rs_company.State <> 1 Then GoTo ExitPath
 
             ' A date that is not a date, or equals the bare midnight time, counts as missing; the
             ' company year range from yearfrom and yearto is used instead.
@@ -140,6 +142,7 @@ Select_Group:
         rs = Nothing
         rs = New ADODB.Recordset
         rs.Open(pvarstring, con, 3, -1)
+        If rs.State <> 1 Then GoTo ExitPath
         fldcount = rs.Fields.Count
         For I = 0 To rs.Fields.Count - 1
             If fields3 = "" Then
@@ -247,6 +250,7 @@ Select_Group:
         Exit Function
 
 ExitPath:
+        con.Close()
 
     End Function
 End Class
