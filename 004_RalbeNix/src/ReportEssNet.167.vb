@@ -42,6 +42,9 @@ Partial Public Class ReportEssNet
 		If Val(FieldNames) = 1 Then
 			mProcessBar = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", TDt1)
 		ElseIf SK_ModGlobal.pmsProcessStatus(mProcessBar, "") = True Then 
+			If rs.State = 1 Then rs.Close()
+			rs = Nothing
+			Con.Close()
 			Exit Sub
 		End If
 		Msg = "Gathering Information....."
