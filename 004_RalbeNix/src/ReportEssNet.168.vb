@@ -60,12 +60,12 @@ Partial Public Class ReportEssNet
             '// call from date 
 
             If Sk_CallDateDialog(constring, 0) = 5 Then
-                Exit Function
+                GoTo ExitSub
             End If
         Else
             If Not IsDate(cdt1) Or cdt1 = CDate("12:00:00 AM") Or Not IsDate(cdt2) Or cdt2 = CDate("12:00:00 AM") Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
-                    Exit Function
+                    GoTo ExitSub
                 End If
             End If
         End If
@@ -182,13 +182,13 @@ Partial Public Class ReportEssNet
                 reporttitle13 = "Select [Company/Group] / Product Wise Report "
                 Call Sk_LoadCusparty(strsql1, 0, reporttitle11, Fldwidth, fldalign, 1, cscnt, 0, "", "", fldhdg, 0, reporttitle12, Fldwidth1, fldalign1, 1, cscnt, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, reporttitle13)
                 If SK_FrmCusparty.cbCheckReject.Checked Then
-                    Exit Function
+                    GoTo ExitSub
                 End If
 
                 serialnumber = 0
                 ' One row means only the header is present, with nothing to choose.
                 If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
-                    Exit Function
+                    GoTo ExitSub
                 End If
                 '// 1 for company 
                 '// 2 for group
@@ -218,7 +218,7 @@ Partial Public Class ReportEssNet
                 End If
                 serialnumber = 0
                 If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
-                    Exit Function
+                    GoTo ExitSub
                 End If
                 ' Product picks come from column 3 and are joined without quotes.
                 For lncnt = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
@@ -266,16 +266,17 @@ Partial Public Class ReportEssNet
             ' returns at once, so only one report is built per call.
             If SK_FrmCusparty.MSHFlexGrid1.TextMatrix(1, 1) = 1 Then
                 Selcttype1 = 1
+                DispRecord(DispStack, 11) = CStr(Selcttype1)
                 Call PriceListDatewise(myform, constring, dt1, dt2, cdt1, cdt2, groupnamee, Ratetype, Selcttype, Ratetype11, Selcttype1, Ratetype1, LoginOperator, RptMenuPath, RptLegend)
 
                 retval11.Clear()
                 retval11.Add("1", DispStack)
                 retval11.Add("2", DispRecord)
+                cscnt.Close()
                 Return retval11
             End If
-            ' This branch is reached only when the datewise branch did not return. It pushes its
-            ' own entry with slots 0 to 10.
-            DispStack = DispStack + 1
+            ' This branch is reached only when the datewise branch did not return. It rewrites
+            ' slots 0 to 10 of the entry pushed above.
             DispRecord(DispStack, 0) = "PRICE LIST ALL" & "|PMS|" & 5 'ReportNumber
             DispRecord(DispStack, 1) = myform
             DispRecord(DispStack, 2) = constring
@@ -297,6 +298,7 @@ Partial Public Class ReportEssNet
 
         End If
 ExitSub:
+        If cscnt.State = ObjectStateEnum.adStateOpen Then cscnt.Close()
     End Function
 
 End Class
