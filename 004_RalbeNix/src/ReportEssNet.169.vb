@@ -225,7 +225,7 @@ Partial Public Class ReportEssNet
                 m = rnd
                 Maxnumber = rnd
                 key = " Price List Latest From : " + Format(cdt1, "dd/MM/yy") + " To " + Format(cdt2, "dd/MM/yy")
-                If Val(Maxnumber) = 1 Then flagorder = pmsSetprocess("Please Wait !!! Preparing Report.....", key) Else If pmsProcessstatus(flagorder, "") = True Then Exit Sub
+                If Val(Maxnumber) = 1 Then flagorder = pmsSetprocess("Please Wait !!! Preparing Report.....", key) Else If pmsProcessstatus(flagorder, "") = True Then conmain.Close() : pmsCloseProcess(flagorder) : Exit Sub
                 filt = "Gathering Information....."
 
                 If stype = 1 Then
@@ -336,16 +336,21 @@ Partial Public Class ReportEssNet
                 discredd = 0
                 Ft = 0
                 batchtoprint = ""
+                pdate = ""
+                tdate = ""
 
                 QRY = "select prodstockopening.* from prodstockopening where (pno1=" & LTrim(RTrim(Str(Sm_pno1))) & " and batchno='" & LTrim(RTrim(Replace(Sm_batch, "'", "''"))) & "')"
+                If rsproope.State = 1 Then rsproope.Close()
                 rsproope = Nothing
                 rsproope = New ADODB.Recordset
                 rsproope.Open(QRY, conmain, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
                 QRY = "select purchasedetail.* from purchasedetail where (pno1=" & LTrim(RTrim(Str(Sm_pno1))) & " and batchno='" & LTrim(RTrim(Replace(Sm_batch, "'", "''"))) & "') order by val(sno)"
+                If rspurdtl.State = 1 Then rspurdtl.Close()
                 rspurdtl = Nothing
                 rspurdtl = New ADODB.Recordset
                 rspurdtl.Open(QRY, conmain, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
                 QRY = "select transferindetail.* from transferindetail where (pno1=" & LTrim(RTrim(Str(Sm_pno1))) & " and batchno='" & LTrim(RTrim(Replace(Sm_batch, "'", "''"))) & "') order by val(sno)"
+                If rstrnfdtl.State = 1 Then rstrnfdtl.Close()
                 rstrnfdtl = Nothing
                 rstrnfdtl = New ADODB.Recordset
                 rstrnfdtl.Open(QRY, conmain, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
@@ -385,11 +390,11 @@ Partial Public Class ReportEssNet
                     If rs_Tdate.State = 1 Then rs_Tdate.Close()
                     rs_Tdate = Nothing
                 End If
-                If Not (pdate < tdate) Then
+                If tdate = "" OrElse (pdate <> "" AndAlso Not (CDate(pdate) < CDate(tdate))) Then
                     If rspurdtl.RecordCount > 0 Then rspurdtl.MoveLast()
                     If Not IsDBNull(rspurdtl.Fields("batchtoprint").Value) Then
                         batchtoprint = CStr(rspurdtl.Fields("batchtoprint").Value)
-                        If Len(IIf(Not IsDBNull(rspurdtl.Fields("scheme").Value), rspurdtl.Fields("scheme").Value, 0)) > 0 Then
+                        If Len(IIf(Not IsDBNull(rspurdtl.Fields("scheme").Value), rspurdtl.Fields("scheme").Value, "")) > 0 Then
                             scheme = CStr(IIf(Not IsDBNull(rspurdtl.Fields("scheme").Value), rspurdtl.Fields("scheme").Value, 0))
                         Else
                             If rspurdtl.Fields("qtyfree").Value > 0 Then
@@ -411,7 +416,6 @@ Partial Public Class ReportEssNet
                                     If OCschval Mod divno = 0 And OCschFVval Mod divno = 0 Then
                                         OCschval = OCschval / divno
                                         OCschFVval = OCschFVval / divno
-                                        divno = divno + 1
                                     Else
                                         divno = divno + 1
                                     End If
@@ -424,7 +428,7 @@ Partial Public Class ReportEssNet
                     If rstrnfdtl.RecordCount > 0 Then rstrnfdtl.MoveLast()
                     If Not IsDBNull(rstrnfdtl.Fields("batchtoprint").Value) Then
                         batchtoprint = CStr(rstrnfdtl.Fields("batchtoprint").Value)
-                        If Len(IIf(Not IsDBNull(rstrnfdtl.Fields("scheme").Value), rstrnfdtl.Fields("scheme").Value, 0)) > 0 Then
+                        If Len(IIf(Not IsDBNull(rstrnfdtl.Fields("scheme").Value), rstrnfdtl.Fields("scheme").Value, "")) > 0 Then
                             scheme = CStr(IIf(Not IsDBNull(rstrnfdtl.Fields("scheme").Value), rstrnfdtl.Fields("scheme").Value, 0))
                         Else
                             If rstrnfdtl.Fields("qtyfree").Value > 0 Then
@@ -446,7 +450,6 @@ Partial Public Class ReportEssNet
                                     If OCschval Mod divno = 0 And OCschFVval Mod divno = 0 Then
                                         OCschval = OCschval / divno
                                         OCschFVval = OCschFVval / divno
-                                        divno = divno + 1
                                     Else
                                         divno = divno + 1
                                     End If
