@@ -30,8 +30,9 @@ Partial Public Class ReportEssNet
 		Dim ptr As Double
 		Dim ptr1, pts1, dis1, dis2, par3, par4 As Double
 		Dim mcaption As String
-		Dim pgno As Integer
-		Dim mRow, mcol1 As Integer
+		Dim pgno As Double
+		Dim mRow As Integer
+		Dim mcol1 As Double
 		Dim jj1 As Integer
 		Dim mcnt As Object
 		Dim mcn As New ADODB.Connection
@@ -294,6 +295,12 @@ Partial Public Class ReportEssNet
 					ws = pmsSetProcess("Please Wait !!! Preparing Report.....", Mcomp1)
 				Else
 					If pmsProcessStatus(ws, "") Then
+						If Not IsNothing(p2) AndAlso p2.State = 1 Then p2.Close()
+						If Not IsNothing(p5) AndAlso p5.State = 1 Then p5.Close()
+						If Not IsNothing(p6) AndAlso p6.State = 1 Then p6.Close()
+						If Not IsNothing(p1) AndAlso p1.State = 1 Then p1.Close()
+						mcn.Close()
+						pmsCloseProcess(ws)
 						Exit Sub
 					End If
 				End If
@@ -420,17 +427,22 @@ Partial Public Class ReportEssNet
 					mschm = ""
 					slab1 = 0
 					slab2 = 0
+					mexpiry = ""
+					msales_date = ""
 					mbatch1 = ""
 					pdt1 = "select prodstockopening.* " & "from prodstockopening " & "where (pno1=" & LTrim(RTrim(Str(mpno1))) & " and batchno='" & Replace(LTrim(RTrim(mbatchno)), "'", "''") & "')"
+					If Not IsNothing(p2) AndAlso p2.State = 1 Then p2.Close()
 					p2 = Nothing
 					p2 = New Recordset
 					p2.Open(pdt1, mcn, CursorTypeEnum.adOpenStatic)
 					
 					pdt1 = "select purchasedetail.* from purchasedetail " & "where (pno1=" & LTrim(RTrim(Str(mpno1))) & " and batchno='" & Replace(LTrim(RTrim(mbatchno)), "'", "''") & "') " & "order by val(sno)"
+					If Not IsNothing(p5) AndAlso p5.State = 1 Then p5.Close()
 					p5 = Nothing
 					p5 = New Recordset
 					p5.Open(pdt1, mcn, CursorTypeEnum.adOpenStatic)
 					pdt1 = "select transferindetail.* from transferindetail " & "where (pno1=" & LTrim(RTrim(Str(mpno1))) & " and batchno='" & Replace(LTrim(RTrim(mbatchno)), "'", "''") & "') " & "order by val(sno)"
+					If Not IsNothing(p6) AndAlso p6.State = 1 Then p6.Close()
 					p6 = Nothing
 					p6 = New Recordset
 					p6.Open(pdt1, mcn, CursorTypeEnum.adOpenStatic)
@@ -476,13 +488,13 @@ Partial Public Class ReportEssNet
 						If p7.State = 1 Then p7.Close()
 						p7 = Nothing
 					End If
-					If mexpiry >= msales_date Then
+					If msales_date = "" OrElse (mexpiry <> "" AndAlso CDate(mexpiry) >= CDate(msales_date)) Then
 						If p5.RecordCount > 0 Then
 							p5.MoveLast()
 						End If
 						If Not IsDBNull(p5.Fields("batchtoprint").Value) Then
 							mbatch1 = p5.Fields("batchtoprint").Value
-							If Len(IIf(Not IsDBNull(p5.Fields("scheme").Value), p5.Fields("scheme").Value, 0)) > 0 Then
+							If Len(IIf(Not IsDBNull(p5.Fields("scheme").Value), p5.Fields("scheme").Value, "")) > 0 Then
 								mschm = IIf(Not IsDBNull(p5.Fields("scheme").Value), p5.Fields("scheme").Value, 0)
 							Else
 								If p5.Fields("qtyfree").Value > 0 Then
@@ -504,7 +516,6 @@ Partial Public Class ReportEssNet
 										If par1 Mod k1 = 0 And par2 Mod k1 = 0 Then
 											par1 = par1 / k1
 											par2 = par2 / k1
-											k1 = k1 + 1
 										Else
 											k1 = k1 + 1
 										End If
@@ -519,7 +530,7 @@ Partial Public Class ReportEssNet
 						End If
 						If Not IsDBNull(p6.Fields("batchtoprint").Value) Then
 							mbatch1 = p6.Fields("batchtoprint").Value
-							If Len(IIf(Not IsDBNull(p6.Fields("scheme").Value), p6.Fields("scheme").Value, 0)) > 0 Then
+							If Len(IIf(Not IsDBNull(p6.Fields("scheme").Value), p6.Fields("scheme").Value, "")) > 0 Then
 								mschm = IIf(Not IsDBNull(p6.Fields("scheme").Value), p6.Fields("scheme").Value, 0)
 							Else
 								If p6.Fields("qtyfree").Value > 0 Then
@@ -541,7 +552,6 @@ Partial Public Class ReportEssNet
 										If par1 Mod k1 = 0 And par2 Mod k1 = 0 Then
 											par1 = par1 / k1
 											par2 = par2 / k1
-											k1 = k1 + 1
 										Else
 											k1 = k1 + 1
 										End If
