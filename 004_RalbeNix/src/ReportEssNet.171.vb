@@ -15,7 +15,7 @@ Partial Public Class ReportEssNet
         DecimalUpto24Num = Format(CDbl(obj), "#######0.00#####")
     End Function
     Function MR_CollectionCompanyWise_MAIN(ByVal Form11 As Object, ByVal constring As String, ByVal UseReportDateUniv As Object, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispRecord(,) As Object, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
-        On Error Resume Next
+        On Error GoTo ErrExit
         Dim err2 As New clsPmsErrorLog
         Dim cn As New ADODB.Connection
         cn.Open(constring)
@@ -52,12 +52,14 @@ Partial Public Class ReportEssNet
 
             ' A dialog result of 5 ends the report without building it.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                cn.Close()
                 Exit Function
             End If
         Else
             If Not IsDate(cdt1) Or cdt1 = CDate("12:00:00 AM") Or Not IsDate(cdt2) Or cdt2 = CDate("12:00:00 AM") Then
 
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    cn.Close()
                     Exit Function
                 End If
             End If
@@ -101,11 +103,13 @@ Partial Public Class ReportEssNet
         ' If the reject box is ticked, retval11 is returned as it stands and nothing is run or
         ' saved.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            cn.Close()
             MR_CollectionCompanyWise_MAIN = retval11
             Exit Function
         End If
         ' Only a header row means there are no invoice types to read, and row 2 is read below.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            cn.Close()
             MR_CollectionCompanyWise_MAIN = retval11
             Exit Function
         End If
@@ -128,6 +132,7 @@ Partial Public Class ReportEssNet
         ComCount = 0
 
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+            cn.Close()
             MR_CollectionCompanyWise_MAIN = retval11
             Exit Function
         End If
@@ -163,6 +168,7 @@ Partial Public Class ReportEssNet
         End If
         ' An empty company list leaves the report unbuilt and the saved settings unchanged.
         If CmdString = "" Then
+            cn.Close()
             MR_CollectionCompanyWise_MAIN = retval11
             Exit Function
         End If
@@ -192,6 +198,12 @@ Partial Public Class ReportEssNet
         retval11.Add("2", DispRecord)
 
         cn.Close()
+        MR_CollectionCompanyWise_MAIN = retval11
+        Exit Function
+
+ErrExit:
+        MsgBox(Err.Description, MsgBoxStyle.Critical)
+        If cn.State <> ADODB.ObjectStateEnum.adStateClosed Then cn.Close()
         MR_CollectionCompanyWise_MAIN = retval11
         Exit Function
 
