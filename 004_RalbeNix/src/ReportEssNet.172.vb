@@ -128,7 +128,13 @@ Partial Public Class ReportEssNet
                     If Val(j1) = 1 Then
                         tbl = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", FILENAME)
                     Else
-                        If SK_ModGlobal.pmsProcessStatus(tbl, "") Then Exit Sub
+                        If SK_ModGlobal.pmsProcessStatus(tbl, "") Then
+                            Call pmsCloseProcess(tbl)
+                            If rstmax.State = 1 Then rstmax.Close()
+                            If rstnetamt.State = 1 Then rstnetamt.Close()
+                            cnnstr.Close()
+                            Exit Sub
+                        End If
                     End If
 
                     Dim msg As String = "Gathering Information....."
@@ -169,6 +175,7 @@ Partial Public Class ReportEssNet
                             vgross = 0
                             vpaid = 0
                             vout = 0
+                            aa = 0
 
                         End If
                         .MSHFlexGrid1.Row = vrow
@@ -220,6 +227,28 @@ Partial Public Class ReportEssNet
                     vcompany = rstmax.Fields("COMPANY").Value
                     rstmax.MoveNext()
                 End While
+
+                If aa >= 2 Then
+                    ' total
+                    vrow = .MSHFlexGrid1.Rows
+                    .MSHFlexGrid1.Rows = vrow + 1
+                    .MSHFlexGrid1.Row = vrow
+                    .MSHFlexGrid1.Col = 0
+                    .MSHFlexGrid1.Cellfontbold = True
+                    .MSHFlexGrid1.set_TextMatrix(vrow, 0, "TOTAL : ")
+                    .MSHFlexGrid1.Row = vrow
+                    .MSHFlexGrid1.Col = 4
+                    .MSHFlexGrid1.Cellfontbold = True
+                    .MSHFlexGrid1.set_TextMatrix(vrow, 4, Format(vgross, "########0.00"))
+                    .MSHFlexGrid1.Row = vrow
+                    .MSHFlexGrid1.Col = 5
+                    .MSHFlexGrid1.Cellfontbold = True
+                    .MSHFlexGrid1.set_TextMatrix(vrow, 5, Format(vpaid, "########0.00"))
+                    .MSHFlexGrid1.Row = vrow
+                    .MSHFlexGrid1.Col = 6
+                    .MSHFlexGrid1.Cellfontbold = True
+                    .MSHFlexGrid1.set_TextMatrix(vrow, 6, Format(vout, "########0.00"))
+                End If
 
             End If
 
