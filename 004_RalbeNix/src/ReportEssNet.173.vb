@@ -8,9 +8,9 @@ Partial Public Class ReportEssNet
     End Function
 
     Public Function SK_PartyOutStandingReportHQRArea_Main(ByVal myform As Object, ByVal constring As String, ByVal UseReportDateUniv As Object, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispRecord As Object(,), ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0, Optional ByVal pmsUseFastMode As Boolean = False) As Object
-        ' Any statement that raises an error is skipped and execution continues with the next one.
-        ' Results must not be assumed to have succeeded.
-        On Error Resume Next
+        ' Any statement that raises an error ends the function, which then returns Nothing.
+        ' A returned Nothing must not be taken as a produced report.
+        On Error GoTo ErrHandler
         Dim SelCount, i, TotCount As Object
         Dim ErrLog As New clsPmsErrorLog
         Dim Cn As New ADODB.Connection
@@ -252,5 +252,9 @@ Partial Public Class ReportEssNet
             Cn.Close()
             Return retval11
         End If
+        Exit Function
+ErrHandler:
+        If Cn.State <> ADODB.ObjectStateEnum.adStateClosed Then Cn.Close()
+        Return Nothing
     End Function
 End Class
