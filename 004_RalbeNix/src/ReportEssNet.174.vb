@@ -54,9 +54,13 @@ Partial Public Class ReportEssNet
         myform.MSHFlexGrid1.Col = column
         myform.MSHFlexGrid1.CellFontBold = True
         ' The dues are taken from the magnitude, not the signed balance, and the first figure's
-        ' suffix is reused. For -1500 with DuesAmt 200 the two cells read "1500.00Cr." and
-        ' "1300.00Cr.".
+        ' suffix is reused unless the dues exceed the magnitude, when the side flips. For -1500
+        ' with DuesAmt 200 the two cells read "1500.00Cr." and "1300.00Cr.".
         curBalance = singlebalance - DuesAmt
+        If curBalance < 0 Then
+            curBalance = curBalance * (-1)
+            drcrShort = If(drcrShort = "Dr.", "Cr.", "Dr.")
+        End If
         myform.MSHFlexGrid1.TextMatrix(row, column) = Format(curBalance, "###############0.00") & drcrShort
 
 
@@ -70,9 +74,9 @@ Partial Public Class ReportEssNet
     ''' includeTransferOut count only when equal to 1.
     ''' </summary>
     Public Function ReturnBalanceSingleLedger(accountCode As Long, closingDate As Date, connectionString As String, Optional includeSale As Integer = 1, Optional includeTransferOut As Integer = 1) As Double
-        ' A run-time error skips only the failing statement and the rest carries on, so a failed
-        ' step leaves its total at zero instead of stopping the calculation.
-        On Error Resume Next
+        ' A run-time error is not trapped here, so it stops the calculation and reaches the
+        ' caller instead of leaving a total at zero.
+        On Error GoTo 0
 
         Dim rsMoneyCredit As DataTable
         Dim rsMoneyDebit As DataTable
