@@ -46,12 +46,13 @@ Partial Public Class ReportEssNet
             kk = Sk_CallDateDialog(constring, 0)
             ' A return of 5 from the date dialog ends the function before any report is built.
             If kk = 5 Then
+                cnProdTemp.Close()
                 Exit Function
             End If
         Else
             If IsDate(cdt1) = False Or cdt1 = CDate("12:00:00 AM") Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 kk = Sk_CallDateDialog(constring, 0)
-                If kk = 5 Then Exit Function
+                If kk = 5 Then cnProdTemp.Close() : Exit Function
             End If
         End If
         tmpStrDT1 = Format(cdt1, "MM/dd/yyyy")
@@ -64,8 +65,8 @@ Partial Public Class ReportEssNet
         Sk_LoadCusparty("|SL|HQtr Wise,|CURP|Area Wise", 1, "SELECT", "3000", "1", 2, cnProdTemp, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "Area/Hqr/Party Wise Bill-Outstandings", 1, 1, 0, 0, 0, 0, 0, False, "Select HQtr Or Area Wise Report", "", "", False)
 
         ' Ends the function when the dialog is rejected or returns no option rows.
-        If SK_FrmCusparty.cbCheckReject.Checked Then Exit Function
-        If SK_FrmCusparty.MSHFlexGrid1.rows = 1 Then Exit Function
+        If SK_FrmCusparty.cbCheckReject.Checked Then cnProdTemp.Close() : Exit Function
+        If SK_FrmCusparty.MSHFlexGrid1.rows = 1 Then cnProdTemp.Close() : Exit Function
         Dim OptCheck As Integer, OptCheck1 As Integer, OptCheck2 As Integer
         Dim OptCheck3 As Integer
         Dim ReportName As String
@@ -93,9 +94,9 @@ Partial Public Class ReportEssNet
                                         "ONE LINE SPACE,|SL|INCLUDE OPENING,INCLUDING JOURNAL", 1, "SELECT", "3000", "1",
                                         1, cnProdTemp, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select Invoice Type HQtr/Area Wise Report", "", "", False)
 
-        If SK_FrmCusparty.cbCheckReject.Checked Then Exit Function
-        If SK_FrmCusparty.MSHFlexGrid1.rows = 1 Then Exit Function
-        If SK_FrmCusparty.MSHFlexGrid2.rows = 1 Then Exit Function
+        If SK_FrmCusparty.cbCheckReject.Checked Then cnProdTemp.Close() : Exit Function
+        If SK_FrmCusparty.MSHFlexGrid1.rows = 1 Then cnProdTemp.Close() : Exit Function
+        If SK_FrmCusparty.MSHFlexGrid2.rows = 1 Then cnProdTemp.Close() : Exit Function
 
         If SupType = 1 Then
             ReportName = "Hqr/Party Wise Bill-Outstandings"
