@@ -253,7 +253,13 @@ Partial Public Class ReportEssNet
                     If Val(i) = 1 Then
                         ProcId = pmsSetProcess("Please Wait !!! Preparing Report.....", PrintStr)
                     Else
-                        If pmsProcessStatus(ProcId, "") Then Exit Sub
+                        If pmsProcessStatus(ProcId, "") Then
+                            rs1.Close()
+                            rs1 = Nothing
+                            cnn.Close()
+                            pmsCloseProcess(ProcId)
+                            Exit Sub
+                        End If
                     End If
                     SqlStr6 = "Gathering Information....."
                 End If
@@ -399,10 +405,14 @@ Partial Public Class ReportEssNet
                         myform.MSHFlexGrid1.Row = or1
                         myform.MSHFlexGrid1.Col = 0
                         myform.MSHFlexGrid1.CellFontBold = True
-                        myform.MSHFlexGrid1.set_TextMatrix(or1, 6, VB.Format(Val(HqGross), "########0.00"))
 
                         myform.MSHFlexGrid1.Row = or1
                         myform.MSHFlexGrid1.Col = 6
+                        myform.MSHFlexGrid1.CellFontBold = True
+                        myform.MSHFlexGrid1.set_TextMatrix(or1, 6, VB.Format(Val(HqGross), "########0.00"))
+
+                        myform.MSHFlexGrid1.Row = or1
+                        myform.MSHFlexGrid1.Col = 7
                         myform.MSHFlexGrid1.CellFontBold = True
                         myform.MSHFlexGrid1.set_TextMatrix(or1, 7, VB.Format(Val(HqPaid), "########0.00"))
 
