@@ -54,11 +54,13 @@ Partial Public Class ReportEssNet
             rs.Close()
             ' A dialog result of 5 ends the report before the grid is filled.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                cn.Close()
                 Exit Function
             End If
         Else
             If Not IsDate(cdt1) = True Or cdt1 = "12:00:00 AM" Or (Not IsDate(cdt2) = True Or cdt2 = "12:00:00 AM") Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    cn.Close()
                     Exit Function
                 End If
             End If
@@ -88,10 +90,12 @@ Partial Public Class ReportEssNet
         Sk_LoadCusparty(SubDetailsList, 1, DEFAULTCU, Orderby, orderstart, 1, cn, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select The Range", "", "", False)
 
         If SK_FrmCusparty.cbCheckReject.Checked Then
+            cn.Close()
             Exit Function
         End If
         ' Only the header row means there is nothing to choose.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            cn.Close()
             Exit Function
         End If
 
