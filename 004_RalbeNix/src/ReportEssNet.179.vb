@@ -57,11 +57,11 @@ Partial Public Class ReportEssNet
 
 
                 ' A dialog result of 5 ends the menu step with no report and a Nothing return.
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then cn.Close() : Exit Function
             End If
         Else
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then cn.Close() : Exit Function
             End If
         End If
 
@@ -79,6 +79,8 @@ Partial Public Class ReportEssNet
 
         ' Reject closes the step without touching the stack or retval11.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            SK_FrmCusparty.Close()
+            cn.Close()
         Else
 
             Dim abc As Int32
@@ -86,7 +88,7 @@ Partial Public Class ReportEssNet
 
             abc = 0
             ' If the grid holds only its header row there are no parties, so nothing runs.
-            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then SK_FrmCusparty.Close() : cn.Close() : Exit Function
             For xxx = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1 Step 1
                 ' Column 1 holds the tick flag and column 3 the party code. The ticked codes build
                 ' a comma-separated list.
