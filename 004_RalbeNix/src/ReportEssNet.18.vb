@@ -8,11 +8,10 @@ Imports TorvoTia.PmsRpt
 Partial Public Class ReportEssNet
 
     Public Function TaxCalFree(ByVal constring As String, ByVal Rate1 As Double, ByVal Mrp1 As Double, ByVal Qty1 As Double, ByVal Free1 As Double, ByVal Dis1 As Double, ByVal TaxPlan1 As String, ByVal Addl As Integer, ByVal acname As Integer, ByVal ddd As Integer)
-        ' Any failing statement is skipped and execution carries on with the next one, so errors
-        ' never reach the caller.
-        On Error Resume Next
+        ' A failing statement closes the connection and the error is passed on to the caller.
+        On Error GoTo TaxCalFreeError
         Dim Taxdesc2, Rat, mrp, Frees, taxonamuont, CalculateOn, DisPer, SubTotal As Double
-        Dim DisBase, LineTax, TaxOnAmount, TaxBase, DeductedTax, AccountTax As Double
+        Dim DisBase, LineTax, TaxOnAmount, TaxBase, DeductedTax, AccountTax, RowStart As Double
         Dim TaxAmount As Double
         Dim objP As New clsPmsErrorLog
 
@@ -42,6 +41,7 @@ Partial Public Class ReportEssNet
             ' No row of the plan carries this account, so the function ends without setting a
             ' result and returns Nothing.
             If RecC = 0 Then
+                con1.Close()
                 Exit Function
             End If
         End If
@@ -104,10 +104,12 @@ Partial Public Class ReportEssNet
                 End If
             End If
 
-            LineTax = 0
+            ' A surcharge row keeps the tax of the row before it as its base.
+            If rec3.Fields("taxsur").Value <> 2 Then LineTax = 0
             TaxOnAmount = 0
             TaxAmount = Mrp
             TaxBase = TaxAmount
+            RowStart = SubTotal
             ' Rows with a zero percent add no tax and never count toward AccountTax.
             If Val(rec3.Fields("percent").Value) = 0 Then
 
@@ -152,10 +154,9 @@ Partial Public Class ReportEssNet
                         TaxBase = TaxAmount
                     End If
                 End If
-                ' SubTotal here is the running total through this row, not this row's tax alone,
-                ' so each matching row adds everything collected so far.
+                ' Only the tax this row added to SubTotal is counted for the account.
                 If rec3.Fields("account").Value = Val(acname) Then
-                    AccountTax = Val(AccountTax + SubTotal)
+                    AccountTax = Val(AccountTax + (SubTotal - RowStart))
                 End If
             End If
 
@@ -170,11 +171,15 @@ Partial Public Class ReportEssNet
             TaxCalFree = Val(SubTotal)
         End If
         Exit Function
+TaxCalFreeError:
+        Dim TaxErr As Exception = Err.GetException()
+        If con1 IsNot Nothing AndAlso con1.State = 1 Then con1.Close()
+        Throw TaxErr
     End Function
 
 
     Public Function TaxCalFreeOnAmount(ByVal constring As String, ByVal Rate1 As Double, ByVal Mrp1 As Double, ByVal Qty1 As Double, ByVal Free1 As Double, ByVal Dis1 As Single, ByVal TaxPlan1 As String, ByVal Addl As Double, ByVal acname As Integer, ByVal ddd As Double)
-        On Error Resume Next
+        On Error GoTo TaxCalFreeOnAmountError
         Dim Taxdesc2, taxonamuont, CalculateOn, DisPer, SubTotal As Double
         Dim Rat, mrp, Frees, DisBase As Double
         Dim LineTax, TaxOnAmount, TaxBase, DeductedTax As Double
@@ -203,6 +208,7 @@ Partial Public Class ReportEssNet
             End If
             If RecC = 0 Then
                 ' No plan row carries this account, so Nothing is returned.
+                con1.Close()
                 Exit Function
             End If
         End If
@@ -311,6 +317,10 @@ Partial Public Class ReportEssNet
         Loop
         If con1.State = 1 Then con1.Close()
         Return TotalTax
+TaxCalFreeOnAmountError:
+        Dim TaxErr As Exception = Err.GetException()
+        If con1 IsNot Nothing AndAlso con1.State = 1 Then con1.Close()
+        Throw TaxErr
     End Function
 
 
@@ -327,8 +337,8 @@ Partial Public Class ReportEssNet
 
         ' Jet date literals between # marks are read month first whatever the locale. Between
         ' includes both end dates.
-        NewD1 = Format(P_Dt1, "MM/dd/yyyy")
-        NewD2 = Format(P_Dt2, "MM/dd/yyyy")
+        NewD1 = P_Dt1.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
+        NewD2 = P_Dt2.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
 
         Rr = "Select Distinct Footerdetail.Pcode " & _
                 " From Footerdetail " & _
