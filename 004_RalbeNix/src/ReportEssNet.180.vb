@@ -35,6 +35,7 @@ Partial Public Class ReportEssNet
 
         Dim ConERP As New ADODB.Connection
         ConERP.Open(constring)
+        If Err.Number <> 0 Then Exit Function
         myform.MSHFlexGrid1.Rows() = 0
         myform.MSHFlexGrid1.set_Cols(0)
         myform.Label3.Text = ""
@@ -49,7 +50,9 @@ Partial Public Class ReportEssNet
         If UseReportDateUniv = False Then
             Dim rsCompany As New ADODB.Recordset
             errstring = "SELECT yearfrom, yearto,prefix From company"
+            Err.Clear()
             rsCompany.Open(errstring, ConERP, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
+            If Err.Number <> 0 Then ConERP.Close() : Exit Function
             ' A Date that was never set equals midnight on its default day, so comparing with
             ' "12:00:00 AM" detects an unset date.
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
@@ -66,10 +69,10 @@ Partial Public Class ReportEssNet
 
             rsCompany.Close()
 
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then ConERP.Close() : Exit Function
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then ConERP.Close() : Exit Function
             End If
         End If
         ' The fixed MM/dd/yyyy pattern keeps these strings independent of the machine culture.
@@ -91,11 +94,14 @@ Partial Public Class ReportEssNet
                              , "", 0, "", "", "", 0, Nothing _
                              , "", 0, 0, 0, 0, 0, 0, 0, False, ListTitle, "", "", False)
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            SK_FrmCusparty.Close()
+            ConERP.Close()
             Exit Function
         Else
             ' Rows = 1 means only the header row is present, so there is nothing to choose from.
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
-
+                SK_FrmCusparty.Close()
+                ConERP.Close()
                 Exit Function
 
             Else
@@ -149,11 +155,15 @@ Partial Public Class ReportEssNet
                               , "", 0, 0, 0, 0, 0, 0, 0, False, ListTitle, "", "", False)
 
                 If SK_FrmCusparty.cbCheckReject.Checked = True Then
+                    SK_FrmCusparty.Close()
+                    ConERP.Close()
                     Exit Function
                 End If
 
                 TCount = 0
                 If SK_FrmCusparty.MSHFlexGrid1.Rows() = 1 Then
+                    SK_FrmCusparty.Close()
+                    ConERP.Close()
                     Exit Function
                 End If
                 ' pWhere becomes an unquoted comma-separated list, for example "A,B".
