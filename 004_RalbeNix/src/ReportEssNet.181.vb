@@ -208,7 +208,6 @@ Partial Public Class ReportEssNet
 
         myform.Text = "|| Self Invoice Register A/c[Reverce Charge Report] ||"
         myform.Label3.Font = New System.Drawing.Font(myform.Label3.Font.name.ToString, myform.Label3.Font.size, System.Drawing.FontStyle.Bold)
-        myform.Label3.Text = "Self Invoice Register A/c From : " & Format(cdt1, dtFormat) & " To:" & Format(cdt2, dtFormat) & " As On:" & Format(Today, dtFormat)
 
         If pmsUseFastMode = False Then
             ' ierr is only declared in this method, so the form is shown whenever fast mode is
@@ -240,6 +239,7 @@ Partial Public Class ReportEssNet
         Else
             dtFormat = "dd/MM/yy"
         End If
+        myform.Label3.Text = "Self Invoice Register A/c From : " & Format(cdt1, dtFormat) & " To:" & Format(cdt2, dtFormat) & " As On:" & Format(Today, dtFormat)
 
         rs9 = New ADODB.Recordset
         ' rs9 supplies the two tax-number column headers and medicinecode, which, when set,
@@ -279,7 +279,9 @@ Partial Public Class ReportEssNet
                     SR4 = SR5 & " union " & SR6
                 End If
             ElseIf qtype = 2 Then
-                SR4 = SR5
+                If SR5 <> "" Then
+                    SR4 = SR5
+                End If
             ElseIf qtype = 1 Then
                 If SR6 <> "" Then
                     SR4 = SR6
@@ -300,6 +302,7 @@ Partial Public Class ReportEssNet
             ' With no tax account in use, the report stops before any grid output.
             If SR7 = "" Then
                 MsgBox("No Transaction Exist")
+                cn.Close()
                 Exit Sub
             End If
             P_Tax = ""
@@ -386,6 +389,7 @@ Partial Public Class ReportEssNet
             rs.MoveFirst()
         Else
             MsgBox("No Record Found!!")
+            cn.Close()
             Exit Sub
         End If
 
@@ -1093,6 +1097,7 @@ Partial Public Class ReportEssNet
                                 lur = 0
                                 lur = lq * rs3.Fields("TAXINQTY").Value
                             End If
+                            If rs4.State = ADODB.ObjectStateEnum.adStateOpen Then rs4.Close()
                             rs4 = New ADODB.Recordset
 
                             ' The component's account is matched to report columns by party name,
@@ -1459,7 +1464,7 @@ Partial Public Class ReportEssNet
         myform.MSHFlexGrid1.Row = k
         myform.MSHFlexGrid1.Col = MULT + account
         myform.MSHFlexGrid1.CellBackColor = System.Drawing.Color.Yellow
-        myform.MSHFlexGrid1.set_TextMatrix(k, MULT + account, Format(lasql, "########0.00"))
+        myform.MSHFlexGrid1.set_TextMatrix(k, MULT + account, Format(totalgross, "########0.00"))
         ' Skips the NARRATION column.
         MULT = MULT + 2
         myform.MSHFlexGrid1.set_TextMatrix(k, MULT + account, Format(totav1, "########0.00"))
