@@ -18,7 +18,12 @@ Partial Public Class ReportEssNet
         adocon.Open()
         ' An empty table name counts as existing and returns before the schema is read.
         If tblName = "" Then
+            adocon.Close()
             MR_CheckTableExistance = True
+            Exit Function
+        End If
+        If adocon.State <> ObjectStateEnum.adStateOpen Then
+            MR_CheckTableExistance = False
             Exit Function
         End If
         Dim AdoSchema As New ADODB.Recordset
@@ -32,6 +37,8 @@ Partial Public Class ReportEssNet
             End If
             AdoSchema.MoveNext()
         Loop
+        AdoSchema.Close()
+        adocon.Close()
         MR_CheckTableExistance = False
     End Function
 
