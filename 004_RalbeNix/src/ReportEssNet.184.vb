@@ -75,7 +75,12 @@ Partial Public Class ReportEssNet
             If Val(Cursor) = 1 Then
                 process = pmsSetProcess("Please Wait !!! Preparing Report.....", proccaption)
             Else
-                If pmsProcessStatus(process) Then Exit Sub
+                If pmsProcessStatus(process) Then
+                    If rsTemp.State = 1 Then rsTemp.Close()
+                    cn.Close()
+                    Call pmsCloseProcess(process)
+                    Exit Sub
+                End If
             End If
             vctl = "Gathering Information....."
 
