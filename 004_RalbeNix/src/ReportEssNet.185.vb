@@ -57,10 +57,10 @@ Partial Public Class ReportEssNet
             End If
             rs.Close()
             ' A dialog result of 5 abandons the report before anything is pushed.
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then cn.Close() : Exit Function
         Else
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or (Not IsDate(cdt2) Or cdt2 = "12:00:00 AM") Then
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then cn.Close() : Exit Function
             End If
         End If
         ' Stack slots 3 and 4 expect MM/dd/yyyy text.
@@ -74,10 +74,11 @@ Partial Public Class ReportEssNet
         Call Sk_LoadCusparty("|SL|IN,OUT", 1, "Select Type", "1000", "1", 2, cn, 0, "Enter Amt", "", "|SL|Interstate,Intrastate", 1, "SELECT ", "2000", "1", 1, cn, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select Invoice Type Inter/Intra[State] Wise", "", "", False)
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            cn.Close()
             Exit Function
         End If
         ' One row is only the header, so there is nothing to read.
-        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then cn.Close() : Exit Function
         ' Column 1 holds the tick. Row 1 is IN, giving NatureType "1"; otherwise it is "2".
         If SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(1, 1) = 1 Then
             NatureType = 1
@@ -110,15 +111,16 @@ Partial Public Class ReportEssNet
             Ratio = False
         End If
 
-        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then cn.Close() : Exit Function
         SK_FrmCusparty.Close()
 
         If NatureType = 1 Then
             Call Sk_LoadCusparty("|SL|Purchase,Transferin,Credit", 1, "SELECT TYPE", "2000", "1", 1, cn, 0, "", "", "|SL|Register,UnRegister", 1, "SELECT ", "2000", "1", 2, cn, "|SL|>,<=", 1, "SELECT", "1500", "1", 2, cn, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select Invoice Type Register Or Unregister", "", "", False)
             If SK_FrmCusparty.cbCheckReject.Checked = True Then
+                cn.Close()
                 Exit Function
             End If
-            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then cn.Close() : Exit Function
             FrmSelect = 1
             ' Rows 1-3 are the three invoice types. Row 1 only gives 4, rows 1+2 give 6, rows 1+3
             ' give 5, row 2 only gives 2, rows 2+3 give 3, and row 3 only gives 1. All three or
@@ -158,9 +160,10 @@ Partial Public Class ReportEssNet
                 Call Sk_LoadCusparty("|SL|Sale,Transferout,Debit", 1, "SELECT TYPE", "2000", "1", 1, cn, 0, "", "", "|SL|Register,UnRegister", 1, "SELECT S", "2000", "1", 2, cn, "|SL|>,<=", 1, "SELECT", "1500", "1", 2, cn, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select Invoice Type Register Or Unregister", "", "", False)
 
                 If SK_FrmCusparty.cbCheckReject.Checked = True Then
+                    cn.Close()
                     Exit Function
                 End If
-                If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+                If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then cn.Close() : Exit Function
                 FrmSelect = 1
                 If SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(1, 1) = 1 Then
                     If SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(2, 1) = 1 Then
@@ -204,18 +207,19 @@ Partial Public Class ReportEssNet
         AdvFilter = 1
         If SK_FrmCusparty.MSHFlexGrid3.get_TextMatrix(1, 1) = 1 Then AdvFilter = 1 Else AdvFilter = 2
 
-        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then cn.Close() : Exit Function
         SK_FrmCusparty.Close()
 
         Call Sk_LoadCusparty("SELECT party.pname,party.pcode FROM party  WHERE party.accounttype=20 ORDER BY party.pname", 0, "TAX, Code", "3000,800", "1,1", 1, cn, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select Tax Wise Report", "", "", False)
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            cn.Close()
             Exit Function
         End If
 
         ExportCon = 0
 
-        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then cn.Close() : Exit Function
 
         ' Joins column 3 of the ticked tax rows with commas. For example, ticked codes 101 and 205
         ' give "101,205".
