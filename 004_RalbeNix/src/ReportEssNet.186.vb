@@ -36,10 +36,10 @@ Partial Public Class ReportEssNet
             Rs.Close()
 
             ' A dialog result of 5 ends without building the report.
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then Mycon.Close() : Exit Function
         Else
             If Not IsDate(cdt1) Or cdt1 = CDate("12:00:00 AM") Or Not IsDate(cdt2) Or cdt2 = CDate("12:00:00 AM") Then
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then Mycon.Close() : Exit Function
             End If
         End If
 
@@ -54,8 +54,8 @@ Partial Public Class ReportEssNet
 
         Call Sk_LoadCusparty(Cnt, 1, asa, brr, HcC, 1, Mycon, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select The Range", "", "", False)
 
-        If SK_FrmCusparty.cbCheckReject.Checked Then Exit Function
-        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+        If SK_FrmCusparty.cbCheckReject.Checked Then Mycon.Close() : Exit Function
+        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Mycon.Close() : Exit Function
 
         Dim OrdR As Integer
         ' Column 1 of rows 1 and 2 holds the order and stock flags; both set gives 3, and neither
@@ -79,11 +79,11 @@ Partial Public Class ReportEssNet
         DispRecord(DispStack, 0) = "HSN BILL COPY|PMS|" & 5
         DispRecord(DispStack, 1) = myform
         DispRecord(DispStack, 2) = constring
-        DispRecord(DispStack, 2) = dt1
-        DispRecord(DispStack, 3) = dt2
-        DispRecord(DispStack, 4) = CStr(cdt1)
-        DispRecord(DispStack, 5) = CStr(cdt2)
-        DispRecord(DispStack, 5) = CStr(OrdR)
+        DispRecord(DispStack, 3) = dt1
+        DispRecord(DispStack, 4) = dt2
+        DispRecord(DispStack, 5) = CStr(cdt1)
+        DispRecord(DispStack, 6) = CStr(cdt2)
+        DispRecord(DispStack, 7) = CStr(OrdR)
         Call RG_HSNPurcahseCopyDateWise(myform, constring, dt1, dt2, cdt1, cdt2, OrdR, LoginOperator)
         ' ListDictionary.Add throws on a duplicate key, so the entries left by an earlier call
         ' must be cleared first.
