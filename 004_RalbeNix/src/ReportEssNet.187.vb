@@ -81,6 +81,7 @@ Partial Public Class ReportEssNet
         ' grid is set up or shown.
         If tin = "" Then
             MsgBox("No Transaction Exist")
+            CN.Close()
             Exit Sub
         End If
 
@@ -342,13 +343,13 @@ Partial Public Class ReportEssNet
             ' amounts are summed per ProdPack (HSN code), with null ProdPack returned as ''.
             If CStr(rs5.Fields("ttp").Value()) = "1" Then
                 ' Quotes in sno are doubled because the value is embedded in a quoted SQL literal.
-                s1 = "SELECT Sum(qtybilled) AS ss, Sum(qtyfree) AS ssfree, Sum(qtyrepl) AS ssrepl, Sum(total) AS sss, Sum(discountamount) AS sssdis, Sum(qtyfree*purchasedetail.purchaserate) AS esssfree,iif(isnull(product.ProdPack),'',product.ProdPack) AS Prodpack FROM purchasedetail LEFT JOIN product ON purchasedetail.pno1 = product.pno1 WHERE purchasedetail.sno='" & Replace(sno, "'", "''") & "' GROUP BY  product.Prodpack order by Prodpack"
+                s1 = "SELECT Sum(qtybilled) AS ss, Sum(qtyfree) AS ssfree, Sum(qtyrepl) AS ssrepl, Sum(total) AS sss, Sum(discountamount) AS sssdis, Sum(qtyfree*purchasedetail.purchaserate) AS esssfree,iif(isnull(product.ProdPack),'',product.ProdPack) AS Prodpack FROM purchasedetail LEFT JOIN product ON purchasedetail.pno1 = product.pno1 WHERE purchasedetail.sno='" & Replace(sno, "'", "''") & "' GROUP BY iif(isnull(product.ProdPack),'',product.ProdPack) order by iif(isnull(product.ProdPack),'',product.ProdPack)"
                 myform.MSHFlexGrid1.set_TextMatrix(r, f, sno)
                 f = f + 1
             Else
                 myform.MSHFlexGrid1.set_TextMatrix(r, f, "TIN-" & sno)
                 f = f + 1
-                s1 = "SELECT Sum(qtybilled) AS ss, Sum(qtyfree) AS ssfree, Sum(qtyrepl) AS ssrepl, Sum(total) AS sss, Sum(discountamount) AS sssdis, Sum(qtyfree*transferindetail.purchaserate) AS esssfree,iif(isnull(product.ProdPack),'',product.ProdPack) AS Prodpack FROM transferindetail LEFT JOIN product ON transferindetail.pno1 = product.pno1 WHERE transferindetail.sno='" & Replace(sno, "'", "''") & "' GROUP BY  product.Prodpack order by Prodpack"
+                s1 = "SELECT Sum(qtybilled) AS ss, Sum(qtyfree) AS ssfree, Sum(qtyrepl) AS ssrepl, Sum(total) AS sss, Sum(discountamount) AS sssdis, Sum(qtyfree*transferindetail.purchaserate) AS esssfree,iif(isnull(product.ProdPack),'',product.ProdPack) AS Prodpack FROM transferindetail LEFT JOIN product ON transferindetail.pno1 = product.pno1 WHERE transferindetail.sno='" & Replace(sno, "'", "''") & "' GROUP BY iif(isnull(product.ProdPack),'',product.ProdPack) order by iif(isnull(product.ProdPack),'',product.ProdPack)"
             End If
             ' Header fields go only on the invoice's first row. Later HSN rows of the same invoice
             ' leave columns 0–8 blank.
@@ -503,16 +504,16 @@ Partial Public Class ReportEssNet
                     hsnIgst = 0
                     If rsc1.State = 1 Then rsc1.Close()
                     ' Reads the individual detail lines of this invoice whose product has this HSN
-                    ' code. For qtype 3, both detail tables are read for the same sno.
+                    ' code. For qtype 3, the detail table of the invoice's source (ttp) is read.
                     If qtype = 3 Then
-                        tq1 = "select total as amount,discountper as discount,taxper,qtybilled as quantity,qtyfree as freequantity,purchaserate as rate,discountper,mrp,0 as orgrate from purchasedetail where sno='" & Replace(sno, "'", "''") & "' and pno1 IN (select pno1 from product where prodpack='" & Replace(hsncode, "'", "''") & "') "
-                        tq2 = "select total as amount,discountper as discount,taxper,qtybilled as quantity,qtyfree as freequantity,purchaserate as rate,discountper,mrp,0 as orgrate from transferindetail where sno='" & Replace(sno, "'", "''") & "' and pno1 IN (select pno1 from product where prodpack='" & Replace(hsncode, "'", "''") & "') "
-                        tq1 = tq1 & " UNION ALL " & tq2
+                        tq1 = "select total as amount,discountper as discount,taxper,qtybilled as quantity,qtyfree as freequantity,purchaserate as rate,discountper,mrp,0 as orgrate from purchasedetail where sno='" & Replace(sno, "'", "''") & "' and pno1 IN (select pno1 from product where iif(isnull(prodpack),'',prodpack)='" & Replace(hsncode, "'", "''") & "') "
+                        tq2 = "select total as amount,discountper as discount,taxper,qtybilled as quantity,qtyfree as freequantity,purchaserate as rate,discountper,mrp,0 as orgrate from transferindetail where sno='" & Replace(sno, "'", "''") & "' and pno1 IN (select pno1 from product where iif(isnull(prodpack),'',prodpack)='" & Replace(hsncode, "'", "''") & "') "
+                        If CStr(rs5.Fields("ttp").Value()) = "2" Then tq1 = tq2
                     Else
                         If qtype = 1 Then
-                            tq1 = "select total as amount,discountper as discount,taxper,qtybilled as quantity,qtyfree as freequantity,purchaserate as rate,discountper,mrp,0 as orgrate from purchasedetail where sno='" & Replace(sno, "'", "''") & "' and pno1 IN (select pno1 from product where prodpack='" & Replace(hsncode, "'", "''") & "') "
+                            tq1 = "select total as amount,discountper as discount,taxper,qtybilled as quantity,qtyfree as freequantity,purchaserate as rate,discountper,mrp,0 as orgrate from purchasedetail where sno='" & Replace(sno, "'", "''") & "' and pno1 IN (select pno1 from product where iif(isnull(prodpack),'',prodpack)='" & Replace(hsncode, "'", "''") & "') "
                         ElseIf qtype = 2 Then
-                            tq1 = "select total as amount,discountper as discount,taxper,qtybilled as quantity,qtyfree as freequantity,purchaserate as rate,discountper,mrp,0 as orgrate from transferindetail where sno='" & Replace(sno, "'", "''") & "' and pno1 IN (select pno1 from product where prodpack='" & Replace(hsncode, "'", "''") & "') "
+                            tq1 = "select total as amount,discountper as discount,taxper,qtybilled as quantity,qtyfree as freequantity,purchaserate as rate,discountper,mrp,0 as orgrate from transferindetail where sno='" & Replace(sno, "'", "''") & "' and pno1 IN (select pno1 from product where iif(isnull(prodpack),'',prodpack)='" & Replace(hsncode, "'", "''") & "') "
                         End If
 
                     End If
@@ -746,17 +747,17 @@ Partial Public Class ReportEssNet
                                         ' grand-total slots of the same account. The three levels
                                         ' therefore stay consistent.
                                         invTax(bb) = Val(invTax(bb)) + Format(Val(mytax1), "########0.00")
-                                        ' Net sale uses the detail row's amount and "discount"
-                                        ' fields directly, not the recomputed dis. In the query,
+                                        ' Net sale uses the detail row's amount less its "discount"
+                                        ' percentage, not the recomputed dis. In the query,
                                         ' "discount" is the discountper column.
-                                        invNetSale(bb) = Val(invNetSale(bb)) + (rsc1.Fields("amount").Value() - rsc1.Fields("discount").Value())
+                                        invNetSale(bb) = Val(invNetSale(bb)) + (rsc1.Fields("amount").Value() - rsc1.Fields("amount").Value() * rsc1.Fields("discount").Value() / 100)
                                         invOnAmt(bb) = Val(invOnAmt(bb)) + Format(Val(oldtx), "########0.00")
                                         hsnTax(bb) = Val(hsnTax(bb)) + Format(Val(mytax1), "########0.00")
                                         hsnOnAmt(bb) = Val(hsnOnAmt(bb)) + Format(Val(oldtx), "########0.00")
-                                        hsnNetSale(bb) = Val(hsnNetSale(bb)) + (rsc1.Fields("amount").Value() - rsc1.Fields("discount").Value())
+                                        hsnNetSale(bb) = Val(hsnNetSale(bb)) + (rsc1.Fields("amount").Value() - rsc1.Fields("amount").Value() * rsc1.Fields("discount").Value() / 100)
                                         totTax(bb) = Val(totTax(bb)) + Format(Val(mytax1), "########0.00")
                                         totOnAmt(bb) = Val(totOnAmt(bb)) + Format(Val(oldtx), "########0.00")
-                                        totNetSale(bb) = Val(totNetSale(bb)) + (rsc1.Fields("amount").Value() - rsc1.Fields("discount").Value())
+                                        totNetSale(bb) = Val(totNetSale(bb)) + (rsc1.Fields("amount").Value() - rsc1.Fields("amount").Value() * rsc1.Fields("discount").Value() / 100)
                                     End If
                                     bb = bb + 1
                                     rs4a.MoveNext()
@@ -868,8 +869,9 @@ Partial Public Class ReportEssNet
         myform.MSHFlexGrid1.set_TextMatrix(r, 14, Format(Val(totDis), "########0.00"))
         myform.MSHFlexGrid1.set_TextMatrix(r, 15, Format(Val(totNetAmt), "########0.00"))
         myform.MSHFlexGrid1.set_TextMatrix(r, 16, Format(Val(totFreeVal), "########0.00"))
-        ' a is 16 here, whether it came from a subtotal or from taxCol, which is always 16. The
-        ' grand-total groups therefore line up with the per-account headers.
+        ' a is set to 16, the Free Value column, so the grand-total groups line up with the
+        ' per-account headers.
+        a = 16
         If rs4a.RecordCount > 0 Then rs4a.MoveFirst()
         ify = 1
         vat2 = 1
@@ -901,6 +903,7 @@ Partial Public Class ReportEssNet
         Next c
         ' Logs the report title and at most the first 200 characters of the caption.
         WriteUserlog(myform.Text, Mid(myform.Label3.Text, 1, 200), constring, LoginOperator)
+        CN.Close()
 
     End Sub
 
