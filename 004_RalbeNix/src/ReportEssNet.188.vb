@@ -71,6 +71,7 @@ Partial Public Class ReportEssNet
 
             ' A dialog result of 5 ends the function with no report and no new display record.
             If Icase = 5 Then
+                db.Close()
                 Exit Function
             End If
 
@@ -78,6 +79,7 @@ Partial Public Class ReportEssNet
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
                 Icase = Sk_CallDateDialog(constring, 0)
                 If Icase = 5 Then
+                    db.Close()
                     Exit Function
                 End If
             End If
@@ -94,11 +96,13 @@ Partial Public Class ReportEssNet
 
         ' A checked reject box means the selection was abandoned.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            SK_FrmCusparty.Close()
+            db.Close()
             Exit Function
         End If
 
         ' A single row is only the header, so there is nothing to choose.
-        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then SK_FrmCusparty.Close() : db.Close() : Exit Function
 
         ' Both rows ticked gives 3, only row 1 gives 1, and only row 2 gives 2. If neither is
         ' ticked, transtype stays 0.
@@ -196,6 +200,7 @@ Partial Public Class ReportEssNet
             Icase = Sk_CallDateDialog(constring, 0)
 
             If Icase = 5 Then
+                db.Close()
                 Exit Function
             End If
 
@@ -203,6 +208,7 @@ Partial Public Class ReportEssNet
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
                 Icase = Sk_CallDateDialog(constring, 0)
                 If Icase = 5 Then
+                    db.Close()
                     Exit Function
                 End If
             End If
@@ -223,11 +229,12 @@ Partial Public Class ReportEssNet
         Dim FYFROM As Integer
         Dim FYtO As Integer
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            db.Close()
             Exit Function
         End If
 
 
-        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then db.Close() : Exit Function
 
         If SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(1, 1) = 1 And SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(2, 1) = 1 Then
             transtype = 3
