@@ -13,7 +13,7 @@ Partial Public Class ReportEssNet
         ' netvalue is reset for each row, so a party with no matching footer entry is written as
         ' 0.00.
         For I = LBound(P_Marray) To UBound(P_Marray)
-            netvalue = 0
+            netvalue = 0 : cramount = 0 : dramount = 0
             J = P_Marray(I, 0)
             J = P_Marray_SMan(I, 0)
             J = P_Marray_GTot(I, 0)
@@ -27,7 +27,7 @@ Partial Public Class ReportEssNet
             cmd.CommandText = sql
             cmd.Parameters.Append(cmd.CreateParameter("mno", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 4000, P_Mno & ""))
             cmd.Parameters.Append(cmd.CreateParameter("type", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 4000, P_Type & ""))
-            cmd.Parameters.Append(cmd.CreateParameter("pname", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 4000, CStr(J)))
+            cmd.Parameters.Append(cmd.CreateParameter("pname", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 4000, P_Marray(I, 0) & ""))
             ' A static cursor (3) is opened so that RecordCount returns the real row count instead
             ' of -1.
             rs.Open(cmd, , 3, 2)
@@ -87,21 +87,21 @@ Partial Public Class ReportEssNet
             ' are used instead.
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
                 Module1.cdt1 = rs.Fields("yearfrom").Value
-                Module1.cdt1.AddDays(-1)
+                Module1.cdt1 = Module1.cdt1.AddDays(-1)
                 Module1.cdt2 = rs.Fields("yearto").Value
-                Module1.cdt1.AddDays(1)
+                Module1.cdt1 = Module1.cdt1.AddDays(1)
                 yf = rs.Fields("yearfrom").Value
-                Module1.cdt1.AddDays(-1)
+                Module1.cdt1 = Module1.cdt1.AddDays(-1)
             Else
                 Module1.cdt1 = cddt1
                 Module1.cdt2 = cddt2
             End If
             rs.Close()
             ' A dialog result of 5 ends the run without producing a report.
-            If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then cn.Close() : Exit Function
         Else
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
-                If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then cn.Close() : Exit Function
             End If
         End If
 
@@ -123,11 +123,12 @@ Partial Public Class ReportEssNet
         Sk_ModCusparty.Sk_LoadCusparty(x1, 1, x5, Combo8, combo2, 1, cn, 0, "",
                                      "Show Additional Detail", x2, 1, Check3, "2300", rd_SCType, 1, cn, "", 0, "", "", "", 0,
                                      Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select The Range", "", "", False)
-        ' When the options dialog is rejected, nothing further runs and no value is returned.
+        ' When the options dialog is rejected, no report runs and no value is returned.
         If SK_FrmCusparty.cbCheckReject.Checked Then
+            cn.Close()
         Else
             ' A grid with only its header row means no sale type was listed.
-            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then cn.Close() : Exit Function
             Dim Mtype1 As Integer
             ' Both type rows ticked, or both unticked, give 3; only row 1 gives 1; only row 2
             ' gives 2.
