@@ -14,10 +14,9 @@ Partial Public Class ReportEssNet
     ''' that staging, nothing here runs the returned SQL.
     ''' </summary>
     Public Function SK_StockReportSummarySql_100909(ByVal P_Tgt As AxMSHierarchicalFlexGridLib.AxMSHFlexGrid, ByVal P_Rtype As Object, ByVal P_SRS As Object, ByVal P_Dt1 As Object, ByVal P_Dt2 As Object, ByVal P_Rt10 As Integer, ByVal P_Rt2 As Integer, ByVal P_Rt3 As Integer, ByVal P_IFRC As Object, ByVal P_Head As String, ByVal P_Lbl As Object, ByVal UseNetRate As Boolean, ByVal ptyper As Boolean, ByVal constr As String) As Object
-        ' No error stops this function. A failing statement is skipped and the next one runs, so
-        ' the grid setup, the staging and the returned string can each be incomplete without any
-        ' exception reaching the caller.
-        On Error Resume Next
+        ' A failing statement ends this function: the open connections are closed and the error
+        ' is passed on to the caller, so no incomplete string is returned.
+        On Error GoTo ErrHandler
 
         ' ErrLog is created but never called, so failures are not logged here.
         Dim ErrLog As clsPmsErrorLog = New clsPmsErrorLog
@@ -1075,6 +1074,17 @@ Partial Public Class ReportEssNet
 
         rrst = Nothing
         rrst1 = Nothing
+        Exit Function
+
+ErrHandler:
+        Dim ex As Exception = Err.GetException()
+        If Not IsNothing(olecon) AndAlso olecon.State = ConnectionState.Open Then
+            olecon.Close()
+        End If
+        If Not IsNothing(nwprlg) AndAlso nwprlg.State = 1 Then
+            nwprlg.Close()
+        End If
+        Throw ex
 
     End Function
 End Class
