@@ -2470,6 +2470,7 @@ Partial Public Class ReportEssNet
                                S39 & "  UNION " & _
                                S40 & " UNION " & _
                                S41 & " UNION " & _
+                               S42 & " UNION " & _
                                S43 & " UNION " & _
                                S44 & " UNION " & _
                                S45 & ""
@@ -2552,10 +2553,12 @@ Partial Public Class ReportEssNet
             End If
 
             If w_c41 = True Then
+                Dim w_cPrev As Double = -1
                 Do
                     System.Threading.Thread.Sleep(2000)
                     StrSql = ""
                     StrSql = "Select * from temp4"
+                    If v.State = 1 Then v.Close()
                     v = Nothing
                     v = New ADODB.Recordset
                     v.Open(StrSql, w_c4, ADODB.CursorTypeEnum.adOpenStatic)
@@ -2563,6 +2566,11 @@ Partial Public Class ReportEssNet
                         If v.State = 1 Then v.Close()
                         Exit Do
                     End If
+                    If (v.RecordCount = w_cPrev) Then
+                        If v.State = 1 Then v.Close()
+                        Exit Do
+                    End If
+                    w_cPrev = v.RecordCount
                 Loop
 
                 StrSql = ""
