@@ -27,7 +27,7 @@ Partial Public Class ReportEssNet
                 Free_qty = Val(P_CLF)
                 ' Quantity is reset for each row so free goods are added once per row, not
                 ' accumulated.
-                Taxamt = 0 : LessAMt = 0
+                Taxamt = 0 : LessAMt = 0 : TaxOnRate = 0
                 Dim Taxon As Double
                 Dim _Percent As Double
                 Dim _LessPeramt As Double
