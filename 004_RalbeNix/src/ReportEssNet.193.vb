@@ -114,12 +114,14 @@ Partial Public Class ReportEssNet
 
             'call date value
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                db_link.Close()
                 Exit Function
             End If
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
                     'call date value
+                    db_link.Close()
                     Exit Function
                 End If
             End If
@@ -155,6 +157,7 @@ Partial Public Class ReportEssNet
 
         ' A checked cbCheckReject means the dialog was cancelled, and the launch stops.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            db_link.Close()
             Exit Function
         Else
             ' A grid with one row holds only its header, so there is nothing to choose and the
@@ -387,6 +390,7 @@ Partial Public Class ReportEssNet
                                False, cTitle, "", "", False)
 
                         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+                            db_link.Close()
                             Exit Function
                         Else
                             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
@@ -394,6 +398,7 @@ Partial Public Class ReportEssNet
                             Else
                                 selected_no = 0
                                 If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                                    db_link.Close()
                                     Exit Function
                                 End If
 
@@ -550,13 +555,13 @@ Partial Public Class ReportEssNet
                                     Else
                                         If selected_series = 2 Then
 
-                                            If (SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(6, 1)) = 1 Then
+                                            If (SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(5, 1)) = 1 Then
                                                 selected_NetRate_value = 1
                                             Else
                                                 selected_NetRate_value = 0
                                             End If
 
-                                            If (SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(7, 1)) = 1 Then
+                                            If (SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(6, 1)) = 1 Then
                                                 selected_FreeOpAmt = 1
                                             Else
                                                 selected_FreeOpAmt = 0
@@ -712,10 +717,12 @@ Partial Public Class ReportEssNet
                                            False, "Select The Range", "", "", False)
 
                                     If SK_FrmCusparty.cbCheckReject.Checked = True Then
+                                        db_link.Close()
                                         Exit Function
                                     Else
                                         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
                                             SK_FrmCusparty.Close()
+                                            db_link.Close()
                                             Exit Function
                                         Else
 
@@ -836,7 +843,7 @@ Partial Public Class ReportEssNet
                                             ' First(Stock.expdate). Its true branch adds the
                                             ' expiry date as dd/MM/yyyy after one more ':$:'
                                             ' separator.
-                                            FldvalRate = "iif(First(Stock.expdate)<>null," & FldsHeaderRate & " & ':$:' & Format(First(Stock.expdate),'dd/MM/yyyy')," & FldsHeaderRate & ")"
+                                            FldvalRate = "iif(Not IsNull(First(Stock.expdate))," & FldsHeaderRate & " & ':$:' & Format(First(Stock.expdate),'dd/MM/yyyy')," & FldsHeaderRate & ")"
 
                                             ' The day box is stored negated, so 60 days becomes
                                             ' -60.
@@ -861,10 +868,12 @@ Partial Public Class ReportEssNet
                                            False, "Select The Range", "", "", False)
 
                                     If SK_FrmCusparty.cbCheckReject.Checked = True Then
+                                        db_link.Close()
                                         Exit Function
                                     Else
                                         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
                                             SK_FrmCusparty.Close()
+                                            db_link.Close()
                                             Exit Function
                                         Else
 
@@ -927,7 +936,7 @@ Partial Public Class ReportEssNet
                                                 FldsHeaderRate = FldsHeaderRate & " & ':$:' & Format(First(Stock.Purchaserate),'########0.00##')"
                                             End If
 
-                                            FldvalRate = "iif(First(Stock.expdate)<>null," & FldsHeaderRate & " & ':$:' & Format(First(Stock.expdate),'dd/MM/yyyy')," & FldsHeaderRate & ")"
+                                            FldvalRate = "iif(Not IsNull(First(Stock.expdate))," & FldsHeaderRate & " & ':$:' & Format(First(Stock.expdate),'dd/MM/yyyy')," & FldsHeaderRate & ")"
 
                                             ' This sets the same negated day count as the branch
                                             ' with a second list; 60 becomes -60.
@@ -988,7 +997,10 @@ Partial Public Class ReportEssNet
                                                 DispRecord(DispStack, 8) = CStr(cdt1)
                                                 DispRecord(DispStack, 9) = CStr(cdt2)
                                                 Call RG_HSN_WiseSalesAndStockStatement_Main(range10, range11, 1, FldBreakRate, constring, blnLessZero, myform, selected_range)
-                                                Exit Function
+                                                retval11.Clear()
+                                                retval11.Add("1", (DispStack))
+                                                retval11.Add("2", (DispRecord))
+                                                Return retval11
 
                                             ElseIf selected_company_group = 2 Then
                                                 DispStack = DispStack + 1
@@ -1005,7 +1017,10 @@ Partial Public Class ReportEssNet
 
                                                 Call RG_HSN_WiseSalesAndStockStatement_Main(range10, range11, 2, FldBreakRate, constring, blnLessZero, myform, selected_group)
 
-                                                Exit Function
+                                                retval11.Clear()
+                                                retval11.Add("1", (DispStack))
+                                                retval11.Add("2", (DispRecord))
+                                                Return retval11
 
                                             End If
                                         End If
@@ -1061,7 +1076,7 @@ Partial Public Class ReportEssNet
                                         If selected_trnrange = 4 Then
                                             If selected_company_group = 1 Then
                                                 DispStack = DispStack + 1
-                                                DispRecord(DispStack, 0) = "STOCK REPORT DETAIL|PMS|" & 8
+                                                DispRecord(DispStack, 0) = "COMPANY/HSN WISE STOCK DETAIL|PMS|" & 7
                                                 DispRecord(DispStack, 1) = range10
                                                 DispRecord(DispStack, 2) = range11
                                                 DispRecord(DispStack, 3) = selected_range
@@ -1073,7 +1088,10 @@ Partial Public Class ReportEssNet
                                                 Module1.LoginOperator = LoginOperator
                                                 Call RG_HSN_WiseStockDetail(range10, range11, selected_range, "", myform, constring)
 
-                                                Exit Function
+                                                retval11.Clear()
+                                                retval11.Add("1", (DispStack))
+                                                retval11.Add("2", (DispRecord))
+                                                Return retval11
                                             ElseIf selected_company_group = 2 Then
                                                 DispStack = DispStack + 1
                                                 DispRecord(DispStack, 0) = "COMPANY/HSN WISE STOCK DETAIL|PMS|" & 7
@@ -1088,7 +1106,10 @@ Partial Public Class ReportEssNet
                                                 Module1.LoginOperator = LoginOperator
                                                 Call RG_HSN_WiseStockDetail(range10, range11, "", selected_group, myform, constring)
 
-                                                Exit Function
+                                                retval11.Clear()
+                                                retval11.Add("1", (DispStack))
+                                                retval11.Add("2", (DispRecord))
+                                                Return retval11
                                             End If
                                         End If
 
@@ -1149,6 +1170,7 @@ Partial Public Class ReportEssNet
                 End If
             End If
         End If
+        db_link.Close()
     End Function
 
 End Class
