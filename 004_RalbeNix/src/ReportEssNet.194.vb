@@ -1,6 +1,6 @@
 Partial Public Class ReportEssNet
     Public Function SK_StockReportSummarySql_100909_G23032021(ByVal P_Tgt As AxMSHierarchicalFlexGridLib.AxMSHFlexGrid, ByVal P_Rtype As Object, ByVal P_SRS As Object, ByVal P_Dt1 As Object, ByVal P_Dt2 As Object, ByVal P_Rt10 As Integer, ByVal P_Rt2 As Integer, ByVal P_Rt3 As Integer, ByVal P_IFRC As Object, ByVal P_Head As String, ByVal P_Lbl As Object, ByVal UseNetRate As Boolean, ByVal ptyper As Boolean, ByVal constr As String) As Object
-        On Error Resume Next
+        On Error GoTo ErrHandler
         Dim serr As New clsPmsErrorLog
         Dim dc As New ADODB.Connection
         dc.Open(constr)
@@ -626,6 +626,16 @@ Partial Public Class ReportEssNet
         rs = Nothing : rstdes1 = Nothing
 
         Return ssql
+
+ErrHandler:
+        Dim ex As Exception = Err.GetException()
+        If Not IsNothing(oConnection) AndAlso oConnection.State = ConnectionState.Open Then
+            oConnection.Close()
+        End If
+        If dc.State = 1 Then
+            dc.Close()
+        End If
+        Throw ex
 
     End Function
 
