@@ -2,7 +2,7 @@ Partial Public Class ReportEssNet
     Public Function SK_StockReportDetailSql_100909_G23032021(ByVal P_Tgt As AxMSHierarchicalFlexGridLib.AxMSHFlexGrid, ByVal P_Rtype As Integer, ByVal P_SRS As Object, ByVal P_Dt1 As Object, ByVal P_Dt2 As Object, ByVal w_tax As Integer, _
                                              ByVal P_Rt10 As Object, ByVal P_Rt2 As Integer, ByVal P_Rt3 As Integer, ByVal P_IFRC As Object, ByVal P_Head As String, ByVal P_Lbl As Object, ByVal UseNetRate As Boolean, ByVal wF_OPAMT As Object, ByVal constr As String) As Object
 
-        On Error Resume Next
+        On Error GoTo ErrHandler
 
         Dim Myerr As New clsPmsErrorLog, c_Cn1 As New ADODB.Connection
         c_Cn1.Open(constr)
@@ -564,5 +564,12 @@ Partial Public Class ReportEssNet
         If c_Cn1.State = 1 Then c_Cn1.Close()
         rs = Nothing : rs1 = Nothing
         Return W_RetSql
+ErrHandler:
+        Dim w_Ex As Exception = Err.GetException()
+        On Error Resume Next
+        If cn.State = ConnectionState.Open Then cn.Close()
+        If c_Cn1.State = 1 Then c_Cn1.Close()
+        On Error GoTo 0
+        Throw w_Ex
     End Function
 End Class
