@@ -9,16 +9,16 @@ Partial Public Class ReportEssNet
 
 
     ''' <summary>
-    ''' Returns the sum of all rules' tax as a two-decimal string. Because of On Error Resume Next,
-    ''' an empty recordset yields "0.00".
+    ''' Returns the sum of all rules' tax as a two-decimal string. An empty recordset yields
+    ''' "0.00"; any other error is raised to the caller.
     ''' </summary>
     Public Function Sk_StockClTax_100909_G23032021(ByVal rsD2 As ADODB.Recordset, ByVal P_CLQ As Object, ByVal P_CLF As Object, ByVal P_TXRATE As Object, ByVal P_TXMRP As Object) '03032021
-        On Error Resume Next
+        On Error GoTo 0
 
         Dim clsErrorLog As New clsPmsErrorLog
         Dim CDisc, CValue, qty, Freequty, Disc, TaxVal, taxonrateamt, AftermrpDisc As Double
 
-        rsD2.MoveFirst()
+        If Not (rsD2.BOF And rsD2.EOF) Then rsD2.MoveFirst()
         Do Until rsD2.EOF
             ' Quantities are reset for each rule, so free goods added by one rule do not carry
             ' into the next.
@@ -26,6 +26,7 @@ Partial Public Class ReportEssNet
             Freequty = Val(P_CLF)
             CDisc = 0
             Disc = 0
+            CValue = 0
             Dim TempTaxperc, TaxEditAmount As Double
             If IsDBNull(rsD2.Fields("Percent").Value) = False Then
                 TempTaxperc = CDbl(rsD2.Fields("Percent").Value)
