@@ -17,7 +17,7 @@ Partial Public Class ReportEssNet
     ''' Runs the stock report through three option dialogs on the shared SK_FrmCusparty form. It
     ''' turns the ticks into filter strings and flags, and pushes one record onto DispRecord so
     ''' the report can be reopened. It then calls the summary, detail or HSN routine. On the
-    ''' summary and detail paths it returns retval11; every early exit returns Nothing.
+    ''' summary, detail and HSN wise paths it returns retval11; every other early exit returns Nothing.
     ''' </summary>
     Public Function SK_StockReport_100909_MAIN_G19032021(myform As Object, constring As String, UseReportDateUniv As Object, cddt1 As Date, cddt2 As Date, DispStack As Object, DispRecord As Object(,), LoginOperator As String, Optional RptMenuPath As String = "", Optional RptLegend As String = "", Optional letterformat As Integer = 0) As Object
         ' Any failing statement is skipped and the next one runs. A failed query or a grid row
@@ -109,10 +109,10 @@ Partial Public Class ReportEssNet
             End If
             rscompany1.Close()
             ' A dialog result of 5 ends the run with no report.
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then RdoCon3.Close() : Exit Function
         Else
             If IsDate(cdt1) = False Or (cdt1 = "12:00:00 AM") Or IsDate(cdt2) = False Or (cdt2 = "12:00:00 AM") Then
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then RdoCon3.Close() : Exit Function
             End If
         End If
 
@@ -140,6 +140,7 @@ Partial Public Class ReportEssNet
 
         ' A ticked reject box means the user cancelled.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            RdoCon3.Close()
             Exit Function
         End If
         If SK_FrmCusparty.Check1.Checked Then
@@ -148,6 +149,7 @@ Partial Public Class ReportEssNet
         ' A single row is only the heading row, so there is nothing to choose from.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
             SK_FrmCusparty.Close()
+            RdoCon3.Close()
             Exit Function
         Else
             ' SUMMARY wins when both are ticked. If neither is ticked, RgSalePurchase stays 0,
@@ -224,12 +226,14 @@ Partial Public Class ReportEssNet
 
         Call Sk_LoadCusparty(Rgparty, 1, startselect, Rgwidth, taxtypes, 1, RdoCon3, 0, "NEAR EXPIRY STOCK DAYS", "", RGCompanyWise, 1, Rggroup, text1, RGCate, 2, RdoCon3, RGBatchWise, 1, Rggroup1, length1, StrProduct, 2, RdoCon3, vv11, 1, empcode1, qtyStringser, Rgcurr1, 2, RdoCon3, "", 0, 0, 0, 0, 0, 0, 0, False, RgBranchwise, "", "", False)
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            RdoCon3.Close()
             Exit Function
         End If
 
 
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
             SK_FrmCusparty.Close()
+            RdoCon3.Close()
             Exit Function
         Else
 
@@ -361,11 +365,13 @@ Partial Public Class ReportEssNet
             ' 1 is ALL HSN SUMMARY.
             Call Sk_LoadCusparty(Rgparty, 0, startselect, Rgwidth, taxtypes, 1, RdoCon3, 0, "SLOW MOVING PRODUCTS FOR DAYS", "", RGCompanyWise, 1, Rggroup, text1, RGCate, 1, RdoCon3, RGBatchWise, 1, Rggroup1, length1, StrProduct, 2, RdoCon3, "ALL HSN SUMMARY", 1, "", "2000", "1", 2, RdoCon3, "", 0, 0, 0, 0, 0, 0, 0, False, RgBranchwise, "", "", False)
             If SK_FrmCusparty.cbCheckReject.Checked = True Then
+                RdoCon3.Close()
                 Exit Function
             End If
 
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
                 SK_FrmCusparty.Close()
+                RdoCon3.Close()
                 Exit Function
             Else
                 Dim RgNonMovingItem As Integer
@@ -373,6 +379,7 @@ Partial Public Class ReportEssNet
 
 
                 If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                    RdoCon3.Close()
                     Exit Function
                 End If
 
@@ -599,7 +606,7 @@ Partial Public Class ReportEssNet
                 End If
                 ' Variant of uptoDate that appends the first expiry date, formatted
                 ' dd/MM/yyyy.
-                uptoDate1 = "iif(First(Stock.expdate)<>null," & uptoDate & " & ':$:' & Format(First(Stock.expdate),'dd/MM/yyyy')," & uptoDate & ")"
+                uptoDate1 = "iif(not isnull(First(Stock.expdate))," & uptoDate & " & ':$:' & Format(First(Stock.expdate),'dd/MM/yyyy')," & uptoDate & ")"
                 ' The slow-moving days are negated; the default 60 becomes -60.
                 Rgrate = 0 - Val(SK_FrmCusparty.Text1.Text)
                 If Rate1 = "" Then
@@ -632,9 +639,13 @@ Partial Public Class ReportEssNet
                                 DispRecord(DispStack, 9) = CStr(cdt2)
 
                                 Call RG_HSN_WiseSalesAndStockStatement_Main(Strdate, Enddate, 1, Rate1, constring, cmpnygrpstk, myform, PartyName)
-                                ' Returns Nothing from here. The return collection is built
-                                ' only on the summary and detail paths.
-                                Exit Function
+                                ' Returns the stack count and records from here, as the
+                                ' summary and detail paths do.
+                                retval11.Clear()
+                                retval11.Add("1", DispStack)
+                                retval11.Add("2", DispRecord)
+                                RdoCon3.Close()
+                                Return retval11
 
 
                             Else
@@ -654,7 +665,11 @@ Partial Public Class ReportEssNet
                                     DispRecord(DispStack, 10) = CStr(cdt2)
 
                                     Call RG_HSN_WiseSalesAndStockStatement_Main(Strdate, Enddate, 2, Rate1, constring, cmpnygrpstk, myform, RGPartyNonMoving1053)
-                                    Exit Function
+                                    retval11.Clear()
+                                    retval11.Add("1", DispStack)
+                                    retval11.Add("2", DispRecord)
+                                    RdoCon3.Close()
+                                    Return retval11
                                 End If
                             End If
                         End If
@@ -704,7 +719,7 @@ Partial Public Class ReportEssNet
                             If RGOrder = 4 Then
                                 If RGGrCategory = 1 Then
                                     DispStack = DispStack + 1
-                                    DispRecord(DispStack, 0) = "STOCK REPORT DETAIL|PMS|" & 8
+                                    DispRecord(DispStack, 0) = "COMPANY/HSN WISE STOCK DETAIL|PMS|" & 7
                                     DispRecord(DispStack, 1) = Strdate
                                     DispRecord(DispStack, 2) = Enddate
                                     ' The detail HSN record keeps a different column order
@@ -719,7 +734,11 @@ Partial Public Class ReportEssNet
 
                                     Call RG_HSN_WiseStockDetail(Strdate, Enddate, PartyName, "", myform, constring)
 
-                                    Exit Function
+                                    retval11.Clear()
+                                    retval11.Add("1", DispStack)
+                                    retval11.Add("2", DispRecord)
+                                    RdoCon3.Close()
+                                    Return retval11
                                 Else
                                     If RGGrCategory = 2 Then
                                         DispStack = DispStack + 1
@@ -735,7 +754,11 @@ Partial Public Class ReportEssNet
 
                                         Call RG_HSN_WiseStockDetail(Strdate, Enddate, "", RGPartyNonMoving1053, myform, constring)
 
-                                        Exit Function
+                                        retval11.Clear()
+                                        retval11.Add("1", DispStack)
+                                        retval11.Add("2", DispRecord)
+                                        RdoCon3.Close()
+                                        Return retval11
                                     End If
                                 End If
                             End If
