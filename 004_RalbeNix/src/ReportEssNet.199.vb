@@ -1,7 +1,7 @@
 Partial Public Class ReportEssNet
 
     Function SK_StockReportSummarySql_100909_G19032021(ByVal P_Tgt As AxMSHierarchicalFlexGridLib.AxMSHFlexGrid, ByVal P_Rtype As Object, ByVal P_SRS As Object, ByVal P_Dt1 As Object, ByVal P_Dt2 As Object, ByVal P_Rt10 As Integer, ByVal P_Rt2 As Integer, ByVal P_Rt3 As Integer, ByVal P_IFRC As Object, ByVal P_Head As String, ByVal P_Lbl As Object, ByVal UseNetRate As Boolean, ByVal ptyper As Boolean, ByVal constr As String) As Object
-        On Error Resume Next
+        On Error GoTo ErrHandler
         Dim Errlog As New clsPmsErrorLog
         Dim cn As New ADODB.Connection
         cn.Open(constr)
@@ -431,6 +431,10 @@ Partial Public Class ReportEssNet
         rsData = Nothing
 
         GC.Collect()
+        Exit Function
+ErrHandler:
+        If cn.State = 1 Then cn.Close()
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Function
 
 End Class
