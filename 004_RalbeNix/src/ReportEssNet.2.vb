@@ -82,6 +82,7 @@ Partial Public Class ReportEssNet
             End If
             If j = 0 Then
                 rs.Close()
+                If CT.State = 1 Then CT.Close()
 
                 ReturnTaxCalAmt = BillTax
 
@@ -284,9 +285,9 @@ Partial Public Class ReportEssNet
 
                 ' Gives "cases-loose". Example: qty 25 with 12 per case gives "2-1", and 24 gives
                 ' "2-0".
-                CaseConv = LTrim(Str(Int(Qty1 / NoOfCases)))
-                If Int(Qty1 Mod NoOfCases) > 0 Then
-                    CaseConv = CaseConv + "-" + LTrim(Str(Int(Qty1 Mod NoOfCases)))
+                CaseConv = LTrim(Str(Fix(Qty1 / NoOfCases)))
+                If Fix(Qty1 Mod NoOfCases) <> 0 Then
+                    CaseConv = CaseConv + "-" + LTrim(Str(Fix(Qty1 Mod NoOfCases)))
 
                 Else
                     CaseConv = CaseConv & "-0"
@@ -294,11 +295,11 @@ Partial Public Class ReportEssNet
 
             ElseIf ReturnType = 1 Then
                 ' Type 1 gives only the case count, "2" for 25 at 12 per case.
-                CaseConv = LTrim(Str(Int(Qty1 / NoOfCases)))
+                CaseConv = LTrim(Str(Fix(Qty1 / NoOfCases)))
             ElseIf ReturnType = 2 Then
                 ' Type 2 gives the loose units, or an empty string when they divide exactly.
-                If Int(Qty1 Mod NoOfCases) > 0 Then
-                    CaseConv = LTrim(Str(Int(Qty1 Mod NoOfCases)))
+                If Fix(Qty1 Mod NoOfCases) <> 0 Then
+                    CaseConv = LTrim(Str(Fix(Qty1 Mod NoOfCases)))
                 End If
             End If
         Else
@@ -308,7 +309,7 @@ Partial Public Class ReportEssNet
     End Function
 
     Public Function NK_CHECK_LEVEL_DIALOG_review(ByVal constring As String) As Object
-        On Error Resume Next
+        On Error GoTo 0
         Dim Chrg As New clsPmsErrorLog
         Dim I, J, X As Integer
         Dim CT As New ADODB.Connection
@@ -352,12 +353,16 @@ Partial Public Class ReportEssNet
             ' On reject, or when the grid has only its header row, no return value is set, so the
             ' caller gets Nothing rather than an empty string.
             If SK_FrmCusparty.cbCheckReject.Checked = True Then
+                If Rs1.State = 1 Then Rs1.Close()
+                If CT.State = 1 Then CT.Close()
                 Exit Function
             End If
 
             J = 0
 
             If SK_FrmCusparty.MSHFlexGrid4.Rows = 1 Then
+                If Rs1.State = 1 Then Rs1.Close()
+                If CT.State = 1 Then CT.Close()
                 Exit Function
             End If
             For I = 1 To SK_FrmCusparty.MSHFlexGrid4.Rows - 1
@@ -438,9 +443,9 @@ Partial Public Class ReportEssNet
             nReturnValue = 28
         End If
 
-        ' The date is built from day/month/year text, so CDate reads it according to the current
-        ' culture's date order. Example: any day in February 2024 gives 29/2/2024.
-        NK_ReturnMonthLastDay = CDate(CDate(nReturnValue & "/" & nMonth & "/" & nYear))
+        ' The date is built from its year, month and day parts, so the current culture's date
+        ' order does not matter. Example: any day in February 2024 gives 29/2/2024.
+        NK_ReturnMonthLastDay = DateSerial(nYear, nMonth, CInt(nReturnValue))
 
     End Function
 
