@@ -71,9 +71,11 @@ Partial Public Class ReportEssNet
 
         ' Cancelling or leaving no rows returns Nothing, and no stack entry is pushed.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            oconn.Close()
             Exit Function
         End If
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            oconn.Close()
             Exit Function
         End If
         ' And binds tighter than Or, so this reads (both 1) Or (both 0). Both checked or both
@@ -212,6 +214,7 @@ Partial Public Class ReportEssNet
                 End While
             End If
             If r = 0 Then
+                oconn.Close()
                 Exit Function
             End If
         End If
@@ -224,6 +227,7 @@ Partial Public Class ReportEssNet
         Dim plansur2 As Double
         Dim plansvalf As Double
         Dim gstring As Double
+        plansur2 = 0
 
         ' Rows are applied in orderby sequence. The order matters because topay carries over
         ' between rows.
@@ -285,8 +289,8 @@ Partial Public Class ReportEssNet
                 discv = Val(discv) - Val((discv * tsur) / 100)
             End If
 
-            plansur2 = 0
             Dim plansur3 As Double = 0
+            Dim rowtopay As Double = topay
 
             plansvalf = oamt
             plans1 = plansvalf
@@ -325,10 +329,9 @@ Partial Public Class ReportEssNet
                 ElseIf olsur.Fields("taxsur").Value = 3 Then
                     plans1 = plansvalf
                 End If
-                ' This adds the running topay total up to this row, not just this row's tax. With
-                ' 5% then 2% on a base of 100, a matching second row adds 7.1.
+                ' Only the tax this row added to topay is counted for the account.
                 If olsur.Fields("account").Value = Val(acname) Then
-                    gstring = Val(gstring + topay)
+                    gstring = Val(gstring + (topay - rowtopay))
                 End If
 
             End If
