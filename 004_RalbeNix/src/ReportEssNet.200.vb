@@ -13,6 +13,19 @@ Partial Public Class ReportEssNet
             Free = Val(P_CLF)
             MRP = 0
             ExciseAmount = 0
+            bdAfAddition = 0
+            Dim bTaxOnFree As Boolean = False
+            Dim bRate1 As Boolean = False
+            Dim bRate2 As Boolean = False
+            Dim bRate3 As Boolean = False
+            Dim bAfter As Boolean = False
+            Dim bTaxSur As Boolean = False
+            bTaxOnFree = (rsD2("TaxonFree").Value = True)
+            bRate1 = (rsD2("TaxOnRate").Value = "1")
+            bRate2 = (rsD2("TaxOnRate").Value = "2")
+            bRate3 = (rsD2("TaxOnRate").Value = "3")
+            bAfter = (rsD2("afterbefore").Value = 1 And bRate1)
+            bTaxSur = (rsD2("TaxSur").Value = 2)
             If Not IsDBNull(rsD2("Percent").Value) Then
                 ExcisePer = rsD2("Percent").Value
             Else
@@ -23,16 +36,16 @@ Partial Public Class ReportEssNet
             Else
                 PerAmt = 0
             End If
-            If rsD2("TaxonFree").Value = True Then
+            If bTaxOnFree Then
                 Qty = Val(Qty) + Val(Free)
             End If
-            If rsD2("TaxOnRate").Value = "1" Then
+            If bRate1 Then
                 bdAfAddition = Val(Qty) * Val(P_TXRATE)
             End If
-            If rsD2("TaxOnRate").Value = "2" Then
+            If bRate2 Then
                 bdAfAddition = Val(Qty) * Val(P_TXMRP)
             End If
-            If rsD2("TaxOnRate").Value = "3" Then
+            If bRate3 Then
                 ' MRP with this record's percent removed, e.g. 10 units at MRP 110 and 10% gives
                 ' 1100 / 110 * 100 = 1000.
                 bdAfAddition = (Val(Qty) * Val(P_TXMRP)) / (100 + Val(ExcisePer)) * 100
@@ -42,13 +55,13 @@ Partial Public Class ReportEssNet
             End If
             ExciseAmount = Format(Val(ExciseAmount), "########0.00")
             bdAfAddition = Val(bdAfAddition) - Val(ExciseAmount)
-            If rsD2("afterbefore").Value = 1 And rsD2("TaxOnRate").Value = "1" Then
+            If bAfter Then
                 bdAfAddition = Val(bdAfAddition) - Val(Sk_TxRate)
             End If
             ' Adding earlier records' tax makes each rule stack on those before it.
             bdAfAddition = Val(bdAfAddition) + Val(lessadditives)
 
-            If rsD2("TaxSur").Value = 2 Then
+            If bTaxSur Then
                 ' When TaxSur is 2, the base is only the tax accumulated so far.
                 bdAfAddition = lessadditives
             End If
