@@ -7,7 +7,7 @@ Partial Public Class ReportEssNet
 
     Public Function RG_HSN_WiseSalesAndStockStatement_Main(ByVal P_Dt1 As String, ByVal P_Dt2 As String, ByVal rTp As Integer, ByVal Rate As Object, ByVal constring As Object, ByVal trans_data As Boolean, ByVal myform As Object, Optional ByVal p_Condition As String = "") As Object
 
-        On Error Resume Next
+        On Error GoTo ErrHandler
         Dim k As New clsPmsErrorLog
 
         Dim SS As String
@@ -242,6 +242,9 @@ Partial Public Class ReportEssNet
             RG_HSN_WiseSalesAndStockStatement_ALL(SS, constring, myform)
 
         End If
+        Exit Function
+ErrHandler:
+        VB.MsgBox(Err.Description)
 
     End Function
 
