@@ -124,16 +124,19 @@ Partial Public Class ReportEssNet
 		CLOSINGAMT_BT = 0
 		rowCountOffset = 0
 		recordcount = rsComDetail.RecordCount
-		Do While Not rsComDetail.EOF
+		Do While rsComDetail.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rsComDetail.EOF
 			xPos = rsComDetail.AbsolutePosition
 			lCount = xPos
 			mText = "Stock Report Detail From : " & Format(cdt1, "dd/MM/yy") & " To " & Format(cdt2, "dd/MM/yy")
 			If Val(lCount) = 1 Then
 				ProcSegmentCntId = pmsSetProcess("Please Wait !!! Preparing Report.....", mText)
 			Else
-				' A true status returns at once, so the progress close, the log entry and the
-				' connection close after the loop do not run.
+				' A true status closes the progress, the recordset and the connection and returns
+				' at once, so the log entry after the loop does not run.
 				If pmsProcessStatus(ProcSegmentCntId, "") Then
+					pmsCloseProcess(ProcSegmentCntId)
+					rsComDetail.Close()
+					mConnection.Close()
 					Exit Sub
 				End If
 			End If
