@@ -43,6 +43,10 @@ Partial Public Class ReportEssNet
         ' Cursor type 3 is a static cursor. RecordCount below needs it to return the real row
         ' count used in the grand total label.
         rs.Open(sqlQuery, conn, 3)
+        If rs.State <> 1 Then
+            conn.Close()
+            Exit Sub
+        End If
 
         ' Row 0 is the header and row 1 is left blank, so data starts at row 2. Throughout the
         ' loop Rows stays at i + 1, so row i always exists as the next empty row.
@@ -112,9 +116,12 @@ Partial Public Class ReportEssNet
             If Val(z) = 1 Then
                 j = pmsSetProcess("Please Wait !!! Preparing Report.....", mtitle)
             Else
-                ' A True result stops the report at once. The closing steps after the loop are
-                ' then not reached, including the user log entry.
+                ' A True result stops the report at once. The user log entry after the loop is
+                ' then not written.
                 If pmsProcessStatus(j, "") = True Then
+                    If rs.State = 1 Then rs.Close()
+                    pmsCloseProcess(j)
+                    conn.Close()
                     Exit Sub
                 End If
             End If
