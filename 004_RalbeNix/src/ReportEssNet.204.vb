@@ -96,7 +96,7 @@ Partial Public Class ReportEssNet
         closingamt = 0
         TotCount = 0
         TotCount = Val(rs.RecordCount)
-        Do While rs.EOF = False
+        Do While rs.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rs.EOF = False
 
             ' AbsolutePosition counts from 1, so the first record opens the progress window and
             ' later records only poll it.
@@ -109,6 +109,8 @@ Partial Public Class ReportEssNet
             Else
                 ' A True status leaves the sub at once, before the totals row is written.
                 If pmsProcessStatus(msg1, "") = True Then
+                    rs.Close()
+                    cn.Close()
                     Exit Sub
                 End If
             End If
