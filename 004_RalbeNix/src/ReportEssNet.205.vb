@@ -146,10 +146,10 @@ Partial Public Class ReportEssNet
             End If
             rsyear.Close()
             ' A dialog result of 5 ends the function before any report is built.
-            If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then cn.Close() : Exit Function
         Else
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or (Not IsDate(cdt2) Or cdt2 = "12:00:00 AM") Then
-                If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then cn.Close() : Exit Function
             End If
         End If
 
@@ -179,6 +179,7 @@ Partial Public Class ReportEssNet
             nexpFlg = 0
         End If
 
+        NearExpDays = Sk_ModCusparty.SK_FrmCusparty.Text1.Text
         rs.Close()
 
 
@@ -214,7 +215,7 @@ Partial Public Class ReportEssNet
                 ' Row 1 of the option grid is COMPANY WISE (1) and row 2 is GROUP WISE (2).
                 If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid2.TextMatrix(1, 1) = 1 Then
                     compwisegrp = 1
-                ElseIf Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid2.TextMatrix(2, 1) = 1 Then
+                Else
                     compwisegrp = 2
                 End If
 
@@ -262,14 +263,13 @@ Partial Public Class ReportEssNet
                 RateTitle = "SELECT RETE"
                 RateCols = "1"
                 RateWidth = "4000"
-                ' This replaces the value set from nearexpirydays at the start. The second dialog
-                ' therefore opens with 60 in the box, and NearExpDays later reads whatever the box
-                ' holds.
-                Sk_ModCusparty.SK_FrmCusparty.Text1.Text = "60"
-                Call Sk_ModCusparty.Sk_LoadCusparty(qry, 0, RqField, ListWidth, ListCols, 1, cn, False, "", "", RateList, 1, RateTitle, RateWidth, RateCols, 2, cn, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select The Range", "", "", False)
+                ' The dialog fills the box from its textBoxValue argument, so the value set from
+                ' nearexpirydays at the start is passed there, and NearExpDays later reads whatever
+                ' the box holds.
+                Call Sk_ModCusparty.Sk_LoadCusparty(qry, 0, RqField, ListWidth, ListCols, 1, cn, False, "", "", RateList, 1, RateTitle, RateWidth, RateCols, 2, cn, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select The Range", CStr(NearExpDays), "", False)
 
                 ' A rejected second dialog ends without a report.
-                If Sk_ModCusparty.SK_FrmCusparty.cbCheckReject.Checked = True Then Exit Function
+                If Sk_ModCusparty.SK_FrmCusparty.cbCheckReject.Checked = True Then cn.Close() : Exit Function
                 If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
                     Sk_ModCusparty.SK_FrmCusparty.Close()
                 Else
@@ -430,10 +430,10 @@ Partial Public Class ReportEssNet
                     ' This wraps RateFormula so that an expiry date, formatted dd/MM/yyyy, can
                     ' follow the rates. The test on the first expdate chooses between the form
                     ' with the date and the form without it.
-                    ExpRateFormula = "iif(First(Stock.expdate)<>null," & RateFormula & " + ':$:' + Format(First(Stock.expdate),'dd/MM/yyyy')," & RateFormula & ")"
+                    ExpRateFormula = "iif(Not IsNull(First(Stock.expdate))," & RateFormula & " + ':$:' + Format(First(Stock.expdate),'dd/MM/yyyy')," & RateFormula & ")"
                     ' The day count is stored as a negative number, so 60 in the box gives -60.
-                    ' The box is read here, after the dialog has closed. It was set to 60 before
-                    ' the second dialog.
+                    ' The box is read here, after the dialog has closed. It was set from
+                    ' nearexpirydays before the second dialog.
                     NearExpDays = 0 - Val(Sk_ModCusparty.SK_FrmCusparty.Text1.Text)
                     ' The connection is closed here. The detail report receives only the
                     ' connection string.
@@ -480,7 +480,7 @@ Partial Public Class ReportEssNet
                     DispRecord(DispStack, 28) = CStr(RateSel)
                     DispRecord(DispStack, 29) = CStr(ExpRateFormula)
                     DispRecord(DispStack, 30) = CStr(NearExpDays)
-                    DispRecord(DispStack, 30) = CStr(reslt)
+                    DispRecord(DispStack, 13) = CStr(reslt)
 
                     MR_StockReportDetail(myform, constring, kcrdate, syear, cdt1, cdt2, rptype, tabletype, compwisegrp, detcal, catcede, reportexp, grpcode, fromgrpcode, optget, opticedetail, stockonlastPurchaherate, productwise, ONLYPCCR, optfreec, optinc, sorttype, optcal, Firstexp, SK_Godeptcancel1, RateCaption, RateFormula, RateSel, ExpRateFormula, NearExpDays, reslt, LoginOperator, RptMenuPath, RptLegend)
                     ' The dialog form is closed only after the detail report has been called.
@@ -498,5 +498,6 @@ Partial Public Class ReportEssNet
                 End If
             End If
         End If
+        cn.Close()
     End Function
 End Class
