@@ -202,17 +202,26 @@ Partial Public Class ReportEssNet
                 ' daily issue rate.
                 Ndays = DateDiff("d", cdt1, cdt2) + 1
 
-                Do While Not rs.EOF
+                Do While rs.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not rs.EOF
                     X = rs.AbsolutePosition
                     Rec = X
                     msg = "Stock Report Detail(Batchwise) From - " & Format(CDate(cdt1), "dd/MM/yy") & " To " & Format(CDate(cdt2), "dd/MM/yy")
                     ' The first row opens the progress display. Every later row polls it, and a
-                    ' True result returns at once, before the recordsets, the connection and the
-                    ' user log are handled.
+                    ' True result closes the recordsets and the connection and returns, before the
+                    ' user log is handled.
                     If Val(Rec) = 1 Then
                         prRec = pmsSetProcess("Please Wait !!! Preparing Report.....", msg)
                     Else
-                        If pmsProcessStatus(prRec, "") = True Then Exit Function
+                        If pmsProcessStatus(prRec, "") = True Then
+                            rs.Close()
+                            rscst.Close()
+                            rs10.Close()
+                            rs2.Close()
+                            Rs3.Close()
+                            rs4.Close()
+                            cn.Close()
+                            Exit Function
+                        End If
                     End If
                     mycaption = "Gathering Information....."
 
@@ -587,7 +596,7 @@ Partial Public Class ReportEssNet
                             End If
                             ' If no receipt matches this product and batch, Sno, Sdate, Invno and
                             ' INVDATE keep the values from the previous batch.
-                            rs2.Filter = "pno1 = (" & Val(BPno1) & ") And Batchno = '" & BATCHNO1 & "'"
+                            rs2.Filter = "pno1 = (" & Val(BPno1) & ") And Batchno = '" & Replace(BATCHNO1, "'", "''") & "'"
 
                             F = .MSHFlexGrid1.Cols - Val(ff)
 
@@ -838,7 +847,7 @@ Partial Public Class ReportEssNet
                                     GrpOp = GrpOp - odamt
                                     GrdQty = GrdQty - IaP
                                     GrdAmt = GrdAmt - IaM
-                                    GrdOp = GrdOp - IaM
+                                    GrdOp = GrdOp - odamt
                                 End If
                             End If
                         End If
@@ -914,7 +923,7 @@ Partial Public Class ReportEssNet
 
                                 ' Per-batch rates for P_Rt3 = 1 come from the last stock row for
                                 ' this product and batch.
-                                Rs3.Filter = "Pno1 = (" & Val(K) & ") AND batchno='" & K1 & "'"
+                                Rs3.Filter = "Pno1 = (" & Val(K) & ") AND batchno='" & Replace(K1 & "", "'", "''") & "'"
                                 wF_PRATE = Format(Rs3.Fields("Prate").Value, "########0.00##")
                                 wF_SRATE = Format(Rs3.Fields("Srate").Value, "########0.00##")
                                 wF_TRADERATE = Format(Rs3.Fields("Traderate").Value, "########0.00##")
