@@ -99,6 +99,7 @@ Partial Public Class ReportEssNet
             slrQty = "party.billingon"
             tdrQty = "party.billingon"
         End If
+        rssls.Close()
 
         ' P_Rt3 selects the layout. 3 leaves only the header row, while 2 and 1 keep one data row.
         ' For any other value the grid is neither cleared nor resized and the caption is left as
@@ -506,7 +507,7 @@ Partial Public Class ReportEssNet
             ' Each pre-period row is copied field by field into TEMP4's generic double and string
             ' columns. This mapping and the aliases in the select after the loop must stay paired
             ' column for column.
-            Do Until rs3.EOF = True
+            Do While rs3.State = ADODB.ObjectStateEnum.adStateOpen AndAlso rs3.EOF <> True
                 rs2.AddNew()
                 rs2.Fields("double1").Value = rs3.Fields("Type2").Value
                 rs2.Fields("double2").Value = rs3.Fields("Type1").Value
@@ -545,6 +546,8 @@ Partial Public Class ReportEssNet
                 rs2.Update()
                 rs3.MoveNext()
             Loop
+            rs3.Close()
+            rs2.Close()
             Sqlcount = ""
             ' Replaces the pre-period union with a read of TEMP4. The aliases restore the original
             ' column names in the 26-column order of sql1, so the final UNION still lines up by
@@ -555,5 +558,6 @@ Partial Public Class ReportEssNet
         ' then in-period rows. UNION drops rows that are identical in all 26 columns. Each query
         ' carries its own Type2, so rows from different sources never merge.
         MR_StockReportDetailSql = "" & sql1 & vbCr & " UNION " & vbCr & Sqlcount & vbCr & " UNION " & vbCr & counttrans & ""
+        Con.Close()
     End Function
 End Class
