@@ -156,7 +156,12 @@ Partial Public Class ReportEssNet
             If Val(mmno2) = 1 Then
                 tProcess_Id = pmsSetProcess("Please Wait !!! Preparing Report.....", mtitle)
             Else
-                If pmsProcessStatus(tProcess_Id, "") Then Exit Sub
+                If pmsProcessStatus(tProcess_Id, "") Then
+                    pmsCloseProcess(tProcess_Id)
+                    If MR.State = 1 Then MR.Close()
+                    mCn.Close()
+                    Exit Sub
+                End If
             End If
             tcmd = "Gathering Information....."
             myform.MSHFlexGrid1.set_TextMatrix(j, 0, Format(MR.Fields("mdate").Value, "dd/MM/yy"))
@@ -335,6 +340,12 @@ Partial Public Class ReportEssNet
             myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
             mtramt = mtramt + 1
         End While
+        If P_TCOM <> "" And mtramt > 1 Then
+            myform.MSHFlexGrid1.set_TextMatrix(j, 1, "S. TOTAL")
+            myform.MSHFlexGrid1.set_TextMatrix(j, 3, Format(tAmount, "######0.00"))
+            j = j + 1
+            myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
+        End If
         If Not IsNothing(MR) Then
             If MR.State = 1 Then MR.Close()
             MR = Nothing
@@ -344,7 +355,7 @@ Partial Public Class ReportEssNet
         myform.MSHFlexGrid1.row = j
         myform.MSHFlexGrid1.col = 1
         myform.MSHFlexGrid1.cellbackcolor = Color.Yellow
-        myform.MSHFlexGrid1.set_TextMatrix(j, 1, "Total-" & LTrim(RTrim(Str(j - 2))))
+        myform.MSHFlexGrid1.set_TextMatrix(j, 1, "Total-" & LTrim(RTrim(Str(mmno1))))
         myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
         myform.MSHFlexGrid1.row = j
         myform.MSHFlexGrid1.col = 3
