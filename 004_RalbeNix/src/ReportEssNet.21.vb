@@ -7,9 +7,9 @@ Imports RalbeNix.modSource
 Partial Public Class ReportEssNet
 
     Function TaxCalFreeOnAmount_g2192018(ByVal constring As String, ByVal Rate1 As Double, ByVal Mrp1 As Double, ByVal Qty1 As Double, ByVal Free1 As Double, ByVal Dis1 As Single, ByVal TaxPlan1 As String, ByVal Addl As Double, ByVal acname As Integer, ByVal ddd As Double)
-        ' Any runtime error, such as a failed open or a missing column, skips to the next
-        ' statement, so later steps run on whatever values were already set.
-        On Error Resume Next
+        ' Any runtime error, such as a failed open or a missing column, closes the connection
+        ' and is passed on to the caller.
+        On Error GoTo TaxCalErr
         Dim TotaTax As Object, q, Percent As Object
         Dim taxsur1, perc1, taxoncode1, taxfree, caltax2, Addlpercent As Double
         Dim cn As New adodb.Connection
@@ -42,7 +42,11 @@ Partial Public Class ReportEssNet
                     rscaltax.MoveNext()
                 Loop
             End If
-            If ccn1 = 0 Then Exit Function
+            If ccn1 = 0 Then
+                rscaltax.Close()
+                cn.Close()
+                Exit Function
+            End If
         End If
 
         ' Rewind after the counting pass so the tax loop starts at the plan's first row.
@@ -118,9 +122,8 @@ Partial Public Class ReportEssNet
             caltax1 = caltax2
             finaltax11 = caltax1
             If Val(rscaltax.Fields("percent").Value) <> 0 Then
-                If discount1 <> 0 Then
                     If rscaltax.Fields("taxsur").Value = 2 Then
-                        finaltax11 = tmptax11
+                        finaltax11 = indtax11
                     End If
                     ' afterbefore 1 applies the percent after the discount. Otherwise only a
                     ' taxsur 3 row does. taxsur 3 subtracts its amount, and other rows add theirs.
@@ -155,7 +158,6 @@ Partial Public Class ReportEssNet
                     ElseIf rscaltax.Fields("taxsur").Value = 3 Then
                         finaltax11 = caltax1
                     End If
-                End If
                 ' The total adds each row's amount, including its base.
                 totaltax2 = totaltax2 + caltax1
             End If
@@ -163,6 +165,11 @@ Partial Public Class ReportEssNet
         End While
         If cn.State = adodb.ObjectStateEnum.adStateOpen = True Then cn.Close()
         TaxCalFreeOnAmount_g2192018 = totaltax2
+        Exit Function
+TaxCalErr:
+        Dim taxErr As Exception = Err.GetException()
+        If cn.State = adodb.ObjectStateEnum.adStateOpen = True Then cn.Close()
+        Throw taxErr
     End Function
 
 
