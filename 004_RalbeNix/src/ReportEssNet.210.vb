@@ -52,11 +52,13 @@ Partial Public Class ReportEssNet
             k.Close()
             ' A dialog result of 5 ends the function with nothing returned.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                LocalConnect.Close()
                 Exit Function
             End If
         Else
             If (IsDate(cdt1) = False) Or (cdt1 = "12:00:00 AM") Or (IsDate(cdt2) = False) Or (cdt2 = "12:00:00 AM") Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    LocalConnect.Close()
                     Exit Function
                 End If
             End If
@@ -88,11 +90,13 @@ Partial Public Class ReportEssNet
             Sk_LoadCusparty(mytyp, 1, sqlqry, caption1, Fieldvalue, 2, LocalConnect, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, caption, "", "", False)
             ' A checked reject box means the user cancelled, so no report or stack entry is made.
             If SK_FrmCusparty.cbCheckReject.Checked = True Then
+                LocalConnect.Close()
                 Exit Function
             End If
 
             ' A single row is only the header, so there is nothing to choose from.
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                LocalConnect.Close()
                 Exit Function
             End If
             ' Column 1 holds 1 for a chosen row. Row 1 (Adjusted) gives 1 and row 2 (Un Adjusted)
