@@ -160,7 +160,12 @@ Partial Public Class ReportEssNet
 			If Val(jr1) = 1 Then
 				Progress = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", p1)
 			Else
-				If SK_ModGlobal.pmsProcessStatus(Progress, "") = True Then Exit Sub
+				If SK_ModGlobal.pmsProcessStatus(Progress, "") = True Then
+					SK_ModGlobal.pmsCloseProcess(Progress)
+					COM4.Close()
+					a1.Close()
+					Exit Sub
+				End If
 			End If
 
 			Display_string = "Gathering Information....."
@@ -323,6 +328,12 @@ Partial Public Class ReportEssNet
 			myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
 			ot = ot + 1
 		Loop
+		If Not P_TCOM = "" And ot > 1 Then
+			myform.MSHFlexGrid1.set_TextMatrix(ct, 1, "S. TOTAL")
+			myform.MSHFlexGrid1.set_TextMatrix(ct, 3, Format(ob, "######0.00"))
+			ct = ct + 1
+			myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
+		End If
 		If Not IsNothing(COM4) Then
 			If COM4.State = ADODB.ObjectStateEnum.adStateOpen Then
 				COM4.Close()
@@ -335,7 +346,7 @@ Partial Public Class ReportEssNet
 		myform.MSHFlexGrid1.Row = ct
 		myform.MSHFlexGrid1.Col = 1
 		myform.MSHFlexGrid1.CellBackColor = System.Drawing.Color.Yellow
-		myform.MSHFlexGrid1.set_TextMatrix(ct, 1, "Total-" & LTrim(RTrim(Str(ct - 2))))
+		myform.MSHFlexGrid1.set_TextMatrix(ct, 1, "Total-" & LTrim(RTrim(Str(jr))))
 		myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
 		myform.MSHFlexGrid1.Row = ct
 		myform.MSHFlexGrid1.Col = 3
