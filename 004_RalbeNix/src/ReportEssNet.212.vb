@@ -12,12 +12,16 @@ Partial Public Class ReportEssNet
         Dim CNTREC As Object
 
         ' Any failing statement is skipped and the next one runs, so later steps still execute
-        ' after a failed open or query.
+        ' after most failures; a failed open or query ends the function.
         On Error Resume Next
         Dim Display As New clsPmsErrorLog
 
         Dim mycn As New ADODB.Connection
         mycn.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Function
+        End If
 
         'To Reset the Qty after Change of Date
         myform.mshflexgrid1.rows = 0
@@ -34,7 +38,13 @@ Partial Public Class ReportEssNet
             rsdisrec = New ADODB.Recordset
             sqlStr = "SELECT yearfrom, yearto,prefix From company"
 
+            Err.Clear()
             rsdisrec.Open(sqlStr, mycn, ADODB.CursorTypeEnum.adOpenStatic)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                mycn.Close()
+                Exit Function
+            End If
 
             ' A date is taken as unset when it is not a date or holds only the midnight time, the
             ' value of an empty Date.
@@ -55,20 +65,22 @@ Partial Public Class ReportEssNet
             ' A dialog result of 5 ends the function before any selection form is shown or stack
             ' entry is made.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                mycn.Close()
                 Exit Function
             End If
         Else
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or (Not IsDate(cdt2) Or cdt2 = "12:00:00 AM") Then
                 'IF PMS DATE IS FALSE
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    mycn.Close()
                     Exit Function
                 End If
             End If
         End If
         ' Month comes first whatever the locale, because these strings go inside the # date
         ' literals of the series query.
-        dt1 = Format(cdt1, "MM/dd/yyyy")
-        dt2 = Format(cdt2, "MM/dd/yyyy")
+        dt1 = Format(cdt1, "MM\/dd\/yyyy")
+        dt2 = Format(cdt2, "MM\/dd\/yyyy")
         cddt1 = cdt1
         cddt2 = cdt2
 
@@ -103,6 +115,7 @@ Partial Public Class ReportEssNet
 
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            mycn.Close()
             Exit Function
         End If
 
@@ -123,6 +136,7 @@ Partial Public Class ReportEssNet
         ' A grid with only its header row means no series exists in the period, so nothing is run
         ' or returned.
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+            mycn.Close()
             Exit Function
         End If
 
