@@ -56,18 +56,20 @@ Partial Public Class ReportEssNet
 
             ' A dialog result of 5 ends the method before any report is built.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                connstring.Close()
                 Exit Function
             End If
         Else
             If Not IsDate(cdt1) Or cdt1 = CDate("12:00:00 AM") Or (Not IsDate(cdt2) Or cdt2 = CDate("12:00:00 AM")) Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    connstring.Close()
                     Exit Function
                 End If
             End If
         End If
         ' Jet reads #...# date literals month first, so the query needs this format.
-        fdate = Format(cdt1, "MM/dd/yyyy")
-        tdate = Format(cdt2, "MM/dd/yyyy")
+        fdate = cdt1.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
+        tdate = cdt2.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
         cddt1 = cdt1
         cddt2 = cdt2
 
@@ -101,10 +103,12 @@ Partial Public Class ReportEssNet
         Else
             ' One row is only the header, so there are no parties to report.
             If SK_FrmCusparty.mshFlexGrid1.Rows = 1 Then
+                connstring.Close()
                 Exit Function
             End If
             indx = 0
             If SK_FrmCusparty.mshFlexGrid1.Rows = 1 Then
+                connstring.Close()
                 Exit Function
             Else
                 For bb = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1 Step 1
