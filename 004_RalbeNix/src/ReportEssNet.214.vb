@@ -164,10 +164,12 @@ Partial Public Class ReportEssNet
 
             If GG = "" Then
                 MsgBox("No Record Found !!!!!!")
+                mcn.Close()
                 Exit Sub
             End If
 
             nn = "SELECT  party.pname, party.pcode FROM party WHERE PARTY.PCODE IN (" & P_TCOM & ") ORDER BY PARTY.PNAME"
+            Rs04.Close()
 
             Rs04 = Nothing
             Rs04 = New ADODB.Recordset
@@ -185,6 +187,7 @@ Partial Public Class ReportEssNet
                         prg = pmsSetProcess("Please Wait !!! Preparing Report.....", cb)
                     Else
                         If pmsProcessStatus(prg, "") Then
+                            mcn.Close()
                             Exit Sub
                         End If
                     End If
@@ -219,7 +222,7 @@ Partial Public Class ReportEssNet
                             .mshflexgrid1.cellfontbold = True
                             .MSHFlexGrid1.set_TextMatrix(attVt, 11, VB.Format(ff, "########0.00"))
 
-                            If tt = 0 Then
+                            If yy = 0 Then
                                 .MSHFlexGrid1.set_TextMatrix(attVt, 12, "0.00")
                             Else
                                 .mshflexgrid1.row = attVt : .mshflexgrid1.col = 12
@@ -621,7 +624,7 @@ Partial Public Class ReportEssNet
                 .mshflexgrid1.cellfontbold = True
                 .MSHFlexGrid1.set_TextMatrix(attVt, 11, VB.Format(ff, "########0.00"))
 
-                If tt = 0 Then
+                If yy = 0 Then
                     .MSHFlexGrid1.set_TextMatrix(attVt, 12, "0.00")
                 Else
                     .mshflexgrid1.row = attVt : .mshflexgrid1.col = 12
@@ -667,6 +670,7 @@ Partial Public Class ReportEssNet
             SK_ModGlobal.WriteUserlog(.Text, Mid(.Label3.Text, 1, 200), constring, LoginOperator)
 
         End With
+        mcn.Close()
         mcn = Nothing
         Rs04 = Nothing
         Rsp = Nothing
