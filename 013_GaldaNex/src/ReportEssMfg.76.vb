@@ -31,9 +31,9 @@ Partial Public Class ReportEssMfg
         intqty = Qty
         If (intqty <> 0 And intcase > 0) Then
             If ReturnType = 0 Then
-                m = LTrim(Str(Int(intqty / intcase)))
-                If Int(intqty Mod intcase) > 0 Then
-                    m = m + "-" + LTrim(Str(Int(intqty Mod intcase)))
+                m = LTrim(Str(Fix(intqty / intcase)))
+                If Fix(intqty Mod intcase) <> 0 Then
+                    m = m + "-" + LTrim(Str(Fix(intqty Mod intcase)))
                 Else
                     ' A whole number of cases still gets "-0", so type 0 always has both parts,
                     ' e.g. "12-0".
