@@ -101,7 +101,7 @@ Partial Public Class ReportEssNet
         cn.Open(constring)
 
         For i = LBound(P_Marray) To UBound(P_Marray)
-            TAmt = 0
+            TAmt = 0 : DrAmt = 0 : CrAmt = 0
 
             m = P_Marray(i, 0)
             m = P_Marray_SMan(i, 0)
