@@ -257,7 +257,7 @@ Partial Module Sk_ModGlobalForDAO
         ' The arrays are expected to share the bounds made by Sk_AcNameInFooterdetail.
         For CI = LBound(P_Marray) To UBound(P_Marray)
 
-            Mval = 0
+            Mval = 0 : Mdamount = 0 : Mcramount = 0
 
             MPname = P_Marray(CI, 0)
             MPname = P_Marray_SMan(CI, 0)
