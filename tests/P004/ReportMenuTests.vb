@@ -128,6 +128,14 @@ Public Class ReportMenuTests
         Assert.Equal("", Cell(2, 1))
     End Sub
 
+    <Fact>
+    Public Sub CompanyStockEvaluationShowsANegativeStockInWholeCasesAndLoose()
+        t.Con.Execute("update product set noofcase='12' where pno1=3")
+        t.Con.Execute("insert into stock (pno1,batchno,quantity) values (3,'B2',-65)")
+        Run("StockStatusEvaluationWithOutBatchCompany_Main")
+        Assert.Equal("PARACETAMOL|-25|-2--1", Cell(3, 1) & "|" & Cell(3, 3) & "|" & Cell(3, 16))
+    End Sub
+
     ''' <summary>One entry of each other family, its selection dialogs accepted: a cell worked out by hand from the rows above.</summary>
     <Theory>
     <InlineData("PackReportBillAll_Main", 5, 2, "RAM STORES")>
