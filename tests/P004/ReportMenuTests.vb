@@ -152,6 +152,35 @@ Public Class ReportMenuTests
         Assert.Equal(expected, Cell(row, col))
     End Sub
 
+    ''' <summary>Party outstandings of sale and transfer out for series A, which no transfer carries: the A bill, with the cheque that part paid it.</summary>
+    <Fact>
+    Public Sub PartyOutstandingsOfBothTypesForASeriesShowItsBillAndCheque()
+        For Each s In {"insert into billseries (seriesname) values ('A')", "insert into sale (invno,invdate,pcode,gross,paid,seriesname) values ('A12',#12/08/2026#,7,90,40,'A')",
+                       "insert into rscollectiondetail (invno,mno) values ('A12','M1')", "insert into [money] (mno,mop,mopno,mopbank) values ('M1','H','CHQ1','SBI')"}
+            t.Con.Execute(s)
+        Next
+        Run("SK_PartyOutStandingReport_Main", Sub(x)
+                                                   CType(Modal.Ctl(x, "MSHFlexGrid1"), AxMSHierarchicalFlexGridLib.AxMSHFlexGrid).set_TextMatrix(2, 1, "1")
+                                                   CType(Modal.Ctl(x, "MSHFlexGrid4"), AxMSHierarchicalFlexGridLib.AxMSHFlexGrid).set_TextMatrix(1, 1, "1")
+                                                   Accept(x)
+                                               End Sub)
+        Assert.Contains("SALE-A12|08/12/26|||0|90.00|40.00|50.00||||A|CHQ1 :: Dt- :: Bank-SBI|", ReportWindow.Shown(f))
+    End Sub
+
+    ''' <summary>With credit notes, RAM STORES (one bill, dues 300) less its credit note of 100, then SHYAM's dues of 50.</summary>
+    <Fact>
+    Public Sub PartyOutstandingsLessTheCreditNoteOfAFirstPartyWithOneBill()
+        For Each s In {"insert into party (pcode,pname,accounttype) values (9,'SHYAM',1)", "insert into sale (invno,invdate,pcode,gross,paid) values ('12',#12/08/2026#,9,50,0)",
+                       "insert into credit (creditno,creditdate,pcode,gross,paid) values ('C1',#12/07/2026#,7,100,0)"}
+            t.Con.Execute(s)
+        Next
+        Run("SK_PartyOutStandingReport_Main", Sub(x)
+                                                   CType(Modal.Ctl(x, "MSHFlexGrid3"), AxMSHierarchicalFlexGridLib.AxMSHFlexGrid).set_TextMatrix(4, 1, "1")
+                                                   Accept(x)
+                                               End Sub)
+        Assert.Contains("TOTAL LESS CREDIT NOTE DUE AMT |||||||250.00|", ReportWindow.Shown(f))
+    End Sub
+
     ' Area reports: RAM STORES (area NORTH) buys and is transferred the same 10 + 1 PARACETAMOL at 50,
     ' is transferred 5 CROCIN and returns 2 PARACETAMOL on a credit note.
     <Fact>
