@@ -60,7 +60,7 @@ Partial Public Class ReportEssNet
         mops = Nothing
         mops = New ADODB.Recordset
         ' Only the first row of the parameter table is read; its three age fields supply the
-        ' column captions.
+        ' column captions and the age buckets.
         mops.Open("select * from parameter", myserver, CursorTypeEnum.adOpenStatic)
 
         Dim ins As String
@@ -342,26 +342,23 @@ Partial Public Class ReportEssNet
                             If rssale.Fields("invdate").Value = it Then
                                 daysage = 0
                                 ' Age is in whole days from the document date to today, not to
-                                ' cdt2. Example: an invoice dated 40 days before today goes to the
-                                ' 31-45 bucket.
+                                ' cdt2.
                                 daysage = DateDiff(DateInterval.Day, CDate(rssale.Fields("invdate").Value), CDate(System.DateTime.Today))
-                                ' Bucket edges are fixed here: up to 30, 31 to 45, 46 to 60, and
-                                ' over 60 days.
-                                If daysage <= 30 Then
+                                ' Bucket edges are the parameter's three age limits.
+                                If daysage <= CDbl(ins) Then
 
                                     gr1 = gr1 + rssale.Fields("gross").Value - rssale.Fields("paid").Value
 
-                                    ' For the area total row, tot30to45 holds the 0-30 bucket,
-                                    ' tot45to60 holds 31-45, totmor60 holds 46-60 and ag holds the
-                                    ' over-60 bucket.
+                                    ' For the area total row, tot30to45 holds the first bucket,
+                                    ' tot45to60 the second, totmor60 the third and ag the last.
                                     tot30to45 = tot30to45 + rssale.Fields("gross").Value - rssale.Fields("paid").Value
 
-                                ElseIf daysage > 30 And daysage <= 45 Then
+                                ElseIf daysage > CDbl(ins) And daysage <= CDbl(ages2) Then
 
                                     gr2 = gr2 + rssale.Fields("gross").Value - rssale.Fields("paid").Value
                                     tot45to60 = tot45to60 + rssale.Fields("gross").Value - rssale.Fields("paid").Value
 
-                                ElseIf daysage > 45 And daysage <= 60 Then
+                                ElseIf daysage > CDbl(ages2) And daysage <= CDbl(ages3) Then
 
                                     gr3 = gr3 + rssale.Fields("gross").Value - rssale.Fields("paid").Value
                                     totmor60 = totmor60 + rssale.Fields("gross").Value - rssale.Fields("paid").Value
@@ -392,18 +389,18 @@ Partial Public Class ReportEssNet
 
                                 daysage = 0
                                 daysage = DateDiff(DateInterval.Day, CDate(rsmo.Fields("invdate").Value), CDate(System.DateTime.Today))
-                                If daysage <= 30 Then
+                                If daysage <= CDbl(ins) Then
 
                                     gr1 = gr1 + rsmo.Fields("gross").Value - rsmo.Fields("paid").Value
                                     tot30to45 = tot30to45 + rsmo.Fields("gross").Value - rsmo.Fields("paid").Value
 
-                                ElseIf daysage > 30 And daysage <= 45 Then
+                                ElseIf daysage > CDbl(ins) And daysage <= CDbl(ages2) Then
 
                                     gr2 = gr2 + rsmo.Fields("gross").Value - rsmo.Fields("paid").Value
 
                                     tot45to60 = tot45to60 + rsmo.Fields("gross").Value - rsmo.Fields("paid").Value
 
-                                ElseIf daysage > 45 And daysage <= 60 Then
+                                ElseIf daysage > CDbl(ages2) And daysage <= CDbl(ages3) Then
                                     gr3 = gr3 + rsmo.Fields("gross").Value - rsmo.Fields("paid").Value
                                     totmor60 = totmor60 + rsmo.Fields("gross").Value - rsmo.Fields("paid").Value
                                 Else
@@ -434,21 +431,21 @@ Partial Public Class ReportEssNet
                                 ' Credit notes reduce the balance, so their unpaid remainder is
                                 ' subtracted from the same bucket an invoice of that age would be
                                 ' added to.
-                                If daysage <= 30 Then
+                                If daysage <= CDbl(ins) Then
 
                                     gr1 = gr1 - (rscr.Fields("gross").Value - rscr.Fields("paid").Value)
 
                                     tot30to45 = tot30to45 - (rscr.Fields("gross").Value - rscr.Fields("paid").Value)
 
 
-                                ElseIf daysage > 30 And daysage <= 45 Then
+                                ElseIf daysage > CDbl(ins) And daysage <= CDbl(ages2) Then
 
                                     gr2 = gr2 - (rscr.Fields("gross").Value - rscr.Fields("paid").Value)
 
                                     tot45to60 = tot45to60 - (rscr.Fields("gross").Value - rscr.Fields("paid").Value)
 
 
-                                ElseIf daysage > 45 And daysage <= 60 Then
+                                ElseIf daysage > CDbl(ages2) And daysage <= CDbl(ages3) Then
 
                                     gr3 = gr3 - (rscr.Fields("gross").Value - rscr.Fields("paid").Value)
 
@@ -487,14 +484,14 @@ Partial Public Class ReportEssNet
 
                                     ' Money receipts reduce the balance by cramount - paid in the
                                     ' bucket for their age.
-                                    If daysage <= 30 Then
+                                    If daysage <= CDbl(ins) Then
 
 
                                         gr1 = gr1 - (rstcr.Fields("cramount").Value - rstcr.Fields("paid").Value)
 
                                         tot30to45 = tot30to45 - (rstcr.Fields("cramount").Value - rstcr.Fields("paid").Value)
 
-                                    ElseIf daysage > 30 And daysage <= 45 Then
+                                    ElseIf daysage > CDbl(ins) And daysage <= CDbl(ages2) Then
 
                                         gr2 = gr2 - (rstcr.Fields("cramount").Value - rstcr.Fields("paid").Value)
 
@@ -502,7 +499,7 @@ Partial Public Class ReportEssNet
                                         tot45to60 = tot45to60 - (rstcr.Fields("cramount").Value - rstcr.Fields("paid").Value)
 
 
-                                    ElseIf daysage > 45 And daysage <= 60 Then
+                                    ElseIf daysage > CDbl(ages2) And daysage <= CDbl(ages3) Then
 
                                         gr3 = gr3 - (rstcr.Fields("cramount").Value - rstcr.Fields("paid").Value)
 
@@ -560,15 +557,15 @@ Partial Public Class ReportEssNet
                                     daysage = DateDiff(DateInterval.Day, CDate(rsjo.Fields("mdate").Value), CDate(System.DateTime.Today))
 
 
-                                    If daysage <= 30 Then
+                                    If daysage <= CDbl(ins) Then
                                         gr1 = gr1 + dr
                                         tot30to45 = tot30to45 + dr
-                                    ElseIf daysage > 30 And daysage <= 45 Then
+                                    ElseIf daysage > CDbl(ins) And daysage <= CDbl(ages2) Then
                                         gr2 = gr2 + dr
 
                                         tot45to60 = tot45to60 + dr
 
-                                    ElseIf daysage > 45 And daysage <= 60 Then
+                                    ElseIf daysage > CDbl(ages2) And daysage <= CDbl(ages3) Then
                                         gr3 = gr3 + dr
 
                                         totmor60 = totmor60 + dr
@@ -624,15 +621,15 @@ Partial Public Class ReportEssNet
                                     daysage = DateDiff(DateInterval.Day, CDate(rsmjo.Fields("mdate").Value), CDate(System.DateTime.Today))
 
 
-                                    If daysage <= 30 Then
+                                    If daysage <= CDbl(ins) Then
                                         gr1 = gr1 + dr
                                         tot30to45 = tot30to45 + dr
-                                    ElseIf daysage > 30 And daysage <= 45 Then
+                                    ElseIf daysage > CDbl(ins) And daysage <= CDbl(ages2) Then
                                         gr2 = gr2 + dr
 
                                         tot45to60 = tot45to60 + dr
 
-                                    ElseIf daysage > 45 And daysage <= 60 Then
+                                    ElseIf daysage > CDbl(ages2) And daysage <= CDbl(ages3) Then
                                         gr3 = gr3 + dr
 
                                         totmor60 = totmor60 + dr
