@@ -59,12 +59,12 @@ Partial Public Class ReportEssNet
             rsCompany.Close()
             ' A result of 5 from the date dialog ends the step without a report.
             If Sk_CallDateDialog(constring, 0) = 5 Then
-                Return Nothing
+                con.Close() : Return Nothing
             End If
         Else
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
-                    Return Nothing
+                    con.Close() : Return Nothing
                 End If
             End If
         End If
@@ -93,8 +93,9 @@ Partial Public Class ReportEssNet
         ' When the dialog is rejected, none of the later code runs and the function ends with its
         ' default value of Nothing.
         If SK_FrmCusparty.cbCheckReject.Checked Then
+            con.Close()
         Else
-            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Return Nothing
+            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then con.Close() : Return Nothing
 
             ' Row 1 (date-wise) is checked before row 3 (invoice-wise), so it wins when both are
             ' ticked. With neither ticked, the headquarters/series report runs.
@@ -129,8 +130,8 @@ Partial Public Class ReportEssNet
                 ' This dialog shows three grids: invoice types with journal/opening options,
                 ' series names, and the ALL / HQtr Wise choice.
                 Call sk_LoadCusparty(test1, 1, test2, test3, test4, 1, con, 0, "", "", test5, 0, test6, test7, test8, 1, con, test9, 1, test10, test11, test12, 2, con, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, Qry, "", "", False)
-                If SK_FrmCusparty.cbCheckReject.Checked Then Return Nothing
-                If SK_FrmCusparty.cbCheckReject.Checked Then Return Nothing
+                If SK_FrmCusparty.cbCheckReject.Checked Then con.Close() : Return Nothing
+                If SK_FrmCusparty.cbCheckReject.Checked Then con.Close() : Return Nothing
                 ' And binds tighter than Or, so both or neither of SALE/TRANSFEROUT ticked gives
                 ' 3, SALE alone gives 1 and TRANSFEROUT alone gives 2.
                 If CDbl(SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(1, 1)) = 1 And CDbl(SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(2, 1)) = 1 Or CDbl(SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(1, 1)) = 0 And CDbl(SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(2, 1)) = 0 Then
@@ -154,7 +155,7 @@ Partial Public Class ReportEssNet
                 End If
                 test19 = 0
                 If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
-                    Return Nothing
+                    con.Close() : Return Nothing
                 End If
                 ' test17 becomes a quoted list for an SQL IN clause, for example 'A','B'. test16
                 ' ends as the length of the last name added.
@@ -214,11 +215,11 @@ Partial Public Class ReportEssNet
                     test4 = "1,1"
                     Qry = "Select HQtr Wise"
                     Call sk_LoadCusparty(test1, 0, test2, test3, test4, 1, con, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, Qry, "", "", False)
-                    If SK_FrmCusparty.cbCheckReject.Checked Then Return Nothing
-                    If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Return Nothing
+                    If SK_FrmCusparty.cbCheckReject.Checked Then con.Close() : Return Nothing
+                    If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then con.Close() : Return Nothing
                     test19 = 0
 
-                    If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Return Nothing
+                    If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then con.Close() : Return Nothing
                     ' Column 3 holds the HQtr number, so test20 is an unquoted numeric list such
                     ' as 4,7.
                     For hqtrno = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
@@ -273,11 +274,11 @@ Partial Public Class ReportEssNet
                 Qry = "Select Series/HQtr Wise Report"
 
                 Call sk_LoadCusparty(test1, 1, test2, test3, test4, 1, con, 0, "", "", test5, 0, test6, test7, test8, 1, con, test9, 0, test10, test11, test12, 1, con, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, Qry, "", "", False)
-                If SK_FrmCusparty.cbCheckReject.Checked Then Return Nothing
+                If SK_FrmCusparty.cbCheckReject.Checked Then con.Close() : Return Nothing
 
-                If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Return Nothing
-                If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then Return Nothing
-                If SK_FrmCusparty.MSHFlexGrid3.Rows = 1 Then Return Nothing
+                If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then con.Close() : Return Nothing
+                If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then con.Close() : Return Nothing
+                If SK_FrmCusparty.MSHFlexGrid3.Rows = 1 Then con.Close() : Return Nothing
                 If CDbl(SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(1, 1)) = 1 Then
                     If CDbl(SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(2, 1)) = 1 Then
                         test13 = 3
