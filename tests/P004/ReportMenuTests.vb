@@ -223,6 +223,37 @@ Public Class ReportMenuTests
         Assert.Contains("|SOUTH|||||||" & vbLf & "|CIPLA LTD|||||||", shown)
     End Sub
 
+    ' Ageing by HQtr (limits 30/60/90): RAM STORES (NORTH) owes an opening 100 of 50 days, SHYAM (SOUTH) holds only an opening credit of 40.
+    <Fact>
+    Public Sub AgeingByHQtrBandsByTheParameterLimitsCountsCreditsAndKeepsEachAreaTotal()
+        For Each s In {"delete from sale", "delete from moneydetail", "update parameter set outstandingage1=30,outstandingage2=60,outstandingage3=90",
+                       "insert into area (areaname,areano) values ('NORTH',1)", "insert into area (areaname,areano) values ('SOUTH',2)",
+                       "insert into district (districtname,districtno,areano) values ('PATNA',1,1)", "insert into district (districtname,districtno,areano) values ('GAYA',2,2)",
+                       "update party set partydistrict=1 where pcode=7", "insert into party (pcode,pname,partydistrict,accounttype) values (9,'SHYAM',2,1)",
+                       "insert into openingbalance (pcode,type,no1,[date],dramount,paid) values (7,'Distribution','A1',#" & Today.AddDays(-50).ToString("MM\/dd\/yyyy") & "#,100,0)",
+                       "insert into openingbalance (pcode,type,no1,[date],cramount,paid) values (9,'Credit','C1',#" & Today.AddDays(-10).ToString("MM\/dd\/yyyy") & "#,40,0)"}
+            t.Con.Execute(s)
+        Next
+        Run("AgeOutAreaSummaryAllHead_main", Tick(1)) ' date wise
+        Assert.StartsWith("PATNA|0.00|100.00|0.00|0.00|100.00|" & vbLf & "||||||" & vbLf & "AREA TOTAL :|0.00|100.00|0.00|0.00|100.00|" & vbLf &
+                          "GAYA|-40.00|0.00|0.00|0.00|-40.00|" & vbLf & "||||||" & vbLf & "AREA TOTAL :|-40.00|", ReportWindow.Shown(f))
+        Run("AgeOutAreaSummaryAllHead_main", Tick()) ' HQtr / series wise
+        Assert.StartsWith("GAYA|-40.00|0.00|0.00|0.00|-40.00|" & vbLf & "PATNA|0.00|100.00|0.00|0.00|100.00|", ReportWindow.Shown(f))
+    End Sub
+
+    ''' <summary>An area none of whose parties owes anything, reported first, leaves the column heads in place.</summary>
+    <Fact>
+    Public Sub AgeingByAreaKeepsTheHeadsWhenTheFirstAreaHasNothingOpen()
+        For Each s In {"insert into area (areaname,areano) values ('EAST',1)", "insert into area (areaname,areano) values ('WEST',2)",
+                       "insert into district (districtname,districtno,areano) values ('AGRA',1,1)", "insert into district (districtname,districtno,areano) values ('PATNA',2,2)",
+                       "insert into party (pcode,pname,partydistrict,accounttype) values (9,'SHYAM',1,1)", "update party set partydistrict=2 where pcode=7"}
+            t.Con.Execute(s)
+        Next
+        Run("AgeOutArea_main")
+        Assert.Equal("DATE", Cell(0, 3))
+        Assert.Contains("AREA TOTAL:", ReportWindow.Shown(f))
+    End Sub
+
     ''' <summary>Sale and transfer out, weekly: a transfer equal to the sale of the same day adds to it, and a week with no Monday opens its own column.</summary>
     <Fact>
     Public Sub CompanyWeeklyReportKeepsEqualSaleAndTransferAndSplitsWeeks()
