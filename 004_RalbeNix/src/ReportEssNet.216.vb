@@ -10,7 +10,7 @@ Partial Public Class ReportEssNet
         Call cn.Open(constring)
         Dim agtdues As Double
         Dim agtbill As Double
-        Dim agtcnno As Double
+        Dim agtcnno As String
         Dim cnnoa As String
         Dim cnadate As String
         Dim CNNO As String
