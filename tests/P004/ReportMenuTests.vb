@@ -181,6 +181,44 @@ Public Class ReportMenuTests
         Assert.Contains("TOTAL LESS CREDIT NOTE DUE AMT |||||||250.00|", ReportWindow.Shown(f))
     End Sub
 
+    ''' <summary>Purchase or sale, neither ticked: the sale groups are offered and reported.</summary>
+    <Fact>
+    Public Sub GroupWiseSalePurchaseWithNeitherTickedReportsTheSaleGroups()
+        t.Con.Execute("update product set groupname='TABLET' where pno1=3")
+        Run("SK_PurchSaleReportGrpProduct_Main", Tick())
+        Assert.Contains("TABLET", ReportWindow.Shown(f))
+    End Sub
+
+    ''' <summary>HQtr wise collection: receipt R1 (a text number) shows the 200 paid into the cash account.</summary>
+    <Fact>
+    Public Sub HQtrCollectionShowsTheAmountOfATextReceiptNumber()
+        For Each s In {"insert into district (districtname,districtno) values ('PATNA',1)", "update party set partydistrict=1 where pcode=7",
+                       "insert into party (pcode,pname,accounttype) values (20,'CASH',16)", "insert into [money] (mno,mdate,mop) values ('R1',#12/06/2026#,'C')",
+                       "insert into moneydetail (mno,mdate,pcode,dramount) values ('R1',#12/06/2026#,20,200)"}
+            t.Con.Execute(s)
+        Next
+        Run("IncomeReportDistrict_MAIN")
+        Assert.Equal("MRT -R1|200.00", Cell(3, 2) & "|" & Cell(3, 3))
+    End Sub
+
+    ''' <summary>Income wise profit: after RAM STORES' profit, SHYAM's and TARA's receipts adjust no sale, so their profit % is 0.</summary>
+    <Fact>
+    Public Sub IncomeProfitPercentOfAPartyWithNoSaleValueIsZero()
+        For Each s In {"update moneydetail set paid=200", "update saledetail set netamount=500",
+                       "insert into adjustvalue (fromno,type,totype,tono,amount) values ('R1',15,'Distribution','11',500)",
+                       "insert into party (pcode,pname,accounttype) values (9,'SHYAM',1)", "insert into party (pcode,pname,accounttype) values (10,'TARA',1)"}
+            t.Con.Execute(s)
+        Next
+        For m As Integer = 1 To 5
+            t.Con.Execute("insert into [money] (mno,mdate) values ('R" & m & "',#12/06/2026#)")
+            If m > 1 Then t.Con.Execute("insert into moneydetail (mno,mdate,pcode,cramount,paid) values ('R" & m & "',#12/06/2026#," & (8 + m \ 2) & ",50,50)")
+        Next
+        Run("RG_IncomeReportParty_Profit_Main")
+        Dim shown As String = ReportWindow.Shown(f)
+        ' Both subtotals: nothing sold, so profit % 0.00.
+        Assert.Equal(3, shown.Split({"|TOTAL : 2|100.00||||||0.00|0.00|0.00|0.00|0.00|"}, StringSplitOptions.None).Length)
+    End Sub
+
     ' Area reports: RAM STORES (area NORTH) buys and is transferred the same 10 + 1 PARACETAMOL at 50,
     ' is transferred 5 CROCIN and returns 2 PARACETAMOL on a credit note.
     <Fact>
