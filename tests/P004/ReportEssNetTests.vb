@@ -181,6 +181,16 @@ Public Class ReportEssNetTests
         Assert.Equal("80.00", Cell(2, 7))
     End Sub
 
+    ''' <summary>Two companies each list a PARACETAMOL: the second company's gets its own row and composition.</summary>
+    <Fact>
+    Public Sub CompositionListingStartsEachCompanysProductsAfresh()
+        Exec("insert into party (pcode,pname) values (8,'CIPLA');insert into party (pcode,pname) values (9,'ZYDUS');update product set company='8' where pno1=3;" &
+             "insert into product (pno1,pname,company) values (5,'PARACETAMOL','9');insert into [comp] (compname,compno) values ('PARA 500',1);" &
+             "insert into prodcompdetail (compno,pno) values (1,'3');insert into prodcompdetail (compno,pno) values (1,'5')")
+        r.SK_CompanyProductListWithCOmposition(f, cs, "8,9", 2)
+        Assert.Equal({"ZYDUS", "PARACETAMOL|PARA 500"}, {Cell(4, 0) & Cell(4, 7) & Cell(4, 8), Cell(5, 0) & "|" & Cell(5, 7)})
+    End Sub
+
     <Fact>
     Public Sub AdvancedReportReturnsSaleBillRows()
         Dim res = New RalbeNix.AdvancedReport.AdvancedReportMasterCreator().Create(New RalbeNix.AdvancedReport.AdvancedReportRequest With {
