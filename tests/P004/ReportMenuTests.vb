@@ -344,6 +344,34 @@ Public Class ReportMenuTests
         Assert.DoesNotContain("CROCIN", ReportWindow.Shown(f))
         Assert.Equal("Total PARACETAMOL", Cell(4, 0))
     End Sub
+
+    ''' <summary>Price list: the scheme of the later bill (purchase of 3 Dec, not the transfer in of 20 Nov), 12 + 8 free in lowest terms; one entry pushed.</summary>
+    <Fact>
+    Public Sub PriceListTakesTheLatestBillsSchemeInLowestTerms()
+        For Each s In {"update purchasedetail set qtybilled=12,qtyfree=8 where pno1=3", "insert into transferin (sno,sdate) values ('9',#11/20/2026#)",
+                       "insert into transferindetail (sno,pno1,batchno,scheme) values ('9',3,'B1','1+1')"}
+            t.Con.Execute(s)
+        Next
+        Assert.Equal(1, CInt(Run("PriceListAll_Main")("1")))
+        Assert.Equal(" 3+ 2", Cell(1, 18))
+    End Sub
+
+    ''' <summary>Date wise price list of CIPLA: the current stock's 40 at 25.13 keeps its paise in the grand total.</summary>
+    <Fact>
+    Public Sub DateWisePriceListTotalsKeepPaise()
+        t.Con.Execute("update purchasedetail set purchaserate=25.13 where pno1=3")
+        Run("PriceListAll_Main", Tick(1), Tick(1))
+        Assert.Contains("GRAND TOTAL : |" & New String("|"c, 20) & "0.00||1005.20|", ReportWindow.Shown(f))
+    End Sub
+
+    ''' <summary>Company wise outstanding: the last (here the only) company's two bills get their total row.</summary>
+    <Fact>
+    Public Sub CompanyOutstandingCollectionTotalsTheLastCompany()
+        t.Con.Execute("insert into sale (invno,invdate,pcode,gross,paid,type) values (12,#12/07/2026#,7,300,0,'SL')")
+        t.Con.Execute("insert into saledetail (invno,pno1,quantity,rate) values (12,3,2,50)")
+        Run("MR_CollectionCompanyWise_MAIN")
+        Assert.Contains(vbLf & "TOTAL : ||||600.00|200.00|600.00|", ReportWindow.Shown(f))
+    End Sub
 End Class
 
 ' The Reports menu of the start itself: each line names a report entry, and its item runs the
