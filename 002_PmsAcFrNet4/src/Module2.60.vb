@@ -22,6 +22,7 @@ Partial Module Module2
             TaxFree = Val(P_CLF)
             Percent = 0
             Amt = 0
+            Tax = 0
             If rsD2.Fields("Percent").Value <> "" Then
                 PerA = rsD2.Fields("Percent").Value
             Else
