@@ -236,7 +236,7 @@ Partial Public Class ReportEssNet
                 Sk_LoadCusparty(query, 1, choice_flds, flds, noof_choices, 1, db_link, 0, "NEAR EXPIRY STOCK DAYS", "", _
                           cHeader, 1, choice_header, choice_len, range1, 2, db_link, RateHeader, 1, Rate1Header, Rate1, Rate, 2, db_link, _
                           RateBreakUp, 1, Rate1BreakUp, fldsLen, Rate1value, 2, db_link, "", 0, 0, 0, 0, 0, 0, 0, _
-                          False, cTitle, "", "", False)
+                          False, cTitle, SK_FrmCusparty.Text1.Text, "", False)
 
                 ' A rejected second dialog skips everything that follows, and the function ends
                 ' without a report.
@@ -387,7 +387,7 @@ Partial Public Class ReportEssNet
                         Sk_LoadCusparty(query, 0, choice_flds, flds, noof_choices, 1, db_link, 0, "SLOW MOVING PRODUCTS FOR DAYS", "", _
                                cHeader, 1, choice_header, choice_len, range1, 1, db_link, "|SL|FREE VALUE IN QTY,INCLUDE FREE COL", 1, "Select:", 2500, 1, 2, db_link, _
                                "|SL|WITH COMPANY/GROUP GROUPING,PRODUCT TOTAL WITH GROUPING,PRODUCT RPT WITHOUT GROUPING", 1, "Select:", 6500, 1, 2, db_link, "", 0, 0, 0, 0, 0, 0, 0, _
-                               False, cTitle, "", "", False)
+                               False, cTitle, SK_FrmCusparty.Text1.Text, "", False)
 
                         If SK_FrmCusparty.cbCheckReject.Checked = True Then
                             db_link.Close()

@@ -224,7 +224,7 @@ Partial Public Class ReportEssNet
         empcode1 = "SELECT RATE"
         RgBranchwise = "Select Invoice Type Selection Wise Report"
 
-        Call Sk_LoadCusparty(Rgparty, 1, startselect, Rgwidth, taxtypes, 1, RdoCon3, 0, "NEAR EXPIRY STOCK DAYS", "", RGCompanyWise, 1, Rggroup, text1, RGCate, 2, RdoCon3, RGBatchWise, 1, Rggroup1, length1, StrProduct, 2, RdoCon3, vv11, 1, empcode1, qtyStringser, Rgcurr1, 2, RdoCon3, "", 0, 0, 0, 0, 0, 0, 0, False, RgBranchwise, "", "", False)
+        Call Sk_LoadCusparty(Rgparty, 1, startselect, Rgwidth, taxtypes, 1, RdoCon3, 0, "NEAR EXPIRY STOCK DAYS", "", RGCompanyWise, 1, Rggroup, text1, RGCate, 2, RdoCon3, RGBatchWise, 1, Rggroup1, length1, StrProduct, 2, RdoCon3, vv11, 1, empcode1, qtyStringser, Rgcurr1, 2, RdoCon3, "", 0, 0, 0, 0, 0, 0, 0, False, RgBranchwise, SK_FrmCusparty.Text1.Text, "", False)
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
             RdoCon3.Close()
             Exit Function
@@ -363,7 +363,7 @@ Partial Public Class ReportEssNet
 
             ' Third dialog. Grid 1 lists the companies or groups from Rgparty, and grid 4, row
             ' 1 is ALL HSN SUMMARY.
-            Call Sk_LoadCusparty(Rgparty, 0, startselect, Rgwidth, taxtypes, 1, RdoCon3, 0, "SLOW MOVING PRODUCTS FOR DAYS", "", RGCompanyWise, 1, Rggroup, text1, RGCate, 1, RdoCon3, RGBatchWise, 1, Rggroup1, length1, StrProduct, 2, RdoCon3, "ALL HSN SUMMARY", 1, "", "2000", "1", 2, RdoCon3, "", 0, 0, 0, 0, 0, 0, 0, False, RgBranchwise, "", "", False)
+            Call Sk_LoadCusparty(Rgparty, 0, startselect, Rgwidth, taxtypes, 1, RdoCon3, 0, "SLOW MOVING PRODUCTS FOR DAYS", "", RGCompanyWise, 1, Rggroup, text1, RGCate, 1, RdoCon3, RGBatchWise, 1, Rggroup1, length1, StrProduct, 2, RdoCon3, "ALL HSN SUMMARY", 1, "", "2000", "1", 2, RdoCon3, "", 0, 0, 0, 0, 0, 0, 0, False, RgBranchwise, SK_FrmCusparty.Text1.Text, "", False)
             If SK_FrmCusparty.cbCheckReject.Checked = True Then
                 RdoCon3.Close()
                 Exit Function
