@@ -979,7 +979,7 @@ CREATE TABLE [transferindetail] (
 
 CREATE TABLE [transferout] (
   AutoInc INTEGER PRIMARY KEY AUTOINCREMENT, Address1 TEXT DEFAULT '', Address2 TEXT DEFAULT '',
-  bank TEXT DEFAULT '', cashdiscount DOUBLE DEFAULT 0, challandate DATETIME, challanno TEXT DEFAULT '',
+  bank TEXT DEFAULT '', billingon TEXT DEFAULT '', cashdiscount DOUBLE DEFAULT 0, challandate DATETIME, challanno TEXT DEFAULT '',
   consgdate DATETIME, consgno INTEGER DEFAULT 0, couriername TEXT DEFAULT '', csno INTEGER DEFAULT 0,
   duedate DATETIME, frieght DOUBLE DEFAULT 0, gross DOUBLE DEFAULT 0, invdate DATETIME, invno TEXT DEFAULT '',
   INVOICETYPE INTEGER DEFAULT 0, invtime TEXT DEFAULT '', lrdate DATETIME, lrno TEXT DEFAULT '',
