@@ -351,8 +351,6 @@ Partial Public Class ReportEssNet
         Public LessThan As Double
         ''' <summary>The total rows show the quantities too, not only the values ("Include Qty Total").</summary>
         Public QtyTotal As Boolean = True
-        ''' <summary>Above 0: only batches (products with batches) expiring within so many days of cdt2.</summary>
-        Public NearExpiryDays As Double
         ''' <summary>Company codes, company names, group names, HSN codes to keep (empty: all).</summary>
         Public Companies, CompanyNames, Groups, Hsn As Object
     End Class
@@ -390,10 +388,6 @@ Partial Public Class ReportEssNet
             sql = sql & ", (select sum(stock.quantity) from stock where stock.pno1=product.pno1), (select max(stock." & rateCol & ") from stock where stock.pno1=product.pno1), product.noofcase, product.weight from product"
         End If
         sql = sql & " left join party on product.company=party.pcode where product.pno1>0"
-        If s.NearExpiryDays > 0 Then
-            sql = sql & IIf(s.ByBatch, " and stock.expdate<=?", " and product.pno1 in (select stock.pno1 from stock where stock.expdate<=?)")
-            args.Add(cdt2.AddDays(s.NearExpiryDays))
-        End If
         sql = sql & WsIn("product.company", s.Companies, args) & WsIn("party.pname", s.CompanyNames, args) & WsIn("product.groupname", s.Groups, args) & WsIn("product.prodpack", s.Hsn, args) & IIf(s.ContinueOnly, " and ucase(ltrim(rtrim(party.status)))='CONTINUE'", "")
         sql = sql & " order by " & IIf(g = "''", "", g & ", ") & IIf(s.ByCode, "product.pno1", "product.pname") & IIf(s.ByBatch, ", stock.batchno", "")
         Dim rows As New List(Of Object())
@@ -783,11 +777,10 @@ Partial Public Class ReportEssNet
     ''' in range; per batch (trnRange 1), product (2) or company/group (3); sale and/or transfer out
     ''' (outOpt); net (netRate 1) or sale (sales 1) rate, changed by incDec %; free columns (freeCol 1);
     ''' without nil or negative stock (lessZero); only continuing companies (continueOnly); the rate
-    ''' ticked in the range dialog (rateName, e.g. "SALE RATE") decides the value; expDays (the
-    ''' dialog's "Near Expiry Stock Days") keeps only stock expiring within so many days of cdt2.
+    ''' ticked in the range dialog (rateName, e.g. "SALE RATE") decides the value.
     ''' </summary>
-    Private Sub WsStockReport(myform, constring, title, cdt1, cdt2, outOpt, companyGroup, trnRange, rangeAll, range, netRate, sales, incDec, freeCol, lessZero, continueOnly, closingOnly, LoginOperator, rateName, expDays)
-        Dim s As New WsRecSel With {.NearExpiryDays = Val(expDays & ""), .OutKind = Math.Max(1, Val(outOpt & "")), .GroupBy = IIf(Val(companyGroup & "") = 2, "Group", "Company"), .ByBatch = Val(trnRange & "") = 1, .GroupSummary = Val(trnRange & "") = 3,
+    Private Sub WsStockReport(myform, constring, title, cdt1, cdt2, outOpt, companyGroup, trnRange, rangeAll, range, netRate, sales, incDec, freeCol, lessZero, continueOnly, closingOnly, LoginOperator, rateName)
+        Dim s As New WsRecSel With {.OutKind = Math.Max(1, Val(outOpt & "")), .GroupBy = IIf(Val(companyGroup & "") = 2, "Group", "Company"), .ByBatch = Val(trnRange & "") = 1, .GroupSummary = Val(trnRange & "") = 3,
             .RateBasis = IIf(Val(netRate & "") = 1, 5, IIf(Val(sales & "") = 1, 2, 1)), .RatePercent = Val(incDec & ""), .WithoutFree = Val(freeCol & "") <> 1, .ExcludeNil = WsFlag(lessZero), .ContinueOnly = WsFlag(continueOnly), .ClosingOnly = closingOnly}
         Dim named As Integer = Array.IndexOf({"PUR RATE", "SALE RATE", "TRADE RATE", "INST RATE", "NET RATE", "M.R.P."}, UCase(Trim(rateName & "")))
         If named >= 0 Then s.RateBasis = named + 1
@@ -802,11 +795,11 @@ Partial Public Class ReportEssNet
     End Sub
 
     Public Sub SK_StockReportSummary_100909(myform, constring, range10, range11, cdt1, cdt2, selected_series, selected_output_opt, selected_company_group, selected_trnrange, selected_hsn, selected_ratewise, if_condition, selected_rangeall, selected_rngapply, selected_optionPerc, selected_optionHSN, Selected_NetRate, selected_Sales, selected_ratesale_inputboxvalue, selected_freecol, selected_grouping, selected_optionVal, RngOther, selected_NetRate_value, RateHeader, FldsHeaderRate, Value4, FldvalRate, ExpDays, blnStatus, blnLessZero, range, Group_Selection, LoginOperator, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing)
-        WsStockReport(myform, constring, "Stock Report Summary", cdt1, cdt2, selected_output_opt, selected_company_group, selected_trnrange, selected_rangeall, range, Selected_NetRate, selected_Sales, selected_ratesale_inputboxvalue, selected_freecol, blnLessZero, blnStatus, True, LoginOperator, RateHeader, selected_ratewise)
+        WsStockReport(myform, constring, "Stock Report Summary", cdt1, cdt2, selected_output_opt, selected_company_group, selected_trnrange, selected_rangeall, range, Selected_NetRate, selected_Sales, selected_ratesale_inputboxvalue, selected_freecol, blnLessZero, blnStatus, True, LoginOperator, RateHeader)
     End Sub
 
     Public Sub SK_StockReportDetail_100909(myform, constring, range10, range11, cdt1, cdt2, selected_series, selected_output_opt, selected_company_group, selected_trnrange, selected_hsn, selected_ratewise, if_condition, selected_rangeall, selected_rngapply, selected_optionPerc, selected_optionHSN, Selected_NetRate, selected_Sales, selected_ratesale_inputboxvalue, selected_freecol, selected_grouping, selected_optionVal, RngOther, selected_NetRate_value, RateHeader, FldsHeaderRate, Value4, FldvalRate, ExpDays, selected_FreeOpAmt, blnLessZero, range, Group_Selection, Optional LoginOperator = Nothing, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing)
-        WsStockReport(myform, constring, "Stock Report Detail", cdt1, cdt2, selected_output_opt, selected_company_group, selected_trnrange, selected_rangeall, range, Selected_NetRate, selected_Sales, selected_ratesale_inputboxvalue, selected_freecol, blnLessZero, False, False, LoginOperator, RateHeader, selected_ratewise)
+        WsStockReport(myform, constring, "Stock Report Detail", cdt1, cdt2, selected_output_opt, selected_company_group, selected_trnrange, selected_rangeall, range, Selected_NetRate, selected_Sales, selected_ratesale_inputboxvalue, selected_freecol, blnLessZero, False, False, LoginOperator, RateHeader)
     End Sub
 
     ''' <summary>Stock of the range by HSN code for the ticked company codes or group names (range10/range11 MM/dd/yyyy).</summary>
