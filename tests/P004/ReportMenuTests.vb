@@ -103,6 +103,14 @@ Public Class ReportMenuTests
                End Sub
     End Function
 
+    ''' <summary>Stock report detail's summary with the parameter's near-expiry days in its box: the stock, none of it expiring, is listed.</summary>
+    <Fact>
+    Public Sub StockReportSummaryWithNearExpiryDaysListsTheStock()
+        t.Con.Execute("update parameter set nearexpirydays='90'")
+        Run("SK_StockReport_100909_MAIN_G23032021", AddressOf Accept, AddressOf Accept, Tick(1))
+        Assert.Contains("PARACETAMOL|B1|25.00|40.00|", ReportWindow.Shown(f))
+    End Sub
+
     <Fact>
     Public Sub HQtrProductWiseOfSaleAndTransferOutAddsBothAndHeadsEachHQtr()
         For Each s As String In {"insert into [state] (statename,stateno) values ('UP',1)", "insert into area (areaname,areano,stateno) values ('EAST',1,1)",
