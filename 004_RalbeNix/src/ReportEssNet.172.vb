@@ -152,22 +152,7 @@ Partial Public Class ReportEssNet
 
                             If aa >= 2 Then
                                 ' total
-                                .MSHFlexGrid1.Row = vrow
-                                .MSHFlexGrid1.Col = 0
-                                .MSHFlexGrid1.Cellfontbold = True
-                                .MSHFlexGrid1.set_TextMatrix(vrow, 0, "TOTAL : ")
-                                .MSHFlexGrid1.Row = vrow
-                                .MSHFlexGrid1.Col = 4
-                                .MSHFlexGrid1.Cellfontbold = True
-                                .MSHFlexGrid1.set_TextMatrix(vrow, 4, Format(vgross, "########0.00"))
-                                .MSHFlexGrid1.Row = vrow
-                                .MSHFlexGrid1.Col = 5
-                                .MSHFlexGrid1.Cellfontbold = True
-                                .MSHFlexGrid1.set_TextMatrix(vrow, 5, Format(vpaid, "########0.00"))
-                                .MSHFlexGrid1.Row = vrow
-                                .MSHFlexGrid1.Col = 6
-                                .MSHFlexGrid1.Cellfontbold = True
-                                .MSHFlexGrid1.set_TextMatrix(vrow, 6, Format(vout, "########0.00"))
+                                MR_CollectionCompanyTotal(.MSHFlexGrid1, vrow, vgross, vpaid, vout)
                                 vrow = .MSHFlexGrid1.Rows
                                 .MSHFlexGrid1.Rows = vrow + 1
                                 aa = 0
@@ -232,22 +217,7 @@ Partial Public Class ReportEssNet
                     ' total
                     vrow = .MSHFlexGrid1.Rows
                     .MSHFlexGrid1.Rows = vrow + 1
-                    .MSHFlexGrid1.Row = vrow
-                    .MSHFlexGrid1.Col = 0
-                    .MSHFlexGrid1.Cellfontbold = True
-                    .MSHFlexGrid1.set_TextMatrix(vrow, 0, "TOTAL : ")
-                    .MSHFlexGrid1.Row = vrow
-                    .MSHFlexGrid1.Col = 4
-                    .MSHFlexGrid1.Cellfontbold = True
-                    .MSHFlexGrid1.set_TextMatrix(vrow, 4, Format(vgross, "########0.00"))
-                    .MSHFlexGrid1.Row = vrow
-                    .MSHFlexGrid1.Col = 5
-                    .MSHFlexGrid1.Cellfontbold = True
-                    .MSHFlexGrid1.set_TextMatrix(vrow, 5, Format(vpaid, "########0.00"))
-                    .MSHFlexGrid1.Row = vrow
-                    .MSHFlexGrid1.Col = 6
-                    .MSHFlexGrid1.Cellfontbold = True
-                    .MSHFlexGrid1.set_TextMatrix(vrow, 6, Format(vout, "########0.00"))
+                    MR_CollectionCompanyTotal(.MSHFlexGrid1, vrow, vgross, vpaid, vout)
                 End If
 
             End If
@@ -309,6 +279,23 @@ Partial Public Class ReportEssNet
         rsttransferout = Nothing
         GC.Collect()
 
+    End Sub
+
+    ''' <summary>
+    ''' Writes a company's TOTAL row vrow in bold: its gross, paid and outstanding totals.
+    ''' </summary>
+    Private Sub MR_CollectionCompanyTotal(ByVal grid As Object, ByVal vrow As Integer, ByVal vgross As Double, ByVal vpaid As Double, ByVal vout As Double)
+        grid.Row = vrow
+        grid.Col = 0
+        grid.Cellfontbold = True
+        grid.set_TextMatrix(vrow, 0, "TOTAL : ")
+        Dim v() As Double = {vgross, vpaid, vout}
+        For c As Integer = 4 To 6
+            grid.Row = vrow
+            grid.Col = c
+            grid.Cellfontbold = True
+            grid.set_TextMatrix(vrow, c, Format(v(c - 4), "########0.00"))
+        Next
     End Sub
 
 End Class
