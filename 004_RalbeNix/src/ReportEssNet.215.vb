@@ -48,6 +48,7 @@ Partial Public Class ReportEssNet
             Select Case Sk_CallDateDialog(constring, 0)
 
                 Case 5
+                    mycon.Close()
                     Exit Function
             End Select
         Else
@@ -56,6 +57,7 @@ Partial Public Class ReportEssNet
                 Select Case Sk_CallDateDialog(constring, 0)
 
                     Case 5
+                        mycon.Close()
                         Exit Function
                 End Select
 
@@ -98,11 +100,11 @@ Partial Public Class ReportEssNet
             Case Else
 
                 ' A grid holding only its header row means no party matched the period.
-                If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+                If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then mycon.Close() : Exit Function
 
                 tempcnt = 0
 
-                If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+                If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then mycon.Close() : Exit Function
 
                 For j = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
                     ' Column 1 holds the tick (1 means selected) and column 3 the party code;
@@ -176,6 +178,7 @@ Partial Public Class ReportEssNet
                     Return retval11
                 End If
         End Select
+        mycon.Close()
         Exit Function
 
 
