@@ -220,6 +220,9 @@ Partial Public Class ReportEssNet
                             ProcessId = pmsSetProcess("Please Wait !!! Preparing Report.....", prt_dt1)
                         Else
                             If pmsProcessStatus(ProcessId, "") = True Then
+                                If rsp.State = 1 Then rsp.Close()
+                                Call pmsCloseProcess(ProcessId)
+                                Call cn.Close()
                                 Exit Sub
                             End If
                         End If
