@@ -39,12 +39,12 @@ Partial Public Class ReportEssNet
             Dim rv8d As Integer
             ' A return value of 5 ends the function without running a report.
             rv8d = Sk_CallDateDialog(constring, 0)
-            If rv8d = 5 Then Exit Function
+            If rv8d = 5 Then myconn.Close() : Exit Function
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 Dim rv8d As Integer
                 rv8d = Sk_CallDateDialog(constring, 0)
-                If rv8d = 5 Then Exit Function
+                If rv8d = 5 Then myconn.Close() : Exit Function
             End If
         End If
 
@@ -93,6 +93,7 @@ Partial Public Class ReportEssNet
        
         ' When the dialog is rejected, no report runs and the function returns Nothing.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            myconn.Close()
         Else
             
 
@@ -106,6 +107,7 @@ Partial Public Class ReportEssNet
            
             ' A single row is only the header, so there are no options to read.
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                myconn.Close()
                 Exit Function
             End If
 
@@ -133,9 +135,9 @@ Partial Public Class ReportEssNet
             For i = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
                 If SK_FrmCusparty.MSHFlexGrid2.TextMatrix(i, 1) = 1 Then
                     If cvflag13 = "" Then
-                        cvflag13 = "'" & SK_FrmCusparty.MSHFlexGrid2.TextMatrix(i, 2) & "'"
+                        cvflag13 = "'" & Replace(SK_FrmCusparty.MSHFlexGrid2.TextMatrix(i, 2), "'", "''") & "'"
                     Else
-                        cvflag13 = cvflag13 & ",'" & SK_FrmCusparty.MSHFlexGrid2.TextMatrix(i, 2) & "'"
+                        cvflag13 = cvflag13 & ",'" & Replace(SK_FrmCusparty.MSHFlexGrid2.TextMatrix(i, 2), "'", "''") & "'"
                     End If
                     cvb = 1
                 End If
@@ -144,9 +146,9 @@ Partial Public Class ReportEssNet
             If cvb = 0 Then
                 For i = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
                     If cvflag13 = "" Then
-                        cvflag13 = "'" & SK_FrmCusparty.MSHFlexGrid2.TextMatrix(i, 2) & "'"
+                        cvflag13 = "'" & Replace(SK_FrmCusparty.MSHFlexGrid2.TextMatrix(i, 2), "'", "''") & "'"
                     Else
-                        cvflag13 = cvflag13 & ",'" & SK_FrmCusparty.MSHFlexGrid2.TextMatrix(i, 2) & "'"
+                        cvflag13 = cvflag13 & ",'" & Replace(SK_FrmCusparty.MSHFlexGrid2.TextMatrix(i, 2), "'", "''") & "'"
                     End If
                 Next
             End If
