@@ -282,6 +282,10 @@ Partial Public Class ReportEssNet
                     bt = pmsSetProcess("Please Wait !!! Preparing Report.....", TT)
                 Else
                     If (pmsProcessStatus(bt, "")) Then
+                        rsStockO.Close()
+                        rsStock.Close()
+                        spCnn.Close()
+                        Call pmsCloseProcess(bt)
                         Exit Sub
                     End If
                 End If
