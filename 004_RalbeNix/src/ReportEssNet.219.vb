@@ -41,6 +41,7 @@ Partial Public Class ReportEssNet
             retval = Sk_CallDateDialog(constring, 0)
             ' A date-dialog result of 5 ends the run with no report.
             If retval = 5 Then
+                con.Close()
                 Exit Function
             End If
         Else
@@ -48,6 +49,7 @@ Partial Public Class ReportEssNet
                 retval = Sk_CallDateDialog(constring, 0)
 
                 If retval = 5 Then
+                    con.Close()
                     Exit Function
                 End If
             End If
@@ -74,11 +76,15 @@ Partial Public Class ReportEssNet
 
 
         If SK_FrmCusparty.cbCheckReject.Checked Then
+            SK_FrmCusparty.Close()
+            con.Close()
             Exit Function
         End If
 
         ' One row means the type grid has only its header, so there is nothing to select.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            SK_FrmCusparty.Close()
+            con.Close()
             Exit Function
         End If
 
