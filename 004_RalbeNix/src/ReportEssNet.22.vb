@@ -284,7 +284,7 @@ Partial Public Class ReportEssNet
         ElseIf qtype = 2 Then
             queryval = "select count(invno) as rec from transferout where invdate between #" & p_Dt1 & "# and #" & p_Dt2 & "#"
         ElseIf qtype = 3 Then
-            queryval = "select sum(val(rec)) as rec from( select count(invno) as rec from sale where invdate between #" & p_Dt1 & "# and #" & p_Dt2 & "# union select count(invno) as rec from transferout where invdate between #" & p_Dt1 & "# and #" & p_Dt2 & "#)"
+            queryval = "select sum(val(rec)) as rec from( select count(invno) as rec from sale where invdate between #" & p_Dt1 & "# and #" & p_Dt2 & "# union all select count(invno) as rec from transferout where invdate between #" & p_Dt1 & "# and #" & p_Dt2 & "#)"
         End If
 
         RsS = New ADODB.Recordset
@@ -472,7 +472,10 @@ Partial Public Class ReportEssNet
                             ' partly filled and pmsCloseProcess is not called.
                             pid = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", msg1)
                         Else
-                            If SK_ModGlobal.pmsProcessStatus(pid, msg1) = True Then Exit Sub
+                            If SK_ModGlobal.pmsProcessStatus(pid, msg1) = True Then
+                                MyConn.Close()
+                                Exit Sub
+                            End If
                         End If
 
                     End If
@@ -1114,7 +1117,7 @@ Partial Public Class ReportEssNet
         myform.MSHFlexGrid1.set_TextMatrix(l, 8, Format(Val(Rs.Fields("TAX").Value), "########0.00"))
 
         If qtype = 3 Then
-            RecCount = 1 + Val(ttaxamount)
+            RecCount = 1
         End If
 
         ' RecCount is the distance from the right edge back to NET AMT. NET AMT plus SeriesName,
@@ -1330,6 +1333,7 @@ Partial Public Class ReportEssNet
         End If
 
         SK_ModGlobal.pmsCloseProcess(CInt(pid))
+        MyConn.Close()
 
     End Sub
 
