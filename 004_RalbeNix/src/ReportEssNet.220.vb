@@ -98,11 +98,11 @@ Partial Public Class ReportEssNet
             End If
             rs.Close()
 
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then oConn.Close() : Exit Function
         Else
             ' With shared report dates, the date dialog appears only when a date is missing.
             If Not IsDate(cdt1) Or cdt1 = CDate("12:00:00 AM") Or Not IsDate(cdt2) Or cdt2 = CDate("12:00:00 AM") Then
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then oConn.Close() : Exit Function
             End If
         End If
 
@@ -129,10 +129,11 @@ Partial Public Class ReportEssNet
 
         ' When reject is ticked, no summary is built and nothing is recorded or returned.
         If SK_FrmCusparty.cbCheckReject.Checked Then
-
+            SK_FrmCusparty.Close()
+            oConn.Close()
         Else
             ' A grid holding only its header row leaves nothing to report, so the run ends.
-            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then oConn.Close() : Exit Function
 
             ' Rows 1 and 2 in column 1 are flags: both set gives 3, only row 1 gives 1, only
             ' row 2 gives 2. With neither set, rejYn stays empty.
