@@ -57,6 +57,7 @@ Partial Public Class ReportEssNet
 
             ' A dialog result of 5 ends the method, which then returns Nothing.
             If RetVal = 5 Then
+                pmscon.Close()
                 Exit Function
             End If
 
@@ -65,6 +66,7 @@ Partial Public Class ReportEssNet
                 Dim RetVal As Integer
                 RetVal = Sk_ModGlobal.Sk_CallDateDialog(constring, 0)
                 If RetVal = 5 Then
+                    pmscon.Close()
                     Exit Function
                 End If
             End If
@@ -85,7 +87,7 @@ Partial Public Class ReportEssNet
         DispRecord(DispStack, 1) = myform
         DispRecord(DispStack, 2) = constring
         DispRecord(DispStack, 3) = CStr(cddt1)
-        DispRecord(DispStack, 4) = CStr(cddt1)
+        DispRecord(DispStack, 4) = CStr(cddt2)
         DispRecord(DispStack, 5) = CStr(Module1.cdt1)
         DispRecord(DispStack, 6) = CStr(Module1.cdt2)
 
