@@ -60,11 +60,13 @@ Partial Public Class ReportEssNet
             rstemp.Close()
             ' A dialog result of 5 ends the function without running a report.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                cn.Close()
                 Exit Function
             End If
         Else
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or (Not IsDate(cdt2) Or cdt2 = "12:00:00 AM") Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    cn.Close()
                     Exit Function
                 End If
             End If
@@ -72,8 +74,8 @@ Partial Public Class ReportEssNet
 
         ' The # delimiters in the query expect month-first dates whatever the locale, e.g.
         ' 03/31/2024.
-        tdt1 = Format(cdt1, "MM/dd/yyyy")
-        tdt2 = Format(cdt2, "MM/dd/yyyy")
+        tdt1 = Format(cdt1, "MM\/dd\/yyyy")
+        tdt2 = Format(cdt2, "MM\/dd\/yyyy")
         cddt1 = cdt1 : cddt2 = cdt2
 
         Dim myd1 As String
@@ -90,11 +92,13 @@ Partial Public Class ReportEssNet
         Call Sk_LoadCusparty(sql, 0, myd1, str6, str16, 1, cn, 0, "", "", str5, 1, strcolheadwidth, str14, str15, 2, cn, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, str7, "", "", False)
         ' A ticked reject box means the pick list was cancelled.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            cn.Close()
             Exit Function
         End If
         srno = 0
         ' One row is the header alone, so no state had collections in the range.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            cn.Close()
             Exit Function
         End If
         Dim IntSumDet As Integer
@@ -124,6 +128,7 @@ Partial Public Class ReportEssNet
             Next
         End If
         If strStateList = "" Then
+            cn.Close()
             Exit Function
         End If
 
