@@ -145,6 +145,9 @@ Partial Public Class ReportEssNet
                     R = pmsSetProcess("Please Wait !!! Preparing Report.....", ErrStr)
                 Else
                     If pmsProcessStatus(R, "") = True Then
+                        If MyRs0.State = 1 Then MyRs0.Close()
+                        FSDN.Close()
+                        Call pmsCloseProcess(R)
                         Exit Sub
                     End If
                 End If
@@ -167,6 +170,7 @@ Partial Public Class ReportEssNet
                     St_chq = 0
                     St_draft = 0
                     St_ECS = 0
+                    H1 = 0
                     I = 0
                     hq = 0
                     y1 = 0
@@ -459,6 +463,35 @@ Partial Public Class ReportEssNet
                         .MSHFlexGrid1.Col = 9
                         .MSHFlexGrid1.Cellfontbold = True
                         .MSHFlexGrid1.set_TextMatrix(RowCount, 9, Format(Val(c2), "########0.00"))
+                    End If
+
+                    If T1 > 1 Then
+                        RowCount = CInt(.MSHFlexGrid1.Rows)
+                        .MSHFlexGrid1.Rows = RowCount + 1
+                        .MSHFlexGrid1.Row = RowCount
+                        .MSHFlexGrid1.Col = 0
+                        .MSHFlexGrid1.Cellfontbold = True
+                        .MSHFlexGrid1.set_TextMatrix(RowCount, 0, "HQtr TOTAL : ")
+                        .MSHFlexGrid1.Row = RowCount
+                        .MSHFlexGrid1.Col = 5
+                        .MSHFlexGrid1.Cellfontbold = True
+                        .MSHFlexGrid1.set_TextMatrix(RowCount, 5, Format(Val(St), "########0.00"))
+                        .MSHFlexGrid1.Row = RowCount
+                        .MSHFlexGrid1.Col = 6
+                        .MSHFlexGrid1.Cellfontbold = True
+                        .MSHFlexGrid1.set_TextMatrix(RowCount, 6, Format(Val(Cashval), "########0.00"))
+                        .MSHFlexGrid1.Row = RowCount
+                        .MSHFlexGrid1.Col = 7
+                        .MSHFlexGrid1.Cellfontbold = True
+                        .MSHFlexGrid1.set_TextMatrix(RowCount, 7, Format(Val(echbarval), "########0.00"))
+                        .MSHFlexGrid1.Row = RowCount
+                        .MSHFlexGrid1.Col = 8
+                        .MSHFlexGrid1.Cellfontbold = True
+                        .MSHFlexGrid1.set_TextMatrix(RowCount, 8, Format(Val(DraftVal), "########0.00"))
+                        .MSHFlexGrid1.Row = RowCount
+                        .MSHFlexGrid1.Col = 9
+                        .MSHFlexGrid1.Cellfontbold = True
+                        .MSHFlexGrid1.set_TextMatrix(RowCount, 9, Format(Val(ECSVal), "########0.00"))
                     End If
 
                     If H1 > 1 Then
