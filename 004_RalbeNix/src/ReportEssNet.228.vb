@@ -47,9 +47,9 @@ Partial Public Class ReportEssNet
         jj = jj + 1
         headarr(jj) = "ACCOUNT NAME"
         jj = jj + 1
-        headarr(jj) = "ACCOUNT TYPE"
-        jj = jj + 1
         headarr(jj) = "ACCOUNT UNDER"
+        jj = jj + 1
+        headarr(jj) = "ACCOUNT TYPE"
         jj = jj + 1
         headarr(jj) = "BOOKS UNDER"
 
@@ -102,7 +102,13 @@ Partial Public Class ReportEssNet
                 ii = pmsSetProcess("Please Wait !!! Preparing Report.....", sTitle)
             Else
                 '**** Checking user pressed Cancel or Not **********
-                If pmsProcessStatus(ii, "") Then Exit Sub
+                If pmsProcessStatus(ii, "") Then
+                    If rs.State = ObjectStateEnum.adStateOpen Then rs.Close()
+                    If rs9.State = ObjectStateEnum.adStateOpen Then rs9.Close()
+                    Call pmsCloseProcess(ii)
+                    mycon.Close()
+                    Exit Sub
+                End If
             End If
             '************************End Process Status ************
             sInfo = "Gathering Information....."
@@ -111,10 +117,12 @@ Partial Public Class ReportEssNet
             ' A groupunder of zero or less marks a top-level group, so the group looks itself up
             ' and column 2 shows its own name.
             If rs9.Fields("groupunder").Value <= 0 Then
+                If rs.State = ObjectStateEnum.adStateOpen Then rs.Close()
                 rs = Nothing
                 rs = New ADODB.Recordset
                 rs.Open("select groupaccount.* from groupaccount where groupaccno=" & rs9.Fields("groupaccno").Value & "  order by groupaccno", mycon, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
             Else
+                If rs.State = ObjectStateEnum.adStateOpen Then rs.Close()
                 rs = Nothing
                 rs = New ADODB.Recordset
                 rs.Open("select groupaccount.* from groupaccount where groupaccno=" & rs9.Fields("groupunder").Value & "  order by groupaccno", mycon, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
