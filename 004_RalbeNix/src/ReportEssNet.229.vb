@@ -59,6 +59,7 @@ Partial Public Class ReportEssNet
         Call Sk_ModCusparty.Sk_LoadCusparty("Select Distinct Rack As Rack From Product order By Rack", 0, "RACK NAME", "4000", "1", 1, Conn1, 1, "", "", "|SL|ALL PRODUCT,HAVING STOCK", 1, "SELECT TYPE", "4000", "1", 2, Conn1, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select Rack Wise / Product Or Stock Wise Report", "", "", False)
         ' Rejecting the selection dialog ends the report with the grid left empty.
         If (Sk_ModCusparty.SK_FrmCusparty.cbCheckReject.Checked = True) Then
+            Conn1.Close()
             Exit Function
         End If
         For i = 1 To Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows - 1
@@ -143,10 +144,10 @@ Partial Public Class ReportEssNet
                         RS = New Recordset
                         RackCmd = New Command
                         RackCmd.ActiveConnection = Conn1
-                        ' The zero filter applies to each stock row before grouping, so a product
-                        ' whose rows are +5 and -5 still appears, with Qty 0. Products with no
+                        ' The zero filter applies to the summed quantity after grouping, so a
+                        ' product whose rows are +5 and -5 is left out. Products with no
                         ' stock rows are dropped by the inner join.
-                        RackCmd.CommandText = "Select Distinct Product.Pname As Product,Product.Groupname As Grp,Sum(Stock.Quantity) As Qty From Product INNER JOIN Stock On Product.Pno1 = Stock.Pno1 Where ltrim(Rtrim(Product.Rack)) = ? And Format(Val(Stock.Quantity),'########0.00') <> '0.00' Group By Product.Pname,Product.Groupname Order By Product.Pname"
+                        RackCmd.CommandText = "Select Distinct Product.Pname As Product,Product.Groupname As Grp,Sum(Stock.Quantity) As Qty From Product INNER JOIN Stock On Product.Pno1 = Stock.Pno1 Where ltrim(Rtrim(Product.Rack)) = ? Group By Product.Pname,Product.Groupname Having Format(Sum(Stock.Quantity),'########0.00') <> '0.00' Order By Product.Pname"
                         RackCmd.Parameters.Append(RackCmd.CreateParameter("Rack", DataTypeEnum.adVarWChar, ParameterDirectionEnum.adParamInput, Math.Max(1, Len(LTrim(RTrim(Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.TextMatrix(i, 2))))), LTrim(RTrim(Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.TextMatrix(i, 2)))))
                         RS.Open(RackCmd, , CursorTypeEnum.adOpenStatic)
                     End If
@@ -181,7 +182,12 @@ Partial Public Class ReportEssNet
                                 If Val(r) = 1 Then
                                     load = pmsSetProcess("Please Wait !!! Preparing Report.....", strPmsg)
                                 Else
-                                    If pmsProcessStatus(load, "") = True Then Exit Function
+                                    If pmsProcessStatus(load, "") = True Then
+                                        If RS.State = 1 Then RS.Close()
+                                        Sk_ModCusparty.SK_FrmCusparty.Close()
+                                        Conn1.Close()
+                                        Exit Function
+                                    End If
                                 End If
                                 ' Wraps to a new row once the pairs pass the last column. With 9
                                 ' columns the pairs fill columns 1-8, and B = 9 starts a new row.
