@@ -11,8 +11,8 @@ Partial Public Class ReportEssNet
 
     Function RG_TaxQTRreport(ByVal myform As Object, ByVal constring As String, ByVal cddt1 As Date, ByVal cddt2 As Date)
 30:
-        ' Any failing statement is skipped and execution continues with the next one, so no error
-        ' ever reaches the caller.
+        ' Most failing statements are skipped and execution continues with the next one; a failed
+        ' connection open or company query is passed to the caller.
         On Error Resume Next
         Dim rs_comp As ADODB.Recordset
         Dim strSql As String
@@ -35,6 +35,11 @@ Partial Public Class ReportEssNet
         cnReportConnection = New Connection
 40:
         cnReportConnection.Open(constring)
+        If Err.Number <> 0 Then
+            Dim openErr As Exception = Err.GetException()
+            On Error GoTo 0
+            Throw openErr
+        End If
         cdt1 = cddt1
         cdt2 = cddt2
         ' When this flag is 0 the date dialog is always shown; otherwise it is shown only when a
@@ -46,6 +51,12 @@ Partial Public Class ReportEssNet
             strSql = "SELECT yearfrom, yearto,prefix From company"
 43:
             rs_comp.Open(strSql, cnReportConnection, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
+            If Err.Number <> 0 Then
+                Dim queryErr As Exception = Err.GetException()
+                On Error GoTo 0
+                cnReportConnection.Close()
+                Throw queryErr
+            End If
             'check for date range and allow
 44:
             ' An unset Date reads as midnight, so either missing bound makes the company's
@@ -66,12 +77,14 @@ Partial Public Class ReportEssNet
             ' A dialog result of 5 ends the function without recording or producing anything.
             If Sk_CallDateDialog(constring, 0) = 5 Then
 45:
+                cnReportConnection.Close()
                 Exit Function
 46:
             End If
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or (IsDate(cdt2) = False Or cdt2 = "12:00:00 AM") Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    cnReportConnection.Close()
                     Exit Function
                 End If
             End If
@@ -106,6 +119,7 @@ Partial Public Class ReportEssNet
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
 51:
 52:
+            cnReportConnection.Close()
         Else
 
             Dim k As Object, j As Integer
@@ -114,6 +128,7 @@ Partial Public Class ReportEssNet
 53:
             ' A grid with only its header row has no size groups to read.
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                cnReportConnection.Close()
                 Exit Function
             End If
 54:
@@ -200,6 +215,7 @@ Partial Public Class ReportEssNet
             RG_TaxQTRrt(myform, constring, invDate, h_invDate, cdt1, cdt2, isChecked, ledgerList, microFarea, smallFarea, largeFarea, mediumFarea, agricFarea, othFarea, LoginOperator)
 
             ' Key "1" holds the current stack depth, and key "2" holds the whole history array.
+            cnReportConnection.Close()
             retval11.Clear()
             retval11.Add("1", DispStack)
             retval11.Add("2", DispRecord)
