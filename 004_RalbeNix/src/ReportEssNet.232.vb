@@ -28,7 +28,8 @@ Partial Public Class ReportEssNet
 
         Dim strQery As String
 
-        Dim SaleAmount, SalzQty3, SaleRate, TaxType_Renamed, SaleQty, Daymrp, Sum2, ActualAmount3 As Double
+        Dim SaleAmount, SalzQty3, SaleRate, SaleQty, Daymrp, Sum2, ActualAmount3 As Double
+        Dim TaxType_Renamed As String
         Dim dis, of3, First, Sum1 As String
         Dim ponrate, Tamt, CalOn3, TaxOnAmt, taxac, taxon, surcal, caltaxonamt As String
         Dim TaxSur, AfterBefore, TaxOnRate, TaxOnFree, CalOn, LessPerOn, Gross_Rate, FlatD, CalculatedTaxAmt, LessPer, TaxTotalAmt, Adis As Double
@@ -173,6 +174,7 @@ Partial Public Class ReportEssNet
             Sum2 = 0
             surcal = 0
             caltaxonamt = 0
+            Adis = 0
 
             Do While Not tmp4.EOF
 
