@@ -50,11 +50,13 @@ Partial Public Class ReportEssNet
                 rs.Close()
                 ' A dialog result of 5 ends the function before anything is pushed onto DispStack.
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    RG_Conn.Close()
                     Exit Function
                 End If
             Else
                 If IsDate(cdt1) = False Or cdt1 = CDate("12:00:00 AM") Or IsDate(cdt2) = False Or cdt2 = CDate("12:00:00 AM") Then
                     If Sk_CallDateDialog(constring, 0) = 5 Then
+                        RG_Conn.Close()
                         Exit Function
                     End If
                 End If
