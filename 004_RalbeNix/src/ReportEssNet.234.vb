@@ -125,7 +125,7 @@ Partial Public Class ReportEssNet
             "Union " & _
             "SELECT party.pname AS Party, party.address1 AS Add1, party.address2 AS Add2, " & _
                 "party.city AS City, party.state AS State, party.phone1 AS Ph1, party.phone2 AS Ph2, " & _
-                "party.phone3 AS Ph3, 'SALE-'+sale.invno AS Invno, sale.invdate AS Invdate,  " & _
+                "party.phone3 AS Ph3, " & WritSale1 & " +sale.invno AS Invno, sale.invdate AS Invdate,  " & _
                 "sale.duedate AS duedate, sale.gross AS gross, adjustvalue.amount AS PaidAmt, " & _
                 "'MRT-'+[Money].mno AS PRefno, Money.mdate AS PRefdate " & _
                 "FROM ((sale LEFT JOIN party ON sale.pcode = party.pcode) INNER JOIN adjustvalue " & _
@@ -149,7 +149,7 @@ Partial Public Class ReportEssNet
                 "adjustvalue.amount AS PaidAmt, 'MRT-'+[Money].mno AS PRefno, Money.mdate AS PRefdate " & _
                 "FROM ((Openingbalance LEFT JOIN party ON Openingbalance.pcode = party.pcode) INNER JOIN adjustvalue ON Openingbalance.no1 = adjustvalue.tono) INNER JOIN [Money] ON adjustvalue.fromno = Money.mno " & _
                 "WHERE  party.pcode in (" & P_TPcode & ") and (((Openingbalance.dramount)>(0) And (Openingbalance.dramount)>[Openingbalance].[paid]) AND ((Openingbalance.type)='Distribution') AND ((adjustvalue.type)=(15)) AND ((adjustvalue.totype)='Opening')) " & _
-                "ORDER BY invdate,Party"
+                "ORDER BY invdate,Party,Invno"
 
         End If
         If ptype = 2 Then
@@ -162,14 +162,14 @@ Partial Public Class ReportEssNet
                 "Union " & _
                  "SELECT party.pname AS Party, party.address1 AS Add1, party.address2 AS Add2, " & _
                     "party.city AS City, party.state AS State, party.phone1 AS Ph1, party.phone2 AS Ph2, " & _
-                    "party.phone3 AS Ph3, 'TOUT-'+transferout.invno AS Invno, transferout.invdate AS Invdate,  " & _
+                    "party.phone3 AS Ph3, " & WritHSale1 & " +transferout.invno AS Invno, transferout.invdate AS Invdate,  " & _
                     "transferout.duedate AS duedate, transferout.gross AS gross, adjustvalue.amount AS PaidAmt, " & _
                     "'MRT-'+[Money].mno AS PRefno, Money.mdate AS PRefdate " & _
                     "FROM ((transferout LEFT JOIN party ON transferout.pcode = party.pcode) INNER JOIN adjustvalue " & _
                     "ON transferout.invno = adjustvalue.tono) INNER JOIN [Money] ON adjustvalue.fromno = " & _
                         "Money.mno " & _
                     "WHERE party.pcode in (" & P_TPcode & ") and  (((transferout.invdate) Between #" & p_Dt1 & "# And #" & p_Dt2 & "#) AND ((transferout.gross)>[transferout].[paid]) AND ((adjustvalue.type)=(15)) AND ((adjustvalue.totype)='TransferOut')) " & _
-                "ORDER BY invdate,Party"
+                "ORDER BY invdate,Party,Invno"
         End If
         If ptype = 3 Then
             SqlSale = "SELECT party.pname AS Party, party.address1 AS Add1, party.address2 AS Add2, " & _
@@ -181,7 +181,7 @@ Partial Public Class ReportEssNet
                 "Union " & _
                 "SELECT party.pname AS Party, party.address1 AS Add1, party.address2 AS Add2, " & _
                     "party.city AS City, party.state AS State, party.phone1 AS Ph1, party.phone2 AS Ph2, " & _
-                    "party.phone3 AS Ph3, 'SALE-'+sale.invno AS Invno, sale.invdate AS Invdate,  " & _
+                    "party.phone3 AS Ph3, " & WritSale1 & " +sale.invno AS Invno, sale.invdate AS Invdate,  " & _
                     "sale.duedate AS duedate, sale.gross AS gross, adjustvalue.amount AS PaidAmt, " & _
                     "'MRT-'+[Money].mno AS PRefno, Money.mdate AS PRefdate " & _
                     "FROM ((sale LEFT JOIN party ON sale.pcode = party.pcode) INNER JOIN adjustvalue " & _
@@ -215,18 +215,22 @@ Partial Public Class ReportEssNet
                 "Union " & _
                 "SELECT party.pname AS Party, party.address1 AS Add1, party.address2 AS Add2, " & _
                                     "party.city AS City, party.state AS State, party.phone1 AS Ph1, party.phone2 AS Ph2, " & _
-                                    "party.phone3 AS Ph3, 'TOUT-'+transferout.invno AS Invno, transferout.invdate AS Invdate,  " & _
+                                    "party.phone3 AS Ph3, " & WritHSale1 & " +transferout.invno AS Invno, transferout.invdate AS Invdate,  " & _
                                     "transferout.duedate AS duedate, transferout.gross AS gross, adjustvalue.amount AS PaidAmt, " & _
                                     "'MRT-'+[Money].mno AS PRefno, Money.mdate AS PRefdate " & _
                 "FROM ((transferout LEFT JOIN party ON transferout.pcode = party.pcode) INNER JOIN adjustvalue ON transferout.invno = adjustvalue.tono) INNER JOIN [Money] ON adjustvalue.fromno = Money.mno " & _
                                     "WHERE party.pcode in (" & P_TPcode & ") and (((transferout.invdate) Between #" & p_Dt1 & "# And #" & p_Dt2 & "#) AND ((transferout.gross)>[transferout].[paid]) AND ((adjustvalue.type)=(15)) AND ((adjustvalue.totype)='TransferOut')) " & _
-                "ORDER BY invdate,Party"
+                "ORDER BY invdate,Party,Invno"
 
         End If
 
         Rs1 = Nothing
         Rs1 = New Recordset
         Rs1.Open(SqlSale, connection, 3, -1)
+        If Rs1.State <> 1 Then
+            connection.Close()
+            Exit Sub
+        End If
         i = 1
         t_Due = 0
         t_Adv = 0
@@ -241,6 +245,9 @@ Partial Public Class ReportEssNet
                     Pstatus = pmsSetProcess("Please Wait !!! Preparing Report.....", RptHeadText)
                 Else
                     If pmsProcessStatus(Pstatus, RptHeadText) = True Then
+                        pmsCloseProcess(Pstatus)
+                        Rs1.Close()
+                        connection.Close()
                         Exit Sub
                     End If
                 End If
