@@ -58,12 +58,14 @@ Partial Public Class ReportEssNet
             ' A result of 5 from the date dialog ends here, before anything is pushed on the
             ' history stack.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                con.Close()
                 Exit Function
             End If
 
         Else
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    con.Close()
                     Exit Function
                 End If
             End If
@@ -81,9 +83,13 @@ Partial Public Class ReportEssNet
         ' Rejecting the dialog, or a grid holding only its header row, leaves with no history
         ' entry.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            SK_FrmCusparty.Close()
+            con.Close()
             Exit Function
         End If
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            SK_FrmCusparty.Close()
+            con.Close()
             Exit Function
         End If
         ' cuno is 1 only when the second option in row 2 is ticked, otherwise 0.
@@ -114,9 +120,13 @@ Partial Public Class ReportEssNet
 
         Call Sk_LoadCusparty("|SL|Pending,All", 1, "", "3000", "1", 2, con, 0, "", "", ss7, 0, ss4, ss5, ss6, 1, con, ss3, 0, ss, ss1, ss2, 1, con, ssg7, 0, ssg4, ssg5, ssg6, 1, con, "", 0, 0, 0, 0, 0, 0, 0, False, str1, "", "", False)
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            SK_FrmCusparty.Close()
+            con.Close()
             Exit Function
         End If
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            SK_FrmCusparty.Close()
+            con.Close()
             Exit Function
         End If
         cuno1 = 0
