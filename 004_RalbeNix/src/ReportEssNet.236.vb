@@ -42,13 +42,19 @@ Partial Public Class ReportEssNet
        
             lxres = Sk_CallDateDialog(constring, 0)
             ' A dialog result of 5 ends the report and returns Nothing.
-            If lxres = 5 Then Exit Function
+            If lxres = 5 Then
+                lxcn4.Close()
+                Exit Function
+            End If
         Else
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or _
                 Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
 
                 lxres = Sk_CallDateDialog(constring, 0)
-                If lxres = 5 Then Exit Function
+                If lxres = 5 Then
+                    lxcn4.Close()
+                    Exit Function
+                End If
             End If
         End If
 
@@ -74,10 +80,16 @@ Partial Public Class ReportEssNet
 
         Dim partyno As String
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            SK_FrmCusparty.Close()
+            lxcn4.Close()
             Exit Function
         End If
         ' One row is only the header, so no parties were listed.
-        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            SK_FrmCusparty.Close()
+            lxcn4.Close()
+            Exit Function
+        End If
 
         Dim k, NoVend, DispCnt As Integer
         NoVend = 0
@@ -114,6 +126,8 @@ Partial Public Class ReportEssNet
             MinBillAmt = Val(SK_FrmCusparty.Text1.Text)
             If MinBillAmt = 0 Then
                 MsgBox("No Amount Entered!,Exiting")
+                SK_FrmCusparty.Close()
+                lxcn4.Close()
                 Exit Function
             End If
         End If
