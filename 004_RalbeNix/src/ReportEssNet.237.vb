@@ -118,6 +118,8 @@ Partial Public Class ReportEssNet
                     ErrNo = pmsSetProcess("Please Wait !!! Preparing Report.....", msubtitle)
                 Else
                     If pmsProcessStatus(ErrNo, "") Then
+                        rs_Grid.Close()
+                        cn.Close()
                         Exit Sub
                     End If
                 End If
@@ -172,6 +174,8 @@ Partial Public Class ReportEssNet
                     ErrNo = pmsSetProcess("Please Wait !!! Preparing Report.....", msubtitle)
                 Else
                     If pmsProcessStatus(ErrNo, "") Then
+                        rs_Grid.Close()
+                        cn.Close()
                         Exit Sub
                     End If
                 End If
@@ -209,6 +213,9 @@ Partial Public Class ReportEssNet
             If srno = 0 Then
                 fmsg = "No Party Found With Collection >=" & xyz & " in Particular Date Range"
                 MsgBox(fmsg)
+                rs_Grid.Close()
+                pmsCloseProcess(ErrNo)
+                cn.Close()
                 Exit Sub
             End If
 
