@@ -253,9 +253,9 @@ Here_Core:
                     ' A subtotal row is written only when the party had more than one line. A
                     ' single-line party gets no total row but still counts toward the grand total.
                     myform.MSHFlexGrid1.Row = rowcntr
-                    myform.MSHFlexGrid1.Col = 2
+                    myform.MSHFlexGrid1.Col = 3
                     myform.MSHFlexGrid1.CellFontBold = True
-                    myform.MSHFlexGrid1.set_TextMatrix(rowcntr, 2, "Total:" & Val(noofline))
+                    myform.MSHFlexGrid1.set_TextMatrix(rowcntr, 3, "Total:" & Val(noofline))
 
                     myform.MSHFlexGrid1.Row = rowcntr
                     ' With seven columns, Cols - 2 and Cols - 1 are QTY(LT) and AMOUNT.
@@ -429,6 +429,9 @@ Here_Core:
         SK_ModGlobal.WriteUserlog(myform.Text, Mid(myform.Label3.Text, 1, 200), constring, LoginOperator)
 
 Return_Part:
+        If oconn.State = 1 Then
+            oconn.Close()
+        End If
 
     End Function
 End Class
