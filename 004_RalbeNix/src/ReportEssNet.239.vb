@@ -78,10 +78,12 @@ Partial Public Class ReportEssNet
 		Title = "Select Group Or Company Wise Report"
 		Sk_LoadCusparty("|SL|Group Wise,Comapny Wise", 1, "", "3000", "1", 2, ccnn, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, Title, "", "", False)
 		If SK_FrmCusparty.cbCheckReject.Checked = True Then
+			ccnn.Close()
 			Exit Function
 		End If
 		' A single row means the choice grid has no option rows to read.
 		If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+			ccnn.Close()
 			Exit Function
 		End If
 		' Row 2 is the second listed choice, so G1Option is 1 for it and stays 0 otherwise.
@@ -108,9 +110,11 @@ Partial Public Class ReportEssNet
 
 		Sk_LoadCusparty("|SL|Pending,All", 1, "", "3000", "1", 2, ccnn, 0, "", "", G2Query, 0, G2Label, G2Width, G2Align, 1, ccnn, G3Query, 0, G3Label, G3Width, G3Align, 1, ccnn, G1Query, 0, G1Label, G1Width, G1Align, 1, ccnn, "", 0, 0, 0, 0, 0, 0, 0, False, Title, "", "", False)
 		If SK_FrmCusparty.cbCheckReject.Checked = True Then
+			ccnn.Close()
 			Exit Function
 		End If
 		If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+			ccnn.Close()
 			Exit Function
 		End If
 		G2Option = 0
