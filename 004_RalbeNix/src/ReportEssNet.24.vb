@@ -27,7 +27,8 @@ Partial Public Class ReportEssNet
         End If
         OleDbconn.Close()
         ' Example: pack1 10, pack2 1 and rQty 2.5 give packing 10 and qty 25, so the result is
-        ' "2-5". With no product row, packing stays 0.
+        ' "2-5". With no product row or blank pack fields, packing is taken as 1.
+        If packing = 0 Then packing = 1
         qty = rQty * packing
         Dim firstQty As Double, secondQty As Double
         firstQty = Int(qty / packing)
