@@ -30,10 +30,10 @@ Partial Public Class ReportEssNet
             End If
             Rec1.Close()
             ' A dialog result of 5 ends the report before any grid is built.
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then RdoADO.Close() : Exit Function
         Else
             If Not IsDate(cdt1) Or cdt1 = CDate("12:00:00 AM") Or Not IsDate(cdt2) Or cdt2 = CDate("12:00:00 AM") Then
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then RdoADO.Close() : Exit Function
             End If
         End If
 
@@ -54,7 +54,7 @@ Partial Public Class ReportEssNet
         If SK_FrmCusparty.cbCheckReject.Checked Then
         Else
             ' A selection grid holding only one row has no options to read, so nothing runs.
-            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then RdoADO.Close() : Exit Function
             ' Grid rows 2, 3 and 4 stand for the second, third and fourth entries of the option
             ' list. The first one found set wins. When none is set, the sale-versus-master report
             ' runs.
@@ -212,6 +212,7 @@ Partial Public Class ReportEssNet
                     i = i + 1
                     rec.MoveNext()
                 End While
+                rec.Close()
                 myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
                 i = i + 1
                 ' CellBackColor colours only the current cell, so Col and Row must be set before
@@ -243,6 +244,7 @@ Partial Public Class ReportEssNet
             End If
 
         End If
+        RdoADO.Close()
 
     End Function
 
