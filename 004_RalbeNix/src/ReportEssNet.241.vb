@@ -20,10 +20,12 @@ Partial Public Class ReportEssNet
         Call SK_LoadCusparty(mString, 1, "", "3000", "1", 2, DbConn1, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select The Range", "", "", False)
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            DbConn1.Close()
             Exit Sub
         End If
 
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            DbConn1.Close()
             Exit Sub
         End If
 
@@ -44,6 +46,10 @@ Partial Public Class ReportEssNet
             Fld2 = SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(3, 2)
         End If
         SK_FrmCusparty.Close()
+        If Fld = "" Then
+            DbConn1.Close()
+            Exit Sub
+        End If
 
 
         Dim sqlstr As String
@@ -122,6 +128,8 @@ Partial Public Class ReportEssNet
 
 
         myform.Show()
+        dbs.Close()
+        DbConn1.Close()
     End Sub
 
 End Class
