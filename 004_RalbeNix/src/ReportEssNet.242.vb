@@ -51,6 +51,8 @@ Partial Public Class ReportEssNet
             myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
             oRs.MoveNext()
         Loop
+        oRs.Close()
+        Dcn.Close()
         ' Only two or more parties get a total row, placed after that blank row; five parties put
         ' it in row 7.
         If J > 1 Then
