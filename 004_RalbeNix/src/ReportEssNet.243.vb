@@ -18,7 +18,7 @@ Partial Public Class ReportEssNet
         Dim Rs, Rs2 As ADODB.Recordset
 
         Rs = New ADODB.Recordset
-        Rs.Open("select statecode from company where (((company.statecode)<>'0')) OR (((IsNull([company].[STATECODE]))=False))", l_Conn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
+        Rs.Open("select statecode from company where (((company.statecode)<>'0')) AND company.statecode<>'' AND (((IsNull([company].[STATECODE]))=False))", l_Conn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
         RecordCount = 0
         RecordCount = Rs.RecordCount
 
@@ -32,8 +32,8 @@ Partial Public Class ReportEssNet
 
             Rs.Open("SELECT distinct  taxplan.taxname FROM taxplan INNER JOIN taxplanstructure ON taxplan.account = taxplanstructure.AccountNo where taxplanstructure.gsttype=1", l_Conn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
             ' This builds a quoted, comma-separated list with embedded quotes doubled. For
-            ' example, names A and O'B give 'A','O''B'. It stays empty when no gsttype 1 plan
-            ' exists.
+            ' example, names A and O'B give 'A','O''B'. When no gsttype 1 plan exists it holds
+            ' '' so the IN lists stay valid.
             Dim intax As Object = ""
             While Rs.EOF = False
                 If intax = "" Then
@@ -43,6 +43,7 @@ Partial Public Class ReportEssNet
                 End If
                 Rs.MoveNext()
             End While
+            If intax = "" Then intax = "''"
             ' Group 1 is customers in the company's own state billed with a tax from the gsttype 1
             ' list. The saledetail join repeats an invoice once per matching line, but UNION (not
             ' UNION ALL) merges those rows because only invoice-level columns are selected. Any
@@ -159,6 +160,11 @@ Partial Public Class ReportEssNet
             ' Only the first 200 characters of the heading are logged.
             WriteUserlog(myform.Text, Mid(myform.Label3.Text, 1, 200), constring, LoginOperator)
         End If
+        If Rs.State = ADODB.ObjectStateEnum.adStateOpen Then Rs.Close()
+        If Not Rs2 Is Nothing Then
+            If Rs2.State = ADODB.ObjectStateEnum.adStateOpen Then Rs2.Close()
+        End If
+        If l_Conn.State = ADODB.ObjectStateEnum.adStateOpen Then l_Conn.Close()
 
     End Sub
 
