@@ -11,13 +11,18 @@ Partial Public Class ReportEssNet
 
     End Function
     Public Function PurchaseReportBillCopyByProductDatewise(ByVal Form11 As Object, ByVal constring As String, ByVal UseReportDateUniv As Object, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispRecord(,) As Object, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0, Optional ByVal pmsUseFastMode As Boolean = False) As Object
-        ' With On Error Resume Next, any failing statement, including the open or a query, is
-        ' skipped and the next line runs.
+        ' With On Error Resume Next, a failing statement is skipped and the next line runs;
+        ' a failed open or company query is passed on to the caller.
         On Error Resume Next
         Dim clPoError As New clsPmsErrorLog
         Dim cn11 As New ADODB.Connection
 
         cn11.Open(constring)
+        If Err.Number <> 0 Then
+            Dim exOpen As Exception = Err.GetException()
+            On Error GoTo 0
+            Throw exOpen
+        End If
 
         Form11.mshflexgrid1.rows = 0 : Form11.mshflexgrid1.cols = 0
         Form11.Label3.Text = "" : Form11.Text = ""
@@ -32,6 +37,12 @@ Partial Public Class ReportEssNet
             Dim rs2 = New ADODB.Recordset
             sql3 = "SELECT yearfrom, yearto,prefix From company"
             rs2.Open(sql3, cn11, ADODB.CursorTypeEnum.adOpenStatic)
+            If Err.Number <> 0 Then
+                Dim exQuery As Exception = Err.GetException()
+                cn11.Close()
+                On Error GoTo 0
+                Throw exQuery
+            End If
             ' A Date that was never set equals midnight of the minimum date, which matches
             ' CDate("12:00:00 AM"), so either bound left unset falls back to the company's year
             ' range.
@@ -48,7 +59,7 @@ Partial Public Class ReportEssNet
             ' A dialog result of 5 ends the report with no output.
             chk = Sk_CallDateDialog(constring)
             If chk = 5 Then
-                Exit Function
+                GoTo turnover
             End If
 
         Else
@@ -56,7 +67,7 @@ Partial Public Class ReportEssNet
 
                 chk = Sk_CallDateDialog(constring)
                 If chk = 5 Then
-                    Exit Function
+                    GoTo turnover
                 End If
             End If
         End If
@@ -79,7 +90,7 @@ Partial Public Class ReportEssNet
         ' When the reject box is checked, the function returns with no value.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then GoTo turnover
         ' A grid with only its header row has no choices to read.
-        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then GoTo turnover
         ' Row 1 is Purchase and row 2 is TransferIn, in the order of x4. Both selected gives 3,
         ' Purchase alone 1, TransferIn alone 2. Neither selected also gives 3 but stops at the
         ' message below.
@@ -104,7 +115,7 @@ Partial Public Class ReportEssNet
 
         If (SK_FrmCusparty.MSHFlexGrid1.TextMatrix(1, 1) = 0 And SK_FrmCusparty.MSHFlexGrid1.TextMatrix(2, 1) = 0) Then
             MsgBox("No Selection ")
-            Exit Function
+            GoTo turnover
         End If
 
         SK_FrmCusparty.Close()
@@ -131,6 +142,7 @@ Partial Public Class ReportEssNet
         cn11.Close()
         Return retval11
 turnover:
+        cn11.Close()
     End Function
 
 End Class
