@@ -352,6 +352,8 @@ Partial Public Class ReportEssNet
                             If pmsUseFastMode = True Then
                                 myform.MSHFlexGrid1.Redraw = True
                             End If
+                            pmsCloseProcess(prgbar2)
+                            myconn.Close()
                             Exit Sub
                         End If
                     End If
@@ -383,11 +385,13 @@ Partial Public Class ReportEssNet
             ' The type column picks the detail table. PUR reads purchasedetail and TIN reads
             ' transferindetail.
             If RS7.Fields("type").Value = "PUR" Then
+                If Not IsNothing(RS1) AndAlso RS1.State = ADODB.ObjectStateConstants.adStateOpen Then RS1.Close()
                 RS1 = Nothing
                 RS1 = New ADODB.Recordset
                 ' sno is compared as text, with single quotes doubled.
                 RS1.Open("select purchasedetail.* from  purchasedetail where sno =" & "'" & Replace(LTrim(RTrim(RecNo)), "'", "''") & "'", myconn, ADODB.CursorTypeEnum.adOpenStatic)
             ElseIf RS7.Fields("type").Value = "TIN" Then
+                If Not IsNothing(RS1) AndAlso RS1.State = ADODB.ObjectStateConstants.adStateOpen Then RS1.Close()
                 RS1 = Nothing
                 RS1 = New ADODB.Recordset
                 RS1.Open("select transferindetail.* from  transferindetail where sno =" & "'" & Replace(LTrim(RTrim(RecNo)), "'", "''") & "'", myconn, ADODB.CursorTypeEnum.adOpenStatic)
@@ -409,6 +413,7 @@ Partial Public Class ReportEssNet
 
                     ' pcode is inserted without quotes, so it is compared as a number.
                     S = "Select * from party where pcode=" & RS7.Fields("pcode").Value
+                    If Not IsNothing(RS2) AndAlso RS2.State = ADODB.ObjectStateConstants.adStateOpen Then RS2.Close()
                     RS2 = Nothing
                     RS2 = New ADODB.Recordset
                     RS2.Open(S, myconn, ADODB.CursorTypeEnum.adOpenStatic)
@@ -439,6 +444,7 @@ Partial Public Class ReportEssNet
                 End If
                 S = "Select * from party where pcode=" & RS3.Fields("company").Value
 
+                If Not IsNothing(RS2) AndAlso RS2.State = ADODB.ObjectStateConstants.adStateOpen Then RS2.Close()
                 RS2 = Nothing
                 RS2 = New ADODB.Recordset
                 RS2.Open(S, myconn, ADODB.CursorTypeEnum.adOpenStatic)
@@ -536,6 +542,7 @@ Partial Public Class ReportEssNet
                 End If
 
                 exdisper = RS1.Fields("Excise").Value + RS1.Fields("CstSuffered").Value
+                If Not IsNothing(RS5) AndAlso RS5.State = ADODB.ObjectStateConstants.adStateOpen Then RS5.Close()
                 RS5 = Nothing
                 RS5 = New ADODB.Recordset
                 ' This loads the taxplan rows for the product's tax name in orderby sequence. The
@@ -552,6 +559,7 @@ Partial Public Class ReportEssNet
                 normaltax = 0
                 joint = 0
                 totaltax = 0
+                taxonamt = 0
                 taxAmount = 0
                 tot_qtytax = 0
                 tot_ontax = 0
@@ -698,6 +706,7 @@ Partial Public Class ReportEssNet
                         End If
 
                         S = "Select * from party where pcode=" & RS5.Fields("account").Value
+                        If Not IsNothing(RS2) AndAlso RS2.State = ADODB.ObjectStateConstants.adStateOpen Then RS2.Close()
                         RS2 = Nothing
                         RS2 = New ADODB.Recordset
                         RS2.Open(S, myconn, ADODB.CursorTypeEnum.adOpenStatic)
@@ -790,10 +799,8 @@ Partial Public Class ReportEssNet
 
                     RS5.MoveNext()
                 Loop
-                ' After the tax-account loop x sits on the ON AMT(T) column, so two more steps
-                ' reach P CODE. This holds only when a taxplan row with a non-negative percent set
-                ' x.
-                x = x + 2
+                ' P CODE is the sixth column from the end, whether or not a taxplan row set x.
+                x = myform.MSHFlexGrid1.get_Cols - 6
                 myform.MSHFlexGrid1.set_TextMatrix(ROW, x, dd1.ToString)
                 RS1.MoveNext()
                 ' The grid grows one row ahead of the row being filled. It starts at 3 rows, so a
