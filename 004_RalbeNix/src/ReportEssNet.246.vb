@@ -63,11 +63,13 @@ Partial Public Class ReportEssNet
 
             ' A dialog result of 5 ends the function, returning Nothing with no report.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                Myconn.Close()
                 Exit Function
             End If
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    Myconn.Close()
                     Exit Function
                 End If
             End If
@@ -89,9 +91,11 @@ Partial Public Class ReportEssNet
         ' A ticked reject box or a grid with only its header row means nothing was chosen, so the
         ' function exits.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            Myconn.Close()
             Exit Function
         End If
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            Myconn.Close()
             Exit Function
         End If
         Dim WillwiseType As Integer
@@ -125,11 +129,13 @@ Partial Public Class ReportEssNet
         Sk_LoadCusparty(StartStr, 1, StartStrft, CalcStrft, Willwellst, 2, Myconn, 0, "", "Do Not Display Row For Total Column", SqlStr, 0, SQLSTR2, SQLSTR1, SQLSTR3, 1, Myconn, FrmCNCQStr, 0, FrmStr, GroupStr, ORderstr, 1, Myconn, "|SL|WITH FREE,VAT WISE STOCK REPORT", 1, "SELECT TYPE", "3000", "1", 1, Myconn, "", 0, 0, 0, 0, 0, 0, 0, False, StrBetween, "", "", False)
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            Myconn.Close()
             Exit Function
         End If
 
 
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            Myconn.Close()
             Exit Function
         End If
         ' The first ticked rate row wins. If none is ticked, Salesrate stays empty.
@@ -163,6 +169,7 @@ Partial Public Class ReportEssNet
         Dim SKINK As Integer
         SKINK = 0
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+            Myconn.Close()
             Exit Function
         Else
             For i = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
@@ -192,6 +199,7 @@ Partial Public Class ReportEssNet
         End If
         SKINK = 0
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+            Myconn.Close()
             Exit Function
         Else
             For i = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
@@ -221,6 +229,7 @@ Partial Public Class ReportEssNet
         'Party
         SKINK = 0
         If SK_FrmCusparty.MSHFlexGrid3.Rows = 1 Then
+            Myconn.Close()
             Exit Function
         Else
             ' Tax codes come from column 3, unquoted, and follow the same rule: an empty choice
