@@ -47,7 +47,7 @@ Partial Public Class ReportEssNet
         lrset2 = Nothing
         lrset2 = New ADODB.Recordset
         lrset2.Open("Select * FROM stock where pno1 in (" & ls_ProductCode & ") and batchno in (" & ls_BatchNo & ")", Co_conn, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
-        While Not lrset2.EOF
+        While lrset2.State = 1 AndAlso Not lrset2.EOF
             ln_CalcCount = ln_CalcCount + 1
             ls_FilterString = " ProductNo=" & lrset2.Fields("pno1").Value & " and batchno='" & lrset2.Fields("batchno").Value & "'"
             lrset1.Filter = ls_FilterString
@@ -139,7 +139,7 @@ Partial Public Class ReportEssNet
             rss.MoveFirst()
             lrs1.Open("select pname,bstno from party where pcode=" & rss.Fields("pcode").Value, CoConn, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
             If lrs1.RecordCount > 0 Then
-                PurName = lrs1.Fields("pname").Value
+                PurName = lrs1.Fields("pname").Value.ToString
                 TinNo = lrs1.Fields("bstno").Value.ToString
             End If
             If rss.Fields("type").Value = "PUR" Then
@@ -156,8 +156,8 @@ Partial Public Class ReportEssNet
             If rat.RecordCount > 0 Then
                 rat.MoveFirst()
             End If
-            While Not rat.EOF
-                Lcom = rat.Fields("datafile").Value
+            While rat.State = 1 AndAlso Not rat.EOF
+                Lcom = rat.Fields("datafile").Value.ToString
                 lds1 = WArea & Lcom
 
                 Dim mpassw As String = CoConn.Properties("Jet OLEDB:Database Password").Value
@@ -178,8 +178,8 @@ Partial Public Class ReportEssNet
                     lrs = New ADODB.Recordset
                     lrs.Open("select pname,bstno from party where pcode=" & rss.Fields("pcode").Value, coconn1, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
                     If lrs.RecordCount > 0 Then
-                        PurName = lrs.Fields("pname").Value
-                        TinNo = lrs.Fields("bstno").Value
+                        PurName = lrs.Fields("pname").Value.ToString
+                        TinNo = lrs.Fields("bstno").Value.ToString
                     End If
                     If rss.Fields("type").Value = "PUR" Then
                         SInv = "PUR" & "-" & rss!sno & "/" & LTrim(RTrim(rss.Fields("invno").Value))
@@ -187,6 +187,9 @@ Partial Public Class ReportEssNet
                         SInv = Rsparam.Fields("tinreportword").Value & "-" & rss!sno & "/" & LTrim(RTrim(rss.Fields("invno").Value))
                     End If
                     SInvDat = Format(rss!sdate, "dd/MM/yy") & " : " & Format(rss.Fields("invdate").Value, "dd/MM/yy")
+                    lrs.Close()
+                    rss.Close()
+                    coconn1.Close()
                     Exit While
                 End If
                 If Not (IsNothing(lrs)) Then
@@ -194,6 +197,12 @@ Partial Public Class ReportEssNet
                         lrs.Close()
                     End If
                     lrs = Nothing
+                End If
+                If (rss.State = 1) Then
+                    rss.Close()
+                End If
+                If (coconn1.State = 1) Then
+                    coconn1.Close()
                 End If
                 rat.MoveNext()
             End While
