@@ -51,11 +51,13 @@ Partial Public Class ReportEssNet
             pmsrsOpenYear.Close()
             ' A dialog result of 5 ends the function without building anything.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                cnn.Close()
                 Exit Function
             End If
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    cnn.Close()
                     Exit Function
                 End If
             End If
@@ -91,6 +93,7 @@ Partial Public Class ReportEssNet
         Sk_LoadCusparty(sql, 0, DispCol, DispColWidth, DispColString, 1, cnn, 0, "", "Load Wise Selection", lblstr, 1, "", wstr, DispColString, 1, cnn, DistrictSql, 0, displaycaption, DispColWidth, DispColString, 1, cnn, SeriesSql, 0, dispcaption, DispColWidth, DispColString, 1, cnn, "", 0, 0, 0, 0, 0, 0, 0, False, msg, "", "", False)
         ' A ticked reject box means the user cancelled, so nothing is built.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            cnn.Close()
         Else
             Dim k1 As Integer
             Dim GridCode$
@@ -120,6 +123,7 @@ Partial Public Class ReportEssNet
             cond = "'0'"
             ' Row 0 is the grid header, so a single row means there is nothing to pick from.
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                cnn.Close()
                 Exit Function
             End If
             ' Column 1 holds the tick (1 = chosen), column 2 the name and column 3 the code.
@@ -160,6 +164,7 @@ Partial Public Class ReportEssNet
             ' The head-quarter grid follows the same rules: exit on no rows, and no ticks means
             ' all districts.
             If SK_FrmCusparty.MSHFlexGrid3.Rows = 1 Then
+                cnn.Close()
                 Exit Function
             End If
             For GridLoop = 1 To SK_FrmCusparty.MSHFlexGrid3.Rows - 1
@@ -189,6 +194,7 @@ Partial Public Class ReportEssNet
             ' The series grid follows the same rules: exit on no rows, and no ticks means all
             ' series.
             If SK_FrmCusparty.MSHFlexGrid4.Rows = 1 Then
+                cnn.Close()
                 Exit Function
             End If
             For GridLoop = 1 To SK_FrmCusparty.MSHFlexGrid4.Rows - 1
@@ -284,10 +290,12 @@ sk1:
                 ' instead of salesperson names.
                 Sk_LoadCusparty(sql, 0, DispCol, DispColWidth, DispColString, 1, cnn, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, msg, "", "", False)
                 If SK_FrmCusparty.cbCheckReject.Checked = True Then
+                    cnn.Close()
                     Exit Function
                 Else
                     AllCount = 0
                     If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                        cnn.Close()
                         Exit Function
                     End If
                     For GridLoop = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
@@ -324,9 +332,11 @@ sk1:
                     sql = "select sale.invno from(sale left join party on party.pcode = sale.pcode) where (invdate between # " & gcddt1 & "# and # " & gcddt2 & "# ) and (salespersonno in (" & GridCode & ")) and party.partydistrict in (" & PmsPartyHqtr & ")  order by invdate,autoinc"
                 End If
                 If PmsPartyHqtr = "" Then
+                    cnn.Close()
                     Exit Function
                 End If
                 If pmsrsChallanEssReport = "" Then
+                    cnn.Close()
                     Exit Function
                 End If
                 pmsRsTemp.Open(sql, cnn, ADODB.CursorTypeEnum.adOpenStatic)
