@@ -53,10 +53,10 @@ Partial Public Class ReportEssNet
 
             ' A result of 5 from the date dialog ends the function with no report and no display
             ' entry.
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then conn.Close() : Exit Function
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then conn.Close() : Exit Function
             End If
            
         End If
@@ -81,12 +81,14 @@ Partial Public Class ReportEssNet
 
         Call Sk_LoadCusparty(cusstr, 1, Selstr, Firstr, Secstr, 1, conn, 0, "AMT Is Greater/Less Than" & Environment.NewLine & "ie. [>500/<500]", "Batch Wise", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, headerline, "", "", False)
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            conn.Close()
             Exit Function
         End If
 
         Dim amtstr As String
         ' A single row means the dialog returned no choice rows, so there is nothing to run.
         If SK_FrmCusparty.MSHFlexGrid1.rows = 1 Then
+            conn.Close()
             Exit Function
         End If
 
