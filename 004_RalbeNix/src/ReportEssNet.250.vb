@@ -203,7 +203,10 @@ Partial Public Class ReportEssNet
         RsRet.Open(strsql, ESSCn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
 
         If Not pmsUseFastMode Then
-            If JK_ReSetProgressbar("Product Wise Sale Pack Challan ", "Preparing...", 0, 0, "", -1) Then Exit Function
+            If JK_ReSetProgressbar("Product Wise Sale Pack Challan ", "Preparing...", 0, 0, "", -1) Then
+                If ESSCn.State = 1 Then ESSCn.Close()
+                Exit Function
+            End If
 
         End If
 
@@ -358,7 +361,10 @@ Partial Public Class ReportEssNet
         Do While Not RsPro.EOF
 
             If Not pmsUseFastMode Then
-                If JK_ReSetProgressbar("Product Wise Sale Pack Challan ", "Preparing...", 0, 0, "", -1) Then Exit Function
+                If JK_ReSetProgressbar("Product Wise Sale Pack Challan ", "Preparing...", 0, 0, "", -1) Then
+                    If ESSCn.State = 1 Then ESSCn.Close()
+                    Exit Function
+                End If
 
             End If
 
@@ -388,7 +394,10 @@ Partial Public Class ReportEssNet
                     Do While Not RsSaleP1.EOF
 
                         If Not pmsUseFastMode Then
-                            If JK_ReSetProgressbar("Product Wise Sale Pack Challan ", "Preparing...", 0, 0, "", -1) Then Exit Function
+                            If JK_ReSetProgressbar("Product Wise Sale Pack Challan ", "Preparing...", 0, 0, "", -1) Then
+                                If ESSCn.State = 1 Then ESSCn.Close()
+                                Exit Function
+                            End If
 
                         End If
 
@@ -593,7 +602,10 @@ Partial Public Class ReportEssNet
             Do While Not RsRet.EOF
 
                 If Not pmsUseFastMode Then
-                    If JK_ReSetProgressbar("Product Wise Sale Pack Challan ", "Preparing...", 0, 0, "", -1) Then Exit Function
+                    If JK_ReSetProgressbar("Product Wise Sale Pack Challan ", "Preparing...", 0, 0, "", -1) Then
+                        If ESSCn.State = 1 Then ESSCn.Close()
+                        Exit Function
+                    End If
 
                 End If
                 myform.MSHFlexGrid1.set_TextMatrix(r, 1, RsRet.Fields("pname").Value)
@@ -637,7 +649,7 @@ Partial Public Class ReportEssNet
             If p_tprod4 <> "" Then
                 p_tprod4 = p_tprod4 & ","
                 BillNos = Split(p_tprod4, ",")
-                For p = 1 To r - 1
+                For p = 1 To UBound(BillNos) - 1
                     myform.MSHFlexGrid1.set_TextMatrix(r - s, k, BillNos(p))
                     k = k + 1
                     If k > 8 Then
