@@ -57,12 +57,18 @@ Partial Public Class ReportEssNet
                 Ct = 1
             End If
         Next
+        If sChk = 0 Then Return Nothing
         conn.Execute("Delete * From Temp")
         conn.Execute("INSERT INTO temp ( dstring,dlong ) SELECT DISTINCT Sale.invno,1 FROM Sale INNER JOIN CompanyOrderbilldetails ON Sale.invno = CompanyOrderbilldetails.Invno Where CompanyOrderbilldetails.Sno In (" & RangeSno & ") And CompanyOrderbilldetails.Type = 'SALE' Order By Sale.Invno")
         conn.Execute("INSERT INTO temp ( dstring,dlong ) SELECT DISTINCT Transferout.invno,2 FROM Transferout INNER JOIN CompanyOrderbilldetails ON Transferout.invno = CompanyOrderbilldetails.Invno Where CompanyOrderbilldetails.Sno In (" & RangeSno & ") And CompanyOrderbilldetails.Type = 'TOUT' Order By Transferout.Invno")
         If conn.State = 1 Then conn.Close()
         Return RangeSno
 ErrPart:
+        FF.ErrNo = Err.Number
+        FF.ErrSource = Err.Source
+        FF.ErrDesc = Err.Description
+        FF.CustomMessage = FF.ErrSource & "::" & FF.ErrDesc
+        FF.Add()
     End Function
 
     Public Function Sk_GetCompOrderBilldetails(ByVal P_Sno As Object, ByVal constring As String, Optional ByVal P_Type As Long = 0) As Object
@@ -131,6 +137,7 @@ ErrPart:
         ErrObj.ErrDesc = Err.Description
         ErrObj.CustomMessage = ErrObj.Errsource & "::" & ErrObj.ErrDesc
         ErrObj.Add()
+        Resume EventExitSub
     End Function
 
     Public Function Sk_ListItemsAsString(ByVal P_lst As Object, Optional ByVal P_RTYPE As Long = 0) As Object
@@ -162,10 +169,10 @@ ErrPart:
             If Sel = 0 Or P_lst.Selected(I) = True Then
                 If FirstRslt = "" Then FirstRslt = P_lst.List(I)
                 If Not IsNumeric(P_lst.List(I)) Then
-                    CurRslt = P_lst.List(I) & "1"
-                    sVal = StrReverse(CurRslt)
-                    sVal = Val(sVal)
-                    iCount = Len(sVal)
+                    CurRslt = CStr(Val(StrReverse(P_lst.List(I) & "1")))
+                    iCount = Len(CurRslt) - 1
+                    sVal = Val(Left(StrReverse(CurRslt), iCount))
+                    iPre = Left(P_lst.List(I), Len(P_lst.List(I)) - iCount)
                 Else
                     iPre = ""
                     sVal = P_lst.List(I)
