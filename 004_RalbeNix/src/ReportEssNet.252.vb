@@ -66,6 +66,7 @@ Partial Public Class ReportEssNet
             rs.Close()
             ' A date dialog result of 5 ends here with no report and no navigation record.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                Cn.Close()
                 Exit Function
             End If
         Else
@@ -74,6 +75,7 @@ Partial Public Class ReportEssNet
             If Not IsDate(Module1.cdt1) Or cdt1 = "12:00:00 AM" Or (Not IsDate(Module1.cdt2) Or cdt2 = "12:00:00 AM") Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
 
+                    Cn.Close()
                     Exit Function
                 End If
             End If
@@ -119,6 +121,7 @@ Partial Public Class ReportEssNet
 
         ' A rejected selection dialog ends without a report.
         If Sk_ModCusparty.SK_FrmCusparty.cbCheckReject.Checked = True Then
+            Cn.Close()
             Exit Function
         End If
 
@@ -133,6 +136,7 @@ Partial Public Class ReportEssNet
         '-------------------
         If Sk_ModCusparty.SK_FrmCusparty.mshflexgrid1.rows = 1 Then
 
+            Cn.Close()
             Exit Function
         End If
 
