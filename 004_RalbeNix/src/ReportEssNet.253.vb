@@ -306,6 +306,7 @@ Partial Public Class ReportEssNet
                         End If
                     End If
                 Next
+                sediflag19 = Replace(sediflag19, ")<>null,", ") Is Not Null,")
             End If
 
             If LTrim(RTrim(sediflag19)) <> "" Then
@@ -457,6 +458,9 @@ Partial Public Class ReportEssNet
                         SK_Prcs = pmsSetProcess("Please Wait !!! Preparing Report.....", st1)
                     Else
                         If pmsProcessStatus(SK_Prcs, "") = True Then
+                            SK_rssignapp.Close()
+                            cnn.Close()
+                            pmsCloseProcess(SK_Prcs)
                             Exit Sub
                         End If
                     End If
