@@ -419,7 +419,12 @@ Partial Public Class ReportEssNet
                     If Val(rowno) = 1 Then
                         rv = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", vp)
                     Else
-                        If SK_ModGlobal.pmsProcessStatus(rv, "") Then Exit Sub
+                        If SK_ModGlobal.pmsProcessStatus(rv, "") Then
+                            tmprs.Close()
+                            SK_ModGlobal.pmsCloseProcess(rv)
+                            cn.Close()
+                            Exit Sub
+                        End If
                     End If
                     Dim pb1 As String = "Gathering Information....."
                     Pb3 = CStr(tmprs.Fields("Product").Value)
