@@ -83,11 +83,13 @@ ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispRecord(,) As Object, B
 
             ' A dialog result of 5 ends the function with no report and no history entry.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                mycn.Close()
                 Exit Function
             End If
         Else
             If IsDate(cdt1) <> True Or cdt1 = "12:00:00 AM" Or (IsDate(cdt2) <> True Or cdt2 = "12:00:00 AM") Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    mycn.Close()
                     Exit Function
                 End If
             End If
@@ -95,8 +97,8 @@ ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispRecord(,) As Object, B
 
         ' These strings go inside # # date literals in the queries below, which read dates month
         ' first. For example, 5 March 2024 becomes 03/05/2024.
-        Dim d1 As String = Format(cdt1, "MM/dd/yyyy")
-        Dim d2 As String = Format(cdt2, "MM/dd/yyyy")
+        Dim d1 As String = Format(cdt1, "MM\/dd\/yyyy")
+        Dim d2 As String = Format(cdt2, "MM\/dd\/yyyy")
         cddt1 = cdt1
         cddt2 = cdt2
 
@@ -135,11 +137,15 @@ ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispRecord(,) As Object, B
         End If
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            SK_FrmCusparty.Close()
+            mycn.Close()
             Exit Function
         End If
 
         If SK_FrmCusparty.MSHFlexGrid1.Row = -1 Then
             MsgBox("User has aborted report preparation!", MsgBoxStyle.Information, "Report Prepation Cancel")
+            SK_FrmCusparty.Close()
+            mycn.Close()
             Exit Function
         End If
 
@@ -155,6 +161,8 @@ ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispRecord(,) As Object, B
         z1 = 0
         ' A grid with one row holds only its header, so there is no party to report on.
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+            SK_FrmCusparty.Close()
+            mycn.Close()
             Exit Function
         Else
             For i_acc = 1 To (SK_FrmCusparty.MSHFlexGrid2.Rows - 1)
@@ -188,6 +196,8 @@ ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispRecord(,) As Object, B
         ' The salesman grid is read only when it was offered. Otherwise ssalesman stays empty.
         If rscus1.RecordCount > 0 Then
             If SK_FrmCusparty.MSHFlexGrid3.Rows = 1 Then
+                SK_FrmCusparty.Close()
+                mycn.Close()
                 Exit Function
             Else
                 For i_item = 1 To (SK_FrmCusparty.MSHFlexGrid3.Rows - 1)
