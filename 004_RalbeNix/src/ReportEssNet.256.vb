@@ -21,6 +21,10 @@ Partial Public Class ReportEssNet
         Dim gtot_Qty As Double, gtot_Free As Double, gtot_Amt As Double, gtot_disc As Double, gtot_netamt As Double
         Dim t_Qty As Double, t_Free As Double, t_Amt As Double, t_disc As Double, t_netamt As Double
         cn.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
         Dim p_Rs As New ADODB.Recordset
         Dim Sql As String
         Dim RepHead1 As String, msg As String
@@ -33,6 +37,7 @@ Partial Public Class ReportEssNet
 
         If sql1 = "" Then
             MsgBox("No Record")
+            cn.Close()
             Exit Sub
         End If
 
@@ -115,7 +120,13 @@ Partial Public Class ReportEssNet
 
         p_Rs = Nothing
         p_Rs = New ADODB.Recordset
+        Err.Clear()
         p_Rs.Open(Sql, cn, 3)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            cn.Close()
+            Exit Sub
+        End If
         lRow = 2
 
         Dim rCount As Long
@@ -149,12 +160,15 @@ Partial Public Class ReportEssNet
                     ProcessTitle = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", ProcMsg)
                 Else
                     If SK_ModGlobal.pmsProcessStatus(ProcessTitle, "") Then
+                        SK_ModGlobal.pmsCloseProcess(ProcessTitle)
+                        p_Rs.Close()
+                        cn.Close()
                         Exit Sub
                     End If
                 End If
                 ProcMsg = "Gathering Information....."
 
-                Party = p_Rs.Fields("PARTY").Value
+                Party = Convert.ToString(p_Rs.Fields("PARTY").Value)
                 If Party <> h_Pname Then
                     If pCount > 0 Then
                         myform.mshflexgrid1.row = lRow
@@ -204,11 +218,11 @@ Partial Public Class ReportEssNet
                     myform.MSHFlexGrid1.Col = 0
                     myform.mshflexgrid1.cellfontbold = True
                     myform.MSHFlexGrid1.CellBackColor = Color.Yellow
-                    myform.MSHFlexGrid1.set_TextMatrix(lRow, 0, p_Rs.Fields("PARTY").Value)
+                    myform.MSHFlexGrid1.set_TextMatrix(lRow, 0, Party)
                     lRow = lRow + 1
                     myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
                 End If
-                h_Pname = p_Rs.Fields("PARTY").Value
+                h_Pname = Party
 
                 myform.MSHFlexGrid1.set_TextMatrix(lRow, 0, p_Rs.Fields("PNAME").Value)
                 myform.MSHFlexGrid1.set_TextMatrix(lRow, 1, Format(p_Rs.Fields("QTY").Value, "#####0.0"))
