@@ -4,8 +4,8 @@ Imports ADODB
 Partial Public Class ReportEssNet
 	
 	Function K_Disp_ReportProductPACK_Main_Original(ByVal myform As Object, ByVal constring As String, ByVal UseReportDateUniv As Boolean, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispRecord(,) As Object, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0) As Object
-		' Any runtime error moves on to the next statement instead of stopping the report.
-		On Error Resume Next
+		' A runtime error closes the connection and is raised to the caller.
+		On Error GoTo ReportFailed
 		Dim x As Object
 		Dim conn As New ADODB.Connection
         Dim ii As Integer
@@ -98,12 +98,13 @@ Partial Public Class ReportEssNet
         End If
 
         If SK_FrmCusparty.cbCheckReject.Checked Then
+            conn.Close()
             Exit Function
 
         End If
         ' Row -1 means nothing was chosen, which is treated as the user cancelling.
         If SK_FrmCusparty.MSHFlexGrid1.Row = -1 Then
-            MsgBox("User has aborted report preparation!", MsgBoxStyle.Information, "Report Prepation Cancel") : Exit Function
+            MsgBox("User has aborted report preparation!", MsgBoxStyle.Information, "Report Prepation Cancel") : conn.Close() : Exit Function
         Else
             ' Row 1 limits the report to challans with convert and convert_tout both 0, and row 2
             ' applies no limit. If neither row is ticked, qlity stays 0 and extraFld stays empty.
@@ -117,6 +118,7 @@ Partial Public Class ReportEssNet
             ' A grid with one row has only its header, meaning no parties had challans in the
             ' range.
             If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+                conn.Close()
                 Exit Function
             End If
             ' Codes from column 3 of the ticked rows are joined with commas, so ticking P1 and P7
@@ -151,6 +153,7 @@ Partial Public Class ReportEssNet
                 ' This grid only has rows when a salesman list was offered, so it and Check1 are
                 ' read only in that case.
                 If SK_FrmCusparty.MSHFlexGrid3.Rows = 1 Then
+                    conn.Close()
                     Exit Function
                 End If
 
@@ -212,6 +215,11 @@ Partial Public Class ReportEssNet
             Return retval11
 
         End If
+        Exit Function
+
+ReportFailed:
+        If conn.State <> ADODB.ObjectStateEnum.adStateClosed Then conn.Close()
+        Err.Raise(Err.Number, Err.Source, Err.Description)
 
     End Function
 End Class
