@@ -29,6 +29,7 @@ Partial Public Class ReportEssNet
 
         If sql1 = "" Then
             MsgBox("No Record")
+            adoconst.Close()
             Exit Sub
         End If
 
@@ -99,6 +100,9 @@ Partial Public Class ReportEssNet
                         Help = pmsSetProcess("Please Wait !!! Preparing Report.....", Str1)
                     Else
                         If pmsProcessStatus(Help, "") Then
+                            pmsCloseProcess(Help)
+                            rsCheck.Close()
+                            adoconst.Close()
                             Exit Sub
                         End If
                     End If
