@@ -52,13 +52,13 @@ Partial Public Class ReportEssNet
 
             rscom.Close()
             ' A dialog result of 5 ends the function before any report is prepared.
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then acccn.Close() : Exit Function
 
 
         Else
 
             If (IsDate(cdt1) = False Or (cdt1 = "12:00:00 AM")) Or (IsDate(cdt2) = False Or (cdt2 = "12:00:00 AM")) Then
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then acccn.Close() : Exit Function
             End If
         End If
 
@@ -98,6 +98,7 @@ Partial Public Class ReportEssNet
         ' A ticked cbCheckReject means the user cancelled the selection form, so nothing is
         ' recorded or run.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            acccn.Close()
             Exit Function
         End If
 
@@ -109,6 +110,7 @@ Partial Public Class ReportEssNet
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
             MsgBox("User has aborted report preparation!", MsgBoxStyle.Information, "Report Cancel")
+            acccn.Close()
             Exit Function
         End If
         ' Rows 1 and 2 of the type grid set headersource: both ticked or both unticked gives 3,
@@ -131,7 +133,7 @@ Partial Public Class ReportEssNet
         Dim Withoutopeningsource As Integer
 
         ' A party grid holding only its header row has no parties, so no report is run.
-        If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then Exit Function
+        If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then acccn.Close() : Exit Function
 
 
         ' Only parties ticked in column 1 are collected, and their codes from column 3 are joined
