@@ -40,11 +40,13 @@ Partial Public Class ReportEssNet
             rs1.Close()
             ' A dialog result of 5 ends the run with no report and no history entry.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                cn.Close()
                 Exit Function
             End If
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    cn.Close()
                     Exit Function
                 End If
             End If
@@ -71,11 +73,12 @@ Partial Public Class ReportEssNet
 
         ' A rejected picker ends the run without returning a value.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
-
+            cn.Close()
         Else
             ' A grid with only its header row means no invoice types were offered, so nothing
             ' runs.
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                cn.Close()
                 Exit Function
             End If
             Dim CusParty As String
@@ -151,11 +154,11 @@ Partial Public Class ReportEssNet
                 DispRecord(DispStack, 3) = CStr(dateStr1)
                 DispRecord(DispStack, 4) = CStr(dateStr2)
                 DispRecord(DispStack, 5) = CStr(cdt1)
-                DispRecord(DispStack, 7) = CStr(cdt2)
-                DispRecord(DispStack, 8) = CStr(billcopy1)
-                DispRecord(DispStack, 9) = CStr(billcopy2)
-                DispRecord(DispStack, 10) = CStr(rejectcopy3)
-                DispRecord(DispStack, 11) = CusParty
+                DispRecord(DispStack, 6) = CStr(cdt2)
+                DispRecord(DispStack, 7) = CStr(billcopy1)
+                DispRecord(DispStack, 8) = CStr(billcopy2)
+                DispRecord(DispStack, 9) = CStr(rejectcopy3)
+                DispRecord(DispStack, 10) = CusParty
                 Call ProductWiseSaleReport_Original210220(myform, constring, dateStr1, dateStr2, cdt1, cdt2, billcopy1, billcopy2, rejectcopy3, CusParty, LoginOperator, RptMenuPath, RptLegend)
             End If
 
