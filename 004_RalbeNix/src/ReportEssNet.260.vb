@@ -131,11 +131,11 @@ Partial Public Class ReportEssNet
             sqlstrm = "Select Party.Pname As Party,'MRT-' + Moneydetail.Mno As Sno,Moneydetail.Mdate As Sdate, '0' As Gross,'0' As TGross,'0' As CGross,Moneydetail.Cramount As Coll From Moneydetail INNER JOIN Party On Moneydetail.Pcode = Party.Pcode Where Party.PCODE In (" & P_TPROD1 & ") And Moneydetail.Mdate Between #" & p_Dt1 & "# And #" & p_Dt2 & "# And Moneydetail.Cramount > (0)"
 
             If qtype = 3 Then
-                sqlstrt = sqlstrk2 & " UNION " & sqlstrn2 & " UNION " & sqlstrcr & " UNION " & sqlstrm & " Order By Party,Sdate,Sno"
+                sqlstrt = sqlstrk2 & " UNION ALL " & sqlstrn2 & " UNION ALL " & sqlstrcr & " UNION ALL " & sqlstrm & " Order By Party,Sdate,Sno"
             ElseIf qtype = 1 Then
-                sqlstrt = sqlstrk2 & " UNION " & sqlstrcr & " UNION " & sqlstrm & " Order By Party,Sdate,Sno"
+                sqlstrt = sqlstrk2 & " UNION ALL " & sqlstrcr & " UNION ALL " & sqlstrm & " Order By Party,Sdate,Sno"
             ElseIf qtype = 2 Then
-                sqlstrt = sqlstrn2 & " UNION " & sqlstrcr & " UNION " & sqlstrm & " Order By Party,Sdate,Sno"
+                sqlstrt = sqlstrn2 & " UNION ALL " & sqlstrcr & " UNION ALL " & sqlstrm & " Order By Party,Sdate,Sno"
             End If
 
 
@@ -160,6 +160,10 @@ Partial Public Class ReportEssNet
                             vProcess = pmsSetProcess("Please Wait !!! Preparing Report.....", Title1)
                         Else
                             If pmsProcessStatus(vProcess, Title1) Then
+                                pmsCloseProcess(vProcess)
+                                If rs_Report.State = 1 Then rs_Report.Close()
+                                rs_Report = Nothing
+                                objConnNet4.Close()
                                 Exit Sub
                             End If
                         End If
