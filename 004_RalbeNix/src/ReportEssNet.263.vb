@@ -188,7 +188,7 @@ Partial Public Class ReportEssNet
 
         scnt = 1
 
-        myform.show()
+        If letterformat = 0 Then myform.show()
         p_Dt1 = Replace(p_Dt1, "#", "")
         p_Dt2 = Replace(p_Dt2, "#", "")
         strqry = "select party.* from party where PCODE in (" & P_TPROD1 & ") ORDER BY pname"
@@ -206,6 +206,9 @@ Partial Public Class ReportEssNet
                     prnt_cnt = pmsSetProcess("Please Wait !!! Preparing Report.....", strr)
                 Else
                     If pmsProcessStatus(prnt_cnt, "") = True Then
+                        rsdetail1.Close()
+                        rsparameter.Close()
+                        cn.Close()
                         Exit Sub
                     End If
                 End If
@@ -389,7 +392,7 @@ Partial Public Class ReportEssNet
                         scnt = scnt + 2 'Total also added
                         myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 2
                     Else
-                        myform.MSHFlexGrid1.set_TextMatrix(scnt - 1, 16, Format(rsmain!invamt, "########0.00"))
+                        If rsdetail.RecordCount = 1 Then myform.MSHFlexGrid1.set_TextMatrix(scnt - 1, 16, Format(rsmain!invamt, "########0.00"))
 
                         gtsht08 = gtsht08 + tq
                         gtsht09 = gtsht09 + tf
