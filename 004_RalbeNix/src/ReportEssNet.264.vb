@@ -50,11 +50,13 @@ Partial Public Class ReportEssNet
             ' A dialog result of 5 ends the report with no output and nothing pushed onto the
             ' stack.
             If SK_CallDateDialog(constring, 0) = 5 Then
+                cn.Close()
                 Exit Function
             End If
         Else
             If IsDate(Cdt1) = False Or Cdt1 = "12:00:00 AM" Or IsDate(Cdt2) = False Or Cdt2 = "12:00:00 AM" Then
                 If SK_CallDateDialog(constring, 0) = 5 Then
+                    cn.Close()
                     Exit Function
                 End If
             End If
@@ -81,9 +83,11 @@ Partial Public Class ReportEssNet
         Dim str, str1 As String
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            cn.Close()
             Exit Function
         Else
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                cn.Close()
                 Exit Function
             ElseIf (CDbl(SK_FrmCusparty.MSHFlexGrid1.TextMatrix(1, 1)) = 1 And CDbl(SK_FrmCusparty.MSHFlexGrid1.TextMatrix(2, 1)) = 1) Or (CDbl(SK_FrmCusparty.MSHFlexGrid1.TextMatrix(1, 1)) = 0 And CDbl(SK_FrmCusparty.MSHFlexGrid1.TextMatrix(2, 1)) = 0) Then
                 InvoiceType = 1
@@ -95,6 +99,7 @@ Partial Public Class ReportEssNet
             Dim cnt As Integer
             cnt = 0
             If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+                cn.Close()
                 Exit Function
             End If
             ' Ticked rows have 1 in column 1. Their column 3 values are joined with commas, for
@@ -123,6 +128,7 @@ Partial Public Class ReportEssNet
             End If
             SK_FrmCusparty.Close()
             If str1 = "" Then
+                cn.Close()
                 Exit Function
             End If
         End If
