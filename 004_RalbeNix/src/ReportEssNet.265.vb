@@ -194,6 +194,10 @@ Partial Public Class ReportEssNet
                     processcnt = pmsSetProcess("Please Wait !!! Preparing Report.....", strstring)
                 Else
                     If pmsProcessStatus(processcnt, "") Then
+                        If rs1.State = ADODB.ObjectStateEnum.adStateOpen Then rs1.Close()
+                        If rs4.State = ADODB.ObjectStateEnum.adStateOpen Then rs4.Close()
+                        Mycon.Close()
+                        pmsCloseProcess(processcnt)
                         Exit Sub
                     End If
                 End If
@@ -364,7 +368,9 @@ Partial Public Class ReportEssNet
                         K = K + 2
                         myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 2
                     Else
-                        myform.MSHFlexGrid1.set_TextMatrix(K - 1, 16, Format(rs2.Fields("invamt").Value, "########0.00"))
+                        If rs3.RecordCount > 0 Then
+                            myform.MSHFlexGrid1.set_TextMatrix(K - 1, 16, Format(rs2.Fields("invamt").Value, "########0.00"))
+                        End If
                         gq = gq + gpamount
                         gca = gca + gpsdis
                         gct = gct + gptot
