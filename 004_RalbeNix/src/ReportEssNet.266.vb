@@ -365,6 +365,7 @@ Partial Public Class ReportEssNet
             WriteUserlog(myform.Text, Mid$(myform.Label3.Text, 1, 200), constring, LoginOperator)
         End With
 
+FinalExit:
         If Not IsNothing(GH) Then
             If GH.State = ADODB.ObjectStateEnum.adStateOpen Then
                 GH.Close()
@@ -377,8 +378,6 @@ Partial Public Class ReportEssNet
         myConn.Close()
         GH = Nothing
         GC.Collect()
-
-FinalExit:
 
 
     End Sub
