@@ -77,11 +77,13 @@ Partial Public Class ReportEssNet
             rs1.Close()
             ' A return of 5 from the date dialog ends the function before any picker is shown.
             If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then
+                conn.Close()
                 Exit Function
             End If
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or (IsDate(cdt2) = False Or cdt2 = "12:00:00 AM") Then
                 If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then
+                    conn.Close()
                     Exit Function
                 End If
             End If
@@ -131,8 +133,10 @@ Partial Public Class ReportEssNet
         End If
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            conn.Close()
         ElseIf SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
             MsgBox("User has aborted report preparation!", MsgBoxStyle.Information, "Report Cancel")
+            conn.Close()
             Exit Function
         Else
             ' The ticked option row sets opt to 1 or 2. If neither row is ticked, opt stays 0.
@@ -143,6 +147,7 @@ Partial Public Class ReportEssNet
             End If
 
             If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+                conn.Close()
                 Exit Function
             End If
             ' Ticked party codes are collected as a quoted, comma-separated list, for example
@@ -171,8 +176,10 @@ Partial Public Class ReportEssNet
 
             If totalbillseries = 1 Then
                 If SK_FrmCusparty.MSHFlexGrid3.Rows = 1 Then
+                    conn.Close()
                     Exit Function
                 End If
+                checkcount = 0
                 ' Ticked series names are collected in the same quoted, comma-separated form as
                 ' the parties.
                 For i = 1 To SK_FrmCusparty.MSHFlexGrid3.Rows - 1
