@@ -33,6 +33,7 @@ Partial Public Class ReportEssNet
         Dim n1, n1Copy, TotalDiscSur, DiscApply As Double
         Dim ITYPE As String
         Dim LessPerOnAmt As Double
+        Dim pbillgross As Double
 
         SD = "SELECT * From Parameter"
         rsdebit = Nothing
@@ -213,9 +214,9 @@ Partial Public Class ReportEssNet
         pform.MSHFlexGrid1.set_ColWidth(6, 1000)
 
         If rsdebit.Fields("godown").Value = True Then
-            pform.MSHFlexGrid1.set_ColWidth(7, 1200)
+            pform.MSHFlexGrid1.set_ColWidth(4, 1200)
         Else
-            pform.MSHFlexGrid1.set_ColWidth(7, 1)
+            pform.MSHFlexGrid1.set_ColWidth(4, 1000)
         End If
 
         pform.MSHFlexGrid1.set_ColWidth(8, 1200)
@@ -344,20 +345,34 @@ Partial Public Class ReportEssNet
             If Val(srno) = 1 Then
                 g = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", tomtitle)
             Else
-                If SK_ModGlobal.pmsProcessStatus(g, "") = True Then Exit Function
+                If SK_ModGlobal.pmsProcessStatus(g, "") = True Then
+                    SK_ModGlobal.pmsCloseProcess(g)
+                    If IsNothing(rs1) = False AndAlso rs1.State = 1 Then rs1.Close()
+                    If IsNothing(rs2) = False AndAlso rs2.State = 1 Then rs2.Close()
+                    If IsNothing(rsparty) = False AndAlso rsparty.State = 1 Then rsparty.Close()
+                    If IsNothing(rsdebit) = False AndAlso rsdebit.State = 1 Then rsdebit.Close()
+                    If IsNothing(Hrsparty) = False AndAlso Hrsparty.State = 1 Then Hrsparty.Close()
+                    For Each cachedRs As ADODB.Recordset In TaxRateCache.Values
+                        If IsNothing(cachedRs) = False AndAlso cachedRs.State = 1 Then cachedRs.Close()
+                    Next
+                    conn.Close()
+                    Exit Function
+                End If
             End If
 
             stitle = "Gathering Information....."
             pname = rs2.Fields("pname").Value
 
             If pname <> ttpname Then
-                If d1 > 1 Then
+                If d1 > 0 Then
+                    If d1 > 1 Then
 
                     If mymultidisc = -1.0# Then
                         y = 19
                     Else
                         y = 15
                     End If
+                    If rsdebit.Fields("godown").Value = True Then y = y + 1
 
                     pform.MSHFlexGrid1.row = i
                     pform.MSHFlexGrid1.col = 2
@@ -389,6 +404,7 @@ Partial Public Class ReportEssNet
                     z1 = 0
                     Rx = 1
                     If mymultidisc = -1.0# Then y = 19 Else y = 15
+                    If rsdebit.Fields("godown").Value = True Then y = y + 1
                     Do While Rx < partyno
                         pform.MSHFlexGrid1.row = i
                         pform.MSHFlexGrid1.col = y
@@ -426,15 +442,16 @@ Partial Public Class ReportEssNet
                     pform.MSHFlexGrid1.row = i
                     pform.MSHFlexGrid1.col = pform.MSHFlexGrid1.get_Cols - 6
                     pform.MSHFlexGrid1.cellfontbold = True
-                    pform.MSHFlexGrid1.set_TextMatrix(i, pform.MSHFlexGrid1.get_Cols - 6, Format(rs2.Fields("gross").Value, "########0.00"))
+                    pform.MSHFlexGrid1.set_TextMatrix(i, pform.MSHFlexGrid1.get_Cols - 6, Format(pbillgross, "########0.00"))
                     y = y + 1
 
                     pform.MSHFlexGrid1.Rows = pform.MSHFlexGrid1.Rows + 1
                     i = i + 1
+                    End If
 
                     TotalDiscSur = Val(TotalDiscSur) + Val(n1)
                     DiscApply = Val(DiscApply) + Val(n1Copy)
-                    GrandGross = Val(GrandGross) + rs2.Fields("gross").Value
+                    GrandGross = Val(GrandGross) + Val(pbillgross)
                     grdisc1amt = Val(grdisc1amt) + Val(pdisc1amt)
                     grdisc2amt = Val(grdisc2amt) + Val(pdisc2amt)
                     grtotalamt = Val(grtotalamt) + Val(pgrossamt)
@@ -449,6 +466,7 @@ Partial Public Class ReportEssNet
                     Tarrayadd = 0
                     n1 = 0
                     n1Copy = 0
+                    pbillgross = 0
                 End If
                 pform.MSHFlexGrid1.Row = i
                 pform.MSHFlexGrid1.Col = 2
@@ -474,6 +492,7 @@ Partial Public Class ReportEssNet
 
             dbtno = rs2.Fields("creditno").Value
             qry1 = "select debitdetail.*,product.pname as productpname,product.pno,party.pname as company from  ((debitdetail  left join product on product.pno1=debitdetail.pno1)left join party on party.pcode=product.company) where debitdetail.creditno ='" & Replace(LTrim(RTrim(dbtno)), "'", "''") & "'"
+            If rs1.State = 1 Then rs1.Close()
             rs1 = Nothing
             rs1 = New ADODB.Recordset
             rs1.Open(qry1, conn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
@@ -735,6 +754,7 @@ Partial Public Class ReportEssNet
                             End If
                         End If
                         If Hrsparty.Fields("afterbefore").Value = 1 Then
+                            PercVal = TotAfterINCLUDINGTAX - Disc
                             If Hrsparty.Fields("taxsur").Value = 3 Then
                                 LessPerOnAmt = TotalTaxAmt - LessPerOnAmt + (TotAfterINCLUDINGTAX - Disc) * Hrsparty.Fields("percent").Value / 100
                                 TotalSurAssess = Val(TotalSurAssess) + (TotAfterINCLUDINGTAX - Disc) * Hrsparty.Fields("percent").Value / 100
@@ -746,6 +766,7 @@ Partial Public Class ReportEssNet
                                 TotBeforeINCLUDINGTAX = Val(TotBeforeINCLUDINGTAX) + Val(Format((TotAfterINCLUDINGTAX - Disc) * Hrsparty.Fields("percent").Value / 100, "#######0.00##"))
                             End If
                         Else
+                            PercVal = TotAfterINCLUDINGTAX
                             If Hrsparty.Fields("taxsur").Value = 3 Then
                                 LessPerOnAmt = TotalTaxAmt - LessPerOnAmt + (TotAfterINCLUDINGTAX - Disc) * Hrsparty.Fields("percent").Value / 100
                                 TotalSurAssess = TotalSurAssess + (TotAfterINCLUDINGTAX - Disc) * Hrsparty.Fields("percent").Value / 100
@@ -783,6 +804,7 @@ Partial Public Class ReportEssNet
                         Else
                             y = 15
                         End If
+                        If rsdebit.Fields("godown").Value = True Then y = y + 1
                         If rsparty.RecordCount > 0 Then rsparty.MoveFirst()
 
                         Do While Not rsparty.EOF
@@ -859,8 +881,46 @@ Partial Public Class ReportEssNet
                 pform.MSHFlexGrid1.set_TextMatrix(i - 1, pform.MSHFlexGrid1.get_Cols - 6, Format(rs2.Fields("gross").Value, "########0.00"))
             End If
 
+            pbillgross = Val(pbillgross) + rs2.Fields("gross").Value
             rs2.MoveNext()
         Loop
+
+        If d1 > 0 Then
+            If d1 > 1 Then
+                If mymultidisc = -1.0# Then y = 19 Else y = 15
+                If rsdebit.Fields("godown").Value = True Then y = y + 1
+                pform.MSHFlexGrid1.row = i
+                pform.MSHFlexGrid1.col = 2
+                pform.MSHFlexGrid1.cellfontbold = True
+                pform.MSHFlexGrid1.set_TextMatrix(i, 2, "TOTAL : ")
+                If mymultidisc = -1.0# Then
+                    pform.MSHFlexGrid1.set_TextMatrix(i, y - 6, Format(pdisc1amt, "########0.00"))
+                    pform.MSHFlexGrid1.set_TextMatrix(i, y - 4, Format(pdisc2amt, "########0.00"))
+                End If
+                pform.MSHFlexGrid1.set_TextMatrix(i, y - 2, Format(pdiscamt, "########0.00"))
+                pform.MSHFlexGrid1.set_TextMatrix(i, y - 1, Format(pgrossamt, "########0.00"))
+                Rx = 1
+                Do While Rx < partyno
+                    pform.MSHFlexGrid1.set_TextMatrix(i, y, Format(pNETamt(Rx), "########0.00"))
+                    pform.MSHFlexGrid1.set_TextMatrix(i, y + 1, Format(PDISC(Rx), "########0.00"))
+                    pform.MSHFlexGrid1.set_TextMatrix(i, y + 2, Format(ptot(Rx), "########0.00"))
+                    y = y + 3
+                    Rx = Rx + 1
+                Loop
+                pform.MSHFlexGrid1.set_TextMatrix(i, pform.MSHFlexGrid1.get_Cols - 9, Format(n1, "########0.00"))
+                pform.MSHFlexGrid1.set_TextMatrix(i, pform.MSHFlexGrid1.get_Cols - 8, Format(n1Copy, "########0.00"))
+                pform.MSHFlexGrid1.set_TextMatrix(i, pform.MSHFlexGrid1.get_Cols - 6, Format(pbillgross, "########0.00"))
+                pform.MSHFlexGrid1.Rows = pform.MSHFlexGrid1.Rows + 1
+                i = i + 1
+            End If
+            TotalDiscSur = Val(TotalDiscSur) + Val(n1)
+            DiscApply = Val(DiscApply) + Val(n1Copy)
+            GrandGross = Val(GrandGross) + Val(pbillgross)
+            grdisc1amt = Val(grdisc1amt) + Val(pdisc1amt)
+            grdisc2amt = Val(grdisc2amt) + Val(pdisc2amt)
+            grtotalamt = Val(grtotalamt) + Val(pgrossamt)
+            grdiscamt = Val(grdiscamt) + Val(pdiscamt)
+        End If
 
         If IsNothing(rs1) = False Then
             If rs1.State = 1 Then rs1.Close()
@@ -892,6 +952,7 @@ Partial Public Class ReportEssNet
         Else
             y = 15
         End If
+        If rsdebit.Fields("godown").Value = True Then y = y + 1
 
         If mymultidisc = -1.0# Then
             pform.MSHFlexGrid1.Row = i
