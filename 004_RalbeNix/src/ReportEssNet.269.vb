@@ -75,18 +75,18 @@ Partial Public Class ReportEssNet
             End If
             rs.Close()
             ans = Sk_CallDateDialog(constring, 0)
-            If ans = 5 Then Exit Function
+            If ans = 5 Then con.Close() : Exit Function
         Else
             If (Not IsDate(cdt1)) Or cdt1 = "12:00:00 AM" Or (Not IsDate(cdt2)) Or cdt2 = "12:00:00 AM" Then
                 ans = Sk_CallDateDialog(constring, 0)
-                If ans = 5 Then Exit Function
+                If ans = 5 Then con.Close() : Exit Function
             End If
         End If
 
         ' The dates are month-first because they go into #...# date literals in the SQL below,
         ' whatever the locale; day 5 of month 3 becomes 03/05/yyyy.
-        dt1 = Format(cdt1, "MM/dd/yyyy")
-        dt2 = Format(cdt2, "MM/dd/yyyy")
+        dt1 = Format(cdt1, "MM\/dd\/yyyy")
+        dt2 = Format(cdt2, "MM\/dd\/yyyy")
         cddt1 = cdt1
         cddt2 = cdt2
         shownetamt = 0
@@ -114,6 +114,7 @@ Partial Public Class ReportEssNet
         Sk_LoadCusparty(SqlText, 1, Sk_strcriteria3, Sk_strcriteria4, Sk_strcriteria5, 2, con, 0, "", "", Sk_strcriteria6, 1, Sk_strcriteria7, Sk_strcriteria8, Sk_strcriteria9, 1, con, Sk_strcriteria10, 1, Sk_strcriteria11, Sk_strcriteria12, Sk_strcriteria13, 2, con, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, captionname, "", "", False)
 
         If SK_FrmCusparty.cbCheckReject.Checked Then
+            con.Close()
             Exit Function
         Else
             If SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(1, 1) = 1 Then
@@ -180,12 +181,12 @@ Partial Public Class ReportEssNet
                 Sk_LoadCusparty(gridcon, 0, "SELECT COMPANY,PCODE", "5000,1500", "1,1", 1, con, 0, "", "", gridcon8, 0, "SELECT PARTY,PCODE", "5000,1500", "1,1", 1, con, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, captionname, "", "", False)
             End If
 
-            If SK_FrmCusparty.cbCheckReject.Checked Then Exit Function
+            If SK_FrmCusparty.cbCheckReject.Checked Then con.Close() : Exit Function
 
             Dim m As Integer
             m = 0
             ' One row is only the header, so there is nothing to report.
-            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then con.Close() : Exit Function
 
             For I = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
                 If SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(I, 1) = 1 Then
@@ -213,7 +214,7 @@ Partial Public Class ReportEssNet
 
             m = 0
             ' The same rules as for grid 1 apply here, and the result goes into k1.
-            If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then con.Close() : Exit Function
             For I = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
                 If SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(I, 1) = 1 Then
                     If k1 = "" Then
@@ -238,8 +239,8 @@ Partial Public Class ReportEssNet
             End If
 
             ' Both lists must be non-empty before a history entry is added.
-            If k1 = "" Then Exit Function
-            If c1 = "" Then Exit Function
+            If k1 = "" Then con.Close() : Exit Function
+            If c1 = "" Then con.Close() : Exit Function
             ' Slots 0 to 13 keep every argument of the report call, so the entry can run the same
             ' report again.
             DispStack = DispStack + 1
