@@ -309,7 +309,7 @@ Partial Public Class ReportEssNet
             If Val(positionNo) = 1 Then
                 processId = pmsSetProcess("Please Wait !!! Preparing Report.....", processCaption)
             Else
-                If pmsProcessStatus(processId, "") Then Exit Sub
+                If pmsProcessStatus(processId, "") Then conn.Close() : Exit Sub
             End If
 
             productNo = rsProduct.Fields("pno1").Value
@@ -526,7 +526,7 @@ Partial Public Class ReportEssNet
                         ssrepl = Format(Val(ssrepl), "########0.0##")
                     End If
                     myform.MSHFlexGrid1.TextMatrix(rowNo, 5) = ssrepl
-                    totalRepl = totalRepl + ssrepl
+                    totalRepl = Val(totalRepl) + Val(ssrepl)
                 Else
                     myform.MSHFlexGrid1.TextMatrix(rowNo, 5) = 0
                 End If
@@ -895,8 +895,8 @@ Partial Public Class ReportEssNet
                                                     rowOnAmt(partyNo) = Val(rowOnAmt(partyNo)) + CDbl(Format(Val(taxableAmt), "########0.00"))
                                                 Else
                                                     If rsTax.Fields("GSTTYPE").Value = 4 Then
-                                                        rowCess = rowCess + Format(Val(taxAmt), "########0.00")
-                                                        totCess = totCess + Format(Val(taxAmt), "########0.00")
+                                                        rowCess = Val(rowCess) + CDbl(Format(Val(taxAmt), "########0.00"))
+                                                        totCess = Val(totCess) + CDbl(Format(Val(taxAmt), "########0.00"))
                                                         rowOnAmt(partyNo) = Val(rowOnAmt(partyNo)) + 0
                                                     End If
                                                 End If
