@@ -57,6 +57,9 @@ Partial Public Class ReportEssNet
 			If dr2.RecordCount > 0 Then
 				dr2.MoveFirst()
 			Else
+				dr1.Close()
+				dr2.Close()
+				pmsDatabase.Close()
 				Exit Sub
 			End If
 			chk_rec = 1
@@ -98,6 +101,10 @@ Partial Public Class ReportEssNet
 					Else
 						err = pmsProcessStatus(proc, "")
 						If err = True Then
+							pmsCloseProcess(proc)
+							dr1.Close()
+							dr2.Close()
+							pmsDatabase.Close()
 							Exit Sub
 						End If
 					End If
@@ -125,7 +132,7 @@ Partial Public Class ReportEssNet
 							Else
 								sqlstr = "Select (sum((saledetail.quantity * saledetail.rate) + saledetail.tax ) - Sum(saledetail.discount)) As AMOUNT " & _
 										"FROM ((saledetail LEFT JOIN sale ON sale.invno=saledetail.invno)LEFT JOIN product ON product.pno1=saledetail.pno1)WHERE PRODUCT.COMPANY = " & prod_code & " AND SALE.PCODE =" & party_code & " AND SALE.INVDATE between # " & p_Dt1 & "# and # " & p_Dt2 & "# "
-								sqlstr = sqlstr & " union Select (sum((transferoutdetail.quantity * transferoutdetail.rate) + transferoutdetail.tax ) - Sum(transferoutdetail.discount)) As AMOUNT " & _
+								sqlstr = sqlstr & " union all Select (sum((transferoutdetail.quantity * transferoutdetail.rate) + transferoutdetail.tax ) - Sum(transferoutdetail.discount)) As AMOUNT " & _
 										"FROM ((transferoutdetail LEFT JOIN transferout ON transferout.invno=transferoutdetail.invno)LEFT JOIN product ON product.pno1=transferoutdetail.pno1)WHERE PRODUCT.COMPANY = " & prod_code & " AND transferout.PCODE =" & party_code & " AND transferout.INVDATE between # " & p_Dt1 & "# and # " & p_Dt2 & "# "
 							End If
 						End If
@@ -140,7 +147,7 @@ Partial Public Class ReportEssNet
 							Else
 								sqlstr = "Select (sum(saledetail.quantity * saledetail.rate)  - Sum(saledetail.discount)) As AMOUNT " & _
 										"FROM ((saledetail LEFT JOIN sale ON sale.invno=saledetail.invno)LEFT JOIN product ON product.pno1=saledetail.pno1)WHERE PRODUCT.COMPANY = " & prod_code & " AND SALE.PCODE =" & party_code & " AND SALE.INVDATE between # " & p_Dt1 & "# and # " & p_Dt2 & "# "
-								sqlstr = sqlstr & " union Select (sum(transferoutdetail.quantity * transferoutdetail.rate)  - Sum(transferoutdetail.discount)) As AMOUNT " & _
+								sqlstr = sqlstr & " union all Select (sum(transferoutdetail.quantity * transferoutdetail.rate)  - Sum(transferoutdetail.discount)) As AMOUNT " & _
 										"FROM ((transferoutdetail LEFT JOIN transferout ON transferout.invno=transferoutdetail.invno)LEFT JOIN product ON product.pno1=transferoutdetail.pno1)WHERE PRODUCT.COMPANY = " & prod_code & " AND transferout.PCODE =" & party_code & " AND transferout.INVDATE between # " & p_Dt1 & "# and # " & p_Dt2 & "# "
 							End If
 						End If
