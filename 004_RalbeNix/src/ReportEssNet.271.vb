@@ -36,11 +36,11 @@ Partial Public Class ReportEssNet
             End If
             rs.Close()
             ' A dialog result of 5 ends the function without a report.
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then cnt.Close() : Exit Function
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" _
                     Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then cnt.Close() : Exit Function
             End If
         End If
 
@@ -64,9 +64,10 @@ Partial Public Class ReportEssNet
 
         Call Sk_LoadCusparty(g, 1, g2, g3, g4, 2, cnt, 0, "", "", xy, 0, g5, g6, g4, 1, cnt, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select The Range", "", "", False)
 
-        If SK_FrmCusparty.cbCheckReject.Checked = True Then Exit Function
+        If SK_FrmCusparty.cbCheckReject.Checked = True Then cnt.Close() : Exit Function
         If SK_FrmCusparty.MSHFlexGrid1.Row = -1 Then
             MsgBox("User has aborted report preparation!", MsgBoxStyle.Information, "Report Prepation Cancel")
+            cnt.Close()
             Exit Function
         End If
 
@@ -85,7 +86,7 @@ Partial Public Class ReportEssNet
 
         tempcount = 0
         ' A single row is only the header, so there are no parties to choose.
-        If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then Exit Function
+        If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then cnt.Close() : Exit Function
         For i = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
             ' A 1 in column 1 marks a ticked party, and its column 3 value is added to a comma
             ' list such as "P1,P7".
@@ -118,7 +119,7 @@ Partial Public Class ReportEssNet
 
         'Figure out Records
 
-        If xstring = "" Then Exit Function
+        If xstring = "" Then cnt.Close() : Exit Function
 
         cnt.Close()
 
