@@ -49,12 +49,14 @@ Partial Public Class ReportEssNet
 
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            If CN_Connection.State = 1 Then CN_Connection.Close()
             Exit Function
         End If
 
         ' A type grid with only its header row is treated as the user aborting.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
             MsgBox("User has aborted report preparation!", 64, "Report Prepation Cancel")
+            If CN_Connection.State = 1 Then CN_Connection.Close()
             Exit Function
         End If
 
@@ -68,6 +70,7 @@ Partial Public Class ReportEssNet
 
         i = 0
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+            If CN_Connection.State = 1 Then CN_Connection.Close()
             Exit Function
         End If
         For j = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
@@ -96,6 +99,7 @@ Partial Public Class ReportEssNet
         End If
         ' Leaves before the display stack is changed when no supplier codes were collected.
         If t_party = "" Then
+            If CN_Connection.State = 1 Then CN_Connection.Close()
             Exit Function
         End If
 
