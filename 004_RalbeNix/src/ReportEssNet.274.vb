@@ -92,7 +92,12 @@ Partial Public Class ReportEssNet
                 If Val(tototalrow) = 1 Then
                     pbar = pmsSetProcess("Please Wait !!! Preparing Report.....", fromtitle)
                 Else
-                    If pmsProcessStatus(pbar, "") = True Then Exit Sub
+                    If pmsProcessStatus(pbar, "") = True Then
+                        pmsCloseProcess(pbar)
+                        Rs.Close()
+                        If cn.State = 1 Then cn.Close()
+                        Exit Sub
+                    End If
                 End If
 
                 '****For Progress Bar****
@@ -138,7 +143,7 @@ Partial Public Class ReportEssNet
                 If F.MSHFlexGrid1.TextMatrix(rowcountaccl, 2) = "0+0" Then
                     F.MSHFlexGrid1.TextMatrix(rowcountaccl, 2) = 0
                 End If
-                iQty = iQty + Val(F.MSHFlexGrid1.TextMatrix(rowcountaccl, 2))
+                iQty = iQty + Val(Rs.Fields.Item("free").Value & "") + Val(Rs.Fields.Item("rpl").Value & "")
 
                 F.MSHFlexGrid1.TextMatrix(rowcountaccl, 3) = Format(Rs.Fields.Item("amt").Value, "######0.00")
                 FValue = FValue + Rs.Fields.Item("amt").Value
