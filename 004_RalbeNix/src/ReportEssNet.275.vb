@@ -68,12 +68,18 @@ Partial Public Class ReportEssNet
             Dim x As Integer
             x = Sk_CallDateDialog(constring, 0)
             ' A dialog result of 5 ends the call without a report.
-            If x = 5 Then Exit Function
+            If x = 5 Then
+                conn1.Close()
+                Exit Function
+            End If
         Else
             If (Not IsDate(cdt1)) Or (cdt1 = "12:00:00 AM") Or (Not IsDate(cdt2)) Or (cdt2 = "12:00:00 AM") Then
                 Dim x As Integer
                 x = Sk_CallDateDialog(constring, 0)
-                If x = 5 Then Exit Function
+                If x = 5 Then
+                    conn1.Close()
+                    Exit Function
+                End If
             End If
         End If
 
@@ -152,6 +158,7 @@ Partial Public Class ReportEssNet
             myrno = 0
 
             If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+                conn1.Close()
                 Exit Function
             Else
 
@@ -184,6 +191,7 @@ Partial Public Class ReportEssNet
                 End If
             End If
             If DispSel = "" Then
+                conn1.Close()
                 Exit Function
             Else
 
@@ -214,6 +222,7 @@ Partial Public Class ReportEssNet
 
         End If
 
+        conn1.Close()
     End Function
 
 End Class
