@@ -87,7 +87,13 @@ Partial Public Class ReportEssNet
 
             Else
 
-                If pmsProcessStatus(J, "") Then Exit Sub
+                If pmsProcessStatus(J, "") Then
+                    If MyRs1.State = ObjectStateEnum.adStateOpen Then MyRs1.Close()
+                    MyRs1 = Nothing
+                    pmsCloseProcess(J)
+                    MyCn.Close()
+                    Exit Sub
+                End If
 
             End If
 
