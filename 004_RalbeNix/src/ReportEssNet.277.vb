@@ -67,6 +67,7 @@ Partial Public Class ReportEssNet
             If Not SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then
 
             Else
+                con1.Close()
                 Exit Function
             End If
         Else
@@ -76,6 +77,7 @@ Partial Public Class ReportEssNet
             If IsDate(Module1.cdt1) = False Or Module1.cdt1 = "12:00:00 AM" Or (IsDate(Module1.cdt2) = False Or Module1.cdt2 = "12:00:00 AM") Then
                 If Not SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then
                 Else
+                    con1.Close()
                     Exit Function
                 End If
             End If
@@ -146,10 +148,14 @@ Partial Public Class ReportEssNet
 
 
         If SK_FrmCusparty.cbCheckReject.Checked Then
+            SK_FrmCusparty.Close()
+            con1.Close()
         Else
 
             ' A grid with only its header row has nothing to select, so no report is run.
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                SK_FrmCusparty.Close()
+                con1.Close()
                 Exit Function
             End If
 
@@ -167,6 +173,8 @@ Partial Public Class ReportEssNet
             checkcheck = 0
 
             If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+                SK_FrmCusparty.Close()
+                con1.Close()
                 Exit Function
             End If
 
