@@ -234,7 +234,10 @@ Partial Public Class ReportEssNet
                     If Val(msctrr) = 1 Then
                         pctr = pmsSetProcess("Please Wait !!! Preparing Report.....", process)
                     Else
-                        If pmsProcessStatus(pctr, "") Then Exit Sub
+                        If pmsProcessStatus(pctr, "") Then
+                            RsTemp.Close() : cn.Close()
+                            Exit Sub
+                        End If
                     End If
                     tmpstr = "Gathering Information....."
                 End If
@@ -245,20 +248,21 @@ Partial Public Class ReportEssNet
                 clform.MSHFlexGrid1.set_TextMatrix(irow, 0, RsTemp.Fields("Sno").Value)
                 clform.MSHFlexGrid1.set_TextMatrix(irow, 1, Format(RsTemp.Fields("Sdate").Value, "dd/MM/yy"))
                 clform.MSHFlexGrid1.set_TextMatrix(irow, 2, RsTemp.Fields("Invno").Value)
-                clform.MSHFlexGrid1.set_TextMatrix(irow, 3, Format(RsTemp.Fields("Invdate").Value, "dd/MM/yy"))
-                clform.MSHFlexGrid1.set_TextMatrix(irow, 4, Format(RsTemp.Fields("duedate").Value, "dd/MM/yy"))
+                If RsTemp.Fields("Invdate").Value.ToString <> "" Then clform.MSHFlexGrid1.set_TextMatrix(irow, 3, Format(RsTemp.Fields("Invdate").Value, "dd/MM/yy"))
+                If RsTemp.Fields("duedate").Value.ToString <> "" Then clform.MSHFlexGrid1.set_TextMatrix(irow, 4, Format(RsTemp.Fields("duedate").Value, "dd/MM/yy"))
 
                 '*** Due Days Calculations ***
                 DueDays = ""
-                If Not IsDbNull(RsTemp.Fields("Invdate").Value) = True Then
+                InstDueDate = ""
+                If Not IsDbNull(RsTemp.Fields("Invdate").Value) = True AndAlso RsTemp.Fields("Invdate").Value.ToString <> "" Then
                     InstDueDate = Format(RsTemp.Fields("Invdate").Value, "dd/MM/yy")
                 End If
 
-                If Not IsDbNull(RsTemp.Fields("duedate").Value) = True Then
+                If Not IsDbNull(RsTemp.Fields("duedate").Value) = True AndAlso RsTemp.Fields("duedate").Value.ToString <> "" Then
                     InstDueDate = Format(RsTemp.Fields("duedate").Value, "dd/MM/yy")
                 End If
 
-                DueDays = DateDiff("d", CDate(InstDueDate), Now.Date)
+                If InstDueDate <> "" Then DueDays = DateDiff("d", Date.ParseExact(InstDueDate, "dd/MM/yy", System.Globalization.CultureInfo.CurrentCulture), Now.Date)
                 clform.MSHFlexGrid1.set_TextMatrix(irow, 5, DueDays)
 
                 clform.MSHFlexGrid1.set_TextMatrix(irow, 6, RsTemp.Fields("Company").Value)
@@ -336,6 +340,9 @@ Partial Public Class ReportEssNet
         Exit Sub
 sk1:
         MsgBox(ErrorToString())
+        If Not IsNothing(RsTemp) AndAlso RsTemp.State = ADODB.ObjectStateEnum.adStateOpen Then RsTemp.Close()
+        If cn.State = 1 Then cn.Close()
+        pmsCloseProcess(pctr)
 
     End Sub
 
