@@ -52,11 +52,13 @@ Partial Public Class ReportEssNet
             RecordSet21.Close()
             ' A return of 5 ends the function with no report and a Nothing result.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                cnn.Close()
                 Exit Function   'exit from here
             End If
         Else
             If Not IsDate(cdt1) Or cdt1 = CDate("12:00:00 AM") Or Not IsDate(cdt2) Or cdt2 = CDate("12:00:00 AM") Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    cnn.Close()
                     Exit Function
                 End If
             End If
@@ -64,8 +66,8 @@ Partial Public Class ReportEssNet
         Dim cdt3, cdt4 As String
 
         ' These strings go inside # # date literals in the SQL, so they must stay month-first.
-        cdt3 = Format(cdt1, "MM/dd/yyyy") 'added nov18
-        cdt4 = Format(cdt2, "MM/dd/yyyy") 'added nov18
+        cdt3 = Format(cdt1, "MM\/dd\/yyyy") 'added nov18
+        cdt4 = Format(cdt2, "MM\/dd\/yyyy") 'added nov18
 
         Dim RepChoice As Integer
 
@@ -78,10 +80,12 @@ Partial Public Class ReportEssNet
                         "select distinct(party.pname)as pname,party.pcode as pcode from (((party left join product on product.company=party.pcode) left join saledetail on saledetail.pno1=product.pno1)left join sale on sale.invno=saledetail.invno) where accounttype=2  and sale.invdate between # " & cdt3 & "# and # " & cdt4 & " # union select distinct(party.pname)as pname,party.pcode as pcode from (((party left join product on product.company=party.pcode) left join transferoutdetail on transferoutdetail.pno1=product.pno1)left join transferout on transferout.invno=transferoutdetail.invno) where accounttype=2 and transferout.invdate between # " & cdt3 & "# and # " & cdt4 & " # order by pname", 0, "Company Name, Company No", "4000,1000", "1,1", 1, cnn, "Batch wise", 1, "Select type", "2000", CStr(1), 1, cnn, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, True, "Select Invoice Type Company Batch wise", "", "", False)
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            cnn.Close()
             Exit Function   ' exit from here
         End If
 
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            cnn.Close()
             Exit Function
         Else
             ' Rows 1 and 2 both ticked or both clear give RepChoice 1. Only row 1 ticked gives 2,
@@ -107,6 +111,7 @@ Partial Public Class ReportEssNet
 
         Dim OrderChoice As Integer
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+            cnn.Close()
             Exit Function
         Else
             ' Column 3 of each ticked row is joined with commas. With no tick, every row is taken,
@@ -160,6 +165,7 @@ Partial Public Class ReportEssNet
         ' Reached only when every company row has an empty code column.
         If cselect = "" Then
             MsgBox("No Data In Selected Period")
+            cnn.Close()
             Exit Function   ' exit from here
         End If
 
@@ -170,10 +176,12 @@ Partial Public Class ReportEssNet
             ' before this call.
             Sk_LoadCusparty(cri, 0, "SELECT PRODUCT,PNO1", "3000,1000", "1,1", 1, cnn, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select Product Wise Report", "", "", False)
             If SK_FrmCusparty.cbCheckReject.Checked = True Then
+                cnn.Close()
                 Exit Function   ' exit from here
             End If
 
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                cnn.Close()
                 Exit Function
             End If
             For i = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
