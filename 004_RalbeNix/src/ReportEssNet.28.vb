@@ -36,6 +36,7 @@ Partial Public Class ReportEssNet
         Dim vcase As Object, vcasestr As Object, totCase1 As Object, totCase2 As Object, totNet As Object, totTax As Object, prodcat As Object
         Dim sql1 As String
         Dim vclc As Double
+        Dim vlinetot As Double
 
         Dim mycn As New clsPmsErrorLog
         Dim cn As New ADODB.Connection
@@ -362,6 +363,8 @@ Partial Public Class ReportEssNet
                 ' A True status ends the report at once, so only the rows built so far remain in
                 ' the grid.
                 If SK_ModGlobal.pmsProcessStatus(vprocessid, "") = True Then
+                    SK_ModGlobal.pmsCloseProcess(vprocessid)
+                    If cn.State = 1 Then cn.Close()
                     Exit Sub
                 End If
             End If
@@ -668,7 +671,7 @@ Partial Public Class ReportEssNet
                         End If
 
                         vlvl = vlvl + 1
-                        myform.MSHFlexGrid1.set_TextMatrix(vrow, vlvl) = vhh
+                        myform.MSHFlexGrid1.set_TextMatrix(vrow, vlvl, vhh)
                         vseq = vseq + 1
                         rssrvcchk.MoveNext()
                     End While
@@ -786,8 +789,8 @@ Partial Public Class ReportEssNet
                         ' compounds on the previous row's tax only.
                         vtaxamt = 0
 
-                        totamt = untype
-                        mQty = totamt
+                        vlinetot = untype
+                        mQty = vlinetot
                         ' Plan rows with a negative percent add neither tax nor any account
                         ' figure.
                         If Val(RsTaxS.Fields("percent").Value) >= 0 Then
@@ -804,11 +807,11 @@ Partial Public Class ReportEssNet
                                 If RsTaxS.Fields("taxsur").Value = 3 Then
                                     vclc = vctax - vclc + ((mQty - disc) * RsTaxS.Fields("percent").Value) / 100
                                     vctax1 = vctax1 + ((mQty - disc) * RsTaxS.Fields("percent").Value) / 100
-                                    totamt = totamt - ((mQty - disc) * RsTaxS.Fields("percent").Value) / 100
+                                    vlinetot = vlinetot - ((mQty - disc) * RsTaxS.Fields("percent").Value) / 100
                                 Else
                                     vctax = vctax - vclc + ((mQty - disc) * RsTaxS.Fields("percent").Value) / 100
                                     vtaxamt = vtaxamt + ((mQty - disc) * RsTaxS.Fields("percent").Value) / 100
-                                    totamt = totamt + ((mQty - disc) * RsTaxS.Fields("percent").Value) / 100
+                                    vlinetot = vlinetot + ((mQty - disc) * RsTaxS.Fields("percent").Value) / 100
                                     vmctax = mQty - disc
                                 End If
                             Else
@@ -817,18 +820,18 @@ Partial Public Class ReportEssNet
                                 If RsTaxS.Fields("taxsur").Value = 3 Then
                                     vclc = vctax - vclc + ((mQty - disc) * RsTaxS.Fields("percent").Value) / 100
                                     vctax1 = vctax1 + ((mQty - disc) * RsTaxS.Fields("percent").Value) / 100
-                                    totamt = totamt - ((mQty - disc) * RsTaxS.Fields("percent").Value) / 100
+                                    vlinetot = vlinetot - ((mQty - disc) * RsTaxS.Fields("percent").Value) / 100
                                 Else
                                     vctax = vctax - vclc + (mQty * RsTaxS.Fields("percent").Value) / 100
                                     vtaxamt = vtaxamt + (mQty * RsTaxS.Fields("percent").Value) / 100
-                                    totamt = totamt + (mQty * RsTaxS.Fields("percent").Value) / 100
+                                    vlinetot = vlinetot + (mQty * RsTaxS.Fields("percent").Value) / 100
                                     vmctax = mQty
                                 End If
                             End If
                             If RsTaxS.Fields("taxsur").Value = 1 Then
-                                mQty = totamt
+                                mQty = vlinetot
                             ElseIf RsTaxS.Fields("taxsur").Value = 3 Then
-                                mQty = totamt
+                                mQty = vlinetot
                             End If
 
                             ' Finds the account column whose name equals the plan row's account.
