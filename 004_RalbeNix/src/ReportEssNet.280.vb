@@ -146,7 +146,12 @@ Partial Public Class ReportEssNet
                         If Val(cnt22nn) = 1 Then
                             uoption = pmsSetProcess("Please Wait !!! Preparing Report.....", addwise)
                         Else
-                            If pmsProcessStatus(uoption, "") Then Exit Function
+                            If pmsProcessStatus(uoption, "") Then
+                                rs.Close()
+                                k.Close()
+                                Call pmsCloseProcess(uoption)
+                                Exit Function
+                            End If
                         End If
                         st_val = "Gathering Information....."
                     End If
@@ -158,7 +163,6 @@ Partial Public Class ReportEssNet
                             .MSHFlexGrid1.col = 0
                             .MSHFlexGrid1.CellFontBold = True
                             .MSHFlexGrid1.set_TextMatrix(i, 0, "TOTAL : " & CStr(cnt))
-                            i1 = i1 + cnt
                             .MSHFlexGrid1.row = i
                             .MSHFlexGrid1.col = 2
                             .MSHFlexGrid1.CellFontBold = True
@@ -208,7 +212,7 @@ Partial Public Class ReportEssNet
                             .MSHFlexGrid1.row = i
                             .MSHFlexGrid1.col = 8
                             .MSHFlexGrid1.CellFontBold = True
-                            .MSHFlexGrid1.set_TextMatrix(i, 8, Format(Val_net_margin_total / Val_cost_total * 100, "########0.00"))
+                            .MSHFlexGrid1.set_TextMatrix(i, 8, Format(If(Val_cost_total <> 0, Val_net_margin_total / Val_cost_total * 100, 100), "########0.00"))
                             .MSHFlexGrid1.row = i
                             .MSHFlexGrid1.col = 9
                             .MSHFlexGrid1.CellFontBold = True
@@ -222,6 +226,7 @@ Partial Public Class ReportEssNet
 
                         End If
 
+                        i1 = i1 + cnt
                         dai_val_total = dai_val_total + Val_sale_total
                         val_tot_cost_total = val_tot_cost_total + Val_cost_total
                         val_tot_gross_total = val_tot_gross_total + Val_gross_margin_total
@@ -255,11 +260,14 @@ Partial Public Class ReportEssNet
                     If qtype = 1 Then
                         sqlsum = "SELECT  sum((quantity*rate)-discount) AS m11,sum(tax) as m6 FROM (saledetail LEFT JOIN sale ON sale.invno=saledetail.invno) where SALE.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & " # and pno1 = " & Val_Pno1 & ""
                         sql1 = "select sum((quantity*rate)-discount) as m11,sum(tax) as m6 from (transferoutdetail LEFT JOIN transferout ON transferout.invno=transferoutdetail.invno)WHERE transferout.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & " #  and pno1 = " & Val_Pno1 & ""
-                        sqlsum = sqlsum & " UNION " & sql1
+                        sqlsum = sqlsum & " UNION ALL " & sql1
                     ElseIf qtype = 2 Then
                         sqlsum = "SELECT  sum((quantity*rate)-discount) AS m11,sum(tax) as m6 FROM (saledetail LEFT JOIN sale ON sale.invno=saledetail.invno) where SALE.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & " # and pno1 = " & Val_Pno1 & ""
                     ElseIf qtype = 3 Then
                         sqlsum = "select sum((quantity*rate)-discount) as m11,sum(tax) as m6 from (transferoutdetail LEFT JOIN transferout ON transferout.invno=transferoutdetail.invno)WHERE transferout.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & " #  and pno1 = " & Val_Pno1 & ""
+                    End If
+                    If IsNothing(rs1) = False Then
+                        If rs1.State = 1 Then rs1.Close()
                     End If
                     rs1 = Nothing
                     rs1 = New ADODB.Recordset
@@ -345,7 +353,7 @@ Partial Public Class ReportEssNet
                             ElseIf mrpena_total = 0 Then
                                 .MSHFlexGrid1.set_TextMatrix(i, 5, Format(100, "########0.00"))
                             ElseIf Val_gross_margin_value = 0 Then
-                                .MSHFlexGrid1.set_TextMatrix(i, 5, Format(-100, "########0.00"))
+                                .MSHFlexGrid1.set_TextMatrix(i, 5, Format(0, "########0.00"))
                             End If
                             Val_margin_gross_total = Val_margin_gross_total + Val_margin_gross_value
 
@@ -394,7 +402,6 @@ Partial Public Class ReportEssNet
                 .MSHFlexGrid1.col = 0
                 .MSHFlexGrid1.CellFontBold = True
                 .MSHFlexGrid1.set_TextMatrix(i, 0, "TOTAL : " & CStr(cnt))
-                i1 = i1 + cnt
                 .MSHFlexGrid1.row = i
                 .MSHFlexGrid1.col = 2
                 .MSHFlexGrid1.CellFontBold = True
@@ -444,7 +451,7 @@ Partial Public Class ReportEssNet
                 .MSHFlexGrid1.row = i
                 .MSHFlexGrid1.col = 8
                 .MSHFlexGrid1.CellFontBold = True
-                .MSHFlexGrid1.set_TextMatrix(i, 8, Format(Val_net_margin_total / Val_cost_total * 100, "########0.00"))
+                .MSHFlexGrid1.set_TextMatrix(i, 8, Format(If(Val_cost_total <> 0, Val_net_margin_total / Val_cost_total * 100, 100), "########0.00"))
                 .MSHFlexGrid1.row = i
                 .MSHFlexGrid1.col = 9
                 .MSHFlexGrid1.CellFontBold = True
@@ -457,6 +464,7 @@ Partial Public Class ReportEssNet
                 i = i + 1
             End If
 
+            i1 = i1 + cnt
             dai_val_total = dai_val_total + Val_sale_total
             val_tot_cost_total = val_tot_cost_total + Val_cost_total
             val_tot_gross_total = val_tot_gross_total + Val_gross_margin_total
@@ -491,7 +499,7 @@ Partial Public Class ReportEssNet
                 .MSHFlexGrid1.Row = i
                 .MSHFlexGrid1.col = 5
                 .MSHFlexGrid1.CellBackColor = Color.Yellow
-                .MSHFlexGrid1.set_TextMatrix(i, 5, Format(val_tot_gross_total / val_tot_cost_total * 100, "########0.00"))
+                .MSHFlexGrid1.set_TextMatrix(i, 5, Format(If(val_tot_cost_total <> 0, val_tot_gross_total / val_tot_cost_total * 100, 100), "########0.00"))
 
                 .MSHFlexGrid1.Row = i
                 .MSHFlexGrid1.col = 6
@@ -506,7 +514,7 @@ Partial Public Class ReportEssNet
                 .MSHFlexGrid1.Row = i
                 .MSHFlexGrid1.col = 8
                 .MSHFlexGrid1.CellBackColor = Color.Yellow
-                .MSHFlexGrid1.set_TextMatrix(i, 8, Format(val_tot_net_margin_total / val_tot_cost_total * 100, "########0.00"))
+                .MSHFlexGrid1.set_TextMatrix(i, 8, Format(If(val_tot_cost_total <> 0, val_tot_net_margin_total / val_tot_cost_total * 100, 100), "########0.00"))
 
                 .MSHFlexGrid1.Row = i
                 .MSHFlexGrid1.col = 9
