@@ -6,9 +6,8 @@ Partial Public Class ReportEssNet
 	
 	Public Function ProfitProductWise_Main(ByVal myform As Object, ByVal constring As String, ByVal UseReportDateUniv As Boolean, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispRecord(,) As Object, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0) As Object
 
-		' Any failing step is skipped and the routine carries on, so later steps can run on empty
-		' values.
-		On Error Resume Next
+		' Any failing step closes the connection and passes the error on to the caller.
+		On Error GoTo ProfitProductWise_MainErr
 		Dim errlog As New clsPmsErrorLog
 		Dim mycon As ADODB.Connection = New ADODB.Connection
 		mycon.Open(constring)
@@ -39,19 +38,19 @@ Partial Public Class ReportEssNet
 			rsetyear.Close()
 			Dim intretd As Integer = Sk_CallDateDialog(constring, 0)
 			' A dialog result of 5 ends the routine without a report.
-			If intretd = 5 Then Exit Function
+			If intretd = 5 Then mycon.Close() : Exit Function
 		Else
 			If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
 				Dim intretd As Integer = Sk_CallDateDialog(constring, 0)
-				If intretd = 5 Then Exit Function
+				If intretd = 5 Then mycon.Close() : Exit Function
 			End If
 		End If
 		Dim dt1 As String
 		Dim dt2 As String
 		' The queries use # delimited date literals, which are read month first, so the month must
 		' come first here.
-		dt1 = Format(cdt1, "MM/dd/yyyy")
-		dt2 = Format(cdt2, "MM/dd/yyyy")
+		dt1 = Format(cdt1, "MM\/dd\/yyyy")
+		dt2 = Format(cdt2, "MM\/dd\/yyyy")
 		cddt1 = cdt1
 		cddt2 = cdt2
 
@@ -90,10 +89,10 @@ Partial Public Class ReportEssNet
 		SK_FrmCusparty.Check1.Checked = True
 		Dim _tdstring As String = "Select Invoice Type Company Batch wise"
 		Sk_LoadCusparty(_sqlstring1, 1, _retlike, _rettitle, _reltTitle, 1, mycon, 0, "", "Include Margin Column", _sqlstring2, 0, _field, _relField, _sqlstring3, 1, mycon, _sqlstring4, 1, _sqlstring5, _retpos, _reltTitle, 1, mycon, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, True, _tdstring, "", "", False)
-		If SK_FrmCusparty.cbCheckReject.Checked Then Exit Function 'call form from calling routine and check cancel press or not 
+		If SK_FrmCusparty.cbCheckReject.Checked Then mycon.Close() : Exit Function 'call form from calling routine and check cancel press or not 
 
 		' A single row is only the header, so there is nothing to choose.
-		If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+		If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then mycon.Close() : Exit Function
 
 		' And binds tighter than Or, so this reads as (both types ticked) Or (neither ticked);
 		' either case gives invtype 1, meaning both Sale and Transferout.
@@ -108,7 +107,7 @@ Partial Public Class ReportEssNet
 			chsql2 = 1
 		End If
 
-		If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then Exit Function
+		If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then mycon.Close() : Exit Function
 
 		Dim kp As Object
 		' Column 3 of each ticked row is joined with commas, e.g. codes 12 and 40 give "12,40".
@@ -159,6 +158,7 @@ Partial Public Class ReportEssNet
 
 		If _rettitlevalue = "" Then
 			MsgBox("No Data In Selected Period")
+			mycon.Close()
 			Exit Function
 		End If
 
@@ -166,9 +166,9 @@ Partial Public Class ReportEssNet
 			_sqlstring1 = "select product.pname, product.pno1 from product where product.company in (" & _rettitlevalue & ") order by pname "
 			_tdstring = "Select Product Wise Report"
 			Sk_LoadCusparty(_sqlstring1, 0, "SELECT PRODUCT,PNO1", "3000,1000", "1,1", 1, mycon, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, _tdstring, "", "", False)
-			If SK_FrmCusparty.cbCheckReject.Checked Then Exit Function 'call form from calling routine and check cancel press or not 
+			If SK_FrmCusparty.cbCheckReject.Checked Then mycon.Close() : Exit Function 'call form from calling routine and check cancel press or not 
 
-			If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+			If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then mycon.Close() : Exit Function
 
 			_rettitlechk2 = 0
 			For kp = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
@@ -245,6 +245,10 @@ Partial Public Class ReportEssNet
 		retval11.Add("2", DispRecord)
 		mycon.Close()
 		Return retval11
+ProfitProductWise_MainErr:
+		Dim ex As Exception = Err.GetException()
+		If mycon IsNot Nothing AndAlso mycon.State <> ObjectStateEnum.adStateClosed Then mycon.Close()
+		Throw ex
 	End Function
 
 End Class
