@@ -355,6 +355,12 @@ Partial Public Class ReportEssNet
                         If Val(y) = 1 Then
                             ws = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", ts)
                         ElseIf SK_ModGlobal.pmsProcessStatus(ws, "") Then
+                            SK_ModGlobal.pmsCloseProcess(ws)
+                            If rec2.State = 1 Then rec2.Close()
+                            If rec1.State = 1 Then rec1.Close()
+                            If rs1.State = 1 Then rs1.Close()
+                            If rs2.State = 1 Then rs2.Close()
+                            pcon.Close()
                             Exit Function
                         End If
                         ss = "Gathering Information....."
@@ -396,7 +402,7 @@ Partial Public Class ReportEssNet
                                 .MSHFlexGrid1.row = icount
                                 .MSHFlexGrid1.col = 5
                                 .MSHFlexGrid1.cellfontbold = True
-                                .MSHFlexGrid1.set_TextMatrix(icount, 5, Format(-100, "########0.00"))
+                                .MSHFlexGrid1.set_TextMatrix(icount, 5, Format(0, "########0.00"))
                             Else
                                 .MSHFlexGrid1.row = icount
                                 .MSHFlexGrid1.col = 5
@@ -414,7 +420,7 @@ Partial Public Class ReportEssNet
                             .MSHFlexGrid1.row = icount
                             .MSHFlexGrid1.col = 8
                             .MSHFlexGrid1.cellfontbold = True
-                            .MSHFlexGrid1.set_TextMatrix(icount, 8, Format(sum9 / sum4 * 100, "########0.00"))
+                            .MSHFlexGrid1.set_TextMatrix(icount, 8, Format(IIf(sum4 <> 0, sum9 / sum4 * 100, 100), "########0.00"))
                             .MSHFlexGrid1.row = icount
                             .MSHFlexGrid1.col = 9
                             .MSHFlexGrid1.cellfontbold = True
@@ -516,7 +522,7 @@ Partial Public Class ReportEssNet
                                     " ON transferout.invno=transferoutdetail.invno)WHERE transferout.invdate " & _
                                     "between # " & p_Dt1 & "# and # " & p_Dt2 & " #  and pno1 = " & pno1 & ""
 
-                        sales_slist = sales_slist & " UNION " & sqlstring2
+                        sales_slist = sales_slist & " UNION ALL " & sqlstring2
                     ElseIf qtype = 2 Then
                         sales_slist = "SELECT  sum((quantity*rate)-discount) AS m11,sum(tax) as m6,sum(discount)" & _
                         " as discunt FROM (saledetail LEFT JOIN sale ON sale.invno=saledetail.invno) where SALE.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & " # and pno1 = " & pno1 & ""
@@ -527,6 +533,7 @@ Partial Public Class ReportEssNet
                                     "between # " & p_Dt1 & "# and # " & p_Dt2 & " #  and pno1 = " & pno1 & ""
                     End If
 
+                    If rec2.State = 1 Then rec2.Close()
                     rec2 = Nothing
                     rec2 = New ADODB.Recordset
                     rec2.Open(sales_slist, pcon, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
@@ -669,7 +676,7 @@ Partial Public Class ReportEssNet
                             ElseIf sum10 = 0 Then
                                 .MSHFlexGrid1.set_TextMatrix(icount, 5, Format(100, "########0.00"))
                             ElseIf pamt = 0 Then
-                                .MSHFlexGrid1.set_TextMatrix(icount, 5, Format(-100, "########0.00"))
+                                .MSHFlexGrid1.set_TextMatrix(icount, 5, Format(0, "########0.00"))
                             End If
                             sum2 = sum2 + pmargin
                             .MSHFlexGrid1.set_TextMatrix(icount, 6, Format(vtex, "########0.00"))
@@ -702,7 +709,7 @@ Partial Public Class ReportEssNet
                                 sumfsales = sumfsales + fvdiscount
                                 .MSHFlexGrid1.set_TextMatrix(icount, wdc, Format(fvdiscount, "########0.00"))
                                 fvmargin = 0
-                                fvmargin = (fvdiscount - sum10) / sum10 * 100
+                                If sum10 <> 0 Then fvmargin = (fvdiscount - sum10) / sum10 * 100 Else fvmargin = 100
                                 sumtsales = sumtsales + fvmargin
                                 .MSHFlexGrid1.set_TextMatrix(icount, wdc + 1, Format(fvmargin, "########0.00"))
                                 fsvm = 0
@@ -771,7 +778,7 @@ Partial Public Class ReportEssNet
                     .MSHFlexGrid1.row = icount
                     .MSHFlexGrid1.col = 5
                     .MSHFlexGrid1.cellfontbold = True
-                    .MSHFlexGrid1.set_TextMatrix(icount, 5, Format(-100, "########0.00"))
+                    .MSHFlexGrid1.set_TextMatrix(icount, 5, Format(0, "########0.00"))
                 Else
                     .MSHFlexGrid1.row = icount
                     .MSHFlexGrid1.col = 5
@@ -789,7 +796,7 @@ Partial Public Class ReportEssNet
                 .MSHFlexGrid1.row = icount
                 .MSHFlexGrid1.col = 8
                 .MSHFlexGrid1.cellfontbold = True
-                .MSHFlexGrid1.set_TextMatrix(icount, 8, Format(sum9 / sum4 * 100, "########0.00"))
+                .MSHFlexGrid1.set_TextMatrix(icount, 8, Format(IIf(sum4 <> 0, sum9 / sum4 * 100, 100), "########0.00"))
                 .MSHFlexGrid1.row = icount
                 .MSHFlexGrid1.col = 9
                 .MSHFlexGrid1.cellfontbold = True
@@ -879,7 +886,7 @@ Partial Public Class ReportEssNet
                 .MSHFlexGrid1.Row = icount
                 .MSHFlexGrid1.col = 5
                 .MSHFlexGrid1.CellBackColor = Color.Yellow
-                .MSHFlexGrid1.set_TextMatrix(icount, 5, Format(((total3 / total2) * 100), "########0.00"))
+                .MSHFlexGrid1.set_TextMatrix(icount, 5, Format(IIf(total2 <> 0, (total3 / total2) * 100, 100), "########0.00"))
 
                 .MSHFlexGrid1.Row = icount
                 .MSHFlexGrid1.col = 6
@@ -894,7 +901,7 @@ Partial Public Class ReportEssNet
                 .MSHFlexGrid1.Row = icount
                 .MSHFlexGrid1.col = 8
                 .MSHFlexGrid1.CellBackColor = Color.Yellow
-                .MSHFlexGrid1.set_TextMatrix(icount, 8, Format((total4 / total2) * 100, "########0.00"))
+                .MSHFlexGrid1.set_TextMatrix(icount, 8, Format(IIf(total2 <> 0, (total4 / total2) * 100, 100), "########0.00"))
 
                 .MSHFlexGrid1.Row = icount
                 .MSHFlexGrid1.col = 9
