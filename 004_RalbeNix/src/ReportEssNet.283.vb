@@ -44,12 +44,14 @@ Partial Public Class ReportEssNet
             ' A dialog result of 5 ends the report with no return value.
             Dim retval As Long = Sk_CallDateDialog(constring, 0)
             If retval = 5 Then
+                db.Close()
                 Exit Function
             End If
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 Dim retval As Long = Sk_CallDateDialog(constring, 0)
                 If retval = 5 Then
+                    db.Close()
                     Exit Function
                 End If
             End If
@@ -87,6 +89,7 @@ Partial Public Class ReportEssNet
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
         Else
             If SK_FrmCusparty.MSHFlexGrid1.Row = -1 Then
+                db.Close()
                 Exit Function
             End If
             ' Rows 1 and 2 follow the "Sale, Transferout" order. Both or neither ticked gives 1,
@@ -104,6 +107,7 @@ Partial Public Class ReportEssNet
             End If
             ' A single row is only the header, meaning no product was listed for the period.
             If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+                db.Close()
                 Exit Function
             End If
             Dim kk1x As Integer
@@ -169,5 +173,6 @@ Partial Public Class ReportEssNet
                 Return retval11
             End If
         End If
+        db.Close()
     End Function
 End Class
