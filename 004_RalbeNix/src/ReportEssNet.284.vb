@@ -175,6 +175,9 @@ Partial Public Class ReportEssNet
 						m_batch = pmsSetProcess("Please Wait !!! Preparing Report.....", mstr)
 					Else
 						If pmsProcessStatus(m_batch, "") Then
+							cn3.Close()
+							cn.Close()
+							Call pmsCloseProcess(m_batch)
 							Exit Function
 						End If
 					End If
@@ -283,6 +286,7 @@ Partial Public Class ReportEssNet
 					cn3.MoveNext()
 					If Not cn3.EOF Then
 						m_vprevdt = cn3.Fields("invdate").Value
+						If cn3.Fields("pname").Value <> m_cust Then m_vprevdt = Date.MinValue
 					End If
 					If m_Vddate <> m_vprevdt Or m_mcount = 0 Then
 						If m_tot_msales > 0 Then
@@ -374,7 +378,7 @@ Partial Public Class ReportEssNet
 					If cn3.State = 1 Then cn3.Close()
 					cn3 = Nothing
 				End If
-				If m_mon_N > 1 Then
+				If m_tot_msales > 0 Then
 					m_tot_mperc = 0
 
 					.MSHFlexGrid1.set_TextMatrix(trow1, 0, Format(m_Vddate, "dd/MM/yy"))
@@ -546,7 +550,9 @@ Partial Public Class ReportEssNet
 				.MSHFlexGrid1.Row = trow1
 				.MSHFlexGrid1.Col = 4
 				.MSHFlexGrid1.CellBackColor = Drawing.Color.Yellow
-				.MSHFlexGrid1.set_TextMatrix(trow1, 4, Format(m_total_gmargin / m_total_gval * 100, "########0.00"))
+				If m_total_gval > 0 Then
+					.MSHFlexGrid1.set_TextMatrix(trow1, 4, Format(m_total_gmargin / m_total_gval * 100, "########0.00"))
+				End If
 
 				.MSHFlexGrid1.Row = trow1
 				.MSHFlexGrid1.Col = 5
@@ -561,7 +567,9 @@ Partial Public Class ReportEssNet
 				.MSHFlexGrid1.Row = trow1
 				.MSHFlexGrid1.Col = 7
 				.MSHFlexGrid1.CellBackColor = Drawing.Color.Yellow
-				.MSHFlexGrid1.set_TextMatrix(trow1, 7, Format(m_total_gmdisc / m_total_gval * 100, "########0.00"))
+				If m_total_gval > 0 Then
+					.MSHFlexGrid1.set_TextMatrix(trow1, 7, Format(m_total_gmdisc / m_total_gval * 100, "########0.00"))
+				End If
 
 				.MSHFlexGrid1.Row = trow1
 				.MSHFlexGrid1.Col = 8
