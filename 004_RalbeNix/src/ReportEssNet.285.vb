@@ -36,11 +36,13 @@ Partial Public Class ReportEssNet
             rsCompany.Close()
             ' A dialog result of 5 ends without building a report.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                cnnew.Close()
                 Exit Function
             End If
         Else
             If Not IsDate(cdt1) Or cdt1 = CDate("12:00:00 AM") Or Not IsDate(cdt2) Or cdt2 = CDate("12:00:00 AM") Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    cnnew.Close()
                     Exit Function
                 End If
             End If
@@ -71,9 +73,11 @@ Partial Public Class ReportEssNet
         SK_FrmCusparty.Check1.Checked = True
         Sk_LoadCusparty(flist, 1, SQLView, FlColWidth, FlColSnoMoreThan1, 1, cnnew, 0, "", "Include Margin Column", sq, 0, shortcutindexgrd2, grd2, allacgrd2, 1, cnnew, FLCondition, 1, shortcutindexgrd1, grd1, Allacgrd1, 1, cnnew, "|SL|F5 GROSS,F5 NET", 1, "", "3000", "1", 2, cnnew, "", 0, 0, 0, 0, 0, 0, 0, True, "Select Invoice Type Party Wise ", "", "", False)
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            cnnew.Close()
             Exit Function
         End If
         If SK_FrmCusparty.MSHFlexGrid1.Row = -1 Then
+            cnnew.Close()
             Exit Function
         End If
 
@@ -99,6 +103,7 @@ Partial Public Class ReportEssNet
         Dim tsno As Integer
         ' One row is only the header, which means there are no parties to choose.
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+            cnnew.Close()
             Exit Function
         End If
 
@@ -172,6 +177,7 @@ Partial Public Class ReportEssNet
         ' When there are no codes, the function returns without touching the history stack.
         If flpcode = "" Then
             MsgBox("No Data In Selected Period")
+            cnnew.Close()
         Else
             ' The selection form is closed only after every grid on it has been read.
             SK_FrmCusparty.Close()
