@@ -213,15 +213,20 @@ Partial Public Class ReportEssNet
                         ExC = pmsSetProcess("Please Wait !!! Preparing Report.....", processmessage)
                     Else
                         If pmsProcessStatus(ExC, "") Then
+                            If (rs2.State = ADODB.ObjectStateEnum.adStateOpen) Then rs2.Close()
+                            If (rs3.State = ADODB.ObjectStateEnum.adStateOpen) Then rs3.Close()
+                            cn.Close()
+                            pmsCloseProcess(ExC)
                             Exit Function
                         End If
                     End If
                     processmessage = "Gathering Information....."
                     M1t = M1t + rs2.Fields!M11.Value
-                    M12t = M12t + rs3.Fields!M11.Value
+                    rs3.Filter = "pname = '" & Replace(CStr(rs2.Fields!pname.Value), "'", "''") & "'"
+                    If Not rs3.EOF Then M12t = M12t + rs3.Fields!M11.Value
                     M18 = M18 + rs2.Fields!m6.Value
                     D_S1 = rs2.Fields!pname.Value
-                    ledger2 = rs3.Fields!pname.Value
+                    ledger2 = D_S1
                     If ledger2 = RecFound Then
                     Else
                         tots = 0
@@ -329,7 +334,7 @@ Partial Public Class ReportEssNet
                                 "where party.pname = '" & Replace(D_S1, "'", "''") & "' and sale.invdate between #" & P_Dt1 & "# and #" & P_Dt2 & "# ", cn, CursorTypeEnum.adOpenStatic)
                                 dbldiff = 0
                                 If Val(.MSHFlexGrid1.TextMatrix(row, 10)) < 0 Then
-                                    dbldiff = -Val(.MSHFlexGrid1.TextMatrix(row, 10))
+                                    dbldiff = Val(.MSHFlexGrid1.TextMatrix(row, 10))
                                 Else
                                     dbldiff = Val(.MSHFlexGrid1.TextMatrix(row, 10))
                                 End If
@@ -462,6 +467,7 @@ Partial Public Class ReportEssNet
                                            "(creditdetail.batchno = stock.batchno)) LEFT JOIN party ON credit.pcode = party.pcode WHERE party.pname ='" & RecFound1 & "' AND creditdetail.STATUS<>'P' and creditdate between #" & P_Dt1 & "# and #" & P_Dt2 & "#"
                     End If
 
+                    If (rs4.State = ADODB.ObjectStateEnum.adStateOpen) Then rs4.Close()
                     rs4 = Nothing
                     rs4 = New ADODB.Recordset
                     rs4.Open(Ledger4, cn, CursorTypeEnum.adOpenStatic)
@@ -548,7 +554,7 @@ Partial Public Class ReportEssNet
                     "where party.pname = '" & RecFound1 & "' and sale.invdate between #" & P_Dt1 & "# and #" & P_Dt2 & "# ", cn, CursorTypeEnum.adOpenStatic)
                     dbldiff = 0
                     If Val(.MSHFlexGrid1.TextMatrix(M, Dec - 1)) < 0 Then
-                        dbldiff = -Val(.MSHFlexGrid1.TextMatrix(M, Dec - 1))
+                        dbldiff = Val(.MSHFlexGrid1.TextMatrix(M, Dec - 1))
                     Else
                         dbldiff = Val(.MSHFlexGrid1.TextMatrix(M, Dec - 1))
                     End If
@@ -564,7 +570,7 @@ Partial Public Class ReportEssNet
             Next
             'TOTAL WITH CREDIT NOTE
             If EXCOL <> 0 Then
-                M = M + 1
+                M = row - 1
                 If IN_CDT = True Then
 
 
