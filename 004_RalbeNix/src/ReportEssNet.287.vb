@@ -44,11 +44,13 @@ Partial Public Class ReportEssNet
 
          ' A return of 5 ends the report with no output.
          If Sk_CallDateDialog(constring, 0) = 5 Then
+            cn.Close()
             Exit Function
          End If
       Else
          If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
             If Sk_CallDateDialog(constring, 0) = 5 Then
+               cn.Close()
                Exit Function
             End If
          End If
@@ -72,9 +74,10 @@ Partial Public Class ReportEssNet
       SK_FrmCusparty.Check1.Checked = True
       Sk_LoadCusparty(vdstr5, 1, vcstr5, vstr5, vstr7, 1, cn, 0, "", "Include Margin Column", vstr2, 0, vstr3, vstr0, vstr4, 1, cn, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, True, vstr6, "", "", False)
       If SK_FrmCusparty.cbCheckReject.Checked = True Then
+         cn.Close()
          Exit Function
       End If
-      If SK_FrmCusparty.MSHFlexGrid1.Row = -1 Then Exit Function
+      If SK_FrmCusparty.MSHFlexGrid1.Row = -1 Then cn.Close() : Exit Function
       Dim rtype As Integer
       ' Both types ticked or both unticked gives 1. Only row 1 ticked gives 2, and only row 2
       ' ticked gives 3.
@@ -87,7 +90,7 @@ Partial Public Class ReportEssNet
       End If
       Dim STARTP, i, X As Integer
       ' A grid with only its header row has nothing to choose from.
-      If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then Exit Function
+      If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then cn.Close() : Exit Function
       ' A 1 in column 1 marks a ticked row. Columns 3 and 2 go into two comma-joined lists in the
       ' same order.
       For i = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
@@ -133,7 +136,7 @@ Partial Public Class ReportEssNet
       End If
 
 
-      If nparty = "" Then MsgBox("No Data In Selected Period") : Exit Function
+      If nparty = "" Then MsgBox("No Data In Selected Period") : cn.Close() : Exit Function
       SK_FrmCusparty.Close()
       ' The choice is pushed as a new entry. DispRecord needs a row at this index and columns 0 to
       ' 11.
