@@ -80,12 +80,14 @@ Partial Public Class ReportEssNet
             ' Without the universal report date the date dialog is always shown; a return of 5
             ' ends the report.
             If SK_CallDateDialog(constring, 0) = 5 Then
+                cn.Close()
                 Exit Function
             End If
         Else
             ' With the universal report date the dialog appears only when a date is missing.
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 If SK_CallDateDialog(constring, 0) = 5 Then
+                    cn.Close()
                     Exit Function
                 End If
             End If
@@ -113,11 +115,13 @@ Partial Public Class ReportEssNet
         reportname = "Select Invoice Type Party Wise Report"
         SK_LoadCusparty(tmpTblName, 1, reptype, party, partytype, 1, cn, 0, "", "Include Margin Column", trypcodecondn, 0, party1, partywidth, partywidthtype, 1, cn, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, True, reportname, "", "", False)
         If SK_FrmCusparty.cbCheckReject.Checked Then
+            cn.Close()
             Exit Function
         End If
 
 
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            cn.Close()
             Exit Function
         End If
         ' Both of the first two type rows ticked, or neither, gives pcd 1; only the first gives 2;
@@ -136,6 +140,7 @@ Partial Public Class ReportEssNet
             End If
         End If
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+            cn.Close()
             Exit Function
         End If
         ' Codes and names are joined in the same row order, so the nth code matches the nth name.
@@ -184,6 +189,7 @@ Partial Public Class ReportEssNet
 
         If pcode = "" Then
             MsgBox("No Data In Selected Period")
+            cn.Close()
         Else
             ' The next stack row is filled in slots 0 to 11, so DispRecord needs at least 12
             ' columns and a row at the new index.
