@@ -64,6 +64,7 @@ Partial Public Class ReportEssNet
             ' pushed on the stack.
             retval = Sk_CallDateDialog(constring, 0)
             If retval = 5 Then
+                ss.Close()
                 Exit Function
             End If
         Else
@@ -71,6 +72,7 @@ Partial Public Class ReportEssNet
             Not IsDate(cdt2) Or cdt2 = CDate("12:00:00 AM") Then
                 retval = Sk_CallDateDialog(constring, 0)
                 If retval = 5 Then
+                    ss.Close()
                     Exit Function
                 End If
             End If
@@ -97,12 +99,14 @@ Partial Public Class ReportEssNet
              Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, strOrder, "", "", False)
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            ss.Close()
             Exit Function
         End If
 
         ' A grid holding only row 0 has no option rows, so the reads of rows 1 to 4 below cannot
         ' be made.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            ss.Close()
             Exit Function
         End If
 
