@@ -60,6 +60,7 @@ Partial Public Class ReportEssNet
             retval = Sk_CallDateDialog(constring, 0)
             If retval = 5 Then
 
+                If conn.State = 1 Then conn.Close()
                 Exit Function
 
             End If
@@ -74,6 +75,7 @@ Partial Public Class ReportEssNet
 
                 If retval = 5 Then
 
+                    If conn.State = 1 Then conn.Close()
                     Exit Function
 
                 End If
@@ -143,6 +145,7 @@ Partial Public Class ReportEssNet
         ' Row -1 means no selection was made, so no report runs.
         If SK_FrmCusparty.MSHFlexGrid1.Row = -1 Then
 
+            If conn.State = 1 Then conn.Close()
             Exit Function
 
         End If
@@ -318,6 +321,7 @@ Partial Public Class ReportEssNet
 
         ' A rejected series dialog ends the method before anything is put on the report stack.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            If conn.State = 1 Then conn.Close()
             Exit Function
         End If
 
@@ -391,6 +395,7 @@ Partial Public Class ReportEssNet
 
         Return retval11
 mylabel1:
+        If conn.State = 1 Then conn.Close()
         Exit Function
 
     End Function
