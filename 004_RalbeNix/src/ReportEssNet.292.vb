@@ -218,7 +218,15 @@ Partial Public Class ReportEssNet
             If Val(rno) = 1 Then
                 procid = pmsSetProcess("Please Wait !!! Preparing Report.....", pnam)
             Else
-                If pmsProcessStatus(procid, "") Then Exit Function
+                If pmsProcessStatus(procid, "") Then
+                    pmsCloseProcess(procid)
+                    rs.Close()
+                    rssale.Close()
+                    rstrout.Close()
+                    rstaxplan.Close()
+                    tcn.Close()
+                    Exit Function
+                End If
             End If
             sql2 = "Gathering Information....."
             invnotran = rs.Fields("invno").Value
@@ -334,7 +342,7 @@ Partial Public Class ReportEssNet
                 If CDIS = 1 Then
                     exSAleTot = 0
                     If Val(myform.MSHFlexGrid1.get_TextMatrix(rowind, 12)) < 0 Then
-                        exSAleTot = -(Val(myform.MSHFlexGrid1.get_TextMatrix(rowind, 12)))
+                        exSAleTot = Val(myform.MSHFlexGrid1.get_TextMatrix(rowind, 12))
                     Else
                         exSAleTot = Val(myform.MSHFlexGrid1.get_TextMatrix(rowind, 12))
                     End If
@@ -368,7 +376,9 @@ Partial Public Class ReportEssNet
                 netsalewtot = netsalewtot + p_profit_netsal_m
 
                 p_profit_nmar_m = 0
-                p_profit_nmar_m = (p_profit_netsal_m - costval) / costval * 100
+                If costval > 0 Then
+                    p_profit_nmar_m = (p_profit_netsal_m - costval) / costval * 100
+                End If
                 dr("netMargin_wd") = p_profit_nmar_m
                 nmartot = nmartot + p_profit_nmar_m
 
@@ -638,7 +648,7 @@ Partial Public Class ReportEssNet
 
                 Dim myRow1() As DataRow, mdrow1 As DataRow
 
-                For loop1 As Integer = 0 To (myform.MSHFlexGrid1.Rows - 1)
+                For loop1 As Integer = 0 To (myform.MSHFlexGrid1.Rows - 2)
                     gridbill = myform.MSHFlexGrid1.get_TextMatrix(loop1 + 1, 0)
                     myRow1 = MDT1.Select("billno='" & gridbill & "'")
 
@@ -657,7 +667,7 @@ Partial Public Class ReportEssNet
 
                         myform.MSHFlexGrid1.Col = cntd1
                         myform.MSHFlexGrid1.CellBackColor = Color.Yellow
-                        myform.MSHFlexGrid1.set_TextMatrix(loopind, cntd1 + 1, Format(nmartot, "#######0.00"))
+                        myform.MSHFlexGrid1.set_TextMatrix(loopind, cntd1 + 1, Format(If(tot7 > 0, (mamttot / tot7) * 100, 0), "#######0.00"))
 
                         myform.MSHFlexGrid1.Col = cntd1 + 1
                         myform.MSHFlexGrid1.CellBackColor = Color.Yellow
