@@ -181,6 +181,7 @@ Partial Public Class ReportEssNet
 
         If S_RET = 1 Then
             sc_combine = ",'0.00' as [F5 GROSS1],'0.00' as [S-F5 MARGIN1]"
+            If CBool(IN_CDT) Then sc_combine = ",'0.00' as [CR GROSS1],'0.00' as [CR COST1],'0.00' as [CR MARGIN1],'0.00' as [S-C MARGIN1]" & sc_combine
             sc_pqry = ", sum([F5 GROSS1]) as [F5 GROSS] ,Format(((sum([SALE VALUE1]))-sum([COST VALUE1])" & cdisstr & ")-sum([F5 GROSS1]),'########0.00') as [S-F5 MARGIN] "
             pq_bilno = ", sum([F5 GROSS]) as [F5 GROSS2] ,Format(sum([S-F5 MARGIN]),'########0.00') as [S-F5 MARGIN2] "
             If CDbl(Stp) = 0 Then
@@ -200,7 +201,7 @@ Partial Public Class ReportEssNet
                           "  sgross as [F5 GROSS1],'0.00' as [S-F5 MARGIN1],TYPE,CSNO,AUTOINC,'0.00' as discunt" & _
                           " from(SELECT sale.invdate,'SALE-' + sale.invno as invno,party.pname,party.city AS CTY,party1.pname as spname," & _
                            "SALE.cgross AS sgross,'S2' as type,SALE.csno,sale.autoinc " & _
-                           "  FROM (SALEleft join party on sale.pcode=party.pcode)left join party as party1 on sale.salespersonno=party1.pcode " & _
+                           "  FROM (SALE left join party on sale.pcode=party.pcode)left join party as party1 on sale.salespersonno=party1.pcode " & _
                           "  where SALE.invdate between # " & P_Dt1 & "# and # " & P_Dt2 & " # " & SSCOND & "  )" & _
                           " group by invdate,invno,pname,CTY,spname,sgross,type,csno,autoinc"
                 End If
@@ -268,7 +269,7 @@ Partial Public Class ReportEssNet
                         " Format(((sum([SALE VALUE1]) " & taxfld & ")-sum([COST VALUE1])" & cdisstr & "),'########0.00')  as [MARAGIN AMT]  " & sc_pqry & " ,spname As [SALES EXC] " & wd_net & " " & _
                         " ,[type] As TYPE1,csno As [CSNUM],autoinc As [AUTONUM] " & _
                         " from(Select invdate As invdate1,'" & hstr2 & "' + Transferout.invno as invno,party.pname,party.city AS CTY,party1.pname as spname,Sum((Transferoutdetail.amount-Transferoutdetail.discount)+Transferoutdetail.tax) as [GROSS VALUE1], " & _
-                        " sum((Transferoutdetail.amount)-Transferoutdetail.discount) AS [SALE VALUE1],'0.00' as [COST VALUE1],Sum(Transferoutdetail.tax) as PRODTAX,Transferout.cashdiscount as cdis " & sc_combine & ",'S1' as type,Transferout.csno,Transferout.autoinc,Sum(Transferoutdetail.discount) as discount" & _
+                        " sum((Transferoutdetail.amount)-Transferoutdetail.discount) AS [SALE VALUE1],'0.00' as [COST VALUE1],Sum(Transferoutdetail.tax) as PRODTAX,Transferout.cashdiscount as cdis " & sc_combine & ",'S1' as type,Transferout.csno,Transferout.autoinc,Sum(Transferoutdetail.discount) as discunt" & _
                         " from   (((Transferout left join Transferoutdetail ON Transferout.invno=Transferoutdetail.invno)left join party on Transferout.pcode=party.pcode)left join party as party1 on Transferout.salespersonno=party1.pcode) WHERE  Transferout.invdate between #" & P_Dt1 & "# and #" & P_Dt2 & "#  group by invdate,Transferout.invno,party.pname,party.city,party1.pname,Transferout.gross,Transferout.prodwisetax,Transferout.cashdiscount,Transferout.type,Transferout.csno,Transferout.autoinc,Transferoutdetail.discount  union ALL " & _
                         " Select INVDATE As invdate1,invno,pname,cty,spname,'0.00' AS  [GROSS VALUE1],'0.00' AS [SALE VALUE1],sum((Transferoutdetail.QUANTITY+Transferoutdetail.FREEQUANTITY)*netrate) as [COST VALUE1],'0.00' as PRODTAX,'0.00' as cdis " & sc_combine & ",type,csno,autoinc,'0.00' as discunt " & _
                         " from(SELECT Transferout.INVDATE, '" & hstr2 & "' +   Transferout.invno as invno,party.pname,party.city AS CTY,party1.pname as spname, Transferoutdetail.pno1, Transferoutdetail.QUANTITY, TransferoutDETAIL.FREEQUANTITY, " & P_SRS & " as netrate, Transferoutdetail.recpos,'S1' as type,Transferout.csno,Transferout.autoinc,Transferoutdetail.discount " & _
@@ -316,6 +317,8 @@ Partial Public Class ReportEssNet
             MsgBox("No Transaction Found!!, Exiting")
         Else
             If pmsProcessStatus(m_Perd, "") Then
+                pmsCloseProcess(m_Perd)
+                oconn.Close()
                 Exit Function
             End If
 
@@ -443,7 +446,7 @@ Partial Public Class ReportEssNet
                         myform.MSHFlexGrid1.set_ColAlignment(m_rate3, 7)
                     End If
                 Next
-                For j = 0 To myform.MSHFlexGrid1.Rows - 1
+                For j = 0 To myform.MSHFlexGrid1.Rows - 2
                     mstr = myform.MSHFlexGrid1.get_TextMatrix(j + 1, 0)
                     If mstr.Contains("TOTAL") Then
                         Exit For
@@ -453,11 +456,8 @@ Partial Public Class ReportEssNet
                     mstr2 = myform.MSHFlexGrid1.get_TextMatrix(j + 1, m_rate2) ' Margin % 
                     If mstr2 <> "" Then
                         m_rate4 = Val(mstr2)
-                        If tcnt3 = 0 Then
-                            tcnt3 = m_rate4
-                        Else
-                            tcnt3 = (tcnt3 + m_rate4) / 2
-                        End If
+                        tcnt1 = tcnt1 + 1
+                        tcnt3 = tcnt3 + (m_rate4 - tcnt3) / tcnt1
 
                     End If
                     tcnt4 = tcnt4 + Val(myform.MSHFlexGrid1.get_TextMatrix(j + 1, m_rate3)) ' Margin (WD)
@@ -467,12 +467,12 @@ Partial Public Class ReportEssNet
             If CDbl(qtype) = 2 Then
                 W_OPT = "Select  Format(sum([GROSS VALUE1]),'########0.00') AS  [GROSS VALUE],Format(sum([SALE VALUE1]),'########0.00') AS [SALE VALUE],  Format(sum([COST VALUE1]),'########0.00') AS [COST VALUE],Format(sum([SALE VALUE1]-[COST VALUE1]),'########0.00') as [MARGIN VALUE],Format(((sum([SALE VALUE1]-[COST VALUE1])*100)/sum([COST VALUE1])) ,'########0.00')as [Margin %],  Format(sum(PRODTAX),'########0.00') AS [TAX], Format (sum([SALE VALUE1]) " & taxfld & ",'########0.00') as [NET SALE],Format(((((sum([SALE VALUE1]) " & taxfld & ")-sum([COST VALUE1]))*100)/sum([COST VALUE1])) ,'########0.00')as [NET MARGIN %],  Format(((sum([SALE VALUE1]) " & taxfld & ")-sum([COST VALUE1])" & cdisstr & "),'########0.00')  as [MARAGIN AMT]  " & sc_pqry & " " & _
                         "  FROM(select invdate as invdate1,'" & hstr3 & "' + sale.invno as invno,party.pname,party.city AS CTY,party1.pname as spname,sale.gross as [GROSS VALUE1], " & _
-                            "sum((saledetail.amount)-discount) AS [SALE VALUE1],'0.00' as [COST VALUE1],sale.prodwisetax as PRODTAX,sale.cashdiscount as cdis " & sc_combine & " ,'S2' as type,SALE.csno,sale.autoinc " & _
+                            "sum((saledetail.amount)-discount) AS [SALE VALUE1],'0.00' as [COST VALUE1],sale.prodwisetax as PRODTAX,sale.cashdiscount as cdis " & sc_combine & " ,'S2' as type,SALE.csno,sale.autoinc,'0.00' as discunt " & _
                             "from  (( sale left join saledetail ON sale.invno=saledetail.invno)left join party on sale.pcode=party.pcode)left join party as party1 on sale.salespersonno=party1.pcode " & _
                             " where SALE.invdate between # " & P_Dt1 & "# and # " & P_Dt2 & " #" & _
                             " group by invdate,sale.invno,party.pname,party.city,party1.pname,sale.gross,sale.prodwisetax,sale.cashdiscount,sale.type,SALE.csno,sale.autoinc " & _
                             " UNION ALL " & _
-                            " SELECT INVDATE as invdate1,invno,pname,cty,spname,'0.00' AS  [GROSS VALUE1],'0.00' AS [SALE VALUE1],sum((saledetail.QUANTITY+saledetail.FREEQUANTITY)*netrate) as [COST VALUE1],'0.00' as PRODTAX,'0.00' as cdis " & sc_combine & " ,type,csno,autoinc   from(SELECT SALE.INVDATE,'" & hstr3 & "' + sale.invno as invno,party.pname,party.city AS CTY,party1.pname as spname, saledetail.pno1, saledetail.QUANTITY," & _
+                            " SELECT INVDATE as invdate1,invno,pname,cty,spname,'0.00' AS  [GROSS VALUE1],'0.00' AS [SALE VALUE1],sum((saledetail.QUANTITY+saledetail.FREEQUANTITY)*netrate) as [COST VALUE1],'0.00' as PRODTAX,'0.00' as cdis " & sc_combine & " ,type,csno,autoinc,'0.00' as discunt   from(SELECT SALE.INVDATE,'" & hstr3 & "' + sale.invno as invno,party.pname,party.city AS CTY,party1.pname as spname, saledetail.pno1, saledetail.QUANTITY," & _
                              " SALEDETAIL.FREEQUANTITY, " & P_SRS & " as netrate, saledetail.recpos,'S2' as type,SALE.csno,sale.autoinc " & _
                             " FROM ((( saledetail inner JOIN sale ON sale.invno=saledetail.invno)inner join party on sale.pcode=party.pcode)LEFT join party as party1 on sale.salespersonno=party1.pcode) inner JOIN stock ON (stock.PNO1=SALEDETAIL.PNO1 and stock.batchno = saledetail.batchno) " & _
                             " where sale.invdate between # " & P_Dt1 & "# and # " & P_Dt2 & " # group by SALE.INVDATE, sale.invno,party.pname,party.city,party1.pname, saledetail.pno1, saledetail.QUANTITY, SALEDETAIL.FREEQUANTITY, saledetail.recpos,sale.type,SALE.csno,sale.autoinc)" & _
@@ -480,33 +480,33 @@ Partial Public Class ReportEssNet
             ElseIf CDbl(qtype) = 3 Then
                 W_OPT = "Select   Format(sum([GROSS VALUE1]),'########0.00') AS  [GROSS VALUE],Format(sum([SALE VALUE1]),'########0.00') AS [SALE VALUE],  Format(sum([COST VALUE1]),'########0.00') AS [COST VALUE],Format(sum([SALE VALUE1]-[COST VALUE1]),'########0.00') as [MARGIN VALUE],Format(((sum([SALE VALUE1]-[COST VALUE1])*100)/sum([COST VALUE1])) ,'########0.00')as [Margin %],  Format(sum(PRODTAX),'########0.00') AS [TAX], Format (sum([SALE VALUE1]) " & taxfld & ",'########0.00') as [NET SALE],Format(((((sum([SALE VALUE1]) " & taxfld & ")-sum([COST VALUE1]))*100)/sum([COST VALUE1])) ,'########0.00')as [NET MARGIN %],  Format(((sum([SALE VALUE1]) " & taxfld & ")-sum([COST VALUE1])" & cdisstr & "),'########0.00')  as [MARAGIN AMT] " & sc_pqry & _
                             "  FROM(select invdate as invdate1,'" & hstr2 & "' + Transferout.invno as invno,party.pname,party.city AS CTY,party1.pname as spname,Transferout.gross as [GROSS VALUE1], " & _
-                            "sum((Transferoutdetail.amount)-discount) AS [SALE VALUE1],'0.00' as [COST VALUE1],Transferout.prodwisetax as PRODTAX,Transferout.cashdiscount as cdis " & sc_combine & " ,'S1' as type,Transferout.csno,Transferout.autoinc " & _
+                            "sum((Transferoutdetail.amount)-discount) AS [SALE VALUE1],'0.00' as [COST VALUE1],Transferout.prodwisetax as PRODTAX,Transferout.cashdiscount as cdis " & sc_combine & " ,'S1' as type,Transferout.csno,Transferout.autoinc,'0.00' as discunt " & _
                             "from   (( Transferout left join Transferoutdetail ON Transferout.invno=Transferoutdetail.invno)left join party on Transferout.pcode=party.pcode)left join party as party1 on Transferout.salespersonno=party1.pcode  " & _
                             "where Transferout.invdate between # " & P_Dt1 & "# and # " & P_Dt2 & " # group by invdate,Transferout.invno,party.pname,party.city,party1.pname,Transferout.gross,Transferout.prodwisetax,Transferout.cashdiscount,Transferout.type,Transferout.csno,Transferout.autoinc " & _
                             " UNION ALL " & _
-                            " SELECT INVDATE as invdate1,invno,pname,cty,spname,'0.00' AS  [GROSS VALUE1],'0.00' AS [SALE VALUE1],sum((Transferoutdetail.QUANTITY+Transferoutdetail.FREEQUANTITY)*netrate) as [COST VALUE1],'0.00' as PRODTAX,'0.00' as cdis " & sc_combine & "  ,type,csno,autoinc  from(SELECT Transferout.INVDATE, '" & hstr2 & "' +  Transferout.invno as invno,party.pname,party.city AS CTY,party1.pname as spname, Transferoutdetail.pno1, Transferoutdetail.QUANTITY, TransferoutDETAIL.FREEQUANTITY, " & P_SRS & " as netrate, Transferoutdetail.recpos,'S1' as type,Transferout.csno,Transferout.autoinc " & _
+                            " SELECT INVDATE as invdate1,invno,pname,cty,spname,'0.00' AS  [GROSS VALUE1],'0.00' AS [SALE VALUE1],sum((Transferoutdetail.QUANTITY+Transferoutdetail.FREEQUANTITY)*netrate) as [COST VALUE1],'0.00' as PRODTAX,'0.00' as cdis " & sc_combine & "  ,type,csno,autoinc,'0.00' as discunt  from(SELECT Transferout.INVDATE, '" & hstr2 & "' +  Transferout.invno as invno,party.pname,party.city AS CTY,party1.pname as spname, Transferoutdetail.pno1, Transferoutdetail.QUANTITY, TransferoutDETAIL.FREEQUANTITY, " & P_SRS & " as netrate, Transferoutdetail.recpos,'S1' as type,Transferout.csno,Transferout.autoinc " & _
                             " FROM ((( Transferoutdetail inner JOIN Transferout ON Transferout.invno=Transferoutdetail.invno)inner join party on Transferout.pcode=party.pcode)LEFT join party as party1 on Transferout.salespersonno=party1.pcode) inner JOIN stock ON (stock.PNO1=TransferoutDETAIL.PNO1 and stock.batchno = Transferoutdetail.batchno) " & _
                             " where Transferout.invdate between # " & P_Dt1 & "# and # " & P_Dt2 & " # group by Transferout.INVDATE, Transferout.invno,party.pname,party.city,party1.pname, Transferoutdetail.pno1, Transferoutdetail.QUANTITY, TransferoutDETAIL.FREEQUANTITY, Transferoutdetail.recpos,Transferout.type,Transferout.csno,Transferout.autoinc)" & _
                             " group by invdate,invno,pname,cty,spname,type,csno,autoinc  " & strperd & strperd1 & " )"
             ElseIf CDbl(qtype) = 1 Then
                 W_OPT = "Select  Format(sum([GROSS VALUE1]),'########0.00') AS  [GROSS VALUE],Format(sum([SALE VALUE1]),'########0.00') AS [SALE VALUE],  Format(sum([COST VALUE1]),'########0.00') AS [COST VALUE],Format(sum([SALE VALUE1]-[COST VALUE1]),'########0.00') as [MARGIN VALUE],Format(((sum([SALE VALUE1]-[COST VALUE1])*100)/sum([COST VALUE1])) ,'########0.00')as [Margin %],  Format(sum(PRODTAX),'########0.00') AS [TAX], Format (sum([SALE VALUE1]) " & taxfld & ",'########0.00') as [NET SALE],Format(((((sum([SALE VALUE1]) " & taxfld & ")-sum([COST VALUE1]))*100)/sum([COST VALUE1])) ,'########0.00')as [NET MARGIN %],  Format(((sum([SALE VALUE1]) " & taxfld & ")-sum([COST VALUE1])" & cdisstr & "),'########0.00')  as [MARAGIN AMT]  " & sc_pqry & " " & _
                             "  FROM(select invdate as invdate1,'" & hstr3 & "' + sale.invno as invno,party.pname,party.city AS CTY,party1.pname as spname,sale.gross as [GROSS VALUE1], " & _
-                            "sum((saledetail.amount)-discount) AS [SALE VALUE1],'0.00' as [COST VALUE1],sale.prodwisetax as PRODTAX,sale.cashdiscount as cdis " & sc_combine & " ,'S2' as type,SALE.csno,sale.autoinc " & _
+                            "sum((saledetail.amount)-discount) AS [SALE VALUE1],'0.00' as [COST VALUE1],sale.prodwisetax as PRODTAX,sale.cashdiscount as cdis " & sc_combine & " ,'S2' as type,SALE.csno,sale.autoinc,'0.00' as discunt " & _
                             "from  (( sale left join saledetail ON sale.invno=saledetail.invno)left join party on sale.pcode=party.pcode)left join party as party1 on sale.salespersonno=party1.pcode  " & _
                             "where SALE.invdate between # " & P_Dt1 & "# and # " & P_Dt2 & " # group by invdate,sale.invno,party.pname,party.city,party1.pname,sale.gross,sale.prodwisetax,sale.cashdiscount,sale.type,SALE.csno,sale.autoinc " & _
                             " UNION ALL " & _
-                            " SELECT INVDATE as invdate1,invno,pname,cty,spname,'0.00' AS  [GROSS VALUE1],'0.00' AS [SALE VALUE1],sum((saledetail.QUANTITY+saledetail.FREEQUANTITY)*netrate) as [COST VALUE1],'0.00' as PRODTAX,'0.00' as cdis " & sc_combine & " ,type,csno,autoinc   from(SELECT SALE.INVDATE,'" & hstr3 & "' + sale.invno as invno,party.pname,party.city AS CTY,party1.pname as spname, saledetail.pno1, saledetail.QUANTITY," & _
+                            " SELECT INVDATE as invdate1,invno,pname,cty,spname,'0.00' AS  [GROSS VALUE1],'0.00' AS [SALE VALUE1],sum((saledetail.QUANTITY+saledetail.FREEQUANTITY)*netrate) as [COST VALUE1],'0.00' as PRODTAX,'0.00' as cdis " & sc_combine & " ,type,csno,autoinc,'0.00' as discunt   from(SELECT SALE.INVDATE,'" & hstr3 & "' + sale.invno as invno,party.pname,party.city AS CTY,party1.pname as spname, saledetail.pno1, saledetail.QUANTITY," & _
                             " SALEDETAIL.FREEQUANTITY, " & P_SRS & " as netrate, saledetail.recpos,'S2' as type,SALE.csno,sale.autoinc " & _
                             " FROM ((( saledetail inner JOIN sale ON sale.invno=saledetail.invno)inner join party on sale.pcode=party.pcode)LEFT join party as party1 on sale.salespersonno=party1.pcode) inner JOIN stock ON (stock.PNO1=SALEDETAIL.PNO1 and stock.batchno = saledetail.batchno) " & _
                             " where sale.invdate between # " & P_Dt1 & "# and # " & P_Dt2 & " # group by SALE.INVDATE, sale.invno,party.pname,party.city,party1.pname, saledetail.pno1, saledetail.QUANTITY, SALEDETAIL.FREEQUANTITY, saledetail.recpos,sale.type,SALE.csno,sale.autoinc)" & _
                             " group by invdate,invno,pname,cty,spname,type,csno,autoinc " & _
                             " UNION ALL " & _
                             " select invdate as invdate1,'" & hstr2 & "' + Transferout.invno as invno,party.pname,party.city AS CTY,party1.pname as spname,Transferout.gross as [GROSS VALUE1], " & _
-                            "sum((Transferoutdetail.amount)-discount) AS [SALE VALUE1],'0.00' as [COST VALUE1],Transferout.prodwisetax as PRODTAX,Transferout.cashdiscount as cdis " & sc_combine & " ,'S1' as type,Transferout.csno,Transferout.autoinc from   " & _
+                            "sum((Transferoutdetail.amount)-discount) AS [SALE VALUE1],'0.00' as [COST VALUE1],Transferout.prodwisetax as PRODTAX,Transferout.cashdiscount as cdis " & sc_combine & " ,'S1' as type,Transferout.csno,Transferout.autoinc,'0.00' as discunt from   " & _
                             "(( Transferout left join Transferoutdetail ON Transferout.invno=Transferoutdetail.invno)left join party on Transferout.pcode=party.pcode)left join party as party1 on Transferout.salespersonno=party1.pcode  " & _
                             "where Transferout.invdate between # " & P_Dt1 & "# and # " & P_Dt2 & " # group by invdate,Transferout.invno,party.pname,party.city,party1.pname,Transferout.gross,Transferout.prodwisetax,Transferout.cashdiscount,Transferout.type,Transferout.csno,Transferout.autoinc " & _
                             " UNION ALL " & _
-                            " SELECT INVDATE as invdate1,invno,pname,cty,spname,'0.00' AS  [GROSS VALUE1],'0.00' AS [SALE VALUE1],sum((Transferoutdetail.QUANTITY+Transferoutdetail.FREEQUANTITY)*netrate) as [COST VALUE1],'0.00' as PRODTAX,'0.00' as cdis " & sc_combine & "  ,type,csno,autoinc  from(SELECT Transferout.INVDATE, '" & hstr2 & "' +  Transferout.invno as invno,party.pname,party.city AS CTY,party1.pname as spname, Transferoutdetail.pno1, Transferoutdetail.QUANTITY, TransferoutDETAIL.FREEQUANTITY, " & P_SRS & " as netrate, Transferoutdetail.recpos,'S1' as type,Transferout.csno,Transferout.autoinc " & _
+                            " SELECT INVDATE as invdate1,invno,pname,cty,spname,'0.00' AS  [GROSS VALUE1],'0.00' AS [SALE VALUE1],sum((Transferoutdetail.QUANTITY+Transferoutdetail.FREEQUANTITY)*netrate) as [COST VALUE1],'0.00' as PRODTAX,'0.00' as cdis " & sc_combine & "  ,type,csno,autoinc,'0.00' as discunt  from(SELECT Transferout.INVDATE, '" & hstr2 & "' +  Transferout.invno as invno,party.pname,party.city AS CTY,party1.pname as spname, Transferoutdetail.pno1, Transferoutdetail.QUANTITY, TransferoutDETAIL.FREEQUANTITY, " & P_SRS & " as netrate, Transferoutdetail.recpos,'S1' as type,Transferout.csno,Transferout.autoinc " & _
                             " FROM ((( Transferoutdetail inner JOIN Transferout ON Transferout.invno=Transferoutdetail.invno)inner join party on Transferout.pcode=party.pcode)LEFT join party as party1 on Transferout.salespersonno=party1.pcode) inner JOIN stock ON (stock.PNO1=TransferoutDETAIL.PNO1 and stock.batchno = Transferoutdetail.batchno) " & _
                             " where Transferout.invdate between # " & P_Dt1 & "# and # " & P_Dt2 & " # group by Transferout.INVDATE, Transferout.invno,party.pname,party.city,party1.pname, Transferoutdetail.pno1, Transferoutdetail.QUANTITY, TransferoutDETAIL.FREEQUANTITY, Transferoutdetail.recpos,Transferout.type,Transferout.csno,Transferout.autoinc)" & _
                             " group by invdate,invno,pname,cty,spname,type,csno,autoinc  " & strperd & strperd1 & " ) "
@@ -541,7 +541,7 @@ Partial Public Class ReportEssNet
                 myform.MSHFlexGrid1.row = j
                 myform.MSHFlexGrid1.col = m_rate
                 myform.MSHFlexGrid1.CellBackColor = Color.Yellow
-                myform.MSHFlexGrid1.set_TextMatrix(j, m_rate2, Format(Val(((tcnt3 - tfret) / tfret) * 100)), "#0.00")
+                myform.MSHFlexGrid1.set_TextMatrix(j, m_rate2, Format(Val(((tcnt2 - tfret) / tfret) * 100), "#0.00"))
                 myform.MSHFlexGrid1.col = m_rate2
                 myform.MSHFlexGrid1.CellBackColor = Color.Yellow
                 myform.MSHFlexGrid1.set_TextMatrix(j, m_rate3, Format((tcnt4), "#.00"))
