@@ -176,12 +176,12 @@ NextTaxPlan:
 
 
             ' A dialog result of 5 ends the report with no output.
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then CONN.Close() : Exit Function
 
         Else
 
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then CONN.Close() : Exit Function
             End If
 
         End If
@@ -192,12 +192,12 @@ NextTaxPlan:
         cddt1 = cdt1
         cddt2 = cdt2
 
-        strcdt1 = Format(cdt1, "dd/MM/yyyy")
-        strcdt2 = Format(cdt2, "dd/MM/yyyy")
+        strcdt1 = Format(DateSerial(Year(cdt1), Month(cdt1), 1), "yyyy-MM-dd")
+        strcdt2 = Format(cdt2, "yyyy-MM-dd")
 
 
-        ' Builds one label per month by stepping a month at a time. From the 15th of one month to
-        ' the 10th two months later gives only two labels.
+        ' Builds one label per month by stepping a month at a time from the first of the start
+        ' month, so a partly covered last month still gets a label.
         While CDate(strcdt1) <= CDate(strcdt2)
             If monthnm = "" Then
                 monthnm = Format(CDate(strcdt1), "MMM yy")
@@ -216,10 +216,12 @@ NextTaxPlan:
         Call Sk_ModCusparty.Sk_LoadCusparty(monthnm, 1, "", "3000", "1", 1, CONN, 1, "", "", cusparty1, 1, "", "3500", "1", 2, CONN, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, str2, "", "", False)
 
         If Sk_ModCusparty.SK_FrmCusparty.cbCheckReject.Checked = True Then
+            CONN.Close()
             Exit Function
         End If
 
         If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            CONN.Close()
             Exit Function
 
         End If
@@ -236,7 +238,7 @@ NextTaxPlan:
         Next
 
 
-        If index = 0 Then Exit Function
+        If index = 0 Then CONN.Close() : Exit Function
 
         flg1 = 0
 
@@ -250,7 +252,7 @@ NextTaxPlan:
         Next
         ' If no month is ticked, every month is taken.
         If flg1 = 0 Then
-            mno = (Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows) - 1
+            mno = (Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows) - 2
         Else
             mno = flg1 - 1
         End If
@@ -294,11 +296,13 @@ NextTaxPlan:
         Call Sk_ModCusparty.Sk_LoadCusparty(qfr1, 1, "", "3500", "1", 1, CONN, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, str2, "", "", False)
 
         If Sk_ModCusparty.SK_FrmCusparty.cbCheckReject.Checked = True Then
+            CONN.Close()
             Exit Function
 
         End If
 
         If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            CONN.Close()
             Exit Function
 
         End If
