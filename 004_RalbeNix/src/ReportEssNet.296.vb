@@ -15,9 +15,10 @@ Partial Public Class ReportEssNet
     ''' passes in for them is ignored.
     ''' </summary>
     Sub SK_MonthlyReport(ByVal myform As Object, ByVal constring As String, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal P_TMonth As String, ByVal P_RTYPE As Integer, ByRef P_GMonth As Object, ByRef P_GQty As Object, ByRef P_GAmt As Object, ByVal P_I As Integer, ByVal P_S1 As String, ByVal P_Qtype As String, ByVal P_Sl As String, ByVal LoginOperator As String)
-        ' Any failing statement is skipped and execution carries on with the next one. A bad
-        ' connection string, an unknown P_RTYPE (empty SQL) or a missing field therefore produces
-        ' a partly filled grid instead of an error.
+        ' Most failing statements are skipped and execution carries on with the next one; a failed
+        ' connection open or query (a bad connection string, an unknown P_RTYPE's empty SQL, a
+        ' missing field) closes what is open and is passed to the caller instead of logging a
+        ' partial grid.
         On Error Resume Next
         Dim Rsfmonthsort2 As String
         Dim operatorname As String
@@ -46,6 +47,11 @@ Partial Public Class ReportEssNet
         Dim CN1 As ADODB.Connection
         CN1 = New ADODB.Connection
         CN1.Open(constring)
+        If Err.Number <> 0 Then
+            Dim openErr As Exception = Err.GetException()
+            On Error GoTo 0
+            Throw openErr
+        End If
         Dim RsProd As New ADODB.Recordset
         Dim rstrec As New ADODB.Recordset
 
@@ -138,11 +144,11 @@ Partial Public Class ReportEssNet
             If P_RTYPE = 6 Then Rsfmonthsort2 = "Select Distinct Product.Pname As Product , Product.Pno1 As Pno1 From ReplaceIn INNER JOIN (ReplaceIndetail INNER JOIN Product On ReplaceIndetail.Pno1 = Product.Pno1) On ReplaceIn.Creditno = ReplaceIndetail.Creditno Where Format(ReplaceIn.Creditdate,'MMM yy') In (" & P_TMonth & ") And Val(Replaceindetail.Pno1) = '0' Order By Product.Pname"
             If P_RTYPE = 7 Then Rsfmonthsort2 = "Select Distinct Product.Pname As Product , Product.Pno1 As Pno1 From ReplaceOut INNER JOIN (ReplaceOutdetail INNER JOIN Product On ReplaceOutdetail.Pno1 = Product.Pno1) On ReplaceOut.Invno = ReplaceOutdetail.Invno Where Format(ReplaceOut.Invdate,'MMM YY') In (" & P_TMonth & ") And Val(Replaceoutdetail.repqty) > '0' Order By Product.Pname"
             If P_RTYPE = 8 Then Rsfmonthsort2 = "Select Distinct Product.Pname As Product , Product.Pno1 As Pno1 From Debit INNER JOIN (Debitdetail INNER JOIN Product On Debitdetail.Pno1 = Product.Pno1) On Debit.Creditno = Debitdetail.Creditno Where Format(Debit.Creditdate,'MMM yy') In (" & P_TMonth & ") And Val(Debitdetail.Pno1) = '0' Order By Product.Pname"
-            If P_RTYPE = 9 Then Rsfmonthsort2 = "Select Distinct Product.Pname As Product , Product.Pno1 As Pno1 From Shortage INNER JOIN (Shortagedetail INNER JOIN Product On Shortagedetail.Pno1 = Product.Pno1) On Shortage.Invno = Shortagedetail.Invno Where Format(Shortage.Invdate,'MMM YY') In (" & P_TMonth & ") And Val(Shortagedetail.Pno1) = '0' Order By Product.Pname"
-            If P_RTYPE = 10 Then Rsfmonthsort2 = "Select Distinct Product.Pname As Product , Product.Pno1 As Pno1 From Surplus INNER JOIN (Surplusdetail INNER JOIN Product On Surplusdetail.Pno1 = Product.Pno1) On Surplus.Invno = Surplusdetail.Invno Where Format(Surplus.Invdate,'MMM yy') In (" & P_TMonth & ") And Val(Surplusdetail.Pno1) = '0' Order By Product.Pname"
-            If P_RTYPE = 11 Then Rsfmonthsort2 = "Select Distinct Product.Pname As Product , Product.Pno1 As Pno1 From Breakage INNER JOIN (Breakagedetail INNER JOIN Product On Breakagedetail.Pno1 = Product.Pno1) On Breakage.Invno = Breakagedetail.Invno Where Format(Breakage.Invdate,'MMM YY') In (" & P_TMonth & ") And Val(Breakagedetail.Pno1) = '0' Order By Product.Pname"
+            If P_RTYPE = 9 Then Rsfmonthsort2 = "Select Distinct Product.Pname As Product , Product.Pno1 As Pno1 From Shortage INNER JOIN (Shortagedetail INNER JOIN Product On Shortagedetail.Pno1 = Product.Pno1) On Shortage.Invno = Shortagedetail.Invno Where Format(Shortage.Invdate,'MMM YY') In (" & P_TMonth & ") And Val(Shortagedetail.repqty) > '0' Order By Product.Pname"
+            If P_RTYPE = 10 Then Rsfmonthsort2 = "Select Distinct Product.Pname As Product , Product.Pno1 As Pno1 From Surplus INNER JOIN (Surplusdetail INNER JOIN Product On Surplusdetail.Pno1 = Product.Pno1) On Surplus.Invno = Surplusdetail.Invno Where Format(Surplus.Invdate,'MMM yy') In (" & P_TMonth & ") And Val(Surplusdetail.repqty) > '0' Order By Product.Pname"
+            If P_RTYPE = 11 Then Rsfmonthsort2 = "Select Distinct Product.Pname As Product , Product.Pno1 As Pno1 From Breakage INNER JOIN (Breakagedetail INNER JOIN Product On Breakagedetail.Pno1 = Product.Pno1) On Breakage.Invno = Breakagedetail.Invno Where Format(Breakage.Invdate,'MMM YY') In (" & P_TMonth & ") And Val(Breakagedetail.repqty) > '0' Order By Product.Pname"
             If P_RTYPE = 12 Then Rsfmonthsort2 = "Select Distinct Product.Pname As Product , Product.Pno1 As Pno1 From Hold INNER JOIN (Holddetail INNER JOIN Product On Holddetail.Pno1 = Product.Pno1) On Hold.Invno = Holddetail.Invno Where Format(Hold.Invdate,'MMM yy') In (" & P_TMonth & ") And Val(Holddetail.repqty) > '0' Order By Product.Pname"
-            If P_RTYPE = 13 Then Rsfmonthsort2 = "Select Distinct Product.Pname As Product , Product.Pno1 As Pno1 From Release INNER JOIN (Releasedetail INNER JOIN Product On Releasedetail.Pno1 = Product.Pno1) On Release.Invno = Releasedetail.Invno Where Format(Release.Invdate,'MMM YY') In (" & P_TMonth & ") And Val(Releasedetail.Pno1) = '0' Order By Product.Pname"
+            If P_RTYPE = 13 Then Rsfmonthsort2 = "Select Distinct Product.Pname As Product , Product.Pno1 As Pno1 From Release INNER JOIN (Releasedetail INNER JOIN Product On Releasedetail.Pno1 = Product.Pno1) On Release.Invno = Releasedetail.Invno Where Format(Release.Invdate,'MMM YY') In (" & P_TMonth & ") And Val(Releasedetail.repqty) > '0' Order By Product.Pname"
 
         Else
 
@@ -166,7 +172,14 @@ Partial Public Class ReportEssNet
         RsProd = New ADODB.Recordset
         ' A static cursor is needed because RecordCount and AbsolutePosition are read below. A
         ' forward-only cursor reports -1 for them.
+        Err.Clear()
         RsProd.Open(Rsfmonthsort2, CN1, ADODB.CursorTypeEnum.adOpenStatic)
+        If Err.Number <> 0 Then
+            Dim listErr As Exception = Err.GetException()
+            On Error GoTo 0
+            CN1.Close()
+            Throw listErr
+        End If
         recids = RsProd.RecordCount
         ' An empty product list skips the loop, so only the header and a trailing blank row
         ' remain.
@@ -184,7 +197,12 @@ Partial Public Class ReportEssNet
                     p = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", cperiod)
 
                 Else
-                    If SK_ModGlobal.pmsProcessStatus(p, "") = True Then Exit Sub
+                    If SK_ModGlobal.pmsProcessStatus(p, "") = True Then
+                        If RsProd.State = 1 Then RsProd.Close()
+                        If CN1.State = 1 Then CN1.Close()
+                        SK_ModGlobal.pmsCloseProcess(p)
+                        Exit Sub
+                    End If
                 End If
                 msstep = "Gathering Information....."
                 recid = RsProd.Fields("Pno1").Value
@@ -261,7 +279,16 @@ Partial Public Class ReportEssNet
                     ' An aggregate without GROUP BY returns exactly one row even when nothing
                     ' matches. In that case every Sum is Null, which is why each field is checked
                     ' with IsDBNull and otherwise left at 0.
+                    Err.Clear()
                     rstrec.Open(cmessage, CN1, ADODB.CursorTypeEnum.adOpenStatic)
+                    If Err.Number <> 0 Then
+                        Dim queryErr As Exception = Err.GetException()
+                        On Error GoTo 0
+                        RsProd.Close()
+                        CN1.Close()
+                        If p <> 0 Then SK_ModGlobal.pmsCloseProcess(p)
+                        Throw queryErr
+                    End If
                     i = rstrec.RecordCount
                     If Not IsDBNull(rstrec.Fields("Qty").Value) Then
                         myqty = rstrec.Fields("Qty").Value
@@ -279,7 +306,7 @@ Partial Public Class ReportEssNet
                     ' Only these types select Rpl and RAmt. Types 3, 6, 7 and 8 have no such
                     ' columns, and reading them there would fail. For every type not listed, the
                     ' replacement quantity and amount stay 0.
-                    If P_RTYPE = 1 Or P_RTYPE = 2 Or P_RTYPE = 4 Or P_RTYPE = 5 Then
+                    If P_RTYPE = 1 Or P_RTYPE = 2 Or P_RTYPE = 4 Or P_RTYPE = 5 Or (P_RTYPE >= 9 And P_RTYPE <= 13) Then
                         If Not IsDBNull(rstrec.Fields("Rpl").Value) Then
                             myrepl = rstrec.Fields("Rpl").Value
                         End If
