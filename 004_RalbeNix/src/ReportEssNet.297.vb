@@ -4,9 +4,9 @@ Partial Public Class ReportEssNet
 
 #Region "Profit Analysis Invoice Type Wise"
     Public Function ProfitDateWise_Main(ByVal myform As Object, ByVal constring As String, ByVal UseReportDateUniv As Object, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispRecord As Object, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
-        ' Any failing step is skipped and the next line runs, so a failed open, query or grid read
-        ' leaves later values at their defaults.
-        On Error Resume Next
+        ' Any failing step closes the connection and raises the error to the caller, so a failed
+        ' open, query or grid read does not produce a report.
+        On Error GoTo ErrHandler
 
         Dim newObj As New clsPmsErrorLog
         Dim MyCon1 As New ADODB.Connection
@@ -57,11 +57,13 @@ Partial Public Class ReportEssNet
 
             ' A return of 5 ends the function with no report and no history entry.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                MyCon1.Close()
                 Exit Function
             End If
         Else
             If IsDate(cddt1) = False Or cddt1 = "12:00:00 AM" Or IsDate(cddt2) = False Or cddt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    MyCon1.Close()
                     Exit Function
                 End If
             End If
@@ -80,11 +82,13 @@ Partial Public Class ReportEssNet
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
             SK_FrmCusparty.Close()
+            MyCon1.Close()
             Exit Function
         End If
 
         ' Row -1 means no row is selected, so no report is drawn.
         If SK_FrmCusparty.MSHFlexGrid1.Row = -1 Then
+            MyCon1.Close()
             Exit Function
         End If
 
@@ -221,8 +225,17 @@ Partial Public Class ReportEssNet
         retval11.Add("1", DispStack)
         retval11.Add("2", DispRecord)
 
-        MyCon1.Close()
+        If MyCon1.State = 1 Then
+            MyCon1.Close()
+        End If
         ProfitDateWise_Main = retval11
+        Exit Function
+
+ErrHandler:
+        If MyCon1.State = 1 Then
+            MyCon1.Close()
+        End If
+        Err.Raise(Err.Number, Err.Source, Err.Description)
     End Function
 #End Region
 
