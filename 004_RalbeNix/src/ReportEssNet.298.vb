@@ -146,7 +146,7 @@ Partial Public Class ReportEssNet
             kk = 0
 
             JK_ShowProgressbar("Profit Date Wise Report ", "Preparing...", myform, 0, 0, "")
-            If JK_ReSetProgressbar("Profit Date Wise Report ", "Preparing...", 0, 0, "", -1) Then Exit Function
+            If JK_ReSetProgressbar("Profit Date Wise Report ", "Preparing...", 0, 0, "", -1) Then JK_CloseProgressbar() : PCn.Close() : Exit Function
 
             If Val(qtype) = 2 Then
                 sname = "select 'SALE' AS TP, invdate,sum(sale.gross)as M11,sum(sale.prodwisetax) as M6 from sale where SALE.invdate between # " & P_Dt1 & "# and # " & P_Dt2 & " # group by invdate ORDER BY invdate"
@@ -179,7 +179,7 @@ Partial Public Class ReportEssNet
 
                 Do While Not p_rs.EOF
 
-                    If JK_ReSetProgressbar("Profit Date Wise Report ", "Preparing...", 0, 0, "", -1) Then Exit Function
+                    If JK_ReSetProgressbar("Profit Date Wise Report ", "Preparing...", 0, 0, "", -1) Then JK_CloseProgressbar() : PCn.Close() : Exit Function
                     pname = Format(p_rs.Fields("invdate").Value, "MM/dd/yy")
                     If qtype = 1 And pname <> pdate Then
                         tgross = 0
@@ -326,7 +326,7 @@ Partial Public Class ReportEssNet
                             s_rs.Open("select sum(cashdiscount) as cdis from sale where sale.invdate = # " & pname & " #", PCn, 3)
                             tcdis = 0
                             If Val(.MSHFlexGrid1.get_TextMatrix(startpoint, 9)) < 0 Then
-                                tcdis = -Val(.MSHFlexGrid1.get_TextMatrix(startpoint, 9))
+                                tcdis = Val(.MSHFlexGrid1.get_TextMatrix(startpoint, 9))
                             Else
                                 tcdis = Val(.MSHFlexGrid1.get_TextMatrix(startpoint, 9))
                             End If
@@ -336,7 +336,7 @@ Partial Public Class ReportEssNet
                         End If
                     End If
                     pdate = Format(p_rs.Fields("invdate").Value, "MM/dd/yy")
-                    .MSHFlexGrid1.Rows = .MSHFlexGrid1.Rows + 1
+                    .MSHFlexGrid1.Rows = startpoint + 3
                     startpoint = startpoint + 1
 xx:
                     p_rs.MoveNext()
@@ -365,10 +365,10 @@ xx:
                 .MSHFlexGrid1.Row = startpoint : .MSHFlexGrid1.Col = 2 : .MSHFlexGrid1.CellBackColor = Color.Yellow : .MSHFlexGrid1.set_TextMatrix(startpoint, 2, Format(tot2, "########0.00"))
                 .MSHFlexGrid1.Row = startpoint : .MSHFlexGrid1.Col = 3 : .MSHFlexGrid1.CellBackColor = Color.Yellow : .MSHFlexGrid1.set_TextMatrix(startpoint, 3, Format(tot3, "########0.00"))
                 .MSHFlexGrid1.Row = startpoint : .MSHFlexGrid1.Col = 4 : .MSHFlexGrid1.CellBackColor = Color.Yellow : .MSHFlexGrid1.set_TextMatrix(startpoint, 4, Format(tmarginper, "########0.00"))
-                .MSHFlexGrid1.Row = startpoint : .MSHFlexGrid1.Col = 5 : .MSHFlexGrid1.CellBackColor = Color.Yellow : .MSHFlexGrid1.set_TextMatrix(startpoint, 5, Format(tmarginper / tot3 * 100, "########0.00"))
+                .MSHFlexGrid1.Row = startpoint : .MSHFlexGrid1.Col = 5 : .MSHFlexGrid1.CellBackColor = Color.Yellow : .MSHFlexGrid1.set_TextMatrix(startpoint, 5, Format(IIf(tot3 > 0, tmarginper / tot3 * 100, 0), "########0.00"))
                 .MSHFlexGrid1.Row = startpoint : .MSHFlexGrid1.Col = 6 : .MSHFlexGrid1.CellBackColor = Color.Yellow : .MSHFlexGrid1.set_TextMatrix(startpoint, 6, Format(tot5, "########0.00"))
                 .MSHFlexGrid1.Row = startpoint : .MSHFlexGrid1.Col = 7 : .MSHFlexGrid1.CellBackColor = Color.Yellow : .MSHFlexGrid1.set_TextMatrix(startpoint, 7, Format(tmarginamt, "########0.00"))
-                .MSHFlexGrid1.Row = startpoint : .MSHFlexGrid1.Col = 8 : .MSHFlexGrid1.CellBackColor = Color.Yellow : .MSHFlexGrid1.set_TextMatrix(startpoint, 8, Format(tnetmargin / tot3 * 100, "########0.00"))
+                .MSHFlexGrid1.Row = startpoint : .MSHFlexGrid1.Col = 8 : .MSHFlexGrid1.CellBackColor = Color.Yellow : .MSHFlexGrid1.set_TextMatrix(startpoint, 8, Format(IIf(tot3 > 0, tnetmargin / tot3 * 100, 0), "########0.00"))
                 .MSHFlexGrid1.Row = startpoint : .MSHFlexGrid1.Col = 9 : .MSHFlexGrid1.CellBackColor = Color.Yellow : .MSHFlexGrid1.set_TextMatrix(startpoint, 9, Format(tnetmargin - tcdis1, "########0.00"))
 
                 If m_check = 0 Then
