@@ -48,6 +48,8 @@ Partial Public Class ReportEssNet
 
         Call JK_ShowProgressbar("Profit Date Wise Report ", "Preparing...", myform, 0, 0, "")
         If JK_ReSetProgressbar("Profit Date Wise Report ", "Preparing...", 0, 0, "", -1) Then
+            Call JK_CloseProgressbar()
+            cn.Close()
             Exit Function
         End If
 
@@ -134,6 +136,8 @@ Partial Public Class ReportEssNet
         If S_RET = 1 Then ' Sale Without Return
 
             If JK_ReSetProgressbar("Profit Date Wise Report ", "Preparing...", 0, 0, "", -1) Then
+                Call JK_CloseProgressbar()
+                cn.Close()
                 Exit Function
             End If
             strPType = _
@@ -198,6 +202,8 @@ Partial Public Class ReportEssNet
         If IN_CDT Then
 
             If JK_ReSetProgressbar("Profit Date Wise Report ", "Preparing...", 0, 0, "", -1) Then
+                Call JK_CloseProgressbar()
+                cn.Close()
                 Exit Function
             End If
             strPType = _
@@ -381,6 +387,8 @@ Partial Public Class ReportEssNet
             MsgBox("No Transaction Found...!!, Exiting")
         Else
             If pmsProcessStatus(k1, "") Then
+                Call JK_CloseProgressbar()
+                cn.Close()
                 Exit Function
             End If
             If rsAdo2 IsNot Nothing Then
@@ -454,6 +462,8 @@ Partial Public Class ReportEssNet
 
 
             If JK_ReSetProgressbar("Profit Date Wise Report ", "Preparing...", 0, 0, "", -1) Then
+                Call JK_CloseProgressbar()
+                cn.Close()
                 Exit Function
             End If
 
