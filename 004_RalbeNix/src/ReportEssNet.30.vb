@@ -298,6 +298,8 @@ Partial Public Class ReportEssNet
             If Val(progVal) = 1 Then
                 procId = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", progTitle)
             ElseIf SK_ModGlobal.pmsProcessStatus(procId, "") Then
+                SK_ModGlobal.pmsCloseProcess(procId)
+                If myconn.State = 1 Then myconn.Close()
                 Exit Sub
             End If
 
@@ -644,7 +646,7 @@ Partial Public Class ReportEssNet
                             End If
                         End If
                         sizeCol = sizeCol + 1
-                        myform.MSHFlexGrid1.set_TextMatrix(rowno, sizeCol) = sizeTot
+                        myform.MSHFlexGrid1.set_TextMatrix(rowno, sizeCol, sizeTot)
                         sizeNo = sizeNo + 1
                         rss.MoveNext()
                     Loop
