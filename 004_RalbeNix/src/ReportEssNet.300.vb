@@ -325,6 +325,7 @@ Partial Public Class ReportEssNet
         Return retval11
 ' Leaving through this label returns Nothing instead of the stack pair.
 Label1:
+        If Con.State = ADODB.ObjectStateEnum.adStateOpen Then Con.Close()
 
     End Function
 
