@@ -71,12 +71,14 @@ Partial Public Class ReportEssNet
             ' A dialog result of 5 ends here, returning Nothing, with no report built and no
             ' history entry pushed.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                If con.State = 1 Then con.Close()
                 Exit Function
             End If
         Else 'if use universal date
             If Not IsDate(cdt1) Or cdt1 = CDate("12:00:00 AM") Or Not IsDate(cdt2) Or cdt2 = CDate("12:00:00 AM") Then
 
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    If con.State = 1 Then con.Close()
                     Exit Function
                 End If
             End If
