@@ -270,9 +270,12 @@ Partial Public Class ReportEssNet
                 If letterformat = 0 Then
 
                     xMsg = "Short List By Minimum Qty From -  " & Format(cdt1, "dd/MM/yy") & " To " & Format(cdt2, "dd/MM/yy")
+                    ProcessBarVal = ProcessBarVal + 1
                     If Val(ProcessBarVal) = 1 Then
                         Procrec = pmsSetProcess("Please Wait !!! Preparing Report.....", xMsg)
                     ElseIf pmsProcessStatus(Procrec, "") Then
+                        If rs8.State = ADODB.ObjectStateEnum.adStateOpen Then rs8.Close()
+                        If Con.State = ADODB.ObjectStateEnum.adStateOpen Then Con.Close()
                         Exit Sub
                     End If
                     mybatch = "Gathering Information....."
@@ -297,6 +300,7 @@ Partial Public Class ReportEssNet
                     .MSHFlexGrid1.set_TextMatrix(rowno, 1, rs8.Fields("pname").Value)
 
                     od = rs8.Fields("unit").Value
+                    dsg = ""
                     ' unit, company and pno1 values are pasted into the SQL as bare numbers
                     ' without quotes.
                     s1 = "select unit.* from unit where unitno = " & od & ""
@@ -438,7 +442,7 @@ Partial Public Class ReportEssNet
                 End If
             End If
         End With
-        ' The connection is closed here only when the loop runs to its end.
+        ' The connection is closed here when the loop runs to its end; a cancel closes it inside the loop.
         If Con.State = ADODB.ObjectStateEnum.adStateOpen Then
             Con.Close()
         End If
