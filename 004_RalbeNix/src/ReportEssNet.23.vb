@@ -5,7 +5,7 @@ Imports System.Math
 Partial Public Class ReportEssNet
 
     Public Function Sk_AccountInFooterdetail_g2192018(ByVal P_Type As Object, ByVal P_Dt1 As Date, ByVal P_Dt2 As Date, ByVal constring As String) As Long
-        On Error Resume Next
+        On Error GoTo AccountCountError
 
         Dim cn As New ADODB.Connection
         Dim RS As ADODB.Recordset
@@ -33,9 +33,14 @@ Partial Public Class ReportEssNet
 
         RS.Close()
         cn.Close()
+        Exit Function
+
+AccountCountError:
+        If cn.State = ObjectStateEnum.adStateOpen Then cn.Close()
+        Err.Raise(Err.Number, Err.Source, Err.Description)
 
     End Function
-    Public Function Sk_AcNameInFooterdetail_g2192018(ByVal P_Type As Object, ByVal P_Date1 As Date, ByVal P_Date2 As Date, ByVal constring As String, ByRef P_Marray As Object(,), Optional ByVal P_Marray_SMan As Object(,) = Nothing, Optional ByVal P_Marray_GTot As Object(,) = Nothing, Optional ByVal P_Marray_Day As Object(,) = Nothing, Optional ByVal P_Marray_Tot As Object(,) = Nothing)
+    Public Function Sk_AcNameInFooterdetail_g2192018(ByVal P_Type As Object, ByVal P_Date1 As Date, ByVal P_Date2 As Date, ByVal constring As String, ByRef P_Marray As Object(,), Optional ByRef P_Marray_SMan As Object(,) = Nothing, Optional ByRef P_Marray_GTot As Object(,) = Nothing, Optional ByRef P_Marray_Day As Object(,) = Nothing, Optional ByRef P_Marray_Tot As Object(,) = Nothing)
 
         On Error Resume Next
 
@@ -74,7 +79,7 @@ Partial Public Class ReportEssNet
             Do While Not RS.EOF
                 P_Marray(i, 0) = RS.Fields("Party").Value
                 P_Marray_SMan(i, 0) = RS.Fields("Party").Value
-                P_Marray_SMan(i, 0) = RS.Fields("Party").Value
+                P_Marray_GTot(i, 0) = RS.Fields("Party").Value
                 P_Marray_Day(i, 0) = RS.Fields("Party").Value
                 P_Marray_Tot(i, 0) = RS.Fields("Party").Value
                 i = i + 1
@@ -293,11 +298,13 @@ Partial Public Class ReportEssNet
             End If
             rscompany.Close()
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                cn.Close()
                 Exit Function
             End If
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    cn.Close()
                     Exit Function
                 End If
             End If
@@ -336,8 +343,10 @@ Partial Public Class ReportEssNet
                Sk_combo_data, 1, cn, "", 0, Sk_Optional_add_caption, "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, Sk_invTitle, "", "Show Quantity In Unit1 And Unit2", PharmaRetail)
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            cn.Close()
         Else
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                cn.Close()
                 Exit Function
             End If
 
