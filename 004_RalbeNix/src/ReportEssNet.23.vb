@@ -439,12 +439,12 @@ AccountCountError:
                 DispRecord(DispStack, 3) = cddate1
                 DispRecord(DispStack, 4) = cddate2
                 DispRecord(DispStack, 5) = cdt1
-                DispRecord(DispStack, 7) = cdt2
-                DispRecord(DispStack, 8) = Mnvtype1
-                DispRecord(DispStack, 9) = SK_discountColumnInTax
-                DispRecord(DispStack, 10) = SK_vatColumnInTax
-                DispRecord(DispStack, 11) = chk_greater_less_than
-                DispRecord(DispStack, 12) = MultiSelectBatch
+                DispRecord(DispStack, 6) = cdt2
+                DispRecord(DispStack, 7) = Mnvtype1
+                DispRecord(DispStack, 8) = SK_discountColumnInTax
+                DispRecord(DispStack, 9) = SK_vatColumnInTax
+                DispRecord(DispStack, 10) = chk_greater_less_than
+                DispRecord(DispStack, 11) = MultiSelectBatch
                 ProductWiseSaleReport_g25032019(myform, constring, cddate1, cddate2, cdt1, cdt2, Mnvtype1, SK_discountColumnInTax, SK_vatColumnInTax, chk_greater_less_than, LoginOperator, RptMenuPath, RptLegend)
             End If
             retval11.Clear()
