@@ -157,13 +157,13 @@ Partial Public Class ReportEssNet
             DispRecord(DispStack, 3) = CStr(Checkcdt2)
             DispRecord(DispStack, 4) = CStr(Checkcdt3)
             DispRecord(DispStack, 5) = CStr(cdt1)
-            DispRecord(DispStack, 7) = CStr(cdt2)
-            DispRecord(DispStack, 8) = CStr(Selectiontype)
+            DispRecord(DispStack, 6) = CStr(cdt2)
+            DispRecord(DispStack, 7) = CStr(Selectiontype)
 
 
-            DispRecord(DispStack, 9) = CStr(Locationsel)
-            DispRecord(DispStack, 10) = CStr(Customersel)
-            DispRecord(DispStack, 11) = amtstr
+            DispRecord(DispStack, 8) = CStr(Locationsel)
+            DispRecord(DispStack, 9) = CStr(Customersel)
+            DispRecord(DispStack, 10) = amtstr
 
             Call ProductWiseSaleReport_g25032019(myform, constring, CStr(Checkcdt2), CStr(Checkcdt3), cdt1, cdt2, Selectiontype, CInt(Locationsel), CInt(Customersel), amtstr, LoginOperator, RptMenuPath, RptLegend)
         End If
