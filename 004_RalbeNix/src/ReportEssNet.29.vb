@@ -176,12 +176,12 @@ Partial Public Class ReportEssNet
             DispRecord(DispStack, 3) = CStr(datefrom)
             DispRecord(DispStack, 4) = CStr(dateto)
             DispRecord(DispStack, 5) = CStr(cdt1)
-            DispRecord(DispStack, 7) = CStr(cdt2)
-            DispRecord(DispStack, 8) = CStr(choice2)
-            DispRecord(DispStack, 9) = CStr(g_Freshaipage)
-            DispRecord(DispStack, 10) = CStr(g_TaxWise)
-            ' Column 11 carries the amount filter in this branch only.
-            DispRecord(DispStack, 11) = amtoper
+            DispRecord(DispStack, 6) = CStr(cdt2)
+            DispRecord(DispStack, 7) = CStr(choice2)
+            DispRecord(DispStack, 8) = CStr(g_Freshaipage)
+            DispRecord(DispStack, 9) = CStr(g_TaxWise)
+            ' Column 10 carries the amount filter in this branch only.
+            DispRecord(DispStack, 10) = amtoper
 
             ProductWiseSaleReport_g25032019(Form11, constring, CStr(datefrom), CStr(dateto), cdt1, cdt2, choice2, g_Freshaipage, g_TaxWise, amtoper, LoginOperator, RptMenuPath, RptLegend)
         End If
