@@ -638,7 +638,7 @@ Partial Public Class ReportEssNet
 
                         End If
                         fcol = fcol + 1
-                        myform.MSHFlexGrid1.set_TextMatrix(cntr, fcol) = msumss
+                        myform.MSHFlexGrid1.set_TextMatrix(cntr, fcol, msumss)
                         cnt = cnt + 1
                         rsv1.MoveNext()
                     Loop
