@@ -965,7 +965,7 @@ Partial Public Class ReportEssNet
                                                 Else
                                                     If rsTax.Fields("GSTTYPE").Value = 4 Then
                                                         pCess = pCess + Format(Val(tFree), "########0.00")
-                                                        TotCess = TotCess + Format(Val(tFree), "########0.00")
+                                                        TotCess = Val(TotCess) + CDbl(Format(Val(tFree), "########0.00"))
                                                         GrandTotPurnNet(ii) = Val(GrandTotPurnNet(ii)) + 0
 
                                                     End If
