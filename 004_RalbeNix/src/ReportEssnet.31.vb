@@ -686,7 +686,7 @@ Partial Public Class ReportEssNet
                                             OnAmt(myb) = Val(OnAmt(myb)) + Format(Val(Fonamount), "########0.00")
                                         ElseIf RsTax.Fields("GSTTYPE").Value = 4 Then
                                             srvc = srvc + Format(Val(FTaxTot), "########0.00")
-                                            TotCess = TotCess + Format(Val(FTaxTot), "########0.00")
+                                            TotCess = Val(TotCess) + CDbl(Format(Val(FTaxTot), "########0.00"))
                                             OnAmt(myb) = Val(OnAmt(myb)) + 0
                                         End If
                                     End If
