@@ -265,6 +265,7 @@ Partial Public Class ReportEssNet
 
                     End If
                 Next i
+                cb = Replace(cb, ")<>null,", ") Is Not Null,")
             End If
 
 
