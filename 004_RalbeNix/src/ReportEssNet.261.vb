@@ -273,25 +273,25 @@ Partial Public Class ReportEssNet
                 If OP_QTYPE = 1 Then
 
                     If qtype = 3 Then
-                        G_REST = G_QRY & " UNION " & G_QRY1 & " UNION " & G_QRY2 & " UNION " & G_FQRY & " UNION " & G_QRY9 & " UNION " & ASC_PM & " UNION " & ASC_AM & " UNION " & ASC_DIVM & " UNION " & ASC_CENTERM & " UNION " & ASC_DEPTM & " UNION " & ASC_CATM & " Order By Sdate,type1,Sno"
+                        G_REST = G_QRY & " UNION ALL " & G_QRY1 & " UNION ALL " & G_QRY2 & " UNION ALL " & G_FQRY & " UNION ALL " & G_QRY9 & " UNION ALL " & ASC_PM & " UNION ALL " & ASC_AM & " UNION ALL " & ASC_DIVM & " UNION ALL " & ASC_CENTERM & " UNION ALL " & ASC_DEPTM & " UNION ALL " & ASC_CATM & " Order By Sdate,type1,Sno"
                     Else
                         If qtype = 1 Then
-                            G_REST = G_QRY & " UNION " & G_QRY2 & " UNION " & G_FQRY & " UNION " & ASC_PM & " UNION " & ASC_AM & " UNION " & ASC_DIVM & " UNION " & ASC_CENTERM & " UNION " & ASC_DEPTM & " UNION " & ASC_CATM & " Order By Sdate,type1,Sno"
+                            G_REST = G_QRY & " UNION ALL " & G_QRY2 & " UNION ALL " & G_FQRY & " UNION ALL " & ASC_PM & " UNION ALL " & ASC_AM & " UNION ALL " & ASC_DIVM & " UNION ALL " & ASC_CENTERM & " UNION ALL " & ASC_DEPTM & " UNION ALL " & ASC_CATM & " Order By Sdate,type1,Sno"
                         Else
                             If qtype = 2 Then
-                                G_REST = G_QRY1 & " UNION " & G_QRY2 & " UNION " & G_QRY9 & " UNION " & ASC_PM & " UNION " & ASC_AM & " UNION " & ASC_DIVM & " UNION " & ASC_CENTERM & " UNION " & ASC_DEPTM & " UNION " & ASC_CATM & " Order By Sdate,type1,Sno"
+                                G_REST = G_QRY1 & " UNION ALL " & G_QRY2 & " UNION ALL " & G_QRY9 & " UNION ALL " & ASC_PM & " UNION ALL " & ASC_AM & " UNION ALL " & ASC_DIVM & " UNION ALL " & ASC_CENTERM & " UNION ALL " & ASC_DEPTM & " UNION ALL " & ASC_CATM & " Order By Sdate,type1,Sno"
                             End If
                         End If
                     End If
                 Else
                     If qtype = 3 Then
-                        G_REST = G_FQRY & " UNION " & G_QRY9 & " UNION " & ASC_PM & " UNION " & ASC_AM & " UNION " & ASC_DIVM & " UNION " & ASC_CENTERM & " UNION " & ASC_DEPTM & " UNION " & ASC_CATM & " Order By Sdate,type1,Sno"
+                        G_REST = G_FQRY & " UNION ALL " & G_QRY9 & " UNION ALL " & ASC_PM & " UNION ALL " & ASC_AM & " UNION ALL " & ASC_DIVM & " UNION ALL " & ASC_CENTERM & " UNION ALL " & ASC_DEPTM & " UNION ALL " & ASC_CATM & " Order By Sdate,type1,Sno"
                     Else
                         If qtype = 1 Then
-                            G_REST = G_FQRY & " UNION " & ASC_PM & " UNION " & ASC_AM & " UNION " & ASC_DIVM & " UNION " & ASC_CENTERM & " UNION " & ASC_DEPTM & " UNION " & ASC_CATM & " Order By Sdate,type1,Sno"
+                            G_REST = G_FQRY & " UNION ALL " & ASC_PM & " UNION ALL " & ASC_AM & " UNION ALL " & ASC_DIVM & " UNION ALL " & ASC_CENTERM & " UNION ALL " & ASC_DEPTM & " UNION ALL " & ASC_CATM & " Order By Sdate,type1,Sno"
                         Else
                             If qtype = 2 Then
-                                G_REST = G_QRY9 & " UNION " & ASC_PM & " UNION " & ASC_AM & " UNION " & ASC_DIVM & " UNION " & ASC_CENTERM & " UNION " & ASC_DEPTM & " UNION " & ASC_CATM & " Order By Sdate,type1,Sno"
+                                G_REST = G_QRY9 & " UNION ALL " & ASC_PM & " UNION ALL " & ASC_AM & " UNION ALL " & ASC_DIVM & " UNION ALL " & ASC_CENTERM & " UNION ALL " & ASC_DEPTM & " UNION ALL " & ASC_CATM & " Order By Sdate,type1,Sno"
                             End If
                         End If
                     End If
