@@ -190,7 +190,7 @@ Partial Public Class ReportEssNet
                                 .MSHFlexGrid1.row = i
                                 .MSHFlexGrid1.col = 5
                                 .MSHFlexGrid1.CellFontBold = True
-                                .MSHFlexGrid1.set_TextMatrix(i, 5, Format(-100, "########0.00"))
+                                .MSHFlexGrid1.set_TextMatrix(i, 5, Format(0, "########0.00"))
                             Else
                                 .MSHFlexGrid1.row = i
                                 .MSHFlexGrid1.col = 5
@@ -429,7 +429,7 @@ Partial Public Class ReportEssNet
                     .MSHFlexGrid1.row = i
                     .MSHFlexGrid1.col = 5
                     .MSHFlexGrid1.CellFontBold = True
-                    .MSHFlexGrid1.set_TextMatrix(i, 5, Format(-100, "########0.00"))
+                    .MSHFlexGrid1.set_TextMatrix(i, 5, Format(0, "########0.00"))
                 Else
                     .MSHFlexGrid1.row = i
                     .MSHFlexGrid1.col = 5
