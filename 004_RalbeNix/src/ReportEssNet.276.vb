@@ -128,7 +128,7 @@ Partial Public Class ReportEssNet
             BILLR1 = BILLR1 + MyRs1.Fields("qty").Value
             myfrm.MSHFlexGrid1.set_TextMatrix(I, 2, MyRs1.Fields("free").Value & "+" & MyRs1.Fields("rpl").Value)
             If (myfrm.MSHFlexGrid1.get_TextMatrix(I, 2)) = "0+0" Then myfrm.MSHFlexGrid1.set_TextMatrix(I, 2, 0)
-            BILLR2 = BILLR2 + Val(myfrm.MSHFlexGrid1.get_TextMatrix(I, 2))
+            BILLR2 = BILLR2 + Val(MyRs1.Fields("free").Value & "") + Val(MyRs1.Fields("rpl").Value & "")
             myfrm.MSHFlexGrid1.set_TextMatrix(I, 3, Format(MyRs1.Fields("amt").Value, "######0.00"))
             BILLR3 = BILLR3 + MyRs1.Fields("amt").Value
             myfrm.MSHFlexGrid1.set_TextMatrix(I, 4, Format(MyRs1.Fields("dis").Value, "#######0.00"))
