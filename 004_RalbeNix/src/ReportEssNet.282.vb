@@ -375,7 +375,6 @@ Partial Public Class ReportEssNet
                             .MSHFlexGrid1.col = 0
                             .MSHFlexGrid1.cellfontbold = True
                             .MSHFlexGrid1.set_TextMatrix(icount, 0, "TOTAL : " & CStr(vcount))
-                            tpcount = tpcount + vcount
                             .MSHFlexGrid1.row = icount
                             .MSHFlexGrid1.col = 2
                             .MSHFlexGrid1.cellfontbold = True
@@ -464,6 +463,7 @@ Partial Public Class ReportEssNet
                             .MSHFlexGrid1.Rows = .MSHFlexGrid1.Rows + 1
                             icount = icount + 1
                         End If
+                        tpcount = tpcount + vcount
                         total1 = total1 + sum5
                         total2 = total2 + sum4
                         total3 = total3 + sum3
@@ -748,7 +748,6 @@ Partial Public Class ReportEssNet
                 .MSHFlexGrid1.col = 0
                 .MSHFlexGrid1.cellfontbold = True
                 .MSHFlexGrid1.set_TextMatrix(icount, 0, "TOTAL : " & CStr(vcount))
-                tpcount = tpcount + vcount
 
                 .MSHFlexGrid1.row = icount
                 .MSHFlexGrid1.col = 2
@@ -842,6 +841,7 @@ Partial Public Class ReportEssNet
                 icount = icount + 1
             End If
 
+            tpcount = tpcount + vcount
             total1 = total1 + sum5
             total2 = total2 + sum4
             total3 = total3 + sum3
