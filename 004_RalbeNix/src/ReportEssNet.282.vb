@@ -448,7 +448,7 @@ Partial Public Class ReportEssNet
                                 .MSHFlexGrid1.row = icount
                                 .MSHFlexGrid1.col = wdc + 1
                                 .MSHFlexGrid1.cellfontbold = True
-                                .MSHFlexGrid1.set_TextMatrix(icount, wdc + 1, Format(Val((sumfsales - sum4) / sum4 * 100), "########0.00"))
+                                .MSHFlexGrid1.set_TextMatrix(icount, wdc + 1, Format(IIf(sum4 <> 0, (sumfsales - sum4) / sum4 * 100, 100), "########0.00"))
                                 .MSHFlexGrid1.row = icount
                                 .MSHFlexGrid1.col = wdc + 2
                                 .MSHFlexGrid1.cellfontbold = True
@@ -825,7 +825,7 @@ Partial Public Class ReportEssNet
                     .MSHFlexGrid1.row = icount
                     .MSHFlexGrid1.col = wdc + 1
                     .MSHFlexGrid1.cellfontbold = True
-                    .MSHFlexGrid1.set_TextMatrix(icount, wdc + 1, Format(Val((sumfsales - sum4) / sum4 * 100), "########0.00"))
+                    .MSHFlexGrid1.set_TextMatrix(icount, wdc + 1, Format(IIf(sum4 <> 0, (sumfsales - sum4) / sum4 * 100, 100), "########0.00"))
                     .MSHFlexGrid1.row = icount
                     .MSHFlexGrid1.col = wdc + 2
                     .MSHFlexGrid1.cellfontbold = True
@@ -938,7 +938,7 @@ Partial Public Class ReportEssNet
                     .MSHFlexGrid1.Row = icount
                     .MSHFlexGrid1.col = wdc + 1
                     .MSHFlexGrid1.CellBackColor = Color.Yellow
-                    .MSHFlexGrid1.set_TextMatrix(icount, wdc + 1, Format(Val(((sumn_saleval - total2) / total2) * 100), "########0.00"))
+                    .MSHFlexGrid1.set_TextMatrix(icount, wdc + 1, Format(IIf(total2 <> 0, ((sumn_saleval - total2) / total2) * 100, 100), "########0.00"))
 
                     .MSHFlexGrid1.Row = icount
                     .MSHFlexGrid1.col = wdc + 2
