@@ -280,7 +280,7 @@ Partial Public Class ReportEssNet
                     If qtype = 1 Then
                         m_pnobuy = "SELECT  sum((quantity*rate)-discount) AS m11,sum(tax) as m6 FROM (saledetail LEFT JOIN sale ON sale.invno=saledetail.invno) where SALE.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & " # and pno1 = " & h_pno1 & " AND SALEDETAIL.BATCHNO = '" & (h_batchno) & "'"
                         m_pnobuy1 = "select sum((quantity*rate)-discount) as m11,sum(tax) as m6 from (transferoutdetail LEFT JOIN transferout ON transferout.invno=transferoutdetail.invno)WHERE transferout.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & " #  and pno1 = " & h_pno1 & " AND TRANSFEROUTDETAIL.BATCHNO = '" & (h_batchno) & "'"
-                        m_pnobuy = m_pnobuy & " UNION " & m_pnobuy1
+                        m_pnobuy = m_pnobuy & " UNION ALL " & m_pnobuy1
                     ElseIf qtype = 2 Then
                         m_pnobuy = "SELECT  sum((quantity*rate)-discount) AS m11,sum(tax) as m6 FROM (saledetail LEFT JOIN sale ON sale.invno=saledetail.invno) where SALE.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & " # and pno1 = " & h_pno1 & " AND SALEDETAIL.BATCHNO = '" & (h_batchno) & "'"
                     ElseIf qtype = 3 Then
