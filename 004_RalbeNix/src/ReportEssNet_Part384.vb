@@ -217,7 +217,7 @@ Partial Public Class ReportEssNet
                                 .MSHFlexGrid1.row = n
                                 .MSHFlexGrid1.col = 5
                                 .MSHFlexGrid1.CellFontBold = True
-                                .MSHFlexGrid1.set_TextMatrix(n, 5, Format(-100, "########0.00"))
+                                .MSHFlexGrid1.set_TextMatrix(n, 5, Format(0, "########0.00"))
                             Else
                                 .MSHFlexGrid1.row = n
                                 .MSHFlexGrid1.col = 5
@@ -235,7 +235,7 @@ Partial Public Class ReportEssNet
                             .MSHFlexGrid1.row = n
                             .MSHFlexGrid1.col = 8
                             .MSHFlexGrid1.CellFontBold = True
-                            .MSHFlexGrid1.set_TextMatrix(n, 8, Format((totalamt / totalcostvalue) * 100, "########0.00"))
+                            .MSHFlexGrid1.set_TextMatrix(n, 8, Format(If(totalcostvalue <> 0, (totalamt / totalcostvalue) * 100, 100), "########0.00"))
                             .MSHFlexGrid1.row = n
                             .MSHFlexGrid1.col = 9
                             .MSHFlexGrid1.CellFontBold = True
@@ -387,7 +387,7 @@ Partial Public Class ReportEssNet
                             ElseIf m_totcost = 0 Then
                                 .MSHFlexGrid1.set_TextMatrix(n, 5, Format(100, "########0.00"))
                             ElseIf m_tocost = 0 Then
-                                .MSHFlexGrid1.set_TextMatrix(n, 5, Format(-100, "########0.00"))
+                                .MSHFlexGrid1.set_TextMatrix(n, 5, Format(0, "########0.00"))
                             End If
                             m_marginvalueafter = m_marginvalueafter + m_perc
                             .MSHFlexGrid1.set_TextMatrix(n, 6, Format(m_taxvalue, "########0.00"))
@@ -456,7 +456,7 @@ Partial Public Class ReportEssNet
                     .MSHFlexGrid1.row = n
                     .MSHFlexGrid1.col = 5
                     .MSHFlexGrid1.CellFontBold = True
-                    .MSHFlexGrid1.set_TextMatrix(n, 5, Format(-100, "########0.00"))
+                    .MSHFlexGrid1.set_TextMatrix(n, 5, Format(0, "########0.00"))
                 Else
                     .MSHFlexGrid1.row = n
                     .MSHFlexGrid1.col = 5
@@ -475,7 +475,7 @@ Partial Public Class ReportEssNet
                 .MSHFlexGrid1.row = n
                 .MSHFlexGrid1.col = 8
                 .MSHFlexGrid1.CellFontBold = True
-                .MSHFlexGrid1.set_TextMatrix(n, 8, Format((totalamt / totalcostvalue) * 100, "########0.00"))
+                .MSHFlexGrid1.set_TextMatrix(n, 8, Format(If(totalcostvalue <> 0, (totalamt / totalcostvalue) * 100, 100), "########0.00"))
                 .MSHFlexGrid1.row = n
                 .MSHFlexGrid1.col = 9
                 .MSHFlexGrid1.CellFontBold = True
@@ -518,7 +518,7 @@ Partial Public Class ReportEssNet
                 .MSHFlexGrid1.Row = n
                 .MSHFlexGrid1.col = 5
                 .MSHFlexGrid1.CellBackColor = Color.Yellow
-                .MSHFlexGrid1.set_TextMatrix(n, 5, Format((Grand_Margin / Grand_batch_cost) * 100, "########0.00"))
+                .MSHFlexGrid1.set_TextMatrix(n, 5, Format(If(Grand_batch_cost <> 0, (Grand_Margin / Grand_batch_cost) * 100, 100), "########0.00"))
                 .MSHFlexGrid1.Row = n
                 .MSHFlexGrid1.col = 6
                 .MSHFlexGrid1.CellBackColor = Color.Yellow
@@ -531,7 +531,7 @@ Partial Public Class ReportEssNet
                 .MSHFlexGrid1.Row = n
                 .MSHFlexGrid1.col = 8
                 .MSHFlexGrid1.CellBackColor = Color.Yellow
-                .MSHFlexGrid1.set_TextMatrix(n, 8, Format((Grand_netmargin / Grand_batch_cost * 100), "########0.00"))
+                .MSHFlexGrid1.set_TextMatrix(n, 8, Format(If(Grand_batch_cost <> 0, Grand_netmargin / Grand_batch_cost * 100, 100), "########0.00"))
                 .MSHFlexGrid1.Row = n
                 .MSHFlexGrid1.col = 9
                 .MSHFlexGrid1.CellBackColor = Color.Yellow
