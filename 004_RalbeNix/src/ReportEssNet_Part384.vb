@@ -190,7 +190,6 @@ Partial Public Class ReportEssNet
                             .MSHFlexGrid1.col = 0
                             .MSHFlexGrid1.CellFontBold = True
                             .MSHFlexGrid1.set_TextMatrix(n, 0, "TOTAL : " & CStr(C))
-                            P = P + C
                             .MSHFlexGrid1.row = n
                             .MSHFlexGrid1.col = 2
                             .MSHFlexGrid1.CellFontBold = True
@@ -247,6 +246,7 @@ Partial Public Class ReportEssNet
                             .MSHFlexGrid1.Rows = .MSHFlexGrid1.Rows + 1
                             n = n + 1
                         End If
+                        P = P + C
                         Grand_value = Grand_value + totalvalue
                         Grand_batch_cost = Grand_batch_cost + totalcostvalue
                         Grand_Margin = Grand_Margin + m_netmarginvalue
@@ -429,7 +429,6 @@ Partial Public Class ReportEssNet
                 .MSHFlexGrid1.col = 0
                 .MSHFlexGrid1.CellFontBold = True
                 .MSHFlexGrid1.set_TextMatrix(n, 0, "TOTAL : " & CStr(C))
-                P = P + C
                 .MSHFlexGrid1.row = n
                 .MSHFlexGrid1.col = 2
                 .MSHFlexGrid1.CellFontBold = True
@@ -488,6 +487,7 @@ Partial Public Class ReportEssNet
                 n = n + 1
             End If
 
+            P = P + C
             Grand_value = Grand_value + totalvalue
             Grand_batch_cost = Grand_batch_cost + totalcostvalue
             Grand_Margin = Grand_Margin + m_netmarginvalue
