@@ -555,7 +555,7 @@ Partial Public Class ReportEssNet
 
                             myform.MSHFlexGrid1.set_TextMatrix(RowCount, 3, Format(sale.Fields("invdate").Value, "dd/MM/yy"))
                             If Not IsDBNull(sale.Fields("lrdate").Value) Then
-                                myform.MSHFlexGrid1.set_TextMatrix(RowCount, 4) = Format(sale.Fields("lrdate").Value, "dd/MM/yy")
+                                myform.MSHFlexGrid1.set_TextMatrix(RowCount, 4, Format(sale.Fields("lrdate").Value, "dd/MM/yy"))
                             End If
                             myform.MSHFlexGrid1.set_TextMatrix(RowCount, 5, Format(sale.Fields("duedate").Value, "dd/MM/yy"))
                             ToTalNoOfDays = 0
@@ -607,7 +607,7 @@ Partial Public Class ReportEssNet
 
                             myform.MSHFlexGrid1.set_TextMatrix(RowCount, 3, Format(transferout.Fields("invdate").Value, "dd/MM/yy"))
                             If Not IsDBNull(transferout.Fields("lrdate").Value) Then
-                                myform.MSHFlexGrid1.set_TextMatrix(RowCount, 4) = Format(transferout.Fields("lrdate").Value, "dd/MM/yy")
+                                myform.MSHFlexGrid1.set_TextMatrix(RowCount, 4, Format(transferout.Fields("lrdate").Value, "dd/MM/yy"))
                             End If
                             If Not IsDBNull(transferout.Fields("duedate").Value) Then
                                 myform.MSHFlexGrid1.set_TextMatrix(RowCount, 5, Format(transferout.Fields("duedate").Value, "dd/MM/yy"))
