@@ -482,7 +482,7 @@ xx:
                         s_rs.Open("select sum(cashdiscount) as cdis from sale WHERE FORMAT(INVDATE,'dd/MM/yy') ='" & rdate & "'", PCn, 3)
                         tcdis = 0
                         If Val(.MSHFlexGrid1.get_TextMatrix(k, ncol - 1)) < 0 Then
-                            tcdis = -Val(.MSHFlexGrid1.get_TextMatrix(k, ncol - 1))
+                            tcdis = Val(.MSHFlexGrid1.get_TextMatrix(k, ncol - 1))
                         Else
                             tcdis = Val(.MSHFlexGrid1.get_TextMatrix(k, ncol - 1))
                         End If
