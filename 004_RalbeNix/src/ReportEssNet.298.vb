@@ -399,7 +399,7 @@ xx:
                     rdate = .MSHFlexGrid1.get_TextMatrix(k, 0)
 
                     If IN_CDT Then
-                        If JK_ReSetProgressbar("Profit Date Wise Report ", "Preparing...", 0, 0, "", -1) Then Exit Function
+                        If JK_ReSetProgressbar("Profit Date Wise Report ", "Preparing...", 0, 0, "", -1) Then JK_CloseProgressbar() : PCn.Close() : Exit Function
                         If pnt_rs.State = 1 Then pnt_rs.Close()
                         sname = "SELECT SUM(CREDIT.GROSS) AS AMT,SUM(CREDIT.AMOUNT) AS AMT1 FROM CREDIT WHERE FORMAT(CREDITDATE,'dd/MM/yy') ='" & rdate & "' "
                         pnt_rs.Open(sname, PCn, 3)
@@ -497,7 +497,7 @@ xx:
 
                 Next
                 If Not EXCOL = 0 Then
-                    If JK_ReSetProgressbar("Profit Date Wise Report ", "Preparing...", 0, 0, "", -1) Then Exit Function
+                    If JK_ReSetProgressbar("Profit Date Wise Report ", "Preparing...", 0, 0, "", -1) Then JK_CloseProgressbar() : PCn.Close() : Exit Function
 
                     k = k + 1
                     If IN_CDT Then
