@@ -569,7 +569,7 @@ Partial Public Class ReportEssNet
                 exSAleTot = 0
 
                 If Val(myform.MSHFlexGrid1.get_TextMatrix(rowind1, d9 - 1)) < 0 Then
-                    exSAleTot = -(Val(myform.MSHFlexGrid1.get_TextMatrix(rowind1, d9 - 1)))
+                    exSAleTot = Val(myform.MSHFlexGrid1.get_TextMatrix(rowind1, d9 - 1))
                 Else
                     exSAleTot = Val(myform.MSHFlexGrid1.get_TextMatrix(rowind1, d9 - 1))
                 End If
