@@ -219,30 +219,7 @@ Partial Public Class ReportEssNet
 
 
                             If T1 > 1 Then
-                                .MSHFlexGrid1.Row = RowCount
-                                .MSHFlexGrid1.Col = 0
-                                .MSHFlexGrid1.Cellfontbold = True
-                                .MSHFlexGrid1.set_TextMatrix(RowCount, 0, "HQtr TOTAL : ")
-                                .MSHFlexGrid1.Row = RowCount
-                                .MSHFlexGrid1.Col = 5
-                                .MSHFlexGrid1.Cellfontbold = True
-                                .MSHFlexGrid1.set_TextMatrix(RowCount, 5, Format(Val(St), "########0.00"))
-                                .MSHFlexGrid1.Row = RowCount
-                                .MSHFlexGrid1.Col = 6
-                                .MSHFlexGrid1.Cellfontbold = True
-                                .MSHFlexGrid1.set_TextMatrix(RowCount, 6, Format(Val(Cashval), "########0.00"))
-                                .MSHFlexGrid1.Row = RowCount
-                                .MSHFlexGrid1.Col = 7
-                                .MSHFlexGrid1.Cellfontbold = True
-                                .MSHFlexGrid1.set_TextMatrix(RowCount, 7, Format(Val(echbarval), "########0.00"))
-                                .MSHFlexGrid1.Row = RowCount
-                                .MSHFlexGrid1.Col = 8
-                                .MSHFlexGrid1.Cellfontbold = True
-                                .MSHFlexGrid1.set_TextMatrix(RowCount, 8, Format(Val(DraftVal), "########0.00"))
-                                .MSHFlexGrid1.Row = RowCount
-                                .MSHFlexGrid1.Col = 9
-                                .MSHFlexGrid1.Cellfontbold = True
-                                .MSHFlexGrid1.set_TextMatrix(RowCount, 9, Format(Val(ECSVal), "########0.00"))
+                                MR_StateCollectionHQtrTotal(.MSHFlexGrid1, RowCount, St, Cashval, echbarval, DraftVal, ECSVal)
                                 RowCount = CInt(.MSHFlexGrid1.Rows)
                                 .MSHFlexGrid1.Rows = RowCount + 1
 
@@ -468,30 +445,7 @@ Partial Public Class ReportEssNet
                     If T1 > 1 Then
                         RowCount = CInt(.MSHFlexGrid1.Rows)
                         .MSHFlexGrid1.Rows = RowCount + 1
-                        .MSHFlexGrid1.Row = RowCount
-                        .MSHFlexGrid1.Col = 0
-                        .MSHFlexGrid1.Cellfontbold = True
-                        .MSHFlexGrid1.set_TextMatrix(RowCount, 0, "HQtr TOTAL : ")
-                        .MSHFlexGrid1.Row = RowCount
-                        .MSHFlexGrid1.Col = 5
-                        .MSHFlexGrid1.Cellfontbold = True
-                        .MSHFlexGrid1.set_TextMatrix(RowCount, 5, Format(Val(St), "########0.00"))
-                        .MSHFlexGrid1.Row = RowCount
-                        .MSHFlexGrid1.Col = 6
-                        .MSHFlexGrid1.Cellfontbold = True
-                        .MSHFlexGrid1.set_TextMatrix(RowCount, 6, Format(Val(Cashval), "########0.00"))
-                        .MSHFlexGrid1.Row = RowCount
-                        .MSHFlexGrid1.Col = 7
-                        .MSHFlexGrid1.Cellfontbold = True
-                        .MSHFlexGrid1.set_TextMatrix(RowCount, 7, Format(Val(echbarval), "########0.00"))
-                        .MSHFlexGrid1.Row = RowCount
-                        .MSHFlexGrid1.Col = 8
-                        .MSHFlexGrid1.Cellfontbold = True
-                        .MSHFlexGrid1.set_TextMatrix(RowCount, 8, Format(Val(DraftVal), "########0.00"))
-                        .MSHFlexGrid1.Row = RowCount
-                        .MSHFlexGrid1.Col = 9
-                        .MSHFlexGrid1.Cellfontbold = True
-                        .MSHFlexGrid1.set_TextMatrix(RowCount, 9, Format(Val(ECSVal), "########0.00"))
+                        MR_StateCollectionHQtrTotal(.MSHFlexGrid1, RowCount, St, Cashval, echbarval, DraftVal, ECSVal)
                     End If
 
                     If H1 > 1 Then
@@ -603,6 +557,23 @@ Partial Public Class ReportEssNet
 
         GC.Collect()
 
+    End Sub
+
+    ''' <summary>
+    ''' Writes an HQtr's total row RowCount in bold: its AMT, CASH, CHEQUE, DRAFT and E C S totals.
+    ''' </summary>
+    Private Sub MR_StateCollectionHQtrTotal(ByVal grid As Object, ByVal RowCount As Integer, ByVal St As Double, ByVal Cashval As Double, ByVal echbarval As Double, ByVal DraftVal As Double, ByVal ECSVal As Double)
+        grid.Row = RowCount
+        grid.Col = 0
+        grid.Cellfontbold = True
+        grid.set_TextMatrix(RowCount, 0, "HQtr TOTAL : ")
+        Dim v() As Double = {St, Cashval, echbarval, DraftVal, ECSVal}
+        For c As Integer = 5 To 9
+            grid.Row = RowCount
+            grid.Col = c
+            grid.Cellfontbold = True
+            grid.set_TextMatrix(RowCount, c, Format(v(c - 5), "########0.00"))
+        Next
     End Sub
 
 End Class
