@@ -25,7 +25,7 @@ Public Class Issue53GstReportTests
                                     For i As Integer = 1 To g.Rows - 1 : g.set_TextMatrix(i, 1, ticks(n)(i - 1)) : Next
                                 End If
                                 n += 1
-                                CType(Modal.Ctl(x, "Command1"), Button).PerformClick()
+                                Accept(x)
                             End Sub
         tm.Start()
         CallByName(New RalbeNix.ReportEssNet, entry, CallType.Method, f, t.Con.ConnectionString, True, New Date(2026, 12, 1), New Date(2026, 12, 31), 0, New Object(100, 20) {}, "op")

@@ -16,21 +16,8 @@ Public Class Issue55BillProductTests
 
     ''' <summary>Runs the entry as the menu does, each selection dialog answered in turn (accepted when no answer is given).</summary>
     Private Sub Run(entry As String, ParamArray answers() As Action(Of Form))
-        Dim tm As New Timer With {.Interval = 50}, n As Integer = 0
-        AddHandler tm.Tick, Sub()
-                                Dim x = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(d) d.Name = "SK_FrmCusparty" AndAlso d.Visible)
-                                If x Is Nothing Then Exit Sub
-                                If n < answers.Length Then answers(n)(x) Else Accept(x)
-                                n += 1
-                            End Sub
-        tm.Start()
-        CallByName(New RalbeNix.ReportEssNet, entry, CallType.Method, f, t.Con.ConnectionString, True, New Date(2026, 12, 1), New Date(2026, 12, 31), 0, New Object(100, 20) {}, "op")
-        tm.Stop()
+        ReportWindow.Run(f, t.Con.ConnectionString, entry, answers)
         f.Show()
-    End Sub
-
-    Private Shared Sub Accept(x As Form)
-        CType(Modal.Ctl(x, "Command1"), Button).PerformClick()
     End Sub
 
     ''' <summary>Ticks the given rows of the dialog's first and second grids and, if asked, its Check1; then OK.</summary>

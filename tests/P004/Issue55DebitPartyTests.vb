@@ -19,7 +19,7 @@ Public Class Issue55DebitPartyTests
                                 If x Is Nothing Then Exit Sub
                                 If n < answers.Length Then answers(n)(x)
                                 n += 1
-                                CType(Modal.Ctl(x, "Command1"), Button).PerformClick()
+                                Accept(x)
                             End Sub
         tm.Start()
         CallByName(New RalbeNix.ReportEssNet, entry, CallType.Method, f, t.Con.ConnectionString, True, New Date(2026, 12, 1), New Date(2026, 12, 31), 0, New Object(100, 20) {}, "op")

@@ -33,10 +33,6 @@ Public Class Issue55MonthlyShortListTests
         Return ReportWindow.Shown(f)
     End Function
 
-    Private Shared Sub Accept(x As Form)
-        CType(Modal.Ctl(x, "Command1"), Button).PerformClick()
-    End Sub
-
     Private Function Head() As String
         Head = ""
         For j As Integer = 0 To f.MSHFlexGrid1.Cols - 1

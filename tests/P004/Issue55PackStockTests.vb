@@ -32,10 +32,6 @@ Public Class Issue55PackStockTests
         tm.Stop()
     End Function
 
-    Private Shared Sub Accept(x As Form)
-        CType(Modal.Ctl(x, "Command1"), Button).PerformClick()
-    End Sub
-
     Private Shared Function Grid(d As Form, n As Integer) As AxMSHierarchicalFlexGridLib.AxMSHFlexGrid
         Return Modal.Ctl(d, "MSHFlexGrid" & n)
     End Function

@@ -34,10 +34,6 @@ Public Class Issue55ProfitChallanTests
         Return ReportWindow.Shown(f)
     End Function
 
-    Private Shared Sub Accept(x As Form)
-        CType(Modal.Ctl(x, "Command1"), Button).PerformClick()
-    End Sub
-
     Private Sub Exec(ParamArray sql() As String)
         For Each s As String In sql
             t.Con.Execute(s)

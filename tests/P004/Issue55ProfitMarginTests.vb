@@ -25,7 +25,7 @@ Public Class Issue55ProfitMarginTests
                                         Next
                                     Next
                                 End If
-                                CType(Modal.Ctl(x, "Command1"), Button).PerformClick()
+                                Accept(x)
                                 n += 1
                             End Sub
         tm.Start()

@@ -34,7 +34,7 @@ Public Class Issue55TaxColumnTests
                                     ElseIf d.Name = "SK_FrmCusparty" Then
                                         n += 1
                                         If n <= answers.Length Then answers(n - 1)(d)
-                                        CType(Modal.Ctl(d, "Command1"), Button).PerformClick()
+                                        Accept(d)
                                     ElseIf d.GetType().Name = "MessageBoxForm" Then
                                         said.Add(CStr(d.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(d)))
                                         d.DialogResult = DialogResult.OK

@@ -22,22 +22,9 @@ Public Class ReportMenuTests
 
     ''' <summary>Runs the entry as the menu does, each selection dialog answered in turn (accepted when no answer is given).</summary>
     Private Function Run(entry As String, ParamArray answers() As Action(Of Form)) As Object
-        Dim tm As New Timer With {.Interval = 50}, n As Integer = 0
-        AddHandler tm.Tick, Sub()
-                                Dim x = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(d) d.Name = "SK_FrmCusparty" AndAlso d.Visible)
-                                If x Is Nothing Then Exit Sub
-                                If n < answers.Length Then answers(n)(x) Else Accept(x)
-                                n += 1
-                            End Sub
-        tm.Start()
-        Run = CallByName(New RalbeNix.ReportEssNet, entry, CallType.Method, f, t.Con.ConnectionString, True, New Date(2026, 12, 1), New Date(2026, 12, 31), 0, New Object(100, 20) {}, "op")
-        tm.Stop()
+        Run = ReportWindow.Run(f, t.Con.ConnectionString, entry, answers)
         f.Show()
     End Function
-
-    Private Shared Sub Accept(x As Form)
-        CType(Modal.Ctl(x, "Command1"), Button).PerformClick()
-    End Sub
 
     Private Function Cell(row As Integer, col As Integer) As String
         Return f.MSHFlexGrid1.get_TextMatrix(row, col)

@@ -10,4 +10,23 @@ Public Module ReportWindow
             Shown &= vbLf
         Next
     End Function
+
+    ''' <summary>Runs the entry as the Reports menu does into the window f, over December 2026, each selection dialog answered in turn (accepted when no answer is given).</summary>
+    Public Function Run(f As Object, connection As String, entry As String, ParamArray answers() As Action(Of Form)) As Object
+        Dim tm As New Timer With {.Interval = 50}, n As Integer = 0
+        AddHandler tm.Tick, Sub()
+                                Dim x = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(d) d.Name = "SK_FrmCusparty" AndAlso d.Visible)
+                                If x Is Nothing Then Exit Sub
+                                If n < answers.Length Then answers(n)(x) Else Accept(x)
+                                n += 1
+                            End Sub
+        tm.Start()
+        Run = CallByName(New RalbeNix.ReportEssNet, entry, CallType.Method, f, connection, True, New Date(2026, 12, 1), New Date(2026, 12, 31), 0, New Object(100, 20) {}, "op")
+        tm.Stop()
+    End Function
+
+    ''' <summary>Accepts a selection dialog (its OK button).</summary>
+    Public Sub Accept(x As Form)
+        CType(Modal.Ctl(x, "Command1"), Button).PerformClick()
+    End Sub
 End Module
