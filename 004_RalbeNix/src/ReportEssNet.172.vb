@@ -152,7 +152,7 @@ Partial Public Class ReportEssNet
 
                             If aa >= 2 Then
                                 ' total
-                                MR_CollectionCompanyTotal(.MSHFlexGrid1, vrow, vgross, vpaid, vout)
+                                MR_BoldTotalRow(.MSHFlexGrid1, vrow, "TOTAL : ", 4, vgross, vpaid, vout)
                                 vrow = .MSHFlexGrid1.Rows
                                 .MSHFlexGrid1.Rows = vrow + 1
                                 aa = 0
@@ -217,7 +217,7 @@ Partial Public Class ReportEssNet
                     ' total
                     vrow = .MSHFlexGrid1.Rows
                     .MSHFlexGrid1.Rows = vrow + 1
-                    MR_CollectionCompanyTotal(.MSHFlexGrid1, vrow, vgross, vpaid, vout)
+                    MR_BoldTotalRow(.MSHFlexGrid1, vrow, "TOTAL : ", 4, vgross, vpaid, vout)
                 End If
 
             End If
@@ -282,19 +282,19 @@ Partial Public Class ReportEssNet
     End Sub
 
     ''' <summary>
-    ''' Writes a company's TOTAL row vrow in bold: its gross, paid and outstanding totals.
+    ''' Writes a bold total row: label in column 0 and the values, formatted to 2 decimals, from
+    ''' column firstCol on.
     ''' </summary>
-    Private Sub MR_CollectionCompanyTotal(ByVal grid As Object, ByVal vrow As Integer, ByVal vgross As Double, ByVal vpaid As Double, ByVal vout As Double)
-        grid.Row = vrow
+    Private Sub MR_BoldTotalRow(ByVal grid As Object, ByVal row As Integer, ByVal label As String, ByVal firstCol As Integer, ByVal ParamArray values() As Double)
+        grid.Row = row
         grid.Col = 0
         grid.Cellfontbold = True
-        grid.set_TextMatrix(vrow, 0, "TOTAL : ")
-        Dim v() As Double = {vgross, vpaid, vout}
-        For c As Integer = 4 To 6
-            grid.Row = vrow
+        grid.set_TextMatrix(row, 0, label)
+        For c As Integer = firstCol To firstCol + values.Length - 1
+            grid.Row = row
             grid.Col = c
             grid.Cellfontbold = True
-            grid.set_TextMatrix(vrow, c, Format(v(c - 4), "########0.00"))
+            grid.set_TextMatrix(row, c, Format(values(c - firstCol), "########0.00"))
         Next
     End Sub
 

@@ -219,7 +219,7 @@ Partial Public Class ReportEssNet
 
 
                             If T1 > 1 Then
-                                MR_StateCollectionHQtrTotal(.MSHFlexGrid1, RowCount, St, Cashval, echbarval, DraftVal, ECSVal)
+                                MR_BoldTotalRow(.MSHFlexGrid1, RowCount, "HQtr TOTAL : ", 5, St, Cashval, echbarval, DraftVal, ECSVal)
                                 RowCount = CInt(.MSHFlexGrid1.Rows)
                                 .MSHFlexGrid1.Rows = RowCount + 1
 
@@ -445,7 +445,7 @@ Partial Public Class ReportEssNet
                     If T1 > 1 Then
                         RowCount = CInt(.MSHFlexGrid1.Rows)
                         .MSHFlexGrid1.Rows = RowCount + 1
-                        MR_StateCollectionHQtrTotal(.MSHFlexGrid1, RowCount, St, Cashval, echbarval, DraftVal, ECSVal)
+                        MR_BoldTotalRow(.MSHFlexGrid1, RowCount, "HQtr TOTAL : ", 5, St, Cashval, echbarval, DraftVal, ECSVal)
                     End If
 
                     If H1 > 1 Then
@@ -557,23 +557,6 @@ Partial Public Class ReportEssNet
 
         GC.Collect()
 
-    End Sub
-
-    ''' <summary>
-    ''' Writes an HQtr's total row RowCount in bold: its AMT, CASH, CHEQUE, DRAFT and E C S totals.
-    ''' </summary>
-    Private Sub MR_StateCollectionHQtrTotal(ByVal grid As Object, ByVal RowCount As Integer, ByVal St As Double, ByVal Cashval As Double, ByVal echbarval As Double, ByVal DraftVal As Double, ByVal ECSVal As Double)
-        grid.Row = RowCount
-        grid.Col = 0
-        grid.Cellfontbold = True
-        grid.set_TextMatrix(RowCount, 0, "HQtr TOTAL : ")
-        Dim v() As Double = {St, Cashval, echbarval, DraftVal, ECSVal}
-        For c As Integer = 5 To 9
-            grid.Row = RowCount
-            grid.Col = c
-            grid.Cellfontbold = True
-            grid.set_TextMatrix(RowCount, c, Format(v(c - 5), "########0.00"))
-        Next
     End Sub
 
 End Class
