@@ -402,25 +402,22 @@ Partial Public Class ReportEssNet
                 myform.MSHFlexGrid1.set_ColAlignmentFixed(pt_col + 1, 7)
             End If
             Dim stuffstr As String
-            Dim tcnt1 As Double, tcnt2 As Double, tcnt3 As Double, tcnt4 As Double, tcost As Double, tfret As Double
+            Dim tcnt2 As Double, tcnt4 As Double, tcost As Double, tfret As Double
             stuffstr = String.Empty
-            tcnt1 = 0
             tcnt2 = 0
-            tcnt3 = 0
             tcnt4 = 0
             tcost = 0
             tfret = 0
             Dim mdt1 As New DataTable
             Dim mstr As String, mstr2 As String
             Dim m_rate As Double, m_rate2 As Double, m_rate3 As Double
-            Dim m_rate4 As Double, m_rate6 As Double
+            Dim m_rate6 As Double
 
             mstr = ""
             mstr2 = CStr(0)
             m_rate = 0
             m_rate2 = 0
             m_rate3 = 0
-            m_rate4 = 0
             m_rate6 = 0
 
 
@@ -453,13 +450,6 @@ Partial Public Class ReportEssNet
                     End If
                     tfret = tfret + Val(myform.MSHFlexGrid1.get_TextMatrix(j + 1, m_rate6))
                     tcnt2 = tcnt2 + Val(myform.MSHFlexGrid1.get_TextMatrix(j + 1, m_rate)) ' Sale Value
-                    mstr2 = myform.MSHFlexGrid1.get_TextMatrix(j + 1, m_rate2) ' Margin % 
-                    If mstr2 <> "" Then
-                        m_rate4 = Val(mstr2)
-                        tcnt1 = tcnt1 + 1
-                        tcnt3 = tcnt3 + (m_rate4 - tcnt3) / tcnt1
-
-                    End If
                     tcnt4 = tcnt4 + Val(myform.MSHFlexGrid1.get_TextMatrix(j + 1, m_rate3)) ' Margin (WD)
                 Next
             End If
