@@ -41,6 +41,7 @@ Partial Public Class ReportEssNet
             RsCompany = New ADODB.Recordset
             tit = "SELECT yearfrom, yearto,prefix From company"
             RsCompany.Open(tit, SK_dbconn, 3, -1)
+            cbstrdt = RsCompany.Fields("yearfrom").Value
             ' A missing date, or one holding only midnight, makes the company's yearfrom and
             ' yearto the default range.
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
@@ -49,8 +50,7 @@ Partial Public Class ReportEssNet
                 cdt2 = RsCompany.Fields("yearto").Value
                 cdt1.AddDays(+1)
 
-                ' cbstrdt is set only here. On every other path it keeps the default Date value,
-                ' and that value is still stored and passed on.
+                ' cbstrdt holds the company's yearfrom as the year-start date.
                 cbstrdt = RsCompany.Fields("yearfrom").Value
                 cdt1.AddDays(-1)
             Else
@@ -62,14 +62,20 @@ Partial Public Class ReportEssNet
             ' A dialog result of 5 ends the function before any selection form opens.
             If Not Sk_CallDateDialog(constring, 0) = 5 Then
             Else
+                SK_dbconn.Close()
                 Exit Function
             End If
 
         Else
             'used common dates of universal reports
+            RsCompany = New ADODB.Recordset
+            RsCompany.Open("SELECT yearfrom From company", SK_dbconn, 3, -1)
+            cbstrdt = RsCompany.Fields("yearfrom").Value
+            RsCompany.Close()
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 If Not Sk_CallDateDialog(constring, 0) = 5 Then
                 Else
+                    SK_dbconn.Close()
                     Exit Function
                 End If
             Else
@@ -105,6 +111,7 @@ Partial Public Class ReportEssNet
                     SK_dbconn, "", 0, 0, 0, 0, 0, 0, 0, True, formtitle, "", "", False)
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            SK_dbconn.Close()
             Exit Function
         Else
         End If
@@ -127,6 +134,7 @@ Partial Public Class ReportEssNet
 
         ' A single row is the header alone, which means there are no companies to choose from.
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+            SK_dbconn.Close()
             Exit Function
         End If
 
@@ -200,6 +208,7 @@ Partial Public Class ReportEssNet
                                 Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, formtitle, "", "", False)
 
                 If SK_FrmCusparty.cbCheckReject.Checked = True Then
+                    SK_dbconn.Close()
                     Exit Function
                 End If
 
@@ -233,6 +242,7 @@ Partial Public Class ReportEssNet
                 ' At least one salesman must be checked, otherwise the report does not run.
                 If stempman = "" Then
                     MsgBox("No SalesMan", MsgBoxStyle.Information)
+                    SK_dbconn.Close()
                     Exit Function
                 End If
             End If
