@@ -147,6 +147,8 @@ Partial Public Class ReportEssNet
                             setPrgressBar = pmsSetProcess("Please Wait !!! Preparing Report.....", pringForm)
                         Else
                             If pmsProcessStatus(setPrgressBar, "") Then
+                                rec.Close()
+                                pms_cn.Close()
                                 Exit Function
                             End If
                         End If
@@ -260,7 +262,7 @@ Partial Public Class ReportEssNet
                 End If
                 rec = Nothing
             End If
-            If Not pcount = 1 Then
+            If Not pcount = 1 AndAlso MyFrequency > 0 Then
                 total_cost = 0
                 If qtype = 2 Then
                     selQuery = "SELECT saledetail.QUANTITY, SALEDETAIL.FREEQUANTITY, stock.netrate , saledetail.recpos FROM ((((saledetail LEFT JOIN sale ON sale.invno=saledetail.invno) LEFT JOIN stock ON (stock.PNO1=SALEDETAIL.PNO1 and saledetail.batchno=stock.batchno))LEFT JOIN product ON product.pno1=saledetail.pno1 )LEFT JOIN party ON party.pcode=product.company) where party.pname = '" & Replace(pitmname, "'", "''") & "' AND SALE.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & " # "
@@ -278,7 +280,13 @@ Partial Public Class ReportEssNet
                 If rec1.RecordCount > 0 Then
                     rec1.MoveFirst()
                     Do While Not rec1.EOF
-                        total_cost = total_cost + (rec1!quantity + rec1!freequantity) * rec1!netrate
+                        pfqty = 0
+                        pfree = 0
+                        pnetrate = 0
+                        If Not IsDBNull(rec1!quantity) Then pfqty = rec1!quantity
+                        If Not IsDBNull(rec1!freequantity) Then pfree = rec1!freequantity
+                        If Not IsDBNull(rec1!netrate) Then pnetrate = rec1!netrate
+                        total_cost = total_cost + (pfqty + pfree) * pnetrate
                         rec1.MoveNext()
                     Loop
                 End If
@@ -298,7 +306,9 @@ Partial Public Class ReportEssNet
                 .MSHFlexGrid1.set_TextMatrix(yline, 3, Format(total_margin, "########0.00"))
                 total_marginCV = total_marginCV + total_margin
                 total_margin_percent = 0
-                total_margin_percent = total_margin / total_cost * 100
+                If total_cost > 0 Then
+                    total_margin_percent = total_margin / total_cost * 100
+                End If
                 .MSHFlexGrid1.set_TextMatrix(yline, 4, Format(total_margin_percent, "########0.00"))
                 total_marginCP = total_marginCP + total_margin_percent
                 .MSHFlexGrid1.set_TextMatrix(yline, 5, Format(total_tax, "########0.00"))
@@ -346,7 +356,7 @@ Partial Public Class ReportEssNet
             .MSHFlexGrid1.Row = yline
             .MSHFlexGrid1.Col = 4
             .MSHFlexGrid1.CellBackColor = Color.Yellow
-            .MSHFlexGrid1.set_TextMatrix(yline, 4, Format(total_marginCV / total_cvalue * 100, "########0.00"))
+            .MSHFlexGrid1.set_TextMatrix(yline, 4, Format(If(total_cvalue <> 0, total_marginCV / total_cvalue * 100, 0), "########0.00"))
             .MSHFlexGrid1.Row = yline
             .MSHFlexGrid1.Col = 5
             .MSHFlexGrid1.CellBackColor = Color.Yellow
@@ -358,7 +368,7 @@ Partial Public Class ReportEssNet
             .MSHFlexGrid1.Row = yline
             .MSHFlexGrid1.Col = 7
             .MSHFlexGrid1.CellBackColor = Color.Yellow
-            .MSHFlexGrid1.set_TextMatrix(yline, 7, Format(total_marginSV / total_cvalue * 100, "########0.00"))
+            .MSHFlexGrid1.set_TextMatrix(yline, 7, Format(If(total_cvalue <> 0, total_marginSV / total_cvalue * 100, 0), "########0.00"))
             .MSHFlexGrid1.Row = yline
             .MSHFlexGrid1.Col = 8
             .MSHFlexGrid1.CellBackColor = Color.Yellow
@@ -409,13 +419,21 @@ Partial Public Class ReportEssNet
                     rec = Nothing
                 End If
                 strSQL = "SELECT  SALE.INVDATE FROM (SALE INNER JOIN SALEDETAIL ON SALEDETAIL.INVNO=SALE.INVNO) INNER JOIN PRODUCT ON PRODUCT.PNO1=SALEDETAIL.PNO1 WHERE SALE.INVDATE between # " & p_Dt1 & "# and # " & p_Dt2 & "# AND PRODUCT.COMPANY IN (" & p_tprod & ")"
+                If pInvnos = "" Then
+                    pInvnos = "''"
+                End If
                 Dim gcnt1 As Integer = (.MSHFlexGrid1.Rows - 4)
                 pr_count1 = 1
 
                 Do While pr_count1 <= gcnt1
                     pdate = .MSHFlexGrid1.get_TextMatrix(pr_count1, 0)
-                    selQuery = "SELECT SUM(CREDIT.GROSS) AS AMT,SUM(CREDIT.AMOUNT) AS AMT1 FROM ((creditdetail LEFT JOIN credit ON credit.creditno=creditdetail.creditno) left join product on product.pno1=creditdetail.pno1) left join party on party.pcode=product.company" & _
-                        "  where CREDITDETAIL.RETINVNO IN(" & pInvnos & ") and CREDIT.CREDITDATE between # " & p_Dt1 & "# and # " & p_Dt2 & "# AND party.pname ='" & Replace(pdate, "'", "''") & "' "
+                    selQuery = "SELECT SUM(CREDIT.GROSS) AS AMT,SUM(CREDIT.AMOUNT) AS AMT1 FROM credit WHERE credit.creditno IN (SELECT creditdetail.creditno FROM (creditdetail left join product on product.pno1=creditdetail.pno1) left join party on party.pcode=product.company" & _
+                        "  where CREDITDETAIL.RETINVNO IN(" & pInvnos & ") AND party.pname ='" & Replace(pdate, "'", "''") & "') and CREDIT.CREDITDATE between # " & p_Dt1 & "# and # " & p_Dt2 & "# "
+                    If Not IsNothing(rec) Then
+                        If rec.State = 1 Then
+                            rec.Close()
+                        End If
+                    End If
                     rec = Nothing
                     rec = New ADODB.Recordset
                     rec.Open(selQuery, pms_cn, 3)
@@ -429,6 +447,9 @@ Partial Public Class ReportEssNet
                         selQuery = "SELECT SUM(((creditdetail.quantity+creditdetail.quantityfree)*creditdetail.rate1)+creditdetail.taxamount-creditdetail.discount) AS AMT FROM ((creditdetail LEFT JOIN credit ON credit.creditno=creditdetail.creditno) left join product on product.pno1=creditdetail.pno1) left join party on party.pcode=product.company WHERE CREDITDETAIL.RETINVNO IN(" & pInvnos & ")  AND CREDIT.CREDITDATE between # " & p_Dt1 & "# and # " & p_Dt2 & "# AND party.pname ='" & Replace(pdate, "'", "''") & "' AND creditdetail.STATUS<>'P'"
                     Else
                         selQuery = "SELECT SUM(((creditdetail.quantity+creditdetail.quantityfree)*creditdetail.rate1)-creditdetail.discount) AS AMT FROM ((creditdetail LEFT JOIN credit ON credit.creditno=creditdetail.creditno) left join product on product.pno1=creditdetail.pno1) left join party on party.pcode=product.company WHERE CREDITDETAIL.RETINVNO IN(" & pInvnos & ") AND CREDIT.CREDITDATE between # " & p_Dt1 & "# and # " & p_Dt2 & "# AND party.pname ='" & Replace(pdate, "'", "''") & "' AND creditdetail.STATUS<>'P'"
+                    End If
+                    If rec.State = 1 Then
+                        rec.Close()
                     End If
                     rec = Nothing
                     rec = New ADODB.Recordset
