@@ -109,6 +109,7 @@ Partial Public Class ReportEssNet
 
             ' A dialog result of 5 ends the function, and the caller receives Nothing.
             If res2 = 5 Then
+                myconn.Close()
                 Exit Function
             End If
 
@@ -118,6 +119,7 @@ Partial Public Class ReportEssNet
                 Dim res2 As Integer
                 res2 = SK_ModGlobal.Sk_CallDateDialog(constring, 0)
                 If res2 = 5 Then
+                    myconn.Close()
                     Exit Function
                 End If
             End If
@@ -176,6 +178,7 @@ Partial Public Class ReportEssNet
 
             ' A grid with one row has only its header, so there is nothing to choose.
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                myconn.Close()
                 Exit Function
             End If
 
@@ -196,6 +199,7 @@ Partial Public Class ReportEssNet
             selcount = 0
 
             If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+                myconn.Close()
                 Exit Function
             End If
 
@@ -282,6 +286,8 @@ Partial Public Class ReportEssNet
             Return retval11
 
         End If
+
+        myconn.Close()
 
         Exit Function
 
