@@ -148,6 +148,8 @@ Partial Public Class ReportEssNet
                         ElseIf pmsUseFastMode = False OrElse Val(xlrow) Mod 25 = 0 OrElse Val(xlrow) = Val(RRS2.RecordCount) Then
                             If pmsProcessStatus(pnp, ptitle) = True Then
                                 If pmsUseFastMode Then .MSHFlexGrid1.Redraw = True
+                                If RRS2.State = 1 Then RRS2.Close()
+                                scn.Close()
                                 Exit Sub
                             End If
                         End If
@@ -405,7 +407,7 @@ Partial Public Class ReportEssNet
                         .MSHFlexGrid1.TextMatrix(L, 0) = "DUMP STOCK VALUE (SIX MONTH)"
                         RRS1 = Nothing
                         RRS1 = New ADODB.Recordset
-                        RRS1.Open("Select Sum(Stock.Quantity * Stock.netrate) As Svalue From Stock,Product Where Stock.Pno1 = Product.Pno1 And Product.Company = (" & Val(PCODEIS) & ") And iif((" & SQLQUERY1 & ")<>null,(" & SQLQUERY1 & "),0) = (0) And iif((" & SQLQUERY32 & ")<>null,(" & SQLQUERY32 & "),0) = (0)", scn, 3, -1)
+                        RRS1.Open("Select Sum(Stock.Quantity * Stock.netrate) As Svalue From Stock,Product Where Stock.Pno1 = Product.Pno1 And Product.Company = (" & Val(PCODEIS) & ") And iif(IsNull((" & SQLQUERY1 & ")),0,(" & SQLQUERY1 & ")) = (0) And iif(IsNull((" & SQLQUERY32 & ")),0,(" & SQLQUERY32 & ")) = (0)", scn, 3, -1)
                         If IsDBNull(RRS1.Fields("Svalue").Value) = False Then
                             .MSHFlexGrid1.TextMatrix(L, 8) = Format(RRS1.Fields("Svalue").Value, "########0.00")
                         Else
@@ -433,7 +435,7 @@ Partial Public Class ReportEssNet
                         .MSHFlexGrid1.TextMatrix(L, 0) = "DUMP STOCK VALUE (THREE MONTH)"
                         RRS1 = Nothing
                         RRS1 = New ADODB.Recordset
-                        RRS1.Open("Select Sum(Stock.Quantity * Stock.netrate) As Svalue From Stock,Product Where Stock.Pno1 = Product.Pno1 And Product.Company = (" & Val(PCODEIS) & ") And iif((" & SQLQUERY1 & ")<>null,(" & SQLQUERY1 & "),0) = (0) And iif((" & SQLQUERY32 & ")<>null,(" & SQLQUERY32 & "),0) = (0)", scn, 3, -1)
+                        RRS1.Open("Select Sum(Stock.Quantity * Stock.netrate) As Svalue From Stock,Product Where Stock.Pno1 = Product.Pno1 And Product.Company = (" & Val(PCODEIS) & ") And iif(IsNull((" & SQLQUERY1 & ")),0,(" & SQLQUERY1 & ")) = (0) And iif(IsNull((" & SQLQUERY32 & ")),0,(" & SQLQUERY32 & ")) = (0)", scn, 3, -1)
                         If IsDBNull(RRS1.Fields("Svalue").Value) = False Then
                             .MSHFlexGrid1.TextMatrix(L, 8) = Format(RRS1.Fields("Svalue").Value, "########0.00")
                         Else
@@ -568,7 +570,7 @@ Partial Public Class ReportEssNet
             End If
             If pmsUseFastMode Then .MSHFlexGrid1.Redraw = True
             If pmsUseFastMode Then .MSHFlexGrid1.Redraw = True
-            If pmsUseFastMode = False Then pmsCloseProcess(pnp)
+            If pmsUseFastMode = False OrElse letterformat = 0 Then pmsCloseProcess(pnp)
             ' Only the first 200 characters of the caption are logged.
             WriteUserlog(.Text, Mid(.Label3.Text, 1, 200), constring, LoginOperator)
         End With
