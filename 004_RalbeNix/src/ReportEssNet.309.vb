@@ -13,6 +13,7 @@ Partial Public Class ReportEssNet
         myform.mshflexgrid1.rows = 0
         myform.mshflexgrid1.set_cols(0)
         cn.Open(constring)
+        If cn.State <> 1 Then Exit Function
 
 
         cdt1 = cddt1
@@ -22,6 +23,7 @@ Partial Public Class ReportEssNet
 
             cb = "SELECT yearfrom, yearto,prefix From company"
             cm1.Open(cb, cn, 3, -1)
+            If cm1.State <> 1 Then cn.Close() : Exit Function
             ' A time-only value of midnight counts as no date given, and the company's financial
             ' year is used instead.
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or (Not IsDate(cdt2) Or cdt2 = "12:00:00 AM") Then
@@ -74,9 +76,10 @@ Partial Public Class ReportEssNet
                         "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, True, "Select The Range", "", "", False)
         '***************Item****************
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
-
+            SK_FrmCusparty.Close()
+            cn.Close()
         Else
-            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then SK_FrmCusparty.Close() : cn.Close() : Exit Function
             ' Rows 1 and 2 are the two types listed in cb. Both ticked or both unticked gives 3,
             ' only the first gives 1, and only the second gives 2.
             If SK_FrmCusparty.MSHFlexGrid1.TextMatrix(1, 1) = 1 And SK_FrmCusparty.MSHFlexGrid1.TextMatrix(2, 1) = 1 Or SK_FrmCusparty.MSHFlexGrid1.TextMatrix(1, 1) = 0 And SK_FrmCusparty.MSHFlexGrid1.TextMatrix(2, 1) = 0 Then
@@ -91,7 +94,7 @@ Partial Public Class ReportEssNet
                 End If
             End If
             i = 0
-            If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then SK_FrmCusparty.Close() : cn.Close() : Exit Function
             ' Builds a comma-separated list from column 3 of the ticked rows. For example, ticking
             ' codes A1 and B2 gives "A1,B2".
             For r = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
