@@ -128,6 +128,8 @@ Partial Public Class ReportEssNet
                         ' When this returns True the method leaves at once. Rows already added
                         ' stay in the grid, and the grid setup and log at the end are not reached.
                         If pmsProcessStatus(procid, rsname) = True Then
+                            rs2.Close()
+                            conn.Close()
                             Exit Sub
                         End If
 
@@ -202,24 +204,22 @@ Partial Public Class ReportEssNet
                         rsma.MSHFlexGrid1.set_TextMatrix(rowindex, 3, Format(CDate(rsmy1.Fields("Invdate").Value), "dd/MM/yy"))
                         rsma.MSHFlexGrid1.set_TextMatrix(rowindex, 4, Format(CDate(rsmy1.Fields("duedate").Value), "dd/MM/yy"))
                         Dim Idate
-                        Dim MyDaysDiff As Object
+                        Dim MyDaysDiff As Object = Nothing
                         If Not IsDBNull(rsmy1.Fields("Invdate").Value) Then
-                            Idate = Format(CDate(rsmy1.Fields("Invdate").Value), "dd/MM/yy")
+                            Idate = CDate(rsmy1.Fields("Invdate").Value)
                         End If
-                        If Not IsDBNull(rsmy1.Fields("duedate").Value) Then
+                        If Not IsDBNull(rsmy1.Fields("duedate").Value) AndAlso rsmy1.Fields("duedate").Value.ToString() <> "" Then
                             Dim ddate
-                            ddate = Format(rsmy1.Fields("duedate").Value, "dd/MM/yy")
+                            ddate = CDate(rsmy1.Fields("duedate").Value)
                             ' Positive values are days past due and negative values are days still
                             ' to go. For example, a due date 10 days ago gives 10.
                             MyDaysDiff = DateDiff("d", ddate, Date.Now)
                         Else
-                            If Not IsDBNull(rsmy1.Fields("Invdate").Value) Then
+                            If Not IsDBNull(rsmy1.Fields("Invdate").Value) AndAlso rsmy1.Fields("Invdate").Value.ToString() <> "" Then
                                 MyDaysDiff = DateDiff("D", Idate, Date.Now)
                             Else
-                                ' With neither date present, the receipt date is read back from
-                                ' column 1 text in dd/MM/yy form, parsed under the current
-                                ' culture.
-                                MyDaysDiff = DateDiff("D", CDate(rsma.MSHFlexGrid1.get_TextMatrix(rowindex, 1)), Date.Now)
+                                ' With neither date present, the receipt date is used.
+                                MyDaysDiff = DateDiff("D", CDate(rsmy1.Fields("Sdate").Value), Date.Now)
                             End If
                         End If
                         rsma.MSHFlexGrid1.set_TextMatrix(rowindex, 5, MyDaysDiff)
@@ -344,7 +344,7 @@ Partial Public Class ReportEssNet
                     myqueryp = "Select Count(Saledetail.Pno1) From Sale INNER JOIN Saledetail On Sale.Invno = Saledetail.Invno Where Saledetail.Pno1 = Stock.Pno1 And Sale.Invdate Between #" & ldate1 & "# And #" & fdate1 & "#"
                     myqueryt = "Select Count(Transferoutdetail.Pno1) From Transferout INNER JOIN Transferoutdetail On Transferout.Invno = Transferoutdetail.Invno Where Transferoutdetail.Pno1 = Stock.Pno1 And Transferout.Invdate Between #" & ldate1 & "# And #" & fdate1 & "#"
 
-                    rsmy1.Open("Select Sum(Stock.Quantity * Stock.netrate) As Svalue From Stock,Product Where Stock.Pno1 = Product.Pno1 And Product.Company = (" & Val(PartyCode1) & ") And iif((" & myqueryp & ")<>null,(" & myqueryp & "),0) = (0) And iif((" & myqueryt & ")<>null,(" & myqueryt & "),0) = (0)", conn, 3)
+                    rsmy1.Open("Select Sum(Stock.Quantity * Stock.netrate) As Svalue From Stock,Product Where Stock.Pno1 = Product.Pno1 And Product.Company = (" & Val(PartyCode1) & ") And iif((" & myqueryp & ") Is Not Null,(" & myqueryp & "),0) = (0) And iif((" & myqueryt & ") Is Not Null,(" & myqueryt & "),0) = (0)", conn, 3)
 
                     If Not IsDBNull(rsmy1.Fields("Svalue").value) Then
                         rsma.MSHFlexGrid1.set_TextMatrix(rowindex, 8, Format((rsmy1.Fields("Svalue").value), "########0.00"))
@@ -368,7 +368,7 @@ Partial Public Class ReportEssNet
                     myqueryt = "Select Count(Transferoutdetail.Pno1) From Transferout INNER JOIN Transferoutdetail On Transferout.Invno = Transferoutdetail.Invno Where Transferoutdetail.Pno1 = Stock.Pno1 And Transferout.Invdate Between #" & ldate1 & "# And #" & fdate1 & "#"
 
 
-                    rsmy1.Open("Select Sum(Stock.Quantity * Stock.netrate) As Svalue From Stock,Product Where Stock.Pno1 = Product.Pno1 And Product.Company = (" & Val(PartyCode1) & ") And iif((" & myqueryp & ")<>null,(" & myqueryp & "),0) = (0) And iif((" & myqueryt & ")<>null,(" & myqueryt & "),0) = (0)", conn, 3)
+                    rsmy1.Open("Select Sum(Stock.Quantity * Stock.netrate) As Svalue From Stock,Product Where Stock.Pno1 = Product.Pno1 And Product.Company = (" & Val(PartyCode1) & ") And iif((" & myqueryp & ") Is Not Null,(" & myqueryp & "),0) = (0) And iif((" & myqueryt & ") Is Not Null,(" & myqueryt & "),0) = (0)", conn, 3)
                     If Not IsDBNull(rsmy1.Fields("Svalue").value) Then
                         rsma.MSHFlexGrid1.set_TextMatrix(rowindex, 8, Format((rsmy1.Fields("Svalue").value), "########0.00"))
                     Else
