@@ -28,7 +28,7 @@ Partial Public Class ReportEssNet
         ' date and a midnight default alike as unset.
         If (IsDate(cdt1) = False) Or (cdt1 = "12:00:00 AM") Or (IsDate(cdt2) = False) Or (cdt2 = "12:00:00 AM") Then
             ' A dialog result of 5 ends the call with Nothing returned and no report run.
-            If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then Gobjcon.Close() : Exit Function
         End If
         GoTo ck_group
 get_rep_date:
@@ -50,7 +50,7 @@ get_rep_date:
         End If
         RCompany1.Close()
         ' On this path the date dialog is always shown, even when the caller supplied both dates.
-        If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+        If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then Gobjcon.Close() : Exit Function
         GoTo ck_group
 
 ck_group:
@@ -73,11 +73,12 @@ Ckret4:
 
         ' A reject ends the call with no report and Nothing returned.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            Gobjcon.Close()
             GoTo ck_end
         Else
             ' One row means only the header, with no report type to choose, so the call ends
             ' returning Nothing.
-            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function Else GoTo x1
+            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Gobjcon.Close() : Exit Function Else GoTo x1
         End If
 x1:
         ' The first ticked rate row wins, in the order of combo2label (rows 1 to 6). With nothing
@@ -147,7 +148,7 @@ x6:
             DispRecord(DispStack, 2) = constring
             DispRecord(DispStack, 3) = date91
             DispRecord(DispStack, 4) = date92
-            DispRecord(DispStack, 5) = CStr(cdt2)
+            DispRecord(DispStack, 5) = CStr(cdt1)
             DispRecord(DispStack, 6) = CStr(cdt2)
             DispRecord(DispStack, 7) = CStr(Show_Vat_Wise)
             DispRecord(DispStack, 8) = CStr(orderby)
@@ -165,7 +166,7 @@ x6:
             DispRecord(DispStack, 2) = constring
             DispRecord(DispStack, 3) = date91
             DispRecord(DispStack, 4) = date92
-            DispRecord(DispStack, 5) = CStr(cdt2)
+            DispRecord(DispStack, 5) = CStr(cdt1)
             DispRecord(DispStack, 6) = CStr(cdt2)
             DispRecord(DispStack, 7) = CStr(Show_Vat_Wise)
             DispRecord(DispStack, 8) = CStr(orderby)
@@ -174,6 +175,7 @@ x6:
             DispRecord(DispStack, 11) = Chk_Order_column
             StockReconciliationAllSummaryDetail(myform, constring, date91, date92, cdt1, cdt2, asc_order, Show_Vat_Wise, orderby, List_With_Case, Show_Op_Cl, Show_Transacted_Bal, WeightFlag, Chk_Order_column, LoginOperator, RptMenuPath, RptLegend, letterformat)
         ElseIf SK_FrmCusparty.MSHFlexGrid1.TextMatrix(1, 1) = 1 Then
+            SK_FrmCusparty.Close()
             Gobjcon.Close()
 
             DispStack = DispStack + 1
@@ -182,15 +184,18 @@ x6:
             DispRecord(DispStack, 2) = constring
             DispRecord(DispStack, 3) = date91
             DispRecord(DispStack, 4) = date92
-            DispRecord(DispStack, 5) = CStr(cdt2)
+            DispRecord(DispStack, 5) = CStr(cdt1)
             DispRecord(DispStack, 6) = CStr(cdt2)
             DispRecord(DispStack, 7) = CStr(Show_Vat_Wise)
             DispRecord(DispStack, 8) = CStr(orderby)
             DispRecord(DispStack, 9) = CStr(List_With_Case)
             DispRecord(DispStack, 10) = CStr(Show_Op_Cl)
             DispRecord(DispStack, 11) = Chk_Order_column
-            StockReconciliationAllSummary(myform, constring, date91, date92, cdt1, cdt2, asc_order, Show_Vat_Wise, orderby, List_With_Case, Show_Op_Cl, Grouping_order, tx2, byoperator, Show_Transacted_Bal, WeightFlag, Chk_Order_column, LoginOperator, RptMenuPath, RptLegend, 0)
+            StockReconciliationAllSummary(myform, constring, date91, date92, cdt1, cdt2, asc_order, Show_Vat_Wise, orderby, List_With_Case, Show_Op_Cl, Grouping_order, tx2, byoperator, Show_Transacted_Bal, WeightFlag, Chk_Order_column, LoginOperator, RptMenuPath, RptLegend, letterformat)
 
+        Else
+            SK_FrmCusparty.Close()
+            Gobjcon.Close()
         End If
         ' Clearing first lets keys "1" and "2" be added again on every call, since
         ' ListDictionary.Add rejects a key that is already present.
