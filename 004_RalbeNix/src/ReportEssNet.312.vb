@@ -59,6 +59,7 @@ Partial Public Class ReportEssNet
             ' then returns Nothing.
             ret = Sk_CallDateDialog(constring, 0)
             If ret = 5 Then
+                dbSales.Close()
                 Exit Function
             End If
         Else
@@ -67,6 +68,7 @@ Partial Public Class ReportEssNet
                 Dim ret As Integer
                 ret = Sk_CallDateDialog(constring, 0)
                 If ret = 5 Then
+                    dbSales.Close()
                     Exit Function
                 End If
             End If
@@ -99,10 +101,12 @@ Partial Public Class ReportEssNet
         ' strings must stay in step with those reads.
         Sk_LoadCusparty(cdtgen1, 1, "SELECT TYPE", "2000", "1", 2, dbSales, 0, "QTY LESS THAN ", "Include Qty Total", cdtgen2, 1, "Select Type", "2000", "1", 2, dbSales, "Op./Cl. Amt. Without Free,With Weight,Show Only Transacted Product,|SL|Order By Product", 1, "Select Type", "4000", "1", 1, dbSales, "Show In Case,With Case,Exclude Chalan", 1, "SelectCase", "2000", "1", 2, dbSales, "", 0, 0, 0, 0, 0, 0, 0, False, head1, "", "", False)
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            dbSales.Close()
             Exit Function
         End If
         ' A single row is only the header, which means there is nothing to choose from.
         If SK_FrmCusparty.MSHFlexGrid1.rows = 1 Then
+            dbSales.Close()
             Exit Function
         End If
         Dim typ As Integer
@@ -195,7 +199,7 @@ Partial Public Class ReportEssNet
             DispRecord(DispStack, 2) = constring
             DispRecord(DispStack, 3) = cdt11
             DispRecord(DispStack, 4) = cdt21
-            DispRecord(DispStack, 5) = CStr(cdt2)
+            DispRecord(DispStack, 5) = CStr(cdt1)
             DispRecord(DispStack, 6) = CStr(cdt2)
             DispRecord(DispStack, 7) = CStr(showinmrp)
             DispRecord(DispStack, 8) = CStr(typ)
@@ -213,7 +217,7 @@ Partial Public Class ReportEssNet
             DispRecord(DispStack, 2) = constring
             DispRecord(DispStack, 3) = cdt11
             DispRecord(DispStack, 4) = cdt21
-            DispRecord(DispStack, 5) = CStr(cdt2)
+            DispRecord(DispStack, 5) = CStr(cdt1)
             DispRecord(DispStack, 6) = CStr(cdt2)
             DispRecord(DispStack, 7) = CStr(showinmrp)
             DispRecord(DispStack, 8) = CStr(typ)
@@ -222,6 +226,7 @@ Partial Public Class ReportEssNet
 
             StockReconciliationAllSummaryDetail(myform, constring, cdt11, cdt21, cdt1, cdt2, showopcl, showinmrp, typ, showinwithcasecalc, showinvestornos, shwtotalqty, rejectwithweight, LoginOperator, RptMenuPath, RptLegend, letterformat)
         ElseIf SK_FrmCusparty.MSHFlexGrid1.TextMatrix(3, 1) = 1 Then
+            SK_FrmCusparty.Close()
             dbSales.Close()
             DispStack = DispStack + 1
             DispRecord(DispStack, 0) = "SALES AND STOCK STATEMENT ALL DETAIL"
@@ -229,7 +234,7 @@ Partial Public Class ReportEssNet
             DispRecord(DispStack, 2) = constring
             DispRecord(DispStack, 3) = cdt11
             DispRecord(DispStack, 4) = cdt21
-            DispRecord(DispStack, 5) = CStr(cdt2)
+            DispRecord(DispStack, 5) = CStr(cdt1)
             DispRecord(DispStack, 6) = CStr(cdt2)
             DispRecord(DispStack, 7) = CStr(showinmrp)
             DispRecord(DispStack, 8) = CStr(typ)
@@ -237,6 +242,9 @@ Partial Public Class ReportEssNet
             DispRecord(DispStack, 10) = CStr(showinvestornos)
 
             StockReconciliationAllSummary(myform, constring, cdt11, cdt21, cdt1, cdt2, showopcl, showinmrp, typ, showinwithcasecalc, showinvestornos, showReportoption, valids, showinkurtaj, shwtotalqty, rejectwithweight, LoginOperator, RptMenuPath, RptLegend, 0)
+        Else
+            SK_FrmCusparty.Close()
+            dbSales.Close()
         End If
         ' retval11 is a single shared object that is cleared and refilled on each call. Any
         ' reference returned earlier therefore sees the new contents.
