@@ -16,8 +16,8 @@ Partial Public Class ReportEssNet
     ''' rejected, or when a list grid has no data rows.
     ''' </summary>
     Public Function SalesStockStatementGroup_Original(ByVal myform As Object, ByVal constring As String, ByVal UseReportDateUniv As Object, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispRecord As Object, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional letterformat As Integer = 0)
-        ' Any failing step falls through to the next line, so a failed query or grid read leaves
-        ' earlier values in place and does not stop the routine.
+        ' Any failing step falls through to the next line, so a failed grid read leaves earlier
+        ' values in place; a failed open or company query ends the call with Nothing.
         On Error Resume Next
         Dim k As New ADODB.Connection
 
@@ -34,6 +34,7 @@ Partial Public Class ReportEssNet
 
 
         k.Open(constring)
+        If Err.Number <> 0 Then MsgBox(Err.Description) : Return Nothing
         myform.mshflexgrid1.rows = 0
         myform.mshflexgrid1.cols = 0
         myform.Label3.Text = ""
@@ -46,6 +47,7 @@ Partial Public Class ReportEssNet
             k1 = "SELECT yearfrom, yearto,prefix From company"
 
             rs7.Open(k1, k, ADODB.CursorTypeEnum.adOpenStatic)
+            If rs7.State = ADODB.ObjectStateEnum.adStateClosed Then MsgBox(Err.Description) : k.Close() : Return Nothing
 
             ' A date that reads as midnight only counts as unset; in that case the company's
             ' yearfrom..yearto period is used.
@@ -66,6 +68,7 @@ Partial Public Class ReportEssNet
             ' A return of 5 from the date dialog means cancel, and nothing is recorded.
             abc = Sk_CallDateDialog(constring, 0)
             If abc = 5 Then
+                k.Close()
                 Return Nothing
             End If
 
@@ -75,6 +78,7 @@ Partial Public Class ReportEssNet
                 Dim abc As Integer
                 abc = Sk_CallDateDialog(constring, 0)
                 If abc = 5 Then
+                    k.Close()
                     Return Nothing
                 End If
             End If
@@ -103,10 +107,12 @@ Partial Public Class ReportEssNet
             stno = Nothing
             ' A grid with a single row holds only its header, so there is nothing to choose.
             If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.rows = 1 Then
+                k.Close()
                 Return Nothing
             End If
             stno1 = 0
             If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid2.rows = 1 Then
+                k.Close()
                 Return Nothing
             End If
             ' Builds a quoted, comma-separated list from column 2 of the ticked rows. For example,
@@ -266,10 +272,12 @@ Partial Public Class ReportEssNet
             retval11.Clear()
             retval11.Add("1", DispStack)
             retval11.Add("2", DispRecord)
+            k.Close()
             Return retval11
         End If
 
         ' Reached when the option dialog was rejected.
+        k.Close()
         Return Nothing
     End Function
 
