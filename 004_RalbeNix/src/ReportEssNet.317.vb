@@ -56,6 +56,7 @@ Partial Public Class ReportEssNet
             ' A dialog result of 5 ends the function with nothing recorded or shown.
             lresult = Sk_CallDateDialog(constring, 0)
             If lresult = 5 Then
+                mconn.Close()
                 Exit Function
             End If
         Else
@@ -63,6 +64,7 @@ Partial Public Class ReportEssNet
                 Dim lresult As Integer
                 lresult = Sk_CallDateDialog(constring, 0)
                 If lresult = 5 Then
+                    mconn.Close()
                     Exit Function
                 End If
             End If
@@ -95,12 +97,14 @@ Partial Public Class ReportEssNet
         Sk_LoadCusparty(LoadStr, 1, LoadStrHead, LoadStrWidth, LoadStrFormula, 2, mconn, 0, "LESS CLOSING QTY ", "Op/Cl Amt With Out Free", LoadRateStr, 1, LoadStrHead, LoadStrWidth, LoadStrFormula, 2, mconn, LoadPackStr, 0, LoadCaptionHead, LoadPackWidth, LoadPackFormula, 1, mconn, "Show In Case,With Case,With Weight,Show Only Transacted Product,Group Wise", 1, "SelectCase", "4000", "1", 1, mconn,,,,,,,,,, OpClAmtWithOutFree)
         ' A ticked reject box means the user backed out.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            mconn.Close()
             Exit Function
         End If
 
 
         ' A grid with only its header row offers no choice, so there is nothing to report.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            mconn.Close()
             Exit Function
         End If
 
@@ -157,6 +161,7 @@ Partial Public Class ReportEssNet
 
         comaddgrid = 0
         If SK_FrmCusparty.MSHFlexGrid3.Rows = 1 Then
+            mconn.Close()
             Exit Function
         End If
         ' Ticked companies give two lists. Column 3 codes are joined unquoted, e.g. A1 and B2 give
@@ -281,10 +286,12 @@ Partial Public Class ReportEssNet
                 OpClAmtWithOutFree = "Select Group Wise"
                 Sk_LoadCusparty(LoadStr, 0, LoadStrHead, LoadStrWidth, LoadStrFormula, 1, mconn,,,,,,,,,,,,,,,,,,,,,,,,,,,,,,,,,, OpClAmtWithOutFree)
                 If SK_FrmCusparty.cbCheckReject.Checked = True Then
+                    mconn.Close()
                     Exit Function
                 End If
 
                 If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                    mconn.Close()
                     Exit Function
                 End If
                 comaddgrid = 0
@@ -316,6 +323,7 @@ Partial Public Class ReportEssNet
 
                 If grpgrid = "" Then
                     MsgBox("No Group Found, Exiting!!")
+                    mconn.Close()
                     Exit Function
                 End If
                 StockReconciliationCOMPANYSummary_grpwise(myform, constring, PMonthFrom, PMonthTo, cdt1, cdt2, PcompanyAdd, repvalue, repvalue, Ptype_num, rtgrid, skipopclamtfree, PCaseWiseNum, rateper, PWeightWiseNum, PTlorder, grpgrid, LoginOperator, RptMenuPath, RptLegend, letterformat)
