@@ -7,8 +7,8 @@ Partial Public Class ReportEssNet
     ''' </summary>
     Function StockStatusEvaluation(ByVal myform As Object, ByVal constring As String, ByVal UseReportDateUniv As Boolean, ByVal cddt1 As Date, ByVal cddt2 As Date, _
                                    ByVal DispStack As Object, ByVal DispRecord(,) As Object, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
-        ' Errors are swallowed here, so every later step still runs after a failed open, query or
-        ' grid read.
+        ' Errors are swallowed here, so every later step still runs after a failed query or
+        ' grid read; a failed open shows the error and ends the report.
         On Error Resume Next
 
 
@@ -18,6 +18,10 @@ Partial Public Class ReportEssNet
         Dim rptcon As New ADODB.Connection
 
         rptcon.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Function
+        End If
 
         myform.mshflexgrid1.rows = 0
         myform.mshflexgrid1.set_cols(0)
@@ -91,6 +95,7 @@ Partial Public Class ReportEssNet
                             , 2, rptcon, tcheck, 0, grpname, grpsize, grptot, 1, rptcon, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, repname)
 
         If Sk_ModCusparty.SK_FrmCusparty.cbCheckReject.Checked = True Then
+            rptcon.Close()
             Exit Function
         Else
             ' The states form a bit mask: positive 4, negative 2, zero 1. For example, positive
@@ -286,6 +291,7 @@ Partial Public Class ReportEssNet
                             2, rptcon, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, repname)
 
         If Sk_ModCusparty.SK_FrmCusparty.cbCheckReject.Checked = True Then
+            rptcon.Close()
             Exit Function
         Else
             ' The bit mask is the same: positive 4, negative 2, zero 1, and an empty selection
