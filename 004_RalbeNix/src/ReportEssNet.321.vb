@@ -269,6 +269,8 @@ Partial Public Class ReportEssNet
                 ' A True result ends the sub at once. Rows filled so far stay in the grid, without
                 ' product, level or grand totals.
                 If JK_Modprogress.JK_ReSetProgressbar("Short List / Reorder, By Min Max With Stock Value ", "Preparing...", 0, 0, "", -1) = True Then
+                    ssql.Close()
+                    PmsEssCon.Close()
                     Exit Sub
                 End If
                 If levelstr <> "" Then
@@ -281,7 +283,53 @@ Partial Public Class ReportEssNet
 
 
 
-                        If cpnamecnt > 1 Then
+                        ' The previous product's subtotal goes above the level total.
+                        If cgroupcnt > 1 Then
+                            .MSHFlexGrid1.row = Rflex
+                            .MSHFlexGrid1.col = 3
+                            .MSHFlexGrid1.CellFontBold = True
+                            .MSHFlexGrid1.set_TextMatrix(Rflex, 3, "TOTAL : " & cgroupcnt)
+
+                            .MSHFlexGrid1.row = Rflex
+                            .MSHFlexGrid1.col = 5
+                            .MSHFlexGrid1.CellFontBold = True
+                            .MSHFlexGrid1.set_TextMatrix(Rflex, 5, Format(pqty, "#######0.0"))
+
+                            .MSHFlexGrid1.row = Rflex
+                            .MSHFlexGrid1.col = 12
+                            .MSHFlexGrid1.CellFontBold = True
+                            .MSHFlexGrid1.set_TextMatrix(Rflex, 12, Format(tpurval, "########0.00"))
+
+                            .MSHFlexGrid1.row = Rflex
+                            .MSHFlexGrid1.col = 14
+                            .MSHFlexGrid1.CellFontBold = True
+                            .MSHFlexGrid1.set_TextMatrix(Rflex, 14, Format(tsaleval, "########0.00"))
+
+                            .MSHFlexGrid1.row = Rflex
+                            .MSHFlexGrid1.col = 16
+                            .MSHFlexGrid1.CellFontBold = True
+                            .MSHFlexGrid1.set_TextMatrix(Rflex, 16, Format(tmrpval, "########0.00"))
+
+                            .MSHFlexGrid1.row = Rflex
+                            .MSHFlexGrid1.col = 18
+                            .MSHFlexGrid1.CellFontBold = True
+                            .MSHFlexGrid1.set_TextMatrix(Rflex, 18, Format(tnetval, "########0.00"))
+
+                            .MSHFlexGrid1.row = Rflex
+                            .MSHFlexGrid1.col = 20
+                            .MSHFlexGrid1.CellFontBold = True
+                            .MSHFlexGrid1.set_TextMatrix(Rflex, 20, Format(ttraderval, "########0.00"))
+
+                            .MSHFlexGrid1.row = Rflex
+                            .MSHFlexGrid1.col = 22
+                            .MSHFlexGrid1.CellFontBold = True
+                            .MSHFlexGrid1.set_TextMatrix(Rflex, 22, Format(tinstval, "########0.00"))
+                            Rflex = Rflex + 1
+                            .MSHFlexGrid1.Rows = .MSHFlexGrid1.Rows + 1
+                        End If
+                        cgroupcnt = 0
+
+                        If cpnamecnt > 0 Then
 
                             ' Row and Col pick the cell that CellFontBold applies to, so they are
                             ' set before each bold change.
@@ -590,6 +638,8 @@ Partial Public Class ReportEssNet
                 Rflex = Rflex + 1
 
                 If JK_Modprogress.JK_ReSetProgressbar("Short List / Reorder, By Min Max With Stock Value ", "Preparing...", 0, 0, "", -1) = True Then
+                    ssql.Close()
+                    PmsEssCon.Close()
                     Exit Sub
                 End If
                 .MSHFlexGrid1.Rows = .MSHFlexGrid1.Rows + 1
@@ -652,7 +702,7 @@ Partial Public Class ReportEssNet
             If levelstr <> "" Then
 
                 ' The last level never sees a level change, so its total row is written here.
-                If cpnamecnt > 1 Then
+                If cpnamecnt > 0 Then
 
                     .MSHFlexGrid1.row = Rflex
                     .MSHFlexGrid1.col = 1
