@@ -35,7 +35,7 @@ Partial Public Class ReportEssNet
         Call Sk_LoadCusparty(hd, 1, flds, desc1, asc1, 1, con, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, defaultbutton, "", "", False)
         ' When the choice is rejected, the function returns Nothing and the history stack is left
         ' unchanged.
-        If SK_FrmCusparty.cbCheckReject.Checked = True Then Exit Function
+        If SK_FrmCusparty.cbCheckReject.Checked = True Then con.Close() : Exit Function
         ' Key is a bit sum: row 1 adds 4, row 2 adds 2 and row 3 adds 1, each when its column 1
         ' reads 1. For example, rows 1 and 3 give 5. No row chosen gives 7, the same as all three.
         If SK_FrmCusparty.MSHFlexGrid1.TextMatrix(1, 1) = 1 Then
@@ -74,8 +74,8 @@ Partial Public Class ReportEssNet
         DispRecord(DispStack, 1) = myform
         DispRecord(DispStack, 2) = constring
         DispRecord(DispStack, 3) = CStr(Key)
-        DispRecord(DispStack, 4) = CStr(cdt1)
-        DispRecord(DispStack, 5) = CStr(cdt2)
+        DispRecord(DispStack, 4) = CStr(cddt1)
+        DispRecord(DispStack, 5) = CStr(cddt2)
         StockStatusEvaluationsub_Original(myform, constring, Key, LoginOperator, RptMenuPath, RptLegend, letterformat)
         ' retval11 is shared between calls and is cleared first so the keys "1" and "2" are not
         ' added twice.
