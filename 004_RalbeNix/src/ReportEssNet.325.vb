@@ -37,6 +37,7 @@ Partial Public Class ReportEssNet
 
 		' A cancelled choice returns before anything is pushed on the back stack.
 		If Sk_FrmCusparty.cbCheckReject.Checked Then
+			cn.Close()
 			Exit Function
 		End If
 
