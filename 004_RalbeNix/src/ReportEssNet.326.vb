@@ -260,9 +260,12 @@ Partial Public Class ReportEssNet
                     frowcount = pmsSetProcess("Please Wait !!! Preparing Report.....", title)
                 Else
                     ' When pmsProcessStatus returns True the routine returns at once: the grid
-                    ' keeps the rows written so far, and no totals, user log entry or
-                    ' pmsCloseProcess call follow.
+                    ' keeps the rows written so far, the recordset and connection are closed
+                    ' (pmsProcessStatus has ended the progress window), and no totals or user
+                    ' log entry follow.
                     If pmsProcessStatus(frowcount, title) Then
+                        rs.Close()
+                        conn.Close()
                         Exit Sub
                     End If
                 End If
@@ -279,10 +282,50 @@ Partial Public Class ReportEssNet
                 ' equal to an empty string, so the first record opens a heading unless its SNAME
                 ' is empty.
                 If LevelNo1 <> Totfld Then
-                    ' rptflg counts every detail row written so far and is never reset. The level
-                    ' subtotal is therefore left out only at the first level break, and only when
-                    ' that first level held a single row; its sums are still cleared below.
-                    If rptflg > 1 Then
+                    ' The previous product's TOTAL row is written before its level closes, so it
+                    ' stays in that level; colindex is then cleared so it is not written again.
+                    If colindex > 1 Then
+                        With myform
+                            .mshflexgrid1.row = rowcount
+                            .mshflexgrid1.col = 3
+                            .mshflexgrid1.CellFontBold = True
+                            .MSHFlexGrid1.set_TextMatrix(rowcount, 3, "TOTAL : " & colindex)
+                            .mshflexgrid1.row = rowcount
+                            .mshflexgrid1.col = 6
+                            .mshflexgrid1.CellFontBold = True
+                            .MSHFlexGrid1.set_TextMatrix(rowcount, 6, Format(addamount, "#######0.0"))
+                            .mshflexgrid1.row = rowcount
+                            .mshflexgrid1.col = 8
+                            .mshflexgrid1.CellFontBold = True
+                            .MSHFlexGrid1.set_TextMatrix(rowcount, 8, Format(dramt, "########0.00"))
+                            .mshflexgrid1.row = rowcount
+                            .mshflexgrid1.col = 10
+                            .mshflexgrid1.CellFontBold = True
+                            .MSHFlexGrid1.set_TextMatrix(rowcount, 10, Format(drdwn, "########0.00"))
+                            .mshflexgrid1.row = rowcount
+                            .mshflexgrid1.col = 12
+                            .mshflexgrid1.CellFontBold = True
+                            .MSHFlexGrid1.set_TextMatrix(rowcount, 12, Format(dramt1, "########0.00"))
+                            .mshflexgrid1.row = rowcount
+                            .mshflexgrid1.col = 14
+                            .mshflexgrid1.CellFontBold = True
+                            .MSHFlexGrid1.set_TextMatrix(rowcount, 14, Format(gtvalue, "########0.00"))
+                            .mshflexgrid1.row = rowcount
+                            .mshflexgrid1.col = 16
+                            .mshflexgrid1.CellFontBold = True
+                            .MSHFlexGrid1.set_TextMatrix(rowcount, 16, Format(drup, "########0.00"))
+                            .mshflexgrid1.row = rowcount
+                            .mshflexgrid1.col = 18
+                            .mshflexgrid1.CellFontBold = True
+                            .MSHFlexGrid1.set_TextMatrix(rowcount, 18, Format(drup1, "########0.00"))
+                            rowcount = rowcount + 1
+                            .MSHFlexGrid1.Rows = .MSHFlexGrid1.Rows + 1
+                        End With
+                        colindex = 0
+                    End If
+                    ' rptflg counts every detail row written so far and is never reset, so it is
+                    ' 0 only before the first record, when no level is open yet.
+                    If rptflg > 0 Then
                         With myform
                             ' CellFontBold applies to the current cell, so Row and Col are set
                             ' before each bold flag; TextMatrix writes by index and does not move
@@ -541,10 +584,9 @@ Partial Public Class ReportEssNet
 
         End If
 
-        ' The last level's L TOTAL row is likewise written only here; it also needs rptflg > 1, so
-        ' a selection that returns a single row gets none.
+        ' The last level's L TOTAL row is likewise written only here, once any row was written.
         If SelectedProductText <> "" Then
-            If rptflg > 1 Then
+            If rptflg > 0 Then
                 With myform
                     .mshflexgrid1.row = rowcount
                     .mshflexgrid1.col = 1
