@@ -59,11 +59,13 @@ Partial Public Class ReportEssNet
         Sk_LoadCusparty(qrystr, 1, "Select Type", "2000", "1", 1, cn, 0, "", CompoundName, "Scheme Less", 1, "Select:", "1800", "1", 2, cn, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, qrystr1, "", "", False)
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
             MsgBox("User has aborted report preparation!", MsgBoxStyle.Information, "Report Cancel")
+            cn.Close()
             Exit Function
         End If
 
         Dim SS_PositionID As Integer
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            cn.Close()
             Exit Function
         End If
 
@@ -130,14 +132,14 @@ Partial Public Class ReportEssNet
         DispRecord(DispStack, 2) = constring
         DispRecord(DispStack, 3) = CStr(SS_PositionID)
         DispRecord(DispStack, 4) = CStr(vrate)
-        DispRecord(DispStack, 5) = CStr(cdt1)
-        DispRecord(DispStack, 6) = CStr(cdt2)
+        DispRecord(DispStack, 5) = CStr(cddt1)
+        DispRecord(DispStack, 6) = CStr(cddt2)
         DispRecord(DispStack, 7) = UnitCheck
 
         If UnitCheck = True Then
-            MR_MltunitStockEvalWithOutBatch(myform, constring, SS_PositionID, vrate, cdt1, cdt2, UnitCheck, LoginOperator, RptMenuPath, RptLegend, letterformat)
+            MR_MltunitStockEvalWithOutBatch(myform, constring, SS_PositionID, vrate, cddt1, cddt2, UnitCheck, LoginOperator, RptMenuPath, RptLegend, letterformat)
         Else
-            StockStatusEvaluationWithOutBatch(myform, constring, SS_PositionID, vrate, cdt1, cdt2, UnitCheck, LoginOperator, RptMenuPath, RptLegend, letterformat)
+            StockStatusEvaluationWithOutBatch(myform, constring, SS_PositionID, vrate, cddt1, cddt2, UnitCheck, LoginOperator, RptMenuPath, RptLegend, letterformat)
         End If
 
         cn.Close()
