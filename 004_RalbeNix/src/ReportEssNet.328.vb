@@ -6,8 +6,8 @@ Imports VB = Microsoft.VisualBasic
 
 Partial Public Class ReportEssNet
     Public Sub StockStatusEvaluationWithOutBatch(ByVal myform As Object, ByVal constring As String, ByVal qtype As Integer, ByVal schless As Integer, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal USEMULTIUNITVARIETY As Boolean, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
-        ' Every failing statement is skipped and execution continues, so a failed open or query
-        ' does not stop the method.
+        ' Every failing statement is skipped and execution continues, except that a failed
+        ' connection open or report query is reported and ends the method.
         On Error Resume Next
 
         Dim errlog As New clsPmsErrorLog
@@ -26,7 +26,12 @@ Partial Public Class ReportEssNet
         Dim str As String, j1 As Integer
 
         Dim cn1 As New Connection
+        Err.Clear()
         cn1.Open(constring)
+        If Err.Number <> 0 Then
+            VB.MsgBox(Err.Description)
+            Exit Sub
+        End If
         Dim sql As String
         Dim rs3 As New Recordset
         Dim rs4 As New Recordset
@@ -152,19 +157,27 @@ Partial Public Class ReportEssNet
           " ON PRODUCT.PNO1=STOCK.PNO1 GROUP BY PRODUCT.pno1, PRODUCT.PNAME,product.groupname,PRODUCT.noofcase " &
           qry1 & " ORDER BY PRODUCT.PNAME) AS DD  ORDER BY PNAME "
         End If
-        ' A True result ends the method at once. The same check runs before the query, for each
-        ' record and for each totals row.
+        ' A True result releases the recordset, connection and progress bar and ends the method.
+        ' The same check runs before the query, for each record and for each totals row.
         If JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...",
                                0, 0, "", -1) = True Then
+            CloseStockEvalWithoutBatch(rs3, cn1)
             Exit Sub
         End If
         rs3 = Nothing
         rs3 = New ADODB.Recordset
+        Err.Clear()
         rs3.Open(qry2, cn1, CursorTypeEnum.adOpenStatic)
+        If Err.Number <> 0 Then
+            VB.MsgBox(Err.Description)
+            CloseStockEvalWithoutBatch(rs3, cn1)
+            Exit Sub
+        End If
 
         If rs3.RecordCount > 0 Then
             If JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...",
                    0, 0, "", -1) = True Then
+                CloseStockEvalWithoutBatch(rs3, cn1)
                 Exit Sub
             End If
             ' Row 0 takes the field names, and each record then appends one row, so N records
@@ -188,6 +201,7 @@ Partial Public Class ReportEssNet
                 Next
                 If JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...",
                        0, 0, "", -1) = True Then
+                    CloseStockEvalWithoutBatch(rs3, cn1)
                     Exit Sub
                 End If
                 myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
@@ -236,6 +250,7 @@ Partial Public Class ReportEssNet
             End With
             If JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...",
                                    0, 0, "", -1) = True Then
+                CloseStockEvalWithoutBatch(rs3, cn1)
                 Exit Sub
             End If
         Next
@@ -368,6 +383,14 @@ Partial Public Class ReportEssNet
         cn1.Close()
         rs3 = Nothing
         System.GC.Collect()
+    End Sub
+
+    Private Sub CloseStockEvalWithoutBatch(ByVal rs As Recordset, ByVal cn As Connection)
+        If Not IsNothing(rs) Then
+            If rs.State = 1 Then rs.Close()
+        End If
+        If cn.State = 1 Then cn.Close()
+        JK_CloseProgressbar()
     End Sub
 
 
