@@ -4,8 +4,9 @@ Imports RalbeNix.clsPmsErrorLog
 Partial Public Class ReportEssNet
     Public Sub MR_MltunitStockEvalWithOutBatch(ByVal myform As Object, ByVal constring As String, ByVal qtype As Integer, ByVal schless As Integer, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal USEMULTIUNITVARIETY As [Boolean], ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
         ' Every failing statement is skipped and the next one runs, so a failed query or grid call
-        ' does not stop the method. The log entry at the end is still written unless a
-        ' progress-bar check exits first.
+        ' does not stop the method, except for the final report query, which is checked after it
+        ' opens. The log entry at the end is still written unless a progress-bar check or that
+        ' query check exits first.
         On Error Resume Next
         '
         Dim errlog As New clsPmsErrorLog
@@ -46,13 +47,13 @@ Partial Public Class ReportEssNet
             stkstr10 = myvalues15.ToString()
             myvalues15 = ""
             myadorst7.Dispose()
-            ' A True return leaves the method immediately, so nothing after it runs, including the
-            ' log entry.
-            If JK_Modprogress.JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+            ' A True return closes the connection and leaves the method, so nothing after it runs,
+            ' including the log entry.
+            If JK_Modprogress.JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...", 0, 0, "", -1) = True Then cn.Close() : Exit Sub
             myadorst7 = New DataTable
             ' Picks the unit with the most unitdetail rows. Its sizes define the column slots, and
             ' every other unit's sizes are merged into those slots by position.
-            grpstr = "select top 1 unitdetail.unitno,count(unitdetail.unitno) as maxnum  from unitdetail where unitdetail.unitno in(" & stkstr10 & ") group by  unitdetail.unitno order by count(unitdetail.unitno)  desc"
+            grpstr = "select top 1 unitdetail.unitno,count(unitdetail.unitno) as maxnum  from unitdetail where unitdetail.unitno in(" & stkstr10 & ") group by  unitdetail.unitno order by count(unitdetail.unitno)  desc, unitdetail.unitno"
             Using objAdapter5 = New OleDb.OleDbDataAdapter(grpstr, (New OleDb.OleDbConnection(constring.ToString)))
                 objAdapter5.Fill(myadorst7)
             End Using
@@ -61,7 +62,7 @@ Partial Public Class ReportEssNet
             stkstr10 = myvaluesmax15.ToString()
             myvaluesmax15 = ""
             myadorst7.Dispose()
-            If JK_Modprogress.JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+            If JK_Modprogress.JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...", 0, 0, "", -1) = True Then cn.Close() : Exit Sub
             Dim maxunitname As Integer = stkstr10
             myadorst7 = New DataTable
             grpstr1 = "select distinct unitdetail.unitno  from (((StockVariety left join product on StockVariety.pno1=product.pno1)left join unit on product.unit=unit.unitno)left join unitdetail on unit.unitno=unitdetail.unitno)left join unitname on unitdetail.unitnameno=unitname.sno where unitname.unitname<>'' and unitdetail.unitno not in(" & stkstr10 & ") "
@@ -74,11 +75,11 @@ Partial Public Class ReportEssNet
             myvaluesr15 = ""
             myadorst7.Dispose()
             Dim remainingunitnames As Object = stkstr10
-            If JK_Modprogress.JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+            If JK_Modprogress.JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...", 0, 0, "", -1) = True Then cn.Close() : Exit Sub
             grpstr1 = "select distinct unitdetail.unitno,unitname.sno,unitname.unitname  from (((StockVariety left join product on StockVariety.pno1=product.pno1)left join unit on product.unit=unit.unitno)left join unitdetail on unit.unitno=unitdetail.unitno)left join unitname on unitdetail.unitnameno=unitname.sno where unitname.unitname<>'' and unitdetail.unitno =(" & maxunitname & ") "
             Dim unitrs As Object
             unitrs = Nothing : unitrs = New ADODB.Recordset : unitrs.Open(grpstr1, cn, ADODB.CursorTypeEnum.adOpenStatic)
-            If JK_Modprogress.JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+            If JK_Modprogress.JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...", 0, 0, "", -1) = True Then cn.Close() : Exit Sub
             Dim itemno As Integer = -1
             Dim GINO As Object = itemno
             Dim GINO11 As Object = itemno
@@ -96,11 +97,11 @@ Partial Public Class ReportEssNet
                 End If
             End If
             itemno11 = GINO
-            If JK_Modprogress.JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+            If JK_Modprogress.JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...", 0, 0, "", -1) = True Then cn.Close() : Exit Sub
             grpstr1 = "select distinct unitdetail.unitno,unitname.sno,unitname.unitname  from (((StockVariety left join product on StockVariety.pno1=product.pno1)left join unit on product.unit=unit.unitno)left join unitdetail on unit.unitno=unitdetail.unitno)left join unitname on unitdetail.unitnameno=unitname.sno where unitname.unitname<>'' and unitdetail.unitno not in(" & maxunitname & ") "
             Dim unitrs1 As Object
             unitrs1 = Nothing : unitrs1 = New ADODB.Recordset : unitrs1.Open(grpstr1, cn, ADODB.CursorTypeEnum.adOpenStatic)
-            If JK_Modprogress.JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+            If JK_Modprogress.JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...", 0, 0, "", -1) = True Then cn.Close() : Exit Sub
             Dim varcnt As Object = 0
             Dim itemno2 As Object = 0
             Dim itemno1 As Object = 0
@@ -119,10 +120,12 @@ Partial Public Class ReportEssNet
                         itemno1 = unitrs1.Fields("unitno").Value
                         GINO = GINO + 1
                         chk = MR_MltUntfindstr(varietyarr, unitrs1.Fields("unitname").Value)
+                        If varcnt > UBound(varietyarr) Then ReDim Preserve varietyarr(varcnt)
                         varietyarr(varcnt) = unitrs1.Fields("unitname").Value
                         varcnt = varcnt + 1
                         ' A name goes into the slot only when the lookup returns False. Every name
-                        ' is still recorded in varietyarr, which holds 101 entries (0 to 100).
+                        ' is still recorded in varietyarr, which starts with 101 entries (0 to 100)
+                        ' and grows by one whenever more names arrive.
                         If chk = False Then
                             ' Slot labels and snos grow as "/"-separated lists. For example, slot
                             ' 0 could hold "S/Small" with snos "1/7", which later becomes one
@@ -134,7 +137,7 @@ Partial Public Class ReportEssNet
                     Loop
                 End If
             End If
-            If JK_Modprogress.JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+            If JK_Modprogress.JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...", 0, 0, "", -1) = True Then cn.Close() : Exit Sub
             itemno = -1
             GINO = itemno
             prccnt1 = ""
@@ -354,8 +357,15 @@ Partial Public Class ReportEssNet
                 grpstr = "SELECT [PRODUCT NAME], PNO,[GROUP NAME],FORMAT(sum(QTY2),'##########0.00') AS QTY,FORMAT([PUR RATE2]" & pcfstr & ") AS [PUR RATE],FORMAT(sum([PUR EVAL2]),'##########0.00') AS [PUR EVAL],FORMAT([SALE RATE2]" & pcfstr & ") AS [SALE RATE],FORMAT(sum([SALE EVAL2]),'##########0.00') AS [SALE EVAL],FORMAT(MRP2" & pcfstr & ") AS MRP,FORMAT(sum([MRP EVAL2]),'##########0.00') AS [MRP EVAL], FORMAT([NET RATE2]" & pcfstr & ") AS [NET RATE],FORMAT(sum([NET EVAL2]),'##########0.00') AS [NET EVAL],FORMAT([TRADE RATE2]" & pcfstr & ") AS [TRADE RATE],FORMAT(sum([TRADE EVAL2]),'##########0.00') AS [TRADE EVAL],FORMAT([MSR RATE2]" & pcfstr & ") AS [MSR RATE],FORMAT(sum([MSR EVAL2]),'##########0.00') AS [MSR EVAL],FORMAT([INST RATE2]" & pcfstr & ") AS [INST RATE], FORMAT(sum([INST EVAL2]),'##########0.00') AS [INST EVAL],CASES,SCHEME,FORMAT([DISC2]" & pcfstr & ") AS [DISC],TYPE1,NOOFCASE" & stkstr18 & " from(" & grpstr & " union all " & stkstr17 & ") group  by [PRODUCT NAME], PNO,[GROUP NAME],[PUR RATE2],[SALE RATE2],MRP2,[NET RATE2],[TRADE RATE2],[MSR RATE2],[INST RATE2],CASES,SCHEME,[DISC2],TYPE1,NOOFCASE order by [PRODUCT NAME]"
             End If
         End If
-        If JK_Modprogress.JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+        If JK_Modprogress.JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...", 0, 0, "", -1) = True Then cn.Close() : Exit Sub
+        Err.Clear()
         rs = Nothing : rs = New ADODB.Recordset : rs.Open(grpstr, cn, ADODB.CursorTypeEnum.adOpenStatic)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Exclamation)
+            JK_Modprogress.JK_CloseProgressbar()
+            cn.Close()
+            Exit Sub
+        End If
         Dim colcnt As Object
         ' With no records, the grid is not rebuilt, but the totals pass below still runs over the
         ' rows the grid already has.
@@ -367,7 +377,7 @@ Partial Public Class ReportEssNet
                 Dim coln As String = rs.GetString(StringFormatEnum.adClipString, rs.RecordCount, "", "", "").Replace(vbNewLine, "")
                 myform.MSHFlexGrid1.set_Cols(rs.Fields.Count)
                 For n = 0 To rs.Fields.Count - 1
-                    If JK_Modprogress.JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+                    If JK_Modprogress.JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...", 0, 0, "", -1) = True Then cn.Close() : Exit Sub
                     myform.MSHFlexGrid1.set_TextMatrix(0, n, rs.Fields(n).Name)
                     myform.MSHFlexGrid1.set_colwidth(n, 1700)
                 Next
@@ -408,7 +418,7 @@ Partial Public Class ReportEssNet
             End If
         End If
         myform.MSHFlexGrid1.Fixedrows = 1
-        If JK_Modprogress.JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+        If JK_Modprogress.JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...", 0, 0, "", -1) = True Then cn.Close() : Exit Sub
         ' This also walks the blank spacer row, where Val of an empty cell adds 0.
         For n = 1 To myform.MSHFlexGrid1.Rows - 1
             Dim vat As String = ""
@@ -441,7 +451,7 @@ Partial Public Class ReportEssNet
                     End If
                 Next k
             End If
-            If JK_Modprogress.JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+            If JK_Modprogress.JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...", 0, 0, "", -1) = True Then cn.Close() : Exit Sub
         Next n
         myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
         ' Here n is the row after the spacer. For example, 5 records give header 0, data 1 to 5,
