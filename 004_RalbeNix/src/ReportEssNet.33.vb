@@ -276,7 +276,10 @@ Partial Public Class ReportEssNet
             If Val(RpA2) = 1 Then
                 pmsObjbusy = pmsSetProcess("Please Wait !!! Preparing Report.....", filenameTitle)
             Else
-                If pmsProcessStatus(pmsObjbusy, "") Then Exit Sub
+                If pmsProcessStatus(pmsObjbusy, "") Then
+                    If DBCon1.State = 1 Then DBCon1.Close()
+                    Exit Sub
+                End If
             End If
 
             x_prod = rsProd.Fields("pno1").Value
@@ -304,10 +307,10 @@ Partial Public Class ReportEssNet
                 If rs4.State = 1 Then rs4.Close()
                 If Rcondition = "" Then
                     rs4.Open("select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(amount) as sss,sum(discount) as sssdis,sum(freequantity*rate) as esssfree from saledetail where " &
-                              "invno in (select sale.invno from sale where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and pno1= " & LTrim(RTrim(Str(x_prod))), DBCon1, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
+                              "invno in (select sale.invno from sale where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and pno1= " & LTrim(RTrim(Str(x_prod))), DBCon1, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
                 Else
                     rs4.Open("select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(amount) as sss,sum(discount) as sssdis,sum(freequantity*rate) as esssfree from saledetail where " &
-                              "invno in (select sale.invno from sale where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and (amount) " & Rcondition & " and pno1= " & LTrim(RTrim(Str(x_prod))), DBCon1, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
+                              "invno in (select sale.invno from sale where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and (amount) " & Rcondition & " and pno1= " & LTrim(RTrim(Str(x_prod))), DBCon1, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
 
                 End If
 
@@ -334,10 +337,10 @@ Partial Public Class ReportEssNet
                 If rs.State = 1 Then rs.Close()
                 If Rcondition = "" Then
                     rs.Open("select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(amount) as sss,sum(discount) as sssdis,sum(freequantity*rate) as esssfree from transferoutdetail where " &
-                             "invno in (select transferout.invno from transferout where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and pno1= " & LTrim(RTrim(Str(x_prod))), DBCon1, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
+                             "invno in (select transferout.invno from transferout where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and pno1= " & LTrim(RTrim(Str(x_prod))), DBCon1, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
                 Else
                     rs.Open("select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(amount) as sss,sum(discount) as sssdis,sum(freequantity*rate) as esssfree from transferoutdetail where " &
-                             "invno in (select transferout.invno from transferout where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and (amount) " & Rcondition & " and pno1= " & LTrim(RTrim(Str(x_prod))), DBCon1, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
+                             "invno in (select transferout.invno from transferout where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and (amount) " & Rcondition & " and pno1= " & LTrim(RTrim(Str(x_prod))), DBCon1, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
 
                 End If
 
@@ -364,11 +367,11 @@ Partial Public Class ReportEssNet
                 If rs4.State = 1 Then rs4.Close()
                 If Rcondition = "" Then
                     rs4.Open("select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(amount) as sss,sum(discount) as sssdis,sum(freequantity*rate) as esssfree from saledetail where " &
-                              "invno in (select sale.invno from sale where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)  and pno1= " & LTrim(RTrim(Str(x_prod))), DBCon1, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
+                              "invno in (select sale.invno from sale where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)  and pno1= " & LTrim(RTrim(Str(x_prod))), DBCon1, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
 
                 Else
                     rs4.Open("select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(amount) as sss,sum(discount) as sssdis,sum(freequantity*rate) as esssfree from saledetail where " &
-                              "invno in (select sale.invno from sale where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)  and (amount) " & Rcondition & " and pno1= " & LTrim(RTrim(Str(x_prod))), DBCon1, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
+                              "invno in (select sale.invno from sale where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)  and (amount) " & Rcondition & " and pno1= " & LTrim(RTrim(Str(x_prod))), DBCon1, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
 
                 End If
 
@@ -395,10 +398,10 @@ Partial Public Class ReportEssNet
                 If rs.State = 1 Then rs.Close()
                 If Rcondition = "" Then
                     rs.Open("select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(amount) as sss,sum(discount) as sssdis, sum(freequantity*rate) as esssfree from transferoutdetail where " &
-                             "invno in (select transferout.invno from transferout where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and pno1= " & LTrim(RTrim(Str(x_prod))), DBCon1, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
+                             "invno in (select transferout.invno from transferout where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and pno1= " & LTrim(RTrim(Str(x_prod))), DBCon1, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
                 Else
                     rs.Open("select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(amount) as sss,sum(discount) as sssdis, sum(freequantity*rate) as esssfree from transferoutdetail where " &
-                             "invno in (select transferout.invno from transferout where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and (amount) " & Rcondition & " and pno1= " & LTrim(RTrim(Str(x_prod))), DBCon1, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
+                             "invno in (select transferout.invno from transferout where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and (amount) " & Rcondition & " and pno1= " & LTrim(RTrim(Str(x_prod))), DBCon1, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
 
                 End If
 
@@ -425,7 +428,7 @@ Partial Public Class ReportEssNet
 
 
             If rs1.State = 1 Then rs1.Close()
-            rs1.Open("select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(x_prod))) & " and status<>'P')", DBCon1, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
+            rs1.Open("select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(x_prod))) & " and status<>'P')", DBCon1, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
             xtotal = 0
             If Not IsDBNull(rs1.Fields("ss").Value) Then
                 xtotal = rs1.Fields("ss").Value
@@ -530,17 +533,17 @@ Partial Public Class ReportEssNet
 
                 xsql = ""
                 If Sreturn = 1 And Treturn = 1 Then
-                    xsql = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(x_prod))) & " and status<>'P') union all " &
-                           "select sum(quantity) as ss, sum((amount)-discount) as sss from salesreturndetail where creditno in (select sale.invno from sale where ((invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(x_prod))) & " and status<>'P') union all " &
-                           "select sum(quantity) as ss, sum((amount)-discount) as sss from toutreturndetail where creditno in (select transferout.invno from transferout where ((invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(x_prod))) & " and status<>'P') )"
+                    xsql = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(x_prod))) & " and status<>'P') union all " &
+                           "select sum(quantity) as ss, sum((amount)-discount) as sss from salesreturndetail where creditno in (select sale.invno from sale where ((invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(x_prod))) & " and status<>'P') union all " &
+                           "select sum(quantity) as ss, sum((amount)-discount) as sss from toutreturndetail where creditno in (select transferout.invno from transferout where ((invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(x_prod))) & " and status<>'P') )"
                 ElseIf Sreturn = 1 Then
-                    xsql = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(x_prod))) & " and status<>'P') union all " &
-                           "select sum(quantity) as ss, sum((amount)-discount) as sss from salesreturndetail where creditno in (select sale.invno from sale where ((invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(x_prod))) & " and status<>'P') )"
+                    xsql = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(x_prod))) & " and status<>'P') union all " &
+                           "select sum(quantity) as ss, sum((amount)-discount) as sss from salesreturndetail where creditno in (select sale.invno from sale where ((invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(x_prod))) & " and status<>'P') )"
                 ElseIf Treturn = 1 Then
-                    xsql = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(x_prod))) & " and status<>'P') union all " &
-                           "select sum(quantity) as ss, sum((amount)-discount) as sss from toutreturndetail where creditno in (select transferout.invno from transferout where ((invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(x_prod))) & " and status<>'P') )"
+                    xsql = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(x_prod))) & " and status<>'P') union all " &
+                           "select sum(quantity) as ss, sum((amount)-discount) as sss from toutreturndetail where creditno in (select transferout.invno from transferout where ((invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(x_prod))) & " and status<>'P') )"
                 Else
-                    xsql = "select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(x_prod))) & " and status<>'P')"
+                    xsql = "select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(x_prod))) & " and status<>'P')"
                 End If
 
                 rs1.Open(xsql, DBCon1, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
@@ -603,7 +606,7 @@ Partial Public Class ReportEssNet
                         Xtot = 0
                         If qtype = 3 Then
                             If rsData1.State = 1 Then rsData1.Close()
-                            rsData1.Open("select sum((" & LTrim(RTrim(xsize)) & ")) as stot  from sizedata where pno1 =" & LTrim(Str(x_prod)) & " and rno in (select sale.invno from sale where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and recordof='SALE'", DBCon1, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
+                            rsData1.Open("select sum((" & LTrim(RTrim(xsize)) & ")) as stot  from sizedata where pno1 =" & LTrim(Str(x_prod)) & " and rno in (select sale.invno from sale where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and recordof='SALE'", DBCon1, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
                             If IsDBNull(rsData1.Fields("stot").Value) Then
                                 Xtot = 0
                             Else
@@ -611,14 +614,14 @@ Partial Public Class ReportEssNet
                             End If
 
                             If rsData1min.State = 1 Then rsData1min.Close()
-                            rsData1min.Open("select sum((" & LTrim(RTrim(xsize)) & ")) as stot  from sizedata where pno1 =" & LTrim(Str(x_prod)) & " and rno in (select transferout.invno from transferout where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and recordof='TOUT'", DBCon1, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
+                            rsData1min.Open("select sum((" & LTrim(RTrim(xsize)) & ")) as stot  from sizedata where pno1 =" & LTrim(Str(x_prod)) & " and rno in (select transferout.invno from transferout where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and recordof='TOUT'", DBCon1, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
                             If IsDBNull(rsData1min.Fields("stot").Value) Then
                             Else
                                 Xtot = Xtot + rsData1min.Fields("stot").Value
                             End If
                         ElseIf qtype = 1 Then
                             If rsData1.State = 1 Then rsData1.Close()
-                            rsData1.Open("select sum((" & LTrim(RTrim(xsize)) & ")) as stot  from sizedata where pno1 =" & LTrim(Str(x_prod)) & " and rno in (select sale.invno from sale where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and recordof='SALE'", DBCon1, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
+                            rsData1.Open("select sum((" & LTrim(RTrim(xsize)) & ")) as stot  from sizedata where pno1 =" & LTrim(Str(x_prod)) & " and rno in (select sale.invno from sale where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and recordof='SALE'", DBCon1, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
                             If IsDBNull(rsData1.Fields("stot").Value) Then
                                 Xtot = 0
                             Else
@@ -626,7 +629,7 @@ Partial Public Class ReportEssNet
                             End If
                         ElseIf qtype = 2 Then
                             If rsData1min.State = 1 Then rsData1min.Close()
-                            rsData1min.Open("select sum((" & LTrim(RTrim(xsize)) & ")) as stot  from sizedata where pno1 =" & LTrim(Str(x_prod)) & " and rno in (select transferout.invno from transferout where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and recordof='TOUT'", DBCon1, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
+                            rsData1min.Open("select sum((" & LTrim(RTrim(xsize)) & ")) as stot  from sizedata where pno1 =" & LTrim(Str(x_prod)) & " and rno in (select transferout.invno from transferout where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and recordof='TOUT'", DBCon1, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
                             If IsDBNull(rsData1min.Fields("stot").Value) Then
                             Else
                                 Xtot = Xtot + rsData1min.Fields("stot").Value
@@ -651,16 +654,16 @@ Partial Public Class ReportEssNet
                 totaltaxcess = 0
                 If qtype = 3 Then
                     xsql = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from saledetail where " &
-                           "invno in (select sale.invno from sale where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and pno1= " & LTrim(RTrim(Str(x_prod)))
+                           "invno in (select sale.invno from sale where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and pno1= " & LTrim(RTrim(Str(x_prod)))
                     qrystr2 = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from transferoutdetail where " &
-                              "invno in (select transferout.invno from transferout where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and pno1= " & LTrim(RTrim(Str(x_prod)))
+                              "invno in (select transferout.invno from transferout where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and pno1= " & LTrim(RTrim(Str(x_prod)))
                     xsql = xsql & " UNION ALL " & qrystr2
                 ElseIf qtype = 1 Then
                     xsql = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from saledetail where " &
-                           "invno in (select sale.invno from sale where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and pno1= " & LTrim(RTrim(Str(x_prod)))
+                           "invno in (select sale.invno from sale where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and pno1= " & LTrim(RTrim(Str(x_prod)))
                 ElseIf qtype = 2 Then
                     xsql = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from transferoutdetail where " &
-                           "invno in (select transferout.invno from transferout where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and pno1= " & LTrim(RTrim(Str(x_prod)))
+                           "invno in (select transferout.invno from transferout where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and pno1= " & LTrim(RTrim(Str(x_prod)))
 
                 End If
 
@@ -842,7 +845,7 @@ Partial Public Class ReportEssNet
                 End While
                 If rs4.State = 1 Then rs4.Close()
                 strSup = "select batchtoprint,ProdDetail from saledetail where " &
-                        "invno in (select sale.invno from sale where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and pno1= " & LTrim(RTrim(Str(x_prod)))
+                        "invno in (select sale.invno from sale where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and pno1= " & LTrim(RTrim(Str(x_prod)))
                 rs4.Open(strSup, DBCon1, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
                 If rs4.RecordCount > 0 Then rs4.MoveFirst()
 
