@@ -41,6 +41,7 @@ Partial Public Class ReportEssNet
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
            MsgBox("User has aborted report preparation!", 64, "Report Cancel")
 
+            locon.Close()
             Exit Function
         End If
 
