@@ -15,14 +15,18 @@ Partial Public Class ReportEssNet
     ''' other value hides it.
     ''' </summary>
     Public Sub StockStatusEvaluationWithOutBatch_Original(ByVal myform As Object, ByVal constring As String, ByVal qtype As Integer, ByVal schless As Integer, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
-        ' From here on, any failing statement is skipped and the next one runs. A failed open or
-        ' query leaves the grid as it was instead of raising an error.
+        ' From here on, any failing statement is skipped and the next one runs. A failed open of
+        ' the connection or of the report query shows its error and ends the method.
         On Error Resume Next
         Dim adoConn As New ADODB.Connection
         Dim mPseud As String, ii As Object
         Dim Pstring As String, mpstring As String
         Dim Rechave_stock5 As New Recordset
         adoConn.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
         Dim Row As Integer, flag As Long
         Dim ProcessName As String
         Dim Process As Integer
@@ -154,7 +158,13 @@ Partial Public Class ReportEssNet
 
         Rechave_stock5 = Nothing
         Rechave_stock5 = New Recordset
+        Err.Clear()
         Rechave_stock5.Open(sqlstring, adoConn, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            adoConn.Close()
+            Exit Sub
+        End If
         If Rechave_stock5.RecordCount > 0 Then
             ' Right after a nonempty recordset opens, the cursor is on record 1. So flag is 1 and
             ' the progress process is started here.
