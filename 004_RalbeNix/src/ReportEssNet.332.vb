@@ -34,6 +34,7 @@ Partial Public Class ReportEssNet
 
             If SK_FrmCusparty.cbCheckReject.Checked = True Then
                 MsgBox("User has aborted report preparation!", MsgBoxStyle.Information, "Report Cancel")
+                con.Close()
                 Exit Function
             ElseIf SK_FrmCusparty.cbCheckReject.Checked = True Then
                 Exit Function
