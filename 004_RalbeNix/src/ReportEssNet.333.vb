@@ -12,12 +12,17 @@ Partial Public Class ReportEssNet
     ''' </summary>
     Public Sub StockStatusEvaluationWithOutBatch_G08022020(ByVal myform As Object, ByVal constring As String, ByVal qtype As Integer, ByVal schless As Integer, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
         ' A failing statement is skipped and execution continues with the next one, so later steps
-        ' run even when an earlier one failed.
+        ' run even when an earlier one failed, except that a failure to open the connection or the
+        ' report query shows its error and stops the report.
         On Error Resume Next
         Dim i As Object
         Dim e As New clsPmsErrorLog
         Dim MyConn As New ADODB.Connection
         MyConn.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
         Dim Csr_Pro, Qstr, L_Update_Text, query As String
         Dim Ad_Dw3, Ad_Dw11, Ad_Dw7, Ad_Dw9, Ad_Dw15, Ad_Dw13, Ad_Dw5, Ad_Dw17 As Double
         Dim K, R_S_Ba As String
@@ -118,7 +123,13 @@ Partial Public Class ReportEssNet
 
         rsRep = Nothing
         rsRep = New ADODB.Recordset
+        Err.Clear()
         rsRep.Open(query, MyConn, ADODB.CursorTypeEnum.adOpenStatic)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            MyConn.Close()
+            Exit Sub
+        End If
         If rsRep.RecordCount > 0 Then
 
 
