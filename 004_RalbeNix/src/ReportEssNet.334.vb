@@ -10,10 +10,10 @@ Partial Public Class ReportEssNet
     ''' "2".
     ''' </summary>
     Function StockStatusBatAll(ByVal myform As Object, ByVal constring As String, ByVal UseReportDateUniv As Object, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispRecord(,) As Object, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0) As Object
-        On Error Resume Next
         Dim ObjPmsErrorLog As New clsPmsErrorLog
         Dim rs As New ADODB.Connection
         rs.Open(constring)
+        On Error Resume Next
         myform.mshflexgrid1.rows = 0
         myform.mshflexgrid1.set_cols(0)
         myform.Label3.Text = ""
@@ -58,7 +58,10 @@ Partial Public Class ReportEssNet
 
         ' On cancel the function returns before any history entry is added, leaving the grid
         ' already cleared.
-        If SK_FrmCusparty.cbCheckReject.Checked Then Exit Function
+        If SK_FrmCusparty.cbCheckReject.Checked Then
+            rs.Close()
+            Exit Function
+        End If
 
         Dim LoadNegativeBatchStock As Integer
         ' A value of 1 in cell (1,1) means negative batch stock is included.
