@@ -54,7 +54,7 @@ Partial Public Class ReportEssNet
         j += 1
         ' The batch header comes from the parameter table's BatchPrintName, with "BATCH" as the
         ' fallback.
-        If rs2.Fields("BatchPrintName").Value <> "" Or Not IsDBNull(rs2.Fields("BatchPrintName").Value) Then
+        If Not IsDBNull(rs2.Fields("BatchPrintName").Value) AndAlso rs2.Fields("BatchPrintName").Value <> "" Then
             kk(j) = rs2.Fields("BatchPrintName").Value
         Else
             kk(j) = "BATCH"
@@ -144,8 +144,8 @@ Partial Public Class ReportEssNet
             myform.MSHFlexGrid1.set_ColAlignment(5, 7)
             myform.MSHFlexGrid1.set_ColAlignmentfixed(5, 7)
         End If
-        ' The last two columns receive each row's MRP and pack text, set right- and left-aligned
-        ' respectively.
+        ' The last two columns are set right- and left-aligned respectively. Each row's MRP and
+        ' pack text go to the MRP and HSN columns.
         myform.MSHFlexGrid1.set_ColWidth(myform.MSHFlexGrid1.get_ColS - 2, 1500)
         myform.MSHFlexGrid1.set_ColAlignment(myform.MSHFlexGrid1.get_ColS - 2, 7)
         myform.MSHFlexGrid1.set_ColAlignmentfixed(myform.MSHFlexGrid1.get_ColS - 2, 7)
@@ -171,6 +171,7 @@ Partial Public Class ReportEssNet
             ' A True result ends the report where it stands, with no subtotal, grand total or user
             ' log written.
             If JK_ReSetProgressbar("Stock Report Batch Wise All ", "Preparing...", 0, 0, "", -1) = True Then
+                CloseStockStatusAll(cn, stockrs, rs, rs1, rs2, stockrs1)
                 Exit Sub
             End If
 
@@ -256,6 +257,7 @@ Partial Public Class ReportEssNet
                 myform.MSHFlexGrid1.set_TextMatrix(j, 0, stockrs.Fields("pno1").Value)
                 i = "select * from product where pno1 =" & stockrs.Fields("pno1").Value
 
+                If Not IsNothing(rs1) AndAlso rs1.State = 1 Then rs1.Close()
                 rs1 = Nothing
                 rs1 = New ADODB.Recordset
                 rs1.Open(i, cn, ADODB.CursorTypeEnum.adOpenStatic)
@@ -269,6 +271,7 @@ Partial Public Class ReportEssNet
             myform.MSHFlexGrid1.set_TextMatrix(j, 3, stockrs.Fields("batchno").Value)
             If rs2.Fields("useexpdate").Value = True Then
                 If JK_ReSetProgressbar("Stock Report Batch Wise All ", "Preparing...", 0, 0, "", -1) = True Then
+                    CloseStockStatusAll(cn, stockrs, rs, rs1, rs2, stockrs1)
                     Exit Sub
                 End If
                 If Not IsDBNull(stockrs.Fields("mfgdate").Value) Then myform.MSHFlexGrid1.set_TextMatrix(j, 4, Format(stockrs.Fields("mfgdate").Value, "dd/MM/yy"))
@@ -312,20 +315,23 @@ Partial Public Class ReportEssNet
                 myform.MSHFlexGrid1.set_TextMatrix(j, 5, i)
             End If
 
-            ' Size cells start at column 6, because i4 is incremented before each write.
-            i4 = 5
+            ' Size cells start after the HSN column, because i4 is incremented before each write.
+            i4 = 7
+            If rs2.Fields("useexpdate").Value = True Then i4 = 9
             If rs.RecordCount > 0 Then
                 rs.MoveFirst()
                 i3 = 1
 
                 While rs.EOF = False
                     If JK_ReSetProgressbar("Stock Report Batch Wise All ", "Preparing...", 0, 0, "", -1) = True Then
+                        CloseStockStatusAll(cn, stockrs, rs, rs1, rs2, stockrs1)
                         Exit Sub
                     End If
                     ' Str puts a leading space before positive numbers, so LTrim is needed to get
                     ' column names s1, s2 and so on, one per SizeMaster row in read order.
                     sa = "s" & LTrim(Str(i3))
 
+                    If Not IsNothing(stockrs1) AndAlso stockrs1.State = 1 Then stockrs1.Close()
                     stockrs1 = Nothing
                     stockrs1 = New ADODB.Recordset
                     ' This sums sN times factorvalue over sizedata rows for this product and
@@ -351,11 +357,11 @@ Partial Public Class ReportEssNet
                 End If
 
             End If
-            myform.MSHFlexGrid1.set_TextMatrix(j, myform.MSHFlexGrid1.get_cols - 2, Format(stockrs.Fields("MRP").Value, "########0.00"))
+            myform.MSHFlexGrid1.set_TextMatrix(j, myform.MSHFlexGrid1.get_cols - 2 - rs.RecordCount, Format(stockrs.Fields("MRP").Value, "########0.00"))
 
             tstot += CDbl(Format(stockrs.Fields("MRP").Value, "########0.00"))
 
-            If Not IsDBNull(stockrs.Fields("prodpack").Value) Then myform.MSHFlexGrid1.set_TextMatrix(j, myform.MSHFlexGrid1.get_cols - 1, stockrs.Fields("prodpack").Value)
+            If Not IsDBNull(stockrs.Fields("prodpack").Value) Then myform.MSHFlexGrid1.set_TextMatrix(j, myform.MSHFlexGrid1.get_cols - 1 - rs.RecordCount, stockrs.Fields("prodpack").Value)
             myform.MSHFlexGrid1.rows = myform.MSHFlexGrid1.rows + 1
             j += 1
             ' ccqty counts batch rows of the current product for the subtotal test. cn1 counts all
@@ -397,14 +403,14 @@ Partial Public Class ReportEssNet
             myform.MSHFlexGrid1.col = 1
             myform.MSHFlexGrid1.cellbackcolor = Color.Yellow
 
-            ' The grand total shows the number of batch rows and the summed quantity in column 4.
+            ' The grand total shows the number of batch rows and the summed quantity in column 6.
             myform.MSHFlexGrid1.set_TextMatrix(j, 1, "GRAND TOTAL : " & LTrim(Str(cn1)))
 
             myform.MSHFlexGrid1.row = j
-            myform.MSHFlexGrid1.col = 4
+            myform.MSHFlexGrid1.col = 6
             myform.MSHFlexGrid1.cellbackcolor = Color.Yellow
 
-            myform.MSHFlexGrid1.set_TextMatrix(j, 4, LTrim(RTrim(Str(tqty))))
+            myform.MSHFlexGrid1.set_TextMatrix(j, 6, LTrim(RTrim(Str(tqty))))
         Else
             myform.MSHFlexGrid1.row = j
             myform.MSHFlexGrid1.col = 1
@@ -438,6 +444,13 @@ Partial Public Class ReportEssNet
         rs2 = Nothing
         stockrs1 = Nothing
         GC.Collect()
+    End Sub
+
+    Private Sub CloseStockStatusAll(ByVal cn As ADODB.Connection, ByVal ParamArray rsets() As ADODB.Recordset)
+        For Each r As ADODB.Recordset In rsets
+            If Not IsNothing(r) AndAlso r.State = 1 Then r.Close()
+        Next
+        If cn.State = 1 Then cn.Close()
     End Sub
 
 
