@@ -476,6 +476,7 @@ Partial Public Class ReportEssNet
         Dim mlnstr7 As String
         Do While rslocal1.EOF = False
             If JK_ReSetProgressbar("Stock Report Batch Wise All ", "Preparing...", 0, 0, "", -1) = True Then
+                objcn.Close()
                 Exit Sub
             End If
             ' Rows arrive ordered by product name, then expiry, so all batches of one product come
@@ -536,6 +537,9 @@ Partial Public Class ReportEssNet
                             cloop = cloop + 1
                         Else
                             tcqty1 = 0
+                            For tCloop = 0 To arrayindex
+                                mqty(0, tCloop) = 0
+                            Next
                         End If
                     Else
                         If tamount <> 0 And tcqty1 > 1 Then
@@ -581,6 +585,9 @@ Partial Public Class ReportEssNet
                             cloop = cloop + 1
                         Else
                             tcqty1 = 0
+                            For tCloop = 0 To arrayindex
+                                mqty(0, tCloop) = 0
+                            Next
                         End If
                     End If
                 End If
@@ -656,10 +663,10 @@ Partial Public Class ReportEssNet
                 MyForm.MSHFlexGrid1.set_TextMatrix(cloop, 5, mlnstr7)
 
             End If
-            ' Size quantities go into columns from 6 onward, one per SizeMaster row in table
+            ' Size quantities go into the columns after HSN, one per SizeMaster row in table
             ' order. Each is taken from sizedata column s1, s2 and so on, matching that row's
             ' position.
-            tinvno = 5
+            tinvno = dbcol - 1 - rsstock1.RecordCount
             If rsstock1.RecordCount > 0 Then
                 rsstock1.MoveFirst()
                 tvalue = 1
@@ -692,16 +699,16 @@ Partial Public Class ReportEssNet
                     rsmaster = Nothing
                 End If
             End If
-            ' MRP and pack are placed relative to dbcol, two columns and one column before it.
-            MyForm.MSHFlexGrid1.set_TextMatrix(cloop, dbcol - 2, Format(rslocal1.Fields("MRP").value, "########0.00"))
+            ' MRP and pack are placed in the two columns before the size columns.
+            MyForm.MSHFlexGrid1.set_TextMatrix(cloop, dbcol - 2 - rsstock1.RecordCount, Format(rslocal1.Fields("MRP").value, "########0.00"))
             tmrp = tmrp + Format(rslocal1.Fields("MRP").value, "########0.00")
             If Not IsDBNull(rslocal1.Fields("prodpack").value) Then
-                MyForm.MSHFlexGrid1.set_TextMatrix(cloop, dbcol - 1, rslocal1.Fields("prodpack").Value)
+                MyForm.MSHFlexGrid1.set_TextMatrix(cloop, dbcol - 1 - rsstock1.RecordCount, rslocal1.Fields("prodpack").Value)
             End If
             If USEMULTIUNITVARIETY = True Then
                 dbstrb1 = dbcol
                 For tCloop = 0 To arrayindex
-                    MyForm.MSHFlexGrid1.set_TextMatrix(cloop, tCloop + dbstrb1, rslocal1.Fields(tCloop + dbstrb1).Value)
+                    MyForm.MSHFlexGrid1.set_TextMatrix(cloop, tCloop + dbstrb1, rslocal1.Fields(rslocal1.Fields.Count - arrayindex - 1 + tCloop).Value)
                     ' Totals are read back from the grid text through Val, so an empty cell adds 0
                     ' and only the leading numeric part of the text counts.
                     mqty(0, tCloop) = mqty(0, tCloop) + Val(MyForm.MSHFlexGrid1.get_TextMatrix(cloop, tCloop + dbstrb1))
@@ -775,9 +782,9 @@ Partial Public Class ReportEssNet
             ' tpno1 counts the data rows printed, one per batch row, not the distinct products.
             MyForm.MSHFlexGrid1.set_TextMatrix(cloop, 1, "GRAND TOTAL : " & LTrim(Str(tpno1)))
             MyForm.MSHFlexGrid1.row = cloop
-            MyForm.MSHFlexGrid1.col = 4
+            MyForm.MSHFlexGrid1.col = 6
             MyForm.MSHFlexGrid1.cellbackcolor = System.Drawing.Color.Yellow
-            MyForm.MSHFlexGrid1.set_TextMatrix(cloop, 4, LTrim(RTrim(Str(tQtymlntot))))
+            MyForm.MSHFlexGrid1.set_TextMatrix(cloop, 6, LTrim(RTrim(Str(tQtymlntot))))
             If USEMULTIUNITVARIETY = True Then
                 dbstrb1 = dbcol
                 For tCloop = 0 To arrayindex
