@@ -40,6 +40,7 @@ Partial Public Class ReportEssNet
         Dim mtot As Double
         Dim exp, mxpdt, stk, atmtot, btmtot, prev_mrp, vl As Double
         Dim ColsMrp, Mrp As Double
+        Dim MrpCol As Integer
         myform.Label3.Font = New System.Drawing.Font(myform.Label3.Font.name.ToString, myform.Label3.Font.size, FontStyle.Bold)
         myform.text = "||Stock Report, Batch Wise All||"
         myform.Label3.text = "Stock In Hand Report For All Product As On : " & Format(Today, "dd/MM/yy")
@@ -57,7 +58,7 @@ Partial Public Class ReportEssNet
         ' batches of one product must come out together, and this ordering is what keeps them
         ' adjacent. Only rows with quantity above zero and product type G, empty or NULL are
         ' listed.
-        Sqlstr = "select stock.*,product.pname,PRODUCT.PRODPACK from  stock inner join product on stock.pno1=product.pno1 where  (Product.producttype ='G' or Product.producttype ='' or Product.producttype is NULL )  and quantity>0 order by [pname] ,[expdate]"
+        Sqlstr = "select stock.*,product.pname,PRODUCT.PRODPACK from  stock inner join product on stock.pno1=product.pno1 where  (Product.producttype ='G' or Product.producttype ='' or Product.producttype is NULL )  and quantity>0 order by [pname] ,stock.pno1 ,[expdate]"
         RsCount = Nothing
         RsCount = New Recordset
         RsCount.Open(Sqlstr, StockCn, 3, -1)
@@ -83,7 +84,7 @@ Partial Public Class ReportEssNet
         Cno = Cno + 1
         ss(Cno) = "GROUP NAME"
         Cno = Cno + 1
-        If RSP.Fields("BatchPrintName").Value <> "" Or IsDBNull(RSP.Fields("BatchPrintName").Value) = False Then
+        If IsDBNull(RSP.Fields("BatchPrintName").Value) = False AndAlso RSP.Fields("BatchPrintName").Value <> "" Then
             ss(Cno) = RSP.Fields("BatchPrintName").Value
         Else
             ss(Cno) = "BATCH"
@@ -106,6 +107,8 @@ Partial Public Class ReportEssNet
         ss(Cno) = "MRP"
         Cno = Cno + 1
         ss(Cno) = "HSN"
+        ' MRP and HSN sit in grid columns MrpCol and MrpCol + 1; sizes follow them.
+        MrpCol = Cno - 2
         If Rssm.RecordCount > 0 Then
             Rssm.MoveFirst()
             Do While Not Rssm.EOF
@@ -177,15 +180,15 @@ Partial Public Class ReportEssNet
 
         End If
 
-        ' The last two grid columns take MRP (right-aligned) and prodpack (left-aligned), matching
-        ' where the row loop writes them at cols-2 and cols-1.
-        myform.MSHFlexGrid1.set_ColWidth(myform.MSHFlexGrid1.get_ColS - 2, 1500)
-        myform.MSHFlexGrid1.set_ColAlignment(myform.MSHFlexGrid1.get_ColS - 2, 7)
-        myform.MSHFlexGrid1.set_ColAlignmentFixed(myform.MSHFlexGrid1.get_ColS - 2, 7)
+        ' The MRP and HSN grid columns take MRP (right-aligned) and prodpack (left-aligned), matching
+        ' where the row loop writes them at MrpCol and MrpCol + 1.
+        myform.MSHFlexGrid1.set_ColWidth(MrpCol, 1500)
+        myform.MSHFlexGrid1.set_ColAlignment(MrpCol, 7)
+        myform.MSHFlexGrid1.set_ColAlignmentFixed(MrpCol, 7)
 
-        myform.MSHFlexGrid1.set_ColWidth(myform.MSHFlexGrid1.get_ColS - 1, 1500)
-        myform.MSHFlexGrid1.set_ColAlignment(myform.MSHFlexGrid1.get_ColS - 1, 1)
-        myform.MSHFlexGrid1.set_ColAlignmentFixed(myform.MSHFlexGrid1.get_ColS - 1, 1)
+        myform.MSHFlexGrid1.set_ColWidth(MrpCol + 1, 1500)
+        myform.MSHFlexGrid1.set_ColAlignment(MrpCol + 1, 1)
+        myform.MSHFlexGrid1.set_ColAlignmentFixed(MrpCol + 1, 1)
         Row = 1
         J = 0
 
@@ -203,6 +206,7 @@ Partial Public Class ReportEssNet
             ' A True result stops the report where it is, and rows already written stay in the
             ' grid.
             If JK_ReSetProgressbar("Stock Report Batch Wise All ", "Preparing...", 0, 0, "", -1) = True Then
+                StockCn.Close()
                 Exit Sub
             End If
             ' Only a product's first batch writes its number, name and group. Later batches fill
@@ -290,6 +294,7 @@ Partial Public Class ReportEssNet
             myform.MSHFlexGrid1.set_TextMatrix(Row, 3, RsCount.Fields("batchno").Value)
             If RSP.Fields("useexpdate").Value = True Then
                 If JK_ReSetProgressbar("Stock Report Batch Wise All ", "Preparing...", 0, 0, "", -1) = True Then
+                    StockCn.Close()
                     Exit Sub
                 End If
                 If IsDBNull(RsCount.Fields("mfgdate").Value) = False Then
@@ -339,18 +344,20 @@ Partial Public Class ReportEssNet
             End If
 
             ' sizes list
-            Cno = 5
+            Cno = MrpCol + 1
             If Rssm.RecordCount > 0 Then
                 Rssm.MoveFirst()
                 I = 1
                 Do While Not Rssm.EOF
                     If JK_ReSetProgressbar("Stock Report Batch Wise All ", "Preparing...", 0, 0, "", -1) = True Then
+                        StockCn.Close()
                         Exit Sub
                     End If
                     ' The i-th SizeMaster row maps to sizedata column s<i> by position only, so
                     ' SizeMaster order must match the s1, s2... columns. A column name cannot be a
                     ' parameter, hence the concatenation.
                     size = "s" & LTrim(Str(I))
+                    If IsNothing(RsTemp) = False AndAlso RsTemp.State = 1 Then RsTemp.Close()
                     RsTemp = Nothing
                     RsTemp = New Recordset
                     Dim SizeCmd As New Command
@@ -377,12 +384,12 @@ Partial Public Class ReportEssNet
                     RsTemp = Nothing
                 End If
             End If
-            myform.MSHFlexGrid1.set_TextMatrix(Row, myform.MSHFlexGrid1.get_cols - 2, Format(RsCount.Fields("MRP").Value, "########0.00"))
+            myform.MSHFlexGrid1.set_TextMatrix(Row, MrpCol, Format(RsCount.Fields("MRP").Value, "########0.00"))
             ' ColsMrp adds the MRP of each batch row, not MRP times quantity. Two batches at 10.00
             ' and 12.50 give 22.5 in the grand total.
             ColsMrp = ColsMrp + CDbl(Format(RsCount.Fields("MRP").Value, "########0.00"))
             If IsDBNull(RsCount.Fields("prodpack").Value) = False Then
-                myform.MSHFlexGrid1.set_TextMatrix(Row, myform.MSHFlexGrid1.get_cols - 1, RsCount.Fields("prodpack").Value)
+                myform.MSHFlexGrid1.set_TextMatrix(Row, MrpCol + 1, RsCount.Fields("prodpack").Value)
             End If
             myform.MSHFlexGrid1.rows = myform.MSHFlexGrid1.rows + 1
             Row = Row + 1
@@ -424,20 +431,20 @@ Partial Public Class ReportEssNet
             myform.MSHFlexGrid1.row = Row
             myform.MSHFlexGrid1.col = 1
             myform.MSHFlexGrid1.cellbackcolor = Color.Yellow
-            ' Str leaves a leading space for the sign, which LTrim removes. Both layouts put Qty
-            ' in column 4 and the MRP sum in column 6.
+            ' Str leaves a leading space for the sign, which LTrim removes. Qty goes under QTY
+            ' (column 6 with dates, 4 without) and the MRP sum under MRP.
             myform.MSHFlexGrid1.set_TextMatrix(Row, 1, "GRAND TOTAL : " & LTrim(Str(J)))
-
-            myform.MSHFlexGrid1.row = Row
-            myform.MSHFlexGrid1.col = 4
-            myform.MSHFlexGrid1.cellbackcolor = Color.Yellow
-            myform.MSHFlexGrid1.set_TextMatrix(Row, 4, LTrim(RTrim(Str(Qty))))
-
 
             myform.MSHFlexGrid1.row = Row
             myform.MSHFlexGrid1.col = 6
             myform.MSHFlexGrid1.cellbackcolor = Color.Yellow
-            myform.MSHFlexGrid1.set_TextMatrix(Row, 6, LTrim(RTrim(Str(ColsMrp))))
+            myform.MSHFlexGrid1.set_TextMatrix(Row, 6, LTrim(RTrim(Str(Qty))))
+
+
+            myform.MSHFlexGrid1.row = Row
+            myform.MSHFlexGrid1.col = MrpCol
+            myform.MSHFlexGrid1.cellbackcolor = Color.Yellow
+            myform.MSHFlexGrid1.set_TextMatrix(Row, MrpCol, LTrim(RTrim(Str(ColsMrp))))
         Else
             myform.MSHFlexGrid1.row = Row
             myform.MSHFlexGrid1.col = 1
