@@ -83,12 +83,14 @@ Partial Public Class ReportEssNet
             rs.Close()
             retval2 = Sk_CallDateDialog(constring, 0)
             If retval2 = 5 Then
+                If cn1.State = 1 Then cn1.Close()
                 Exit Function
             End If
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or (IsDate(cdt2) = False Or cdt2 = "12:00:00 AM") Then
                 retval2 = Sk_CallDateDialog(constring, 0)
                 If retval2 = 5 Then
+                    If cn1.State = 1 Then cn1.Close()
                     Exit Function
                 End If
             End If
@@ -105,8 +107,8 @@ Partial Public Class ReportEssNet
         cddt1 = cdt1
         cddt2 = cdt2
 
-        ' s and cm11 are read back with CDate, so this dd/MM/yyyy order must match the machine's
-        ' date settings.
+        ' s and cm11 are read back in this same dd/MM/yyyy order, whatever the machine's date
+        ' settings.
         s = Format(cdt1, "dd/MM/yyyy")
         cm11 = Format(cdt2, "dd/MM/yyyy")
         Sk_ObjBaseCurrType = "2000" 'or 0 to refer base curr
@@ -115,13 +117,13 @@ Partial Public Class ReportEssNet
         ' This builds the month list one month at a time and keeps the start day. For example,
         ' 15/01 to 10/03 gives "Jan 24,Feb 24", because 15/03 is later than 10/03. After the loop,
         ' s holds the first step past cm11, and that value is what gets stored in slot 10.
-        While CDate(s) <= CDate(cm11)
+        While SkDayFirstDate(s) <= SkDayFirstDate(cm11)
             If pname = "" Then
-                pname = Format(CDate(s), "MMM yy")
+                pname = Format(SkDayFirstDate(s), "MMM yy")
             Else
                 pname = pname & "," & Format(s, "MMM yy")
             End If
-            s = DateAdd("M", 1, CDate(s))
+            s = DateAdd("M", 1, SkDayFirstDate(s))
         End While
 
         ' This lists accounttype 1 parties that have a sale or a transfer in g..k.
@@ -145,11 +147,13 @@ Partial Public Class ReportEssNet
 
         Sk_LoadCusparty(pname, 1, Sk_ObjBaseCurrFormat, Sk_ObjBaseCurrType, Sk_ObjBaseCurrDec, 1, cn1, 0, "", "Including Free Quantity", qont, 0, Sk_CusPartyFldnames, Sk_CusPartyFldLengths, Sk_CusPartyFldTypes, 1, cn1, Sk_CusPartyCriteria1Name, 1, Sk_CusPartyCriteria1Prompt, Sk_CusPartyCriteria1Length, Sk_CusPartyCriteria1Type, 1, cn1, sqlstring1, 0, Sk_CusPartyFldnames1, Sk_CusPartyFldLengths1, Sk_CusPartyFldTypes1, 1, cn1, "", 0, 0, 0, 0, 0, 0, 0, False, "Select The Range", "", "", False)
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            If cn1.State = 1 Then cn1.Close()
             Exit Function
         End If
 
         ' One row is only the header, so there is nothing to choose from.
         If SK_FrmCusparty.MSHFlexGrid1.rows = 1 Then
+            If cn1.State = 1 Then cn1.Close()
             Exit Function
         End If
 
@@ -175,6 +179,7 @@ Partial Public Class ReportEssNet
 
 
         If SK_FrmCusparty.MSHFlexGrid2.rows = 1 Then
+            If cn1.State = 1 Then cn1.Close()
             Exit Function
         End If
 
@@ -209,6 +214,7 @@ Partial Public Class ReportEssNet
 
         'company names
         If SK_FrmCusparty.MSHFlexGrid4.rows = 1 Then
+            If cn1.State = 1 Then cn1.Close()
             Exit Function
         End If
         For j = 1 To SK_FrmCusparty.MSHFlexGrid4.rows - 1
@@ -241,6 +247,7 @@ Partial Public Class ReportEssNet
         val2 = 0
 
         If SK_FrmCusparty.MSHFlexGrid1.rows = 1 Then
+            If cn1.State = 1 Then cn1.Close()
             Exit Function
         End If
         gapTo = 0
@@ -280,6 +287,7 @@ Partial Public Class ReportEssNet
         End If
 
         If val3 = "" Or val1 = "" Or Valueand11 = "" Then
+            If cn1.State = 1 Then cn1.Close()
             Exit Function
         End If
 
@@ -326,6 +334,11 @@ Partial Public Class ReportEssNet
         retval11.Add("2", DispRecord)
         Return retval11
 
+    End Function
+
+    Private Function SkDayFirstDate(ByVal v As Object) As Date
+        If TypeOf v Is Date Then Return CDate(v)
+        Return Date.ParseExact(CStr(v), "dd/MM/yyyy", System.Globalization.CultureInfo.CurrentCulture)
     End Function
 
 End Class
