@@ -371,6 +371,7 @@ Partial Public Class ReportEssNet
                 K_Pro = pmsSetProcess("Please Wait !!! Preparing Report.....", Org)
             Else
                 If pmsProcessStatus(K_Pro, "") Then
+                    If gstSale.State = 1 Then gstSale.Close()
                     Exit Sub
                 End If
             End If
@@ -404,10 +405,10 @@ Partial Public Class ReportEssNet
                 If Rs200.State = 1 Then Rs200.Close()
                 If Rcondition = "" Then
                     Rs200.Open("select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(amount) as sss,sum(discount) as sssdis,sum(freequantity*rate) as esssfree from saledetail where invno in (select sale.invno from sale where invdate between #" _
-                    & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and pno1= " & LTrim(RTrim(Str(nAvg))), gstSale, ADODB.CursorTypeEnum.adOpenStatic)
+                    & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and pno1= " & LTrim(RTrim(Str(nAvg))), gstSale, ADODB.CursorTypeEnum.adOpenStatic)
                 Else
                     Rs200.Open("select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(amount) as sss,sum(discount) as sssdis,sum(freequantity*rate) as esssfree from saledetail where invno in (select sale.invno from sale where invdate between #" _
-                    & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and (amount) " & Rcondition & " and pno1= " & LTrim(RTrim(Str(nAvg))), gstSale, ADODB.CursorTypeEnum.adOpenStatic)
+                    & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and (amount) " & Rcondition & " and pno1= " & LTrim(RTrim(Str(nAvg))), gstSale, ADODB.CursorTypeEnum.adOpenStatic)
                 End If
                 If IsDBNull(Rs200.Fields("ss").Value) = False Then
                     Tcase = Tcase + Rs200.Fields("ss").Value
@@ -433,10 +434,10 @@ Partial Public Class ReportEssNet
                 If rs3.State = 1 Then rs3.Close()
                 If Rcondition = "" Then
                     rs3.Open("select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(amount) as sss,sum(discount) as sssdis,sum(freequantity*rate) as esssfree from transferoutdetail where invno in (select transferout.invno from transferout where invdate between #" _
-                    & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and pno1= " & LTrim(RTrim(Str(nAvg))), gstSale, ADODB.CursorTypeEnum.adOpenStatic)
+                    & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and pno1= " & LTrim(RTrim(Str(nAvg))), gstSale, ADODB.CursorTypeEnum.adOpenStatic)
                 Else
                     rs3.Open("select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(amount) as sss,sum(discount) as sssdis,sum(freequantity*rate) as esssfree from transferoutdetail where invno in (select transferout.invno from transferout where invdate between #" _
-                    & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and (amount) " & Rcondition & " and pno1= " & LTrim(RTrim(Str(nAvg))), gstSale, ADODB.CursorTypeEnum.adOpenStatic)
+                    & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and (amount) " & Rcondition & " and pno1= " & LTrim(RTrim(Str(nAvg))), gstSale, ADODB.CursorTypeEnum.adOpenStatic)
                 End If
                 If IsDBNull(rs3.Fields("ss").Value) = False Then
                     Tcase = Tcase + rs3.Fields("ss").Value
@@ -462,10 +463,10 @@ Partial Public Class ReportEssNet
                     If Rs200.State = 1 Then Rs200.Close()
                     If Rcondition = "" Then
                         Rs200.Open("select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(amount) as sss,sum(discount) as sssdis,sum(freequantity*rate) as esssfree from saledetail where invno in (select sale.invno from sale where invdate between #" _
-                        & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)  and pno1= " & LTrim(RTrim(Str(nAvg))), gstSale, ADODB.CursorTypeEnum.adOpenStatic)
+                        & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)  and pno1= " & LTrim(RTrim(Str(nAvg))), gstSale, ADODB.CursorTypeEnum.adOpenStatic)
                     Else
                         Rs200.Open("select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(amount) as sss,sum(discount) as sssdis,sum(freequantity*rate) as esssfree from saledetail where invno in (select sale.invno from sale where invdate between #" _
-                        & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)  and (amount) " & Rcondition & " and pno1= " & LTrim(RTrim(Str(nAvg))), gstSale, ADODB.CursorTypeEnum.adOpenStatic)
+                        & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)  and (amount) " & Rcondition & " and pno1= " & LTrim(RTrim(Str(nAvg))), gstSale, ADODB.CursorTypeEnum.adOpenStatic)
                     End If
                     If IsDBNull(Rs200.Fields("ss").Value) = False Then
                         Tcase = Tcase + Rs200.Fields("ss").Value
@@ -490,10 +491,10 @@ Partial Public Class ReportEssNet
                         If rs3.State = 1 Then rs3.Close()
                         If Rcondition = "" Then
                             rs3.Open("select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(amount) as sss,sum(discount) as sssdis, sum(freequantity*rate) as esssfree from transferoutdetail where invno in (select transferout.invno from transferout where invdate between #" _
-                            & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and pno1= " & LTrim(RTrim(Str(nAvg))), gstSale, ADODB.CursorTypeEnum.adOpenStatic)
+                            & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and pno1= " & LTrim(RTrim(Str(nAvg))), gstSale, ADODB.CursorTypeEnum.adOpenStatic)
                         Else
                             rs3.Open("select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(amount) as sss,sum(discount) as sssdis, sum(freequantity*rate) as esssfree from transferoutdetail where invno in (select transferout.invno from transferout where invdate between #" _
-                            & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and (amount) " & Rcondition & " and pno1= " & LTrim(RTrim(Str(nAvg))), gstSale, ADODB.CursorTypeEnum.adOpenStatic)
+                            & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and (amount) " & Rcondition & " and pno1= " & LTrim(RTrim(Str(nAvg))), gstSale, ADODB.CursorTypeEnum.adOpenStatic)
                         End If
                         If IsDBNull(rs3.Fields("ss").Value) = False Then
                             Tcase = Tcase + rs3.Fields("ss").Value
@@ -519,7 +520,7 @@ Partial Public Class ReportEssNet
             End If
             If rs4.State = 1 Then rs4.Close()
             rs4.Open("select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" _
-            & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(nAvg))) & " and status<>'P')", gstSale, ADODB.CursorTypeEnum.adOpenStatic)
+            & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(nAvg))) & " and status<>'P')", gstSale, ADODB.CursorTypeEnum.adOpenStatic)
             TcrQty = 0
             If IsDBNull(rs4.Fields("ss").Value) = False Then
                 TcrQty = rs4.Fields("ss").Value
@@ -598,27 +599,27 @@ Partial Public Class ReportEssNet
 
                 If Sreturn = 1 And Treturn = 1 Then
                     ev = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" _
-                    & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(nAvg))) & " and status<>'P') " _
+                    & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(nAvg))) & " and status<>'P') " _
                     & "union all select sum(quantity) as ss, sum((amount)-discount) as sss from salesreturndetail where creditno in (select sale.invno from sale where ((invdate between #" _
-                    & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(nAvg))) & " and status<>'P') " _
+                    & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(nAvg))) & " and status<>'P') " _
                     & "union all select sum(quantity) as ss, sum((amount)-discount) as sss from toutreturndetail where creditno in (select transferout.invno from transferout where ((invdate between #" _
-                    & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(nAvg))) & " and status<>'P') )"
+                    & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(nAvg))) & " and status<>'P') )"
 
                 Else
                     If Sreturn = 1 Then
                         ev = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" _
-                         & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(nAvg))) & " and status<>'P') " _
+                         & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(nAvg))) & " and status<>'P') " _
                          & "union all select sum(quantity) as ss, sum((amount)-discount) as sss from salesreturndetail where creditno in (select sale.invno from sale where ((invdate between #" _
-                         & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(nAvg))) & " and status<>'P') )"
+                         & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(nAvg))) & " and status<>'P') )"
                     Else
                         If Treturn = 1 Then
                             ev = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" _
-                            & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(nAvg))) & " and status<>'P') " _
+                            & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(nAvg))) & " and status<>'P') " _
                             & "union all select sum(quantity) as ss, sum((amount)-discount) as sss from toutreturndetail where creditno in (select transferout.invno from transferout where ((invdate between #" _
-                            & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(nAvg))) & " and status<>'P') )"
+                            & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(nAvg))) & " and status<>'P') )"
                         Else
                             ev = "select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" _
-                            & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(nAvg))) & " and status<>'P')"
+                            & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(nAvg))) & " and status<>'P')"
 
                         End If
 
@@ -696,7 +697,7 @@ Partial Public Class ReportEssNet
                         If qtype = 3 Then
                             If rs1t.State = 1 Then rs1t.Close()
                             rs1t.Open("select sum((" & LTrim(RTrim(ss)) & ")) as stot  from sizedata where pno1 =" & LTrim(Str(nAvg)) & " and rno in (select sale.invno from sale where invdate between #" _
-                                & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and recordof='SALE'", gstSale, ADODB.CursorTypeEnum.adOpenStatic)
+                                & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and recordof='SALE'", gstSale, ADODB.CursorTypeEnum.adOpenStatic)
                             If IsDBNull(rs1t.Fields("stot").Value) = True Then
                                 sz = 0
                             Else
@@ -708,7 +709,7 @@ Partial Public Class ReportEssNet
 
 
                             rs1z.Open("select sum((" & LTrim(RTrim(ss)) & ")) as stot  from sizedata where pno1 =" & LTrim(Str(nAvg)) & " and rno in (select transferout.invno from transferout where invdate between #" _
-                                & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and recordof='TOUT'", gstSale, ADODB.CursorTypeEnum.adOpenStatic)
+                                & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and recordof='TOUT'", gstSale, ADODB.CursorTypeEnum.adOpenStatic)
                             If IsDBNull(rs1z.Fields("stot").Value) = True Then
                             Else
                                 sz = sz + rs1z.Fields("stot").Value
@@ -720,7 +721,7 @@ Partial Public Class ReportEssNet
 
 
                                 rs1t.Open("select sum((" & LTrim(RTrim(ss)) & ")) as stot  from sizedata where pno1 =" & LTrim(Str(nAvg)) & " and rno in (select sale.invno from sale where invdate between #" _
-                                    & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and recordof='SALE'", gstSale, ADODB.CursorTypeEnum.adOpenStatic)
+                                    & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and recordof='SALE'", gstSale, ADODB.CursorTypeEnum.adOpenStatic)
                                 If IsDBNull(rs1t.Fields("stot").Value) = True Then
                                     sz = 0
                                 Else
@@ -732,7 +733,7 @@ Partial Public Class ReportEssNet
 
 
                                     rs1z.Open("select sum((" & LTrim(RTrim(ss)) & ")) as stot  from sizedata where pno1 =" & LTrim(Str(nAvg)) & " and rno in (select transferout.invno from transferout where invdate between #" _
-                                        & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and recordof='TOUT'", gstSale, ADODB.CursorTypeEnum.adOpenStatic)
+                                        & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and recordof='TOUT'", gstSale, ADODB.CursorTypeEnum.adOpenStatic)
                                     If IsDBNull(rs1z.Fields("stot").Value) = True Then
                                     Else
                                         sz = sz + rs1z.Fields("stot").Value
@@ -760,22 +761,22 @@ Partial Public Class ReportEssNet
                 If qtype = 3 Then
 
                     ev = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from saledetail where invno in (select sale.invno from sale where invdate between #" _
-                      & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and pno1= " & LTrim(RTrim(Str(nAvg)))
+                      & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and pno1= " & LTrim(RTrim(Str(nAvg)))
 
                     evs = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from transferoutdetail where invno in (select transferout.invno from transferout where invdate between #" _
-                      & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and pno1= " & LTrim(RTrim(Str(nAvg)))
+                      & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and pno1= " & LTrim(RTrim(Str(nAvg)))
                     ev = ev & " UNION ALL " & evs
 
                 Else
                     If qtype = 1 Then
                         ev = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from saledetail where invno in (select sale.invno from sale where invdate between #" _
-                       & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and pno1= " & LTrim(RTrim(Str(nAvg)))
+                       & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and pno1= " & LTrim(RTrim(Str(nAvg)))
 
                     Else
                         If qtype = 2 Then
 
                             ev = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from transferoutdetail where invno in (select transferout.invno from transferout where invdate between #" _
-                           & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and pno1= " & LTrim(RTrim(Str(nAvg)))
+                           & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and pno1= " & LTrim(RTrim(Str(nAvg)))
 
                         End If
                     End If
@@ -1003,7 +1004,7 @@ Partial Public Class ReportEssNet
                 If Rs200.State = 1 Then Rs200.Close()
                 'Open for Bill
                 Ty_TL = "select batchtoprint,ProdDetail from saledetail where invno in (select sale.invno from sale where invdate between #" _
-                     & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and pno1= " & LTrim(RTrim(Str(nAvg)))
+                     & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and pno1= " & LTrim(RTrim(Str(nAvg)))
 
                 Rs200.Open(Ty_TL, gstSale, ADODB.CursorTypeEnum.adOpenStatic)
 
