@@ -27,9 +27,9 @@ Partial Public Class ReportEssNet
         ' 1.
         Sk_ModCusparty.Sk_LoadCusparty(Words, 1, "Select:", "2000", "1", 2, cn, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, _
                        "Select Detail OR Summary Wise Report", "", "", False)
-        If Sk_ModCusparty.SK_FrmCusparty.cbCheckReject.Checked = True Then Exit Function 'CHECK USER HITS CANCEL OR CLOSE OF FORM AND HAS NOT SELECTED AN OPTION THEN RETURN BACK TO CALLING FROM
+        If Sk_ModCusparty.SK_FrmCusparty.cbCheckReject.Checked = True Then cn.Close() : Exit Function 'CHECK USER HITS CANCEL OR CLOSE OF FORM AND HAS NOT SELECTED AN OPTION THEN RETURN BACK TO CALLING FROM
         ' One row means only the header row, so nothing was offered or chosen.
-        If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+        If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then cn.Close() : Exit Function
         ' Row 1 is tested first, so Detail wins if both rows are marked.
         If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.TextMatrix(1, 1) = 1 Then
             ' DispRecord must have room for index DispStack + 1 and columns 0 to 7.
