@@ -31,6 +31,8 @@ Partial Public Class ReportEssNet
         ' With no products the function leaves without assigning a result, so the caller gets
         ' Nothing rather than 0.
         If rsProd.RecordCount <= 0 Then
+            rsProd.Close()
+            cnt.Close()
             Exit Function
 
         End If
@@ -58,6 +60,10 @@ Partial Public Class ReportEssNet
         ' balance applies.
         If qym < ydt Then
             ReturnOpeningStockFree = qrt
+            rs.Close()
+            rsProd.Close()
+            rsCompany.Close()
+            cnt.Close()
             Exit Function
         End If
 
