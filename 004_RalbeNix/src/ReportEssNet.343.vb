@@ -57,11 +57,17 @@ Partial Public Class ReportEssNet
             rs.Close()
             ' A result of 5 from the date dialog ends the function with no report, and Nothing is
             ' returned.
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then
+                connection.Close()
+                Exit Function
+            End If
         Else
             ' With UseReportDateUniv set, the dialog appears only when a passed date is unset.
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then
+                    connection.Close()
+                    Exit Function
+                End If
             End If
         End If
         '----------------
@@ -198,6 +204,8 @@ Partial Public Class ReportEssNet
         ' without a report.
         Sk_LoadCusparty(tempdate, 1, f1, f2, f3, 1, connection, 0, "", "", pcode, 0, pvalue, pname, wherepvalue, 1, connection, tempdate1, 1, retst3, retst2, retst2nu, 1, connection, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select Invoice type/Mo Company Wise", "", "", False)
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            SK_FrmCusparty.Close()
+            connection.Close()
             Exit Function
         End If
 
@@ -226,6 +234,8 @@ Partial Public Class ReportEssNet
 
         ' A single row is only the header, so there is no company to report.
         If SK_FrmCusparty.MSHFlexGrid1.rows = 1 Then
+            SK_FrmCusparty.Close()
+            connection.Close()
             Exit Function
         End If
 
@@ -265,6 +275,8 @@ Partial Public Class ReportEssNet
         iCnt = 0
 
         If SK_FrmCusparty.MSHFlexGrid2.rows = 1 Then
+            SK_FrmCusparty.Close()
+            connection.Close()
             Exit Function
         End If
 
@@ -294,6 +306,8 @@ Partial Public Class ReportEssNet
             Next
         End If
         If retst31 = "" Then
+            SK_FrmCusparty.Close()
+            connection.Close()
             Exit Function
         End If
 
@@ -310,7 +324,7 @@ Partial Public Class ReportEssNet
             End If
         End If
 
-        ' The picker is closed only after all three grids have been read.
+        ' On the normal path, the picker is closed after all three grids have been read.
         SK_FrmCusparty.Close()
         ' This stack slot keeps every argument of the report call so it can be run again later.
         ' Columns 0 to 12 must stay in the order the reader of DispRecord expects.
