@@ -16,6 +16,7 @@ Partial Public Class ReportEssNet
 
 		Dim TCON_1 As New ADODB.Connection
 		TCON_1.Open(constring)
+		If Err.Number <> 0 Then GoTo ErrHandler
 
 		Dim p_Frmdate As String
 		Dim p_TODate As String
@@ -133,7 +134,9 @@ Partial Public Class ReportEssNet
 			str1 = "SELECT PARTY.* FROM PARTY WHERE PARTY.PCODE IN (" & P_TPROD1 & ") order by pname"
 			RSTEMP1A = Nothing
 			RSTEMP1A = New ADODB.Recordset
+			Err.Clear()
 			RSTEMP1A.Open(str1, TCON_1, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
+			If Err.Number <> 0 Then GoTo ErrHandler
 			m = RSTEMP1A.RecordCount
 			For i1 = 0 To RSTEMP1A.RecordCount - 1
 				j = RSTEMP1A.AbsolutePosition
@@ -143,7 +146,7 @@ Partial Public Class ReportEssNet
 					record = pmsSetProcess("Please Wait !!! Preparing Report.....", p_Header1)
 				Else
 					If pmsProcessStatus(record, "") = True Then
-						Exit Sub
+						GoTo ExitReport
 					End If
 				End If
 				p_tname = "Gathering Information....."
@@ -168,7 +171,9 @@ Partial Public Class ReportEssNet
 
 				RSTEMP = Nothing
 				RSTEMP = New ADODB.Recordset
+				Err.Clear()
 				RSTEMP.Open(sqlstr1, TCON_1, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
+				If Err.Number <> 0 Then GoTo ErrHandler
 				n_tot = RSTEMP.RecordCount
 				If n_tot > 0 Then
 					N_gtot = N_gtot + 1
@@ -194,6 +199,7 @@ Partial Public Class ReportEssNet
 							dblval1 = 0
 							vb_Qty1 = 0
 							vb_Amt1 = 0
+							Err.Clear()
 
 							If P_RTYPE = 1 Then
 								str1 = "Select Sum(Saledetail.Quantity) As Qty, Sum(Saledetail.Quantity * Saledetail.rate) As Amt From Saledetail INNER JOIN Sale On Saledetail.Invno = Sale.Invno Where Val(Saledetail.Pno1) = '" & rec_tag & "' And Format(Sale.Invdate,'MMM YY') = '" & M_P_NO(i) & "'"
@@ -275,6 +281,7 @@ Partial Public Class ReportEssNet
 								vb_Qty = Val(dblval) + Val(vb_Qty1)
 								vb_Amt = Val(dblval1) + Val(vb_Amt1)
 							End If
+							If Err.Number <> 0 Then GoTo ErrHandler
 
 							.MSHFlexGrid1.set_TextMatrix(v, n, Val(vb_Qty))
 							TQty = Val(TQty) + Val(vb_Qty)
@@ -391,5 +398,23 @@ Partial Public Class ReportEssNet
 		RSTEMP1 = Nothing
 		RSTEMP1A = Nothing
 		GC.Collect()
+		Exit Sub
+ErrHandler:
+		MsgBox(Err.Description, MsgBoxStyle.Critical)
+ExitReport:
+		Call pmsCloseProcess(record)
+		If IsNothing(RSTEMP1) <> True Then
+			If RSTEMP1.State = 1 Then RSTEMP1.Close()
+		End If
+		If IsNothing(RSTEMP) <> True Then
+			If RSTEMP.State = 1 Then RSTEMP.Close()
+		End If
+		If IsNothing(RSTEMP1A) <> True Then
+			If RSTEMP1A.State = 1 Then RSTEMP1A.Close()
+		End If
+		If TCON_1.State = 1 Then TCON_1.Close()
+		RSTEMP = Nothing
+		RSTEMP1 = Nothing
+		RSTEMP1A = Nothing
 	End Sub
 End Class
