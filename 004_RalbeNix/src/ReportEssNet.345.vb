@@ -76,6 +76,7 @@ Partial Public Class ReportEssNet
             ' When the universal report date is off, the period dialog is always shown.
             retvar = Sk_CallDateDialog(constring, 0)
             If retvar = 5 Then
+                mysupcon2.Close()
                 Exit Function
             End If
         Else
@@ -84,6 +85,7 @@ Partial Public Class ReportEssNet
             If Not IsDate(cdt1) = True Or cdt1 = CDate("12:00:00 AM") Or Not IsDate(cdt2) = True Or cdt2 = CDate("12:00:00 AM") Then
                 retvar = Sk_CallDateDialog(constring, 0)
                 If retvar = 5 Then
+                    mysupcon2.Close()
                     Exit Function
                 End If
 
@@ -125,7 +127,7 @@ Partial Public Class ReportEssNet
         Call Sk_LoadCusparty(myfstsql, 0, myfstheader, myfstwidth, myfstfield, 1, mysupcon2, 0, "", "", mysecondsql, 0, mysecondheader, mysecondwidth, mysecondfield, 1, mysupcon2, mythirdsql, 0, mythirdheader, mythirdwidth, mythirdfield, 1, mysupcon2, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, myheadln, "", "", False)
 
         ' A grid with only its header row has no groups to choose from.
-        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then mysupcon2.Close() : Exit Function
         For cnt = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
             ' Column 1 is the tick flag. Names are quoted and inner single quotes doubled for an
             ' SQL IN list, so O'Hara becomes 'O''Hara'.
