@@ -17,7 +17,7 @@ Partial Public Class ReportEssNet
 		xy.Open(constring, "", "", -1)
 		Dim Srep, p, group, company, gi_company, pname, gr_group, gp_group, caseCT As String
 		Dim gp_rec, fg, grantsrno, l, gr_sno, gp_sno, gr_comp, gt_sno As Integer
-		Dim gp_qty2total, gt_noofcase, y2, gi_comp, gi_qty2total, gt_qty2total, gr_qty2total, gq_qty2 As Double
+		Dim gp_qty2total, gt_noofcase, y2, gi_comp, gi_qty2total, gt_qty2total, gr_qty2total, gq_qty2, gp_noofcase As Double
 		Dim MessageString As String
 		Dim gi_rcount, checkincreament As Long
 		Dim rs As ADODB.Recordset
@@ -106,6 +106,8 @@ Partial Public Class ReportEssNet
 					l = pmsSetProcess("Please Wait !!! Preparing Report.....", Srep)
 				Else
 					If pmsProcessStatus(l, "") Then
+						rs.Close()
+						xy.Close()
 						Exit Sub
 					End If
 				End If
@@ -127,7 +129,7 @@ Partial Public Class ReportEssNet
 					myform.mshflexgrid1.cellfontbold = True
 					myform.MSHFlexGrid1.set_TextMatrix(gp_rec, 7, gp_qty2total)
 					gt_noofcase = 0
-					gt_noofcase = CDbl(rs.Fields("noofcase").Value)
+					gt_noofcase = gp_noofcase
 					myform.mshflexgrid1.row = gp_rec
 					myform.mshflexgrid1.col = 8
 
@@ -289,6 +291,7 @@ Partial Public Class ReportEssNet
 			gr_group = CStr(rs.Fields("groupname").Value)
 			gi_company = CStr(rs.Fields("companyname").Value)
 			gp_group = CStr(rs.Fields("pname").Value)
+			gp_noofcase = CDbl(rs.Fields("noofcase").Value)
 
 			gp_sno = gp_sno + 1
 
@@ -298,6 +301,19 @@ Partial Public Class ReportEssNet
 			gp_rec = gp_rec + 1
 
 		End While
+		If gp_sno > 1 Then
+			myform.MSHFlexGrid1.Row = gp_rec
+			myform.MSHFlexGrid1.col = 6
+			myform.MSHFlexGrid1.CellFontBold = True
+			myform.MSHFlexGrid1.set_TextMatrix(gp_rec, 6, "TOTAL : " & CStr(gp_sno))
+			myform.MSHFlexGrid1.Row = gp_rec
+			myform.MSHFlexGrid1.col = 7
+			myform.MSHFlexGrid1.CellFontBold = True
+			myform.MSHFlexGrid1.set_TextMatrix(gp_rec, 7, gp_qty2total)
+			myform.MSHFlexGrid1.set_TextMatrix(gp_rec, 8, CaseConv(gp_noofcase, gp_qty2total, 0))
+			myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
+			gp_rec = gp_rec + 1
+		End If
 		If Not IsNothing(rs) Then
 			If rs.State = 1 Then
 				rs.Close()
