@@ -76,10 +76,10 @@ Partial Public Class ReportEssNet
             End If
             CP.Close()
             ' A dialog result of 5 leaves without building a report.
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then mycon1.Close() : Exit Function
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then mycon1.Close() : Exit Function
             End If
         End If
         ' These MM/dd/yyyy strings go to the report, and both they and the raw dates are saved
@@ -111,7 +111,7 @@ Partial Public Class ReportEssNet
         Call Sk_LoadCusparty(myStr, 1, GrouptagName5, vcolsize, Align, 1, mycon1, 0, "", "", FifthRecord, 0, ReportTitle1, vcolsize2, Align2, 1, mycon1, FirstRecord, 0, GrouptagName1, vcolsize3, Align3, 1, mycon1, SecondRecord, 1, MStrname1, vcolsize4, Align4, 2, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, FrmTitle)
         ' If the dialog was rejected, the function returns without saving a view or producing a
         ' report.
-        If SK_FrmCusparty.cbCheckReject.Checked = True Then Exit Function
+        If SK_FrmCusparty.cbCheckReject.Checked = True Then mycon1.Close() : Exit Function
         Dim MSHFLXID As Integer
         Dim CompanyParameter As String
         ' Ticking only DISTRIBUTION gives 1 and only TRANSFEROUT gives 2. Ticking both, or
@@ -190,7 +190,7 @@ Partial Public Class ReportEssNet
         FrmTitle = "Product Company Wise"
 
         Sk_LoadCusparty(Query, 0, Colname, vcolsize, Align, 1, mycon1, 1, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, FrmTitle)
-        If SK_FrmCusparty.cbCheckReject.Checked = True Then Exit Function
+        If SK_FrmCusparty.cbCheckReject.Checked = True Then mycon1.Close() : Exit Function
         Dim PrdCount As Integer
 
         PrdCount = 0
