@@ -96,6 +96,9 @@ Partial Public Class ReportEssNet
                         uid = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", mtext)
                     Else
                         If SK_ModGlobal.pmsProcessStatus(uid, "") Then
+                            rs.Close()
+                            rs = Nothing
+                            c.Close()
                             Exit Sub
                         End If
                     End If
@@ -144,7 +147,7 @@ Partial Public Class ReportEssNet
             ElseIf P_RTYPE = 2 Then
                 mlr = lr & " UNION " & tpno & ""
             ElseIf P_RTYPE = 3 Then
-                mlr = lf & " UNION " & tpno & ""
+                mlr = lf & " UNION ALL " & tpno & ""
             End If
             If P_RT = 1 Then
                 rs = Nothing
