@@ -113,15 +113,16 @@ Partial Public Class ReportEssNet
             recpst.Open(comcmd, , 3, -1)
             If recpst.RecordCount > 0 Then recpst.MoveFirst()
             y1 = recpst.RecordCount
-            Do While recpst.EOF = False
+            Do While recpst.State = 1 AndAlso recpst.EOF = False
                 ' A True result ends the report at once, leaving the rows written so far in the
                 ' grid.
                 If JK_ReSetProgressbar("Stock Report Batch Company ", "Preparing...", 0, 0, "", -1) = True Then
-                    Exit Sub
+                    GoTo CloseReport
                 End If
                 ' Only batches with quantity above zero are read. They are ordered by product
                 ' name, then expiry, so the batches of one product arrive together.
                 resultstring = "SELECT stock.*,product.pname as pname,product.pno1 as pno1,product.noofcase as noofcase,PRODUCT.groupname as groupname FROM (stock INNER JOIN product ON product.pno1=stock.pno1)WHERE PRODUCT.COMPANY=" & recpst.Fields("pcode").Value & " and stock.quantity>0 ORDER BY PRODUCT.Pname,stock.[expdate]"
+                If recslm.State = 1 Then recslm.Close()
                 recslm = Nothing
                 recslm = New ADODB.Recordset
                 recslm.Open(resultstring, adoperrorconn, 3, -1)
@@ -138,7 +139,7 @@ Partial Public Class ReportEssNet
                 End If
                 Do While recslm.EOF = False
                     If JK_ReSetProgressbar("Stock Report Batch Company ", "Preparing...", 0, 0, "", -1) = True Then
-                        Exit Sub
+                        GoTo CloseReport
                     End If
                     ' CurrentPcode is not reset between companies. A change of pno1 marks the
                     ' first batch of a new product.
@@ -159,7 +160,7 @@ Partial Public Class ReportEssNet
                                 .MSHFlexGrid1.CellFontBold = True
                                 .MSHFlexGrid1.set_TextMatrix(x1, 5, "TOTAL : ")
                                 splitedstr1 = ""
-                                splitedstr1 = CaseConv(recslm.Fields("noofcase").Value, recslm.Fields("quantity").Value, 0)
+                                splitedstr1 = CaseConv(amt4, amt2, 0)
                                 ' Fractional totals get at least two decimals, for example 12.5
                                 ' becomes "12.50" and 1.2345 becomes "1.235". Whole numbers are
                                 ' written as they are.
@@ -224,7 +225,7 @@ Partial Public Class ReportEssNet
                 ' so the subtotal is written here.
                 If i > 1 Then
                     If JK_ReSetProgressbar("Stock Report Batch Company ", "Preparing...", 0, 0, "", -1) = True Then
-                        Exit Sub
+                        GoTo CloseReport
                     End If
                     resultstring = "select product.* from product where pno1=" & CurrentPcode
                     recdet = Nothing
@@ -232,9 +233,9 @@ Partial Public Class ReportEssNet
                     recdet.Open(resultstring, adoperrorconn, 3, -1)
                     splitedstr1 = ""
                     If recpst.RecordCount > 0 Then
-                        ' Cases use the product's noofcase together with amt5, the quantity of the
-                        ' last batch read.
-                        splitedstr1 = CaseConv(recdet.Fields("noofcase").Value, amt5, 0)
+                        ' Cases use the product's noofcase together with amt2, the summed quantity
+                        ' of the product's batches.
+                        splitedstr1 = CaseConv(recdet.Fields("noofcase").Value, amt2, 0)
                     End If
                     If Not IsNothing(recdet) Then
                         If recdet.State = 1 Then recdet.Close()
@@ -299,6 +300,7 @@ Partial Public Class ReportEssNet
             ' heading label.
             WriteUserlog(.Text, Mid(.Label3.Text, 1, 200), constring, LoginOperator)
         End With
+CloseReport:
         If Not IsNothing(recslm) Then
             If recslm.State = 1 Then recslm.Close()
             recslm = Nothing
