@@ -164,7 +164,11 @@ Partial Public Class ReportEssNet
             Rs1.MoveFirst()
         End If
         ' A True result stops the report before any product row is written.
-        If JK_ReSetProgressbar("Please Wait !!! Preparing Report ", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+        If JK_ReSetProgressbar("Please Wait !!! Preparing Report ", "Preparing...", 0, 0, "", -1) = True Then
+            Rs1.Close()
+            Econ.Close()
+            Exit Sub
+        End If
         Dim iCode As Long
         ' Every saleable product gets a row, even one with no movement in the period; its numeric
         ' cells show 0.
@@ -174,32 +178,31 @@ Partial Public Class ReportEssNet
 
             End If
             If P_RTYPE = 1 Then
-                ' The # literal is built month-day-year from the date's text, taking the day from
-                ' characters 1-2, the month from 4-5 and the year from 7-10. It only holds where
-                ' that text reads dd/MM/yyyy. sss is the gross value quantity*rate and sssdis is
-                ' the total discount.
-                Estr = "select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(quantity*rate) as sss,sum(discount) as sssdis from saledetail where invno in (select sale.invno from sale where invdate between #" & Mid(cdt1, _
-                     4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, _
-                     4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and pno1= " & LTrim(RTrim(Str(iCode))) & ""
+                ' The # literal is built month-day-year from the date value itself, so it does not
+                ' depend on the machine's date format. sss is the gross value quantity*rate and
+                ' sssdis is the total discount.
+                Estr = "select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(quantity*rate) as sss,sum(discount) as sssdis from saledetail where invno in (select sale.invno from sale where invdate between #" & Format$(cdt1, _
+                     "MM-dd-yyyy") & "# and #" & Format$(cdt2, _
+                     "MM-dd-yyyy") & "#) and pno1= " & LTrim(RTrim(Str(iCode))) & ""
                 Ers = Nothing
                 Ers = New ADODB.Recordset
                 Ers.Open(Estr, Econ, ADODB.CursorTypeEnum.adOpenStatic)
             ElseIf P_RTYPE = 2 Then
-                EstrTO = "select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(quantity*rate) as sss,sum(discount) as sssdis from transferoutdetail where invno in (select transferout.invno from transferout where invdate between #" & Mid(cdt1, _
-                     4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, _
-                     4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and pno1= " & LTrim(RTrim(Str(iCode))) & ""
+                EstrTO = "select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(quantity*rate) as sss,sum(discount) as sssdis from transferoutdetail where invno in (select transferout.invno from transferout where invdate between #" & Format$(cdt1, _
+                     "MM-dd-yyyy") & "# and #" & Format$(cdt2, _
+                     "MM-dd-yyyy") & "#) and pno1= " & LTrim(RTrim(Str(iCode))) & ""
                 Ers = Nothing
                 Ers = New ADODB.Recordset
                 Ers.Open(EstrTO, Econ, ADODB.CursorTypeEnum.adOpenStatic)
             Else
 
 
-                Estr = "select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(quantity*rate) as sss,sum(discount) as sssdis from saledetail where invno in (select sale.invno from sale where invdate between #" & Mid(cdt1, _
-                     4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, _
-                     4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and pno1= " & LTrim(RTrim(Str(iCode))) & ""
-                EstrTO = "select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(quantity*rate) as sss,sum(discount) as sssdis from transferoutdetail where invno in (select transferout.invno from transferout where invdate between #" & Mid(cdt1, _
-                     4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, _
-                     4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and pno1= " & LTrim(RTrim(Str(iCode))) & ""
+                Estr = "select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(quantity*rate) as sss,sum(discount) as sssdis from saledetail where invno in (select sale.invno from sale where invdate between #" & Format$(cdt1, _
+                     "MM-dd-yyyy") & "# and #" & Format$(cdt2, _
+                     "MM-dd-yyyy") & "#) and pno1= " & LTrim(RTrim(Str(iCode))) & ""
+                EstrTO = "select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(quantity*rate) as sss,sum(discount) as sssdis from transferoutdetail where invno in (select transferout.invno from transferout where invdate between #" & Format$(cdt1, _
+                     "MM-dd-yyyy") & "# and #" & Format$(cdt2, _
+                     "MM-dd-yyyy") & "#) and pno1= " & LTrim(RTrim(Str(iCode))) & ""
 
                 ' UNION ALL keeps both rows even when the sale and transfer sums are identical,
                 ' where plain UNION would drop one. The outer SUM then adds the two sources. A
