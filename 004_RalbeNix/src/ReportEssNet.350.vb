@@ -80,11 +80,13 @@ Partial Public Class ReportEssNet
             ' A dialog result of 5 ends the function here, so it returns Nothing and no report is
             ' built.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                dbAccounts.Close()
                 Exit Function
             End If
         Else
             If Not (IsDate(cdt1)) Or cdt1 = "12:00:00 AM" Or Not (IsDate(cdt2)) Or cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    dbAccounts.Close()
                     Exit Function
                 End If
             End If
@@ -113,7 +115,7 @@ Partial Public Class ReportEssNet
         selectionstring2 = "SELECT Distinct Party.pname As Company,PARTY.PCODE FROM Product INNER JOIN Party On Product.Company = Party.Pcode Order By Party.pname"
         SelectionOrder2 = "SELECT COMPANY, PCODE"
         SelectColWidth3 = "3000,2000"
-        SelectAlign = "1,1"
+        SelectAlign3 = "1,1"
         Dim rptcap As String
         rptcap = "Select Invoice Type Party / Company Wise"
 
@@ -121,6 +123,7 @@ Partial Public Class ReportEssNet
 
         ' With the reject box checked, nothing is built and the function returns Nothing.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            dbAccounts.Close()
         Else
             ' Row 1 and row 2 of the invoice type grid hold 1 in column 1 when ticked. Both ticked
             ' or neither ticked gives ReportType 3, only row 1 gives 1, and only row 2 gives 2.
@@ -141,7 +144,7 @@ Partial Public Class ReportEssNet
 
             CmpFlag = 0
             ' A grid with only its header row has no companies, so the function ends with Nothing.
-            If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then dbAccounts.Close() : Exit Function
             ' Column 1 holds 1 for a ticked row and column 3 holds the code. Ticked codes C1 and
             ' C7 become "C1,C7".
             For i = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
@@ -168,7 +171,7 @@ Partial Public Class ReportEssNet
             End If
 
             PrtFlag = 0
-            If SK_FrmCusparty.MSHFlexGrid3.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid3.Rows = 1 Then dbAccounts.Close() : Exit Function
             For i = 1 To SK_FrmCusparty.MSHFlexGrid3.Rows - 1
                 If SK_FrmCusparty.MSHFlexGrid3.get_TextMatrix(i, 1) = 1 Then
                     If PartyStr = "" Then
