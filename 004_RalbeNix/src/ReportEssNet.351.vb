@@ -142,11 +142,11 @@ Partial Public Class ReportEssNet
         strc = strc & " GROUP BY party_1.pname, product.pname"
 
         If mp_qty1 = 1 Then
-            strg = stra & " UNION " & strc & " Order By Party,Product"
+            strg = stra & " UNION ALL " & strc & " Order By Party,Product"
         ElseIf mp_qty1 = 2 Then
-            strg = strb & " UNION " & strc & " Order By Party,Product"
+            strg = strb & " UNION ALL " & strc & " Order By Party,Product"
         ElseIf mp_qty1 = 3 Then
-            strg = stra & " UNION " & strb & " UNION " & strc & " Order By Party,Product"
+            strg = stra & " UNION ALL " & strb & " UNION ALL " & strc & " Order By Party,Product"
         End If
         rsmain = Nothing
         rsmain = New ADODB.Recordset
@@ -163,6 +163,8 @@ Partial Public Class ReportEssNet
                         ProgressValue = pmsSetProcess("Please Wait !!! Preparing Report.....", strheading)
                     Else
                         If pmsProcessStatus(ProgressValue, "") = True Then
+                            rsmain.Close()
+                            cnn.Close()
                             Exit Sub
                         End If
                     End If
