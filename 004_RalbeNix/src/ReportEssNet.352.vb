@@ -143,14 +143,14 @@ Partial Public Class ReportEssNet
                     XY = RS1.AbsolutePosition
                     pnt = XY
                     Eval = " Company BatchWise, Stock Evaluation From : " & Format(cdt1, "dd/MM/yy") & " To " & Format(cdt2, "dd/MM/yy")
-                    If Val(pnt) = 1 Then Idx = pmsSetProcess("Please Wait !!! Preparing Report.....", Eval) Else If pmsProcessStatus(Idx, "") Then Exit Sub
+                    If Val(pnt) = 1 Then Idx = pmsSetProcess("Please Wait !!! Preparing Report.....", Eval) Else If pmsProcessStatus(Idx, "") Then RS1.Close() : ptcon.Close() : Exit Sub
                     srep = "Gathering Information....."
                 End If
 
                 TmpCmp = RS1.Fields("CompanyName").Value
                 TmpProd = RS1.Fields("pname").Value
                 If LTrim(RTrim(TmpCmp)) <> LTrim(RTrim(NextTmpCmp)) Then
-                    If CmpCunt > 1 Then
+                    If CmpCunt > 0 Then
 
                         If LTrim(RTrim(TmpProd)) <> LTrim(RTrim(NextTmpProd)) Then
                             If ProdCount > 1 Then
@@ -198,6 +198,7 @@ Partial Public Class ReportEssNet
                             CompTotTREv = 0
                             CompTotIREv = 0
                         End If
+                        If CmpCunt > 1 Then
                         .MSHFlexGrid1.Row = Cont
                         .MSHFlexGrid1.Col = 1
                         .MSHFlexGrid1.CellFontBold = True
@@ -232,6 +233,7 @@ Partial Public Class ReportEssNet
                         .MSHFlexGrid1.set_TextMatrix(Cont, 18, Format(GrandTotIREv, "########0.00"))
                         Cont = Cont + 1
                         .MSHFlexGrid1.Rows = .MSHFlexGrid1.Rows + 1
+                        End If
                     End If
 
                     .MSHFlexGrid1.Row = Cont
