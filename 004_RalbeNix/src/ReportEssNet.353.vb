@@ -33,8 +33,10 @@ Partial Public Class ReportEssNet
         ' Either box ends the function before the stack is touched, so the caller gets Nothing
         ' instead of the stack pair.
         If Sk_ModCusparty.SK_FrmCusparty.cbCheckReject.Checked = True Then
+            cn.Close()
             Exit Function
         ElseIf Sk_ModCusparty.SK_FrmCusparty.Check1.Checked = True Then
+            cn.Close()
             Exit Function
         Else
             ' Row 0 is the header, so scanning starts at 1.
@@ -75,6 +77,8 @@ Partial Public Class ReportEssNet
             ' DispStack is passed ByVal, so this new depth reaches the caller only through
             ' retval11 key "1". Writes into DispRecord are seen by the caller because the array is
             ' shared.
+            strFromDate = Format(cddt1, "MM/dd/yyyy")
+            strToDate = Format(cddt2, "MM/dd/yyyy")
             DispStack = DispStack + 1
             DispRecord(DispStack, 0) = "Stock Report Stock Evaluation, Company without Batchwise" & "|PMS|" & 5
             DispRecord(DispStack, 1) = myform
