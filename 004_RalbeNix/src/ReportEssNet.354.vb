@@ -192,6 +192,10 @@ Partial Public Class ReportEssNet
         rs = Nothing
         rs = New Recordset
         rs.Open(sqlstring, sqlconstring, CursorTypeEnum.adOpenStatic)
+        If rs.State <> ObjectStateEnum.adStateOpen Then
+            sqlconstring.Close()
+            Exit Sub
+        End If
 
 
         If rs.RecordCount > 0 Then
@@ -206,11 +210,13 @@ Partial Public Class ReportEssNet
 
                     If letterformat = 0 Then
                     rec1 = CInt(rs.AbsolutePosition)
-                    glTotalCount = rec1
+                    glTotalCount = cntrec + 1
                     legend = "Stock Evaluation, Company Without Batch From : " & VB.Format(cdt1, "dd/MM/yy") & " To " & VB.Format(cdt2, "dd/MM/yy")
                     If Val(glTotalCount) = 1 Then
                         succ = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", legend)
                     ElseIf SK_ModGlobal.pmsProcessStatus(succ, "") Then
+                        rs.Close()
+                        sqlconstring.Close()
                         Exit Sub
                     End If
                         ssUserLogText = "Gathering Information....."
@@ -477,7 +483,7 @@ Partial Public Class ReportEssNet
 
             .set_TextMatrix(arv, 15, VB.Format(g_total_t7, "########0.00"))
 
-            .mshflexgrid1.rows = .mshflexgrid1.rows + 1
+            .Rows = .Rows + 1
             arv = arv + 1
 
         End With
