@@ -63,6 +63,7 @@ Partial Public Class ReportEssNet
         Dim k1 As New clsPmsErrorLog
         Dim Cn As New ADODB.Connection
         Cn.Open(constring)
+        If Cn.State <> 1 Then Exit Function
         myform.mshflexgrid1.rows = 0
         myform.mshflexgrid1.set_cols(0)
         myform.Label3.Text = ""
@@ -97,6 +98,7 @@ Partial Public Class ReportEssNet
             ' A dialog result of 5 ends the run with no report, and the function returns Nothing.
             retval21 = Sk_CallDateDialog(constring, 0)
             If retval21 = 5 Then
+                Cn.Close()
                 Exit Function
             End If
         Else
@@ -104,6 +106,7 @@ Partial Public Class ReportEssNet
                 Dim retval21 As Integer
                 retval21 = Sk_CallDateDialog(constring, 0)
                 If retval21 = 5 Then
+                    Cn.Close()
                     Exit Function
                 End If
             End If
@@ -167,19 +170,21 @@ Partial Public Class ReportEssNet
         Call Sk_LoadCusparty(SK_Columnwidthttl1, 0, SK_FLDNM7, SK_TOTLSIZ6, SK_FLDSLNO7, 1, Cn, 0, "", "", SK_dummy22, 1, lblselqry, SK_TOTLSIZ21, SK_FLDSLNO21, 2, Cn, SK_PrnType21, 1, SK_FilterF21, SK_TOTLSIZ31, SK_FLDSLNO31, 2, Cn, SK_PrnType31, 1, SK_FilterF31, SK_TOTLSIZ5, SK_FLDSLNO6, 2, Cn, "", 0, 0, 0, 0, 0, 0, 0, False, SK_FLDTITLE6, "", "", False)
         ' A rejected dialog runs nothing, and the function returns Nothing.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            Cn.Close()
         Else
             opt111 = 0
             ' A grid with only its header row offers no companies, so the run stops.
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                Cn.Close()
                 Exit Function
             End If
             For select2 = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
                 If SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(select2, 1) = 1 Then
                     If SelectOrderByQuery = "" Then
                         ' Company names are quoted and comma-joined for use in an SQL IN list.
-                        SelectOrderByQuery = "'" & SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(select2, 2) & "'"
+                        SelectOrderByQuery = "'" & Replace(SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(select2, 2), "'", "''") & "'"
                     Else
-                        SelectOrderByQuery = SelectOrderByQuery & "," & "'" & SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(select2, 2) & "'"
+                        SelectOrderByQuery = SelectOrderByQuery & "," & "'" & Replace(SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(select2, 2), "'", "''") & "'"
                     End If
                     optionall = optionall + 1
                     opt111 = opt111 + 1
@@ -189,9 +194,9 @@ Partial Public Class ReportEssNet
             If opt111 = 0 Then
                 For select2 = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
                     If SelectOrderByQuery = "" Then
-                        SelectOrderByQuery = "'" & SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(select2, 2) & "'"
+                        SelectOrderByQuery = "'" & Replace(SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(select2, 2), "'", "''") & "'"
                     Else
-                        SelectOrderByQuery = SelectOrderByQuery & "," & "'" & SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(select2, 2) & "'"
+                        SelectOrderByQuery = SelectOrderByQuery & "," & "'" & Replace(SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(select2, 2), "'", "''") & "'"
                     End If
                     optionall = optionall + 1
                 Next select2
@@ -199,6 +204,7 @@ Partial Public Class ReportEssNet
 
             opt111 = 0
             If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+                Cn.Close()
                 Exit Function
             End If
             ' When several types are ticked, only the last one is kept.
