@@ -63,11 +63,11 @@ Partial Public Class ReportEssNet
 			End If
 
 			If P_RTYPE = 1 Then
-				SQ = SB & " UNION " & SB & " UNION " & SC & " UNION " & SA & " UNION " & SQ1 & " UNION " & SQ2 & " Order By Type,Product,Type1"
+				SQ = SB & " UNION ALL " & SC & " UNION ALL " & SA & " UNION ALL " & SQ1 & " UNION ALL " & SQ2 & " Order By Type,Product,Type1"
 			ElseIf P_RTYPE = 2 Then
-				SQ = SB & " UNION " & SB & " UNION " & SC & " UNION " & SA & " UNION " & SQ1 & " UNION " & SQ3 & " Order By Type,Product,Type1"
+				SQ = SB & " UNION ALL " & SC & " UNION ALL " & SA & " UNION ALL " & SQ1 & " UNION ALL " & SQ3 & " Order By Type,Product,Type1"
 			ElseIf P_RTYPE = 3 Then
-				SQ = SB & " UNION " & SB & " UNION " & SC & " UNION " & SA & " UNION " & SQ1 & " UNION " & SQ2 & " UNION " & SQ3 & " Order By Type,Product,Type1"
+				SQ = SB & " UNION ALL " & SC & " UNION ALL " & SA & " UNION ALL " & SQ1 & " UNION ALL " & SQ2 & " UNION ALL " & SQ3 & " Order By Type,Product,Type1"
 			End If
 
 			myform.MSHFlexGrid1.Clear()
@@ -144,7 +144,11 @@ Partial Public Class ReportEssNet
 					If Val(RowCtr) = 1 Then
 						MaxRows = pmsSetProcess("Please Wait !!! Preparing Report.....", SQL2)
 					Else
-						If pmsProcessStatus(MaxRows, "") Then Exit Sub
+						If pmsProcessStatus(MaxRows, "") Then
+							rs.Close()
+							cn.Close()
+							Exit Sub
+						End If
 					End If
 
 					SQL1 = "Gathering Information....."
@@ -248,13 +252,13 @@ Partial Public Class ReportEssNet
 					End If
 					PrevProd = rs.Fields("Product").Value
 
-					If CStr(rs.Fields("Qty").Value).ToString <> "" Then
+					If Not IsDBNull(rs.Fields("Qty").Value) AndAlso CStr(rs.Fields("Qty").Value).ToString <> "" Then
 						TotalRepQty = CDbl(rs.Fields("Qty").Value)
 					Else
 						TotalRepQty = 0
 					End If
 
-					If CStr(rs.Fields("Amt").Value).ToString <> "" Then
+					If Not IsDBNull(rs.Fields("Amt").Value) AndAlso CStr(rs.Fields("Amt").Value).ToString <> "" Then
 						TotalAmt = CDbl(rs.Fields("Amt").Value)
 					Else
 						TotalAmt = 0
