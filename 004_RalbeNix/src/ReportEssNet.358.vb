@@ -55,12 +55,14 @@ Partial Public Class ReportEssNet
             ' report with no output and nothing returned.
             retval = Sk_CallDateDialog(constring, 0)
             If retval = 5 Then
+                condb.Close()
                 Exit Function
             End If
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 retval = Sk_CallDateDialog(constring, 0)
                 If retval = 5 Then
+                    condb.Close()
                     Exit Function
                 End If
             End If
@@ -190,6 +192,7 @@ Partial Public Class ReportEssNet
         AgeOutParty_MAIN = retval11
         Exit Function
 finalline:
+        condb.Close()
         Exit Function
     End Function
 End Class
