@@ -155,7 +155,12 @@ Partial Public Class ReportEssNet
         rs_party = Nothing
         rs_party = New ADODB.Recordset
         rs_party.Open(qry, mycn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
-        If rs_party.RecordCount = 0 Then Exit Sub
+        If rs_party.RecordCount = 0 Then
+            rs_party.Close()
+            rs_ledger.Close()
+            mycn.Close()
+            Exit Sub
+        End If
         ' Starting at 6 makes the first pass skip the padding above, since no block has been
         ' written yet.
         rcnt = 6
@@ -181,6 +186,9 @@ Partial Public Class ReportEssNet
                     ss = pmsSetProcess("Please Wait !!! Preparing Report.....", ptitle)
                 Else
                     If pmsProcessStatus(ss, "") = True Then
+                        rs_party.Close()
+                        rs_ledger.Close()
+                        mycn.Close()
                         Exit Sub
                     End If
                 End If
@@ -200,6 +208,7 @@ Partial Public Class ReportEssNet
 
             ' Opening credits not fully adjusted. They are shown as negative amounts.
             qry = "select openingbalance.* from openingbalance where paid < cramount and type = 'Credit' and pcode = " & LTrim(Str(cnt)) + " order by date,no1"
+            If rs_credit.State = 1 Then rs_credit.Close()
             rs_credit = Nothing
             rs_credit = New ADODB.Recordset
             rs_credit.Open(qry, mycn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
@@ -486,7 +495,7 @@ Partial Public Class ReportEssNet
                             qry = "SELECT sum(adjustvalue.amount)as amount " & _
                             "FROM (adjustvalue LEFT JOIN [money] ON money.mno=adjustvalue.fromno) " & _
                             "LEFT JOIN moneydetail ON money.mno=moneydetail.mno " & _
-                            "WHERE money.mop<>'c' and money.cleardate=null and moneydetail.pcode=" & rs_saleout.Fields("pcode").Value & " " & _
+                            "WHERE money.mop<>'c' and money.cleardate is null and moneydetail.pcode=" & rs_saleout.Fields("pcode").Value & " " & _
                             "and adjustvalue.tono='" & Replace(rs_saleout.Fields("invno").Value & "", "'", "''") & "'"
                             rs_adjust = Nothing
                             rs_adjust = New ADODB.Recordset
@@ -516,7 +525,7 @@ Partial Public Class ReportEssNet
                             d_amt = d_amt + Val(rs_saleout.Fields("gross").Value) - Val(rs_saleout.Fields("paid").Value) - Val(t_adjval)
                         ElseIf m_age > o_edlmt2 And m_age <= t_edlmt Then
                             myform.MSHFlexGrid1.set_TextMatrix(rw, 8, Format(Val(rs_saleout.Fields("gross").Value) - Val(rs_saleout.Fields("paid").Value) - Val(t_adjval), "########0.00"))
-                            m_amt = m_amt + Val(rs_saleout.Fields("gross").Value) - Val(rs_saleout.Fields("paid").Value)
+                            m_amt = m_amt + Val(rs_saleout.Fields("gross").Value) - Val(rs_saleout.Fields("paid").Value) - Val(t_adjval)
                         Else
                             myform.MSHFlexGrid1.set_TextMatrix(rw, 9, Format(Val(rs_saleout.Fields("gross").Value) - Val(rs_saleout.Fields("paid").Value) - Val(t_adjval), "########0.00"))
                             minus_amt = minus_amt + Val(rs_saleout.Fields("gross").Value) - Val(rs_saleout.Fields("paid").Value) - Val(t_adjval)
