@@ -316,8 +316,8 @@ Partial Public Class ReportEssNet
         If rs2.RecordCount > 0 Then rs2.MoveFirst()
         Do While rs2.EOF = False
             ' The first record opens the progress display, and later records poll it. A true
-            ' result ends the method at once, before the totals row and before the connection is
-            ' closed.
+            ' result (the poll has already closed the display) closes the connection and ends the
+            ' method, before the totals row.
             rowcnt = rs2.AbsolutePosition
             norows = rowcnt
             pmsg = "Sale Report Product Wise " & Format(cdt1, "dd/MM/yy") & " To " & Format(cdt2, "dd/MM/yy")
@@ -325,7 +325,10 @@ Partial Public Class ReportEssNet
             If Val(norows) = 1 Then
                 pprocess = pmsSetProcess("Please Wait !!! Preparing Report.....", pmsg)
             Else
-                If pmsProcessStatus(pprocess, "") Then Exit Sub
+                If pmsProcessStatus(pprocess, "") Then
+                    If dr.State = 1 Then dr.Close()
+                    Exit Sub
+                End If
             End If
 
             prno1 = rs2.Fields("pno1").Value
@@ -411,20 +414,18 @@ Partial Public Class ReportEssNet
             ' transfer-out returns, and lines with status 'P' are left out. The outer query sums
             ' the single-row totals of each UNION ALL branch.
             If Sreturn = 1 And Treturn = 1 Then
-                ' Dates are rebuilt from the text of cdt1 and cdt2 by position, taking characters
-                ' 4-5, 1-2 and 7-10. This turns dd/MM/yyyy text into MM-dd-yyyy and relies on that
-                ' text form.
-                qstring = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(prno1))) & " and status<>'P' and batchno='" & Replace(LTrim(RTrim(lbatch)), "'", "''") & "') " & _
-" union all select sum(quantity) as ss, sum((amount)-discount) as sss from salesreturndetail where creditno in (select sale.invno from sale where ((invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(prno1))) & " and status<>'P' and batchno='" & Replace(LTrim(RTrim(lbatch)), "'", "''") & "') " & _
-" union all select sum(quantity) as ss, sum((amount)-discount) as sss from toutreturndetail where creditno in (select transferout.invno from transferout where ((invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(prno1))) & " and status<>'P' and batchno='" & Replace(LTrim(RTrim(lbatch)), "'", "''") & "') )"
+                ' Dates are written from cdt1 and cdt2 in MM-dd-yyyy form.
+                qstring = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(prno1))) & " and status<>'P' and batchno='" & Replace(LTrim(RTrim(lbatch)), "'", "''") & "') " & _
+" union all select sum(quantity) as ss, sum((amount)-discount) as sss from salesreturndetail where creditno in (select sale.invno from sale where ((invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(prno1))) & " and status<>'P' and batchno='" & Replace(LTrim(RTrim(lbatch)), "'", "''") & "') " & _
+" union all select sum(quantity) as ss, sum((amount)-discount) as sss from toutreturndetail where creditno in (select transferout.invno from transferout where ((invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(prno1))) & " and status<>'P' and batchno='" & Replace(LTrim(RTrim(lbatch)), "'", "''") & "') )"
             ElseIf Treturn = 1 Then
-                qstring = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(prno1))) & " and status<>'P' and batchno='" & Replace(LTrim(RTrim(lbatch)), "'", "''") & "')" & _
-" union all select sum(quantity) as ss, sum((amount)-discount) as sss from toutreturndetail where creditno in (select transferout.invno from transferout where ((invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(prno1))) & " and status<>'P' and batchno='" & Replace(LTrim(RTrim(lbatch)), "'", "''") & "') )"
+                qstring = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(prno1))) & " and status<>'P' and batchno='" & Replace(LTrim(RTrim(lbatch)), "'", "''") & "')" & _
+" union all select sum(quantity) as ss, sum((amount)-discount) as sss from toutreturndetail where creditno in (select transferout.invno from transferout where ((invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(prno1))) & " and status<>'P' and batchno='" & Replace(LTrim(RTrim(lbatch)), "'", "''") & "') )"
             ElseIf Sreturn = 1 Then
-                qstring = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(prno1))) & " and status<>'P' and batchno='" & Replace(LTrim(RTrim(lbatch)), "'", "''") & "')" & _
-" union all select sum(quantity) as ss, sum((amount)-discount) as sss from salesreturndetail where creditno in (select sale.invno from sale where ((invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(prno1))) & " and status<>'P' and batchno='" & Replace(LTrim(RTrim(lbatch)), "'", "''") & "') )"
+                qstring = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(prno1))) & " and status<>'P' and batchno='" & Replace(LTrim(RTrim(lbatch)), "'", "''") & "')" & _
+" union all select sum(quantity) as ss, sum((amount)-discount) as sss from salesreturndetail where creditno in (select sale.invno from sale where ((invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(prno1))) & " and status<>'P' and batchno='" & Replace(LTrim(RTrim(lbatch)), "'", "''") & "') )"
             Else
-                qstring = "select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(prno1))) & " and status<>'P' and batchno='" & Replace(LTrim(RTrim(lbatch)), "'", "''") & "')"
+                qstring = "select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(prno1))) & " and status<>'P' and batchno='" & Replace(LTrim(RTrim(lbatch)), "'", "''") & "')"
             End If
             rs1.Open(qstring, dr, CursorTypeEnum.adOpenStatic)
             srr = 0
@@ -604,7 +605,7 @@ Partial Public Class ReportEssNet
                             If rss33.State = 1 Then rss33.Close()
                             ' Size sums are filtered by product and period, not by batch, so every
                             ' batch row of one product shows the same size figures.
-                            rss33.Open("select sum((" & LTrim(RTrim(tmsumss)) & ")) as stot  from sizedata where pno1 =" & LTrim(Str(prno1)) & " and rno in (select sale.invno from sale where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and recordof='SALE'", dr, CursorTypeEnum.adOpenStatic)
+                            rss33.Open("select sum((" & LTrim(RTrim(tmsumss)) & ")) as stot  from sizedata where pno1 =" & LTrim(Str(prno1)) & " and rno in (select sale.invno from sale where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and recordof='SALE'", dr, CursorTypeEnum.adOpenStatic)
                             If IsDBNull(rss33.Fields("stot").Value) Then
                                 msumss = 0
                             Else
@@ -612,7 +613,7 @@ Partial Public Class ReportEssNet
                             End If
 
                             If rsstot.State = 1 Then rsstot.Close()
-                            rsstot.Open("select sum((" & LTrim(RTrim(tmsumss)) & ")) as stot  from sizedata where pno1 =" & LTrim(Str(prno1)) & " and rno in (select transferout.invno from transferout where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and recordof='TOUT'", dr, CursorTypeEnum.adOpenStatic)
+                            rsstot.Open("select sum((" & LTrim(RTrim(tmsumss)) & ")) as stot  from sizedata where pno1 =" & LTrim(Str(prno1)) & " and rno in (select transferout.invno from transferout where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and recordof='TOUT'", dr, CursorTypeEnum.adOpenStatic)
                             If IsDBNull(rsstot.Fields("stot").Value) Then
                             Else
                                 msumss = msumss + rsstot.Fields("stot").Value
@@ -621,7 +622,7 @@ Partial Public Class ReportEssNet
 
                             If qtype = 1 Then
                                 If rss33.State = 1 Then rss33.Close()
-                                rss33.Open("select sum((" & LTrim(RTrim(tmsumss)) & ")) as stot  from sizedata where pno1 =" & LTrim(Str(prno1)) & " and rno in (select sale.invno from sale where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and recordof='SALE'", dr, CursorTypeEnum.adOpenStatic)
+                                rss33.Open("select sum((" & LTrim(RTrim(tmsumss)) & ")) as stot  from sizedata where pno1 =" & LTrim(Str(prno1)) & " and rno in (select sale.invno from sale where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and recordof='SALE'", dr, CursorTypeEnum.adOpenStatic)
                                 If IsDBNull(rss33.Fields("stot").Value) Then
                                     msumss = 0
                                 Else
@@ -629,7 +630,7 @@ Partial Public Class ReportEssNet
                                 End If
                             ElseIf qtype = 2 Then
                                 If rsstot.State = 1 Then rsstot.Close()
-                                rsstot.Open("select sum((" & LTrim(RTrim(tmsumss)) & ")) as stot  from sizedata where pno1 =" & LTrim(Str(prno1)) & " and rno in (select transferout.invno from transferout where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and recordof='TOUT'", dr, CursorTypeEnum.adOpenStatic)
+                                rsstot.Open("select sum((" & LTrim(RTrim(tmsumss)) & ")) as stot  from sizedata where pno1 =" & LTrim(Str(prno1)) & " and rno in (select transferout.invno from transferout where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and recordof='TOUT'", dr, CursorTypeEnum.adOpenStatic)
                                 If IsDBNull(rsstot.Fields("stot").Value) Then
                                 Else
                                     msumss = msumss + rsstot.Fields("stot").Value
@@ -647,13 +648,13 @@ Partial Public Class ReportEssNet
                 If rs5.State = 1 Then rs5.Close()
 
                 If qtype = 3 Then
-                    qstring = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from saledetail where invno in (select sale.invno from sale where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) AND batchno='" & Replace(LTrim(RTrim(lbatch)), "'", "''") & "' and pno1= " & LTrim(RTrim(Str(prno1)))
-                    astring2 = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from transferoutdetail where invno in (select transferout.invno from transferout where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)  AND batchno='" & Replace(LTrim(RTrim(lbatch)), "'", "''") & "' and pno1= " & LTrim(RTrim(Str(prno1)))
+                    qstring = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from saledetail where invno in (select sale.invno from sale where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) AND batchno='" & Replace(LTrim(RTrim(lbatch)), "'", "''") & "' and pno1= " & LTrim(RTrim(Str(prno1)))
+                    astring2 = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from transferoutdetail where invno in (select transferout.invno from transferout where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)  AND batchno='" & Replace(LTrim(RTrim(lbatch)), "'", "''") & "' and pno1= " & LTrim(RTrim(Str(prno1)))
                     qstring = qstring & " UNION ALL " & astring2
                 ElseIf qtype = 1 Then
-                    qstring = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from saledetail where invno in (select sale.invno from sale where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) AND batchno='" & Replace(LTrim(RTrim(lbatch)), "'", "''") & "' and pno1= " & LTrim(RTrim(Str(prno1)))
+                    qstring = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from saledetail where invno in (select sale.invno from sale where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) AND batchno='" & Replace(LTrim(RTrim(lbatch)), "'", "''") & "' and pno1= " & LTrim(RTrim(Str(prno1)))
                 ElseIf qtype = 2 Then
-                    qstring = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from transferoutdetail where invno in (select transferout.invno from transferout where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)  AND batchno='" & Replace(LTrim(RTrim(lbatch)), "'", "''") & "' and pno1= " & LTrim(RTrim(Str(prno1)))
+                    qstring = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from transferoutdetail where invno in (select transferout.invno from transferout where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)  AND batchno='" & Replace(LTrim(RTrim(lbatch)), "'", "''") & "' and pno1= " & LTrim(RTrim(Str(prno1)))
                 End If
 
                 rs5.Open(qstring, dr, CursorTypeEnum.adOpenStatic)
@@ -691,6 +692,7 @@ Partial Public Class ReportEssNet
                     surcharge = 0
                     TbltouchMRP = 0
                     ngstcharge = 0
+                    taxadd = 0
 
                     ' Each tax plan stage runs in orderby order, and a stage can build on earlier
                     ' ones. gstcharge still holds the previous stage's tax until it is cleared
@@ -885,7 +887,7 @@ Partial Public Class ReportEssNet
                 If rs.State = 1 Then rs.Close()
                 ' Product details come from sales lines only, even when transfers are reported.
                 ' Lines are joined with "::", and line breaks inside a detail become commas.
-                prdsql = "select batchtoprint,ProdDetail from saledetail where invno in (select sale.invno from sale where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) AND batchno='" & Replace(LTrim(RTrim(lbatch)), "'", "''") & "' and pno1= " & LTrim(RTrim(Str(prno1)))
+                prdsql = "select batchtoprint,ProdDetail from saledetail where invno in (select sale.invno from sale where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) AND batchno='" & Replace(LTrim(RTrim(lbatch)), "'", "''") & "' and pno1= " & LTrim(RTrim(Str(prno1)))
                 rs.Open(prdsql, dr, CursorTypeEnum.adOpenStatic)
 
                 If rs.RecordCount > 0 Then rs.MoveFirst()
