@@ -69,83 +69,81 @@ Partial Public Class ReportEssNet
 
         rs = Nothing
         rs = New ADODB.Recordset
-        ' The date text is cut by position, which assumes CStr gives dd/MM/yyyy. Characters 4-5,
-        ' 1-2 and 7-10 are reordered into MM-dd-yyyy, which the # literal reads month-first.
-        ' BETWEEN includes both ends.
-        rs.Open("select sum(qtyfree) as temp from  purchasedetail where sno in (select purchase.sno from  purchase where sdate between #" & Mid(CStr(ydt), 4, 2) & "-" & Mid(CStr(ydt), 1, 2) & "-" & Mid(CStr(ydt), 7, 4) & "# and #" & Mid(CStr(qym), 4, 2) & "-" & Mid(CStr(qym), 1, 2) & "-" & Mid(CStr(qym), 7, 4) & "#) and pno1 = " & RTrim(LTrim(Str(pco))), cnt)
+        ' The # literal reads MM-dd-yyyy month-first. BETWEEN includes both ends.
+        rs.Open("select sum(qtyfree) as temp from  purchasedetail where sno in (select purchase.sno from  purchase where sdate between #" & Format(ydt, "MM-dd-yyyy") & "# and #" & Format(qym, "MM-dd-yyyy") & "#) and pno1 = " & RTrim(LTrim(Str(pco))), cnt)
         If IsDBNull(rs.Fields("Temp").Value) = False Then qrt = qrt + rs.Fields("Temp").Value
         rs = Nothing
         rs = New ADODB.Recordset
         ' Only credit lines with status 'F' add stock. The same status filter applies to debit,
         ' replace-in and both return tables.
-        rs.Open("select sum(quantityfree) as temp from  creditdetail where (creditno in (select credit.creditno from  credit where creditdate between #" & Mid(CStr(ydt), 4, 2) & "-" & Mid(CStr(ydt), 1, 2) & "-" & Mid(CStr(ydt), 7, 4) & "# and #" & Mid(CStr(qym), 4, 2) & "-" & Mid(CStr(qym), 1, 2) & "-" & Mid(CStr(qym), 7, 4) & "#) and (status='F' and pno1=" & RTrim(LTrim(Str(pco))) & "))", cnt)
+        rs.Open("select sum(quantityfree) as temp from  creditdetail where (creditno in (select credit.creditno from  credit where creditdate between #" & Format(ydt, "MM-dd-yyyy") & "# and #" & Format(qym, "MM-dd-yyyy") & "#) and (status='F' and pno1=" & RTrim(LTrim(Str(pco))) & "))", cnt)
         If IsDBNull(rs.Fields("Temp").Value) = False Then qrt = qrt + rs.Fields("Temp").Value
         rs = Nothing
         rs = New ADODB.Recordset
-        rs.Open("select sum(qtyfree) as temp from  transferindetail where sno in (select transferin.sno from  transferin where ((sdate between #" & Mid(CStr(ydt), 4, 2) & "-" & Mid(CStr(ydt), 1, 2) & "-" & Mid(CStr(ydt), 7, 4) & "# and #" & Mid(CStr(qym), 4, 2) & "-" & Mid(CStr(qym), 1, 2) & "-" & Mid(CStr(qym), 7, 4) & "#) ) and pno1 = " & RTrim(LTrim(Str(pco))) & ")", cnt)
+        rs.Open("select sum(qtyfree) as temp from  transferindetail where sno in (select transferin.sno from  transferin where ((sdate between #" & Format(ydt, "MM-dd-yyyy") & "# and #" & Format(qym, "MM-dd-yyyy") & "#) ) and pno1 = " & RTrim(LTrim(Str(pco))) & ")", cnt)
         If IsDBNull(rs.Fields("Temp").Value) = False Then qrt = qrt + rs.Fields("Temp").Value
 
         rs = Nothing
         rs = New ADODB.Recordset
         ' Held quantities are subtracted, while surplus, replace-in and release below add back.
-        rs.Open("select sum(freequantity) as temp from  holddetail where invno in (select hold.invno from  hold where invdate between #" & Mid(CStr(ydt), 4, 2) & "-" & Mid(CStr(ydt), 1, 2) & "-" & Mid(CStr(ydt), 7, 4) & "# and #" & Mid(CStr(qym), 4, 2) & "-" & Mid(CStr(qym), 1, 2) & "-" & Mid(CStr(qym), 7, 4) & "#) and pno1 = " & RTrim(LTrim(Str(pco))), cnt)
+        rs.Open("select sum(freequantity) as temp from  holddetail where invno in (select hold.invno from  hold where invdate between #" & Format(ydt, "MM-dd-yyyy") & "# and #" & Format(qym, "MM-dd-yyyy") & "#) and pno1 = " & RTrim(LTrim(Str(pco))), cnt)
         If IsDBNull(rs.Fields("Temp").Value) = False Then qrt = qrt - rs.Fields("Temp").Value
         rs = Nothing
         rs = New ADODB.Recordset
-        rs.Open("select sum(freequantity) as temp from  surplusdetail where invno in (select surplus.invno from  surplus where invdate between #" & Mid(CStr(ydt), 4, 2) & "-" & Mid(CStr(ydt), 1, 2) & "-" & Mid(CStr(ydt), 7, 4) & "# and #" & Mid(CStr(qym), 4, 2) & "-" & Mid(CStr(qym), 1, 2) & "-" & Mid(CStr(qym), 7, 4) & "#) and pno1 = " & RTrim(LTrim(Str(pco))), cnt)
+        rs.Open("select sum(freequantity) as temp from  surplusdetail where invno in (select surplus.invno from  surplus where invdate between #" & Format(ydt, "MM-dd-yyyy") & "# and #" & Format(qym, "MM-dd-yyyy") & "#) and pno1 = " & RTrim(LTrim(Str(pco))), cnt)
         If IsDBNull(rs.Fields("Temp").Value) = False Then qrt = qrt + rs.Fields("Temp").Value
         rs = Nothing
         rs = New ADODB.Recordset
-        rs.Open("select sum(freequantity) as temp from  saledetail where invno in (select sale.invno from  sale where invdate between #" & Mid(CStr(ydt), 4, 2) & "-" & Mid(CStr(ydt), 1, 2) & "-" & Mid(CStr(ydt), 7, 4) & "# and #" & Mid(CStr(qym), 4, 2) & "-" & Mid(CStr(qym), 1, 2) & "-" & Mid(CStr(qym), 7, 4) & "#) and pno1 = " & RTrim(LTrim(Str(pco))), cnt)
+        rs.Open("select sum(freequantity) as temp from  saledetail where invno in (select sale.invno from  sale where invdate between #" & Format(ydt, "MM-dd-yyyy") & "# and #" & Format(qym, "MM-dd-yyyy") & "#) and pno1 = " & RTrim(LTrim(Str(pco))), cnt)
         If IsDBNull(rs.Fields("Temp").Value) = False Then qrt = qrt - rs.Fields("Temp").Value
         rs = Nothing
         rs = New ADODB.Recordset
-        rs.Open("select sum(freequantity) as temp from  sampledetail where invno in (select sample.invno from  sample where ((invdate between #" & Mid(CStr(ydt), 4, 2) & "-" & Mid(CStr(ydt), 1, 2) & "-" & Mid(CStr(ydt), 7, 4) & "# and #" & Mid(CStr(qym), 4, 2) & "-" & Mid(CStr(qym), 1, 2) & "-" & Mid(CStr(qym), 7, 4) & "#) ) and pno1 = " & RTrim(LTrim(Str(pco))) & ")", cnt)
+        rs.Open("select sum(freequantity) as temp from  sampledetail where invno in (select sample.invno from  sample where ((invdate between #" & Format(ydt, "MM-dd-yyyy") & "# and #" & Format(qym, "MM-dd-yyyy") & "#) ) and pno1 = " & RTrim(LTrim(Str(pco))) & ")", cnt)
         If IsDBNull(rs.Fields("Temp").Value) = False Then qrt = qrt - rs.Fields("Temp").Value
         rs = Nothing
         rs = New ADODB.Recordset
-        rs.Open("select sum(freequantity) as temp from  transferoutdetail where invno in (select transferout.invno from  transferout where ((invdate between #" & Mid(CStr(ydt), 4, 2) & "-" & Mid(CStr(ydt), 1, 2) & "-" & Mid(CStr(ydt), 7, 4) & "# and #" & Mid(CStr(qym), 4, 2) & "-" & Mid(CStr(qym), 1, 2) & "-" & Mid(CStr(qym), 7, 4) & "#) ) and pno1 = " & RTrim(LTrim(Str(pco))) & ")", cnt)
+        rs.Open("select sum(freequantity) as temp from  transferoutdetail where invno in (select transferout.invno from  transferout where ((invdate between #" & Format(ydt, "MM-dd-yyyy") & "# and #" & Format(qym, "MM-dd-yyyy") & "#) ) and pno1 = " & RTrim(LTrim(Str(pco))) & ")", cnt)
         If IsDBNull(rs.Fields("Temp").Value) = False Then qrt = qrt - rs.Fields("Temp").Value
         rs = Nothing
         rs = New ADODB.Recordset
-        rs.Open("select sum(quantityfree) as temp from  debitdetail where (creditno in (select debit.creditno from  debit where creditdate between #" & Mid(CStr(ydt), 4, 2) & "-" & Mid(CStr(ydt), 1, 2) & "-" & Mid(CStr(ydt), 7, 4) & "# and #" & Mid(CStr(qym), 4, 2) & "-" & Mid(CStr(qym), 1, 2) & "-" & Mid(CStr(qym), 7, 4) & "#) and (status='F' and pno1=" & RTrim(LTrim(Str(pco))) & "))", cnt)
+        rs.Open("select sum(quantityfree) as temp from  debitdetail where (creditno in (select debit.creditno from  debit where creditdate between #" & Format(ydt, "MM-dd-yyyy") & "# and #" & Format(qym, "MM-dd-yyyy") & "#) and (status='F' and pno1=" & RTrim(LTrim(Str(pco))) & "))", cnt)
         If IsDBNull(rs.Fields("Temp").Value) = False Then qrt = qrt - rs.Fields("Temp").Value
         rs = Nothing
         rs = New ADODB.Recordset
-        rs.Open("select sum(freequantity) as temp from  breakagedetail where invno in (select breakage.invno from  breakage where ((invdate between #" & Mid(CStr(ydt), 4, 2) & "-" & Mid(CStr(ydt), 1, 2) & "-" & Mid(CStr(ydt), 7, 4) & "# and #" & Mid(CStr(qym), 4, 2) & "-" & Mid(CStr(qym), 1, 2) & "-" & Mid(CStr(qym), 7, 4) & "#)) and pno1 = " & RTrim(LTrim(Str(pco))) & ")", cnt)
+        rs.Open("select sum(freequantity) as temp from  breakagedetail where invno in (select breakage.invno from  breakage where ((invdate between #" & Format(ydt, "MM-dd-yyyy") & "# and #" & Format(qym, "MM-dd-yyyy") & "#)) and pno1 = " & RTrim(LTrim(Str(pco))) & ")", cnt)
         If IsDBNull(rs.Fields("Temp").Value) = False Then qrt = qrt - rs.Fields("Temp").Value
         rs = Nothing
         rs = New ADODB.Recordset
-        rs.Open("select sum(freequantity) as temp from  shortagedetail where invno in (select shortage.invno from  shortage where ((invdate between #" & Mid(CStr(ydt), 4, 2) & "-" & Mid(CStr(ydt), 1, 2) & "-" & Mid(CStr(ydt), 7, 4) & "# and #" & Mid(CStr(qym), 4, 2) & "-" & Mid(CStr(qym), 1, 2) & "-" & Mid(CStr(qym), 7, 4) & "#)) and pno1 = " & RTrim(LTrim(Str(pco))) & ")", cnt)
+        rs.Open("select sum(freequantity) as temp from  shortagedetail where invno in (select shortage.invno from  shortage where ((invdate between #" & Format(ydt, "MM-dd-yyyy") & "# and #" & Format(qym, "MM-dd-yyyy") & "#)) and pno1 = " & RTrim(LTrim(Str(pco))) & ")", cnt)
         If IsDBNull(rs.Fields("Temp").Value) = False Then qrt = qrt - rs.Fields("Temp").Value
         rs = Nothing
         rs = New ADODB.Recordset
-        rs.Open("select sum(quantityfree) as temp from  replaceindetail where (creditno in (select replacein.creditno from  replacein where creditdate between #" & Mid(CStr(ydt), 4, 2) & "-" & Mid(CStr(ydt), 1, 2) & "-" & Mid(CStr(ydt), 7, 4) & "# and #" & Mid(CStr(qym), 4, 2) & "-" & Mid(CStr(qym), 1, 2) & "-" & Mid(CStr(qym), 7, 4) & "#) and (status='F' and pno1=" & RTrim(LTrim(Str(pco))) & "))", cnt)
+        rs.Open("select sum(quantityfree) as temp from  replaceindetail where (creditno in (select replacein.creditno from  replacein where creditdate between #" & Format(ydt, "MM-dd-yyyy") & "# and #" & Format(qym, "MM-dd-yyyy") & "#) and (status='F' and pno1=" & RTrim(LTrim(Str(pco))) & "))", cnt)
         If IsDBNull(rs.Fields("Temp").Value) = False Then qrt = qrt + rs.Fields("Temp").Value
         rs = Nothing
         rs = New ADODB.Recordset
-        rs.Open("select sum(freequantity) as temp from  replaceoutdetail where invno in (select replaceout.invno from  replaceout where invdate between #" & Mid(CStr(ydt), 4, 2) & "-" & Mid(CStr(ydt), 1, 2) & "-" & Mid(CStr(ydt), 7, 4) & "# and #" & Mid(CStr(qym), 4, 2) & "-" & Mid(CStr(qym), 1, 2) & "-" & Mid(CStr(qym), 7, 4) & "#) and pno1 = " & RTrim(LTrim(Str(pco))), cnt)
+        rs.Open("select sum(freequantity) as temp from  replaceoutdetail where invno in (select replaceout.invno from  replaceout where invdate between #" & Format(ydt, "MM-dd-yyyy") & "# and #" & Format(qym, "MM-dd-yyyy") & "#) and pno1 = " & RTrim(LTrim(Str(pco))), cnt)
         If IsDBNull(rs.Fields("Temp").Value) = False Then qrt = qrt - rs.Fields("Temp").Value
         rs = Nothing
         rs = New ADODB.Recordset
-        rs.Open("select sum(freequantity) as temp from  releasedetail where invno in (select release.invno from  release where invdate between #" & Mid(CStr(ydt), 4, 2) & "-" & Mid(CStr(ydt), 1, 2) & "-" & Mid(CStr(ydt), 7, 4) & "# and #" & Mid(CStr(qym), 4, 2) & "-" & Mid(CStr(qym), 1, 2) & "-" & Mid(CStr(qym), 7, 4) & "#) and pno1 = " & RTrim(LTrim(Str(pco))), cnt)
+        rs.Open("select sum(freequantity) as temp from  releasedetail where invno in (select release.invno from  release where invdate between #" & Format(ydt, "MM-dd-yyyy") & "# and #" & Format(qym, "MM-dd-yyyy") & "#) and pno1 = " & RTrim(LTrim(Str(pco))), cnt)
         If IsDBNull(rs.Fields("Temp").Value) = False Then qrt = qrt + rs.Fields("Temp").Value
         rs = Nothing
         rs = New ADODB.Recordset
         ' Only pack lines with convert = false reduce stock.
-        rs.Open("select sum(freequantity) as temp from  packdetail where invno in (select pack.invno from  pack where invdate between #" & Mid(CStr(ydt), 4, 2) & "-" & Mid(CStr(ydt), 1, 2) & "-" & Mid(CStr(ydt), 7, 4) & "# and #" & Mid(CStr(qym), 4, 2) & "-" & Mid(CStr(qym), 1, 2) & "-" & Mid(CStr(qym), 7, 4) & "#) and convert=false and pno1 = " & RTrim(LTrim(Str(pco))), cnt)
+        rs.Open("select sum(freequantity) as temp from  packdetail where invno in (select pack.invno from  pack where invdate between #" & Format(ydt, "MM-dd-yyyy") & "# and #" & Format(qym, "MM-dd-yyyy") & "#) and convert=false and pno1 = " & RTrim(LTrim(Str(pco))), cnt)
         If IsDBNull(rs.Fields("Temp").Value) = False Then qrt = qrt - rs.Fields("Temp").Value
         rs = Nothing
         rs = New ADODB.Recordset
         ' These return lines are tied to sale invoices through creditno. The date range therefore
         ' applies to the original sale's invdate, not to any date of the return.
-        rs.Open("select sum(quantityfree) as temp from  salesreturndetail where (creditno in (select sale.invno from  sale where invdate between #" & Mid(CStr(ydt), 4, 2) & "-" & Mid(CStr(ydt), 1, 2) & "-" & Mid(CStr(ydt), 7, 4) & "# and #" & Mid(CStr(qym), 4, 2) & "-" & Mid(CStr(qym), 1, 2) & "-" & Mid(CStr(qym), 7, 4) & "#) and (status='F' and pno1=" & RTrim(LTrim(Str(pco))) & "))", cnt)
+        rs.Open("select sum(quantityfree) as temp from  salesreturndetail where (creditno in (select sale.invno from  sale where invdate between #" & Format(ydt, "MM-dd-yyyy") & "# and #" & Format(qym, "MM-dd-yyyy") & "#) and (status='F' and pno1=" & RTrim(LTrim(Str(pco))) & "))", cnt)
         If IsDBNull(rs.Fields("Temp").Value) = False Then qrt = qrt + rs.Fields("Temp").Value
         rs = Nothing
         rs = New ADODB.Recordset
         ' Transfer-out returns are likewise dated by the transfer-out invdate that their creditno
         ' points to.
-        rs.Open("select sum(quantityfree) as temp from  toutreturndetail where (creditno in (select transferout.invno from  transferout where invdate between #" & Mid(CStr(ydt), 4, 2) & "-" & Mid(CStr(ydt), 1, 2) & "-" & Mid(CStr(ydt), 7, 4) & "# and #" & Mid(CStr(qym), 4, 2) & "-" & Mid(CStr(qym), 1, 2) & "-" & Mid(CStr(qym), 7, 4) & "#) and (status='F' and pno1=" & RTrim(LTrim(Str(pco))) & "))", cnt)
+        rs.Open("select sum(quantityfree) as temp from  toutreturndetail where (creditno in (select transferout.invno from  transferout where invdate between #" & Format(ydt, "MM-dd-yyyy") & "# and #" & Format(qym, "MM-dd-yyyy") & "#) and (status='F' and pno1=" & RTrim(LTrim(Str(pco))) & "))", cnt)
         If IsDBNull(rs.Fields("Temp").Value) = False Then qrt = qrt + rs.Fields("Temp").Value
         ' rs holds only the last query at this point; each earlier recordset was set to Nothing
         ' without being closed.
