@@ -268,13 +268,11 @@ Partial Public Class ReportEssNet
         'free purchase
         rsfreegrp1 = Nothing
         rsfreegrp1 = New ADODB.Recordset
-        ' The date literal takes characters 4-5, 1-2 and 7-10 of the date's text form. It
-        ' therefore relies on the date converting to text as dd/MM/yyyy, and it produces a
-        ' month-first #MM-dd-yyyy# literal. Example: 05/03/2024 becomes #03-05-2024#. Between
-        ' includes both ends of the range. Every movement query below repeats this pattern.
+        ' The date literal is month-first #MM-dd-yyyy#. Between includes both ends of the range.
+        ' Every movement query below repeats this pattern.
         rsfreegrp1.Open("select pno1,sum(qtyfree) as m1ss2,sum(qtyfree*purchaserate) as m1ss4" _
         & " from  purchasedetail where sno in (select purchase.sno from  purchase" _
-        & " where sdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" _
+        & " where sdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)" _
         & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
         'free transferin
@@ -282,7 +280,7 @@ Partial Public Class ReportEssNet
         rsTinnew = New ADODB.Recordset
         rsTinnew.Open("select pno1,sum(qtyfree) as m8ss2,sum(qtyfree*purchaserate) as m8ss4" _
       & " from  transferindetail where sno in (select transferin.sno from  transferin" _
-      & " where (sdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) )" _
+      & " where (sdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) )" _
       & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
         'free Return
@@ -292,7 +290,7 @@ Partial Public Class ReportEssNet
         ' sales return, transfer-out return and replace-in.
         rsCredit.Open("select pno1,sum(quantityfree) as m4ss3,sum(quantityfree*rate1) as m4ss2" _
         & " from  creditdetail where (creditno in (select credit.creditno from  credit" _
-        & " where creditdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and status='F')" _
+        & " where creditdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and status='F')" _
         & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
         'free surplus
@@ -300,7 +298,7 @@ Partial Public Class ReportEssNet
         rsNew = New ADODB.Recordset
         rsNew.Open("select pno1,sum(freequantity) as m9ss2,sum(freequantity*rate) as m9ss3" _
         & " from  surplusdetail where invno in (select surplus.invno from  surplus" _
-        & " where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" _
+        & " where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)" _
         & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
 
@@ -309,7 +307,7 @@ Partial Public Class ReportEssNet
         rsSale = New ADODB.Recordset
         rsSale.Open("select pno1,sum(freequantity) as m10ss2,sum(freequantity*rate) as m10ss4" _
         & " from  saledetail where invno in (select sale.invno from  sale" _
-        & " where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" _
+        & " where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)" _
         & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
         'free transferout
@@ -317,7 +315,7 @@ Partial Public Class ReportEssNet
         rsToutNew = New ADODB.Recordset
         rsToutNew.Open("select pno1,sum(freequantity) as m11ss2,sum(freequantity*rate) as m11ss4" _
         & " from  transferoutdetail where invno in (select transferout.invno from  transferout" _
-        & " where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" _
+        & " where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)" _
         & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
 
@@ -326,7 +324,7 @@ Partial Public Class ReportEssNet
         rsSampleOutNew = New ADODB.Recordset
         rsSampleOutNew.Open("select pno1,sum(freequantity) as m12ss2,sum(freequantity*rate) as m12ss4" _
         & " from  sampledetail where invno in (select sample.invno from  sample" _
-        & " where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" _
+        & " where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)" _
         & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
         'free debit
@@ -334,7 +332,7 @@ Partial Public Class ReportEssNet
         rsDebit = New ADODB.Recordset
         rsDebit.Open("select pno1,sum(quantityfree) as m13ss3,sum(quantityfree*rate1) as m13ss2" _
         & " from  debitdetail where (creditno in (select debit.creditno from  debit" _
-         & " where creditdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and status='F')" _
+         & " where creditdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and status='F')" _
         & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
         'free shortage
@@ -342,7 +340,7 @@ Partial Public Class ReportEssNet
         rsShortage = New ADODB.Recordset
         rsShortage.Open("select pno1,sum(freequantity) as m14ss1,sum(freequantity*rate) as m14ss3" _
         & " from  shortagedetail where invno in (select shortage.invno from  shortage" _
-        & " where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" _
+        & " where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)" _
         & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
 
@@ -352,7 +350,7 @@ Partial Public Class ReportEssNet
         rsBreakage1 = New ADODB.Recordset
         rsBreakage1.Open("select pno1,sum(freequantity) as m15ss2,sum(freequantity*rate) as m15ss3" _
          & " from  breakagedetail where invno in (select breakage.invno from  breakage" _
-         & " where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" _
+         & " where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)" _
         & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
 
@@ -361,7 +359,7 @@ Partial Public Class ReportEssNet
         rsHold1 = New ADODB.Recordset
         rsHold1.Open("select pno1,sum(freequantity) as m16ss2,sum(freequantity*rate) as m16ss3" _
       & " from  holddetail where invno in (select hold.invno from  hold" _
-      & " where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" _
+      & " where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)" _
       & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
 
@@ -370,7 +368,7 @@ Partial Public Class ReportEssNet
         rsSaleRet1 = New ADODB.Recordset
         rsSaleRet1.Open("select pno1,sum(quantityfree) as m19ss3,sum(quantityfree*rate1) as m19ss2" _
         & " from  salesreturndetail where (creditno in (select sale.invno from  sale" _
-        & " where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and status='F')" _
+        & " where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and status='F')" _
         & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
 
@@ -379,7 +377,7 @@ Partial Public Class ReportEssNet
         rsToutRet1 = New ADODB.Recordset
         rsToutRet1.Open("select pno1,sum(quantityfree) as m20ss3,sum(quantityfree*rate1) as m20ss2" _
         & " from  toutreturndetail where (creditno in (select transferout.invno from  transferout" _
-         & " where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and status='F')" _
+         & " where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and status='F')" _
         & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
 
@@ -388,7 +386,7 @@ Partial Public Class ReportEssNet
         rsRelOut1 = New ADODB.Recordset
         rsRelOut1.Open("select pno1,sum(freequantity) as m21ss2,sum(freequantity*rate) as m21ss3" _
         & " from  releasedetail where invno in (select release.invno from  release" _
-        & " where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" _
+        & " where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)" _
         & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
         'free replacein
@@ -396,7 +394,7 @@ Partial Public Class ReportEssNet
         rsReplaceIn = New ADODB.Recordset
         rsReplaceIn.Open("select pno1,sum(quantityfree) as m22ss3,sum(quantityfree*rate1) as m22ss2" _
         & " from  replaceindetail where (creditno in (select replacein.creditno from  replacein" _
-        & " where creditdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and status='F')" _
+        & " where creditdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and status='F')" _
         & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
         'free pack
@@ -405,7 +403,7 @@ Partial Public Class ReportEssNet
         ' Pack rows are counted only when the pack header has convert set to false.
         rsPack.Open("select pno1,sum(freequantity) as m23ss2,sum(freequantity*rate) as m23ss4" _
         & " from  packdetail where invno in (select pack.invno from  pack" _
-        & " where (invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and convert=false)" _
+        & " where (invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and convert=false)" _
         & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
         'free replaceout
@@ -413,7 +411,7 @@ Partial Public Class ReportEssNet
         rsReplaceOut = New ADODB.Recordset
         rsReplaceOut.Open("select pno1,sum(freequantity) as m24ss2,sum(freequantity*rate) as m24ss4" _
         & " from  replaceoutdetail where invno in (select replaceout.invno from  replaceout" _
-        & " where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" _
+        & " where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)" _
         & " group by pno1 order by pno1", cn23, ADODB.CursorTypeEnum.adOpenStatic)
 
         ' Every cursor starts at its first row before the walk. An empty result is left at EOF, so
