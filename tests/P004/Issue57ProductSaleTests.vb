@@ -1,0 +1,38 @@
+Imports Xunit
+
+' Issue 57's mends of the product wise sale report (ReportEssNet.34) and its commission report (.35),
+' each run by its menu entry on a machine whose dates read month first.
+Public Class Issue57ProductSaleTests
+    Private ReadOnly t As New P002Db(
+        "insert into party (pcode,pname,accounttype) values (8,'CIPLA LTD',2)", "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)",
+        "insert into product (pno1,pname,company,saleable,commission) values (3,'PARACETAMOL','8',1,2)",
+        "insert into sale (invno,invdate,pcode,gross,total,type) values (11,#12/05/2026#,7,500,500,'SALE')",
+        "insert into saledetail (invno,pno1,batchno,quantity,rate,amount) values (11,3,'B1',10,50,500)")
+    ' Off the screen: the window's header row sets a hand cursor through user32, which Mono lacks.
+    Private ReadOnly f As New PmsAcFrNet4.Form11JK With {.StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-3000, 0)}
+
+    ''' <summary>Runs the entry as the menu does, under a month-first date format, its selection dialog accepted.</summary>
+    Private Sub RunMonthFirst(entry As String)
+        Dim was = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Try
+            ReportWindow.Run(f, t.Con.ConnectionString, entry)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = was
+        End Try
+    End Sub
+
+    ''' <summary>Product wise sale report: the December sale's quantity and amount are counted.</summary>
+    <Fact>
+    Public Sub ProductWiseCountsTheSaleWithMonthFirstDates()
+        RunMonthFirst("ProductWiseSaleReport_Main")
+        Assert.Equal("PARACETAMOL|10|500.00", String.Join("|", f.MSHFlexGrid1.get_TextMatrix(1, 1), f.MSHFlexGrid1.get_TextMatrix(1, 3), f.MSHFlexGrid1.get_TextMatrix(1, 6)))
+    End Sub
+
+    ''' <summary>Commission report: the December sale's quantity, amount and 2% commission are counted.</summary>
+    <Fact>
+    Public Sub CommissionCountsTheSaleWithMonthFirstDates()
+        RunMonthFirst("ProductWiseSaleReportCommission_Main")
+        Assert.Equal("PARACETAMOL|10|500.00|10.0", String.Join("|", f.MSHFlexGrid1.get_TextMatrix(1, 1), f.MSHFlexGrid1.get_TextMatrix(1, 3), f.MSHFlexGrid1.get_TextMatrix(1, 6), f.MSHFlexGrid1.get_TextMatrix(1, 8)))
+    End Sub
+End Class
