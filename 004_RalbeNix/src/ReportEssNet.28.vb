@@ -451,20 +451,18 @@ Partial Public Class ReportEssNet
             ' folds them into one ss/sss pair. Lines with status 'P' are left out, and sss is
             ' amount less discount.
             If Sreturn = 1 And Treturn = 1 Then
-                sqlup = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(pcd))) & " and status<>'P' and batchno='" & LTrim(RTrim(BatchToPrint1)) & "') " _
-                        & " union all select sum(quantity) as ss, sum((amount)-discount) as sss from salesreturndetail where creditno in (select sale.invno from sale where ((invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(pcd))) & " and status<>'P' and batchno='" & LTrim(RTrim(BatchToPrint1)) & "') " _
-                        & " union all select sum(quantity) as ss, sum((amount)-discount) as sss from toutreturndetail where creditno in (select transferout.invno from transferout where ((invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(pcd))) & " and status<>'P' and batchno='" & LTrim(RTrim(BatchToPrint1)) & "') )"
+                sqlup = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(pcd))) & " and status<>'P' and batchno='" & LTrim(RTrim(BatchToPrint1)) & "') " _
+                        & " union all select sum(quantity) as ss, sum((amount)-discount) as sss from salesreturndetail where creditno in (select sale.invno from sale where ((invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(pcd))) & " and status<>'P' and batchno='" & LTrim(RTrim(BatchToPrint1)) & "') " _
+                        & " union all select sum(quantity) as ss, sum((amount)-discount) as sss from toutreturndetail where creditno in (select transferout.invno from transferout where ((invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(pcd))) & " and status<>'P' and batchno='" & LTrim(RTrim(BatchToPrint1)) & "') )"
             ElseIf Treturn = 1 Then
-                sqlup = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(pcd))) & " and status<>'P' and batchno='" & LTrim(RTrim(BatchToPrint1)) & "') " _
-                        & "union all select sum(quantity) as ss, sum((amount)-discount) as sss from toutreturndetail where creditno in (select transferout.invno from transferout where ((invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(pcd))) & " and status<>'P' and batchno='" & LTrim(RTrim(BatchToPrint1)) & "') )"
+                sqlup = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(pcd))) & " and status<>'P' and batchno='" & LTrim(RTrim(BatchToPrint1)) & "') " _
+                        & "union all select sum(quantity) as ss, sum((amount)-discount) as sss from toutreturndetail where creditno in (select transferout.invno from transferout where ((invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(pcd))) & " and status<>'P' and batchno='" & LTrim(RTrim(BatchToPrint1)) & "') )"
             ElseIf Sreturn = 1 Then
-                sqlup = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(pcd))) & " and status<>'P' and batchno='" & LTrim(RTrim(BatchToPrint1)) & "') " _
-                        & "union all select sum(quantity) as ss, sum((amount)-discount) as sss from salesreturndetail where creditno in (select sale.invno from sale where ((invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(pcd))) & " and status<>'P' and batchno='" & LTrim(RTrim(BatchToPrint1)) & "') )"
+                sqlup = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(pcd))) & " and status<>'P' and batchno='" & LTrim(RTrim(BatchToPrint1)) & "') " _
+                        & "union all select sum(quantity) as ss, sum((amount)-discount) as sss from salesreturndetail where creditno in (select sale.invno from sale where ((invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(pcd))) & " and status<>'P' and batchno='" & LTrim(RTrim(BatchToPrint1)) & "') )"
             Else
-                ' cdt1/cdt2 are rebuilt as MM-dd-yyyy from the date's text, taken as dd/MM/yyyy.
-                ' For example, a date shown as 05/03/2021 becomes #03-05-2021#. The same
-                ' conversion is used in every later cdt query.
-                sqlup = "select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(pcd))) & " and status<>'P' and batchno='" & LTrim(RTrim(BatchToPrint1)) & "')"
+                ' cdt1/cdt2 are written as MM-dd-yyyy from the date value, as in every later cdt query.
+                sqlup = "select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(pcd))) & " and status<>'P' and batchno='" & LTrim(RTrim(BatchToPrint1)) & "')"
             End If
             rsTaxQry.Open(sqlup, cn, CursorTypeEnum.adOpenStatic)
             tCred = 0
@@ -637,14 +635,14 @@ Partial Public Class ReportEssNet
                             ' Size totals are filtered by product, date and record type but not by
                             ' batch. Every batch row of one product therefore shows the same size
                             ' figures.
-                            rs3.Open("select sum((" & LTrim(RTrim(ssrvc)) & ")) as stot  from sizedata where pno1 =" & LTrim(Str(pcd)) & " and rno in (select sale.invno from sale where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and recordof='SALE'", cn, CursorTypeEnum.adOpenStatic)
+                            rs3.Open("select sum((" & LTrim(RTrim(ssrvc)) & ")) as stot  from sizedata where pno1 =" & LTrim(Str(pcd)) & " and rno in (select sale.invno from sale where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and recordof='SALE'", cn, CursorTypeEnum.adOpenStatic)
                             If IsDBNull(rs3.Fields("stot").Value) = True Then
                                 vhh = 0
                             Else
                                 vhh = rs3.Fields("stot").Value
                             End If
                             If rs4.State = 1 Then rs4.Close()
-                            rs4.Open("select sum((" & LTrim(RTrim(ssrvc)) & ")) as stot  from sizedata where pno1 =" & LTrim(Str(pcd)) & " and rno in (select transferout.invno from transferout where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and recordof='TOUT'", cn, CursorTypeEnum.adOpenStatic)
+                            rs4.Open("select sum((" & LTrim(RTrim(ssrvc)) & ")) as stot  from sizedata where pno1 =" & LTrim(Str(pcd)) & " and rno in (select transferout.invno from transferout where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and recordof='TOUT'", cn, CursorTypeEnum.adOpenStatic)
                             ' A null transfer sum adds nothing to the sale figure.
                             If IsDBNull(rs4.Fields("stot").Value) = True Then
 
@@ -654,7 +652,7 @@ Partial Public Class ReportEssNet
 
                         ElseIf qtype = 1 Then
                             If rs3.State = 1 Then rs3.Close()
-                            rs3.Open("select sum((" & LTrim(RTrim(ssrvc)) & ")) as stot  from sizedata where pno1 =" & LTrim(Str(pcd)) & " and rno in (select sale.invno from sale where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and recordof='SALE'", cn, CursorTypeEnum.adOpenStatic)
+                            rs3.Open("select sum((" & LTrim(RTrim(ssrvc)) & ")) as stot  from sizedata where pno1 =" & LTrim(Str(pcd)) & " and rno in (select sale.invno from sale where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and recordof='SALE'", cn, CursorTypeEnum.adOpenStatic)
                             If IsDBNull(rs3.Fields("stot").Value) = True Then
                                 vhh = 0
                             Else
@@ -662,7 +660,7 @@ Partial Public Class ReportEssNet
                             End If
                         ElseIf qtype = 2 Then
                             If rs4.State = 1 Then rs4.Close()
-                            rs4.Open("select sum((" & LTrim(RTrim(ssrvc)) & ")) as stot  from sizedata where pno1 =" & LTrim(Str(pcd)) & " and rno in (select transferout.invno from transferout where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) and recordof='TOUT'", cn, CursorTypeEnum.adOpenStatic)
+                            rs4.Open("select sum((" & LTrim(RTrim(ssrvc)) & ")) as stot  from sizedata where pno1 =" & LTrim(Str(pcd)) & " and rno in (select transferout.invno from transferout where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and recordof='TOUT'", cn, CursorTypeEnum.adOpenStatic)
                             If IsDBNull(rs4.Fields("stot").Value) = True Then
 
                             Else
@@ -683,15 +681,15 @@ Partial Public Class ReportEssNet
 
                 ' These are the sale and transfer lines of this batch, used for the GST split.
                 If qtype = 3 Then
-                    sqlup = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from saledetail where invno in (select sale.invno from sale where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) AND batchno='" & LTrim(RTrim(BatchToPrint1)) & "' and pno1= " & LTrim(RTrim(Str(pcd)))
-                    sql2 = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from transferoutdetail where invno in (select transferout.invno from transferout where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)  AND batchno='" & LTrim(RTrim(BatchToPrint1)) & "' and pno1= " & LTrim(RTrim(Str(pcd)))
+                    sqlup = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from saledetail where invno in (select sale.invno from sale where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) AND batchno='" & LTrim(RTrim(BatchToPrint1)) & "' and pno1= " & LTrim(RTrim(Str(pcd)))
+                    sql2 = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from transferoutdetail where invno in (select transferout.invno from transferout where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)  AND batchno='" & LTrim(RTrim(BatchToPrint1)) & "' and pno1= " & LTrim(RTrim(Str(pcd)))
                     ' UNION ALL keeps identical lines from both sources. UNION would drop them and
                     ' under-count tax.
                     sqlup = sqlup & " UNION ALL " & sql2
                 ElseIf qtype = 1 Then
-                    sqlup = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from saledetail where invno in (select sale.invno from sale where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) AND batchno='" & LTrim(RTrim(BatchToPrint1)) & "' and pno1= " & LTrim(RTrim(Str(pcd)))
+                    sqlup = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from saledetail where invno in (select sale.invno from sale where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) AND batchno='" & LTrim(RTrim(BatchToPrint1)) & "' and pno1= " & LTrim(RTrim(Str(pcd)))
                 ElseIf qtype = 2 Then
-                    sqlup = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from transferoutdetail where invno in (select transferout.invno from transferout where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)  AND batchno='" & LTrim(RTrim(BatchToPrint1)) & "' and pno1= " & LTrim(RTrim(Str(pcd)))
+                    sqlup = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from transferoutdetail where invno in (select transferout.invno from transferout where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)  AND batchno='" & LTrim(RTrim(BatchToPrint1)) & "' and pno1= " & LTrim(RTrim(Str(pcd)))
                 End If
                 rsPacking.Open(sqlup, cn, CursorTypeEnum.adOpenStatic)
                 If rsPacking.RecordCount > 0 Then rsPacking.MoveFirst()
@@ -896,7 +894,7 @@ Partial Public Class ReportEssNet
                 ' Product details come from sale lines only. Entries are joined with "::" and line
                 ' breaks inside an entry become commas. For example, "A<CRLF>B" and "C" give
                 ' "A,B::C".
-                sqlDetail = "select batchtoprint,ProdDetail from saledetail where invno in (select sale.invno from sale where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#) AND batchno='" & LTrim(RTrim(BatchToPrint1)) & "' and pno1= " & LTrim(RTrim(Str(pcd)))
+                sqlDetail = "select batchtoprint,ProdDetail from saledetail where invno in (select sale.invno from sale where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) AND batchno='" & LTrim(RTrim(BatchToPrint1)) & "' and pno1= " & LTrim(RTrim(Str(pcd)))
                 rs1.Open(sqlDetail, cn, CursorTypeEnum.adOpenStatic)
                 If rs1.RecordCount > 0 Then rs1.MoveFirst()
                 ProdDetail = ""
