@@ -340,7 +340,7 @@ Partial Public Class ReportEssNet
                         "sum(amount) as sss,sum(discount) as sssdis," &
                         "sum(freequantity*rate) as esssfree from saledetail " &
                         "where invno in (select sale.invno from sale " &
-                        "where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" &
+                        "where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)" &
                         " and pno1= " & LTrim(RTrim(Str(productNo))), conn, CursorTypeEnum.adOpenStatic)
                 Else
                     rsSale.Open("select sum(quantity) as ss," &
@@ -349,7 +349,7 @@ Partial Public Class ReportEssNet
                         "sum(freequantity*rate) as esssfree from saledetail " &
                         "where invno in " & _
                         "(select sale.invno from sale " &
-                        "where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" &
+                        "where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)" &
                         " and (amount) " & Rcondition & " and pno1= " & LTrim(RTrim(Str(productNo))), conn, CursorTypeEnum.adOpenStatic)
                 End If
                 If IsDBNull(rsSale.Fields("ss").Value) = False Then
@@ -378,7 +378,7 @@ Partial Public Class ReportEssNet
                         "sum(amount) as sss,sum(discount) as sssdis," &
                         "sum(freequantity*rate) as esssfree from transferoutdetail " &
                         "where invno in (select transferout.invno from transferout " &
-                        "where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" &
+                        "where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)" &
                         " and pno1= " & LTrim(RTrim(Str(productNo))), conn, CursorTypeEnum.adOpenStatic)
                 Else
                     rsTout.Open("select sum(quantity) as ss," & _
@@ -386,7 +386,7 @@ Partial Public Class ReportEssNet
                         "sum(amount) as sss,sum(discount) as sssdis," & _
                         "sum(freequantity*rate) as esssfree from transferoutdetail " & _
                         "where invno in (select transferout.invno from transferout " & _
-                        "where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" &
+                        "where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)" &
                         " and (amount) " & Rcondition & " and pno1= " & LTrim(RTrim(Str(productNo))), conn, CursorTypeEnum.adOpenStatic)
                 End If
                 If IsDBNull(rsTout.Fields("ss").Value) = False Then
@@ -416,7 +416,7 @@ Partial Public Class ReportEssNet
                             "sum(amount) as sss,sum(discount) as sssdis," &
                             "sum(freequantity*rate) as esssfree from saledetail " &
                             "where invno in (select sale.invno from sale " &
-                            "where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" &
+                            "where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)" &
                             " " & " and pno1= " & LTrim(RTrim(Str(productNo))), conn, CursorTypeEnum.adOpenStatic)
                     Else
                         rsSale.Open("select sum(quantity) as ss," &
@@ -424,7 +424,7 @@ Partial Public Class ReportEssNet
                             "sum(amount) as sss,sum(discount) as sssdis," &
                             "sum(freequantity*rate) as esssfree from saledetail " &
                             "where invno in (select sale.invno from sale " &
-                            "where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" &
+                            "where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)" &
                             " " & " and (amount) " & Rcondition & " and pno1= " & LTrim(RTrim(Str(productNo))), conn, CursorTypeEnum.adOpenStatic)
                     End If
 
@@ -455,7 +455,7 @@ Partial Public Class ReportEssNet
                                 "sum(amount) as sss,sum(discount) as sssdis, " &
                                 "sum(freequantity*rate) as esssfree from transferoutdetail " &
                                 "where invno in (select transferout.invno from transferout " &
-                                "where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" &
+                                "where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)" &
                                 " and pno1= " & LTrim(RTrim(Str(productNo))), conn, CursorTypeEnum.adOpenStatic)
                         Else
                             rsTout.Open("select sum(quantity) as ss," &
@@ -463,7 +463,7 @@ Partial Public Class ReportEssNet
                                 "sum(amount) as sss,sum(discount) as sssdis, " &
                                 "sum(freequantity*rate) as esssfree from transferoutdetail " &
                                 "where invno in (select transferout.invno from transferout " &
-                                "where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" &
+                                "where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)" &
                                 " and (amount) " & Rcondition & " and pno1= " & LTrim(RTrim(Str(productNo))), conn, CursorTypeEnum.adOpenStatic)
                         End If
 
@@ -494,7 +494,7 @@ Partial Public Class ReportEssNet
 
             rsCredit.Open("select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail " &
                     "where creditno in (select credit.creditno from credit " &
-                    "where ((creditdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(productNo))) & " and status<>'P')", conn, CursorTypeEnum.adOpenStatic)
+                    "where ((creditdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(productNo))) & " and status<>'P')", conn, CursorTypeEnum.adOpenStatic)
             creditQty = 0
             If IsDBNull(rsCredit.Fields("ss").Value) = False Then
                 creditQty = rsCredit.Fields("ss").Value
@@ -563,39 +563,39 @@ Partial Public Class ReportEssNet
                     sqlText = "select sum(ss) as ss,sum(sss) as sss from ( " & _
                         "select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail " & _
                         "where creditno in (select credit.creditno from credit " & _
-                        "where ((creditdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(productNo))) & " and status<>'P') " &
+                        "where ((creditdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(productNo))) & " and status<>'P') " &
                         "union all " & _
                         "select sum(quantity) as ss, sum((amount)-discount) as sss from salesreturndetail " & _
                         "where creditno in (select sale.invno from sale " & _
-                        "where ((invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(productNo))) & " and status<>'P') " & _
+                        "where ((invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(productNo))) & " and status<>'P') " & _
                         "union all " & _
                         "select sum(quantity) as ss, sum((amount)-discount) as sss from toutreturndetail " & _
                         "where creditno in (select transferout.invno from transferout " & _
-                        "where ((invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(productNo))) & " and status<>'P') )"
+                        "where ((invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(productNo))) & " and status<>'P') )"
                 Else
                     If Sreturn = 1 Then
                         sqlText = "select sum(ss) as ss,sum(sss) as sss from ( " & _
                         "select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail " & _
                         "where creditno in (select credit.creditno from credit " & _
-                        "where ((creditdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(productNo))) & " and status<>'P') " & _
+                        "where ((creditdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(productNo))) & " and status<>'P') " & _
                         "union all " & _
                         "select sum(quantity) as ss, sum((amount)-discount) as sss from salesreturndetail " & _
                         "where creditno in (select sale.invno from sale " & _
-                        "where ((invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(productNo))) & " and status<>'P') )"
+                        "where ((invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(productNo))) & " and status<>'P') )"
                     Else
                         If Treturn = 1 Then
                             sqlText = "select sum(ss) as ss,sum(sss) as sss from ( " & _
                             "select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail " & _
                             "where creditno in (select credit.creditno from credit " & _
-                            "where ((creditdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(productNo))) & " and status<>'P') " & _
+                            "where ((creditdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(productNo))) & " and status<>'P') " & _
                             "union all " & _
                             "select sum(quantity) as ss, sum((amount)-discount) as sss from toutreturndetail " & _
                             "where creditno in (select transferout.invno from transferout " & _
-                            "where ((invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(productNo))) & " and status<>'P') )"
+                            "where ((invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(productNo))) & " and status<>'P') )"
                         Else
                             sqlText = "select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail " & _
                                     "where creditno in (select credit.creditno from credit " & _
-                                    "where ((creditdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(productNo))) & " and status<>'P')"
+                                    "where ((creditdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(productNo))) & " and status<>'P')"
                         End If
                     End If
                 End If
@@ -663,7 +663,7 @@ Partial Public Class ReportEssNet
                             If rsSizeSale.State = 1 Then rsSizeSale.Close()
                             rsSizeSale.Open("select sum((" & LTrim(RTrim(sizeField)) & ")) as stot " _
                             & " from sizedata where pno1 =" & LTrim(Str(productNo)) & " and rno in " _
-                            & "(select sale.invno from sale where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" & _
+                            & "(select sale.invno from sale where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)" & _
                             " and recordof='SALE'", conn, CursorTypeEnum.adOpenStatic)
                             If IsDBNull(rsSizeSale.Fields("stot").Value) Then
                                 sizeTotal = 0
@@ -674,7 +674,7 @@ Partial Public Class ReportEssNet
                             If rsSizeTout.State = 1 Then rsSizeTout.Close()
                             rsSizeTout.Open("select sum((" & LTrim(RTrim(sizeField)) & ")) as stot " _
                             & " from sizedata where pno1 =" & LTrim(Str(productNo)) & " and rno in " _
-                            & "(select transferout.invno from transferout where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" & _
+                            & "(select transferout.invno from transferout where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)" & _
                             " and recordof='TOUT'", conn, CursorTypeEnum.adOpenStatic)
                             If IsDBNull(rsSizeTout.Fields("stot").Value) Then
                             Else
@@ -687,7 +687,7 @@ Partial Public Class ReportEssNet
                                 If rsSizeSale.State = 1 Then rsSizeSale.Close()
                                 rsSizeSale.Open("select sum((" & LTrim(RTrim(sizeField)) & ")) as stot " _
                                 & " from sizedata where pno1 =" & LTrim(Str(productNo)) & " and rno in " _
-                                & "(select sale.invno from sale where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" & _
+                                & "(select sale.invno from sale where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)" & _
                                 " and recordof='SALE'", conn, CursorTypeEnum.adOpenStatic)
                                 If IsDBNull(rsSizeSale.Fields("stot").Value) Then
                                     sizeTotal = 0
@@ -700,7 +700,7 @@ Partial Public Class ReportEssNet
                                     If rsSizeTout.State = 1 Then rsSizeTout.Close()
                                     rsSizeTout.Open("select sum((" & LTrim(RTrim(sizeField)) & ")) as stot " _
                                     & " from sizedata where pno1 =" & LTrim(Str(productNo)) & " and rno in " _
-                                    & "(select transferout.invno from transferout where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" & _
+                                    & "(select transferout.invno from transferout where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)" & _
                                     " and recordof='TOUT'", conn, CursorTypeEnum.adOpenStatic)
                                     If IsDBNull(rsSizeTout.Fields("stot").Value) Then
 
@@ -729,24 +729,24 @@ Partial Public Class ReportEssNet
                 If qtype = 3 Then
                     sqlText = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from saledetail " & _
                                  "where invno in (select sale.invno from sale " & _
-                                 "where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" & _
+                                 "where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)" & _
                                  " and pno1= " & LTrim(RTrim(Str(productNo)))
                     toutQuery = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from transferoutdetail " & _
                                 "where invno in (select transferout.invno from transferout " & _
-                                "where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" & _
+                                "where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)" & _
                                 " and pno1= " & LTrim(RTrim(Str(productNo)))
                     sqlText = sqlText & " UNION ALL " & toutQuery
                 Else
                     If qtype = 1 Then
                         sqlText = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from saledetail " & _
                                      "where invno in (select sale.invno from sale " & _
-                                     "where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" & _
+                                     "where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)" & _
                                      " and pno1= " & LTrim(RTrim(Str(productNo)))
                     Else
                         If qtype = 2 Then
                             sqlText = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from transferoutdetail " & _
                                         "where invno in (select transferout.invno from transferout " & _
-                                        "where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" & _
+                                        "where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)" & _
                                         " and pno1= " & LTrim(RTrim(Str(productNo)))
                         End If
                     End If
@@ -924,7 +924,7 @@ Partial Public Class ReportEssNet
 
                 If rsSale.State = 1 Then rsSale.Close()
                 detailQuery = "select batchtoprint,ProdDetail from saledetail where invno in (select sale.invno from sale " & _
-                        "where invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#)" & _
+                        "where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)" & _
                         " and pno1= " & LTrim(RTrim(Str(productNo)))
                 rsSale.Open(detailQuery, conn, CursorTypeEnum.adOpenStatic)
                 If rsSale.RecordCount > 0 Then
