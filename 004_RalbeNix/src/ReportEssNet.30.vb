@@ -6,10 +6,9 @@ Partial Public Class ReportEssNet
     ''' <summary>
     ''' Fills myform.MSHFlexGrid1 with one row per product and batch that has sale, free,
     ''' replacement or credit quantity in the range, then a totals row. qtype 1 reads sales, 2
-    ''' transfer-outs and 3 both. p_Dt1 and p_Dt2 go straight into #...# date literals. cdt1 and
-    ''' cdt2 are cut by character position, so the string form of each must carry the day in
-    ''' characters 1-2, the month in 4-5 and the year in 7-10; for example 05/03/2019 becomes
-    ''' #03-05-2019#, in month-day-year order. Credit notes always count as returns; Sreturn = 1
+    ''' transfer-outs and 3 both. p_Dt1 and p_Dt2 go straight into #...# date literals; cdt1 and
+    ''' cdt2 are written month-day-year, for example 5 March 2019 as #03-05-2019#, whatever the
+    ''' machine's date format. Credit notes always count as returns; Sreturn = 1
     ''' adds sales returns and Treturn = 1 adds transfer-out returns.
     ''' </summary>
     Public Sub ProductWiseSaleReport_BatchWise_OPTIMIZED03102019(ByVal myform As Object, ByVal constring As String, ByVal p_Dt1 As String, ByVal p_Dt2 As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal qtype As Object, ByVal Sreturn As Integer, ByVal Treturn As Integer, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "")
@@ -430,19 +429,19 @@ Partial Public Class ReportEssNet
             ' transfer-out returns likewise by the transfer's date; credit notes use their own
             ' creditdate.
             If Sreturn = 1 And Treturn = 1 Then
-                Str3 = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((creditdetail.amount)-discount) as sss from credit left join creditdetail on credit.creditno=creditdetail.creditno where credit.creditdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "# and (pno1= " & LTrim(RTrim(Str(pno))) & " and creditdetail.status<>'P' and creditdetail.batchno='" & Replace(LTrim(RTrim(batch)), "'", "''") & "')  union all " & _
-                "select sum(quantity) as ss, sum((salesreturndetail.amount)-discount) as sss from sale left join salesreturndetail on sale.invno=salesreturndetail.creditno where sale.invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "# and (pno1= " & LTrim(RTrim(Str(pno))) & " and salesreturndetail.status<>'P' and salesreturndetail.batchno='" & Replace(LTrim(RTrim(batch)), "'", "''") & "')  union all " & _
-                "select sum(quantity) as ss, sum((toutreturndetail.amount)-discount) as sss from transferout left join toutreturndetail on transferout.invno=toutreturndetail.creditno where transferout.invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "# and pno1= " & LTrim(RTrim(Str(pno))) & " and toutreturndetail.status<>'P' and toutreturndetail.batchno='" & Replace(LTrim(RTrim(batch)), "'", "''") & "')"
+                Str3 = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((creditdetail.amount)-discount) as sss from credit left join creditdetail on credit.creditno=creditdetail.creditno where credit.creditdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "# and (pno1= " & LTrim(RTrim(Str(pno))) & " and creditdetail.status<>'P' and creditdetail.batchno='" & Replace(LTrim(RTrim(batch)), "'", "''") & "')  union all " & _
+                "select sum(quantity) as ss, sum((salesreturndetail.amount)-discount) as sss from sale left join salesreturndetail on sale.invno=salesreturndetail.creditno where sale.invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "# and (pno1= " & LTrim(RTrim(Str(pno))) & " and salesreturndetail.status<>'P' and salesreturndetail.batchno='" & Replace(LTrim(RTrim(batch)), "'", "''") & "')  union all " & _
+                "select sum(quantity) as ss, sum((toutreturndetail.amount)-discount) as sss from transferout left join toutreturndetail on transferout.invno=toutreturndetail.creditno where transferout.invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "# and pno1= " & LTrim(RTrim(Str(pno))) & " and toutreturndetail.status<>'P' and toutreturndetail.batchno='" & Replace(LTrim(RTrim(batch)), "'", "''") & "')"
             Else
                 If Treturn = 1 Then
-                    Str3 = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((creditdetail.amount)-discount) as sss from credit left join creditdetail on credit.creditno=creditdetail.creditno where credit.creditdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "# and (pno1= " & LTrim(RTrim(Str(pno))) & " and creditdetail.status<>'P' and creditdetail.batchno='" & Replace(LTrim(RTrim(batch)), "'", "''") & "')" & _
-                    " union all select sum(quantity) as ss, sum((toutreturndetail.amount)-discount) as sss from transferout left join toutreturndetail on transferout.invno=toutreturndetail.creditno where transferout.invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "# and pno1= " & LTrim(RTrim(Str(pno))) & " and toutreturndetail.status<>'P' and toutreturndetail.batchno='" & Replace(LTrim(RTrim(batch)), "'", "''") & "')"
+                    Str3 = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((creditdetail.amount)-discount) as sss from credit left join creditdetail on credit.creditno=creditdetail.creditno where credit.creditdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "# and (pno1= " & LTrim(RTrim(Str(pno))) & " and creditdetail.status<>'P' and creditdetail.batchno='" & Replace(LTrim(RTrim(batch)), "'", "''") & "')" & _
+                    " union all select sum(quantity) as ss, sum((toutreturndetail.amount)-discount) as sss from transferout left join toutreturndetail on transferout.invno=toutreturndetail.creditno where transferout.invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "# and pno1= " & LTrim(RTrim(Str(pno))) & " and toutreturndetail.status<>'P' and toutreturndetail.batchno='" & Replace(LTrim(RTrim(batch)), "'", "''") & "')"
                 Else
                     If Sreturn = 1 Then
-                        Str3 = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((creditdetail.amount)-discount) as sss from credit left join creditdetail on credit.creditno=creditdetail.creditno where credit.creditdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "# and (pno1= " & LTrim(RTrim(Str(pno))) & " and creditdetail.status<>'P' and creditdetail.batchno='" & Replace(LTrim(RTrim(batch)), "'", "''") & "')" & _
-                        " union all select sum(quantity) as ss, sum((salesreturndetail.amount)-discount) as sss from sale left join salesreturndetail on sale.invno=salesreturndetail.creditno where sale.invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "# and pno1= " & LTrim(RTrim(Str(pno))) & " and salesreturndetail.status<>'P' and salesreturndetail.batchno='" & Replace(LTrim(RTrim(batch)), "'", "''") & "')"
+                        Str3 = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((creditdetail.amount)-discount) as sss from credit left join creditdetail on credit.creditno=creditdetail.creditno where credit.creditdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "# and (pno1= " & LTrim(RTrim(Str(pno))) & " and creditdetail.status<>'P' and creditdetail.batchno='" & Replace(LTrim(RTrim(batch)), "'", "''") & "')" & _
+                        " union all select sum(quantity) as ss, sum((salesreturndetail.amount)-discount) as sss from sale left join salesreturndetail on sale.invno=salesreturndetail.creditno where sale.invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "# and pno1= " & LTrim(RTrim(Str(pno))) & " and salesreturndetail.status<>'P' and salesreturndetail.batchno='" & Replace(LTrim(RTrim(batch)), "'", "''") & "')"
                     Else
-                        Str3 = "select sum(quantity) as ss, sum((creditdetail.amount)-discount) as sss from credit left join creditdetail on credit.creditno=creditdetail.creditno where credit.creditdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "# and (pno1= " & LTrim(RTrim(Str(pno))) & " and creditdetail.status<>'P' and creditdetail.batchno='" & Replace(LTrim(RTrim(batch)), "'", "''") & "')"
+                        Str3 = "select sum(quantity) as ss, sum((creditdetail.amount)-discount) as sss from credit left join creditdetail on credit.creditno=creditdetail.creditno where credit.creditdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "# and (pno1= " & LTrim(RTrim(Str(pno))) & " and creditdetail.status<>'P' and creditdetail.batchno='" & Replace(LTrim(RTrim(batch)), "'", "''") & "')"
                     End If
                 End If
             End If
@@ -619,20 +618,20 @@ Partial Public Class ReportEssNet
                         ' added to zero, and with qtype 3 the sale and transfer totals are summed.
                         If qtype = 3 Then
                             If RT.State = 1 Then RT.Close()
-                            RT.Open("select sum((" & LTrim(RTrim(sizeField)) & ")) as stot  from sale left join sizedata on sale.invno=sizedata.rno  where sizedata.pno1 =" & LTrim(Str(pno)) & " and sale.invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "# and recordof='SALE'", myconn, ADODB.CursorTypeEnum.adOpenStatic)
+                            RT.Open("select sum((" & LTrim(RTrim(sizeField)) & ")) as stot  from sale left join sizedata on sale.invno=sizedata.rno  where sizedata.pno1 =" & LTrim(Str(pno)) & " and sale.invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "# and recordof='SALE'", myconn, ADODB.CursorTypeEnum.adOpenStatic)
                             If IsDBNull(RT("stot").Value) Then
                                 sizeTot = 0
                             Else
                                 sizeTot = RT("stot").Value
                             End If
                             If T1.State = 1 Then T1.Close()
-                            T1.Open("select sum((" & LTrim(RTrim(sizeField)) & ")) as stot  from transferout left join sizedata on transferout.invno=sizedata.rno  where sizedata.pno1 =" & LTrim(Str(pno)) & " and transferout.invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "# and recordof='TOUT'", myconn, ADODB.CursorTypeEnum.adOpenStatic)
+                            T1.Open("select sum((" & LTrim(RTrim(sizeField)) & ")) as stot  from transferout left join sizedata on transferout.invno=sizedata.rno  where sizedata.pno1 =" & LTrim(Str(pno)) & " and transferout.invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "# and recordof='TOUT'", myconn, ADODB.CursorTypeEnum.adOpenStatic)
                             If Not IsDBNull(T1("stot").Value) Then
                                 sizeTot = sizeTot + T1("stot").Value
                             End If
                         ElseIf qtype = 1 Then
                             If RT.State = 1 Then RT.Close()
-                            RT.Open("select sum((" & LTrim(RTrim(sizeField)) & ")) as stot  from sale left join sizedata on sale.invno=sizedata.rno  where sizedata.pno1 =" & LTrim(Str(pno)) & " and sale.invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "# and recordof='SALE'", myconn, ADODB.CursorTypeEnum.adOpenStatic)
+                            RT.Open("select sum((" & LTrim(RTrim(sizeField)) & ")) as stot  from sale left join sizedata on sale.invno=sizedata.rno  where sizedata.pno1 =" & LTrim(Str(pno)) & " and sale.invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "# and recordof='SALE'", myconn, ADODB.CursorTypeEnum.adOpenStatic)
                             If IsDBNull(RT("stot").Value) Then
                                 sizeTot = 0
                             Else
@@ -640,7 +639,7 @@ Partial Public Class ReportEssNet
                             End If
                         ElseIf qtype = 2 Then
                             If T1.State = 1 Then T1.Close()
-                            T1.Open("select sum((" & LTrim(RTrim(sizeField)) & ")) as stot  from transferout left join sizedata on transferout.invno=sizedata.rno  where sizedata.pno1 =" & LTrim(Str(pno)) & " and transferout.invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "# and recordof='TOUT'", myconn, ADODB.CursorTypeEnum.adOpenStatic)
+                            T1.Open("select sum((" & LTrim(RTrim(sizeField)) & ")) as stot  from transferout left join sizedata on transferout.invno=sizedata.rno  where sizedata.pno1 =" & LTrim(Str(pno)) & " and transferout.invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "# and recordof='TOUT'", myconn, ADODB.CursorTypeEnum.adOpenStatic)
                             If Not IsDBNull(T1("stot").Value) Then
                                 sizeTot = sizeTot + T1("stot").Value
                             End If
@@ -656,13 +655,13 @@ Partial Public Class ReportEssNet
                 ' UNION ALL keeps identical sale and transfer lines apart; UNION would merge them
                 ' and count their tax once.
                 If qtype = 3 Then
-                    Str3 = "select saledetail.amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from sale left join saledetail on sale.invno=saledetail.invno where sale.invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "# AND saledetail.batchno='" & Replace(LTrim(RTrim(batch)), "'", "''") & "' and saledetail.pno1= " & LTrim(RTrim(Str(pno)))
-                    Str4 = "select transferoutdetail.amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from transferout left join transferoutdetail on transferout.invno=transferoutdetail.invno where transferout.invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#  AND transferoutdetail.batchno='" & Replace(LTrim(RTrim(batch)), "'", "''") & "' and transferoutdetail.pno1= " & LTrim(RTrim(Str(pno)))
+                    Str3 = "select saledetail.amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from sale left join saledetail on sale.invno=saledetail.invno where sale.invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "# AND saledetail.batchno='" & Replace(LTrim(RTrim(batch)), "'", "''") & "' and saledetail.pno1= " & LTrim(RTrim(Str(pno)))
+                    Str4 = "select transferoutdetail.amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from transferout left join transferoutdetail on transferout.invno=transferoutdetail.invno where transferout.invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#  AND transferoutdetail.batchno='" & Replace(LTrim(RTrim(batch)), "'", "''") & "' and transferoutdetail.pno1= " & LTrim(RTrim(Str(pno)))
                     Str3 = Str3 & " UNION ALL " & Str4
                 ElseIf qtype = 1 Then
-                    Str3 = "select saledetail.amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from sale left join saledetail on sale.invno=saledetail.invno where sale.invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "# AND saledetail.batchno='" & Replace(LTrim(RTrim(batch)), "'", "''") & "' and saledetail.pno1= " & LTrim(RTrim(Str(pno)))
+                    Str3 = "select saledetail.amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from sale left join saledetail on sale.invno=saledetail.invno where sale.invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "# AND saledetail.batchno='" & Replace(LTrim(RTrim(batch)), "'", "''") & "' and saledetail.pno1= " & LTrim(RTrim(Str(pno)))
                 ElseIf qtype = 2 Then
-                    Str3 = "select transferoutdetail.amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from transferout left join transferoutdetail on transferout.invno=transferoutdetail.invno where transferout.invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#  AND transferoutdetail.batchno='" & Replace(LTrim(RTrim(batch)), "'", "''") & "' and transferoutdetail.pno1= " & LTrim(RTrim(Str(pno)))
+                    Str3 = "select transferoutdetail.amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from transferout left join transferoutdetail on transferout.invno=transferoutdetail.invno where transferout.invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#  AND transferoutdetail.batchno='" & Replace(LTrim(RTrim(batch)), "'", "''") & "' and transferoutdetail.pno1= " & LTrim(RTrim(Str(pno)))
                 End If
                 ys.Open(Str3, myconn, ADODB.CursorTypeEnum.adOpenStatic)
                 If ys.RecordCount > 0 Then
@@ -869,7 +868,7 @@ Partial Public Class ReportEssNet
                 ' PRODUCT DETAILS come from sale lines only, even with qtype 2 or 3. Lines are
                 ' joined with "::" and line breaks inside one are turned into commas, so "A" and
                 ' "B" on two lines, then "C", gives "A,B::C".
-                Str5 = "select batchtoprint,ProdDetail from sale left join saledetail on sale.invno=saledetail.invno where sale.invdate between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "# AND saledetail.batchno='" & Replace(LTrim(RTrim(batch)), "'", "''") & "' and saledetail.pno1= " & LTrim(RTrim(Str(pno)))
+                Str5 = "select batchtoprint,ProdDetail from sale left join saledetail on sale.invno=saledetail.invno where sale.invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "# AND saledetail.batchno='" & Replace(LTrim(RTrim(batch)), "'", "''") & "' and saledetail.pno1= " & LTrim(RTrim(Str(pno)))
                 rs1.Open(Str5, myconn, ADODB.CursorTypeEnum.adOpenStatic)
                 If rs1.RecordCount > 0 Then
                     rs1.MoveFirst()
