@@ -275,9 +275,9 @@ Partial Public Class ReportEssNet
             If qtype = 3 Then
                 If Rsd.State = 1 Then Rsd.Close()
                 If Rcondition = "" Then
-                    Rsd.Open("select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(amount) as sss,sum(discount) as sssdis,sum(freequantity*rate) as esssfree from saledetail where invno in (select sale.invno from sale where invdate between #" & Mid(cdt1, 4, 2) + "-" + Mid(cdt1, 1, 2) + "-" + Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) + "-" + Mid(cdt2, 1, 2) + "-" + Mid(cdt2, 7, 4) & "#) and pno1= " & LTrim(RTrim(Str(Pno))), myconn, ADODB.CursorTypeEnum.adOpenStatic)
+                    Rsd.Open("select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(amount) as sss,sum(discount) as sssdis,sum(freequantity*rate) as esssfree from saledetail where invno in (select sale.invno from sale where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and pno1= " & LTrim(RTrim(Str(Pno))), myconn, ADODB.CursorTypeEnum.adOpenStatic)
                 Else
-                    Rsd.Open("select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(amount) as sss,sum(discount) as sssdis,sum(freequantity*rate) as esssfree from saledetail where invno in (select sale.invno from sale where invdate between #" & Mid(cdt1, 4, 2) + "-" + Mid(cdt1, 1, 2) + "-" + Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) + "-" + Mid(cdt2, 1, 2) + "-" + Mid(cdt2, 7, 4) & "#) and (amount) " & Rcondition & " and pno1= " & LTrim(RTrim(Str(Pno))), myconn, ADODB.CursorTypeEnum.adOpenStatic)
+                    Rsd.Open("select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(amount) as sss,sum(discount) as sssdis,sum(freequantity*rate) as esssfree from saledetail where invno in (select sale.invno from sale where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and (amount) " & Rcondition & " and pno1= " & LTrim(RTrim(Str(Pno))), myconn, ADODB.CursorTypeEnum.adOpenStatic)
                 End If
                 If IsDBNull(Rsd.Fields("ss").Value) = False Then
                     qty = qty + Rsd.Fields("ss").Value
@@ -299,9 +299,9 @@ Partial Public Class ReportEssNet
                 End If
                 If Rsst.State = 1 Then Rsst.Close()
                 If Rcondition = "" Then
-                    Rsst.Open("select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(amount) as sss,sum(discount) as sssdis,sum(freequantity*rate) as esssfree from transferoutdetail where invno in (select transferout.invno from transferout where invdate between #" & Mid(cdt1, 4, 2) + "-" + Mid(cdt1, 1, 2) + "-" + Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) + "-" + Mid(cdt2, 1, 2) + "-" + Mid(cdt2, 7, 4) & "#) and pno1= " & LTrim(RTrim(Str(Pno))), myconn, ADODB.CursorTypeEnum.adOpenStatic)
+                    Rsst.Open("select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(amount) as sss,sum(discount) as sssdis,sum(freequantity*rate) as esssfree from transferoutdetail where invno in (select transferout.invno from transferout where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and pno1= " & LTrim(RTrim(Str(Pno))), myconn, ADODB.CursorTypeEnum.adOpenStatic)
                 Else
-                    Rsst.Open("select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(amount) as sss,sum(discount) as sssdis,sum(freequantity*rate) as esssfree from transferoutdetail where invno in (select transferout.invno from transferout where invdate between #" & Mid(cdt1, 4, 2) + "-" + Mid(cdt1, 1, 2) + "-" + Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) + "-" + Mid(cdt2, 1, 2) + "-" + Mid(cdt2, 7, 4) & "#) and (amount) " & Rcondition & " and pno1= " & LTrim(RTrim(Str(Pno))), myconn, ADODB.CursorTypeEnum.adOpenStatic)
+                    Rsst.Open("select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(amount) as sss,sum(discount) as sssdis,sum(freequantity*rate) as esssfree from transferoutdetail where invno in (select transferout.invno from transferout where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and (amount) " & Rcondition & " and pno1= " & LTrim(RTrim(Str(Pno))), myconn, ADODB.CursorTypeEnum.adOpenStatic)
                 End If
                 If IsDBNull(Rsst.Fields("ss").Value) = False Then
                     qty = qty + Rsst.Fields("ss").Value
@@ -325,9 +325,9 @@ Partial Public Class ReportEssNet
             ElseIf qtype = 1 Then
                 If Rsd.State = 1 Then Rsd.Close()
                 If Rcondition = "" Then
-                    Rsd.Open("select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(amount) as sss,sum(discount) as sssdis,sum(freequantity*rate) as esssfree from saledetail where invno in (select sale.invno from sale where invdate between #" & Mid(cdt1, 4, 2) + "-" + Mid(cdt1, 1, 2) + "-" + Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) + "-" + Mid(cdt2, 1, 2) + "-" + Mid(cdt2, 7, 4) & "#)  and pno1= " & LTrim(RTrim(Str(Pno))), myconn, ADODB.CursorTypeEnum.adOpenStatic)
+                    Rsd.Open("select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(amount) as sss,sum(discount) as sssdis,sum(freequantity*rate) as esssfree from saledetail where invno in (select sale.invno from sale where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)  and pno1= " & LTrim(RTrim(Str(Pno))), myconn, ADODB.CursorTypeEnum.adOpenStatic)
                 Else
-                    Rsd.Open("select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(amount) as sss,sum(discount) as sssdis,sum(freequantity*rate) as esssfree from saledetail where invno in (select sale.invno from sale where invdate between #" & Mid(cdt1, 4, 2) + "-" + Mid(cdt1, 1, 2) + "-" + Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) + "-" + Mid(cdt2, 1, 2) + "-" + Mid(cdt2, 7, 4) & "#)  and (amount) " & Rcondition & " and pno1= " & LTrim(RTrim(Str(Pno))), myconn, ADODB.CursorTypeEnum.adOpenStatic)
+                    Rsd.Open("select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(amount) as sss,sum(discount) as sssdis,sum(freequantity*rate) as esssfree from saledetail where invno in (select sale.invno from sale where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#)  and (amount) " & Rcondition & " and pno1= " & LTrim(RTrim(Str(Pno))), myconn, ADODB.CursorTypeEnum.adOpenStatic)
                 End If
                 If IsDBNull(Rsd.Fields("ss").Value) = False Then
                     qty = qty + Rsd.Fields("ss").Value
@@ -350,9 +350,9 @@ Partial Public Class ReportEssNet
             ElseIf qtype = 2 Then
                 If Rsst.State = 1 Then Rsst.Close()
                 If Rcondition = "" Then
-                    Rsst.Open("select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(amount) as sss,sum(discount) as sssdis, sum(freequantity*rate) as esssfree from transferoutdetail where invno in (select transferout.invno from transferout where invdate between #" & Mid(cdt1, 4, 2) + "-" + Mid(cdt1, 1, 2) + "-" + Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) + "-" + Mid(cdt2, 1, 2) + "-" + Mid(cdt2, 7, 4) & "#) and pno1= " & LTrim(RTrim(Str(Pno))), myconn, ADODB.CursorTypeEnum.adOpenStatic)
+                    Rsst.Open("select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(amount) as sss,sum(discount) as sssdis, sum(freequantity*rate) as esssfree from transferoutdetail where invno in (select transferout.invno from transferout where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and pno1= " & LTrim(RTrim(Str(Pno))), myconn, ADODB.CursorTypeEnum.adOpenStatic)
                 Else
-                    Rsst.Open("select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(amount) as sss,sum(discount) as sssdis, sum(freequantity*rate) as esssfree from transferoutdetail where invno in (select transferout.invno from transferout where invdate between #" & Mid(cdt1, 4, 2) + "-" + Mid(cdt1, 1, 2) + "-" + Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) + "-" + Mid(cdt2, 1, 2) + "-" + Mid(cdt2, 7, 4) & "#) and (amount) " & Rcondition & " and pno1= " & LTrim(RTrim(Str(Pno))), myconn, ADODB.CursorTypeEnum.adOpenStatic)
+                    Rsst.Open("select sum(quantity) as ss,sum(freequantity) as ssfree,sum(repqty) as ssrepl,sum(amount) as sss,sum(discount) as sssdis, sum(freequantity*rate) as esssfree from transferoutdetail where invno in (select transferout.invno from transferout where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and (amount) " & Rcondition & " and pno1= " & LTrim(RTrim(Str(Pno))), myconn, ADODB.CursorTypeEnum.adOpenStatic)
                 End If
                 If IsDBNull(Rsst.Fields("ss").Value) = False Then
                     qty = qty + Rsst.Fields("ss").Value
@@ -374,7 +374,7 @@ Partial Public Class ReportEssNet
                 End If
             End If
             If Rsp.State = 1 Then Rsp.Close()
-            Rsp.Open("select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Mid(cdt1, 4, 2) + "-" + Mid(cdt1, 1, 2) + "-" + Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) + "-" + Mid(cdt2, 1, 2) + "-" + Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(Pno))) & " and status<>'P')", myconn, ADODB.CursorTypeEnum.adOpenStatic)
+            Rsp.Open("select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(Pno))) & " and status<>'P')", myconn, ADODB.CursorTypeEnum.adOpenStatic)
             chk = 0
             If IsDBNull(Rsp.Fields("ss").Value) = False Then
                 chk = Rsp.Fields("ss").Value
@@ -441,13 +441,13 @@ Partial Public Class ReportEssNet
                 If Rsp.State = 1 Then Rsp.Close()
                 My_Query = ""
                 If Sreturn = 1 And Treturn = 1 Then
-                    My_Query = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Mid(cdt1, 4, 2) + "-" + Mid(cdt1, 1, 2) + "-" + Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) + "-" + Mid(cdt2, 1, 2) + "-" + Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(Pno))) & " and status<>'P') union all select sum(quantity) as ss, sum((amount)-discount) as sss from salesreturndetail where creditno in (select sale.invno from sale where ((invdate between #" & Mid(cdt1, 4, 2) + "-" + Mid(cdt1, 1, 2) + "-" + Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) + "-" + Mid(cdt2, 1, 2) + "-" + Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(Pno))) & " and status<>'P') union all select sum(quantity) as ss, sum((amount)-discount) as sss from toutreturndetail where creditno in (select transferout.invno from transferout where ((invdate between #" & Mid(cdt1, 4, 2) + "-" + Mid(cdt1, 1, 2) + "-" + Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) + "-" + Mid(cdt2, 1, 2) + "-" + Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(Pno))) & " and status<>'P') )"
+                    My_Query = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(Pno))) & " and status<>'P') union all select sum(quantity) as ss, sum((amount)-discount) as sss from salesreturndetail where creditno in (select sale.invno from sale where ((invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(Pno))) & " and status<>'P') union all select sum(quantity) as ss, sum((amount)-discount) as sss from toutreturndetail where creditno in (select transferout.invno from transferout where ((invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(Pno))) & " and status<>'P') )"
                 ElseIf Sreturn = 1 Then
-                    My_Query = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Mid(cdt1, 4, 2) + "-" + Mid(cdt1, 1, 2) + "-" + Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) + "-" + Mid(cdt2, 1, 2) + "-" + Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(Pno))) & " and status<>'P') union all select sum(quantity) as ss, sum((amount)-discount) as sss from salesreturndetail where creditno in (select sale.invno from sale where ((invdate between #" & Mid(cdt1, 4, 2) + "-" + Mid(cdt1, 1, 2) + "-" + Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) + "-" + Mid(cdt2, 1, 2) + "-" + Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(Pno))) & " and status<>'P') )"
+                    My_Query = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(Pno))) & " and status<>'P') union all select sum(quantity) as ss, sum((amount)-discount) as sss from salesreturndetail where creditno in (select sale.invno from sale where ((invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(Pno))) & " and status<>'P') )"
                 ElseIf Treturn = 1 Then
-                    My_Query = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Mid(cdt1, 4, 2) + "-" + Mid(cdt1, 1, 2) + "-" + Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) + "-" + Mid(cdt2, 1, 2) + "-" + Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(Pno))) & " and status<>'P') union all select sum(quantity) as ss, sum((amount)-discount) as sss from toutreturndetail where creditno in (select transferout.invno from transferout where ((invdate between #" & Mid(cdt1, 4, 2) + "-" + Mid(cdt1, 1, 2) + "-" + Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) + "-" + Mid(cdt2, 1, 2) + "-" + Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(Pno))) & " and status<>'P') )"
+                    My_Query = "select sum(ss) as ss,sum(sss) as sss from ( select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(Pno))) & " and status<>'P') union all select sum(quantity) as ss, sum((amount)-discount) as sss from toutreturndetail where creditno in (select transferout.invno from transferout where ((invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(Pno))) & " and status<>'P') )"
                 Else
-                    My_Query = "select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Mid(cdt1, 4, 2) + "-" + Mid(cdt1, 1, 2) + "-" + Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) + "-" + Mid(cdt2, 1, 2) + "-" + Mid(cdt2, 7, 4) & "#))) and (pno1= " & LTrim(RTrim(Str(Pno))) & " and status<>'P')"
+                    My_Query = "select sum(quantity) as ss, sum((amount)-discount) as sss from creditdetail where creditno in (select credit.creditno from credit where ((creditdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#))) and (pno1= " & LTrim(RTrim(Str(Pno))) & " and status<>'P')"
                 End If
                 Rsp.Open(My_Query, myconn, ADODB.CursorTypeEnum.adOpenStatic)
                 If IsDBNull(Rsp.Fields("ss").Value) = False Then
@@ -503,21 +503,21 @@ Partial Public Class ReportEssNet
                         ss = 0
                         If qtype = 3 Then
                             If Rstr.State = 1 Then Rstr.Close()
-                            Rstr.Open("select sum((" + LTrim(RTrim(SzCloum)) + ")) as stot  from sizedata where pno1 =" & LTrim(Str(Pno)) & " and rno in (select sale.invno from sale where invdate between #" & Mid(cdt1, 4, 2) + "-" + Mid(cdt1, 1, 2) + "-" + Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) + "-" + Mid(cdt2, 1, 2) + "-" + Mid(cdt2, 7, 4) & "#) and recordof='SALE'", myconn, ADODB.CursorTypeEnum.adOpenStatic)
+                            Rstr.Open("select sum((" + LTrim(RTrim(SzCloum)) + ")) as stot  from sizedata where pno1 =" & LTrim(Str(Pno)) & " and rno in (select sale.invno from sale where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and recordof='SALE'", myconn, ADODB.CursorTypeEnum.adOpenStatic)
                             If IsDBNull(Rstr.Fields("stot").Value) = True Then
                                 ss = 0
                             Else
                                 ss = Rstr.Fields("stot").Value
                             End If
                             If RsP3.State = 1 Then RsP3.Close()
-                            RsP3.Open("select sum((" + LTrim(RTrim(SzCloum)) + ")) as stot  from sizedata where pno1 =" & LTrim(Str(Pno)) & " and rno in (select transferout.invno from transferout where invdate between #" & Mid(cdt1, 4, 2) + "-" + Mid(cdt1, 1, 2) + "-" + Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) + "-" + Mid(cdt2, 1, 2) + "-" + Mid(cdt2, 7, 4) & "#) and recordof='TOUT'", myconn, ADODB.CursorTypeEnum.adOpenStatic)
+                            RsP3.Open("select sum((" + LTrim(RTrim(SzCloum)) + ")) as stot  from sizedata where pno1 =" & LTrim(Str(Pno)) & " and rno in (select transferout.invno from transferout where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and recordof='TOUT'", myconn, ADODB.CursorTypeEnum.adOpenStatic)
                             If IsDBNull(RsP3.Fields("stot").Value) = True Then
                             Else
                                 ss = ss + RsP3.Fields("stot").Value
                             End If
                         ElseIf qtype = 1 Then
                             If Rstr.State = 1 Then Rstr.Close()
-                            Rstr.Open("select sum((" + LTrim(RTrim(SzCloum)) + ")) as stot  from sizedata where pno1 =" & LTrim(Str(Pno)) & " and rno in (select sale.invno from sale where invdate between #" & Mid(cdt1, 4, 2) + "-" + Mid(cdt1, 1, 2) + "-" + Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) + "-" + Mid(cdt2, 1, 2) + "-" + Mid(cdt2, 7, 4) & "#) and recordof='SALE'", myconn, ADODB.CursorTypeEnum.adOpenStatic)
+                            Rstr.Open("select sum((" + LTrim(RTrim(SzCloum)) + ")) as stot  from sizedata where pno1 =" & LTrim(Str(Pno)) & " and rno in (select sale.invno from sale where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and recordof='SALE'", myconn, ADODB.CursorTypeEnum.adOpenStatic)
                             If IsDBNull(Rstr.Fields("stot").Value) = True Then
                                 ss = 0
                             Else
@@ -525,7 +525,7 @@ Partial Public Class ReportEssNet
                             End If
                         ElseIf qtype = 2 Then
                             If RsP3.State = 1 Then RsP3.Close()
-                            RsP3.Open("select sum((" + LTrim(RTrim(SzCloum)) + ")) as stot  from sizedata where pno1 =" & LTrim(Str(Pno)) & " and rno in (select transferout.invno from transferout where invdate between #" & Mid(cdt1, 4, 2) + "-" + Mid(cdt1, 1, 2) + "-" + Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) + "-" + Mid(cdt2, 1, 2) + "-" + Mid(cdt2, 7, 4) & "#) and recordof='TOUT'", myconn, ADODB.CursorTypeEnum.adOpenStatic)
+                            RsP3.Open("select sum((" + LTrim(RTrim(SzCloum)) + ")) as stot  from sizedata where pno1 =" & LTrim(Str(Pno)) & " and rno in (select transferout.invno from transferout where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and recordof='TOUT'", myconn, ADODB.CursorTypeEnum.adOpenStatic)
                             If IsDBNull(RsP3.Fields("stot").Value) = True Then
                             Else
                                 ss = ss + RsP3.Fields("stot").Value
@@ -546,13 +546,13 @@ Partial Public Class ReportEssNet
                 srvc = 0
 
                 If qtype = 3 Then
-                    My_Query = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from saledetail where invno in (select sale.invno from sale where invdate between #" & Mid(cdt1, 4, 2) + "-" + Mid(cdt1, 1, 2) + "-" + Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) + "-" + Mid(cdt2, 1, 2) + "-" + Mid(cdt2, 7, 4) & "#) and pno1= " & LTrim(RTrim(Str(Pno)))
-                    TempQry = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from transferoutdetail where invno in (select transferout.invno from transferout where invdate between #" & Mid(cdt1, 4, 2) + "-" + Mid(cdt1, 1, 2) + "-" + Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) + "-" + Mid(cdt2, 1, 2) + "-" + Mid(cdt2, 7, 4) & "#) and pno1= " & LTrim(RTrim(Str(Pno)))
+                    My_Query = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from saledetail where invno in (select sale.invno from sale where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and pno1= " & LTrim(RTrim(Str(Pno)))
+                    TempQry = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from transferoutdetail where invno in (select transferout.invno from transferout where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and pno1= " & LTrim(RTrim(Str(Pno)))
                     My_Query = My_Query & " UNION ALL " & TempQry
                 ElseIf qtype = 1 Then
-                    My_Query = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from saledetail where invno in (select sale.invno from sale where invdate between #" & Mid(cdt1, 4, 2) + "-" + Mid(cdt1, 1, 2) + "-" + Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) + "-" + Mid(cdt2, 1, 2) + "-" + Mid(cdt2, 7, 4) & "#) and pno1= " & LTrim(RTrim(Str(Pno)))
+                    My_Query = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from saledetail where invno in (select sale.invno from sale where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and pno1= " & LTrim(RTrim(Str(Pno)))
                 ElseIf qtype = 2 Then
-                    My_Query = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from transferoutdetail where invno in (select transferout.invno from transferout where invdate between #" & Mid(cdt1, 4, 2) + "-" + Mid(cdt1, 1, 2) + "-" + Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) + "-" + Mid(cdt2, 1, 2) + "-" + Mid(cdt2, 7, 4) & "#) and pno1= " & LTrim(RTrim(Str(Pno)))
+                    My_Query = "select amount,discount,taxper,quantity,freequantity,rate,discountper,mrp,orgrate from transferoutdetail where invno in (select transferout.invno from transferout where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and pno1= " & LTrim(RTrim(Str(Pno)))
                 End If
                 Rstpacks.Open(My_Query, myconn, ADODB.CursorTypeEnum.adOpenStatic)
                 If Rstpacks.RecordCount > 0 Then Rstpacks.MoveFirst()
@@ -709,7 +709,7 @@ Partial Public Class ReportEssNet
                 Loop
 
                 If Rsd.State = 1 Then Rsd.Close()
-                BatchQry = "select batchtoprint,ProdDetail from saledetail where invno in (select sale.invno from sale where invdate between #" & Mid(cdt1, 4, 2) + "-" + Mid(cdt1, 1, 2) + "-" + Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) + "-" + Mid(cdt2, 1, 2) + "-" + Mid(cdt2, 7, 4) & "#) and pno1= " & LTrim(RTrim(Str(Pno)))
+                BatchQry = "select batchtoprint,ProdDetail from saledetail where invno in (select sale.invno from sale where invdate between #" & Format(cdt1, "MM-dd-yyyy") & "# and #" & Format(cdt2, "MM-dd-yyyy") & "#) and pno1= " & LTrim(RTrim(Str(Pno)))
                 Rsd.Open(BatchQry, myconn, ADODB.CursorTypeEnum.adOpenStatic)
                 If Rsd.RecordCount > 0 Then Rsd.MoveFirst()
                 prodetail = ""
