@@ -1,6 +1,6 @@
 Imports Xunit
 
-' Issue 57's mends of the product wise sale report (ReportEssNet.34) and its commission report (.35),
+' Issue 57's mends of the product wise sale report (ReportEssNet.34, its batch wise .28) and its commission report (.35),
 ' each run by its menu entry on a machine whose dates read month first.
 Public Class Issue57ProductSaleTests
     Private ReadOnly t As New P002Db(
@@ -12,11 +12,11 @@ Public Class Issue57ProductSaleTests
     Private ReadOnly f As New PmsAcFrNet4.Form11JK With {.StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-3000, 0)}
 
     ''' <summary>Runs the entry as the menu does, under a month-first date format, its selection dialog accepted.</summary>
-    Private Sub RunMonthFirst(entry As String)
+    Private Sub RunMonthFirst(entry As String, ParamArray answers() As Action(Of Form))
         Dim was = Threading.Thread.CurrentThread.CurrentCulture
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
         Try
-            ReportWindow.Run(f, t.Con.ConnectionString, entry)
+            ReportWindow.Run(f, t.Con.ConnectionString, entry, answers)
         Finally
             Threading.Thread.CurrentThread.CurrentCulture = was
         End Try
@@ -27,6 +27,20 @@ Public Class Issue57ProductSaleTests
     Public Sub ProductWiseCountsTheSaleWithMonthFirstDates()
         RunMonthFirst("ProductWiseSaleReport_Main")
         Assert.Equal("PARACETAMOL|10|500.00", String.Join("|", f.MSHFlexGrid1.get_TextMatrix(1, 1), f.MSHFlexGrid1.get_TextMatrix(1, 3), f.MSHFlexGrid1.get_TextMatrix(1, 6)))
+    End Sub
+
+    ''' <summary>Product wise sale report, batch wise, with one size in SizeMaster: the batch row shows the size's total.</summary>
+    <Fact>
+    Public Sub BatchWiseShowsTheSizeTotalWithMonthFirstDates()
+        For Each s In {"insert into SizeMaster (size) values (7)", "alter table sizedata add column s1 DOUBLE",
+                       "insert into sizedata (pno1,rno,recordof,s1) values (3,11,'SALE',4)"}
+            t.Con.Execute(s)
+        Next
+        RunMonthFirst("ProductWiseSaleReport_Main", Sub(x)
+                                                        CType(Modal.Ctl(x, "Check1"), CheckBox).Checked = True
+                                                        ReportWindow.Accept(x)
+                                                    End Sub)
+        Assert.Equal("B1|7|4", String.Join("|", f.MSHFlexGrid1.get_TextMatrix(1, 2), f.MSHFlexGrid1.get_TextMatrix(0, 15), f.MSHFlexGrid1.get_TextMatrix(1, 15)))
     End Sub
 
     ''' <summary>Commission report: the December sale's quantity, amount and 2% commission are counted.</summary>
