@@ -425,7 +425,7 @@ Partial Public Class ReportEssNet
 			.MSHFlexGrid1.Row = I1
 			.MSHFlexGrid1.Col = 4
 			.MSHFlexGrid1.CellBackColor = System.Drawing.Color.Yellow
-			.MSHFlexGrid1.set_TextMatrix(I1, 4, Format(TMarginAmount1 / TCostAmount1 * 100, "########0.00"))
+			.MSHFlexGrid1.set_TextMatrix(I1, 4, Format(If(TCostAmount1 <> 0, TMarginAmount1 / TCostAmount1 * 100, 0), "########0.00"))
 			.MSHFlexGrid1.Row = I1
 			.MSHFlexGrid1.Col = 5
 			.MSHFlexGrid1.CellBackColor = System.Drawing.Color.Yellow
@@ -437,7 +437,7 @@ Partial Public Class ReportEssNet
 			.MSHFlexGrid1.Row = I1
 			.MSHFlexGrid1.Col = 7
 			.MSHFlexGrid1.CellBackColor = System.Drawing.Color.Yellow
-			.MSHFlexGrid1.set_TextMatrix(I1, 7, Format(NetTMarginAmount / TCostAmount1 * 100, "########0.00"))
+			.MSHFlexGrid1.set_TextMatrix(I1, 7, Format(If(TCostAmount1 <> 0, NetTMarginAmount / TCostAmount1 * 100, 0), "########0.00"))
 			.MSHFlexGrid1.Row = I1
 			.MSHFlexGrid1.Col = 8
 			.MSHFlexGrid1.CellBackColor = System.Drawing.Color.Yellow
