@@ -329,7 +329,11 @@ Partial Public Class ReportEssNet
 				If rs1.RecordCount > 0 Then
 					rs1.MoveFirst()
 					Do While Not rs1.EOF
-						TCostAmount = TCostAmount + (rs1.Fields("quantity").Value + rs1.Fields("freequantity").Value) * rs1.Fields("netrate").Value
+						qty = 0
+						free = 0
+						If Not IsDBNull(rs1.Fields("quantity").Value) Then qty = rs1.Fields("quantity").Value
+						If Not IsDBNull(rs1.Fields("freequantity").Value) Then free = rs1.Fields("freequantity").Value
+						TCostAmount = TCostAmount + (qty + free) * rs1.Fields("netrate").Value
 						rs1.MoveNext()
 					Loop
 				End If
