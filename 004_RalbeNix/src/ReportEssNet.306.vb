@@ -188,6 +188,8 @@ Partial Public Class ReportEssNet
 						If Val(lrec) = 1 Then
 							entryfor = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", msg)
 						ElseIf SK_ModGlobal.pmsProcessStatus(entryfor, msg) Then
+							rs.Close()
+							cn.Close()
 							Exit Function
 						End If
 					End If
