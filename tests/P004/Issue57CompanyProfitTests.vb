@@ -14,11 +14,11 @@ Public Class Issue57CompanyProfitTests
         "insert into saledetail (invno,pno1,batchno,quantity,freequantity,rate,amount,recpos) values ('11',4,'C1',5,0,40,200,'2')")
     Private ReadOnly f As New PmsAcFrNet4.Form11JK With {.StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-3000, 0)}
 
-    ''' <summary>Runs the entry as the menu does; its pick list gets the cells of ticks ("grid:row ...") ticked, the other rows of those grids unticked.</summary>
-    Private Function Run(Optional ticks As String = "") As String()
-        ReportWindow.Run(f, t.Con.ConnectionString, "ProfitCompanyWise_Main",
+    ''' <summary>Runs the entry as the menu does; pick list n gets the cells of ticks(n) ("grid:row ...") ticked, the other rows of those grids unticked.</summary>
+    Private Function Run(ParamArray ticks() As String) As String()
+        ReportWindow.Run(f, t.Con.ConnectionString, "ProfitCompanyWise_Main", ticks.Select(Function(a) New Action(Of Form)(
                          Sub(x)
-                             Dim cells = ticks.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
+                             Dim cells = a.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
                              For Each c In cells
                                  Dim g = CType(Modal.Ctl(x, c.Split(":"c)(0)), AxMSHierarchicalFlexGridLib.AxMSHFlexGrid)
                                  For i As Integer = 1 To g.Rows - 1
@@ -26,7 +26,7 @@ Public Class Issue57CompanyProfitTests
                                  Next
                              Next
                              ReportWindow.Accept(x)
-                         End Sub)
+                         End Sub)).ToArray())
         Return ReportWindow.Shown(f).Split(ChrW(10))
     End Function
 
@@ -63,5 +63,23 @@ Public Class Issue57CompanyProfitTests
         Dim rows = Run("MSHFlexGrid3:1")
         Assert.Equal("100.00|90.00", rows(0).Split("|"c)(9) & "|" & rows(0).Split("|"c)(10))
         Assert.Equal("100.00", rows(3).Split("|"c)(9))
+    End Sub
+
+    ''' <summary>HQtr/salesman wise, no stock rates: the total cost is 0, and the TOTAL row's margin percents show 0.00.</summary>
+    <Fact>
+    Public Sub SalesmanWiseNoStockRatesShowZeroTotalMarginPercents()
+        t.Con.Execute("insert into party (pcode,pname,accounttype) values (30,'RAVI',30)")
+        t.Con.Execute("update sale set salespersonno=30")
+        t.Con.Execute("delete from stock")
+        Assert.StartsWith("TOTAL :  |700.00|0.00|700.00|0.00|0.00|700.00|0.00|700.00|", Run("MSHFlexGrid4:1", "MSHFlexGrid2:1")(6))
+    End Sub
+
+    ''' <summary>HQtr/salesman wise: BETA's line has no free quantity (null), and its cost 5 x 20 still counts.</summary>
+    <Fact>
+    Public Sub SalesmanWiseNullFreeQuantityOnTheLastCompanyStillCountsItsCost()
+        t.Con.Execute("insert into party (pcode,pname,accounttype) values (30,'RAVI',30)")
+        t.Con.Execute("update sale set salespersonno=30")
+        t.Con.Execute("update saledetail set freequantity=null where pno1=4")
+        Assert.StartsWith("BETA LABS|200.00|100.00|100.00|100.00|", Run("MSHFlexGrid4:1", "MSHFlexGrid2:1")(4))
     End Sub
 End Class
