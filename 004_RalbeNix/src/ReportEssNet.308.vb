@@ -231,18 +231,16 @@ Partial Public Class ReportEssNet
                             End If
                             Dim myattr As String
 
-                            If IsDBNull(RRS1.Fields("duedate").Value) = False Then
+                            If IsDBNull(RRS1.Fields("duedate").Value) = False AndAlso RRS1.Fields("duedate").Value.ToString() <> "" Then
                                 VDELDT = RRS1.Fields("duedate").Value
                                 ' Due days run from the due date to now: positive means overdue
                                 ' and negative means not yet due. Without a due date the invoice
-                                ' date is used, and failing that the record date from column 1.
+                                ' date is used, and failing that the record date.
                                 myattr = DateDiff("d", VDELDT, Date.Now)
-                            ElseIf IsDBNull(RRS1.Fields("Invdate").Value) = False Then
+                            ElseIf IsDBNull(RRS1.Fields("Invdate").Value) = False AndAlso RRS1.Fields("Invdate").Value.ToString() <> "" Then
                                 myattr = DateDiff("D", BCB, Date.Now)
                             Else
-                                ' The dd/MM/yy text is parsed back with CDate, so the result
-                                ' depends on the current culture's date order.
-                                myattr = DateDiff("D", CDate(.MSHFlexGrid1.TextMatrix(L, 1)), Date.Now)
+                                myattr = DateDiff("D", CDate(RRS1.Fields("Sdate").Value), Date.Now)
                             End If
 
                             .MSHFlexGrid1.TextMatrix(L, 5) = myattr
