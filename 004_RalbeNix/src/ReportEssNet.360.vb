@@ -233,7 +233,7 @@ Partial Public Class ReportEssNet
             ' receipt loop reads when C_TYPE = 1. Both variants keep only this party's rows,
             ' ordered by date, then by number read as a value.
             If C_TYPE = 1 Then
-                Sql1 = "SELECT moneydetail.*, money.mop, money.cleardate FROM moneydetail LEFT JOIN [money] ON money.mno=moneydetail.mno WHERE ((((mop<>'C' AND cleardate=NULL)OR paid < cramount) OR (mop='C' AND paid < cramount))and pcode = " & LTrim(Str(rno5)) & ") order by MONEYDETAIL.[mdate],val(MONEYDETAIL.mno)"
+                Sql1 = "SELECT moneydetail.*, money.mop, money.cleardate FROM moneydetail LEFT JOIN [money] ON money.mno=moneydetail.mno WHERE ((((mop<>'C' AND cleardate is NULL)OR paid < cramount) OR (mop='C' AND paid < cramount))and pcode = " & LTrim(Str(rno5)) & ") order by MONEYDETAIL.[mdate],val(MONEYDETAIL.mno)"
             Else
                 Sql1 = "select moneydetail.* from moneydetail where paid < cramount and pcode = " & LTrim(Str(rno5)) & " order by [mdate],val(mno)"
             End If
@@ -461,7 +461,7 @@ Partial Public Class ReportEssNet
                             ' the sale's unpaid remainder in every column and total below. It
                             ' is 0 unless C_TYPE = 1. A SUM over no rows returns null, read
                             ' here as 0.
-                            Sql1 = "SELECT sum(adjustvalue.amount)as amount FROM (adjustvalue LEFT JOIN [money] ON money.mno=adjustvalue.fromno) LEFT JOIN moneydetail ON money.mno=moneydetail.mno WHERE money.mop<>'c' and money.cleardate=null and moneydetail.pcode=" & rs14.Fields("pcode").Value & " and adjustvalue.tono='" & Replace(rs14.Fields("invno").Value & "", "'", "''") & "'"
+                            Sql1 = "SELECT sum(adjustvalue.amount)as amount FROM (adjustvalue LEFT JOIN [money] ON money.mno=adjustvalue.fromno) LEFT JOIN moneydetail ON money.mno=moneydetail.mno WHERE money.mop<>'c' and money.cleardate is null and moneydetail.pcode=" & rs14.Fields("pcode").Value & " and adjustvalue.tono='" & Replace(rs14.Fields("invno").Value & "", "'", "''") & "'"
                             rs19 = Nothing
                             rs19 = New Recordset
                             rs19.Open(Sql1, pms, CursorTypeEnum.adOpenStatic)
