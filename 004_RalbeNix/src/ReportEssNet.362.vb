@@ -246,7 +246,7 @@ Partial Public Class ReportEssNet
             ' which the receipt loop reads. The other form returns neither column.
             If C_TYPE = 1 Then
                 Mess = "SELECT moneydetail.*, money.mop, money.cleardate " & _
-                        "FROM moneydetail LEFT JOIN [money] ON money.mno=moneydetail.mno WHERE ((((mop<>'C' AND cleardate=NULL)OR paid < cramount) OR (mop='C' AND paid < cramount))and pcode = " & LTrim(Str(phno)) & ") order by MONEYDETAIL.[mdate],val(MONEYDETAIL.mno)"
+                        "FROM moneydetail LEFT JOIN [money] ON money.mno=moneydetail.mno WHERE ((((mop<>'C' AND cleardate is NULL)OR paid < cramount) OR (mop='C' AND paid < cramount))and pcode = " & LTrim(Str(phno)) & ") order by MONEYDETAIL.[mdate],val(MONEYDETAIL.mno)"
             Else
                 Mess = "select moneydetail.* " & _
                     "from moneydetail where paid < cramount and pcode = " & LTrim(Str(phno)) & " order by [mdate],val(mno)"
@@ -518,7 +518,7 @@ Partial Public Class ReportEssNet
                         If C_TYPE = 1 Then
                             ' Appending "" turns a null invno into an empty string before single
                             ' quotes are doubled for the SQL literal.
-                            Mess = "SELECT sum(adjustvalue.amount)as amount FROM (adjustvalue LEFT JOIN [money] ON money.mno=adjustvalue.fromno) LEFT JOIN moneydetail ON money.mno=moneydetail.mno WHERE money.mop<>'c' and money.cleardate=null and moneydetail.pcode=" & sub_rs.Fields("pcode").Value & " and adjustvalue.tono='" & Replace(sub_rs.Fields("invno").Value & "", "'", "''") & "'"
+                            Mess = "SELECT sum(adjustvalue.amount)as amount FROM (adjustvalue LEFT JOIN [money] ON money.mno=adjustvalue.fromno) LEFT JOIN moneydetail ON money.mno=moneydetail.mno WHERE money.mop<>'c' and money.cleardate is null and moneydetail.pcode=" & sub_rs.Fields("pcode").Value & " and adjustvalue.tono='" & Replace(sub_rs.Fields("invno").Value & "", "'", "''") & "'"
                             adjust_rs = Nothing
                             adjust_rs = New ADODB.Recordset
                             adjust_rs.Open(Mess, cn, 3, -1)
