@@ -569,7 +569,7 @@ Partial Public Class ReportEssNet
                             StrCode = "SELECT sum(adjustvalue.amount)as amount" & _
                                     " FROM (adjustvalue LEFT JOIN [money] ON money.mno=adjustvalue.fromno)" & _
                                     " LEFT JOIN moneydetail ON money.mno=moneydetail.mno" & _
-                                    " WHERE money.mop<>'c' and money.cleardate=null and moneydetail.pcode=" & RS5.Fields("pcode").Value & " and adjustvalue.tono='" & _
+                                    " WHERE money.mop<>'c' and money.cleardate is null and moneydetail.pcode=" & RS5.Fields("pcode").Value & " and adjustvalue.tono='" & _
                                     Replace(RS5.Fields("invno").Value & "", "'", "''") & "'"
                             RSA = New ADODB.Recordset
                             RSA.Open(StrCode, AgeOutParty_conn1, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
