@@ -64,6 +64,17 @@ Public Class Issue57OutstandingTests
         Assert.Equal("200.00", Cell("SALE-S1", 10, 1))
     End Sub
 
+    ''' <summary>The same with the collection column shown (NK_AgeOutParty).</summary>
+    <Fact>
+    Public Sub AgeWisePartyWithCollectionColumnTakesAnUnclearedChequeOffTheBill()
+        ChequeAdjusted()
+        ReportWindow.Run(f, t.Con.ConnectionString, "AgeOutParty_MAIN", Sub(x)
+                                                                            CType(Modal.Ctl(x, "MSHFlexGrid2"), AxMSHierarchicalFlexGridLib.AxMSHFlexGrid).set_TextMatrix(1, 1, "1")
+                                                                            Tick(x)
+                                                                        End Sub)
+        Assert.Equal("200.00", Cell("SALE-S1", 10, 1))
+    End Sub
+
     ''' <summary>Party age wise, effected by clear date, the bill in the third age band: the band's total takes the cheque off as its cell does.</summary>
     <Fact>
     Public Sub AgeWisePartyThirdBandTotalTakesTheChequeOff()
