@@ -70,11 +70,13 @@ Partial Public Class ReportEssNet
 
             ' A dialog result of 5 ends here, before anything is logged.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                sqlconn1.Close()
                 Exit Function
             End If
         Else
             If (Not IsDate(cddt1)) Or (cddt1 = "12:00:00 AM") Or (Not IsDate(cddt2)) Or (cddt2 = "12:00:00 AM") Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    sqlconn1.Close()
                     Exit Function
                 End If
             End If
@@ -109,10 +111,12 @@ Partial Public Class ReportEssNet
         Call Sk_LoadCusparty(rept1, 1, "SELECT TYPE", "2000", "1", 2, sqlconn1, 0, "QTY LESS THAN ", "Include Qty Total", rept2, 1, "Select Type", "2000", "1", 2, sqlconn1, "Op./Cl. Amt. Without Free,With Weight,Show Only Transacted Product", 1, "Select Type", "4000", "1", 1, sqlconn1, "Show In Case,With Case,Exclude Chalan", 1, "SelectCase", "2000", "1", 2, sqlconn1, "", 0, 0, 0, 0, 0, 0, 0, False, titl, "", "", False)
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            sqlconn1.Close()
             Exit Function
         End If
         ' One row is only the header, so there is no report type to pick.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            sqlconn1.Close()
             Exit Function
         End If
 
@@ -196,7 +200,7 @@ Partial Public Class ReportEssNet
             DispRecord(DispStack, 2) = constring
             DispRecord(DispStack, 3) = cb
             DispRecord(DispStack, 4) = di
-            DispRecord(DispStack, 5) = CStr(cdt2)
+            DispRecord(DispStack, 5) = CStr(cdt1)
             DispRecord(DispStack, 6) = CStr(cdt2)
             DispRecord(DispStack, 7) = CStr(FBCheck0)
             DispRecord(DispStack, 8) = CStr(optsorttype)
@@ -213,7 +217,7 @@ Partial Public Class ReportEssNet
             DispRecord(DispStack, 2) = constring
             DispRecord(DispStack, 3) = cb
             DispRecord(DispStack, 4) = di
-            DispRecord(DispStack, 5) = CStr(cdt2)
+            DispRecord(DispStack, 5) = CStr(cdt1)
             DispRecord(DispStack, 6) = CStr(cdt2)
             DispRecord(DispStack, 7) = CStr(FBCheck0)
             DispRecord(DispStack, 8) = CStr(optsorttype)
@@ -223,6 +227,7 @@ Partial Public Class ReportEssNet
             Call StockReconciliationAllSummaryDetail(myform, constring, cb, di, cdt1, cdt2, msc, FBCheck0, optsorttype, DispChln, DispClstk, cmptradeterms, LoginOperator, RptMenuPath, RptLegend, letterformat)
 
         ElseIf SK_FrmCusparty.MSHFlexGrid1.TextMatrix(3, 1) = 1 Then 'SUMMARY-last
+            SK_FrmCusparty.Close()
             sqlconn1.Close()
             DispStack = DispStack + 1
             DispRecord(DispStack, 0) = "SALES AND STOCK STATEMENT ALL DETAIL"
@@ -230,13 +235,16 @@ Partial Public Class ReportEssNet
             DispRecord(DispStack, 2) = constring
             DispRecord(DispStack, 3) = cb
             DispRecord(DispStack, 4) = di
-            DispRecord(DispStack, 5) = CStr(cdt2)
+            DispRecord(DispStack, 5) = CStr(cdt1)
             DispRecord(DispStack, 6) = CStr(cdt2)
             DispRecord(DispStack, 7) = CStr(FBCheck0)
             DispRecord(DispStack, 8) = CStr(optsorttype)
             DispRecord(DispStack, 9) = CStr(DispChln)
             DispRecord(DispStack, 10) = CStr(DispClstk)
             Call StockReconciliationAllSummary(myform, constring, cb, di, cdt1, cdt2, msc, FBCheck0, optsorttype, DispChln, DispClstk, OPCasewise, lessthanqty, FBOPCaseCheck, cmptradeterms, LoginOperator, RptMenuPath, RptLegend, 0)
+        Else
+            SK_FrmCusparty.Close()
+            sqlconn1.Close()
         End If
         ' retval11 is shared across calls, so earlier entries are cleared. Key "1" holds DispStack
         ' and key "2" holds DispRecord.
