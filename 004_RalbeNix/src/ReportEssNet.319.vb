@@ -205,8 +205,8 @@ Partial Public Class ReportEssNet
             DispRecord(DispStack, 3) = CStr(selectedStaus)
             DispRecord(DispStack, 4) = IsUnitName
 
-            DispRecord(DispStack, 5) = CStr(cdt1)
-            DispRecord(DispStack, 6) = CStr(cdt2)
+            DispRecord(DispStack, 5) = CStr(cddt1)
+            DispRecord(DispStack, 6) = CStr(cddt2)
             DispRecord(DispStack, 7) = IsUnitName
 
             If IsUnitName = True Then
@@ -333,8 +333,8 @@ Partial Public Class ReportEssNet
             DispRecord(DispStack, 1) = myform
             DispRecord(DispStack, 2) = constring
             DispRecord(DispStack, 3) = CStr(selectedStaus)
-            DispRecord(DispStack, 4) = CStr(cdt1)
-            DispRecord(DispStack, 5) = CStr(cdt2)
+            DispRecord(DispStack, 4) = CStr(cddt1)
+            DispRecord(DispStack, 5) = CStr(cddt2)
             ByMinMaxWithStockValueSub(myform, constring, selectedStaus, LoginOperator, DispStack, DispRecord, 0)
 
             retval11.Clear()
