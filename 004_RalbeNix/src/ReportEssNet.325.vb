@@ -84,8 +84,8 @@ Partial Public Class ReportEssNet
 		DispRecord(DispStack, 1) = myform
 		DispRecord(DispStack, 2) = constring
 		DispRecord(DispStack, 3) = CStr(typ)
-		DispRecord(DispStack, 4) = CStr(cdt1)
-		DispRecord(DispStack, 5) = CStr(cdt2)
+		DispRecord(DispStack, 4) = CStr(cddt1)
+		DispRecord(DispStack, 5) = CStr(cddt2)
 
 		StockStatusEvaluationsub_G08022020(myform, constring, typ, LoginOperator, RptMenuPath, RptLegend, letterformat)
 
