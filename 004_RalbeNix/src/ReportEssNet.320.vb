@@ -323,7 +323,48 @@ Partial Public Class ReportEssNet
                 If tempstate1 <> "" Then
                     myStartofgroup = rcdstk.Fields("Sname").Value
                     If myStartofgroup <> tempgstate Then  ''change of group
-                        If gtotalgroup > 1 Then
+                        ' The previous product's TOTAL row is written before its level closes, so it
+                        ' stays in that level; gtotalpack is then cleared so it is not written again.
+                        If gtotalpack > 1 Then
+                            .mshflexgrid1.row = result
+                            .mshflexgrid1.col = 3
+                            .mshflexgrid1.cellfontbold = True
+                            .MSHFlexGrid1.set_TextMatrix(result, 3, "TOTAL : " & CStr(gtotalpack))
+                            .mshflexgrid1.row = result
+                            .mshflexgrid1.col = 6
+                            .mshflexgrid1.cellfontbold = True
+                            .MSHFlexGrid1.set_TextMatrix(result, 6, Format(totpurchaserate, "#######0.0"))
+                            .mshflexgrid1.row = result
+                            .mshflexgrid1.col = 10
+                            .mshflexgrid1.cellfontbold = True
+                            .MSHFlexGrid1.set_TextMatrix(result, 10, Format(totsupprate, "########0.00"))
+                            .mshflexgrid1.row = result
+                            .mshflexgrid1.col = 12
+                            .mshflexgrid1.cellfontbold = True
+                            .MSHFlexGrid1.set_TextMatrix(result, 12, Format(totupprate, "########0.00"))
+                            .mshflexgrid1.row = result
+                            .mshflexgrid1.col = 14
+                            .mshflexgrid1.cellfontbold = True
+                            .MSHFlexGrid1.set_TextMatrix(result, 14, Format(totmrp, "########0.00"))
+                            .mshflexgrid1.row = result
+                            .mshflexgrid1.col = 16
+                            .mshflexgrid1.cellfontbold = True
+                            .MSHFlexGrid1.set_TextMatrix(result, 16, Format(totnetrate, "########0.00"))
+                            .mshflexgrid1.row = result
+                            .mshflexgrid1.col = 18
+                            .mshflexgrid1.cellfontbold = True
+                            .MSHFlexGrid1.set_TextMatrix(result, 18, Format(tottraderate, "########0.00"))
+                            .mshflexgrid1.row = result
+                            .mshflexgrid1.col = 20
+                            .mshflexgrid1.cellfontbold = True
+                            .MSHFlexGrid1.set_TextMatrix(result, 20, Format(totinstrate, "########0.00"))
+                            result = result + 1
+                            If result >= .MSHFlexGrid1.Rows Then
+                                .MSHFlexGrid1.Rows = .MSHFlexGrid1.Rows + maxgrd
+                            End If
+                        End If
+                        gtotalpack = 0
+                        If gtotalgroup > 0 Then
                             .mshflexgrid1.row = result
                             .mshflexgrid1.col = 1
                             .mshflexgrid1.cellfontbold = True
@@ -632,7 +673,7 @@ nextrecordmain:
             End If
 
             If tempstate1 <> "" Then
-                If gtotalgroup > 1 Then
+                If gtotalgroup > 0 Then
                     .mshflexgrid1.row = result
                     .mshflexgrid1.col = 1
                     .mshflexgrid1.cellfontbold = True
