@@ -607,6 +607,8 @@ Partial Public Class ReportEssNet
                 result = result + 1
                 If GStotNumbers Mod tempgrd = 0 Then
                     If JK_ReSetProgressbar("All Batchwise, Stock Evaluation ", "Preparing...", rcdstk.RecordCount, GStotNumbers, CStr(GStotNumbers) & " Of " & CStr(rcdstk.RecordCount) & " Rows", -1) = True Then
+                        rcdstk.Close()
+                        mycn.Close()
                         Exit Sub
                     End If
                 End If
