@@ -269,9 +269,48 @@ Partial Public Class ReportEssNet
                 ' the pno1csv test; the other queries have no Sname field.
                 currentprodlevel = rs.Fields("Sname").Value
                 If currentprodlevel <> tempprodlevelname Then
+                    ' The previous product's TOTAL row is written before its level closes, so it
+                    ' stays in that level; batchcount is then cleared so it is not written again.
+                    If batchcount > 1 Then
+                        myformname.mshflexgrid1.row = rwcnt
+                        myformname.mshflexgrid1.col = 3
+                        myformname.mshflexgrid1.cellfontbold = True
+                        myformname.MSHFlexGrid1.set_TextMatrix(rwcnt, 3, "TOTAL : " & batchcount)
+                        myformname.mshflexgrid1.row = rwcnt
+                        myformname.mshflexgrid1.col = 6
+                        myformname.mshflexgrid1.cellfontbold = True
+                        myformname.MSHFlexGrid1.set_TextMatrix(rwcnt, 6, Format$(totalsqty, "#######0.0"))
+                        myformname.mshflexgrid1.row = rwcnt
+                        myformname.mshflexgrid1.col = 8
+                        myformname.mshflexgrid1.cellfontbold = True
+                        myformname.MSHFlexGrid1.set_TextMatrix(rwcnt, 8, Format$(totalpeval, "########0.00"))
+                        myformname.mshflexgrid1.row = rwcnt
+                        myformname.mshflexgrid1.col = 10
+                        myformname.mshflexgrid1.cellfontbold = True
+                        myformname.MSHFlexGrid1.set_TextMatrix(rwcnt, 10, Format$(totalseval, "########0.00"))
+                        myformname.mshflexgrid1.row = rwcnt
+                        myformname.mshflexgrid1.col = 12
+                        myformname.mshflexgrid1.cellfontbold = True
+                        myformname.MSHFlexGrid1.set_TextMatrix(rwcnt, 12, Format$(totalmrateeval, "########0.00"))
+                        myformname.mshflexgrid1.row = rwcnt
+                        myformname.mshflexgrid1.col = 14
+                        myformname.mshflexgrid1.cellfontbold = True
+                        myformname.MSHFlexGrid1.set_TextMatrix(rwcnt, 14, Format$(totalnrateeval, "########0.00"))
+                        myformname.mshflexgrid1.row = rwcnt
+                        myformname.mshflexgrid1.col = 16
+                        myformname.mshflexgrid1.cellfontbold = True
+                        myformname.MSHFlexGrid1.set_TextMatrix(rwcnt, 16, Format$(totaltrateeval, "########0.00"))
+                        myformname.mshflexgrid1.row = rwcnt
+                        myformname.mshflexgrid1.col = 18
+                        myformname.mshflexgrid1.cellfontbold = True
+                        myformname.MSHFlexGrid1.set_TextMatrix(rwcnt, 18, Format$(totalinstrateeval, "########0.00"))
+                        rwcnt = rwcnt + 1
+                        myformname.MSHFlexGrid1.Rows = myformname.MSHFlexGrid1.Rows + 1
+                    End If
+                    batchcount = 0
                     ' Because tempcnt2 only grows, every level change after the first writes an L
                     ' TOTAL row, even for a level with a single batch.
-                    If tempcnt2 > 1 Then
+                    If tempcnt2 > 0 Then
                         ' Cell formatting properties act on the current cell, so Row and Col are
                         ' set before each CellFontBold.
                         myformname.mshflexgrid1.row = rwcnt
@@ -544,7 +583,7 @@ Partial Public Class ReportEssNet
         ' Likewise, the last level's L TOTAL row is written here, and then the level totals are
         ' cleared.
         If pno1csv <> "" Then
-            If tempcnt2 > 1 Then
+            If tempcnt2 > 0 Then
                 myformname.mshflexgrid1.row = rwcnt
                 myformname.mshflexgrid1.col = 1
                 myformname.mshflexgrid1.cellfontbold = True
