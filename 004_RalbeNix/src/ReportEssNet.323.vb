@@ -250,13 +250,15 @@ Partial Public Class ReportEssNet
                 a = tempcnt1
                 msg = "Stock Evaluation All BatchWise" & " " & "From : " & Format(cdt1, "dd/MM/yy") & " To " & Format(cdt2, "dd/MM/yy")
                 ' The first record opens the progress window and keeps its handle in extra, and
-                ' later records update it. A True return stops the report at once, before the
-                ' subtotals, grand total and closing steps below. This happens only when
+                ' later records update it. A True return closes the recordset and connection and
+                ' stops the report, before the subtotals and grand total below. This happens only when
                 ' letterformat is 0; otherwise extra stays 0.
                 If Val(a) = 1 Then
                     extra = pmsSetProcess("Please Wait !!! Preparing Report.....", msg)
                 Else
                     If pmsProcessStatus(extra, msg) = True Then
+                        rs.Close()
+                        cn.Close()
                         Exit Sub
                     End If
                 End If
