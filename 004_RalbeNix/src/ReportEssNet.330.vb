@@ -108,8 +108,8 @@ Partial Public Class ReportEssNet
             DispRecord(DispStack, 2) = constring
             DispRecord(DispStack, 3) = CStr(DateTypeOption1)
             DispRecord(DispStack, 4) = CStr(DateTypeOption)
-            DispRecord(DispStack, 5) = CStr(cdt1)
-            DispRecord(DispStack, 6) = CStr(cdt2)
+            DispRecord(DispStack, 5) = CStr(cddt1)
+            DispRecord(DispStack, 6) = CStr(cddt2)
 
 
             Call StockStatusEvaluationWithOutBatch_Original(myform, constring, DateTypeOption1, DateTypeOption, LoginOperator, RptMenuPath, RptLegend, letterformat)
