@@ -92,8 +92,8 @@ Partial Public Class ReportEssNet
         tempdate1 = Nothing
         tempdate = ""
         Dim mydt1, mydt2 As Date
-        mydt1 = Format(cdt1, "dd/MM/yyyy")
-        mydt2 = Format(cdt2, "dd/MM/yyyy")
+        mydt1 = cdt1.Date
+        mydt2 = cdt2.Date
         ' Builds one comma-separated "MMM yy" header per calendar month, stepping from the start
         ' day. For example, 15 Apr 2023 to 10 Jun 2023 gives "Apr 23,May 23", because 15 Jun is
         ' past the end. If the start is after the end, the list stays empty.
