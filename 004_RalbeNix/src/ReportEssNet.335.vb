@@ -28,8 +28,8 @@ Partial Public Class ReportEssNet
         rs2 = New ADODB.Recordset
         rs2.Open("select * from parameter", cn, ADODB.CursorTypeEnum.adOpenStatic)
         ' Only products of type G, blank or NULL with positive stock are listed. The pname,
-        ' expdate order is what the per-product subtotal grouping depends on.
-        i = "select stock.pno1,stock.quantity,stock.batchno,stock.mfgdate,stock.expdate,stock.MRP,product.pname,PRODUCT.PRODPACK from  stock inner join product on stock.pno1=product.pno1 where  (Product.producttype ='G' or Product.producttype ='' or Product.producttype is NULL )  and quantity>0 order by [pname] ,[expdate]"
+        ' pno1, expdate order is what the per-product subtotal grouping depends on.
+        i = "select stock.pno1,stock.quantity,stock.batchno,stock.mfgdate,stock.expdate,stock.MRP,product.pname,PRODUCT.PRODPACK from  stock inner join product on stock.pno1=product.pno1 where  (Product.producttype ='G' or Product.producttype ='' or Product.producttype is NULL )  and quantity>0 order by [pname] ,stock.pno1 ,[expdate]"
 
         stockrs = Nothing
         stockrs = New ADODB.Recordset
