@@ -320,11 +320,11 @@ Partial Public Class ReportEssNet
             dbphysical1 = "SELECT pno1,Sum(qty2) as qty,batchno,mfgdate,expdate,MRP,pname,PRODPACK " & tms1 & " FROM (SELECT pno1,batchno,mfgdate,expdate,MRP,pname,PRODPACK,Sum(qty3) as qty2 " & tms & " FROM (" & dbphysical & ") group by pno1,batchno,mfgdate,expdate,MRP,pname,PRODPACK)As DD group by pno1,batchno,mfgdate,expdate,MRP,pname,PRODPACK"
             ' Union all followed by a group adds stock quantity to the variety sums for the same
             ' product, batch, dates, MRP and pack. Combinations whose total quantity is not above
-            ' 0 are dropped. Ordering by name keeps a product's batches together, which the
+            ' 0 are dropped. Ordering by name, then pno1, keeps a product's batches together, which the
             ' grouping loop depends on.
-            dbstr4 = "Select pno1,batchno,mfgdate,expdate,MRP,pname,PRODPACK,Sum(qty) as quantity " & tp3 & " From (" & dbmaster & " union all " & dbphysical1 & ") group by pno1,batchno,mfgdate,expdate,MRP,pname,PRODPACK having Sum(qty)>0 order by [pname] ,[expdate]"
+            dbstr4 = "Select pno1,batchno,mfgdate,expdate,MRP,pname,PRODPACK,Sum(qty) as quantity " & tp3 & " From (" & dbmaster & " union all " & dbphysical1 & ") group by pno1,batchno,mfgdate,expdate,MRP,pname,PRODPACK having Sum(qty)>0 order by [pname] ,pno1 ,[expdate]"
         Else
-            dbstr4 = "select stock.pno1,stock.quantity,stock.batchno,stock.mfgdate,stock.expdate,stock.MRP,product.pname,PRODUCT.PRODPACK from  stock inner join product on stock.pno1=product.pno1 where  (Product.producttype ='G' or Product.producttype ='' or Product.producttype is NULL )  and quantity>0 order by [pname] ,[expdate]"
+            dbstr4 = "select stock.pno1,stock.quantity,stock.batchno,stock.mfgdate,stock.expdate,stock.MRP,product.pname,PRODUCT.PRODPACK from  stock inner join product on stock.pno1=product.pno1 where  (Product.producttype ='G' or Product.producttype ='' or Product.producttype is NULL )  and quantity>0 order by [pname] ,stock.pno1 ,[expdate]"
         End If
 
         rslocal1 = Nothing
