@@ -612,6 +612,7 @@ Partial Public Class ReportEssNet
 
             If rss3.Fields("useexpdate").value = True Then
                 If JK_ReSetProgressbar("Stock Report Batch Wise All ", "Preparing...", 0, 0, "", -1) = True Then
+                    objcn.Close()
                     Exit Sub
                 End If
 
@@ -672,6 +673,7 @@ Partial Public Class ReportEssNet
                 tvalue = 1
                 Do While rsstock1.EOF = False
                     If JK_ReSetProgressbar("Stock Report Batch Wise All ", "Preparing...", 0, 0, "", -1) = True Then
+                        objcn.Close()
                         Exit Sub
                     End If
                     myvar = "s" & LTrim(Str(tvalue))
