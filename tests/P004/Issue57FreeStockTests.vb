@@ -14,18 +14,12 @@ Public Class Issue57FreeStockTests
     ''' <summary>Summary, on a machine whose short date is month first (en-US): the free bought before the period opens the stock (4), the period's free in (5) and out (1) are counted.</summary>
     <Fact>
     Public Sub SummaryCountsTheFreeOnAMonthFirstMachine()
-        Dim c = Threading.Thread.CurrentThread.CurrentCulture
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
-        Try
-            ReportWindow.Run(f, t.Con.ConnectionString, "FreeSalesStockStatement", Sub(d)
-                                                                                        Dim g As AxMSHierarchicalFlexGridLib.AxMSHFlexGrid = Modal.Ctl(d, "MSHFlexGrid1")
-                                                                                        g.set_TextMatrix(1, 1, "0")
-                                                                                        g.set_TextMatrix(2, 1, "1")
-                                                                                        ReportWindow.Accept(d)
-                                                                                    End Sub)
-        Finally
-            Threading.Thread.CurrentThread.CurrentCulture = c
-        End Try
+        ReportWindow.MonthFirst(Sub() ReportWindow.Run(f, t.Con.ConnectionString, "FreeSalesStockStatement", Sub(d)
+                                                                                                           Dim g As AxMSHierarchicalFlexGridLib.AxMSHFlexGrid = Modal.Ctl(d, "MSHFlexGrid1")
+                                                                                                           g.set_TextMatrix(1, 1, "0")
+                                                                                                           g.set_TextMatrix(2, 1, "1")
+                                                                                                           ReportWindow.Accept(d)
+                                                                                                       End Sub))
         Assert.StartsWith(" 3|PARACETAMOL|ALPHA PHARMA|||||4.0|0.00|5|0.00|1.0|0.00|8.0|0.00|" & vbLf, ReportWindow.Shown(f))
     End Sub
 End Class

@@ -27,15 +27,9 @@ Public Class Issue57MonthlyTests
                                     End If
                                 Next
                             End Sub
-        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
-        Try
-            tm.Start()
-            CallByName(New RalbeNix.ReportEssNet, entry, CallType.Method, f, t.Con.ConnectionString, True, New Date(2026, 12, d1), New Date(2026, 12, d2), 0, New Object(100, 20) {}, "op")
-        Finally
-            tm.Stop()
-            Threading.Thread.CurrentThread.CurrentCulture = culture
-        End Try
+        tm.Start()
+        ReportWindow.MonthFirst(Sub() CallByName(New RalbeNix.ReportEssNet, entry, CallType.Method, f, t.Con.ConnectionString, True, New Date(2026, 12, d1), New Date(2026, 12, d2), 0, New Object(100, 20) {}, "op"))
+        tm.Stop()
         Return ReportWindow.Shown(f)
     End Function
 

@@ -13,13 +13,7 @@ Public Class Issue57ProductSaleTests
 
     ''' <summary>Runs the entry as the menu does, under a month-first date format, its selection dialog accepted.</summary>
     Private Sub RunMonthFirst(entry As String, ParamArray answers() As Action(Of Form))
-        Dim was = Threading.Thread.CurrentThread.CurrentCulture
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
-        Try
-            ReportWindow.Run(f, t.Con.ConnectionString, entry, answers)
-        Finally
-            Threading.Thread.CurrentThread.CurrentCulture = was
-        End Try
+        ReportWindow.MonthFirst(Sub() ReportWindow.Run(f, t.Con.ConnectionString, entry, answers))
     End Sub
 
     ''' <summary>Product wise sale report: the December sale's quantity and amount are counted.</summary>

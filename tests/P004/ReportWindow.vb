@@ -25,6 +25,17 @@ Public Module ReportWindow
         tm.Stop()
     End Function
 
+    ''' <summary>Runs a as on a machine whose short date is month first (en-US).</summary>
+    Public Sub MonthFirst(a As Action)
+        Dim was = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Try
+            a()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = was
+        End Try
+    End Sub
+
     ''' <summary>Accepts a selection dialog (its OK button).</summary>
     Public Sub Accept(x As Form)
         CType(Modal.Ctl(x, "Command1"), Button).PerformClick()
