@@ -194,7 +194,6 @@ Partial Public Class ReportEssNet
                     If SK_ModGlobal.pmsProcessStatus(dj, "") Then
                         If Rs1.State = 1 Then Rs1.Close()
                         cnn.Close()
-                        SK_ModGlobal.pmsCloseProcess(dj)
                         Exit Sub
                     End If
                 End If

@@ -193,7 +193,6 @@ Partial Public Class ReportEssNet
             Else
                 If SK_ModGlobal.pmsProcessStatus(PPBARKEY, "") = True Then
                     If pmsUseFastMode = True Then myform.MSHFlexGrid1.Redraw = True
-                    SK_ModGlobal.pmsCloseProcess(PPBARKEY)
                     If Not IsNothing(RSDIST) Then If RSDIST.State = 1 Then RSDIST.Close()
                     If RSAREA.State = 1 Then RSAREA.Close()
                     If RSPARAM1.State = 1 Then RSPARAM1.Close()

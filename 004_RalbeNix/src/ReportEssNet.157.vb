@@ -118,7 +118,6 @@ Partial Public Class ReportEssNet
                         ProcId = pmsSetProcess("Please Wait !!! Preparing Report.....", msg1)
                     Else
                         If pmsProcessStatus(ProcId, "") Then
-                            pmsCloseProcess(ProcId)
                             If Not IsNothing(rsta) AndAlso rsta.State = 1 Then rsta.Close()
                             If Not IsNothing(rstemp) AndAlso rstemp.State = 1 Then rstemp.Close()
                             con.Close()

@@ -155,7 +155,6 @@ Partial Public Class ReportEssNet
                                             , msg1)
                     Else
                         If pmsProcessStatus(eq, "") = True Then
-                            pmsCloseProcess(eq)
                             p_cn.Close()
                             Exit Sub
 

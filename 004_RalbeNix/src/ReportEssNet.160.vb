@@ -96,7 +96,6 @@ Partial Public Class ReportEssNet
                         If pmsProcessStatus(loopid, "") = True Then
                             rs_Report.Close()
                             dbConn16.Close()
-                            pmsCloseProcess(loopid)
                             Exit Sub
                         End If
                     End If

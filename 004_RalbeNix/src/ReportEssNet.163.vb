@@ -167,7 +167,6 @@ Partial Public Class ReportEssNet
                 Else
                     procStatus = pmsProcessStatus(mih, "")
                     If procStatus = True Then
-                        Call pmsCloseProcess(mih)
                         If rsSale.State = 1 Then rsSale.Close()
                         If rsdistrict.State = 1 Then rsdistrict.Close()
                         cn.Close()

@@ -178,7 +178,6 @@ Partial Public Class ReportEssNet
                 s = pmsSetProcess("Please Wait !!! Preparing Report.....", V_Name)
             Else
                 If pmsProcessStatus(s, "") = True Then
-                    Call pmsCloseProcess(s)
                     If RSet1.State = ObjectStateEnum.adStateOpen Then RSet1.Close()
                     If RSet.State = ObjectStateEnum.adStateOpen Then RSet.Close()
                     MyConn.Close()

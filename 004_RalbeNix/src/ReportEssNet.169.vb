@@ -225,7 +225,7 @@ Partial Public Class ReportEssNet
                 m = rnd
                 Maxnumber = rnd
                 key = " Price List Latest From : " + Format(cdt1, "dd/MM/yy") + " To " + Format(cdt2, "dd/MM/yy")
-                If Val(Maxnumber) = 1 Then flagorder = pmsSetprocess("Please Wait !!! Preparing Report.....", key) Else If pmsProcessstatus(flagorder, "") = True Then conmain.Close() : pmsCloseProcess(flagorder) : Exit Sub
+                If Val(Maxnumber) = 1 Then flagorder = pmsSetprocess("Please Wait !!! Preparing Report.....", key) Else If pmsProcessstatus(flagorder, "") = True Then conmain.Close() : Exit Sub
                 filt = "Gathering Information....."
 
                 If stype = 1 Then

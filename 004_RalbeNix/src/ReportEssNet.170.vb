@@ -300,7 +300,6 @@ Partial Public Class ReportEssNet
 						If Not IsNothing(p6) AndAlso p6.State = 1 Then p6.Close()
 						If Not IsNothing(p1) AndAlso p1.State = 1 Then p1.Close()
 						mcn.Close()
-						pmsCloseProcess(ws)
 						Exit Sub
 					End If
 				End If

@@ -129,7 +129,6 @@ Partial Public Class ReportEssNet
                         tbl = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", FILENAME)
                     Else
                         If SK_ModGlobal.pmsProcessStatus(tbl, "") Then
-                            Call pmsCloseProcess(tbl)
                             If rstmax.State = 1 Then rstmax.Close()
                             If rstnetamt.State = 1 Then rstnetamt.Close()
                             cnnstr.Close()

@@ -257,7 +257,6 @@ Partial Public Class ReportEssNet
                             rs1.Close()
                             rs1 = Nothing
                             cnn.Close()
-                            pmsCloseProcess(ProcId)
                             Exit Sub
                         End If
                     End If

@@ -78,7 +78,6 @@ Partial Public Class ReportEssNet
                 If pmsProcessStatus(process) Then
                     If rsTemp.State = 1 Then rsTemp.Close()
                     cn.Close()
-                    Call pmsCloseProcess(process)
                     Exit Sub
                 End If
             End If

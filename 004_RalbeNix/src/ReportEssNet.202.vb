@@ -134,7 +134,6 @@ Partial Public Class ReportEssNet
 				' A true status closes the progress, the recordset and the connection and returns
 				' at once, so the log entry after the loop does not run.
 				If pmsProcessStatus(ProcSegmentCntId, "") Then
-					pmsCloseProcess(ProcSegmentCntId)
 					rsComDetail.Close()
 					mConnection.Close()
 					Exit Sub

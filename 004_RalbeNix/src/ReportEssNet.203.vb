@@ -120,7 +120,6 @@ Partial Public Class ReportEssNet
                 ' then not written.
                 If pmsProcessStatus(j, "") = True Then
                     If rs.State = 1 Then rs.Close()
-                    pmsCloseProcess(j)
                     conn.Close()
                     Exit Sub
                 End If

@@ -157,7 +157,6 @@ Partial Public Class ReportEssNet
                 tProcess_Id = pmsSetProcess("Please Wait !!! Preparing Report.....", mtitle)
             Else
                 If pmsProcessStatus(tProcess_Id, "") Then
-                    pmsCloseProcess(tProcess_Id)
                     If MR.State = 1 Then MR.Close()
                     mCn.Close()
                     Exit Sub

@@ -161,7 +161,6 @@ Partial Public Class ReportEssNet
 				Progress = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", p1)
 			Else
 				If SK_ModGlobal.pmsProcessStatus(Progress, "") = True Then
-					SK_ModGlobal.pmsCloseProcess(Progress)
 					COM4.Close()
 					a1.Close()
 					Exit Sub

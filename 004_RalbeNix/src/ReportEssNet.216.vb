@@ -221,7 +221,6 @@ Partial Public Class ReportEssNet
                         Else
                             If pmsProcessStatus(ProcessId, "") = True Then
                                 If rsp.State = 1 Then rsp.Close()
-                                Call pmsCloseProcess(ProcessId)
                                 Call cn.Close()
                                 Exit Sub
                             End If

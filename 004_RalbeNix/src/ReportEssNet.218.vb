@@ -285,7 +285,6 @@ Partial Public Class ReportEssNet
                         rsStockO.Close()
                         rsStock.Close()
                         spCnn.Close()
-                        Call pmsCloseProcess(bt)
                         Exit Sub
                     End If
                 End If

@@ -179,7 +179,6 @@ Partial Public Class ReportEssNet
                     If pmsUseFastMode = True Then
                         myform.mshflexgrid1.Redraw = True
                     End If
-                    pmsCloseProcess(pproc)
                     myco.close()
                     Exit Function
                 End If

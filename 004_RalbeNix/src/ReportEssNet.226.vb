@@ -147,7 +147,6 @@ Partial Public Class ReportEssNet
                     If pmsProcessStatus(R, "") = True Then
                         If MyRs0.State = 1 Then MyRs0.Close()
                         FSDN.Close()
-                        Call pmsCloseProcess(R)
                         Exit Sub
                     End If
                 End If

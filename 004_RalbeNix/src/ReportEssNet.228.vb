@@ -105,7 +105,6 @@ Partial Public Class ReportEssNet
                 If pmsProcessStatus(ii, "") Then
                     If rs.State = ObjectStateEnum.adStateOpen Then rs.Close()
                     If rs9.State = ObjectStateEnum.adStateOpen Then rs9.Close()
-                    Call pmsCloseProcess(ii)
                     mycon.Close()
                     Exit Sub
                 End If

@@ -245,7 +245,6 @@ Partial Public Class ReportEssNet
                     Pstatus = pmsSetProcess("Please Wait !!! Preparing Report.....", RptHeadText)
                 Else
                     If pmsProcessStatus(Pstatus, RptHeadText) = True Then
-                        pmsCloseProcess(Pstatus)
                         Rs1.Close()
                         connection.Close()
                         Exit Sub

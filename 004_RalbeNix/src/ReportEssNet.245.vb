@@ -352,7 +352,6 @@ Partial Public Class ReportEssNet
                             If pmsUseFastMode = True Then
                                 myform.MSHFlexGrid1.Redraw = True
                             End If
-                            pmsCloseProcess(prgbar2)
                             myconn.Close()
                             Exit Sub
                         End If

@@ -460,7 +460,6 @@ Partial Public Class ReportEssNet
                         If pmsProcessStatus(SK_Prcs, "") = True Then
                             SK_rssignapp.Close()
                             cnn.Close()
-                            pmsCloseProcess(SK_Prcs)
                             Exit Sub
                         End If
                     End If

@@ -422,7 +422,6 @@ Partial Public Class ReportEssNet
                     Else
                         If SK_ModGlobal.pmsProcessStatus(rv, "") Then
                             tmprs.Close()
-                            SK_ModGlobal.pmsCloseProcess(rv)
                             cn.Close()
                             Exit Sub
                         End If

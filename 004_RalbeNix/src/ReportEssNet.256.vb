@@ -160,7 +160,6 @@ Partial Public Class ReportEssNet
                     ProcessTitle = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", ProcMsg)
                 Else
                     If SK_ModGlobal.pmsProcessStatus(ProcessTitle, "") Then
-                        SK_ModGlobal.pmsCloseProcess(ProcessTitle)
                         p_Rs.Close()
                         cn.Close()
                         Exit Sub

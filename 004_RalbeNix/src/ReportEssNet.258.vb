@@ -100,7 +100,6 @@ Partial Public Class ReportEssNet
                         Help = pmsSetProcess("Please Wait !!! Preparing Report.....", Str1)
                     Else
                         If pmsProcessStatus(Help, "") Then
-                            pmsCloseProcess(Help)
                             rsCheck.Close()
                             adoconst.Close()
                             Exit Sub

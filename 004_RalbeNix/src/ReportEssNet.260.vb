@@ -160,7 +160,6 @@ Partial Public Class ReportEssNet
                             vProcess = pmsSetProcess("Please Wait !!! Preparing Report.....", Title1)
                         Else
                             If pmsProcessStatus(vProcess, Title1) Then
-                                pmsCloseProcess(vProcess)
                                 If rs_Report.State = 1 Then rs_Report.Close()
                                 rs_Report = Nothing
                                 objConnNet4.Close()

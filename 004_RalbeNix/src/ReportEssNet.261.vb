@@ -213,7 +213,6 @@ Partial Public Class ReportEssNet
                         pbarindex = pmsSetProcess("Please Wait !!! Preparing Report.....", FOOTER4)
                     Else
                         If pmsProcessStatus(pbarindex, FOOTER4) = True Then
-                            pmsCloseProcess(pbarindex)
                             If Not IsNothing(RS0) AndAlso RS0.State = 1 Then RS0.Close()
                             If Not IsNothing(RS01) AndAlso RS01.State = 1 Then RS01.Close()
                             conn.Close()

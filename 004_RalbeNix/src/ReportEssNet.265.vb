@@ -197,7 +197,6 @@ Partial Public Class ReportEssNet
                         If rs1.State = ADODB.ObjectStateEnum.adStateOpen Then rs1.Close()
                         If rs4.State = ADODB.ObjectStateEnum.adStateOpen Then rs4.Close()
                         Mycon.Close()
-                        pmsCloseProcess(processcnt)
                         Exit Sub
                     End If
                 End If

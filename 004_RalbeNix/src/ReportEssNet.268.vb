@@ -346,7 +346,6 @@ Partial Public Class ReportEssNet
                 g = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", tomtitle)
             Else
                 If SK_ModGlobal.pmsProcessStatus(g, "") = True Then
-                    SK_ModGlobal.pmsCloseProcess(g)
                     If IsNothing(rs1) = False AndAlso rs1.State = 1 Then rs1.Close()
                     If IsNothing(rs2) = False AndAlso rs2.State = 1 Then rs2.Close()
                     If IsNothing(rsparty) = False AndAlso rsparty.State = 1 Then rsparty.Close()

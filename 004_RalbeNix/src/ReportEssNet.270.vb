@@ -101,7 +101,6 @@ Partial Public Class ReportEssNet
 					Else
 						err = pmsProcessStatus(proc, "")
 						If err = True Then
-							pmsCloseProcess(proc)
 							dr1.Close()
 							dr2.Close()
 							pmsDatabase.Close()

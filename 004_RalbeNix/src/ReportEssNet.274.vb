@@ -93,7 +93,6 @@ Partial Public Class ReportEssNet
                     pbar = pmsSetProcess("Please Wait !!! Preparing Report.....", fromtitle)
                 Else
                     If pmsProcessStatus(pbar, "") = True Then
-                        pmsCloseProcess(pbar)
                         Rs.Close()
                         If cn.State = 1 Then cn.Close()
                         Exit Sub

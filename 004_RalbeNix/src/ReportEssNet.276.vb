@@ -90,7 +90,6 @@ Partial Public Class ReportEssNet
                 If pmsProcessStatus(J, "") Then
                     If MyRs1.State = ObjectStateEnum.adStateOpen Then MyRs1.Close()
                     MyRs1 = Nothing
-                    pmsCloseProcess(J)
                     MyCn.Close()
                     Exit Sub
                 End If

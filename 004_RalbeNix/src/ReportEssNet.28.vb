@@ -363,7 +363,6 @@ Partial Public Class ReportEssNet
                 ' A True status ends the report at once, so only the rows built so far remain in
                 ' the grid.
                 If SK_ModGlobal.pmsProcessStatus(vprocessid, "") = True Then
-                    SK_ModGlobal.pmsCloseProcess(vprocessid)
                     If cn.State = 1 Then cn.Close()
                     Exit Sub
                 End If

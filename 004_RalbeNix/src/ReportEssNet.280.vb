@@ -149,7 +149,6 @@ Partial Public Class ReportEssNet
                             If pmsProcessStatus(uoption, "") Then
                                 rs.Close()
                                 k.Close()
-                                Call pmsCloseProcess(uoption)
                                 Exit Function
                             End If
                         End If

@@ -355,7 +355,6 @@ Partial Public Class ReportEssNet
                         If Val(y) = 1 Then
                             ws = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", ts)
                         ElseIf SK_ModGlobal.pmsProcessStatus(ws, "") Then
-                            SK_ModGlobal.pmsCloseProcess(ws)
                             If rec2.State = 1 Then rec2.Close()
                             If rec1.State = 1 Then rec1.Close()
                             If rs1.State = 1 Then rs1.Close()

@@ -177,7 +177,6 @@ Partial Public Class ReportEssNet
 						If pmsProcessStatus(m_batch, "") Then
 							cn3.Close()
 							cn.Close()
-							Call pmsCloseProcess(m_batch)
 							Exit Function
 						End If
 					End If

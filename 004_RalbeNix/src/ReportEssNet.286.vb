@@ -216,7 +216,6 @@ Partial Public Class ReportEssNet
                             If (rs2.State = ADODB.ObjectStateEnum.adStateOpen) Then rs2.Close()
                             If (rs3.State = ADODB.ObjectStateEnum.adStateOpen) Then rs3.Close()
                             cn.Close()
-                            pmsCloseProcess(ExC)
                             Exit Function
                         End If
                     End If

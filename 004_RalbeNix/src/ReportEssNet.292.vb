@@ -219,7 +219,6 @@ Partial Public Class ReportEssNet
                 procid = pmsSetProcess("Please Wait !!! Preparing Report.....", pnam)
             Else
                 If pmsProcessStatus(procid, "") Then
-                    pmsCloseProcess(procid)
                     rs.Close()
                     rssale.Close()
                     rstrout.Close()

@@ -317,7 +317,6 @@ Partial Public Class ReportEssNet
             MsgBox("No Transaction Found!!, Exiting")
         Else
             If pmsProcessStatus(m_Perd, "") Then
-                pmsCloseProcess(m_Perd)
                 oconn.Close()
                 Exit Function
             End If

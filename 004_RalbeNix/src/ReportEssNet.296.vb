@@ -200,7 +200,6 @@ Partial Public Class ReportEssNet
                     If SK_ModGlobal.pmsProcessStatus(p, "") = True Then
                         If RsProd.State = 1 Then RsProd.Close()
                         If CN1.State = 1 Then CN1.Close()
-                        SK_ModGlobal.pmsCloseProcess(p)
                         Exit Sub
                     End If
                 End If

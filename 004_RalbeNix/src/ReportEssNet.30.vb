@@ -297,7 +297,6 @@ Partial Public Class ReportEssNet
             If Val(progVal) = 1 Then
                 procId = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", progTitle)
             ElseIf SK_ModGlobal.pmsProcessStatus(procId, "") Then
-                SK_ModGlobal.pmsCloseProcess(procId)
                 If myconn.State = 1 Then myconn.Close()
                 Exit Sub
             End If
