@@ -183,7 +183,7 @@ Partial Public Class ReportEssNet
         ' Party codes are rebuilt as a plain numeric list before going into the IN clause. If none
         ' parse, the sub ends here with only the headings in the grid.
         Dim partyCodes As String = AgeOutPartyCodeList(P_TPROD1)
-        If partyCodes = "" Then Exit Sub
+        If partyCodes = "" Then GoTo AgeOutDone
         ' Parties come out in PNAME order. The LEFT JOIN keeps parties that have no matching
         ' district row.
         TEMP = "SELECT PARTY.*,DISTRICT.districtname FROM (PARTY LEFT JOIN district ON district.districtno=party.partydistrict) WHERE PARTY.PCODE IN (" & partyCodes & ") ORDER BY PNAME "
@@ -191,7 +191,7 @@ Partial Public Class ReportEssNet
         rst2 = Nothing
         rst2 = New ADODB.Recordset
         rst2.Open(TEMP, cn, ADODB.CursorTypeEnum.adOpenStatic)
-        If rst2.RecordCount = 0 Then Exit Sub
+        If rst2.RecordCount = 0 Then GoTo AgeOutDone
 
         J = 6
         TMPOPBALA = 0.0
@@ -210,7 +210,7 @@ Partial Public Class ReportEssNet
                 If Val(recno) = 1 Then
                     tobedel = pmsSetProcess("Please Wait !!! Preparing Report.....", star) '30112011
                 Else
-                    If pmsProcessStatus(tobedel, "") = True Then Exit Sub
+                    If pmsProcessStatus(tobedel, "") = True Then GoTo AgeOutDone
                 End If
                 TXTCLN = "Gathering Information....."
             End If
@@ -278,14 +278,14 @@ Partial Public Class ReportEssNet
             ' with paid < dramount come here and are shown positive; lines with paid < cramount go
             ' to rstmoneyco and are shown negative.
             TEMP = "select MJOURNALdetail.*, MJOURNAL.mop, MJOURNAL.cleardate FROM MJOURNALdetail LEFT JOIN MJOURNAL ON MJOURNAL.mno=MJOURNALdetail.mno where (paid < dramount) and pcode = " & LTrim(Str(mycode)) & " "
-            If C_TYPE = 1 Then TEMP = TEMP & " UNION SELECT MJOURNALdetail.*, MJOURNAL.mop, MJOURNAL.cleardate FROM MJOURNALdetail LEFT JOIN MJOURNAL ON MJOURNAL.mno=MJOURNALdetail.mno WHERE mop<>'C' AND (cleardate is NULL OR paid < DRamount) and pcode = " & LTrim(Str(mycode)) & " "
+            If C_TYPE = 1 Then TEMP = TEMP & " UNION SELECT MJOURNALdetail.*, MJOURNAL.mop, MJOURNAL.cleardate FROM MJOURNALdetail LEFT JOIN MJOURNAL ON MJOURNAL.mno=MJOURNALdetail.mno WHERE mop<>'C' AND (cleardate is NULL OR paid < DRamount) and DRamount > 0 and pcode = " & LTrim(Str(mycode)) & " "
 
             rstmjour = Nothing
             rstmjour = New ADODB.Recordset
             rstmjour.Open(TEMP & "order by MJOURNALDETAIL.[mdate],MJOURNALDETAIL.mno", cn, ADODB.CursorTypeEnum.adOpenStatic)
 
             TEMP = "select MJOURNALdetail.*, MJOURNAL.mop, MJOURNAL.cleardate FROM MJOURNALdetail LEFT JOIN MJOURNAL ON MJOURNAL.mno=MJOURNALdetail.mno where (paid < cramount) and pcode = " & LTrim(Str(mycode)) & " "
-            If C_TYPE = 1 Then TEMP = TEMP & " UNION SELECT MJOURNALdetail.*, MJOURNAL.mop, MJOURNAL.cleardate FROM MJOURNALdetail LEFT JOIN MJOURNAL ON MJOURNAL.mno=MJOURNALdetail.mno WHERE mop<>'C' AND (cleardate is NULL OR paid < CRamount) and pcode = " & LTrim(Str(mycode)) & " "
+            If C_TYPE = 1 Then TEMP = TEMP & " UNION SELECT MJOURNALdetail.*, MJOURNAL.mop, MJOURNAL.cleardate FROM MJOURNALdetail LEFT JOIN MJOURNAL ON MJOURNAL.mno=MJOURNALdetail.mno WHERE mop<>'C' AND (cleardate is NULL OR paid < CRamount) and CRamount > 0 and pcode = " & LTrim(Str(mycode)) & " "
             rstmoneyco = Nothing
             rstmoneyco = New ADODB.Recordset
             rstmoneyco.Open(TEMP & " order by MJOURNALDETAIL.[mdate],MJOURNALDETAIL.mno", cn, ADODB.CursorTypeEnum.adOpenStatic)
@@ -336,7 +336,7 @@ Partial Public Class ReportEssNet
             ' and the loop is skipped. The later loops use the same guard.
             If rstopdr.RecordCount > 0 Then rstopdr.MoveFirst()
             Do While Not rstopdr.EOF
-                If pmsProcessStatus(tobedel, star) = True Then Exit Sub
+                If pmsProcessStatus(tobedel, star) = True Then GoTo AgeOutDone
                 Ix = 0
                 myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
                 ' A narration whose first non-blank character is @ swaps the two text columns. The
@@ -402,7 +402,7 @@ Partial Public Class ReportEssNet
             End If
             If rst1n.RecordCount > 0 Then rst1n.MoveFirst()
             Do While Not rst1n.EOF
-                If pmsProcessStatus(tobedel, star) = True Then Exit Sub
+                If pmsProcessStatus(tobedel, star) = True Then GoTo AgeOutDone
                 Ixc = 0
                 myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
 
@@ -465,7 +465,7 @@ Partial Public Class ReportEssNet
             Do While Not E_date > cdt2
                 If rst4.RecordCount > 0 Then rst4.MoveFirst()
                 Do While Not rst4.EOF
-                    If pmsProcessStatus(tobedel, star) = True Then Exit Sub
+                    If pmsProcessStatus(tobedel, star) = True Then GoTo AgeOutDone
                     If rst4.Fields("invdate").Value = E_date Then
                         myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
                         myform.MSHFlexGrid1.set_TextMatrix(I, 1, salewrd & "-" & LTrim(rst4.Fields("invno").Value))
@@ -524,7 +524,7 @@ Partial Public Class ReportEssNet
                 Loop
                 If rst3.RecordCount > 0 Then rst3.MoveFirst()
                 Do While Not rst3.EOF
-                    If pmsProcessStatus(tobedel, star) = True Then Exit Sub
+                    If pmsProcessStatus(tobedel, star) = True Then GoTo AgeOutDone
                     If rst3.Fields("invdate").Value = E_date Then
                         myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
                         ' The transfer prefix is read from rs2 each time a transfer row is
@@ -563,7 +563,7 @@ Partial Public Class ReportEssNet
                 Loop
                 If rst2non.RecordCount > 0 Then rst2non.MoveFirst()
                 Do While Not rst2non.EOF
-                    If pmsProcessStatus(tobedel, star) = True Then Exit Sub
+                    If pmsProcessStatus(tobedel, star) = True Then GoTo AgeOutDone
                     If rst2non.Fields("creditdate").Value = E_date Then
                         myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
                         ' Str gives positive credit numbers a leading blank, which the trims
@@ -600,7 +600,7 @@ Partial Public Class ReportEssNet
                 Loop
                 If rst1m.RecordCount > 0 Then rst1m.MoveFirst()
                 Do While Not rst1m.EOF
-                    If pmsProcessStatus(tobedel, star) = True Then Exit Sub
+                    If pmsProcessStatus(tobedel, star) = True Then GoTo AgeOutDone
                     If rst1m.Fields("mdate").Value = E_date Then
                         If rst1m.Fields("pcode").Value = mycode Then
                             myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
@@ -648,7 +648,7 @@ Partial Public Class ReportEssNet
                 Dim dadjnet As Double
                 If rstjourdr.RecordCount > 0 Then rstjourdr.MoveFirst()
                 Do While Not rstjourdr.EOF
-                    If pmsProcessStatus(tobedel, star) = True Then Exit Sub
+                    If pmsProcessStatus(tobedel, star) = True Then GoTo AgeOutDone
                     jdate = rstjourdr.Fields("mdate").Value
                     If rstjourdr.Fields("mdate").Value = E_date Then
                         If rstjourdr.Fields("pcode").Value = mycode Then
@@ -706,7 +706,7 @@ Partial Public Class ReportEssNet
                 totd1 = 0.0
                 If rstjournal.RecordCount > 0 Then rstjournal.MoveFirst()
                 Do While Not rstjournal.EOF
-                    If pmsProcessStatus(tobedel, star) = True Then Exit Sub
+                    If pmsProcessStatus(tobedel, star) = True Then GoTo AgeOutDone
                     jdate = rstjournal.Fields("mdate").Value
                     If rstjournal.Fields("mdate").Value = E_date Then
                         If rstjournal.Fields("pcode").Value = mycode Then
@@ -753,7 +753,7 @@ Partial Public Class ReportEssNet
                 totd1 = 0.0
                 If rstmjour.RecordCount > 0 Then rstmjour.MoveFirst()
                 Do While Not rstmjour.EOF
-                    If pmsProcessStatus(tobedel, star) = True Then Exit Sub
+                    If pmsProcessStatus(tobedel, star) = True Then GoTo AgeOutDone
                     jdate = rstmjour.Fields("mdate").Value
                     If rstmjour.Fields("mdate").Value = E_date Then
                         If rstmjour.Fields("pcode").Value = mycode Then
@@ -802,7 +802,7 @@ Partial Public Class ReportEssNet
                 totd1 = 0.0
                 If rstmoneyco.RecordCount > 0 Then rstmoneyco.MoveFirst()
                 Do While Not rstmoneyco.EOF
-                    If pmsProcessStatus(tobedel, star) = True Then Exit Sub
+                    If pmsProcessStatus(tobedel, star) = True Then GoTo AgeOutDone
                     jdate = rstmoneyco.Fields("mdate").Value
                     If rstmoneyco.Fields("mdate").Value = E_date Then
                         If rstmoneyco.Fields("pcode").Value = mycode Then
@@ -932,6 +932,7 @@ Partial Public Class ReportEssNet
         myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows - 4
         I = I - 4
         pmsCloseProcess(tobedel)
+AgeOutDone:
         cn.Close()
         rst1 = Nothing
         rst1m = Nothing
