@@ -17,6 +17,10 @@ Partial Public Class ReportEssNet
         Dim cnt As New ADODB.Connection
 
         cnt.Open(constring)
+        If cnt.State <> ObjectStateEnum.adStateOpen Then
+            MsgBox("Unable to open the database connection.")
+            Exit Function
+        End If
         myform.mshflexgrid1.rows = 0
         myform.mshflexgrid1.set_cols(0)
         myform.Label3.Text = ""
@@ -32,8 +36,8 @@ Partial Public Class ReportEssNet
         Dim ii As Integer
 
 
-        Dim rfdt1 As DateTime
-        Dim rfdt2 As DateTime
+        Dim rfdt1 As String
+        Dim rfdt2 As String
         Dim yrfromdt As DateTime
         cdt1 = cddt1
         cdt2 = cddt2
@@ -43,6 +47,11 @@ Partial Public Class ReportEssNet
             Dim rs As New ADODB.Recordset
             qrystring = "SELECT yearfrom, yearto,prefix From company"
             rs.Open(qrystring, cnt, CursorTypeEnum.adOpenStatic)
+            If rs.State <> ObjectStateEnum.adStateOpen Then
+                MsgBox("Unable to read the company year.")
+                cnt.Close()
+                Exit Function
+            End If
             ' A non-date or a bare midnight value counts as unset, and the company's financial
             ' year is used instead.
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
@@ -62,17 +71,19 @@ Partial Public Class ReportEssNet
 
             ' A return of 5 ends the run without a report.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                cnt.Close()
                 Exit Function
             End If
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    cnt.Close()
                     Exit Function
                 End If
             End If
         End If
 
-        ' The time part is dropped, so both bounds are whole days.
+        ' Kept as month-first text, as the workers' p_Dt1 and p_Dt2 and the history row take it.
         rfdt1 = Format(cdt1, "MM/dd/yyyy")
         rfdt2 = Format(cdt2, "MM/dd/yyyy")
 
@@ -89,10 +100,12 @@ Partial Public Class ReportEssNet
 
         Sk_LoadCusparty(qrystring, 0, "PARTY NAME,PARTY PCODE", "3000,2000", "1,1", 1, cnt, False, "", "EFFECTED BY CLEAR DATE", cscdds, 1, "SELECT TYPE", "3000", "1", 1, cnt, "", False, "", "", "", False, Nothing, "", False, "", "", "", False, Nothing, "", False, False, False, False, False, False, False, True, frmcap, "", "", False)
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            cnt.Close()
         Else
             cuschecked = 0
             ' A single row means the grid holds only its header and lists no parties.
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                cnt.Close()
                 Exit Function
             End If
             ' Column 1 equal to 1 marks a ticked row, and column 3 values are joined with commas,
@@ -137,6 +150,7 @@ Partial Public Class ReportEssNet
             SK_FrmCusparty.Close()
 
             If selectedcust = "" Then
+                cnt.Close()
                 Exit Function
             End If
 
