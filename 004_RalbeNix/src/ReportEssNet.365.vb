@@ -60,10 +60,10 @@ Partial Public Class ReportEssNet
             End If
             ra.Close()
 
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then csT_CON.Close() : Exit Function
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then   'this is for blank date
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then csT_CON.Close() : Exit Function
             End If
         End If
 
@@ -83,13 +83,14 @@ Partial Public Class ReportEssNet
 
         Sk_LoadCusparty(tmp_query, 0, tmp_FieldString, tmp_FieldSize1, tmp_FieldJust1, 1, csT_CON, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, tmp_Caption1, "", "", False)
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            csT_CON.Close()
             Exit Function
         Else
             Dim int_total As Integer
             Dim int_counter As Integer
             int_counter = 0
             ' A single row is the header only, so there is nothing to pick.
-            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then csT_CON.Close() : Exit Function
 
             ' Rows flagged 1 in column 1 add their column 3 value to a comma list, so two ticked
             ' rows holding 4 and 7 give "4,7".
