@@ -172,6 +172,8 @@ Partial Public Class ReportEssNet
                     pmProcessStatus = SM.pmsSetProcess("Please Wait !!! Preparing Report ....", lblPro)
                 ElseIf SM.pmsProcessStatus(pmProcessStatus, "") Then
                     If pmsUseFastMode Then myform.MSHFlexGrid1.Redraw = True
+                    CloseAgeOutRs(rs7) : CloseAgeOutRs(rs10)
+                    conpms.Close()
                     Exit Sub
                 End If
                 lblInfo = "Gathering Information..."
@@ -213,6 +215,7 @@ Partial Public Class ReportEssNet
                 dsql = "select sale.* from sale where paid < gross And (Sale.Cancel Is Null Or Sale.Cancel <> 'Y') and pcode = " + LTrim(Str(cnt)) + " order by [invdate],autoinc"
                 ' Cancelled sales, marked Cancel = 'Y', are left out; a null Cancel counts as
                 ' live.
+                CloseAgeOutRs(rs1)
                 rs1 = Nothing : rs1 = New ADODB.Recordset : rs1.Open(dsql, conpms, ADODB.CursorTypeEnum.adOpenStatic)
                 If rs1.RecordCount > 0 Then
                     m_opening = m_opening + 1
@@ -710,6 +713,7 @@ Partial Public Class ReportEssNet
                     row = row + 2
                     lpRow = row
                 End If
+                CloseAgeOutRs(rs1) : CloseAgeOutRs(rs2) : CloseAgeOutRs(rs3) : CloseAgeOutRs(rs4) : CloseAgeOutRs(rs5) : CloseAgeOutRs(rs6) : CloseAgeOutRs(rs8) : CloseAgeOutRs(rs9)
                 rs.MoveNext()
             End While
             If Not IsNothing(rs) Then
