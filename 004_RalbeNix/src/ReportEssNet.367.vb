@@ -73,6 +73,7 @@ Partial Public Class ReportEssNet
             rs213.Close()
             ' A dialog result of 5 ends the function with no report and no stack entry.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                con.Close()
                 Exit Function
             End If
         Else
@@ -80,6 +81,7 @@ Partial Public Class ReportEssNet
 
                 If Sk_CallDateDialog(constring, 0) = 5 Then
 
+                    con.Close()
                     Exit Function
                 End If
 
@@ -98,6 +100,7 @@ Partial Public Class ReportEssNet
         ' A ticked reject box means the company popup was cancelled.
         If SK_FrmCusparty.cbCheckReject.Checked = False Then
         Else
+            con.Close()
             Exit Function
         End If
         ' Only one company is kept: if several rows are ticked, column 3 of the last ticked row
@@ -116,6 +119,7 @@ Partial Public Class ReportEssNet
 
         If kk = "" Then
             MsgBox("Please Select Company First !!!! ",, Nothing)
+            con.Close()
             Exit Function
         End If
         ' The selection is read before closing because the same popup form is reused for the
@@ -128,10 +132,12 @@ Partial Public Class ReportEssNet
         Call Sk_LoadCusparty(ReportType, 1, "Select Type", "1500", 1, 1, con, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, PopupHead, "", "", False)
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            con.Close()
             Exit Function
         Else
             ' One row means only the header row and nothing to choose from.
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                con.Close()
                 Exit Function
             End If
         End If
