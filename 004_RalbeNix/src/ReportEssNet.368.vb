@@ -141,6 +141,7 @@ Partial Public Class ReportEssNet
         If Dt2.RecordCount > 0 Then Dt2.MoveFirst()
         Do While Not Dt2.EOF
             PrdCode = (Dt2.Fields("pno1").Value)
+            If Dt9.State = ADODB.ObjectStateEnum.adStateOpen Then Dt9.Close()
             Dt9 = Nothing
             Dt9 = New ADODB.Recordset
             Dt9.Open("select * from stock WHERE pno1=" & LTrim(RTrim(Str(PrdCode))) & " order by stock.pno2 asc", mpdbcon, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
@@ -159,6 +160,7 @@ Partial Public Class ReportEssNet
         If Dt2.RecordCount > 0 Then Dt2.MoveFirst()
         Do While Not Dt2.EOF
             PrdCode = (Dt2.Fields("pno1").Value)
+            If Dt9.State = ADODB.ObjectStateEnum.adStateOpen Then Dt9.Close()
             Dt9 = Nothing
             Dt9 = New ADODB.Recordset
             Dt9.Open("select * from stock WHERE pno1=" & LTrim(RTrim(Str(PrdCode))) & " order by stock.pno2 asc", mpdbcon, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
@@ -263,6 +265,7 @@ Partial Public Class ReportEssNet
                 processid_K = pmsSetProcess("Please Wait !!! Preparing Report.....", open_dt)
             Else
                 If pmsProcessStatus(processid_K, "") = True Then
+                    mpdbcon.Close()
                     Exit Sub
                 End If
             End If
@@ -273,6 +276,7 @@ Partial Public Class ReportEssNet
             sundry6 = 0
             sundry7 = 0
             PrdCode = Dt8.Fields("pno1").Value
+            If Dt9.State = ADODB.ObjectStateEnum.adStateOpen Then Dt9.Close()
             Dt9 = Nothing
             Dt9 = New ADODB.Recordset
 
@@ -297,10 +301,12 @@ Partial Public Class ReportEssNet
 
             'purchase
             v1 = Dt8.Fields("pno1").Value
+            If Dt5.State = ADODB.ObjectStateEnum.adStateOpen Then Dt5.Close()
             Dt5 = Nothing
             Dt5 = New ADODB.Recordset
             Dt5.Open("select sum((qtybilled*purchaserate)-discountamount) as sss211,sum(qtybilled+qtyfree+qtyrepl) as qsss211 from purchasedetail where " & "((pno1 =" & LTrim(RTrim(Str(v1))) & ")" & " and ((sno in " & "(select purchase.sno from purchase where sdate Between #" & p_Dt1 & "# And #" & p_Dt2 & "#))))", mpdbcon, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
 
+            If Dt6.State = ADODB.ObjectStateEnum.adStateOpen Then Dt6.Close()
             Dt6 = Nothing
             Dt6 = New ADODB.Recordset
             Dt6.Open("select sum((qtybilled*purchaserate)-discountamount) as sss211,sum(qtybilled+qtyfree+qtyrepl) as qsss211 from transferindetail where " & "((pno1 =" & LTrim(RTrim(Str(v1))) & ")" & " and ((sno in " & "(select transferin.sno from transferin where sdate Between #" & p_Dt1 & "# And #" & p_Dt2 & "#))))", mpdbcon, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
@@ -343,10 +349,12 @@ Partial Public Class ReportEssNet
 
             'sales
             v1 = Dt8.Fields("pno1").Value
+            If Dt1.State = ADODB.ObjectStateEnum.adStateOpen Then Dt1.Close()
             Dt1 = Nothing
             Dt1 = New ADODB.Recordset
             Dt1.Open("select sum((quantity*rate)-discount) as sss211,sum(quantity+freequantity+repqty) as qsss211 from saledetail where " & "((pno1 =" & LTrim(RTrim(Str(v1))) & ")" & " and ((invno in " & "(select sale.invno from sale where invdate Between #" & p_Dt1 & "# And #" & p_Dt2 & "#))))", mpdbcon, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
 
+            If Dt7.State = ADODB.ObjectStateEnum.adStateOpen Then Dt7.Close()
             Dt7 = Nothing
             Dt7 = New ADODB.Recordset
             Dt7.Open("select sum((quantity*rate)-discount) as sss211,sum(quantity+freequantity+repqty) as qsss211 from transferoutdetail where " & "((pno1 =" & LTrim(RTrim(Str(v1))) & ")" & " and ((invno in " & "(select transferout.invno from transferout where invdate Between #" & p_Dt1 & "# And #" & p_Dt2 & "#))))", mpdbcon, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
@@ -386,6 +394,7 @@ Partial Public Class ReportEssNet
             v15 = 0
             v16 = 0
             PrdCode = Dt8.Fields("pno1").Value
+            If Dt9.State = ADODB.ObjectStateEnum.adStateOpen Then Dt9.Close()
             Dt9 = Nothing
             Dt9 = New ADODB.Recordset
 
