@@ -60,11 +60,13 @@ Partial Public Class ReportEssNet
 
             ' A dialog result of 5 ends the report before anything is shown.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                cn.Close()
                 Exit Function
             End If
         Else
             If Not IsDate(cdt1) Or cdt1 = CDate("12:00:00 AM") Or (Not IsDate(cdt2) Or cdt2 = CDate("12:00:00 AM")) Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    cn.Close()
                     Exit Function
                 End If
             End If
@@ -93,12 +95,14 @@ Partial Public Class ReportEssNet
 
         ' A checked cbCheckReject means the user cancelled the picker.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            cn.Close()
             Exit Function
         End If
         dbtype = 0
 
         ' Rows = 1 means only the header row, so there was nothing to pick.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            cn.Close()
             Exit Function
         End If
 
@@ -143,6 +147,7 @@ Partial Public Class ReportEssNet
 
         Sk_LoadCusparty(sq, 0, fr, sCOMDIST, dicvalue, 1, cn, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, sqst, "", "", False)
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            cn.Close()
             Exit Function
         End If
         ' cb is reset so the party codes replace the district codes.
@@ -150,6 +155,7 @@ Partial Public Class ReportEssNet
         dbtype = 0
 
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            cn.Close()
             Exit Function
         End If
         For EX1 = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
@@ -177,6 +183,7 @@ Partial Public Class ReportEssNet
 
 
         If cb = "" Then
+            cn.Close()
             Exit Function
         End If
         SK_FrmCusparty.Close()
