@@ -82,6 +82,7 @@ Partial Public Class ReportEssNet
 
             ' A return of 5 from the date dialog ends the report with no output.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                con5.Close()
                 Exit Function
             End If
 
@@ -91,6 +92,7 @@ Partial Public Class ReportEssNet
             ' unset.
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    con5.Close()
                     Exit Function
                 End If
             End If
@@ -102,8 +104,8 @@ Partial Public Class ReportEssNet
 
         ' The # date literals in the queries are read month first, so the period is formatted that
         ' way whatever the user's locale.
-        t1 = Format(cdt1, "MM/dd/yyyy")
-        t2 = Format(cdt2, "MM/dd/yyyy")
+        t1 = Format(cdt1, "MM\/dd\/yyyy")
+        t2 = Format(cdt2, "MM\/dd\/yyyy")
 
         cddt1 = cdt1
         cddt2 = cdt2
@@ -152,6 +154,7 @@ Partial Public Class ReportEssNet
         Call Sk_LoadCusparty(oq, 1, qr, cn4, col10, 2, con5, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select The Range", "", "", False)
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            con5.Close()
             Exit Function
         Else
             If SK_FrmCusparty.MSHFlexGrid1.TextMatrix(2, 1) = 1 Then
@@ -177,12 +180,14 @@ Partial Public Class ReportEssNet
                 Call Sk_LoadCusparty(st, 0, qr, cn4, col10, 1, con5, 0, "", "", cn3, 0, qr1, cn4, col10, 1, con5, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, ts, "", "", False)
 
                 If SK_FrmCusparty.cbCheckReject.Checked = True Then
+                    con5.Close()
                     Exit Function
                 End If
 
                 ' A party grid with only its header row means the dialog returned no data.
                 If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
                     MsgBox("User has aborted report preparation!", MsgBoxStyle.Information, "Report Cancel")
+                    con5.Close()
                     Exit Function
                 End If
 
@@ -196,6 +201,7 @@ Partial Public Class ReportEssNet
                 cc = 0
 
                 If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                    con5.Close()
                     Exit Function
                 Else
                     ' Row 0 is the header. Column 1 holds the tick (1 means selected) and column 3
@@ -229,6 +235,7 @@ Partial Public Class ReportEssNet
 
 
                 If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+                    con5.Close()
                     Exit Function
                 Else
                     For i = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
@@ -295,11 +302,13 @@ Partial Public Class ReportEssNet
 
 
                 If SK_FrmCusparty.cbCheckReject.Checked = True Then
+                    con5.Close()
                     Exit Function
                 End If
 
                 If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
                     MsgBox("User has aborted report preparation!", MsgBoxStyle.Information, "Report Cancel")
+                    con5.Close()
                     Exit Function
                 End If
 
@@ -368,6 +377,7 @@ Partial Public Class ReportEssNet
 
 
                 If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                    con5.Close()
                     Exit Function
                 Else
                     For i = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
@@ -399,6 +409,7 @@ Partial Public Class ReportEssNet
 
 
                 If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+                    con5.Close()
                     Exit Function
                 Else
                     For i = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
@@ -445,6 +456,7 @@ Partial Public Class ReportEssNet
                 If rs.RecordCount > 0 Then
 
                     If SK_FrmCusparty.MSHFlexGrid3.Rows = 1 Then
+                        con5.Close()
                         Exit Function
                     Else
                         For i = 1 To SK_FrmCusparty.MSHFlexGrid3.Rows - 1
@@ -484,6 +496,7 @@ Partial Public Class ReportEssNet
             ' end if order in
             If col1 = "" Or col = "" Then
                 ' With no party or no product codes there is nothing to report.
+                con5.Close()
                 Exit Function
             End If
 
