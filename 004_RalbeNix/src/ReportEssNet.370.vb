@@ -146,6 +146,8 @@ Partial Public Class ReportEssNet
 					If Val(le) = 1 Then
 						processid = pmsSetProcess("Please Wait !!! Preparing Report.....", headercaption)
 					ElseIf pmsProcessStatus(processid, "") Then
+						If rs.State = 1 Then rs.Close()
+						cnnDataBase.Close()
 						Exit Sub
 					End If
 					mvarRecPanel = "Gathering Information....."
@@ -157,11 +159,13 @@ Partial Public Class ReportEssNet
 				' Opening-balance rows are not limited to cdt1..cdt2. Every unpaid one is listed,
 				' before any dated entry.
 				dte = "select openingbalance.* from openingbalance where paid < dramount and type = 'Distribution' and pcode = " & LTrim(Str(partyname)) & " order by date,[no1]"
+				If Not IsNothing(rs1) Then If rs1.State = 1 Then rs1.Close()
 				rs1 = Nothing
 				rs1 = New ADODB.Recordset
 				rs1.Open(dte, cnnDataBase, 3, -1)
 				If rs1.RecordCount > 0 Then srnocol = srnocol + 1 : rs1.MoveFirst()
 				dte = "select openingbalance.* from openingbalance where paid < cramount and type = 'Credit' and pcode = " & LTrim(Str(partyname)) & " order by date,no1"
+				If Not IsNothing(rs3) Then If rs3.State = 1 Then rs3.Close()
 				rs3 = Nothing
 				rs3 = New ADODB.Recordset
 				rs3.Open(dte, cnnDataBase, 3, -1)
@@ -169,6 +173,7 @@ Partial Public Class ReportEssNet
 				' A sale counts unless Cancel is 'Y'. A null Cancel is tested separately, because
 				' a comparison with NULL is never true in SQL.
 				dte = "select sale.* from sale where paid < gross And (Sale.Cancel Is Null Or Sale.Cancel <> 'Y') and pcode = " & LTrim(Str(partyname)) & " order by [invdate],autoinc"
+				If Not IsNothing(rssale) Then If rssale.State = 1 Then rssale.Close()
 				rssale = Nothing
 				rssale = New ADODB.Recordset
 				rssale.Open(dte, cnnDataBase, 3, -1)
@@ -176,27 +181,32 @@ Partial Public Class ReportEssNet
 				' Credit notes use paid <> gross, not paid < gross. A note paid beyond its gross
 				' still appears.
 				dte = "select credit.* from credit where paid <> gross and pcode = " & LTrim(Str(partyname)) & " order by [creditdate],val(creditno)"
+				If Not IsNothing(rscredit) Then If rscredit.State = 1 Then rscredit.Close()
 				rscredit = Nothing
 				rscredit = New ADODB.Recordset
 				rscredit.Open(dte, cnnDataBase, 3, -1)
 				If rscredit.RecordCount > 0 Then srnocol = srnocol + 1 : rscredit.MoveFirst()
 				dte = "select transferout.* from transferout where paid < gross and pcode = " & LTrim(Str(partyname)) & " Order by [invdate],val(invno)"
+				If Not IsNothing(rstout) Then If rstout.State = 1 Then rstout.Close()
 				rstout = Nothing
 				rstout = New ADODB.Recordset
 				rstout.Open(dte, cnnDataBase, 3, -1)
 				If rstout.RecordCount > 0 Then srnocol = srnocol + 1 : rstout.MoveFirst()
 				dte = "select moneydetail.*,money.narration from moneydetail LEFT JOIN [money] ON [money].mno=moneydetail.mno where paid < cramount and pcode = " & LTrim(Str(partyname)) & " order by moneydetail.[mdate],val(moneydetail.mno)"
+				If Not IsNothing(rsmoney) Then If rsmoney.State = 1 Then rsmoney.Close()
 				rsmoney = Nothing
 				rsmoney = New ADODB.Recordset
 				rsmoney.Open(dte, cnnDataBase, 3, -1)
 				If rsmoney.RecordCount > 0 Then srnocol = srnocol + 1 : rsmoney.MoveFirst()
 				' A journal line is open when either side, debit or credit, is not fully paid.
 				dte = "select journaldetail.*,journal.narration from journaldetail LEFT JOIN journal ON journal.mno=journaldetail.mno where (paid < dramount or paid < cramount) and pcode = " & LTrim(Str(partyname)) & " order by journaldetail.[mdate],val(journaldetail.mno)"
+				If Not IsNothing(rs2) Then If rs2.State = 1 Then rs2.Close()
 				rs2 = Nothing
 				rs2 = New ADODB.Recordset
 				rs2.Open(dte, cnnDataBase, 3, -1)
 				If rs2.RecordCount > 0 Then srnocol = srnocol + 1 : rs2.MoveFirst()
 				dte = "select mjournaldetail.* from mjournaldetail where (paid < dramount or paid < cramount) and pcode = " & LTrim(Str(partyname)) & " order by [mdate],val(mno)"
+				If Not IsNothing(rs4) Then If rs4.State = 1 Then rs4.Close()
 				rs4 = Nothing
 				rs4 = New ADODB.Recordset
 				rs4.Open(dte, cnnDataBase, 3, -1)
@@ -576,6 +586,10 @@ Partial Public Class ReportEssNet
 					If Not IsNothing(rs1) Then
 						If rs1.State = 1 Then rs1.Close()
 						rs1 = Nothing
+					End If
+					If Not IsNothing(rstout) Then
+						If rstout.State = 1 Then rstout.Close()
+						rstout = Nothing
 					End If
 					' This is the party total row, with the five per-party sums in bold under the
 					' band columns. The extra row added after it leaves a blank line between
