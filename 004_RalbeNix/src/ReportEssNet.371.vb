@@ -6,11 +6,15 @@ Partial Public Class ReportEssNet
     '############ Collection Report   (modibied CLERK_COLLECTION_11_INC_GROUP5_RPT.rdl ) ###########################
     Function IncomeReportAllHeadQtr_main(ByVal myform As Object, ByVal constring As String, ByVal UseReportDateUniv As Object, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispRecord(,) As Object, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
         ' Every statement that fails from here on is skipped and execution carries on with the
-        ' next one.
+        ' next one; only a failed connection open or company query is shown and ends the launch.
         On Error Resume Next
         Dim k As New clsPmsErrorLog
         Dim cn As New ADODB.Connection
         cn.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Function
+        End If
 
         myform.mshflexgrid1.rows = 0
         myform.mshflexgrid1.set_cols(0)
@@ -30,7 +34,13 @@ Partial Public Class ReportEssNet
             str = "SELECT yearfrom, yearto,prefix " & _
                 "From company"
 
+            Err.Clear()
             rs.Open(str, cn, 3)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                cn.Close()
+                Exit Function
+            End If
             ' The default Date value (midnight of year 1) counts as a missing date, so the company
             ' fiscal year is used instead.
             If IsDate(cdt1) = False Or cdt1 = #12:00:00 AM# Or IsDate(cdt2) = False Or cdt2 = #12:00:00 AM# Then
@@ -49,11 +59,11 @@ Partial Public Class ReportEssNet
 
             ' A dialog result of 5 ends the function without running the report or adding a
             ' history entry.
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then cn.Close() : Exit Function
 
         Else
             If IsDate(cdt1) = False Or cdt1 = #12:00:00 AM# Or IsDate(cdt2) = False Or cdt2 = #12:00:00 AM# Then
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then cn.Close() : Exit Function
             End If
         End If
 
