@@ -116,6 +116,8 @@ Partial Public Class ReportEssNet
             If Val(lngcurrentposition) = 1 Then
                 ctr = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", message)
             ElseIf SK_ModGlobal.pmsProcessStatus(ctr, "") Then
+                ag_RecDist.Close()
+                ag_cn.Close()
                 Exit Sub
             End If
             Msg = "Gathering Information....."
@@ -134,9 +136,9 @@ Partial Public Class ReportEssNet
             If ag_recmoney.RecordCount > 0 Then
                 ' temp_area = 0 means no area is open yet, so an areano of 0 is treated as no
                 ' area. The previous area's total is written before the new area header, and only
-                ' if an area was already open.
+                ' if an area was already open or an amount is still pending.
                 If temp_area = 0 Or temp_area <> ag_RecDist.Fields("areano").Value Then
-                    If temp_area > 0 Then
+                    If temp_area > 0 Or areatotamt <> 0 Then
                         myform.MSHFlexGrid1.set_TextMatrix(prow, 1, "Area Total :")
                         myform.MSHFlexGrid1.set_TextMatrix(prow, 3, Format(areatotamt, "#########0.00"))
                         areatotamt = 0
@@ -205,6 +207,7 @@ Partial Public Class ReportEssNet
                         ' the order of the comma lists in columns 7 to 9. Example: "O12,D345" with
                         ' "500.00,1200.00".
                         sSql = "select adjustvalue.* from adjustvalue where ((tono ='" & Replace(LTrim(RTrim(strmno)), "'", "''") & "' and type=11) or (fromno ='" & Replace(LTrim(RTrim(strmno)), "'", "''") & "' and type=15)) order by orderby"
+                        If Not IsNothing(ag_recadjust) AndAlso ag_recadjust.State = 1 Then ag_recadjust.Close()
                         ag_recadjust = Nothing
                         ag_recadjust = New ADODB.Recordset
                         ag_recadjust.Open(sSql, ag_cn, ADODB.CursorTypeEnum.adOpenStatic)
@@ -221,6 +224,7 @@ Partial Public Class ReportEssNet
                                     strbillno = strbillno & "O" & LTrim(RTrim(ag_recadjust.Fields("fromno").Value))
                                     strOpeningno = ag_recadjust.Fields("fromno").Value
                                     sSql = "select openingbalance.* from openingbalance where no1='" & Replace(LTrim(RTrim(strOpeningno)), "'", "''") & "' and type='Distribution'"
+                                    If Not IsNothing(ag_rectemp) AndAlso ag_rectemp.State = 1 Then ag_rectemp.Close()
                                     ag_rectemp = Nothing
                                     ag_rectemp = New ADODB.Recordset
                                     ag_rectemp.Open(sSql, ag_cn, ADODB.CursorTypeEnum.adOpenStatic)
@@ -231,6 +235,7 @@ Partial Public Class ReportEssNet
                                 ElseIf ag_recadjust.Fields("totype").Value = "Distribution" Then
                                     strbillno = strbillno & "D" & LTrim(RTrim(ag_recadjust.Fields("fromno").Value))
                                     sSql = "select sale.* from sale where sale.invno= '" & Replace(ag_recadjust.Fields("fromno").Value & "", "'", "''") & "' "
+                                    If Not IsNothing(ag_rectemp) AndAlso ag_rectemp.State = 1 Then ag_rectemp.Close()
                                     ag_rectemp = Nothing
                                     ag_rectemp = New ADODB.Recordset
                                     ag_rectemp.Open(sSql, ag_cn, ADODB.CursorTypeEnum.adOpenStatic)
@@ -252,6 +257,7 @@ Partial Public Class ReportEssNet
                                     strbillno = strbillno & "O" & LTrim(RTrim(ag_recadjust.Fields("tono").Value))
                                     strOpeningno = ag_recadjust.Fields("tono").Value
                                     sSql = "select openingbalance.* from openingbalance where no1='" & Replace(LTrim(RTrim(strOpeningno)), "'", "''") & "' and type='Distribution'"
+                                    If Not IsNothing(ag_rectemp) AndAlso ag_rectemp.State = 1 Then ag_rectemp.Close()
                                     ag_rectemp = Nothing
                                     ag_rectemp = New ADODB.Recordset
                                     ag_rectemp.Open(sSql, ag_cn, ADODB.CursorTypeEnum.adOpenStatic)
@@ -262,6 +268,7 @@ Partial Public Class ReportEssNet
                                 ElseIf ag_recadjust.Fields("totype").Value = "Distribution" Then
                                     strbillno = strbillno & "D" & LTrim(RTrim(ag_recadjust.Fields("tono").Value))
                                     sSql = "select sale.* from sale where sale.invno= '" & Replace(ag_recadjust.Fields("tono").Value & "", "'", "''") & "'"
+                                    If Not IsNothing(ag_rectemp) AndAlso ag_rectemp.State = 1 Then ag_rectemp.Close()
                                     ag_rectemp = Nothing
                                     ag_rectemp = New ADODB.Recordset
                                     ag_rectemp.Open(sSql, ag_cn, ADODB.CursorTypeEnum.adOpenStatic)
@@ -287,6 +294,7 @@ Partial Public Class ReportEssNet
                     ' The bank is the party with accounttype 17 on the same receipt number. If
                     ' several match, only the first is shown.
                     sSql = "select moneydetail.*,party.pname as pname from (moneydetail left join party on party.pcode=moneydetail.pcode) where (mno ='" & Replace(LTrim(RTrim(strmno)), "'", "''") & "' and moneydetail.pcode in (select party.pcode from party where accounttype=17))"
+                    If Not IsNothing(ag_recbank) AndAlso ag_recbank.State = 1 Then ag_recbank.Close()
                     ag_recbank = Nothing
                     ag_recbank = New ADODB.Recordset
                     ag_recbank.Open(sSql, ag_cn, ADODB.CursorTypeEnum.adOpenStatic)
