@@ -372,11 +372,11 @@ Function ProductWisePurchaseReport_Main(ByVal myform As Object, ByVal constring 
 
             ' A return of 5 ends the launch before any list is shown; the function returns Nothing
             ' and adds no stack row.
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then con.Close() : Exit Function
         Else
             If Not IsDate(cdt1) Or cdt1 = CDate("12:00:00 AM") Or Not IsDate(cdt2) Or cdt2 = CDate("12:00:00 AM") Then
 
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then con.Close() : Exit Function
             End If
         End If
 
@@ -419,6 +419,7 @@ Function ProductWisePurchaseReport_Main(ByVal myform As Object, ByVal constring 
         ' Cancelling returns Nothing without adding a stack row, so callers must treat Nothing as
         ' no report run.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            con.Close()
             Exit Function
         Else
 
@@ -1090,11 +1091,11 @@ Function ProductWisePurchaseReport_Main(ByVal myform As Object, ByVal constring 
             End With
             adouser.Close()
 
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then con.Close() : Exit Function
         Else
             If Not IsDate(cdt1) Or cdt1 = CDate("12:00:00 AM") Or Not IsDate(cdt2) Or cdt2 = CDate("12:00:00 AM") Then
 
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then con.Close() : Exit Function
             End If
         End If
         ' Month first for the # date literals in the queries below.
@@ -1164,6 +1165,8 @@ Function ProductWisePurchaseReport_Main(ByVal myform As Object, ByVal constring 
 
         ' Cancelling returns Nothing and adds no stack row.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            If rsParty.State = 1 Then rsParty.Close()
+            con.Close()
             Exit Function
         End If
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
