@@ -32,6 +32,7 @@ Partial Public Class ReportEssNet
 
         If sql1 = "" Then
             MsgBox("No Record Found ...!!!")
+            mcn1.Close()
             Exit Sub
         End If
 
@@ -140,6 +141,8 @@ Partial Public Class ReportEssNet
                                 v_ = pmsSetProcess("Please Wait !!! Preparing Report.....", sql)
                             Else
                                 If pmsProcessStatus(v_, sql) Then
+                                    rs1.Close()
+                                    mcn1.Close()
                                     Exit Sub
                                 End If
                             End If
@@ -211,7 +214,7 @@ Partial Public Class ReportEssNet
                         myform.mshflexgrid1.TextMatrix(i_, 0) = rs1.Fields("invno").Value
                         myform.mshflexgrid1.TextMatrix(i_, 1) = Format$(CDate(rs1.Fields("invdate").Value), "dd/MM/yy")
                         myform.mshflexgrid1.TextMatrix(i_, 2) = rs1.Fields("pname").Value
-                        If Not IsDBNull(rs1.Fields("city")) Then
+                        If Not IsDBNull(rs1.Fields("city").Value) Then
                             myform.mshflexgrid1.TextMatrix(i_, 3) = rs1.Fields("city").Value
                         End If
                         myform.mshflexgrid1.TextMatrix(i_, 4) = Format$(rs1.Fields("total").Value, "#######0.00")
@@ -238,6 +241,7 @@ Partial Public Class ReportEssNet
                         sno = sno + 1
                     End While
 
+                    EsPicrowset = S_WISE
                     If EsPicrowset Then
                         If sno > 1 Then
                             i_ = i_ + 1
