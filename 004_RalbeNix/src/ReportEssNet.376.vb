@@ -21,7 +21,7 @@ Partial Public Class ReportEssNet
         Dim RRDT4 As New ADODB.Recordset
         Dim alert_wind As Integer
 
-        myform.Label3.text = "Sale Report, Pack Challan Sale, Quotation Product Wise "
+        myform.Text = "Sale Report, Pack Challan Sale, Quotation Product Wise "
         myform.Label3.Font = New Font(myform.Label3.Font.name.ToString, myform.Label3.Font.size, FontStyle.Bold)
         myform.Label3.text = " Quotation Product Wise, Sale Report From : " & Format(cdt1, "dd/MM/yy") & " To " & Format(cdt2, "dd/MM/yy")
         With myform
@@ -96,7 +96,11 @@ Partial Public Class ReportEssNet
                     If Val(k1) = 1 Then
                         alert_wind = pmsSetProcess("Please Wait !!! Preparing Report.....", ShowString)
                     Else
-                        If pmsProcessStatus(alert_wind, ShowString) Then Exit Sub
+                        If pmsProcessStatus(alert_wind, ShowString) Then
+                            RRDT4.Close()
+                            Dbc.Close()
+                            Exit Sub
+                        End If
                     End If
                 End If
 
@@ -248,11 +252,10 @@ Partial Public Class ReportEssNet
                 myform.MSHFlexGrid1.set_TextMatrix(kk, 5, Format(netamt, "#######0.00"))
                 kk = kk + 1
                 myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
-
-                Call WriteUserlog(myform.Text, Mid(myform.Label3.Text, 1, 200), constring, LoginOperator)
             End If
 
         End If
+        Call WriteUserlog(myform.Text, Mid(myform.Label3.Text, 1, 200), constring, LoginOperator)
 
         If Not IsNothing(RRDT4) Then
             If RRDT4.State = 1 Then RRDT4.Close()
