@@ -45,10 +45,12 @@ Partial Public Class ReportEssNet
         ' A ticked reject box means the user cancelled. The function then returns Nothing and no
         ' history entry is added.
         If Sk_ModCusparty.SK_FrmCusparty.cbCheckReject.Checked = True Then
+            raziCon.Close()
             Exit Function
         End If
         ' A row count of 1 means only the header row exists, so there is nothing to choose from.
         If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            raziCon.Close()
             Exit Function
         End If
         ' A value of 1 in column 1 marks a ticked row, and the first ticked row of rows 1 to 3
@@ -83,14 +85,17 @@ Partial Public Class ReportEssNet
             razreqcri1 = "Select Batch Wise Report"
             Call Sk_ModCusparty.Sk_LoadCusparty(razcat, 0, razquery, razhead, razcoltyp, 1, raziCon, 0, "", "SELECTION OF BATCH WISE", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, razreqcri1, "", "", False)
             If Sk_ModCusparty.SK_FrmCusparty.cbCheckReject.Checked = True Then
+                raziCon.Close()
                 Exit Function
             End If
             If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                raziCon.Close()
                 Exit Function
             End If
 
             razstockexpcnt = 0
             If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                raziCon.Close()
                 Exit Function
             End If
             For i = 1 To Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows - 1
@@ -141,8 +146,9 @@ Partial Public Class ReportEssNet
             ' than by date. Only months with an expiry after today are offered.
             razstrhead = "Select Distinct Format(Stock.Expdate,'YYMM') As Mnth, Format(Stock.Expdate,'MMM YY') As Expmonth From Stock Where Stock.Expdate > #" & razstartdate & "#" & " Order By Format(Stock.Expdate,'YYMM')"
             razreqcri1 = "Select Invoice Type Report"
-            Call Sk_ModCusparty.Sk_LoadCusparty(razcat, 0, razquery, razhead, razcoltyp, 1, raziCon, 0, "", "", razstrhead, 0, razquery, razcat, razcoltyp, 1, raziCon, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, razreqcri1, "", "", False)
+            Call Sk_ModCusparty.Sk_LoadCusparty(razcat, 0, razquery, razhead, razcoltyp, 1, raziCon, 0, "", "", razstrhead, 0, razquery, razhead, razcoltyp, 1, raziCon, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, razreqcri1, "", "", False)
             If Sk_ModCusparty.SK_FrmCusparty.cbCheckReject.Checked = True Then
+                raziCon.Close()
                 Exit Function
             End If
 
@@ -150,6 +156,7 @@ Partial Public Class ReportEssNet
             ' tests only that grid's own ticks.
             razstockexpcnt = 0
             If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                raziCon.Close()
                 Exit Function
             End If
             For i = 1 To Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows - 1
@@ -185,6 +192,7 @@ Partial Public Class ReportEssNet
             ' racks come from column 2 of the first grid.
             razstockexpcnt = 0
             If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+                raziCon.Close()
                 Exit Function
             End If
 
@@ -218,10 +226,12 @@ Partial Public Class ReportEssNet
             razreqcri1 = "Select Product / Stock Wise Report"
             Call Sk_ModCusparty.Sk_LoadCusparty(razcat, 0, razquery, razhead, razcoltyp, 1, raziCon, 0, "", "", razstrhead, 1, razstrotherfld, razstrcolsize, razstrcoltyp, 1, raziCon, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, razreqcri1, "", "", False)
             If Sk_ModCusparty.SK_FrmCusparty.cbCheckReject.Checked = True Then
+                raziCon.Close()
                 Exit Function
             End If
             razstockexpcnt = 0
             If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                raziCon.Close()
                 Exit Function
             End If
             For i = 1 To Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows - 1
@@ -272,8 +282,8 @@ Partial Public Class ReportEssNet
         DispRecord(DispStack, 2) = constring
         DispRecord(DispStack, 3) = razpass
         DispRecord(DispStack, 4) = razpass2
-        DispRecord(DispStack, 5) = CStr(cdt1)
-        DispRecord(DispStack, 6) = CStr(cdt2)
+        DispRecord(DispStack, 5) = CStr(cddt1)
+        DispRecord(DispStack, 6) = CStr(cddt2)
         DispRecord(DispStack, 7) = CStr(razGrptype)
         DispRecord(DispStack, 8) = razstockbatch
         DispRecord(DispStack, 9) = CStr(razstockqty1)
@@ -282,7 +292,7 @@ Partial Public Class ReportEssNet
         DispRecord(DispStack, 12) = CStr(razstockrevcat)
 
 
-        Call Sk_RackStockProductList(myform, constring, razpass, razpass2, cdt1, cdt2, razGrptype, razstockbatch, razstockqty1, razstockprod, razblank, razstockrevcat, LoginOperator, RptMenuPath, RptLegend, letterformat)
+        Call Sk_RackStockProductList(myform, constring, razpass, razpass2, cddt1, cddt2, razGrptype, razstockbatch, razstockqty1, razstockprod, razblank, razstockrevcat, LoginOperator, RptMenuPath, RptLegend, letterformat)
         ' retval11 is a shared field that is cleared on every call. Key "1" holds the stack top
         ' and key "2" holds the record array.
         retval11.Clear()
