@@ -323,6 +323,8 @@ Partial Public Class ReportEssNet
                     x = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", oprgnn)
                 Else
                     If SK_ModGlobal.pmsProcessStatus(x, "") Then
+                        rs.Close()
+                        cn.Close()
                         Exit Sub
                     End If
                 End If
