@@ -23,6 +23,7 @@ Partial Public Class ReportEssNet
         Dim mcn As ADODB.Connection
         mcn = New ADODB.Connection
         mcn.Open(constring)
+        If Err.Number <> 0 Then MsgBox(Err.Description) : Exit Function
         myform.mshflexgrid1.Rows = 0
         myform.mshflexgrid1.set_cols(0)
         myform.Label3.Text = ""
@@ -53,7 +54,9 @@ Partial Public Class ReportEssNet
             Dim yrf As Date
             Dim yrc As Date
             sql1 = "SELECT yearfrom, yearto,prefix From company"
+            Err.Clear()
             mrs.Open(sql1, mcn, ADODB.CursorTypeEnum.adOpenStatic)
+            If Err.Number <> 0 Then MsgBox(Err.Description) : mcn.Close() : Exit Function
             ' A date that equals "12:00:00 AM" was never set, so the company's financial year
             ' range is used instead.
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
@@ -70,10 +73,10 @@ Partial Public Class ReportEssNet
             mrs.Close()
             ' A dialog result of 5 ends the function with no report and nothing pushed on the
             ' stack.
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then mcn.Close() : Exit Function
         Else
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then mcn.Close() : Exit Function
             End If
         End If
         Dim F As String
@@ -90,11 +93,12 @@ Partial Public Class ReportEssNet
         Dim columnAlign As String = "1,1"
         SK_LoadCusparty(sql1, False, columnTitle, columnWidth, columnAlign, 1, mcn, 1, "", "", "", False, "", "", "", False, Nothing, "", 0, "", "", "", False, Nothing, "", 0, "", "", "", False, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, headerTitle, "", "", False)
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            mcn.Close()
             Exit Function
         Else
             ' A grid holding only its header row means there are no products, so no report is
             ' built.
-            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then mcn.Close() : Exit Function
             ' Column 1 holds "1" for a ticked row, column 2 the product name and column 4 its
             ' code. The codes become a comma list.
             For p = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
