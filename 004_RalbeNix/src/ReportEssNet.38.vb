@@ -62,7 +62,7 @@ Partial Public Class ReportEssNet
         usdt1 = Format(cyrfrom, "MM/dd/yy")
 
         If cyrfrom >= cdt1 Then
-            usdt5 = Format(cdt1, "MM/dd/yy")
+            usdt5 = Format(cdt1.AddDays(-1), "MM/dd/yy")
             usdt6 = Format(cdt1, "dd/MM/yy")
         Else
             usdt5 = Format(cdt1.AddDays(-1), "MM/dd/yy")
@@ -375,8 +375,8 @@ Partial Public Class ReportEssNet
 
             rsFill = Nothing
             rsFill = New ADODB.Recordset
-            rsFill.Open(s3, mcon, CursorTypeEnum.adOpenStatic)
-            If rsFill.EOF = False Then
+            If Not IsNothing(s3) Then rsFill.Open(s3, mcon, CursorTypeEnum.adOpenStatic)
+            If rsFill.State = 1 AndAlso rsFill.EOF = False Then
                 Dim nRow As Long = 0
                 Do While rsFill.EOF = False
                     Dim dRow As DataRow = oDataSet.Tables(0).NewRow
@@ -475,7 +475,7 @@ Partial Public Class ReportEssNet
 
                     pcd = ""
 
-                    If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Exit Function
+                    If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then GoTo CancelReport
                     pcd = r_p!pcode
 
                     rcm.Filter = "PartyCode=" & pcd
@@ -619,10 +619,14 @@ Partial Public Class ReportEssNet
                                 " and orderin.pcode in (" & pcd & ") group by product.pname,product.pack1,product.pack2,product.pno1  " & _
                                 " Union All select product.pname,product.pack1,product.pack2, 0 as pp11,0 as pp22,product.pno1 as pno1 " & _
                                 "  from (saledetail left join product on product.pno1=saledetail.pno1)left join sale on sale.invno=saledetail.invno where sale.invdate between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") " & notInPno & " and sale.Pcode in (" & pcd & ") group by product.pname,product.pack1,product.pack2,product.pno1  "
-                                pq = "select pname,pack1,pack2,pno1, sum(pp11) as pp1,sum(pp22) as pp2 from (" & unq & vbCr & " UNION " & vbCr & nstlq & ") group by pname,pack1,pack2,pno1 order by pname "
+                                pq = "select pname,pack1,pack2,pno1, sum(pp11) as pp1,sum(pp22) as pp2 from (" & unq & vbCr & " UNION " & vbCr & nstlq & " and tmp5dlong1=?) group by pname,pack1,pack2,pno1 order by pname "
+                                Dim cmdOrd As New ADODB.Command
+                                cmdOrd.ActiveConnection = mcon
+                                cmdOrd.CommandText = pq
+                                cmdOrd.Parameters.Append(cmdOrd.CreateParameter("pcode", DataTypeEnum.adInteger, ParameterDirectionEnum.adParamInput, , pcd))
                                 rsOrder = Nothing
                                 rsOrder = New ADODB.Recordset
-                                rsOrder.Open(pq, mcon, CursorTypeEnum.adOpenStatic)
+                                rsOrder.Open(cmdOrd, , CursorTypeEnum.adOpenStatic)
 
                                 pq = "select product.pname,product.pack1,product.pack2,product.pno1 as pno1,last(orderindetail.rate) as ratee" & _
                                 " from (orderindetail left join product on product.pno1=OrderIndetail.pno1)left join OrderIn" & _
@@ -645,7 +649,7 @@ Partial Public Class ReportEssNet
 
                     End If
 
-                    If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Exit Function
+                    If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then GoTo CancelReport
 
                     stpk = r_s.RecordCount
                     stun = rsOrder.RecordCount
@@ -679,30 +683,30 @@ Partial Public Class ReportEssNet
                         Do While rsOrder.EOF = False
                             qtyop = 0
                             valop = 0
-                            If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Exit Function
+                            If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then GoTo CancelReport
                             If wbtch = 1 Then
-                                r_s.Filter = "Product='" & rsOrder!pname & "' and batchno='" & rsOrder!batchno & "'"
+                                r_s.Filter = "Product='" & Replace(rsOrder!pname & "", "'", "''") & "' and batchno='" & rsOrder!batchno & "'"
                                 stpk = r_s.RecordCount
                             Else
-                                r_s.Filter = "Product='" & rsOrder!pname & "'"
+                                r_s.Filter = "Product='" & Replace(rsOrder!pname & "", "'", "''") & "'"
                                 stpk = r_s.RecordCount
                             End If
                             rsSale.Filter = FilterGroupEnum.adFilterNone
 
                             If S_WISE = True Then
                                 If wbtch = 1 Then
-                                    rsSale.Filter = "pname='" & rsOrder!pname & "' and batchno='" & rsOrder!batchno & "'"
+                                    rsSale.Filter = "pname='" & Replace(rsOrder!pname & "", "'", "''") & "' and batchno='" & rsOrder!batchno & "'"
                                     stcst = rsSale.RecordCount
                                 Else
-                                    rsSale.Filter = "pname='" & rsOrder!pname & "'"
+                                    rsSale.Filter = "pname='" & Replace(rsOrder!pname & "", "'", "''") & "'"
                                     stcst = rsSale.RecordCount
                                 End If
                             Else
                                 If wbtch = 1 Then
-                                    rsSale.Filter = "pname='" & rsOrder!pname & "' and batchno='" & rsOrder!batchno & "'"
+                                    rsSale.Filter = "pname='" & Replace(rsOrder!pname & "", "'", "''") & "' and batchno='" & rsOrder!batchno & "'"
                                     stcst = rsSale.RecordCount
                                 Else
-                                    rsSale.Filter = "pname='" & rsOrder!pname & "'"
+                                    rsSale.Filter = "pname='" & Replace(rsOrder!pname & "", "'", "''") & "'"
                                     stcst = rsSale.RecordCount
                                 End If
                             End If
@@ -768,7 +772,7 @@ Partial Public Class ReportEssNet
                             Else
                                 chk3 = False
                             End If
-                            If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Exit Function
+                            If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then GoTo CancelReport
                             If cbox2 = 0 Then
                                 p_n = ""
                                 p_n = rsOrder!pp1 - qtyop
@@ -822,7 +826,7 @@ Partial Public Class ReportEssNet
                             End If
 
                             n_c = n_c + 1
-                            If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Exit Function
+                            If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then GoTo CancelReport
 
                             If wbtch = 1 Then
                                 pq = "select sum(quantity) as qty from stock where batchno='" & Replace(rsOrder!batchno & "", "'", "''") & "' and  pno1=" & rsOrder!pno1
@@ -845,6 +849,11 @@ Partial Public Class ReportEssNet
                                 ss1.Close()
                             End If
                             n_c = n_c + 1
+                            If wbtch = 1 Then
+                                rsRate.Filter = "pno1=" & rsOrder!pno1 & " and batchno='" & Replace(rsOrder!batchno & "", "'", "''") & "'"
+                            Else
+                                rsRate.Filter = "pno1=" & rsOrder!pno1
+                            End If
                             If rsRate.EOF = False Then
                                 If Not IsDBNull(rsRate!ratee) Then
                                     .MSHFlexGrid1.set_TextMatrix(rcd, n_c, Val(rsRate!ratee))
@@ -854,7 +863,7 @@ Partial Public Class ReportEssNet
                             Else
                                 .MSHFlexGrid1.set_TextMatrix(rcd, n_c, 0)
                             End If
-                            If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Exit Function
+                            If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then GoTo CancelReport
 
                             If chk1 = True And chk2 = True And chk3 = True Then
                             Else
@@ -878,7 +887,7 @@ Partial Public Class ReportEssNet
                             rsSale = Nothing
                         End If
                     End If
-                    If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Exit Function
+                    If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then GoTo CancelReport
 
                     rcm.Filter = FilterGroupEnum.adFilterNone
                     r_p.MoveNext()
@@ -961,7 +970,7 @@ Partial Public Class ReportEssNet
                         End If
                     End If
 
-                    If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Exit Function
+                    If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then GoTo CancelReport
 
                     ddg_tq = ddg_tq + dd_tq
                     dvg_tq = dvg_tq + tact_sal_tq
@@ -995,7 +1004,7 @@ Partial Public Class ReportEssNet
                 End If
             End If
 
-            If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Exit Function
+            If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then GoTo CancelReport
             .MSHFlexGrid1.Rows = .MSHFlexGrid1.Rows + 1
             rcd = rcd + 1
             n_c = 0
@@ -1068,6 +1077,7 @@ Partial Public Class ReportEssNet
             JK_CloseProgressbar()
         End With
 
+CancelReport:
         If mcon.State = 1 Then mcon.Close()
 
         rsOrder = Nothing
