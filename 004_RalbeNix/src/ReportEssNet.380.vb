@@ -23,6 +23,7 @@ Partial Public Class ReportEssNet
         Dim con As Adodb.Connection
         con = New Adodb.Connection
         con.Open(constring)
+        If con.State <> ObjectStateEnum.adStateOpen Then MsgBox(Err.Description) : Return Nothing
 
         Dim startdt As Date
 
@@ -44,6 +45,7 @@ Partial Public Class ReportEssNet
             rs111 = New Adodb.Recordset
             str = "SELECT yearfrom, yearto,prefix From company"
             ' Only the first company row supplies the financial year bounds.
+            Err.Clear()
             rs111.Open(str, con, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
 
             ' An unassigned Date equals midnight of the default day, so a "12:00:00 AM" value
@@ -59,15 +61,23 @@ Partial Public Class ReportEssNet
                 Module1.cdt1 = cddt1
                 Module1.cdt2 = cddt2
             End If
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                rs111.Close()
+                con.Close()
+                Return Nothing
+            End If
 
             rs111.Close()
             ' Ignore from the date dialog cancels the whole report.
             If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = MsgBoxResult.Ignore Then
+                con.Close()
                 Exit Function
             End If
         Else
             If IsDate(Module1.cdt1) = False Or Module1.cdt1 = "12:00:00 AM" Or (IsDate(Module1.cdt2) = False Or Module1.cdt2 = "12:00:00 AM") Then
                 If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = MsgBoxResult.Ignore Then
+                    con.Close()
                     Exit Function
                 End If
             End If
@@ -75,8 +85,8 @@ Partial Public Class ReportEssNet
 
 
         ' The query dates are always month first, whatever the machine's locale.
-        Dim firstDate As String = Format(Module1.cdt1, "MM/dd/yyyy")
-        Dim secondDate As String = Format(Module1.cdt2, "MM/dd/yyyy")
+        Dim firstDate As String = Module1.cdt1.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
+        Dim secondDate As String = Module1.cdt2.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
 
         cddt1 = Module1.cdt1
         cddt2 = Module1.cdt2
@@ -102,6 +112,7 @@ Partial Public Class ReportEssNet
         Else
             ' Only the header row means there are no companies to choose from.
             If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                con.Close()
                 Exit Function
             End If
 
@@ -158,6 +169,7 @@ Partial Public Class ReportEssNet
             Return retval11
 
         End If
+        con.Close()
         Return Nothing
     End Function
 End Class
