@@ -78,6 +78,7 @@ Partial Public Class ReportEssNet
             Else
                 xitm(3) = "BATCH"
             End If
+            rs.Close()
         End If
         xitm(4) = "PACKING"
         xitm(5) = "COMPANY"
@@ -171,6 +172,8 @@ Partial Public Class ReportEssNet
                     ProgId = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", xdate)
                 Else
                     If pmsProcessStatus(ProgId, "") = True Then
+                        rs3.Close()
+                        myConn.Close()
                         Exit Sub
                     End If
                 End If
@@ -228,6 +231,8 @@ Partial Public Class ReportEssNet
                 rs.Open(Sqlstr, myConn, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
                 If rs.RecordCount > 0 Then
                     Pakng = rs.Fields("subhead1").Value
+                Else
+                    Pakng = ""
                 End If
                 If Not IsNothing(rs) Then
                     If rs.State = 1 Then
