@@ -20,6 +20,7 @@ ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispR
         Dim i As Object, MyLog As New clsPmsErrorLog
         Dim SK_Conn As New ADODB.Connection
         SK_Conn.Open(constring)
+        If Err.Number <> 0 Then MsgBox(Err.Description) : Exit Function
         myform.mshflexgrid1.rows = 0 : myform.mshflexgrid1.cols = 0
         myform.Label3.Text = "" : myform.Text = ""
 
@@ -31,7 +32,9 @@ ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispR
         If UseReportDateUniv = False Then
             SK_CmpRec = New Recordset
             sSql = "SELECT yearfrom, yearto,prefix From company"
+            Err.Clear()
             SK_CmpRec.Open(sSql, SK_Conn, CursorTypeEnum.adOpenStatic, CInt(-1))
+            If Err.Number <> 0 Then MsgBox(Err.Description) : SK_Conn.Close() : Exit Function
             ' A Date equal to "12:00:00 AM" is the default, unset value, so it counts as no date
             ' given and the company financial year is used instead.
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
@@ -48,10 +51,10 @@ ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispR
             SK_CmpRec.Close()
             ' The date dialog is shown in this branch even when dates were passed in, and a result
             ' of 5 ends without any report.
-            If SK_CallDateDialog(constring) = 5 Then Exit Function
+            If SK_CallDateDialog(constring) = 5 Then SK_Conn.Close() : Exit Function
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
-                If SK_CallDateDialog(constring) = 5 Then Exit Function 'Exit form memory when user press esc key on querry dialog
+                If SK_CallDateDialog(constring) = 5 Then SK_Conn.Close() : Exit Function 'Exit form memory when user press esc key on querry dialog
             End If
         End If
         Dim F1, F2 As String
@@ -64,11 +67,11 @@ ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispR
         Dim xFldWdth As String = "3000,2000"
         Dim xAlign As String = "1,1"
         Call Sk_LoadCusparty(sSql, 0, xFields, xFldWdth, xAlign, 1, SK_Conn, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select Group Wise Report", "", "", False)
-        If SK_FrmCusparty.cbCheckReject.Checked = True Then MsgBox("User has aborted report preparation!", MsgBoxStyle.Information + MsgBoxStyle.OKOnly, "Report Cancel") : Exit Function
+        If SK_FrmCusparty.cbCheckReject.Checked = True Then MsgBox("User has aborted report preparation!", MsgBoxStyle.Information + MsgBoxStyle.OKOnly, "Report Cancel") : SK_Conn.Close() : Exit Function
 
         SK_Exception = 0
         ' Rows = 1 means only the header row, so no group was listed.
-        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then SK_Conn.Close() : Exit Function
         For i = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
             If SK_FrmCusparty.MSHFlexGrid1.TextMatrix(i, 1) = 1 Then
                 If bygrp = "" Then
@@ -94,14 +97,14 @@ ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispR
         ':=======================================================================================================================
 
         For Each grpNo As String In Split(bygrp, ",")
-            If Not IsNumeric(grpNo) Then Exit Function
+            If Not IsNumeric(grpNo) Then SK_Conn.Close() : Exit Function
         Next
         sSql = "select party.pname as pname,party.pcode as pcode from (party left join groupaccount on groupaccount.groupaccno=party.accounttype)where groupaccount.groupaccno in(" & bygrp & ") order by party.pname"
         xFields = "Party Name, pcode" : xFldWdth = "3000,2000" : xAlign = "1,1"
         Dim opt2name As String = "|SL|Party Wise, HQtr wise"
         Dim cap2 As String = "Select Report Type", tag2 As String = "1", tagwidth2 As String = "3000"
         Call Sk_LoadCusparty(sSql, 0, xFields, xFldWdth, xAlign, 1, SK_Conn, 0, "", "Not Show Group By Total", opt2name, 1, cap2, tagwidth2, tag2, 2, SK_Conn, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select Party Wise Party Or HQtr ", "", "", False)
-        If SK_FrmCusparty.cbCheckReject.Checked = True Then Exit Function
+        If SK_FrmCusparty.cbCheckReject.Checked = True Then SK_Conn.Close() : Exit Function
 
         Dim GrpTotal As String = "" 'To avoid bug happened during screen keep the same report function
         ' Rows 1 and 2 follow the order of the options in opt2name; if neither is ticked, GrpTotal
@@ -113,7 +116,8 @@ ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispR
         End If
 
         SK_Exception = 0
-        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+        bygrp = ""
+        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then SK_Conn.Close() : Exit Function
         For i = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
             If SK_FrmCusparty.MSHFlexGrid1.TextMatrix(i, 1) = 1 Then
                 If bygrp = "" Then
