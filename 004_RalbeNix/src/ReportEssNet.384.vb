@@ -19,6 +19,7 @@ Partial Public Class ReportEssNet
 
         Dim mcon As New Connection
         mcon.Open(constring)
+        If Err.Number <> 0 Then MsgBox(Err.Description) : Exit Function
 
         myform.mshflexgrid1.rows = 0
         myform.mshflexgrid1.set_cols(0)
@@ -37,7 +38,9 @@ Partial Public Class ReportEssNet
             Dim xrs As New ADODB.Recordset
             Dim str As String
             str = "SELECT yearfrom, yearto,prefix From company"
+            Err.Clear()
             xrs.Open(str, mcon, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
+            If Err.Number <> 0 Then MsgBox(Err.Description) : mcon.Close() : Exit Function
             ' A date that is not a date, or that equals bare midnight, counts as not supplied, and
             ' the company's yearfrom and yearto are used instead.
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
@@ -56,11 +59,11 @@ Partial Public Class ReportEssNet
             xrs.Close()
             ' In this branch the date dialog is always shown; a result of 5 ends the method with
             ' no report and nothing pushed.
-            If Sk_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then mcon.Close() : Exit Function
         Else
             ' With the universal report date, the dialog appears only when a date is missing.
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
-                If Sk_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then mcon.Close() : Exit Function
             End If
 
         End If
@@ -89,16 +92,18 @@ Partial Public Class ReportEssNet
         a_party_combotext = "4000,1000"
         a_party_label1caption = "Select Type"
         a_area_combotext = "3000"
+        a_area_WillcomboBeDisabled = "1"
         a_party_WillcomboBeDisabled = "1"
         a_FormCaption = "Select Invoice Type Party Wise Report"
 
         Call Sk_LoadCusparty( _
                     a_PrReportCode, 1, a_label1caption, a_combotext, a_WillcomboBeDisabled, 2, mcon, 0, "", "", _
-                    a_party_sqlquery, 0, a_party_lblAreaTxt, a_party_combotext, a_party_comboDisabled, 1, mcon, _
+                    a_party_sqlquery, 0, a_party_lblAreaTxt, a_party_combotext, a_party_WillcomboBeDisabled, 1, mcon, _
                     a_party_Areavalue, 1, a_party_label1caption, a_area_combotext, a_area_WillcomboBeDisabled, 1, mcon, _
                     "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, a_FormCaption, "", "", False)
 
         If SK_FrmCusparty.cbCheckReject.Checked Then
+            mcon.Close()
             Exit Function
         End If
 
@@ -106,6 +111,7 @@ Partial Public Class ReportEssNet
         ' A grid holding only its header row is treated as an abort.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
             MsgBox("User has aborted report preparation!", MsgBoxStyle.Information, "Report Cancel")
+            mcon.Close()
             Exit Function
         End If
 
@@ -123,6 +129,7 @@ Partial Public Class ReportEssNet
 
         Dim r As Integer = 0
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+            mcon.Close()
             Exit Function
         Else
 
