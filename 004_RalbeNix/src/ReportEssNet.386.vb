@@ -69,12 +69,14 @@ Partial Public Class ReportEssNet
 
             ' A dialog result of 5 ends the report with nothing shown.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                constring1.Close()
                 Exit Function
             End If
 
         Else
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    constring1.Close()
                     Exit Function
                 End If
             End If
@@ -92,8 +94,8 @@ Partial Public Class ReportEssNet
         columnlist = "3000,1000"
         StrDate = "SELECT PNAME,PCODE"
 
-        vfdate = Format(cdt1, "dd/MM/yyyy")
-        vtdate = Format(cdt2, "dd/MM/yyyy")
+        vfdate = CStr(cdt1)
+        vtdate = CStr(cdt2)
 
         ' Adds one "MMM yy" label per month, stepping a month at a time from the start day. If the
         ' start day falls later in the month than the end day, the end month is left out, because
@@ -117,6 +119,7 @@ Partial Public Class ReportEssNet
         Sk_LoadCusparty(str, 0, StrDate, columnlist, strcolumn, 1, constring1, 0, "", "", Date3, 1, "SELECT MONTH", distinctmonth, distinctvaluefield, 1, constring1, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, Msg, "", "", False)
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            constring1.Close()
             Exit Function
         End If
 
@@ -124,7 +127,7 @@ Partial Public Class ReportEssNet
 
         CntFlg = 0
         ' A single row means only the header, so there is no party to choose.
-        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then constring1.Close() : Exit Function
 
         For I = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
             ' Column 1 holds 1 for a ticked row, and column 3 holds the value that is collected.
