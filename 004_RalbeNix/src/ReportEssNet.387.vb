@@ -68,7 +68,7 @@ Partial Public Class ReportEssNet
         todate = m_date2
         colcount = 1
 
-        While Not fromdate >= todate
+        While Not fromdate > todate
             colcount = colcount + 1
             ReturnDate(fromdate, Date.MinValue, Date.MinValue)
             fromdate = fromdate.AddMonths(Val(todate1) - Val(fromdate1) + 1)
@@ -131,7 +131,11 @@ Partial Public Class ReportEssNet
             If Val(counter) = 1 Then
                 process = pmsSetProcess("Please Wait !!! Preparing Report.....", loopstring)
             Else
-                If pmsProcessStatus(process, "") Then Exit Sub
+                If pmsProcessStatus(process, "") Then
+                    Rs1.Close()
+                    conpms.Close()
+                    Exit Sub
+                End If
             End If
             msg = "Gathering Information....."
 
@@ -147,6 +151,9 @@ Partial Public Class ReportEssNet
             If Rs1.RecordCount > 0 Then
                 Rs1.MoveFirst()
             Else
+                Rs1.Close()
+                conpms.Close()
+                pmsCloseProcess(process)
                 Exit Sub
             End If
 
@@ -167,10 +174,10 @@ Partial Public Class ReportEssNet
                 Rs.Open(T_Query, conpms, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
 
 
-                If ii = 2 Then
+                If ii = 1 Then
                     msg1 = ""
                     msg1 = msg1 + Rs1.Fields("pname").Value
-                    myform.MSHFlexGrid1.set_TextMatrix(pcol, ii - 2, msg1)
+                    myform.MSHFlexGrid1.set_TextMatrix(pcol, ii - 1, msg1)
                 End If
 
                 ' A month with no sales sums to NULL and shows 0.00. A sum of zero or less also
