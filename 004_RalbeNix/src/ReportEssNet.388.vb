@@ -16,8 +16,8 @@ Partial Public Class ReportEssNet
         Dim mt As Integer
         Dim yr
 
-        Dim curmth As Object = VB.Month(VB.Format(mth, "dd/MM/yyyy"))
-        yr = VB.Year(VB.Format(mth, "dd/MM/yyyy"))
+        Dim curmth As Object = VB.Month(mth)
+        yr = VB.Year(mth)
         Select Case curmth
             Case 1
                 mt = 31
@@ -51,8 +51,8 @@ Partial Public Class ReportEssNet
                 mt = 31
         End Select
 
-        startmth = VB.Format(CDate("01" & "/" & LTrim(RTrim(Str(curmth))) & "/" & LTrim(RTrim(Str(yr)))), "dd/MM/yyyy")
-        endmth = VB.Format(CDate(LTrim(RTrim(Str(mt))) & "/" & LTrim(RTrim(Str(curmth))) & "/" & LTrim(RTrim(Str(yr)))), "dd/MM/yyyy")
+        startmth = DateSerial(yr, curmth, 1)
+        endmth = DateSerial(yr, curmth, mt)
     End Function
 
     Function PriceListBatchAll_Main(ByVal myform As Object, ByVal constring As String, ByVal UseReportDateUniv As Boolean, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispRecord As Object(,), ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
@@ -96,12 +96,18 @@ Partial Public Class ReportEssNet
             Recordset1.Close()
             Dim i8 As Integer = Sk_CallDateDialog(constring, 0) ' term dialog
             ' A return of 5 from the date dialog ends the run without a report.
-            If (i8 = 5) Then Exit Function
+            If (i8 = 5) Then
+                Connection1.Close()
+                Exit Function
+            End If
 
         Else
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or (Not IsDate(cdt2) Or cdt2 = "12:00:00 AM") Then
                 Dim i8 As Integer = Sk_CallDateDialog(constring, 0) ' term dialog
-                If (i8 = 5) Then Exit Function
+                If (i8 = 5) Then
+                    Connection1.Close()
+                    Exit Function
+                End If
 
             End If
         End If
@@ -121,12 +127,16 @@ Partial Public Class ReportEssNet
         Dim cntval
         ' Rejecting the picker ends the run before any stack entry is made.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            Connection1.Close()
             Exit Function
         Else
             Dim chk As Integer
             chk = 0
             ' A single row is only the header, so there are no companies to pick.
-            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                Connection1.Close()
+                Exit Function
+            End If
             For cntval = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
                 ' Column 1 flags a ticked row, and column 3 gives the code added to the
                 ' comma-separated list.
@@ -154,6 +164,7 @@ Partial Public Class ReportEssNet
             SK_FrmCusparty.Close()
         End If
         If desp = "" Then
+            Connection1.Close()
             Exit Function
         End If
         ' DispStack is passed ByVal, so the new depth reaches the caller only through retval11.
