@@ -118,6 +118,9 @@ Partial Public Class ReportEssNet
                     SrNo = pmsSetProcess("Please Wait !!! Preparing Report.....", strBook)
                 Else
                     If pmsProcessStatus(SrNo, "") Then
+                        If RS1.State() = 1 Then RS1.Close()
+                        RS1 = Nothing
+                        cn.Close()
                         Exit Sub
                     End If
                 End If
