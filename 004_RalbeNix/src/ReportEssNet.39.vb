@@ -49,7 +49,7 @@ Partial Public Class ReportEssNet
             factyearfromdt1 = Format(cdt1.AddDays(-1), "MM/dd/yy")
             factyearfromdt2 = Format(cdt1, "dd/MM/yy")
         Else
-            factyearfromdt1 = Format(cdt1, "MM/dd/yy")
+            factyearfromdt1 = Format(cdt1.AddDays(-1), "MM/dd/yy")
             factyearfromdt2 = Format(cdt1, "dd/MM/yy")
         End If
 
@@ -449,7 +449,7 @@ Partial Public Class ReportEssNet
                     spname = ""
 
                     If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then
-                        Exit Function
+                        GoTo CancelReport
                     End If
 
                     spname = rstParty("pcode").Value
@@ -603,7 +603,7 @@ Partial Public Class ReportEssNet
                     End If
 
                     If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then
-                        Exit Function
+                        GoTo CancelReport
                     End If
 
                     mstcnt = rstsale123.RecordCount
@@ -633,14 +633,14 @@ Partial Public Class ReportEssNet
                             camt2 = 0
 
                             If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then
-                                Exit Function
+                                GoTo CancelReport
                             End If
 
                             If wbtch = 1 Then
-                                rstsale123.Filter = "Product='" & rstpartyproductPending("pname").Value & "' and batchno='" & rstpartyproductPending("batchno").Value & "'"
+                                rstsale123.Filter = "Product='" & Replace(rstpartyproductPending("pname").Value.ToString, "'", "''") & "' and batchno='" & rstpartyproductPending("batchno").Value & "'"
                                 mstcnt = rstsale123.RecordCount
                             Else
-                                rstsale123.Filter = "Product='" & rstpartyproductPending("pname").Value & "'"
+                                rstsale123.Filter = "Product='" & Replace(rstpartyproductPending("pname").Value.ToString, "'", "''") & "'"
                                 mstcnt = rstsale123.RecordCount
                             End If
 
@@ -648,18 +648,18 @@ Partial Public Class ReportEssNet
 
                             If S_WISE = True Then
                                 If wbtch = 1 Then
-                                    rstOrderIn123.Filter = "pname='" & rstpartyproductPending("pname").Value & "' and batchno='" & rstpartyproductPending("batchno").Value & "'"
+                                    rstOrderIn123.Filter = "pname='" & Replace(rstpartyproductPending("pname").Value.ToString, "'", "''") & "' and batchno='" & rstpartyproductPending("batchno").Value & "'"
                                     mcnt2 = rstOrderIn123.RecordCount
                                 Else
-                                    rstOrderIn123.Filter = "pname='" & rstpartyproductPending("pname").Value & "'"
+                                    rstOrderIn123.Filter = "pname='" & Replace(rstpartyproductPending("pname").Value.ToString, "'", "''") & "'"
                                     mcnt2 = rstOrderIn123.RecordCount
                                 End If
                             Else
                                 If wbtch = 1 Then
-                                    rstOrderIn123.Filter = "pname='" & rstpartyproductPending("pname").Value & "' and batchno='" & rstpartyproductPending("batchno").Value & "'"
+                                    rstOrderIn123.Filter = "pname='" & Replace(rstpartyproductPending("pname").Value.ToString, "'", "''") & "' and batchno='" & rstpartyproductPending("batchno").Value & "'"
                                     mcnt2 = rstOrderIn123.RecordCount
                                 Else
-                                    rstOrderIn123.Filter = "pname='" & rstpartyproductPending("pname").Value & "'"
+                                    rstOrderIn123.Filter = "pname='" & Replace(rstpartyproductPending("pname").Value.ToString, "'", "''") & "'"
                                     mcnt2 = rstOrderIn123.RecordCount
                                 End If
                             End If
@@ -734,7 +734,7 @@ Partial Public Class ReportEssNet
                             End If
 
                             If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then
-                                Exit Function
+                                GoTo CancelReport
                             End If
 
                             If cbox2 = 0 Then
@@ -794,7 +794,7 @@ Partial Public Class ReportEssNet
                             xx = xx + 1
 
                             If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then
-                                Exit Function
+                                GoTo CancelReport
                             End If
 
                             If wbtch = 1 Then
@@ -819,6 +819,11 @@ Partial Public Class ReportEssNet
                             End If
                             xx = xx + 1
 
+                            If wbtch = 1 Then
+                                rstOrdervsSale.Filter = "pname='" & Replace(rstpartyproductPending("pname").Value.ToString, "'", "''") & "' and batchno='" & rstpartyproductPending("batchno").Value & "'"
+                            Else
+                                rstOrdervsSale.Filter = "pname='" & Replace(rstpartyproductPending("pname").Value.ToString, "'", "''") & "'"
+                            End If
                             If Not rstOrdervsSale.EOF Then
                                 If Not IsDBNull(rstOrdervsSale("ratee").Value) Then
                                     .MSHFlexGrid1.set_TextMatrix(mycnt, xx, Val(rstOrdervsSale("ratee").Value))
@@ -830,7 +835,7 @@ Partial Public Class ReportEssNet
                             End If
 
                             If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then
-                                Exit Function
+                                GoTo CancelReport
                             End If
 
                             If flag And flag4 And flag5 Then
@@ -864,7 +869,7 @@ Partial Public Class ReportEssNet
                     End If
 
                     If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then
-                        Exit Function
+                        GoTo CancelReport
                     End If
 
                     rststocksale.Filter = ADODB.FilterGroupEnum.adFilterNone
@@ -948,7 +953,7 @@ Partial Public Class ReportEssNet
                     End If
 
                     If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then
-                        Exit Function
+                        GoTo CancelReport
                     End If
 
                     gtot_cl_orderqty = gtot_cl_orderqty + ctot1
@@ -970,6 +975,7 @@ Partial Public Class ReportEssNet
 
                     gtot_cl_orderamt = gtot_cl_orderamt + camt6
                     gtot_cl_issueamt = gtot_cl_issueamt + camt22
+                    gtot_cl_qty = gtot_cl_qty + mtot_op_orderqty
 
                     mtot_cl_orderamt = 0
                     ctot1 = 0
@@ -988,7 +994,7 @@ Partial Public Class ReportEssNet
             End If
 
             If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then
-                Exit Function
+                GoTo CancelReport
             End If
             '-------------------------GRAND TOTAL OF PENDING ORDER
             .MSHFlexGrid1.Rows = .MSHFlexGrid1.Rows + 1
@@ -1064,6 +1070,7 @@ Partial Public Class ReportEssNet
             JK_CloseProgressbar()
 
         End With
+CancelReport:
         If myconnection.State = 1 Then myconnection.Close()
         rstpartyproductPending = Nothing
         rstOrderIn123 = Nothing
