@@ -3,14 +3,18 @@ Partial Public Class ReportEssNet
 
     Public Function DispatchRegister_Main(ByVal myform As Object, ByVal constring As String, ByVal UseReportDateUniv As Boolean, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispRecord As Object(,), ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
 
-        ' Any failing statement is skipped and the next one runs, so later steps can see values an
-        ' earlier step never set.
+        ' Any failing statement is skipped and the next one runs; a failed open or company query
+        ' shows the error and ends the report.
         On Error Resume Next
 
         Dim clserrlog As New clsPmsErrorLog
         Dim Sk_ocon As New ADODB.Connection
 
         Sk_ocon.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Function
+        End If
 
         myform.mshflexgrid1.rows = 0
         myform.mshflexgrid1.set_cols(0)
@@ -24,7 +28,13 @@ Partial Public Class ReportEssNet
         If (UseReportDateUniv = False) Then
             Dim Sk_othlp As New ADODB.Recordset
             strsql = "SELECT yearfrom, yearto,prefix From company"
+            Err.Clear()
             Sk_othlp.Open(strsql, Sk_ocon, 3, -1)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                Sk_ocon.Close()
+                Exit Function
+            End If
 
             ' A Date holding only midnight on day one equals the unset Date value, so this test
             ' catches dates that were never given.
@@ -44,11 +54,13 @@ Partial Public Class ReportEssNet
 
             ' A dialog result of 5 ends the report without building anything.
             If (Sk_CallDateDialog(constring, 0) = 5) Then
+                Sk_ocon.Close()
                 Exit Function
             End If
         Else
             If Not IsDate(cdt1) Or cdt1 = CDate("12:00:00 AM") Or Not IsDate(cdt2) Or cdt2 = CDate("12:00:00 AM") Then
                 If (Sk_CallDateDialog(constring, 0) = 5) Then
+                    Sk_ocon.Close()
                     Exit Function
                 End If
             End If
@@ -78,6 +90,7 @@ Partial Public Class ReportEssNet
 
         Call Sk_LoadCusparty(Head1, 1, sfld, cri, sTbl, 2, Sk_ocon, 0, "", "Show WithOut Opening Bill", Head2, 1, sfld, cri, sTbl, 2, Sk_ocon, alias1, 0, sfld1, sTbl1, cri1, 1, Sk_ocon, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select The Range", "", "", False)
         If (SK_FrmCusparty.cbCheckReject.Checked = True) Then
+            Sk_ocon.Close()
             Exit Function
         End If
 
@@ -88,6 +101,7 @@ Partial Public Class ReportEssNet
 
         ' One row means only the header, so there is no choice to read.
         If (SK_FrmCusparty.MSHFlexGrid1.Rows = 1) Then
+            Sk_ocon.Close()
             Exit Function
         End If
 
