@@ -322,6 +322,8 @@ Partial Public Class ReportEssNet
                 If (Val(lngAns) = 1) Then
                     lngProcessBar = pmsSetProcess("Please Wait !!! Preparing Report.....", strProgressMessage)
                 ElseIf (pmsProcessStatus(lngProcessBar, strProgressMessage) = True) Then
+                    RstBasePartyMaster.Close()
+                    If CONN.State = 1 Then CONN.Close()
                     Exit Function
                 End If
             End If
@@ -456,7 +458,7 @@ Partial Public Class ReportEssNet
 
         srno = srno + 2
         myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 2
-        myform.MSHFlexGrid1.set_TextMatrix(srno, 1, "Total-" + LTrim(RTrim(Str(srno - 2))))
+        myform.MSHFlexGrid1.set_TextMatrix(srno, 1, "Total-" + LTrim(RTrim(Str(srno - 3))))
 
         myform.MSHFlexGrid1.set_TextMatrix(srno, 16, Format(vgtotal, "########0.00"))
         myform.MSHFlexGrid1.set_TextMatrix(srno, 17, Format(vgdiscount, "########0.00"))
