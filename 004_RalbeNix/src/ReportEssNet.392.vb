@@ -53,12 +53,14 @@ Partial Public Class ReportEssNet
             ' This branch always opens the date dialog. A return of 5 ends the report with nothing
             ' recorded.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                con.Close()
                 Exit Function
             End If
         Else
             ' Here the dialog opens only when a date is missing.
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or (IsDate(cdt2) = False Or cdt2 = "12:00:00 AM") Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    con.Close()
                     Exit Function
                 End If
             End If
@@ -91,6 +93,7 @@ Partial Public Class ReportEssNet
         Sk_LoadCusparty(strsearch, 1, typecode, collist, value1, 1, con, 0, "", "By Collection Date", sqlpro, 0, collist2, value2, Value, 1, con, "SHOW OPENING BILL", 1, "", "4000", 1, 2, con, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, reptitle, "", "", False)
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            con.Close()
             Exit Function
         End If
 
@@ -110,6 +113,7 @@ Partial Public Class ReportEssNet
         PrdCount = 0
         ' A grid holding only its header row has no companies to choose from.
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+            con.Close()
             Exit Function
         End If
         ' Codes of ticked rows in column 3 are joined with commas, so ticked rows holding 12 and
@@ -154,6 +158,7 @@ Partial Public Class ReportEssNet
         ' Every exit above this line leaves DispStack and DispRecord untouched, so a cancelled
         ' request records nothing.
         If sumallHSDgrid = "" Then
+            con.Close()
             Exit Function
         End If
         ' The opening-bill path and the other path share the same title in slot 0 but differ in
