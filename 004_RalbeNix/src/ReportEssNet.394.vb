@@ -195,6 +195,7 @@ Partial Public Class ReportEssNet
             While RSAdjust.EOF = False
 
                 If JK_ReSetProgressbar("Collection Report Company Wise... ", "Preparing...Plz Wait...", 0, 0, "", -1) = True Then
+                    rsSelection.Close()
                     Exit Sub
                 End If
 
@@ -224,13 +225,13 @@ Partial Public Class ReportEssNet
                             If RSPARTY.Fields("PNAME").Value = RSUnionAdjust.Fields("pname").Value Then
                                 frmReport.MSHFlexGrid1.TextMatrix(R, mcoltot - 2) = Format(RSUnionAdjust.Fields("amount").Value, "######0.00")
                                 frmReport.MSHFlexGrid1.TextMatrix(R, mcoltot - 1) = Format(RSAdjust.Fields("amt").Value, "######0.00")
-                            Else
+                            ElseIf frmReport.MSHFlexGrid1.TextMatrix(R, mcoltot - 2) = "" Then
                                 frmReport.MSHFlexGrid1.TextMatrix(R, mcoltot - 2) = "00"
                                 frmReport.MSHFlexGrid1.TextMatrix(R, mcoltot - 1) = "00"
                             End If
-                            frmReport.MSHFlexGrid1.TextMatrix(R, mcoltot) = RSAdjust.Fields("Mrecno").Value
                             RSPARTY.MoveNext()
                         End While
+                        frmReport.MSHFlexGrid1.TextMatrix(R, mcoltot) = RSAdjust.Fields("Mrecno").Value
                         RSUnionAdjust.MoveNext()
                     End While
                 End If
@@ -241,6 +242,7 @@ Partial Public Class ReportEssNet
                 End If
 
                 If JK_ReSetProgressbar("Collection Report Company Wise... ", "Preparing...Plz Wait...", 0, 0, "", -1) = True Then
+                    rsSelection.Close()
                     Exit Sub
                 End If
 
@@ -320,6 +322,8 @@ Partial Public Class ReportEssNet
                             m_result = pmsSetProcess("Please Wait !!! Preparing Report.....", m_WorkingProcessTitle)
                         Else
                             If pmsProcessStatus(m_result, "") = True Then
+                                JK_CloseProgressbar()
+                                rsSelection.Close()
                                 Exit Sub
                             End If
                         End If
@@ -443,6 +447,7 @@ Partial Public Class ReportEssNet
 
             End If
             If JK_ReSetProgressbar("Collection Report Company Wise... ", "Preparing...Plz Wait...", 0, 0, "", -1) = True Then
+                rsSelection.Close()
                 Exit Sub
             End If
 
