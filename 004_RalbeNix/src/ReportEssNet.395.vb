@@ -8,14 +8,18 @@ Partial Public Class ReportEssNet
 
 
     Public Function Sk_CollectionCompanyWise_MAIN_Original27032021(ByVal myform As Object, ByVal constring As String, ByVal UseReportDateUniv As Boolean, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispRecord As Object(,), ByVal LoginOperator As String, Optional ByVal D_pwd As String = "", Optional ByVal WArea1 As String = "", Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
-        ' Any failing statement is skipped and execution continues, so later steps can run on
-        ' empty values.
+        ' Any failing statement is skipped and execution continues; a failed open or company
+        ' query shows the error and ends the method.
         On Error Resume Next
         Dim objerr As New clsPmsErrorLog
         Dim DbSk1 As New ADODB.Connection
         Dim DbSk1Rs As ADODB.Recordset
 
         DbSk1.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Function
+        End If
         myform.mshflexgrid1.rows = 0
         myform.mshflexgrid1.set_cols(0)
         myform.Label3.Text = ""
@@ -30,7 +34,12 @@ Partial Public Class ReportEssNet
         If UseReportDateUniv = False Then
             DbSk1Rs = New ADODB.Recordset
             REPORTSTR1 = "SELECT yearfrom, yearto,prefix From company"
+            Err.Clear()
             DbSk1Rs.Open(REPORTSTR1, DbSk1, CursorTypeEnum.adOpenStatic)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                GoTo PMSEXITSECTION
+            End If
             ' With Option Strict Off, "12:00:00 AM" converts to the default Date, so an unset
             ' Date counts as missing and the company year range is used.
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
@@ -49,12 +58,12 @@ Partial Public Class ReportEssNet
             ' A dialog result of 5 ends the method before any report runs.
             If Sk_CallDateDialog(constring, 0) = 5 Then
 
-                Exit Function
+                GoTo PMSEXITSECTION
             End If
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
-                    Exit Function
+                    GoTo PMSEXITSECTION
                 End If
             End If
         End If
@@ -95,7 +104,7 @@ Partial Public Class ReportEssNet
         ' One row means the grid has only its header and no companies, so the method returns
         ' Nothing.
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
-            Exit Function
+            GoTo PMSEXITSECTION
         End If
         ' This builds a comma list from column 3 of the ticked rows. For example, ticked rows
         ' holding A01 and B02 give "A01,B02".
@@ -188,6 +197,8 @@ lklklklkl:
         DbSk1.Close()
         Return retval11
 PMSEXITSECTION:
+        SK_FrmCusparty.Close()
+        If DbSk1.State <> ObjectStateEnum.adStateClosed Then DbSk1.Close()
         Exit Function
     End Function
 End Class
