@@ -128,7 +128,12 @@ Partial Public Class ReportEssNet
                 If Val(CntRecord) = 1 Then
                     tno = pmsSetProcess("Please Wait !!! Preparing Report.....", str)
                 Else
-                    If pmsProcessStatus(tno, "") Then Exit Sub
+                    If pmsProcessStatus(tno, "") Then
+                        If rs.State = 1 Then rs.Close()
+                        If rs4.State = 1 Then rs4.Close()
+                        dbcurr.Close()
+                        Exit Sub
+                    End If
                 End If
                 Dim pstatus As String = "Gathering Information....."
                 RCnt = RCnt + 1
@@ -270,12 +275,12 @@ Partial Public Class ReportEssNet
                                 Loop
                                 rs1.MoveNext()
                             Loop
+                            .MSHFlexGrid1.TextMatrix(RCnt, Cols) = IIf(IsDBNull(rs.Fields("Mrecno").Value), "", rs.Fields("Mrecno").Value)
                         End If
                         If Not IsNothing(rs1) Then
                             If rs1.State = 1 Then rs1.Close()
                             rs1 = Nothing
                         End If
-                        .MSHFlexGrid1.TextMatrix(RCnt, Cols) = IIf(IsDBNull(rs.Fields("Mrecno").Value), "", rs.Fields("Mrecno").Value)
                 End Select
                 rs.MoveNext()
             Loop
