@@ -91,8 +91,8 @@ Partial Public Class ReportEssNet
         '== End
         If [ctype] = 1 Then
             Squery = "SELECT adjustvalue.tono,adjustvalue.TOTYPE,len(adjustvalue.tono) as linv,SUM(adjustvalue.AMOUNT)AS AMT,[MONEY].MRecno AS MRecno FROM (adjustvalue LEFT JOIN [money] ON [money].mno=adjustvalue.fromno) WHERE adjustvalue.totype IN('DISTRIBUTION','TRANSFEROUT')AND adjustvalue.type=15 AND [MONEY].MDATE between # " & p_Dt1 & "# and # " & p_Dt2 & "#  GROUP BY adjustvalue.tono,adjustvalue.TOTYPE,[money].MRecno" & _
-                     " UNION ALL SELECT adjustvalue.tono,len(adjustvalue.tono) as linv,adjustvalue.TOTYPE,SUM(adjustvalue.amount) AS AMT,'' as MRECNO FROM (adjustvalue LEFT JOIN journal ON journal.mno=adjustvalue.fromno) WHERE adjustvalue.totype IN('DISTRIBUTION','TRANSFEROUT')AND adjustvalue.type=20 AND JOURNAL.MDATE between # " & p_Dt1 & "# and # " & p_Dt2 & "#  GROUP BY adjustvalue.tono,adjustvalue.TOTYPE "
-            Squery = Squery & " UNION ALL SELECT adjustvalue.tono,len(adjustvalue.tono) as linv,adjustvalue.TOTYPE,SUM(adjustvalue.amount) AS AMT,'' AS MRecno FROM (adjustvalue LEFT JOIN credit ON CREDIT.CREDITNO=adjustvalue.fromno) WHERE adjustvalue.totype IN('DISTRIBUTION','TRANSFEROUT')AND adjustvalue.type=3 AND CREDIT.CREDITDATE between # " & p_Dt1 & "# and # " & p_Dt2 & "# GROUP BY adjustvalue.tono,adjustvalue.TOTYPE"
+                     " UNION ALL SELECT adjustvalue.tono,adjustvalue.TOTYPE,len(adjustvalue.tono) as linv,SUM(adjustvalue.amount) AS AMT,'' as MRECNO FROM (adjustvalue LEFT JOIN journal ON journal.mno=adjustvalue.fromno) WHERE adjustvalue.totype IN('DISTRIBUTION','TRANSFEROUT')AND adjustvalue.type=20 AND JOURNAL.MDATE between # " & p_Dt1 & "# and # " & p_Dt2 & "#  GROUP BY adjustvalue.tono,adjustvalue.TOTYPE "
+            Squery = Squery & " UNION ALL SELECT adjustvalue.tono,adjustvalue.TOTYPE,len(adjustvalue.tono) as linv,SUM(adjustvalue.amount) AS AMT,'' AS MRecno FROM (adjustvalue LEFT JOIN credit ON CREDIT.CREDITNO=adjustvalue.fromno) WHERE adjustvalue.totype IN('DISTRIBUTION','TRANSFEROUT')AND adjustvalue.type=3 AND CREDIT.CREDITDATE between # " & p_Dt1 & "# and # " & p_Dt2 & "# GROUP BY adjustvalue.tono,adjustvalue.TOTYPE"
             Rs = Nothing
             Rs = New ADODB.Recordset
             Rs.Open(Squery & " ORDER BY linv,adjustvalue.tono", SqlConn, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
@@ -107,6 +107,9 @@ Partial Public Class ReportEssNet
                         PCount = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", mmsg)
                     Else
                         If SK_ModGlobal.pmsProcessStatus(PCount, "") Then
+                            If Rs.State = 1 Then Rs.Close()
+                            If RsTmp1.State = 1 Then RsTmp1.Close()
+                            SqlConn.Close()
                             Exit Sub
                         End If
                     End If
@@ -139,13 +142,13 @@ Partial Public Class ReportEssNet
                             If RsTmp1.Fields("PNAME").Value = rstmp.Fields("pname").Value Then
                                 m.MSHFlexGrid1.set_TextMatrix(j2, vCont - 2, Format(rstmp.Fields("amount").Value, "######0.00"))
                                 m.MSHFlexGrid1.set_TextMatrix(j2, vCont - 1, Format(Rs.Fields("amt").Value, "######0.00"))
-                            Else
+                            ElseIf m.MSHFlexGrid1.get_TextMatrix(j2, vCont - 2) = "" Then
                                 m.MSHFlexGrid1.set_TextMatrix(j2, vCont - 2, "00")
                                 m.MSHFlexGrid1.set_TextMatrix(j2, vCont - 1, "00")
                             End If
-                            m.MSHFlexGrid1.set_TextMatrix(j2, vCont, Rs.Fields("Mrecno").Value)
                             RsTmp1.MoveNext()
                         End While
+                        m.MSHFlexGrid1.set_TextMatrix(j2, vCont, Rs.Fields("Mrecno").Value)
                         rstmp.MoveNext()
                     End While
                 End If
@@ -195,6 +198,9 @@ Partial Public Class ReportEssNet
                             PCount = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", mmsg)
                         Else
                             If SK_ModGlobal.pmsProcessStatus(PCount, "") Then
+                                If Rs.State = 1 Then Rs.Close()
+                                If RsTmp1.State = 1 Then RsTmp1.Close()
+                                SqlConn.Close()
                                 Exit Sub
                             End If
                         End If
