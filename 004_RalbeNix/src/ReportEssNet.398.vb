@@ -89,10 +89,14 @@ Partial Public Class ReportEssNet
 
         ' A ticked reject box ends the function without running a report.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            SK_FrmCusparty.Close()
+            con.Close()
             Exit Function
         End If
         ' A grid with only its header row offers nothing to choose.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            SK_FrmCusparty.Close()
+            con.Close()
             Exit Function
         End If
 
@@ -114,6 +118,8 @@ Partial Public Class ReportEssNet
         Dim i1 As Object
         Dim acceptpartyno As Integer
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+            SK_FrmCusparty.Close()
+            con.Close()
             Exit Function
         End If
         ' Column 1 holds the tick and column 3 the code. Ticked codes are joined with commas, for
@@ -155,6 +161,8 @@ Partial Public Class ReportEssNet
         End If
         ' An empty company list ends the function with no report and no stack entry.
         If valStrparty = "" Then
+            SK_FrmCusparty.Close()
+            con.Close()
             Exit Function
         End If
         If alldiscountallcompuseflag = 1 Then
@@ -172,8 +180,8 @@ Partial Public Class ReportEssNet
             DispRecord(DispStack, 6) = CStr(cdt2)
             DispRecord(DispStack, 7) = valStrparty
             DispRecord(DispStack, 8) = CStr(reportbyflag)
-            DispRecord(DispStack, 8) = WArea1
-            DispRecord(DispStack, 8) = D_pwd
+            DispRecord(DispStack, 9) = WArea1
+            DispRecord(DispStack, 10) = D_pwd
             Call RG_OpCollectionCompWise(myform, constring, mdate1, mdate2, cdt1, cdt2, valStrparty, CStr(reportbyflag), WArea1, D_pwd)
         Else
 
@@ -187,8 +195,8 @@ Partial Public Class ReportEssNet
             DispRecord(DispStack, 6) = CStr(cdt2)
             DispRecord(DispStack, 7) = valStrparty
             DispRecord(DispStack, 8) = CStr(reportbyflag)
-            DispRecord(DispStack, 8) = CStr(showcheckflag)
-            DispRecord(DispStack, 8) = CStr(dstart)
+            DispRecord(DispStack, 9) = CStr(showcheckflag)
+            DispRecord(DispStack, 10) = CStr(dstart)
             Call Sk_CollectionCompanyWise_g(myform, constring, mdate1, mdate2, cdt1, cdt2, valStrparty, reportbyflag, showcheckflag, dstart, LoginOperator, RptMenuPath, RptLegend, letterformat)
         End If
 
