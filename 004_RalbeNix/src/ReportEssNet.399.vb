@@ -182,6 +182,9 @@ Partial Public Class ReportEssNet
                         End If
                         RecDum.MoveNext()
                     Loop
+                    If cndum.State = ObjectStateEnum.adStateOpen Then
+                        cndum.Close()
+                    End If
                 End If
             Else
 
@@ -229,8 +232,8 @@ Partial Public Class ReportEssNet
                         Loop
                         RsQty.MoveNext()
                     Loop
+                    myfor.MSHFlexGrid1.set_TextMatrix(Itemcol, Itmname, IIf(IsDBNull(RsQty1.Fields("Mrecno").Value) = True, "", RsQty1.Fields("Mrecno").Value))
                 End If
-                myfor.MSHFlexGrid1.set_TextMatrix(Itemcol, Itmname, IIf(IsDBNull(RsQty1.Fields("Mrecno").Value) = True, "", RsQty1.Fields("Mrecno").Value))
             End If
             RsQty1.MoveNext()
         Loop
