@@ -421,7 +421,9 @@ Partial Public Class ReportEssNet
                 While Not dbRsTempB.EOF
 
                     recpay = ""
-                    If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) Then Exit Function
+                    If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) Then
+                        GoTo CancelReport
+                    End If
                     recpay = dbRsTempB.Fields("pcode").Value
                     dbRsTempA.Filter = "PartyCode=" & recpay
                     mdbrs266 = Nothing
@@ -714,7 +716,7 @@ Partial Public Class ReportEssNet
                         End If
                     End If
 
-                    If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) Then Exit Function
+                    If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) Then GoTo CancelReport
 
                     abc1 = mdbrs266.RecordCount
                     abc3 = Mdbrs11.RecordCount
@@ -734,12 +736,12 @@ Partial Public Class ReportEssNet
                         While Not Mdbrs11.EOF
                             pk5 = 0
                             pk6 = 0
-                            If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) Then Exit Function
+                            If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) Then GoTo CancelReport
                             If wbtch = 1 Then
-                                mdbrs266.Filter = "Product='" & Mdbrs11.Fields("pname").Value & "' and batchno='" & Mdbrs11.Fields("batchno").Value & "'"
+                                mdbrs266.Filter = "Product='" & Mdbrs11.Fields("pname").Value.ToString.Replace("'", "''") & "' and batchno='" & Mdbrs11.Fields("batchno").Value & "'"
                                 abc1 = mdbrs266.RecordCount
                             Else
-                                mdbrs266.Filter = "Product='" & Mdbrs11.Fields("pname").Value & "'"
+                                mdbrs266.Filter = "Product='" & Mdbrs11.Fields("pname").Value.ToString.Replace("'", "''") & "'"
                                 abc1 = mdbrs266.RecordCount
                             End If
                             Mdbrs21.Filter = ADODB.FilterGroupEnum.adFilterNone
@@ -824,7 +826,7 @@ Partial Public Class ReportEssNet
                                 bcond2 = False
                             End If
 
-                            If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) Then Exit Function
+                            If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) Then GoTo CancelReport
 
                             If cbox2 = 0 Then
                                 tmpstk = ""
@@ -877,7 +879,7 @@ Partial Public Class ReportEssNet
                             End If
                             j = j + 1
 
-                            If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) Then Exit Function
+                            If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) Then GoTo CancelReport
 
                             If wbtch = 1 Then
                                 sqlstr = "select sum(quantity) as qty from stock where batchno=? and  pno1=?"
@@ -905,6 +907,11 @@ Partial Public Class ReportEssNet
 
                             End If
                             j = j + 1
+                            If wbtch = 1 Then
+                                Mdbrs12.Filter = "pno1=" & Mdbrs11.Fields("pno1").Value & " and batchno='" & Mdbrs11.Fields("batchno").Value.ToString.Replace("'", "''") & "'"
+                            Else
+                                Mdbrs12.Filter = "pno1=" & Mdbrs11.Fields("pno1").Value
+                            End If
                             If Not Mdbrs12.EOF Then
                                 If Not IsDBNull(Mdbrs12.Fields("ratee").Value) Then
                                     .MSHFlexGrid1.set_TextMatrix(i, j, Val(Mdbrs12.Fields("ratee").Value))
@@ -915,7 +922,7 @@ Partial Public Class ReportEssNet
                                 .MSHFlexGrid1.set_TextMatrix(i, j, 0)
                             End If
 
-                            If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) Then Exit Function
+                            If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) Then GoTo CancelReport
 
                             If Not (bcond1 And bcond3 And bcond2) Then
                                 .MSHFlexGrid1.Rows = .MSHFlexGrid1.Rows + 1
@@ -941,7 +948,7 @@ Partial Public Class ReportEssNet
 
                     End If
 
-                    If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) Then Exit Function
+                    If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) Then GoTo CancelReport
 
                     dbRsTempA.Filter = ADODB.FilterGroupEnum.adFilterNone
                     dbRsTempB.MoveNext()
@@ -1023,7 +1030,7 @@ Partial Public Class ReportEssNet
                         i = i + 1
                     End If
 
-                    If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) Then Exit Function
+                    If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) Then GoTo CancelReport
 
                     grpcrdr112 = grpcrdr112 + oldmrv
                     grpnewdtt4 = grpnewdtt4 + oldmrv1
@@ -1038,6 +1045,7 @@ Partial Public Class ReportEssNet
                     End If
                     grpmrv = grpmrv + oldmrv2
                     grpmrv1 = grpmrv1 + pk8
+                    grpclqty = grpclqty + oppostk5
                     crdr2 = 0
                     oldmrv = 0
                     oldmrv1 = 0
@@ -1054,7 +1062,7 @@ Partial Public Class ReportEssNet
                 End If
             End If
 
-            If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) Then Exit Function
+            If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) Then GoTo CancelReport
 
             .MSHFlexGrid1.Rows = .MSHFlexGrid1.Rows + 1
             i = i + 1
@@ -1129,6 +1137,7 @@ Partial Public Class ReportEssNet
 
             JK_CloseProgressbar()
         End With
+CancelReport:
         If adoConnection.State = 1 Then adoConnection.Close()
         Mdbrs11 = Nothing
         Mdbrs21 = Nothing
