@@ -146,10 +146,10 @@ rs3.Close()
 If [ctype] = 1 Then
     sql = "SELECT adjustvalue.tono,adjustvalue.TOTYPE,len(adjustvalue.tono) as linv,SUM(adjustvalue.AMOUNT)AS AMT,[MONEY].MRecno AS MRecno " & _
     "FROM (adjustvalue LEFT JOIN [money] ON [money].mno=adjustvalue.fromno) WHERE adjustvalue.totype IN('DISTRIBUTION','TRANSFEROUT')AND adjustvalue.type=15 AND [MONEY].MDATE between # " & p_Dt1 & "# and # " & p_Dt2 & "# " & _
-    " GROUP BY adjustvalue.tono,adjustvalue.TOTYPE,[money].MRecno UNION ALL SELECT adjustvalue.tono,len(adjustvalue.tono) as linv,adjustvalue.TOTYPE,SUM(adjustvalue.amount) AS AMT,'' as MRECNO " & _
+    " GROUP BY adjustvalue.tono,adjustvalue.TOTYPE,[money].MRecno UNION ALL SELECT adjustvalue.tono,adjustvalue.TOTYPE,len(adjustvalue.tono) as linv,SUM(adjustvalue.amount) AS AMT,'' as MRECNO " & _
     "FROM (adjustvalue LEFT JOIN journal ON journal.mno=adjustvalue.fromno) WHERE adjustvalue.totype IN('DISTRIBUTION','TRANSFEROUT')AND adjustvalue.type=20 AND JOURNAL.MDATE between # " & p_Dt1 & "# and # " & p_Dt2 & "# " & _
     " GROUP BY adjustvalue.tono,adjustvalue.TOTYPE "
-    sql = sql & " UNION ALL SELECT adjustvalue.tono,len(adjustvalue.tono) as linv,adjustvalue.TOTYPE,SUM(adjustvalue.amount) AS AMT,'' AS MRecno " & _
+    sql = sql & " UNION ALL SELECT adjustvalue.tono,adjustvalue.TOTYPE,len(adjustvalue.tono) as linv,SUM(adjustvalue.amount) AS AMT,'' AS MRecno " & _
     "FROM (adjustvalue LEFT JOIN credit ON CREDIT.CREDITNO=adjustvalue.fromno) WHERE adjustvalue.totype IN('DISTRIBUTION','TRANSFEROUT')AND adjustvalue.type=3 AND CREDIT.CREDITDATE between # " & p_Dt1 & "# and # " & p_Dt2 & "# GROUP BY adjustvalue.tono,adjustvalue.TOTYPE"
 
     rs3.Open(sql & " ORDER BY linv,adjustvalue.tono", con1, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
@@ -166,6 +166,9 @@ If [ctype] = 1 Then
                 procname = pmsSetProcess("Please Wait !!! Preparing Report.....", ti)
             Else
                 If pmsProcessStatus(procname, "") = True Then
+                    rs3.Close()
+                    rsc1.Close()
+                    If con1.State = 1 Then con1.Close()
                     Exit Sub
                 End If
             End If
@@ -201,13 +204,13 @@ If [ctype] = 1 Then
                     If rsc1.Fields("PNAME").Value = rs4.Fields("pname").Value Then
                         myform1.MSHFlexGrid1.set_TextMatrix(chm, gc - 2, Format(rs4.Fields("amount").Value, "######0.00"))
                         myform1.MSHFlexGrid1.set_TextMatrix(chm, gc - 1, Format(rs3.Fields("amt").Value, "######0.00"))
-                    Else
+                    ElseIf myform1.MSHFlexGrid1.get_TextMatrix(chm, gc - 2) = "" Then
                         myform1.MSHFlexGrid1.set_TextMatrix(chm, gc - 2, "00")
                         myform1.MSHFlexGrid1.set_TextMatrix(chm, gc - 1, "00")
                     End If
-                    myform1.MSHFlexGrid1.set_TextMatrix(chm, gc, rs3.Fields("Mrecno").Value)
                     rsc1.MoveNext()
                 Loop
+                myform1.MSHFlexGrid1.set_TextMatrix(chm, gc, rs3.Fields("Mrecno").Value)
                 rs4.MoveNext()
             Loop
         End If
