@@ -49,10 +49,10 @@ Partial Public Class ReportEssNet
             End If
             rs.Close()
             ' A return value of 5 ends the routine without a report.
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then cn.Close() : Exit Function
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then cn.Close() : Exit Function
             End If
         End If
         Dim fromdt As String
@@ -104,7 +104,7 @@ Partial Public Class ReportEssNet
         formcaption = "Select Invoice Type Group Wise Report"
         Sk_LoadCusparty(sp1, 1, str1, str2, sp2, 1, cn, 0, "", "Include Margin Column", str2table, 0, str2field, sp1width, sp2align, 1, cn, str1result, 1, str3fld, str3table, bt, 1, cn, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, True, formcaption, "", "", False)
         ' The reject box being ticked means the selection was cancelled.
-        If SK_FrmCusparty.cbCheckReject.Checked = True Then Exit Function
+        If SK_FrmCusparty.cbCheckReject.Checked = True Then cn.Close() : Exit Function
 
         ' Both type rows ticked or both unticked give selecttype 1. Only row 1 gives 2 and
         ' sets secondusrctrl. Only row 2 gives 3 and sets firstusrctrl.
@@ -120,6 +120,7 @@ Partial Public Class ReportEssNet
 
         ' A grid with only its header row has no groups, so no report is produced.
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+            cn.Close()
             Exit Function
         Else
             ' Collects column 3 of each ticked row as a comma list. For example, ticked rows
@@ -172,6 +173,7 @@ Partial Public Class ReportEssNet
         ' str4 stays empty only when the group numbers read are blank.
         If str4 = "" Then
             MsgBox("No Data In Selected Period", MsgBoxStyle.OkOnly)
+            cn.Close()
             Exit Function
         End If
 
