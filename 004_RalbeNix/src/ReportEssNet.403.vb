@@ -206,6 +206,8 @@ Partial Public Class ReportEssNet
                             MyProcessCount = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", t_group)
                         Else
                             If (SK_ModGlobal.pmsProcessStatus(MyProcessCount, "")) Then
+                                rs.Close()
+                                cn.Close()
                                 Exit Function
                             End If
                         End If
@@ -220,7 +222,7 @@ Partial Public Class ReportEssNet
                     If qtype = 1 Then
                         pinvounot = "SELECT  sum((quantity*rate)-discount) AS m11,sum(tax) as m6 FROM ((saledetail LEFT JOIN sale ON sale.invno=saledetail.invno)LEFT JOIN product ON product.pno1=saledetail.pno1) where SALE.invdate between # " & p_Dt1 & "# And # " & p_Dt2 & " # And product.groupname ='" & prod & "'"
                         strstr = "SELECT sum((quantity*rate)-discount) AS m11,sum(tax) as m6 FROM ((transferoutdetail LEFT JOIN transferout ON transferout.invno=transferoutdetail.invno)LEFT JOIN product ON product.pno1=transferoutdetail.pno1) WHERE transferout.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & " #  and product.groupname ='" & prod & "'"
-                        pinvounot = pinvounot & " UNION " & strstr
+                        pinvounot = pinvounot & " UNION ALL " & strstr
                     ElseIf qtype = 2 Then
                         pinvounot = "SELECT  sum((quantity*rate)-discount) AS m11,sum(tax) as m6 FROM ((saledetail LEFT JOIN sale ON sale.invno=saledetail.invno)LEFT JOIN product ON product.pno1=saledetail.pno1)where SALE.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & " # and product.groupname ='" & prod & "' "
                     ElseIf qtype = 3 Then
@@ -264,7 +266,7 @@ Partial Public Class ReportEssNet
 
 
                             strstr2 = "SELECT transferoutdetail.QUANTITY, transferoutDETAIL.FREEQUANTITY, stock.netrate , transferoutdetail.recpos FROM (((transferoutdetail LEFT JOIN transferout ON transferout.invno=transferoutdetail.invno) LEFT JOIN stock ON (stock.PNO1=transferoutDETAIL.PNO1 and stock.batchno=transferoutdetail.batchno))LEFT JOIN product ON product.pno1=transferoutdetail.pno1 )   where  product.groupname ='" & prod & "' AND TRANSFEROUT.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & " # "
-                            str1 = str1 & " UNION " & strstr2
+                            str1 = str1 & " UNION ALL " & strstr2
 
                         End If
 
@@ -450,6 +452,9 @@ Partial Public Class ReportEssNet
                     End If
                     rs2.MoveNext()
                 Loop
+                If notin = "" Then
+                    notin = "NULL"
+                End If
 
                 If Not IsNothing(rs2) Then
                     If rs2.State = ADODB.ObjectStateEnum.adStateOpen Then
@@ -474,6 +479,7 @@ Partial Public Class ReportEssNet
                     Else
                         .MSHFlexGrid1.set_TextMatrix(vz, 9, "0.00")
                     End If
+                    rs2.Close()
 
                     If W_CTAX = True Then
                         str1 = "SELECT SUM(((creditdetail.quantity+creditdetail.quantityfree)*creditdetail.rate1)+creditdetail.taxamount-creditdetail.discount) AS AMT FROM ((creditdetail LEFT JOIN credit ON credit.creditno=creditdetail.creditno) left join product on product.pno1=creditdetail.pno1)  WHERE CREDITDETAIL.RETINVNO IN(" & notin & ") and CREDIT.CREDITDATE between # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.groupname ='" & prod & "' AND creditdetail.STATUS<>'P'"
@@ -493,6 +499,7 @@ Partial Public Class ReportEssNet
                         .MSHFlexGrid1.set_TextMatrix(vz, 10, "0.00")
 
                     End If
+                    rs2.Close()
                     .MSHFlexGrid1.set_TextMatrix(vz, 11, Format(Val(.MSHFlexGrid1.get_TextMatrix(vz, 10)) - Val(.MSHFlexGrid1.get_TextMatrix(vz, 9)), "########0.00"))
 
                     If W_CTAX = True Then
