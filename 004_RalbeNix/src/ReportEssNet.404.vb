@@ -88,8 +88,8 @@ Partial Public Class ReportEssNet
 
         ' The dates are written as MM/dd/yyyy inside # delimiters for the date literals in the
         ' queries below.
-        dt1 = Format(cdt1, "MM/dd/yyyy")
-        dt2 = Format(cdt2, "MM/dd/yyyy")
+        dt1 = Format(cdt1, "MM\/dd\/yyyy")
+        dt2 = Format(cdt2, "MM\/dd\/yyyy")
 
 
         cddt1 = cdt1
