@@ -221,6 +221,9 @@ Partial Public Class ReportEssNet
                             Progress_Handle = pmsSetProcess("Please Wait !!! Preparing Report.....", Progress_Text)
                         Else
                             If pmsProcessStatus(Progress_Handle, Progress_Text) Then
+                                rs.Close()
+                                orgAccountsConnection.Close()
+                                oCon.Close()
                                 Return Nothing
                             End If
                         End If
