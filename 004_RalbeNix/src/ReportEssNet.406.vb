@@ -78,6 +78,7 @@ Partial Public Class ReportEssNet
             ' A return of 5 from the date dialog ends the method with Nothing. On this path the
             ' dialog is always shown.
             If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then
+                cn.Close()
                 Exit Function
             End If
 
@@ -85,6 +86,7 @@ Partial Public Class ReportEssNet
             If (VB.IsDate(cdt1) = False) Or (cdt1 = "12:00:00 AM") Or (VB.IsDate(cdt2) = False) Or (cdt2 = "12:00:00 AM") Then
 
                 If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then
+                    cn.Close()
                     Exit Function
                 End If
             End If
@@ -93,8 +95,8 @@ Partial Public Class ReportEssNet
 
         ' Month-first strings suit the #...# date literals in the SQL below. For example, 5 March
         ' 2021 becomes "03/05/2021".
-        chkQuery = Format(cdt1, "MM/dd/yyyy")
-        c1 = Format(cdt2, "MM/dd/yyyy")
+        chkQuery = Format(cdt1, "MM'/'dd'/'yyyy")
+        c1 = Format(cdt2, "MM'/'dd'/'yyyy")
 
         cddt1 = cdt1
         cddt2 = cdt2
@@ -122,15 +124,19 @@ Partial Public Class ReportEssNet
         ' message, and either way the method ends without a return value.
         If SK_ModCusparty.SK_FrmCusparty.cbCheckReject.Checked = True Then
 
+            cn.Close()
             Exit Function
 
         ElseIf SK_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
 
             MsgBox("User has aborted report preparation!", MsgBoxStyle.Information, "Report Cancel")
+            cn.Close()
 
         ElseIf SK_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            cn.Close()
             Exit Function
         ElseIf SK_ModCusparty.SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+            cn.Close()
             Exit Function
         Else
 
@@ -222,12 +228,15 @@ Partial Public Class ReportEssNet
                 If SK_ModCusparty.SK_FrmCusparty.cbCheckReject.Checked = True Then
 
 
+                    cn.Close()
                     Exit Function
                 ElseIf SK_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
                     MsgBox("User has aborted report preparation!", MsgBoxStyle.Information, "Report Cancel")
 
+                    cn.Close()
                     Exit Function
                 ElseIf SK_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                    cn.Close()
                     Exit Function
                 Else
                     ' ch turns to 5 once any row is ticked. When none is ticked, the next loop
@@ -330,13 +339,16 @@ Partial Public Class ReportEssNet
 
                 If SK_ModCusparty.SK_FrmCusparty.cbCheckReject.Checked = True Then
 
+                    cn.Close()
                     Exit Function
                 ElseIf SK_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
 
                     MsgBox("User has aborted report preparation!", MsgBoxStyle.Information, "Report Cancle")
 
+                    cn.Close()
                     Exit Function
                 ElseIf SK_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                    cn.Close()
                     Exit Function
                 Else
                     ch = 0
@@ -353,16 +365,16 @@ Partial Public Class ReportEssNet
                         ' into quer.
                         If ch = 0 Or CDbl(SK_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.TextMatrix(cl, 1)) = 1 Then
                             If quer = "" Then
-                                quer = "Party = '" & SK_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.TextMatrix(cl, 3) & "'"
+                                quer = "Party = '" & Replace(SK_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.TextMatrix(cl, 3), "'", "''") & "'"
 
                             Else
-                                quer = quer & " Or Party = '" & SK_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.TextMatrix(cl, 3) & "'"
+                                quer = quer & " Or Party = '" & Replace(SK_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.TextMatrix(cl, 3), "'", "''") & "'"
                             End If
                             If kstr = "" Then
-                                kstr = "'" & SK_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.TextMatrix(cl, 3) & "'"
+                                kstr = "'" & Replace(SK_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.TextMatrix(cl, 3), "'", "''") & "'"
 
                             Else
-                                kstr = kstr & "'" & SK_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.TextMatrix(cl, 3) & "'"
+                                kstr = kstr & ",'" & Replace(SK_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.TextMatrix(cl, 3), "'", "''") & "'"
                             End If
 
                         End If
