@@ -51,11 +51,13 @@ Partial Public Class ReportEssNet
             temprec10.Close()
             ' A dialog result of 5 ends the function without a report.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                asdc.Close()
                 Exit Function
             End If
         Else
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    asdc.Close()
                     Exit Function
                 End If
             End If
@@ -141,18 +143,22 @@ Partial Public Class ReportEssNet
 
         ' A rejected dialog ends the function and returns Nothing.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            asdc.Close()
             Exit Function
         End If
 
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
             Call MsgBox("User has aborted report preparation!", MsgBoxStyle.Information, "Report Cancel")
+            asdc.Close()
             Exit Function
         End If
 
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            asdc.Close()
             Exit Function
         End If
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+            asdc.Close()
             Exit Function
         End If
 
@@ -223,18 +229,21 @@ Partial Public Class ReportEssNet
             Call Sk_LoadCusparty(sql1, 0, t1queryname, t1width, t1order, 1, asdc, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, frmhead, "", "", False)
 
             If SK_FrmCusparty.cbCheckReject.Checked = True Then
+                asdc.Close()
                 Exit Function
             End If
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
                 Call MsgBox("User has aborted report preparation!", MsgBoxStyle.Information, "Report Cancel")
+                asdc.Close()
                 Exit Function
             End If
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                asdc.Close()
                 Exit Function
             End If
             tmpCount = 0
-            For x1 = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
-                If SK_FrmCusparty.MSHFlexGrid2.TextMatrix(x1, 1) = 1 Then
+            For x1 = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
+                If SK_FrmCusparty.MSHFlexGrid1.TextMatrix(x1, 1) = 1 Then
                     tmpCount = 5
                     Exit For
                 End If
@@ -285,6 +294,7 @@ Partial Public Class ReportEssNet
         frmhead = "Select Party Wise Report"
         Call Sk_LoadCusparty(qu2, 0, sa, sb, sc, 1, asdc, 1, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, frmhead, "", "", False)
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            asdc.Close()
             Exit Function
         End If
 
@@ -292,8 +302,10 @@ Partial Public Class ReportEssNet
         ' returns Nothing and no report is run.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
             Call MsgBox("User has aborted report preparation!", MsgBoxStyle.Information, "Report Cancle")
+            asdc.Close()
         Else
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                asdc.Close()
                 Exit Function
             End If
             ' If no party is ticked, every listed party is taken. Otherwise only the ticked ones
@@ -317,7 +329,7 @@ Partial Public Class ReportEssNet
                     If params = "" Then
                         params = "'" & Replace(SK_FrmCusparty.MSHFlexGrid1.TextMatrix(y, 3), "'", "''") & "'"
                     Else
-                        params = params & "'" & Replace(SK_FrmCusparty.MSHFlexGrid1.TextMatrix(y, 3), "'", "''") & "'"
+                        params = params & "," & "'" & Replace(SK_FrmCusparty.MSHFlexGrid1.TextMatrix(y, 3), "'", "''") & "'"
                     End If
                 End If
             Next y
