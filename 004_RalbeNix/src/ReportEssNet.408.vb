@@ -49,6 +49,7 @@ Partial Public Class ReportEssNet
             ' any picker is shown.
             dt = Sk_CallDateDialog(constring, 0)
             If dt = 5 Then
+                db.Close()
                 Exit Function
             End If
 
@@ -59,6 +60,7 @@ Partial Public Class ReportEssNet
                 Dim dt As Integer
                 dt = Sk_CallDateDialog(constring, 0)
                 If dt = 5 Then
+                    db.Close()
                     Exit Function
                 End If
             End If
@@ -101,12 +103,13 @@ Partial Public Class ReportEssNet
         Call Sk_LoadCusparty(strfields3, 0, strrecords3, strhiddencols3, stralign3, 1, db, 0, "", "Composition Wise", strfields5, 0, stralign5, strhiddencols5, hidden, 1, db, strrecords1, 1, strfields1, strhiddencols1, stralign1, 1, db, strfields4, 0, strrecords4, strhiddencols4, stralign4, 1, db, "", 0, 0, 0, 0, 0, 0, 0, False, setcaption1, "", "", False)
         ' When the dialog is rejected nothing below runs and the function returns Nothing.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            db.Close()
         Else
 
-            If SK_FrmCusparty.cbCheckReject.Checked = True Then Exit Function
+            If SK_FrmCusparty.cbCheckReject.Checked = True Then db.Close() : Exit Function
             qty = 0
             ' A grid holding only its header row offers no choices, so the report is not run.
-            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then db.Close() : Exit Function
             ' Column 1 is the tick flag and column 3 the code; ticked codes are joined with
             ' commas, for example codes 12 and 40 give "12,40".
             For cnt5 = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
@@ -134,7 +137,7 @@ Partial Public Class ReportEssNet
             End If
 
             qty = 0
-            If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then db.Close() : Exit Function
             For cnt5 = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
                 If (SK_FrmCusparty.MSHFlexGrid2.TextMatrix(cnt5, 1) = 1) Then
                     If strProds3 = "" Then
@@ -179,7 +182,7 @@ Partial Public Class ReportEssNet
             ' product groups.
             If SK_FrmCusparty.Check1.Checked = True Then HaveComposition = 1 Else HaveComposition = 0
             qty = 0
-            If SK_FrmCusparty.MSHFlexGrid4.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid4.Rows = 1 Then db.Close() : Exit Function
 
 
             For cnt5 = 1 To SK_FrmCusparty.MSHFlexGrid4.Rows - 1
@@ -226,12 +229,12 @@ Partial Public Class ReportEssNet
             ' chosen products, grid 3 the party VAT option.
             Call Sk_LoadCusparty(strfields3, 0, strrecords3, strhiddencols3, stralign3, 1, db, 0, "", "SHOW OPENING BILL", strfields5, 0, stralign5, strhiddencols5, hidden, 1, db, "SHOW PARTY VAT/DL", 1, "", "3000", "1", 1, db, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, setcaption5, "", "", False)
 
-            If SK_FrmCusparty.cbCheckReject.Checked = True Then Exit Function
+            If SK_FrmCusparty.cbCheckReject.Checked = True Then db.Close() : Exit Function
 
 
             '*******          PRODUCT          *****
             qty = 0
-            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then db.Close() : Exit Function
             ' Here column 2, the name, is taken and each value is wrapped in single quotes, for
             ' example 'A','B'.
             For cnt5 = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
@@ -258,7 +261,7 @@ Partial Public Class ReportEssNet
             End If
             '************             STORE              *****
             qty = 0
-            If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then db.Close() : Exit Function
             ' This loop does not add to tabq2, unlike the other pick loops.
             For cnt5 = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
                 If (SK_FrmCusparty.MSHFlexGrid2.TextMatrix(cnt5, 1) = 1) Then
@@ -297,10 +300,10 @@ Partial Public Class ReportEssNet
             SK_FrmCusparty.Dispose()
 
 
-            If strProds3 = "" Then Exit Function
+            If strProds3 = "" Then db.Close() : Exit Function
 
             ' The report runs only when parties, products and companies all produced a list.
-            If strProds3 = "" Or compnames = "" Or compnos3 = "" Then Exit Function
+            If strProds3 = "" Or compnames = "" Or compnos3 = "" Then db.Close() : Exit Function
 
             ' DispStack is passed ByVal, so the caller sees the new depth only through entry "1"
             ' of the returned dictionary; the new index must stay within DispRecord's first
