@@ -164,6 +164,7 @@ Partial Public Class ReportEssNet
         mainrset7.Open(smsd1, mainconstring, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
         Do While Not mainrset7.EOF
             If JK_ReSetProgressbar("Party Product By Invoice Report ", "Preparing...", 0, 0, "", -1) = True Then
+                mainconstring.Close()
                 Exit Sub
             End If
             If PCode = "" Then
@@ -206,6 +207,7 @@ Partial Public Class ReportEssNet
 
             Do While Not mainrset2.EOF
                 If JK_ReSetProgressbar("Party Product By Invoice Report ", "Preparing...", 0, 0, "", -1) = True Then
+                    mainconstring.Close()
                     Exit Sub
                 End If
                 spcode1 = mainrset2.Fields("pcode").Value
@@ -262,7 +264,7 @@ Partial Public Class ReportEssNet
                     myform.MSHFlexGrid1.Col = 2
                     myform.MSHFlexGrid1.CellBackColor = Color.Yellow
 
-                    If Len(LTrim(RTrim(mainrset2.Fields("city").Value))) > 0 Then
+                    If Len(LTrim(RTrim("" & mainrset2.Fields("city").Value))) > 0 Then
                         myform.MSHFlexGrid1.set_TextMatrix(counter, 2, mainrset2.Fields("Pname").Value + ", " + mainrset2.Fields("city").Value)
                     Else
                         myform.MSHFlexGrid1.set_TextMatrix(counter, 2, mainrset2.Fields("Pname").Value)
@@ -280,6 +282,7 @@ Partial Public Class ReportEssNet
                 mtrate = 0
                 Do While Not mainrset.EOF
                     If JK_ReSetProgressbar("Party Product By Invoice Report ", "Preparing...", 0, 0, "", -1) = True Then
+                        mainconstring.Close()
                         Exit Sub
                     End If
 
@@ -332,8 +335,8 @@ Partial Public Class ReportEssNet
                         If Not IsDBNull(mainrset1.Fields("EXPdate").Value) Then
                             myform.MSHFlexGrid1.set_TextMatrix(counter, 11, Format(mainrset1.Fields("EXPdate").Value, "MM/yyyy"))
                         End If
-                        myform.MSHFlexGrid1.set_TextMatrix(counter, 12, mainrset.Fields("groupname").Value)
                     End If
+                    myform.MSHFlexGrid1.set_TextMatrix(counter, 12, mainrset.Fields("groupname").Value)
 
                     If Not IsNothing(mainrset1) Then
                         If mainrset1.State = 1 Then
@@ -453,6 +456,7 @@ Partial Public Class ReportEssNet
                 mainrset2 = Nothing
             End If
         End If
+        mainconstring.Close()
         Call JK_CloseProgressbar()
     End Sub
 #End Region
