@@ -342,7 +342,7 @@ Partial Public Class ReportEssNet
                 While Not (rsn.EOF)
                     Party_Values = ""
                     'progressbar function 
-                    If JK_Modprogress.JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Exit Function
+                    If JK_Modprogress.JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Cn.Close() : Exit Function
                     'progressbar function 
                     Party_Values = rsn.Fields("pcode").Value
 
@@ -543,7 +543,7 @@ Partial Public Class ReportEssNet
 
                     End If
                     'progressbar function 
-                    If JK_Modprogress.JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Exit Function
+                    If JK_Modprogress.JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Cn.Close() : Exit Function
                     'progressbar function 
 
                     qtyo = mytemp1.RecordCount
@@ -572,30 +572,30 @@ Partial Public Class ReportEssNet
                             OP_AMT = 0
                             orderamount = 0
 
-                            If JK_Modprogress.JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Exit Function
+                            If JK_Modprogress.JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Cn.Close() : Exit Function
 
                             If wbtch = 1 Then
-                                mytemp1.Filter = "Product='" & mypackupdatebatch1.Fields("pname").Value & "' and batchno='" & mypackupdatebatch1.Fields("batchno").Value & "'"
+                                mytemp1.Filter = "Product='" & Replace(mypackupdatebatch1.Fields("pname").Value & "", "'", "''") & "' and batchno='" & Replace(mypackupdatebatch1.Fields("batchno").Value & "", "'", "''") & "'"
                                 qtyo = mytemp1.RecordCount
                             Else
-                                mytemp1.Filter = "Product='" & mypackupdatebatch1.Fields("pname").Value & "'"
+                                mytemp1.Filter = "Product='" & Replace(mypackupdatebatch1.Fields("pname").Value & "", "'", "''") & "'"
                                 qtyo = mytemp1.RecordCount
                             End If
                             mypackupdatebatch3.Filter = ADODB.FilterGroupEnum.adFilterNone
                             If S_WISE Then
                                 If wbtch = 1 Then
-                                    mypackupdatebatch3.Filter = "pname='" & mypackupdatebatch1.Fields("pname").Value & "' and batchno='" & mypackupdatebatch1.Fields("batchno").Value & "'"
+                                    mypackupdatebatch3.Filter = "pname='" & Replace(mypackupdatebatch1.Fields("pname").Value & "", "'", "''") & "' and batchno='" & Replace(mypackupdatebatch1.Fields("batchno").Value & "", "'", "''") & "'"
                                     Pktrate = mypackupdatebatch3.RecordCount
                                 Else
-                                    mypackupdatebatch3.Filter = "pname='" & mypackupdatebatch1.Fields("pname").Value & "'"
+                                    mypackupdatebatch3.Filter = "pname='" & Replace(mypackupdatebatch1.Fields("pname").Value & "", "'", "''") & "'"
                                     Pktrate = mypackupdatebatch3.RecordCount
                                 End If
                             Else
                                 If wbtch = 1 Then
-                                    mypackupdatebatch3.Filter = "pname='" & mypackupdatebatch1.Fields("pname").Value & "' and batchno='" & mypackupdatebatch1.Fields("batchno").Value & "'"
+                                    mypackupdatebatch3.Filter = "pname='" & Replace(mypackupdatebatch1.Fields("pname").Value & "", "'", "''") & "' and batchno='" & Replace(mypackupdatebatch1.Fields("batchno").Value & "", "'", "''") & "'"
                                     Pktrate = mypackupdatebatch3.RecordCount
                                 Else
-                                    mypackupdatebatch3.Filter = "pname='" & mypackupdatebatch1.Fields("pname").Value & "'"
+                                    mypackupdatebatch3.Filter = "pname='" & Replace(mypackupdatebatch1.Fields("pname").Value & "", "'", "''") & "'"
                                     Pktrate = mypackupdatebatch3.RecordCount
                                 End If
                             End If
@@ -664,7 +664,7 @@ Partial Public Class ReportEssNet
                             End If
 
                             'progressbar function 
-                            If JK_Modprogress.JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Exit Function
+                            If JK_Modprogress.JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Cn.Close() : Exit Function
                             'progressbar function 
 
                             If cbox2 = 0 Then
@@ -721,7 +721,7 @@ Partial Public Class ReportEssNet
                             k1 = k1 + 1
 
                             'progressbar function 
-                            If JK_Modprogress.JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Exit Function
+                            If JK_Modprogress.JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Cn.Close() : Exit Function
                             'progressbar function 
 
                             If wbtch = 1 Then
@@ -746,6 +746,11 @@ Partial Public Class ReportEssNet
                             End If
 
                             k1 = k1 + 1
+                            If wbtch = 1 Then
+                                mypackupdatebatch2.Filter = "pno1=" & mypackupdatebatch1.Fields("pno1").Value & " and batchno='" & Replace(mypackupdatebatch1.Fields("batchno").Value & "", "'", "''") & "'"
+                            Else
+                                mypackupdatebatch2.Filter = "pno1=" & mypackupdatebatch1.Fields("pno1").Value
+                            End If
                             If Not mypackupdatebatch2.EOF Then
                                 If Not IsDBNull(mypackupdatebatch2.Fields("ratee").Value) Then
                                     .MSHFlexGrid1.set_TextMatrix(rowindex, k1, Val(mypackupdatebatch2.Fields("ratee").Value))
@@ -756,7 +761,7 @@ Partial Public Class ReportEssNet
                                 .MSHFlexGrid1.set_TextMatrix(rowindex, k1, 0)
                             End If
                             'progressbar function 
-                            If JK_Modprogress.JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Exit Function
+                            If JK_Modprogress.JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Cn.Close() : Exit Function
                             'progressbar function 
 
                             If v1 And v2 And v3 Then
@@ -785,9 +790,11 @@ Partial Public Class ReportEssNet
                     End If
 
                     'progressbar function 
-                    If JK_Modprogress.JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Exit Function
+                    If JK_Modprogress.JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Cn.Close() : Exit Function
                     'progressbar function 
                     rsst.Filter = ADODB.FilterGroupEnum.adFilterNone
+                    If mypackupdatebatch2.State = ADODB.ObjectStateEnum.adStateOpen = True Then mypackupdatebatch2.Close()
+                    If mytemp1.State = ADODB.ObjectStateEnum.adStateOpen = True Then mytemp1.Close()
                     rsn.MoveNext()
                     If ordcount > 1 Then
                         colindex = 0
@@ -868,9 +875,10 @@ Partial Public Class ReportEssNet
                     End If
 
                     'progressbar function 
-                    If JK_Modprogress.JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Exit Function
+                    If JK_Modprogress.JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Cn.Close() : Exit Function
                     'progressbar function 
                     grandorder_Qty += party_OrderQty
+                    grandcl_Qty += party_ClQty
                     grandissue_Qty += party_IssueQty
                     If cbox2 = 0 Then
                         If Total_pd > 0 Then
@@ -900,7 +908,7 @@ Partial Public Class ReportEssNet
             End If
 
             'progressbar function 
-            If JK_Modprogress.JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Exit Function
+            If JK_Modprogress.JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Cn.Close() : Exit Function
             'progressbar function 
 
             .MSHFlexGrid1.Rows = .MSHFlexGrid1.Rows + 1
