@@ -16,6 +16,10 @@ Partial Public Class ReportEssNet
         Dim descstring, type3, llab1 As String
 
         cn.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Function
+        End If
         'Clear
         myform.mshflexgrid1.rows = 0
         myform.mshflexgrid1.cols = 0
@@ -43,10 +47,10 @@ Partial Public Class ReportEssNet
             End If
             rs1.Close()
             ' A dialog result of 5 cancels the report.
-            If Sk_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then cn.Close() : Exit Function
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
-                If Sk_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then cn.Close() : Exit Function
             End If
         End If
 
@@ -66,6 +70,7 @@ Partial Public Class ReportEssNet
 
         ' cbCheckReject checked means the user rejected the dialog.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            cn.Close()
             Exit Function
         Else
             ' Column 1 of rows 1 and 2 holds the SALE and TRANSFEROUT selection flags. Both set or
@@ -99,6 +104,7 @@ Partial Public Class ReportEssNet
                                 "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, type3, "", "", False)
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            cn.Close()
             Exit Function
         End If
         ' The depth is raised before writing, so DispRecord must allow index DispStack and columns
