@@ -152,7 +152,10 @@ Partial Public Class ReportEssNet
             myform.MSHFlexGrid1.set_ColWidth(14, 0)
         End If
         ' An empty picker grid has only its header row, so there is nothing to report.
-        If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Sub
+        If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            cn.Close()
+            Exit Sub
+        End If
         For K4 = 1 To Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows - 1
             If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(K4, 1) = 1 Then
                 Invarr1 = Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(K4, 3)
@@ -325,10 +328,10 @@ Partial Public Class ReportEssNet
                         myform.MSHFlexGrid1.row = j
                         myform.MSHFlexGrid1.col = 14
                         myform.MSHFlexGrid1.cellfontbold = True
+                        TotMarginPer = 0
                         If P_SaleTotal > 0 Then
                             TotMarginPer = Val(Margin_Total) / Val(P_SaleTotal) * 100
                         End If
-                        TotMarginPer = 0
                         myform.MSHFlexGrid1.set_TextMatrix(j, 14, Format(TotMarginPer, "######0.00"))
                     End If
                     ' These sums are cleared even when no subtotal row was written, so the next
@@ -502,10 +505,10 @@ Partial Public Class ReportEssNet
                         myform.MSHFlexGrid1.cellfontbold = True
                         myform.MSHFlexGrid1.set_TextMatrix(j, 13, Format(Margin_Total, "######0.00"))
 
-                        P_SaleTotal = 0
                         If P_SaleTotal > 0 Then
                             TotMarginPer = Val(Margin_Total) / Val(P_SaleTotal) * 100
                         End If
+                        P_SaleTotal = 0
                         myform.MSHFlexGrid1.row = j
                         myform.MSHFlexGrid1.col = 14
                         myform.MSHFlexGrid1.cellfontbold = True
@@ -563,10 +566,10 @@ Partial Public Class ReportEssNet
             myform.MSHFlexGrid1.cellbackcolor = Color.Yellow
             myform.MSHFlexGrid1.set_TextMatrix(K, 13, Format(ST_Margin_Total, "######0.00"))
 
-            ST_SaleTotal = 0
             If ST_SaleTotal > 0 Then
                 ST_MarginPer = Val(ST_Margin_Total) / Val(ST_SaleTotal) * 100
             End If
+            ST_SaleTotal = 0
             myform.MSHFlexGrid1.row = K
             myform.MSHFlexGrid1.col = 14
             myform.MSHFlexGrid1.cellbackcolor = Color.Yellow
