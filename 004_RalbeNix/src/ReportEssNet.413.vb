@@ -112,7 +112,11 @@ Partial Public Class ReportEssNet
         SK_FrmCusparty.Check1.Checked = True
         Sk_LoadCusparty(common, 1, "SELECT TYPE", "2000", "1", 1, cn, 0, "", "Include Margin Column", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, True, "Select Invoice Type Report", "", "", False)
         ' A ticked reject box means the dialog was cancelled, so no report is produced.
-        If SK_FrmCusparty.cbCheckReject.Checked = True Then Exit Function
+        If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            SK_FrmCusparty.Close()
+            cn.Close()
+            Exit Function
+        End If
         ' Ticking both types or neither lists invoices from both tables.
         If (SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(1, 1) = 1 And SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(2, 1) = 1) Or (SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(1, 1) = 0 And SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(2, 1) = 0) Then
             termdet = 3
@@ -142,7 +146,11 @@ Partial Public Class ReportEssNet
         ' The invoice picker reuses SK_FrmCusparty. Its grid is read by both loops below, so it is
         ' not closed here. Column 3 holds the invoice number and column 4 the type.
         Sk_LoadCusparty(common, 0, "SELECT INVNO", "2000,2000", "1,1", 1, cn, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select Invoice Wise Report", "", "", False)
-        If SK_FrmCusparty.cbCheckReject.Checked = True Then Exit Function
+        If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            SK_FrmCusparty.Close()
+            cn.Close()
+            Exit Function
+        End If
 
         myform.Text = "|| Bill Wise Detail Profit Report ||"
         ' A non-zero letterformat fills the grid without showing the form.
@@ -240,7 +248,11 @@ Partial Public Class ReportEssNet
                 .MSHFlexGrid1.set_ColWidth(14, 0)
             End If
             ' Rows = 1 means the picker listed no invoice. The grid is left with only its header.
-            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                SK_FrmCusparty.Close()
+                cn.Close()
+                Exit Function
+            End If
             For ctr = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
                 ' Only ticked invoices are reported in this pass.
                 If SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(ctr, 1) = 1 Then
@@ -277,6 +289,7 @@ Partial Public Class ReportEssNet
                     cmd.Parameters.Append(cmd.CreateParameter("invno", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 255, ikey))
                     cdr = Nothing
                     cdr = New ADODB.Recordset
+                    recordcount = 0
                     ' Cursor type 3 is a static cursor. It makes RecordCount a real count; a
                     ' forward-only cursor would report -1.
                     cdr.Open(cmd, , 3, -1)
@@ -306,9 +319,8 @@ Partial Public Class ReportEssNet
                             .MSHFlexGrid1.Rows = gridrow + 1
                             invno = cdr.Fields("Invno").Value
                             ' Number, date and party are written only on an invoice's first line,
-                            ' and later lines leave columns 0 to 2 blank. previnvno carries across
-                            ' invoices, so an invoice whose number equals the one just shown gets
-                            ' no header cells.
+                            ' and later lines leave columns 0 to 2 blank. previnvno is cleared
+                            ' after each invoice, so every invoice gets its header cells.
                             If invno <> previnvno Then
                                 ' In this pass the number is shown with its type in front, SALE or
                                 ' TOUT.
@@ -407,15 +419,16 @@ Partial Public Class ReportEssNet
                             .MSHFlexGrid1.row = gridrow
                             .MSHFlexGrid1.col = 14
                             .MSHFlexGrid1.cellfontbold = True
+                            grpmarginper = 0
                             If grppamt > 0 Then
                                 grpmarginper = Val(grpmargin) / Val(grppamt) * 100
                             End If
-                            grpmarginper = 0
                             .MSHFlexGrid1.set_TextMatrix(gridrow, 14, Format(grpmarginper, "########0.00"))
                         End If
                         ' Group sums restart for each invoice, while the tot* sums run across
                         ' every invoice in the report.
                         grpindicator = 0
+                        previnvno = ""
                         grpqty = 0
                         grpfree = 0
                         grprepl = 0
@@ -475,6 +488,7 @@ Partial Public Class ReportEssNet
                     cmd.Parameters.Append(cmd.CreateParameter("invno", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 255, ikey))
                     cdr = Nothing
                     cdr = New ADODB.Recordset
+                    recordcount = 0
                     cdr.Open(cmd, , 3, -1)
                     recordcount = cdr.RecordCount
                     If recordcount > 0 Then
@@ -580,7 +594,7 @@ Partial Public Class ReportEssNet
                             .MSHFlexGrid1.cellfontbold = True
 
                             .MSHFlexGrid1.set_TextMatrix(gridrow, 13, Format(grpmargin, "########0.00"))
-                            grppamt = 0
+                            grpmarginper = 0
                             If grppamt > 0 Then
                                 grpmarginper = Val(grpmargin) / Val(grppamt) * 100
                             End If
@@ -590,6 +604,7 @@ Partial Public Class ReportEssNet
                             .MSHFlexGrid1.set_TextMatrix(gridrow, 14, Format(grpmarginper, "########0.00"))
                         End If
                         grpindicator = 0
+                        previnvno = ""
                         grpqty = 0
                         grpfree = 0
                         grprepl = 0
@@ -615,9 +630,9 @@ Partial Public Class ReportEssNet
 
 
             End If
-            ' The grand total row appears only when more than one invoice went through the
-            ' all-invoices pass.
-            If i > 1 Then
+            ' The grand total row appears only when more than one invoice went through either
+            ' pass.
+            If i > 1 Or oldrow > 1 Then
 
                 gridrow = .MSHFlexGrid1.Rows
                 .MSHFlexGrid1.Rows = gridrow + 1
@@ -648,7 +663,7 @@ Partial Public Class ReportEssNet
                 .MSHFlexGrid1.cellbackcolor = Color.Yellow
 
                 .MSHFlexGrid1.set_TextMatrix(gridrow, 13, Format(totmargin, "########0.00"))
-                totpamt = 0
+                totmarginper = 0
                 If totpamt > 0 Then
                     totmarginper = Val(totmargin) / Val(totpamt) * 100
                 End If
