@@ -87,12 +87,12 @@ Partial Public Class ReportEssNet
             End If
             rs.Close()
             '---Years Ends
-            ReportType = Sk_CallDateDialog(constring, 0) : If ReportType = 5 Then Exit Function
+            ReportType = Sk_CallDateDialog(constring, 0) : If ReportType = 5 Then cnn.Close() : Exit Function
 
         Else
             ' With the shared report dates, the dialog appears only when those dates are missing.
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
-                ReportType = Sk_CallDateDialog(constring, 0) : If ReportType = 5 Then Exit Function
+                ReportType = Sk_CallDateDialog(constring, 0) : If ReportType = 5 Then cnn.Close() : Exit Function
             End If
         End If
         Dim cdate1 As String : Dim cdate2 As String
@@ -120,13 +120,13 @@ Partial Public Class ReportEssNet
 
         ' When cbCheckReject is checked, nothing after this runs and Nothing is returned.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
-
+            cnn.Close()
         ElseIf SK_FrmCusparty.cbCheckReject.Checked = True Then
-            Exit Function
+            cnn.Close() : Exit Function
         Else
             ' A grid with a single row holds only its header, so there is nothing to choose from.
-            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
-            If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then cnn.Close() : Exit Function
+            If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then cnn.Close() : Exit Function
             ' Only row 1 ticked gives 1, only row 2 gives 2, and both or neither give 3.
             If SK_FrmCusparty.MSHFlexGrid1.TextMatrix(1, 1) = 1 Then
                 If SK_FrmCusparty.MSHFlexGrid1.TextMatrix(2, 1) = 1 Then
@@ -167,7 +167,7 @@ Partial Public Class ReportEssNet
                     spartyQuery = "Select Areaname As Sname From Area order By Areaname"
                 End If
 
-                trptno = "AREA NAME"
+                If sbi = 3 Then trptno = "AREA NAME"
                 paraPartyname = "3000"
                 paraSHQtr = "1"
                 TitleStr = "Select HQtr / Area Wise Report"
@@ -177,15 +177,15 @@ Partial Public Class ReportEssNet
                 "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, TitleStr, "", "", False)
 
                 If SK_FrmCusparty.cbCheckReject.Checked = True Then
-                    Exit Function
+                    cnn.Close() : Exit Function
                 Else
                 End If
-                If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+                If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then cnn.Close() : Exit Function
                 ' ss becomes 5 once any row is ticked. While it stays 0, every listed row is
                 ' taken.
                 ss = 0
-                For i = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
-                    If SK_FrmCusparty.MSHFlexGrid2.TextMatrix(i, 1) = 1 Then ss = 5 : Exit For
+                For i = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
+                    If SK_FrmCusparty.MSHFlexGrid1.TextMatrix(i, 1) = 1 Then ss = 5 : Exit For
                 Next
                 For i = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
                     If ss = 0 Or SK_FrmCusparty.MSHFlexGrid1.TextMatrix(i, 1) = 1 Then
@@ -263,9 +263,9 @@ Partial Public Class ReportEssNet
             "", "", False)
 
             If SK_FrmCusparty.cbCheckReject.Checked = True Then
-                Exit Function
+                cnn.Close() : Exit Function
             End If
-            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then cnn.Close() : Exit Function
             ' As above, if no party is ticked, every listed party is taken.
             ss = 0
             For i = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
@@ -284,10 +284,10 @@ Partial Public Class ReportEssNet
 
                     End If
                     If SPARTY1 = "" Then
-                        SPARTY1 = "'" & SK_FrmCusparty.MSHFlexGrid1.TextMatrix(i, 3) & "'"
+                        SPARTY1 = "'" & Replace(SK_FrmCusparty.MSHFlexGrid1.TextMatrix(i, 3), "'", "''") & "'"
                     Else
 
-                        SPARTY1 = SPARTY1 & "'" & SK_FrmCusparty.MSHFlexGrid1.TextMatrix(i, 3) & "'"
+                        SPARTY1 = SPARTY1 & "," & "'" & Replace(SK_FrmCusparty.MSHFlexGrid1.TextMatrix(i, 3), "'", "''") & "'"
                     End If
                 End If
             Next
