@@ -55,6 +55,7 @@ Partial Public Class ReportEssNet
             ' A dialog result of 5 ends the report before anything is built.
             Dim calldial As Integer = Sk_CallDateDialog(constring, 0)
             If calldial = 5 Then
+                cn2.Close()
                 Exit Function
             End If
 
@@ -62,6 +63,7 @@ Partial Public Class ReportEssNet
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 Dim calldial As Integer = Sk_CallDateDialog(constring, 0)
                 If calldial = 5 Then
+                    cn2.Close()
                     Exit Function
                 End If
             End If
@@ -74,8 +76,8 @@ Partial Public Class ReportEssNet
 
         cddt1 = cdt1
         cddt2 = cdt2
-        frmdate = CDate(Format(cdt1, "dd/MM/yy"))
-        todate = CDate(Format(cdt2, "dd/MM/yy"))
+        frmdate = CDate(cdt1).Date
+        todate = CDate(cdt2).Date
 
         invTypestr = "|SL|Purchase, TransferIn"
 
@@ -102,6 +104,7 @@ Partial Public Class ReportEssNet
 
         Dim Strcompcode As String
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            cn2.Close()
             Exit Function
         End If
 
@@ -111,6 +114,7 @@ Partial Public Class ReportEssNet
         ainvchecked = 0
         ' A single row is only the header, meaning no company matched the date range.
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+            cn2.Close()
             Exit Function
         End If
         ' Column 1 holds the tick flag and column 3 the company code. Ticked codes are joined with
@@ -157,6 +161,7 @@ Partial Public Class ReportEssNet
 
         If Strcompcode = "" Then
             MsgBox("Company Not Found...Exiting...!!!")
+            cn2.Close()
             Exit Function
         End If
 
