@@ -285,6 +285,8 @@ Partial Public Class ReportEssNet
                     Else
                         If pmsProcessStatus(pmsRowNo, stemp1) Then
                             If pmsUseFastMode = True Then myform.MSHFlexGrid1.Redraw = True
+                            If rs.State = 1 Then rs.Close()
+                            Conn.Close()
                             Exit Sub
                         End If
                     End If
@@ -374,11 +376,10 @@ Partial Public Class ReportEssNet
                                                 "((Transferin INNER JOIN Transferindetail ON Transferin.sno = Transferindetail.sno) " &
                                                 "INNER JOIN product ON Transferindetail.pno1 = product.pno1) INNER JOIN party ON " &
                                                 "product.company = party.pcode Where Transferin.Sdate between #" & Format(dm1, "MM/dd/yyyy") & "# And #" & Format(dm3, "MM/dd/yyyy") & "# And Party.PCODE In (" & Selproduct & ") and product.pname ='" & Replace(Pno1, "'", "''") & "'"
-                                    strsQ2 = strsQ3 & " UNION " & strsQ4
+                                    strsQ2 = "SELECT sum(pmsUnion.Qty) As Qty, sum(pmsUnion.Free) As Free, sum(pmsUnion.Rpl) As Rpl, sum(pmsUnion.Amt) As Amt FROM (" & strsQ3 & " UNION ALL " & strsQ4 & ") AS pmsUnion"
                                 End If
                             End If
                         End If
-                    End If
                     rs1 = Nothing
                     rs1 = New ADODB.Recordset
                     rs1.Open(strsQ2, Conn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
@@ -419,6 +420,7 @@ Partial Public Class ReportEssNet
                         If rs1.State = 1 Then rs1.Close()
 
                         rs1 = Nothing
+                    End If
                     End If
                     dm1 = CType(dm3, Date).AddDays(1)
                 End While
