@@ -33,6 +33,7 @@ Partial Public Class ReportEssNet
             ' ends the report with no output.
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    adoConn.Close()
                     Exit Function
                 End If
             End If
@@ -61,6 +62,7 @@ Partial Public Class ReportEssNet
 
             tmprs.Close()
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                adoConn.Close()
                 Exit Function
             End If
         End If
@@ -69,8 +71,8 @@ Partial Public Class ReportEssNet
 
         ' The queries use # date literals, which are read month first. For example, 5 March 2024
         ' becomes #03/05/2024#.
-        cb = Format(cdt1, "MM/dd/yyyy")
-        di = Format(cdt2, "MM/dd/yyyy")
+        cb = cdt1.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
+        di = cdt2.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
         cddt1 = cdt1
         cddt2 = cdt2
 
@@ -139,6 +141,7 @@ Partial Public Class ReportEssNet
 
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            adoConn.Close()
             Exit Function
         End If
 
@@ -148,6 +151,7 @@ Partial Public Class ReportEssNet
 
         'Get Company/Supplier
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            adoConn.Close()
             Exit Function
         Else
             ' Column 1 holds the tick (1 = selected) and column 3 the code. Ticked codes are
@@ -178,6 +182,7 @@ Partial Public Class ReportEssNet
         ' The counter is reused for each grid, so it must be reset before the next one.
         suppliercount = 0
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+            adoConn.Close()
             Exit Function
         Else
             For gridrowval = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
@@ -204,12 +209,14 @@ Partial Public Class ReportEssNet
         End If
 
         If s2 = "" Then
+            adoConn.Close()
             Exit Function
         End If
 
 
         suppliercount = 0
         If SK_FrmCusparty.MSHFlexGrid4.Rows = 1 Then
+            adoConn.Close()
             Exit Function
         Else
             For gridrowval = 1 To SK_FrmCusparty.MSHFlexGrid4.Rows - 1
