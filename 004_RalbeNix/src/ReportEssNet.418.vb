@@ -159,7 +159,11 @@ Partial Public Class ReportEssNet
 			If Val(xj) = 1 Then
 				process_status = pmsSetProcess("Please Wait !!! Preparing Report.....", pr_step)
 			Else
-				If pmsProcessStatus(process_status, "") Then Exit Sub
+				If pmsProcessStatus(process_status, "") Then
+					rs1.Close()
+					cn.Close()
+					Exit Sub
+				End If
 			End If
 			pr_Details = "Gathering Information....."
 			ACOM = rs1.Fields("COMP").Value
@@ -190,6 +194,8 @@ Partial Public Class ReportEssNet
 					Else
 						myform.MSHFlexGrid1.set_TextMatrix(spos, 4, rs1.Fields("COMP").Value)
 					End If
+				Else
+					myform.MSHFlexGrid1.set_TextMatrix(spos, 4, rs1.Fields("COMP").Value)
 				End If
 			End If
 			BCOM = rs1.Fields("COMP").Value
@@ -293,7 +299,7 @@ Partial Public Class ReportEssNet
 			rs1 = Nothing
 		End If
 		myform1 = Nothing
-		cn.Close()
+		If cn.State = 1 Then cn.Close()
 		rs1 = Nothing
 		rsIn = Nothing
 		System.GC.Collect()
