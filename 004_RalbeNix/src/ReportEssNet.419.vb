@@ -71,12 +71,14 @@ Partial Public Class ReportEssNet
         Dim No_Party As Integer
 
         If Sk_ModCusparty.SK_FrmCusparty.cbCheckReject.Checked = True Then
+            tpdes5.Close()
             Exit Function
         End If
 
         ' A grid holding only its header row means nothing was chosen.
         If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
             MsgBox("User has aborted report preparation!", vbInformation, "Report Prepation Cancel")
+            tpdes5.Close()
             Exit Function
         End If
 
@@ -89,7 +91,7 @@ Partial Public Class ReportEssNet
 
         No_Party = 0
 
-        If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then Exit Function
+        If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then tpdes5.Close() : Exit Function
         ' Column 1 holds 1 for a ticked party; column 3 holds its pcode, joined as e.g. "P01,P07".
         For I_El = 1 To Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid2.Rows - 1
             If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid2.TextMatrix(I_El, 1) = 1 Then
@@ -119,7 +121,7 @@ Partial Public Class ReportEssNet
         PChk = T_PChk
 
 
-        If PChk = "" Then Exit Function
+        If PChk = "" Then tpdes5.Close() : Exit Function
 
         Sk_ModCusparty.SK_FrmCusparty.Close()
         If tpdes5.State = 1 Then
