@@ -442,7 +442,10 @@ Partial Public Class ReportEssNet
             nrow = RSS1.RecordCount
             While Not RSS1.EOF
                 k = ""
-                If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "") = True Then Exit Function
+                If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "") = True Then
+                    If con1.State = ADODB.ObjectStateEnum.adStateOpen Then con1.Close()
+                    Exit Function
+                End If
                 k = RSS1("pcode").Value
 
                 ' The filter compares PartyCode without quotes, so k must be a numeric code. The
@@ -589,7 +592,7 @@ Partial Public Class ReportEssNet
                              " where ((pcode<>dlong11 and pno1<>dlong22) or (pcode=dlong11 and pno1<>dlong22) or (pcode<>dlong11 and pno1=dlong22)) "
                     ' Those products are turned into rows with zero quantity and zero amount, in
                     ' the same column order as the RS6 queries.
-                    sql3 = "select pname,pack1,pack2, 0 as pp1,0 as pp2,product.pno1 from (" & sql2a & ")"
+                    sql3 = "select pname,pack1,pack2, 0 as pp1,0 as pp2,pno1 from (" & sql2a & ")"
                 End If
 
                 ' RS6 is the product list to print, with ordered quantity pp1 and order value pp2.
@@ -702,7 +705,7 @@ Partial Public Class ReportEssNet
 
                     End If
                 End If
-                If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "") = True Then Exit Function
+                If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "") = True Then con1.Close() : Exit Function
 
                 ' The static cursors make these counts reliable. rows5 and rows2 are counted again
                 ' below once the per-product filters are applied.
@@ -732,7 +735,7 @@ Partial Public Class ReportEssNet
                         ' issued value. Both start at zero so a product with no sales shows zeros.
                         m_dblamt = 0
                         m_dblAmt2 = 0
-                        If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "") = True Then Exit Function
+                        If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "") = True Then con1.Close() : Exit Function
                         '********* OPNG QTY ***************
                         If wbtch = 1 Then
                             ' Opening rows are matched by product name and, with batches, by
@@ -845,7 +848,7 @@ Partial Public Class ReportEssNet
                             clqtyconsiderflg = False
                         End If
 
-                        If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "") = True Then Exit Function
+                        If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "") = True Then con1.Close() : Exit Function
 
                         ' Pending quantity = ordered - issued. With cbox2 = 0 a negative value
                         ' shows as 0 and is left out of the subtotal. Example: ordered 10 and
@@ -917,7 +920,7 @@ Partial Public Class ReportEssNet
                         W1 = W1 + 1
 
 
-                        If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "") = True Then Exit Function
+                        If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "") = True Then con1.Close() : Exit Function
 
                         ' Current stock is the sum of stock.quantity for the product, and for its
                         ' batch with batches, whatever the report dates. A NULL sum shows as 0.
@@ -942,9 +945,13 @@ Partial Public Class ReportEssNet
                         End If
                         W1 = W1 + 1
 
-                        ' RS7 is not matched by product. Its current row is read and it moves on
-                        ' once per RS6 row, so the rate is right only while both recordsets list
-                        ' products in the same order.
+                        ' RS7 is filtered to the current product, and to its batch with batches,
+                        ' so the rate shown is that product's own order rate.
+                        If wbtch = 1 Then
+                            RS7.Filter = "pno1=" & RS6("pno1").Value & " and batchno='" & VB.Replace(RS6("batchno").Value & "", "'", "''") & "'"
+                        Else
+                            RS7.Filter = "pno1=" & RS6("pno1").Value
+                        End If
                         If Not RS7.EOF Then
                             If Not IsDBNull(RS7("ratee").Value) Then
                                 myform.MSHFlexGrid1.set_TextMatrix(i, W1, Val(RS7("ratee").Value))
@@ -955,8 +962,11 @@ Partial Public Class ReportEssNet
                             myform.MSHFlexGrid1.set_TextMatrix(i, W1, 0)
                         End If
 
-                        If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "") = True Then Exit Function
+                        If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "") = True Then con1.Close() : Exit Function
                         If prevprodclqty = True And cumpprevprodclqty = True And clqtyconsiderflg = True Then
+                            For lngCol = 0 To W1
+                                myform.MSHFlexGrid1.set_TextMatrix(i, lngCol, "")
+                            Next
                         Else
                             myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
                             i = i + 1
@@ -983,7 +993,7 @@ Partial Public Class ReportEssNet
                     End If
                 End If
 
-                If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "") = True Then Exit Function
+                If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "") = True Then con1.Close() : Exit Function
                 RSP4.Filter = ADODB.FilterGroupEnum.adFilterNone
 
                 RSS1.MoveNext()
@@ -1063,7 +1073,7 @@ Partial Public Class ReportEssNet
                     myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
                     i = i + 1
                 End If
-                If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "") = True Then Exit Function
+                If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "") = True Then con1.Close() : Exit Function
                 gtot_rp1 = gtot_rp1 + tparty_qty
                 gtot_rp2 = gtot_rp2 + grou_tot3
                 ' With cbox2 = 0, the party's pending quantity and pending amount go into the
@@ -1079,6 +1089,7 @@ Partial Public Class ReportEssNet
                     grntpndgamt_tot = grntpndgamt_tot + grou_tot2
                 End If
                 gtot_rp6 = gtot_rp6 + tparty_ppamt
+                gtot_rp4 = gtot_rp4 + opngqty_tot
                 tpndgamt_tot = tpndgamt_tot + tparty_amt
                 ' Per-party totals are reset so the next party starts from zero. The grand opening
                 ' total gtot_rp5 is added row by row and is not touched here.
@@ -1097,7 +1108,7 @@ Partial Public Class ReportEssNet
             End If
         End If
 
-        If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "") = True Then Exit Function
+        If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "") = True Then con1.Close() : Exit Function
         ' One blank row separates the last party from the grand total row.
         myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
         i = i + 1
