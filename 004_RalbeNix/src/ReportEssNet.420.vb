@@ -101,7 +101,13 @@ Partial Public Class ReportEssNet
                         "FROM challan LEFT JOIN party ON party.pcode=challan.pcode where party.pcode in(" & P_TPROD1 & ")" & _
                         " and challan.sdate between # " & p_Dt1 & "# and # " & p_Dt2 & "# ORDER BY val(sno), sdate, party.pname"
         End If
+        Err.Clear()
         Call Myrs.Open(SqlString, mycnML, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified, -1)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            mycnML.Close()
+            Exit Sub
+        End If
         Dim ECnt As Integer = 0
         Dim ActiveSeria, MMsg As String
         Dim PLOWER As Integer
@@ -131,6 +137,8 @@ Partial Public Class ReportEssNet
                         Prog_Id = pmsSetProcess(MMsg, ActiveSeria)
                     Else
                         If pmsProcessStatus(Prog_Id, "") = True Then
+                            Myrs.Close()
+                            mycnML.Close()
                             Exit Sub
                         End If
                     End If
