@@ -70,10 +70,10 @@ Partial Public Class ReportEssNet
 270:             cdt2 = cddt2
 280:         End If
 290:         rs.Close()
-300:         If Sk_CallDateDialog(constring) = 5 Then Exit Function
+300:         If Sk_CallDateDialog(constring) = 5 Then cn.Close() : Exit Function
 310:     Else
 320:         If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
-330:             If Sk_CallDateDialog(constring) = 5 Then Exit Function
+330:             If Sk_CallDateDialog(constring) = 5 Then cn.Close() : Exit Function
 340:         End If
 350:     End If
 
@@ -101,6 +101,7 @@ Partial Public Class ReportEssNet
 540:         If Sk_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
 
 550:             MsgBox("User has aborted report preparation!", MsgBoxStyle.Information, "Report Prepation Cancel")
+                cn.Close()
 560:             Exit Function
 570:         Else
 580:             If Sk_FrmCusparty.MSHFlexGrid1.get_TextMatrix(1, 1) = 1 Then
@@ -112,6 +113,8 @@ Partial Public Class ReportEssNet
 640:             End If
 650:             c = 0
 660:             If Sk_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+                    cn.Close()
+                    Sk_FrmCusparty.Close()
 670:                 Exit Function
 680:             End If
                 ' Counts the parties ticked in column 1; zero means none were ticked, and then
@@ -141,7 +144,7 @@ Partial Public Class ReportEssNet
 870:                     c = c + 1
 880:                 Next
 890:             End If
-900:             If allcustomer = "" Then Exit Function
+900:             If allcustomer = "" Then cn.Close() : Sk_FrmCusparty.Close() : Exit Function
 910:             Sk_FrmCusparty.Close()
 920:             DispStack = DispStack + 1
 
@@ -165,6 +168,7 @@ Partial Public Class ReportEssNet
 1080:         End If
 1090:     End If
 
+        cn.Close()
 1100:     Exit Function
 
 End Function
