@@ -133,7 +133,11 @@ Partial Public Class ReportEssNet
                 L5 = pmsSetProcess("Please Wait !!! Preparing Report.....", PTITLE)
 
             Else
-                If pmsProcessStatus(L5, "") = True Then Exit Sub
+                If pmsProcessStatus(L5, "") = True Then
+                    p_rs.Close()
+                    tcn.Close()
+                    Exit Sub
+                End If
             End If
             M1 = "Gathering Information....."
 
