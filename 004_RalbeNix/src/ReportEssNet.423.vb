@@ -38,12 +38,18 @@ Partial Public Class ReportEssNet
             Dim d As Integer
             d = Sk_CallDateDialog(constring, 0)
             ' A dialog result of 5 ends the call before the history stack or grid is touched.
-            If d = 5 Then Exit Function
+            If d = 5 Then
+                cn.Close()
+                Exit Function
+            End If
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 Dim d As Integer
                 d = Sk_CallDateDialog(constring, 0)
-                If d = 5 Then Exit Function
+                If d = 5 Then
+                    cn.Close()
+                    Exit Function
+                End If
             End If
         End If
         f1fdt1 = Format(cdt1, "MM/dd/yyyy")
