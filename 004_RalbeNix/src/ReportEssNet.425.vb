@@ -52,10 +52,10 @@ Partial Public Class ReportEssNet
                 End If
                 .Close()
                 ' A dialog result of 5 ends the function before any query or grid work.
-                If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then AccountSet.Close() : Exit Function
             End With
         ElseIf (IsDate(Module1.cdt1) = False Or CDate(Module1.cdt1) = CDate("12:00:00 AM") Or IsDate(Module1.cdt2) = False Or CDate(Module1.cdt2) = CDate("12:00:00 AM")) Then
-            If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then AccountSet.Close() : Exit Function
         End If
         D3 = Format((Module1.cdt1), "MM/dd/yyyy")
         D4 = Format((Module1.cdt2), "MM/dd/yyyy")
@@ -129,6 +129,11 @@ Partial Public Class ReportEssNet
                 M1 = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", D2)
             Else
                 If (SK_ModGlobal.pmsProcessStatus(M1, "")) Then
+                    Rsreport.Close()
+                    If Rschartflow.State = 1 Then
+                        Rschartflow.Close()
+                    End If
+                    AccountSet.Close()
                     Exit Function
                 End If
             End If
