@@ -70,10 +70,10 @@ Partial Public Class ReportEssNet
 
             ' A return of 5 from the date dialog ends the function with no report and no stack
             ' entry.
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then GoTo updaterec
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then GoTo updaterec
             End If
         End If
         ' Month-first format is needed because Jet reads #...# date literals as month/day/year.
@@ -155,7 +155,7 @@ Partial Public Class ReportEssNet
 
         If compString = "" Then
             MsgBox("Supplier Not Found...Exiting...!!!")
-            Exit Function
+            GoTo updaterec
         End If
 
         ' Columns 1 to 8 keep every input to purchasecomp so this report can be run again from the
