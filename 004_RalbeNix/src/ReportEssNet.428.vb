@@ -65,12 +65,12 @@ Partial Public Class ReportEssNet
             RSyearfromto.Close()
             ' A dialog result of 5 ends here with no report and no history entry.
             If Sk_CallDateDialog(constring, 0) = 5 Then
-                Exit Function
+                GoTo zerocheck
             End If
         Else
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or (Not IsDate(cdt2) Or cdt2 = "12:00:00 AM") Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
-                    Exit Function
+                    GoTo zerocheck
                 End If
             End If
         End If
@@ -126,7 +126,7 @@ Partial Public Class ReportEssNet
         ct5 = 0
         ' A grid with only its header row offers nothing to pick, so no report runs.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
-            Exit Function
+            GoTo zerocheck
         End If
         ' A value of 1 in column 1 marks a ticked row. The name in column 2 becomes a quoted SQL
         ' literal with quotes doubled, so A'B becomes 'A''B'.
@@ -154,7 +154,7 @@ Partial Public Class ReportEssNet
         End If
         ct5 = 0
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
-            Exit Function
+            GoTo zerocheck
         End If
         ' Only the last ticked row is kept in Type_Item.
         For I = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
@@ -187,7 +187,7 @@ Partial Public Class ReportEssNet
         End If
         ct5 = 0
         If SK_FrmCusparty.MSHFlexGrid4.Rows = 1 Then
-            Exit Function
+            GoTo zerocheck
         End If
         For I = 1 To SK_FrmCusparty.MSHFlexGrid4.Rows - 1
             If SK_FrmCusparty.MSHFlexGrid4.TextMatrix(I, 1) = 1 Then
@@ -241,6 +241,7 @@ Partial Public Class ReportEssNet
         PMSCN.Close()
         Return retval11
 zerocheck:
+        PMSCN.Close()
 
     End Function
 
