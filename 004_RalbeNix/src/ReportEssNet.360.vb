@@ -148,6 +148,8 @@ Partial Public Class ReportEssNet
         ' entry.
         Dim partyCodes As String = AgeOutPartyCodeList(P_TPROD1)
         If partyCodes = "" Then
+            rs2.Close()
+            pms.Close()
             Exit Sub
         End If
         Sql1 = "SELECT PARTY.*,DISTRICT.districtname FROM (PARTY LEFT JOIN district ON district.districtno=party.partydistrict) WHERE PARTY.PCODE IN(" & partyCodes & ") ORDER BY PNAME "
@@ -156,6 +158,9 @@ Partial Public Class ReportEssNet
         rs8.Open(Sql1, pms, CursorTypeEnum.adOpenStatic)
         ' No matching party also ends the run here, with no log entry.
         If rs8.RecordCount = 0 Then
+            rs8.Close()
+            rs2.Close()
+            pms.Close()
             Exit Sub
         End If
         ' rno starts above 4 so the padding check below is skipped for the first party; from
@@ -184,8 +189,8 @@ Partial Public Class ReportEssNet
             ' opened; status1 then stays 0 when pmsCloseProcess runs at the end.
             If letterformat = 0 Then
                 ' The progress window is opened for the first party only, at AbsolutePosition
-                ' 1. For later parties it is polled, and a cancel ends the run there without
-                ' reaching pmsCloseProcess or the user log.
+                ' 1. For later parties it is polled; a cancel (the poll has already closed the
+                ' window) ends the run there without reaching the user log.
                 cury1 = rs8.AbsolutePosition
                 Dim stp As Int64
                 stp = cury1
@@ -196,6 +201,9 @@ Partial Public Class ReportEssNet
                     Dim flg1 As Boolean
                     flg1 = pmsProcessStatus(status1, "")
                     If flg1 = True Then
+                        rs8.Close()
+                        rs2.Close()
+                        pms.Close()
                         Exit Sub
                     End If
                 End If
@@ -243,7 +251,8 @@ Partial Public Class ReportEssNet
             rs4.Open(Sql1, pms, CursorTypeEnum.adOpenStatic)
             ' rs12 holds debit journal lines and rs13 credit ones; rs11 and rs10 do the same
             ' for mjournaldetail. The C_TYPE = 1 variants add mop and cleardate, read in the
-            ' credit loops.
+            ' credit loops; there an uncleared line not in mode "C" is taken however much is
+            ' paid, but only when it has a credit amount, so no debit line enters a credit list.
             If C_TYPE = 1 Then
                 Sql1 = "SELECT JOURNALdetail.*, JOURNAL.mop, JOURNAL.cleardate FROM JOURNALdetail LEFT JOIN JOURNAL ON JOURNAL.mno=JOURNALdetail.mno WHERE ((((mop<>'C' AND cleardate=NULL)OR paid < DRamount) OR (mop='C' AND paid < DRamount))and pcode = " & LTrim(Str(rno5)) & ") order by JOURNALDETAIL.[mdate],val(JOURNALDETAIL.mno)"
             Else
@@ -253,7 +262,7 @@ Partial Public Class ReportEssNet
             rs12 = New Recordset
             rs12.Open(Sql1, pms, CursorTypeEnum.adOpenStatic)
             If C_TYPE = 1 Then
-                Sql1 = "SELECT JOURNALdetail.*, JOURNAL.mop, JOURNAL.cleardate FROM JOURNALdetail LEFT JOIN JOURNAL ON JOURNAL.mno=JOURNALdetail.mno WHERE ((((mop<>'C' AND cleardate=NULL)OR paid < CRamount) OR (mop='C' AND paid < CRamount))and pcode = " & LTrim(Str(rno5)) & ") order by JOURNALDETAIL.[mdate],val(JOURNALDETAIL.mno)"
+                Sql1 = "SELECT JOURNALdetail.*, JOURNAL.mop, JOURNAL.cleardate FROM JOURNALdetail LEFT JOIN JOURNAL ON JOURNAL.mno=JOURNALdetail.mno WHERE ((((mop<>'C' AND cleardate IS NULL AND CRamount > 0)OR paid < CRamount) OR (mop='C' AND paid < CRamount))and pcode = " & LTrim(Str(rno5)) & ") order by JOURNALDETAIL.[mdate],val(JOURNALDETAIL.mno)"
             Else
                 Sql1 = "select journaldetail.* from journaldetail where (paid < cramount) and pcode = " & LTrim(Str(rno5)) & " order by [mdate],val(mno)"
             End If
@@ -270,7 +279,7 @@ Partial Public Class ReportEssNet
             rs11 = New Recordset
             rs11.Open(Sql1, pms, CursorTypeEnum.adOpenStatic)
             If C_TYPE = 1 Then
-                Sql1 = "SELECT MJOURNALdetail.*, MJOURNAL.mop, MJOURNAL.cleardate FROM MJOURNALdetail LEFT JOIN MJOURNAL ON MJOURNAL.mno=MJOURNALdetail.mno WHERE ((((mop<>'C' AND cleardate=NULL)OR paid < CRamount) OR (mop='C' AND paid < CRamount))and pcode = " & LTrim(Str(rno5)) & ") order by MJOURNALDETAIL.[mdate],val(MJOURNALDETAIL.mno)"
+                Sql1 = "SELECT MJOURNALdetail.*, MJOURNAL.mop, MJOURNAL.cleardate FROM MJOURNALdetail LEFT JOIN MJOURNAL ON MJOURNAL.mno=MJOURNALdetail.mno WHERE ((((mop<>'C' AND cleardate IS NULL AND CRamount > 0)OR paid < CRamount) OR (mop='C' AND paid < CRamount))and pcode = " & LTrim(Str(rno5)) & ") order by MJOURNALDETAIL.[mdate],val(MJOURNALDETAIL.mno)"
             Else
                 Sql1 = "select mjournaldetail.* from mjournaldetail where (paid < cramount) and pcode = " & LTrim(Str(rno5)) & " order by [mdate],val(mno)"
             End If
@@ -290,6 +299,9 @@ Partial Public Class ReportEssNet
             amount18 = 0
             amount1 = 0
             myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
+            If myform.MSHFlexGrid1.Rows < rno2 + 5 Then
+                myform.MSHFlexGrid1.Rows = rno2 + 5
+            End If
             myform.MSHFlexGrid1.Row = rno2
             myform.MSHFlexGrid1.col = 0
             myform.MSHFlexGrid1.CellBackColor = System.Drawing.Color.Yellow
@@ -581,7 +593,7 @@ Partial Public Class ReportEssNet
                             ' Receipts are never aged: they always go to column 6. With C_TYPE
                             ' = 1, an uncleared receipt whose mode is not "C" counts in full,
                             ' ignoring paid; otherwise only the unpaid part counts.
-                            If IsDBNull(rs4.Fields("cleardate").Value) And rs4.Fields("mop").Value.ToString <> "C" And C_TYPE = 1 Then
+                            If C_TYPE = 1 AndAlso IsDBNull(rs4.Fields("cleardate").Value) AndAlso rs4.Fields("mop").Value.ToString <> "C" Then
                                 myform.MSHFlexGrid1.TextMatrix(rno2, 6) = Format$(VB.Val(rs4.Fields("cramount").Value) * -1, "########0.00")
                                 amount4 = amount4 + VB.Val(rs4.Fields("cramount").Value) * -1
                                 myform.MSHFlexGrid1.TextMatrix(rno2, 10) = Format$(VB.Val(rs4.Fields("cramount").Value) * -1, "########0.00")
@@ -766,7 +778,7 @@ Partial Public Class ReportEssNet
                             ' With C_TYPE = 1, an uncleared entry whose mode is not "C" is
                             ' treated as nothing paid, so the full credit shows. The same
                             ' amount16 drives column 12 below.
-                            If IsDBNull(rs10.Fields("cleardate").Value) And rs10.Fields("mop").Value.ToString <> "C" And C_TYPE = 1 Then
+                            If C_TYPE = 1 AndAlso IsDBNull(rs10.Fields("cleardate").Value) AndAlso rs10.Fields("mop").Value.ToString <> "C" Then
                                 amount16 = 0
                             Else
                                 amount16 = VB.Val(rs10.Fields("paid").Value)
@@ -911,8 +923,8 @@ Partial Public Class ReportEssNet
         ' set to one past rno2 so the last party's five heading lines stay inside the grid.
         If rno < 5 Then
             rno2 = rno2 + 5 - rno
-            myform.MSHFlexGrid1.Rows = rno2 + 1
         End If
+        myform.MSHFlexGrid1.Rows = rno2 + 1
         Call pmsCloseProcess(status1)
         ' The run is logged with the form title and the first 200 characters of the heading
         ' label.
