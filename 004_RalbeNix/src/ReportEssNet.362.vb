@@ -153,7 +153,10 @@ Partial Public Class ReportEssNet
         ' Only numeric codes reach the IN list. An empty result ends the report before any party
         ' query runs.
         Dim partyCodes As String = AgeOutPartyCodeList(P_TPROD1)
-        If partyCodes = "" Then Exit Sub
+        If partyCodes = "" Then
+            cn.Close()
+            Exit Sub
+        End If
         Mess = "SELECT PARTY.*,DISTRICT.districtname " & _
                     "FROM (PARTY LEFT JOIN district ON district.districtno=party.partydistrict) WHERE PARTY.PCODE IN(" & _
                     partyCodes & ") ORDER BY PNAME "
@@ -161,7 +164,11 @@ Partial Public Class ReportEssNet
         party_rs = Nothing
         party_rs = New ADODB.Recordset
         party_rs.Open(Mess, cn, 3, -1)
-        If party_rs.RecordCount = 0 Then Exit Sub
+        If party_rs.RecordCount = 0 Then
+            party_rs.Close()
+            cn.Close()
+            Exit Sub
+        End If
         ' Setting i to 6 keeps the padding step above from running for the first party.
         i = 6
         tempamount1 = 0
@@ -192,6 +199,8 @@ Partial Public Class ReportEssNet
                     ' pmsCloseProcess at the end.
                     ProcessNo = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", cHead)
                 ElseIf SK_ModGlobal.pmsProcessStatus(ProcessNo, "") Then
+                    party_rs.Close()
+                    cn.Close()
                     Exit Sub
                 End If
                 cMess = "Gathering Information....."
@@ -316,7 +325,7 @@ Partial Public Class ReportEssNet
             Moneyadj = 0
             opBAlance = 0
 
-            myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
+            If myform.MSHFlexGrid1.Rows < indRow + 5 Then myform.MSHFlexGrid1.Rows = indRow + 5
             myform.MSHFlexGrid1.Row = indRow
             myform.MSHFlexGrid1.Col = 0
             myform.MSHFlexGrid1.CellBackColor = Color.Yellow
@@ -696,7 +705,7 @@ Partial Public Class ReportEssNet
                             ' unadjusted rest is taken off. With cramount 1000 and paid 600, that
                             ' gives -1000 or -400. Receipts always go to the first age column,
                             ' whatever their date.
-                            If IsDBNull(Money_RS.Fields("cleardate").Value) And Money_RS.Fields("mop").Value.ToString <> "C" And C_TYPE = 1 Then
+                            If C_TYPE = 1 AndAlso IsDBNull(Money_RS.Fields("cleardate").Value) AndAlso Money_RS.Fields("mop").Value.ToString <> "C" Then
                                 myform.MSHFlexGrid1.set_TextMatrix(indRow, 6, Format((Val(Money_RS.Fields("cramount").Value) * -1), "########0.00"))
                                 Advanceregular = Advanceregular + (Val(Money_RS.Fields("cramount").Value) * -1)
                                 myform.MSHFlexGrid1.set_TextMatrix(indRow, 10, Format((Val(Money_RS.Fields("cramount").Value) * -1), "########0.00"))
@@ -817,7 +826,7 @@ Partial Public Class ReportEssNet
                                 ' the age column. Uncleared non-"C" lines under C_TYPE 1 count the
                                 ' whole cramount, and others count cramount less paid, always
                                 ' negated.
-                                If IsDBNull(recsr.Fields("cleardate").Value) And recsr.Fields("mop").Value <> "C" And C_TYPE = 1 Then
+                                If C_TYPE = 1 AndAlso IsDBNull(recsr.Fields("cleardate").Value) AndAlso recsr.Fields("mop").Value <> "C" Then
                                     paidamount = recsr.Fields("cramount").Value * -1
                                 Else
                                     paidamount = (recsr.Fields("cramount").Value - halfamount) * -1
@@ -951,7 +960,7 @@ Partial Public Class ReportEssNet
                             ' For uncleared non-"C" lines under C_TYPE 1, halfamount is 0, so the
                             ' full cramount is used. The same halfamount feeds the collection
                             ' column below, so here both cells agree.
-                            If IsDBNull(Mjour_rs.Fields("cleardate").Value) And Mjour_rs.Fields("mop").Value.ToString <> "C" And C_TYPE = 1 Then
+                            If C_TYPE = 1 AndAlso IsDBNull(Mjour_rs.Fields("cleardate").Value) AndAlso Mjour_rs.Fields("mop").Value.ToString <> "C" Then
                                 halfamount = 0
                             Else
                                 halfamount = Val(Mjour_rs.Fields("paid").Value)
@@ -1116,6 +1125,10 @@ Partial Public Class ReportEssNet
 
             party_rs.MoveNext()
         End While
+        ' The last party's five heading lines stay inside the grid, which ends one row past them
+        ' or past its net balance row.
+        If i < 5 Then indRow = indRow + 5 - i
+        myform.MSHFlexGrid1.Rows = indRow + 1
 
         If Not IsNothing(party_rs) Then
             If party_rs.State = 1 Then
