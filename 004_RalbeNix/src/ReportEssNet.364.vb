@@ -235,9 +235,9 @@ Partial Public Class ReportEssNet
 
         rs2 = New ADODB.Recordset
         rs2.Open(StrCode, AgeOutParty_conn1, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
-        ' With no matching party the method returns here with only the headings filled, before the
-        ' progress window or any closing step.
-        If rs2.RecordCount = 0 Then Exit Sub
+        ' With no matching party the method goes straight to the closing steps here with only the
+        ' headings filled, before the progress window.
+        If rs2.RecordCount = 0 Then GoTo AgeOutParty_Done
         ' Starting ah at 6 keeps the padding step from firing on the first party. After that, ah
         ' counts the detail rows written for the party just finished.
         ah = 6
@@ -271,8 +271,8 @@ Partial Public Class ReportEssNet
                     mprocid = pmsSetProcess("Please Wait !!! Preparing Report.....", istg)
                 Else
                     ' A True status abandons the report at once. The grid is left partly filled
-                    ' and the closing steps at the end are skipped.
-                    If pmsProcessStatus(mprocid, "") Then Exit Sub
+                    ' and only the closing steps at the end are run.
+                    If pmsProcessStatus(mprocid, "") Then GoTo AgeOutParty_Done
                 End If
                 mProcessCode = "Gathering Information....."
             End If
@@ -426,7 +426,7 @@ Partial Public Class ReportEssNet
             Do While Not rs8.EOF
                 If pmsProcessStatus(mprocid, istg) Then
 
-                    Exit Sub
+                    GoTo AgeOutParty_Done
                 Else
                     AgeOutParty_D_FLAG = 0
                     myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
@@ -487,7 +487,7 @@ Partial Public Class ReportEssNet
             End If
             If rs9.RecordCount > 0 Then rs9.MoveFirst()
             Do While Not rs9.EOF
-                If pmsProcessStatus(mprocid, istg) Then Exit Sub
+                If pmsProcessStatus(mprocid, istg) Then GoTo AgeOutParty_Done
                 AgeOutParty_D_FLAG = 0
                 myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
                 ' A null narration is checked first here because the next branch applies Mid and
@@ -533,6 +533,10 @@ Partial Public Class ReportEssNet
                 AgeOutParty_mno = AgeOutParty_mno + 1
                 rs9.MoveNext()
             Loop
+            If Not IsNothing(rs9) Then
+                If rs9.State = 1 Then rs9.Close()
+                rs9 = Nothing
+            End If
 
             ' This walks day by day from cdt1 to cdt2 inclusive. Every recordset is rewound and
             ' fully rescanned for each day, and only rows whose date equals mn are written. Output
@@ -544,7 +548,7 @@ Partial Public Class ReportEssNet
 
                 If RS5.RecordCount > 0 Then RS5.MoveFirst()
                 Do Until RS5.EOF
-                    If pmsProcessStatus(mprocid, istg) Then Exit Sub
+                    If pmsProcessStatus(mprocid, istg) Then GoTo AgeOutParty_Done
 
                     ' Date values are compared exactly, so a stored time of day would keep the row
                     ' out of every day.
@@ -623,7 +627,7 @@ Partial Public Class ReportEssNet
 
                 If rs3.RecordCount > 0 Then rs3.MoveFirst()
                 Do Until rs3.EOF
-                    If pmsProcessStatus(mprocid, istg) Then Exit Sub
+                    If pmsProcessStatus(mprocid, istg) Then GoTo AgeOutParty_Done
 
                     If rs3.Fields("invdate").Value = mn Then
                         myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
@@ -671,7 +675,7 @@ Partial Public Class ReportEssNet
 
                 If rs7.RecordCount > 0 Then rs7.MoveFirst()
                 Do Until rs7.EOF
-                    If pmsProcessStatus(mprocid, istg) Then Exit Sub
+                    If pmsProcessStatus(mprocid, istg) Then GoTo AgeOutParty_Done
                     If rs7.Fields("creditdate").Value = mn Then
                         myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
                         ' Str adds a leading space to a non-negative creditno, and the trims
@@ -714,7 +718,7 @@ Partial Public Class ReportEssNet
                 ' items, sales, transfers and credit notes are spread across the age bands.
                 If rs4.RecordCount > 0 Then rs4.MoveFirst()
                 Do While Not rs4.EOF
-                    If pmsProcessStatus(mprocid, istg) Then Exit Sub
+                    If pmsProcessStatus(mprocid, istg) Then GoTo AgeOutParty_Done
                     If rs4.Fields("mdate").Value = mn Then
                         If rs4.Fields("pcode").Value = AgeOutParty_PCODE Then
                             myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
@@ -762,7 +766,7 @@ Partial Public Class ReportEssNet
                 Amt3 = 0.0#
                 If rs13.RecordCount > 0 Then rs13.MoveFirst()
                 Do While Not rs13.EOF
-                    If pmsProcessStatus(mprocid, istg) Then Exit Sub
+                    If pmsProcessStatus(mprocid, istg) Then GoTo AgeOutParty_Done
                     DTMAIN = rs13.Fields("mdate").Value
                     If rs13.Fields("mdate").Value = mn Then
                         If rs13.Fields("pcode").Value = AgeOutParty_PCODE Then
@@ -813,7 +817,7 @@ Partial Public Class ReportEssNet
                 Amt3 = 0.0#
                 If rs1.RecordCount > 0 Then rs1.MoveFirst()
                 Do While Not rs1.EOF
-                    If pmsProcessStatus(mprocid, istg) Then Exit Sub
+                    If pmsProcessStatus(mprocid, istg) Then GoTo AgeOutParty_Done
                     DTMAIN = rs1.Fields("mdate").Value
                     If rs1.Fields("mdate").Value = mn Then
                         If rs1.Fields("pcode").Value = AgeOutParty_PCODE Then
@@ -864,7 +868,7 @@ Partial Public Class ReportEssNet
                 Amt3 = 0.0#
                 If rs12.RecordCount > 0 Then rs12.MoveFirst()
                 Do While Not rs12.EOF
-                    If pmsProcessStatus(mprocid, istg) Then Exit Sub
+                    If pmsProcessStatus(mprocid, istg) Then GoTo AgeOutParty_Done
                     DTMAIN = rs12.Fields("mdate").Value
                     If rs12.Fields("mdate").Value = mn Then
                         If rs12.Fields("pcode").Value = AgeOutParty_PCODE Then
@@ -883,6 +887,7 @@ Partial Public Class ReportEssNet
 
                             End If
 
+                            ML = 0.0#
                             If Val(rs12.Fields("dramount").Value) > 0 Then
                                 ML = rs12.Fields("dramount").Value - MONEYAMT
                                 myform.MSHFlexGrid1.set_TextMatrix(AgeOutParty_mno, 2, Format(ML, "########0.00"))
@@ -925,7 +930,7 @@ Partial Public Class ReportEssNet
                 Amt3 = 0.0#
                 If rs10.RecordCount > 0 Then rs10.MoveFirst()
                 Do While Not rs10.EOF
-                    If pmsProcessStatus(mprocid, istg) Then Exit Sub
+                    If pmsProcessStatus(mprocid, istg) Then GoTo AgeOutParty_Done
                     DTMAIN = rs10.Fields("mdate").Value
                     If rs10.Fields("mdate").Value = mn Then
                         If rs10.Fields("pcode").Value = AgeOutParty_PCODE Then
@@ -1057,12 +1062,30 @@ Partial Public Class ReportEssNet
             If rs2.State = 1 Then rs2.Close()
             rs2 = Nothing
         End If
-        ' This drops four rows from the bottom. Rows starts at 7 and grows by one per party, one
-        ' per detail row and any padding, so a single party with n detail rows ends at 4 + n rows.
-        myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows - 4
+        ' This drops up to four rows from the bottom, fewer when the last party has under three
+        ' detail rows so its info rows stay. Rows starts at 7 and grows by one per party, one
+        ' per detail row and any padding, so a single party with n detail rows ends at 4 + n rows,
+        ' or 7 when n is below 3.
+        myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows - Math.Min(4, 1 + ah)
         AgeOutParty_mno = AgeOutParty_mno - 4
-
         pmsCloseProcess(mprocid)
+
+AgeOutParty_Done:
+        CloseAgeOutRs(G1)
+        CloseAgeOutRs(rs2)
+        CloseAgeOutRs(rs8)
+        CloseAgeOutRs(rs9)
+        CloseAgeOutRs(RS5)
+        CloseAgeOutRs(rs3)
+        CloseAgeOutRs(rs7)
+        CloseAgeOutRs(rs4)
+        CloseAgeOutRs(rs13)
+        CloseAgeOutRs(rs1)
+        CloseAgeOutRs(rs12)
+        CloseAgeOutRs(rs10)
+        CloseAgeOutRs(rs11)
+        CloseAgeOutRs(rs)
+        CloseAgeOutRs(RSA)
 
         AgeOutParty_conn1.Close()
 
