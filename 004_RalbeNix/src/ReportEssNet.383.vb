@@ -136,6 +136,7 @@ Partial Public Class ReportEssNet
 			End If
 			w = rs.RecordCount
 			dp = ""
+			c = ""
 			Do While rs.EOF = False
 				' A true result ends the report at once, leaving the grid as filled so far.
 				If JK_ReSetProgressbar("List Of Opening Account ", "Preparing...", 0, 0, "", -1) = True Then rs.Close() : rs1.Close() : k.Close() : JK_CloseProgressbar() : Exit Sub
@@ -174,13 +175,12 @@ Partial Public Class ReportEssNet
 				If JK_ReSetProgressbar("List Of Opening Account ", "Preparing...", 0, 0, "", -1) = True Then rs.Close() : rs1.Close() : k.Close() : JK_CloseProgressbar() : Exit Sub
 				dp = rs.Fields("Party").Value
 				rec = IsDBNull(rs.Fields("Hqr").Value)
-				c = ""
 				If P_RTYPE = "HQtr Wise" Then
-					If rec <> c Then
+					If rs.Fields("Hqr").Value.ToString <> c Then
 						.MSHFlexGrid1.set_TextMatrix(i, 0, rs.Fields("Hqr").Value)
 					End If
 				End If
-				c = IsDBNull(rs.Fields("Hqr").Value)
+				c = rs.Fields("Hqr").Value.ToString
 				If rs.Fields("Type").Value.ToString <> "" Then .MSHFlexGrid1.set_TextMatrix(i, 2, rs.Fields("Type").Value)
 				If rs.Fields("No1").Value.ToString <> "" Then .MSHFlexGrid1.set_TextMatrix(i, 3, rs.Fields("No1").Value)
 				If IsDBNull(rs.Fields("Odate").Value) = False Then .MSHFlexGrid1.set_TextMatrix(i, 4, Format(rs.Fields("Odate").Value, "dd/MM/yy"))
