@@ -59,13 +59,13 @@ Partial Public Class ReportEssNet
         rec1.Open(pq, mcon, CursorTypeEnum.adOpenStatic)
         cyrfrom = rec1!yearfrom
         If rec1.State = 1 Then rec1.Close()
-        usdt1 = Format(cyrfrom, "MM/dd/yy")
+        usdt1 = Format(cyrfrom, "MM\/dd\/yy")
 
         If cyrfrom >= cdt1 Then
-            usdt5 = Format(cdt1.AddDays(-1), "MM/dd/yy")
+            usdt5 = Format(cdt1.AddDays(-1), "MM\/dd\/yy")
             usdt6 = Format(cdt1, "dd/MM/yy")
         Else
-            usdt5 = Format(cdt1.AddDays(-1), "MM/dd/yy")
+            usdt5 = Format(cdt1.AddDays(-1), "MM\/dd\/yy")
             usdt6 = Format(cdt1, "dd/MM/yy")
         End If
 
