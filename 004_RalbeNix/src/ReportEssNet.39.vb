@@ -44,12 +44,12 @@ Partial Public Class ReportEssNet
         rstOrderIn.Open(wsql, myconnection, ADODB.CursorTypeEnum.adOpenStatic)
         factyrfrm = rstOrderIn("yearfrom").Value
         If rstOrderIn.State = 1 Then rstOrderIn.Close()
-        factyearfrom = Format(factyrfrm, "MM/dd/yy")
+        factyearfrom = Format(factyrfrm, "MM\/dd\/yy")
         If factyrfrm < cdt1 Then
-            factyearfromdt1 = Format(cdt1.AddDays(-1), "MM/dd/yy")
+            factyearfromdt1 = Format(cdt1.AddDays(-1), "MM\/dd\/yy")
             factyearfromdt2 = Format(cdt1, "dd/MM/yy")
         Else
-            factyearfromdt1 = Format(cdt1.AddDays(-1), "MM/dd/yy")
+            factyearfromdt1 = Format(cdt1.AddDays(-1), "MM\/dd\/yy")
             factyearfromdt2 = Format(cdt1, "dd/MM/yy")
         End If
 
