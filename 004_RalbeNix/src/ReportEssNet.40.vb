@@ -59,12 +59,12 @@ Partial Public Class ReportEssNet
         Mdbrs4.Open(sqlstr, adoConnection, 3, -1)
         cmpyfdt1 = CDate(Mdbrs4.Fields("yearfrom").Value)
         If Mdbrs4.State = 1 Then Mdbrs4.Close()
-        cmpyfdt = VB.Format(cmpyfdt1, "MM/dd/yy")
+        cmpyfdt = VB.Format(cmpyfdt1, "MM\/dd\/yy")
         If cmpyfdt1 < cdt1 Then
-            cmpfrdt = VB.Format(CDate(cdt1).AddDays(-1), "MM/dd/yy")
+            cmpfrdt = VB.Format(CDate(cdt1).AddDays(-1), "MM\/dd\/yy")
             olddtt = VB.Format(CDate(cdt1), "dd/MM/yy")
         Else
-            cmpfrdt = VB.Format(CDate(cdt1), "MM/dd/yy")
+            cmpfrdt = VB.Format(CDate(cdt1), "MM\/dd\/yy")
             olddtt = VB.Format(CDate(cdt1), "dd/MM/yy")
         End If
 
