@@ -64,7 +64,7 @@ Partial Public Class ReportEssNet
             cmpfrdt = VB.Format(CDate(cdt1).AddDays(-1), "MM\/dd\/yy")
             olddtt = VB.Format(CDate(cdt1), "dd/MM/yy")
         Else
-            cmpfrdt = VB.Format(CDate(cdt1), "MM\/dd\/yy")
+            cmpfrdt = VB.Format(CDate(cdt1).AddDays(-1), "MM\/dd\/yy")
             olddtt = VB.Format(CDate(cdt1), "dd/MM/yy")
         End If
 
