@@ -581,10 +581,14 @@ Partial Public Class ReportEssNet
                                             "from (saledetail left join product on product.pno1=saledetail.pno1)left join sale on sale.invno=saledetail.invno " & _
                                            "where sale.invdate between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") " & smysts5 & " and sale.Pcode in (" & spname & ") " & _
                                            "group by product.pname,product.pack1,product.pack2,product.pno1  "
-                                sql1 = "select pname,pack1,pack2,pno1, sum(pp11) as pp1,sum(pp22) as pp2 from (" & APpstr1 & Chr(13) & " UNION " & Chr(13) & pendingsql & ") group by pname,pack1,pack2,pno1 order by pname "
+                                sql1 = "select pname,pack1,pack2,pno1, sum(pp11) as pp1,sum(pp22) as pp2 from (" & APpstr1 & Chr(13) & " UNION " & Chr(13) & pendingsql & " and tmp5dlong1=?) group by pname,pack1,pack2,pno1 order by pname "
+                                Dim cmdPend As New ADODB.Command
+                                cmdPend.ActiveConnection = myconnection
+                                cmdPend.CommandText = sql1
+                                cmdPend.Parameters.Append(cmdPend.CreateParameter("pcode", ADODB.DataTypeEnum.adInteger, ADODB.ParameterDirectionEnum.adParamInput, , spname))
                                 rstpartyproductPending = Nothing
                                 rstpartyproductPending = New ADODB.Recordset
-                                rstpartyproductPending.Open(sql1, myconnection, ADODB.CursorTypeEnum.adOpenStatic)
+                                rstpartyproductPending.Open(cmdPend, , ADODB.CursorTypeEnum.adOpenStatic)
 
                                 sql1 = "select product.pname,product.pack1,product.pack2,product.pno1 as pno1,last(orderindetail.rate) as ratee " & _
                                        "from (orderindetail left join product on product.pno1=OrderIndetail.pno1)left join OrderIn on OrderIn.sno=OrderIndetail.sno " & _
