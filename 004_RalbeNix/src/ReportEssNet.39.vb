@@ -327,9 +327,9 @@ Partial Public Class ReportEssNet
             da.Fill(ds, "tNew")
             rstsale2 = Nothing
             rstsale2 = New ADODB.Recordset
-            rstsale2.Open(ssno1, myconnection, ADODB.CursorTypeEnum.adOpenStatic)
+            If Not IsNothing(ssno1) Then rstsale2.Open(ssno1, myconnection, ADODB.CursorTypeEnum.adOpenStatic)
 
-            If Not rstsale2.EOF Then
+            If rstsale2.State = 1 AndAlso Not rstsale2.EOF Then
                 Dim cl As Long
                 cl = 0
                 Do While Not rstsale2.EOF
