@@ -283,7 +283,7 @@ Partial Public Class ReportEssNet
                 Do While rsvl.EOF = False
                     pqty = ""
                     If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", True) Then
-                        Exit Function
+                        GoTo CancelReport
                     End If
 
                     pqty = rsvl.Fields("pcode").Value
@@ -407,7 +407,7 @@ Partial Public Class ReportEssNet
                     End If '' ter 14022021
 
                     If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", True) Then
-                        Exit Function
+                        GoTo CancelReport
                     End If
                     dbbatq = rspvl.RecordCount
                     dbtrstv = rsbatch.RecordCount
@@ -430,7 +430,7 @@ Partial Public Class ReportEssNet
                             dblrs = 0
                             pamt = 0
                             If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", True) Then
-                                Exit Function
+                                GoTo CancelReport
                             End If
                             If wbtch = 1 Then
                                 rspvl.Filter = "Product='" & Replace(Convert.ToString(rsbatch.Fields("pname").Value), "'", "''") & "' and batchno='" & Replace(Convert.ToString(rsbatch.Fields("batchno").Value), "'", "''") & "'"
@@ -506,7 +506,7 @@ Partial Public Class ReportEssNet
                             dacpqty = dacpqty - dblrs
                             tcol2 = tcol2 + 1
                             If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", True) Then
-                                Exit Function
+                                GoTo CancelReport
                             End If
                             If cbox2 = 0 Then
 
@@ -579,7 +579,7 @@ Partial Public Class ReportEssNet
                             tcol2 = tcol2 + 1
 
                             If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", True) Then
-                                Exit Function
+                                GoTo CancelReport
                             End If
                             If wbtch = 1 Then
                                 cn = "select sum(quantity) as qty from stock where batchno='" & Replace(Convert.ToString(rsbatch.Fields("batchno").Value), "'", "''") & "' and  pno1=" & rsbatch.Fields("pno1").Value
@@ -619,7 +619,7 @@ Partial Public Class ReportEssNet
                             End If
 
                             If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", True) Then
-                                Exit Function
+                                GoTo CancelReport
                             End If
                             .MSHFlexGrid1.Rows = .MSHFlexGrid1.Rows + 1
                             e = e + 1
@@ -643,7 +643,7 @@ Partial Public Class ReportEssNet
                         End If
                     End If
                     If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", True) Then
-                        Exit Function
+                        GoTo CancelReport
                     End If
                     rspvn2st.Filter = ADODB.FilterGroupEnum.adFilterNone
                     rsvl.MoveNext()
@@ -723,7 +723,7 @@ Partial Public Class ReportEssNet
                     End If
 
                     If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", True) Then
-                        Exit Function
+                        GoTo CancelReport
                     End If
 
                     dbQtyTot = dbQtyTot + dblq
@@ -755,7 +755,7 @@ Partial Public Class ReportEssNet
                 End If
             End If
             If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", True) Then
-                Exit Function
+                GoTo CancelReport
             Else
                 .MSHFlexGrid1.Rows = .MSHFlexGrid1.Rows + 1
                 e = e + 1
@@ -829,6 +829,7 @@ Partial Public Class ReportEssNet
             End If
         End With
 
+CancelReport:
         If cb.State = 1 Then cb.Close()
         rsbatch = Nothing
         rspvlstr = Nothing
