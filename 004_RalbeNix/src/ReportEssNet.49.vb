@@ -606,6 +606,11 @@ Partial Public Class ReportEssNet
 
                             tcol2 = tcol2 + 1
 
+                            If wbtch = 1 Then
+                                rssalerate.Filter = "pno1=" & rsbatch.Fields("pno1").Value & " and batchno='" & Replace(Convert.ToString(rsbatch.Fields("batchno").Value), "'", "''") & "'"
+                            Else
+                                rssalerate.Filter = "pno1=" & rsbatch.Fields("pno1").Value
+                            End If
                             If rssalerate.EOF = False Then
                                 If Not IsDBNull(rssalerate.Fields("ratee").Value) Then
                                     .MSHFlexGrid1.set_TextMatrix(e, tcol2, Val(rssalerate.Fields("ratee").Value))
