@@ -46,7 +46,7 @@ Partial Public Class ReportEssNet
         If rs.State = 1 Then rs.Close()
         dfrmm = Format(dt, "MM/dd/yy")
         If dt >= cdt1 Then
-            dtom = Format(cdt1, "MM/dd/yy")
+            dtom = Format(cdt1.AddDays(-1), "MM/dd/yy")
             dbtdt = Format(cdt1, "dd/MM/yy")
         Else
             dtom = Format(cdt1.AddDays(-1), "MM/dd/yy")
