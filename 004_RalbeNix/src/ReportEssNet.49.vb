@@ -44,12 +44,12 @@ Partial Public Class ReportEssNet
         rs.Open(cn, cb, ADODB.CursorTypeEnum.adOpenDynamic)
         dt = rs.Fields("yearfrom").Value
         If rs.State = 1 Then rs.Close()
-        dfrmm = Format(dt, "MM/dd/yy")
+        dfrmm = Format(dt, "MM\/dd\/yy")
         If dt >= cdt1 Then
-            dtom = Format(cdt1.AddDays(-1), "MM/dd/yy")
+            dtom = Format(cdt1.AddDays(-1), "MM\/dd\/yy")
             dbtdt = Format(cdt1, "dd/MM/yy")
         Else
-            dtom = Format(cdt1.AddDays(-1), "MM/dd/yy")
+            dtom = Format(cdt1.AddDays(-1), "MM\/dd\/yy")
             dbtdt = Format(cdt1, "dd/MM/yy")
         End If
 
