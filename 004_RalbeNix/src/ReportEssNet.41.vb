@@ -765,7 +765,9 @@ Partial Public Class ReportEssNet
                             'progressbar function 
 
                             If v1 And v2 And v3 Then
-
+                                For colindex = 0 To k1
+                                    .MSHFlexGrid1.set_TextMatrix(rowindex, colindex, "")
+                                Next
                             Else
                                 .MSHFlexGrid1.Rows = .MSHFlexGrid1.Rows + 1
                                 rowindex = rowindex + 1
