@@ -681,7 +681,7 @@ Partial Public Class ReportEssNet
                                 ' Credit journals count as negatives. With C_TYPE = 1, an
                                 ' uncleared entry whose mode is not "C" counts in full;
                                 ' otherwise only the unpaid part counts.
-                                If IsDBNull(rs13.Fields("cleardate").Value) And rs13.Fields("mop").Value <> "C" And C_TYPE = 1 Then
+                                If C_TYPE = 1 AndAlso IsDBNull(rs13.Fields("cleardate").Value) AndAlso rs13.Fields("mop").Value.ToString <> "C" Then
                                     amount15 = rs13.Fields("cramount").Value * -1
                                 Else
                                     amount15 = (rs13.Fields("cramount").Value - amount16) * -1
