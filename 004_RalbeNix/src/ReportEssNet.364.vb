@@ -366,7 +366,7 @@ Partial Public Class ReportEssNet
             Dim mn As Date
             mn = cdt1
             ' ML and AMT1 in the journal loops below are these same variables, because VB names
-            ' are case-insensitive. ML is not reset per party or per row.
+            ' are case-insensitive. Each MJOURNAL row starts ML at 0.
             Dim ml As Double
             Dim Amt1 As Double
             Dim Amt2 As Double
@@ -945,6 +945,7 @@ Partial Public Class ReportEssNet
 
                             End If
 
+                            ML = 0.0#
                             If Val(rs10.Fields("cramount").Value) > 0 Then
                                 ML = (rs10.Fields("cramount").Value - MONEYAMT) * -1
                                 myform.MSHFlexGrid1.set_TextMatrix(AgeOutParty_mno, 2, Format(ML, "########0.00"))
