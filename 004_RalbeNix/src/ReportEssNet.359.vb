@@ -275,7 +275,7 @@ Partial Public Class ReportEssNet
             If C_TYPE = 1 Then
                 qry = qry + " UNION SELECT MJOURNALdetail.*, MJOURNAL.mop, MJOURNAL.cleardate " & _
                       "FROM MJOURNALdetail LEFT JOIN MJOURNAL ON MJOURNAL.mno=MJOURNALdetail.mno " +
-                      "WHERE mop<>'C' AND (cleardate is NULL OR paid < DRamount) and pcode = " + LTrim(Str(cnt)) + " "
+                      "WHERE mop<>'C' AND (cleardate is NULL OR paid < DRamount) and DRamount > 0 and pcode = " + LTrim(Str(cnt)) + " "
             End If
             rs_mjournal_dr = Nothing
             rs_mjournal_dr = New ADODB.Recordset
@@ -286,7 +286,7 @@ Partial Public Class ReportEssNet
             If C_TYPE = 1 Then
                 qry = qry + " UNION SELECT MJOURNALdetail.*, MJOURNAL.mop, MJOURNAL.cleardate " & _
                       "FROM MJOURNALdetail LEFT JOIN MJOURNAL ON MJOURNAL.mno=MJOURNALdetail.mno " +
-                      "WHERE mop<>'C' AND (cleardate is NULL OR paid < CRamount) and pcode = " + LTrim(Str(cnt)) + " "
+                      "WHERE mop<>'C' AND (cleardate is NULL OR paid < CRamount) and CRamount > 0 and pcode = " + LTrim(Str(cnt)) + " "
             End If
             rs_mjournal_cr = Nothing
             rs_mjournal_cr = New ADODB.Recordset
