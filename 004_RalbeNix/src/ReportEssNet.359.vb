@@ -353,6 +353,7 @@ Partial Public Class ReportEssNet
 
             Do While Not rs_openingbalance.EOF
                 If pmsProcessStatus(ss, ptitle) = True Then
+                    mycn.Close()
                     Exit Sub
                 End If
                 entryage = 0
@@ -416,6 +417,7 @@ Partial Public Class ReportEssNet
 
             Do While Not rs_credit.EOF
                 If pmsProcessStatus(ss, ptitle) = True Then
+                    mycn.Close()
                     Exit Sub
                 End If
                 entryage = 0
@@ -474,6 +476,7 @@ Partial Public Class ReportEssNet
 
                 Do While Not rs_saleout.EOF
                     If pmsProcessStatus(ss, ptitle) = True Then
+                        mycn.Close()
                         Exit Sub
                     End If
                     ' Only records whose invdate equals the current day exactly are listed in this
@@ -547,6 +550,7 @@ Partial Public Class ReportEssNet
 
                 Do While Not rs_transferout.EOF
                     If pmsProcessStatus(ss, ptitle) = True Then
+                        mycn.Close()
                         Exit Sub
                     End If
                     If rs_transferout.Fields("invdate").Value = pDateEd Then
@@ -591,6 +595,7 @@ Partial Public Class ReportEssNet
 
                 Do While Not rs_credit_v.EOF
                     If pmsProcessStatus(ss, ptitle) = True Then
+                        mycn.Close()
                         Exit Sub
                     End If
                     If rs_credit_v.Fields("creditdate").Value = pDateEd Then
@@ -633,6 +638,7 @@ Partial Public Class ReportEssNet
 
                 Do While Not rs_moneydetail.EOF
                     If pmsProcessStatus(ss, ptitle) = True Then
+                        mycn.Close()
                         Exit Sub
                     End If
                     If rs_moneydetail.Fields("mdate").Value = pDateEd Then
@@ -687,6 +693,7 @@ Partial Public Class ReportEssNet
 
                 Do While Not rs_journal_dr.EOF
                     If pmsProcessStatus(ss, ptitle) = True Then
+                        mycn.Close()
                         Exit Sub
                     End If
                     pDate = rs_journal_dr.Fields("mdate").Value
@@ -747,6 +754,7 @@ Partial Public Class ReportEssNet
 
                 Do While Not rs_journal.EOF
                     If pmsProcessStatus(ss, ptitle) = True Then
+                        mycn.Close()
                         Exit Sub
                     End If
                     pDate = rs_journal.Fields("mdate").Value
@@ -802,6 +810,7 @@ Partial Public Class ReportEssNet
 
                 Do While Not rs_mjournal_dr.EOF
                     If pmsProcessStatus(ss, ptitle) = True Then
+                        mycn.Close()
                         Exit Sub
                     End If
                     pDate = rs_mjournal_dr.Fields("mdate").Value
@@ -858,6 +867,7 @@ Partial Public Class ReportEssNet
 
                 Do While Not rs_mjournal_cr.EOF
                     If pmsProcessStatus(ss, ptitle) = True Then
+                        mycn.Close()
                         Exit Sub
                     End If
                     pDate = rs_mjournal_cr.Fields("mdate").Value
