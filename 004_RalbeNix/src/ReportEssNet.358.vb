@@ -13,6 +13,10 @@ Partial Public Class ReportEssNet
         Dim objpmserror As New clsPmsErrorLog
         Dim condb As New ADODB.Connection
         condb.Open(constring)
+        If condb.State <> ObjectStateEnum.adStateOpen Then
+            MsgBox("Unable to open the database connection.")
+            Exit Function
+        End If
         With myform
             .mshflexgrid1.rows = 0
             .mshflexgrid1.cols = 0
@@ -36,6 +40,11 @@ Partial Public Class ReportEssNet
             yrrs = New ADODB.Recordset
             strsql = "SELECT yearfrom, yearto,prefix From company"
             yrrs.Open(strsql, condb, ADODB.CursorTypeEnum.adOpenStatic)
+            If yrrs.State <> ObjectStateEnum.adStateOpen Then
+                MsgBox("Unable to read the company year.")
+                condb.Close()
+                Exit Function
+            End If
             ' A Date that was never set displays as "12:00:00 AM", so that value counts as no date
             ' given, and the company's financial year is used instead.
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
