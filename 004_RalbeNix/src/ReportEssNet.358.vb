@@ -162,7 +162,7 @@ Partial Public Class ReportEssNet
         End If
         ' Every value is read from the selection form before it is closed.
         SK_FrmCusparty.Close()
-        If ptcode = "" Then Exit Function
+        If ptcode = "" Then GoTo finalline
         If withbox = 1 Then
             ' Both branches write the same history row. Slot 0 is the title, and slots 3 to 9
             ' repeat the arguments passed to the report call.
