@@ -302,6 +302,7 @@ Partial Public Class ReportEssNet
 
             With myform
                 .MSHFlexGrid1.Rows = .MSHFlexGrid1.Rows + 1
+                If .MSHFlexGrid1.Rows < I + 5 Then .MSHFlexGrid1.Rows = I + 5
                 .MSHFlexGrid1.Row = I
                 .MSHFlexGrid1.Col = 0
                 .MSHFlexGrid1.CellBackColor = System.Drawing.Color.Yellow
@@ -929,7 +930,7 @@ Partial Public Class ReportEssNet
             If rst2.State = 1 Then rst2.Close()
             rst2 = Nothing
         End If
-        myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows - 4
+        myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows - Math.Min(4, J)
         I = I - 4
         pmsCloseProcess(tobedel)
 AgeOutDone:
