@@ -267,7 +267,8 @@ Partial Public Class ReportEssNet
 
             ' jour_rs holds journal lines with debit still open, and the next query, recsr, holds
             ' lines with credit still open. The same pairing applies to mjournal, with tmprs for
-            ' debit and Mjour_rs for credit.
+            ' debit and Mjour_rs for credit. With C_TYPE 1 the credit lists also take uncleared
+            ' credit lines not in mode "C", however much is paid.
             If C_TYPE = 1 Then
                 Mess = "SELECT JOURNALdetail.*, JOURNAL.mop, JOURNAL.cleardate " & _
                         "FROM JOURNALdetail LEFT JOIN JOURNAL ON JOURNAL.mno=JOURNALdetail.mno WHERE ((((mop<>'C' AND cleardate=NULL)OR paid < DRamount) OR (mop='C' AND paid < DRamount))and pcode = " & LTrim(Str(phno)) & ") order by JOURNALDETAIL.[mdate],val(JOURNALDETAIL.mno)"
@@ -282,7 +283,7 @@ Partial Public Class ReportEssNet
 
             If C_TYPE = 1 Then
                 Mess = "SELECT JOURNALdetail.*, JOURNAL.mop, JOURNAL.cleardate " & _
-                        "FROM JOURNALdetail LEFT JOIN JOURNAL ON JOURNAL.mno=JOURNALdetail.mno WHERE ((((mop<>'C' AND cleardate=NULL)OR paid < CRamount) OR (mop='C' AND paid < CRamount))and pcode = " & LTrim(Str(phno)) & ") order by JOURNALDETAIL.[mdate],val(JOURNALDETAIL.mno)"
+                        "FROM JOURNALdetail LEFT JOIN JOURNAL ON JOURNAL.mno=JOURNALdetail.mno WHERE ((((mop<>'C' AND cleardate IS NULL AND CRamount > 0)OR paid < CRamount) OR (mop='C' AND paid < CRamount))and pcode = " & LTrim(Str(phno)) & ") order by JOURNALDETAIL.[mdate],val(JOURNALDETAIL.mno)"
             Else
                 Mess = "select journaldetail.* from journaldetail" & _
                         " where (paid < cramount) and pcode = " & LTrim(Str(phno)) & " order by [mdate],val(mno)"
@@ -304,7 +305,7 @@ Partial Public Class ReportEssNet
 
             If C_TYPE = 1 Then
                 Mess = "SELECT MJOURNALdetail.*, MJOURNAL.mop, MJOURNAL.cleardate " & _
-                        "FROM MJOURNALdetail LEFT JOIN MJOURNAL ON MJOURNAL.mno=MJOURNALdetail.mno WHERE ((((mop<>'C' AND cleardate=NULL)OR paid < CRamount) OR (mop='C' AND paid < CRamount))and pcode = " & LTrim(Str(phno)) & ") order by MJOURNALDETAIL.[mdate],val(MJOURNALDETAIL.mno)"
+                        "FROM MJOURNALdetail LEFT JOIN MJOURNAL ON MJOURNAL.mno=MJOURNALdetail.mno WHERE ((((mop<>'C' AND cleardate IS NULL AND CRamount > 0)OR paid < CRamount) OR (mop='C' AND paid < CRamount))and pcode = " & LTrim(Str(phno)) & ") order by MJOURNALDETAIL.[mdate],val(MJOURNALDETAIL.mno)"
             Else
                 Mess = "select mjournaldetail.* from mjournaldetail" & _
                         " where (paid < cramount) and pcode = " & LTrim(Str(phno)) & " order by [mdate],val(mno)"
