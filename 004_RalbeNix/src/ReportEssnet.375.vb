@@ -123,11 +123,13 @@ Partial Public Class ReportEssNet
 			rsinvoice.Close()
 			' A dialog result of 5 ends the function with no report.
 			If Sk_CallDateDialog(constring, 0) = 5 Then
+				connection.Close()
 				Exit Function
 			End If
 		Else
 			If Not IsDate(cdt1) = True Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) = True Or cdt2 = "12:00:00 AM" Then
 				If Sk_CallDateDialog(constring, 0) = 5 Then
+					connection.Close()
 					Exit Function
 				End If
 			End If
@@ -177,6 +179,8 @@ Partial Public Class ReportEssNet
 
 		' When cbCheckReject is ticked, nothing below runs and the function returns Nothing.
 		If Sk_FrmCusparty.cbCheckReject.Checked = True Then
+			If myrs1.State = 1 Then myrs1.Close()
+			connection.Close()
 		Else
 			tmpchk1 = 0
 			If Sk_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
