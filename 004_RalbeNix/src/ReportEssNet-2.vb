@@ -158,6 +158,7 @@ Partial Public Class ReportEssNet
             '============================================================
 
             stock = ""
+            nlastrow = ""
 
             While Not rs.EOF
                 ' A True return ends the report at once, with no subtotal or grand total rows
@@ -210,14 +211,13 @@ Partial Public Class ReportEssNet
                 stock = rs.Fields("Party").Value
 
                 mhqr = IsDBNull(rs.Fields("Hqr").Value)
-                nlastrow = ""
                 If P_RTYPE = "HQtr Wise" Then
-                    If mhqr <> nlastrow Then
+                    If rs.Fields("Hqr").Value.ToString <> nlastrow Then
                         .MSHFlexGrid1.set_TextMatrix(nRow, 0, rs.Fields("Hqr").Value)
                     End If
 
                 End If
-                nlastrow = IsDBNull(rs.Fields("Hqr").Value)
+                nlastrow = rs.Fields("Hqr").Value.ToString
                 If rs.Fields("Type").Value.ToString <> "" Then
                     .MSHFlexGrid1.set_TextMatrix(nRow, 2, rs.Fields("Type").Value)
                 End If
