@@ -79,4 +79,18 @@ Public Class Issue59G5OpeningMonthlyTests
         Assert.Equal("DEC 2026|TOTAL", Cell(0, 2) & "|" & Cell(0, 3))
         Assert.StartsWith("CIPLA LTD|0.00|500.00|500.00|", shown)
     End Sub
+
+    ''' <summary>Short list all: a product whose unit has no unit row showed the unit of the product listed before it.</summary>
+    <Fact>
+    Public Sub ShortListShowsNoUnitWhereTheProductsUnitIsMissing()
+        For Each s In {"update product set pack1=10,unit='1' where pno1=3", "insert into unit (unitno,subhead1) values (1,'TAB')",
+                       "insert into product (pno1,pname,company,pack1,unit) values (4,'VITAMIN C','8',20,'2')",
+                       "insert into saledetail (invno,pno1,batchno,quantity,rate,amount) values ('11',4,'V1',1,10,10)"}
+            t.Con.Execute(s)
+        Next
+        ReportWindow.Run(f, t.Con.ConnectionString, "ShortListProdAll_Main")
+        Dim shown As String = ReportWindow.Shown(f)
+        Assert.Contains("|PARACETAMOL|", shown)
+        Assert.Equal("10TAB|20", Cell(3, 3) & "|" & Cell(4, 3))
+    End Sub
 End Class
