@@ -238,6 +238,7 @@ Partial Public Class ReportEssNet
                         End While
                         rsSALES.MoveNext()
                     End While
+                    RG2.MSHFlexGrid1.set_TextMatrix(ag, ah, IIf(IsDBNull(rsvoucher.Fields("Mrecno").Value) = True, "", rsvoucher.Fields("Mrecno").Value))
                 End If
 
                 If IsNothing(rsSALES) = False Then
@@ -245,7 +246,6 @@ Partial Public Class ReportEssNet
                     rsSALES = Nothing
                 End If
 
-                RG2.MSHFlexGrid1.set_TextMatrix(ag, ah, IIf(IsDBNull(rsvoucher.Fields("Mrecno").Value) = True, "", rsvoucher.Fields("Mrecno").Value))
                 If JK_ReSetProgressbar("Company Wise Collection Report... ", "Preparing...Plz Wait...", 0, 0, "", -1) = True Then Exit Sub
             End If
 
