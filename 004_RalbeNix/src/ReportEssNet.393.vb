@@ -86,7 +86,7 @@ Partial Public Class ReportEssNet
         RG2.MSHFlexGrid1.set_ColAlignment(a, 1)
         RG2.MSHFlexGrid1.set_ColAlignmentfixed(a, 1)
 
-        If JK_ReSetProgressbar("Company Wise Collection Report... ", "Preparing...Plz Wait...", 0, 0, "", -1) = True Then Exit Sub
+        If JK_ReSetProgressbar("Company Wise Collection Report... ", "Preparing...Plz Wait...", 0, 0, "", -1) = True Then SKCON.Close() : Exit Sub
 
         t1 = P_TPROD1
         rsvoucher = Nothing
@@ -118,7 +118,7 @@ Partial Public Class ReportEssNet
         rsvoucher.MoveFirst()
 
         While rsvoucher.EOF = False
-            If JK_ReSetProgressbar("Company Wise Collection Report... ", "Preparing...Plz Wait...", 0, 0, "", -1) = True Then Exit Sub
+            If JK_ReSetProgressbar("Company Wise Collection Report... ", "Preparing...Plz Wait...", 0, 0, "", -1) = True Then SKCON.Close() : Exit Sub
             k1 = rsvoucher.AbsolutePosition
             tot1 = tot1 + 1
 
@@ -246,13 +246,13 @@ Partial Public Class ReportEssNet
                     rsSALES = Nothing
                 End If
 
-                If JK_ReSetProgressbar("Company Wise Collection Report... ", "Preparing...Plz Wait...", 0, 0, "", -1) = True Then Exit Sub
+                If JK_ReSetProgressbar("Company Wise Collection Report... ", "Preparing...Plz Wait...", 0, 0, "", -1) = True Then SKCON.Close() : Exit Sub
             End If
 
             rsvoucher.MoveNext()
         End While
 
-        If JK_ReSetProgressbar("Company Wise Collection Report... ", "Preparing...Plz Wait...", 0, 0, "", -1) = True Then Exit Sub
+        If JK_ReSetProgressbar("Company Wise Collection Report... ", "Preparing...Plz Wait...", 0, 0, "", -1) = True Then SKCON.Close() : Exit Sub
         If Val(tot1) > 1 Then
             ag = RG2.MSHFlexGrid1.Rows
             RG2.MSHFlexGrid1.Rows = ag + 1
