@@ -227,9 +227,9 @@ Partial Public Class ReportEssNet
                         j = myform.MSHFlexGrid1.Rows
                         myform.MSHFlexGrid1.Rows = j + 1
                         OldTckeyNo = rsTemp1.Fields("Invno").Value
-                        ' Invno1 keeps its value across invoices, so the number, date and party
-                        ' are written only on the first line of each invoice. Later lines leave
-                        ' those cells blank.
+                        ' The number, date and party are written only on the first line of each
+                        ' invoice; later lines leave those cells blank. Invno1 is cleared after
+                        ' each invoice, so a sale and a transfer of one number both get them.
                         If OldTckeyNo <> Invno1 Then
                             ' The number is shown with its type in front, for example "SALE"
                             ' followed by the invoice number.
@@ -337,6 +337,7 @@ Partial Public Class ReportEssNet
                     ' These sums are cleared even when no subtotal row was written, so the next
                     ' invoice starts from zero.
                     TotRate = 0
+                    Invno1 = ""
                     TotQty = 0
                     TotFre = 0
                     TotRepl = 0
@@ -516,6 +517,7 @@ Partial Public Class ReportEssNet
 
                     End If
                     TotRate = 0
+                    Invno1 = ""
                     TotQty = 0
                     TotFre = 0
                     TotRepl = 0
