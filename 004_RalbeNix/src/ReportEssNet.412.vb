@@ -537,9 +537,8 @@ Partial Public Class ReportEssNet
                 flag1 = flag1 + 1
             Next
         End If
-        ' The grand total row is written only when the all-rows pass covered more than one picker
-        ' row.
-        If flag1 > 1 Then
+        ' The grand total row is written when either pass covered more than one picker row.
+        If flag1 > 1 Or flag > 1 Then
             K = myform.MSHFlexGrid1.Rows
             myform.MSHFlexGrid1.Rows = K + 1
             ' cellbackcolor colours only the current cell, so row and col are set before each
