@@ -205,6 +205,7 @@ Partial Public Class ReportEssNet
                 cmdInv.Parameters.Append(cmdInv.CreateParameter("Invno", ADODB.DataTypeEnum.adVarChar, ADODB.ParameterDirectionEnum.adParamInput, 255, Dummy))
                 ' Cursor type 3 is adOpenStatic. A static cursor gives a real RecordCount, where a
                 ' forward-only cursor would report -1.
+                SaleCount = 0
                 rsTemp1.Open(cmdInv, , 3)
                 SaleCount = rsTemp1.RecordCount
                 If SaleCount > 0 Then
@@ -402,6 +403,7 @@ Partial Public Class ReportEssNet
                 cmdInv.ActiveConnection = cn
                 cmdInv.CommandText = SQLSTR
                 cmdInv.Parameters.Append(cmdInv.CreateParameter("Invno", ADODB.DataTypeEnum.adVarChar, ADODB.ParameterDirectionEnum.adParamInput, 255, Dummy))
+                SaleCount = 0
                 rsTemp1.Open(cmdInv, , 3)
                 SaleCount = rsTemp1.RecordCount
                 If SaleCount > 0 Then
