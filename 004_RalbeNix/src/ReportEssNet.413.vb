@@ -86,6 +86,7 @@ Partial Public Class ReportEssNet
             acr.Close()
             ' A dialog result of 5 ends the function before any report is built.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                cn.Close()
                 Exit Function
             End If
         Else
@@ -93,6 +94,7 @@ Partial Public Class ReportEssNet
             ' bound is missing.
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or (IsDate(cdt2) = False Or cdt2 = "12:00:00 AM") Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    cn.Close()
                     Exit Function
                 End If
             End If
