@@ -109,6 +109,8 @@ Partial Public Class ReportEssNet
                 ' A True result ends the routine here, so the total row and the user log are not
                 ' written.
                 If pmsProcessStatus(cnt, "") Then
+                    rsmst.Close()
+                    CN2.Close()
                     Exit Sub
                 End If
             End If
