@@ -113,7 +113,13 @@ Partial Public Class ReportEssNet
 
         p_rs = Nothing
         p_rs = New ADODB.Recordset
+        Err.Clear()
         p_rs.Open(T9, tcn, 3)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            tcn.Close()
+            Exit Sub
+        End If
 
         If p_rs.RecordCount > 0 Then
             p_rs.MoveFirst()
