@@ -133,7 +133,13 @@ Partial Public Class ReportEssNet
 
         End If
 
+        Err.Clear()
         Rs.Open(SQLCommand, Cn, 3, -1)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Cn.Close()
+            Exit Sub
+        End If
 
         If Rs.RecordCount > 0 Then
             Rs.MoveFirst()
@@ -162,6 +168,8 @@ Partial Public Class ReportEssNet
                     If Val(ROW) <> 1 Then
                         Savestatus = pmsProcessStatus(ccc, StatusText)
                         If Savestatus = True Then
+                            Rs.Close()
+                            Cn.Close()
                             Exit Sub
                         End If
                     End If
