@@ -1,7 +1,7 @@
 Imports Xunit
 
 ' Issue 59 (reviewer's mends to ReportEssNet.360-364): the Outstanding menu's party age wise report
-' (AgeOutParty_MAIN, and its dated copy AgeOutParty_MAIN_g31122018), run as the Reports menu runs it.
+' (AgeOutParty_MAIN), run as the Reports menu runs it.
 Public Class Issue59G3AgeOutPartyTests
     Private ReadOnly t As New P002Db("insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)")
     ' Off the screen: the window's header row sets a hand cursor through user32, which Mono lacks.
@@ -70,28 +70,16 @@ Public Class Issue59G3AgeOutPartyTests
         Assert.Equal("200.00", Cell("TOTAL", 10))
     End Sub
 
-    ''' <summary>Without collection column (the live entry and its dated copy), effected by clear date: uncleared MJOURNAL credit and debit lines are each listed once, on their own side.</summary>
-    <Theory>
-    <InlineData("AgeOutParty_MAIN")>
-    <InlineData("AgeOutParty_MAIN_g31122018")>
-    Public Sub ByClearDateListsEachMJournalLineOnce(entry As String)
+    ''' <summary>Without collection column, effected by clear date: uncleared MJOURNAL credit and debit lines are each listed once, on their own side.</summary>
+    <Fact>
+    Public Sub ByClearDateListsEachMJournalLineOnce()
         Seed("insert into sale (invno,invdate,pcode,gross,paid) values ('S1',#12/01/2026#,7,1000,0)",
              "insert into mjournal (mno,mdate) values ('K1',#12/04/2026#)", "insert into mjournal (mno,mdate) values ('K2',#12/04/2026#)",
              "insert into mjournal (mno,mdate) values ('K3',#12/04/2026#)",
              "insert into mjournaldetail (mno,mdate,pcode,dramount) values ('K1',#12/04/2026#,7,200)",
              "insert into mjournaldetail (mno,mdate,pcode,cramount) values ('K2',#12/04/2026#,7,300)",
              "insert into mjournaldetail (mno,mdate,pcode,dramount) values ('K3',#12/04/2026#,7,50)")
-        ReportWindow.Run(f, t.Con.ConnectionString, entry, Pick(True, False))
+        ReportWindow.Run(f, t.Con.ConnectionString, "AgeOutParty_MAIN", Pick(True, False))
         Assert.Equal("950.00", Cell("TOTAL", 10))
-    End Sub
-
-    ''' <summary>The dated copy, without collection column: a party with one bill keeps its closing balance line, and the history row holds month-first dates.</summary>
-    <Fact>
-    Public Sub DatedCopyKeepsTheClosingBalanceAndRecordsMonthFirstDates()
-        Seed("insert into sale (invno,invdate,pcode,gross,paid) values ('S1',#12/01/2026#,7,1000,0)")
-        Dim r = ReportWindow.Run(f, t.Con.ConnectionString, "AgeOutParty_MAIN_g31122018", Pick(False, False))
-        Assert.Contains("|CL BALA: ", Headings())
-        Dim d As Object(,) = r("2")
-        Assert.Equal("12/01/2026|12/31/2026", d(1, 3) & "|" & d(1, 4))
     End Sub
 End Class

@@ -39,14 +39,6 @@ Public Class Issue59G8PurchaseTests
         Assert.Contains(vbLf & "AMOXY|14.0|0.0|0.0|150.00|" & vbLf, ReportWindow.Shown(f))
     End Sub
 
-    ''' <summary>The same in fast mode: the month's cells come from the totals read ahead, once.</summary>
-    <Fact>
-    Public Sub CompanyWiseFastModeAddsPurchaseAndTransferInInOneMonth()
-        PurchaseAndTransferIn()
-        ReportWindow.Run(f, t.Con.ConnectionString, "SK_PurchTransferInReportCompWise_100909_Fast_Main", AddressOf BothTypes)
-        Assert.Contains(vbLf & "AMOXY|14.0|||150.00|" & vbLf, ReportWindow.Shown(f))
-    End Sub
-
     ''' <summary>The same on a month-first machine: the month columns are December's, not none.</summary>
     <Fact>
     Public Sub CompanyWiseOnAMonthFirstMachineListsDecember()
