@@ -326,38 +326,7 @@ Partial Public Class ReportEssNet
                         ' The previous product's TOTAL row is written before its level closes, so it
                         ' stays in that level; gtotalpack is then cleared so it is not written again.
                         If gtotalpack > 1 Then
-                            .mshflexgrid1.row = result
-                            .mshflexgrid1.col = 3
-                            .mshflexgrid1.cellfontbold = True
-                            .MSHFlexGrid1.set_TextMatrix(result, 3, "TOTAL : " & CStr(gtotalpack))
-                            .mshflexgrid1.row = result
-                            .mshflexgrid1.col = 6
-                            .mshflexgrid1.cellfontbold = True
-                            .MSHFlexGrid1.set_TextMatrix(result, 6, Format(totpurchaserate, "#######0.0"))
-                            .mshflexgrid1.row = result
-                            .mshflexgrid1.col = 10
-                            .mshflexgrid1.cellfontbold = True
-                            .MSHFlexGrid1.set_TextMatrix(result, 10, Format(totsupprate, "########0.00"))
-                            .mshflexgrid1.row = result
-                            .mshflexgrid1.col = 12
-                            .mshflexgrid1.cellfontbold = True
-                            .MSHFlexGrid1.set_TextMatrix(result, 12, Format(totupprate, "########0.00"))
-                            .mshflexgrid1.row = result
-                            .mshflexgrid1.col = 14
-                            .mshflexgrid1.cellfontbold = True
-                            .MSHFlexGrid1.set_TextMatrix(result, 14, Format(totmrp, "########0.00"))
-                            .mshflexgrid1.row = result
-                            .mshflexgrid1.col = 16
-                            .mshflexgrid1.cellfontbold = True
-                            .MSHFlexGrid1.set_TextMatrix(result, 16, Format(totnetrate, "########0.00"))
-                            .mshflexgrid1.row = result
-                            .mshflexgrid1.col = 18
-                            .mshflexgrid1.cellfontbold = True
-                            .MSHFlexGrid1.set_TextMatrix(result, 18, Format(tottraderate, "########0.00"))
-                            .mshflexgrid1.row = result
-                            .mshflexgrid1.col = 20
-                            .mshflexgrid1.cellfontbold = True
-                            .MSHFlexGrid1.set_TextMatrix(result, 20, Format(totinstrate, "########0.00"))
+                            SK_StockEvaluationProductTotal(.MSHFlexGrid1, result, gtotalpack, 6, totpurchaserate, 10, totsupprate, totupprate, totmrp, totnetrate, tottraderate, totinstrate)
                             result = result + 1
                             If result >= .MSHFlexGrid1.Rows Then
                                 .MSHFlexGrid1.Rows = .MSHFlexGrid1.Rows + maxgrd
@@ -830,5 +799,27 @@ nextrecordmain:
         rcdstk = Nothing
         GC.Collect()
 
+    End Sub
+
+    ''' <summary>
+    ''' A product's bold TOTAL row of the stock evaluation reports (.320, .321, .323, .326), written in
+    ''' row r before its level closes: "TOTAL : " and the batch count in column 3, the quantity to one
+    ''' decimal in column qtyCol, and the values to two decimals in every second column from firstCol.
+    ''' </summary>
+    Private Sub SK_StockEvaluationProductTotal(ByVal grid As Object, ByVal r As Integer, ByVal count As Integer, ByVal qtyCol As Integer, ByVal qty As Double, ByVal firstCol As Integer, ByVal ParamArray values() As Double)
+        grid.row = r
+        grid.col = 3
+        grid.cellfontbold = True
+        grid.set_TextMatrix(r, 3, "TOTAL : " & count)
+        grid.row = r
+        grid.col = qtyCol
+        grid.cellfontbold = True
+        grid.set_TextMatrix(r, qtyCol, Format(qty, "#######0.0"))
+        For k As Integer = 0 To values.Length - 1
+            grid.row = r
+            grid.col = firstCol + 2 * k
+            grid.cellfontbold = True
+            grid.set_TextMatrix(r, firstCol + 2 * k, Format(values(k), "########0.00"))
+        Next
     End Sub
 End Class

@@ -285,45 +285,7 @@ Partial Public Class ReportEssNet
 
                         ' The previous product's subtotal goes above the level total.
                         If cgroupcnt > 1 Then
-                            .MSHFlexGrid1.row = Rflex
-                            .MSHFlexGrid1.col = 3
-                            .MSHFlexGrid1.CellFontBold = True
-                            .MSHFlexGrid1.set_TextMatrix(Rflex, 3, "TOTAL : " & cgroupcnt)
-
-                            .MSHFlexGrid1.row = Rflex
-                            .MSHFlexGrid1.col = 5
-                            .MSHFlexGrid1.CellFontBold = True
-                            .MSHFlexGrid1.set_TextMatrix(Rflex, 5, Format(pqty, "#######0.0"))
-
-                            .MSHFlexGrid1.row = Rflex
-                            .MSHFlexGrid1.col = 12
-                            .MSHFlexGrid1.CellFontBold = True
-                            .MSHFlexGrid1.set_TextMatrix(Rflex, 12, Format(tpurval, "########0.00"))
-
-                            .MSHFlexGrid1.row = Rflex
-                            .MSHFlexGrid1.col = 14
-                            .MSHFlexGrid1.CellFontBold = True
-                            .MSHFlexGrid1.set_TextMatrix(Rflex, 14, Format(tsaleval, "########0.00"))
-
-                            .MSHFlexGrid1.row = Rflex
-                            .MSHFlexGrid1.col = 16
-                            .MSHFlexGrid1.CellFontBold = True
-                            .MSHFlexGrid1.set_TextMatrix(Rflex, 16, Format(tmrpval, "########0.00"))
-
-                            .MSHFlexGrid1.row = Rflex
-                            .MSHFlexGrid1.col = 18
-                            .MSHFlexGrid1.CellFontBold = True
-                            .MSHFlexGrid1.set_TextMatrix(Rflex, 18, Format(tnetval, "########0.00"))
-
-                            .MSHFlexGrid1.row = Rflex
-                            .MSHFlexGrid1.col = 20
-                            .MSHFlexGrid1.CellFontBold = True
-                            .MSHFlexGrid1.set_TextMatrix(Rflex, 20, Format(ttraderval, "########0.00"))
-
-                            .MSHFlexGrid1.row = Rflex
-                            .MSHFlexGrid1.col = 22
-                            .MSHFlexGrid1.CellFontBold = True
-                            .MSHFlexGrid1.set_TextMatrix(Rflex, 22, Format(tinstval, "########0.00"))
+                            SK_StockEvaluationProductTotal(.MSHFlexGrid1, Rflex, cgroupcnt, 5, pqty, 12, tpurval, tsaleval, tmrpval, tnetval, ttraderval, tinstval)
                             Rflex = Rflex + 1
                             .MSHFlexGrid1.Rows = .MSHFlexGrid1.Rows + 1
                         End If

@@ -274,38 +274,7 @@ Partial Public Class ReportEssNet
                     ' The previous product's TOTAL row is written before its level closes, so it
                     ' stays in that level; batchcount is then cleared so it is not written again.
                     If batchcount > 1 Then
-                        myformname.mshflexgrid1.row = rwcnt
-                        myformname.mshflexgrid1.col = 3
-                        myformname.mshflexgrid1.cellfontbold = True
-                        myformname.MSHFlexGrid1.set_TextMatrix(rwcnt, 3, "TOTAL : " & batchcount)
-                        myformname.mshflexgrid1.row = rwcnt
-                        myformname.mshflexgrid1.col = 6
-                        myformname.mshflexgrid1.cellfontbold = True
-                        myformname.MSHFlexGrid1.set_TextMatrix(rwcnt, 6, Format$(totalsqty, "#######0.0"))
-                        myformname.mshflexgrid1.row = rwcnt
-                        myformname.mshflexgrid1.col = 8
-                        myformname.mshflexgrid1.cellfontbold = True
-                        myformname.MSHFlexGrid1.set_TextMatrix(rwcnt, 8, Format$(totalpeval, "########0.00"))
-                        myformname.mshflexgrid1.row = rwcnt
-                        myformname.mshflexgrid1.col = 10
-                        myformname.mshflexgrid1.cellfontbold = True
-                        myformname.MSHFlexGrid1.set_TextMatrix(rwcnt, 10, Format$(totalseval, "########0.00"))
-                        myformname.mshflexgrid1.row = rwcnt
-                        myformname.mshflexgrid1.col = 12
-                        myformname.mshflexgrid1.cellfontbold = True
-                        myformname.MSHFlexGrid1.set_TextMatrix(rwcnt, 12, Format$(totalmrateeval, "########0.00"))
-                        myformname.mshflexgrid1.row = rwcnt
-                        myformname.mshflexgrid1.col = 14
-                        myformname.mshflexgrid1.cellfontbold = True
-                        myformname.MSHFlexGrid1.set_TextMatrix(rwcnt, 14, Format$(totalnrateeval, "########0.00"))
-                        myformname.mshflexgrid1.row = rwcnt
-                        myformname.mshflexgrid1.col = 16
-                        myformname.mshflexgrid1.cellfontbold = True
-                        myformname.MSHFlexGrid1.set_TextMatrix(rwcnt, 16, Format$(totaltrateeval, "########0.00"))
-                        myformname.mshflexgrid1.row = rwcnt
-                        myformname.mshflexgrid1.col = 18
-                        myformname.mshflexgrid1.cellfontbold = True
-                        myformname.MSHFlexGrid1.set_TextMatrix(rwcnt, 18, Format$(totalinstrateeval, "########0.00"))
+                        SK_StockEvaluationProductTotal(myformname.MSHFlexGrid1, rwcnt, batchcount, 6, totalsqty, 8, totalpeval, totalseval, totalmrateeval, totalnrateeval, totaltrateeval, totalinstrateeval)
                         rwcnt = rwcnt + 1
                         myformname.MSHFlexGrid1.Rows = myformname.MSHFlexGrid1.Rows + 1
                     End If

@@ -286,38 +286,7 @@ Partial Public Class ReportEssNet
                     ' stays in that level; colindex is then cleared so it is not written again.
                     If colindex > 1 Then
                         With myform
-                            .mshflexgrid1.row = rowcount
-                            .mshflexgrid1.col = 3
-                            .mshflexgrid1.CellFontBold = True
-                            .MSHFlexGrid1.set_TextMatrix(rowcount, 3, "TOTAL : " & colindex)
-                            .mshflexgrid1.row = rowcount
-                            .mshflexgrid1.col = 6
-                            .mshflexgrid1.CellFontBold = True
-                            .MSHFlexGrid1.set_TextMatrix(rowcount, 6, Format(addamount, "#######0.0"))
-                            .mshflexgrid1.row = rowcount
-                            .mshflexgrid1.col = 8
-                            .mshflexgrid1.CellFontBold = True
-                            .MSHFlexGrid1.set_TextMatrix(rowcount, 8, Format(dramt, "########0.00"))
-                            .mshflexgrid1.row = rowcount
-                            .mshflexgrid1.col = 10
-                            .mshflexgrid1.CellFontBold = True
-                            .MSHFlexGrid1.set_TextMatrix(rowcount, 10, Format(drdwn, "########0.00"))
-                            .mshflexgrid1.row = rowcount
-                            .mshflexgrid1.col = 12
-                            .mshflexgrid1.CellFontBold = True
-                            .MSHFlexGrid1.set_TextMatrix(rowcount, 12, Format(dramt1, "########0.00"))
-                            .mshflexgrid1.row = rowcount
-                            .mshflexgrid1.col = 14
-                            .mshflexgrid1.CellFontBold = True
-                            .MSHFlexGrid1.set_TextMatrix(rowcount, 14, Format(gtvalue, "########0.00"))
-                            .mshflexgrid1.row = rowcount
-                            .mshflexgrid1.col = 16
-                            .mshflexgrid1.CellFontBold = True
-                            .MSHFlexGrid1.set_TextMatrix(rowcount, 16, Format(drup, "########0.00"))
-                            .mshflexgrid1.row = rowcount
-                            .mshflexgrid1.col = 18
-                            .mshflexgrid1.CellFontBold = True
-                            .MSHFlexGrid1.set_TextMatrix(rowcount, 18, Format(drup1, "########0.00"))
+                            SK_StockEvaluationProductTotal(.MSHFlexGrid1, rowcount, colindex, 6, addamount, 8, dramt, drdwn, dramt1, gtvalue, drup, drup1)
                             rowcount = rowcount + 1
                             .MSHFlexGrid1.Rows = .MSHFlexGrid1.Rows + 1
                         End With
