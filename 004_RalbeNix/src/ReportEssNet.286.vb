@@ -332,11 +332,7 @@ Partial Public Class ReportEssNet
                                 "LEFT JOIN party on sale.pcode=party.pcode " & _
                                 "where party.pname = '" & Replace(D_S1, "'", "''") & "' and sale.invdate between #" & P_Dt1 & "# and #" & P_Dt2 & "# ", cn, CursorTypeEnum.adOpenStatic)
                                 dbldiff = 0
-                                If Val(.MSHFlexGrid1.TextMatrix(row, 10)) < 0 Then
-                                    dbldiff = Val(.MSHFlexGrid1.TextMatrix(row, 10))
-                                Else
-                                    dbldiff = Val(.MSHFlexGrid1.TextMatrix(row, 10))
-                                End If
+                                dbldiff = Val(.MSHFlexGrid1.TextMatrix(row, 10))
                                 dbldiff = dbldiff - Rs1.Fields("cdis").Value
                                 .MSHFlexGrid1.TextMatrix(row, 10) = Format$(Val(dbldiff), "########0.00")
                                 tcdis = tcdis + Rs1.Fields("cdis").Value
@@ -552,11 +548,7 @@ Partial Public Class ReportEssNet
                     "LEFT JOIN party on sale.pcode=party.pcode " & _
                     "where party.pname = '" & RecFound1 & "' and sale.invdate between #" & P_Dt1 & "# and #" & P_Dt2 & "# ", cn, CursorTypeEnum.adOpenStatic)
                     dbldiff = 0
-                    If Val(.MSHFlexGrid1.TextMatrix(M, Dec - 1)) < 0 Then
-                        dbldiff = Val(.MSHFlexGrid1.TextMatrix(M, Dec - 1))
-                    Else
-                        dbldiff = Val(.MSHFlexGrid1.TextMatrix(M, Dec - 1))
-                    End If
+                    dbldiff = Val(.MSHFlexGrid1.TextMatrix(M, Dec - 1))
                     dbldiff = dbldiff - IIf(IsDBNull(Rs1.Fields("cdis").Value), 0, Rs1.Fields("cdis").Value)
                     m_billwisecdis = m_billwisecdis + IIf(IsDBNull(Rs1.Fields("cdis").Value), 0, Rs1.Fields("cdis").Value)
                     .MSHFlexGrid1.TextMatrix(M, Dec - 1) = Format$(Val(dbldiff), "########0.00")

@@ -340,11 +340,7 @@ Partial Public Class ReportEssNet
             If EXCOL = 0 Then
                 If CDIS = 1 Then
                     exSAleTot = 0
-                    If Val(myform.MSHFlexGrid1.get_TextMatrix(rowind, 12)) < 0 Then
-                        exSAleTot = Val(myform.MSHFlexGrid1.get_TextMatrix(rowind, 12))
-                    Else
-                        exSAleTot = Val(myform.MSHFlexGrid1.get_TextMatrix(rowind, 12))
-                    End If
+                    exSAleTot = Val(myform.MSHFlexGrid1.get_TextMatrix(rowind, 12))
 
                     exSAleTot = exSAleTot - discvalre
                     myform.MSHFlexGrid1.set_TextMatrix(rowind, 12, Format(Val(exSAleTot), "########0.00"))
@@ -567,11 +563,7 @@ Partial Public Class ReportEssNet
                 rs1.Open("select sum(cashdiscount) as cdis from sale WHERE invno ='" & Replace(txt, "'", "''") & "'", tcn, 3, -1)
                 exSAleTot = 0
 
-                If Val(myform.MSHFlexGrid1.get_TextMatrix(rowind1, d9 - 1)) < 0 Then
-                    exSAleTot = Val(myform.MSHFlexGrid1.get_TextMatrix(rowind1, d9 - 1))
-                Else
-                    exSAleTot = Val(myform.MSHFlexGrid1.get_TextMatrix(rowind1, d9 - 1))
-                End If
+                exSAleTot = Val(myform.MSHFlexGrid1.get_TextMatrix(rowind1, d9 - 1))
 
                 If IsDBNull(rs1.Fields("cdis").Value) = False Then
                     exSAleTot = exSAleTot - rs1.Fields("cdis").Value

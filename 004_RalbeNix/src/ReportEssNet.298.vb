@@ -325,11 +325,7 @@ Partial Public Class ReportEssNet
                             If s_rs.State = 1 Then s_rs.Close()
                             s_rs.Open("select sum(cashdiscount) as cdis from sale where sale.invdate = # " & pname & " #", PCn, 3)
                             tcdis = 0
-                            If Val(.MSHFlexGrid1.get_TextMatrix(startpoint, 9)) < 0 Then
-                                tcdis = Val(.MSHFlexGrid1.get_TextMatrix(startpoint, 9))
-                            Else
-                                tcdis = Val(.MSHFlexGrid1.get_TextMatrix(startpoint, 9))
-                            End If
+                            tcdis = Val(.MSHFlexGrid1.get_TextMatrix(startpoint, 9))
                             tcdis = tcdis - s_rs.Fields("cdis").Value
                             tcdis1 = tcdis1 + s_rs.Fields("cdis").Value
                             .MSHFlexGrid1.set_TextMatrix(startpoint, 9, Format(Val(tcdis), "########0.00"))
@@ -481,11 +477,7 @@ xx:
                         If s_rs.State = 1 Then s_rs.Close()
                         s_rs.Open("select sum(cashdiscount) as cdis from sale WHERE FORMAT(INVDATE,'dd/MM/yy') ='" & rdate & "'", PCn, 3)
                         tcdis = 0
-                        If Val(.MSHFlexGrid1.get_TextMatrix(k, ncol - 1)) < 0 Then
-                            tcdis = Val(.MSHFlexGrid1.get_TextMatrix(k, ncol - 1))
-                        Else
-                            tcdis = Val(.MSHFlexGrid1.get_TextMatrix(k, ncol - 1))
-                        End If
+                        tcdis = Val(.MSHFlexGrid1.get_TextMatrix(k, ncol - 1))
                         If Not IsDBNull(s_rs.Fields("cdis").Value) Then
                             tcdis = tcdis - s_rs.Fields("cdis").Value
                         End If

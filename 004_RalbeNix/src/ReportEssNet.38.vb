@@ -61,13 +61,8 @@ Partial Public Class ReportEssNet
         If rec1.State = 1 Then rec1.Close()
         usdt1 = Format(cyrfrom, "MM\/dd\/yy")
 
-        If cyrfrom >= cdt1 Then
-            usdt5 = Format(cdt1.AddDays(-1), "MM\/dd\/yy")
-            usdt6 = Format(cdt1, "dd/MM/yy")
-        Else
-            usdt5 = Format(cdt1.AddDays(-1), "MM\/dd\/yy")
-            usdt6 = Format(cdt1, "dd/MM/yy")
-        End If
+        usdt5 = Format(cdt1.AddDays(-1), "MM\/dd\/yy")
+        usdt6 = Format(cdt1, "dd/MM/yy")
 
         With myform
             .text = " Party / Product Order In Report"

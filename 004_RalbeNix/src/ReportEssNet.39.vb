@@ -45,13 +45,8 @@ Partial Public Class ReportEssNet
         factyrfrm = rstOrderIn("yearfrom").Value
         If rstOrderIn.State = 1 Then rstOrderIn.Close()
         factyearfrom = Format(factyrfrm, "MM\/dd\/yy")
-        If factyrfrm < cdt1 Then
-            factyearfromdt1 = Format(cdt1.AddDays(-1), "MM\/dd\/yy")
-            factyearfromdt2 = Format(cdt1, "dd/MM/yy")
-        Else
-            factyearfromdt1 = Format(cdt1.AddDays(-1), "MM\/dd\/yy")
-            factyearfromdt2 = Format(cdt1, "dd/MM/yy")
-        End If
+        factyearfromdt1 = Format(cdt1.AddDays(-1), "MM\/dd\/yy")
+        factyearfromdt2 = Format(cdt1, "dd/MM/yy")
 
         Dim mrow As DataRow
         Dim cmd3 As OleDb.OleDbCommand

@@ -60,13 +60,8 @@ Partial Public Class ReportEssNet
         cmpyfdt1 = CDate(Mdbrs4.Fields("yearfrom").Value)
         If Mdbrs4.State = 1 Then Mdbrs4.Close()
         cmpyfdt = VB.Format(cmpyfdt1, "MM\/dd\/yy")
-        If cmpyfdt1 < cdt1 Then
-            cmpfrdt = VB.Format(CDate(cdt1).AddDays(-1), "MM\/dd\/yy")
-            olddtt = VB.Format(CDate(cdt1), "dd/MM/yy")
-        Else
-            cmpfrdt = VB.Format(CDate(cdt1).AddDays(-1), "MM\/dd\/yy")
-            olddtt = VB.Format(CDate(cdt1), "dd/MM/yy")
-        End If
+        cmpfrdt = VB.Format(CDate(cdt1).AddDays(-1), "MM\/dd\/yy")
+        olddtt = VB.Format(CDate(cdt1), "dd/MM/yy")
 
         Dim rdr1 As DataRow
         With myform

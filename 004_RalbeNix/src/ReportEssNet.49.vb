@@ -45,13 +45,8 @@ Partial Public Class ReportEssNet
         dt = rs.Fields("yearfrom").Value
         If rs.State = 1 Then rs.Close()
         dfrmm = Format(dt, "MM\/dd\/yy")
-        If dt >= cdt1 Then
-            dtom = Format(cdt1.AddDays(-1), "MM\/dd\/yy")
-            dbtdt = Format(cdt1, "dd/MM/yy")
-        Else
-            dtom = Format(cdt1.AddDays(-1), "MM\/dd\/yy")
-            dbtdt = Format(cdt1, "dd/MM/yy")
-        End If
+        dtom = Format(cdt1.AddDays(-1), "MM\/dd\/yy")
+        dbtdt = Format(cdt1, "dd/MM/yy")
 
         With myform
             .text = " Party / Product Order In Report"
