@@ -39,7 +39,6 @@ Partial Public Class ReportEssNet
         Dim kk2 As Double
         Dim mhqvl3 As Double
         Dim mhqvl4 As Double
-        Dim mhqr As Double
         Dim mcr As Double
         Dim mdr As Double
         Dim mqty As Double
@@ -210,7 +209,6 @@ Partial Public Class ReportEssNet
                 If JK_ReSetProgressbar("List Of Opening Account ", "Preparing...", 0, 0, "", -1) Then rs.Close() : rs2.Close() : cn.Close() : JK_CloseProgressbar() : Exit Sub
                 stock = rs.Fields("Party").Value
 
-                mhqr = IsDBNull(rs.Fields("Hqr").Value)
                 If P_RTYPE = "HQtr Wise" Then
                     If rs.Fields("Hqr").Value.ToString <> nlastrow Then
                         .MSHFlexGrid1.set_TextMatrix(nRow, 0, rs.Fields("Hqr").Value)

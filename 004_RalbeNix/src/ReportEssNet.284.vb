@@ -20,7 +20,7 @@ Partial Public Class ReportEssNet
 		Dim m_Pname, m_cust As String
 		Dim mstr, m_labelinfo As String
 		Dim m_vprevcnt As String
-		Dim trow1, m_count, m_mcount, m_cnt_A, m_tot_N, m_mon_N As Integer
+		Dim trow1, m_count, m_mcount, m_cnt_A, m_tot_N As Integer
 		Dim m_Vddate, m_vprevdt As Date
 		Dim m_stsdate As Date = Mid(p_Dt1, 4, 2) & "/" & Mid(p_Dt1, 1, 2) & "/" & Mid(p_Dt1, 9, 2)
 		Dim m_stedate As Date = Mid(p_Dt2, 4, 2) & "/" & Mid(p_Dt2, 1, 2) & "/" & Mid(p_Dt2, 9, 2)
@@ -352,7 +352,6 @@ Partial Public Class ReportEssNet
 							.MSHFlexGrid1.Rows = .MSHFlexGrid1.Rows + 1
 
 							m_mcount = m_mcount + 1
-							m_mon_N = m_mon_N + 1
 
 							trow1 = trow1 + 1
 						End If

@@ -62,7 +62,6 @@ Partial Public Class ReportEssNet
         Dim p_profit_netsal_m As Double = 0
         Dim netsalewtot As Double = 0
         Dim p_profit_nmar_m As Double = 0
-        Dim nmartot As Double = 0
         Dim tsaleretwt As Double = 0
         Dim mamttot As Double = 0
         Dim MDT1 As DataTable = New DataTable
@@ -375,7 +374,6 @@ Partial Public Class ReportEssNet
                     p_profit_nmar_m = (p_profit_netsal_m - costval) / costval * 100
                 End If
                 dr("netMargin_wd") = p_profit_nmar_m
-                nmartot = nmartot + p_profit_nmar_m
 
                 mamtwd = 0
                 mamtwd = p_profit_netsal_m - costval

@@ -18,7 +18,6 @@ Partial Public Class ReportEssNet
         Dim amt2 As Double
         Dim amt3 As Double
         Dim amt4 As Double
-        Dim amt5 As Double
         Dim J As Double
         Dim CurrentPcode As Long
         Dim y1 As Long
@@ -218,7 +217,6 @@ Partial Public Class ReportEssNet
                     x1 = x1 + 1
                     Z = Z + 1
                     amt4 = recslm.Fields("noofcase").Value
-                    amt5 = recslm.Fields("quantity").Value
                     recslm.MoveNext()
                 Loop
                 ' The last product of a company has no following product to trigger its subtotal,
@@ -262,7 +260,6 @@ Partial Public Class ReportEssNet
                     amt2 = 0
                 End If
                 amt4 = 0
-                amt5 = 0
 
                 ' This leaves a blank row after the last product block.
                 .MSHFlexGrid1.Rows = .MSHFlexGrid1.Rows + 1

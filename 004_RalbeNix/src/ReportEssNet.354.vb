@@ -7,7 +7,7 @@ Partial Public Class ReportEssNet
 
         Dim i As Integer
         Dim j1 As Integer
-        Dim cntrec As Integer = 0 : Dim rec1 As Integer
+        Dim cntrec As Integer = 0
         Dim sqlstring As String
         Dim comp As Double
         Dim legend As String
@@ -209,7 +209,6 @@ Partial Public Class ReportEssNet
                 If LTrim(RTrim(compcode)) <> LTrim(RTrim(lastcompcode)) Then
 
                     If letterformat = 0 Then
-                    rec1 = CInt(rs.AbsolutePosition)
                     glTotalCount = cntrec + 1
                     legend = "Stock Evaluation, Company Without Batch From : " & VB.Format(cdt1, "dd/MM/yy") & " To " & VB.Format(cdt2, "dd/MM/yy")
                     If Val(glTotalCount) = 1 Then

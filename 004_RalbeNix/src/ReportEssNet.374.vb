@@ -7,7 +7,6 @@ Partial Public Class ReportEssNet
         Dim mcn1 As New ADODB.Connection
         mcn1.Open(constring)
         Dim arr_head() As String
-        Dim EsPicrowset As Boolean
         Dim sql As String, express As String, Tpname As String, Tcity As String
         Dim r1 As Integer, Cnt As Integer
         Dim sno As Double = 0, Stotal As Double = 0, Gtotal As Double = 0
@@ -241,8 +240,7 @@ Partial Public Class ReportEssNet
                         sno = sno + 1
                     End While
 
-                    EsPicrowset = S_WISE
-                    If EsPicrowset Then
+                    If S_WISE Then
                         If sno > 1 Then
                             i_ = i_ + 1
                             myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1

@@ -19,7 +19,6 @@ Partial Public Class ReportEssNet
 		Dim bs As String = ""
 		Dim ar As String
 		Dim dmm As Object
-		Dim rec As Double
 		Dim dp As String
 		Dim dacc As Double
 		Dim dpd As Double
@@ -174,7 +173,6 @@ Partial Public Class ReportEssNet
 				End If
 				If JK_ReSetProgressbar("List Of Opening Account ", "Preparing...", 0, 0, "", -1) = True Then rs.Close() : rs1.Close() : k.Close() : JK_CloseProgressbar() : Exit Sub
 				dp = rs.Fields("Party").Value
-				rec = IsDBNull(rs.Fields("Hqr").Value)
 				If P_RTYPE = "HQtr Wise" Then
 					If rs.Fields("Hqr").Value.ToString <> c Then
 						.MSHFlexGrid1.set_TextMatrix(i, 0, rs.Fields("Hqr").Value)

@@ -85,7 +85,7 @@ Partial Public Class ReportEssNet
         a_WillcomboBeDisabled = "1"
 
         Dim a_party_sqlquery, a_party_lblAreaTxt, a_party_Areavalue, a_party_label1caption, a_party_combotext, a_party_WillcomboBeDisabled As String
-        Dim a_party_comboDisabled, a_area_combotext, a_area_WillcomboBeDisabled, a_FormCaption As String
+        Dim a_area_combotext, a_area_WillcomboBeDisabled, a_FormCaption As String
         a_party_sqlquery = "Select party.Pname ,party.Pcode As Party From Party where accounttype=1 order by Pname"
         a_party_lblAreaTxt = "Party Name, Pcode"
         a_party_Areavalue = "Breakage, Expiry, Sales Return"
