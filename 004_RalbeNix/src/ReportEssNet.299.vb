@@ -387,8 +387,6 @@ Partial Public Class ReportEssNet
             MsgBox("No Transaction Found...!!, Exiting")
         Else
             If pmsProcessStatus(k1, "") Then
-                Call JK_CloseProgressbar()
-                cn.Close()
                 Exit Function
             End If
             If rsAdo2 IsNot Nothing Then

@@ -65,7 +65,6 @@ Partial Public Class ReportEssNet
 
         Dim SS_PositionID As Integer
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
-            cn.Close()
             Exit Function
         End If
 

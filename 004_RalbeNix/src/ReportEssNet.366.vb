@@ -215,7 +215,6 @@ Partial Public Class ReportEssNet
                 dsql = "select sale.* from sale where paid < gross And (Sale.Cancel Is Null Or Sale.Cancel <> 'Y') and pcode = " + LTrim(Str(cnt)) + " order by [invdate],autoinc"
                 ' Cancelled sales, marked Cancel = 'Y', are left out; a null Cancel counts as
                 ' live.
-                CloseAgeOutRs(rs1)
                 rs1 = Nothing : rs1 = New ADODB.Recordset : rs1.Open(dsql, conpms, ADODB.CursorTypeEnum.adOpenStatic)
                 If rs1.RecordCount > 0 Then
                     m_opening = m_opening + 1
