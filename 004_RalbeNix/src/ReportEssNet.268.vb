@@ -402,8 +402,6 @@ Partial Public Class ReportEssNet
                     If rsparty.RecordCount > 0 Then rsparty.MoveFirst()
                     z1 = 0
                     Rx = 1
-                    If mymultidisc = -1.0# Then y = 19 Else y = 15
-                    If rsdebit.Fields("godown").Value = True Then y = y + 1
                     Do While Rx < partyno
                         pform.MSHFlexGrid1.row = i
                         pform.MSHFlexGrid1.col = y

@@ -50,8 +50,6 @@ Partial Public Class ReportEssNet
                 cdt2 = RsCompany.Fields("yearto").Value
                 cdt1.AddDays(+1)
 
-                ' cbstrdt holds the company's yearfrom as the year-start date.
-                cbstrdt = RsCompany.Fields("yearfrom").Value
                 cdt1.AddDays(-1)
             Else
                 cdt1 = cddt1
