@@ -161,7 +161,7 @@ Partial Public Class ReportEssNet
         ' The same check runs before the query, for each record and for each totals row.
         If JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...",
                                0, 0, "", -1) = True Then
-            CloseStockEvalWithoutBatch(rs3, cn1)
+            CloseStockStatusAll(cn1, rs3)
             Exit Sub
         End If
         rs3 = Nothing
@@ -170,14 +170,15 @@ Partial Public Class ReportEssNet
         rs3.Open(qry2, cn1, CursorTypeEnum.adOpenStatic)
         If Err.Number <> 0 Then
             VB.MsgBox(Err.Description)
-            CloseStockEvalWithoutBatch(rs3, cn1)
+            JK_CloseProgressbar()
+            CloseStockStatusAll(cn1, rs3)
             Exit Sub
         End If
 
         If rs3.RecordCount > 0 Then
             If JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...",
                    0, 0, "", -1) = True Then
-                CloseStockEvalWithoutBatch(rs3, cn1)
+                CloseStockStatusAll(cn1, rs3)
                 Exit Sub
             End If
             ' Row 0 takes the field names, and each record then appends one row, so N records
@@ -201,7 +202,7 @@ Partial Public Class ReportEssNet
                 Next
                 If JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...",
                        0, 0, "", -1) = True Then
-                    CloseStockEvalWithoutBatch(rs3, cn1)
+                    CloseStockStatusAll(cn1, rs3)
                     Exit Sub
                 End If
                 myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
@@ -250,7 +251,7 @@ Partial Public Class ReportEssNet
             End With
             If JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...",
                                    0, 0, "", -1) = True Then
-                CloseStockEvalWithoutBatch(rs3, cn1)
+                CloseStockStatusAll(cn1, rs3)
                 Exit Sub
             End If
         Next
@@ -383,14 +384,6 @@ Partial Public Class ReportEssNet
         cn1.Close()
         rs3 = Nothing
         System.GC.Collect()
-    End Sub
-
-    Private Sub CloseStockEvalWithoutBatch(ByVal rs As Recordset, ByVal cn As Connection)
-        If Not IsNothing(rs) Then
-            If rs.State = 1 Then rs.Close()
-        End If
-        If cn.State = 1 Then cn.Close()
-        JK_CloseProgressbar()
     End Sub
 
 
