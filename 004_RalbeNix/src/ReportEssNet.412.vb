@@ -511,7 +511,6 @@ Partial Public Class ReportEssNet
                         If P_SaleTotal > 0 Then
                             TotMarginPer = Val(Margin_Total) / Val(P_SaleTotal) * 100
                         End If
-                        P_SaleTotal = 0
                         myform.MSHFlexGrid1.row = j
                         myform.MSHFlexGrid1.col = 14
                         myform.MSHFlexGrid1.cellfontbold = True
@@ -572,7 +571,6 @@ Partial Public Class ReportEssNet
             If ST_SaleTotal > 0 Then
                 ST_MarginPer = Val(ST_Margin_Total) / Val(ST_SaleTotal) * 100
             End If
-            ST_SaleTotal = 0
             myform.MSHFlexGrid1.row = K
             myform.MSHFlexGrid1.col = 14
             myform.MSHFlexGrid1.cellbackcolor = Color.Yellow
