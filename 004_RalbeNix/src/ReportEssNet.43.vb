@@ -185,7 +185,7 @@ Partial Public Class ReportEssNet
             RECCOUNT11 = RSPARTY.RecordCount
             While Not RSPARTY.EOF
                 ENTRYNO = ""
-                If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Exit Function
+                If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then GoTo CancelReport
                 ENTRYNO = RSPARTY.Fields("pcode").Value
 
                 If S_WISE Then
@@ -210,11 +210,11 @@ Partial Public Class ReportEssNet
                         RSBP.Open(TQry, p_conn, ADODB.CursorTypeEnum.adOpenStatic)
 
 
-                        TQry = "select product.pname,product.pack1,product.pack2,saledetail.batchno, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2" & _
+                        TQry = "select product.pname,product.pack1,product.pack2,saledetail.batchno, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2,product.pno1 as pno1" & _
                             " from (saledetail left join product on product.pno1=saledetail.pno1)left join sale on sale.invno=saledetail.invno" & _
                             " where sale.invdate between  # " & p_Dt1 & "# and # " & p_Dt2 & _
                           "# and product.pno1 in (" & p_tprod2 & ") and saledetail.batchno in (" & P_TBAT & ") and sale.salespersonno in (" & ENTRYNO & ")" & _
-                            " group by product.pname,product.pack1,product.pack2,saledetail.batchno order by product.pname"
+                            " group by product.pname,product.pack1,product.pack2,saledetail.batchno,product.pno1 order by product.pname"
 
                         RsS = Nothing
                         RsS = New ADODB.Recordset
@@ -241,11 +241,11 @@ Partial Public Class ReportEssNet
                         RSBP.Open(TQry, p_conn, ADODB.CursorTypeEnum.adOpenStatic)
 
 
-                        TQry = "select product.pname,product.pack1,product.pack2, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2" & _
+                        TQry = "select product.pname,product.pack1,product.pack2, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2,product.pno1 as pno1" & _
                       " from (saledetail left join product on product.pno1=saledetail.pno1)left join sale on sale.invno=saledetail.invno" & _
                        " where sale.invdate between  # " & p_Dt1 & "# and # " & p_Dt2 & _
                       "# and product.pno1 in (" & p_tprod2 & ") and sale.salespersonno in (" & ENTRYNO & ")" & _
-                      " group by product.pname,product.pack1,product.pack2 order by product.pname"
+                      " group by product.pname,product.pack1,product.pack2,product.pno1 order by product.pname"
 
                         RsS = Nothing
                         RsS = New ADODB.Recordset
@@ -273,11 +273,11 @@ Partial Public Class ReportEssNet
                         RSBP.Open(TQry, p_conn, ADODB.CursorTypeEnum.adOpenStatic)
 
 
-                        TQry = "select product.pname,product.pack1,product.pack2,saledetail.batchno, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2" & _
+                        TQry = "select product.pname,product.pack1,product.pack2,saledetail.batchno, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2,product.pno1 as pno1" & _
                             " from (saledetail left join product on product.pno1=saledetail.pno1)left join sale on sale.invno=saledetail.invno" & _
                              " where sale.invdate between  # " & p_Dt1 & "# and # " & p_Dt2 & _
                             "# and product.pno1 in (" & p_tprod2 & ") and saledetail.batchno in (" & P_TBAT & ") and sale.pcode in (" & ENTRYNO & ")" & _
-                            " group by product.pname,product.pack1,product.pack2,saledetail.batchno order by product.pname"
+                            " group by product.pname,product.pack1,product.pack2,saledetail.batchno,product.pno1 order by product.pname"
 
                         RsS = Nothing
                         RsS = New ADODB.Recordset
@@ -303,11 +303,11 @@ Partial Public Class ReportEssNet
                         RSBP.Open(TQry, p_conn, ADODB.CursorTypeEnum.adOpenStatic)
 
 
-                        TQry = "select product.pname,product.pack1,product.pack2, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2" & _
+                        TQry = "select product.pname,product.pack1,product.pack2, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2,product.pno1 as pno1" & _
                            " from (saledetail left join product on product.pno1=saledetail.pno1)left join sale on sale.invno=saledetail.invno" & _
                             " where sale.invdate between  # " & p_Dt1 & "# and # " & p_Dt2 & _
                            "# and product.pno1 in (" & p_tprod2 & ") and sale.pcode in (" & ENTRYNO & ")" & _
-                           " group by product.pname,product.pack1,product.pack2 order by product.pname"
+                           " group by product.pname,product.pack1,product.pack2,product.pno1 order by product.pname"
 
                         RsS = Nothing
                         RsS = New ADODB.Recordset
@@ -316,7 +316,7 @@ Partial Public Class ReportEssNet
                     End If
                 End If
 
-                If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Exit Function
+                If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then GoTo CancelReport
 
                 COUNT = RsP.RecordCount
                 A_COUNT = RsS.RecordCount
@@ -337,24 +337,24 @@ Partial Public Class ReportEssNet
                         A_Pp = 0
                         A_B = 0
 
-                        If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Exit Function
+                        If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then GoTo CancelReport
 
                         RsS.Filter = ADODB.FilterGroupEnum.adFilterNone
 
                         If S_WISE Then
                             If wbtch = 1 Then
-                                RsS.Filter = "pname='" & FilterText(RsP.Fields("pname").Value) & "' and batchno='" & FilterText(RsP.Fields("batchno").Value) & "'"
+                                RsS.Filter = "pname='" & FilterText(RsP.Fields("pname").Value) & "' and pno1=" & RsP.Fields("pno1").Value & " and batchno='" & FilterText(RsP.Fields("batchno").Value) & "'"
                                 A_COUNT = RsS.RecordCount
                             Else
-                                RsS.Filter = "pname='" & FilterText(RsP.Fields("pname").Value) & "'"
+                                RsS.Filter = "pname='" & FilterText(RsP.Fields("pname").Value) & "' and pno1=" & RsP.Fields("pno1").Value
                                 A_COUNT = RsS.RecordCount
                             End If
                         Else
                             If wbtch = 1 Then
-                                RsS.Filter = "pname='" & FilterText(RsP.Fields("pname").Value) & "' and batchno='" & FilterText(RsP.Fields("batchno").Value) & "'"
+                                RsS.Filter = "pname='" & FilterText(RsP.Fields("pname").Value) & "' and pno1=" & RsP.Fields("pno1").Value & " and batchno='" & FilterText(RsP.Fields("batchno").Value) & "'"
                                 A_COUNT = RsS.RecordCount
                             Else
-                                RsS.Filter = "pname='" & FilterText(RsP.Fields("pname").Value) & "'"
+                                RsS.Filter = "pname='" & FilterText(RsP.Fields("pname").Value) & "' and pno1=" & RsP.Fields("pno1").Value
                                 A_COUNT = RsS.RecordCount
                             End If
                         End If
@@ -386,7 +386,7 @@ Partial Public Class ReportEssNet
                         myform.MSHFlexGrid1.set_TextMatrix(I, COL, A_Pp)
                         D_P_T_P = D_P_T_P + A_Pp
                         COL = COL + 1
-                        If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Exit Function
+                        If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then GoTo CancelReport
                         If cbox2 = 0 Then
                             RSPP = ""
                             RSPP = RsP.Fields("pp1").Value - A_Pp
@@ -440,7 +440,7 @@ Partial Public Class ReportEssNet
                             D_A_P_T_P = D_A_P_T_P + VB.Format(RsP.Fields("pp2").Value - A_B, "########0.00")
                         End If
                         COL = COL + 1
-                        If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Exit Function
+                        If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then GoTo CancelReport
                         If wbtch = 1 Then
                             TQry = "select sum(quantity) as qty from stock where batchno=? and  pno1=?"
                             Dim cmdStock As New ADODB.Command
@@ -480,7 +480,7 @@ Partial Public Class ReportEssNet
                         End If
 
 
-                        If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Exit Function
+                        If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then GoTo CancelReport
                         myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
                         I = I + 1
                         RsP.MoveNext()
@@ -495,7 +495,10 @@ Partial Public Class ReportEssNet
                         RsS = Nothing
                     End If
                 End If
-                If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Exit Function
+                If Not RsP Is Nothing AndAlso RsP.State = 1 Then RsP.Close()
+                If Not RsS Is Nothing AndAlso RsS.State = 1 Then RsS.Close()
+                If Not RSBP Is Nothing AndAlso RSBP.State = 1 Then RSBP.Close()
+                If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then GoTo CancelReport
 
                 RSPARTY.MoveNext()
 
@@ -561,7 +564,7 @@ Partial Public Class ReportEssNet
 
                 End If
 
-                If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Exit Function
+                If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then GoTo CancelReport
 
                 SubTotal_QTY1 = SubTotal_QTY1 + D_P_V_P
                 SubTotal_QTY3 = SubTotal_QTY3 + D_P_T_P
@@ -594,7 +597,7 @@ Partial Public Class ReportEssNet
         End If
 
         'Final totaling row
-        If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then Exit Function
+        If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then GoTo CancelReport
 
         myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
         I = I + 1
@@ -663,6 +666,10 @@ Partial Public Class ReportEssNet
         RSBP = Nothing
         RSO = Nothing
         System.GC.Collect()
+        Exit Function
+
+CancelReport:
+        CloseStockStatusAll(p_conn, RsP, RsS, RSBP, RSO, RSPARTY)
 
     End Function
 
