@@ -10,13 +10,17 @@ Partial Public Class ReportEssNet
     ''' late bound, so it must expose Show, Text, Label3 and MSHFlexGrid1.
     ''' </summary>
     Public Sub au_CreditReportBreakExp(ByVal myform As Object, ByVal constring As String, ByVal P_dt1 As String, ByVal P_dt2 As String, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
-        ' Every failing statement is skipped and the next one runs. A bad connection string, a
-        ' missing field or a null value never stops the report; it only leaves cells, totals or
-        ' the log incomplete.
+        ' Every failing statement is skipped and the next one runs. A connection or query that
+        ' fails to open stops the report with a message; a missing field or a null value only
+        ' leaves cells, totals or the log incomplete.
         On Error Resume Next
         Dim goFrm As New clsPmsErrorLog
         Dim cnt As New ADODB.Connection
         cnt.Open(constring)
+        If cnt.State <> 1 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
         Dim i As Integer
         Dim tit As Integer
         Dim status1 As String = ""
@@ -173,6 +177,11 @@ Partial Public Class ReportEssNet
         ' what makes RecordCount and AbsolutePosition return real numbers; the progress step below
         ' depends on them.
         rsCredit.Open(outstring, cnt, 3, -1)
+        If rsCredit.State <> 1 Then
+            MsgBox(Err.Description)
+            cnt.Close()
+            Exit Sub
+        End If
         total = 0
         ' MoveFirst on an empty recordset raises an error, so it is guarded by the count.
         If rsCredit.RecordCount > 0 Then
@@ -191,12 +200,14 @@ Partial Public Class ReportEssNet
             str7 = "Credit Report(Breakage/Expiry) From : " & Format(cdt1, "dd/MM/yy") & " To " & Format(cdt2, "dd/MM/yy")
             ' AbsolutePosition is 1-based, so the first record opens the progress window and keeps
             ' its handle in rs. Every later record polls that handle. When pmsProcessStatus
-            ' returns True, the sub exits at once, with no totals row, no log entry and the
-            ' connection still open.
+            ' returns True, it has closed the progress window; the recordset and connection are
+            ' closed and the sub exits, with no totals row and no log entry.
             If Val(lastrow) = 1 Then
                 rs = pmsSetProcess("Please Wait !!! Preparing Report.....", str7)
             Else
                 If pmsProcessStatus(rs, "") Then
+                    rsCredit.Close()
+                    cnt.Close()
                     Exit Sub
                 End If
             End If
@@ -374,7 +385,7 @@ Partial Public Class ReportEssNet
         ' Only the first 200 characters of the caption are passed to the log, together with the
         ' form title and LoginOperator.
         WriteUserlog(myform.Text, Mid(myform.Label3.Text, 1, 200), constring, LoginOperator)
-        ' The connection is closed here only on the path that reaches the end of the report.
+        ' The connection is closed here on the path that reaches the end of the report.
         cnt.close()
         rscredi = Nothing
         rsdetail = Nothing
