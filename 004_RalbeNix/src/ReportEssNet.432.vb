@@ -60,10 +60,10 @@ Partial Public Class ReportEssNet
             rc1.Close()
             ' A return of 5 from the date dialog ends the function before the grid is filled, so
             ' nothing is returned.
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then cn.Close() : Exit Function
         Else 'useuniv
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then cn.Close() : Exit Function
             End If
         End If
 
@@ -127,10 +127,9 @@ Partial Public Class ReportEssNet
         Dim srVal As Double, excise As Double, visdate As String, qty As Integer
         Dim repqty As Double
         If rsCreditDetail.State = ObjectStateEnum.adStateOpen Then rsCreditDetail.Close()
-        ' The date literals are built by swapping the first two fields of the date's text, so the
-        ' dates must convert to dd/MM/yyyy. For example, "25/03/2024" becomes #03-25-2024#. Only
+        ' The date literals use dt1 and dt2, already formatted month-first. Only
         ' Breakage and Expiry detail lines are selected, ordered numerically by credit number.
-        Dim sq = "select creditdetail.* from creditdetail where (creditno in (select credit.creditno from credit where creditdate between #" & Mid$(cdt1, 4, 2) & "-" & Mid$(cdt1, 1, 2) & "-" & Mid$(cdt1, 7, 4) & "# and #" & Mid$(cdt2, 4, 2) & "-" & Mid$(cdt2, 1, 2) & "-" & Mid$(cdt2, 7, 4) & "#) and (status='B' or status='E')) order by val(creditno)"
+        Dim sq = "select creditdetail.* from creditdetail where (creditno in (select credit.creditno from credit where creditdate between #" & dt1 & "# and #" & dt2 & "#) and (status='B' or status='E')) order by val(creditno)"
 
         rsCreditDetail.Open(sq, cn, 3, -1)
         Dim grandtotal As Double = 0
@@ -230,6 +229,8 @@ Partial Public Class ReportEssNet
         myform.MSHFlexGrid1.TextMatrix(rowno + 2, 7) = Format(grandtotal, "########0.00")
         myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
         rowno = rowno + 1
+
+        CloseStockStatusAll(cn, rsCreditDetail, rs5, rs6, rs2, rs13)
 
     End Function
 
