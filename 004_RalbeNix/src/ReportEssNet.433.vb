@@ -46,11 +46,13 @@ Partial Public Class ReportEssNet
 			rsCompany.Close()
 			' A return of 5 from the date dialog ends the report with no result.
 			If Sk_CallDateDialog(constring, 0) = 5 Then
+				gcn1.Close()
 				Exit Function
 			End If
 		Else
 			If Not IsDate(cdt1) = True Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) = True Or cdt2 = "12:00:00 AM" Then
 				If Sk_CallDateDialog(constring, 0) = 5 Then
+					gcn1.Close()
 					Exit Function
 				End If
 			End If
@@ -77,6 +79,7 @@ Partial Public Class ReportEssNet
 				cntstk = 0
                 ' Only the header row means there is no customer to choose.
                 If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                    gcn1.Close()
                     Exit Function
                 End If
                 For m = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
@@ -131,6 +134,7 @@ Partial Public Class ReportEssNet
 				Exit Function
 			End If
 		End If
+		gcn1.Close()
 	End Function
 	
 End Class
