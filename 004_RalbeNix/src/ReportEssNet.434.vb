@@ -82,6 +82,9 @@ Partial Public Class ReportEssNet
                             MmsgHourGlass = pmsSetProcess("Please Wait !!! Preparing Report.....", mprocess)
                         Else
                             If pmsProcessStatus(MmsgHourGlass, mprocess) Then
+                                If Conn1.State = 1 Then
+                                    Conn1.Close()
+                                End If
                                 Exit Sub
                             End If
                         End If
