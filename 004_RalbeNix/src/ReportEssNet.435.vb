@@ -45,12 +45,12 @@ Partial Public Class ReportEssNet
             Dim retval As Short
             ' A dialog result of 5 ends the report before anything is built.
             retval = Sk_CallDateDialog(constring, 0)
-            If retval = 5 Then Exit Function
+            If retval = 5 Then cn.Close() : Exit Function
         Else
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
                 Dim retval As Short
                 retval = Sk_CallDateDialog(constring, 0)
-                If retval = 5 Then Exit Function
+                If retval = 5 Then cn.Close() : Exit Function
             End If
         End If
         Dim strfdt As String
@@ -84,7 +84,7 @@ Partial Public Class ReportEssNet
         Sk_LoadCusparty(partyMsql, 0, partyMCap, partyMCaption, partyMColWidth, 1, cn, 0, "", "", prodMSql, 0, prodMCaption, prodMColWidth, prodMColAlign, 1, cn, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, Label1, "", "", False)
 
         ' A ticked cbCheckReject means the picker was cancelled, so the grids are not read.
-        If SK_FrmCusparty.cbCheckReject.Checked = True Then Exit Function
+        If SK_FrmCusparty.cbCheckReject.Checked = True Then cn.Close() : Exit Function
         Dim partylist As String
         Dim invlist As String
 
@@ -154,10 +154,12 @@ Partial Public Class ReportEssNet
 
         If partylist = "" Then
             MsgBox("No Party Found!!, Exiting")
+            cn.Close()
             Exit Function
         End If
         If invlist = "" Then
             MsgBox("No Transaction Found!!, Exiting")
+            cn.Close()
             Exit Function
         End If
 
@@ -193,7 +195,7 @@ Partial Public Class ReportEssNet
 
         Sk_LoadCusparty(partyMSql1, 0, partyMCap1, partyMCaption1, partyMColWidth1, 1, cn, 0, "", "", prodMSql1, 1, prodMCaption1, prodMColWidth1, prodMColAlign1, 1, cn, prodMSql2, 1, prodMCaption2, prodMColWidth2, prodMColAlign2, 2, cn, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, Label1, "", "", False)
 
-        If SK_FrmCusparty.cbCheckReject.Checked = True Then Exit Function
+        If SK_FrmCusparty.cbCheckReject.Checked = True Then cn.Close() : Exit Function
 
         If SK_FrmCusparty.cbCheckReject.Checked Then
             MsgBox("User has aborted report preparation!", MsgBoxStyle.ApplicationModal + MsgBoxStyle.Information, "Report Cancel")
@@ -210,7 +212,7 @@ Partial Public Class ReportEssNet
         cnt = 0
         ' A grid with only its header row means no quotation matched, and the report ends without
         ' a message.
-        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then cn.Close() : Exit Function
         For i = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
             If SK_FrmCusparty.MSHFlexGrid1.TextMatrix(i, 1) = 1 Then
                 If invnoarray = "" Then
@@ -238,6 +240,7 @@ Partial Public Class ReportEssNet
         End If
         If invnoarray = "''" Then
             MsgBox("No Transaction Found!!, Exiting")
+            cn.Close()
             Exit Function
         End If
 
