@@ -352,7 +352,7 @@ Partial Public Class ReportEssNet
 
                     Else
                         If QTYPE = 2 Then
-                            myform.MSHFlexGrid1.set_TextMatrix(cnt, 13, Format((Val(myform.MSHFlexGrid1.get_TextMatrix(cnt, 13).ToString) + Val(rsInvoiceCom.Fields("QTY").Value.ToString)), "#####0.00"))
+                            myform.MSHFlexGrid1.set_TextMatrix(cnt - 1, 13, Format((Val(myform.MSHFlexGrid1.get_TextMatrix(cnt - 1, 13).ToString) + Val(rsInvoiceCom.Fields("QTY").Value.ToString)), "#####0.00"))
                         End If
                     End If
 
