@@ -209,6 +209,8 @@ Partial Public Class ReportEssNet
                         iSort = pmsSetProcess("Please Wait !!! Preparing Report.....", PName)
                     Else
                         If pmsProcessStatus(iSort, PName) = True Then
+                            RSTemp.Close()
+                            Conn.Close()
                             Exit Sub
                         End If
                     End If
@@ -250,7 +252,7 @@ Partial Public Class ReportEssNet
 
                     If InvKey <> InvType Then
                         If QTYPE = 1 Then
-                            ff.MSHFlexGrid1.TextMatrix(iSno, 13) = Format((Val(ff.MSHFlexGrid1.TextMatrix(iSno, 13).ToString) + RSTemp.Fields("QTY").Value), "#####0.00")
+                            ff.MSHFlexGrid1.TextMatrix(iSno, 13) = Format((Val(ff.MSHFlexGrid1.TextMatrix(iSno, 13).ToString) + Val(RSTemp.Fields("QTY").Value.ToString)), "#####0.00")
                             inv_typ = RSTemp.Fields("QRNO").Value & "" & RSTemp.Fields("INV TYPE").Value
                             If inv_typ = str2 Then
                                 ScrollQty = ScrollQty - Val(RSTemp.Fields("qty").Value.ToString)
@@ -263,7 +265,7 @@ Partial Public Class ReportEssNet
                             str2 = RSTemp.Fields("QRNO").Value & "" & RSTemp.Fields("INV TYPE").Value
                         Else
                             If QTYPE = 2 Then
-                                ff.MSHFlexGrid1.TextMatrix(iSno, 13) = Format((Val(ff.MSHFlexGrid1.TextMatrix(iSno, 13).ToString) + RSTemp.Fields("QTY").Value), "#####0.00")
+                                ff.MSHFlexGrid1.TextMatrix(iSno, 13) = Format((Val(ff.MSHFlexGrid1.TextMatrix(iSno, 13).ToString) + Val(RSTemp.Fields("QTY").Value.ToString)), "#####0.00")
                             Else
                                 If QTYPE = 3 Then
                                     inv_typ = RSTemp.Fields("QRNO").Value & "" & RSTemp.Fields("INV TYPE").Value
@@ -283,7 +285,14 @@ Partial Public Class ReportEssNet
                         ff.MSHFlexGrid1.Rows = ff.MSHFlexGrid1.Rows + 1
                     Else
                         If QTYPE = 2 Then
-                            ff.MSHFlexGrid1.TextMatrix(iSno, 13) = Format((Val(ff.MSHFlexGrid1.TextMatrix(iSno, 13).ToString) + Val(RSTemp.Fields("QTY").Value.ToString)), "#####0.00")
+                            ff.MSHFlexGrid1.TextMatrix(iSno - 1, 13) = Format((Val(ff.MSHFlexGrid1.TextMatrix(iSno - 1, 13).ToString) + Val(RSTemp.Fields("QTY").Value.ToString)), "#####0.00")
+                        ElseIf QTYPE = 1 Then
+                            ff.MSHFlexGrid1.TextMatrix(iSno - 1, 13) = Format((Val(ff.MSHFlexGrid1.TextMatrix(iSno - 1, 13).ToString) + Val(RSTemp.Fields("QTY").Value.ToString)), "#####0.00")
+                            ScrollQty = ScrollQty - Val(RSTemp.Fields("qty").Value.ToString)
+                            ff.MSHFlexGrid1.TextMatrix(iSno - 1, 14) = Format(ScrollQty, "########0.00")
+                        ElseIf QTYPE = 3 Then
+                            ScrollQty = ScrollQty - Val(RSTemp.Fields("qty").Value.ToString)
+                            ff.MSHFlexGrid1.TextMatrix(iSno - 1, 13) = Format(ScrollQty, "########0.00")
                         End If
                     End If
                     InvType = RSTemp.Fields("QRNO").Value & "" & RSTemp.Fields("INV TYPE").Value & "" & RSTemp.Fields("SERIESNAME").Value & "" & RSTemp.Fields("invno").Value
