@@ -107,10 +107,12 @@ Partial Public Class ReportEssNet
                 ' The dialog is opened in multi-year mode only when companylist names a datafile.
                 ' A result of 5 ends the report.
                 If Sk_CallDateDialog(constring, 1) = 5 Then
+                    TORMENEX_Cn.Close()
                     Exit Function
                 End If
             Else
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    TORMENEX_Cn.Close()
                     Exit Function
                 End If
             End If
@@ -120,10 +122,12 @@ Partial Public Class ReportEssNet
             If IsDate(cdt1) = False Or cdt1 = CDate("12:00:00 AM") Or (IsDate(cdt2) = False Or cdt2 = CDate("12:00:00 AM")) Then
                 If IsMultiYear = True Then
                     If Sk_CallDateDialog(constring, 1) = 5 Then
+                        TORMENEX_Cn.Close()
                         Exit Function
                     End If
                 Else
                     If Sk_CallDateDialog(constring, 0) = 5 Then
+                        TORMENEX_Cn.Close()
                         Exit Function
                     End If
                 End If
@@ -173,6 +177,7 @@ Partial Public Class ReportEssNet
         ' Rejecting the selection form, or leaving either grid with only its header row, ends the
         ' report.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            TORMENEX_Cn.Close()
             Exit Function
         End If
 
@@ -182,9 +187,11 @@ Partial Public Class ReportEssNet
             Vartolevelval = 1
         End If
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            TORMENEX_Cn.Close()
             Exit Function
         End If
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+            TORMENEX_Cn.Close()
             Exit Function
         End If
 
@@ -224,6 +231,7 @@ Partial Public Class ReportEssNet
         ' are opened.
         If CompGroupCode = "" Then
             MsgBox("No Party Selected, Exiting")
+            TORMENEX_Cn.Close()
             Exit Function
         End If
         Dim Use_RepTable As Boolean
@@ -318,9 +326,11 @@ Partial Public Class ReportEssNet
             BillNo = "Select Invoice Type Report"
             Call Sk_LoadCusparty(Temp1, 0, Temp3, Temp4, Temp5, 1, TORMENEX_Cn, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, BillNo, "", "", False)
             If SK_FrmCusparty.cbCheckReject.Checked = True Then
+                TORMENEX_Cn.Close()
                 Exit Function
             End If
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                TORMENEX_Cn.Close()
                 Exit Function
             End If
             If SK_FrmCusparty.MSHFlexGrid1.Rows > 1 Then
