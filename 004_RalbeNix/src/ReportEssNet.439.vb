@@ -40,10 +40,10 @@ Partial Public Class ReportEssNet
             End If
             rs1.Close()
             ' A return of 5 from the date dialog ends the report without output.
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then pcn.Close() : Exit Function
         Else
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then pcn.Close() : Exit Function
             End If
         End If
 
@@ -68,13 +68,16 @@ Partial Public Class ReportEssNet
         Call Sk_LoadCusparty(series, 1, fields, fitemlen, Dim1, 1, pcn, 0, "", "", tablename, 0, DimtitlesCode, dim1len, SelectCriteria, 2, pcn, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, boxLegend, "", "", False)
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            pcn.Close()
             Exit Function
         End If
         ' A grid with one row has only its header, so there is nothing to choose.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            pcn.Close()
             Exit Function
         Else
             If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+                pcn.Close()
                 Exit Function
             Else
                 ' Rows 1 and 2 of the first grid are the two invoice types, and a 1 in column 1
@@ -106,6 +109,7 @@ Partial Public Class ReportEssNet
 
                 If item = "" Then
                     MsgBox("No Party Selected, Exiting")
+                    pcn.Close()
                     Exit Function
                 End If
 
