@@ -61,12 +61,14 @@ Partial Public Class ReportEssNet
                 ' The date dialog is always shown on this path; a result of 5 ends the function
                 ' with no report.
                 If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then
+                    Conn.Close()
                     Exit Function
                 End If
             Else
                 ' With the universal report date, the dialog is shown only when a date is missing.
                 If (IsDate(Module1.cdt1) = False Or Module1.cdt1 = "12:00:00 AM") Or (IsDate(Module1.cdt2) = False Or Module1.cdt2 = "12:00:00 AM") Then
                     If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then
+                        Conn.Close()
                         Exit Function
                     End If
                 End If
@@ -121,6 +123,7 @@ Partial Public Class ReportEssNet
             Dim ChkVal As Integer, CmbOut As Integer, CmbVal As Integer, ChkVal1%, ChkVal2%
 
             If SK_ModCusparty.SK_FrmCusparty.cbCheckReject.Checked = True Then
+                Conn.Close()
                 Exit Function
             End If
 
@@ -131,9 +134,11 @@ Partial Public Class ReportEssNet
 
             ' A single row is only the header, so there is nothing to choose from.
             If SK_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                Conn.Close()
                 Exit Function
             End If
             If SK_ModCusparty.SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+                Conn.Close()
                 Exit Function
             End If
 
@@ -181,6 +186,7 @@ Partial Public Class ReportEssNet
 
             If incParty = "" Then
                 MsgBox("No Party Selected, Exiting")
+                Conn.Close()
                 Exit Function
             End If
 
