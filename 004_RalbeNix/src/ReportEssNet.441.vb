@@ -22,7 +22,7 @@ Partial Public Class ReportEssNet
     ''' </summary>
     Function MR_DailyProductReport_Main(ByVal myform As Object, ByVal constring As String, ByVal UseReportDateUniv As Object, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispRecord As Object, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "") As Object
         ' Runtime errors do not stop the function. Each failing statement is skipped and execution
-        ' goes on with the next one.
+        ' goes on with the next one; a failed open is shown and ends the function.
         On Error Resume Next
 
         Dim qstr As String
@@ -61,6 +61,7 @@ Partial Public Class ReportEssNet
         Dim fcon As ADODB.Connection
         fcon = New ADODB.Connection
         fcon.Open(constring)
+        If Err.Number <> 0 Then MsgBox(Err.Description) : Exit Function
         myform.mshflexgrid1.rows = 0
         myform.mshflexgrid1.set_cols(0)
         myform.label3.text = ""
@@ -106,7 +107,7 @@ Partial Public Class ReportEssNet
             ' On this path the date dialog is always shown. A result of 5 ends the function, which
             ' then returns Nothing.
             If Sk_CallDateDialog(constring, 0) = 5 Then
-
+                fcon.Close()
                 Exit Function
             End If
         Else
@@ -114,7 +115,7 @@ Partial Public Class ReportEssNet
             If IsDate(Module1.cdt1) = False Or CDate(Module1.cdt1) = CDate("12:00:00 AM") Or IsDate(Module1.cdt2) = False Or CDate(Module1.cdt2) = CDate("12:00:00 AM") Then
 
                 If Sk_CallDateDialog(constring, 0) = 5 Then
-
+                    fcon.Close()
                     Exit Function
                 End If
             End If
@@ -154,9 +155,11 @@ Partial Public Class ReportEssNet
 
         ' When cbCheckReject is checked, nothing is stored and the function returns Nothing.
         If SK_FrmCusparty.cbCheckReject.Checked Then
+            fcon.Close()
         Else
             ' A single row means the grid holds only its header, so there is nothing to read.
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                fcon.Close()
                 Exit Function
             End If
             rejflag = 0
@@ -182,6 +185,7 @@ Partial Public Class ReportEssNet
             Dim crawl As Object
             counts = 0
             If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+                fcon.Close()
                 Exit Function
             End If
             ' Column 2 of the checked rows is joined as quoted text, so two checked rows X and Y
@@ -210,6 +214,7 @@ Partial Public Class ReportEssNet
 
             If groupcodecap = "" Then
                 MsgBox("NO Group Found!!, Exiting")
+                fcon.Close()
                 Exit Function
             End If
 
@@ -267,13 +272,14 @@ Partial Public Class ReportEssNet
 
 
             If SK_FrmCusparty.cbCheckReject.Checked Then
-
+                fcon.Close()
                 Exit Function
 
 
             Else
 
                 If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                    fcon.Close()
                     Exit Function
                 End If
 
