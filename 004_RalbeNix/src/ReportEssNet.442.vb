@@ -169,6 +169,8 @@ Partial Public Class ReportEssNet
         Return retval11
 ' Every early exit lands here and returns Nothing without recording anything.
 loopout:
+        cn.Close()
+        SK_FrmCusparty.Close()
         Exit Function
     End Function
 
