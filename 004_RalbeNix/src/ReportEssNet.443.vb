@@ -5,8 +5,8 @@ Imports VB = Microsoft.VisualBasic
 Imports System.Data.SqlClient
 Partial Public Class ReportEssNet
     Function MR_DailyProductReport_Main_g26062019(ByVal myform As Object, ByVal constring As String, ByVal UseReportDateUniv As Object, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispRecord As Object, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "")
-        ' Any failing statement is skipped and execution continues. For example, if cn.Open fails,
-        ' the recordset and dialog steps run anyway without raising an error.
+        ' Any failing statement is skipped and execution continues. If cn.Open fails, the function
+        ' ends and returns nothing.
         On Error Resume Next
         Dim cn As New Connection
         Dim ftime As String
@@ -22,7 +22,11 @@ Partial Public Class ReportEssNet
         Dim i As Object
 
 
+        Err.Clear()
         cn.Open(constring)
+        If Err.Number <> 0 Then
+            Exit Function
+        End If
         myform.mshflexgrid1.rows = 0
         myform.mshflexgrid1.set_cols(0)
         myform.label3.text = ""
@@ -63,6 +67,7 @@ Partial Public Class ReportEssNet
             ' A dialog result of 5 ends the function before any report is built. In that case
             ' nothing is returned.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                cn.Close()
                 Exit Function
             End If
         Else
@@ -70,6 +75,7 @@ Partial Public Class ReportEssNet
             ' missing or is midnight.
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    cn.Close()
                     Exit Function
                 End If
             End If
@@ -97,10 +103,13 @@ Partial Public Class ReportEssNet
         Sk_LoadCusparty(selstring, 1, "Select", "3000", "1", 1, cn, 0, "", "Batch Wise", selectgroup, 0, "Group Name,Code", "3000,1000", "1,1", 1, cn, "|SL|Sort On Prodcuct,Sort On Product No.", 1, "Select Criteria", "3000", "1", 2, cn, "|SL|PURCHASE RATE, SALE RETE, TRADE RATE, INST RATE, NET RATE, MRP RATE", 1, "Select Rate", "2000", "1", 2, cn)
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
-
+            cn.Close()
+            SK_FrmCusparty.Close()
             Exit Function
         End If
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            cn.Close()
+            SK_FrmCusparty.Close()
             Exit Function
         End If
         CheckLabel = False
@@ -128,7 +137,8 @@ Partial Public Class ReportEssNet
 
         ' For locate in multi-select grid start here
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
-
+            cn.Close()
+            SK_FrmCusparty.Close()
             Exit Function
         End If
         ' Checked groups are joined as a quoted, comma-separated list. For example, checking
@@ -156,6 +166,8 @@ Partial Public Class ReportEssNet
         End If
         If thisproduct = "" Then
             MsgBox("NO Group Found!!, Exiting")
+            cn.Close()
+            SK_FrmCusparty.Close()
             Exit Function
         End If
 
@@ -203,13 +215,14 @@ Partial Public Class ReportEssNet
         Sk_LoadCusparty(selstring, 1, "Select", "3000", "1", 1, cn, 0, "", "", "|SL|Show Day Only,Show Day/Month", 1, "Select", "3000", "1", 2, cn, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0)
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
-
+            cn.Close()
+            SK_FrmCusparty.Close()
             Exit Function
         End If
 
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
-
-
+            cn.Close()
+            SK_FrmCusparty.Close()
             Exit Function
 
 
