@@ -43,12 +43,14 @@ Partial Public Class ReportEssNet
             ' Without a universal report date the date dialog always opens. A return of 5 ends the
             ' function without building the report.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                cn.Close()
                 Exit Function
             End If
         Else
             ' With a universal report date, the dialog opens only when a date is missing.
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = 0 Or cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    cn.Close()
                     Exit Function
                 End If
             End If
@@ -81,10 +83,11 @@ Partial Public Class ReportEssNet
         Dim l15 As String = "Select Rate"
         Sk_LoadCusparty(l1, 1, l4, l3, l2, 1, cn, 0, "", "Batch Wise", codelist1, 0, l7, l6, l5, 1, cn, l8, 1, l11, l10, l9, 2, cn, l12, 1, l15, l14, l13, 2, cn, "", 0, 0, 0, 0, 0, 0, 0, False, "Select The Range", "", "", False)
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            cn.Close()
             Exit Function
         End If
         ' A grid holding only its header row has nothing to choose from, so no report is built.
-        If SK_FrmCusparty.MSHFlexGrid1.rows = 1 Then Exit Function
+        If SK_FrmCusparty.MSHFlexGrid1.rows = 1 Then cn.Close() : Exit Function
         Dim CorpObjPurchase As Boolean = False
         If SK_FrmCusparty.Check1.Checked = True Then
             CorpObjPurchase = True
@@ -104,7 +107,7 @@ Partial Public Class ReportEssNet
             inivalue = 3
         End If
         Dim k1 As Integer = 0
-        If SK_FrmCusparty.MSHFlexGrid2.rows = 1 Then Exit Function
+        If SK_FrmCusparty.MSHFlexGrid2.rows = 1 Then cn.Close() : Exit Function
         For j = 1 To SK_FrmCusparty.MSHFlexGrid2.rows - 1
             If SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(j, 1) = 1 Then
                 If groupcode = "" Then
@@ -134,22 +137,22 @@ Partial Public Class ReportEssNet
             Option3 = 2
         End If
         Dim Option4 As Object = 1
-        If SK_FrmCusparty.MSHFlexGrid3.get_TextMatrix(1, 1) = 1 Then
+        If SK_FrmCusparty.MSHFlexGrid4.get_TextMatrix(1, 1) = 1 Then
             Option4 = 1
         Else
-            If SK_FrmCusparty.MSHFlexGrid3.get_TextMatrix(2, 1) = 1 Then
+            If SK_FrmCusparty.MSHFlexGrid4.get_TextMatrix(2, 1) = 1 Then
                 Option4 = 2
             Else
-                If SK_FrmCusparty.MSHFlexGrid3.get_TextMatrix(3, 1) = 1 Then
+                If SK_FrmCusparty.MSHFlexGrid4.get_TextMatrix(3, 1) = 1 Then
                     Option4 = 3
                 Else
-                    If SK_FrmCusparty.MSHFlexGrid3.get_TextMatrix(4, 1) = 1 Then
+                    If SK_FrmCusparty.MSHFlexGrid4.get_TextMatrix(4, 1) = 1 Then
                         Option4 = 4
                     Else
-                        If SK_FrmCusparty.MSHFlexGrid3.get_TextMatrix(5, 1) = 1 Then
+                        If SK_FrmCusparty.MSHFlexGrid4.get_TextMatrix(5, 1) = 1 Then
                             Option4 = 5
                         Else
-                            If SK_FrmCusparty.MSHFlexGrid3.get_TextMatrix(6, 1) = 1 Then
+                            If SK_FrmCusparty.MSHFlexGrid4.get_TextMatrix(6, 1) = 1 Then
                                 Option4 = 6
                             Else
                                 ' When no rate row is ticked, the choice defaults to 1.
@@ -172,9 +175,10 @@ Partial Public Class ReportEssNet
         ' meanings.
         Sk_LoadCusparty(l16, 1, l19, l18, l17, 1, cn, 0, "", "", l20, 1, l23, l22, l21, 2, cn, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select The Range", "", "", False)
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            cn.Close()
             Exit Function
         End If
-        If SK_FrmCusparty.MSHFlexGrid1.rows = 1 Then Exit Function
+        If SK_FrmCusparty.MSHFlexGrid1.rows = 1 Then cn.Close() : Exit Function
         If SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(1, 1) = 1 Then
             Ncodes = 1
         End If
