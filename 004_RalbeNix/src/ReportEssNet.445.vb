@@ -67,11 +67,11 @@ Partial Public Class ReportEssNet
             srsource.Close()
 
             ' A dialog result of 5 ends the report with no output.
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then dbConn.Close() : Exit Function
         Else
             'Checks if both dates are passed from other reports
             If Not (IsDate(cdt1) = True) Or cdt1 = "12:00:00 AM" Or Not (IsDate(cdt2) = True) Or cdt2 = "12:00:00 AM" Then
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then dbConn.Close() : Exit Function
             End If
 
         End If
@@ -79,8 +79,8 @@ Partial Public Class ReportEssNet
         Dim f1dt, f2dt As String
         ' Month-first text is needed because these strings go into #...# date literals in the
         ' party query.
-        f1dt = Format(cdt1, "MM/dd/yyyy")
-        f2dt = Format(cdt2, "MM/dd/yyyy")
+        f1dt = Format(cdt1, "MM\/dd\/yyyy")
+        f2dt = Format(cdt2, "MM\/dd\/yyyy")
         cddt1 = cdt1
         cddt2 = cdt2
 
@@ -125,11 +125,13 @@ Partial Public Class ReportEssNet
 
         ' Rejecting the dialog ends the function with nothing added to the history.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            dbConn.Close()
             Exit Function
         Else
 
             ' One row is only the header, so there is nothing to choose from.
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                dbConn.Close()
                 Exit Function
             End If
 
@@ -226,11 +228,12 @@ Partial Public Class ReportEssNet
 
             If GroupnameList = "" Then
                 MsgBox("No Group Found!!, Exiting")
+                dbConn.Close()
                 Exit Function
             End If
 
-            ' grPList collects pno1 of products quoted at the chosen godowns. An empty list stops
-            ' the report below.
+            ' grPList collects pno1 of products quoted at the chosen godowns. When godowns exist, an
+            ' empty list stops the report below.
             grPList = ""
 
             If (Val(ColNo) > 0) Then
@@ -263,8 +266,9 @@ Partial Public Class ReportEssNet
                 End If
             End If
 
-            If grPList = "" Then
+            If grPList = "" And Val(ColNo) > 0 Then
                 MsgBox("Sorry!, No Transaction Found, Exiting!!")
+                dbConn.Close()
                 Exit Function
             Else
 
@@ -313,10 +317,12 @@ Partial Public Class ReportEssNet
                 Sk_LoadCusparty(strfield4A, 0, strfield5A, strfield6A, strfield4B, 1, dbConn, 0, "", "Show Qty In Upper Limit", strfield1, 0, strfield2, strfield3, strfield4, 1, dbConn, strfield5B, 1, strfield7A, strfield6B, strfield7B, 2, dbConn, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select The Range", "", "", False)
 
                 If SK_FrmCusparty.cbCheckReject.Checked = True Then
+                    dbConn.Close()
                     Exit Function
                 Else
 
                     If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                        dbConn.Close()
                         Exit Function
                     End If
 
@@ -381,12 +387,14 @@ Partial Public Class ReportEssNet
                     ' An empty pcname means the first grid had no usable values.
                     If pcname = "" Then
                         MsgBox("No Transaction Found!!, Exiting")
+                        dbConn.Close()
                         Exit Function
                     End If
                     grnameList = ""
                     grpcount = 0
 
                     If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+                        dbConn.Close()
                         Exit Function
                     End If
 
@@ -421,6 +429,7 @@ Partial Public Class ReportEssNet
 
                     If grnameList = "" Then
                         MsgBox("No Party Found!!, Exiting")
+                        dbConn.Close()
                         Exit Function
                     End If
 
