@@ -285,6 +285,7 @@ Partial Public Class ReportEssNet
         End If
         If rsrep1.RecordCount <= 0 Then
             MsgBox("NO Record Found!!, Exiting")
+            CN.Close()
         Else
             Dim i As Integer
             i = 1
@@ -293,6 +294,7 @@ Partial Public Class ReportEssNet
                 rsrep1.MoveFirst()
                 If rsrep1.RecordCount > 1 Then
                     savinvno = rsrep1.Fields("invno").Value
+                    myform.MSHFlexGrid1.set_TextMatrix(i, flxtrnrem + 1, LTrim(RTrim(rsrep1.Fields("remarks").Value)))
                 End If
                 Dim K As Long
                 K = rsrep1.RecordCount
@@ -308,6 +310,8 @@ Partial Public Class ReportEssNet
                             lngNewprocesspg = pmsSetProcess("Please Wait !!! Preparing Report.....", mtitle)
                         Else
                             If pmsProcessStatus(lngNewprocesspg, mtitle) = True Then
+                                If rsrep1.State = 1 Then rsrep1.Close()
+                                CN.Close()
                                 Exit Sub
                             End If
                         End If
