@@ -11,12 +11,14 @@ Partial Public Class ReportEssNet
     Public Function MR_QuotationWithoutOrder_Main_g17062019(ByVal myform As Object, ByVal constring As String, ByVal UseReportDateUniv As Boolean, ByVal cddt1 As Date, ByVal cddt2 As Date, _
                        ByVal DispStack As Object, ByVal DispRecord(,) As Object, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", _
                        Optional ByVal RptLegend As String = "", Optional ByVal LetterFormat As Integer = 0) As Object
-        ' Failing statements are skipped, so a failed open or query still reaches the report call.
+        ' Failing statements are skipped, so a failed query still reaches the report call; a failed
+        ' open returns Nothing.
         On Error Resume Next
         'UPGRADE_WARNING: Dispatch used 'myform Object' was not upgraded Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="FAE78A8D-8978-4FD4-8208-5B7324A8F795"'
         Dim conn As ADODB.Connection
         conn = New ADODB.Connection
         conn.Open(constring)
+        If conn.State <> ADODB.ObjectStateEnum.adStateOpen Then Exit Function
         myform.Mshflexgrid1.rows = 0
         myform.Mshflexgrid1.set_cols(0)
         myform.Label3.Text = ""
@@ -52,12 +54,14 @@ Partial Public Class ReportEssNet
 
             ' A dialog result of 5 returns Nothing before the display stack is touched.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                conn.Close()
                 Exit Function
             End If
 
         Else
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    conn.Close()
                     Exit Function
                 End If
             End If
