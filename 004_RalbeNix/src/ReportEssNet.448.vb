@@ -4,11 +4,16 @@ Partial Public Class ReportEssNet
 
 
     Public Sub MR_QuotationWithoutOrder_g17062019(ByVal myform As Object, ByVal constring As String, ByVal p_Dt1 As Object, ByVal p_Dt2 As Object, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
-        ' A failing statement is skipped and execution carries on with the next one, so a failed
-        ' open or query shows up only as an empty or partial grid.
+        ' A failing statement is skipped and execution carries on with the next one; a failed
+        ' open or query is reported and ends the report.
         On Error Resume Next
         Dim lco As New ADODB.Connection
+        Err.Clear()
         lco.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
 
         Dim Crocess As Int32
         Dim rowcount As Long
@@ -123,11 +128,19 @@ Partial Public Class ReportEssNet
         If sql <> "" Then
             rscom = Nothing
             rscom = New ADODB.Recordset
+            Err.Clear()
             rscom.Open(sql, lco, ADODB.CursorTypeEnum.adOpenStatic)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                lco.Close()
+                Exit Sub
+            End If
         End If
 
         If rscom.RecordCount <= 0 Then
             MsgBox("NO Record Found!!, Exiting")
+            rscom.Close()
+            lco.Close()
             Exit Sub
         End If
 
@@ -151,6 +164,8 @@ Partial Public Class ReportEssNet
                         Crocess = pmsSetProcess("Please Wait !!! Preparing Report.....", rptstr)
                     Else
                         If pmsProcessStatus(Crocess, rptstr) = True Then
+                            rscom.Close()
+                            lco.Close()
                             Exit Sub
                         End If
                     End If
