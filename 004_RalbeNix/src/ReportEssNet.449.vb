@@ -62,13 +62,13 @@ Partial Public Class ReportEssNet
             ' A return of 5 from the date dialog ends the run before any connection-dependent
             ' work, returning Nothing.
             If Sk_CallDateDialog(constring, 0) = 5 Then
-                Exit Function
+                GoTo EndGo9
             End If
         Else
             If IsDate(cdt1) = False Or cdt1 = CDate("12:00:00 AM") Or IsDate(cdt2) = False Or cdt2 = CDate("12:00:00 AM") Then
 
                 If Sk_CallDateDialog(constring, 0) = 5 Then
-                    Exit Function
+                    GoTo EndGo9
                 End If
             End If
         End If
@@ -118,7 +118,7 @@ Partial Public Class ReportEssNet
         Else
             ' One row means only the header row, so there is nothing to choose from.
             If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
-                Exit Function
+                GoTo EndGo9
             End If
             groupcode = ""
             recqty = 0
@@ -240,7 +240,7 @@ Partial Public Class ReportEssNet
                 End If
             End If
         End If
-        If GCode = "" Then
+        If Val(egodownname) > 0 AndAlso GCode = "" Then
             MsgBox("Sorry!, No Transaction Found, Exiting!!")
             GoTo EndGo9
         End If
@@ -301,10 +301,10 @@ Partial Public Class ReportEssNet
 
         '-------------------
         If Sk_ModCusparty.SK_FrmCusparty.cbCheckReject.Checked = True Then
-            Exit Function
+            GoTo EndGo9
         End If
         If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
-            Exit Function
+            GoTo EndGo9
         End If
         ProductStr = ""
         CaseStr = ""
@@ -362,7 +362,7 @@ Partial Public Class ReportEssNet
         TmpGodownStr = ""
         recqty = 0
         If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
-            Exit Function
+            GoTo EndGo9
         End If
         ' Party column 3 is pcode, so TmpGodownStr is a list of party codes despite its name.
         For qq = 1 To (Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid2.Rows - 1)
@@ -451,6 +451,7 @@ Partial Public Class ReportEssNet
 ' The cancel and not-found paths arrive here without setting the function value, so they return
 ' Nothing.
 EndGo9:
+        cn.Close()
 
     End Function
 
