@@ -178,24 +178,24 @@ Partial Public Class ReportEssNet
             'make query for transaction sum
             If wbtch = 1 Then
 
-                sql = "select product.pname,product.pack1,product.pack2,orderindetail.batchno, sum(quantity+free) as pp1,sum(quantity*rate) as pp2,product.pno1 as pno1 from (orderindetail left join product on product.pno1=OrderIndetail.pno1)left join OrderIn on OrderIn.sno=OrderIndetail.sno where OrderIn.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") and orderindetail.batchno in (" & P_TBAT & ") group by product.pname,product.pack1,product.pack2,orderindetail.batchno,product.pno1  order by product.pname"
+                sql = "select product.pname,product.pack1,product.pack2,orderindetail.batchno, sum(quantity+free) as pp1,sum(quantity*rate) as pp2,product.pno1 as pno1 from (orderindetail left join product on product.pno1=OrderIndetail.pno1)left join OrderIn on OrderIn.sno=OrderIndetail.sno where OrderIn.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") and orderindetail.batchno in (" & P_TBAT & ") group by product.pname,product.pack1,product.pack2,orderindetail.batchno,product.pno1  order by product.pname,product.pack1,product.pack2,orderindetail.batchno,product.pno1"
                 Rs = Nothing
                 Rs = New ADODB.Recordset
                 Rs.Open(sql, oEssCon, 3, -1)
 
-                sql = "select product.pname,product.pack1,product.pack2,orderindetail.batchno,product.pno1 as pno1,last(orderindetail.rate) as ratee from (orderindetail left join product on product.pno1=OrderIndetail.pno1)left join OrderIn on OrderIn.sno=OrderIndetail.sno where OrderIn.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") and orderindetail.batchno in (" & P_TBAT & ") group by product.pname,product.pack1,product.pack2,orderindetail.batchno,product.pno1  order by product.pname"
+                sql = "select product.pname,product.pack1,product.pack2,orderindetail.batchno,product.pno1 as pno1,last(orderindetail.rate) as ratee from (orderindetail left join product on product.pno1=OrderIndetail.pno1)left join OrderIn on OrderIn.sno=OrderIndetail.sno where OrderIn.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") and orderindetail.batchno in (" & P_TBAT & ") group by product.pname,product.pack1,product.pack2,orderindetail.batchno,product.pno1  order by product.pname,product.pack1,product.pack2,orderindetail.batchno,product.pno1"
                 rs1 = Nothing
                 rs1 = New ADODB.Recordset
                 rs1.Open(sql, oEssCon, 3, -1)
 
             Else
 
-                sql = "select product.pname,product.pack1,product.pack2, sum(quantity+free) as pp1,sum(quantity*rate) as pp2,product.pno1 as pno1 from (orderindetail left join product on product.pno1=OrderIndetail.pno1)left join OrderIn on OrderIn.sno=OrderIndetail.sno where OrderIn.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") group by product.pname,product.pack1,product.pack2,product.pno1  order by product.pname"
+                sql = "select product.pname,product.pack1,product.pack2, sum(quantity+free) as pp1,sum(quantity*rate) as pp2,product.pno1 as pno1 from (orderindetail left join product on product.pno1=OrderIndetail.pno1)left join OrderIn on OrderIn.sno=OrderIndetail.sno where OrderIn.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") group by product.pname,product.pack1,product.pack2,product.pno1  order by product.pname,product.pack1,product.pack2,product.pno1"
                 Rs = Nothing
                 Rs = New ADODB.Recordset
                 Rs.Open(sql, oEssCon, 3, -1)
 
-                sql = "select product.pname,product.pack1,product.pack2,product.pno1 as pno1,last(orderindetail.rate) as ratee from (orderindetail left join product on product.pno1=OrderIndetail.pno1)left join OrderIn on OrderIn.sno=OrderIndetail.sno where OrderIn.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") group by product.pname,product.pack1,product.pack2,product.pno1  order by product.pname"
+                sql = "select product.pname,product.pack1,product.pack2,product.pno1 as pno1,last(orderindetail.rate) as ratee from (orderindetail left join product on product.pno1=OrderIndetail.pno1)left join OrderIn on OrderIn.sno=OrderIndetail.sno where OrderIn.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") group by product.pname,product.pack1,product.pack2,product.pno1  order by product.pname,product.pack1,product.pack2,product.pno1"
                 rs1 = Nothing
                 rs1 = New ADODB.Recordset
                 rs1.Open(sql, oEssCon, 3, -1)
@@ -286,6 +286,7 @@ Partial Public Class ReportEssNet
 
 
             If JK_ReSetProgressbar("Order IN Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then
+                CloseStockStatusAll(oEssCon, Rs, rs1, rsbatch, rscouter)
                 Exit Function
             End If
 
@@ -304,6 +305,7 @@ Partial Public Class ReportEssNet
                     OPamt = 0
 
                     If JK_ReSetProgressbar("Order IN Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then
+                        CloseStockStatusAll(oEssCon, Rs, rs1, rsbatch, rscouter)
                         Exit Function
                     End If
 
@@ -343,6 +345,7 @@ Partial Public Class ReportEssNet
 
                             sql = "select product.pname,product.pack1,product.pack2,saledetail.batchno, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2 from (saledetail left join product on product.pno1=saledetail.pno1)left join sale on sale.invno=saledetail.invno where sale.invdate between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and sale.pcode in (" & l & ") and product.pno1 in (" & Rs.Fields("pno1").Value & ") and saledetail.batchno in ('" & Replace(Rs.Fields("batchno").Value & "", "'", "''") & "') group by product.pname,product.pack1,product.pack2,saledetail.batchno order by product.pname"
 
+                            If Not IsNothing(rsbatch) AndAlso rsbatch.State = 1 Then rsbatch.Close()
                             rsbatch = Nothing
                             rsbatch = New ADODB.Recordset
                             rsbatch.Open(sql, oEssCon, 3, -1)
@@ -361,6 +364,7 @@ Partial Public Class ReportEssNet
                             dataTbl.Dispose()
 
                             sql = "select product.pname,product.pack1,product.pack2, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2 from (saledetail left join product on product.pno1=saledetail.pno1)left join sale on sale.invno=saledetail.invno where sale.invdate between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and sale.pcode in (" & l & ") and product.pno1 in (" & Rs.Fields("pno1").Value & ") group by product.pname,product.pack1,product.pack2 order by product.pname"
+                            If Not IsNothing(rsbatch) AndAlso rsbatch.State = 1 Then rsbatch.Close()
                             rsbatch = Nothing
                             rsbatch = New ADODB.Recordset
                             rsbatch.Open(sql, oEssCon, 3, -1)
@@ -374,6 +378,7 @@ Partial Public Class ReportEssNet
 
 
                     If JK_ReSetProgressbar("Order IN Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then
+                        CloseStockStatusAll(oEssCon, Rs, rs1, rsbatch, rscouter)
                         Exit Function
                     End If
 
@@ -429,6 +434,7 @@ Partial Public Class ReportEssNet
                     End If
 
                     If JK_ReSetProgressbar("Order IN Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then
+                        CloseStockStatusAll(oEssCon, Rs, rs1, rsbatch, rscouter)
                         Exit Function
                     End If
                     If SUP2 > 0 And pmsUseFastMode = False Then
@@ -462,6 +468,7 @@ Partial Public Class ReportEssNet
                     mCols = mCols + 1
 
                     If JK_ReSetProgressbar("Order IN Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then
+                        CloseStockStatusAll(oEssCon, Rs, rs1, rsbatch, rscouter)
                         Exit Function
                     End If
 
@@ -516,6 +523,7 @@ Partial Public Class ReportEssNet
                     End If
 
                     If JK_ReSetProgressbar("Order IN Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then
+                        CloseStockStatusAll(oEssCon, Rs, rs1, rsbatch, rscouter)
                         Exit Function
                     End If
 
@@ -549,6 +557,7 @@ Partial Public Class ReportEssNet
             End If
 
             If JK_ReSetProgressbar("Order IN Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then
+                CloseStockStatusAll(oEssCon, Rs, rs1, rsbatch, rscouter)
                 Exit Function
             End If
             If SUP1 > 1 Then
@@ -593,6 +602,7 @@ Partial Public Class ReportEssNet
 
             End If
             If JK_ReSetProgressbar("Order IN Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then
+                CloseStockStatusAll(oEssCon, Rs, rs1, rsbatch, rscouter)
                 Exit Function
             End If
 
