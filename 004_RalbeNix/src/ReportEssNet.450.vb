@@ -164,7 +164,7 @@ Partial Public Class ReportEssNet
                 ElseIf wtordqtn = 3 Then
                     slineO = " Select Sale.invno,Sale.csno,Sale.invdate,Sale.Orderno,Sale.Orderdate,Sale.challanno,Sale.challandate,Sale.lrno,Sale.lrdate,Product.noofcase,Party.pname as party,Product.pname as Product,Sale.gross,Sale.remarks,Sum(Saledetail.quantity+Saledetail.freequantity) as qty "
                     slineO = slineO & " from ((Sale left join Saledetail on Sale.invno=Saledetail.invno)left join party on Sale.pcode=party.pcode)left join product on Saledetail.pno1=Product.pno1 " _
-                    & " where ((Sale.challanno='' or Sale.challanno is NULL) and (Sale.lrno='' or Sale.lrno is NULL)) and Saledetail.PNO1 IN(" & P_TPROD7 & ") and PARTY.PCODE in" & "(" & P_TPROD1 & ")" _
+                    & " where ((Sale.challanno='' or Sale.challanno is NULL)) and Saledetail.PNO1 IN(" & P_TPROD7 & ") and PARTY.PCODE in" & "(" & P_TPROD1 & ")" _
                     & " and  Sale.invdate between #" & p_Dt1 & "# and #" & p_Dt2 & "#" _
                     & " group by Sale.invno,Sale.csno,Sale.invdate,Sale.Orderno,Sale.Orderdate,Sale.challanno,Sale.challandate,Sale.lrno,Sale.lrdate,Product.noofcase,Party.pname ,Product.pname ,Sale.gross,Sale.remarks Order by Sale.invdate,Sale.csno,Product.pname"
                 ElseIf wtordqtn = 4 Then
@@ -182,6 +182,10 @@ Partial Public Class ReportEssNet
             End If
             If RSR.RecordCount <= 0 Then
                 MsgBox("NO Record Found!!, Exiting")
+                If RSR.State = 1 Then
+                    RSR.Close()
+                End If
+                conn.Close()
                 Exit Sub
             End If
             Dim vrno As String
@@ -236,6 +240,10 @@ Partial Public Class ReportEssNet
                             RSBT = pmsSetProcess("Please Wait !!! Preparing Report.....", sqlstr)
                         Else
                             If pmsProcessStatus(RSBT, sqlstr) Then
+                                If RSR.State = 1 Then
+                                    RSR.Close()
+                                End If
+                                conn.Close()
                                 Exit Sub
                             End If
                         End If
