@@ -70,6 +70,7 @@ Partial Public Class ReportEssNet
             ' A result of 5 from the date dialog ends the call before anything is pushed on the
             ' stack.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                ocn.Close()
                 Exit Function
             End If
         Else
@@ -77,6 +78,7 @@ Partial Public Class ReportEssNet
 
 
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    ocn.Close()
                     Exit Function
                 End If
 
