@@ -84,6 +84,7 @@ Partial Public Class ReportEssNet
         End If
         If RSt.RecordCount <= 0 Then
             MsgBox("NO Record Found!!, Exiting")
+            RSt.Close() : RSc.Close()
             Exit Sub
         End If
         prw = 1
@@ -104,7 +105,7 @@ Partial Public Class ReportEssNet
                     If Val(ProLine) = 1 Then
                         PrSts = pmsSetProcess("Please Wait !!! Preparing Report.....", ProcMsg)
                     Else
-                        If pmsProcessStatus(PrSts, ProcMsg) Then Exit Sub
+                        If pmsProcessStatus(PrSts, ProcMsg) Then RSt.Close() : RSc.Close() : Exit Sub
                     End If
                 End If
                 lastrec = 5 : lhead = ""
