@@ -178,6 +178,8 @@ Partial Public Class ReportEssNet
             End If
             If aa_rs.RecordCount <= 0 Then
 				MsgBox("NO Record Found!!, Exiting")
+				If aa_rs.State = 1 Then aa_rs.Close()
+				cn.Close()
 				Exit Sub
 			End If
 			
@@ -197,6 +199,8 @@ Partial Public Class ReportEssNet
                             pk_Proc = pmsSetProcess("Please Wait !!! Preparing Report.....", rptfilename)
                         Else
                             If pmsProcessStatus(pk_Proc, rptfilename) = True Then
+                                If aa_rs.State = 1 Then aa_rs.Close()
+                                cn.Close()
                                 Exit Sub
                             End If
                         End If
