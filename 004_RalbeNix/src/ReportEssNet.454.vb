@@ -11,6 +11,7 @@ Partial Public Class ReportEssNet
             Dim retval0
             Dim x0 As New ADODB.Connection
             x0.Open(constring)
+            Try
             myform.mshflexgrid1.rows = 0
             myform.mshflexgrid1.set_cols(0)
             myform.Label3.Text = ""
@@ -73,8 +74,10 @@ Partial Public Class ReportEssNet
             retval11.Clear()
             retval11.Add("1", DispStack)
             retval11.Add("2", DispRecord)
-            x0.Close()
             retval0 = retval11
             Return retval0
+            Finally
+                x0.Close()
+            End Try
         End Function
 End Class
