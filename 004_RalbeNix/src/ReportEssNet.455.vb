@@ -202,6 +202,8 @@ Partial Public Class ReportEssNet
 
             If RSPRINT.RecordCount <= 0 Then
                 MsgBox("NO Record Found!!, Exiting", MsgBoxStyle.OkOnly)
+                RSPRINT.Close()
+                Cn.Close()
                 Exit Sub
             End If
 
@@ -235,6 +237,8 @@ Partial Public Class ReportEssNet
                             ' A True result ends the report early, and the grid keeps the rows
                             ' already written.
                             If pmsProcessStatus(PCnt, PTitle) Then
+                                RSPRINT.Close()
+                                Cn.Close()
                                 Exit Sub
                             End If
                         End If
@@ -313,9 +317,9 @@ Partial Public Class ReportEssNet
                     ' row.
                     sgross = sgross + Val(RSPRINT.Fields("qty").Value)
 
-                    cell_change = RSPRINT.Fields("invno").Value
+                    cell_change = RSPRINT.Fields("invno").Value & "" & RSPRINT.Fields("invdate").Value
 
-                    ' Gross is repeated on every product row, so it is flushed once per invno
+                    ' Gross is repeated on every product row, so it is flushed once per entry
                     ' change. It is written to the previous entry's last product row (lastcnt) and
                     ' added to TGrandRate only then. Example: A has qty 3 and 4 with gross 500,
                     ' and B has qty 2 with gross 200. When B arrives, 500.00 goes to A's second
@@ -334,7 +338,7 @@ Partial Public Class ReportEssNet
                     End If
 
 
-                    prev_L_Tcs = RSPRINT.Fields("invno").Value
+                    prev_L_Tcs = RSPRINT.Fields("invno").Value & "" & RSPRINT.Fields("invdate").Value
 
                     c = c + 1
 
