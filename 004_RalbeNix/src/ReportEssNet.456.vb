@@ -64,11 +64,13 @@ Partial Public Class ReportEssNet
             End If
             rsyear.Close()
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                con.Close()
                 Exit Function
             End If
         Else
             If Not IsDate(cdt1) Or cdt1 = CDate("12:00:00 AM") Or (Not IsDate(cdt2) Or cdt2 = CDate("12:00:00 AM")) Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    con.Close()
                     Exit Function
                 End If
             End If
@@ -78,8 +80,8 @@ Partial Public Class ReportEssNet
 
         ' The # date literals in the SQL below are read month first, so MM/dd/yyyy is required.
         ' For example, 5 March becomes #03/05/2024#.
-        dtfrom = Format(cdt1, "MM/dd/yyyy")
-        dtto = Format(cdt2, "MM/dd/yyyy")
+        dtfrom = Format(cdt1, "MM\/dd\/yyyy")
+        dtto = Format(cdt2, "MM\/dd\/yyyy")
         cddt1 = cdt1
         cddt2 = cdt2
         rsgodown = New ADODB.Recordset
@@ -118,6 +120,7 @@ Partial Public Class ReportEssNet
             Else
                 reccount = 0
             End If
+            If rsno.State = 1 Then rsno.Close()
         Else
             reccount = 0
         End If
@@ -131,8 +134,10 @@ Partial Public Class ReportEssNet
         If Val(reccount) > 0 Then
             Sk_LoadCusparty((name), 0, (filed), (width1), (range), 1, con, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select The Range", "", "", False)
             If SK_FrmCusparty.cbCheckReject.Checked = True Then
+                con.Close()
                 Exit Function
             ElseIf SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                con.Close()
                 Exit Function
             Else
                 If Val(reccount) > 0 Then
@@ -150,9 +155,9 @@ Partial Public Class ReportEssNet
                                 godown = godown & "," & SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(i, 3)
                             End If
                             If getGroupNo = "" Then
-                                getGroupNo = "'" & SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(i, 2) & "'"
+                                getGroupNo = "'" & Replace(SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(i, 2), "'", "''") & "'"
                             Else
-                                getGroupNo = getGroupNo & ",'" & SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(i, 2) & "'"
+                                getGroupNo = getGroupNo & ",'" & Replace(SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(i, 2), "'", "''") & "'"
                             End If
                             Counter = Counter + 1
                             gg = gg + 1
@@ -167,9 +172,9 @@ Partial Public Class ReportEssNet
                                 godown = godown & "," & SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(i, 3)
                             End If
                             If getGroupNo = "" Then
-                                getGroupNo = "'" & SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(i, 2) & "'"
+                                getGroupNo = "'" & Replace(SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(i, 2), "'", "''") & "'"
                             Else
-                                getGroupNo = getGroupNo & ",'" & SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(i, 2) & "'"
+                                getGroupNo = getGroupNo & ",'" & Replace(SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(i, 2), "'", "''") & "'"
                             End If
                             gg = gg + 1
                         Next i
@@ -199,12 +204,13 @@ Partial Public Class ReportEssNet
                     Loop
                 End If
             End If
+            If rsgodown.State = 1 Then rsgodown.Close()
         End If
         Dim bs3 As String
         Dim bs4 As String
         Dim bssss As String
         Dim prorange As Object
-        If Val(reccount) > 0 Then
+        If Val(reccount) > 0 And bs1 <> "" Then
             bs2 = "Select distinct product.pname,Product.groupname,Product.pno1,Product.noofcase from  (product left join orderindetail  on product.pno1=orderindetail.pno1)left join godown on orderindetail.godownname=godown.godownname where  orderindetail.godownname in(" & getGroupNo & ")   "
             bs3 = "Select distinct pname,groupname,pno1,noofcase from (" & bs2 & ") "
             bs4 = "Select distinct product.pname,Product.groupname,Product.pno1,Product.noofcase from product where  pno1 not in (" & bs1 & ")"
@@ -240,9 +246,11 @@ Partial Public Class ReportEssNet
         ' in MSHFlexGrid3.
         Sk_LoadCusparty(bssss, 0, product, cntrange, prorange, 1, con, 0, "", "Show Qty In Upper Limit", dt1, 0, cntbottom, cntbottom1, cntbottom2, 1, con, bs, 1, condt, dt2, bss, 2, con, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, prodname, "", "", False)
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            con.Close()
             Exit Function
         Else
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                con.Close()
                 Exit Function
             End If
 
@@ -303,6 +311,7 @@ Partial Public Class ReportEssNet
             product = ""
             Counter = 0
             If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+                con.Close()
                 Exit Function
             End If
 
@@ -333,6 +342,7 @@ Partial Public Class ReportEssNet
             ' An empty list here means every party value was blank.
             If product = "" Then
                 MsgBox("No Party Found!!, Exiting")
+                con.Close()
                 Exit Function
             End If
 
