@@ -62,11 +62,13 @@ Partial Public Class ReportEssNet
             RS10.Close()
             ' A dialog result of 5 ends the function without running the report.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                Con3.Close()
                 Exit Function
             End If
         Else
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or (Not IsDate(cdt2) Or cdt2 = "12:00:00 AM") Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    Con3.Close()
                     Exit Function
                 End If
             End If
@@ -95,6 +97,7 @@ Partial Public Class ReportEssNet
             Else
                 Mcntr = 0
             End If
+            RS4.Close()
         Else
             Mcntr = 0
         End If
@@ -112,9 +115,9 @@ Partial Public Class ReportEssNet
         SK_FrmCusparty.Text1.MaxLength = 5
         If Val(Mcntr) > 0 Then
             SK_LoadCusparty(ComboQueryFirst, 0, ComboColumnNames, ComboColumnSizes, ComboColumnNos, 1, con3, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select The Range", "", "", False)
-            If SK_FrmCusparty.cbCheckReject.Checked = True Then Exit Function
+            If SK_FrmCusparty.cbCheckReject.Checked = True Then Con3.Close() : Exit Function
             Dim ParametersCnt As Object
-            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Con3.Close() : Exit Function
             If Val(Mcntr) > 0 Then
                 GodownNo = ""
                 GodownName = ""
@@ -131,9 +134,9 @@ Partial Public Class ReportEssNet
                         End If
 
                         If GodownName = "" Then
-                            GodownName = "'" & SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(ParametersCnt, 2) & "'"
+                            GodownName = "'" & Replace(SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(ParametersCnt, 2), "'", "''") & "'"
                         Else
-                            GodownName = GodownName & ",'" & SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(ParametersCnt, 2) & "'"
+                            GodownName = GodownName & ",'" & Replace(SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(ParametersCnt, 2), "'", "''") & "'"
                         End If
                         SelCount = SelCount + 1
                         ReptLevel = ReptLevel + 1
@@ -150,9 +153,9 @@ Partial Public Class ReportEssNet
                         End If
 
                         If GodownName = "" Then
-                            GodownName = "'" & SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(ParametersCnt, 2) & "'"
+                            GodownName = "'" & Replace(SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(ParametersCnt, 2), "'", "''") & "'"
                         Else
-                            GodownName = GodownName & ",'" & SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(ParametersCnt, 2) & "'"
+                            GodownName = GodownName & ",'" & Replace(SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(ParametersCnt, 2), "'", "''") & "'"
                         End If
                         SelCount = SelCount + 1
                     Next ParametersCnt
@@ -181,6 +184,7 @@ Partial Public Class ReportEssNet
                         RS3.MoveNext()
                     End While
                 End If
+                RS3.Close()
             End If
         End If
 
@@ -189,7 +193,7 @@ Partial Public Class ReportEssNet
             OrdQuery1 = "Select distinct pname,groupname,pno1,noofcase from (" & OrdQuery & ") "
             ' The union adds every product outside that set. The picker therefore still lists all
             ' products, with duplicates removed and sorted by name.
-            OrdQuery2 = "Select distinct product.pname,Product.groupname,Product.pno1,Product.noofcase" & " from product where  pno1 not in (" & CSQuery & ")"
+            OrdQuery2 = "Select distinct product.pname,Product.groupname,Product.pno1,Product.noofcase" & " from product" & IIf(CSQuery = "", "", " where  pno1 not in (" & CSQuery & ")")
             OrdQuery = "Select distinct pname,groupname,pno1,noofcase from (" & OrdQuery1 & " union all " & OrdQuery2 & ") order by pname"
         Else
             ' With no warehouse filter, every product is offered.
@@ -217,9 +221,10 @@ Partial Public Class ReportEssNet
 
         ' When the picker is rejected, nothing is recorded or run.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            Con3.Close()
         Else
             Dim ParameteLen, ParametersCnt As Object
-            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Con3.Close() : Exit Function
             ParametersDel = ""
             ReptLevel = 0
             ' For each ticked product, column 4 is added to ASNo, column 5 to ParametersDel, and
@@ -270,7 +275,7 @@ Partial Public Class ReportEssNet
             fsel = "" : ReptLevel = 0
             ' A party grid with only its header row means there are no parties in the range, so
             ' the function stops.
-            If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then Con3.Close() : Exit Function
             ' Party numbers are read from column 3 into fsel. Ticking none selects all.
             For ParametersCnt = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
                 If SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(ParametersCnt, 1) = 1 Then
@@ -296,6 +301,7 @@ Partial Public Class ReportEssNet
             ' This is reached only when every party row has an empty number.
             If fsel = "" Then
                 MsgBox("No Party Found!!, Exiting")
+                Con3.Close()
                 Exit Function
             End If
             Dim RptOption As Object
