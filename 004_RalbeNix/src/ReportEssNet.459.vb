@@ -121,9 +121,9 @@ Partial Public Class ReportEssNet
         If trans = 0 Then
             ProductCode = "Select product.pname,Product.pno1,Product.noofcase from Product where  Product.PNO1 IN(" & P_TPROD7 & ") order by product.pname"
         Else
-            ProductCode = "Select distinct product.pname,Product.pno1,Product.noofcase from ((((((orderin left join orderindetail on orderin.sno=orderindetail.sno)left join quotation on cstr(orderin.sno)=QUOTATION.ORDERNO)left join sale on quotation.invno=sale.lrno)  left join saledetail on sale.invno=saledetail.invno)left join product on orderindetail.pno1=product.pno1)left join party on sale.pcode=party.pcode)left join district on party.partydistrict=district.districtno where saledetail.PNO1 IN(" & P_TPROD7 & ") and PARTY.PCODE in(" & P_TPROD1 & ") and sale.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & "# "
+            ProductCode = "Select distinct product.pname,Product.pno1,Product.noofcase from ((((((orderin left join orderindetail on orderin.sno=orderindetail.sno)left join quotation on cstr(orderin.sno)=QUOTATION.ORDERNO)left join sale on quotation.invno=sale.lrno)  left join saledetail on sale.invno=saledetail.invno)left join product on saledetail.pno1=product.pno1)left join party on sale.pcode=party.pcode)left join district on party.partydistrict=district.districtno where saledetail.PNO1 IN(" & P_TPROD7 & ") and PARTY.PCODE in(" & P_TPROD1 & ") and sale.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & "# "
             PackProductCode = "Select distinct product.pname,Product.pno1,Product.noofcase from ((((((orderin left join orderindetail on orderin.sno=orderindetail.sno)left join quotation on cstr(orderin.sno)=QUOTATION.ORDERNO)left join pack on quotation.invno=pack.lrno)  left join packdetail on pack.invno=packdetail.invno)left join product on packdetail.pno1=product.pno1)left join party on pack.pcode=party.pcode)left join district on party.partydistrict=district.districtno where packdetail.PNO1 IN(" & P_TPROD7 & ") and PARTY.PCODE in(" & P_TPROD1 & ") and pack.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & "# "
-            ProductCode = ProductCode & " union all " & PackProductCode & " order by product.pname "
+            ProductCode = ProductCode & " union " & PackProductCode & " order by product.pname "
         End If
 
         rsproduct = Nothing
@@ -136,6 +136,8 @@ Partial Public Class ReportEssNet
             ReDim Preserve ProdArr1(ProdOffset + 1 + NoOfProd)
         Else
             MsgBox("No Transaction Found!, Exiting")
+            rsproduct.Close()
+            cnrep.Close()
             Exit Sub
         End If
 
@@ -216,6 +218,8 @@ Partial Public Class ReportEssNet
 
         If rsorderin.RecordCount <= 0 Then
             MsgBox("NO Record Found!!, Exiting")
+            rsorderin.Close()
+            cnrep.Close()
             Exit Sub
         End If
 
@@ -237,7 +241,11 @@ Partial Public Class ReportEssNet
                     If Val(s11) = 1 Then
                         procId = pmsSetProcess("Please Wait !!! Preparing Report.....", s2)
                     Else
-                        If pmsProcessStatus(procId, s2) Then Exit Sub
+                        If pmsProcessStatus(procId, s2) Then
+                            rsorderin.Close()
+                            cnrep.Close()
+                            Exit Sub
+                        End If
                     End If
                 End If
 
@@ -344,7 +352,8 @@ Partial Public Class ReportEssNet
                     .MSHFlexGrid1.set_TextMatrix(razz, MyCol, LTrim(RTrim(rsorderin.Fields("remarks").Value)))
                 End With
 
-                x2 = x2 + Val(rsorderin.Fields("gross").Value)
+                If ZZZF <> ZZZE Then x2 = x2 + Val(rsorderin.Fields("gross").Value)
+                ZZZF = ZZZE
                 MyCol = GrossCol + 2
 
                 If Val(NoOfgodown) > 0 Then
