@@ -173,29 +173,29 @@ Partial Public Class ReportEssNet
         adtt = New System.Data.DataTable
         If wbtch = 1 Then
             VQuery = "select product.pname,product.pack1,product.pack2,orderindetail.batchno, " & _
-            "sum(quantity+free) as pp1,sum(quantity*rate) as pp2,product.pno1 as pno1 from (orderindetail left join product on product.pno1=OrderIndetail.pno1)left join OrderIn on OrderIn.sno=OrderIndetail.sno where OrderIn.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and orderin.pcode in (" & P_TPROD1 & ") and product.pno1 in (" & p_tprod2 & ") and orderindetail.batchno in (" & P_TBAT & ") group by product.pname,product.pack1,product.pack2,orderindetail.batchno,product.pno1  order by product.pname"
+            "sum(quantity+free) as pp1,sum(quantity*rate) as pp2,product.pno1 as pno1 from (orderindetail left join product on product.pno1=OrderIndetail.pno1)left join OrderIn on OrderIn.sno=OrderIndetail.sno where OrderIn.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and orderin.pcode in (" & P_TPROD1 & ") and product.pno1 in (" & p_tprod2 & ") and orderindetail.batchno in (" & P_TBAT & ") group by product.pname,product.pack1,product.pack2,orderindetail.batchno,product.pno1  order by product.pname,product.pno1,orderindetail.batchno"
             Recd1 = Nothing
             Recd1 = New ADODB.Recordset
             Recd1.Open(VQuery, dbget1, CursorTypeEnum.adOpenStatic)
 
-            VQuery = "select product.pname,product.pack1,product.pack2,orderindetail.batchno,product.pno1 as pno1,last(orderindetail.rate) as ratee from (orderindetail left join product on product.pno1=OrderIndetail.pno1)left join OrderIn on OrderIn.sno=OrderIndetail.sno where OrderIn.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and orderin.pcode in (" & P_TPROD1 & ") and product.pno1 in (" & p_tprod2 & ") and orderindetail.batchno in (" & P_TBAT & ") group by product.pname,product.pack1,product.pack2,orderindetail.batchno,product.pno1  order by product.pname"
+            VQuery = "select product.pname,product.pack1,product.pack2,orderindetail.batchno,product.pno1 as pno1,last(orderindetail.rate) as ratee from (orderindetail left join product on product.pno1=OrderIndetail.pno1)left join OrderIn on OrderIn.sno=OrderIndetail.sno where OrderIn.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and orderin.pcode in (" & P_TPROD1 & ") and product.pno1 in (" & p_tprod2 & ") and orderindetail.batchno in (" & P_TBAT & ") group by product.pname,product.pack1,product.pack2,orderindetail.batchno,product.pno1  order by product.pname,product.pno1,orderindetail.batchno"
             Recd11 = Nothing
             Recd11 = New ADODB.Recordset
             Recd11.Open(VQuery, dbget1, CursorTypeEnum.adOpenStatic)
         Else
             VQuery = "select product.pname,product.pack1,product.pack2, " & _
-            "sum(quantity+free) as pp1,sum(quantity*rate) as pp2,product.pno1 as pno1 from (orderindetail left join product on product.pno1=OrderIndetail.pno1)left join OrderIn on OrderIn.sno=OrderIndetail.sno where OrderIn.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and orderin.pcode in (" & P_TPROD1 & ") and product.pno1 in (" & p_tprod2 & ") group by product.pname,product.pack1,product.pack2,product.pno1  order by product.pname"
+            "sum(quantity+free) as pp1,sum(quantity*rate) as pp2,product.pno1 as pno1 from (orderindetail left join product on product.pno1=OrderIndetail.pno1)left join OrderIn on OrderIn.sno=OrderIndetail.sno where OrderIn.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and orderin.pcode in (" & P_TPROD1 & ") and product.pno1 in (" & p_tprod2 & ") group by product.pname,product.pack1,product.pack2,product.pno1  order by product.pname,product.pno1"
             Recd1 = Nothing
             Recd1 = New ADODB.Recordset
             Recd1.Open(VQuery, dbget1, CursorTypeEnum.adOpenStatic)
 
-            VQuery = "select product.pname,product.pack1,product.pack2,product.pno1 as pno1,last(orderindetail.rate) as ratee from (orderindetail left join product on product.pno1=OrderIndetail.pno1)left join OrderIn on OrderIn.sno=OrderIndetail.sno where OrderIn.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and orderin.pcode in (" & P_TPROD1 & ") and product.pno1 in (" & p_tprod2 & ") group by product.pname,product.pack1,product.pack2,product.pno1  order by product.pname"
+            VQuery = "select product.pname,product.pack1,product.pack2,product.pno1 as pno1,last(orderindetail.rate) as ratee from (orderindetail left join product on product.pno1=OrderIndetail.pno1)left join OrderIn on OrderIn.sno=OrderIndetail.sno where OrderIn.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and orderin.pcode in (" & P_TPROD1 & ") and product.pno1 in (" & p_tprod2 & ") group by product.pname,product.pack1,product.pack2,product.pno1  order by product.pname,product.pno1"
             Recd11 = Nothing
             Recd11 = New ADODB.Recordset
             Recd11.Open(VQuery, dbget1, CursorTypeEnum.adOpenStatic)
         End If
 
-        If JK_ReSetProgressbar("Pending Order Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then Exit Function
+        If JK_ReSetProgressbar("Pending Order Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then CloseStockStatusAll(dbget1, Recd1, Recd11, Recd2) : Exit Function
 
         totalrows = Recd1.RecordCount
         totalrows30 = Recd11.RecordCount
@@ -205,11 +205,11 @@ Partial Public Class ReportEssNet
             Do While Not Recd1.EOF
                 v1 = 0
                 v2 = 0
-                If JK_ReSetProgressbar("Pending Order Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then Exit Function
+                If JK_ReSetProgressbar("Pending Order Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then CloseStockStatusAll(dbget1, Recd1, Recd11, Recd2) : Exit Function
 
                 vtc1 = 0
                 If wbtch = 1 Then
-                    VQuery = "select distinct orderin.pcode from (orderindetail left join product on product.pno1=orderindetail.pno1)left join orderin on orderin.sno=orderindetail.sno where orderin.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & Recd1.Fields("pno1").Value & ") and orderindetail.batchno in ('" & Replace(Recd1.Fields("batchno").Value & "", "'", "''") & "') "
+                    VQuery = "select distinct orderin.pcode from (orderindetail left join product on product.pno1=orderindetail.pno1)left join orderin on orderin.sno=orderindetail.sno where orderin.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and orderin.pcode in (" & P_TPROD1 & ") and product.pno1 in (" & Recd1.Fields("pno1").Value & ") and orderindetail.batchno in ('" & Replace(Recd1.Fields("batchno").Value & "", "'", "''") & "') "
 
                     adtt = New System.Data.DataTable
                     Using adp As New System.Data.OleDb.OleDbDataAdapter(VQuery, New System.Data.OleDb.OleDbConnection(constring.ToString()))
@@ -228,7 +228,7 @@ Partial Public Class ReportEssNet
                     Recd2.Open(VQuery, dbget1, CursorTypeEnum.adOpenStatic)
                     vcnt = Recd2.RecordCount
                 Else
-                    VQuery = "select distinct orderin.pcode from (orderindetail left join product on product.pno1=orderindetail.pno1)left join orderin on orderin.sno=orderindetail.sno where orderin.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & Recd1.Fields("pno1").Value & ") "
+                    VQuery = "select distinct orderin.pcode from (orderindetail left join product on product.pno1=orderindetail.pno1)left join orderin on orderin.sno=orderindetail.sno where orderin.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and orderin.pcode in (" & P_TPROD1 & ") and product.pno1 in (" & Recd1.Fields("pno1").Value & ") "
                     adtt = New System.Data.DataTable
                     Using adp As New System.Data.OleDb.OleDbDataAdapter(VQuery, New System.Data.OleDb.OleDbConnection(constring.ToString()))
                         adp.Fill(adtt)
@@ -254,7 +254,7 @@ Partial Public Class ReportEssNet
                     End If
                 End If
 
-                If JK_ReSetProgressbar("Pending Order Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then Exit Function
+                If JK_ReSetProgressbar("Pending Order Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then CloseStockStatusAll(dbget1, Recd1, Recd11, Recd2) : Exit Function
 
                 If Val(Recd1.Fields("pp1").Value - v1) > 0 Then
                     myform.MSHFlexGrid1.set_TextMatrix(Vaa, 0, Recd1.Fields("pname").Value)
@@ -313,7 +313,7 @@ Partial Public Class ReportEssNet
                     End If
                     Vbb = Vbb + 1
 
-                    If JK_ReSetProgressbar("Pending Order Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then Exit Function
+                    If JK_ReSetProgressbar("Pending Order Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then CloseStockStatusAll(dbget1, Recd1, Recd11, Recd2) : Exit Function
 
                     If wbtch = 1 Then
                         VQuery = "select sum(quantity) as qty from stock where batchno='" & Replace(Recd1.Fields("batchno").Value & "", "'", "''") & "' and  pno1=" & Recd1.Fields("pno1").Value
@@ -340,7 +340,7 @@ Partial Public Class ReportEssNet
                         Recd3.Close()
                     End If
 
-                    If JK_ReSetProgressbar("Pending Order Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then Exit Function
+                    If JK_ReSetProgressbar("Pending Order Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then CloseStockStatusAll(dbget1, Recd1, Recd11, Recd2) : Exit Function
 
 
                     Vbb = Vbb + 1
@@ -370,7 +370,7 @@ Partial Public Class ReportEssNet
             End If
         End If
 
-        If JK_ReSetProgressbar("Pending Order Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then Exit Function
+        If JK_ReSetProgressbar("Pending Order Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then CloseStockStatusAll(dbget1, Recd1, Recd11, Recd2) : Exit Function
 
         If totalrows > 1 Then
 
@@ -408,7 +408,7 @@ Partial Public Class ReportEssNet
 
         End If
 
-        If JK_ReSetProgressbar("Pending Order Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then Exit Function
+        If JK_ReSetProgressbar("Pending Order Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then CloseStockStatusAll(dbget1, Recd1, Recd11, Recd2) : Exit Function
 
         vP105 = vP105 + vTT
         vP102 = vP102 + vC
