@@ -69,11 +69,13 @@ Partial Public Class ReportEssNet
             SaleOrderRegister_rst2.Close()
             ' A return of 5 abandons the report before any list is shown.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                myconn.Close()
                 Exit Function
             End If
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    myconn.Close()
                     Exit Function
                 End If
             End If
@@ -96,13 +98,15 @@ Partial Public Class ReportEssNet
         SK_FrmCusparty.Text1.MaxLength = 5
         ' In both list calls the header, width and flag strings carry one comma-separated entry
         ' per shown column.
-        Sk_LoadCusparty(SaleOrderRegister_msql, 0, SaleOrderRegister_strcr, SaleOrderRegister_cnt1, SaleOrderRegister_cnt2, 1, myconn, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select The Range", "", "", False)
+        Sk_LoadCusparty(SaleOrderRegister_msql, 0, SaleOrderRegister_strcr, SaleOrderRegister_cnt1, SaleOrderRegister_cnt2, 1, myconn, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, SaleOrderRegister_Param, "", "", False)
         ' A ticked reject box means the user cancelled the list.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            myconn.Close()
             Exit Function
         End If
         ' A single row is only the header, so there is nothing to pick.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            myconn.Close()
             Exit Function
         End If
         SaleOrderRegister_Qty0 = 0
@@ -158,9 +162,11 @@ Partial Public Class ReportEssNet
         SK_FrmCusparty.Text1.MaxLength = 5
         Sk_LoadCusparty(SaleOrderRegister_msql_Prod, 0, SaleOrderRegister_strcr, SaleOrderRegister_cnt1, SaleOrderRegister_cnt2, 1, myconn, 0, "", "Show Qty In Upper Limit", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, SaleOrderRegister_Param, "", "", False)
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            myconn.Close()
             Exit Function
         End If
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            myconn.Close()
             Exit Function
         End If
         SaleOrderRegister_Qty1 = ""
