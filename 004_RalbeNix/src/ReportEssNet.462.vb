@@ -51,12 +51,14 @@ Partial Public Class ReportEssNet
             rs_comp.Close()
             ' A dialog result of 5 ends the function before any selection or report.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                conmain.Close()
                 Exit Function
             End If
         Else
             ' With UseReportDateUniv set, the date dialog appears only when a date is missing.
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or (IsDate(cdt2) = False Or cdt2 = "12:00:00 AM") Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    conmain.Close()
                     Exit Function
                 End If
             End If
@@ -84,11 +86,13 @@ Partial Public Class ReportEssNet
 
         ' A checked reject box ends the function with no report.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            conmain.Close()
             Exit Function
         End If
 
         ' A single row means the grid holds only its header, so no groups were listed.
         If SK_FrmCusparty.MSHFlexGrid1.rows = 1 Then
+            conmain.Close()
             Exit Function
         End If
         ' tstr joins the group numbers from column 3. tstr1 joins the quoted group names from
@@ -142,10 +146,12 @@ Partial Public Class ReportEssNet
         SK_FrmCusparty.Text1.MaxLength = 5
         Call Sk_LoadCusparty(stmtt, 0, strcaption, strwidth, stralign, 1, conmain, 0, "", "Show Qty In Upper Limit", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, titles, "", "", False)
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            conmain.Close()
             Exit Function
         End If
 
         If SK_FrmCusparty.MSHFlexGrid1.rows = 1 Then
+            conmain.Close()
             Exit Function
         End If
 
