@@ -132,6 +132,8 @@ Partial Public Class ReportEssNet
         End If
         If rs1.RecordCount <= 0 Then
             MsgBox("NO Record Found!!, Exiting")
+            If rs1.State = 1 Then rs1.Close()
+            CN.Close()
             Exit Sub
         End If
         jDis_Newgrid_qty = 1
@@ -150,7 +152,11 @@ Partial Public Class ReportEssNet
                         If Val(cnt) = 1 Then
                             FrmProcessCnt1 = pmsSetProcess("Please Wait !!! Preparing Report.....", str)
                         Else
-                            If pmsProcessStatus(FrmProcessCnt1, str) = True Then Exit Sub
+                            If pmsProcessStatus(FrmProcessCnt1, str) = True Then
+                                If rs1.State = 1 Then rs1.Close()
+                                CN.Close()
+                                Exit Sub
+                            End If
                         End If
                     End If
                     kRow11 = 7
@@ -202,6 +208,7 @@ Partial Public Class ReportEssNet
                         k_Newgrid_qty = 0
                         S2PS = 0
                     Else
+                        jRow = jDis_Newgrid_qty - 1
                         RepCol = RepCol + 7
                     End If
 
@@ -226,7 +233,7 @@ Partial Public Class ReportEssNet
                         S2PS = S2PS + Val(rs1.Fields("qty").Value)
                         jFree = jFree + Val(rs1.Fields("qty").Value)
                     End If
-                    jCcode1 = rs1.Fields("sno").Value
+                    jCcode1 = rs1.Fields("invno").Value
                     If jCcode1 <> kCcode1 Then
                         kRow11 = RepCol
                         .MSHFlexGrid1.set_TextMatrix(jRow, RepCol, Format(Val(kqty1), "########0.00"))
@@ -234,9 +241,10 @@ Partial Public Class ReportEssNet
                         .MSHFlexGrid1.set_TextMatrix(jDis_Newgrid_qty, RepCol, LTrim(RTrim(rs1.Fields("remarks").Value)))
                         UCess = UCess + Val(kqty1)
                     Else
+                        kRow11 = RepCol
                         RepCol = RepCol + 1
                     End If
-                    kCcode1 = rs1.Fields("sno").Value
+                    kCcode1 = rs1.Fields("invno").Value
                     k_Newgrid_qty = k_Newgrid_qty + 1
                     MCount_Newgrid_qty = MCount_Newgrid_qty + 1
 
