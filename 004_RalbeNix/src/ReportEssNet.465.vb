@@ -59,13 +59,21 @@ Partial Public Class ReportEssNet
             Sk_ModCusparty.Sk_LoadCusparty(STRQ, 0, Fld1, Fld1wd, Fld2, 1, cn, 0, "", "USE LEVEL", Fld3, 0, Fld4, Fld1wd, Fld2, 1, cn, Fld7, 0, Fld5, Fld1wd, Fld2, 1, cn, Fld6, 0, Fld11, Fld1wd, Fld2, 1, cn, "", 0, 0, 0, 0, 0, 0, 0, False, caption, "", "", False)
             ' A ticked reject box means the user cancelled, so no report is produced.
             If SK_FrmCusparty.cbCheckReject.Checked Then
+                If rng.State = 1 Then rng.Close()
+                cn.Close()
+                SK_FrmCusparty.Close()
                 Exit Function
             End If
             Dim lvlcntr As Integer = 0
             Dim totcntr As Integer
             Dim i As Integer
             ' Only the header row is present, so there are no levels to choose from.
-            If SK_FrmCusparty.MSHFlexGrid4.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid4.Rows = 1 Then
+                If rng.State = 1 Then rng.Close()
+                cn.Close()
+                SK_FrmCusparty.Close()
+                Exit Function
+            End If
             For i = 1 To SK_FrmCusparty.MSHFlexGrid4.Rows - 1
                 ' Column 1 holds 1 for a ticked row and column 3 the level number. Non-numeric
                 ' numbers are skipped so they never reach the IN list.
@@ -153,12 +161,12 @@ Partial Public Class ReportEssNet
 
         DispRecord(DispStack, 3) = IndStr
         DispRecord(DispStack, 4) = SchDate
-        DispRecord(DispStack, 5) = CStr(cdt1)
-        DispRecord(DispStack, 6) = CStr(cdt2)
+        DispRecord(DispStack, 5) = CStr(cddt1)
+        DispRecord(DispStack, 6) = CStr(cddt2)
         DispRecord(DispStack, 7) = PnoStr
 
 
-        MR_Prdlevelwise(myform, constring, IndStr, SchDate, cdt1, cdt2, PnoStr, LoginOperator, RptMenuPath, RptLegend, letterformat)
+        MR_Prdlevelwise(myform, constring, IndStr, SchDate, cddt1, cddt2, PnoStr, LoginOperator, RptMenuPath, RptLegend, letterformat)
         ' DispStack is passed ByVal, so the new depth reaches the caller only through key "1" of
         ' this result.
         retval11.Clear()
