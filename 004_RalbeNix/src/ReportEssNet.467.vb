@@ -71,12 +71,12 @@ Partial Public Class ReportEssNet
 			
 			rs1.Close()
 			' A dialog result of 5 ends the report before any picker is shown.
-			If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+			If Sk_CallDateDialog(constring, 0) = 5 Then cn.Close() : Exit Function
 		Else
 			' With the universal report date, the date dialog appears only when either date is
 			' unset.
 			If Not IsDate(cdt1) Or cdt1 = CDate("12:00:00 AM") Or Not IsDate(cdt2) Or cdt2 = CDate("12:00:00 AM") Then
-				If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+				If Sk_CallDateDialog(constring, 0) = 5 Then cn.Close() : Exit Function
 			End If
 		End If
 		
@@ -84,8 +84,8 @@ Partial Public Class ReportEssNet
 		
 		' Month comes first because the dates go into #...# literals in the queries; the third day
 		' of the tenth month becomes "10/03/yyyy".
-		dtfrom = Format(cdt1, "MM/dd/yyyy")
-		dtto = Format(cdt2, "MM/dd/yyyy")
+		dtfrom = Format(cdt1, "MM\/dd\/yyyy")
+		dtto = Format(cdt2, "MM\/dd\/yyyy")
 		
 		cddt1 = cdt1
 		cddt2 = cdt2
@@ -108,6 +108,7 @@ Partial Public Class ReportEssNet
 		
 		' A ticked reject box means the user cancelled, so nothing is recorded or built.
 		If SK_FrmCusparty.cbCheckReject.Checked = True Then
+			cn.Close()
 			Exit Function
 		Else
 			'UPGRADE_WARNING: Couldn't resolve default property of object myitem. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
@@ -117,6 +118,7 @@ Partial Public Class ReportEssNet
 			
 			' One row is only the header, so there is nothing to choose from.
 			If SK_FrmCusparty.MSHFlexGrid1.rows = 1 Then
+				cn.Close()
 				Exit Function
 			End If
 			'UPGRADE_WARNING: Couldn't resolve default property of object d. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
@@ -158,6 +160,7 @@ Partial Public Class ReportEssNet
 			If myitem = "" Then
 				' Reached only when every listed code is blank.
 				MsgBox("No Company Selected!!, Exiting")
+				cn.Close()
 				Exit Function
 			End If
 			
@@ -173,6 +176,7 @@ Partial Public Class ReportEssNet
 			Sk_LoadCusparty(sqstring1, 0, cnamestring, owidth, cnamewidth, 1, cn, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select The Range", "", "", False)
 			
 			If SK_FrmCusparty.cbCheckReject.Checked = True Then
+				cn.Close()
 				Exit Function
 			Else
 				'UPGRADE_WARNING: Couldn't resolve default property of object item. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
@@ -181,6 +185,7 @@ Partial Public Class ReportEssNet
 				i = 0
 				' One row is only the header, so there is nothing to choose from.
 				If SK_FrmCusparty.MSHFlexGrid1.rows = 1 Then
+					cn.Close()
 					Exit Function
 				End If
 				'UPGRADE_WARNING: Couldn't resolve default property of object d. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
@@ -221,6 +226,7 @@ Partial Public Class ReportEssNet
 				'UPGRADE_WARNING: Couldn't resolve default property of object item. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 				If item = "" Then
 					MsgBox("No Party Selected!!, Exiting")
+					cn.Close()
 					Exit Function
 				End If
 				
