@@ -133,6 +133,8 @@ Partial Public Class ReportEssNet
                     cnt = pmsSetProcess("Please Wait !!! Preparing Report.....", tval)
                 Else
                     If pmsProcessStatus(cnt, "") = True Then
+                        rsreport.Close()
+                        dt.Close()
                         Exit Sub
                     End If
                 End If
