@@ -68,12 +68,14 @@ Partial Public Class ReportEssNet
             rsCompany.Close()
             ' A return of 5 from the date dialog ends the run with no report.
             If Sk_CallDateDialog(constring, 1) = 5 Then
+                cn.Close()
                 Exit Function
             End If
         Else
             ' With UseReportDateUniv the dialog is shown only when a date is missing.
             If Not IsDate(Module1.cdt1) Or Module1.cdt1 = "12:00:00 AM" Or Not IsDate(Module1.cdt2) Or Module1.cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 1) = 5 Then
+                    cn.Close()
                     Exit Function
                 End If
             End If
@@ -185,6 +187,7 @@ Partial Public Class ReportEssNet
 
             If SK_FrmCusparty.cbCheckReject.Checked Then
 
+                cn.Close()
                 Exit Function
             Else
                 If SK_FrmCusparty.Check1.Checked = True Then
@@ -215,6 +218,7 @@ Partial Public Class ReportEssNet
                 ' A grid holding only its header row has nothing to choose from.
                 If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
 
+                    cn.Close()
                     Exit Function
                 End If
                 Dim II2 As Object
@@ -256,6 +260,7 @@ Partial Public Class ReportEssNet
                 SelCount = 0
                 If SK_FrmCusparty.MSHFlexGrid4.Rows = 1 Then
 
+                    cn.Close()
                     Exit Function
                 End If
                 ' Same rule for customers: ticked rows go into Rec and PartyList, or all rows if
@@ -292,15 +297,18 @@ Partial Public Class ReportEssNet
         End If
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            cn.Close()
             Exit Function
         Else
             If Grpuper = "PARTY COMMISSION" Then
                 ' An empty salesman list ends the run before anything is recorded.
                 If SalesOptList = "" Then
+                    cn.Close()
                     Exit Function
                 End If
             Else
                 If OptionalSalesRef = "" Then
+                    cn.Close()
                     Exit Function
                 End If
             End If
