@@ -51,12 +51,14 @@ Partial Public Class ReportEssNet
 
 			' A return of 5 from the date dialog ends the function without building a report.
 			If Sk_CallDateDialog(constring, 0) = 5 Then
+				cn.Close()
 				Exit Function
 			End If
 		Else
 			If Not IsDate(cdt1) Or cdt1 = CDate("12:00:00 AM") Or Not IsDate(cdt2) Or cdt2 = CDate("12:00:00 AM") Then
 
 				If Sk_CallDateDialog(constring, 0) = 5 Then
+					cn.Close()
 					Exit Function
 				End If
 
@@ -130,11 +132,15 @@ Partial Public Class ReportEssNet
 
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            rspara.Close()
+            cn.Close()
             Exit Function
         End If
         ' A grid with only its header row means there was nothing to choose, so preparation stops.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
             MsgBox("User has aborted report preparation!", MsgBoxStyle.Information, "Report Cancel")
+            rspara.Close()
+            cn.Close()
             Exit Function
         End If
 
@@ -182,6 +188,8 @@ Partial Public Class ReportEssNet
 
         flag = 0
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            rspara.Close()
+            cn.Close()
             Exit Function
         End If
         ' Column 1 holds 1 for a ticked row and column 3 holds the code. Codes are joined with
@@ -212,6 +220,8 @@ Partial Public Class ReportEssNet
         
         flag = 0
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+            rspara.Close()
+            cn.Close()
             Exit Function
         End If
 
@@ -252,6 +262,8 @@ Partial Public Class ReportEssNet
         flag = 0
         If rspara.RecordCount > 0 Then
             If SK_FrmCusparty.MSHFlexGrid3.Rows = 1 Then
+                rspara.Close()
+                cn.Close()
                 Exit Function
             End If
             ' Salespeople are collected only when the third list was shown. Otherwise salesmanstr
@@ -289,6 +301,8 @@ Partial Public Class ReportEssNet
 
         ' Without at least one party and one product there is nothing to report.
         If strproduct = "" Or oprstr = "" Then
+            rspara.Close()
+            cn.Close()
             Exit Function
         End If
 
