@@ -117,6 +117,8 @@ Partial Public Class ReportEssNet
             rsTarget1 = New ADODB.Recordset
             rsTarget1.Open(strsql2, cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
             If JK_Modprogress.JK_ReSetProgressbar("Party Target Achievement Report ", "Preparing...", 0, 0, "", -1) Then
+                ogbConVet.Close()
+                cn.Close()
                 Exit Sub
             End If
             PnoList = ""
@@ -153,6 +155,8 @@ Partial Public Class ReportEssNet
                     End If
 
                     If JK_Modprogress.JK_ReSetProgressbar("Party Target Achievement Report ", "Preparing...", 0, 0, "", -1) Then
+                        ogbConVet.Close()
+                        cn.Close()
                         Exit Sub
                     End If
 
@@ -279,6 +283,8 @@ Partial Public Class ReportEssNet
                     End If
 
                     If JK_Modprogress.JK_ReSetProgressbar("Party Target Achievement Report ", "Preparing...", 0, 0, "", -1) Then
+                        ogbConVet.Close()
+                        cn.Close()
                         Exit Sub
                     End If
 
@@ -328,6 +334,8 @@ Partial Public Class ReportEssNet
                                 End If
 
                                 If JK_Modprogress.JK_ReSetProgressbar("Party Target Achievement Report ", "Preparing...", 0, 0, "", -1) Then
+                                    ogbConVet.Close()
+                                    cn.Close()
                                     Exit Sub
                                 End If
 
@@ -339,7 +347,7 @@ Partial Public Class ReportEssNet
                                              & " left join Party as Party1 on Product.company=Party1.pcode)left " _
                                              & " join party as CParty on Target.msrno=Cparty.pcode " _
                                              & " Where Target.Partytype=2 and Target.msrno= " & Val(rsSubSale.Fields("SPcode").Value.ToString) & " and Targetdetail.Groupname= '" & Replace(rsSubSale.Fields("groupname").Value.ToString, "'", "''") & "' and " _
-                                             & "Format(Target.targetmonth,'MMM yy') In(" & tlstrDate & ") and iif(Targetdetail.Groupname<>null,len(Targetdetail.Groupname),0)>0 and val(Targetdetail.quantity)>0 " _
+                                             & "Format(Target.targetmonth,'MMM yy') In(" & tlstrDate & ") and iif(Targetdetail.Groupname is not null,len(Targetdetail.Groupname),0)>0 and val(Targetdetail.quantity)>0 " _
                                              & IIf(TargetPnoList <> "", " and Product.pno1 not in (" & TargetPnoList & ") ", "") _
                                              & IIf(f_Sub2_Value <> "", " and Product.Groupname not in (" & f_Sub2_Value & ") ", "")
                                     End If
@@ -373,6 +381,8 @@ Partial Public Class ReportEssNet
                                 End If
 
                                 If JK_Modprogress.JK_ReSetProgressbar("Party Target Achievement Report ", "Preparing...", 0, 0, "", -1) Then
+                                    ogbConVet.Close()
+                                    cn.Close()
                                     Exit Sub
                                 End If
 
@@ -410,6 +420,7 @@ Jmp1:
             End If
             cbLedgerShow.GetInsertCommand()
             daLedgerShow.Update(dsLedgerShow, "tNew")
+            daLedgerShow.SelectCommand.Connection.Close()
 
             useNoOfDatetTable = False
             strQuery = "Select pdouble1 from temp1"
@@ -429,6 +440,8 @@ Jmp1:
         End If
 
         If JK_Modprogress.JK_ReSetProgressbar("Party Target Achievement Report ", "Preparing...", 0, 0, "", -1) Then
+            ogbConVet.Close()
+            cn.Close()
             Exit Sub
         End If
 
@@ -490,6 +503,7 @@ Jmp1:
 
             Else
 
+                If ogbConVet.State = ConnectionState.Open Then ogbConVet.Close()
                 ogbConVet = New OleDb.OleDbConnection
                 ogbConVet.ConnectionString = cn.ConnectionString
                 ogbConVet.Open()
@@ -500,6 +514,7 @@ Jmp1:
 
                     daLedgerShow = New OleDb.OleDbDataAdapter
                     daLedgerShow.SelectCommand = New OleDb.OleDbCommand("delete * from temp3", ogbConVet)
+                    daLedgerShow.SelectCommand.ExecuteNonQuery()
 
                     dsLedgerShow.Tables.Clear()
                     dsLedgerShow = New DataSet
@@ -527,6 +542,7 @@ Jmp1:
                         Loop
 
                     End If
+                    drSqlString.Close()
                     If cbLedgerShow.QuotePrefix.Length = 0 Then
                         cbLedgerShow.QuotePrefix = "["
                         cbLedgerShow.QuoteSuffix = "]"
@@ -541,6 +557,7 @@ Jmp1:
 
                     daLedgerShow = New OleDb.OleDbDataAdapter
                     daLedgerShow.SelectCommand = New OleDb.OleDbCommand("delete * from temp333", ogbConVet)
+                    daLedgerShow.SelectCommand.ExecuteNonQuery()
 
                     dsLedgerShow.Tables.Clear()
                     dsLedgerShow = New DataSet
@@ -568,6 +585,7 @@ Jmp1:
                         Loop
 
                     End If
+                    drSqlString.Close()
                     If cbLedgerShow.QuotePrefix.Length = 0 Then
                         cbLedgerShow.QuotePrefix = "["
                         cbLedgerShow.QuoteSuffix = "]"
@@ -581,6 +599,7 @@ Jmp1:
 
                 daLedgerShow = New OleDb.OleDbDataAdapter
                 daLedgerShow.SelectCommand = New OleDb.OleDbCommand("delete * from temp", ogbConVet)
+                daLedgerShow.SelectCommand.ExecuteNonQuery()
 
 
                 dsLedgerShow.Tables.Clear()
@@ -607,6 +626,7 @@ Jmp1:
                     Loop
 
                 End If
+                drSqlString.Close()
                 If cbLedgerShow.QuotePrefix.Length = 0 Then
                     cbLedgerShow.QuotePrefix = "["
                     cbLedgerShow.QuoteSuffix = "]"
@@ -747,12 +767,16 @@ Jmp1:
         End If
 
         If JK_Modprogress.JK_ReSetProgressbar("Party Target Achievement Report ", "Preparing...", 0, 0, "", -1) Then
+            ogbConVet.Close()
+            cn.Close()
             Exit Sub
         End If
 
         ReportQry = ""
 
         If JK_Modprogress.JK_ReSetProgressbar("Party Target Achievement Report ", "Preparing...", 0, 0, "", -1) Then
+            ogbConVet.Close()
+            cn.Close()
             Exit Sub
         End If
 
@@ -798,6 +822,8 @@ Jmp1:
             End If
 
             If JK_Modprogress.JK_ReSetProgressbar("Party Target Achievement Report ", "Preparing...", 0, 0, "", -1) Then
+                ogbConVet.Close()
+                cn.Close()
                 Exit Sub
             End If
 
@@ -862,6 +888,8 @@ Jmp1:
                 .MSHFlexGrid1.Rows = P_SLNO + 1
                 Do Until rsSubSale.EOF
                     If JK_Modprogress.JK_ReSetProgressbar("Party Target Achievement Report ", "Preparing...", 0, 0, "", -1) Then
+                        ogbConVet.Close()
+                        cn.Close()
                         Exit Sub
                     End If
                     If P_CGType = 1 Then
@@ -873,9 +901,9 @@ Jmp1:
                     End If
                     CurParty = rsSubSale.Fields("Party").Value
                     If CurParty <> PrevParty Then
-                        If P_noofyear <> outLooke2 Then
+                        If P_noofyear <> outLooke2 Or CurParty <> PrevParty Then
                             If P_CGType = 1 Then
-                                If P_currecord <> PrevRecord Then
+                                If P_currecord <> PrevRecord Or CurParty <> PrevParty Then
                                     If RowCount > 1 Then
                                         .MSHFlexGrid1.Row = P_SLNO
                                         .MSHFlexGrid1.Col = 0
@@ -904,7 +932,7 @@ Jmp1:
                                     End If
                                 End If
                             Else
-                                If P_currecord <> PrevRecord Then
+                                If P_currecord <> PrevRecord Or CurParty <> PrevParty Then
                                     If RowCount > 1 Then
                                         .MSHFlexGrid1.Row = P_SLNO
                                         .MSHFlexGrid1.Col = 0
@@ -1054,6 +1082,8 @@ Jmp1:
 
                     RowCount = RowCount + 1
                     If JK_Modprogress.JK_ReSetProgressbar("Party Target Achievement Report ", "Preparing...", 0, 0, "", -1) Then
+                        ogbConVet.Close()
+                        cn.Close()
                         Exit Sub
                     End If
 
@@ -1128,6 +1158,7 @@ Jmp1:
             End If
             JK_Modprogress.JK_CloseProgressbar()
         End With
+        If ogbConVet.State = ConnectionState.Open Then ogbConVet.Close()
         cn.Close()
 
         rsPara = Nothing
