@@ -68,12 +68,14 @@ Partial Public Class ReportEssNet
             ' A dialog result of 5 stops the report before any selection is shown.
             If Sk_CallDateDialog(constring, 0) = 5 Then
 
+                mycnadoe.Close()
                 Exit Function
             End If
         Else
 
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    mycnadoe.Close()
                     Exit Function
                 End If
             End If
@@ -101,10 +103,12 @@ Partial Public Class ReportEssNet
         Sk_LoadCusparty(fststr, 1, snmsg1, wcol1, scol1, 1, mycnadoe, 0, "", "", scol2, 1, Nothing, Nothing, scol1, 1, mycnadoe, fststr2, 1, snmsg2, wcol2, snmsg3, 1, mycnadoe, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select E-Invoice Type Party Wise Report", "", "", False)
         ' A ticked cbCheckReject means the selection dialog was cancelled.
         If sk_FrmCusparty.cbCheckReject.Checked = True Then
+            mycnadoe.Close()
             Exit Function
         End If
         ' A grid left with only its header row means nothing was chosen, so no report runs.
         If sk_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            mycnadoe.Close()
             Exit Function
         End If
         Dim StDate2 As Boolean = False
