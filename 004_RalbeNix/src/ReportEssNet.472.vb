@@ -87,6 +87,7 @@ Partial Public Class ReportEssNet
                 End If
                 If ct = 0 Then
                     ReturnTaxCalAmt = ctcmmSub
+                    Exit Function
                 End If
             End If
             ctcmmSub = 0
