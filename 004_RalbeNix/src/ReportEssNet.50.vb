@@ -75,6 +75,7 @@ Partial Public Class ReportEssNet
             ' When the universal report date is not used, the date dialog is always shown. A
             ' result of 5 abandons the run.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                cnnto.Close()
                 Exit Function
             End If
         Else
@@ -82,6 +83,7 @@ Partial Public Class ReportEssNet
             ' missing.
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or (Not IsDate(cdt2) Or cdt2 = "12:00:00 AM") Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    cnnto.Close()
                     Exit Function
                 End If
             End If
@@ -89,8 +91,8 @@ Partial Public Class ReportEssNet
 
         ' The # literals in the queries are read month first, so the dates are formatted month
         ' first whatever the machine's locale.
-        CDate1 = Format(cdt1, "MM/dd/yyyy")
-        CDate2 = Format(cdt2, "MM/dd/yyyy")
+        CDate1 = Format(cdt1, "MM\/dd\/yyyy")
+        CDate2 = Format(cdt2, "MM\/dd\/yyyy")
         cddt1 = cdt1
         cddt2 = cdt2
 
@@ -159,7 +161,8 @@ Partial Public Class ReportEssNet
         End If
         ' A checked reject box ends the run with nothing recorded and Nothing returned.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
-
+            rs1.Close()
+            cnnto.Close()
         Else
 
             pno = 0
@@ -189,7 +192,11 @@ Partial Public Class ReportEssNet
                 End If
             End If
 
-            If SK_FrmCusparty.MSHFlexGrid4.get_TextMatrix(3, 1) = 1 Then
+            If rs1.RecordCount > 0 Then
+                If SK_FrmCusparty.MSHFlexGrid4.get_TextMatrix(3, 1) = 1 Then
+                    reject = 1
+                End If
+            ElseIf SK_FrmCusparty.MSHFlexGrid3.get_TextMatrix(3, 1) = 1 Then
                 reject = 1
             End If
             '=========================================== Party Name =========================================
@@ -198,6 +205,7 @@ Partial Public Class ReportEssNet
             ' A grid holding only its header row has nothing to choose from, so the run is
             ' abandoned.
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                cnnto.Close()
                 Exit Function
 
             Else
@@ -236,6 +244,7 @@ Partial Public Class ReportEssNet
             '======================================== Product No  =================================================
             EntryForNavVat = 0
             If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+                cnnto.Close()
                 Exit Function
 
             Else
@@ -291,6 +300,7 @@ Partial Public Class ReportEssNet
             If rs1.RecordCount > 0 Then
 
                 If SK_FrmCusparty.MSHFlexGrid3.Rows = 1 Then
+                    cnnto.Close()
                     Exit Function
 
                 Else
@@ -330,7 +340,7 @@ Partial Public Class ReportEssNet
             End If
             '================================================ ALL Select or Not  condition ======================================================
             If temparr1 = "" Or temparr = "" Then
-
+                cnnto.Close()
                 Exit Function
             Else
 
