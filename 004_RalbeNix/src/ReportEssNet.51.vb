@@ -152,7 +152,11 @@ Partial Public Class ReportEssNet
                     If Val(recd2) = 1 Then
                         EntryProcess = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", cvlegend)
                     Else
-                        If SK_ModGlobal.pmsProcessStatus(EntryProcess, cvlegend) = True Then Exit Function
+                        If SK_ModGlobal.pmsProcessStatus(EntryProcess, cvlegend) = True Then
+                            If RsOrder.State = ADODB.ObjectStateEnum.adStateOpen Then RsOrder.Close()
+                            conn.Close()
+                            Exit Function
+                        End If
                     End If
                 End If
                 cvpcode = RsOrder.Fields("pcode").Value
@@ -213,7 +217,7 @@ Partial Public Class ReportEssNet
                         RS231 = Nothing
                         RS231 = New ADODB.Recordset
                         RS231.Open(RS23, conn, ADODB.CursorTypeEnum.adOpenStatic)
-                        RS23 = "select product.pname,product.pack1,product.pack2, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2 from (saledetail left join product on product.pno1=saledetail.pno1)left join sale on sale.invno=saledetail.invno where sale.invdate between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") and sale.pcode in (" & cvpcode & ") group by product.pname,product.pack1,product.pack2 order by product.pname"
+                        RS23 = "select product.pname,product.pack1,product.pack2, sum(ReleaseQty) as pp1,sum(ReleaseQty*rate) as pp2 from (orderindetail left join product on product.pno1=OrderIndetail.pno1)left join OrderIn on OrderIn.sno=OrderIndetail.sno where OrderIn.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") and orderin.pcode in (" & cvpcode & ") group by product.pname,product.pack1,product.pack2 order by product.pname"
                         RS6 = Nothing
                         RS6 = New ADODB.Recordset
                         RS6.Open(RS23, conn, ADODB.CursorTypeEnum.adOpenStatic)
@@ -337,6 +341,9 @@ Partial Public Class ReportEssNet
                         If RS6.State = ADODB.ObjectStateEnum.adStateOpen Then RS6.Close()
                         RS6 = Nothing
                     End If
+                End If
+                If Not IsNothing(RS231) Then
+                    If RS231.State = ADODB.ObjectStateEnum.adStateOpen Then RS231.Close()
                 End If
                 RsOrder.MoveNext()
                 If cbatch > 1 Then
