@@ -178,7 +178,7 @@ Partial Public Class ReportEssNet
             & " where OrderIn.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ")" _
             & " and orderindetail.batchno in (" & P_TBAT & ")" _
             & " group by product.pname,product.pack1,product.pack2,orderindetail.batchno,product.pno1 " _
-            & " order by product.pname"
+            & " order by product.pname,product.pack1,product.pack2,orderindetail.batchno"
             rs1 = Nothing
             rs1 = New ADODB.Recordset
             rs1.Open(mstr, mcn, 3, -1)
@@ -188,7 +188,7 @@ Partial Public Class ReportEssNet
             & " where OrderIn.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ")" _
             & " and orderindetail.batchno in (" & P_TBAT & ")" _
             & " group by product.pname,product.pack1,product.pack2,orderindetail.batchno,product.pno1 " _
-            & " order by product.pname"
+            & " order by product.pname,product.pack1,product.pack2,orderindetail.batchno"
             rs3 = Nothing
             rs3 = New ADODB.Recordset
             rs3.Open(mstr1, mcn, 3, -1)
@@ -199,7 +199,7 @@ Partial Public Class ReportEssNet
             & " where OrderIn.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ")" _
             & " and orderindetail.batchno in (" & P_TBAT & ")" _
             & " group by product.pname,product.pack1,product.pack2,orderindetail.batchno" _
-            & " order by product.pname"
+            & " order by product.pname,product.pack1,product.pack2,orderindetail.batchno"
             rs2 = Nothing
             rs2 = New ADODB.Recordset
             rs2.Open(mstr, mcn, 3, -1)
@@ -256,6 +256,7 @@ Partial Public Class ReportEssNet
                         fysdt = pmsSetProcess("Please Wait !!! Preparing Report.....", msgstr)
                     Else
                         If pmsProcessStatus(fysdt, msgstr) Then
+                            CloseStockStatusAll(mcn, rs1, rs2, rs3)
                             Exit Function
                         End If
                     End If
