@@ -64,10 +64,11 @@ Partial Public Class ReportEssNet
             rsY.Close()
             retdailyrun = Sk_CallDateDialog(constring, 0)
             ' A return of 5 from the date dialog ends the report without building anything.
-            If retdailyrun = 5 Then Exit Function
+            If retdailyrun = 5 Then cn.Close() : Exit Function
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    cn.Close()
                     Exit Function
                 End If
             End If
@@ -75,8 +76,8 @@ Partial Public Class ReportEssNet
 
         ' These go between # marks in the SQL, where date literals are read month first. The 5th
         ' of March becomes 03/05, never 05/03.
-        cn1 = Format(cdt1, "MM/dd/yyyy")
-        cn2 = Format(cdt2, "MM/dd/yyyy")
+        cn1 = Format(cdt1, "MM'/'dd'/'yyyy")
+        cn2 = Format(cdt2, "MM'/'dd'/'yyyy")
 
         cddt1 = cdt1
         cddt2 = cdt2
@@ -106,9 +107,10 @@ Partial Public Class ReportEssNet
 
         Sk_LoadCusparty(cadd, 0, cdtstr, cdtstr1, cn5, 1, cn, 0, "", "", cn3, 0, acn2, acn1, cn4, 1, cn, "|SL|Order Date,Order Validity Date", 1, "", "3000", "1", 2, cn, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, cadd1, "", "", False)
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            cn.Close()
             Exit Function
         Else
-            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then cn.Close() : Exit Function
             ' Group names are quoted for the IN list, with embedded quotes doubled, so Tom's
             ' becomes 'Tom''s'.
             For i = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
@@ -169,6 +171,9 @@ Partial Public Class ReportEssNet
                 cadd = "select product.pname,product.pno1  from (((orderindetail left join orderin on orderindetail.sno=orderin.sno )left join product on orderindetail.pno1=product.pno1) left join party on orderin.pcode=party.pcode) left join party as p1 on product.company=p1.pcode where groupname in (" & cn6dtl & ")" & " and company in (" & acn3 & ")  and orderin.date between #" & cn1 & "# and #" & cn2 & "#"
             ElseIf compid = 2 Then
                 cadd = "select product.pname,product.pno1  from (((orderindetail left join orderin on orderindetail.sno=orderin.sno )left join product on orderindetail.pno1=product.pno1) left join party on orderin.pcode=party.pcode) left join party as p1 on product.company=p1.pcode where groupname in (" & cn6dtl & ")" & " and company in (" & acn3 & ")  and orderin.Validdate between #" & cn1 & "# and #" & cn2 & "#"
+            Else
+                cn.Close()
+                Exit Function
             End If
 
             cdtstr1 = "4000,1000"
@@ -178,7 +183,7 @@ Partial Public Class ReportEssNet
             cadd1 = " Select Product / With Batch Wise Report"
 
             Sk_LoadCusparty(cadd, 0, cdtstr, cdtstr1, cn5, 1, cn, 1, "", "With Batch", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, cadd1, "", "", False)
-            If SK_FrmCusparty.cbCheckReject.Checked = True Then Exit Function
+            If SK_FrmCusparty.cbCheckReject.Checked = True Then cn.Close() : Exit Function
 
             iBatch = 0
             ' Batch-wise is used only when the "With Batch" box is ticked and SALEORDERBATCH is 1.
@@ -190,7 +195,7 @@ Partial Public Class ReportEssNet
             End If
 
             ' A single row is only the header, so there is nothing to report.
-            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then cn.Close() : Exit Function
             iCheck = 0
             For i = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
                 If SK_FrmCusparty.MSHFlexGrid1.TextMatrix(i, 1) = 1 Then
@@ -218,6 +223,7 @@ Partial Public Class ReportEssNet
             ' history stack.
             If xstr = "" Then
                 MsgBox("No Record !!!!! ")
+                cn.Close()
                 Exit Function
             End If
         End If
