@@ -118,37 +118,41 @@ Partial Public Class ReportEssNet
             Do While Not myRsD1.EOF
                 If wtbat = 0 Then
                     If pmsUseFastMode = False Then
-                        If JK_Modprogress.JK_ReSetProgressbar("Please Wait !!! Preparing Report..... ", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+                        If JK_Modprogress.JK_ReSetProgressbar("Please Wait !!! Preparing Report..... ", "Preparing...", 0, 0, "", -1) = True Then
+                            CloseStockStatusAll(myconN, myRs, myRsD, myRsD1)
+                            Exit Sub
+                        End If
                     End If
 
                     If orderOrValidDate = 1 Then
-                        mysql = "SELECT sum(quantity+free) as pp1,sum(quantity*rate) as pp2,Min(date) as orderdate,Max(date) as maxorderdate,orderin.narration as remarks " _
+                        mysql = "SELECT sum(quantity+free) as pp1,sum(quantity*rate) as pp2,Min(date) as orderdate,Max(date) as maxorderdate,Max(orderin.narration) as remarks " _
                         & " FROM OrderIn LEFT JOIN OrderIndetail ON OrderIn.sno = OrderIndetail.sno" _
-                        & " WHERE OrderIn.date between #" & p_Dt1 & "# and #" & p_Dt2 & "# and pno1=" & myRsD1.Fields("pno1").Value & " group by orderin.narration"
+                        & " WHERE OrderIn.date between #" & p_Dt1 & "# and #" & p_Dt2 & "# and pno1=" & myRsD1.Fields("pno1").Value & ""
 
                     ElseIf orderOrValidDate = 2 Then
-                        mysql = "SELECT sum(quantity+free) as pp1,sum(quantity*rate) as pp2,Min(date) as orderdate,Max(date) as maxorderdate,orderin.narration as remarks " _
+                        mysql = "SELECT sum(quantity+free) as pp1,sum(quantity*rate) as pp2,Min(date) as orderdate,Max(date) as maxorderdate,Max(orderin.narration) as remarks " _
                          & " FROM OrderIn LEFT JOIN OrderIndetail ON OrderIn.sno = OrderIndetail.sno" _
-                         & " WHERE OrderIn.Validdate between #" & p_Dt1 & "# and #" & p_Dt2 & "# and pno1=" & myRsD1.Fields("pno1").Value & " group by orderin.narration"
+                         & " WHERE OrderIn.Validdate between #" & p_Dt1 & "# and #" & p_Dt2 & "# and pno1=" & myRsD1.Fields("pno1").Value & ""
 
                     End If
                 Else
                     If orderOrValidDate = 1 Then
-                        mysql = "select  sum(quantity+free) as pp1,sum(quantity*rate) as pp2,Min(date) as orderdate,Max(date) as maxorderdate,orderin.narration as remarks," _
+                        mysql = "select  sum(quantity+free) as pp1,sum(quantity*rate) as pp2,Min(date) as orderdate,Max(date) as maxorderdate,Max(orderin.narration) as remarks," _
                         & "orderindetail.batchno as batch" _
                         & " from (orderindetail left join product on product.pno1=OrderIndetail.pno1)left join OrderIn on OrderIn.sno=OrderIndetail.sno" _
-                        & " where OrderIn.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 =" & myRsD1.Fields("pno1").Value & " and orderindetail.batchno ='" & Replace(myRsD1.Fields("batchno").Value & "", "'", "''") & "' group by  orderindetail.batchno,orderin.narration "
+                        & " where OrderIn.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 =" & myRsD1.Fields("pno1").Value & " and orderindetail.batchno ='" & Replace(myRsD1.Fields("batchno").Value & "", "'", "''") & "' group by  orderindetail.batchno "
 
                     ElseIf orderOrValidDate = 2 Then
-                        mysql = "select  sum(quantity+free) as pp1,sum(quantity*rate) as pp2,Min(date) as orderdate,Max(date) as maxorderdate,orderin.narration as remarks," _
+                        mysql = "select  sum(quantity+free) as pp1,sum(quantity*rate) as pp2,Min(date) as orderdate,Max(date) as maxorderdate,Max(orderin.narration) as remarks," _
                        & "orderindetail.batchno as batch" _
                        & " from (orderindetail left join product on product.pno1=OrderIndetail.pno1)left join OrderIn on OrderIn.sno=OrderIndetail.sno" _
-                       & " where OrderIn.Validdate between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 =" & myRsD1.Fields("pno1").Value & " and orderindetail.batchno ='" & Replace(myRsD1.Fields("batchno").Value & "", "'", "''") & "' group by  orderindetail.batchno,orderin.narration "
+                       & " where OrderIn.Validdate between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 =" & myRsD1.Fields("pno1").Value & " and orderindetail.batchno ='" & Replace(myRsD1.Fields("batchno").Value & "", "'", "''") & "' group by  orderindetail.batchno "
 
                     End If
 
                 End If
 
+                If myRs.State = 1 Then myRs.Close()
                 myRs = Nothing
                 myRs = New ADODB.Recordset
                 myRs.Open(mysql, myconN, ADODB.CursorTypeEnum.adOpenStatic)
@@ -174,6 +178,7 @@ Partial Public Class ReportEssNet
 
                     End If
 
+                    If myRsD.State = 1 Then myRsD.Close()
                     myRsD = Nothing
                     myRsD = New ADODB.Recordset
                     myRsD.Open(mysql, myconN, ADODB.CursorTypeEnum.adOpenStatic)
@@ -285,6 +290,7 @@ ll1:            ''''''''''''''''''''''''MoveNext''''''''''''''''''
         rCnt = rCnt + 2
         myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 2
 
+        myform.MSHFlexGrid1.row = rCnt
         myform.MSHFlexGrid1.col = 0
         myform.MSHFlexGrid1.cellbackcolor = Color.Yellow
         If orderOrValidDate = 1 Then
