@@ -57,11 +57,11 @@ Partial Public Class ReportEssNet
             rsrep.Close()
             Dim DateRet As Integer = Sk_CallDateDialog(constring, 0)
             ' A dialog result of 5 ends the function without a report, and Nothing is returned.
-            If DateRet = 5 Then Exit Function
+            If DateRet = 5 Then xcn.Close() : Exit Function
         Else
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
                 Dim DateRet As Integer = Sk_CallDateDialog(constring, 0)
-                If DateRet = 5 Then Exit Function
+                If DateRet = 5 Then xcn.Close() : Exit Function
             End If
         End If
         ' Month-first text is needed for the # date literals in the query. For example, 5 Feb 2024
@@ -79,7 +79,7 @@ Partial Public Class ReportEssNet
         LBLCAPTION = "Select Party / With Order Detail"
         Sk_LoadCusparty(sup2, 0, headers, colwidth, headers1, 1, xcn, 1, "", "SHOW WITH ORDER DETAIL", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, LBLCAPTION, "", "", False)
 
-        If SK_FrmCusparty.cbCheckReject.Checked = True Then Exit Function
+        If SK_FrmCusparty.cbCheckReject.Checked = True Then xcn.Close() : Exit Function
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
             Dim xmsg As String = "User has aborted report preparation!"
             MsgBox(xmsg, vbInformation, "Report Cancel")
@@ -93,6 +93,7 @@ Partial Public Class ReportEssNet
         allselect = 0
         '---------when all party is selected
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            xcn.Close()
             Exit Function
         End If
         ' Ticked rows hold 1 in column 1, and their codes come from column 3. Ticking codes A1 and
@@ -127,6 +128,7 @@ Partial Public Class ReportEssNet
         SK_FrmCusparty.Close()
         If bbnamestack = "" Then
             MsgBox("No Record !!!")
+            xcn.Close()
             Exit Function
         End If
 
