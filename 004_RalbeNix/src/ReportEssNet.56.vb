@@ -179,6 +179,8 @@ Partial Public Class ReportEssNet
 				' written.
 				If pmsProcessStatus(pcode, "") Then
 					If (pmsUseFastMode) Then myform.MSHFlexGrid1.Redraw = True
+					If NewRs.State = 1 Then NewRs.Close()
+					mydb.Close()
 					Exit Function
 				End If
 			End If
