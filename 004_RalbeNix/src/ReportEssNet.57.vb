@@ -122,6 +122,7 @@ Partial Public Class ReportEssNet
                                 If pmsUseFastMode = True Then
                                     myform.MSHFlexGrid1.Redraw = True
                                 End If
+                                CloseStockStatusAll(CN, rssIG, rsspendig)
                                 Exit Function
                             End If
                         End If
@@ -170,6 +171,7 @@ Partial Public Class ReportEssNet
                          " WHERE OrderIn.date BETWEEN #" & p_Dt1 & "# AND #" & p_Dt2 & "#" & _
                          " AND party.pcode in (" & rssIG.Fields("pcode").Value & ") " & _
                                  "GROUP BY OrderIn.sno, OrderIn.date, party.pname, party.city,district.districtname " & _
+                                 "HAVING Sum(OrderIndetail.quantity+OrderIndetail.free) - IIf(IsNull(Sum(OrderIndetail.ReleaseQty)),0,Sum(OrderIndetail.ReleaseQty)) > 0 " & _
                                  "ORDER BY party.pname, OrderIn.date, OrderIn.sno"
 
                     rssIGOrdinDetail = Nothing
