@@ -61,6 +61,7 @@ Partial Public Class ReportEssNet
             retval = Sk_CallDateDialog(constring, 0)
             ' A dialog result of 5 ends with no report.
             If retval = 5 Then
+                cn.Close()
                 Exit Function
             End If
         Else
@@ -69,6 +70,7 @@ Partial Public Class ReportEssNet
                 Dim retval As Integer
                 retval = Sk_CallDateDialog(constring, 0)
                 If retval = 5 Then
+                    cn.Close()
                     Exit Function
                 End If
             End If
@@ -117,11 +119,12 @@ Partial Public Class ReportEssNet
 
         ' A rejected dialog ends with no report.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
-
+            cn.Close()
         Else
 
             ' One row is only the header, so there is nothing to choose.
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                cn.Close()
                 Exit Function
             Else
 
