@@ -66,6 +66,7 @@ Partial Public Class ReportEssNet
         End If
         If p_tprod = "" Then
             MsgBox("No Record !!!")
+            objCon.Close()
             Exit Sub
         End If
         myform.MSHFlexGrid1.Cols = 24
@@ -230,6 +231,7 @@ Partial Public Class ReportEssNet
                 If Val(totalRec) = 1 Then
                     ProcessID = pmsSetProcess("Please Wait !!! Preparing Report.....", oldDt)
                 ElseIf pmsProcessStatus(ProcessID, "") = True Then
+                    CloseStockStatusAll(objCon, rsdbf1, rsdbf2)
                     Exit Sub
                 End If
             End If
@@ -387,6 +389,7 @@ Partial Public Class ReportEssNet
                 Else
                     sqlDbf = "select sum(quantity) as qty1 from stock where pno1=" & rsdbf1.Fields("pno1").Value
                 End If
+                If rsdbf2.State = 1 Then rsdbf2.Close()
                 rsdbf2 = Nothing
                 rsdbf2 = New ADODB.Recordset
                 rsdbf2.Open(sqlDbf, objCon, 3, -1)
