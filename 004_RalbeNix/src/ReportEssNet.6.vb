@@ -74,6 +74,7 @@ Partial Public Class ReportEssNet
         If da4 >= cdtt Then
             tot = openb
             ReturnBalance = tot
+            cn.Close()
             Exit Function
         End If
         ' Account types 1 and 2 total their own documents by pcode. Sales, posted transfers out
@@ -184,9 +185,9 @@ Partial Public Class ReportEssNet
                 ' The sign of the summed adjustment is dropped; for example, -40 and 40 both give
                 ' 40.
                 If rs7.Fields("puractot").Value > 0 Then
-                    de2 = Format(rs7.Fields("puractot").Value, "#########0.00")
+                    de2 = de2 + Format(rs7.Fields("puractot").Value, "#########0.00")
                 Else
-                    de2 = Format(rs7.Fields("puractot").Value * -1, "#########0.00")
+                    de2 = de2 + Format(rs7.Fields("puractot").Value * -1, "#########0.00")
                 End If
             End If
         ElseIf acc = 7 Then
