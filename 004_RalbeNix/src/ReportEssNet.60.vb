@@ -53,6 +53,7 @@ Partial Public Class ReportEssNet
 
             ' A dialog result of 5 ends the function without running a report.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                newconn.Close()
                 Exit Function
 
             End If
@@ -61,6 +62,7 @@ Partial Public Class ReportEssNet
             ' With the universal report date, the dialog appears only when a date is unset.
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    newconn.Close()
                     Exit Function
 
                 End If
@@ -107,6 +109,7 @@ Partial Public Class ReportEssNet
         End If
         ' A single row means the grid has no option rows, so the report is not run.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            newconn.Close()
             Exit Function
         Else
             ' Order type is 0 when nothing is ticked, 1 for row 1 and 2 for row 2. If both rows
@@ -198,11 +201,11 @@ Partial Public Class ReportEssNet
         retval11.Clear()
         retval11.Add("1", DispStack)
         retval11.Add("2", DispRecord)
+        newconn.Close()
         Return retval11
 
-        newconn.Close()
-
 LLene:
+        newconn.Close()
 
     End Function
 End Class
