@@ -28,14 +28,15 @@ Partial Public Class ReportEssNet
         cn = New ADODB.Connection
         cn.Open(constring)
         If p_tp = 1 Then
-            SQL = "SELECT product.pno1 as pno1,sale.lrdate as lrdate,sale.lrno as lrno,OrderIn.narration as remarks,party.pname as partynm, OrderIn.sno,NetAmount,discount,tax, OrderIn.date, product.pname, OrderIndetail.batchno, OrderIndetail.quantity, OrderIndetail.ReleaseQty, OrderIndetail.amount, OrderIndetail.rate FROM (((OrderIn LEFT JOIN OrderIndetail ON OrderIn.sno = OrderIndetail.sno) LEFT JOIN product ON OrderIndetail.pno1 = product.pno1) LEFT JOIN Party on OrderIn.pcode=party.pcode)left join sale on orderIn.sno=iif(isnull(sale.orderno),0,val(sale.orderno)) WHERE PARTY.PCODE IN (" & PCC & ") AND PRODUCT.PNO1 IN (" & p_tprod & ")  AND OrderIn.date BETWEEN #" & p_Dt1 & "# AND #" & p_Dt2 & "# and quantity>ReleaseQty ORDER BY party.pname,OrderIn.sno,product.pname"
+            SQL = "SELECT product.pno1 as pno1,sl.lrdt as lrdate,sl.lrnum as lrno,OrderIn.narration as remarks,party.pname as partynm, OrderIn.sno,NetAmount,discount,tax, OrderIn.date, product.pname, OrderIndetail.batchno, OrderIndetail.quantity, OrderIndetail.ReleaseQty, OrderIndetail.amount, OrderIndetail.rate FROM (((OrderIn LEFT JOIN OrderIndetail ON OrderIn.sno = OrderIndetail.sno) LEFT JOIN product ON OrderIndetail.pno1 = product.pno1) LEFT JOIN Party on OrderIn.pcode=party.pcode)left join (select iif(isnull(orderno),0,val(orderno)) as ordno, max(lrdate) as lrdt, max(lrno) as lrnum from sale group by iif(isnull(orderno),0,val(orderno))) as sl on orderIn.sno=sl.ordno WHERE PARTY.PCODE IN (" & PCC & ") AND PRODUCT.PNO1 IN (" & p_tprod & ")  AND OrderIn.date BETWEEN #" & p_Dt1 & "# AND #" & p_Dt2 & "# and quantity>ReleaseQty ORDER BY party.pname,OrderIn.sno,product.pname"
         Else
-            SQL = "SELECT product.pno1 as pno1,sale.lrdate as lrdate,sale.lrno as lrno,OrderIn.narration as remarks,party.pname as partynm, OrderIn.sno,NetAmount,discount,tax, OrderIn.date, product.pname, OrderIndetail.batchno, OrderIndetail.quantity, OrderIndetail.ReleaseQty, OrderIndetail.amount, OrderIndetail.rate FROM (((OrderIn LEFT JOIN OrderIndetail ON OrderIn.sno = OrderIndetail.sno) LEFT JOIN product ON OrderIndetail.pno1 = product.pno1) LEFT JOIN Party on OrderIn.pcode=party.pcode)left join sale on orderIn.sno=iif(isnull(sale.orderno),0,val(sale.orderno))  WHERE PARTY.PCODE IN (" & PCC & ") AND PRODUCT.PNO1 IN (" & p_tprod & ")  AND OrderIn.date BETWEEN #" & p_Dt1 & "# AND #" & p_Dt2 & "# ORDER BY party.pname,OrderIn.sno,product.pname"
+            SQL = "SELECT product.pno1 as pno1,sl.lrdt as lrdate,sl.lrnum as lrno,OrderIn.narration as remarks,party.pname as partynm, OrderIn.sno,NetAmount,discount,tax, OrderIn.date, product.pname, OrderIndetail.batchno, OrderIndetail.quantity, OrderIndetail.ReleaseQty, OrderIndetail.amount, OrderIndetail.rate FROM (((OrderIn LEFT JOIN OrderIndetail ON OrderIn.sno = OrderIndetail.sno) LEFT JOIN product ON OrderIndetail.pno1 = product.pno1) LEFT JOIN Party on OrderIn.pcode=party.pcode)left join (select iif(isnull(orderno),0,val(orderno)) as ordno, max(lrdate) as lrdt, max(lrno) as lrnum from sale group by iif(isnull(orderno),0,val(orderno))) as sl on orderIn.sno=sl.ordno  WHERE PARTY.PCODE IN (" & PCC & ") AND PRODUCT.PNO1 IN (" & p_tprod & ")  AND OrderIn.date BETWEEN #" & p_Dt1 & "# AND #" & p_Dt2 & "# ORDER BY party.pname,OrderIn.sno,product.pname"
 
         End If
 
         If p_tprod = "" Then
             MsgBox("No Record !!!", MsgBoxStyle.OkOnly)
+            cn.Close()
             Exit Sub
         End If
 
@@ -160,6 +161,8 @@ Partial Public Class ReportEssNet
                 clr = pmsSetProcess("Please Wait !!! Preparing Report.....", msg)
             Else
                 If pmsProcessStatus(clr, "") = True Then
+                    oleview.Close()
+                    cn.Close()
                     Exit Sub
                 End If
             End If
@@ -317,6 +320,11 @@ Partial Public Class ReportEssNet
                 SQL = "select sum(quantity) as qty1 from stock where pno1=" & oleview.Fields("pno1").Value & "  and batchno= '" & Replace(oleview.Fields("batchno").Value.ToString, "'", "''") & "'"
             Else
                 SQL = "select sum(quantity) as qty1 from stock where pno1=" & oleview.Fields("pno1").Value
+            End If
+            If Not IsNothing(oleview1) Then
+                If oleview1.State = ADODB.ObjectStateEnum.adStateOpen Then
+                    oleview1.Close()
+                End If
             End If
             oleview1 = Nothing
             oleview1 = New ADODB.Recordset
