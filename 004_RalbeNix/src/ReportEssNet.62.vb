@@ -63,12 +63,14 @@ Partial Public Class ReportEssNet
             rsCompany.Close()
             ' A dialog result of 5 ends the function before anything is recorded or run.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                cn.Close()
                 Exit Function
             End If
         Else
 
             If Not IsDate(cdt1) Or cdt1 = CDate("12:00:00 AM") Or (Not IsDate(cdt2) Or cdt2 = CDate("12:00:00 AM")) Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    cn.Close()
                     Exit Function
                 End If
             End If
@@ -88,6 +90,7 @@ Partial Public Class ReportEssNet
         ' A rejected selection form, or a grid holding only its header row, ends the function
         ' without a report.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            cn.Close()
             Exit Function
         End If
 
@@ -95,6 +98,7 @@ Partial Public Class ReportEssNet
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
 
 
+            cn.Close()
             Exit Function
 
         End If
@@ -103,6 +107,8 @@ Partial Public Class ReportEssNet
 
         If SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(2, 1) = 1 Then
             retval11 = MR_BillCopyHqtrSalesmanProductWise(myform, constring, dt1, dt2, LoginOperator)
+            cn.Close()
+            Return retval11
         End If
 
 
@@ -130,11 +136,13 @@ Partial Public Class ReportEssNet
         reptit = "Select Invoice Type / Party / Product / Group Wise Report"
         Sk_LoadCusparty("|SL|Pending,All", 1, "", "3000", "1", 2, cn, 0, "", "", chklst, 0, qrystr, lcond1, Lcond, 1, cn, chklstprd, 0, Concond, Stkconcond, stmconcond, 1, cn, Grdpcond, 0, PartyName, partycond, Prodcond, 1, cn, "", 0, 0, 0, 0, 0, 0, 0, False, reptit, "", "", False)
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            cn.Close()
             Exit Function
         End If
 
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
 
+            cn.Close()
             Exit Function
         End If
 
