@@ -48,9 +48,11 @@ Partial Public Class ReportEssNet
         ' If the dialog is rejected, or the first grid has only its header row, the function
         ' returns Nothing and pushes nothing onto DispStack.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            Cn.Close()
             Exit Function
         Else
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                Cn.Close()
                 Exit Function
             Else
             End If
