@@ -75,11 +75,11 @@ Partial Public Class ReportEssNet
 
             Dim RetStatus As Long = Sk_CallDateDialog(constring, 0)
             ' A status of 5 abandons the report and returns Nothing.
-            If RetStatus = 5 Then Exit Function
+            If RetStatus = 5 Then GoTo sjmp
         Else
             If VB.IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or VB.IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 Dim RetStatus As Long = Sk_CallDateDialog(constring, 0)
-                If RetStatus = 5 Then Exit Function
+                If RetStatus = 5 Then GoTo sjmp
             End If
         End If
         'cDt1, cDt2 sre of type Date 
@@ -130,7 +130,7 @@ Partial Public Class ReportEssNet
         If SK_FrmCusparty.cbCheckReject.Checked = True Then GoTo sjmp
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
 
-            Exit Function
+            GoTo sjmp
         End If
         Dim cntr3 As Integer
         cntr3 = 0
@@ -171,7 +171,7 @@ Partial Public Class ReportEssNet
         ' This second check repeats the first one on the party grid.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
 
-            Exit Function
+            GoTo sjmp
         End If
         ' Products follow the same rule as parties: ticked codes from column 3, or all rows when
         ' none are ticked.
@@ -226,7 +226,7 @@ Partial Public Class ReportEssNet
         If PartyPno = "" Then
             ' An empty product list means the product grid had no rows. Nothing is recorded or
             ' reported.
-            Exit Function
+            GoTo sjmp
         End If
 
         ' DispStack is passed ByVal, so the caller sees the new depth only through retval11 key
@@ -254,6 +254,7 @@ Partial Public Class ReportEssNet
         concompany.Close()
         Return retval11
 sjmp:
+        concompany.Close()
     End Function
 
 End Class
