@@ -95,7 +95,9 @@ Partial Public Class ReportEssNet
         ' Issue date: sale date or transfer out date.
         orsFinal = Nothing
         orsFinal = New ADODB.Recordset
+        Err.Clear()
         orsFinal.Open(strSql, Mycn, 3, ADODB.LockTypeEnum.adLockUnspecified)
+        If Err.Number <> 0 Then GoTo EndReport
         sstype = "" : sstt = "" : strBuyerT = "" : strBuyerS = "" : prnee = "" : strSno = "" : pname = "" : pnameS = ""
 
         ncnt = 0 : lncnt = 0
@@ -116,7 +118,7 @@ Partial Public Class ReportEssNet
             Partyy = orsFinal.Fields("pno1").Value
             pcode = orsFinal.Fields("pcode").Value
 
-            If JK_Modprogress.JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then Exit Sub
+            If JK_Modprogress.JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then GoTo EndReport
 
             strSql = ("select sale.invno,sale.invdate,product.pname,sale.type,sum(saledetail.quantity) as quantity,party.pname as pparty from ((sale left join saledetail on sale.invno=saledetail.invno) left join product on saledetail.pno1=product.pno1)left join party on sale.pcode=party.pcode where sale.orderno = '" & LTrim(RTrim(Str(orsFinal.Fields("sno").Value))) & "' and product.pno1 in (" & orsFinal.Fields("pno1").Value & ") and party.pcode in (" & pcode & ") group by sale.invno,sale.invdate,product.pname,party.pname,sale.type  " & _
                " union select transferout.invno,transferout.invdate,product.pname,transferout.type,sum(transferoutdetail.quantity) as quantity,party.pname as pparty from ((transferout left join transferoutdetail on transferout.invno=transferoutdetail.invno) left join product on transferoutdetail.pno1=product.pno1)left join party on transferout.pcode=party.pcode where transferout.orderno = '" & LTrim(RTrim(Str(orsFinal.Fields("sno").Value))) & "' and product.pno1 in (" & orsFinal.Fields("pno1").Value & ") and party.pcode in (" & pcode & ") group by transferout.invno,transferout.invdate,product.pname,party.pname,transferout.type order by pname,invno,type")
@@ -124,12 +126,14 @@ Partial Public Class ReportEssNet
             orsStmt = Nothing
             orsStmt = New ADODB.Recordset
 
+            Err.Clear()
             orsStmt.Open(strSql, Mycn, 3, ADODB.LockTypeEnum.adLockUnspecified)
+            If Err.Number <> 0 Then GoTo EndReport
             If Not orsStmt.EOF Then
                 pmflag = True
             End If
 
-            If Not orsStmt.EOF Then
+            If Not orsFinal.EOF Then
                 strBuyerT = orsFinal.Fields("partyy").Value
                 If UCase(strBuyerT) <> UCase(strBuyerS) Then
 
@@ -203,14 +207,14 @@ Partial Public Class ReportEssNet
                 End If
                 strBuyerS = orsFinal.Fields("partyy").Value
             End If
-            If JK_Modprogress.JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then Exit Sub
+            If JK_Modprogress.JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then GoTo EndReport
             sstype = ""
             sstt = ""
             Pcheck = False
 
             If Not orsStmt.EOF Then
                 Do While Not orsStmt.EOF
-                    If JK_Modprogress.JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then Exit Sub
+                    If JK_Modprogress.JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then GoTo EndReport
                     jcol = 0
                     sstype = orsFinal.Fields("pname").Value
                     If UCase(sstype) <> UCase(sstt) Then
@@ -244,7 +248,7 @@ Partial Public Class ReportEssNet
 
                     End If
                     sstt = orsFinal.Fields("pname").Value
-                    If JK_Modprogress.JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then Exit Sub
+                    If JK_Modprogress.JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then GoTo EndReport
                     If Pcheck = False Then
                         qty4 = qty4 + 1
                         jcol = 0
@@ -278,7 +282,7 @@ Partial Public Class ReportEssNet
                             jcol = jcol + 1
                             If NeVal = 1 Then
                                 ordqty = ordqty + orsStmt.Fields("quantity").Value
-                            ElseIf Val(orsFinal.Fields("quantity").Value) > Val(orsStmt.Fields("quantity").Value) Then
+                            ElseIf Val(orsFinal.Fields("quantity").Value) >= Val(orsStmt.Fields("quantity").Value) Then
                                 ordqty = ordqty + orsStmt.Fields("quantity").Value
                             ElseIf Val(orsStmt.Fields("quantity").Value) > Val(orsFinal.Fields("quantity").Value) Then
                                 ordqty = ordqty + orsFinal.Fields("quantity").Value
@@ -290,7 +294,7 @@ Partial Public Class ReportEssNet
                             jcol = jcol + 1
                             If NeVal = 1 Then
                                 ordqty = ordqty + orsStmt.Fields("quantity").Value
-                            ElseIf Val(orsFinal.Fields("quantity").Value) > Val(orsStmt.Fields("quantity").Value) Then
+                            ElseIf Val(orsFinal.Fields("quantity").Value) >= Val(orsStmt.Fields("quantity").Value) Then
                                 ordqty = ordqty + orsStmt.Fields("quantity").Value
                             ElseIf Val(orsStmt.Fields("quantity").Value) > Val(orsFinal.Fields("quantity").Value) Then
                                 ordqty = ordqty + orsFinal.Fields("quantity").Value
@@ -303,7 +307,7 @@ Partial Public Class ReportEssNet
                             jcol = jcol + 1
                             If NeVal = 1 Then
                                 ordqty = ordqty + orsStmt.Fields("quantity").Value
-                            ElseIf Val(orsFinal.Fields("quantity").Value) > Val(orsStmt.Fields("quantity").Value) Then
+                            ElseIf Val(orsFinal.Fields("quantity").Value) >= Val(orsStmt.Fields("quantity").Value) Then
                                 ordqty = ordqty + orsStmt.Fields("quantity").Value
                             ElseIf Val(orsStmt.Fields("quantity").Value) > Val(orsFinal.Fields("quantity").Value) Then
                                 ordqty = ordqty + orsFinal.Fields("quantity").Value
@@ -317,7 +321,7 @@ Partial Public Class ReportEssNet
                             jcol = jcol + 1
                             If NeVal = 1 Then
                                 ordqty = ordqty + orsStmt.Fields("quantity").Value
-                            ElseIf Val(orsFinal.Fields("quantity").Value) > Val(orsStmt.Fields("quantity").Value) Then
+                            ElseIf Val(orsFinal.Fields("quantity").Value) >= Val(orsStmt.Fields("quantity").Value) Then
                                 ordqty = ordqty + orsStmt.Fields("quantity").Value
                             ElseIf Val(orsStmt.Fields("quantity").Value) > Val(orsFinal.Fields("quantity").Value) Then
                                 ordqty = ordqty + orsFinal.Fields("quantity").Value
@@ -383,7 +387,7 @@ Partial Public Class ReportEssNet
 
             End If
 
-            If JK_Modprogress.JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then Exit Sub
+            If JK_Modprogress.JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then GoTo EndReport
 
             If pmflag = True Then
                 pend += Val(myform.MSHFlexGrid1.get_TextMatrix(irow - 1, 5).ToString)
@@ -405,7 +409,7 @@ Partial Public Class ReportEssNet
             orsFinal.MoveNext()
         Loop
 
-        If JK_Modprogress.JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then Exit Sub
+        If JK_Modprogress.JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then GoTo EndReport
 
         If qty4 > 1 Then
             If snnn <= irow - 2 Then
@@ -483,6 +487,11 @@ Partial Public Class ReportEssNet
         orsStmt = Nothing
 
         GC.Collect()
+        Exit Sub
+
+EndReport:
+        JK_Modprogress.JK_CloseProgressbar()
+        CloseStockStatusAll(Mycn, orsFinal, orsStmt)
 
     End Sub
 
