@@ -58,6 +58,7 @@ Partial Public Class ReportEssNet
             ab = Sk_CallDateDialog(constring, 0)
             ' A dialog result of 5 ends the report with no output and no history entry.
             If ab = 5 Then
+                db.Close()
                 Exit Function
             End If
         Else
@@ -65,6 +66,7 @@ Partial Public Class ReportEssNet
                 Dim ab As Integer
                 ab = Sk_CallDateDialog(constring, 0)
                 If ab = 5 Then
+                    db.Close()
                     Exit Function
                 End If
             End If
@@ -163,6 +165,7 @@ Partial Public Class ReportEssNet
         End If
         ' One row means only the header, so there are no parties to choose from.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            db.Close()
             Exit Function
         End If
         Dim r1 As Object
@@ -230,6 +233,7 @@ nxtpart:
 
         Dim ResultByPro As String
         If StrProduct = "" Then
+            db.Close()
             Exit Function
         End If
         ' DispStack is passed ByVal, so the new height reaches the caller only through retval11.
