@@ -66,8 +66,8 @@ Partial Public Class ReportEssNet
 		End If
 		' The dates are embedded in #...# literals, which are read month-first, so 15 March 2020
 		' must become "03/15/2020" whatever the regional setting.
-		t1 = Format(cdt1, "MM/dd/yyyy")
-		t2 = Format(cdt2, "MM/dd/yyyy")
+		t1 = Format(cdt1, "MM\/dd\/yyyy")
+		t2 = Format(cdt2, "MM\/dd\/yyyy")
 		cddt1 = cdt1
         cddt2 = cdt2
         Dim sta As Integer = 0
