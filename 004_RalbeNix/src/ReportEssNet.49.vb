@@ -645,6 +645,8 @@ Partial Public Class ReportEssNet
                     If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", True) Then
                         GoTo CancelReport
                     End If
+                    If rssalerate.State = 1 Then rssalerate.Close()
+                    If rspvl.State = 1 Then rspvl.Close()
                     rspvn2st.Filter = ADODB.FilterGroupEnum.adFilterNone
                     rsvl.MoveNext()
                     If dbtrstv > 1 Then
