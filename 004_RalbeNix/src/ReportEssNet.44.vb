@@ -172,7 +172,7 @@ Partial Public Class ReportEssNet
                             rsRate = Nothing
                             rsRate = New ADODB.Recordset
                             rsRate.Open(strSql, con, CursorTypeEnum.adOpenStatic)
-                            strSql = "select product.pname,product.pack1,product.pack2,saledetail.batchno, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2 from (saledetail left join product on product.pno1=saledetail.pno1)left join sale on sale.invno=saledetail.invno where sale.invdate between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") and saledetail.batchno in (" & P_TBAT & ") and sale.salespersonno in (" & partyCode & ") group by product.pname,product.pack1,product.pack2,saledetail.batchno order by product.pname"
+                            strSql = "select product.pname,product.pack1,product.pack2,saledetail.batchno, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2,product.pno1 as pno1 from (saledetail left join product on product.pno1=saledetail.pno1)left join sale on sale.invno=saledetail.invno where sale.invdate between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") and saledetail.batchno in (" & P_TBAT & ") and sale.salespersonno in (" & partyCode & ") group by product.pname,product.pack1,product.pack2,saledetail.batchno,product.pno1 order by product.pname"
                             rsSale = Nothing
                             rsSale = New ADODB.Recordset
                             rsSale.Open(strSql, con, CursorTypeEnum.adOpenStatic)
@@ -185,7 +185,7 @@ Partial Public Class ReportEssNet
                             rsRate = Nothing
                             rsRate = New ADODB.Recordset
                             rsRate.Open(strSql, con, CursorTypeEnum.adOpenStatic)
-                            strSql = "select product.pname,product.pack1,product.pack2, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2 from (saledetail left join product on product.pno1=saledetail.pno1)left join sale on sale.invno=saledetail.invno where sale.invdate between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") and sale.salespersonno in (" & partyCode & ") group by product.pname,product.pack1,product.pack2 order by product.pname"
+                            strSql = "select product.pname,product.pack1,product.pack2, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2,product.pno1 as pno1 from (saledetail left join product on product.pno1=saledetail.pno1)left join sale on sale.invno=saledetail.invno where sale.invdate between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") and sale.salespersonno in (" & partyCode & ") group by product.pname,product.pack1,product.pack2,product.pno1 order by product.pname"
                             rsSale = Nothing
                             rsSale = New ADODB.Recordset
                             rsSale.Open(strSql, con, CursorTypeEnum.adOpenStatic)
@@ -200,7 +200,7 @@ Partial Public Class ReportEssNet
                             rsRate = Nothing
                             rsRate = New ADODB.Recordset
                             rsRate.Open(strSql, con, CursorTypeEnum.adOpenStatic)
-                            strSql = "select product.pname,product.pack1,product.pack2,saledetail.batchno, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2 from (saledetail left join product on product.pno1=saledetail.pno1)left join sale on sale.invno=saledetail.invno where sale.invdate between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") and saledetail.batchno in (" & P_TBAT & ") and sale.pcode in (" & partyCode & ") group by product.pname,product.pack1,product.pack2,saledetail.batchno order by product.pname"
+                            strSql = "select product.pname,product.pack1,product.pack2,saledetail.batchno, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2,product.pno1 as pno1 from (saledetail left join product on product.pno1=saledetail.pno1)left join sale on sale.invno=saledetail.invno where sale.invdate between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") and saledetail.batchno in (" & P_TBAT & ") and sale.pcode in (" & partyCode & ") group by product.pname,product.pack1,product.pack2,saledetail.batchno,product.pno1 order by product.pname"
                             rsSale = Nothing
                             rsSale = New ADODB.Recordset
                             rsSale.Open(strSql, con, CursorTypeEnum.adOpenStatic)
@@ -213,7 +213,7 @@ Partial Public Class ReportEssNet
                             rsRate = Nothing
                             rsRate = New ADODB.Recordset
                             rsRate.Open(strSql, con, CursorTypeEnum.adOpenStatic)
-                            strSql = "select product.pname,product.pack1,product.pack2, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2 from (saledetail left join product on product.pno1=saledetail.pno1)left join sale on sale.invno=saledetail.invno where sale.invdate between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") and sale.pcode in (" & partyCode & ") group by product.pname,product.pack1,product.pack2 order by product.pname"
+                            strSql = "select product.pname,product.pack1,product.pack2, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2,product.pno1 as pno1 from (saledetail left join product on product.pno1=saledetail.pno1)left join sale on sale.invno=saledetail.invno where sale.invdate between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") and sale.pcode in (" & partyCode & ") group by product.pname,product.pack1,product.pack2,product.pno1 order by product.pname"
                             rsSale = Nothing
                             rsSale = New ADODB.Recordset
                             rsSale.Open(strSql, con, CursorTypeEnum.adOpenStatic)
@@ -249,18 +249,18 @@ Partial Public Class ReportEssNet
                             rsSale.Filter = ADODB.FilterGroupEnum.adFilterNone
                             If S_WISE Then
                                 If wbtch = 1 Then
-                                    rsSale.Filter = "pname='" & VB.Replace(rsOrder.Fields("pname").Value & "", "'", "''") & "' and batchno='" & VB.Replace(rsOrder.Fields("batchno").Value & "", "'", "''") & "'"
+                                    rsSale.Filter = "pname='" & VB.Replace(rsOrder.Fields("pname").Value & "", "'", "''") & "' and pno1=" & rsOrder.Fields("pno1").Value & " and batchno='" & VB.Replace(rsOrder.Fields("batchno").Value & "", "'", "''") & "'"
                                     saleCount = rsSale.RecordCount
                                 Else
-                                    rsSale.Filter = "pname='" & VB.Replace(rsOrder.Fields("pname").Value & "", "'", "''") & "'"
+                                    rsSale.Filter = "pname='" & VB.Replace(rsOrder.Fields("pname").Value & "", "'", "''") & "'" & " and pno1=" & rsOrder.Fields("pno1").Value
                                     saleCount = rsSale.RecordCount
                                 End If
                             Else
                                 If wbtch = 1 Then
-                                    rsSale.Filter = "pname='" & VB.Replace(rsOrder.Fields("pname").Value & "", "'", "''") & "' and batchno='" & VB.Replace(rsOrder.Fields("batchno").Value & "", "'", "''") & "'"
+                                    rsSale.Filter = "pname='" & VB.Replace(rsOrder.Fields("pname").Value & "", "'", "''") & "' and pno1=" & rsOrder.Fields("pno1").Value & " and batchno='" & VB.Replace(rsOrder.Fields("batchno").Value & "", "'", "''") & "'"
                                     saleCount = rsSale.RecordCount
                                 Else
-                                    rsSale.Filter = "pname='" & VB.Replace(rsOrder.Fields("pname").Value & "", "'", "''") & "'"
+                                    rsSale.Filter = "pname='" & VB.Replace(rsOrder.Fields("pname").Value & "", "'", "''") & "'" & " and pno1=" & rsOrder.Fields("pno1").Value
                                     saleCount = rsSale.RecordCount
                                 End If
                             End If
