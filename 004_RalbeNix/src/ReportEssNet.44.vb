@@ -161,7 +161,7 @@ Partial Public Class ReportEssNet
                 Do While rsParty.EOF = False
                     partyCode = ""
                     partyCode = rsParty.Fields("pcode").Value
-                    If JK_ReSetProgressbar("Pending Order Party / Product Report ", "Preparing...", 0, 0, "", -1) Then Exit Function
+                    If JK_ReSetProgressbar("Pending Order Party / Product Report ", "Preparing...", 0, 0, "", -1) Then GoTo CancelReport
                     If S_WISE Then
                         If wbtch = 1 Then
                             strSql = "select product.pname,product.pack1,product.pack2,orderindetail.batchno, sum(quantity+free) as pp1,sum(quantity*rate) as pp2,product.pno1 as pno1   from (orderindetail left join product on product.pno1=OrderIndetail.pno1)left join OrderIn on OrderIn.sno=OrderIndetail.sno where OrderIn.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") and orderindetail.batchno in (" & P_TBAT & ") and orderin.salespersonno in (" & partyCode & ") group by product.pname,product.pack1,product.pack2,orderindetail.batchno,product.pno1  order by product.pname"
@@ -219,7 +219,7 @@ Partial Public Class ReportEssNet
                             rsSale.Open(strSql, con, CursorTypeEnum.adOpenStatic)
                         End If
                     End If
-                    If JK_ReSetProgressbar("Pending Order Party / Product Report ", "Preparing...", 0, 0, "", -1) Then Exit Function
+                    If JK_ReSetProgressbar("Pending Order Party / Product Report ", "Preparing...", 0, 0, "", -1) Then GoTo CancelReport
                     orderCount = rsOrder.RecordCount
                     saleCount = rsSale.RecordCount
                     rateCount = rsRate.RecordCount
@@ -245,7 +245,7 @@ Partial Public Class ReportEssNet
                         Do While rsOrder.EOF = False
                             issueQty = 0
                             issueAmt = 0
-                            If JK_ReSetProgressbar("Pending Order Party / Product Report ", "Preparing...", 0, 0, "", -1) Then Exit Function
+                            If JK_ReSetProgressbar("Pending Order Party / Product Report ", "Preparing...", 0, 0, "", -1) Then GoTo CancelReport
                             rsSale.Filter = ADODB.FilterGroupEnum.adFilterNone
                             If S_WISE Then
                                 If wbtch = 1 Then
@@ -271,7 +271,7 @@ Partial Public Class ReportEssNet
                                     issueQty = 0
                                 End If
                             End If
-                            If JK_ReSetProgressbar("Pending Order Party / Product Report ", "Preparing...", 0, 0, "", -1) Then Exit Function
+                            If JK_ReSetProgressbar("Pending Order Party / Product Report ", "Preparing...", 0, 0, "", -1) Then GoTo CancelReport
                             If Val(rsOrder.Fields("pp1").Value - issueQty) > 0 Then
                                 .MSHFlexGrid1.set_TextMatrix(curRow, 0, rsOrder.Fields("pname").Value)
                                 If wbtch = 1 Then
@@ -350,7 +350,7 @@ Partial Public Class ReportEssNet
                                 .MSHFlexGrid1.Rows = .MSHFlexGrid1.Rows + 1
                                 curRow = curRow + 1
                             End If
-                            If JK_ReSetProgressbar("Pending Order Party / Product Report ", "Preparing...", 0, 0, "", -1) Then Exit Function
+                            If JK_ReSetProgressbar("Pending Order Party / Product Report ", "Preparing...", 0, 0, "", -1) Then GoTo CancelReport
                             rsOrder.MoveNext()
                             If rateCount > 0 Then
                                 rsRate.MoveNext()
@@ -365,7 +365,7 @@ Partial Public Class ReportEssNet
                             rsSale = Nothing
                         End If
                     End If
-                    If JK_ReSetProgressbar("Pending Order Party / Product Report ", "Preparing...", 0, 0, "", -1) Then Exit Function
+                    If JK_ReSetProgressbar("Pending Order Party / Product Report ", "Preparing...", 0, 0, "", -1) Then GoTo CancelReport
                     rsParty.MoveNext()
                     If orderCount > 1 And curRow > partyRow + 2 Then
                         totalRow = curRow
@@ -411,7 +411,7 @@ Partial Public Class ReportEssNet
                         .MSHFlexGrid1.Rows = .MSHFlexGrid1.Rows + 1
                         curRow = curRow + 1
                     End If
-                    If JK_ReSetProgressbar("Pending Order Party / Product Report ", "Preparing...", 0, 0, "", -1) Then Exit Function
+                    If JK_ReSetProgressbar("Pending Order Party / Product Report ", "Preparing...", 0, 0, "", -1) Then GoTo CancelReport
                     grandPendingAmt = grandPendingAmt + partyPendingAmt
                     grandOrderQty = grandOrderQty + partyOrderQty
                     grandIssueQty = grandIssueQty + partyIssueQty
@@ -438,7 +438,7 @@ Partial Public Class ReportEssNet
                 curRow = curRow - 1
                 .MSHFlexGrid1.Rows = .MSHFlexGrid1.Rows - 1
             End If
-            If JK_ReSetProgressbar("Pending Order Party / Product Report ", "Preparing...", 0, 0, "", -1) Then Exit Function
+            If JK_ReSetProgressbar("Pending Order Party / Product Report ", "Preparing...", 0, 0, "", -1) Then GoTo CancelReport
             .MSHFlexGrid1.Rows = .MSHFlexGrid1.Rows + 1
             curRow = curRow + 1
             curCol = 0
@@ -489,6 +489,7 @@ Partial Public Class ReportEssNet
             .MSHFlexGrid1.CellFontBold = True
             JK_CloseProgressbar()
         End With
+CancelReport:
         con.Close()
         rsOrder = Nothing
         rsSale = Nothing
