@@ -337,7 +337,7 @@ Partial Public Class ReportEssNet
                                 rssalerate = New ADODB.Recordset
                                 rssalerate.Open(cn, cb, ADODB.CursorTypeEnum.adOpenDynamic)
 
-                                cn = "select product.pname,product.pack1,product.pack2,saledetail.batchno, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2 from (saledetail left join product on product.pno1=saledetail.pno1)left join sale on sale.invno=saledetail.invno where sale.invdate between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") and Saledetail.batchno in (" & P_TBAT & ") and sale.salespersonno in (" & pqty & ") group by product.pname,product.pack1,product.pack2,saledetail.batchno order by product.pname"
+                                cn = "select product.pname,product.pack1,product.pack2,saledetail.batchno, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2,product.pno1 as pno1 from (saledetail left join product on product.pno1=saledetail.pno1)left join sale on sale.invno=saledetail.invno where sale.invdate between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") and Saledetail.batchno in (" & P_TBAT & ") and sale.salespersonno in (" & pqty & ") group by product.pname,product.pack1,product.pack2,saledetail.batchno,product.pno1 order by product.pname"
                                 rspvlstr = Nothing
                                 rspvlstr = New ADODB.Recordset
                                 rspvlstr.Open(cn, cb, ADODB.CursorTypeEnum.adOpenDynamic) 'rstotsal 14022021
@@ -355,7 +355,7 @@ Partial Public Class ReportEssNet
                                 rssalerate = New ADODB.Recordset
                                 rssalerate.Open(cn, cb, ADODB.CursorTypeEnum.adOpenDynamic)
 
-                                cn = "select product.pname,product.pack1,product.pack2, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2 from (saledetail left join product on product.pno1=saledetail.pno1)left join sale on sale.invno=saledetail.invno where sale.invdate between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") and sale.salespersonno in (" & pqty & ") group by product.pname,product.pack1,product.pack2 order by product.pname"
+                                cn = "select product.pname,product.pack1,product.pack2, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2,product.pno1 as pno1 from (saledetail left join product on product.pno1=saledetail.pno1)left join sale on sale.invno=saledetail.invno where sale.invdate between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") and sale.salespersonno in (" & pqty & ") group by product.pname,product.pack1,product.pack2,product.pno1 order by product.pname"
                                 rspvlstr = Nothing
                                 rspvlstr = New ADODB.Recordset
                                 rspvlstr.Open(cn, cb, ADODB.CursorTypeEnum.adOpenDynamic)
@@ -375,7 +375,7 @@ Partial Public Class ReportEssNet
                                 rssalerate = New ADODB.Recordset
                                 rssalerate.Open(cn, cb, ADODB.CursorTypeEnum.adOpenDynamic)
 
-                                cn = "select product.pname,product.pack1,product.pack2,saledetail.batchno, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2 from (saledetail left join product on product.pno1=saledetail.pno1)left join sale on sale.invno=saledetail.invno where sale.invdate between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") and Saledetail.batchno in (" & P_TBAT & ") and sale.pcode in (" & pqty & ") group by product.pname,product.pack1,product.pack2,saledetail.batchno order by product.pname"
+                                cn = "select product.pname,product.pack1,product.pack2,saledetail.batchno, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2,product.pno1 as pno1 from (saledetail left join product on product.pno1=saledetail.pno1)left join sale on sale.invno=saledetail.invno where sale.invdate between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") and Saledetail.batchno in (" & P_TBAT & ") and sale.pcode in (" & pqty & ") group by product.pname,product.pack1,product.pack2,saledetail.batchno,product.pno1 order by product.pname"
                                 rspvlstr = Nothing
                                 rspvlstr = New ADODB.Recordset
                                 rspvlstr.Open(cn, cb, ADODB.CursorTypeEnum.adOpenDynamic)
@@ -393,7 +393,7 @@ Partial Public Class ReportEssNet
                                 rssalerate = New ADODB.Recordset
                                 rssalerate.Open(cn, cb, ADODB.CursorTypeEnum.adOpenDynamic)
 
-                                cn = "select product.pname,product.pack1,product.pack2, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2 from (saledetail left join product on product.pno1=saledetail.pno1)left join sale on sale.invno=saledetail.invno where sale.invdate between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") and sale.pcode in (" & pqty & ") group by product.pname,product.pack1,product.pack2 order by product.pname"
+                                cn = "select product.pname,product.pack1,product.pack2, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2,product.pno1 as pno1 from (saledetail left join product on product.pno1=saledetail.pno1)left join sale on sale.invno=saledetail.invno where sale.invdate between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") and sale.pcode in (" & pqty & ") group by product.pname,product.pack1,product.pack2,product.pno1 order by product.pname"
                                 rspvlstr = Nothing
                                 rspvlstr = New ADODB.Recordset
                                 rspvlstr.Open(cn, cb, ADODB.CursorTypeEnum.adOpenDynamic)
@@ -437,18 +437,18 @@ Partial Public Class ReportEssNet
                             rspvlstr.Filter = ADODB.FilterGroupEnum.adFilterNone
                             If S_WISE Then
                                 If wbtch = 1 Then
-                                    rspvlstr.Filter = "pname='" & Replace(Convert.ToString(rsbatch.Fields("pname").Value), "'", "''") & "' and batchno='" & Replace(Convert.ToString(rsbatch.Fields("batchno").Value), "'", "''") & "'"
+                                    rspvlstr.Filter = "pname='" & Replace(Convert.ToString(rsbatch.Fields("pname").Value), "'", "''") & "' and pno1=" & rsbatch.Fields("pno1").Value & " and batchno='" & Replace(Convert.ToString(rsbatch.Fields("batchno").Value), "'", "''") & "'"
                                     dbtrsal = rspvlstr.RecordCount
                                 Else
-                                    rspvlstr.Filter = "pname='" & Replace(Convert.ToString(rsbatch.Fields("pname").Value), "'", "''") & "'"
+                                    rspvlstr.Filter = "pname='" & Replace(Convert.ToString(rsbatch.Fields("pname").Value), "'", "''") & "'" & " and pno1=" & rsbatch.Fields("pno1").Value
                                     dbtrsal = rspvlstr.RecordCount
                                 End If
                             Else
                                 If wbtch = 1 Then
-                                    rspvlstr.Filter = "pname='" & Replace(Convert.ToString(rsbatch.Fields("pname").Value), "'", "''") & "' and batchno='" & Replace(Convert.ToString(rsbatch.Fields("batchno").Value), "'", "''") & "'"
+                                    rspvlstr.Filter = "pname='" & Replace(Convert.ToString(rsbatch.Fields("pname").Value), "'", "''") & "' and pno1=" & rsbatch.Fields("pno1").Value & " and batchno='" & Replace(Convert.ToString(rsbatch.Fields("batchno").Value), "'", "''") & "'"
                                     dbtrsal = rspvlstr.RecordCount
                                 Else
-                                    rspvlstr.Filter = "pname='" & Replace(Convert.ToString(rsbatch.Fields("pname").Value), "'", "''") & "'"
+                                    rspvlstr.Filter = "pname='" & Replace(Convert.ToString(rsbatch.Fields("pname").Value), "'", "''") & "'" & " and pno1=" & rsbatch.Fields("pno1").Value
                                     dbtrsal = rspvlstr.RecordCount
                                 End If
                             End If
