@@ -223,6 +223,7 @@ Partial Public Class ReportEssNet
                     VQuery = "select product.pname,product.pack1,product.pack2,saledetail.batchno, " & _
                              "sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2 from (saledetail left join product on product.pno1=saledetail.pno1)left join sale on sale.invno=saledetail.invno where sale.invdate between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and sale.pcode in (" & vtc1 & ") and product.pno1 in (" & Recd1.Fields("pno1").Value & ") and saledetail.batchno in ('" & Replace(Recd1.Fields("batchno").Value & "", "'", "''") & "') group by product.pname,product.pack1,product.pack2,saledetail.batchno order by product.pname"
 
+                    If Not IsNothing(Recd2) AndAlso Recd2.State = 1 Then Recd2.Close()
                     Recd2 = Nothing
                     Recd2 = New ADODB.Recordset
                     Recd2.Open(VQuery, dbget1, CursorTypeEnum.adOpenStatic)
@@ -240,6 +241,7 @@ Partial Public Class ReportEssNet
 
                     VQuery = "select product.pname,product.pack1,product.pack2, " & _
                              "sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2 from (saledetail left join product on product.pno1=saledetail.pno1)left join sale on sale.invno=saledetail.invno where sale.invdate between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and sale.pcode in (" & vtc1 & ") and product.pno1 in (" & Recd1.Fields("pno1").Value & ") group by product.pname,product.pack1,product.pack2 order by product.pname"
+                    If Not IsNothing(Recd2) AndAlso Recd2.State = 1 Then Recd2.Close()
                     Recd2 = Nothing
                     Recd2 = New ADODB.Recordset
                     Recd2.Open(VQuery, dbget1, CursorTypeEnum.adOpenStatic)
