@@ -36,32 +36,32 @@ Partial Public Class ReportEssNet
         Dim totalRec As Long
         If orderOrValidDate = 1 Then
             If p_tp = 1 Then
-                sql = "SELECT product.pno1 as pno1,sale.lrdate as lrdate,sale.lrno as lrno,OrderIn.narration as remarks,party.pname as partynm, OrderIn.sno,NetAmount,discount,tax, OrderIn.date, product.pname, " & _
+                sql = "SELECT product.pno1 as pno1,sl.lrdt as lrdate,sl.lrnum as lrno,OrderIn.narration as remarks,party.pname as partynm, OrderIn.sno,NetAmount,discount,tax, OrderIn.date, product.pname, " & _
                 "OrderIndetail.batchno, OrderIndetail.quantity, OrderIndetail.ReleaseQty, OrderIndetail.amount, OrderIndetail.rate,OrderIn.Validdate,OrderIn.header,OrderIn.footer,OrderIn.transport" & _
                 " FROM (((OrderIn LEFT JOIN OrderIndetail ON OrderIn.sno = OrderIndetail.sno)" & _
                 " LEFT JOIN product ON OrderIndetail.pno1 = product.pno1)" & _
-                " LEFT JOIN Party on OrderIn.pcode=party.pcode)left join sale on orderIn.sno=iif(isnull(sale.orderno),0,val(sale.orderno))" & _
+                " LEFT JOIN Party on OrderIn.pcode=party.pcode)left join (select iif(isnull(orderno),0,val(orderno)) as ordno, max(lrdate) as lrdt, max(lrno) as lrnum from sale group by iif(isnull(orderno),0,val(orderno))) as sl on orderIn.sno=sl.ordno" & _
                 " WHERE PARTY.PCODE IN (" & PCC & ") AND PRODUCT.PNO1 IN (" & p_tprod & ")  AND OrderIn.date BETWEEN #" & p_Dt1 & "# AND #" & p_Dt2 & "# and quantity>ReleaseQty ORDER BY party.pname,OrderIn.sno,product.pname"
             Else
-                sql = "SELECT product.pno1 as pno1,sale.lrdate as lrdate,sale.lrno as lrno,OrderIn.narration as remarks,party.pname as partynm, OrderIn.sno,NetAmount,discount,tax, OrderIn.date, product.pname, " & _
+                sql = "SELECT product.pno1 as pno1,sl.lrdt as lrdate,sl.lrnum as lrno,OrderIn.narration as remarks,party.pname as partynm, OrderIn.sno,NetAmount,discount,tax, OrderIn.date, product.pname, " & _
               "OrderIndetail.batchno, OrderIndetail.quantity, OrderIndetail.ReleaseQty, OrderIndetail.amount, OrderIndetail.rate,OrderIn.Validdate,OrderIn.header,OrderIn.footer,OrderIn.transport FROM (((OrderIn" & _
                 " LEFT JOIN OrderIndetail ON OrderIn.sno = OrderIndetail.sno)" & _
                 " LEFT JOIN product ON OrderIndetail.pno1 = product.pno1)" & _
-                " LEFT JOIN Party on OrderIn.pcode=party.pcode)left join sale on orderIn.sno=iif(isnull(sale.orderno),0,val(sale.orderno))  WHERE PARTY.PCODE IN (" & PCC & ") AND PRODUCT.PNO1 IN (" & p_tprod & ")  AND OrderIn.date BETWEEN #" & p_Dt1 & "# AND #" & p_Dt2 & "# ORDER BY party.pname,OrderIn.sno,product.pname"
+                " LEFT JOIN Party on OrderIn.pcode=party.pcode)left join (select iif(isnull(orderno),0,val(orderno)) as ordno, max(lrdate) as lrdt, max(lrno) as lrnum from sale group by iif(isnull(orderno),0,val(orderno))) as sl on orderIn.sno=sl.ordno  WHERE PARTY.PCODE IN (" & PCC & ") AND PRODUCT.PNO1 IN (" & p_tprod & ")  AND OrderIn.date BETWEEN #" & p_Dt1 & "# AND #" & p_Dt2 & "# ORDER BY party.pname,OrderIn.sno,product.pname"
             End If
         ElseIf orderOrValidDate = 2 Then
             If p_tp = 1 Then
-                sql = "SELECT product.pno1 as pno1,sale.lrdate as lrdate,sale.lrno as lrno,OrderIn.narration as remarks,party.pname as partynm, OrderIn.sno,NetAmount,discount,tax, OrderIn.date, product.pname, " & _
+                sql = "SELECT product.pno1 as pno1,sl.lrdt as lrdate,sl.lrnum as lrno,OrderIn.narration as remarks,party.pname as partynm, OrderIn.sno,NetAmount,discount,tax, OrderIn.date, product.pname, " & _
                 "OrderIndetail.batchno, OrderIndetail.quantity, OrderIndetail.ReleaseQty, OrderIndetail.amount, OrderIndetail.rate,OrderIn.Validdate,OrderIn.header,OrderIn.footer,OrderIn.transport FROM (((OrderIn" & _
                 " LEFT JOIN OrderIndetail ON OrderIn.sno = OrderIndetail.sno)" & _
                 " LEFT JOIN product ON OrderIndetail.pno1 = product.pno1)" & _
-                " LEFT JOIN Party on OrderIn.pcode=party.pcode)left join sale on orderIn.sno=iif(isnull(sale.orderno),0,val(sale.orderno)) WHERE PARTY.PCODE IN (" & PCC & ") AND PRODUCT.PNO1 IN (" & p_tprod & ")  AND OrderIn.Validdate BETWEEN #" & p_Dt1 & "# AND #" & p_Dt2 & "# and quantity>ReleaseQty ORDER BY party.pname,OrderIn.sno,product.pname"
+                " LEFT JOIN Party on OrderIn.pcode=party.pcode)left join (select iif(isnull(orderno),0,val(orderno)) as ordno, max(lrdate) as lrdt, max(lrno) as lrnum from sale group by iif(isnull(orderno),0,val(orderno))) as sl on orderIn.sno=sl.ordno WHERE PARTY.PCODE IN (" & PCC & ") AND PRODUCT.PNO1 IN (" & p_tprod & ")  AND OrderIn.Validdate BETWEEN #" & p_Dt1 & "# AND #" & p_Dt2 & "# and quantity>ReleaseQty ORDER BY party.pname,OrderIn.sno,product.pname"
             Else
-                sql = "SELECT product.pno1 as pno1,sale.lrdate as lrdate,sale.lrno as lrno,OrderIn.narration as remarks,party.pname as partynm, OrderIn.sno,NetAmount,discount,tax, OrderIn.date, product.pname, OrderIndetail.batchno, " & _
+                sql = "SELECT product.pno1 as pno1,sl.lrdt as lrdate,sl.lrnum as lrno,OrderIn.narration as remarks,party.pname as partynm, OrderIn.sno,NetAmount,discount,tax, OrderIn.date, product.pname, OrderIndetail.batchno, " & _
              "OrderIndetail.quantity, OrderIndetail.ReleaseQty, OrderIndetail.amount, OrderIndetail.rate,OrderIn.Validdate,OrderIn.header,OrderIn.footer,OrderIn.transport FROM (((OrderIn" & _
                 " LEFT JOIN OrderIndetail ON OrderIn.sno = OrderIndetail.sno)" & _
                 " LEFT JOIN product ON OrderIndetail.pno1 = product.pno1)" & _
-                " LEFT JOIN Party on OrderIn.pcode=party.pcode)left join sale on orderIn.sno=iif(isnull(sale.orderno),0,val(sale.orderno))  WHERE PARTY.PCODE IN (" & PCC & ") AND PRODUCT.PNO1 IN (" & p_tprod & ")  AND OrderIn.Validdate BETWEEN #" & p_Dt1 & "# AND #" & p_Dt2 & "# ORDER BY party.pname,OrderIn.sno,product.pname"
+                " LEFT JOIN Party on OrderIn.pcode=party.pcode)left join (select iif(isnull(orderno),0,val(orderno)) as ordno, max(lrdate) as lrdt, max(lrno) as lrnum from sale group by iif(isnull(orderno),0,val(orderno))) as sl on orderIn.sno=sl.ordno  WHERE PARTY.PCODE IN (" & PCC & ") AND PRODUCT.PNO1 IN (" & p_tprod & ")  AND OrderIn.Validdate BETWEEN #" & p_Dt1 & "# AND #" & p_Dt2 & "# ORDER BY party.pname,OrderIn.sno,product.pname"
             End If
         End If
         If p_tprod = "" Then
