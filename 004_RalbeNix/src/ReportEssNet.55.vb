@@ -66,8 +66,8 @@ Partial Public Class ReportEssNet
         End If
         ' Month-first text is needed for the # date literals in the query. For example, 5 Feb 2024
         ' becomes "02/05/2024".
-        a = Format(cdt1, "MM/dd/yyyy")
-        a3 = Format(cdt2, "MM/dd/yyyy")
+        a = Format(cdt1, "MM'/'dd'/'yyyy")
+        a3 = Format(cdt2, "MM'/'dd'/'yyyy")
         cddt1 = cdt1
         cddt2 = cdt2
         ' Each party with an order dated in the range appears once, sorted by name. The
