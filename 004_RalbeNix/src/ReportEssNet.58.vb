@@ -78,8 +78,8 @@ Partial Public Class ReportEssNet
 
         Dim std1, std2 As String
         ' Month-first text dates, passed on to the report as std1 and std2.
-        std1 = Format(cdt1, "MM/dd/yyyy")
-        std2 = Format(cdt2, "MM/dd/yyyy")
+        std1 = Format(cdt1, "MM'/'dd'/'yyyy")
+        std2 = Format(cdt2, "MM'/'dd'/'yyyy")
         cddt1 = cdt1
         cddt2 = cdt2
 
