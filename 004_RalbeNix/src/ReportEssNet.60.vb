@@ -72,8 +72,8 @@ Partial Public Class ReportEssNet
 
         Dim date1, date2 As String
         ' The dates are passed on as month-first, zero-padded strings.
-        date1 = Format(cdt1, "MM/dd/yyyy")
-        date2 = Format(cdt2, "MM/dd/yyyy")
+        date1 = Format(cdt1, "MM'/'dd'/'yyyy")
+        date2 = Format(cdt2, "MM'/'dd'/'yyyy")
         cddt1 = cdt1
         cddt2 = cdt2
 
