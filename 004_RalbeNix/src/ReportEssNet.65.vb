@@ -76,7 +76,9 @@ Partial Public Class ReportEssNet
         CmdStr = "select distinct orderin.sno,orderin.date,orderindetail.pno1,product.pname,sum(orderindetail.quantity)as quantity,party.pname as partyy,Party.pcode, party.city,district.districtname,orderin.Narration from (((orderin left join orderindetail on orderin.sno=orderindetail.sno)left join product on orderindetail.pno1=product.pno1)left join party on orderin.pcode=party.pcode) LEFT JOIN district ON party.partydistrict = district.districtno where orderindetail.pno1 in(" & Rsource1 & ") and orderin.pcode in(" & pnmee & ") and orderin.date  between # " & p_Dt1 & "# and # " & p_Dt2 & " # group by orderin.sno,orderin.date,product.pname,orderindetail.pno1,party.pname ,Party.pcode, party.city,district.districtname,orderin.Narration order by party.pname,orderin.sno,product.pname"
         nep1 = Nothing
         nep1 = New ADODB.Recordset
+        Err.Clear()
         nep1.Open(CmdStr, cn, ADODB.CursorTypeEnum.adOpenStatic)
+        If Err.Number <> 0 Then GoTo EndReport
         partyno = ""
         pname = ""
         partyy = ""
@@ -106,12 +108,14 @@ Partial Public Class ReportEssNet
 
 
             If pmsUseFastMode = False Then
-                If JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then Exit Sub
+                If JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then CloseStockStatusAll(cn, nep1, currrs) : Exit Sub
             End If
             CmdStr = "select sale.invno,sale.invdate,product.pname,sale.type,sum(saledetail.quantity) as quantity,party.pname as pparty,sale.remarks from ((sale left join saledetail on sale.invno=saledetail.invno) left join product on saledetail.pno1=product.pno1)left join party on sale.pcode=party.pcode where sale.orderno = '" & LTrim(RTrim(Str(nep1.Fields("sno").Value))) & "' and product.pno1 in (" & nep1.Fields("pno1").Value & ") and party.pcode in (" & pquantity & ") group by sale.invno,sale.invdate,product.pname,party.pname,sale.type,sale.remarks  " & " union select transferout.invno,transferout.invdate,product.pname,transferout.type,sum(transferoutdetail.quantity) as quantity,party.pname as pparty,transferout.remarks from ((transferout left join transferoutdetail on transferout.invno=transferoutdetail.invno) left join product on transferoutdetail.pno1=product.pno1)left join party on transferout.pcode=party.pcode where transferout.orderno = '" & LTrim(RTrim(Str(nep1.Fields("sno").Value))) & "' and product.pno1 in (" & nep1.Fields("pno1").Value & ") and party.pcode in (" & pquantity & ") group by transferout.invno,transferout.invdate,product.pname,party.pname,transferout.type,transferout.remarks order by pname,invno,type"
             currrs = Nothing
             currrs = New ADODB.Recordset
+            Err.Clear()
             currrs.Open(CmdStr, cn, ADODB.CursorTypeEnum.adOpenStatic)
+            If Err.Number <> 0 Then GoTo EndReport
             If currrs.EOF = False Then billflag = True
             If nep1.EOF = False Then
                 partyy = nep1.Fields("partyy").Value
@@ -178,7 +182,7 @@ Partial Public Class ReportEssNet
             End If
 
             If pmsUseFastMode = False Then
-                If JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then Exit Sub
+                If JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then CloseStockStatusAll(cn, nep1, currrs) : Exit Sub
             End If
             partyno = ""
             pname = ""
@@ -186,7 +190,7 @@ Partial Public Class ReportEssNet
             If currrs.EOF = False Then
                 Do While currrs.EOF = False
                     If pmsUseFastMode = False Then
-                        If JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then Exit Sub
+                        If JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then CloseStockStatusAll(cn, nep1, currrs) : Exit Sub
                     End If
                     l = 0
                     partyno = nep1.Fields("pname").Value
@@ -216,7 +220,7 @@ Partial Public Class ReportEssNet
                     End If
                     pname = nep1.Fields("pname").Value
                     If pmsUseFastMode = False Then
-                        If JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then Exit Sub
+                        If JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then CloseStockStatusAll(cn, nep1, currrs) : Exit Sub
                     End If
                     If rowflag = False Then
                         reccounter = reccounter + 1
@@ -245,7 +249,7 @@ Partial Public Class ReportEssNet
                             If NeVal = 1 Then
                                 totalissues = totalissues + currrs.Fields("quantity").Value
                             Else
-                                If Val(nep1.Fields("quantity").Value) > Val(currrs.Fields("quantity").Value) Then
+                                If Val(nep1.Fields("quantity").Value) >= Val(currrs.Fields("quantity").Value) Then
                                     totalissues = totalissues + currrs.Fields("quantity").Value
                                 Else
                                     If Val(currrs.Fields("quantity").Value) > Val(nep1.Fields("quantity").Value) Then
@@ -260,7 +264,7 @@ Partial Public Class ReportEssNet
                             If NeVal = 1 Then
                                 totalissues = totalissues + currrs.Fields("quantity").Value
                             Else
-                                If Val(nep1.Fields("quantity").Value) > Val(currrs.Fields("quantity").Value) Then
+                                If Val(nep1.Fields("quantity").Value) >= Val(currrs.Fields("quantity").Value) Then
                                     totalissues = totalissues + currrs.Fields("quantity").Value
                                 Else
                                     If Val(currrs.Fields("quantity").Value) > Val(nep1.Fields("quantity").Value) Then
@@ -276,7 +280,7 @@ Partial Public Class ReportEssNet
                             If NeVal = 1 Then
                                 totalissues = totalissues + currrs.Fields("quantity").Value
                             Else
-                                If Val(nep1.Fields("quantity").Value) > Val(currrs.Fields("quantity").Value) Then
+                                If Val(nep1.Fields("quantity").Value) >= Val(currrs.Fields("quantity").Value) Then
                                     totalissues = totalissues + currrs.Fields("quantity").Value
                                 Else
                                     If Val(currrs.Fields("quantity").Value) > Val(nep1.Fields("quantity").Value) Then
@@ -292,7 +296,7 @@ Partial Public Class ReportEssNet
                             If NeVal = 1 Then
                                 totalissues = totalissues + currrs.Fields("quantity").Value
                             Else
-                                If Val(nep1.Fields("quantity").Value) > Val(currrs.Fields("quantity").Value) Then
+                                If Val(nep1.Fields("quantity").Value) >= Val(currrs.Fields("quantity").Value) Then
                                     totalissues = totalissues + currrs.Fields("quantity").Value
                                 Else
                                     If Val(currrs.Fields("quantity").Value) > Val(nep1.Fields("quantity").Value) Then
@@ -350,7 +354,7 @@ Partial Public Class ReportEssNet
                 fg = k
             End If
             If pmsUseFastMode = False Then
-                If JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then Exit Sub
+                If JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then CloseStockStatusAll(cn, nep1, currrs) : Exit Sub
             End If
             If billflag Then
                 openingtotal1 = openingtotal1 + Val(myform.MSHFlexGrid1.get_TextMatrix(k - 1, 5).ToString)
@@ -371,7 +375,7 @@ Partial Public Class ReportEssNet
             nep1.MoveNext()
         Loop
         If pmsUseFastMode = False Then
-            If JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then Exit Sub
+            If JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then CloseStockStatusAll(cn, nep1, currrs) : Exit Sub
         End If
         If reccounter > 1 Then
             If fg <= (k - 2) Then
@@ -437,7 +441,12 @@ Partial Public Class ReportEssNet
         nep1 = Nothing
         currrs = Nothing
         System.GC.Collect()
+        Exit Sub
 
+EndReport:
+        If pmsUseFastMode = False Then JK_CloseProgressbar()
+        If pmsUseFastMode Then myform.MSHFlexGrid1.Redraw = True
+        CloseStockStatusAll(cn, nep1, currrs)
     End Sub
 
 End Class
