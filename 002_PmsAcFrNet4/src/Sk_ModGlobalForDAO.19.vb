@@ -297,7 +297,7 @@ Partial Module Sk_ModGlobalForDAO
             End If
             rs30 = Nothing
 
-            ' When the sum of purchase otheradj is not null, its result replaces the debit-note
+            ' When the sum of purchase otheradj is not null, its result is added to the debit-note
             ' total held in purretot.
             rs30 = Db.OpenRecordset("select sum(purchase.otheradj) as puractot from purchase where sdate between #" & Mid(yfrom, 4, 2) & "-" & Mid(yfrom, 1, 2) & "-" & Mid(yfrom, 7, 4) & "# and #" & Mid(cdattill, 4, 2) & "-" & Mid(cdattill, 1, 2) & "-" & Mid(cdattill, 7, 4) & "# ", RecordsetTypeEnum.dbOpenDynaset)
 
@@ -305,9 +305,9 @@ Partial Module Sk_ModGlobalForDAO
                 ' Only the size of the adjustment is kept, so -120.50 and 120.50 both subtract
                 ' 120.50.
                 If rs30.Fields("puractot").Value > 0 Then
-                    purretot = Format(rs30.Fields("puractot").Value, "#########0.00")
+                    purretot = purretot + Format(rs30.Fields("puractot").Value, "#########0.00")
                 Else
-                    purretot = Format(rs30.Fields("puractot").Value * -1, "#########0.00")
+                    purretot = purretot + Format(rs30.Fields("puractot").Value * -1, "#########0.00")
                 End If
             End If
 

@@ -257,17 +257,17 @@ Public Class pmsPartyInfo
             End If
 
             rdgetadjTot1 = Nothing
-            ' When this read returns, it replaces the debit-note figure taken above. The value is
+            ' When this read returns, it is added to the debit-note figure taken above. The value is
             ' made non-negative: -250 and 250 both give 250.
             sqlStr = "select sum(purchase.otheradj) as puractot from purchase where sdate between #" & Mid(dtt, 4, 2) & "-" & Mid(dtt, 1, 2) & "-" & Mid(dtt, 7, 4) & "# and #" & Mid(mdtt, 4, 2) & "-" & Mid(mdtt, 1, 2) & "-" & Mid(mdtt, 7, 4) & "# "
             rdgetadjTot1 = dmReturnDataReader(rdgetadjTot1, cn, sqlStr)
             If rdgetadjTot1.HasRows Then
                 rdgetadjTot1.Read()
                 If Val(rdgetadjTot1.Item("puractot").ToString) > 0 Then
-                    otherAdjAmount = Format(Val(rdgetadjTot1.Item("puractot").ToString), "#########0.00")
+                    otherAdjAmount = otherAdjAmount + Format(Val(rdgetadjTot1.Item("puractot").ToString), "#########0.00")
                 Else
 
-                    otherAdjAmount = Format(Val(rdgetadjTot1.Item("puractot").ToString) * -1, "#########0.00")
+                    otherAdjAmount = otherAdjAmount + Format(Val(rdgetadjTot1.Item("puractot").ToString) * -1, "#########0.00")
                 End If
 
             End If
@@ -597,13 +597,13 @@ Public Class pmsPartyInfo
             Adata.Fill(dtOther)
             Adata.Dispose()
             If Not IsDBNull(dtOther.Rows(0).Item("puractot")) Then
-                ' As in ReturnBalance, the otheradj total replaces the debit figure above and is
+                ' As in ReturnBalance, the otheradj total is added to the debit figure above and is
                 ' made non-negative.
                 If dtOther.Rows(0).Item("puractot") > 0 Then
-                    puractot1 = Format(dtOther.Rows(0).Item("puractot"), "#########0.00")
+                    puractot1 = puractot1 + Format(dtOther.Rows(0).Item("puractot"), "#########0.00")
                 Else
 
-                    puractot1 = Format(dtOther.Rows(0).Item("puractot") * -1, "#########0.00")
+                    puractot1 = puractot1 + Format(dtOther.Rows(0).Item("puractot") * -1, "#########0.00")
                 End If
 
             End If
