@@ -335,7 +335,7 @@ Partial Public Class ReportEssNet
                         f1.MSHFlexGrid1.Rows = f1.MSHFlexGrid1.Rows + 1
                     Else
                         If QTYPE = 2 Then
-                            f1.MSHFlexGrid1.set_TextMatrix(iRow, CSNO, Format(Val(f1.MSHFlexGrid1.get_TextMatrix(iRow, CSNO).ToString) + Val(RS_Report.Fields("QTY").Value.ToString), "#####0.00"))
+                            f1.MSHFlexGrid1.set_TextMatrix(iRow - 1, CSNO, Format(Val(f1.MSHFlexGrid1.get_TextMatrix(iRow - 1, CSNO).ToString) + Val(RS_Report.Fields("QTY").Value.ToString), "#####0.00"))
                             CSNO = CSNO + 1
                         End If
                     End If
