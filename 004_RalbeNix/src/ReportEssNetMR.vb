@@ -337,6 +337,10 @@ Partial Public Class ReportEssNet
                         If QTYPE = 2 Then
                             f1.MSHFlexGrid1.set_TextMatrix(iRow - 1, CSNO, Format(Val(f1.MSHFlexGrid1.get_TextMatrix(iRow - 1, CSNO).ToString) + Val(RS_Report.Fields("QTY").Value.ToString), "#####0.00"))
                             CSNO = CSNO + 1
+                        ElseIf QTYPE = 1 Or QTYPE = 3 Then
+                            f1.MSHFlexGrid1.set_TextMatrix(iRow - 1, CSNO, Format(Val(f1.MSHFlexGrid1.get_TextMatrix(iRow - 1, CSNO).ToString) + Val(RS_Report.Fields("QTY").Value.ToString), "#####0.00"))
+                            sign = sign - Val(RS_Report.Fields("qty").Value.ToString)
+                            f1.MSHFlexGrid1.set_TextMatrix(iRow - 1, CSNO + 1, Format(IIf(sign > 0, sign, 0), "########0.00"))
                         End If
                     End If
                     CNO = RS_Report.Fields("QRNO").Value & "" & RS_Report.Fields("INV TYPE").Value & "" & RS_Report.Fields("SERIESNAME").Value & "" & RS_Report.Fields("invno").Value
