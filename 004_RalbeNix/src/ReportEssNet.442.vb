@@ -125,17 +125,17 @@ Partial Public Class ReportEssNet
 		If SK_FrmCusparty.MSHFlexGrid3.TextMatrix (1,1) = 1 then tSelect = 1 Else tSelect = 2
         tDivisionType = 1
         ' The first checked row wins, and none checked gives 1.
-        If SK_FrmCusparty.MSHFlexGrid3.TextMatrix(1, 1) = 1 Then
+        If SK_FrmCusparty.MSHFlexGrid4.TextMatrix(1, 1) = 1 Then
             tDivisionType = 1
-        ElseIf SK_FrmCusparty.MSHFlexGrid3.TextMatrix(2, 1) = 1 Then
+        ElseIf SK_FrmCusparty.MSHFlexGrid4.TextMatrix(2, 1) = 1 Then
             tDivisionType = 2
-        ElseIf SK_FrmCusparty.MSHFlexGrid3.TextMatrix(3, 1) = 1 Then
+        ElseIf SK_FrmCusparty.MSHFlexGrid4.TextMatrix(3, 1) = 1 Then
             tDivisionType = 3
-        ElseIf SK_FrmCusparty.MSHFlexGrid3.TextMatrix(4, 1) = 1 Then
+        ElseIf SK_FrmCusparty.MSHFlexGrid4.TextMatrix(4, 1) = 1 Then
             tDivisionType = 4
-        ElseIf SK_FrmCusparty.MSHFlexGrid3.TextMatrix(5, 1) = 1 Then
+        ElseIf SK_FrmCusparty.MSHFlexGrid4.TextMatrix(5, 1) = 1 Then
             tDivisionType = 5
-        ElseIf SK_FrmCusparty.MSHFlexGrid3.TextMatrix(6, 1) = 1 Then
+        ElseIf SK_FrmCusparty.MSHFlexGrid4.TextMatrix(6, 1) = 1 Then
             tDivisionType = 6
         Else
             tDivisionType = 1
