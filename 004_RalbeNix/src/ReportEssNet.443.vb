@@ -179,24 +179,24 @@ Partial Public Class ReportEssNet
             sort1 = 2
         End If
         sortgroup = 1
-        ' In MSHFlexGrid3, the first checked row from 1 to 6 decides sortgroup, with 1 as the
-        ' default. Only row 1 also sets sort1 to 1; any other choice gives sort1 = 2.
-        If SK_FrmCusparty.MSHFlexGrid3.TextMatrix(1, 1) = 1 Then
+        ' In MSHFlexGrid4, the rate list, the first checked row from 1 to 6 decides sortgroup, with
+        ' 1 as the default.
+        If SK_FrmCusparty.MSHFlexGrid4.TextMatrix(1, 1) = 1 Then
             sortgroup = 1
         Else
-            If SK_FrmCusparty.MSHFlexGrid3.TextMatrix(2, 1) = 1 Then
+            If SK_FrmCusparty.MSHFlexGrid4.TextMatrix(2, 1) = 1 Then
                 sortgroup = 2
             Else
-                If SK_FrmCusparty.MSHFlexGrid3.TextMatrix(3, 1) = 1 Then
+                If SK_FrmCusparty.MSHFlexGrid4.TextMatrix(3, 1) = 1 Then
                     sortgroup = 3
                 Else
-                    If SK_FrmCusparty.MSHFlexGrid3.TextMatrix(4, 1) = 1 Then
+                    If SK_FrmCusparty.MSHFlexGrid4.TextMatrix(4, 1) = 1 Then
                         sortgroup = 4
                     Else
-                        If SK_FrmCusparty.MSHFlexGrid3.TextMatrix(5, 1) = 1 Then
+                        If SK_FrmCusparty.MSHFlexGrid4.TextMatrix(5, 1) = 1 Then
                             sortgroup = 5
                         Else
-                            If SK_FrmCusparty.MSHFlexGrid3.TextMatrix(6, 1) = 1 Then
+                            If SK_FrmCusparty.MSHFlexGrid4.TextMatrix(6, 1) = 1 Then
                                 sortgroup = 6
                             Else
                                 sortgroup = 1
