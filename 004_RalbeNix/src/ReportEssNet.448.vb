@@ -150,6 +150,7 @@ Partial Public Class ReportEssNet
             rscom.MoveFirst()
             If rscom.RecordCount > 1 Then
                 tempcno = rscom.Fields("invno").Value
+                myform.MSHFlexGrid1.set_TextMatrix(newrow, 6, LTrim(RTrim(rscom.Fields("remarks").Value)))
             End If
             rowcount = rscom.RecordCount
 
