@@ -229,7 +229,7 @@ Partial Public Class ReportEssNet
                 End If
             End If
         End If
-        If Tmid = "" Then
+        If Tmid = "" And Val(l) > 0 Then
             MsgBox("Sorry!, No Transaction Found, Exiting!!")
             Exit Function
         End If
