@@ -299,7 +299,7 @@ Partial Public Class ReportEssNet
 
         ' This check must stay before the union query, because prodstr goes into NOT IN (...)
         ' there and an empty list would break that SQL.
-        If prodstr = "" Then
+        If prodstr = "" And Val(GodownCnt) > 0 Then
             MsgBox("Sorry!, No Transaction Found, Exiting!!")
             Exit Function
         End If
