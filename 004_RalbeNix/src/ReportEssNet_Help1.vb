@@ -104,11 +104,13 @@ Partial Public Class ReportEssNet
             ' A result of 5 from the date dialog ends the run with no report and no change to
             ' DispRecord.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                CN.Close()
                 Exit Function
             End If
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    CN.Close()
                     Exit Function
                 End If
             End If
@@ -165,11 +167,13 @@ Partial Public Class ReportEssNet
         End If
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            CN.Close()
             Exit Function
         End If
 
         ' A grid with one row has only its header, so there is nothing to pick.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            CN.Close()
             Exit Function
         End If
 
@@ -269,6 +273,7 @@ Partial Public Class ReportEssNet
 
         If sel1 = "" Then
             MsgBox("No Group Found!!, Exiting")
+            CN.Close()
             Exit Function
         End If
 
@@ -301,6 +306,7 @@ Partial Public Class ReportEssNet
         ' there and an empty list would break that SQL.
         If prodstr = "" And Val(GodownCnt) > 0 Then
             MsgBox("Sorry!, No Transaction Found, Exiting!!")
+            CN.Close()
             Exit Function
         End If
 
@@ -342,10 +348,12 @@ Partial Public Class ReportEssNet
         Sk_LoadCusparty(tempstr1, 0, tempstr, tempstr2, tempstr3, 1, CN, 0, "", "Show Qty In Upper Limit", sql1, 0, pstring, GrpnamefilterString, GNoString, 1, CN, Partystring, 1, idStr, idWidthstr, idalignstr, 2, CN, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select The Range", "", "", False)
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            CN.Close()
             Exit Function
         End If
 
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            CN.Close()
             Exit Function
         End If
 
@@ -405,6 +413,7 @@ Partial Public Class ReportEssNet
 
         If prodstr = "" Then
             MsgBox("No Transaction Found!!, Exiting")
+            CN.Close()
             Exit Function
         End If
 
@@ -412,6 +421,7 @@ Partial Public Class ReportEssNet
         y = 0
         ' No parties had a pack in the period, so the run ends here.
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+            CN.Close()
             Exit Function
         End If
         ' Column 3 is the party code, joined unquoted into Partystring1. No ticks means every
@@ -443,6 +453,7 @@ Partial Public Class ReportEssNet
 
         If Partystring1 = "" Then
             MsgBox("No Party Found!!, Exiting")
+            CN.Close()
             Exit Function
         End If
 
