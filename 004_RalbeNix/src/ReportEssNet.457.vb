@@ -81,6 +81,7 @@ Partial Public Class ReportEssNet
                 ReDim Preserve SRPos(Tot + 1 + RecVar)
             Else
                 MsgBox("No Transaction Found!, Exiting")
+                oCn.Close()
                 Exit Sub
             End If
             RowVar = 0 : ColVar = 9 : CurrentRec = ColPos + 1 : RecCnt = CurrentRec
@@ -159,6 +160,7 @@ Partial Public Class ReportEssNet
             End If
             If rs2.RecordCount <= 0 Then
                 MsgBox("NO Record Found!!, Exiting")
+                oCn.Close()
                 Exit Sub
             End If
             CurrLine = 0 : TotQty = 0
@@ -175,7 +177,7 @@ Partial Public Class ReportEssNet
                         If Val(processcount) = 1 Then
                             Process = pmsSetProcess("Please Wait !!! Preparing Report.....", StrTitle)
                         Else
-                            If pmsProcessStatus(Process, StrTitle) = True Then Exit Sub
+                            If pmsProcessStatus(Process, StrTitle) = True Then oCn.Close() : Exit Sub
                         End If
                     End If
 
