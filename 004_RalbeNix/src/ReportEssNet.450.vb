@@ -348,7 +348,7 @@ Partial Public Class ReportEssNet
                         indt = indt + Val(RSR.Fields("qty").Value)
                         Cols = Cols + 1
                     End If
-                    inv_no = RSR.Fields("invno").Value
+                    inv_no = RSR.Fields("invno").Value & "" & RSR.Fields("invdate").Value
                     If inv_no <> pverno1 Then
                         .MSHFlexGrid1.set_TextMatrix(rrow, cols2, Format(Val(totnetamt), "########0.00"))
                         Cols = Cols + 1
@@ -358,7 +358,7 @@ Partial Public Class ReportEssNet
                     Else
                         Cols = Cols + 1
                     End If
-                    pverno1 = RSR.Fields("invno").Value
+                    pverno1 = RSR.Fields("invno").Value & "" & RSR.Fields("invdate").Value
                     ind = ind + 1
                     TotOrder1 = TotOrder1 + 1
                     totnetamt = Val(RSR.Fields("gross").Value)
