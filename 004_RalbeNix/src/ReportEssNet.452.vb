@@ -111,8 +111,7 @@ Partial Public Class ReportEssNet
                 lastrec = 5 : lhead = ""
                 lhead = LTrim(RTrim((RSt.Fields("remarks").Value)))
                 jline = 0
-                ' A group is keyed on invoice number and date together, while the gross check
-                ' below compares the invoice number only.
+                ' A group is keyed on invoice number and date together, as is the gross check below.
                 val1 = RSt.Fields("invno").Value & "" & RSt.Fields("invdate").Value
                 If val1 <> LastKey Then
                     ' A subtotal row appears only for invoices with more than one product row.
@@ -153,7 +152,7 @@ Partial Public Class ReportEssNet
                 myform.MSHFlexGrid1.set_TextMatrix(prw, jline, Format(Val(RSt.Fields("qty").Value), "########0.00")) : jline = jline + 1
                 daysum = daysum + Val(RSt.Fields("qty").Value)
                 slsrec = slsrec + Val(RSt.Fields("qty").Value)
-                curinv = RSt.Fields("invno").Value
+                curinv = RSt.Fields("invno").Value & "" & RSt.Fields("invdate").Value
                 If curinv <> previnv Then
                     lastrec = jline
                     ' The gross written here belongs to the previous invoice. sgross still holds
@@ -168,7 +167,7 @@ Partial Public Class ReportEssNet
                 Else
                     jline = jline + 1
                 End If
-                previnv = RSt.Fields("invno").Value
+                previnv = RSt.Fields("invno").Value & "" & RSt.Fields("invdate").Value
                 brec = brec + 1
                 grptot = grptot + 1
                 ' This is assigned after the write above so that, at the next invoice change, it
