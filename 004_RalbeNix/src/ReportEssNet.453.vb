@@ -329,7 +329,7 @@ Partial Public Class ReportEssNet
 
                     End If
 
-                    sv_invno = aa_rs("invno").Value
+                    sv_invno = aa_rs("invno").Value & "" & aa_rs("invdate").Value
 					If sv_invno <> invn2 Then
                         .MSHFlexGrid1.set_TextMatrix(onum1, onum, Format(Val(grsval), "########0.00"))
                         i = i + 1
@@ -339,7 +339,7 @@ Partial Public Class ReportEssNet
                     Else
                         i = i + 1
                     End If
-					invn2 = aa_rs("invno").Value
+					invn2 = aa_rs("invno").Value & "" & aa_rs("invdate").Value
 					onum2 = onum2 + 1
 					grsval_Fld = grsval_Fld + 1
 					grsval = Val(aa_rs("gross").Value)
