@@ -262,6 +262,7 @@ Partial Public Class ReportEssNet
                         rw = rw + 1
                         pft_val = pft_val + Val(pGross)
                     Else
+                        netvalcol = rw
                         rw = rw + 1
                     End If
                     pClosStk = rs.Fields("invno").Value
