@@ -147,6 +147,8 @@ Partial Public Class ReportEssNet
             If rs.RecordCount > 0 Then
             Else
                 MsgBox("NO Record Found!!, Exiting")
+                If rs.State = 1 Then rs.Close()
+                conreport.Close()
                 Exit Sub
             End If
             totrw = 1
@@ -166,7 +168,11 @@ Partial Public Class ReportEssNet
                         If Val(ac) = 1 Then
                             intFile = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", strm)
                         Else
-                            If SK_ModGlobal.pmsProcessStatus(intFile, strm) = True Then Exit Sub
+                            If SK_ModGlobal.pmsProcessStatus(intFile, strm) = True Then
+                                If rs.State = 1 Then rs.Close()
+                                conreport.Close()
+                                Exit Sub
+                            End If
                         End If
                     End If
                     netvalcol = 7
