@@ -537,10 +537,10 @@ Partial Public Class ReportEssNet
                                 rsRate = New ADODB.Recordset
                                 rsRate.Open(pq, mcon, CursorTypeEnum.adOpenStatic)
 
-                                pq = "select product.pname,product.pack1,product.pack2,saledetail.batchno, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2 " & _
+                                pq = "select product.pname,product.pack1,product.pack2,saledetail.batchno, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2,product.pno1 as pno1 " & _
                                       "from (saledetail left join product on product.pno1=saledetail.pno1)left join sale on sale.invno=saledetail.invno" & _
                                       " where sale.invdate between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") and Saledetail.batchno in (" & P_TBAT & ")" & _
-                                      " and sale.salespersonno in (" & pcd & ") group by product.pname,product.pack1,product.pack2,saledetail.batchno order by product.pname"
+                                      " and sale.salespersonno in (" & pcd & ") group by product.pname,product.pack1,product.pack2,saledetail.batchno,product.pno1 order by product.pname"
                                 rsSale = Nothing
                                 rsSale = New ADODB.Recordset
                                 rsSale.Open(pq, mcon, CursorTypeEnum.adOpenStatic)
@@ -564,10 +564,10 @@ Partial Public Class ReportEssNet
                                 rsRate = New ADODB.Recordset
                                 rsRate.Open(pq, mcon, CursorTypeEnum.adOpenStatic)
 
-                                pq = "select product.pname,product.pack1,product.pack2, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2 " & _
+                                pq = "select product.pname,product.pack1,product.pack2, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2,product.pno1 as pno1 " & _
                                       "from (saledetail left join product on product.pno1=saledetail.pno1)left join sale on sale.invno=saledetail.invno" & _
                                       " where sale.invdate between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ")" & _
-                                      " and sale.salespersonno in (" & pcd & ") group by product.pname,product.pack1,product.pack2 order by product.pname"
+                                      " and sale.salespersonno in (" & pcd & ") group by product.pname,product.pack1,product.pack2,product.pno1 order by product.pname"
                                 rsSale = Nothing
                                 rsSale = New ADODB.Recordset
                                 rsSale.Open(pq, mcon, CursorTypeEnum.adOpenStatic)
@@ -596,10 +596,10 @@ Partial Public Class ReportEssNet
                                 rsRate = New ADODB.Recordset
                                 rsRate.Open(pq, mcon, CursorTypeEnum.adOpenStatic)
 
-                                pq = "select product.pname,product.pack1,product.pack2,saledetail.batchno, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2 " & _
+                                pq = "select product.pname,product.pack1,product.pack2,saledetail.batchno, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2,product.pno1 as pno1 " & _
                                       "from (saledetail left join product on product.pno1=saledetail.pno1)left join sale on sale.invno=saledetail.invno" & _
                                       " where sale.invdate between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") and Saledetail.batchno in (" & P_TBAT & ")" & _
-                                      " and sale.pcode in (" & pcd & ") group by product.pname,product.pack1,product.pack2,saledetail.batchno order by product.pname"
+                                      " and sale.pcode in (" & pcd & ") group by product.pname,product.pack1,product.pack2,saledetail.batchno,product.pno1 order by product.pname"
                                 rsSale = Nothing
                                 rsSale = New ADODB.Recordset
                                 rsSale.Open(pq, mcon, CursorTypeEnum.adOpenStatic)
@@ -631,10 +631,10 @@ Partial Public Class ReportEssNet
                                 rsRate = New ADODB.Recordset
                                 rsRate.Open(pq, mcon, CursorTypeEnum.adOpenStatic)
 
-                                pq = "select product.pname,product.pack1,product.pack2, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2 " & _
+                                pq = "select product.pname,product.pack1,product.pack2, sum(quantity+freequantity) as pp1,sum(quantity*rate) as pp2,product.pno1 as pno1 " & _
                                       "from (saledetail left join product on product.pno1=saledetail.pno1)left join sale on sale.invno=saledetail.invno" & _
                                       " where sale.invdate between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ")" & _
-                                      " and sale.pcode in (" & pcd & ") group by product.pname,product.pack1,product.pack2 order by product.pname"
+                                      " and sale.pcode in (" & pcd & ") group by product.pname,product.pack1,product.pack2,product.pno1 order by product.pname"
                                 rsSale = Nothing
                                 rsSale = New ADODB.Recordset
                                 rsSale.Open(pq, mcon, CursorTypeEnum.adOpenStatic)
@@ -690,18 +690,18 @@ Partial Public Class ReportEssNet
 
                             If S_WISE = True Then
                                 If wbtch = 1 Then
-                                    rsSale.Filter = "pname='" & Replace(rsOrder!pname & "", "'", "''") & "' and batchno='" & rsOrder!batchno & "'"
+                                    rsSale.Filter = "pname='" & Replace(rsOrder!pname & "", "'", "''") & "' and pno1=" & rsOrder!pno1 & " and batchno='" & rsOrder!batchno & "'"
                                     stcst = rsSale.RecordCount
                                 Else
-                                    rsSale.Filter = "pname='" & Replace(rsOrder!pname & "", "'", "''") & "'"
+                                    rsSale.Filter = "pname='" & Replace(rsOrder!pname & "", "'", "''") & "' and pno1=" & rsOrder!pno1
                                     stcst = rsSale.RecordCount
                                 End If
                             Else
                                 If wbtch = 1 Then
-                                    rsSale.Filter = "pname='" & Replace(rsOrder!pname & "", "'", "''") & "' and batchno='" & rsOrder!batchno & "'"
+                                    rsSale.Filter = "pname='" & Replace(rsOrder!pname & "", "'", "''") & "' and pno1=" & rsOrder!pno1 & " and batchno='" & rsOrder!batchno & "'"
                                     stcst = rsSale.RecordCount
                                 Else
-                                    rsSale.Filter = "pname='" & Replace(rsOrder!pname & "", "'", "''") & "'"
+                                    rsSale.Filter = "pname='" & Replace(rsOrder!pname & "", "'", "''") & "' and pno1=" & rsOrder!pno1
                                     stcst = rsSale.RecordCount
                                 End If
                             End If
