@@ -2,7 +2,7 @@ Imports Xunit
 
 ' Issue 61's mends to the Order In party/product reports (PartyProductByOrderIn, ReportEssNet.43,
 ' and MR_PendingPartyProductOrderIn, ReportEssNet.44), run as the Reports menu runs them
-' (PartyProductByOrderIn_Main) over December 2026.
+' (PartyProductByOrderIn_Main) over December 2026, and the same fault in the Order Vs Sale worker (ReportEssNet.38).
 Public Class Issue61G1OrderInPartyProductTests
     Private ReadOnly f As New PmsAcFrNet4.Form11JK With {.StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-3000, 0)}
 
@@ -37,5 +37,19 @@ Public Class Issue61G1OrderInPartyProductTests
         Dim s = ReportWindow.Shown(f)
         Assert.Contains("ALPHA|1 X 10|10|0|10|", s)
         Assert.Contains("ALPHA|1 X 20|20|8|12|", s)
+    End Sub
+
+    ''' <summary>The report type answered "Order Vs Sale Report" (ReportEssNet.38): each ALPHA row shows its own issue.</summary>
+    <Fact>
+    Public Sub OrderVsSaleIssueStaysWithItsProductOfTheSameName()
+        Dim t = TwoAlphas()
+        ReportWindow.MonthFirst(Sub() ReportWindow.Run(f, t.Con.ConnectionString, "PartyProductByOrderIn_Main", Sub(d)
+                                                                                                              Dim g As AxMSHierarchicalFlexGridLib.AxMSHFlexGrid = Modal.Ctl(d, "MSHFlexGrid1")
+                                                                                                              g.set_TextMatrix(2, 1, "1")
+                                                                                                              ReportWindow.Accept(d)
+                                                                                                          End Sub))
+        Dim s = ReportWindow.Shown(f)
+        Assert.Contains("ALPHA|1 X 10|0.0|10.0|0.0|10.0|10.0|50.00|0.00|50.00|", s)
+        Assert.Contains("ALPHA|1 X 20|0.0|20.0|8.0|12.0|12.0|100.00|40.00|60.00|", s)
     End Sub
 End Class
