@@ -353,6 +353,13 @@ Partial Public Class ReportEssNet
                     Else
                         If QTYPE = 2 Then
                             myform.MSHFlexGrid1.set_TextMatrix(cnt - 1, 13, Format((Val(myform.MSHFlexGrid1.get_TextMatrix(cnt - 1, 13).ToString) + Val(rsInvoiceCom.Fields("QTY").Value.ToString)), "#####0.00"))
+                        ElseIf QTYPE = 1 Then
+                            myform.MSHFlexGrid1.set_TextMatrix(cnt - 1, 13, Format((Val(myform.MSHFlexGrid1.get_TextMatrix(cnt - 1, 13).ToString) + Val(rsInvoiceCom.Fields("QTY").Value.ToString)), "#####0.00"))
+                            QR_QTY = QR_QTY - Val(rsInvoiceCom.Fields("qty").Value.ToString)
+                            myform.MSHFlexGrid1.set_TextMatrix(cnt - 1, 14, Format(IIf(QR_QTY > 0, QR_QTY, 0), "########0.00"))
+                        ElseIf QTYPE = 3 Then
+                            QR_QTY = QR_QTY - Val(rsInvoiceCom.Fields("qty").Value.ToString)
+                            myform.MSHFlexGrid1.set_TextMatrix(cnt - 1, 13, Format(IIf(QR_QTY > 0, QR_QTY, 0), "########0.00"))
                         End If
                     End If
 
