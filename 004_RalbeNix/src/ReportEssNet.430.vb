@@ -71,7 +71,7 @@ Partial Public Class ReportEssNet
         DispRecord(DispStack, 6) = CStr(cdt2)
 
 
-        au_CreditReportBreakExp(myform, constring, fdt, tdt, cdt1, cdt2, LoginOperator, 0)
+        au_CreditReportBreakExp(myform, constring, fdt, tdt, LoginOperator, RptMenuPath, RptLegend, letterformat)
 
 
 
