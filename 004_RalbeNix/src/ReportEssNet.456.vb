@@ -147,17 +147,17 @@ Partial Public Class ReportEssNet
                     ' A checked row has 1 in column 1. Column 3 builds the plain list in godown,
                     ' and column 2 builds the quoted list in getGroupNo for the IN clause. For
                     ' example, checked names A and B give "'A','B'".
-                    For i = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
-                        If SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(i, 1) = 1 Then
+                    For i = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
+                        If SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(i, 1) = 1 Then
                             If godown = "" Then
-                                godown = SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(i, 3)
+                                godown = SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(i, 3)
                             Else
-                                godown = godown & "," & SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(i, 3)
+                                godown = godown & "," & SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(i, 3)
                             End If
                             If getGroupNo = "" Then
-                                getGroupNo = "'" & Replace(SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(i, 2), "'", "''") & "'"
+                                getGroupNo = "'" & Replace(SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(i, 2), "'", "''") & "'"
                             Else
-                                getGroupNo = getGroupNo & ",'" & Replace(SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(i, 2), "'", "''") & "'"
+                                getGroupNo = getGroupNo & ",'" & Replace(SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(i, 2), "'", "''") & "'"
                             End If
                             Counter = Counter + 1
                             gg = gg + 1
@@ -165,16 +165,16 @@ Partial Public Class ReportEssNet
                     Next i
                     ' When nothing is checked, every listed godown is used.
                     If Counter = 0 Then
-                        For i = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
+                        For i = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
                             If godown = "" Then
-                                godown = SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(i, 3)
+                                godown = SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(i, 3)
                             Else
-                                godown = godown & "," & SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(i, 3)
+                                godown = godown & "," & SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(i, 3)
                             End If
                             If getGroupNo = "" Then
-                                getGroupNo = "'" & Replace(SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(i, 2), "'", "''") & "'"
+                                getGroupNo = "'" & Replace(SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(i, 2), "'", "''") & "'"
                             Else
-                                getGroupNo = getGroupNo & ",'" & Replace(SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(i, 2), "'", "''") & "'"
+                                getGroupNo = getGroupNo & ",'" & Replace(SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(i, 2), "'", "''") & "'"
                             End If
                             gg = gg + 1
                         Next i

@@ -125,18 +125,18 @@ Partial Public Class ReportEssNet
                 ' Row 0 is the header. A row counts as ticked when column 1 is 1. Column 3
                 ' supplies the number and column 2 supplies the name, which is quoted for an IN
                 ' list. For example, ticking Main and Store gives GodownName "'Main','Store'".
-                For ParametersCnt = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
-                    If SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(ParametersCnt, 1) = 1 Then
+                For ParametersCnt = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
+                    If SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(ParametersCnt, 1) = 1 Then
                         If GodownNo = "" Then
-                            GodownNo = SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(ParametersCnt, 3)
+                            GodownNo = SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(ParametersCnt, 3)
                         Else
-                            GodownNo = GodownNo & "," & SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(ParametersCnt, 3)
+                            GodownNo = GodownNo & "," & SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(ParametersCnt, 3)
                         End If
 
                         If GodownName = "" Then
-                            GodownName = "'" & Replace(SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(ParametersCnt, 2), "'", "''") & "'"
+                            GodownName = "'" & Replace(SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(ParametersCnt, 2), "'", "''") & "'"
                         Else
-                            GodownName = GodownName & ",'" & Replace(SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(ParametersCnt, 2), "'", "''") & "'"
+                            GodownName = GodownName & ",'" & Replace(SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(ParametersCnt, 2), "'", "''") & "'"
                         End If
                         SelCount = SelCount + 1
                         ReptLevel = ReptLevel + 1
@@ -145,17 +145,17 @@ Partial Public Class ReportEssNet
                 ' If nothing is ticked, every listed warehouse is used, so an empty selection
                 ' means all of them.
                 If ReptLevel = 0 Then
-                    For ParametersCnt = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
+                    For ParametersCnt = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
                         If GodownNo = "" Then
-                            GodownNo = SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(ParametersCnt, 3)
+                            GodownNo = SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(ParametersCnt, 3)
                         Else
-                            GodownNo = GodownNo & "," & SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(ParametersCnt, 3)
+                            GodownNo = GodownNo & "," & SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(ParametersCnt, 3)
                         End If
 
                         If GodownName = "" Then
-                            GodownName = "'" & Replace(SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(ParametersCnt, 2), "'", "''") & "'"
+                            GodownName = "'" & Replace(SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(ParametersCnt, 2), "'", "''") & "'"
                         Else
-                            GodownName = GodownName & ",'" & Replace(SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(ParametersCnt, 2), "'", "''") & "'"
+                            GodownName = GodownName & ",'" & Replace(SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(ParametersCnt, 2), "'", "''") & "'"
                         End If
                         SelCount = SelCount + 1
                     Next ParametersCnt
