@@ -15,9 +15,10 @@ Public Class Issue61G6QuotationWithoutOrderTests
     ' Off the screen: the window's header row sets a hand cursor through user32, which Mono lacks.
     Private ReadOnly f As New PmsAcFrNet4.Form11JK With {.StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-3000, 0)}
 
-    ''' <summary>Runs the entry as the menu does, every selection dialog accepted and every message box closed.</summary>
+    ''' <summary>Runs the entry as the menu does, every selection dialog accepted and a message box closed.</summary>
     Private Sub Run(entry As String)
-        ReportWindow.Quiet(Sub() ReportWindow.Run(f, t.Con.ConnectionString, entry))
+        Modal.WhenShown("MessageBoxForm", Sub(m) m.Close())
+        ReportWindow.Run(f, t.Con.ConnectionString, entry)
     End Sub
 
     Private Function Cells(row As Integer, ParamArray cols() As Integer) As String

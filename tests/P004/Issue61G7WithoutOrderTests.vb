@@ -9,9 +9,10 @@ Public Class Issue61G7WithoutOrderTests
     ' Off the screen: the window's header row sets a hand cursor through user32, which Mono lacks.
     Private ReadOnly f As New PmsAcFrNet4.Form11JK With {.StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-3000, 0)}
 
-    ''' <summary>Runs the entry as the menu does (ReportWindow.Run), every message box closed; returns the grid.</summary>
+    ''' <summary>Runs the entry as the menu does (ReportWindow.Run), a message box closed; returns the grid.</summary>
     Private Function Run(entry As String, ParamArray answers() As Action(Of Form)) As String
-        ReportWindow.Quiet(Sub() ReportWindow.Run(f, t.Con.ConnectionString, entry, answers))
+        Modal.WhenShown("MessageBoxForm", Sub(m) m.Close())
+        ReportWindow.Run(f, t.Con.ConnectionString, entry, answers)
         Return ReportWindow.Shown(f)
     End Function
 

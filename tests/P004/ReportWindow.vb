@@ -36,18 +36,6 @@ Public Module ReportWindow
         End Try
     End Sub
 
-    ''' <summary>Runs a with each message box closed as it opens.</summary>
-    Public Sub Quiet(a As Action)
-        Dim tm As New Timer With {.Interval = 50}
-        AddHandler tm.Tick, Sub()
-                                Dim m = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(d) d.GetType().Name = "MessageBoxForm" AndAlso d.Visible)
-                                If m IsNot Nothing Then m.Close()
-                            End Sub
-        tm.Start()
-        a()
-        tm.Stop()
-    End Sub
-
     ''' <summary>Accepts a selection dialog (its OK button).</summary>
     Public Sub Accept(x As Form)
         CType(Modal.Ctl(x, "Command1"), Button).PerformClick()
