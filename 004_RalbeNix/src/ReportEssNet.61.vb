@@ -321,11 +321,7 @@ Partial Public Class ReportEssNet
             Else
                 SQL = "select sum(quantity) as qty1 from stock where pno1=" & oleview.Fields("pno1").Value
             End If
-            If Not IsNothing(oleview1) Then
-                If oleview1.State = ADODB.ObjectStateEnum.adStateOpen Then
-                    oleview1.Close()
-                End If
-            End If
+            CloseAgeOutRs(oleview1)
             oleview1 = Nothing
             oleview1 = New ADODB.Recordset
             oleview1.Open(SQL, cn, 3)
