@@ -36,7 +36,7 @@ Partial Public Class ReportEssNet
         YearFrom = rs11.Fields("yearfrom").Value
         If rs11.State = 1 Then rs11.Close()
         YearFrom1 = VB.Format(YearFrom, "MM/dd/yy")
-        If YearFrom >= cdt1 Then
+        If YearFrom > cdt1 Then
             YearEndDt = VB.Format(cdt1, "MM/dd/yy")
             YearEndDt2 = VB.Format(cdt1, "dd/MM/yy")
         Else
@@ -167,16 +167,16 @@ Partial Public Class ReportEssNet
         rs1 = New ADODB.Recordset
         rs1.Open(sqlstring, dbconn, 3)
         sql6 = ""
-        sql6 = "Select '1' as type, Product.pno1,Product.pname,'S-ORD-' & OrderIn.sno as invno, OrderIn.Date as invdate,party.pcode, party.pname As partyy, Sum(OrderIndetail.quantity+OrderIndetail.free) As qty5,0 as qty6, party.city,district.districtname,OrderIn.sno as csno FROM (((OrderIn LEFT JOIN OrderIndetail On OrderIn.sno = OrderIndetail.sno) LEFT JOIN party On OrderIn.pcode = party.pcode) LEFT JOIN district On party.partydistrict = district.districtno)left join product On orderindetail.pno1=product.pno1 WHERE OrderIn.Date BETWEEN # " & YearFrom1 & "# and # " & YearEndDt & " # GROUP BY Product.pno1,Product.pname,OrderIn.sno, OrderIn.Date,party.pcode, party.pname, party.city,district.districtname "
+        sql6 = "Select '1' as type, Product.pno1,Product.pname,'S-ORD-' & OrderIn.sno as invno, OrderIn.Date as invdate,party.pcode, party.pname As partyy, Sum(OrderIndetail.quantity+OrderIndetail.free) As qty5,0 as qty6, party.city,district.districtname,OrderIn.sno as csno FROM (((OrderIn LEFT JOIN OrderIndetail On OrderIn.sno = OrderIndetail.sno) LEFT JOIN party On OrderIn.pcode = party.pcode) LEFT JOIN district On party.partydistrict = district.districtno)left join product On orderindetail.pno1=product.pno1 WHERE OrderIn.Date >= # " & YearFrom1 & "# and OrderIn.Date <= # " & YearEndDt & " # GROUP BY Product.pno1,Product.pname,OrderIn.sno, OrderIn.Date,party.pcode, party.pname, party.city,district.districtname "
         sqlstring4 = ""
-        sqlstring4 = "select '2' as type,product.pno1,product.pname,'SALE-' & sale.invno as sno,sale.invdate,party.pcode, party.pname As partyy,0 as qty5,sum(saledetail.quantity+saledetail.freequantity) as qty6, party.city,district.districtname ,sale.csno from (((sale left join saledetail on sale.invno=saledetail.invno) left join product on saledetail.pno1=product.pno1)left join party on sale.pcode=party.pcode)left join district on party.partydistrict=district.districtno where sale.invDate BETWEEN # " & YearFrom1 & "# and # " & YearEndDt & " #  group by sale.invno,sale.csno,sale.invdate,product.pname,product.pno1,party.pname,party.pcode, party.city,district.districtname"
+        sqlstring4 = "select '2' as type,product.pno1,product.pname,'SALE-' & sale.invno as sno,sale.invdate,party.pcode, party.pname As partyy,0 as qty5,sum(saledetail.quantity+saledetail.freequantity) as qty6, party.city,district.districtname ,sale.csno from (((sale left join saledetail on sale.invno=saledetail.invno) left join product on saledetail.pno1=product.pno1)left join party on sale.pcode=party.pcode)left join district on party.partydistrict=district.districtno where sale.invDate >= # " & YearFrom1 & "# and sale.invDate <= # " & YearEndDt & " #  group by sale.invno,sale.csno,sale.invdate,product.pname,product.pno1,party.pname,party.pcode, party.city,district.districtname"
         sqlstring8 = ""
         sqlstring8 = "Select PartyCode,Party,ProdNum,Product,(qty3-qty4) as opngqty from(Select pcode as PartyCode,partyy as Party,pno1 as ProdNum,pname as Product,sum(qty5) as qty3,sum(qty6) as qty4 from (" & sql6 & " union all " & sqlstring4 & ") group by pcode,partyy,pno1,pname) Order by party,Product"
 
         rsOpng = Nothing
         rsOpng = New ADODB.Recordset
         rsOpng.Open(sqlstring8, dbconn, 3)
-        If JK_Modprogress.JK_ReSetProgressbar("Party Wise Order And Sale Report", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+        If JK_Modprogress.JK_ReSetProgressbar("Party Wise Order And Sale Report", "Preparing...", 0, 0, "", -1) = True Then dbconn.Close() : Exit Sub
 
         sqlstring5 = "Select Product.pno1,Product.pname,'S-ORD-' & OrderIn.sno as invno, OrderIn.Date,orderin.Narration,party.pcode, party.pname As partyy, party.city,district.districtname,last(OrderIndetail.rate) As ratee,OrderIn.sno FROM (((OrderIn LEFT JOIN OrderIndetail On OrderIn.sno = OrderIndetail.sno) LEFT JOIN party On OrderIn.pcode = party.pcode) LEFT JOIN district On party.partydistrict = district.districtno)left join product On orderindetail.pno1=product.pno1 WHERE OrderIn.Date BETWEEN #" & p_Dt1 & "# And #" & p_Dt2 & "# And party.pcode In (" & P_TPROD1 & ")  And orderindetail.pno1 In(" & Rsource1 & ")GROUP BY Product.pno1,Product.pname,OrderIn.sno, OrderIn.Date,orderin.Narration,party.pcode, party.pname, party.city,district.districtname ORDER BY party.pname,Product.pname, OrderIn.Date, OrderIn.sno"
 
@@ -188,7 +188,7 @@ Partial Public Class ReportEssNet
         If rs1.State = 1 Then
             If rs1.RecordCount > 0 Then
                 Do While rs1.EOF = False
-                    If JK_Modprogress.JK_ReSetProgressbar("Party Wise Order And Sale Report", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+                    If JK_Modprogress.JK_ReSetProgressbar("Party Wise Order And Sale Report", "Preparing...", 0, 0, "", -1) = True Then dbconn.Close() : Exit Sub
                     If Val((rs1.Fields("dtype").Value).ToString) = 0 Then
                         newopngqty = 0
                         rsOpng.Filter = "PartyCode=" & rs1.Fields("pcode").Value & " and ProdNum=" & rs1.Fields("pno1").Value
@@ -294,7 +294,7 @@ mgra:
                     If str1.ToString.Contains(".") Then str1 = Format(Val(str1), "########0.0#")
 
                     If rs1.Fields("type").Value = 1 Then
-                        rs.Filter = "partyy='" & rs1.Fields("partyy").Value & "' and pno1=" & rs1.Fields("pno1").Value & " and invno='" & rs1.Fields("invno").Value & "'"
+                        rs.Filter = "partyy='" & Replace(rs1.Fields("partyy").Value.ToString, "'", "''") & "' and pno1=" & rs1.Fields("pno1").Value & " and invno='" & rs1.Fields("invno").Value & "'"
                         If rs.State = 1 Then
                             If rs.RecordCount > 0 Then
                                 If IsDBNull(rs.Fields("ratee").Value) = False Then
@@ -346,7 +346,7 @@ mgra:
                         ordercount2 = ordercount2 + 1
                     End If
                     myform.MSHFlexGrid1.set_TextMatrix(rowcount, 7, (rs1.Fields("narration").Value).ToString)
-                    If JK_Modprogress.JK_ReSetProgressbar("Party Wise Order And Sale Report", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+                    If JK_Modprogress.JK_ReSetProgressbar("Party Wise Order And Sale Report", "Preparing...", 0, 0, "", -1) = True Then dbconn.Close() : Exit Sub
                     itemcount = itemcount + 1
                     rowcount = myform.MSHFlexGrid1.Rows
                     myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
@@ -356,11 +356,13 @@ nextrec:
             Else
                 JK_Modprogress.JK_CloseProgressbar()
                 MsgBox("NO Transaction Exist For The Current Selection!!, Exiting...")
+                dbconn.Close()
                 Exit Sub
             End If
         Else
             JK_Modprogress.JK_CloseProgressbar()
             MsgBox("NO Transaction Exist For The Current Selection!!, Exiting...")
+            dbconn.Close()
             Exit Sub
         End If
         If itemcount > 2 Or ordercount = 2 Or ordercount2 = 2 Then
@@ -384,7 +386,7 @@ nextrec:
         End If
         myform.MSHFlexGrid1.set_ColPosition(2, myform.MSHFlexGrid1.get_Cols - 1)
         myform.MSHFlexGrid1.set_Cols(myform.MSHFlexGrid1.get_Cols - 1)
-        If JK_Modprogress.JK_ReSetProgressbar("Party Wise Order And Sale Report", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+        If JK_Modprogress.JK_ReSetProgressbar("Party Wise Order And Sale Report", "Preparing...", 0, 0, "", -1) = True Then dbconn.Close() : Exit Sub
         JK_Modprogress.JK_CloseProgressbar()
         WriteUserlog(myform.Text, Mid(myform.Label3.Text, 1, 200), constring, LoginOperator)
         dbconn.Close()
