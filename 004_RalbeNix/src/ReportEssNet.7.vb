@@ -2,7 +2,7 @@ Partial Public Class ReportEssNet
 
     ''' <summary>
     ''' Returns the PNO1 values for the chosen level-4 products as a comma list, "" when none
-    ''' match, or Nothing when the picker is cancelled or has no rows.
+    ''' match, or Nothing when the database does not open or the picker is cancelled or has no rows.
     ''' </summary>
     Function NK_CHECK_LEVEL_DIALOG(ByVal constring As String)
         ' Because of On Error Resume Next, a failing step does not stop the function;
@@ -18,6 +18,8 @@ Partial Public Class ReportEssNet
         Dim ErrLog As New clsPmsErrorLog
         Dim cn As New ADODB.Connection
         cn.Open(constring)
+        ' A connection that did not open returns Nothing, as a cancel does, without the picker.
+        If cn.State <> 1 Then Exit Function
         Dim PnoProductLevel4EXP As String
         Dim PnoProduct As String
         Dim strSql As String, sSql1 As String, sSql2 As String, sSql3 As String, sSql4 As String
@@ -51,18 +53,22 @@ Partial Public Class ReportEssNet
             ' On cancel the function exits before the result is assigned, so the caller gets
             ' Nothing rather than "".
             If SK_FrmCusparty.cbCheckReject.Checked = True Then
+                strSet.Close()
+                cn.Close()
                 Exit Function
             End If
             k = 0
             ' One row means the level-4 grid holds only its header, so there is nothing to
             ' pick.
             If SK_FrmCusparty.MSHFlexGrid4.Rows = 1 Then
+                strSet.Close()
+                cn.Close()
                 Exit Function
             Else
                 For j = 1 To SK_FrmCusparty.MSHFlexGrid4.Rows - 1
                     ' Column 1 holds the check flag (1 = checked) and column 3 holds the
                     ' level-4 number collected into the list.
-                    If CDbl(Trim(SK_FrmCusparty.MSHFlexGrid4.get_TextMatrix(j, 1))) = 1 Then
+                    If Val(Trim(SK_FrmCusparty.MSHFlexGrid4.get_TextMatrix(j, 1))) = 1 Then
                         If PnoProductLevel4EXP = "" Then
                             PnoProductLevel4EXP = Trim(SK_FrmCusparty.MSHFlexGrid4.get_TextMatrix(j, 3))
                         Else
