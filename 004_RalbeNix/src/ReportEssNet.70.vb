@@ -105,17 +105,17 @@ Partial Public Class ReportEssNet
             'Show calendar
             rn = Sk_CallDateDialog(constring, 0)
             ' A return of 5 from the date dialog ends the function without a report.
-            If rn = 5 Then Exit Function
+            If rn = 5 Then con1.Close() : Exit Function
         Else
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
                 rn = Sk_CallDateDialog(constring, 0)
-                If rn = 5 Then Exit Function
+                If rn = 5 Then con1.Close() : Exit Function
             End If
         End If
         ' Month-first text is needed because both queries wrap these values in # as Jet/Access
         ' date literals, whatever the machine's locale.
-        strDateFrom = Format(cdt1, "MM/dd/yyyy")
-        strDateTo = Format(cdt2, "MM/dd/yyyy")
+        strDateFrom = cdt1.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
+        strDateTo = cdt2.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
 
         cddt1 = cdt1
         cddt2 = cdt2
@@ -185,11 +185,13 @@ Partial Public Class ReportEssNet
 
         ' The reject box cancels the whole report.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            con1.Close()
             Exit Function
         End If
 
         ' One row is only the header, so no party was found in the range.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            con1.Close()
             Exit Function
         End If
         Dim intSelOne As Int32
@@ -219,6 +221,7 @@ Partial Public Class ReportEssNet
         intSelOne = 0
         Dim strCusproduct As String
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            con1.Close()
             Exit Function
         End If
 
@@ -252,6 +255,7 @@ Partial Public Class ReportEssNet
         SK_FrmCusparty.Close()
         ' An empty product list ends the function without a report or a navigation entry.
         If strCusproduct = "" Then
+            con1.Close()
             Exit Function
         End If
 
