@@ -36,13 +36,8 @@ Partial Public Class ReportEssNet
             rscompany1.Close()
         End If
         RefMyDate1 = Format(MYDATE1, "MM/dd/yy")
-        If MYDATE1 < cdt1 Then
-            RefMyDate2 = Format(cdt1.AddDays(-1), "MM/dd/yy")
-            transpername1 = Format(cdt1, "dd/MM/yy")
-        Else
-            RefMyDate2 = Format(cdt1, "MM/dd/yy")
-            transpername1 = Format(cdt1, "dd/MM/yy")
-        End If
+        RefMyDate2 = Format(cdt1.AddDays(-1), "MM/dd/yy")
+        transpername1 = Format(cdt1, "dd/MM/yy")
         strsql = ""
         mj = 0
         mk = 0
@@ -139,10 +134,10 @@ Partial Public Class ReportEssNet
 
         sm = ""
 
-        sm = "Select '1' as type, Product.pno1,Product.pname,'S-ORD-' & OrderIn.sno as invno, OrderIn.Date as invdate,party.pcode, party.pname As partyy, Sum(OrderIndetail.quantity+OrderIndetail.free) As qty5,0 as qty6, party.city,district.districtname,OrderIn.sno as csno FROM (((OrderIn LEFT JOIN OrderIndetail On OrderIn.sno = OrderIndetail.sno) LEFT JOIN party On OrderIn.pcode = party.pcode) LEFT JOIN district On party.partydistrict = district.districtno)left join product On orderindetail.pno1=product.pno1 WHERE OrderIn.Date BETWEEN # " & RefMyDate1 & "# and # " & RefMyDate2 & " # GROUP BY Product.pno1,Product.pname,OrderIn.sno, OrderIn.Date,party.pcode, party.pname, party.city,district.districtname "
+        sm = "Select '1' as type, Product.pno1,Product.pname,'S-ORD-' & OrderIn.sno as invno, OrderIn.Date as invdate,party.pcode, party.pname As partyy, Sum(OrderIndetail.quantity+OrderIndetail.free) As qty5,0 as qty6, party.city,district.districtname,OrderIn.sno as csno FROM (((OrderIn LEFT JOIN OrderIndetail On OrderIn.sno = OrderIndetail.sno) LEFT JOIN party On OrderIn.pcode = party.pcode) LEFT JOIN district On party.partydistrict = district.districtno)left join product On orderindetail.pno1=product.pno1 WHERE OrderIn.Date >= # " & RefMyDate1 & "# and OrderIn.Date <= # " & RefMyDate2 & " # GROUP BY Product.pno1,Product.pname,OrderIn.sno, OrderIn.Date,party.pcode, party.pname, party.city,district.districtname "
 
         sm1 = ""
-        sm1 = "select '2' as type,product.pno1,product.pname,'SALE-' & sale.invno as sno,sale.invdate,party.pcode, party.pname As partyy,0 as qty5,sum(saledetail.quantity+saledetail.freequantity) as qty6, party.city,district.districtname ,sale.csno from (((sale left join saledetail on sale.invno=saledetail.invno) left join product on saledetail.pno1=product.pno1)left join party on sale.pcode=party.pcode)left join district on party.partydistrict=district.districtno where sale.invDate BETWEEN # " & RefMyDate1 & "# and # " & RefMyDate2 & " #  group by sale.invno,sale.csno,sale.invdate,product.pname,product.pno1,party.pname,party.pcode, party.city,district.districtname"
+        sm1 = "select '2' as type,product.pno1,product.pname,'SALE-' & sale.invno as sno,sale.invdate,party.pcode, party.pname As partyy,0 as qty5,sum(saledetail.quantity+saledetail.freequantity) as qty6, party.city,district.districtname ,sale.csno from (((sale left join saledetail on sale.invno=saledetail.invno) left join product on saledetail.pno1=product.pno1)left join party on sale.pcode=party.pcode)left join district on party.partydistrict=district.districtno where sale.invDate >= # " & RefMyDate1 & "# and sale.invDate <= # " & RefMyDate2 & " #  group by sale.invno,sale.csno,sale.invdate,product.pname,product.pno1,party.pname,party.pcode, party.city,district.districtname"
 
         r = ""
         r = "Select PartyCode,Party,ProdNum,Product,(qty3-qty4) as opngqty from(Select pcode as PartyCode,partyy as Party,pno1 as ProdNum,pname as Product,sum(qty5) as qty3,sum(qty6) as qty4 from (" & sm & " union all " & sm1 & ") group by pcode,partyy,pno1,pname) Order by party,Product"
@@ -174,7 +169,7 @@ Partial Public Class ReportEssNet
 
                     newalias = rs2.Fields("partyy").Value
 
-                    mmgrade = rs2.Fields("pname").Value
+                    mmgrade = rs2.Fields("pcode").Value & "|" & rs2.Fields("pname").Value
 
                     If mmgrade <> newpcode Then
 
@@ -332,7 +327,7 @@ cont:
 
                     End If
 
-                    newpcode = rs2.Fields("pname").Value
+                    newpcode = rs2.Fields("pcode").Value & "|" & rs2.Fields("pname").Value
 
                     mobject.MSHFlexGrid1.set_TextMatrix(j, 0, " " & rs2.Fields("invno").Value)
 
@@ -444,13 +439,14 @@ cont:
             Else
                 JK_CloseProgressbar()
                 MsgBox("NO Transaction Exist For The Current Selection!!, Exiting...")
-
+                cn.Close()
                 Exit Sub
             End If
         Else
 
             JK_CloseProgressbar()
             MsgBox("NO Transaction Exist For The Current Selection!!, Exiting...")
+            cn.Close()
             Exit Sub
         End If
 
@@ -518,6 +514,7 @@ cont:
         GC.Collect()
         Exit Sub
 ending1:
+        cn.Close()
     End Sub
 
 
