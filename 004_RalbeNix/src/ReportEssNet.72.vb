@@ -150,6 +150,7 @@ Partial Public Class ReportEssNet
         rs1.Open(SqlStr, oConn, CursorTypeEnum.adOpenStatic)
 
         If JK_ReSetProgressbar("Party Wise Order And Sale Report", "Preparing...", 0, 0, "", -1) Then
+            oConn.Close()
             Exit Sub
         End If
 
@@ -176,12 +177,43 @@ Partial Public Class ReportEssNet
                 While Not rs1.EOF
 
                     If JK_ReSetProgressbar("Party Wise Order And Sale Report", "Preparing...", 0, 0, "", -1) Then
+                        oConn.Close()
                         Exit Sub
                     End If
 
                     vpartynm = rs1.Fields("partyy").value
 
                     If vpartynm <> vPcode Then
+
+                        If rep > 2 Then
+                            myform.MSHFlexGrid1.Row = MyRow
+                            myform.MSHFlexGrid1.Col = 0
+                            myform.MSHFlexGrid1.CellFontBold = True
+                            myform.MSHFlexGrid1.CellBackColor = System.Drawing.Color.Yellow
+                            myform.MSHFlexGrid1.set_TextMatrix(MyRow, 0, "Total")
+
+                            myform.MSHFlexGrid1.Row = MyRow
+                            myform.MSHFlexGrid1.Col = 3
+                            myform.MSHFlexGrid1.CellFontBold = True
+                            myform.MSHFlexGrid1.CellBackColor = System.Drawing.Color.Yellow
+                            If MytdTotqty.ToString.Contains(".") Then
+                                MytdTotqty = Format(Val(MytdTotqty), "########0.0#")
+                            End If
+                            myform.MSHFlexGrid1.set_TextMatrix(MyRow, 3, MytdTotqty)
+
+                            myform.MSHFlexGrid1.Row = MyRow
+                            myform.MSHFlexGrid1.Col = 4
+                            myform.MSHFlexGrid1.CellFontBold = True
+                            myform.MSHFlexGrid1.CellBackColor = System.Drawing.Color.Yellow
+                            If MytdTotRate.ToString.Contains(".") Then
+                                MytdTotRate = Format(Val(MytdTotRate), "########0.0#")
+                            End If
+                            myform.MSHFlexGrid1.set_TextMatrix(MyRow, 4, MytdTotRate)
+
+                            MyRow = myform.MSHFlexGrid1.Rows
+                            myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
+                        End If
+                        rep = 0
 
                         myform.MSHFlexGrid1.Row = MyRow
                         myform.MSHFlexGrid1.Col = 0
@@ -338,6 +370,7 @@ Partial Public Class ReportEssNet
                     myform.MSHFlexGrid1.set_TextMatrix(MyRow, 7, rs1.Fields("narration").Value.ToString)
 
                     If JK_ReSetProgressbar("Party Wise Order And Sale Report", "Preparing...", 0, 0, "", -1) Then
+                        oConn.Close()
                         Exit Sub
                     End If
 
@@ -351,6 +384,7 @@ Partial Public Class ReportEssNet
             Else
                 JK_CloseProgressbar()
                 MsgBox("NO Transaction Exist For The Current Selection!!, Exiting...")
+                oConn.Close()
                 Exit Sub
 
             End If
@@ -358,6 +392,7 @@ Partial Public Class ReportEssNet
         Else
             JK_CloseProgressbar()
             MsgBox("NO Transaction Exist For The Current Selection!!, Exiting...")
+            oConn.Close()
             Exit Sub
 
         End If
@@ -401,6 +436,7 @@ Partial Public Class ReportEssNet
         myform.MSHFlexGrid1.Cols = myform.MSHFlexGrid1.Cols - 1
 
         If JK_ReSetProgressbar("Party Wise Order And Sale Report", "Preparing...", 0, 0, "", -1) Then
+            oConn.Close()
             Exit Sub
         End If
 
