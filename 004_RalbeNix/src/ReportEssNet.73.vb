@@ -80,7 +80,7 @@ Partial Public Class ReportEssNet
                "party.city,district.districtname FROM (((OrderIn LEFT JOIN OrderIndetail On OrderIn.sno = OrderIndetail.sno) " & _
                "LEFT JOIN party On OrderIn.pcode = party.pcode) LEFT JOIN district On party.partydistrict = district.districtno)left join product On orderindetail.pno1=product.pno1 " & _
                "WHERE OrderIn.Date BETWEEN #" & p_Dt1 & "# And #" & p_Dt2 & "# And party.pcode In (" & P_TPROD1 & ")  And orderindetail.pno1 In(" & Rsource1 & ")" & _
-               "GROUP BY Product.pno1,Product.pname,OrderIn.sno, OrderIn.Date,orderin.Narration,party.pcode, party.pname, party.city,district.districtname ORDER BY party.pname, OrderIn.Date, OrderIn.sno"
+               "GROUP BY Product.pno1,Product.pname,OrderIn.sno, OrderIn.Date,orderin.Narration,party.pcode, party.pname, party.city,district.districtname ORDER BY party.pname, OrderIn.Date, OrderIn.sno, Product.pno1"
         'Get Ord
         ds1 = Nothing
         ds1 = New ADODB.Recordset
@@ -91,7 +91,7 @@ Partial Public Class ReportEssNet
                "party.city,district.districtname,last(OrderIndetail.rate) As ratee FROM (((OrderIn LEFT JOIN OrderIndetail On OrderIn.sno = OrderIndetail.sno) " & _
                "LEFT JOIN party On OrderIn.pcode = party.pcode) LEFT JOIN district On party.partydistrict = district.districtno)left join product On orderindetail.pno1=product.pno1 " & _
                "WHERE OrderIn.Date BETWEEN #" & p_Dt1 & "# And #" & p_Dt2 & "# And party.pcode In (" & P_TPROD1 & ")  And orderindetail.pno1 In(" & Rsource1 & ")" & _
-               "GROUP BY Product.pno1,Product.pname,OrderIn.sno, OrderIn.Date,orderin.Narration,party.pcode, party.pname, party.city,district.districtname ORDER BY party.pname, OrderIn.Date, OrderIn.sno"
+               "GROUP BY Product.pno1,Product.pname,OrderIn.sno, OrderIn.Date,orderin.Narration,party.pcode, party.pname, party.city,district.districtname ORDER BY party.pname, OrderIn.Date, OrderIn.sno, Product.pno1"
         'Get Ord
         ds3 = Nothing
         ds3 = New ADODB.Recordset
@@ -107,7 +107,7 @@ Partial Public Class ReportEssNet
         cur_sale_key = ""
         While ds1.EOF = False
 
-            If JK_ReSetProgressbar("Party Wise Order And Sale Report", "Preparing...", 0, 0, "", -1) Then Exit Sub
+            If JK_ReSetProgressbar("Party Wise Order And Sale Report", "Preparing...", 0, 0, "", -1) Then cn.Close() : Exit Sub
 
             cur_date = ""
             sqld = ""
@@ -128,6 +128,7 @@ Partial Public Class ReportEssNet
                            "from ((sale left join saledetail on sale.invno=saledetail.invno) left join product on saledetail.pno1=product.pno1)left join party " & _
                            "on sale.pcode=party.pcode where sale.invDate BETWEEN #" & p_Dt1 & "# And #" & p_Dt2 & "# and  product.pno1 in (" & w & ") and party.pcode in (" & cur_pcode & ") " & _
                            "group by sale.invno,sale.csno,sale.invdate,product.pname,product.pno1,party.pname,sale.REMARKS order by sale.invdate,sale.csno  "
+                    If ds.State = 1 Then ds.Close()
                     ds = Nothing
                     ds = New ADODB.Recordset
                     ds.Open(sqlb, cn, ADODB.CursorTypeEnum.adOpenStatic)
@@ -181,7 +182,7 @@ Partial Public Class ReportEssNet
             End If
 
             If party_name <> cur_party Then
-                If r > 1 Then
+                If r > 0 Then
                     myform.MSHFlexGrid1.Row = cnt1
                     myform.MSHFlexGrid1.Col = 0
                     myform.MSHFlexGrid1.CellFontBold = True
@@ -246,7 +247,7 @@ Partial Public Class ReportEssNet
             cur_party = ds1.Fields("partyy").Value
             cur_pcode = ds1.Fields("pcode").Value 'party code
 
-            If JK_ReSetProgressbar("Party Wise Order And Sale Report", "Preparing...", 0, 0, "", -1) Then Exit Sub
+            If JK_ReSetProgressbar("Party Wise Order And Sale Report", "Preparing...", 0, 0, "", -1) Then cn.Close() : Exit Sub
 
             G1 = "S-ORD- " & ds1.Fields("sno").Value
             If G1 <> H1 Then
@@ -311,6 +312,7 @@ Partial Public Class ReportEssNet
                            "group by sale.invno,sale.csno,sale.invdate,product.pname,product.pno1,party.pname,party.pcode,sale.REMARKS order by sale.invdate,sale.csno  "
 
 
+            If ds.State = 1 Then ds.Close()
             ds = Nothing
             ds = New ADODB.Recordset
             ds.Open(sqlb, cn, ADODB.CursorTypeEnum.adOpenStatic)
@@ -359,7 +361,7 @@ Partial Public Class ReportEssNet
         End If
 
 
-        If JK_ReSetProgressbar("Party Wise Order And Sale Report", "Preparing...", 0, 0, "", -1) Then Exit Sub
+        If JK_ReSetProgressbar("Party Wise Order And Sale Report", "Preparing...", 0, 0, "", -1) Then cn.Close() : Exit Sub
 
         If Not IsNothing(ds1) Then
             If ds1.State = 1 Then ds1.Close()
@@ -377,7 +379,7 @@ Partial Public Class ReportEssNet
 
         total_party = total_party + r
 
-        If sale_flag > 1 Then
+        If r > 0 Then
             myform.MSHFlexGrid1.Row = cnt1
             myform.MSHFlexGrid1.Col = 0
             myform.MSHFlexGrid1.CellFontBold = True
