@@ -60,12 +60,14 @@ Partial Public Class ReportEssNet
             ' When report dates are not universal, the date dialog always opens. A result of 5
             ' ends the function without a report.
             If (Sk_CallDateDialog(constring, 0)) = 5 Then
+                acon.Close()
                 Exit Function
             End If
         Else
             ' Here the dialog opens only when a date is unset.
             If ((Not IsDate((cdt1)) Or cdt1 = "12:00:00 AM") Or (Not IsDate(cdt2) Or cdt2 = "12:00:00 AM")) Then
                 If (Sk_CallDateDialog(constring, 0)) = 5 Then
+                    acon.Close()
                     Exit Function
                 End If
             End If
@@ -116,10 +118,12 @@ Partial Public Class ReportEssNet
 
         ' Rejecting the selection leaves the display stack unchanged.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            acon.Close()
             Exit Function
         End If
 
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            acon.Close()
             Exit Function
         End If
         Dim j1 = 0
@@ -149,6 +153,7 @@ Partial Public Class ReportEssNet
 
         j1 = 0
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            acon.Close()
             Exit Function
         End If
 
@@ -185,6 +190,7 @@ Partial Public Class ReportEssNet
         SK_FrmCusparty.Close()
 
         If profnme = "" Then
+            acon.Close()
             Exit Function
         End If
 
