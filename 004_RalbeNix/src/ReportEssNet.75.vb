@@ -73,7 +73,7 @@ Partial Public Class ReportEssNet
                 " LEFT JOIN district On party.partydistrict = district.districtno)left join product On orderindetail.pno1=product.pno1" & _
                 " WHERE OrderIn.Date BETWEEN #" & p_Dt1 & "# And #" & p_Dt2 & "# And party.pcode In (" & P_TPROD1 & ") " & _
                 " And orderindetail.pno1 In(" & Rsource1 & ")" & _
-                "GROUP BY Product.pno1,Product.pname,OrderIn.sno, OrderIn.Date,party.pcode, party.pname, party.city,district.districtname ORDER BY party.pname, OrderIn.Date, OrderIn.sno"
+                "GROUP BY Product.pno1,Product.pname,OrderIn.sno, OrderIn.Date,party.pcode, party.pname, party.city,district.districtname ORDER BY party.pname, OrderIn.Date, OrderIn.sno, Product.pno1"
         rst3 = Nothing
         rst3 = New ADODB.Recordset
         rst3.Open(sqlstr1, cn, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
@@ -84,14 +84,14 @@ Partial Public Class ReportEssNet
                " LEFT JOIN district On party.partydistrict = district.districtno)left join product On orderindetail.pno1=product.pno1" & _
                " WHERE OrderIn.Date BETWEEN #" & p_Dt1 & "# And #" & p_Dt2 & "# And party.pcode In (" & P_TPROD1 & ") " & _
               " And orderindetail.pno1 In(" & Rsource1 & ")" & _
-               "GROUP BY Product.pno1,Product.pname,OrderIn.sno, OrderIn.Date,party.pcode, party.pname, party.city,district.districtname ORDER BY party.pname, OrderIn.Date, OrderIn.sno"
+               "GROUP BY Product.pno1,Product.pname,OrderIn.sno, OrderIn.Date,party.pcode, party.pname, party.city,district.districtname ORDER BY party.pname, OrderIn.Date, OrderIn.sno, Product.pno1"
         rst4 = Nothing
         rst4 = New ADODB.Recordset
         rst4.Open(sqlstr1, cn, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
         Dim C As Integer
         C = rst4.RecordCount
         While Not rst3.EOF
-            If JK_ReSetProgressbar("Party Wise Order And Sale Report", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+            If JK_ReSetProgressbar("Party Wise Order And Sale Report", "Preparing...", 0, 0, "", -1) = True Then cn.Close() : Exit Sub
             Dim mydate1, sno, pname, partyy As String
             Dim pcd As Object
             mydate1 = "" : pcd = "" : sno = "" : pname = "" : partyy = ""
@@ -144,7 +144,7 @@ Partial Public Class ReportEssNet
                 TotAmt = 0.0
             End If
             If LastItem <> PrvItem Then
-                If fh > 1 Then
+                If fh > 0 Then
                     myform.MSHFlexGrid1.Row = R
                     myform.MSHFlexGrid1.Col = 0
                     myform.MSHFlexGrid1.CellFontBold = True
@@ -206,7 +206,7 @@ Partial Public Class ReportEssNet
             End If
             PrvItem = rst3.Fields("partyy").Value
             PrvPcode = rst3.Fields("pcode").Value
-            If JK_ReSetProgressbar("Party Wise Order And Sale Report", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+            If JK_ReSetProgressbar("Party Wise Order And Sale Report", "Preparing...", 0, 0, "", -1) = True Then cn.Close() : Exit Sub
             myform.MSHFlexGrid1.set_TextMatrix(R, 0, "S-ORD- " & rst3.Fields("sno").Value)
             myform.MSHFlexGrid1.set_TextMatrix(R, 1, Format(rst3.Fields("date").Value, "dd/MM/yy"))
             myform.MSHFlexGrid1.set_TextMatrix(R, 2, rst3.Fields("pname").Value)
@@ -275,7 +275,7 @@ Partial Public Class ReportEssNet
                 End If
             End If
         End If
-        If JK_ReSetProgressbar("Party Wise Order And Sale Report", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+        If JK_ReSetProgressbar("Party Wise Order And Sale Report", "Preparing...", 0, 0, "", -1) = True Then cn.Close() : Exit Sub
         If IsNothing(rst3) = False Then
             If rst3.State = 1 Then rst3.Close()
             rst3 = Nothing
@@ -291,7 +291,7 @@ Partial Public Class ReportEssNet
             rst1 = Nothing
         End If
         J = J + fh
-        If SaleFlag > 1 Then
+        If fh > 0 Then
             myform.MSHFlexGrid1.Row = R
             myform.MSHFlexGrid1.Col = 0
             myform.MSHFlexGrid1.CellFontBold = True
