@@ -58,6 +58,7 @@ Partial Public Class ReportEssNet
 			u1a = SK_ModGlobal.Sk_CallDateDialog(constring, 0)
 			' A dialog result of 5 ends the run with no report and no history entry.
 			If u1a = 5 Then
+				con1.Close()
 				Exit Function
 			End If
 		Else
@@ -65,6 +66,7 @@ Partial Public Class ReportEssNet
 				Dim u1a As Integer
 				u1a = SK_ModGlobal.Sk_CallDateDialog(constring, 0)
 				If u1a = 5 Then
+					con1.Close()
 					Exit Function
 				End If
 			End If
@@ -99,9 +101,11 @@ Partial Public Class ReportEssNet
 		' If the selection is rejected, nothing is shown or recorded and the function returns
 		' Nothing.
 		If Sk_ModCusparty.SK_FrmCusparty.cbCheckReject.Checked = True Then
+			con1.Close()
 		Else
 			' One row is only the header, meaning no party has orders in the range.
 			If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+				con1.Close()
 				Exit Function
 			End If
 			m1 = 0
@@ -128,6 +132,7 @@ Partial Public Class ReportEssNet
 			End If
 			m1 = 0
 			If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+				con1.Close()
 				Exit Function
 			End If
 			For i = 1 To Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid2.Rows - 1 Step 1
@@ -159,6 +164,7 @@ Partial Public Class ReportEssNet
 			Sk_ModCusparty.SK_FrmCusparty.Close()
 			' With no product codes, the run stops before a history slot is taken.
 			If c451 = "" Then
+				con1.Close()
 				Exit Function
 			End If
 			' DispStack is passed ByVal, so the caller only sees the new depth through retval11
