@@ -94,6 +94,7 @@ Partial Public Class ReportEssNet
             rep = Sk_CallDateDialog(constring, 0)
             ' A dialog result of 5 ends the report with no return value.
             If rep = 5 Then
+                cn.Close()
                 Exit Function
             End If
 
@@ -103,6 +104,7 @@ Partial Public Class ReportEssNet
                 Dim rep As Integer
                 rep = Sk_CallDateDialog(constring, 0)
                 If rep = 5 Then
+                    cn.Close()
                     Exit Function
                 End If
             End If
@@ -128,8 +130,10 @@ Partial Public Class ReportEssNet
         Call Sk_LoadCusparty("|SL|Group Wise,Comapny Wise", 1, "", "3000", "1", 2, cn, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, strname, "", "", False)
         ' A ticked reject box, or a grid holding only its header row, means nothing was chosen.
         If SK_FrmCusparty.cbCheckReject.Checked Then
+            cn.Close()
             Exit Function
         ElseIf SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            cn.Close()
             Exit Function
         Else
             pn = 0
@@ -163,9 +167,11 @@ Partial Public Class ReportEssNet
             strname = "Select Invoice Type/ Party/ Product/ Group wise "
             Sk_LoadCusparty("|SL|Pending,All", 1, "", "3000", "1", 2, cn, 0, "", "", sql, 0, partyhead, partywidth, partyflag, 1, cn, sql1, 0, producthead, productwidth, productflag, 1, cn, sql2, 0, grouphead, groupwidth, groupflag, 1, cn, "", 0, 0, 0, 0, 0, 0, 0, False, strname, "", "", False)
             If SK_FrmCusparty.cbCheckReject.Checked Then
+                cn.Close()
                 Exit Function
             ElseIf SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
 
+                cn.Close()
                 Exit Function
             End If
             Dim pname1, pname2, groupname As String
