@@ -58,11 +58,13 @@ Partial Public Class ReportEssNet
             rs2.Close()
             ' A result of 5 from the date dialog ends the run and returns Nothing.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                dbs.Close()
                 Exit Function
             End If
         Else
             If (IsDate(cdt1) = False Or cdt1 = "12:00:00 AM") Or (IsDate(cdt2) = False Or cdt2 = "12:00:00 AM") Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    dbs.Close()
                     Exit Function
                 End If
             End If
@@ -91,6 +93,7 @@ Partial Public Class ReportEssNet
         ' A rejected selection jumps to the final Else and returns Nothing.
         If SK_FrmCusparty.cbCheckReject.Checked = False Then
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                dbs.Close()
                 Exit Function
             End If
             ' A tick in row 1 (Party Wise) gives t = 0; anything else means salesman-wise, t = 1.
@@ -129,10 +132,12 @@ Partial Public Class ReportEssNet
 
             Call Sk_LoadCusparty(xselect, 0, "SELECT", "3000", "1", 1, dbs, 1, "", "Show Pending Order", formname2, 0, fscaption, fjcolwidth, fjnumformat, 1, dbs, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, True, fcol, "", "", False)
             If SK_FrmCusparty.cbCheckReject.Checked Then
+                dbs.Close()
                 Exit Function
             End If
 
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                dbs.Close()
                 Exit Function
             End If
             Dim i As Object
@@ -163,6 +168,7 @@ Partial Public Class ReportEssNet
 
             flag000 = 0
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                dbs.Close()
                 Exit Function
             End If
             ' Products follow the same rule. An empty product grid leaves pno empty, and the run
@@ -198,6 +204,7 @@ Partial Public Class ReportEssNet
             SK_FrmCusparty.Close()
 
             If pno = "" Then
+                dbs.Close()
                 Exit Function
             End If
             If currctind = 1 Then
@@ -239,6 +246,7 @@ Partial Public Class ReportEssNet
             dbs.Close()
             Return retval11
         Else
+            dbs.Close()
             Exit Function
         End If
     End Function
