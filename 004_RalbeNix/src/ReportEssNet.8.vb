@@ -63,11 +63,11 @@ Partial Public Class ReportEssNet
             rs_company.Close()
             ' On this path the date dialog is always shown, prefilled from the company year when
             ' no dates were passed. A return of 5 ends the run with no report.
-            If SK_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If SK_CallDateDialog(constring, 0) = 5 Then cn.Close() : Exit Function
         Else
             ' On this path the date dialog is shown only when a date is missing.
             If (Not IsDate(cdt1)) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
-                If SK_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If SK_CallDateDialog(constring, 0) = 5 Then cn.Close() : Exit Function
             End If
         End If
 
@@ -91,6 +91,7 @@ Partial Public Class ReportEssNet
 
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            cn.Close()
             Exit Function
         End If
 
@@ -136,6 +137,7 @@ Partial Public Class ReportEssNet
                 Call SK_LoadCusparty("select districtname,districtno from district order by districtname", 0, "Select HQtr", "3000,1000", "1,1", 1, cn, 0, "", "", "select areaname,areano from area order by areaname,areano", 0, orderstring, "3000,1000", "1,1", 1, cn, "|SL|Show Amt(Qty *rate),Show Amt (Qty * rate -discount)", 1, "Select Sale Amt", "3500", "1", 2, cn, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, titlename, "", "", False)
 
                 If SK_FrmCusparty.cbCheckReject.Checked = True Then
+                    cn.Close()
                     Exit Function
                 End If
 
@@ -202,6 +204,7 @@ Partial Public Class ReportEssNet
                 Call SK_LoadCusparty(sqlstr, 0, orderstring, "3000, 1000", "1, 1", 1, cn, 0, "", "", "|SL|Show Amt(Qty *rate),Show Amt (Qty * rate -discount)", 1, "Select Sale Amt", "3500", "1", 2, cn, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, titlename, "", "", False)
 
                 If SK_FrmCusparty.cbCheckReject.Checked = True Then
+                    cn.Close()
                     Exit Function
                 End If
                 ''-----------------------------------------------------------
@@ -241,7 +244,7 @@ Partial Public Class ReportEssNet
             titlename = "Select Sale Amt Option"
             Call SK_LoadCusparty("|SL|Show Amt(Qty *rate),Show Amt (Qty * rate -discount)", 1, "Select Sale Amt", "3500", "1", 2, cn, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, titlename, "", "", False)
 
-            If SK_FrmCusparty.cbCheckReject.Checked = True Then Exit Function
+            If SK_FrmCusparty.cbCheckReject.Checked = True Then cn.Close() : Exit Function
 
             ''-----------------------------------------------------------
 
