@@ -152,7 +152,10 @@ Partial Public Class ReportEssNet
             If Val(iCntCol) = 1 Then
                 iProcess = pmsSetProcess("Please Wait !!! Preparing Report.....", strPDate)
             Else
-                If pmsProcessStatus(iProcess, "") = True Then Exit Sub
+                If pmsProcessStatus(iProcess, "") = True Then
+                    CloseStockStatusAll(cn, rs2, rs)
+                    Exit Sub
+                End If
             End If
             sTotalDW = "Gathering Information....."
 
@@ -171,7 +174,6 @@ Partial Public Class ReportEssNet
             End If
             If rs2.State = 1 Then rs2.Close()
             rs2.Open(strPName, cn, 3)
-            nOrdCnt = 0
             If Not rs2.EOF Then bFound = True
 
             If Not rs2.EOF Then
