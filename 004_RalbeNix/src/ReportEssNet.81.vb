@@ -164,6 +164,7 @@ Partial Public Class ReportEssNet
             If Val(mRecordCount) = 1 Then
                 nlop = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", Status)
             ElseIf SK_ModGlobal.pmsProcessStatus(nlop, "") Then
+                CloseStockStatusAll(Cn, Rs, RsC, RsP)
                 Exit Sub
             End If
 
@@ -190,6 +191,7 @@ Partial Public Class ReportEssNet
                 End If
             End If
 
+            CloseAgeOutRs(Rs)
             Rs = Nothing
             Rs = New ADODB.Recordset
             Rs.Open(STrQ & " And Product.Company = " & LTrim(Str(PercentCount)) & " Group By Product.Company , Product.Pname,Product.pno,Product.prodpack,Product.producttype,Product.gstprodcategory,Product.itc Order By Product.Company , Product.Pname", Cn, ADODB.CursorTypeEnum.adOpenStatic)
