@@ -52,11 +52,13 @@ Partial Public Class ReportEssNet
             rsa.Close()
             ' A dialog result of 5 ends the method before any report is built.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                ocn.Close()
                 Exit Function
             End If
         Else
             If Not IsDate(cdt1) Or cdt1 = CDate("12:00:00 AM") Or Not IsDate(cdt2) Or cdt2 = CDate("12:00:00 AM") Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    ocn.Close()
                     Exit Function
                 End If
             Else
@@ -84,16 +86,21 @@ Partial Public Class ReportEssNet
         Sk_LoadCusparty(closedate, 0, FieldName, caption, type, 1, ocn, 1, "No. Of Columns For Product", "", "|SL|Order By Product,Order By Company,Order by HQtr,Order by SalesMan", 1, "SELECT", "3000", "1", 2, ocn, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "F6:SALEREPORT:ALL:ORDER(COMPANY):GENERATEDCORDER(COLUMN)", "1", 0, 0, 0, 0, 1, 0, False, str, "", "", False)
         ' When cbCheckReject is ticked, the method exits without a report or stack entry.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
-
+            SK_FrmCusparty.Close()
+            ocn.Close()
             Exit Function
         End If
         ' Rows = 1 means only the header row, so there are no orders in the chosen range.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            SK_FrmCusparty.Close()
+            ocn.Close()
             Exit Function
         End If
         Dim dtcount As Integer
         dtcount = 0
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            SK_FrmCusparty.Close()
+            ocn.Close()
             Exit Function
         End If
         ' Builds a comma list from column 2 of the rows whose column 1 is 1. For example, ticked
@@ -146,7 +153,7 @@ Partial Public Class ReportEssNet
         ' The form is closed only after both of its grids have been read.
         SK_FrmCusparty.Close()
         If asif = "" Then
-
+            ocn.Close()
             Exit Function
         End If
 
