@@ -123,12 +123,14 @@ Partial Public Class ReportEssNet
                 hProcess = pmsSetProcess("Please Wait !!! Preparing Report.....", D)
             Else
                 If pmsProcessStatus(hProcess, "") = True Then
+                    CloseStockStatusAll(pmscn, R11, R1)
                     Exit Sub
                 End If
             End If
 
             S = "Gathering Information....."
 
+            CloseAgeOutRs(R11)
             R11 = Nothing
             R11 = New ADODB.Recordset
             R11.Open("select pname from party where pcode=" & R1.Fields(0).Value, pmscn, 3)
