@@ -157,6 +157,8 @@ Partial Public Class ReportEssNet
                 processID = pmsSetProcess("Please Wait !!! Preparing Report.....", BarTit)
             Else
                 If pmsProcessStatus(processID, "") = True Then
+                    If pmsUseFastMode = True Then myform.MSHFlexGrid1.Redraw = True
+                    CloseStockStatusAll(p_conn, rs3, rs1, rs2)
                     Exit Sub
                 End If
             End If
@@ -170,6 +172,7 @@ Partial Public Class ReportEssNet
                     grouppName = "Blank District"
                 End If
             Else
+                CloseAgeOutRs(rs1)
                 rs1 = Nothing
                 rs1 = New ADODB.Recordset
                 rs1.Open("select IIF(ISNULL(district.districtname) or district.districtno=0,'Blank District',district.districtname) as pname from district where districtno=" & rs2.Fields(0).Value, p_conn, 3)
