@@ -46,11 +46,13 @@ Partial Public Class ReportEssNet
         myRs.Open(s1 & "Group By orderin.salespersonno, Product.Pname,Product.pno1", P_Cnn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
         Dim tmp As Double
         tmp = (myRs.RecordCount)
+        myRs.Close()
         myRs = Nothing
         myRs = New ADODB.Recordset
         myRs.Open(s, P_Cnn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
         Dim tmp1 As Double
         tmp1 = (myRs.RecordCount)
+        myRs.Close()
         If ptype = "salesperson" Then
             P_D = tmp + tmp1
         ElseIf ptype = "product" Then
@@ -58,7 +60,7 @@ Partial Public Class ReportEssNet
         End If
         If ((P_D Mod Val(P_K)) > 0) Then
             Grp_Num = (P_D / Val(P_K))
-            Grp_Num = Format(Val(Grp_Num), "####0")
+            Grp_Num = Int(Grp_Num)
             Grp_Num = Grp_Num + 1
         Else
             Grp_Num = (P_D / Val(P_K))
@@ -149,7 +151,16 @@ Line1:  myform.MSHFlexGrid1.set_Cols(3 * Val(P_K))
             If Val(D_No) = 1 Then
                 Chk_F = pmsSetProcess("Please Wait !!! Preparing Report.....", w)
             Else
-                If pmsProcessStatus(Chk_F, "") Then Exit Sub
+                If pmsProcessStatus(Chk_F, "") Then
+                    If pmsUseFastMode Then
+                        PQRY.Close()
+                        myform.MSHFlexGrid1.Redraw = True
+                    End If
+                    If BQRY.State = ADODB.ObjectStateEnum.adStateOpen Then BQRY.Close()
+                    Party_MyRs.Close()
+                    P_Cnn.Close()
+                    Exit Sub
+                End If
             End If
             P_Srt_Str = "Gathering Information....."
             If pmsUseFastMode Then
@@ -161,6 +172,7 @@ Line1:  myform.MSHFlexGrid1.set_Cols(3 * Val(P_K))
             Else
                 BQRY = Nothing
                 BQRY = New Recordset
+                Cl_OBal = ""
                 BQRY.Open("select pname from party where pcode=" & Party_MyRs.Fields(0).Value, P_Cnn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
                 Cl_OBal = BQRY.Fields("pname").Value
             End If
