@@ -65,10 +65,16 @@ Partial Public Class ReportEssNet
             End If
             objrs.Close()
             ' A result of 5 from the date dialog abandons the report without building anything.
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then
+                conn.Close()
+                Exit Function
+            End If
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then
+                    conn.Close()
+                    Exit Function
+                End If
             End If
         End If
         ' The dates go into #...# literals in the query below, which read dates as month/day/year.
@@ -94,7 +100,7 @@ Partial Public Class ReportEssNet
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
             GoTo 1
         End If
-        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then GoTo 1
         'Added 02/03/2004
         If ((SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(1, 1) = 1) And (SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(2, 1) = 1)) Or ((SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(1, 1) = 0) And (SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(2, 1) = 0)) Then
             masters = 1
@@ -108,7 +114,7 @@ Partial Public Class ReportEssNet
 
         rowcheck = 0
 
-        If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then Exit Function
+        If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then GoTo 1
         ' Column 3 of the ticked type rows is joined with commas; ticked codes A and B give "A,B".
         For I = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
             If SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(I, 1) = 1 Then
@@ -136,7 +142,7 @@ Partial Public Class ReportEssNet
         ' Both grids on the selection form have been read by this point, so it can be closed.
         SK_FrmCusparty.Close()
 
-        If autypestring = "" Then Exit Function
+        If autypestring = "" Then GoTo 1
 
         'Changed on 24/02/2009
         DispStack = DispStack + 1
@@ -160,6 +166,8 @@ Partial Public Class ReportEssNet
         conn.Close()
         Return retval11
 1:
+        SK_FrmCusparty.Close()
+        conn.Close()
     End Function
 #End Region
 End Class
