@@ -163,7 +163,8 @@ Partial Public Class ReportEssNet
                             hndl = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", cmsg)
                         Else
                             If SK_ModGlobal.pmsProcessStatus(hndl, "") Then
-                                Exit Sub
+                                If rs1.State = 1 Then rs1.Close()
+                                GoTo pmsExit
                             End If
                         End If
                         cap = "Gathering Information....."
