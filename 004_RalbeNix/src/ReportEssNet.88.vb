@@ -31,6 +31,10 @@ Partial Public Class ReportEssNet
         myform.mshflexgrid1.cols = 0
         cdt1 = cddt1
         cdt2 = cddt2
+        rs2 = New ADODB.Recordset
+        rs2.Open("SELECT yearfrom From company", opendp, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
+        CNT4xyz = rs2.Fields("yearfrom").Value
+        rs2.Close()
         If Not UseReportDateUniv Then
             rs2 = New ADODB.Recordset
             Query = "SELECT yearfrom, yearto,prefix From company"
@@ -54,11 +58,11 @@ Partial Public Class ReportEssNet
             ' A return value of 5 from the date dialog ends the function with no report and no
             ' history entry.
             k = Sk_CallDateDialog(constring, 0)
-            If k = 5 Then Exit Function
+            If k = 5 Then opendp.Close() : Exit Function
         Else
             If Not (IsDate(cdt1)) Or cdt1 = "12:00:00 AM" Or Not (IsDate(cdt2)) Or cdt2 = "12:00:00 AM" Then
                 k = Sk_CallDateDialog(constring, 0)
-                If k = 5 Then Exit Function
+                If k = 5 Then opendp.Close() : Exit Function
             End If
         End If
 
@@ -121,16 +125,18 @@ Partial Public Class ReportEssNet
         cr = "Invoice Type Party/Group/Cases Wise Report"
         Sk_LoadCusparty(ps1, 1, pd, ps2, ps3, 1, opendp, 0, "", sh2, Query, 0, pz, ps, ga, 1, opendp, f, 1, z, ps2, ps3, 1, opendp, s2, 0, "Group,Code", "1200,800", "1,1", 1, opendp, "", 0, 0, 0, 0, 0, 0, 0, False, "Select The Range", "", "", False)
 
-        If SK_FrmCusparty.cbCheckReject.Checked Then Exit Function
+        If SK_FrmCusparty.cbCheckReject.Checked Then opendp.Close() : Exit Function
         ' A type grid with only its header row means the user aborted.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
             MsgBox("User has aborted report preparation!", MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "Report Cancel")
+            opendp.Close()
             Exit Function
         End If
         SK_FrmCusparty.MSHFlexGrid4.Visible = False
 
 
         If (SK_FrmCusparty.MSHFlexGrid2.Rows = 1) Then
+            opendp.Close()
             Exit Function
         End If
 
@@ -163,6 +169,7 @@ Partial Public Class ReportEssNet
 
 
         If comma = "" Then
+            opendp.Close()
             Exit Function
         End If
 
@@ -366,6 +373,7 @@ Partial Public Class ReportEssNet
                 AnalysisSalesPayment_Original(myform, constring, invdate1, invdate2, cdt1, cdt2, comma, WithRate, WithTax, ShowCases, ActiveRecordcount4, farr, cdt1, LoginOperator, RptMenuPath, RptLegend, letterformat)
             End If
         End If
+        opendp.Close()
         retval11.Clear()
         retval11.Add("1", DispStack)
         retval11.Add("2", DispRecord)
