@@ -74,8 +74,8 @@ Partial Public Class ReportEssNet
 
         ' coname and prefix hold the start and end dates as text for the # literals in prdSql. For
         ' example, 1 April 2023 becomes "04/01/2023".
-        coname = Format(cdt1, "MM/dd/yyyy")
-        prefix = Format(cdt2, "MM/dd/yyyy")
+        coname = Format(cdt1, "MM\/dd\/yyyy")
+        prefix = Format(cdt2, "MM\/dd\/yyyy")
 
         cddt1 = cdt1
         cddt2 = cdt2
@@ -380,6 +380,7 @@ Partial Public Class ReportEssNet
             AnalysisSalesPayment_Main_G08022020 = retval11
         End If
 1000:
+        Cnn2.Close()
 
 9999:
     End Function
