@@ -50,8 +50,8 @@ Partial Public Class ReportEssNet
 			rowText = Trim(myform.MSHFlexGrid1.get_TextMatrix(i, 0))
 			If rowText <> "" And InStr(1, UCase(rowText), "TOTAL", CompareMethod.Text) = 0 Then
 				If GetDwmActAmtDateRange(rowText, P_RT, dtFrom, dtTo) Then
-					dt1 = Date.ParseExact(dtFrom, "MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
-					dt2 = Date.ParseExact(dtTo, "MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
+					dt1 = Date.ParseExact(dtFrom, "MM/dd/yyyy", System.Globalization.CultureInfo.CurrentCulture)
+					dt2 = Date.ParseExact(dtTo, "MM/dd/yyyy", System.Globalization.CultureInfo.CurrentCulture)
 					If Not hasDateRow Then
 						startDt = dt1 : endDt = dt2 : hasDateRow = True
 					Else
