@@ -25,10 +25,12 @@ Partial Public Class ReportEssNet
         For Each tByrl In cat.tables
             If LCase(tByrl.Name) = LCase(tblName) Then
                 retVal = True
+                tbl.Close()
                 Return retVal
             End If
         Next tByrl
         cat = Nothing
+        tbl.Close()
         tbl = Nothing
         Return retVal
     End Function
@@ -125,6 +127,7 @@ Partial Public Class ReportEssNet
             ' so the user can still change the period.
             a = SK_CallDateDialog(constring, 0)
             If a = 5 Then ' WHEN USER CLICKS ON CANCEL BUTTON
+                cn.Close()
                 Exit Function
             End If
         Else
@@ -133,6 +136,7 @@ Partial Public Class ReportEssNet
                 a = 0
                 a = SK_CallDateDialog(constring, 0)
                 If a = 5 Then ' WHEN USER CLICKS ON CANCEL BUTTON
+                    cn.Close()
                     Exit Function
                 End If
             End If
@@ -167,6 +171,7 @@ Partial Public Class ReportEssNet
         ' UNION lists a party once even when it has both.
         Call SK_LoadCusparty("|SL|Sale, TransferOut", 1, "Select Type", "3000", "1", 1, cn, 0, "", "SHOW CASES", "SELECT party.pname AS pname , party.pcode as pcode FROM party inner join sale on sale.pcode=party.pcode WHERE accounttype=1 and sale.invdate between # " & sdate1 & "# and # " & sdate2 & "#   union SELECT party.pname AS pname , party.pcode as pcode FROM party inner join transferout on transferout.pcode=party.pcode WHERE accounttype=1 and transferout.invdate between # " & sdate1 & "# and # " & sdate2 & "# ORDER BY pname", 0, "Party Name , pcode", "3500,1000", "1,1", 1, cn, "|SL|Incl. Free In Net Wt., Inc. Credit Return , Inc. Sales Return(F5), Inc. Tout Return(F5),Group Wise,With Tax", 1, "Select type", "3000", "1", 1, cn, "Select groupname,gno from [group] order by groupname", 0, "Group,Code", "1200,800", "1,1", 1, cn, "", 0, 0, 0, 0, 0, 0, 0, False, "Select The Range", "", "", False)
 
+        cn.Close()
         If SK_FrmCusparty.cbCheckReject.Checked = True Then Exit Function
         ' A grid with only its header row left is treated as an abort.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
@@ -228,8 +233,8 @@ Partial Public Class ReportEssNet
             Chk = SK_FrmCusparty.MSHFlexGrid4.get_TextMatrix(i, 1)
             If Chk = 1 Then
                 If ProductGno = "" Then
-                    ' Group codes are quoted for an IN list. For example, codes 3 and 7 give
-                    ' "'3','7'".
+                    ' Group names are quoted for an IN list on product.groupname. For example,
+                    ' groups A and B give "'A','B'".
                     ProductGno = "'" & SK_FrmCusparty.MSHFlexGrid4.get_TextMatrix(i, 2) & "'"
                 Else
                     ProductGno = ProductGno & ",'" & SK_FrmCusparty.MSHFlexGrid4.get_TextMatrix(i, 2) & "'"
