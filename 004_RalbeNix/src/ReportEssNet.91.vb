@@ -54,11 +54,13 @@ Partial Public Class ReportEssNet
             ' A return value of 5 from the date dialog ends the function before any history entry
             ' is pushed.
             If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then
+                constr.Close()
                 Exit Function
             End If
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then
+                    constr.Close()
                     Exit Function
                 End If
             End If
@@ -91,6 +93,7 @@ Partial Public Class ReportEssNet
         ' The grids of SK_FrmCusparty hold the result of this dialog and are read below while the
         ' form is still open.
         Call Sk_LoadCusparty(cmd, 1, p1, p3, p2, 1, constr, 0, "", "SHOW CASES", pgroup, 0, order, t4, t2, 1, constr, t3, 1, t1, sql1, sql2, 1, constr, "Select groupname,gno from [group] order by groupname", 0, "Group,Code", "1200,800", "1,1", 1, constr, "", 0, 0, 0, 0, 0, 0, 0, False, "Select The Range", "", "", False)
+        constr.Close()
         ''''''''''''''''call frmcusparty 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
             Exit Function
