@@ -78,10 +78,10 @@ Partial Public Class ReportEssNet
                 cdt2 = cddt2
             End If
             rs.Close()
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then cn.Close() : Exit Function
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or (IsDate(cdt2) = False Or cdt2 = "12:00:00 AM") Then
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then cn.Close() : Exit Function
             End If
         End If
 
@@ -127,16 +127,19 @@ Partial Public Class ReportEssNet
         Call Sk_LoadCusparty(tablename1, 1, scriptname, strtablename, pccode1, 1, cn, 0, "", "SHOW CASES", buildstr, 0, ledname, tabtypestr, checkparty1, 1, cn, strreportstype1, 1, reportstype1, strtablename1, nextscript, 1, cn, "Select groupname,gno from [group] order by groupname", 0, "Group,Code", "1200,800", "1,1", 1, cn, "", 0, 0, 0, 0, 0, 0, 0, False, "Select The Range", "", "", False)
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            cn.Close()
             Exit Function
         End If
         ' A type grid holding only its header row is treated as a user abort.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
             MsgBox("User has aborted report preparation!", vbInformation, "Report Cancel")
+            cn.Close()
             Exit Function
         End If
 
         SK_FrmCusparty.MSHFlexGrid4.Visible = False
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+            cn.Close()
             Exit Function
         End If
         ' Column 1 holds 1 for a ticked row and column 3 the party code. Ticked codes are joined
@@ -163,7 +166,7 @@ Partial Public Class ReportEssNet
                 zz = zz + 1
             Next i
         End If
-        If cusparty1 = "" Then Exit Function
+        If cusparty1 = "" Then cn.Close() : Exit Function
         NoHistory = 0
         ' Group codes from column 2 are quoted for an SQL IN list, for example '4','7'. As with
         ' parties, no tick means all groups.
@@ -338,6 +341,7 @@ Partial Public Class ReportEssNet
         retval11.Add("1", DispStack)
         retval11.Add("2", DispRecord)
 
+        cn.Close()
         Return retval11
     End Function
 
