@@ -62,12 +62,13 @@ Partial Public Class ReportEssNet
 
             ' A result of 5 ends the function with no report. The dialog is shown here even when
             ' both dates were supplied.
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then cnnn.Close() : Exit Function
 
         Else
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or _
                 Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    cnnn.Close()
                     Exit Function
                 End If
             End If
@@ -102,18 +103,21 @@ Partial Public Class ReportEssNet
                              Caption, FieldName, FieldFormat, 1, cnnn, p2, 1, Caption1, FieldName1, FieldFormat1, 1, cnnn, "Select groupname,gno from [group] order by groupname", 0, "Group,Code", "1200,800", "1,1", 1, cnnn, "", 0, 0, 0, 0, 0, 0, 0, False, DispPara, "", "", False)
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            cnnn.Close()
             Exit Function
         End If
 
         ' A grid with a single row holds only its header, so nothing was offered to choose.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
             MsgBox("User has aborted report preparation!", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "Report Cancel")
+            cnnn.Close()
             Exit Function
         End If
 
         SK_FrmCusparty.MSHFlexGrid4.Visible = False
 
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+            cnnn.Close()
             Exit Function
         End If
 
@@ -147,6 +151,7 @@ Partial Public Class ReportEssNet
         End If
 
         If charge = "" Then
+            cnnn.Close()
             Exit Function
         End If
 
@@ -240,6 +245,7 @@ Partial Public Class ReportEssNet
         ' Every selection must be read from the dialog before this point, because the form is
         ' closed here.
         SK_FrmCusparty.Close()
+        cnnn.Close()
 
 
         ' Check7 picks the tax builders and Check6 picks the variant that also takes SearchInput.
