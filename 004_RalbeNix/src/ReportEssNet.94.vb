@@ -319,11 +319,11 @@ Partial Public Class ReportEssNet
                 ' For qtype 1 the sale and transfer-out results are combined and summed again per
                 ' product, so each product appears on a single row. qtype 2 reads sales only and
                 ' qtype 3 reads transfer-outs only.
-                h_sql = "SELECT PNO1,WEIGHT,PNAME,pno,noofcase,SUM(SS) AS SS,SUM(SSFREE) AS SSFREE,SUM(SSREPL) AS SSREPL,SUM(SSS) AS SSS,SUM(SSSDIS) AS SSSDIS,SUM(FREEAMT) AS FREEAMT FROM (" & h_sql & " UNION " & h_sql1 & " ) GROUP BY PNO1,WEIGHT,PNAME,pno,noofcase"
+                h_sql = "SELECT PNO1,WEIGHT,PNAME,pno,noofcase,SUM(SS) AS SS,SUM(SSFREE) AS SSFREE,SUM(SSREPL) AS SSREPL,SUM(SSS) AS SSS,SUM(SSSDIS) AS SSSDIS,SUM(FREEAMT) AS FREEAMT FROM (" & h_sql & " UNION ALL " & h_sql1 & " ) GROUP BY PNO1,WEIGHT,PNAME,pno,noofcase"
             ElseIf (qtype = 2) Then
                 h_sql = "SELECT DISTINCT (product.pno1) AS pno1, product.weight, product.pname,product.pno,product.noofcase, sum(saledetail.quantity) AS ss, sum(saledetail.freequantity) AS ssfree, sum(saledetail.repqty) AS ssrepl, sum(saledetail.quantity * saledetail.rate) AS sss, sum (saledetail.discount) AS sssdis, sum(saledetail.freequantity * saledetail.rate) AS freeamt FROM ((product LEFT JOIN saledetail ON saledetail.pno1=product.pno1) LEFT JOIN sale ON saledetail.invno = sale.invno) LEFT JOIN party ON party.pcode=sale.pcode WHERE product.saleable=true and sale.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & "# and party.pcode in (" & pcodesql & ")" & "GROUP BY product.pname,product.pno, product.weight, product.pno1,product.noofcase ORDER BY product.pname"
             ElseIf (qtype = 3) Then
-                h_sql = "SELECT DISTINCT (product.pno1) AS pno1, product.weight, product.pname,product.pno, sum(transferoutdetail.quantity) AS ss, sum(transferoutdetail.freequantity) AS ssfree, sum(transferoutdetail.repqty) AS ssrepl, sum(transferoutdetail.quantity * transferoutdetail.rate) AS sss, sum (transferoutdetail.discount) AS sssdis, sum(transferoutdetail.freequantity * transferoutdetail.rate) AS freeamt FROM ((product LEFT JOIN transferoutdetail ON transferoutdetail.pno1=product.pno1) LEFT JOIN transferout ON transferoutdetail.invno = transferout.invno) LEFT JOIN party ON party.pcode=transferout.pcode WHERE product.saleable=true and transferout.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & "# and party.pcode in (" & pcodesql & ")" & "GROUP BY product.pname,product.pno, product.weight, product.pno1,product.noofcase ORDER BY product.pname"
+                h_sql = "SELECT DISTINCT (product.pno1) AS pno1, product.weight, product.pname,product.pno,product.noofcase, sum(transferoutdetail.quantity) AS ss, sum(transferoutdetail.freequantity) AS ssfree, sum(transferoutdetail.repqty) AS ssrepl, sum(transferoutdetail.quantity * transferoutdetail.rate) AS sss, sum (transferoutdetail.discount) AS sssdis, sum(transferoutdetail.freequantity * transferoutdetail.rate) AS freeamt FROM ((product LEFT JOIN transferoutdetail ON transferoutdetail.pno1=product.pno1) LEFT JOIN transferout ON transferoutdetail.invno = transferout.invno) LEFT JOIN party ON party.pcode=transferout.pcode WHERE product.saleable=true and transferout.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & "# and party.pcode in (" & pcodesql & ")" & "GROUP BY product.pname,product.pno, product.weight, product.pno1,product.noofcase ORDER BY product.pname"
             End If
             ' A fresh recordset is used for each party's product query.
             hrs = Nothing
@@ -352,6 +352,9 @@ Partial Public Class ReportEssNet
                     ' When pmsProcessStatus returns True, the sub exits at once and no totals are
                     ' written.
                     If pmsProcessStatus(As1, "") Then
+                        If hrs.State = 1 Then hrs.Close()
+                        If qtyrs1.State = 1 Then qtyrs1.Close()
+                        If Hcn.State = 1 Then Hcn.Close()
                         Exit Sub
                     End If
                 End If
@@ -658,6 +661,9 @@ Partial Public Class ReportEssNet
                             If Val(s) = 1 Then
                             Else
                                 If pmsProcessStatus(As1, "") Then
+                                    If hrs.State = 1 Then hrs.Close()
+                                    If qtyrs1.State = 1 Then qtyrs1.Close()
+                                    If Hcn.State = 1 Then Hcn.Close()
                                     Exit Sub
                                 End If
                             End If
@@ -704,6 +710,7 @@ Partial Public Class ReportEssNet
                                 End If
                             ElseIf (qtype = 3) Then
                                 h_sql = "select sum((" & LTrim(RTrim(sname)) & ")) as stot " & " from sizedata where pno1 =" & LTrim(Str(cpno1)) & " and rno in (select transferout.invno from transferout where invdate between # " & p_Dt1 & "# and # " & p_Dt2 & "# and pcode = " & LTrim(Str(send)) & ") and recordof='TOUT'"
+                                If IsNothing(hrs6) Then hrs6 = New ADODB.Recordset
                                 If hrs6.State = 1 Then hrs6.Close()
                                 hrs6.Open(h_sql, Hcn, ADODB.CursorTypeEnum.adOpenStatic)
                                 If IsDBNull(hrs6.Fields("stot").Value) Then
@@ -723,10 +730,10 @@ Partial Public Class ReportEssNet
                                     hrs5 = Nothing
                                 End If
                             End If
-                            If Not IsNothing(hrs5) Then
-                                If hrs5.State = 1 Then
-                                    hrs5.Close()
-                                    hrs5 = Nothing
+                            If Not IsNothing(hrs6) Then
+                                If hrs6.State = 1 Then
+                                    hrs6.Close()
+                                    hrs6 = Nothing
                                 End If
                             End If
 
