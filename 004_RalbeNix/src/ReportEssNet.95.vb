@@ -227,7 +227,7 @@ Partial Public Class ReportEssNet
                     "GROUP BY product.Groupname,product.pname, product.weight, product.pno1,product.noofcase order by product.Groupname"
 
                 strsqlsize = _
-                    "SELECT DISTINCT (product.pno1) AS pno1, product.Groupname as gpname, product.weight, product.weight, product.pname,product.noofcase as noofcase, " & _
+                    "SELECT DISTINCT (product.pno1) AS pno1, product.Groupname as gpname, product.weight, product.pname,product.noofcase as noofcase, " & _
                     "sum(transferoutdetail.quantity) AS ss, " & _
                     "sum(transferoutdetail.freequantity) AS ssfree, " & _
                     "sum(transferoutdetail.repqty) AS ssrepl, " & _
@@ -241,9 +241,9 @@ Partial Public Class ReportEssNet
                     "GROUP BY product.Groupname,product.pname, product.weight, product.pno1,product.noofcase order by product.Groupname"
 
                 strsql = _
-                    "SELECT PNO1,WEIGHT,PNAME,noofcase,SUM(SS) AS SS,SUM(SSFREE) AS SSFREE,SUM(SSREPL) AS SSREPL,SUM(SSS) AS SSS,SUM(SSSDIS) AS SSSDIS,SUM(FREEAMT) AS FREEAMT " & _
+                    "SELECT PNO1,gpname,WEIGHT,PNAME,noofcase,SUM(SS) AS SS,SUM(SSFREE) AS SSFREE,SUM(SSREPL) AS SSREPL,SUM(SSS) AS SSS,SUM(SSSDIS) AS SSSDIS,SUM(FREEAMT) AS FREEAMT " & _
                     "FROM (" & strsql & " UNION " & strsqlsize & " ) " & _
-                    "GROUP BY PNO1,WEIGHT,PNAME,noofcase"
+                    "GROUP BY PNO1,gpname,WEIGHT,PNAME,noofcase ORDER BY gpname"
 
             ElseIf qtype = 2 Then
                 strsql = _
@@ -263,7 +263,7 @@ Partial Public Class ReportEssNet
             ElseIf qtype = 3 Then
 
                 strsql = _
-                     "SELECT DISTINCT (product.pno1) AS pno1, product.Groupname as gpname, product.weight, product.pname, " & _
+                     "SELECT DISTINCT (product.pno1) AS pno1, product.Groupname as gpname, product.weight, product.pname,product.noofcase, " & _
                      "sum(transferoutdetail.quantity) AS ss, " & _
                      "sum(transferoutdetail.freequantity) AS ssfree, " & _
                      "sum(transferoutdetail.repqty) AS ssrepl, " & _
@@ -590,7 +590,12 @@ Partial Public Class ReportEssNet
                             If Val(ss1) = 1 Then
                                 s = pmsSetProcess("Please Wait !!! Preparing Report.....", rpt_title)
                             Else
-                                If pmsProcessStatus(s, "") Then Exit Sub
+                                If pmsProcessStatus(s, "") Then
+                                    If rs_saledetail.State = 1 Then rs_saledetail.Close()
+                                    If rs_gr.State = 1 Then rs_gr.Close()
+                                    If conn.State = 1 Then conn.Close()
+                                    Exit Sub
+                                End If
                             End If
 
                             Tsmsg = "Gathering Information....."
