@@ -280,6 +280,7 @@ Partial Public Class ReportEssNet
             End If
             RsP.Open(selqy4, cn1, ADODB.CursorTypeEnum.adOpenStatic, -1)
 
+            S_PNAME = ""
             S_PNAME = RsP.Fields("pname").Value
             If LTrim(RsP.Fields("city").Value) <> "" Then
                 S_PNAME = S_PNAME & "," & RsP.Fields("city").Value
@@ -292,13 +293,13 @@ Partial Public Class ReportEssNet
                 selqy1 = "SELECT DISTINCT (product.pno1) AS pno1, product.weight, product.pname,product.noofcase as noofcase, sum(saledetail.quantity) AS ss, sum(saledetail.freequantity) AS ssfree, sum(saledetail.repqty) AS ssrepl, sum(saledetail.quantity * saledetail.rate) AS sss, sum (saledetail.discount) AS sssdis, sum(saledetail.freequantity * saledetail.rate) AS freeamt, sum(saledetail.tax) as stax FROM ((product LEFT JOIN saledetail ON saledetail.pno1=product.pno1) LEFT JOIN sale ON saledetail.invno = sale.invno) LEFT JOIN party ON party.pcode=sale.pcode WHERE product.saleable=true and sale.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & "# and party.pcode in (" & pcodestr & ") GROUP BY product.pname, product.weight, product.pno1,product.noofcase"
                 selqy11 = "SELECT DISTINCT (product.pno1) AS pno1, product.weight, product.pname,product.noofcase as noofcase, sum(transferoutdetail.quantity) AS ss, sum(transferoutdetail.freequantity) AS ssfree, sum(transferoutdetail.repqty) AS ssrepl, sum(transferoutdetail.quantity * transferoutdetail.rate) AS sss, sum (transferoutdetail.discount) AS sssdis, sum(transferoutdetail.freequantity * transferoutdetail.rate) AS freeamt, sum(transferoutdetail.tax) as stax FROM ((product LEFT JOIN transferoutdetail ON transferoutdetail.pno1=product.pno1) LEFT JOIN transferout ON transferoutdetail.invno = transferout.invno) LEFT JOIN party ON party.pcode=transferout.pcode WHERE product.saleable=true and transferout.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & "# and party.pcode in (" & pcodestr & ") GROUP BY product.pname, product.weight, product.pno1,product.noofcase"
                 ' For qtype 1 the sale and transfer-out aggregates are built separately, joined by
-                ' UNION and grouped again. Each product then ends up as one row with both sources
+                ' UNION ALL and grouped again. Each product then ends up as one row with both sources
                 ' summed.
-                selqy1 = "SELECT PNO1,WEIGHT,PNAME,noofcase,SUM(SS) AS SS,SUM(SSFREE) AS SSFREE,SUM(SSREPL) AS SSREPL,SUM(SSS) AS SSS,SUM(SSSDIS) AS SSSDIS,SUM(FREEAMT) AS FREEAMT,sum(stax) as stax FROM (" & selqy1 & " UNION " & selqy11 & " ) GROUP BY PNO1,WEIGHT,PNAME,noofcase"
+                selqy1 = "SELECT PNO1,WEIGHT,PNAME,noofcase,SUM(SS) AS SS,SUM(SSFREE) AS SSFREE,SUM(SSREPL) AS SSREPL,SUM(SSS) AS SSS,SUM(SSSDIS) AS SSSDIS,SUM(FREEAMT) AS FREEAMT,sum(stax) as stax FROM (" & selqy1 & " UNION ALL " & selqy11 & " ) GROUP BY PNO1,WEIGHT,PNAME,noofcase"
             ElseIf qtype = 2 Then
                 selqy1 = "SELECT DISTINCT (product.pno1) AS pno1, product.weight, product.pname,product.noofcase, sum(saledetail.quantity) AS ss, sum(saledetail.freequantity) AS ssfree, sum(saledetail.repqty) AS ssrepl, sum(saledetail.quantity * saledetail.rate) AS sss, sum (saledetail.discount) AS sssdis, sum(saledetail.freequantity * saledetail.rate) AS freeamt, sum(saledetail.tax) as stax FROM ((product LEFT JOIN saledetail ON saledetail.pno1=product.pno1) LEFT JOIN sale ON saledetail.invno = sale.invno) LEFT JOIN party ON party.pcode=sale.pcode WHERE product.saleable=true and sale.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & "# and party.pcode in (" & pcodestr & ")" & "GROUP BY product.pname, product.weight, product.pno1,product.noofcase ORDER BY product.pname"
             ElseIf qtype = 3 Then
-                selqy1 = "SELECT DISTINCT (product.pno1) AS pno1, product.weight, product.pname, sum(transferoutdetail.quantity) AS ss, sum(transferoutdetail.freequantity) AS ssfree, sum(transferoutdetail.repqty) AS ssrepl, sum(transferoutdetail.quantity * transferoutdetail.rate) AS sss, sum (transferoutdetail.discount) AS sssdis, sum(transferoutdetail.freequantity * transferoutdetail.rate) AS freeamt, sum(transferoutdetail.tax) as stax FROM ((product LEFT JOIN transferoutdetail ON transferoutdetail.pno1=product.pno1) LEFT JOIN transferout ON transferoutdetail.invno = transferout.invno) LEFT JOIN party ON party.pcode=transferout.pcode WHERE product.saleable=true and transferout.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & "# and party.pcode in (" & pcodestr & ")" & "GROUP BY product.pname, product.weight, product.pno1,product.noofcase ORDER BY product.pname"
+                selqy1 = "SELECT DISTINCT (product.pno1) AS pno1, product.weight, product.pname,product.noofcase as noofcase, sum(transferoutdetail.quantity) AS ss, sum(transferoutdetail.freequantity) AS ssfree, sum(transferoutdetail.repqty) AS ssrepl, sum(transferoutdetail.quantity * transferoutdetail.rate) AS sss, sum (transferoutdetail.discount) AS sssdis, sum(transferoutdetail.freequantity * transferoutdetail.rate) AS freeamt, sum(transferoutdetail.tax) as stax FROM ((product LEFT JOIN transferoutdetail ON transferoutdetail.pno1=product.pno1) LEFT JOIN transferout ON transferoutdetail.invno = transferout.invno) LEFT JOIN party ON party.pcode=transferout.pcode WHERE product.saleable=true and transferout.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & "# and party.pcode in (" & pcodestr & ")" & "GROUP BY product.pname, product.weight, product.pno1,product.noofcase ORDER BY product.pname"
             End If
 
             rssd = Nothing
@@ -665,7 +666,12 @@ Partial Public Class ReportEssNet
                             If Val(ni_pos) = 1 Then
                                 goproc = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", pot)
                             Else
-                                If SK_ModGlobal.pmsProcessStatus(goproc, "") Then Exit Sub
+                                If SK_ModGlobal.pmsProcessStatus(goproc, "") Then
+                                    If rssd.State = 1 Then rssd.Close()
+                                    If rsm.State = 1 Then rsm.Close()
+                                    If cn1.State = 1 Then cn1.Close()
+                                    Exit Sub
+                                End If
                             End If
 
                             addstr = "Gathering Information....."
