@@ -72,12 +72,14 @@ Partial Public Class ReportEssNet
             rsco.Close()
             ' A return of 5 from the date dialog ends the run before anything is picked or drawn.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                cn.Close()
                 Exit Function
             End If
 
         Else
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    cn.Close()
                     Exit Function
                 End If
             End If
@@ -187,11 +189,13 @@ Partial Public Class ReportEssNet
         Call Sk_LoadCusparty(Cqur, 0, Cfld, Cwid, CRetfld, 1, cn, 0, "", "Group by Party", CqurP, 0, CfldP, CwidP, CRetfldP, 1, cn, CBstr, 1, CqurS, CwidS, CRetfldS, 1, cn, CrqurR, 0, CBrfld, CBrwid, CRSeriesWid, 1, cn, "", 0, 0, 0, 0, 0, 0, 0, False, BookString, "", "", False)
         ' Reject ends the function with no report drawn.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            cn.Close()
             Exit Function
         End If
 
         ' One row means only the header, so there is nothing to choose from.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            cn.Close()
             Exit Function
         End If
 
@@ -295,10 +299,12 @@ Partial Public Class ReportEssNet
         ' This can only be empty when the list had no data rows.
         If ProductCode = "" Then
             SK_FrmCusparty.Close()
+            cn.Close()
             Exit Function
         End If
         If PartyCode = "" Then
             SK_FrmCusparty.Close()
+            cn.Close()
             Exit Function
         End If
         Dim BillSeriesbool As Boolean = False
