@@ -49,11 +49,11 @@ Partial Public Class ReportEssNet
                 myrs.Close()
                 ' A dialog result of 5 ends the function before anything is pushed onto the stack
                 ' or the report runs.
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then mycn.Close() : Exit Function
             Else
 
                 If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
-                    If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function 'date is fetched in class module for call dialog with date purpose
+                    If Sk_CallDateDialog(constring, 0) = 5 Then mycn.Close() : Exit Function 'date is fetched in class module for call dialog with date purpose
                 End If
             End If
 
@@ -74,11 +74,13 @@ Partial Public Class ReportEssNet
             Dim msg1 As String = "Select Invoice Type / HQtr Wise Report"
             Sk_LoadCusparty(str, 1, str1, str2, str3, 1, mycn, 0, "", "", str4, 0, str5, str6, str7, 1, mycn, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, msg1, "", "", False)
             If SK_FrmCusparty.cbCheckReject.Checked = True Then
+                mycn.Close()
                 Exit Function
             End If
 
             ' A grid with only its header row means there was nothing to choose.
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                mycn.Close()
                 Exit Function
             End If
             ' Both rows ticked or neither ticked gives 1, only row 1 ticked gives 2, and only row
@@ -96,6 +98,7 @@ Partial Public Class ReportEssNet
             End If
 
             If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+                mycn.Close()
                 Exit Function
             Else
                 For distrcounter1 = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
@@ -145,6 +148,7 @@ Partial Public Class ReportEssNet
 
 
             If selectdistrictstr = "" Then
+                mycn.Close()
                 Exit Function
             End If
             SaleReportBillDistrict(myform, constring, fromdate, todate, cdt1, cdt2, typeindex, selectdistrictstr, prefixno, LoginOperator, RptMenuPath, RptLegend, letterformat)
