@@ -35,6 +35,7 @@ Partial Public Class ReportEssNet
             Dim kk As Integer
             kk = Sk_CallDateDialog(constring, 0)
             If kk = 5 Then
+                cn.Close()
                 Exit Function
             End If
         Else
@@ -42,6 +43,7 @@ Partial Public Class ReportEssNet
                 Dim kk As Integer
                 kk = Sk_CallDateDialog(constring, 0)
                 If kk = 5 Then
+                    cn.Close()
                     Exit Function
                 End If
             End If
@@ -71,15 +73,18 @@ Partial Public Class ReportEssNet
         Call Sk_LoadCusparty(sn, 1, "SELECT TYPE", "2000", "1", 2, cn, 0, "STOCK LESS THAN", "Include Qty Total", SelQry1, 0, GrpBy, spnm, SeldtCol, 1, cn, SelQry, 1, "SELECT TYPE", "2000", "1", 2, cn, "OP./CL. AMT. WITHOUT FREE , With Case,Show Only Transacted Product,Formatted Qty,Show Only Qty", 1, "SELECT TYPE", "3000", "1", 1, cn, "", 0, 0, 0, 0, 0, 0, 0, True, rptttl, "", "", False)
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            cn.Close()
             Exit Function
         End If
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            cn.Close()
             Exit Function
         End If
         Dim cnt2, cnt33, cnt4 As Integer
         cnt33 = 0
 
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+            cn.Close()
             Exit Function
         End If
         Dim igrp As Integer
