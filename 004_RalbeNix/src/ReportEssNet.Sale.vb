@@ -8,6 +8,7 @@ Partial Public Class ReportEssNet
     Public Function SaleReportBillCopyByProductDatewise_Main_OriginalRunning31032021(ByVal myform As Object, ByVal constring As String, ByVal UseReportDateUniv As Boolean, ByVal cddt1 As Date, ByVal cddt2 As Date _
                                                                     , ByVal DispStack As Integer, ByVal DispRecord(,) As Object, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0) As Object
         ' Errors do not stop this function; a failing step is skipped and the next line runs.
+        ' Only a connection that fails to open ends it, returning Nothing.
         On Error Resume Next
         Dim i As Object, j As Integer
         Dim Objerr As New clsPmsErrorLog
@@ -17,6 +18,7 @@ Partial Public Class ReportEssNet
 
         Dim cn As New ADODB.Connection
         cn.Open(constring)
+        If cn.State = 0 Then Exit Function
 
         Dim rs As ADODB.Recordset
         Dim strsql As String
@@ -54,6 +56,7 @@ Partial Public Class ReportEssNet
             ' A dialog result of 5 ends the function early, returning Nothing and leaving the
             ' history untouched.
             If SK_CallDateDialog(constring, 0) = 5 Then
+                cn.Close()
                 Exit Function
             End If
         Else
@@ -61,14 +64,15 @@ Partial Public Class ReportEssNet
               Not IsDate(cdt2) Or cdt2 = #12:00:00 AM# Then
 
                 If SK_CallDateDialog(constring, 0) = 5 Then
+                    cn.Close()
                     Exit Function
                 End If
             End If
         End If
 
         ' The query dates are fixed to MM/dd/yyyy, whatever the machine's locale.
-        Dim cntdt1 As String = Format(cdt1, "MM/dd/yyyy")
-        Dim cntdt2 As String = Format(cdt2, "MM/dd/yyyy")
+        Dim cntdt1 As String = cdt1.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
+        Dim cntdt2 As String = cdt2.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
 
         cddt1 = cdt1
         cddt2 = cdt2
@@ -113,10 +117,12 @@ Partial Public Class ReportEssNet
 
         ' A ticked reject box means the user cancelled the picker.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            cn.Close()
             Exit Function
         Else
             ' A single row is only the header, so there is nothing to choose from.
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                cn.Close()
                 Exit Function
             ElseIf SK_FrmCusparty.MSHFlexGrid1.TextMatrix(1, 1) = 1 And SK_FrmCusparty.MSHFlexGrid1.TextMatrix(2, 1) = 1 Or _
             SK_FrmCusparty.MSHFlexGrid1.TextMatrix(1, 1) = 0 And SK_FrmCusparty.MSHFlexGrid1.TextMatrix(2, 1) = 0 Then
@@ -131,6 +137,7 @@ Partial Public Class ReportEssNet
             End If
 
             If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+                cn.Close()
                 Exit Function
             Else
 
