@@ -206,7 +206,8 @@ Partial Public Class ReportEssNet
                 rs1 = Nothing
                 rs1 = New ADODB.Recordset
                 rs1.Open("Select * From Company", cn1, 3, -1)
-                i = rs.RecordCount
+                i = rs1.RecordCount
+                strtemp333 = ""
                 If i > 0 Then
                     ' Doubled quotes keep company info and the connection string valid as SQL
                     ' literals. mfg holds yyyyMMdd, and netrate joins the two-digit years, so a
@@ -221,7 +222,7 @@ Partial Public Class ReportEssNet
                                     Val(Format(CDate(rs1.Fields("yearfrom").Value), "yy") & Format(CDate(rs1.Fields("yearto").Value), "yy")) & _
                                     ",'" & Replace(constringR & "", "'", "''") & _
                                     "')"
-                    cn.Execute(strtemp333)
+                    If strtemp333 <> "" Then cn.Execute(strtemp333)
                 End If
                 rs.MoveNext()
             Loop
