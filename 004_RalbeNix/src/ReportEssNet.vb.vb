@@ -117,6 +117,9 @@ Partial Public Class ReportEssNet
                 Do While Not lRS1.EOF
                     If i = 0 Then
                         If pmsProcessStatus(i_Process, "Company/HQtr Wise Sale Report From - " & Format(cdt1, "dd/MM/yy") & " To " & Format(cdt2, "dd/MM/yy")) = True Then
+                            lRS1.Close()
+                            lRS1 = Nothing
+                            Gcon.Close()
                             Exit Sub
                         End If
                     End If
