@@ -77,14 +77,14 @@ Partial Public Class ReportEssNet
             Rst.Close()
 
             ' A dialog result of 5 ends the report before the selector opens.
-            If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then Conn.Close() : Exit Function
 
 
         Else
             'check whether the date set in the code is proper or not
             If Not (IsDate(cdt1)) Or (cdt1 = "12:00:00 AM") Or Not (IsDate(cdt2)) Or (cdt2 = "12:00:00 AM") Then
 
-                If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If SK_ModGlobal.Sk_CallDateDialog(constring, 0) = 5 Then Conn.Close() : Exit Function
             End If
 
         End If
@@ -120,7 +120,7 @@ Partial Public Class ReportEssNet
 
         If Not SK_FrmCusparty.cbCheckReject.Checked Then
             ' One row means only the header, so there is nothing to choose from.
-            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Conn.Close() : Exit Function
             SK_FrmCusparty.Text1.Text = "3"
             Dim Count1 As Integer
             Count1 = 0
@@ -129,7 +129,7 @@ Partial Public Class ReportEssNet
             'In case of selecting companies. The prevCust is very useful in product one by one grid that is printing.
             'In this fxn size is used to store no. of columns but later on assigned to prevcust. So, for avoiding confusion prevCust is set to ""
 
-            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+            If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Conn.Close() : Exit Function
 
             ' Row 0 is the header, so data rows start at 1.
             For i = 1 To (SK_FrmCusparty.MSHFlexGrid1.Rows - 1)
@@ -176,7 +176,7 @@ Partial Public Class ReportEssNet
             ' The selector is closed only after all of its values have been read.
             SK_FrmCusparty.Close()
 
-            If strproductinclude = "" Then Exit Function
+            If strproductinclude = "" Then Conn.Close() : Exit Function
 
             'TO REMEMBER WHICH OPTION IS SELECTED BY THE USER FOR PARTICULAR REPORT
             'WHENEVER FORM GETS CLOSED THE 1D ARRAY AUTOMATICALLY GETS CLEARED
@@ -206,5 +206,6 @@ Partial Public Class ReportEssNet
             Conn.Close()
             Return (retval11)
         End If
+        Conn.Close()
     End Function
 End Class
