@@ -360,6 +360,8 @@ Partial Public Class ReportEssNet
                     ProgressLngHandle = pmsSetProcess("Please Wait !!! Preparing Report.....", ProgressCaption)
                 Else
                     If pmsProcessStatus(ProgressLngHandle, "") = True Then
+                        rs1.Close()
+                        conn1.Close()
                         Exit Sub
                     End If
                 End If
@@ -745,6 +747,7 @@ Partial Public Class ReportEssNet
 
             End If
 
+            If Not IsNothing(rs2) AndAlso rs2.State = 1 Then rs2.Close()
             rs2 = Nothing
             rs2 = New ADODB.Recordset
 
@@ -774,7 +777,7 @@ Partial Public Class ReportEssNet
 
             n = n + 1
             myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
-            Do While Not rs2.EOF
+            Do While rs2.State = 1 AndAlso Not rs2.EOF
 
 
                 myform.MSHFlexGrid1.set_TextMatrix(n, 0, Format(rs2.Fields("INVDATE").Value, "dd/MM/yy"))
