@@ -90,10 +90,10 @@ Partial Public Class ReportEssNet
             rr.Close()
 
             ' A dialog result of 5 ends the run before any picker, report or history entry.
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then conn.Close() : Exit Function
         Else
             If IsDate(cdt1) = False Or cdt1 = CDate("12:00:00 AM") Or IsDate(cdt2) = False Or cdt2 = CDate("12:00:00 AM") Then
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then conn.Close() : Exit Function
             End If
         End If
 
@@ -121,11 +121,12 @@ Partial Public Class ReportEssNet
 
         ' Rejecting the picker leaves the grid cleared and pushes no history entry.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            conn.Close()
             Exit Function
         End If
 
         ' A single row is only the header, so there is no HQtr to build a list from.
-        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then conn.Close() : Exit Function
 
         Dim j As Object
         Dim zz As Integer
@@ -255,10 +256,10 @@ Partial Public Class ReportEssNet
             End If
             rr.Close()
 
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then conn.Close() : Exit Function
         Else
             If IsDate(cdt1) = False Or cdt1 = CDate("12:00:00 AM") Or IsDate(cdt2) = False Or cdt2 = CDate("12:00:00 AM") Then
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then conn.Close() : Exit Function
             End If
         End If
 
@@ -286,9 +287,9 @@ Partial Public Class ReportEssNet
         len2 = "Select Invoice Type Report"
         Sk_LoadCusparty(con1str, 1, rtstr, ReStr, alltstr, 1, conn, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, len2, "", "", False)
 
-        If SK_FrmCusparty.cbCheckReject.Checked = True Then Exit Function
+        If SK_FrmCusparty.cbCheckReject.Checked = True Then conn.Close() : Exit Function
 
-        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then conn.Close() : Exit Function
 
         If SK_FrmCusparty.MSHFlexGrid1.get_TextMatrix(1, 1) = 1 Then
             product = 1
