@@ -139,7 +139,7 @@ Partial Public Class ReportEssNet
 
         cnt2 = rs4.RecordCount
         While Not rs2.EOF
-            If JK_Modprogress.JK_ReSetProgressbar("All Party Pending Order ", "Preparing...", 0, 0) = True Then Exit Sub
+            If JK_Modprogress.JK_ReSetProgressbar("All Party Pending Order ", "Preparing...", 0, 0) = True Then mycon.Close() : Exit Sub
             yy = ""
             tt = ""
             ppc = ""
@@ -178,13 +178,13 @@ Partial Public Class ReportEssNet
             If Not IsDBNull(rs1.Fields("qty").Value) And Val(rs1.Fields("qty").Value) > 0 Then
                 qty1 = IIf(IsDBNull(rs1.Fields("qty").Value), 0, rs1.Fields("qty").Value)
             End If
-            If JK_Modprogress.JK_ReSetProgressbar("All Party Pending Order ", "Preparing...", 0, 0) = True Then Exit Sub
+            If JK_Modprogress.JK_ReSetProgressbar("All Party Pending Order ", "Preparing...", 0, 0) = True Then mycon.Close() : Exit Sub
             If (Val(rs1.Fields("qty").Value) < 1) Then
                 If Not rs3.EOF Then
                     strSql = "Select sale.invno,sale.invdate,product.pname,sum(saledetail.quantity) As qty,party.pname As pparty" _
                     & " from ((sale left join saledetail On sale.invno=saledetail.invno)" _
                     & " left join product On saledetail.pno1=product.pno1)left join party On sale.pcode=party.pcode" _
-                    & " where sale.orderno Like '%" & LTrim(RTrim(Str(tt))) & "%' and  sale.invdate >= #" & yy & "# and sale.invdate <=#" _
+                    & " where (sale.orderno = '" & LTrim(RTrim(Str(tt))) & "' or sale.orderno like '" & LTrim(RTrim(Str(tt))) & ",%' or sale.orderno like '%," & LTrim(RTrim(Str(tt))) & "' or sale.orderno like '%," & LTrim(RTrim(Str(tt))) & ",%') and  sale.invdate >= #" & yy & "# and sale.invdate <=#" _
                     & Format(CDate(rs3.Fields("date").Value), "MM/dd/yyyy") & "# and product.pno1 in (" & rs2.Fields("PNO1").Value _
                     & ") and party.pcode in (" & aa & ") group by sale.invno,sale.invdate,product.pname,party.pname  " _
                     & " order by product.pname,sale.invno"
@@ -222,11 +222,15 @@ Partial Public Class ReportEssNet
                 qty1 = 0
             Else
 
-                qty1 = IIf(IsDBNull(rs1.Fields("qty").Value), 0, rs1.Fields("qty").Value)
+                qty1 = 0
+                While Not rs1.EOF
+                    qty1 = qty1 + IIf(IsDBNull(rs1.Fields("qty").Value), 0, rs1.Fields("qty").Value)
+                    rs1.MoveNext()
+                End While
 
 
             End If
-            If JK_Modprogress.JK_ReSetProgressbar("All Party Pending Order ", "Preparing...", 0, 0) = True Then Exit Sub
+            If JK_Modprogress.JK_ReSetProgressbar("All Party Pending Order ", "Preparing...", 0, 0) = True Then mycon.Close() : Exit Sub
             If (Val(rs2.Fields("qty").Value) > Val(qty1)) Then
                 Dim str1 As String
                 str1 = (rs2.Fields("partyy").Value)
@@ -281,7 +285,7 @@ Partial Public Class ReportEssNet
                 End If
                 str2 = rs2.Fields("partyy").Value
             End If
-            If JK_Modprogress.JK_ReSetProgressbar("All Party Pending Order ", "Preparing...", 0, 0) = True Then Exit Sub
+            If JK_Modprogress.JK_ReSetProgressbar("All Party Pending Order ", "Preparing...", 0, 0) = True Then mycon.Close() : Exit Sub
             ss = IIf(Val(qty1) > Val(rs2.Fields("qty").Value), 0, rs2.Fields("qty").Value - qty1)
             If (Val(rs2.Fields("qty").Value) > Val(qty1)) Then
 
@@ -314,7 +318,7 @@ Partial Public Class ReportEssNet
             End If
             eofstatus = False
         End While
-        If JK_Modprogress.JK_ReSetProgressbar("All Party Pending Order ", "Preparing...", 0, 0) = True Then Exit Sub
+        If JK_Modprogress.JK_ReSetProgressbar("All Party Pending Order ", "Preparing...", 0, 0) = True Then mycon.Close() : Exit Sub
         If Not IsNothing(rs2) Then
             If rs2.State = ADODB.ObjectStateEnum.adStateOpen Then rs2.Close()
             rs2 = Nothing
