@@ -47,10 +47,12 @@ Partial Public Class ReportEssNet
         ' Rejecting the first dialog, or leaving its grid without data rows, ends the function and
         ' returns Nothing.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            sqlConnection1.Close()
             Exit Function
         End If
 
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            sqlConnection1.Close()
             Exit Function
         End If
 
@@ -95,11 +97,13 @@ Partial Public Class ReportEssNet
                 dtst.Close()
                 ' A dialog result of 5 ends the function without running the report.
                 If Sk_CallDateDialog(constring) = 5 Then
+                    sqlConnection1.Close()
                     Exit Function
                 End If
             Else
                 If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
                     If Sk_CallDateDialog(constring) = 5 Then
+                        sqlConnection1.Close()
                         Exit Function
                     End If
                 End If
@@ -153,14 +157,17 @@ Partial Public Class ReportEssNet
 
         '11A)
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            sqlConnection1.Close()
             Exit Function
         End If
 
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            sqlConnection1.Close()
             Exit Function
         End If
 
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+            sqlConnection1.Close()
             Exit Function
         End If
 
