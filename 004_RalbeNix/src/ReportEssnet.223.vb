@@ -209,11 +209,12 @@ Partial Public Class ReportEssNet
             Processtitle1 = "OutStandingAge Wise, ALL" & " From - " & Format(cdt1, "dd/MM/yy") & " To " & Format(cdt2, "dd/MM/yy")
             ' The progress window is opened for the first party only. From the second party on,
             ' pmsProcessStatus is polled, and a True result ends the function at once. The grid
-            ' then keeps the rows built so far, and the closing steps at the end are not reached.
+            ' then keeps the rows built so far, and the progress window and connection are closed.
             If Val(PartyForCount) = 1 Then
                 ProcessID = pmsSetProcess("Please Wait !!! Preparing Report.....", Processtitle1)
             Else
                 If pmsProcessStatus(ProcessID, "") = True Then
+                    If k.State = 1 Then k.Close()
                     Exit Function
                 End If
             End If
@@ -733,7 +734,7 @@ Partial Public Class ReportEssNet
                                     End If
                                     RowCount = RowCount + 1
 
-                                    myform.MSHFlexGrid1.set_TextMatrix(RowCount, 2, Format(NewDateOut, "dd/MM/yy"))
+                                    myform.MSHFlexGrid1.set_TextMatrix(RowCount, 3, Format(NewDateOut, "dd/MM/yy"))
 
                                     Dim Jno As String
                                     Jno = journaldetail.Fields("mno").Value
@@ -797,7 +798,7 @@ Partial Public Class ReportEssNet
                                     End If
                                     RowCount = RowCount + 1
 
-                                    myform.MSHFlexGrid1.set_TextMatrix(RowCount, 2, Format(NewDateOut, "dd/MM/yy"))
+                                    myform.MSHFlexGrid1.set_TextMatrix(RowCount, 3, Format(NewDateOut, "dd/MM/yy"))
 
                                     Dim Jno As String
                                     Jno = mjournaldetail.Fields("mno").Value
