@@ -105,10 +105,14 @@ Partial Public Class ReportTelvilioNet
         ' A ticked reject box jumps to the end, so no history is recorded, no report runs and the
         ' function returns Nothing.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            SK_FrmCusparty.Close()
+            cn.Close()
             GoTo msh12
         End If
         ' A grid holding only its header row means there is nothing to choose.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            SK_FrmCusparty.Close()
+            cn.Close()
             Exit Function
         End If
 
@@ -237,6 +241,11 @@ msh12:
 
 
         Call Sk_LoadCusparty(sSql, 0, strcheck, condcheck, ccrdr, 1, cn, 0, "", "", sSql2, 1, strcheck2, condcheck2, ccrdr2, 1, cn, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, frm2, "", "", False)
+        If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            SK_FrmCusparty.Close()
+            cn.Close()
+            Exit Function
+        End If
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
             Exit Function
         End If
