@@ -66,14 +66,15 @@ Partial Public Class ReportTelvilioNet
         If Sk_ModCusparty.SK_FrmCusparty.cbCheckReject.Checked = True Then
             MyConn.Close()
         Else
+            MyConn.Close()
 
             ' Row 1 of the selector is User Log and row 2 is Modified User Log. A value of 1 marks
             ' the checked row. If neither row is checked, nothing opens.
             If Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.TextMatrix(1, 1) = 1 Then
                 DispStack += 1
-                ' DispRecord is an array, so entries written here stay visible to the caller. Slot
-                ' 0 is the title, slot 1 the form, slot 2 the connection string, and slots 3 to 6
-                ' the dates.
+                ' Slot 0 is the title, slot 1 the form, slot 2 the connection string, and slots 3
+                ' to 6 the dates. The report called below is given DispStack - 1 and writes its own
+                ' entry over the same slot, so the run leaves one history entry.
                 DispRecord(DispStack, 0) = "User Log Report|PMS|" & 5
                 DispRecord(DispStack, 1) = myform
                 DispRecord(DispStack, 2) = constring
@@ -82,7 +83,7 @@ Partial Public Class ReportTelvilioNet
                 DispRecord(DispStack, 5) = CStr(cdt1)
                 DispRecord(DispStack, 6) = CStr(cdt2)
 
-                USL_UserlogrecordRectype_Main(myform, constring, UseReportDateUniv, cddt1, cddt2, DispStack, DispRecord, LoginOperator, , , , orgConStr)
+                Return USL_UserlogrecordRectype_Main(myform, constring, UseReportDateUniv, cddt1, cddt2, DispStack - 1, DispRecord, LoginOperator, , , , orgConStr)
             ElseIf Sk_ModCusparty.SK_FrmCusparty.MSHFlexGrid1.TextMatrix(2, 1) = 1 Then
                 DispStack += 1
                 DispRecord(DispStack, 0) = "User Log Report|PMS|" & 5
@@ -93,7 +94,7 @@ Partial Public Class ReportTelvilioNet
                 DispRecord(DispStack, 5) = CStr(cdt1)
                 DispRecord(DispStack, 6) = CStr(cdt2)
 
-                MR_USL_UserlogrecordRectype_Main(myform, constring, UseReportDateUniv, cddt1, cddt2, DispStack, DispRecord, LoginOperator, , , , orgConStr)
+                Return MR_USL_UserlogrecordRectype_Main(myform, constring, UseReportDateUniv, cddt1, cddt2, DispStack - 1, DispRecord, LoginOperator, , , , orgConStr)
 
             End If
 
@@ -115,6 +116,12 @@ Partial Public Class ReportTelvilioNet
         ' myconn1 is the original database and MyConn is the rewritten log database.
         myconn1.Open(orgConStr)
         MyConn.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox("Log database could not be opened: " & Err.Description, vbInformation, "Report Cancel")
+            MyConn.Close()
+            myconn1.Close()
+            Exit Function
+        End If
 
         myform.mshflexgrid1.rows = 0
         myform.mshflexgrid1.cols = 0
