@@ -57,6 +57,7 @@ Partial Public Class ReportTelvilioNet
             ' A return of 5 from the date dialog ends the function before any picker is shown or
             ' any stack entry is written.
             If i1 = 5 Then
+                Cn.Close()
                 Exit Function
             End If
         Else
@@ -65,6 +66,7 @@ Partial Public Class ReportTelvilioNet
                 Dim i As Integer
                 i = Sk_CallDateDialog(constring, 0)
                 If i = 5 Then
+                    Cn.Close()
                     Exit Function
                 End If
             End If
@@ -75,8 +77,8 @@ Partial Public Class ReportTelvilioNet
         Dim mdt2 As String
         ' Jet # date literals read month before day, so the span is formatted MM/dd/yyyy whatever
         ' the machine locale is.
-        mdt1 = Format(cdt1, "MM/dd/yyyy")
-        mdt2 = Format(cdt2, "MM/dd/yyyy")
+        mdt1 = CDate(cdt1).ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
+        mdt2 = CDate(cdt2).ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
 
         ' cddt1 and cddt2 are passed ByVal, so these assignments do not reach the caller.
         cddt1 = cdt1
@@ -157,19 +159,23 @@ Partial Public Class ReportTelvilioNet
         ' A reject tick, or a grid holding only its header row, ends the function without a report
         ' or a stack entry.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            Cn.Close()
             Exit Function
         Else
 
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                Cn.Close()
                 Exit Function
             End If
 
             If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
+                Cn.Close()
                 Exit Function
             End If
 
 
             If SK_FrmCusparty.MSHFlexGrid3.Rows = 1 Then
+                Cn.Close()
                 Exit Function
             End If
         End If
@@ -311,10 +317,12 @@ Partial Public Class ReportTelvilioNet
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
 
+            Cn.Close()
             Exit Function
         Else
 
             If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+                Cn.Close()
                 Exit Function
             End If
 
