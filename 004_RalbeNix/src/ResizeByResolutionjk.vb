@@ -147,8 +147,8 @@ Module ResizeByResolutionjk
         Dim SFW As Double
         STheta = (SFX + SFY) / 2
         Dim FrmSize As Object
-        Dim KHwidth As Integer
-        Dim KHheight As Integer
+        Dim KHwidth As Integer = 1
+        Dim KHheight As Integer = 1
         Dim myctl As System.Windows.Forms.Form
         myctl = myform
         If Reposition = True And onlyGrid = False Then
@@ -413,9 +413,10 @@ L2:
                                     ElseIf TypeOf (myctl2.Controls(Ctl_0_)) Is System.Windows.Forms.TabControl Then
                                         ' TabPage derives from Panel, so the recursive call treats
                                         ' each page as a container and scales both its children
-                                        ' and the page. The tab control's position is not scaled;
-                                        ' only its size changes, in the Reposition step of the
+                                        ' and the page. The tab control's position is scaled here;
+                                        ' its size changes in the Reposition step of the
                                         ' recursive call.
+                                        myctl2.Controls(Ctl_0_).Location = New System.Drawing.Point(myctl2.Controls(Ctl_0_).Left * SFX, myctl2.Controls(Ctl_0_).Top * SFY)
                                         Resize_For_ResolutionFull(SFX, SFY, myctl2.Controls(Ctl_0_), 0)
                                     Else
                                         myctl2.Controls(Ctl_0_).SetBounds(myctl2.Controls(Ctl_0_).Left * SFX, myctl2.Controls(Ctl_0_).Top * SFY, myctl2.Controls(Ctl_0_).Width * SFX, myctl2.Controls(Ctl_0_).Height * SFY)
@@ -490,6 +491,7 @@ L2:
                                     myctl1.Controls(Ctl_2_).SetBounds(myctl1.Controls(Ctl_2_).Left * SFX, myctl1.Controls(Ctl_2_).Top * SFY, myctl1.Controls(Ctl_2_).Width * SFX, myctl1.Controls(Ctl_2_).Height * SFY)
                                     myctl1.Controls(Ctl_2_).Font = FontChangeSize(myctl1.Controls(Ctl_2_).Font, myctl1.Controls(Ctl_2_).Font.Size * STheta)
                                 ElseIf TypeOf (myctl1.Controls(Ctl_2_)) Is System.Windows.Forms.TabControl Then
+                                    myctl1.Controls(Ctl_2_).Location = New System.Drawing.Point(myctl1.Controls(Ctl_2_).Left * SFX, myctl1.Controls(Ctl_2_).Top * SFY)
                                     Resize_For_ResolutionFull(SFX, SFY, myctl1.Controls(Ctl_2_), 0)
 
                                 Else
@@ -561,6 +563,7 @@ L2:
                             myctl.Controls(Ctl_1_).SetBounds(myctl.Controls(Ctl_1_).Left * SFX, myctl.Controls(Ctl_1_).Top * SFY, myctl.Controls(Ctl_1_).Width * SFX, myctl.Controls(Ctl_1_).Height * SFY)
                             myctl.Controls(Ctl_1_).Font = FontChangeSize(myctl.Controls(Ctl_1_).Font, myctl.Controls(Ctl_1_).Font.Size * STheta)
                         ElseIf TypeOf (myctl.Controls(Ctl_1_)) Is System.Windows.Forms.TabControl Then
+                            myctl.Controls(Ctl_1_).Location = New System.Drawing.Point(myctl.Controls(Ctl_1_).Left * SFX, myctl.Controls(Ctl_1_).Top * SFY)
                             Resize_For_ResolutionFull(SFX, SFY, myctl.Controls(Ctl_1_), 0)
                         Else
                             myctl.Controls(Ctl_1_).SetBounds(myctl.Controls(Ctl_1_).Left * SFX, myctl.Controls(Ctl_1_).Top * SFY, myctl.Controls(Ctl_1_).Width * SFX, myctl.Controls(Ctl_1_).Height * SFY)
