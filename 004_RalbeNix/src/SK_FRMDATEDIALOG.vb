@@ -21,12 +21,14 @@ Public Class SK_FrmDateDialog
         ' Only the first row of the company table is read.
         fDatejk = rs.Fields("yearfrom").Value
         tDatejk = rs.Fields("yearto").Value
+        rs.Close()
         DateTimePicker1.MinDate = fDatejk
         DateTimePicker1.MaxDate = tDatejk
         DateTimePicker2.MinDate = fDatejk
         DateTimePicker2.MaxDate = tDatejk
-        ' If either incoming date's year is before the year start, both fields show today instead.
-        If cdt1.Year < fDatejk.Year Or cdt2.Year < fDatejk.Year Then
+        ' If either incoming date's year is before the year start, or a date is outside a bound that
+        ' this CheckFinYearjk level enforces, both fields show today instead.
+        If cdt1.Year < fDatejk.Year Or cdt2.Year < fDatejk.Year Or (CheckFinYearjk = 0 And (cdt1 < fDatejk Or cdt2 < fDatejk)) Or (CheckFinYearjk < 2 And (cdt1 > tDatejk Or cdt2 > tDatejk)) Then
             DateTimePicker1.Value = Date.Now
             DateTimePicker2.Value = Date.Now
             MaskedTextBox1.Text = Format(Date.Now, "dd/MM/yyyy")
