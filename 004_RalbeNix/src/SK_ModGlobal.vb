@@ -421,6 +421,7 @@ Function Sk_Fulldate(ByVal P_Dbox As MaskedTextBox) As Integer
         G_con.Close()
         If SK_FrmDateDialog.AccessibleDescription IsNot Nothing Then
             If SK_FrmDateDialog.AccessibleDescription = "1" Then
+                SK_FrmDateDialog.Dispose()
                 Return 5
             End If
         End If
@@ -614,8 +615,9 @@ Function Sk_Fulldate(ByVal P_Dbox As MaskedTextBox) As Integer
             EnRow = RowCount
 
             RowCnt = 0
+            If CSV Then ReDim aryData(ExRowsMax - 1, EnCol - StCol + 1)
             While Not Val(RowCount) > Val(ExRowsMax)
-                ReDim aryData(RowCount - StRow, EnCol - StCol + 1)
+                If Not CSV Then ReDim aryData(RowCount - StRow, EnCol - StCol + 1)
                 colcnt1 = 0
                 For c = StCol To EnCol
                     myColH = 0
@@ -627,7 +629,7 @@ Function Sk_Fulldate(ByVal P_Dbox As MaskedTextBox) As Integer
                             ReDim aryData(RowCount - StRow, 0)
                             colcnt1 = 0
                         End If
-                        pov = 0
+                        pov = IIf(CSV, StRow - 1, 0)
                         For r = StRow To EnRow
                             aryData(pov, colcnt1) = target.TextMatrix(r, c)
 
@@ -776,14 +778,19 @@ Function Sk_Fulldate(ByVal P_Dbox As MaskedTextBox) As Integer
                     End If
                 End If
                 For yy = 0 To lastCol
-                    lodj.Append(aryData(c, yy) & ",")
+                    ' Only a value holding a comma, a quote or a line break is quoted, its quotes doubled.
+                    If (aryData(c, yy) & "").IndexOfAny(New Char() {","c, """"c, ControlChars.Cr, ControlChars.Lf}) >= 0 Then
+                        lodj.Append("""" & Replace(aryData(c, yy) & "", """", """""") & """,")
+                    Else
+                        lodj.Append(aryData(c, yy) & ",")
+                    End If
                 Next
                 My.Computer.FileSystem.WriteAllText(strFile, lodj.ToString & vbNewLine, True)
                 lodj = New System.Text.StringBuilder
             Next
             ' Auto reports skip the prompt.
             If Not IsAutoReport Then
-                Dim myMessage1 As String = "CSV file is Created in Path :- " & csvfolderpath & "\" & exlfilename & vbNewLine &
+                Dim myMessage1 As String = "CSV file is Created in Path :- " & strFile & vbNewLine &
                                             " Do You Want to open ?"
                 If MessageBox.Show(myMessage1, "File Created.", MessageBoxButtons.YesNo) = DialogResult.Yes Then
                     System.Diagnostics.Process.Start(strFile)
