@@ -70,10 +70,10 @@ Partial Public Class ReportEssNet
 
             ' A result of 5 ends the report without filling the grid, and the function returns
             ' Nothing.
-            If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+            If Sk_CallDateDialog(constring, 0) = 5 Then CONNECTION.Close() : Exit Function
         Else
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
-                If Sk_CallDateDialog(constring, 0) = 5 Then Exit Function
+                If Sk_CallDateDialog(constring, 0) = 5 Then CONNECTION.Close() : Exit Function
             End If
         End If
         Dim ct1 As String, ct2 As String
@@ -117,10 +117,11 @@ Partial Public Class ReportEssNet
         Dim m As Object, mno As Integer, sno As Integer, bn As String, sf As Integer
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            CONNECTION.Close()
             Exit Function
         End If
         ' A single row is only the header, so there is nothing to choose.
-        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then Exit Function
+        If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then CONNECTION.Close() : Exit Function
         ' mno is 1 when both types or neither are ticked, 2 when only row 1 is ticked, and 3 when
         ' only row 2 is ticked.
         If (SK_FrmCusparty.MSHFlexGrid1.TextMatrix(1, 1) = 1 And SK_FrmCusparty.MSHFlexGrid1.TextMatrix(2, 1) = 1) Or (SK_FrmCusparty.MSHFlexGrid1.TextMatrix(1, 1) = 0 And SK_FrmCusparty.MSHFlexGrid1.TextMatrix(2, 1) = 0) Then
@@ -133,7 +134,7 @@ Partial Public Class ReportEssNet
             End If
 
         End If
-        If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then Exit Function
+        If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then CONNECTION.Close() : Exit Function
         ' bn joins the column 3 values of the ticked rows with commas. For example, ticks on rows
         ' 2 and 5 give "v2,v5".
         For m = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
