@@ -20,7 +20,7 @@ Public Class Main
 
     Sub JK_NewMultiSeriesNo_SeriesSALE(ByVal SNO As Object, ByVal BillSeries As String, ByVal P_Date As String, ByVal OldInvNo As String, Optional ByVal raNoOfRecord As Integer = 0, Optional ByVal rWindowID As String = "")
         On Error Resume Next
-        ' The worker thread reads these shared fields when it runs. Accept, reject and delete
+        ' Each worker thread gets its own copy of these values. Accept, reject and delete
         ' later reuse rP_Date and raWindowID from the latest call.
         rBillSeries = BillSeries
         rP_Date = P_Date
@@ -28,15 +28,38 @@ Public Class Main
         rNoOfRecord = raNoOfRecord
         raWindowID = rWindowID
         ' A thread can be started only once, so each request gets a new one.
-        thr = New Threading.Thread(New Threading.ParameterizedThreadStart(AddressOf jkoperation))
-        thr.Start(SNO)
+        thr = New Threading.Thread(New Threading.ParameterizedThreadStart(AddressOf jkreserve))
+        thr.Start(New Object() {SNO, BillSeries, P_Date, OldInvNo, raNoOfRecord, rWindowID})
     End Sub
     Sub jkoperation(ByVal obj As Object)
         On Error Resume Next
-        jkinvno = JK_NewMultiSeriesNo(rBillSeries, rP_Date, rOldInvNo, rNoOfRecord, raWindowID)
         ' SNO is late-bound here and must have a writable Text property.
-        obj.Text = jkinvno
+        jkreserve(New Object() {obj, rBillSeries, rP_Date, rOldInvNo, rNoOfRecord, raWindowID})
         Application.DoEvents()
+    End Sub
+
+    Private Shared ReadOnly jkLock As New Object()
+
+    Private Sub jkreserve(ByVal args As Object)
+        Try
+            Dim a() As Object = DirectCast(args, Object())
+            Dim invNo As Object
+            SyncLock jkLock
+                jkinvno = JK_NewMultiSeriesNo(CStr(a(1)), CStr(a(2)), CStr(a(3)), CInt(a(4)), CStr(a(5)))
+                invNo = jkinvno
+            End SyncLock
+            jksettext(a(0), invNo)
+        Catch
+        End Try
+    End Sub
+
+    Private Sub jksettext(ByVal obj As Object, ByVal value As Object)
+        Dim ctl As System.Windows.Forms.Control = TryCast(obj, System.Windows.Forms.Control)
+        If ctl IsNot Nothing AndAlso ctl.InvokeRequired Then
+            ctl.BeginInvoke(New Action(Of Object, Object)(AddressOf jksettext), obj, value)
+        Else
+            obj.Text = value
+        End If
     End Sub
 
     Public Sub DisposeOleCon()
@@ -60,7 +83,7 @@ Public Class Main
     End Sub
 
     Public Sub JK_RejectSale(ByVal P_Sno As String)
-        On Error Resume Next
+        On Error GoTo SaleFailed
         Dim afUpdate As OleDbCommand
         Dim acrtransaction As OleDbTransaction
         Dim strupdateSql As String = ""
@@ -87,9 +110,17 @@ Public Class Main
         afUpdate.ExecuteNonQuery()
         acrtransaction.Commit()
         afUpdate.Dispose()
+        Exit Sub
+SaleFailed:
+        ' The failed step is rolled back and the steps after it are skipped. GoTo -1 ends the
+        ' handled error first; without it a Rollback that fails here would still be raised.
+        On Error GoTo -1
+        On Error Resume Next
+        acrtransaction.Rollback()
+        afUpdate.Dispose()
     End Sub
     Public Sub JK_AcceptSale(ByVal P_Sno As String)
-        On Error Resume Next
+        On Error GoTo SaleFailed
         Dim afUpdate As OleDbCommand
         Dim acrtransaction As OleDbTransaction
         Dim strupdateSql As String = ""
@@ -115,6 +146,14 @@ Public Class Main
         afUpdate.Transaction = acrtransaction
         afUpdate.ExecuteNonQuery()
         acrtransaction.Commit()
+        afUpdate.Dispose()
+        Exit Sub
+SaleFailed:
+        ' The failed step is rolled back and the steps after it are skipped. GoTo -1 ends the
+        ' handled error first; without it a Rollback that fails here would still be raised.
+        On Error GoTo -1
+        On Error Resume Next
+        acrtransaction.Rollback()
         afUpdate.Dispose()
     End Sub
     Public Sub JK_DeleteSale(ByVal P_Sno As String)
