@@ -6,6 +6,7 @@ Public Class pmsPartyInfo
     Dim GretValue As Double
     Dim Gacc As Long
     Dim Gcdtt As Date
+    Dim GpendingPara As Dictionary(Of String, Object)
 
     Public bgwReturnBalance As New BackgroundWorker
 
@@ -32,6 +33,12 @@ Public Class pmsPartyInfo
     End Sub
 
     Private Sub bgwReturnBalance_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
+        If GpendingPara IsNot Nothing Then
+            Dim nextPara As Dictionary(Of String, Object) = GpendingPara
+            GpendingPara = Nothing
+            bgwReturnBalance.RunWorkerAsync(nextPara)
+            Return
+        End If
         Dim Strl As String = "0.00"
         ' If DoWork caught an exception, e.Result is Nothing and CDbl gives 0, so a failed fetch
         ' shows as a nil balance.
@@ -69,11 +76,12 @@ Public Class pmsPartyInfo
         para.Add("conStr", conStr)
         para.Add("showsale", showsale)
         para.Add("showtout", showtout)
-        ' While a fetch is running, a new request is not queued. StatusLabel has already been
-        ' replaced by lbl and set to "Fetching..", so the running fetch's result, for its own
-        ' party and date, is written to the new label.
+        ' While a fetch is running, the newest request is held and started when that fetch
+        ' completes; the running fetch's result is then not written to the label.
         If Not bgwReturnBalance.IsBusy Then
             bgwReturnBalance.RunWorkerAsync(para)
+        Else
+            GpendingPara = para
         End If
 
     End Sub
@@ -145,6 +153,7 @@ Public Class pmsPartyInfo
         If dtt >= cdtt Then
             balance = opening
             ReturnBalance = balance
+            cn.Close()
             Return ReturnBalance
         End If
         ' Only accounttype 1 and 2 read the party's own sale, transfer, purchase, credit and debit
@@ -261,8 +270,7 @@ Public Class pmsPartyInfo
             ' made non-negative: -250 and 250 both give 250.
             sqlStr = "select sum(purchase.otheradj) as puractot from purchase where sdate between #" & Mid(dtt, 4, 2) & "-" & Mid(dtt, 1, 2) & "-" & Mid(dtt, 7, 4) & "# and #" & Mid(mdtt, 4, 2) & "-" & Mid(mdtt, 1, 2) & "-" & Mid(mdtt, 7, 4) & "# "
             rdgetadjTot1 = dmReturnDataReader(rdgetadjTot1, cn, sqlStr)
-            If rdgetadjTot1.HasRows Then
-                rdgetadjTot1.Read()
+            If rdgetadjTot1.HasRows AndAlso rdgetadjTot1.Read() AndAlso Not IsDBNull(rdgetadjTot1.Item("puractot")) Then
                 If Val(rdgetadjTot1.Item("puractot").ToString) > 0 Then
                     otherAdjAmount = otherAdjAmount + Format(Val(rdgetadjTot1.Item("puractot").ToString), "#########0.00")
                 Else
