@@ -42,7 +42,7 @@ Module JK_ModTimer
             End If
         ElseIf DateTimeMaskedTextBox.Mask = "##:## >??" Or DateTimeMaskedTextBox.Mask = "##:##:## >??" Then
             If DateTimeMaskedTextBox.Text = "  :  :     " Or DateTimeMaskedTextBox.Text = "  :     " Then
-                Exit Function
+                GoTo ExitValidate
             End If
 
             FigA = CInt(Val(Left(DateTimeMaskedTextBox.Text, 2)))
@@ -127,7 +127,12 @@ ExitValidate:
                 If P_Type = 1 Then
                     RsTmp = New ADODB.Recordset
                     StrTmp = "Select * From Company"
+                    Err.Clear()
                     RsTmp.Open(StrTmp, G_Con, ADODB.CursorTypeEnum.adOpenStatic)
+                    If Err.Number <> 0 Then
+                        MsgBox(Err.Description, MsgBoxStyle.Information)
+                        JK_MskDateValidate = False
+                    End If
                     RecCount = RsTmp.RecordCount
                     If RecCount > 0 Then
                         If IsDBNull(RsTmp.Fields("YearFrom").Value) = True Then
