@@ -200,6 +200,10 @@ Partial Class MDIForm1
         End If
         G_Con = New ADODB.Connection
         G_Con.Open(ADOStrcnn)
+        If G_Con.State <> 1 Then
+            MsgBox("Unable to open database " & file & ".accdb")
+            Application.Exit()
+        End If
     End Sub
     Private Sub mnuutluser_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuutluser.Click
         Dim frm As New Main
