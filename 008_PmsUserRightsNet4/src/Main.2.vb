@@ -275,7 +275,7 @@ Partial Public Class Main
                     'Ok No Problem Search Move Next To Present Operator
 
                 End If
-            Else
+            ElseIf MyRec.EOF = False Then
                 If MyRec.Fields(Fd1).Value.ToString <> "" Then
                     P_Nbox.Text = MyRec.Fields(Fd1).Value
                 End If
@@ -323,7 +323,7 @@ Partial Public Class Main
                     'Ok No Problem Search Move Next To Present Operator
 
                 End If
-            Else
+            ElseIf MyRec.EOF = False Then
                 If MyRec.Fields(Fd1).Value.ToString <> "" Then
                     P_Nbox.Text = MyRec.Fields(Fd1).Value
                 End If
@@ -357,7 +357,7 @@ Partial Public Class Main
 
                     If Sk_ModOperator.Sk_DateWiseRights(LoginOperator, Tbl, DFd, MyRec.Fields(DFd).Value, P_Nbox.FindForm, P_Cnn) = False Then
                         'Modify Rights Operator Is Not Same
-                        Sk_ModOperator.Sk_SetModifyRights(P_Nbox.FindForm(), 1, False, MyRec.Fields(DFd).Value, DFd, Tbl)
+                        Sk_ModOperator.Sk_SetModifyRights(P_Nbox.FindForm(), False, False, MyRec.Fields(DFd).Value, DFd, Tbl)
                     Else
                         'Rights Not Allowed Automatically Perform (-:
                         'Ok No Problem Search Move Next To Present Operator
@@ -367,7 +367,7 @@ Partial Public Class Main
 
 
                 Else
-                    Sk_ModOperator.Sk_SetModifyRights(P_Nbox.FindForm(), 1, False, MyRec.Fields(DFd).Value, DFd, Tbl)
+                    Sk_ModOperator.Sk_SetModifyRights(P_Nbox.FindForm(), 1, False, Nothing, DFd, Tbl)
                 End If
 
 
@@ -548,9 +548,13 @@ Partial Public Class Main
                 MyRec.Find(Fd1 & " Like '" & searchText & "'")
                 ' PageDown moves forward ten times; Down moves once.
                 If KeyCode = Keys.PageDown Then
-                    While Not MyRec.BOF
+                    While Not MyRec.EOF
                         Rno = Rno + 1
                         MyRec.MoveNext()
+                        If MyRec.EOF Then
+                            MyRec.MovePrevious()
+                            Exit While
+                        End If
                         If Rno = 10 Then Exit While
                     End While
                 Else
@@ -620,10 +624,13 @@ Partial Public Class Main
 
 
                 Else
-                    Sk_ModOperator.Sk_SetModifyRights(P_Nbox.FindForm(), 1, False, MyRec.Fields(DFd).Value, DFd, Tbl)
+                    Sk_ModOperator.Sk_SetModifyRights(P_Nbox.FindForm(), 1, False, Nothing, DFd, Tbl)
                 End If
 
 
+                If Not MyRec Is Nothing Then
+                    MyRec.Close()
+                End If
             End If
 
         End If
