@@ -211,10 +211,10 @@ Partial Friend Class Sk_FrmOperatorGroupJK
 		
 		If KeyCode = System.Windows.Forms.Keys.Escape Then
 			
-			If Not Sk_MultiStrNoCreatable(Text1, "Sno", "GroupName", "OperatorGroup",  pms.G_Con,  P_Cl, "") Then
+			If Not Sk_MultiIntNoCreatable(Text1, "Sno", "GroupName", "OperatorGroup",  pms.G_Con,  P_Cl, "") Then
                 MsgBox("Please Try Other No !!!" & Chr(13) & "No Reserved By " & P_Cl & " ???", MsgBoxStyle.Information)
                 Text1.Focus()
-			ElseIf SK_SavemultiStrSno(Text1, "Sno", "OperatorGroup",  pms.G_Con) = True Then 
+			ElseIf SK_SavemultiIntSno(Text1, "Sno", "OperatorGroup",  pms.G_Con) = True Then 
 				
 				' Check2 is hidden and is passed to SK_SerialNoValidate on each key typed in the
 				' number; when checked, the stored group is reloaded once and the flag cleared.
