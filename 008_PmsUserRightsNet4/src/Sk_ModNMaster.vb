@@ -136,12 +136,12 @@ Module Sk_ModNMaster
         ElseIf E.KeyCode = Keys.Insert Then
             Dim InsText As Object
             If LTrim(RTrim(P_Ctl.Text)) <> "" Then
-                ' P_Sl 0 saves the whole text. Otherwise Mid takes P_Sl characters from the
-                ' 1-based position P_St.
+                ' P_Sl 0 saves the whole text. Otherwise Mid takes P_Sl characters after the
+                ' first P_St characters.
                 If P_Sl = 0 Then
                     InsText = P_Ctl.Text
                 Else
-                    InsText = Mid(P_Ctl.Text, P_St, P_Sl)
+                    InsText = Mid(P_Ctl.Text, P_St + 1, P_Sl)
                 End If
                 SK_Savenmasterdetail(P_Frm.Name, P_Ctl.Name, LTrim(RTrim(InsText)))
             End If
@@ -163,7 +163,7 @@ Module Sk_ModNMaster
         Dim I As Object
         r = Tgt.Rows
         c = 0
-        For I = 1 To r - 2
+        For I = 1 To r - 1
             Slen = Len(Trim(Tx))
             Stext1 = Tgt.get_TextMatrix(I, c)
             P_Stx1 = Tx
@@ -524,7 +524,7 @@ Module Sk_ModNMaster
         If Rstrt > 0 Then Rstrt = Rstrt Else Rstrt = 0
         If Cstrt > 0 Then Cstrt = Cstrt Else Cstrt = 0
         For I = Rstrt To P_Tgt.Rows - 1
-            ' Cstrt applies to every row, so columns left of it are skipped in later rows as well.
+            ' Cstrt applies to the first row only, and later rows start at column 0.
             For J = Cstrt To P_Tgt.Cols - 1
                 Stext1 = P_Tgt.get_TextMatrix(I, J)
                 Slen = Len(LTrim(RTrim(Stext1)))
@@ -550,6 +550,7 @@ Module Sk_ModNMaster
                     End If
                 Next
             Next
+            Cstrt = 0
         Next
         ' With no match, the position boxes are left as they were and the current cell is
         ' highlighted again.
