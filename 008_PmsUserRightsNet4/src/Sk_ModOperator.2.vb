@@ -275,8 +275,9 @@ Partial Public Module Sk_ModOperator
                     Do Until Rs_addgroupRight.EOF
                         If Not IsDBNull(Rs_addgroupRight.Fields("Rights").Value) Then
                             i = Rs_addgroupRight.Fields("Rights").Value
+                        Else
+                            i = 0
                         End If
-                        i = Rs_addgroupRight.Fields("Rights").Value
                         JK_GetOperatorGroupRightNode(.TreeView1.Nodes(0), i)
                         JK_GetOperatorGroupRightNode(.TreeView1.Nodes(1), i)
                         JK_GetOperatorGroupRightNode(.TreeView1.Nodes(2), i)
