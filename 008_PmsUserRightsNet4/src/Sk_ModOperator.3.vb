@@ -8,7 +8,7 @@ Partial Public Module Sk_ModOperator
 
     Public Function SK_LoadOperatorMenu_170519(ByRef P_Operator As Object, ByRef P_Frm As Object, Optional ByVal jkcon As ADODB.Connection = Nothing) As Object
         ' Every runtime error is skipped and execution goes on with the next statement. A
-        ' failed query, a missing item or a missing mnuservice never raises to the caller.
+        ' failed rights query is raised to the caller; a missing item or a missing mnuservice never raises.
         On Error Resume Next
         Dim K_Grp As Integer
         Dim B_MenuStrip As MenuStrip
@@ -62,7 +62,13 @@ Partial Public Module Sk_ModOperator
         Cmd_Menu.Parameters.Append(Cmd_Menu.CreateParameter("FormName2", DataTypeEnum.adVarWChar, ParameterDirectionEnum.adParamInput, 255, LTrim(RTrim(L_ItemName))))
         ' A static cursor makes RecordCount return the real row count. A forward-only cursor
         ' would return -1 and skip the loop.
+        Err.Clear()
         Rs_Menu.Open(Cmd_Menu, , CursorTypeEnum.adOpenStatic)
+        If Err.Number <> 0 Then
+            Dim L_Err As Exception = Err.GetException()
+            On Error GoTo 0
+            Throw L_Err
+        End If
         Rec_Count = Rs_Menu.RecordCount
         If Rec_Count > 0 Then
             Do Until Rs_Menu.EOF = True
@@ -169,6 +175,7 @@ Partial Public Module Sk_ModOperator
                             If K_Grp > 0 Then Exit For
                         End If
                     Next
+                    If K_Grp = 0 Then B_Toolitem = Nothing
                 End If
                 If IsDBNull(Rs_Menu.Fields("MenuName").Value) Then
                     CurName = ""
@@ -231,8 +238,10 @@ Partial Public Module Sk_ModOperator
                         B_Toolitem.Visible = False
                     End If
                 Else
-                    B_Toolitem.Visible = False
-                    B_Toolitem.Enabled = False
+                    If Not B_Toolitem Is Nothing Then
+                        B_Toolitem.Visible = False
+                        B_Toolitem.Enabled = False
+                    End If
                 End If
                 Rs_Menu.MoveNext()
             Loop
