@@ -74,6 +74,8 @@ Partial Public Module Sk_ModOperator
 				ModMenu = ""
 				DelMenu = ""
 				TreeMenuPath = ""
+				Menu_Renamed = ""
+				Count = 0
 				' MenuName takes the entry list, EntryMenu the modify list, ModMenu the delete
 				' list, and DelMenu the new menu name.
 				MenuName = EntryMnu(L)
@@ -111,6 +113,8 @@ Partial Public Module Sk_ModOperator
 					' do not stack on earlier ones. This happens only when old rows exist.
 					RS1.Open("Delete * From OperatorGroupRight Where Sno = (" & Val(Num) & ") And FormName = '" & Replace(P_Formname, "'", "''") & "' And menuname = '" & Replace(DelMenu, "'", "''") & "' And Rightname Is Not Null", pms.G_Con, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockUnspecified)
 					Do While Not RS.EOF
+						Rightname = ""
+						Right = ""
 						If IsDBNull(RS.Fields("MenuName").Value) Then
 							RecMenuName = ""
 						Else
@@ -164,6 +168,8 @@ Partial Public Module Sk_ModOperator
 				If Count > 0 Then
 					RS1.Open("Delete * From OperatorRight Where Sno = (" & Val((GrpNum)) & ") And FormName = '" & Replace(P_Formname, "'", "''") & "' And menuname = '" & Replace(DelMenu, "'", "''") & "' And Rightname is Not Null", pms.G_Con, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockUnspecified)
 					Do While Not RS.EOF
+						Rightname = ""
+						Right = ""
 						If IsDBNull(RS.Fields("MenuName").Value) Then
 							RecMenuName = ""
 						Else
