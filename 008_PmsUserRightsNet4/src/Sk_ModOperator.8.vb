@@ -6,10 +6,10 @@ Imports ADODB
 Partial Public Module Sk_ModOperator
     ''' <summary>
     ''' Walks every child of the node recursively and adds one recordset row for each unchecked
-    ''' node. Because of On Error Resume Next, a failing step is skipped and the walk goes on.
+    ''' node. A failing step raises its error to the caller and the walk stops.
     ''' </summary>
     Public Sub JK_GetFullpathOfNode(ByVal treeNode As System.Windows.Forms.TreeNode, ByVal RSDD As ADODB.Recordset)
-        On Error Resume Next
+        On Error GoTo 0
         Dim Formname As String
         Dim pos As Object
         Dim Rightx As String = ""
