@@ -168,13 +168,15 @@ Partial Public Module Sk_ModOperator
             End If
             .ApplyUpdate = True
             MyRst = New ADODB.Recordset
+            On Error GoTo Err1
+            G_Con.BeginTrans()
             MyRst.Open("Delete * From OperatorRight Where Sno = (" & Val(.Text1.Text) & ")", G_Con, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockPessimistic)
             MyRst.Open("Select * from OperatorRight where Sno = (" & Val(.Text1.Text) & ")", G_Con, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockPessimistic)
             If .TreeView1.Nodes.Count > 0 Then
                 JK_GetFullpathOfNode(.TreeView1.Nodes(0), MyRst)
-                JK_GetFullpathOfNode(.TreeView1.Nodes(1), MyRst)
-                JK_GetFullpathOfNode(.TreeView1.Nodes(2), MyRst)
-                JK_GetFullpathOfNode(.TreeView1.Nodes(3), MyRst)
+                If .TreeView1.Nodes.Count > 1 Then JK_GetFullpathOfNode(.TreeView1.Nodes(1), MyRst)
+                If .TreeView1.Nodes.Count > 2 Then JK_GetFullpathOfNode(.TreeView1.Nodes(2), MyRst)
+                If .TreeView1.Nodes.Count > 3 Then JK_GetFullpathOfNode(.TreeView1.Nodes(3), MyRst)
             End If
             If Not MyRst Is Nothing Then MyRst.Close()
             MyRst.Open("Select * from Operator where Sno = (" & Val(.Text1.Text) & ")", G_Con, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockPessimistic)
@@ -248,7 +250,7 @@ Partial Public Module Sk_ModOperator
             If LTrim(RTrim(.txtLockF5Return.Text)) <> "" Then
                 Dim f5val As String = .txtLockF5Return.Text
                 Dim Str1 As Short = 0
-                Str1 = CInt(getf5ReturnValue(f5val, 0))
+                Str1 = Val(getf5ReturnValue(f5val, 0))
                 MyRst.Fields("LockF5Return").Value = Str1
             End If
             If MyCount = 0 Then
@@ -279,6 +281,8 @@ Partial Public Module Sk_ModOperator
                 End If
                 If Not MyRst Is Nothing Then MyRst.Close()
             End If
+            G_Con.CommitTrans()
+            On Error Resume Next
             If .Command2.Text = "&Accept" Then
                 .Text1.Text = SK_NewMultiIntSNo("Sno", "Operator", G_Con, Nothing, "")
                 .Text2.Focus()
@@ -290,6 +294,8 @@ Partial Public Module Sk_ModOperator
         Exit Sub
 Err1:
         MsgBox(Err.Description)
+        G_Con.RollbackTrans()
+        Exit Sub
 Err2:
         Resume Next
         OperatorName = Nothing
