@@ -5,9 +5,8 @@ Public Module Sk_ModOperatorGroup
     ''' already exists.
     ''' </summary>
     Public Sub SK_AcceptOperatorGroupno()
-        ' Any failing statement is skipped and the next one runs. If the Delete fails, for
-        ' example, the new rows are still written beside the old ones.
-        On Error Resume Next
+        ' Any failing statement stops the save, and its error is shown to the user.
+        On Error GoTo ErrHandler
         Dim tempstrname As String
         Dim TmpTag As Integer
         Dim Strsql As String
@@ -33,15 +32,14 @@ Public Module Sk_ModOperatorGroup
                 Strsql = "Delete * From OperatorGroupRight Where Sno = (" & Val(.Text1.Text) & ")"
                 RSDD.Open(Strsql, G_Con, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
                 ' Only the first four roots are walked. These are the four forms that
-                ' SK_AddMenuList adds. With fewer roots, the out-of-range index raises an error
-                ' that On Error Resume Next passes over.
+                ' SK_AddMenuList adds. A root that is missing is skipped.
                 If .TreeView1.Nodes.Count > 0 Then
                     ' Each unchecked node at any depth becomes one OperatorGroupRight row. Stored
                     ' rows are therefore the denied items, and checked nodes leave no row.
                     JK_GetFullpathOfNodeGroup(.TreeView1.Nodes(0))
-                    JK_GetFullpathOfNodeGroup(.TreeView1.Nodes(1))
-                    JK_GetFullpathOfNodeGroup(.TreeView1.Nodes(2))
-                    JK_GetFullpathOfNodeGroup(.TreeView1.Nodes(3))
+                    If .TreeView1.Nodes.Count > 1 Then JK_GetFullpathOfNodeGroup(.TreeView1.Nodes(1))
+                    If .TreeView1.Nodes.Count > 2 Then JK_GetFullpathOfNodeGroup(.TreeView1.Nodes(2))
+                    If .TreeView1.Nodes.Count > 3 Then JK_GetFullpathOfNodeGroup(.TreeView1.Nodes(3))
                 End If
 
                 Strsql1 = "Select * from OperatorGroup where Sno = (" & Val(.Text1.Text) & ")"
@@ -95,6 +93,9 @@ Public Module Sk_ModOperatorGroup
         RSDD = Nothing
         Strsql = Nothing
         Strsql1 = Nothing
+        Exit Sub
+ErrHandler:
+        MsgBox(Err.Description, vbCritical)
     End Sub
     ''' <summary>
     ''' Removes the group row and all of its rights rows. No confirmation is asked here.
@@ -547,7 +548,7 @@ Public Module Sk_ModOperatorGroup
 
                                                 Dim MenuItem31 As System.Windows.Forms.ToolStripDropDownItem
                                                 MenuItem31 = MenuItem1.DropDownItems(k1)
-                                                MnuCount = MenuItem31.DropDownItems.Count
+                                                MnuCount31 = MenuItem31.DropDownItems.Count
 
                                                 If Val(MnuCount31) > 0 Then
                                                     TmpLvl2New1Adr1 = TmpLvl1New1Adr1 & "\" & MnuTag
@@ -605,7 +606,7 @@ Public Module Sk_ModOperatorGroup
                                                                 MnuCount41 = GetMenuItemCount(hSubMenu4)
                                                                 Dim MenuItem4 As System.Windows.Forms.ToolStripDropDownItem
                                                                 MenuItem4 = MenuItem31.DropDownItems(m2)
-                                                                MnuCount = MenuItem4.DropDownItems.Count
+                                                                MnuCount41 = MenuItem4.DropDownItems.Count
 
                                                                 If Val(MnuCount41) > 0 Then
                                                                     TmpLvl3New1Adr1 = TmpLvl2New1Adr1 & "\" & MnuTag
@@ -665,7 +666,7 @@ Public Module Sk_ModOperatorGroup
                                                                                 Dim SubMenuItem4 As System.Windows.Forms.ToolStripDropDownItem
 
                                                                                 SubMenuItem4 = MenuItem4.DropDownItems(Idx5)
-                                                                                MnuCount = SubMenuItem4.DropDownItems.Count
+                                                                                Lvl41 = SubMenuItem4.DropDownItems.Count
 
                                                                                 If Val(Lvl41) > 0 Then
                                                                                     TmpLvl4New1Adr1 = TmpLvl3New1Adr1 & "\" & MnuTag
@@ -685,7 +686,7 @@ Public Module Sk_ModOperatorGroup
                                                                                         TmpMenuTagNo = CInt(TmpMenuTag1(I))
                                                                                         I = I + 1
 
-                                                                                        If TmpMenuCaption5.Trim <> "" Then
+                                                                                        If TmpMenuCaption6.Trim <> "" Then
                                                                                             iTn.Expand()
                                                                                             iTn.Checked = True
 
