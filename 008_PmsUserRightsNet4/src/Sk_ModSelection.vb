@@ -31,7 +31,7 @@ Module Sk_ModSelection
             Case 13
                 'When Enter key is pressed
                 ftype = P_Tgt.Row
-                Nbox.Text = P_Tgt.get_TextMatrix(ftype, Val(Slbl.Text))
+                Nbox.Text = P_Tgt.get_TextMatrix(ftype, 0)
                 Nbox.Focus()
                 Container.Visible = False
                 Exit Function
@@ -1222,14 +1222,14 @@ Sk_MultiColWndErr:
 
                     JK_ResetSelectionWnd = ""
 
+                    For SK_Dim_Col = 0 To P_Tgt.Cols - 1
+                        P_Tgt.set_ColData(SK_Dim_Col, 0)
+                    Next
+
                     If Val(SK_Dim_LChange) > 0 Then
                         P_Tgt.set_ColData(13, 120)
                         P_Tgt.set_ColWidth(13, 1500)
                     End If
-
-                    For SK_Dim_Col = 0 To P_Tgt.Cols - 1
-                        P_Tgt.set_ColData(SK_Dim_Col, 0)
-                    Next
 
                     P_Tgt.Tag = SK_Dim_Str
                     P_Tgt.Col = P_Mcol
