@@ -182,9 +182,9 @@ Public Class JK_FrmPartyModificationJK
                         JK_ModifyPartyAllRowsOfColumn("SEZTYPE", DataGridView1.Rows(currrownumber).Cells(25).Value.ToString)
                         FieldName = "party.SEZTYPE"
                         DataGridView1.Focus()
-                    ElseIf DataGridView1.CurrentCell.ColumnIndex = 24 Then
-                        JK_ModifyPartyAllRowsOfColumn("HQTRNAME", DataGridView1.Rows(currrownumber).Cells(27).Value.ToString)
-                        FieldName = "party.HQTRNAME"
+                    ElseIf DataGridView1.CurrentCell.ColumnIndex = 26 Then
+                        JK_ModifyPartyAllRowsOfColumn("partydistrict", DataGridView1.Rows(currrownumber).Cells(27).Value.ToString)
+                        FieldName = "party.partydistrict"
                         DataGridView1.Focus()
                     End If
                     Dim sp As String() = Split(TxtCreteria.Text, " And ", -1, CompareMethod.Binary)
