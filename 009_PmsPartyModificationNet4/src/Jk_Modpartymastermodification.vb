@@ -151,7 +151,7 @@ Module JK_Modpartymastermodification
                              "Party.SEZTYPE," & _
                              "district.districtname AS HQTRNAME," & _
                              "party.partydistrict AS HQTRNO," & _
-                             "iif(party.Supplier=-1,True,False) as splr From (Party Left Join groupaccount on  Party.accounttype = groupaccount.groupaccno)" & _
+                             "iif(party.Supplier=-1,1,0) as splr From (Party Left Join groupaccount on  Party.accounttype = groupaccount.groupaccno)" & _
                              " Left join district on party.partydistrict=district.districtno  where " & FldCreteria & " Order By Party.Pname"
 
                     SqlStr1 = "select StateName as state ,StateCode from StateMaster Order By StateName"
@@ -241,7 +241,8 @@ ErrorHandler:
             Resume
         Else
             My.Computer.FileSystem.WriteAllText(Application.StartupPath & "\operation\errorlog\ModpartymastermodificationSaveErr.txt", "  LN: -" & LNo & Err.Number.ToString & " -Run Time Ex:(" & Err.Description & ") Fun:" & StrFunName & vbCrLf, True)
-            Resume Next
+            MsgBox(Err.Description, MsgBoxStyle.Critical)
+            Exit Sub
         End If
     End Sub
 
@@ -302,10 +303,11 @@ ErrorHandler:
             ElseIf DataGridCell.ColumnIndex = 23 Then
                 JK_PrepareProductCreteria = "Party.SEZTYPE=" & Val(Convert.ToString(.DataGridView1.Rows(DataGridCell.RowIndex).Cells(25).Value)) & ""
             ElseIf DataGridCell.ColumnIndex = 24 Then
-                .ComboBox2.SelectedValue = DataGridCell.Value
-                JK_PrepareProductCreteria = "Party.HQTRNAME='" & JK_SqlText(.ComboBox2.Text) & "'"
+                JK_PrepareProductCreteria = "Party.partytype=" & Val(Convert.ToString(DataGridCell.Value)) & ""
             ElseIf DataGridCell.ColumnIndex = 25 Then
-                JK_PrepareProductCreteria = "Party.districtno='" & JK_SqlText(DataGridCell.Value) & "'"
+                JK_PrepareProductCreteria = "Party.SEZTYPE=" & Val(Convert.ToString(DataGridCell.Value)) & ""
+            ElseIf DataGridCell.ColumnIndex = 26 Then
+                JK_PrepareProductCreteria = "Party.partydistrict=" & Val(Convert.ToString(.DataGridView1.Rows(DataGridCell.RowIndex).Cells(27).Value)) & ""
             End If
             If .TxtCreteria.Text <> "" Then
                 .TxtCreteria.Text = .TxtCreteria.Text & " And " & JK_PrepareProductCreteria
@@ -566,11 +568,11 @@ ErrorHandler:
                     rst.UpdateBatch(ADODB.AffectEnum.adAffectCurrent)
 
 
-                    rst = Nothing
                 End If
                 If Not (rst Is Nothing) Then
                     rst.Close()
                 End If
+                rst = Nothing
 
             Next
         End With
