@@ -24,8 +24,10 @@ Public Class Main
         ' screen.
         On Error GoTo JK_er
         G_conJK = G_conx
-        J_con.ConnectionString = G_conx.ConnectionString
-        J_con.Open()
+        If J_con.State = ConnectionState.Closed Then
+            J_con.ConnectionString = G_conx.ConnectionString
+            J_con.Open()
+        End If
 
         If Not IsNothing(mdiparent) Then
             JK_FrmPartyModification.MdiParent = mdiparent
