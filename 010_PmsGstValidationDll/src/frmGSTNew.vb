@@ -7,9 +7,9 @@ Public Class frmGSTNew
     End Sub
 
     Private Sub ExportToExcelToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ExportToExcelToolStripMenuItem.Click
-        ' Any error moves on to the next statement, so the progress bar is still hidden when the
+        ' Any error is reported to the user, and the progress bar is still hidden when the
         ' export fails.
-        On Error Resume Next
+        Try
         Dim myTool As ToolStripMenuItem = sender
         ' dg and dg1 share this menu, so SourceControl tells which grid was right-clicked and one
         ' handler exports either.
@@ -21,7 +21,11 @@ Public Class frmGSTNew
         strFilePath = Application.StartupPath & "\OPERATION\GSTUPDATE\Multi_section_sheet.xls"
         pBar.Visible = True
         asCopyToExcel(myContextMenu.SourceControl, lblSheetName.Text, lblGSTR.Text, strFilePath, pBar)
-        pBar.Visible = False
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+        Finally
+            pBar.Visible = False
+        End Try
     End Sub
 
     Public Sub asCopyToExcel(ByVal dg As DataGridView, Optional ByVal SheetName As String = "Sheet1", Optional ByVal ReportDescription As String = "", Optional ByVal exPath As String = "", Optional ByVal pbar As ProgressBar = Nothing)
@@ -33,6 +37,7 @@ Public Class frmGSTNew
         Else
             ExcelMaxRows = 65535
         End If
+        objExcelApp.Quit()
 
         Dim Missing As Object = System.Reflection.Missing.Value
 
@@ -70,7 +75,7 @@ Public Class frmGSTNew
             For k As Integer = 0 To dg.ColumnCount - 1
                 Dim str As String = ""
 
-                If IsDBNull(dg.Item(k, j).Value) = False Then
+                If IsDBNull(dg.Item(k, j).Value) = False AndAlso dg.Item(k, j).Value IsNot Nothing Then
                     If listDataSet(k) = "System.String" Then
                         str = dg.Item(k, j).Value.ToString
                     ElseIf listDataSet(k) = "System.Int32" Then
