@@ -30,7 +30,7 @@ Public Class frmLoginGstApi
 
             dtSetting = JsonConvert.DeserializeObject(Of DataTable)(json)
 
-            If IsNothing(dtSetting) Then MsgBox("Server Not Response. Please Check Internet Connection") : Me.Close()
+            If IsNothing(dtSetting) Then MsgBox("Server Not Response. Please Check Internet Connection") : Me.Close() : Exit Sub
 
             If dtSetting.Rows.Count <> 0 Then
                 txtGstin.Text = dtSetting.Rows(0).Item("GSTIN")
@@ -49,7 +49,7 @@ Public Class frmLoginGstApi
                 txtGstin.Text = pmsFillTable(queryGetGstNo, "").Rows(0)(0).ToString()
             End If
         Catch ex As Exception
-
+            MsgBox("E-Invoice setting could not be loaded. " & ex.Message)
         End Try
 
 
