@@ -30,6 +30,7 @@ Module mdlGSTR
         If bln = False Then isCreditTaxAcStruc = 1
         ' IsStruc becomes 1 only when all three table checks return False.
         If isSaleTaxAcStruc = 1 And isToutTaxAcStruc = 1 And isCreditTaxAcStruc = 1 Then IsStruc = 1
+        cnHead.Close()
 
         Dim mcn As Boolean = False
         If mcn = True Then Exit Sub
@@ -38,9 +39,9 @@ Module mdlGSTR
         P_Dt2 = Format(cdt2, "yyyy/MM/dd")
         d1 = cdt1
         d2 = cdt2
-        ' The literal is converted using the current culture's date format. Early periods exit
+        ' The start date is compared with 1 October 2020. Early periods exit
         ' here with the message in returnData, leaving both buttons disabled.
-        If d1 < "01/10/2020" Then
+        If d1 < New Date(2020, 10, 1) Then
             Dim msgBod As String = ""
             msgBod = Space(3) & "E-INVOICE IS APPLICABLE FROM '01/10/2020'." & vbCrLf
             msgBod = msgBod & Space(3) & "DATE PERIOD BEFORE '01/10/2020' IS INVLAID." & vbCrLf
