@@ -27,10 +27,10 @@ Partial Module pmsMdlGSTReports
     ''' mrflag is set, it also applies the compact layout.
     ''' </summary>
     Public Sub MRV_EINVOICING_MAIN(ByVal dg As DataGridView, ByVal prjname As String, ByVal bill_no As String, ByVal dtMn As DataTable, Optional ByVal src As Integer = 0, Optional ExNilAll As Boolean = False, Optional ExNilHsn As Boolean = False, Optional ExAll As Boolean = False, Optional ExHsn As Boolean = False, Optional NilAll As Boolean = False, Optional NilHsn As Boolean = False, Optional NonGstAll As Boolean = False, Optional NonGstHsn As Boolean = False, Optional NonOpt As Boolean = False, Optional ByVal mrflag As Boolean = False, Optional ByVal prjnm As String = "PMS")
-        ' Every failing statement is skipped silently, so the sub keeps going. This covers a
-        ' missing company row, a missing year column, a grid with fewer than 13 columns or 3 rows,
-        ' and a report error. The connection is still closed at the end.
-        On Error Resume Next
+        ' A missing company row or a missing year column closes the connection and is passed on
+        ' to the caller; the report skips its own failing statements. Only the compact layout
+        ' below skips failing statements here, such as a grid with fewer than 13 columns or 3 rows.
+        On Error GoTo Fail
 
         Dim conn As New OleDbConnection
         pmsOpenConnection(conn)
@@ -69,13 +69,14 @@ Partial Module pmsMdlGSTReports
         End If
 
         ' The grid is unbound first because clearing Rows on a data-bound DataGridView throws.
-        ' Under Resume Next, that error would otherwise leave the old rows in place.
+        ' That error would otherwise reach the caller and leave the old rows in place.
         dg.DataSource = Nothing
         dg.Rows.Clear()
         ' The old columns are removed so the new table's columns are generated fresh and the
         ' index-based styling below lines up with them.
         dg.Columns.Clear()
         dg.DataSource = tbSal
+        On Error Resume Next
         ' The compact layout addresses columns 0 to 12 and rows 0 to 2 by index. It assumes the
         ' report produced at least 13 columns and 3 rows.
         If mrflag = True Then
@@ -171,8 +172,13 @@ Partial Module pmsMdlGSTReports
             dg.Rows(2).Height = 30
         End If
 
-        ' This is reached even after errors because of Resume Next.
+        ' This is reached even after layout errors because of Resume Next.
         conn.Close()
+        Exit Sub
+Fail:
+        Dim failEx As Exception = Err.GetException()
+        conn.Close()
+        Throw failEx
     End Sub
 
     ''' <summary>
@@ -180,9 +186,9 @@ Partial Module pmsMdlGSTReports
     ''' applies the same binding steps and the same compact layout.
     ''' </summary>
     Public Sub MRV_EINVOICINGITEMS_MAIN(ByVal dg As DataGridView, ByVal prjname As String, ByVal bill_no As String, ByVal dtMn As DataTable, Optional ByVal src As Integer = 0, Optional ExNilAll As Boolean = False, Optional ExNilHsn As Boolean = False, Optional ExAll As Boolean = False, Optional ExHsn As Boolean = False, Optional NilAll As Boolean = False, Optional NilHsn As Boolean = False, Optional NonGstAll As Boolean = False, Optional NonGstHsn As Boolean = False, Optional NonOpt As Boolean = False, Optional ByVal mrflag As Boolean = False, Optional ByVal prjnm As String = "PMS")
-        ' As in the invoice-level sub, every failing statement is skipped and the connection is
-        ' still closed at the end.
-        On Error Resume Next
+        ' As in the invoice-level sub, a data error closes the connection and is passed on, while
+        ' the compact layout skips failing statements.
+        On Error GoTo Fail
 
         Dim conn As New OleDbConnection
         pmsOpenConnection(conn)
@@ -223,6 +229,7 @@ Partial Module pmsMdlGSTReports
         dg.Rows.Clear()
         dg.Columns.Clear()
         dg.DataSource = tbSal
+        On Error Resume Next
         ' This layout repeats the invoice-level one by index: 13 columns totalling 1350 pixels,
         ' with the first three rows styled. Both copies must change together if the columns
         ' change.
@@ -312,5 +319,10 @@ Partial Module pmsMdlGSTReports
         End If
 
         conn.Close()
+        Exit Sub
+Fail:
+        Dim failEx As Exception = Err.GetException()
+        conn.Close()
+        Throw failEx
     End Sub
 End Module
