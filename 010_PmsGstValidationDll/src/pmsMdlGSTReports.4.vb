@@ -189,16 +189,16 @@ Partial Module pmsMdlGSTReports
                     For i2 As Integer = 0 To dtGroupTaxType.Rows.Count - 1
                         If Not IsDBNull(dtGroupTaxType.Rows(i2)("gsttype")) Then
                             If dtGroupTaxType.Rows(i2)("gsttype") = 0 Then
-                                strSGST = dtGroupTaxType.Rows(i2)("StructureName").ToString
+                                strSGST = "[" & dtGroupTaxType.Rows(i2)("StructureName").ToString & "]"
                             End If
                             If dtGroupTaxType.Rows(i2)("gsttype") = 2 Then
-                                strCGST = dtGroupTaxType.Rows(i2)("StructureName").ToString
+                                strCGST = "[" & dtGroupTaxType.Rows(i2)("StructureName").ToString & "]"
                             End If
                             If dtGroupTaxType.Rows(i2)("gsttype") = 1 Then
-                                strIGST = dtGroupTaxType.Rows(i2)("StructureName").ToString
+                                strIGST = "[" & dtGroupTaxType.Rows(i2)("StructureName").ToString & "]"
                             End If
                             If dtGroupTaxType.Rows(i2)("gsttype") = 4 Then
-                                strCESS = dtGroupTaxType.Rows(i2)("StructureName").ToString
+                                strCESS = "[" & dtGroupTaxType.Rows(i2)("StructureName").ToString & "]"
                             End If
                             If dtGroupTaxType.Rows(i2)("gsttype") = 3 Then
                                 strCESSNONAdv = "[" & dtGroupTaxType.Rows(i2)("StructureName").ToString & "]"
@@ -303,13 +303,15 @@ Partial Module pmsMdlGSTReports
             dtSaleNew = New DataTable
             If gsthsn.Tables.Contains("eInvoiceItems Detail") = True Then
                 dtSaleNew = gsthsn.Tables("eInvoiceItems Detail")
+                ' Rows 1 and 2 come before the data: row 1 takes the totals below, and the data starts at row 3.
+                dtMain.Rows.Add(dtMain.NewRow) : dtMain.Rows.Add(dtMain.NewRow)
                 For Slno As Integer = 0 To dtSaleNew.Rows.Count - 1
+                    drMn1 = dtMain.NewRow
+                    dtMain.Rows.Add(drMn1)
                     For srno As Integer = 0 To dtSaleNew.Columns.Count - 1
-                        drMn1 = dtMain.NewRow
-                        dtMain.Rows.Add(drMn1)
                         dtMain.Rows(Slno + 3).Item(srno) = dtSaleNew.Rows(Slno).Item(srno)
 
-                        If srno = 4 Or srno = 11 Or srno = 12 Then
+                        If srno = 11 Or srno = 12 Then
                             dtMain.Rows(Slno + 3).Item(srno) = Format(Val(dtMain.Rows(Slno + 3).Item(srno).ToString), "########0.00")
                         End If
                     Next
