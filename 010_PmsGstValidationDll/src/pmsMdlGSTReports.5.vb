@@ -275,27 +275,29 @@ Partial Module pmsMdlGSTReports
             dtPro = New DataTable
             If gsthsn.Tables.Contains("eInvoice Detail") = True Then
                 dtPro = gsthsn.Tables("eInvoice Detail")
+                ' Rows 1 and 2 come before the data: row 1 takes the totals below, and the data starts at row 3.
+                dtMain.Rows.Add(dtMain.NewRow) : dtMain.Rows.Add(dtMain.NewRow)
                 For j = 0 To dtPro.Rows.Count - 1
+                    drNew = dtMain.NewRow
                     For k = 0 To dtPro.Columns.Count - 1
-                        drNew = dtMain.NewRow
-                        dtMain.Rows.Add(drNew)
-                        dtMain.Rows(j + 3).Item(k) = dtPro.Rows(j).Item(k)
-                        If k = 4 Or k = 11 Or k = 12 Then
-                            dtMain.Rows(j + 3).Item(k) = Format(Val(dtMain.Rows(j + 3).Item(k).ToString), "########0.00")
+                        drNew.Item(k) = dtPro.Rows(j).Item(k)
+                        If dtPro.Columns(k).DataType Is GetType(Double) OrElse dtPro.Columns(k).DataType Is GetType(Decimal) Then
+                            drNew.Item(k) = Format(Val(drNew.Item(k).ToString), "########0.00")
                         End If
                     Next
+                    dtMain.Rows.Add(drNew)
                 Next
             End If
-            dtTemp = dtPro.DefaultView.ToTable(True, "GSTIN/UIN of Recipient")
+            dtTemp = dtPro.DefaultView.ToTable(True, "Buyer GSTIN *")
             vol1 = dtTemp.Rows.Count()
             dtTemp.Dispose() : dtTemp = New DataTable
-            dtTemp = dtPro.DefaultView.ToTable(True, "Invoice Number")
+            dtTemp = dtPro.DefaultView.ToTable(True, "Document Number *")
             vol2 = dtTemp.Rows.Count()
             dtTemp.Dispose() : dtTemp = New DataTable
-            dtTemp = dtPro.DefaultView.ToTable(True, "Invoice Number", "Invoice Value")
-            vol3 = Val(dtTemp.Compute("sum([Invoice Value])", "").ToString())
-            dblVolDisc = Val(dtPro.Compute("sum([Taxable Value])", "").ToString())
-            dblCust = Val(dtPro.Compute("sum([Cess Amount])", "").ToString())
+            dtTemp = dtPro.DefaultView.ToTable(True, "Document Number *", "Total Invoice value *")
+            vol3 = Val(dtTemp.Compute("sum([Total Invoice value *])", "").ToString())
+            dblVolDisc = Val(dtPro.Compute("sum([Total Taxable value *])", "").ToString())
+            dblCust = Val(dtPro.Compute("sum([Cess Amt])", "").ToString())
             dtMain.Rows(1).Item(0) = vol1 : dtMain.Rows(1).Item(2) = vol2 : dtMain.Rows(1).Item(4) = Format(vol3, "########0.00") : dtMain.Rows(1).Item(11) = Format(dblVolDisc, "########0.00") : dtMain.Rows(1).Item(12) = Format(dblCust, "########0.00")
         End If
     End Sub
