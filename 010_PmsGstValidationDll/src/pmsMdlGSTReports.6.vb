@@ -9,9 +9,9 @@ Partial Module pmsMdlGSTReports
     ''' </summary>
     Private Function MRV_ValidationOfTaxTable(ByVal FromDate As Date, ByVal ToDate As Date, ByVal asCon As OleDbConnection, _
                                               Optional ByVal frm3 As Object = Nothing, Optional ByVal invType As String = "Sale") As Boolean
-        ' Any runtime error is skipped and execution goes on with the next statement, so a failed
-        ' step leaves its variables as they were.
-        On Error Resume Next
+        ' Any runtime error ends the check and returns False, so a failed step never yields a
+        ' result from values it left as they were.
+        On Error GoTo ValidationFailed
         Dim dt As New DataTable
         Dim dtTemp As New DataTable
         Dim dsTemp As New DataTable
@@ -188,19 +188,19 @@ Partial Module pmsMdlGSTReports
                     If IsDBNull(dtTemp1.Rows(countt).Item("gsttype")) Then
                     Else
                         If dtTemp1.Rows(countt).Item("gsttype") = 0 Then
-                            temp2 = dtTemp1.Rows(countt).Item("StructureName").ToString
+                            temp2 = "[" & dtTemp1.Rows(countt).Item("StructureName").ToString & "]"
                         End If
 
                         If dtTemp1.Rows(countt).Item("gsttype") = 2 Then
-                            temp1 = dtTemp1.Rows(countt).Item("StructureName").ToString
+                            temp1 = "[" & dtTemp1.Rows(countt).Item("StructureName").ToString & "]"
                         End If
 
                         If dtTemp1.Rows(countt).Item("gsttype") = 1 Then
-                            temp3 = dtTemp1.Rows(countt).Item("StructureName").ToString
+                            temp3 = "[" & dtTemp1.Rows(countt).Item("StructureName").ToString & "]"
                         End If
 
                         If dtTemp1.Rows(countt).Item("gsttype") = 4 Then
-                            temp4 = dtTemp1.Rows(countt).Item("StructureName").ToString
+                            temp4 = "[" & dtTemp1.Rows(countt).Item("StructureName").ToString & "]"
                         End If
 
                     End If
@@ -285,7 +285,7 @@ Partial Module pmsMdlGSTReports
                         & "  group by SALE.invno,sale.seriesname,sale.csno , sale.invdate, sale.pcode , party.pname , party.bstno, party.STATECODE,party.SEZTYPE, " _
                         & " StateMaster.StateName, sale.gross,product.pno1, " _
                         & " Product.pname ,SALEDETAIL.TAXPER ,sale_taxac.prodpos,saledetail.productpos,product.gstProdCategory, saledetail.batchno, " _
-                        & " saledetail.quantity ,  saledetail.freequantity , saledetail.repqty, saledetail.tax , saledetail.discountrs, saledetail.DisForNet) where  (gstProdCategory=1 or gstProdCategory=0 or gstProdCategory=null ) AND quantity > 0    ) as mrsql3 " _
+                        & " saledetail.quantity ,  saledetail.freequantity , saledetail.repqty, saledetail.tax , saledetail.discountrs, saledetail.DisForNet) where  (gstProdCategory=1 or gstProdCategory=0 or gstProdCategory is null ) AND quantity > 0    ) as mrsql3 " _
                         & " left join (select taxname,first(LessPerOnAmt) as lponamt, sum(txpercnt) as taxwprcnt from (  select distinct  taxplan.taxname,taxplan.LessPerOnAmt,taxplan.orderby,iif((taxplanstructure.GSTTYPE=0 or taxplanstructure.GSTTYPE=1 or taxplanstructure.GSTTYPE=2),taxplan.percent,0) as txpercnt  ,party.pname as tx, " _
                         & " taxplanstructure.GSTTYPE from (  taxplan inner join party on taxplan.account=party.pcode) LEFT JOIN taxplanstructure ON party.pcode = taxplanstructure.AccountNo where applicablefor=1 order by orderby)  group by taxname) as mrsql4 on mrsql3.taxper=mrsql4.taxname group by bstno , " _
                         & " PartyName,invdate,invno, STATECODE,SEZTYPE, " _
@@ -390,7 +390,7 @@ Partial Module pmsMdlGSTReports
         Else
             ' Sale is also the fallback when invType matches none of the names above.
             strquery = "Select sum((saledetail.amount-saledetail.discount)+saledetail.tax) as [Total Value] from (sale left join saledetail on sale.invno=saledetail.invno)left join product on saledetail.pno1=product.pno1 " _
-                & "where sale.invdate between #" & Format(FromDate, "MM/dd/yyyy") & "# and #" & Format(ToDate, "MM/dd/yyyy") & "# and (product.gstProdCategory=1 or product.gstProdCategory=0 or product.gstProdCategory=null ) AND saledetail.quantity > 0"
+                & "where sale.invdate between #" & Format(FromDate, "MM/dd/yyyy") & "# and #" & Format(ToDate, "MM/dd/yyyy") & "# and (product.gstProdCategory=1 or product.gstProdCategory=0 or product.gstProdCategory is null ) AND saledetail.quantity > 0"
         End If
 
         ds.Clear()
@@ -412,5 +412,8 @@ Partial Module pmsMdlGSTReports
         Else
             MRV_ValidationOfTaxTable = False
         End If
+        Exit Function
+ValidationFailed:
+        MRV_ValidationOfTaxTable = False
     End Function
 End Module
