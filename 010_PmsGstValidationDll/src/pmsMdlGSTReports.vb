@@ -16,7 +16,7 @@ Partial Module pmsMdlGSTReports
     ''' Anchored, so the whole value must match. For example "AB1C123" is 2 letters, 1 digit, 1
     ''' letter and 3 digits.
     ''' </summary>
-    Public Const VCHNUM_REGEX As String = "^[A-Z|a-z]{2}[0-9]{1,2}[A-Z|a-z]{1,2}[0-9]{1,4}$"
+    Public Const VCHNUM_REGEX As String = "^[A-Za-z]{2}[0-9]{1,2}[A-Za-z]{1,2}[0-9]{1,4}$"
     ''' <summary>
     ''' Digits only, 10 to 12 of them. A leading + or any space or dash fails.
     ''' </summary>
@@ -33,9 +33,9 @@ Partial Module pmsMdlGSTReports
     ''' e-invoice header and items. The outcome is passed back through clsMainM.returnData.
     ''' </summary>
     Public Function MRV_FormBEInvoiceSystem_20042021(ByVal frm1 As Object, ByVal dg As DataGridView, ByVal lbl As Label, ByVal FromDate As Date, ByVal ToDate As Date, Optional ByVal defval As Integer = 1, Optional ByVal prjname As String = "PMS", Optional invType As String = "Sale")
-        ' Any failing statement is skipped and the next one runs, so later steps can run on partly
-        ' filled state.
-        On Error Resume Next
+        ' Any failing statement stops the run; the handler at the end closes the connection and
+        ' passes the error back through clsMainM.returnData.
+        On Error GoTo ErrHandler
         gsthsn.Tables.Clear()
         If Not IO.Directory.Exists(Application.StartupPath & "\OPERATION\GSTUPDATE") Then
             IO.Directory.CreateDirectory(Application.StartupPath & "\OPERATION\GSTUPDATE")
@@ -104,6 +104,7 @@ Partial Module pmsMdlGSTReports
         ' other call stops here.
         If str2 = "" Then
             MsgBox("No Transaction Found, For Current Date Period. Exiting!!")
+            a.Close()
             Exit Function
         End If
 
@@ -143,6 +144,7 @@ Partial Module pmsMdlGSTReports
             mSysMsg = Space(3) & "Plz Verify These below Taxes:" & Chr(13) & Chr(10) & Space(3) & tempTx & Chr(13) & Chr(10) & Space(3) & "'Before Discount' is used in all These Taxplans." & Chr(13) & Chr(10) & Space(3) & "Which Is Not Valid In E-Invoicing System."
 
             clsMainM.returnData = mSysMsg
+            a.Close()
             Exit Function
         End If
 
@@ -152,6 +154,7 @@ Partial Module pmsMdlGSTReports
             ' the report headings are filled.
             Result = MRV_GstValidationReport_Main(dg, lbl, True, FromDate, ToDate, Nothing, Nothing, False, False, Nothing, "", "GST_VALIDATION", 1, frm1, True, str2, TAX1, invType)
             If Result = "EXITPMS" Then
+                a.Close()
                 Return 0
             End If
             ' The grid's new-row line counts as one row, so a count above 1 means at least one
@@ -162,6 +165,7 @@ Partial Module pmsMdlGSTReports
                 frm1.SplitContainer1.Panel2.Visible = False
                 frm1.SplitContainer1.Panel1.Dock = DockStyle.Fill
                 clsMainM.returnData = "Exception Found In Data!! " & Chr(13) & Chr(10) & " Please Resolve That and Try again"
+                a.Close()
                 Return 0
             End If
         End If
@@ -183,6 +187,10 @@ Partial Module pmsMdlGSTReports
         a.Close()
         prjname = Nothing : Y11 = Nothing : Y22 = Nothing : Y2 = Nothing : YY1 = Nothing : YY2 = Nothing : YY3 = Nothing : YY4 = Nothing : YY5 = Nothing : YY6 = Nothing
         Return ""
+ErrHandler:
+        If a IsNot Nothing Then a.Close()
+        clsMainM.returnData = Err.Description
+        Return 0
 
     End Function
 
@@ -284,7 +292,11 @@ Partial Module pmsMdlGSTReports
         ' The period is shown day-first, unlike the MM/dd/yyyy format used in the queries.
         lbl.Text = "DATA EXCEPTION REPORT[" & Format(FDT1, "dd/MM/yyyy") & " TO " & Format(FDT2, "dd/MM/yyyy") & "]"
 
+        ' A failed step above ends the run here with its message. The check comes before the report
+        ' because the report skips failing steps by design, and Err keeps the last of those after it.
+        If Err.Number <> 0 Then clsMainM.returnData = Err.Description : ap.Close() : cnMain.Close() : Return "EXITPMS"
         Call MRV_GstValidationReport(dg, FDT1, FDT2, gridorexcel, pBar, ConnectionString, wbkname, RPTTYPE, frm2, EINVCETYPE, bill_no, dtMn)
+        ap.Close() : cnMain.Close()
 
     End Function
 
