@@ -75,6 +75,11 @@ namespace ADODB
         }
         public void Dispose() { Inner?.Dispose(); Inner = null; }
 
+        SqliteTransaction trans;
+        public int BeginTrans() { trans = Need().BeginTransaction(); return 1; }
+        public void CommitTrans() { trans?.Commit(); trans = null; }
+        public void RollbackTrans() { trans?.Rollback(); trans = null; }
+
         internal SqliteConnection Need() => Inner ?? throw new JetException(3704, "Operation is not allowed when the object is closed.");
 
         /// <summary>Properties(7) is the Data Source (the database path), as the code reads it.</summary>
