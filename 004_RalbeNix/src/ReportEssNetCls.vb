@@ -109,7 +109,7 @@ Partial Public Class ReportEssNet
                 & " And orderindetail.pno1 In(" & Rsource1 & ")" _
                 & "GROUP BY Product.pno1,Product.pname,OrderIn.sno, " _
                 & "OrderIn.Date,party.pcode, party.pname, party.city,district.districtname " _
-                & "ORDER BY party.pname, OrderIn.Date, OrderIn.sno"
+                & "ORDER BY party.pname, OrderIn.Date, OrderIn.sno, Product.pno1"
 
         rs2 = Nothing
         rs2 = New ADODB.Recordset
@@ -131,7 +131,7 @@ Partial Public Class ReportEssNet
                  & " And orderindetail.pno1 In(" & Rsource1 & ")" _
                  & "GROUP BY Product.pno1,Product.pname,OrderIn.sno, " _
                  & "OrderIn.Date,party.pcode, party.pname, party.city,district.districtname " _
-                 & "ORDER BY party.pname, OrderIn.Date, OrderIn.sno"
+                 & "ORDER BY party.pname, OrderIn.Date, OrderIn.sno, Product.pno1"
 
         rs4 = Nothing
         rs4 = New ADODB.Recordset
