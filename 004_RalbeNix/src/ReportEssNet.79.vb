@@ -126,6 +126,7 @@ Partial Public Class ReportEssNet
                         If pmsUseFastMode = True Then
                             myform.MSHFlexGrid1.Redraw = True
                         End If
+                        Db.Close()
                         Exit Function
                     End If
                 End If
