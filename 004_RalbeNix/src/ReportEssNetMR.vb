@@ -213,7 +213,11 @@ Partial Public Class ReportEssNet
                         pid = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", RptHeader)
                     Else
                         FileOpen = SK_ModGlobal.pmsProcessStatus(pid, RptHeader)
-                        If FileOpen = True Then Exit Sub
+                        If FileOpen = True Then
+                            RS_Report.Close()
+                            cn.Close()
+                            Exit Sub
+                        End If
                     End If
                 End If
 
@@ -247,6 +251,9 @@ Partial Public Class ReportEssNet
                     End If
                     If Not IsDBNull(RS_Report.Fields("MRO QTY").Value) Then
                         f1.MSHFlexGrid1.set_TextMatrix(iRow, CSNO, Format(Val(RS_Report.Fields("MRO QTY").Value), "######0.00"))
+                        CSNO = CSNO + 1
+                    Else
+                        f1.MSHFlexGrid1.set_TextMatrix(iRow, CSNO, "")
                         CSNO = CSNO + 1
                     End If
                     If Not IsDBNull(RS_Report.Fields("SRO").Value) Then
