@@ -55,11 +55,13 @@ Partial Public Class ReportEssNet
             personRs.Close()
             'Date Validation
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                connection.Close()
                 Exit Function
             End If
         Else
             If (Not IsDate(cdt1)) Or cdt1 = "12:00:00 AM" Or ((Not IsDate(cdt2)) Or cdt2 = "12:00:00 AM") Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    connection.Close()
                     Exit Function
                 End If
             End If
@@ -109,11 +111,13 @@ Partial Public Class ReportEssNet
         End If
         ' A rejected dialog ends the step before any selection is read.
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            connection.Close()
             Exit Function
         End If
 
         ' A single row is the heading alone, so there are no groups to choose from.
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            connection.Close()
             Exit Function
         End If
 
@@ -200,6 +204,7 @@ Partial Public Class ReportEssNet
 
         If Grp_Group = "" Then
             MsgBox("No Group Found!!, Exiting")
+            connection.Close()
             Exit Function
         End If
         '-----------Query for party selection------------------
@@ -231,6 +236,7 @@ Partial Public Class ReportEssNet
         End If
         If Tmid = "" And Val(l) > 0 Then
             MsgBox("Sorry!, No Transaction Found, Exiting!!")
+            connection.Close()
             Exit Function
         End If
         If Val(l) > 0 Then
@@ -257,6 +263,7 @@ Partial Public Class ReportEssNet
         SK_LoadCusparty(strsql, 0, GrpHead, GrpCol, GrpWid, 1, connection, 0, "", "", strsql1, 0, GrpHead1, GrpCol1, GrpWid1, 1, connection, "", False, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", False, False, False, False, False, False, False, False, ExtraTitle, "", "", False)
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            connection.Close()
             Exit Function
         End If
         Grp_Party = ""
@@ -319,10 +326,12 @@ Partial Public Class ReportEssNet
 
         If Grp_Party = "" Then
             MsgBox("No Party Found!!, Exiting")
+            connection.Close()
             Exit Function
         End If
         If Grp_Pno = "" Then
             MsgBox("No Transaction Found!!, Exiting")
+            connection.Close()
             Exit Function
         End If
 
@@ -353,16 +362,19 @@ Partial Public Class ReportEssNet
 
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
+            connection.Close()
             Exit Function
         End If
 
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
             MsgBox("User has aborted report preparation!", MsgBoxStyle.Information, "Report Cancel")
+            connection.Close()
             Exit Function
         End If
 
         RecRowNo = 0
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            connection.Close()
             Exit Function
         End If
         ' Quotation numbers from column 2 are quoted, so invno is compared as text.
@@ -391,6 +403,7 @@ Partial Public Class ReportEssNet
         ' This only matches when the single collected invno is blank.
         If QtnNo = "''" Then
             MsgBox("No Transaction Found!!, Exiting")
+            connection.Close()
             Exit Function
         End If
 
