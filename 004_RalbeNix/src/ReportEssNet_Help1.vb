@@ -298,6 +298,7 @@ Partial Public Class ReportEssNet
                         rsgdcnt.MoveNext()
                     Loop
                 End If
+                rsgdcnt.Close()
             End If
 
         End If
