@@ -176,6 +176,8 @@ Partial Public Class ReportEssNet
                             pbit = pmsSetProcess("Please Wait !!! Preparing Report.....", p_Apx)
                         Else
                             If pmsProcessStatus(pbit, "") Then
+                                If (rs1.State = 1) Then rs1.Close()
+                                mcn.Close()
                                 Exit Function
                             End If
                         End If
