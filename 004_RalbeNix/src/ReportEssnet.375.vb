@@ -184,6 +184,8 @@ Partial Public Class ReportEssNet
 		Else
 			tmpchk1 = 0
 			If Sk_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+				If myrs1.State = 1 Then myrs1.Close()
+				connection.Close()
 				Exit Function
 			Else
 				For g = 1 To Sk_FrmCusparty.MSHFlexGrid1.Rows - 1
@@ -228,6 +230,8 @@ Partial Public Class ReportEssNet
 			' empty.
 			If myrs1.RecordCount > 0 Then
 				If Sk_FrmCusparty.MSHFlexGrid3.Rows = 1 Then
+					If myrs1.State = 1 Then myrs1.Close()
+					connection.Close()
 					Exit Function
 				Else
 					For g = 1 To Sk_FrmCusparty.MSHFlexGrid3.Rows - 1
@@ -262,6 +266,8 @@ Partial Public Class ReportEssNet
 
 			If PartyCode = "" Then
 				MsgBox("Party Not Found...Exiting...!!!")
+				If myrs1.State = 1 Then myrs1.Close()
+				connection.Close()
 				Exit Function
 			End If
 
