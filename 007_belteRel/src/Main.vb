@@ -157,7 +157,7 @@ SaleFailed:
         afUpdate.Dispose()
     End Sub
     Public Sub JK_DeleteSale(ByVal P_Sno As String)
-        On Error Resume Next
+        On Error GoTo SaleFailed
         Dim afUpdate As OleDbCommand
         Dim acrtransaction As OleDbTransaction
         Dim strupdateSql As String = ""
@@ -182,6 +182,14 @@ SaleFailed:
         afUpdate.Transaction = acrtransaction
         afUpdate.ExecuteNonQuery()
         acrtransaction.Commit()
+        afUpdate.Dispose()
+        Exit Sub
+SaleFailed:
+        ' The failed step is rolled back and the steps after it are skipped. GoTo -1 ends the
+        ' handled error first; without it a Rollback that fails here would still be raised.
+        On Error GoTo -1
+        On Error Resume Next
+        acrtransaction.Rollback()
         afUpdate.Dispose()
     End Sub
 
