@@ -158,7 +158,7 @@ Module ResizeByResolutionjk
         Dim fSize As Single = (SFX + SFY) / 2
         Dim CurrentForm As Form
         CurrentForm = myform
-        Dim vertRatio, horzRatio As Integer
+        Dim vertRatio As Integer = 1, horzRatio As Integer = 1
         If Reposition And Not onlyGrid Then
             If KScreenX = 1024 And KScreenY = 768 Then
                 Dim k1, k2 As Double
@@ -407,7 +407,8 @@ L0:
                                                 ' The recursive call passes Wctl 0 so the walk runs
                                                 ' inside the TabControl. The TabControl's own size
                                                 ' is scaled by the Reposition step at the end of
-                                                ' that call, and its location is left as is.
+                                                ' that call, and its location here.
+                                                .Controls(j).Location = New Point(.Controls(j).Left * SFX, .Controls(j).Top * SFY)
                                                 Resize_For_ResolutionFull(SFX, SFY, .Controls(j), 0, False)
                                             Else
                                                 .Controls(j).SetBounds(.Controls(j).Left * SFX, .Controls(j).Top * SFY, .Controls(j).Width * SFX, .Controls(j).Height * SFY)
@@ -480,6 +481,7 @@ L0:
                                         .Controls(l).Font = VB6.FontChangeSize(.Controls(l).Font, .Controls(l).Font.Size * fSize)
 
                                     ElseIf TypeOf .Controls(l) Is TabControl Then
+                                        .Controls(l).Location = New Point(.Controls(l).Left * SFX, .Controls(l).Top * SFY)
                                         Resize_For_ResolutionFull(SFX, SFY, .Controls(l), 0, False)
                                     Else
                                         .Controls(l).SetBounds(.Controls(l).Left * SFX, .Controls(l).Top * SFY, .Controls(l).Width * SFX, .Controls(l).Height * SFY)
@@ -546,6 +548,7 @@ L0:
                             CurrentForm.Controls(k).Font = VB6.FontChangeSize(CurrentForm.Controls(k).Font, CurrentForm.Controls(k).Font.Size * fSize)
 
                         ElseIf TypeOf CurrentForm.Controls(k) Is TabControl Then
+                            CurrentForm.Controls(k).Location = New Point(CurrentForm.Controls(k).Left * SFX, CurrentForm.Controls(k).Top * SFY)
                             Resize_For_ResolutionFull(SFX, SFY, CurrentForm.Controls(k), 0, False)
 
                         Else
