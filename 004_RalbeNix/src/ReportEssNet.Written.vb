@@ -48,7 +48,7 @@ Partial Public Class ReportEssNet
         Dim map As New Dictionary(Of String, Double)
         For Each t As String In WrDayTables(P_RTYPE)
             Dim d As String = t & "detail"
-            Dim d1 As Date = Date.ParseExact(dtFrom, "MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture), d2 As Date = Date.ParseExact(dtTo, "MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture)
+            Dim d1 As Date = Date.ParseExact(dtFrom, "MM/dd/yyyy", Globalization.CultureInfo.CurrentCulture), d2 As Date = Date.ParseExact(dtTo, "MM/dd/yyyy", Globalization.CultureInfo.CurrentCulture)
             If WrDwmTo > Date.MinValue Then
                 If d1 < WrDwmFrom Then d1 = WrDwmFrom
                 If d2 > WrDwmTo Then d2 = WrDwmTo
@@ -65,8 +65,8 @@ Partial Public Class ReportEssNet
     End Function
 
     Private Function SumDwmActAmtFromMap(ByVal map As Dictionary(Of String, Double), ByVal dtFrom As String, ByVal dtTo As String, ByVal aptName As String) As Double
-        Dim d As Date = Date.ParseExact(dtFrom, "MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture)
-        Dim d2 As Date = Date.ParseExact(dtTo, "MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture)
+        Dim d As Date = Date.ParseExact(dtFrom, "MM/dd/yyyy", Globalization.CultureInfo.CurrentCulture)
+        Dim d2 As Date = Date.ParseExact(dtTo, "MM/dd/yyyy", Globalization.CultureInfo.CurrentCulture)
         Dim amt As Double
         Do While d <= d2
             If map.ContainsKey(aptName & "|" & Format(d, "MM/dd/yyyy")) Then amt = amt + map(aptName & "|" & Format(d, "MM/dd/yyyy"))
