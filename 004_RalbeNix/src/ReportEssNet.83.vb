@@ -48,7 +48,7 @@ Partial Public Class ReportEssNet
 
         If P_D Mod Val(P_K) > 0 Then
             XP = P_D / Val(P_K)
-            XP = Format(Val(XP), "####0")
+            XP = Int(XP)
             XP = XP + 1
         Else
             XP = P_D / Val(P_K)
