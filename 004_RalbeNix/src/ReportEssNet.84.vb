@@ -65,7 +65,7 @@ Partial Public Class ReportEssNet
 
         If (P_D Mod Val(P_K)) > 0 Then
             all_row = P_D / Val(P_K)
-            all_row = Format(Val(all_row), "####0")
+            all_row = Int(all_row)
             all_row = all_row + 1
         Else
             all_row = P_D / Val(P_K)
