@@ -175,6 +175,7 @@ Partial Public Class ReportEssNet
                 CloseAgeOutRs(rs1)
                 rs1 = Nothing
                 rs1 = New ADODB.Recordset
+                grouppName = "Blank District"
                 rs1.Open("select IIF(ISNULL(district.districtname) or district.districtno=0,'Blank District',district.districtname) as pname from district where districtno=" & rs2.Fields(0).Value, p_conn, 3)
                 grouppName = rs1.Fields("pname").Value
             End If
