@@ -13,18 +13,8 @@ Public Class Issue63G6ReportTelvilioTests
     Private ReadOnly f As New PmsAcFrNet4.Form11JK With {.StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-3000, 0)}
     Private ReadOnly stack As Object(,) = New Object(100, 20) {}
 
-    ''' <summary>Runs the ReportTelvilioNet entry as the menu does, over December 2026, each selection dialog answered in turn (accepted when no answer is given).</summary>
     Private Function Run(entry As String, ParamArray answers() As Action(Of Form)) As Object
-        Dim tm As New Timer With {.Interval = 50}, n As Integer = 0
-        AddHandler tm.Tick, Sub()
-                                Dim x = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(d) d.Name = "SK_FrmCusparty" AndAlso d.Visible)
-                                If x Is Nothing Then Exit Sub
-                                If n < answers.Length Then answers(n)(x) Else ReportWindow.Accept(x)
-                                n += 1
-                            End Sub
-        tm.Start()
-        Run = CallByName(New RalbeNix.ReportTelvilioNet, entry, CallType.Method, f, t.Con.ConnectionString, True, New Date(2026, 12, 1), New Date(2026, 12, 31), 0, stack, "op")
-        tm.Stop()
+        Return RunOn(New RalbeNix.ReportTelvilioNet, f, t.Con.ConnectionString, entry, stack, answers)
     End Function
 
     ''' <summary>Bill by single product: rejecting the product / invoice type dialog runs no report and records no history.</summary>

@@ -13,6 +13,11 @@ Public Module ReportWindow
 
     ''' <summary>Runs the entry as the Reports menu does into the window f, over December 2026, each selection dialog answered in turn (accepted when no answer is given).</summary>
     Public Function Run(f As Object, connection As String, entry As String, ParamArray answers() As Action(Of Form)) As Object
+        Return RunOn(New RalbeNix.ReportEssNet, f, connection, entry, New Object(100, 20) {}, answers)
+    End Function
+
+    ''' <summary>Runs the entry of the report class r as Run does, with the history stack given.</summary>
+    Public Function RunOn(r As Object, f As Object, connection As String, entry As String, stack As Object(,), ParamArray answers() As Action(Of Form)) As Object
         Dim tm As New Timer With {.Interval = 50}, n As Integer = 0
         AddHandler tm.Tick, Sub()
                                 Dim x = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(d) d.Name = "SK_FrmCusparty" AndAlso d.Visible)
@@ -21,7 +26,7 @@ Public Module ReportWindow
                                 n += 1
                             End Sub
         tm.Start()
-        Run = CallByName(New RalbeNix.ReportEssNet, entry, CallType.Method, f, connection, True, New Date(2026, 12, 1), New Date(2026, 12, 31), 0, New Object(100, 20) {}, "op")
+        RunOn = CallByName(r, entry, CallType.Method, f, connection, True, New Date(2026, 12, 1), New Date(2026, 12, 31), 0, stack, "op")
         tm.Stop()
     End Function
 
