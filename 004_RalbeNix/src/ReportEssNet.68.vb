@@ -50,13 +50,8 @@ Partial Public Class ReportEssNet
         If rs4.State = 1 Then rs4.Close()
 
         ffs = Format(cm8, "MM/dd/yy")
-        If cm8 >= cdt1 Then
-            ffs1 = Format(cdt1, "MM/dd/yy")
-            cw2 = Format(cdt1, "dd/MM/yy")
-        Else
-            ffs1 = Format(cdt1.AddDays(-1), "MM/dd/yy")
-            cw2 = Format(cdt1, "dd/MM/yy")
-        End If
+        ffs1 = Format(cdt1.AddDays(-1), "MM/dd/yy")
+        cw2 = Format(cdt1, "dd/MM/yy")
 
         t1 = ""
         CNt = 0
@@ -128,9 +123,9 @@ Partial Public Class ReportEssNet
             blank = 0
 
             par3 = ""
-            par3 = "Select '1' as type, Product.pno1,Product.pname,'S-ORD-' & OrderIn.sno as invno2, OrderIn.Date as invdate,party.pcode, party.pname As partyy, Sum(OrderIndetail.quantity+OrderIndetail.free) As qty5,0 as qty6, party.city,district.districtname,OrderIn.sno as csno  FROM (((OrderIn LEFT JOIN OrderIndetail On OrderIn.sno = OrderIndetail.sno) LEFT JOIN party On OrderIn.pcode = party.pcode) LEFT JOIN district On party.partydistrict = district.districtno)left join product On orderindetail.pno1=product.pno1 WHERE OrderIn.Date BETWEEN # " & ffs & "# and # " & ffs1 & " #  GROUP BY Product.pno1,Product.pname,OrderIn.sno, OrderIn.Date,party.pcode, party.pname, party.city,district.districtname "
+            par3 = "Select '1' as type, Product.pno1,Product.pname,'S-ORD-' & OrderIn.sno as invno2, OrderIn.Date as invdate,party.pcode, party.pname As partyy, Sum(OrderIndetail.quantity+OrderIndetail.free) As qty5,0 as qty6, party.city,district.districtname,OrderIn.sno as csno  FROM (((OrderIn LEFT JOIN OrderIndetail On OrderIn.sno = OrderIndetail.sno) LEFT JOIN party On OrderIn.pcode = party.pcode) LEFT JOIN district On party.partydistrict = district.districtno)left join product On orderindetail.pno1=product.pno1 WHERE OrderIn.Date >= # " & ffs & "# and OrderIn.Date <= # " & ffs1 & " #  GROUP BY Product.pno1,Product.pname,OrderIn.sno, OrderIn.Date,party.pcode, party.pname, party.city,district.districtname "
             par4 = ""
-            par4 = "select '2' as type,product.pno1,product.pname,'SALE-' & sale.invno as invno2,sale.invdate,party.pcode, party.pname As partyy,0 as qty5,sum(saledetail.quantity+saledetail.freequantity) as qty6, party.city,district.districtname ,sale.csno from (((sale left join saledetail on sale.invno=saledetail.invno) left join product on saledetail.pno1=product.pno1)left join party on sale.pcode=party.pcode)left join district on party.partydistrict=district.districtno where sale.invDate BETWEEN # " & ffs & "# and # " & ffs1 & " #  group by sale.invno,sale.csno,sale.invdate,product.pname,product.pno1,party.pname,party.pcode, party.city,district.districtname"
+            par4 = "select '2' as type,product.pno1,product.pname,'SALE-' & sale.invno as invno2,sale.invdate,party.pcode, party.pname As partyy,0 as qty5,sum(saledetail.quantity+saledetail.freequantity) as qty6, party.city,district.districtname ,sale.csno from (((sale left join saledetail on sale.invno=saledetail.invno) left join product on saledetail.pno1=product.pno1)left join party on sale.pcode=party.pcode)left join district on party.partydistrict=district.districtno where sale.invDate >= # " & ffs & "# and sale.invDate <= # " & ffs1 & " #  group by sale.invno,sale.csno,sale.invdate,product.pname,product.pno1,party.pname,party.pcode, party.city,district.districtname"
 
             par5 = ""
             par5 = "Select PartyCode,Party,ProdNum,Product,(qty3-qty4) as opngqty from(Select pcode as PartyCode,partyy as Party,pno1 as ProdNum,pname as Product,sum(qty5) as qty3,sum(qty6) as qty4 from (" & par3 & " union all " & par4 & ") group by pcode,partyy,pno1,pname) where val(qty3-qty4)<>0 Order by party,Product"
@@ -239,9 +234,9 @@ Partial Public Class ReportEssNet
 
             'OPENING QTY
             par3 = ""
-            par3 = "Select '1' as type, Product.pno1,Product.pname,'S-ORD-' & OrderIn.sno as invno2, OrderIn.Date as invdate,party.pcode, party.pname As partyy, Sum(OrderIndetail.quantity+OrderIndetail.free) As qty5,0 as qty6, party.city,district.districtname,OrderIn.sno as csno  FROM (((OrderIn LEFT JOIN OrderIndetail On OrderIn.sno = OrderIndetail.sno) LEFT JOIN party On OrderIn.pcode = party.pcode) LEFT JOIN district On party.partydistrict = district.districtno)left join product On orderindetail.pno1=product.pno1 WHERE OrderIn.Date BETWEEN # " & ffs & "# and # " & ffs1 & " #  GROUP BY Product.pno1,Product.pname,OrderIn.sno, OrderIn.Date,party.pcode, party.pname, party.city,district.districtname "
+            par3 = "Select '1' as type, Product.pno1,Product.pname,'S-ORD-' & OrderIn.sno as invno2, OrderIn.Date as invdate,party.pcode, party.pname As partyy, Sum(OrderIndetail.quantity+OrderIndetail.free) As qty5,0 as qty6, party.city,district.districtname,OrderIn.sno as csno  FROM (((OrderIn LEFT JOIN OrderIndetail On OrderIn.sno = OrderIndetail.sno) LEFT JOIN party On OrderIn.pcode = party.pcode) LEFT JOIN district On party.partydistrict = district.districtno)left join product On orderindetail.pno1=product.pno1 WHERE OrderIn.Date >= # " & ffs & "# and OrderIn.Date <= # " & ffs1 & " #  GROUP BY Product.pno1,Product.pname,OrderIn.sno, OrderIn.Date,party.pcode, party.pname, party.city,district.districtname "
             par4 = ""
-            par4 = "select '2' as type,product.pno1,product.pname,'SALE-' & sale.invno as invno2,sale.invdate,party.pcode, party.pname As partyy,0 as qty5,sum(saledetail.quantity+saledetail.freequantity) as qty6, party.city,district.districtname ,sale.csno from (((sale left join saledetail on sale.invno=saledetail.invno) left join product on saledetail.pno1=product.pno1)left join party on sale.pcode=party.pcode)left join district on party.partydistrict=district.districtno where sale.invDate BETWEEN # " & ffs & "# and # " & ffs1 & " #  group by sale.invno,sale.csno,sale.invdate,product.pname,product.pno1,party.pname,party.pcode, party.city,district.districtname"
+            par4 = "select '2' as type,product.pno1,product.pname,'SALE-' & sale.invno as invno2,sale.invdate,party.pcode, party.pname As partyy,0 as qty5,sum(saledetail.quantity+saledetail.freequantity) as qty6, party.city,district.districtname ,sale.csno from (((sale left join saledetail on sale.invno=saledetail.invno) left join product on saledetail.pno1=product.pno1)left join party on sale.pcode=party.pcode)left join district on party.partydistrict=district.districtno where sale.invDate >= # " & ffs & "# and sale.invDate <= # " & ffs1 & " #  group by sale.invno,sale.csno,sale.invdate,product.pname,product.pno1,party.pname,party.pcode, party.city,district.districtname"
             paratrans = ""
             paratrans = "Select PartyCode,Party,ProdNum,Product,(qty3-qty4) as opngqty from(Select pcode as PartyCode,partyy as Party,pno1 as ProdNum,pname as Product,sum(qty5) as qty3,sum(qty6) as qty4 from (" & par3 & " union all " & par4 & ") group by pcode,partyy,pno1,pname) Order by party,Product"
             rs7 = Nothing
