@@ -280,7 +280,7 @@ Partial Public Class ReportEssNet
 
                         strname = rs3.Fields("partyy").Value
 
-                        fcode = rs3.Fields("pname").Value
+                        fcode = rs3.Fields("pcode").Value & "|" & rs3.Fields("pname").Value
 
                         If fcode <> prodD Then
                             If ifcols > 2 Or CNt = 2 Or CNt1 = 2 Then
@@ -425,7 +425,7 @@ loopskip1:
                             qty5 = 0
                             qty5 = qty5 + TprodD1
                         End If
-                        prodD = rs3.Fields("pname").Value
+                        prodD = rs3.Fields("pcode").Value & "|" & rs3.Fields("pname").Value
 
                         If Val(rs3.Fields("dtype").Value.ToString) = 0 Then
                             GoTo nextrec1
