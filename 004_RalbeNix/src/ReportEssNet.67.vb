@@ -77,9 +77,9 @@ Partial Public Class ReportEssNet
         Dim cdpdfrom As String
         Dim cdpdto As String
         ' Month-first text because these values go inside #...# date literals in the Jet SQL
-        ' below.
-        cdpdfrom = Format(cdt1, "MM/dd/yyyy")
-        cdpdto = Format(cdt2, "MM/dd/yyyy")
+        ' below; the slashes are escaped so that they stay slashes whatever the locale.
+        cdpdfrom = Format(cdt1, "MM\/dd\/yyyy")
+        cdpdto = Format(cdt2, "MM\/dd\/yyyy")
 
         cddt1 = cdt1
         cddt2 = cdt2
