@@ -49,8 +49,8 @@ Partial Public Class ReportEssNet
         cm8 = CDate(rs4.Fields("yearfrom").Value)
         If rs4.State = 1 Then rs4.Close()
 
-        ffs = Format(cm8, "MM/dd/yy")
-        ffs1 = Format(cdt1.AddDays(-1), "MM/dd/yy")
+        ffs = Format(cm8, "MM\/dd\/yy")
+        ffs1 = Format(cdt1.AddDays(-1), "MM\/dd\/yy")
         cw2 = Format(cdt1, "dd/MM/yy")
 
         t1 = ""
