@@ -199,7 +199,7 @@ Partial Public Class ReportEssNet
                         If newopngqty = 0 Then GoTo nextrec
                     End If
                     newStr = rs1.Fields("partyy").Value
-                    newStr2 = rs1.Fields("pname").Value
+                    newStr2 = rs1.Fields("pcode").Value & "|" & rs1.Fields("pname").Value
                     If newStr2 <> prodchk Then
                         If itemcount > 2 Or ordercount = 2 Or ordercount2 = 2 Then
                             Prnt = True : GoTo mgra
@@ -282,7 +282,7 @@ mgra:
                         newpendqty = 0 : newordqty = 0
                         newordqty = newordqty + newopngqty
                     End If
-                    prodchk = rs1.Fields("pname").Value
+                    prodchk = rs1.Fields("pcode").Value & "|" & rs1.Fields("pname").Value
 
                     If Val((rs1.Fields("dtype").Value).ToString) = 0 Then GoTo nextrec
 
