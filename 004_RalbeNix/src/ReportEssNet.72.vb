@@ -252,7 +252,7 @@ Partial Public Class ReportEssNet
                     vPcode = rs1.Fields("partyy").Value
 
                     PtyID = rs1.Fields("pcode").Value
-                    vpname1 = rs1.Fields("pname").Value
+                    vpname1 = rs1.Fields("pcode").Value & "|" & rs1.Fields("pname").Value
 
                     If vpname1 <> vpname Then
 
@@ -300,7 +300,7 @@ Partial Public Class ReportEssNet
                         MytdTotqty = 0
                     End If
 
-                    vpname = rs1.Fields("pname").Value
+                    vpname = rs1.Fields("pcode").Value & "|" & rs1.Fields("pname").Value
 
 
                     myform.MSHFlexGrid1.set_TextMatrix(MyRow, 0, " " & rs1.Fields("invno").Value)
