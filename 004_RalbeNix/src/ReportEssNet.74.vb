@@ -76,9 +76,9 @@ Partial Public Class ReportEssNet
         Dim ddt1S As String
         Dim ddt2S As String
         ' Dates go month-first to suit the # literals in the queries below, so 5 March 2019 is
-        ' written 03/05/2019.
-        ddt1S = Format(cdt1, "MM/dd/yyyy")
-        ddt2S = Format(cdt2, "MM/dd/yyyy")
+        ' written 03/05/2019, with slashes whatever the locale.
+        ddt1S = Format(cdt1, "MM\/dd\/yyyy")
+        ddt2S = Format(cdt2, "MM\/dd\/yyyy")
 
         cddt1 = cdt1
         cddt2 = cdt2
