@@ -166,16 +166,16 @@ Partial Module pmsMdlGSTReports
                     Do While i <= dtPcode.Rows.Count - 1
                         If IsDBNull(dtPcode.Rows(i).Item("gsttype")) = False Then
                             If dtPcode.Rows(i).Item("gsttype") = 0 Then
-                                txStr8SQL = dtPcode.Rows(i).Item("StructureName").ToString
+                                txStr8SQL = "[" & dtPcode.Rows(i).Item("StructureName").ToString & "]"
                             End If
                             If dtPcode.Rows(i).Item("gsttype") = 2 Then
-                                tstr2SQL = dtPcode.Rows(i).Item("StructureName").ToString
+                                tstr2SQL = "[" & dtPcode.Rows(i).Item("StructureName").ToString & "]"
                             End If
                             If dtPcode.Rows(i).Item("gsttype") = 1 Then
-                                tstr11SQL = dtPcode.Rows(i).Item("StructureName").ToString
+                                tstr11SQL = "[" & dtPcode.Rows(i).Item("StructureName").ToString & "]"
                             End If
                             If dtPcode.Rows(i).Item("gsttype") = 4 Then
-                                tstr12SQL = dtPcode.Rows(i).Item("StructureName").ToString
+                                tstr12SQL = "[" & dtPcode.Rows(i).Item("StructureName").ToString & "]"
                             End If
                             If dtPcode.Rows(i).Item("gsttype") = 3 Then
                                 tstr13SQL = "[" & dtPcode.Rows(i).Item("StructureName").ToString & "]"
