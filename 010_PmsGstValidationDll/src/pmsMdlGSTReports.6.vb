@@ -319,7 +319,7 @@ Partial Module pmsMdlGSTReports
                             & "  group by Credit.creditno,Credit.seriesname,Credit.csno , Credit.creditdate, Credit.pcode , party.pname , party.bstno, party.STATECODE,party.SEZTYPE, " _
                             & " StateMaster.StateName, Credit.gross,product.pno1, " _
                             & " Product.pname ,CreditDETAIL.taxtype ,Credit_taxac.prodpos,Creditdetail.productpos,product.gstProdCategory, Creditdetail.batchno, " _
-                            & " Creditdetail.quantity ,  Creditdetail.quantityfree , Creditdetail.qtyrepl, Creditdetail.taxamount , Creditdetail.prodtax, Creditdetail.discount) where  (gstProdCategory=1 or gstProdCategory=0 or gstProdCategory=null ) AND quantity > 0    ) as mrsql3 " _
+                            & " Creditdetail.quantity ,  Creditdetail.quantityfree , Creditdetail.qtyrepl, Creditdetail.taxamount , Creditdetail.prodtax, Creditdetail.discount) where  (gstProdCategory=1 or gstProdCategory=0 or gstProdCategory is null ) AND quantity > 0    ) as mrsql3 " _
                             & " left join (select taxname,first(LessPerOnAmt) as lponamt, sum(txpercnt) as taxwprcnt from (  select distinct  taxplan.taxname,taxplan.LessPerOnAmt,taxplan.orderby,iif((taxplanstructure.GSTTYPE=0 or taxplanstructure.GSTTYPE=1 or taxplanstructure.GSTTYPE=2),taxplan.percent,0) as txpercnt  ,party.pname as tx, " _
                             & " taxplanstructure.GSTTYPE from (  taxplan inner join party on taxplan.account=party.pcode) LEFT JOIN taxplanstructure ON party.pcode = taxplanstructure.AccountNo where applicablefor=1 order by orderby)  group by taxname) as mrsql4 on mrsql3.taxtype=mrsql4.taxname group by bstno , " _
                             & " PartyName,creditdate,creditno, STATECODE,SEZTYPE, " _
@@ -353,7 +353,7 @@ Partial Module pmsMdlGSTReports
                             & "  group by Debit.creditno,Debit.seriesname,Debit.csno , Debit.creditdate, Debit.pcode , party.pname , party.bstno, party.STATECODE,party.SEZTYPE, " _
                             & " StateMaster.StateName, Debit.gross,product.pno1, " _
                             & " Product.pname ,DebitDETAIL.taxtype ,Debit_taxac.prodpos,Debitdetail.productpos,product.gstProdCategory, Debitdetail.batchno, " _
-                            & " Debitdetail.quantity ,  Debitdetail.quantityfree , Debitdetail.taxamount , Debitdetail.discount) where  (gstProdCategory=1 or gstProdCategory=0 or gstProdCategory=null ) AND quantity > 0    ) as mrsql3 " _
+                            & " Debitdetail.quantity ,  Debitdetail.quantityfree , Debitdetail.taxamount , Debitdetail.discount) where  (gstProdCategory=1 or gstProdCategory=0 or gstProdCategory is null ) AND quantity > 0    ) as mrsql3 " _
                             & " left join (select taxname,first(LessPerOnAmt) as lponamt, sum(txpercnt) as taxwprcnt from (  select distinct  taxplan.taxname,taxplan.LessPerOnAmt,taxplan.orderby,iif((taxplanstructure.GSTTYPE=0 or taxplanstructure.GSTTYPE=1 or taxplanstructure.GSTTYPE=2),taxplan.percent,0) as txpercnt  ,party.pname as tx, " _
                             & " taxplanstructure.GSTTYPE from (  taxplan inner join party on taxplan.account=party.pcode) LEFT JOIN taxplanstructure ON party.pcode = taxplanstructure.AccountNo where applicablefor=1 order by orderby)  group by taxname) as mrsql4 on mrsql3.taxtype=mrsql4.taxname group by bstno , " _
                             & " PartyName,creditdate,creditno, STATECODE,SEZTYPE, " _
@@ -383,10 +383,10 @@ Partial Module pmsMdlGSTReports
             ' The line total is the sum of (amount - discount) + tax amount over every credit line
             ' in the period, with the same product category and quantity filters as the report.
             strquery = "Select sum((Creditdetail.amount-Creditdetail.discount)+Creditdetail.taxamount) as [Total Value] from (Credit left join Creditdetail on Credit.creditno=Creditdetail.creditno)left join product on Creditdetail.pno1=product.pno1 " _
-                & "where Credit.creditdate between #" & Format(FromDate, "MM/dd/yyyy") & "# and #" & Format(ToDate, "MM/dd/yyyy") & "# and (product.gstProdCategory=1 or product.gstProdCategory=0 or product.gstProdCategory=null ) AND Creditdetail.quantity > 0"
+                & "where Credit.creditdate between #" & Format(FromDate, "MM/dd/yyyy") & "# and #" & Format(ToDate, "MM/dd/yyyy") & "# and (product.gstProdCategory=1 or product.gstProdCategory=0 or product.gstProdCategory is null ) AND Creditdetail.quantity > 0"
         ElseIf invType = "DEBIT" Or invType = "DEBIT NOTE" Then
             strquery = "Select sum((Debitdetail.amount-Debitdetail.discount)+Debitdetail.taxamount) as [Total Value] from (Debit left join Debitdetail on Debit.creditno=Debitdetail.creditno)left join product on Debitdetail.pno1=product.pno1 " _
-                & "where Debit.creditdate between #" & Format(FromDate, "MM/dd/yyyy") & "# and #" & Format(ToDate, "MM/dd/yyyy") & "# and (product.gstProdCategory=1 or product.gstProdCategory=0 or product.gstProdCategory=null ) AND Debitdetail.quantity > 0"
+                & "where Debit.creditdate between #" & Format(FromDate, "MM/dd/yyyy") & "# and #" & Format(ToDate, "MM/dd/yyyy") & "# and (product.gstProdCategory=1 or product.gstProdCategory=0 or product.gstProdCategory is null ) AND Debitdetail.quantity > 0"
         Else
             ' Sale is also the fallback when invType matches none of the names above.
             strquery = "Select sum((saledetail.amount-saledetail.discount)+saledetail.tax) as [Total Value] from (sale left join saledetail on sale.invno=saledetail.invno)left join product on saledetail.pno1=product.pno1 " _
