@@ -41,8 +41,10 @@ Module mdlCommon
 
         Dim rngExcelToExportReportH As Microsoft.Office.Interop.Excel.Range
 
-        If CreateObject("Excel.Application").Version >= 12 Then
+        Dim xlVersion As Object = CreateObject("Excel.Application")
+        If xlVersion.Version >= 12 Then
         End If
+        xlVersion.Quit()
 
         Dim misValue As Object = System.Reflection.Missing.Value
         Dim xlSheet As Object = mExcel.ActiveWorkbook.Sheets(sheet)
