@@ -390,6 +390,7 @@ Err:
         'For Existing voucherNo
         Dim s As Object
         'For Existing voucherNo
+        N = Nbox.Text
         s = N
         Rs = New ADODB.Recordset
         Rs.Open("Select " & Fd1 & " , " & Fd2 & "  from " & Tbl & " Where Val(" & Fd1 & ") = '" & s & "'", P_Cnn, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
@@ -576,6 +577,7 @@ Err:
                         P_Tbox.Text = RS_v.Fields(0).Value
                         P_Nbox.Text = RS_v.Fields(1).Value
                         SK_Strvalidate = True
+                        If Not RS_v Is Nothing Then RS_v.Close()
                         Exit Function
                     Else
                         If Not RS_v Is Nothing Then RS_v.Close()
@@ -588,6 +590,7 @@ Err:
                         P_Tbox.Text = RS_v.Fields(0).Value
                         P_Nbox.Text = RS_v.Fields(0).Value
                         SK_Strvalidate = True
+                        If Not RS_v Is Nothing Then RS_v.Close()
                         Exit Function
                     Else
                         If Not RS_v Is Nothing Then RS_v.Close()
@@ -602,6 +605,7 @@ Err:
                 P_Tbox.Text = RS_v.Fields(0).Value
                 P_Nbox.Text = RS_v.Fields(1).Value
                 SK_Strvalidate = True
+                If Not RS_v Is Nothing Then RS_v.Close()
                 Exit Function
             Else
                 If Not RS_v Is Nothing Then RS_v.Close()
@@ -615,6 +619,7 @@ Err:
                     P_Tbox.Text = RS_v.Fields(0).Value
                     P_Nbox.Text = RS_v.Fields(1).Value
                     SK_Strvalidate = True
+                    If Not RS_v Is Nothing Then RS_v.Close()
                     Exit Function
                 Else
                     If Not RS_v Is Nothing Then RS_v.Close()
@@ -922,7 +927,7 @@ Err:
             Tdate = Rs.Fields("Date").Name
             If LTrim(RTrim(Tdate)) <> "" Then
                 Rs.Fields("Date").Value = Format(Today, "dd/MM/yyyy")
-                Rs.Fields("Time").Value = Format(TimeOfDay, "hh:mm:ss AM/PM")
+                Rs.Fields("Time").Value = Format(TimeOfDay, "hh:mm:ss tt")
             End If
             ' The key is read again right before Update, so a reservation made by another
             ' workstation after the count above is caught here instead of at Update.
@@ -1301,7 +1306,7 @@ Err1:
                 Count = RS_p.RecordCount
                 If Count > 0 Then
                     If Sk_DateWiseRights(LoginOperator, Tbl, DFd, RS_p.Fields(DFd), P_Nbox.FindForm, P_Cnn) = False Then
-                        Sk_SetModifyRights(P_Nbox.FindForm, 1, False, Date.MinValue, "", "")
+                        Sk_SetModifyRights(P_Nbox.FindForm, 0, False, Date.MinValue, "", "")
                     Else
                         Sk_SetModifyRights(P_Nbox.FindForm, 1, False, Date.MinValue, "", "")
                     End If
@@ -1431,9 +1436,13 @@ Err1:
                 T_Str = Replace(P_Nbox.Text, "'", "''") & "%"
                 Rs.Find(Fd1 & " Like '" & T_Str & "'", 0, ADODB.SearchDirectionEnum.adSearchForward)
                 If KeyCode = 34 Then
-                    While Not Rs.BOF
+                    While Not Rs.EOF
                         ctr = ctr + 1
                         Rs.MoveNext()
+                        If Rs.EOF Then
+                            Rs.MovePrevious()
+                            Exit While
+                        End If
                         If ctr = 10 Then
                             Exit While
                         End If
