@@ -1000,7 +1000,7 @@ Int_New:
             Tdate = Rs.Fields("Date").Name
             If LTrim(RTrim(Tdate)) <> "" Then
                 Rs.Fields("Date").Value = Format(Today, "dd/MM/yyyy")
-                Rs.Fields("Time").Value = Format(TimeOfDay, "hh:mm:ss AM/PM")
+                Rs.Fields("Time").Value = Format(TimeOfDay, "hh:mm:ss tt")
             End If
             If SK_StrSnoExist(Sno, "Sno", "XXX", P_Cnn) = False Then
                 On Error GoTo Err1
@@ -1068,7 +1068,7 @@ Err1:
                 Tdate = Rs.Fields("Date").Name
                 If LTrim(RTrim(Tdate)) <> "" Then
                     Rs.Fields("Date").Value = Format(Today, "dd/MM/yyyy")
-                    Rs.Fields("Time").Value = Format(TimeOfDay, "hh:mm:ss AM/PM")
+                    Rs.Fields("Time").Value = Format(TimeOfDay, "hh:mm:ss tt")
                 End If
                 If SK_StrSnoExist(Sno, "Sno", "XXX", P_Cnn) = False Then
                     On Error GoTo Err1
@@ -1883,7 +1883,7 @@ Err1:
             Tdate = Rs.Fields("Date").Name
             If LTrim(RTrim(Tdate)) <> "" Then
                 Rs.Fields("Date").Value = Format(Today, "dd/MM/yyyy")
-                Rs.Fields("Time").Value = Format(TimeOfDay, "hh:mm:ss AM/PM")
+                Rs.Fields("Time").Value = Format(TimeOfDay, "hh:mm:ss tt")
             End If
             If SK_StrSnoExist(Sno, "Sno", "XXX", P_Cnn) = False Then
                 On Error GoTo Err
@@ -1952,7 +1952,7 @@ Int_Retry:
             Tdate = Rs.Fields("Date").Name
             If LTrim(RTrim(Tdate)) <> "" Then
                 Rs.Fields("Date").Value = Format(Today, "dd/MM/yyyy")
-                Rs.Fields("Time").Value = Format(TimeOfDay, "hh:mm:ss AM/PM")
+                Rs.Fields("Time").Value = Format(TimeOfDay, "hh:mm:ss tt")
             End If
             If SK_StrSnoExist(Sno, "Sno", "XXX", P_Cnn) = False Then
                 On Error GoTo Err
@@ -2027,7 +2027,7 @@ Err:
                 Tdate = Rs.Fields("Date").Name
                 If LTrim(RTrim(Tdate)) <> "" Then
                     Rs.Fields("Date").Value = Format(Today, "dd/MM/yyyy")
-                    Rs.Fields("Time").Value = Format(TimeOfDay, "hh:mm:ss AM/PM")
+                    Rs.Fields("Time").Value = Format(TimeOfDay, "hh:mm:ss tt")
                 End If
                 If SK_StrSnoExist(Sno, "Sno", "XXX", P_Cnn) = False Then
                     On Error GoTo Err
