@@ -327,13 +327,13 @@ Friend Class Sk_FrmOperatorJK
 
         On Error Resume Next
         If KeyCode = System.Windows.Forms.Keys.Escape Then
-            ' Escape uses the string variants of the reservation check and save, while
-            ' Text1_Validating uses the integer variants.
-            If Sk_MultiStrNoCreatable(Text1, "Sno", "UserName", "Operator", G_Con, P_Cl, "") = False Then
+            ' Escape uses the integer variants of the reservation check and save, as
+            ' Text1_Validating does.
+            If Sk_MultiIntNoCreatable(Text1, "Sno", "UserName", "Operator", G_Con, P_Cl, "") = False Then
                 MsgBox("Please Try Other No !!!" & Chr(13) & "No Reserved By " & P_Cl & " ???", MsgBoxStyle.Exclamation)
                 Text1.Focus()
             Else
-                If SK_SavemultiStrSno(Text1, "Sno", "Operator", G_Con) = True Then
+                If SK_SavemultiIntSno(Text1, "Sno", "Operator", G_Con) = True Then
                     ' Check2 is handed to SK_SerialNoValidate on each keypress; when it is ticked
                     ' the operator is reloaded once and the flag cleared.
                     If Check2.CheckState = System.Windows.Forms.CheckState.Checked Then
