@@ -237,9 +237,9 @@ Public Function Sk_SetModifyRights(ByRef P_Frm As Object, Optional ByRef P_Type 
                                                 End If
 
                                             End If
-                                            If rsOperator IsNot Nothing Then
-                                                rsOperator.Close()
-                                            End If
+                                        End If
+                                        If rsOperator IsNot Nothing Then
+                                            rsOperator.Close()
                                         End If
 
                                     End If
