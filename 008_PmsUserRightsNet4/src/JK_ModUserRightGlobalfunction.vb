@@ -425,8 +425,8 @@ Module JK_ModUserRightGlobalfunction
                                             End If
                                         End If
                                     End If
-                                    rs.Close()
                                 End If
+                                rs.Close()
                             End If
                         End If
                     Else
