@@ -1,0 +1,52 @@
+Imports Xunit
+Imports PmsUserRightsNet4
+
+' Issue 63 (reviewer's mends to 008): the Operator Group window as the Utility menu opens it
+' (Main.ShowOperatorGroupEntry) over 008's copy of the main menu, on a database made from
+' schema/pms.sql; the group's member then logs in (Main.LoadMain).
+Public Class Issue63G7OperatorGroupTests
+    Private ReadOnly con As New ADODB.Connection
+    Private ReadOnly m As New Main
+    Private ReadOnly host As New MDIForm1
+
+    Public Sub New()
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "p008g7" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(dir)
+        JetStandIn.Jet.CreateDatabase(IO.Path.Combine(dir, "pms1.mdb"), SchemaScript("pms.sql"))
+        con.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & dir & "\pms1.mdb")
+        con.Execute("insert into company (name) values ('C')")
+        con.Execute("insert into parameter (comboascdsc) values (1)")
+        host.Show()
+        m.LoadMain(con, host, "")
+    End Sub
+
+    Private Shared Function Node(ByVal nodes As TreeNodeCollection, ByVal menuName As String) As TreeNode
+        For Each n As TreeNode In nodes
+            If CStr(n.Tag) = menuName Then Return n
+            Dim c As TreeNode = Node(n.Nodes, menuName)
+            If c IsNot Nothing Then Return c
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>Utility > Other > Loyality Privilage Program > Card Type Master sits four levels
+    ''' down: the group window lists it, and once it is unticked for the group, the member logging
+    ''' in no longer has it, while Choice Master beside it stays.</summary>
+    <Fact>
+    Public Sub FourthLevelItemDeniedToAGroupIsHiddenFromItsMember()
+        m.ShowOperatorGroupEntry(con, host)
+        Dim f As Form = Application.OpenForms.Cast(Of Form).Last(Function(x) x.Name = "Sk_FrmOperatorGroupJK")
+        Dim no As String = Modal.Ctl(f, "Text1").Text
+        Modal.Ctl(f, "Text2").Text = "LOYALTY DESK"
+        Dim item As TreeNode = Node(CType(Modal.Ctl(f, "TreeView1"), TreeView).Nodes, "mnuCardTypeMaster")
+        Assert.NotNull(item)
+        item.Checked = False
+        CType(Modal.Ctl(f, "Command2"), Button).PerformClick()
+        con.Execute("insert into operator (Sno, UserName, [Password], [group]) values (8, 'DESK', 'pw', " & Val(no) & ")")
+
+        Dim w As New MDIForm1
+        m.LoadMain(con, w, "DESK")
+        Assert.False(w.mnuCardTypeMaster.Available)
+        Assert.True(w.mnuChoiceMaster.Available)
+    End Sub
+End Class
