@@ -49,4 +49,19 @@ Public Class Issue63G7OperatorGroupTests
         Assert.False(w.mnuCardTypeMaster.Available)
         Assert.True(w.mnuChoiceMaster.Available)
     End Sub
+
+    ''' <summary>Opening the window reserves the next group number in XXX for this computer, with
+    ''' the time of the reservation, which the two-hour check of another computer reads back.</summary>
+    <Fact>
+    Public Sub NumberReservedOnOpeningTheWindowKeepsTheTimeOfDay()
+        Dim before As Date = TimeOfDay
+        m.ShowOperatorGroupEntry(con, host)
+        Dim f As Form = Application.OpenForms.Cast(Of Form).Last(Function(x) x.Name = "Sk_FrmOperatorGroupJK")
+        Dim rs As New ADODB.Recordset
+        rs.Open("select [Time] from XXX where Sno = 'OperatorGroup" & Modal.Ctl(f, "Text1").Text & "'", con, ADODB.CursorTypeEnum.adOpenStatic)
+        Assert.Equal(1, rs.RecordCount)
+        Dim stored As Date = CDate(rs.Fields(0).Value)
+        rs.Close()
+        Assert.InRange(stored.TimeOfDay, before.TimeOfDay.Subtract(TimeSpan.FromSeconds(1)), TimeOfDay.TimeOfDay.Add(TimeSpan.FromSeconds(1)))
+    End Sub
 End Class
