@@ -242,7 +242,7 @@ Partial Public Class ReportEssNet
 
                 strsql = _
                     "SELECT PNO1,gpname,WEIGHT,PNAME,noofcase,SUM(SS) AS SS,SUM(SSFREE) AS SSFREE,SUM(SSREPL) AS SSREPL,SUM(SSS) AS SSS,SUM(SSSDIS) AS SSSDIS,SUM(FREEAMT) AS FREEAMT " & _
-                    "FROM (" & strsql & " UNION " & strsqlsize & " ) " & _
+                    "FROM (" & strsql & " UNION ALL " & strsqlsize & " ) " & _
                     "GROUP BY PNO1,gpname,WEIGHT,PNAME,noofcase ORDER BY gpname"
 
             ElseIf qtype = 2 Then
