@@ -103,7 +103,7 @@ Partial Public Class ReportEssNet
             ElseIf P_RTYPE = 2 Then
                 lSQLQuery4 = lSQLQuery1 & " UNION " & lSQLQuery3 & " Order By Company,HQr,Product"
             ElseIf P_RTYPE = 3 Then
-                lSQLQuery4 = lSQLQuery2 & " UNION " & lSQLQuery3 & " Order By Company,HQr,Product"
+                lSQLQuery4 = lSQLQuery2 & " UNION ALL " & lSQLQuery3 & " Order By Company,HQr,Product"
             End If
             lRS1 = Nothing
             lRS1 = New ADODB.Recordset
