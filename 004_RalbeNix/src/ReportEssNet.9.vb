@@ -145,7 +145,7 @@ Partial Public Class ReportEssNet
 			End If
 			Exit Function
 		ElseIf P_RT = 2 Then
-			rangeParts = Split(rowText, "-")
+			rangeParts = Split(rowText, " - ")
 			If UBound(rangeParts) >= 1 Then
 				If Not IsDate(Trim(rangeParts(0))) Then Exit Function
 				If Not IsDate(Trim(rangeParts(1))) Then Exit Function
