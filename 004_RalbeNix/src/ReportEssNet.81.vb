@@ -68,7 +68,7 @@ Partial Public Class ReportEssNet
 
         If (P_D Mod Val(P_K)) > 0 Then
             kount = P_D / Val(P_K)
-            kount = Format(Val(kount), "####0")
+            kount = Int(kount)
             kount = kount + 1
         Else
             kount = P_D / Val(P_K)
