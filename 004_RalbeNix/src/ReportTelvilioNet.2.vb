@@ -68,12 +68,14 @@ Partial Public Class ReportTelvilioNet
             ' A dialog result of 5 ends the launcher before anything is recorded, and the function
             ' returns Nothing.
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                cn.Close()
                 Exit Function
             End If
         Else 'UseReportDateUniv
             ' With the universal report date, the dialog opens only when no usable dates came in.
             If Not IsDate(Module1.cdt1) Or Module1.cdt1 = "12:00:00 AM" Or (Not IsDate(Module1.cdt2)) Or Module1.cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    cn.Close()
                     Exit Function
                 End If
             End If
@@ -205,11 +207,13 @@ msh12:
             rs.Close()
 
             If Sk_CallDateDialog(constring, 0) = 5 Then
+                cn.Close()
                 Exit Function
             End If
         Else 'UseReportDateUniv
             If Not IsDate(Module1.cdt1) Or Module1.cdt1 = "12:00:00 AM" Or (Not IsDate(Module1.cdt2)) Or Module1.cdt2 = "12:00:00 AM" Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
+                    cn.Close()
                     Exit Function
                 End If
             End If
@@ -247,6 +251,8 @@ msh12:
             Exit Function
         End If
         If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
+            SK_FrmCusparty.Close()
+            cn.Close()
             Exit Function
         End If
         If SK_FrmCusparty.MSHFlexGrid2.get_TextMatrix(1, 1) = 1 Then
