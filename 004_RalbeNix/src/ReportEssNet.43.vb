@@ -495,9 +495,9 @@ Partial Public Class ReportEssNet
                         RsS = Nothing
                     End If
                 End If
-                If Not RsP Is Nothing AndAlso RsP.State = 1 Then RsP.Close()
-                If Not RsS Is Nothing AndAlso RsS.State = 1 Then RsS.Close()
-                If Not RSBP Is Nothing AndAlso RSBP.State = 1 Then RSBP.Close()
+                CloseAgeOutRs(RsP)
+                CloseAgeOutRs(RsS)
+                CloseAgeOutRs(RSBP)
                 If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then GoTo CancelReport
 
                 RSPARTY.MoveNext()

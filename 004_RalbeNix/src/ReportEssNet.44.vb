@@ -365,9 +365,9 @@ Partial Public Class ReportEssNet
                             rsSale = Nothing
                         End If
                     End If
-                    If Not rsOrder Is Nothing AndAlso rsOrder.State = 1 Then rsOrder.Close()
-                    If Not rsSale Is Nothing AndAlso rsSale.State = 1 Then rsSale.Close()
-                    If Not rsRate Is Nothing AndAlso rsRate.State = 1 Then rsRate.Close()
+                    CloseAgeOutRs(rsOrder)
+                    CloseAgeOutRs(rsSale)
+                    CloseAgeOutRs(rsRate)
                     If JK_ReSetProgressbar("Pending Order Party / Product Report ", "Preparing...", 0, 0, "", -1) Then GoTo CancelReport
                     rsParty.MoveNext()
                     If orderCount > 1 And curRow > partyRow + 2 Then

@@ -352,9 +352,7 @@ Partial Public Class ReportEssNet
                     ' When pmsProcessStatus returns True, the sub exits at once and no totals are
                     ' written.
                     If pmsProcessStatus(As1, "") Then
-                        If hrs.State = 1 Then hrs.Close()
-                        If qtyrs1.State = 1 Then qtyrs1.Close()
-                        If Hcn.State = 1 Then Hcn.Close()
+                        CloseStockStatusAll(Hcn, hrs, qtyrs1)
                         Exit Sub
                     End If
                 End If
@@ -661,9 +659,7 @@ Partial Public Class ReportEssNet
                             If Val(s) = 1 Then
                             Else
                                 If pmsProcessStatus(As1, "") Then
-                                    If hrs.State = 1 Then hrs.Close()
-                                    If qtyrs1.State = 1 Then qtyrs1.Close()
-                                    If Hcn.State = 1 Then Hcn.Close()
+                                    CloseStockStatusAll(Hcn, hrs, qtyrs1)
                                     Exit Sub
                                 End If
                             End If

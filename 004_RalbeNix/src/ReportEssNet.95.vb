@@ -591,9 +591,7 @@ Partial Public Class ReportEssNet
                                 s = pmsSetProcess("Please Wait !!! Preparing Report.....", rpt_title)
                             Else
                                 If pmsProcessStatus(s, "") Then
-                                    If rs_saledetail.State = 1 Then rs_saledetail.Close()
-                                    If rs_gr.State = 1 Then rs_gr.Close()
-                                    If conn.State = 1 Then conn.Close()
+                                    CloseStockStatusAll(conn, rs_saledetail, rs_gr)
                                     Exit Sub
                                 End If
                             End If

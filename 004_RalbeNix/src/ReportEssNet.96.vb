@@ -667,9 +667,7 @@ Partial Public Class ReportEssNet
                                 goproc = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", pot)
                             Else
                                 If SK_ModGlobal.pmsProcessStatus(goproc, "") Then
-                                    If rssd.State = 1 Then rssd.Close()
-                                    If rsm.State = 1 Then rsm.Close()
-                                    If cn1.State = 1 Then cn1.Close()
+                                    CloseStockStatusAll(cn1, rssd, rsm)
                                     Exit Sub
                                 End If
                             End If

@@ -413,9 +413,7 @@ Partial Public Class ReportEssNet
                                     s = pmsSetProcess("Please Wait !!! Preparing Report.....", title)
                                 Else
                                     If pmsProcessStatus(s, "") Then
-                                        If rstsize.State = 1 Then rstsize.Close()
-                                        If rsts2.State = 1 Then rsts2.Close()
-                                        If conn.State = 1 Then conn.Close()
+                                        CloseStockStatusAll(conn, rstsize, rsts2)
                                         Exit Sub
                                     End If
                                 End If
