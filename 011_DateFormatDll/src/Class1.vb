@@ -168,6 +168,7 @@ Public Class Class1
         P_V = 0
         Dat = target.Text
 
+        If IsDate(Dat) = False Then Return P_V
         If CType(Dat, Date) < Mytable1000.Fields("yearfrom").Value Then
             P_V = 1
             MsgBox("               PLEASE !!!" & Chr(13) & "Date Should be > Of Financial Year.")
@@ -180,8 +181,7 @@ Public Class Class1
     End Function
 
     ''' <summary>
-    ''' Widens the yearfrom..yearto range by 30 at each end; on the lower side these are days, since
-    ''' FromOADate counts days.
+    ''' Widens the yearfrom..yearto range by 30 days at each end.
     ''' </summary>
     Function DateCheckExtra(ByRef target As Control, ByVal Mytable1000 As DAO.Recordset)
         On Error Resume Next
@@ -189,7 +189,7 @@ Public Class Class1
         Dim Dat As String
         P_V = 0
         Dat = target.Text
-        If CType(Dat, Date) < Date.FromOADate(Mytable1000.Fields("yearfrom").Value - 30) Or CType(Dat, Date) > Mytable1000.Fields("yearto").Value + 30 Then
+        If CType(Dat, Date) < Date.FromOADate(CDate(Mytable1000.Fields("yearfrom").Value).ToOADate() - 30) Or CType(Dat, Date) > Date.FromOADate(CDate(Mytable1000.Fields("yearto").Value).ToOADate() + 30) Then
             P_V = 1
             MsgBox("               PLEASE !!!" & Chr(13) & "Date Beyond Range Of Financial Year.")
             target.Focus()
@@ -287,6 +287,7 @@ Public Class Class1
 
         End If
         D_Range.Close()
+        D_Range.Dispose()
     End Sub
 
     ''' <summary>
@@ -430,12 +431,12 @@ Public Class Class1
 
         pnt_row_tar = 0
         pnt_col_tar = 1
-        ' A multi-row selection exports rows Row through RowSel; otherwise every row after header
-        ' row 0 is exported. Row and RowSel must be read here, before the column loop below moves
-        ' the grid's current cell.
+        ' A multi-row selection exports its rows from the upper to the lower, whichever way it was
+        ' made; otherwise every row after header row 0 is exported. Row and RowSel must be read
+        ' here, before the column loop below moves the grid's current cell.
         If app_tar.Row <> app_tar.RowSel Then
-            rowstart_tar = app_tar.Row
-            rowend_tar = app_tar.RowSel
+            rowstart_tar = IIf(app_tar.Row < app_tar.RowSel, app_tar.Row, app_tar.RowSel)
+            rowend_tar = IIf(app_tar.Row < app_tar.RowSel, app_tar.RowSel, app_tar.Row)
         Else
             rowstart_tar = 1
             rowend_tar = app_tar.Rows - 1
@@ -524,7 +525,7 @@ displine_tar:
             If Mytable1000.Fields("bstno").Value() <> "" Then
                 .value = Mytable1000.Fields("bstno").Value()
                 .Font.Size = .Font.Size + 2
-                .VerticalAlignment = Excel.Constants.xlLeft
+                .HorizontalAlignment = Excel.Constants.xlLeft
             End If
         End With
 
@@ -533,7 +534,7 @@ displine_tar:
             If Mytable1000.Fields("dlno").Value() <> "" Then
                 .value = Mytable1000.Fields("dlno").Value()
                 .Font.Size = .Font.Size + 2
-                .VerticalAlignment = Excel.Constants.xlRight
+                .HorizontalAlignment = Excel.Constants.xlRight
             End If
         End With
 
@@ -563,7 +564,7 @@ displine_tar:
                 With objBook_tar
                     obj_Head = .Cells(pnt_row2_tar + 7, j_tar + 1)
                     pnt_txt_tar = ""
-                    obj_Head.Font.Name = pnt_font1_tar
+                    obj_Head.Font.Name = pnt_font1_tar.Name
                     obj_Head.Font.Italic = True
                     pnt_txt_tar = app_tar.get_TextMatrix(pnt_row_tar, pnt_col_tar)
                     ' IsNumeric is tested before IsDate, so text that passes both is written as a
@@ -729,7 +730,7 @@ displine_tar:
     ''' </summary>
     Function FindAccountP(ByRef pno As Object, ByVal Db As DAO.Database)
         On Error Resume Next
-        Dim RS As DAO.Recordset
+        Dim RS, Old As DAO.Recordset
         ' pno is ByRef, so the caller's value comes back as a trimmed string; Str puts a leading
         ' space before positive numbers and LTrim removes it.
         pno = LTrim(Str(pno))
@@ -739,117 +740,172 @@ displine_tar:
         ' passes.
         If pno <= 10 Then MsgBox("Basic Accounts Record !!! Can Not Modify.") : Found += 1 : Return Found
         ' With a dynaset, RecordCount counts only the rows reached so far. It is still above zero
-        ' whenever any row matches, which is all these checks need.
+        ' whenever any row matches, which is all these checks need. A query that fails (a table
+        ' the database lacks) leaves RS on the last open, empty recordset, so that table is
+        ' skipped; Old is closed only once a new recordset has opened.
         RS = Db.OpenRecordset("select company " & _
                               "from product " & _
                               "where company = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Product !!! Can Not Modify.") : Found += 1 : Return Found
+        If RS.RecordCount > 0 Then MsgBox("Record Exist In Product !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
+        Old = RS
         RS = Db.OpenRecordset("select pcode " & _
                               "from sale " & _
                               "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Sale !!! Can Not Modify.") : Found += 1 : Return Found
+        If RS IsNot Old Then Old.Close()
+        If RS.RecordCount > 0 Then MsgBox("Record Exist In Sale !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
+        Old = RS
         RS = Db.OpenRecordset("select pcode " & _
                               "from transferout " & _
                               "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Transfer Out !!! Can Not Modify.") : Found += 1 : Return Found
+        If RS IsNot Old Then Old.Close()
+        If RS.RecordCount > 0 Then MsgBox("Record Exist In Transfer Out !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
+        Old = RS
         RS = Db.OpenRecordset("select pcode " & _
                               "from replaceout " & _
                               "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Replacement Out !!! Can Not Modify.") : Found += 1 : Return Found
+        If RS IsNot Old Then Old.Close()
+        If RS.RecordCount > 0 Then MsgBox("Record Exist In Replacement Out !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
+        Old = RS
         RS = Db.OpenRecordset("select pcode " & _
                               "from sample " & _
                               "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In sample !!! Can Not Modify.") : Found += 1 : Return Found
+        If RS IsNot Old Then Old.Close()
+        If RS.RecordCount > 0 Then MsgBox("Record Exist In sample !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
+        Old = RS
         RS = Db.OpenRecordset("select pcode " & _
                               "from debit " & _
                               "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Return To Supplier !!! Can Not Modify.") : Found += 1 : Return Found
+        If RS IsNot Old Then Old.Close()
+        If RS.RecordCount > 0 Then MsgBox("Record Exist In Return To Supplier !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
+        Old = RS
         RS = Db.OpenRecordset("select pcode " & _
                               "from breakage " & _
                               "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Breakage !!! Can Not Modify.") : Found += 1 : Return Found
+        If RS IsNot Old Then Old.Close()
+        If RS.RecordCount > 0 Then MsgBox("Record Exist In Breakage !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
+        Old = RS
         RS = Db.OpenRecordset("select pcode " & _
                               "from pack" & _
                               " where  pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Packing Slip / Challan !!! Can Not Modify.") : Found += 1 : Return Found
+        If RS IsNot Old Then Old.Close()
+        If RS.RecordCount > 0 Then MsgBox("Record Exist In Packing Slip / Challan !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
+        Old = RS
         RS = Db.OpenRecordset("select pcode " & _
                               "from purchase " & _
                               "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Purcahse !!! Can Not Modify.") : Found += 1 : Return Found
+        If RS IsNot Old Then Old.Close()
+        If RS.RecordCount > 0 Then MsgBox("Record Exist In Purcahse !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
+        Old = RS
         RS = Db.OpenRecordset("select pcode " & _
                               "from transferin " & _
                               "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Transfer In !!! Can Not Modify.") : Found += 1 : Return Found
+        If RS IsNot Old Then Old.Close()
+        If RS.RecordCount > 0 Then MsgBox("Record Exist In Transfer In !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
+        Old = RS
         RS = Db.OpenRecordset("select pcode " & _
                               "from replacein " & _
                               "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Replacement In !!! Can Not Modify.") : Found += 1 : Return Found
+        If RS IsNot Old Then Old.Close()
+        If RS.RecordCount > 0 Then MsgBox("Record Exist In Replacement In !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
+        Old = RS
         RS = Db.OpenRecordset("select pcode " & _
                               "from credit " & _
                               "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Credit !!! Can Not Modify.") : Found += 1 : Return Found
+        If RS IsNot Old Then Old.Close()
+        If RS.RecordCount > 0 Then MsgBox("Record Exist In Credit !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
+        Old = RS
         RS = Db.OpenRecordset("select pcode " & _
                               "from challan " & _
                               "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Challan !!! Can Not Modify.") : Found += 1 : Return Found
+        If RS IsNot Old Then Old.Close()
+        If RS.RecordCount > 0 Then MsgBox("Record Exist In Challan !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
+        Old = RS
         RS = Db.OpenRecordset("select pcode " & _
                               "from companyorder " & _
                               "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Order Form !!! Can Not Modify.") : Found += 1 : Return Found
+        If RS IsNot Old Then Old.Close()
+        If RS.RecordCount > 0 Then MsgBox("Record Exist In Order Form !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
+        Old = RS
         RS = Db.OpenRecordset("select pcode " & _
                               "from companyscheme " & _
                               "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Scheme Circular !!! Can Not Modify.") : Found += 1 : Return Found
+        If RS IsNot Old Then Old.Close()
+        If RS.RecordCount > 0 Then MsgBox("Record Exist In Scheme Circular !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
+        Old = RS
         RS = Db.OpenRecordset("select pcode " & _
-                              "from order " & _
+                              "from [order] " & _
                               "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Breakage !!! Can Not Modify.") : Found += 1 : Return Found
+        If RS IsNot Old Then Old.Close()
+        If RS.RecordCount > 0 Then MsgBox("Record Exist In Breakage !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
+        Old = RS
         RS = Db.OpenRecordset("select pcode " & _
                               "from inventory " & _
                               "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Inventory !!! Can Not Modify.") : Found += 1 : Return Found
+        If RS IsNot Old Then Old.Close()
+        If RS.RecordCount > 0 Then MsgBox("Record Exist In Inventory !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
+        Old = RS
         RS = Db.OpenRecordset("select pcode " & _
                               "from moneydetail " & _
                               "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Money Receipt !!! Can Not Modify.") : Found += 1 : Return Found
+        If RS IsNot Old Then Old.Close()
+        If RS.RecordCount > 0 Then MsgBox("Record Exist In Money Receipt !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
+        Old = RS
         RS = Db.OpenRecordset("select pcode " & _
                               "from voucherdetail " & _
                               "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Voucher !!! Can Not Modify.") : Found += 1 : Return Found
+        If RS IsNot Old Then Old.Close()
+        If RS.RecordCount > 0 Then MsgBox("Record Exist In Voucher !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
+        Old = RS
         RS = Db.OpenRecordset("select pcode " & _
                               "from journaldetail " & _
                               "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Journal !!! Can Not Modify.") : Found += 1 : Return Found
+        If RS IsNot Old Then Old.Close()
+        If RS.RecordCount > 0 Then MsgBox("Record Exist In Journal !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
+        Old = RS
         RS = Db.OpenRecordset("select pcode " & _
                               "from meeting " & _
                               "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Meeting !!! Can Not Modify.") : Found += 1 : Return Found
+        If RS IsNot Old Then Old.Close()
+        If RS.RecordCount > 0 Then MsgBox("Record Exist In Meeting !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
+        Old = RS
         RS = Db.OpenRecordset("select pcode " & _
                               "from partyshare " & _
                               "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Party Sharing !!! Can Not Modify.") : Found += 1 : Return Found
+        If RS IsNot Old Then Old.Close()
+        If RS.RecordCount > 0 Then MsgBox("Record Exist In Party Sharing !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
+        Old = RS
         RS = Db.OpenRecordset("select pcode " & _
                               "from wholesale " & _
                               "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Whole Sale !!! Can Not Modify.") : Found += 1 : Return Found
+        If RS IsNot Old Then Old.Close()
+        If RS.RecordCount > 0 Then MsgBox("Record Exist In Whole Sale !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
+        Old = RS
         ' Tax plans are checked on both account columns. Discount and party share details store
         ' the code as partycode.
         RS = Db.OpenRecordset("select account as pcode  " & _
                               "from taxplan " & _
                               "where account = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Tax Plan !!! Can Not Modify.") : Found += 1 : Return Found
+        If RS IsNot Old Then Old.Close()
+        If RS.RecordCount > 0 Then MsgBox("Record Exist In Tax Plan !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
+        Old = RS
         RS = Db.OpenRecordset("select taxplanaccount as pcode  " & _
                               "from taxplan " & _
                               "where taxplanaccount = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Tax Plan !!! Can Not Modify.") : Found += 1 : Return Found
+        If RS IsNot Old Then Old.Close()
+        If RS.RecordCount > 0 Then MsgBox("Record Exist In Tax Plan !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
+        Old = RS
         RS = Db.OpenRecordset("select partycode as pcode  " & _
                               "from discount " & _
                               "where partycode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Discount !!! Can Not Modify.") : Found += 1 : Return Found
+        If RS IsNot Old Then Old.Close()
+        If RS.RecordCount > 0 Then MsgBox("Record Exist In Discount !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
+        Old = RS
         RS = Db.OpenRecordset("select partycode as pcode  " & _
                               "from partysharedetail " & _
                               "where partycode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Party Share !!! Can Not Modify.") : Found += 1 : Return Found
+        If RS IsNot Old Then Old.Close()
+        If RS.RecordCount > 0 Then MsgBox("Record Exist In Party Share !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
+        RS.Close()
 
         Return Found
 
@@ -973,6 +1029,10 @@ displine_tar:
             ' blocks are separate Ifs, not ElseIf, so one pass walks down through every group as
             ' each block lowers Number2.
             Do Until Number2 = 0
+                If Number2 > 9 Then
+                    V = RupeesInWords(Val(Left(Number1, Number2 - 7))) & " Crore" & RupeesInWords(Val(Right(Number1, 7)))
+                    Number2 = 0
+                End If
                 If Number2 = 9 Then
                     Dr = Tv(Val1)
                     Dr = Dr * 10 + Tv(Val1 + 1)
