@@ -330,6 +330,7 @@ Partial Public Class asClsConvertOrderToSale
                 Next
                 If lspersoncnt > 0 Then
                     lsquery = "update orderin set WebToSale=true where sno=" & dtxOrderNos.Rows(j).Item("sno")
+                    asRunInsertUpdateQuery(lsquery, asCon)
                 End If
             Next
             Dim ldblRetValue As Double = 0
@@ -348,11 +349,11 @@ Partial Public Class asClsConvertOrderToSale
 
                     lsquery = "Select debit from party where pcode=1"
                     ldblDebit = as_GetValue(lsquery, asCon)
-                    lsquery = "Select credit from party where pcode=1"
+                    lsquery = "Select credit from party where pcode=" & lsNewPartyCode
                     ldblCredit = as_GetValue(lsquery, asCon)
 
-                    dblBalAmt = ldblCredit - ldblnetamountitem
-                    ldblNewDebit = ldblNewDebit - ldblnetamountitem
+                    dblBalAmt = ldblCredit
+                    ldblNewDebit = ldblDebit
 
                     lsquery = "Update party set credit=" & dblBalAmt.ToString & " where pcode=" & lsNewPartyCode
                     asRunInsertUpdateQuery(lsquery, asCon)
