@@ -233,7 +233,7 @@ Partial Public Class asClsConvertOrderToSale
                     ' Without a batch, rows come oldest entdate first.
                     If _BatchNo.Trim <> "" Then
                         If negativebilling = 0 Then
-                            sSql = "Select * From Stock Where Pno1 = (" & Val(asPNo1) & ") And batchno='" & Replace(_BatchNo, "'", "''") & "' And ExpDate > #" & Format(Now.Date, "MM/dd/yyyy") & "# Or Pno1 = (" & Val(asPNo1) & ") And ExpDate is Null"
+                            sSql = "Select * From Stock Where Pno1 = (" & Val(asPNo1) & ") And batchno='" & Replace(_BatchNo, "'", "''") & "' And ExpDate > #" & Format(Now.Date, "MM/dd/yyyy") & "# Or Pno1 = (" & Val(asPNo1) & ") And batchno='" & Replace(_BatchNo, "'", "''") & "' And ExpDate is Null"
 
                         ElseIf cashcreditFalg = 1 Then
                             If tblparameter.Rows(0)("negativebilling") = False Then
@@ -393,7 +393,7 @@ Partial Public Class asClsConvertOrderToSale
                                 Localdeduct = Val(Localdeduct) + Val(fninserqty)
 
                                 If orderByMinDate = 2 Then
-                                    scheme = Sk_PartyProductScheme(asCon, localParty_lock, asPNo1, fninserqty, Now.Date, 0, 0)
+                                    scheme = Sk_PartyProductScheme(asCon, asParty, asPNo1, fninserqty, Now.Date, 0, 0)
                                 Else
                                     scheme = IIf(IsDBNull(dt1.Rows(stockIdx).Item("Scheme")) = True, "", dt1.Rows(stockIdx).Item("Scheme"))
                                 End If
@@ -597,12 +597,12 @@ Partial Public Class asClsConvertOrderToSale
                     sSql = "Select debit from party where pcode=1"
                     OldDebit1 = as_GetValue(sSql, asCon)
 
-                    sSql = "Select credit from party where pcode=1"
+                    sSql = "Select credit from party where pcode=" & (asParty)
                     Crt1 = as_GetValue(sSql, asCon)
 
-                    drt = Crt1 - asPartyNetAmount
+                    drt = Crt1
 
-                    crt = crt - asPartyNetAmount
+                    crt = OldDebit1
 
                     sSql = "Update party set credit=" & drt.ToString() & " where pcode=" & (asParty)
                     asRunInsertUpdateQuery(sSql, asCon)
@@ -622,7 +622,7 @@ Partial Public Class asClsConvertOrderToSale
 
 
                     ' The matching debit goes to account pcode 1 under the same mno.
-                    sSql = "insert into moneydetail(mno,acctype,pcode,dramount,mdate)values('" & (mnoMN) & "','Dr',1," & (asPartyNetAmount) & ",#" & Format(Now.Date, "MM/dd/yyyy") & "#)"
+                    sSql = "insert into moneydetail(mno,acctype,pcode,dramount,mdate)values('" & (mnoMN) & "','Dr',1," & (asPartyNetAmount) & ",#" & Format(asInvDate, "MM/dd/yyyy") & "#)"
 
 
                     asRunInsertUpdateQuery(sSql, asCon)
