@@ -71,6 +71,7 @@ Partial Public Class asClsConvertOrderToSale
             Dim vPartyCode As String = ""
             vPartyCode = dtOrderno.Rows(io).Item("pcode")
             vPCode = dtOrderno.Rows(io).Item("pcode")
+            asCustomerNo = vPCode
             ' This loads every order of the customer on asDate, not only the selected ones.
             astr = "select * from orderin where pcode =" & vPartyCode & " and date=#" & Format$(asDate, "MM/dd/yyyy") & "#"
             dtSOrder = asFillDataTable(astr, asCon)
@@ -115,7 +116,7 @@ Partial Public Class asClsConvertOrderToSale
             If CatType = -1 Then
                 astr = "Select orderindetail.* from orderin inner join orderindetail on orderin.sno=orderindetail.sno " & _
                           " where orderin.pcode=" & vPartyCode & " AND orderindetail.vehicleno=" & Val(dtOrderno.Rows(io).Item("vehicleno")) & " and quantity>releaseqty  " & _
-                          " and orderin.[date]=#" & Format$(asDate, "MM/dd/yyyy") & "#"
+                          " and orderin.[date]=#" & Format$(asDate, "MM/dd/yyyy") & "# and orderin.sno in (" & asSnoList & ")"
             ElseIf CatType = 1 Then
                 ' The left join turns a product without a category, or with no product row, into
                 ' category 0, which is included here.
@@ -123,7 +124,7 @@ Partial Public Class asClsConvertOrderToSale
                          " left join product on orderindetail.pno1=product.pno1) " & _
                           " where orderin.pcode=" & vPartyCode & " and orderindetail.vehicleno=" & Val(dtOrderno.Rows(io).Item("vehicleno")) & " AND orderindetail.quantity>orderindetail.releaseqty and " & _
                              " iif(Product.gstProdCategory is null,0,Product.gstProdCategory) in (1,0) " & _
-                         " and orderin.[date]=#" & Format$(asDate, "MM/dd/yyyy") & "#"
+                         " and orderin.[date]=#" & Format$(asDate, "MM/dd/yyyy") & "# and orderin.sno in (" & asSnoList & ")"
             ElseIf CatType = 2 Then
                 ' Category must be 2 or 3. Lines whose product has no category, or no product row,
                 ' are left out.
@@ -131,7 +132,7 @@ Partial Public Class asClsConvertOrderToSale
                          " left join product on orderindetail.pno1=product.pno1) " & _
                           " where orderin.pcode=" & vPartyCode & " and orderindetail.vehicleno=" & Val(dtOrderno.Rows(io).Item("vehicleno")) & " AND orderindetail.quantity>orderindetail.releaseqty and " & _
                              "Product.gstProdCategory in (2,3) " & _
-                         "  and orderin.[date]=#" & Format$(asDate, "MM/dd/yyyy") & "#"
+                         "  and orderin.[date]=#" & Format$(asDate, "MM/dd/yyyy") & "# and orderin.sno in (" & asSnoList & ")"
             End If
             dtsaletmp = asFillDataTable(astr, asCon)
 
@@ -197,9 +198,9 @@ Partial Public Class asClsConvertOrderToSale
 
                 If asBatchno.Trim <> "" Then
                     If asExpDay = 0 Then
-                        ' With no parentheses, AND binds before OR. Rows with a null ExpDate
-                        ' therefore match on product alone, whatever their batch number.
-                        astr = "Select * From Stock Where Pno1 = (" & Val(asprodno) & ") And batchno='" & asSqlText(asBatchno) & "' And ExpDate > #" & Format$(Now.Date, "MM/dd/yyyy") & "# Or Pno1 = (" & Val(asprodno) & ") And ExpDate is Null"
+                        ' The parentheses keep the batch number in both the unexpired and the
+                        ' no-expiry branch.
+                        astr = "Select * From Stock Where (Pno1 = (" & Val(asprodno) & ") And batchno='" & asSqlText(asBatchno) & "' And ExpDate > #" & Format$(Now.Date, "MM/dd/yyyy") & "#) Or (Pno1 = (" & Val(asprodno) & ") And batchno='" & asSqlText(asBatchno) & "' And ExpDate is Null)"
                     Else
                         If AutoSchemeFrom = 1 Then
                             If dtpara.Rows(0).Item("negativebilling") = False Then
@@ -535,6 +536,7 @@ Partial Public Class asClsConvertOrderToSale
 
             If acnt > 0 Then
                 astr = "update orderin set WebToSale=true where sno=" & dtSOrder.Rows(asOrdRow).Item("sno")
+                asRunInsertUpdateQuery(astr, asCon)
             End If
 
             Dim astotamt As Double = 0
@@ -564,11 +566,11 @@ Partial Public Class asClsConvertOrderToSale
                     astr = "Select debit from party where pcode=1"
                     drbalance = as_GetValue(astr, asCon)
 
-                    astr = "Select credit from party where pcode=1"
+                    astr = "Select credit from party where pcode=" & vPCode
                     crbalance = as_GetValue(astr, asCon)
 
-                    crnewbal = crbalance - asTotal
-                    actbal = actbal - asTotal
+                    crnewbal = crbalance
+                    actbal = drbalance
 
                     'cash & carry
                     astr = "Update party set credit=" & crnewbal.ToString & " where pcode=" & vPCode
@@ -623,7 +625,7 @@ Partial Public Class asClsConvertOrderToSale
                 astr = "INSERT INTO " & invtype & " (INVNO,SERIESNAME,CSNO,INVDATE,INVTIME,PCODE,GROSS, NOITEM,PAID,TOTAL,REMARKS,INVOICETYPE,PRODWISETAX,PRODWISEDISCOUNT,ADDRESS1, ROUNDEDOFF,SALESPERSONNO,ORDERNO)VALUES('" & asSqlText(saveinvno) & "','" & asSqlText(asSerial) & "'," & asInv & ",#" & Format$(asInvDate, "MM/dd/yyyy") & "#,#" & Format$(Now, "hh:mm tt") & "#," & vPCode & "," &
        asTotal & "," & asNoItem.ToString & "," & _
        astotamt & "," & asGross & ",'CONVERTED FROM APP ORDER -" & asSqlText(asApporderno) & "'," & [cType] & "," & asTaxTotal & "," &
-       asDiscTotal & ",''," & asRoundOff & ",0,'" & vPartyCode & "')"
+       asDiscTotal & ",''," & asRoundOff & ",0,'" & dtsaletmp.Rows(0).Item("sno") & "')"
                 asRunInsertUpdateQuery(astr, asCon)
 
                 astr = ""
