@@ -196,7 +196,7 @@ Partial Public Class asClsConvertOrderToSale
                 Dim rsStk As New DataTable
                 If BatchNo.Trim() <> "" Then
                     If NegBilling1 = 0 Then
-                        ssql = "Select * From Stock Where Pno1 = (" & Val(ProSno) & ") And batchno='" & BatchNo & "' And ExpDate > #" & Format(Now.Date, "MM/dd/yyyy") & "# Or Pno1 = (" & Val(ProSno) & ") And ExpDate is Null"
+                        ssql = "Select * From Stock Where Pno1 = (" & Val(ProSno) & ") And batchno='" & BatchNo & "' And ExpDate > #" & Format(Now.Date, "MM/dd/yyyy") & "# Or Pno1 = (" & Val(ProSno) & ") And batchno='" & BatchNo & "' And ExpDate is Null"
                     ElseIf NegativeBilling = 1 Then
                         If rsParmDice.Rows(0).Item("negativebilling") = False Then
                             ssql = "Select * From Stock Where Pno1 = (" & Val(ProSno) & ") And batchno='" & BatchNo & "' And Quantity > (0) And ExpDate > #" & Format(Now.Date, "MM/dd/yyyy") & "# Or Pno1 = (" & Val(ProSno) & ") And Quantity > (0) And ExpDate is Null"
@@ -329,7 +329,7 @@ Partial Public Class asClsConvertOrderToSale
                             TotalQuantity = Val(TotalQuantity) + Val(SaleQty)
 
                             If AutoSchemeSaleFrom = 2 Then
-                                Scheme = Sk_PartyProductScheme(asCon, SchemePCode, ProSno, SaleQty, Now.Date, 0, 0)
+                                Scheme = Sk_PartyProductScheme(asCon, PCode, ProSno, SaleQty, Now.Date, 0, 0)
                             Else
                                 Scheme = IIf(IsDBNull(rsStk.Rows(rssklooper).Item("Scheme")), "", rsStk.Rows(rssklooper).Item("Scheme"))
                             End If
@@ -488,10 +488,10 @@ Partial Public Class asClsConvertOrderToSale
                     Dim NewDebit As Double = 0
                     ssql = "Select debit from party where pcode=1"
                     CashDebit = as_GetValue(ssql, asCon)
-                    ssql = "Select credit from party where pcode=1"
+                    ssql = "Select credit from party where pcode=" & PCode
                     PartyCredit = as_GetValue(ssql, asCon)
-                    NewCredit = PartyCredit - netamount
-                    NewDebit = NewDebit - netamount
+                    NewCredit = PartyCredit
+                    NewDebit = CashDebit
                     ssql = "Update party set credit=" & NewCredit.ToString() & " where pcode=" & PCode
                     asRunInsertUpdateQuery(ssql, asCon)
                     ssql = "Update party set debit=" & NewDebit.ToString() & " where pcode=1"
