@@ -411,7 +411,7 @@ Partial Public Class asClsConvertOrderToSale
             asData = "Mrp"
             QItemCode = 0
             QItemCode = Product
-            asQuery = "select stock." & LTrim(RTrim(asData)) & " as BillMy from " & QBilledAt & ".stock where (pno1=" & LTrim(RTrim(Str(QItemCode))) & " and batchno=?)"
+            asQuery = "select stock." & LTrim(RTrim(asData)) & " as BillMy from stock where (pno1=" & LTrim(RTrim(Str(QItemCode))) & " and batchno=?)"
 
             asBatch = New DataTable
 
