@@ -288,6 +288,8 @@ Partial Public Class asMakeEMI
                 sScriptName = "UPDATE EMI SET PROCFEEJRL='' WHERE EMINO=" & Val(TxtEmiSno.Text)
                 KE_ExecuteNonQuery(sScriptName, cs)
             End If
+            sScriptName = "UPDATE EMI SET PROCFEEJRL='' WHERE EMINO=" & Val(TxtEmiSno.Text)
+            KE_ExecuteNonQuery(sScriptName, cs)
         End If
 
         lblIsJRL.Text = 0
@@ -318,7 +320,8 @@ Partial Public Class asMakeEMI
 
             Dim mtd As DateTime = Nothing
 
-            mtd = Format(Val(txtDay.Text.Trim), "00") & "/" & Dg(1, moncnt).Value
+            Dim mfirst As DateTime = Convert.ToDateTime("01/" & Dg(1, moncnt).Value)
+            mtd = mfirst.AddDays(Min(Val(txtDay.Text.Trim), DateTime.DaysInMonth(mfirst.Year, mfirst.Month)) - 1)
             ''''DEBIT ENTRY
             If txtInvNo.Text <> "" Then
                 mst1 = "P-EMI- INVNO: " & txtInvNo.Text & ", TYPE: " & txtInvoiceType.Text & ",LOAN: " & TxtLoanAmt.Text & ",PARTY: " & txtpartyName.Text & ",NO: " & Dg.Rows(moncnt).Cells(0).Value
