@@ -2,8 +2,8 @@ Partial Public Class asMakeEMI
     Inherits System.Windows.Forms.Form
 
     Private Sub rKEmiRecordRead()
-        ' A failing line is skipped and the next one runs. A DBNull in one of the EMI columns read
-        ' below leaves that field with its previous text.
+        ' A failing line is skipped and the next one runs. A DBNull in one of the EMI text columns
+        ' read below shows as empty text.
         On Error Resume Next
 
         Dim asq As String = ""
@@ -65,21 +65,21 @@ Partial Public Class asMakeEMI
 
         If rsCount > 0 Then
 
-            txtInvNo.Text = asDt.Rows(0)("INVNO")
-            txtPartyNo.Text = asDt.Rows(0)("PCODE")
-            txtpartyName.Text = asDt.Rows(0)("PARTYNAME")
-            txtMobile.Text = asDt.Rows(0)("MOBILENO")
-            TxtLoanAmt.Text = asDt.Rows(0)("LOANAMOUNT")
-            txtEmiDate.Text = asDt.Rows(0)("CREATEDATE")
-            DtpEmiDate.Text = asDt.Rows(0)("EMISTARTDATE")
-            txtInterest.Text = asDt.Rows(0)("RATEOFINTEREST")
-            TxtEmiNo.Text = asDt.Rows(0)("NOIFEMI")
-            TxtEmiAmtGen.Text = asDt.Rows(0)("EMIAMOUNTMONTHLY")
-            txtremarks.Text = asDt.Rows(0)("REMARKS")
+            txtInvNo.Text = asDt.Rows(0)("INVNO") & ""
+            txtPartyNo.Text = asDt.Rows(0)("PCODE") & ""
+            txtpartyName.Text = asDt.Rows(0)("PARTYNAME") & ""
+            txtMobile.Text = asDt.Rows(0)("MOBILENO") & ""
+            TxtLoanAmt.Text = asDt.Rows(0)("LOANAMOUNT") & ""
+            txtEmiDate.Text = asDt.Rows(0)("CREATEDATE") & ""
+            DtpEmiDate.Text = asDt.Rows(0)("EMISTARTDATE") & ""
+            txtInterest.Text = asDt.Rows(0)("RATEOFINTEREST") & ""
+            TxtEmiNo.Text = asDt.Rows(0)("NOIFEMI") & ""
+            TxtEmiAmtGen.Text = asDt.Rows(0)("EMIAMOUNTMONTHLY") & ""
+            txtremarks.Text = asDt.Rows(0)("REMARKS") & ""
             cmbCalculationOn.SelectedIndex = cmbCalculationOn.FindStringExact(asDt.Rows(0)("CALCULATIONON"))
             ' Two fixed decimals, so 1500 shows as "1500.00".
             txtProcFee.Text = Format(asDt.Rows(0)("PROCESSINGFEE"), "########0.00")
-            txtDay.Text = asDt.Rows(0)("EMIDUEDATEDAY")
+            txtDay.Text = asDt.Rows(0)("EMIDUEDATEDAY") & ""
 
             If Not IsDBNull(asDt.Rows(0)("PROCFEEMNO")) Then
                 txtProcFeeMNO.Text = asDt.Rows(0)("PROCFEEMNO")
@@ -113,6 +113,11 @@ Partial Public Class asMakeEMI
                 Label27.Visible = True
                 cmbAc.Visible = True
                 cmbAc.SelectedIndex = cmbAc.FindStringExact(asDt.Rows(0)("PARTYEMINAME"))
+            Else
+                CheckBox1.Checked = False
+                Label27.Visible = False
+                cmbAc.Visible = False
+                cmbAc.SelectedIndex = -1
             End If
 
             BtnAccept.Text = "&Modify"
@@ -308,7 +313,7 @@ Partial Public Class asMakeEMI
         Dim asDate As Date = Nothing
         asDate = Today.Date
         Dim asTime As Date = Nothing
-        asTime = CDate(Format(Now, "h:m:s"))
+        asTime = CDate(Format(Now, "H:m:s"))
         Dim TextToStore As String = TextToCheck
         Dim New_Sno As String = ""
         Dim asMax As String = ""
@@ -332,6 +337,7 @@ Partial Public Class asMakeEMI
         Else
             asMax = 1
         End If
+        mdr.Close()
         New_No = asMax
         Dim asTdt As New DataTable
         ' Skips numbers already reserved in xxx under the same prefix, including by other
@@ -367,7 +373,7 @@ Partial Public Class asMakeEMI
         Dim asDate As Date = Nothing
         asDate = Today.Date
         Dim asTime As Date = Nothing
-        asTime = CDate(Format(Now, "h:m:s"))
+        asTime = CDate(Format(Now, "H:m:s"))
         Dim TextToStore As String = "EMI"
         Dim New_Sno As String = ""
         Dim asMax As String = ""
@@ -389,6 +395,7 @@ Partial Public Class asMakeEMI
         Else
             asMax = 1
         End If
+        mdr.Close()
         New_No = asMax
         Dim asTdt As New DataTable
         Do
