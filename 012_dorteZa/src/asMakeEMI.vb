@@ -210,6 +210,7 @@ Partial Public Class asMakeEMI
             If TDuelocal <> LblbInstallment Then
                 If TDuelocal > LblbInstallment Then
                     Dg(3, Dg.RowCount - 1).Value = Val(Dg(3, Dg.RowCount - 1).Value) + (TDuelocal - LblbInstallment)
+                    Dg(4, Dg.RowCount - 1).Value = Val(Dg(4, Dg.RowCount - 1).Value) - (TDuelocal - LblbInstallment)
                 ElseIf TDuelocal < LblbInstallment Then
                     ' When interest is too high, the excess moves from the last row's interest to
                     ' its principal, so that row's due stays the same.
@@ -327,6 +328,7 @@ Partial Public Class asMakeEMI
             If TDuelocal <> LblbInstallment Then
                 If TDuelocal > LblbInstallment Then
                     Dg(3, Dg.RowCount - 1).Value = Val(Dg(3, Dg.RowCount - 1).Value) + (TDuelocal - LblbInstallment)
+                    Dg(4, Dg.RowCount - 1).Value = Val(Dg(4, Dg.RowCount - 1).Value) - (TDuelocal - LblbInstallment)
                 ElseIf TDuelocal < LblbInstallment Then
                     Dg(3, Dg.RowCount - 1).Value = Val(Dg(3, Dg.RowCount - 1).Value) - (LblbInstallment - TDuelocal)
                     Dg(4, Dg.RowCount - 1).Value = Val(Dg(4, Dg.RowCount - 1).Value) + (LblbInstallment - TDuelocal)
@@ -423,7 +425,7 @@ Partial Public Class asMakeEMI
         ' compared are upper-case too.
         command = New OleDbCommand(UCase(query), G_con1)
         command.ExecuteNonQuery()
-        mmm = "Record Added Successfully"
+        If Err.Number = 0 Then mmm = "Record Added Successfully" Else mmm = Err.Description
         KE_ExecuteNonQuery = mmm
     End Function
 
