@@ -32,6 +32,7 @@ Public Class clsClientInformation
     ''' chart is then hidden. Otherwise Result is the table of monthly totals.
     ''' </summary>
     Private Sub bg_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bg.DoWork
+        Dim asCon As OleDb.OleDbConnection = Nothing
         Try
 
             If bg.CancellationPending Then
@@ -45,7 +46,6 @@ Public Class clsClientInformation
                 Dim asSql As String
                 asSql = ""
 
-                Dim asCon As OleDb.OleDbConnection
                 Dim asDa As OleDb.OleDbDataAdapter
                 Dim asDr() As DataRow
                 asCon = New OleDb.OleDbConnection
@@ -100,6 +100,7 @@ Public Class clsClientInformation
                 e.Result = asDtPara
             End If
         Catch ex As Exception
+            If asCon IsNot Nothing Then asCon.Close()
             ' Failures are only appended to dll4Err.txt in the startup folder, tagged with the
             ' site number 01. Nothing is rethrown, and e.Result stays unset.
             Dim asf As String = Application.StartupPath & "\dll4Err.txt"
@@ -191,6 +192,7 @@ Public Class clsClientInformation
     ''' This mirrors bg_DoWork, but it sums the purchase table by sdate and logs under 04.
     ''' </summary>
     Private Sub bg2_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bg2.DoWork
+        Dim asCon As OleDb.OleDbConnection = Nothing
         Try
 
             If bg2.CancellationPending Then
@@ -204,7 +206,6 @@ Public Class clsClientInformation
                 Dim asSql As String
                 asSql = ""
 
-                Dim asCon As OleDb.OleDbConnection
                 Dim asDa As OleDb.OleDbDataAdapter
                 Dim asDr() As DataRow
                 asCon = New OleDb.OleDbConnection
@@ -251,6 +252,7 @@ Public Class clsClientInformation
                 e.Result = asDtPara
             End If
         Catch ex As Exception
+            If asCon IsNot Nothing Then asCon.Close()
             Dim asf As String = Application.StartupPath & "\dll4Err.txt"
             Dim sw As New System.IO.StreamWriter(asf, True)
 
