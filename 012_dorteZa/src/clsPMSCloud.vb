@@ -8,16 +8,18 @@ Public Class clsPMSCloud
         Application.DoEvents()
 
         Dim lsCloudFilePath As String = ""
+        Dim response As HttpWebResponse = Nothing
+        Dim fileStream As FileStream = Nothing
 
         lsCloudFilePath = My.Settings.PmsCloudUrl & asRegNo & "/" & asZipFileName
 
         Try
             'read file
             Dim request As HttpWebRequest = CType(HttpWebRequest.Create(lsCloudFilePath), HttpWebRequest)
-            Dim response As HttpWebResponse = CType(request.GetResponse(), HttpWebResponse)
+            response = CType(request.GetResponse(), HttpWebResponse)
             Dim contentLength As Long = response.ContentLength
             'write file
-            Dim fileStream As New FileStream(asDestinationFolder & "\" & asZipFileName, FileMode.Create, FileAccess.Write)
+            fileStream = New FileStream(asDestinationFolder & "\" & asZipFileName, FileMode.Create, FileAccess.Write)
             'get file info
             Dim speed As New System.Diagnostics.Stopwatch()
             Dim kb_sec As Double = -1
@@ -28,8 +30,13 @@ Public Class clsPMSCloud
                 Dim readBytes As Byte() = New Byte(4095) {}          'define buffer length  
                 Dim bytesread As Integer = response.GetResponseStream().Read(readBytes, 0, 4096)        'returns number of bytes read        
                 tspeed += bytesread
-                Dim percent As Long = tspeed * 100L / contentLength  'solve for percent complete
-                obj.caption = percent & "% downloaded..."
+                Dim percent As Long = 0
+                If contentLength > 0 Then percent = tspeed * 100L / contentLength  'solve for percent complete
+                If contentLength > 0 Then
+                    obj.caption = percent & "% downloaded..."
+                Else
+                    obj.caption = (tspeed \ 1024) & " KB downloaded..."
+                End If
                 Application.DoEvents()
                 If Not bytesread = 0 Then                           'if more data in stream
                     fileStream.Write(readBytes, 0, bytesread)       'write buffered bytes to file
@@ -42,13 +49,15 @@ Public Class clsPMSCloud
             fileStream.Close()                                      'close file stream            
             Return "OK"
         Catch ex As Exception
+            If fileStream IsNot Nothing Then fileStream.Close()
+            If response IsNot Nothing Then response.Close()
             Return "FAIL"
         End Try
 
     End Function
 
     Function asExtractFile(ByVal asFileToExtract As String, ByVal asLocationWhereFileWillBeExtract As String) As Boolean
-        Dim zip1 As ZipFile
+        Dim zip1 As ZipFile = Nothing
         Try
             zip1 = ZipFile.Read(asFileToExtract)
             Dim e As ZipEntry
@@ -58,6 +67,7 @@ Public Class clsPMSCloud
             zip1.Dispose()
             Return True
         Catch ex As Exception
+            If zip1 IsNot Nothing Then zip1.Dispose()
             Return False
         End Try
 
