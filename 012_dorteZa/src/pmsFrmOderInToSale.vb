@@ -413,11 +413,13 @@ Public Class pmsFrmOderInToSale
                 msg = "You Can Not Generate/Create Sale Invoice On This Date." & vbCrLf & "There is/are " & rTemp.Rows(0)("tot").ToString & " Invoice(s) Found Made After " & Format(dtf.Value.Date, "dd/MM/yyyy") & vbCrLf & vbCrLf & "Suggestions: " & _
                     vbCrLf & "----------------------" & vbCrLf & "1. Delete Those Invoices Which Invoice Date Is Greater To " & Format(dtf.Value.Date, "dd/MM/yyyy") & vbCrLf & "2. Update Invoice Date Of Those Invoices Which Invoice Date Is Greater To " & Format(dtf.Value.Date, "dd/MM/yyyy")
                 MsgBox(msg, MsgBoxStyle.Information, "Invalid Invoice Date")
+                _con.Close()
                 btnExportToSale.Text = "Create &Sale Invoice"
                 btnExportToSale.Enabled = True
                 Exit Sub
             End If
         End If
+        _con.Close()
 
         ' These flags come from the category text in Cells(2) of the item grid as last shown, not
         ' from the database.
