@@ -15,6 +15,11 @@ Public Class pmsPartyProductInformation
     Private asPartyCode As Long
     Private asConnectionString As String
 
+    Private asPendingTop As Boolean = False
+    Private gPending1 As Object
+    Private asPendingPartyCode As Long
+    Private asPendingConnectionString As String
+
     Private gMostFrequent As Object
 
     Private asPartyCodeMostFrequent As Long
@@ -145,11 +150,18 @@ Public Class pmsPartyProductInformation
 
     End Sub
     ''' <summary>
-    ''' Fields are overwritten before RunWorkerAsync. If bg is still busy, RunWorkerAsync raises,
-    ''' the error is skipped, and the running work finishes using the newly stored grid.
+    ''' If bg is still busy, the new request is kept and started when the running work completes;
+    ''' the older result is then not drawn.
     ''' </summary>
     Public Sub asShowTopInvoices(ByVal PartyCode As String, ByVal ConnectionString As String, ByVal GridObj As Object)
         On Error Resume Next
+        If bg.IsBusy Then
+            gPending1 = GridObj
+            asPendingPartyCode = Val(PartyCode)
+            asPendingConnectionString = ConnectionString
+            asPendingTop = True
+            Exit Sub
+        End If
         gObj1 = GridObj
         asPartyCode = Val(PartyCode)
         asConnectionString = ConnectionString
@@ -158,6 +170,14 @@ Public Class pmsPartyProductInformation
     Private Sub bg_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bg.RunWorkerCompleted
         On Error Resume Next
         If bg.IsBusy() Then Exit Sub
+        If asPendingTop Then
+            asPendingTop = False
+            gObj1 = gPending1
+            asPartyCode = asPendingPartyCode
+            asConnectionString = asPendingConnectionString
+            bg.RunWorkerAsync()
+            Exit Sub
+        End If
         Dim DT1 As DataTable
 
         ' Keeps an empty table when e.Result cannot be read, as happens after a cancelled run.
@@ -183,9 +203,9 @@ Public Class pmsPartyProductInformation
         gObj1.set_ColWidth(1, 900)
         gObj1.set_ColWidth(2, 1300)
         gObj1.set_ColWidth(3, 500)
-        gObj1.set_ColWidth(3, 800)
         gObj1.set_ColWidth(4, 800)
         gObj1.set_ColWidth(5, 800)
+        gObj1.set_ColWidth(6, 800)
 
 
         gObj1.set_ColAlignmentFixed(0, 3)
@@ -289,7 +309,7 @@ Public Class pmsPartyProductInformation
             RowsCount = 10
         End If
 
-        SQLstring = "SELECT TOP " & RowsCount.ToString & " K.PNO1,P.PNAME,A.TOT, LTRIM(RTRIM(P.PACK1))+'X'+LTRIM(RTRIM(PACK2)) AS PACKING, SUM(ST.QUANTITY) AS totStock," & _
+        SQLstring = "SELECT TOP " & RowsCount.ToString & " K.PNO1,P.PNAME,K.TOT, LTRIM(RTRIM(P.PACK1))+'X'+LTRIM(RTRIM(PACK2)) AS PACKING, SUM(ST.QUANTITY) AS totStock," & _
                         "K.AA AS RATE, " & _
                         " K.SCHEME,K.DISC,K.QTY,K.FREE,K.TAX,k.orgrate " & _
                         " FROM  (((select a.pno1, a.tot," & _
@@ -520,11 +540,11 @@ Public Class pmsPartyProductInformation
 
             For irow = 0 To DT2.Rows.Count - 1
                 OBJ2.rows = OBJ2.rows + 1
-                OBJ2.TextMatrix(ii, 0, DT2.Rows(irow).Item("PNAME"))
-                OBJ2.TextMatrix(ii, 1, DT2.Rows(irow).Item("COMPANY"))
-                OBJ2.TextMatrix(ii, 2, DT2.Rows(irow).Item("STOCKQTY"))
-                OBJ2.TextMatrix(ii, 3, DT2.Rows(irow).Item("SALER"))
-                OBJ2.TextMatrix(ii, 4, DT2.Rows(irow).Item("mrpr"))
+                OBJ2.set_TextMatrix(ii, 0, DT2.Rows(irow).Item("PNAME"))
+                OBJ2.set_TextMatrix(ii, 1, DT2.Rows(irow).Item("COMPANY"))
+                OBJ2.set_TextMatrix(ii, 2, DT2.Rows(irow).Item("STOCKQTY"))
+                OBJ2.set_TextMatrix(ii, 3, DT2.Rows(irow).Item("SALER"))
+                OBJ2.set_TextMatrix(ii, 4, DT2.Rows(irow).Item("mrpr"))
                 ii = ii + 1
             Next
         Else
@@ -649,6 +669,9 @@ Public Class pmsPartyProductInformation
         If CHK4 = 1 Then Exit Sub
         CHK4 = 1
 
+        gObj4.ROWS = 2
+        gObj4.set_COLS(3)
+
         ' The count in this header includes entries that the loop below skips as repeats.
         gObj4.set_TextMatrix(1, 0, "NO [" & (ArResult.Count).ToString & "]")
         gObj4.set_TextMatrix(1, 1, "DATE")
@@ -665,8 +688,8 @@ Public Class pmsPartyProductInformation
             If pp > 0 Then
                 If t = ArResult(pp) Then Continue For
             End If
-            ' Rows are appended after whatever the grid already holds; it is not cleared on this
-            ' path. Rows 0 and 1 become fixed below, and the headers go in row 1.
+            ' Rows are appended after the two header rows, to which the grid is cut back above.
+            ' Rows 0 and 1 become fixed below, and the headers go in row 1.
             gObj4.ROWS = gObj4.ROWS + 1
             Dim iii As Integer = 0
             iii = gObj4.ROWS - 1
