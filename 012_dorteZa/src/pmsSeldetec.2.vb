@@ -109,22 +109,20 @@ Partial Public Class pmsSeldetec
             dg.Columns.RemoveAt(n)
         Next
         dg.Rows.Clear()
-        ' There are four fixed columns, then one triple per party: quantity at 3+3m, FACTORY at
-        ' 4+3m and VEHICLE at 5+3m. For 4 parties that is 3 + 12 = 15 columns, with triples at
-        ' 3-5, 6-8, 9-11 and 12-14.
+        ' Three fixed columns (name, code, total), as the refresh, the saved view, the totals, the
+        ' save and Make Order read them, then one triple per party: quantity at 3+3m, FACTORY at
+        ' 4+3m and VEHICLE at 5+3m. For 4 parties that is 3 + 12 = 15 columns.
         dg.ColumnCount = 3 + (dtParty.Rows.Count * 3)
         Dim asTot() As String
         ReDim asTot(dtParty.Rows.Count)
 
         dg.Columns(0).HeaderText = "PRODUCT NAME"
         dg.Columns(1).HeaderText = "CODE"
-        dg.Columns(2).HeaderText = "PROD GROUP"
-        dg.Columns(3).HeaderText = "TOTAL"
+        dg.Columns(2).HeaderText = "TOTAL"
         dg.Columns(0).ReadOnly = True
         dg.Columns(1).ReadOnly = True
         dg.Columns(2).ReadOnly = True
-        dg.Columns(3).ReadOnly = True
-        dg.Columns(3).DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
+        dg.Columns(2).DefaultCellStyle.Alignment = DataGridViewContentAlignment.BottomRight
 
         Dim k As Integer = 3
         Dim i As Integer = 1
@@ -201,8 +199,7 @@ Partial Public Class pmsSeldetec
 
         dg.Columns(0).Width = 200
         dg.Columns(1).Width = 75
-        dg.Columns(2).Width = 100
-        dg.Columns(3).Width = 75
+        dg.Columns(2).Width = 75
 
         Dim dtProd As New DataTable
         ' Only products ordered on the chosen day become grid rows, in name order.
@@ -222,7 +219,6 @@ Partial Public Class pmsSeldetec
 
         Dim prevpr As String = ""
         Dim prPname As String
-        Dim wbPname As String
         Dim pno1 As Long
         Dim dv As DataView
         Dim KOL As Integer
@@ -237,7 +233,7 @@ Partial Public Class pmsSeldetec
             dv.RowFilter = "PNO1=" & pno1.ToString
             KOL = 0
             If dv.Count > 0 Then
-                If prevpr = "" Or prevpr <> dv(0)("pname") Then
+                If dg.Rows.Count = 0 OrElse Val(dg.Rows(dg.Rows.Count - 1).Cells(1).Value) <> pno1 Then
                     dg.Rows.Add()
                     KOL = dg.Rows.Count - 1
                     If cbProductFullName.Checked = False Then
@@ -256,12 +252,9 @@ Partial Public Class pmsSeldetec
                     Else
                         prevpr = dv(0)("pname")
                     End If
-                    wbPname = ""
-                    wbPname = dv(0)("groupname")
                     dg.Rows(KOL).Cells(0).Value = prevpr
                     dg.Rows(KOL).Cells(1).Value = pno1
-                    dg.Rows(KOL).Cells(2).Value = wbPname
-                    dg.Rows(KOL).Cells(3).Value = "0"
+                    dg.Rows(KOL).Cells(2).Value = "0"
                 End If
                 qtnity = 0.0
                 ' qtnity adds every matching row's totQty for this product across all parties and
@@ -285,7 +278,7 @@ Partial Public Class pmsSeldetec
                     Next
                 Next
                 If qtnity > 0 Then
-                    dg.Rows(KOL).Cells(3).Value = qtnity.ToString
+                    dg.Rows(KOL).Cells(2).Value = qtnity.ToString
                     'grand Total Calculation
                     asTot(0) = Val(asTot(0)) + qtnity
                 End If
@@ -300,7 +293,7 @@ Partial Public Class pmsSeldetec
             Dim pv As Integer = 0
             pv = dg.Rows.Count - 1
             dg.Rows(pv).Cells(0).Value = "TOTAL"
-            dg.Rows(pv).Cells(3).Value = asTot(0)
+            dg.Rows(pv).Cells(2).Value = asTot(0)
             For m As Integer = 3 To dg.ColumnCount - 1 Step 3
 
                 Dim gstpcode As Long
@@ -320,14 +313,15 @@ Partial Public Class pmsSeldetec
                     dg.Rows(pv).Cells(m).Value = tot.ToString
                 End If
             Next
-            ' Freezing column 3 also freezes every column to its left, so the product details stay
+            ' Freezing column 2 also freezes every column to its left, so the product details stay
             ' visible while scrolling across parties.
-            dg.Columns(3).Frozen = True
+            dg.Columns(2).Frozen = True
 
             ' This runs only when at least one product row was built.
             asCheckOrderInStatus()
 
         End If
+        myCon.Dispose()
 
     End Sub
     Private Sub asCheckOrderInStatus()
