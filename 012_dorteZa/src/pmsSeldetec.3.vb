@@ -19,9 +19,8 @@ Partial Public Class pmsSeldetec
         On Error Resume Next
         Dim AllowedChars As String = "0123456789."
 
-        ' Any key outside these eleven characters is swallowed, including control keys such as
-        ' Backspace.
-        If Not AllowedChars.Contains(e.KeyChar) Then
+        ' Any key outside these eleven characters is swallowed, except Backspace.
+        If Not AllowedChars.Contains(e.KeyChar) And e.KeyChar <> ControlChars.Back Then
             e.Handled = True
             Return False
         End If
@@ -154,8 +153,8 @@ ShowSavedData:
         On Error Resume Next
         ' In party-wise mode, row 0 is ignored by every cell handler.
         If cbOrdType.Checked = True Then If e.RowIndex = 0 Then Exit Sub
-        ' Only columns after 3 trigger a recalculation when the cell is left.
-        If e.ColumnIndex > 3 Then asSumTotal()
+        ' Only columns from 3 on trigger a recalculation when the cell is left.
+        If e.ColumnIndex >= 3 Then asSumTotal()
         Dim fntReg As New Font("Calibri", 8.25, FontStyle.Regular)
         ' This undoes the bold 9.25 font that dg_CellEnter applies to the current row.
         dg.CurrentRow.DefaultCellStyle.Font = fntReg
