@@ -228,7 +228,7 @@ Partial Public Class pmsSeldetec
         Dim Tper, LessPerAmt, NetRate, AmountBeforeLess, OnValue, MrpTaxAmt As Double
         Dim T1, T2 As Double
         Dim TotalTax As Double
-        Dim CounterTax As Integer
+        Dim CounterTax As Double
         qT = ""
         qT = "Select * From Taxplan Where Taxname = ? Order By [orderby]"
         CounterTax = 0
@@ -403,7 +403,7 @@ Partial Public Class pmsSeldetec
         Dim ips As Integer = 0
         For p = 3 To dg.Columns.Count - 1 Step 3
             udid = dg.Rows(0).Cells(p).Value
-            If udid <> 0 AndAlso (Not dg.Columns(p).HeaderText = "FACTORY" Or Not dg.Columns(p).HeaderText = "VEHICLE") Then
+            If udid <> 0 AndAlso (Not dg.Columns(p).HeaderText = "FACTORY" AndAlso Not dg.Columns(p).HeaderText = "VEHICLE") Then
                 ' The loop stops at Count - 2, so the last grid row is left out.
                 For p1 = 0 To dg.Rows.Count - 2
                     pp = Split(dg.Columns(p).Name, "|PMS|")
