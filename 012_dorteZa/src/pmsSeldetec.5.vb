@@ -124,8 +124,7 @@ Partial Public Class pmsSeldetec
         dg.Columns(1).Width = 75
         dg.Columns(2).Width = 75
 
-        ' The connection is checked again because jk_GetPartyCodeWithName closes it when its query
-        ' fails.
+        ' The connection is checked again in case it was closed since the open above.
         If asCon.State = ConnectionState.Closed Or asCon.State = ConnectionState.Broken Then
             If asCon.ConnectionString = "" Then
                 asCon.ConnectionString = asConStr
@@ -239,9 +238,9 @@ Partial Public Class pmsSeldetec
             drvOrder.RowFilter = ""
             drvOrder = dtEditSavedData.DefaultView
             drvOrder.RowFilter = "pno1=" & ipnoAsdataInt.ToString & "and pcode=" & ipcodeAsDataInt.ToString
-            If drvOrder.Count > 0 Then
-                ipQty2 = Val(drvOrder.Item(0)("totQty"))
-            End If
+            For k As Integer = 0 To drvOrder.Count - 1
+                ipQty2 += Val(drvOrder.Item(k)("totQty"))
+            Next
             ' A positive saved quantity wins over the live order quantity. For example, saved 12
             ' and ordered 10 gives 12; no saved row gives 10; neither gives 0.
             dtProductParty.Rows(i)("totQty") = IIf(ipQty1 > 0, ipQty1, ipQty2)
@@ -256,12 +255,12 @@ Partial Public Class pmsSeldetec
             drvProductParty.RowFilter = ""
             drvProductParty = dtProductParty.DefaultView
             drvProductParty.RowFilter = "PNO1=" & PRIntAsData.ToString
-            Dim RowNo As Integer = 0
+            Dim RowNo As Integer = dg.Rows.Count - 1
             Dim drvForPCode As New DataView
             If drvProductParty.Count > 0 Then
-                ' Products arrive sorted by pname. A new grid row starts only when CurP is empty
-                ' or differs from this product's name.
-                If CurP = "" Or CurP <> drvProductParty.Item(0)("pname") Then
+                ' Products arrive sorted by pname. A new grid row starts when CurP is empty,
+                ' differs from this product's name or the last row holds another product.
+                If CurP = "" OrElse CurP <> drvProductParty.Item(0)("pname") OrElse Val(dg.Rows(RowNo).Cells(1).Value) <> PRIntAsData Then
                     dg.Rows.Add()
                     RowNo = dg.Rows.Count - 1
 
@@ -427,9 +426,9 @@ Partial Public Class pmsSeldetec
             cmd.Dispose()
             Return dt
         Catch ex As Exception
-            ' On any failure the connection is closed and Nothing is returned instead of a table.
+            ' On any failure the connection is closed and the exception is passed on to the caller.
             rcon.Close()
-            Return Nothing
+            Throw
         End Try
     End Function
 
