@@ -57,6 +57,7 @@ Partial Public Class pmsSeldetec
         cm = New OleDbConnection
         cm.ConnectionString = asConStr
         cm.Open()
+        Try
         ' Jet date literals use # delimiters and month-first order, whatever the machine locale
         ' is. This query does not filter on OrderInNo, so dtWBOrder holds every order for the
         ' date.
@@ -305,7 +306,7 @@ Partial Public Class pmsSeldetec
             dv.RowFilter = "PNO1=" & pno.ToString
             Dim cRowIndex As Integer = 0
             If dv.Count > 0 Then
-                If asProductName = "" Or asProductName <> dv(0).Item("pname") Then
+                If asProductName = "" Or asProductName <> dv(0).Item("pname") Or pno <> Val(dg.Rows(dg.Rows.Count - 1).Cells(1).Value) Then
                     dg.Rows.Add()
                     cRowIndex = dg.Rows.Count - 1
                     If cbProductFullName.Checked = False Then
@@ -400,6 +401,10 @@ Partial Public Class pmsSeldetec
             ' stay visible while scrolling across orders.
             dg.Columns(2).Frozen = True
         End If
+        Finally
+            cm.Close()
+            cm.Dispose()
+        End Try
     End Sub
 #End Region
 
