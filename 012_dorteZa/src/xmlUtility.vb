@@ -104,14 +104,13 @@ Public Class xmlUtility
 
         ' DATETIME is ddMMyyhhmmss followed by the seconds since midnight rounded to at least
         ' three digits. For example, at 10:00:00 the suffix is "36000".
-        strXMLTextData = "<MOBILE>" & asMobileNo & "</MOBILE><SMSTEXT>" & asSMSText & "</SMSTEXT>" & _
+        strXMLTextData = "<MOBILE>" & System.Security.SecurityElement.Escape(asMobileNo) & "</MOBILE><SMSTEXT>" & System.Security.SecurityElement.Escape(asSMSText) & "</SMSTEXT>" & _
                          "<DATETIME>" & Format(Now, "ddMMyyhhmmss") & Format(Microsoft.VisualBasic.Timer, "000") & "</DATETIME>" & _
-                         "<MAILSUBJECT>" & asMailSubject & "</MAILSUBJECT>" & _
-                         "<MAILMATTER>" & asMailMatter & "</MAILMATTER>" & _
-                         "<MAILFOOTER>" & asMailFooter & "</MAILFOOTER>" & _
-                         "<ATTADDRESS>" & asAttPath & "</ATTADDRESS>"
-        ' The values go into the markup exactly as given, with no escaping. Each one must already
-        ' be valid XML text: a bare '<' or '&' in any of them makes this assignment throw.
+                         "<MAILSUBJECT>" & System.Security.SecurityElement.Escape(asMailSubject) & "</MAILSUBJECT>" & _
+                         "<MAILMATTER>" & System.Security.SecurityElement.Escape(asMailMatter) & "</MAILMATTER>" & _
+                         "<MAILFOOTER>" & System.Security.SecurityElement.Escape(asMailFooter) & "</MAILFOOTER>" & _
+                         "<ATTADDRESS>" & System.Security.SecurityElement.Escape(asAttPath) & "</ATTADDRESS>"
+        ' Each value is escaped before it goes into the markup, so it is stored as plain text.
         xMLBarData.InnerXml = strXMLTextData
 
 
@@ -176,13 +175,14 @@ Public Class xmlUtility
 
 
         recentLINE = ""
-        recordCount = 0
+        recordCount = tmpArrayList.Count
         jj = 0
+        Dim maxRecords As Integer = CInt(Val(asGetMostRecentFileSetting(asPath, 0)))
         ' Only the last entry for the method being opened is dropped, so each method shows up
         ' once, with the new entry at the top. Blank lines and lines with an empty first field are
         ' dropped as well.
-        Do While sr.Peek() >= 0
-            If recordCount <= 15 Then
+        Do While sr.Peek() >= 0 AndAlso recordCount < maxRecords
+            If recordCount < maxRecords Then
                 recentLINE = sr.ReadLine()
                 If recentLINE.Trim = "" Then
 
@@ -204,6 +204,7 @@ Public Class xmlUtility
                                 strCodeNarration.AppendLine()
                             End If
                             tmpArrayList.Add(recentLINE)
+                            recordCount = recordCount + 1
                         End If
                     End If
                 End If
@@ -622,7 +623,7 @@ Public Class xmlUtility
                                   " left join product p on b.pno1=p.saleableno) " & _
                                   " where a.pcode=?" & " and p.pno1=?" & _
                                   " group by a.sno, a.sdate,p.saleableno,P.PNAME " & _
-                                  " ORDER BY VAL(A.SNO), A.sdate DESC"
+                                  " ORDER BY VAL(A.SNO) DESC, A.sdate DESC"
         End If
 
         pmsOleDbDataAdapterOBJ = New OleDbDataAdapter(strCommandString, pmsOleDbConnectionOBJ)
@@ -787,8 +788,8 @@ Public Class xmlUtility
     ''' </summary>
     Public Sub asShowVirtual_Vs_PhysicalProducts_G130917(ByVal asConStr As String, ByVal asPartyCode As String, ByVal asProductCode As String, ByVal asLikedInvNO As String, Optional ByVal tp As Integer = 0)
 
-        ' Any runtime error is skipped and execution goes on, so a failed query can still lead to
-        ' a partly filled grid being shown.
+        ' A runtime error while the data is read stops the method and shows its message; other
+        ' errors are skipped and execution goes on.
         On Error Resume Next
         If asLikedInvNO = "" Then
 
@@ -808,6 +809,7 @@ Public Class xmlUtility
         Dim pmsOleDbDataAdapterOBJ As OleDbDataAdapter = New OleDbDataAdapter
 
         pmsOleDbConnectionOBJ.ConnectionString = asConStr
+        On Error GoTo asErrHandler
         pmsOleDbConnectionOBJ.Open()
 
         'code start describtion
@@ -881,7 +883,7 @@ Public Class xmlUtility
         If astProductCode = 0 Then
             astProductCode = Val(asProductCode)
         End If
-        strProductName = pmsTbl.Rows(0).Item("PNAME")
+        strProductName = pmsTbl.Rows(0).Item("PNAME") & ""
 
 
         If tp = 0 Then
@@ -915,6 +917,7 @@ Public Class xmlUtility
         pmsOleDbDataAdapterOBJ.Fill(pmsTbl)
         pmsOleDbDataAdapterOBJ.Dispose()
         pmsOleDbConnectionOBJ.Close()
+        On Error Resume Next
 
         dblPackoutQtyTotal = 0
         For i As Int32 = 0 To pmsTbl.Rows.Count - 1
@@ -1009,6 +1012,11 @@ Public Class xmlUtility
         HistoryOBJ.Width = HistoryOBJ.Width + 200
         HistoryOBJ.StartPosition = FormStartPosition.CenterScreen
         HistoryOBJ.ShowDialog()
+        Exit Sub
+
+asErrHandler:
+        pmsOleDbConnectionOBJ.Close()
+        MsgBox(Err.Description)
 
     End Sub
 
