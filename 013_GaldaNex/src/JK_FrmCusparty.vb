@@ -176,9 +176,9 @@ Public Class JK_FrmCusparty
         End If
         ' In single mode Space first clears every box in this grid and then toggles the current
         ' row. Because the clear runs first, the toggle always ends at True, so Space can move the
-        ' tick but not remove it. In this grid the clear also runs before the Ctrl check, so
-        ' Ctrl+Space clears the boxes as well.
-        If e.KeyCode = Keys.Space And K = 1 Then
+        ' tick but not remove it. Ctrl+Space is left out of the clear, so it leaves the boxes
+        ' alone.
+        If e.KeyCode = Keys.Space And K = 1 And Not e.Control Then
 
             For Each xRow As DataGridViewRow In DataGridView1.Rows
                 For Each xcell As DataGridViewCell In xRow.Cells
