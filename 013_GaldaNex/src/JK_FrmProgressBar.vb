@@ -63,10 +63,14 @@ Partial Friend Class JK_FrmProgressBar
                 If System.IO.Directory.Exists(My.Application.Info.DirectoryPath & "\Operation\PrgImage") Then
                     stw.Stop()
                     ts = stw.Elapsed
-                    DisplayTime = ts.TotalMilliseconds
+                    DisplayTime = ts.TotalMilliseconds + DisplayTimePrev
                     My.Computer.FileSystem.WriteAllText(My.Application.Info.DirectoryPath & "\Operation\PrgImage\Record.txt", DisplayIndex & "," & DisplayTime, False)
                 End If
-                ' Shares the Try with the write above, so a failing write skips the close.
+            Catch ex As Exception
+
+            End Try
+            Try
+                ' Runs apart from the write above, so a failing write does not skip the close.
                 JK_CloseProgressbar()
             Catch ex As Exception
 
@@ -154,6 +158,7 @@ Partial Friend Class JK_FrmProgressBar
                         If JK_Modprogress.PrgDisplayFilejk.Count - 1 >= DisplayIndex + 1 Then
                             PictureBox2.Image = Image.FromFile(My.Application.Info.DirectoryPath & "\Operation\PrgImage\" & JK_Modprogress.PrgDisplayFilejk(DisplayIndex + 1))
                             DisplayIndex = DisplayIndex + 1
+                            DisplayTime = 0
                             stw.Stop()
                             stw = New Stopwatch
                             stw.Start()
@@ -161,6 +166,7 @@ Partial Friend Class JK_FrmProgressBar
                             stw.Stop()
                             stw = New Stopwatch
                             DisplayIndex = 0
+                            DisplayTime = 0
                             PictureBox2.Image = Image.FromFile(My.Application.Info.DirectoryPath & "\Operation\PrgImage\" & JK_Modprogress.PrgDisplayFilejk(DisplayIndex))
                             stw.Start()
                         End If
@@ -184,6 +190,7 @@ Partial Friend Class JK_FrmProgressBar
                     stw.Start()
                 Else
                     DisplayIndex = 0
+                    DisplayTime = 0
                     PictureBox2.Image = Image.FromFile(My.Application.Info.DirectoryPath & "\Operation\PrgImage\" & JK_Modprogress.PrgDisplayFilejk(DisplayIndex))
 
                     stw.Start()
@@ -201,6 +208,7 @@ Partial Friend Class JK_FrmProgressBar
             ' The saved elapsed time becomes the carry-over that the worker adds to its stopwatch
             ' on each check.
             arg.DisplayTimePrev = DisplayTime
+            DisplayTimePrev = DisplayTime
             BackgroundWorker1.RunWorkerAsync(arg)
 
         Else
@@ -373,7 +381,9 @@ Partial Friend Class JK_FrmProgressBar
                         stw = arg.stw
                         DisplayTimePrev = arg.DisplayTimePrev
 
+                        Dim oldImage As Image = PictureBox2.Image
                         PictureBox2.Image = Image.FromFile(My.Application.Info.DirectoryPath & "\Operation\PrgImage\" & JK_Modprogress.PrgDisplayFilejk(DisplayIndex))
+                        If oldImage IsNot Nothing Then oldImage.Dispose()
 
                         Timer1.Start()
                     End If
@@ -412,7 +422,7 @@ Partial Friend Class JK_FrmProgressBar
             If System.IO.Directory.Exists(My.Application.Info.DirectoryPath & "\Operation\PrgImage") Then
                 stw.Stop()
                 ts = stw.Elapsed
-                DisplayTime = ts.TotalMilliseconds
+                DisplayTime = ts.TotalMilliseconds + DisplayTimePrev
 
                 ' The separator here is ", " with a blank, and Val on load still reads the number.
                 My.Computer.FileSystem.WriteAllText(My.Application.Info.DirectoryPath & "\Operation\PrgImage\Record.txt", DisplayIndex & ", " & DisplayTime, False)
