@@ -240,6 +240,7 @@ Module JK_ModCommonForAll
                 MsgBox("Please Enter Valid Date(Between 1-31).", MsgBoxStyle.Information)
                 DateTimeMaskedTextBox.Focus()
                 KbValidateDateTime_G230614 = False
+                Con2.Close()
                 Exit Function
             End If
             Hour = Mid(DateTimeMaskedTextBox.Text, 4, 2)
@@ -248,6 +249,7 @@ Module JK_ModCommonForAll
                 MsgBox("Please Enter Valid Month(Between 1-12).", MsgBoxStyle.Information)
                 DateTimeMaskedTextBox.Focus()
                 KbValidateDateTime_G230614 = False
+                Con2.Close()
                 Exit Function
             End If
             CompanyQ = "SELECT Company.YearFrom, Company.YearTo FROM Company"
@@ -277,6 +279,7 @@ Module JK_ModCommonForAll
                     MsgBox("Please Enter Valid Year(Between " & YD1 & "-" & YD2 & ").", MsgBoxStyle.Information)
                     DateTimeMaskedTextBox.Focus()
                     KbValidateDateTime_G230614 = False
+                    Con2.Close()
                     Exit Function
                 End If
             End If
@@ -288,6 +291,7 @@ Module JK_ModCommonForAll
                 MsgBox("Please Enter Valid Hour(Between 1-12).", MsgBoxStyle.Information)
                 DateTimeMaskedTextBox.Focus()
                 KbValidateDateTime_G230614 = False
+                Con2.Close()
                 Exit Function
             End If
             Hour = Val(Mid(DateTimeMaskedTextBox.Text, 4, 2))
@@ -296,6 +300,7 @@ Module JK_ModCommonForAll
                 MsgBox("Please Enter Valid Minute(Between 0-59).", MsgBoxStyle.Information)
                 DateTimeMaskedTextBox.Focus()
                 KbValidateDateTime_G230614 = False
+                Con2.Close()
                 Exit Function
             End If
             If (DateTimeMaskedTextBox.Mask = "##:## >??") Then
@@ -308,6 +313,7 @@ Module JK_ModCommonForAll
                     MsgBox("Please Enter Valid Meridian(AM or PM).", MsgBoxStyle.Information)
                     DateTimeMaskedTextBox.Focus()
                     KbValidateDateTime_G230614 = False
+                    Con2.Close()
                     Exit Function
                 End If
             ElseIf (DateTimeMaskedTextBox.Mask = "##:##:## >??") Then
@@ -317,6 +323,7 @@ Module JK_ModCommonForAll
                     MsgBox("Please Enter Valid Second(Between 0-59).", MsgBoxStyle.Information)
                     DateTimeMaskedTextBox.Focus()
                     KbValidateDateTime_G230614 = False
+                    Con2.Close()
                     Exit Function
                 End If
                 ' For "##:##:## >??" the text reads "hh:mm:ss AM", so the meridian starts at
@@ -327,6 +334,7 @@ Module JK_ModCommonForAll
                     MsgBox("Please Enter Valid Meridian(AM or PM).", MsgBoxStyle.Information)
                     DateTimeMaskedTextBox.Focus()
                     KbValidateDateTime_G230614 = False
+                    Con2.Close()
                     Exit Function
                 End If
             End If
@@ -359,6 +367,7 @@ Module JK_ModCommonForAll
                 MsgBox("Please Enter Valid Date(Between 1-31).", MsgBoxStyle.Information)
                 DateTimeMaskedTextBox.Focus()
                 KbValidateDateTime = False
+                Con2.Close()
                 Exit Function
             End If
             Hour = Mid(DateTimeMaskedTextBox.Text, 4, 2)
@@ -367,6 +376,7 @@ Module JK_ModCommonForAll
                 MsgBox("Please Enter Valid Month(Between 1-12).", MsgBoxStyle.Information)
                 DateTimeMaskedTextBox.Focus()
                 KbValidateDateTime = False
+                Con2.Close()
                 Exit Function
             End If
             CompanyQ = "SELECT Company.YearFrom, Company.YearTo FROM Company"
@@ -386,11 +396,13 @@ Module JK_ModCommonForAll
                 End If
                 Hour = Mid(DateTimeMaskedTextBox.Text, 7, 4)
                 If ((Hour >= YD1) And (Hour <= YD2)) Then
+                    Con2.Close()
                     Exit Function
                 Else
                     MsgBox("Please Enter Valid Year(Between " & YD1 & "-" & YD2 & ").", MsgBoxStyle.Information)
                     DateTimeMaskedTextBox.Focus()
                     KbValidateDateTime = False
+                    Con2.Close()
                     Exit Function
                 End If
             End If
@@ -403,6 +415,7 @@ Module JK_ModCommonForAll
                 MsgBox("Please Enter Valid Hour(Between 1-12).", MsgBoxStyle.Information)
                 DateTimeMaskedTextBox.Focus()
                 KbValidateDateTime = False
+                Con2.Close()
                 Exit Function
             End If
             Hour = Val(Mid(DateTimeMaskedTextBox.Text, 4, 2))
@@ -411,6 +424,7 @@ Module JK_ModCommonForAll
                 MsgBox("Please Enter Valid Minute(Between 0-59).", MsgBoxStyle.Information)
                 DateTimeMaskedTextBox.Focus()
                 KbValidateDateTime = False
+                Con2.Close()
                 Exit Function
             End If
             If (DateTimeMaskedTextBox.Mask = "##:## >??") Then
@@ -420,6 +434,7 @@ Module JK_ModCommonForAll
                     MsgBox("Please Enter Valid Meridian(AM or PM).", MsgBoxStyle.Information)
                     DateTimeMaskedTextBox.Focus()
                     KbValidateDateTime = False
+                    Con2.Close()
                     Exit Function
                 End If
             ElseIf (DateTimeMaskedTextBox.Mask = "##:##:## >??") Then
@@ -429,6 +444,7 @@ Module JK_ModCommonForAll
                     MsgBox("Please Enter Valid Second(Between 0-59).", MsgBoxStyle.Information)
                     DateTimeMaskedTextBox.Focus()
                     KbValidateDateTime = False
+                    Con2.Close()
                     Exit Function
                 End If
                 MeridianStr = Trim(Mid(DateTimeMaskedTextBox.Text, 10, 2))
@@ -437,10 +453,12 @@ Module JK_ModCommonForAll
                     MsgBox("Please Enter Valid Meridian(AM or PM).", MsgBoxStyle.Information)
                     DateTimeMaskedTextBox.Focus()
                     KbValidateDateTime = False
+                    Con2.Close()
                     Exit Function
                 End If
             End If
         End If
+        Con2.Close()
         KbValidateDateTime = KbValidateDateTime
         Exit Function
     End Function
@@ -473,6 +491,7 @@ Module JK_ModCommonForAll
         CompareAdp.SelectCommand.Parameters.AddWithValue("?", Trim(Value2Compare.Text))
         CompareAdp.Fill(dtb)
         CompareAdp.Dispose()
+        con1.Close()
         If dtb.Rows.Count > 0 Then
             MsgBox("Please Enter Unique " + Trim(FieldTitle) + "." + vbCr + Trim(FieldTitle) + " : '" + Value2Compare.Text + "' Already Exist.", MsgBoxStyle.Information)
             ' A duplicate is cleared and focus is returned so the user has to type a new value.
