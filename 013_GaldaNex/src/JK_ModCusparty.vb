@@ -152,13 +152,13 @@ Module JK_ModCusparty
                 End If
 
             ElseIf Val(IntRefCount) <= 3 And P_AutoResize > 0 Then
-                If Val(P_SelType1) > 0 And Val(P_SelType2) > 0 Then
+                If Val(P_SelType1) > 0 And Val(P_SelType2) > 0 And Val(P_SelType3) = 0 Then
                     .DataGridView1.Size = New Size(265, 313)
                     .DataGridView1.Location = New Point(5, 26)
                     .DataGridView2.Size = New Size(265, 313)
                     .DataGridView2.Location = New Point(273, 26)
                 End If
-                If Val(P_SelType1) > 0 And Val(P_SelType3) > 0 Then
+                If Val(P_SelType1) > 0 And Val(P_SelType3) > 0 And Val(P_SelType2) = 0 Then
                     .DataGridView1.Size = New Size(533, 193)
                     .DataGridView1.Location = New Point(5, 26)
                     .DataGridView3.Size = New Size(533, 117)
@@ -405,7 +405,7 @@ Module JK_ModCusparty
             P_Tgt.AutoGenerateColumns = True
             P_Tgt.AccessibleDescription = 0
             If P_SqlType = 0 Then
-                D1 = KE_as_TableDataListInDataTable(P_Sql, Tcn1)
+                D1 = KE_as_TableDataListInDataTable(P_Sql, If(P_Cnn Is Nothing, Tcn1, P_Cnn))
                 ' An empty result leaves the grid unbound, so only the checkbox column is added.
                 If D1.Rows.Count > 0 Then
                     P_Tgt.DataSource = D1
@@ -663,7 +663,8 @@ Module JK_ModCusparty
 
                 Trd1 = KE_as_TableDataListInDataTable(RunSql, Tcn1)
 
-                Trd1.Compute("", SumD)
+                Trd1.DefaultView.RowFilter = SumD
+                Trd1 = Trd1.DefaultView.ToTable()
 
                 ' The target is rebound only when the query returns rows. Otherwise it keeps its
                 ' old contents.
