@@ -92,7 +92,7 @@ Module JK_Modprogress
                 JK_FrmProgress.Focus()
             End If
         Catch ex As Exception
-
+            Return returnData
         End Try
 
         'call progress background thread
@@ -460,6 +460,10 @@ Module JK_Modprogress
     End Sub
 
     Private Sub DownloadFileCallBack2(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs)
+        Dim wClient As WebClient = CType(sender, WebClient)
+        RemoveHandler wClient.DownloadProgressChanged, AddressOf DownloadProgressCallback
+        RemoveHandler wClient.DownloadFileCompleted, AddressOf DownloadFileCallBack2
+        wClient.Dispose()
         Dim ImgDoc As XDocument = Nothing
         Dim ImgQuery As IEnumerable(Of XElement)
 
@@ -510,10 +514,10 @@ Module JK_Modprogress
                         Do While webCLientm.IsBusy = True
                             Application.DoEvents()
                         Loop
-                        PrgDisplayFilejk.Add(ImgName.Name.ToString)
-                        PrgDisplayTimejk.Add(ImgName.Value.ToString)
                         webCLientm.Dispose()
                     End If
+                    PrgDisplayFilejk.Add(ImgName.Name.ToString)
+                    PrgDisplayTimejk.Add(ImgName.Value.ToString)
                 Catch ex As Exception
                 End Try
             End If
