@@ -10,7 +10,7 @@ Public Class MDIParent1
         On Error Resume Next
         Dbopen()
         common.LoginOperator = "programmer"
-        ' One instance is made at startup and reused by every menu reopen.
+        ' One instance is made at startup and reused by menu reopens until it is closed.
         pmsdisplayMfgNew = New GaldaNex.pmsdisplayMfgNew
         mnuProductionSection_Click(sender, e)
     End Sub
@@ -42,6 +42,7 @@ Public Class MDIParent1
 
     Private Sub mnuProductionSection_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuProductionSection.Click
         On Error Resume Next
+        If pmsdisplayMfgNew.IsDisposed Then pmsdisplayMfgNew = New GaldaNex.pmsdisplayMfgNew
         pmsdisplayMfgNew.MdiParent = Me
         pmsdisplayMfgNew.Frame2.Visible = False
         pmsdisplayMfgNew.Combo1.Visible = False
