@@ -133,7 +133,10 @@ Partial Public Class ReportEssMfg
         Dim resflg As Boolean = False
         Call Sk_CallDateDialog(resflg)
         ' Exits before the stack is touched, returning Nothing.
-        If resflg = True Then Exit Function
+        If resflg = True Then
+            cn.Close()
+            Exit Function
+        End If
 
         P_Dt1 = Format(cdt1, "dd/MM/yyyy")
         P_Dt2 = Format(cdt2, "dd/MM/yyyy")
