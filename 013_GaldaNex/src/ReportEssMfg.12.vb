@@ -26,7 +26,7 @@ Partial Public Class ReportEssMfg
         ' The dialog sets the flag; True means the report is not built and the function returns
         ' Nothing.
         Sk_CallDateDialog(blnSetDateRange)
-        If blnSetDateRange = True Then Exit Function
+        If blnSetDateRange = True Then oconn.Close() : Exit Function
         P_Dt1 = Format(cdt1, "dd/MM/yyyy")
         P_Dt2 = Format(cdt2, "dd/MM/yyyy")
 
@@ -107,7 +107,7 @@ Partial Public Class ReportEssMfg
 
         If Val(dtlength) > 0 Then
 
-            If JK_ReSetProgressbar("Daily Consumption Register", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+            If JK_ReSetProgressbar("Daily Consumption Register", "Preparing...", 0, 0, "", -1) = True Then dtMain.Dispose() : dadet.Dispose() : dtgeninfo.Dispose() : Ocn.Close() : Exit Sub
 
             ' Each distinct washing name in the range becomes its own column, sorted by name,
             ' between DATE OF USE and the final TOTAL USED column.
@@ -126,14 +126,14 @@ Partial Public Class ReportEssMfg
                     dtMain.Columns.Add(tcoln)
                 Next
                 dtacid.Dispose()
-                tcoln = New DataColumn("TOTAL USED", GetType(String))
-                dtMain.Columns.Add(tcoln)
 
             End If
+            tcoln = New DataColumn("TOTAL USED", GetType(String))
+            dtMain.Columns.Add(tcoln)
 
             For lnth = 0 To dtgeninfo.Rows.Count - 1
 
-                If JK_ReSetProgressbar("Daily Consumption Register", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+                If JK_ReSetProgressbar("Daily Consumption Register", "Preparing...", 0, 0, "", -1) = True Then dtMain.Dispose() : dadet.Dispose() : dtgeninfo.Dispose() : Ocn.Close() : Exit Sub
                 rw = dtMain.NewRow()
                 dtMain.Rows.Add(rw)
                 itm = dtMain.Rows.Count - 1
@@ -143,7 +143,7 @@ Partial Public Class ReportEssMfg
                 rw(0) = dtgeninfo.Rows(lnth)("sno")
                 rw(1) = (Format(dtgeninfo.Rows(lnth)("dateofuse"), "dd/MM/yyyy"))
 
-                ' The last column is TOTAL USED when washing columns were added.
+                ' The last column is TOTAL USED.
                 rw(dtMain.Columns.Count - 1) = (dtgeninfo.Rows(lnth)("Total"))
 
                 lclscmd = "SELECT DISTINCT (Washing.Washingname),quantity From DailyConsuptiondmwaterDetail, Washing WHERE " & "DailyConsuptiondmwaterDetail.sno = ?" & " and DailyConsuptiondmwaterDetail.Washingfor=Washing.sno ORDER BY Washing.Washingname"
