@@ -27,7 +27,7 @@ Partial Public Class ReportEssMfg
     Dim EscButtonPressed As Boolean = False
     Call Sk_CallDateDialog(EscButtonPressed)
     ' On cancel, the function returns Nothing before the history changes.
-    If EscButtonPressed = True Then Exit Function
+    If EscButtonPressed = True Then pmsConn.Close() : Exit Function
 
 
     P_Dt1 = Format(cdt1, "dd/MM/yyyy")
