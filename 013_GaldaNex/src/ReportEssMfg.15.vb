@@ -16,7 +16,7 @@ Partial Public Class ReportEssMfg
         Dim LastExitFlag As Boolean = False
         Call JK_ModCommonForAll.Sk_CallDateDialog(LastExitFlag)
         ' Cancelling returns Nothing before the push, leaving the caller's stack unchanged.
-        If LastExitFlag = True Then Exit Function
+        If LastExitFlag = True Then salConn.Close() : Exit Function
         P_Dt1 = Format(cdt1, "dd/MM/yyyy")
         P_Dt2 = Format(cdt2, "dd/MM/yyyy")
         '-------
@@ -26,7 +26,7 @@ Partial Public Class ReportEssMfg
         dispRecord(DispStack, 2) = constring
         dispRecord(DispStack, 3) = P_Dt1
         dispRecord(DispStack, 4) = P_Dt2
-        ' These are cdt1 and cdt2, not the cddt1 and cddt2 parameters used for filling.
+        ' These are cdt1 and cdt2 from the dialog, the same dates used for filling.
         dispRecord(DispStack, 5) = cdt1
         dispRecord(DispStack, 6) = cdt2
 
