@@ -19,6 +19,7 @@ Partial Public Class ReportEssMfg
         Dim cnt2 As New OleDbConnection
         cnt2.ConnectionString = constring
         cnt2.Open()
+        If Err.Number <> 0 Then MsgBox(Err.Description) : Exit Sub
         Dim sqlstring As String
         Dim da As New OleDbDataAdapter
         Dim dr As DataRow
@@ -51,9 +52,9 @@ Partial Public Class ReportEssMfg
 
         JK_LoadCusparty(PrimaryGroup, 1, HeaderCaption, HeaderWidth, DefaultSelection, 2, cnt2, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, ReportTitle)
 
-        If SK_FrmCusparty.JK_Close Then Exit Sub
+        If SK_FrmCusparty.JK_Close Then cnt2.Close() : Exit Sub
         ' A single row means the list has no choices to pick from.
-        If SK_FrmCusparty.DataGridView1.RowCount = 1 Then Exit Sub ' if no accounts then exit
+        If SK_FrmCusparty.DataGridView1.RowCount = 1 Then cnt2.Close() : Exit Sub ' if no accounts then exit
         ' Rows 0, 1 and 2 of the selection grid follow the order in PrimaryGroup: Not Completed,
         ' Completed, Both. If no row is checked, varaccind stays 0.
         Dim varaccind As Integer
@@ -100,7 +101,9 @@ Partial Public Class ReportEssMfg
             da.SelectCommand = New OleDbCommand(sqlstring, cnt2)
         End If
 
+        Err.Clear()
         da.Fill(ds3Console)
+        If Err.Number <> 0 Then MsgBox(Err.Description) : JK_CloseProgressbar() : cnt2.Close() : Exit Sub
 
         totrecs = ds3Console.Rows.Count
 
@@ -120,9 +123,8 @@ Partial Public Class ReportEssMfg
         Dim totqty, totvalue As Double
         If Val(totrecs) > 0 Then
             For i = 0 To ds3Console.Rows.Count - 1
-                ' A True return ends the report here, before dtMain is bound to the grid and
-                ' before the progress bar is closed.
-                If JK_ReSetProgressbar("Planning Register", "Preparing...") = True Then Exit Sub
+                ' A True return ends the report here, before dtMain is bound to the grid.
+                If JK_ReSetProgressbar("Planning Register", "Preparing...") = True Then cnt2.Close() : Exit Sub
 
                 dr = dtMain.NewRow()
                 dtMain.Rows.Add(dr)
