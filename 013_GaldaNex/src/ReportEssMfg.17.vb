@@ -22,6 +22,7 @@ Partial Public Class ReportEssMfg
         ' Cancelling the date dialog returns Nothing before the stack grows, so the caller keeps
         ' its old stack.
         If ef = True Then
+            conn.Close()
             Return Nothing
         End If
 
