@@ -25,7 +25,10 @@ Partial Public Class ReportEssMfg
         Sk_CallDateDialog(MadeDisp)
         ' If MadeDisp returns True, the function exits here, returning Nothing and adding no
         ' history entry.
-        If MadeDisp Then Exit Function
+        If MadeDisp Then
+            ADORsConn.Close()
+            Exit Function
+        End If
         P_Dt1 = Format(cdt1, "dd/MM/yyyy")
         P_Dt2 = Format(cdt2, "dd/MM/yyyy")
 
