@@ -27,7 +27,10 @@ Partial Public Class ReportEssMfg
 
         ' Cancelling returns Nothing and adds no history entry, after the grid has already been
         ' emptied.
-        If canceled = True Then Exit Function
+        If canceled = True Then
+            CN.Close()
+            Exit Function
+        End If
 
         P_Dt1 = Format(cdt1, "dd/MM/yyyy")
         P_Dt2 = Format(cdt2, "dd/MM/yyyy")
