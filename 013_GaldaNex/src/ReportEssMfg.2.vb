@@ -42,7 +42,11 @@ Partial Public Class ReportEssMfg
         Dim i As Integer
         For i = 0 To dtEQ.Rows.Count - 1
             ' A True result leaves the sub before the grid is bound.
-            If JK_ReSetProgressbar("LIST OF BMR EQUIPMENTS", "Preparing...", 0, 0, "", -1) Then Exit Sub
+            If JK_ReSetProgressbar("LIST OF BMR EQUIPMENTS", "Preparing...", 0, 0, "", -1) Then
+                cmd_OleDb.Dispose()
+                o_OleDb_con.Close()
+                Exit Sub
+            End If
             ' The row is added before it is filled. It is the same object, so the values set
             ' afterwards still show.
             dr_OleDb = dtMain.NewRow()
@@ -111,10 +115,11 @@ Partial Public Class ReportEssMfg
         ' Closing the selection ends the function before the history is touched, and it returns
         ' Nothing.
         If SK_FrmCusparty.JK_Close = True Then
+            PmsCon.Close()
             Exit Function
         End If
 
-        If SK_FrmCusparty.DataGridView1.RowCount = 0 Then Exit Function ' (04.01.07)
+        If SK_FrmCusparty.DataGridView1.RowCount = 0 Then PmsCon.Close() : Exit Function ' (04.01.07)
 
         Dim flagAll As Object = 0
         Dim iCtr As Integer
