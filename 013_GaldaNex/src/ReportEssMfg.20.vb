@@ -73,6 +73,7 @@ Partial Public Class ReportEssMfg
                 ' A True result stops the report at once. The grid binding below is then skipped,
                 ' so nothing from this run is shown.
                 If JK_ReSetProgressbar("Production Start Process", "Preparing...", 0, 0, "", -1) = True Then
+                    cnReport.Close()
                     Exit Sub
                 End If
                 ' This blank row separates each batch block from the one before.
