@@ -24,6 +24,7 @@ Partial Public Class ReportEssMfg
         Call Sk_CallDateDialog(GotCddt)
         ' A True flag ends the function before the history is written, leaving the grid empty.
         If GotCddt = True Then
+            co0.Close()
             Exit Function
         End If
 
