@@ -57,7 +57,7 @@ Partial Public Class ReportEssMfg
         'CALLING DATE DIALOG        
         Dim errFnd As Boolean = False
         Call Sk_CallDateDialog(errFnd)
-        If errFnd = True Then Exit Function
+        If errFnd = True Then acDbConnection.Close() : Exit Function
         ' These take cdt1 and cdt2 from the date dialog, not the cddt1 and cddt2 parameters.
         P_Dt1 = Format(cdt1, "dd/MM/yyyy") : P_Dt2 = Format(cdt2, "dd/MM/yyyy")
 
