@@ -18,7 +18,7 @@ Partial Public Class ReportEssMfg
 
         Dim errFlag As Boolean : errFlag = False
         Call Sk_CallDateDialog(errFlag)
-        If errFlag = True Then Exit Function
+        If errFlag = True Then cn1.Close() : Exit Function
 
         ' Dates go out as dd/MM/yyyy text, e.g. 5 March 2024 becomes "05/03/2024", for both the
         ' report and the stack entry.
@@ -38,8 +38,8 @@ Partial Public Class ReportEssMfg
         Header = "Select Type"
         HeaderCaption = "Untested Or Pending Selection"
         JK_LoadCusparty(CStr(Ftype), 1, CStr(Header), CStr(Cmbwidth), CStr(DefaultVal), 2, cn1, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, CStr(HeaderCaption))
-        If SK_FrmCusparty.JK_Close Then Exit Function
-        If SK_FrmCusparty.DataGridView1.RowCount = 0 Then Exit Function
+        If SK_FrmCusparty.JK_Close Then cn1.Close() : Exit Function
+        If SK_FrmCusparty.DataGridView1.RowCount = 0 Then cn1.Close() : Exit Function
         ' A ticked first row gives 0; any other state gives 1.
         If SK_FrmCusparty.DataGridView1.Rows(0).Cells(0).Value = True Then ReturnVal = 0 Else ReturnVal = 1
         ' The depth is raised before writing, so the new entry sits at the top and dispRecord must
