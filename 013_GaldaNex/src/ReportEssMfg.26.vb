@@ -28,7 +28,7 @@ Partial Public Class ReportEssMfg
         Dim Cancel As Boolean = False
         Call Sk_CallDateDialog(Cancel)
         ' On cancel the grid stays empty and the function returns Nothing.
-        If Cancel Then Exit Function
+        If Cancel Then _OleDbConnection.Close() : Exit Function
 
         P_Dt1 = Format(cdt1, "dd/MM/yyyy")
         P_Dt2 = Format(cdt2, "dd/MM/yyyy")
