@@ -6,12 +6,16 @@ Partial Public Class ReportEssMfg
 
     Public Sub ar_ISlipRegisterSeriesWise(ByVal myform As Object, ByVal constring As String, ByVal P_Dt1 As String, ByVal P_Dt2 As String, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal dtMain As System.Data.DataTable, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
 
-        ' Any runtime error skips to the next statement and execution continues, so later steps
-        ' can run on an unopened connection or an empty table.
+        ' Any runtime error skips to the next statement and execution continues, except where the
+        ' connection and the query are checked below.
         On Error Resume Next
         Dim mycon As New OleDbConnection()
         mycon.ConnectionString = constring
         mycon.Open()
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Exclamation)
+            Exit Sub
+        End If
 
         Dim mysqladp As New OleDbDataAdapter()
         Dim mydatarow As DataRow
@@ -46,10 +50,10 @@ Partial Public Class ReportEssMfg
         Dim name_of_form As String = "Invoice Type Selection"
         JK_ModCusparty.JK_LoadCusparty(inst_type, 0, myform_heading, tmpSpace, myeveslipno, 1, mycon, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, name_of_form)
 
-        If SK_FrmCusparty.JK_Close = True Then Exit Sub
+        If SK_FrmCusparty.JK_Close = True Then mycon.Close() : Exit Sub
         ' A picker grid holding a single row is treated as having nothing to choose, and no report
         ' is built.
-        If SK_FrmCusparty.DataGridView1.RowCount = 1 Then Exit Sub
+        If SK_FrmCusparty.DataGridView1.RowCount = 1 Then mycon.Close() : Exit Sub
 
         ' WhereCon is only a flag. It stays 0 when no row is ticked, and then every listed type is
         ' included.
@@ -122,7 +126,14 @@ Partial Public Class ReportEssMfg
             ' placeholders.
             mysqladp.SelectCommand.Parameters.AddWithValue("?", typeValue)
         Next
+        Err.Clear()
         mysqladp.Fill(dtGrid)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Exclamation)
+            JK_Modprogress.JK_CloseProgressbar()
+            mycon.Close()
+            Exit Sub
+        End If
 
         idate = dtGrid.Rows.Count
         mydatarow = dtMain.NewRow
@@ -132,6 +143,7 @@ Partial Public Class ReportEssMfg
         If idate > 0 Then
             For i = 0 To dtGrid.Rows.Count - 1
                 If JK_Modprogress.JK_ReSetProgressbar("INTIMATION SLIP REGISTER", "Preparing...", 0, 0, "", -1) Then
+                    mycon.Close()
                     Exit Sub
                 End If
 
