@@ -23,6 +23,7 @@ Partial Public Class ReportEssMfg
         ' When the date dialog sets RetVal to True, the function returns Nothing, and the grid has
         ' already been cleared.
         If RetVal = True Then
+            oleDbConnection1.Close()
             Exit Function
         End If
         JK_ModCommonForAll.P_Dt1 = Format$(JK_ModCommonForAll.cdt1, "dd/MM/yyyy")
