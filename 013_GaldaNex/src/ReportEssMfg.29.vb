@@ -4,12 +4,17 @@ Imports System.Windows.Forms
 
 Partial Public Class ReportEssMfg
     Public Sub ar_PendingISlipRegisterSeriesWise(ByVal myform As Object, ByVal constring As String, ByVal P_Dt1 As String, ByVal P_Dt2 As String, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal dtMain As DataTable, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
-        ' Any failing statement is skipped and the next one runs, so a failed step leaves later
-        ' steps working on empty or partial data.
+        ' Any failing statement is skipped and the next one runs; a failed connection or fill
+        ' ends the routine.
         On Error Resume Next
         Dim mconn As New OleDbConnection
         mconn.ConnectionString = constring
         mconn.Open()
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            mconn.Close()
+            Exit Sub
+        End If
         Dim msql As String
         Dim da As New OleDbDataAdapter
         Dim dt, dt1 As New DataTable
@@ -46,9 +51,13 @@ Partial Public Class ReportEssMfg
         str = "Select Pending Or Complete"
         JK_LoadCusparty(msql, 0, tmpFname, pr1, tstr, 1, mconn, 0, "", "", mfile, 1, str, q, p, 2, mconn, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, "Select The Range")
         If SK_FrmCusparty.JK_Close = True Then
+            mconn.Close()
             Exit Sub
         End If
-        If SK_FrmCusparty.DataGridView1.RowCount = 1 Then Exit Sub
+        If SK_FrmCusparty.DataGridView1.RowCount = 1 Then
+            mconn.Close()
+            Exit Sub
+        End If
         ' If no series is ticked, pendcom stays 0 and every listed series goes into the IN list.
         pendcom = 0
         For i = 0 To SK_FrmCusparty.DataGridView1.Rows.Count - 1
@@ -115,14 +124,26 @@ Partial Public Class ReportEssMfg
             da.SelectCommand = New OleDbCommand(msql, mconn)
         End If
 
+        Err.Clear()
         da.Fill(dt)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            JK_CloseProgressbar()
+            da.Dispose()
+            mconn.Close()
+            Exit Sub
+        End If
         j = 0
         ' A blank first row is added, so the first heading sits at grid row 1.
         dr = dtMain.NewRow
         dtMain.Rows.Add(dr)
         For i = 0 To dt.Rows.Count - 1
             ' A True result ends the routine before the grid is bound.
-            If JK_ReSetProgressbar("Intimation Slip [Pending / Completed]", "Preparing...", 0, 0) = True Then Exit Sub
+            If JK_ReSetProgressbar("Intimation Slip [Pending / Completed]", "Preparing...", 0, 0) = True Then
+                da.Dispose()
+                mconn.Close()
+                Exit Sub
+            End If
             mtype1 = dt.Rows(i).Item("Type")
 
             ' mtype2 starts empty, so the first record always opens a heading.
