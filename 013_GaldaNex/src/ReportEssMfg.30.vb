@@ -25,6 +25,7 @@ Partial Public Class ReportEssMfg
         Dim Cancel As Boolean = False
         Sk_CallDateDialog(Cancel)
         If Cancel Then
+            MyCn.Close()
             Exit Function
         End If
 
@@ -81,9 +82,10 @@ Partial Public Class ReportEssMfg
         Dim titlestr As String = "Select Type"
         Dim mtit As Object = "Invoice Type Selection"
         Call JK_LoadCusparty(pmc_str, 0, titlestr, postr, tstr1, 1, MyCn, False, "", "", "", False, "", "", "", False, Nothing, "", False, "", "", "", False, Nothing, "", False, "", "", "", False, Nothing, "", False, False, False, False, False, False, False, mtit)
-        If SK_FrmCusparty.JK_Close = True Then Exit Sub
+        If SK_FrmCusparty.JK_Close = True Then MyCn.Close() : Exit Sub
         ' A series list with only one grid row ends the report here.
         If SK_FrmCusparty.DataGridView1.RowCount = 1 Then
+            MyCn.Close()
             Exit Sub
         End If
         ' ctstr stays 0 only when no series row is ticked.
@@ -142,7 +144,7 @@ Partial Public Class ReportEssMfg
 
 
                 ' A True result ends the build before the grid is bound.
-                If JK_ReSetProgressbar("INTIMATION SLIP REGISTER", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+                If JK_ReSetProgressbar("REALEASE ORDER REGISTER", "Preparing...", 0, 0, "", -1) = True Then MyCn.Close() : Exit Sub
 
                 mtgrp = MyTb.Rows(i)("Type")
                 ' Rows arrive sorted by series name, so a change of name marks a new group. pmtgrp
