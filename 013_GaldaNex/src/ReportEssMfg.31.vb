@@ -21,7 +21,7 @@ Partial Public Class ReportEssMfg
             .lblGSTR.text = ""
             Dim isCancel As Boolean = False
             Call Sk_CallDateDialog(isCancel)
-            If isCancel = True Then Exit Function
+            If isCancel = True Then Cn.Close() : Exit Function
             P_Dt1 = Format(cdt1, "dd/MM/yyyy")
             P_Dt2 = Format(cdt2, "dd/MM/yyyy")
             Dim Sql1, SFieldName, Width1, FieldWise1, Caption1 As Object
@@ -34,9 +34,11 @@ Partial Public Class ReportEssMfg
             JK_LoadCusparty(Sql1, 0, SFieldName, Width1, FieldWise1, 1, Cn, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, Caption1)
 
             If SK_FrmCusparty.JK_Close = True Then
+                Cn.Close()
                 Exit Function
             End If
             If SK_FrmCusparty.DataGridView1.RowCount = 0 Then
+                Cn.Close()
                 Exit Function
             End If
 
