@@ -32,7 +32,11 @@ Partial Public Class ReportEssMfg
 
         Dim bOKPressed As Boolean
         Call Sk_CallDateDialog(bOKPressed)
-        If bOKPressed = True Then Exit Function
+        ' Sk_CallDateDialog sets its argument to True when the dialog is closed without OK.
+        If bOKPressed = True Then
+            MyConn.Close()
+            Exit Function
+        End If
 
 
         P_Dt1 = Format(cdt1, "dd/MM/yyyy")
@@ -53,9 +57,11 @@ Partial Public Class ReportEssMfg
 
 
         If SK_FrmCusparty.JK_Close = True Then
+            MyConn.Close()
             Exit Function
         End If
         If SK_FrmCusparty.DataGridView1.RowCount = 0 Then
+            MyConn.Close()
             Exit Function
         End If
 
