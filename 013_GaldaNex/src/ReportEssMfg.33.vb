@@ -43,8 +43,10 @@ Partial Public Class ReportEssMfg
         cSQL = " Select processingindetail.inpno1, sum(processingindetail.inpno1qty) as pqw,product.pno1,product.pname" & _
                                                         " From processingindetail left join [; PWD=" & pwd & ";DATABASE=" & dbstr1 & "].product on processingindetail.inpno1 = product.pno1 " & _
                                                         " where processingname in (select processing.processingname from processing where (dateofprocessing between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#  And planforprocessing in (" & P_TName & "))) group by processingInDetail.inpno1,product.pno1,product.pname"
+        Err.Clear()
         ada.SelectCommand = New OleDbCommand(cSQL, Conn)
         ada.Fill(dtaIn)
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, "Production Report Date Wise") : Conn.Close() : Exit Sub
         JK_ShowProgressbar("Production Report Date Wise", "Preparing...", myform, 0, 0, "")
         CNo = 0
         JJ = 0
@@ -55,7 +57,7 @@ Partial Public Class ReportEssMfg
         dr = dtMain.NewRow
         dtMain.Rows.Add(dr)
         For JJ = 0 To dtaIn.Rows.Count - 1
-            If JK_ReSetProgressbar("Production Report Date Wise", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+            If JK_ReSetProgressbar("Production Report Date Wise", "Preparing...", 0, 0, "", -1) = True Then Conn.Close() : Exit Sub
             dr.Item(0) = dtaIn.Rows(JJ)("pno1")
             dr.Item(1) = dtaIn.Rows(JJ)("pname")
             dr.Item(2) = dtaIn.Rows(JJ)("pqw")
@@ -71,18 +73,20 @@ Partial Public Class ReportEssMfg
         dr = dtMain.NewRow
         dtMain.Rows.Add(dr)
         Dim fjunk As Object = "SELECT processingoutdetail.outpno1, Sum(processingoutdetail.outpno1qty) AS pqw, product.pname" & vbCrLf & _
-            "FROM processingoutdetail LEFT JOIN product ON processingoutdetail.outpno1 = product.pno1" & vbCrLf & _
+            "FROM processingoutdetail LEFT JOIN [; PWD=" & pwd & ";DATABASE=" & dbstr1 & "].product ON processingoutdetail.outpno1 = product.pno1" & vbCrLf & _
             "WHERE (((processingoutdetail.[processingname]) In (select processing.processingname from processing where (dateofprocessing between #" & Mid(cdt1, 4, 2) & "-" & Mid(cdt1, 1, 2) & "-" & Mid(cdt1, 7, 4) & "# and #" & Mid(cdt2, 4, 2) & "-" & Mid(cdt2, 1, 2) & "-" & Mid(cdt2, 7, 4) & "#  and planforprocessing in (" & P_TName & ")))))" & vbCrLf & _
             "GROUP BY processingoutdetail.outpno1, product.pname;"
+        Err.Clear()
         ada.SelectCommand = New OleDbCommand(fjunk, Conn)
         ada.Fill(dtOut)
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, "Production Report Date Wise") : JK_CloseProgressbar() : Conn.Close() : Exit Sub
         dr.Item(1) = "OUT PRODUCT DETAIL"
         myarr.Add(dtMain.Rows.Count - 1 & ":" & 1 & ":" & "Y")
         dr = dtMain.NewRow
         dtMain.Rows.Add(dr)
         KK = 0
         For LL = 0 To dtOut.Rows.Count - 1
-            If JK_ReSetProgressbar("Production Report Date Wise", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+            If JK_ReSetProgressbar("Production Report Date Wise", "Preparing...", 0, 0, "", -1) = True Then Conn.Close() : Exit Sub
             dr.Item(0) = dtOut.Rows(LL)("outpno1")
             dr.Item(1) = dtOut.Rows(LL)("pname")
             dr.Item(3) = dtOut.Rows(LL)("pqw")
