@@ -61,7 +61,7 @@ Partial Public Class ReportEssMfg
 
         k = 0
         For L = 0 To dt.Rows.Count - 1
-            If JK_ReSetProgressbar("Production Plan Report Date Wise", "Preparing...", 0, 0, "", -1) Then Exit Sub
+            If JK_ReSetProgressbar("Production Plan Report Date Wise", "Preparing...", 0, 0, "", -1) Then cn.Close() : Exit Sub
             Dr(0) = dt.Rows(L).Item("processingname")
             Dr(1) = Format(dt.Rows(L).Item("dateofprocessing"), "dd/MM/yyyy")
             Dr(2) = dt.Rows(L).Item("planforprocessing")
