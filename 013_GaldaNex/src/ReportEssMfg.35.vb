@@ -35,6 +35,7 @@ Partial Public Class ReportEssMfg
         ' the stack untouched.
         If UseReportDate = True Then
 
+            cnesstmp.Close()
             Exit Function
 
         End If
@@ -54,8 +55,8 @@ Partial Public Class ReportEssMfg
         Call JK_LoadCusparty(CStr(op), CLng(clp), CStr(cnt), CStr(num), CStr(cntype), CnField, CType(cnesstmp, OleDb.OleDbConnection), 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, CStr(tit))
 
 
-        If SK_FrmCusparty.JK_Close = True Then Exit Function
-        If SK_FrmCusparty.DataGridView1.RowCount = 0 Then Exit Function
+        If SK_FrmCusparty.JK_Close = True Then cnesstmp.Close() : Exit Function
+        If SK_FrmCusparty.DataGridView1.RowCount = 0 Then cnesstmp.Close() : Exit Function
 
         ' A ticked first row ("By Date", first in op) gives 0; anything else gives 1.
         If SK_FrmCusparty.DataGridView1.Rows.Item(0).Cells(0).Value = True Then
