@@ -11,8 +11,8 @@ Partial Public Class ReportEssMfg
                         Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal ConstringMain As String = "", _
                         Optional ByVal FileMain As String = "", Optional ByVal MainFileP As String = "") As Object
 
-        ' With Resume Next, any failing step is skipped and execution goes on. A failed query
-        ' leaves the grid with only a "Total - 0" row.
+        ' With Resume Next, any failing step is skipped and execution goes on. A failed product
+        ' query ends the report with a message.
         On Error Resume Next
 
         pmsConnectionString = constring
@@ -95,6 +95,13 @@ Partial Public Class ReportEssMfg
          "].product where saleable=true order by pname"
         dscmd.SelectCommand = New OleDbCommand(qrystr, myconnection)
         dscmd.Fill(dt)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Exclamation, "Rejection Price List")
+            dscmd.Dispose()
+            dt.Dispose()
+            myconnection.Close()
+            Exit Sub
+        End If
         myform.text = "Production-Rejection Price List"
 
         myform.lblGSTR.text = "Rejection Price List"
@@ -122,7 +129,13 @@ Partial Public Class ReportEssMfg
 
         For i = 0 To dt.Rows.Count - 1
             ' If this returns True, the sub stops before the grid is bound.
-            If JK_ReSetProgressbar("Rejection Price List", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+            If JK_ReSetProgressbar("Rejection Price List", "Preparing...", 0, 0, "", -1) = True Then
+                dtMain.Dispose()
+                dscmd.Dispose()
+                dt.Dispose()
+                myconnection.Close()
+                Exit Sub
+            End If
             Myrow(0) = dt.Rows(i)("pno1")
             Myrow(1) = dt.Rows(i)("pname")
             ' Str puts a leading space before positive numbers, hence the trims. For example, 12
