@@ -36,6 +36,7 @@ Partial Public Class ReportEssMfg
         Sk_CallDateDialog(Quit)
 		If Quit Then
             ' If the dialog is quit, the return value is Nothing and the stack stays unchanged.
+            dt.Close()
             ProductionYieldReport = ProductionYieldReportRet
 			Exit Function
 		End If
