@@ -60,10 +60,10 @@ Partial Public Class ReportEssMfg
         JK_Modprogress.JK_ShowProgressbar("Production Yield", "Preparing...", myform, 0, 0, "")
         ' Mid picks positions 4-5, 1-2 and 7-10, so the dates must be in dd/MM/yyyy text; they are
         ' rebuilt as month-day-year for the Access # literals.
-        sSql1 = "select processingoutdetail.outpno1, sum(processingoutdetail.outpno1qty) as s1,product.pno1,product.pname,product.pack1,processingoutdetail.processingname " & _
+        sSql1 = "select processingoutdetail.outpno1, sum(processingoutdetail.outpno1qty) as s1,product.pno1,product.pname,product.pack1,product.pack2,processingoutdetail.processingname " & _
                " from processingoutdetail left join [; PWD=" & dbPWD & ";DATABASE=" & dbName & "].product on processingoutdetail.outpno1 = product.pno1 " & _
         " where processingname in (select processingname from processing where (dateofprocessing between #" & Mid$(cdt1, 4, 2) & "-" & Mid$(cdt1, 1, 2) & "-" & Mid$(cdt1, 7, 4) & "# and #" & Mid$(cdt2, 4, 2) & "-" & Mid$(cdt2, 1, 2) & "-" & Mid$(cdt2, 7, 4) & "#)) " & _
-        " group by outpno1,product.pno1,product.pname,product.pack1,processingoutdetail.processingname"
+        " group by outpno1,product.pno1,product.pname,product.pack1,product.pack2,processingoutdetail.processingname"
 
         DA.SelectCommand = New OleDb.OleDbCommand(sSql1, cnx)
         DA.Fill(DT)
@@ -73,7 +73,13 @@ Partial Public Class ReportEssMfg
         Dim prvno As Object
         For z = 0 To DT.Rows.Count - 1
             ' A True result ends the report at once.
-            If JK_Modprogress.JK_ReSetProgressbar("Production Yield", "Preparing...", 0, 0, "", -1) = True Then Return
+            If JK_Modprogress.JK_ReSetProgressbar("Production Yield", "Preparing...", 0, 0, "", -1) = True Then
+                dt1.Dispose()
+                DA.Dispose()
+                DT.Dispose()
+                cnx.Close()
+                Return
+            End If
             ' Rows are grouped per product and processing, so one product can span several rows; a
             ' grid row opens only when pno1 changes. ctr3 starts at 0, so the first row opens one
             ' unless its pno1 is 0.
@@ -89,7 +95,7 @@ Partial Public Class ReportEssMfg
             DR.Item(0) = DT.Rows(z).Item("pno1")
             DR.Item(1) = DT.Rows(z).Item("pname")
             ' Str puts a leading space before positive numbers, so the text is trimmed.
-            DR.Item(2) = LTrim(RTrim(Str(DT.Rows(z).Item("pack1")))) & " X " & LTrim(RTrim(Str(DT.Rows(z).Item("pack1"))))
+            DR.Item(2) = LTrim(RTrim(Str(DT.Rows(z).Item("pack1")))) & " X " & LTrim(RTrim(Str(DT.Rows(z).Item("pack2"))))
             DR.Item(3) += DT.Rows(z).Item("s1")
             Dim processingname As String = ""
             processingname = DT.Rows(z).Item("processingname")
