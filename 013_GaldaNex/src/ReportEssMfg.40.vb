@@ -118,6 +118,8 @@ Partial Public Class ReportEssMfg
                 qry = qry & ",'" & Replace(dt.Rows(rq1).Item("Pno1").ToString, "'", "''") & "'"
             End If
         Next
+        ' With no packing products, an empty subquery keeps the IN lists valid.
+        If qry = "" Then qry = "Select Val(inpno1) From processingindetail Where 1 = 0"
         dt.Dispose()
 
         '-------------------------product
@@ -183,7 +185,14 @@ Partial Public Class ReportEssMfg
             Dim t1 As Integer
             For t1 = 0 To dt.Rows.Count - 1
 
-                If JK_Modprogress.JK_ReSetProgressbar("Production Cost of Production", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+                If JK_Modprogress.JK_ReSetProgressbar("Production Cost of Production", "Preparing...", 0, 0, "", -1) = True Then
+                    dtMain.Dispose()
+                    cmd.Dispose()
+                    dt.Dispose()
+                    dt1.Dispose()
+                    ocnn.Close()
+                    Exit Sub
+                End If
 
                 psno = dt.Rows(t1).Item("Psno")
                 ' ptype is empty on the first row, so the header block is always written before
