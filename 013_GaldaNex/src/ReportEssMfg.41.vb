@@ -41,16 +41,16 @@ Partial Public Class ReportEssMfg
         Dim blnCdParam As Boolean = False
 
         Call Sk_CallDateDialog(blnCdParam)
-        If blnCdParam Then Exit Function
+        If blnCdParam Then dbs.Close() : Exit Function
         ' The report dates come from cdt1 and cdt2 as set by the date dialog, not from the cddt1
         ' and cddt2 parameters.
         P_Dt1 = Format(cdt1, "dd/MM/yyyy")
         P_Dt2 = Format(cdt2, "dd/MM/yyyy")
-        AllDt1 = cdt1
+        AllDt1 = DateSerial(Year(cdt1), Month(cdt1), 1)
         AllDt2 = cdt2
 
-        ' Each pass adds one "MMM yy" name and steps a month on the same day, so 15 Jan 24 to 10
-        ' Mar 24 gives "Jan 24,Feb 24" because 15 Mar passes the end date.
+        ' Each pass adds one "MMM yy" name and steps a month from the first of the start month,
+        ' so 15 Jan 24 to 10 Mar 24 gives "Jan 24,Feb 24,Mar 24".
         Do While CDate(AllDt1) <= CDate(AllDt2)
 
             If TMonthDt = "" Then
@@ -70,8 +70,8 @@ Partial Public Class ReportEssMfg
         Range_Space = "1"
         ReportName = "Month / Group or Company Wise Report"
         JK_LoadCusparty(TMonthDt, 1, Itmes_No, Itmes_Range, Dissplace, 1, dbs, 0, "", "", sSqLDt, 1, Company_Wise, Range_Width, Range_Space, 2, dbs, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, ReportName)
-        If SK_FrmCusparty.JK_Close = True Then Exit Function
-        If SK_FrmCusparty.DataGridView1.Rows.Count = 0 Then Exit Function
+        If SK_FrmCusparty.JK_Close = True Then dbs.Close() : Exit Function
+        If SK_FrmCusparty.DataGridView1.Rows.Count = 0 Then dbs.Close() : Exit Function
 
 
         Dim ccount As Object = 0
@@ -164,18 +164,18 @@ Partial Public Class ReportEssMfg
         ReportName = "Select The Range"
 
         JK_LoadCusparty(TMonthDt, 1, Itmes_No, Itmes_Range, Dissplace, 1, dbs, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, ReportName)
-        If SK_FrmCusparty.JK_Close = True Then Exit Function
-        ' The progress bar is shown before the empty-grid check, so an empty range list still
-        ' leaves it open.
+        If SK_FrmCusparty.JK_Close = True Then dbs.Close() : Exit Function
+        ' The empty-grid check comes before the progress bar, so an empty range list never
+        ' opens it.
+        If SK_FrmCusparty.DataGridView1.Rows.Count = 0 Then dbs.Close() : Exit Function
         JK_ShowProgressbar("Requisition Material  [Monthly] Report", "Preparing...", myform, 0, 0, "")
-        If SK_FrmCusparty.DataGridView1.Rows.Count = 0 Then Exit Function
         ccount = 0
         For i As Integer = 0 To SK_FrmCusparty.DataGridView1.Rows.Count - 1
             If SK_FrmCusparty.DataGridView1.Rows(i).Cells(0).Value = True Then
                 If SelRange = "" Then
-                    SelRange = "'" & SK_FrmCusparty.DataGridView1.Rows(i).Cells(1).Value & "'"
+                    SelRange = "'" & Replace(CStr(SK_FrmCusparty.DataGridView1.Rows(i).Cells(1).Value), "'", "''") & "'"
                 Else
-                    SelRange = SelRange & ",'" & SK_FrmCusparty.DataGridView1.Rows(i).Cells(1).Value & "'"
+                    SelRange = SelRange & ",'" & Replace(CStr(SK_FrmCusparty.DataGridView1.Rows(i).Cells(1).Value), "'", "''") & "'"
                 End If
                 ccount = 5
             End If
@@ -183,9 +183,9 @@ Partial Public Class ReportEssMfg
         If ccount = 0 Then
             For i As Integer = 0 To SK_FrmCusparty.DataGridView1.Rows.Count - 1
                 If SelRange = "" Then
-                    SelRange = "'" & SK_FrmCusparty.DataGridView1.Rows(i).Cells(1).Value & "'"
+                    SelRange = "'" & Replace(CStr(SK_FrmCusparty.DataGridView1.Rows(i).Cells(1).Value), "'", "''") & "'"
                 Else
-                    SelRange = SelRange & ",'" & SK_FrmCusparty.DataGridView1.Rows(i).Cells(1).Value & "'"
+                    SelRange = SelRange & ",'" & Replace(CStr(SK_FrmCusparty.DataGridView1.Rows(i).Cells(1).Value), "'", "''") & "'"
                 End If
             Next
         End If
