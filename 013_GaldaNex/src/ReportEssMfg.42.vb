@@ -7,6 +7,7 @@ Partial Public Class ReportEssMfg
         Dim cn As OleDbConnection = New OleDbConnection
         cn.ConnectionString = constring
         cn.Open()
+        Try
         Dim cm As OleDbCommand
         Dim da As OleDbDataAdapter = New OleDbDataAdapter
         Dim dr, dr1, drNew As DataRow
@@ -66,7 +67,7 @@ Partial Public Class ReportEssMfg
         sSQL = "Select Format(Rqtable.Sdate,'MMM YY') As Smonth,Rqtabledetail.Pno1 As Pno1, Rqtabledetail.Quantity As Qty From Rqtable INNER JOIN Rqtabledetail On Rqtable.Sno = Rqtabledetail.Sno Where Val(Rqtabledetail.Pno1) In (" + P_Tpno + ") And Format(Rqtable.Sdate,'MMM YY') In (" + P_TMonth + ")  Order By Rqtabledetail.Pno1,Rqtable.Sdate"
         da.SelectCommand = New OleDbCommand(sSQL, cn)
         dtSQ = New DataTable
-        da.Fill(dtSQ)
+        If P_Tpno <> Nothing Then da.Fill(dtSQ)
         dv4 = New DataView(dtSQ)
 
         Dim Y As String = String.Empty
@@ -152,6 +153,20 @@ Partial Public Class ReportEssMfg
                 End If
         Next
 
+        If i = 1 Then
+            drNew = dtMain.NewRow
+            dtMain.Rows.Add(drNew)
+            For j As Integer = 0 To dtMain.Columns.Count - 1
+                drNew(j) = "0"
+                arr.Add(dtMain.Rows.Count - 1 & ":" & j & ":" & "B")
+            Next
+            drNew(0) = "TOTAL"
+            For Each fndr As DataRow In dtSQ.Select("Pno1 in (" & Y & ")")
+                drNew.Item(fndr("Smonth")) += fndr("Qty")
+                drNew.Item("Total") += fndr("Qty")
+            Next
+        End If
+
         drNew = dtMain.NewRow
         dtMain.Rows.Add(drNew)
         drNew = dtMain.NewRow
@@ -209,6 +224,8 @@ Partial Public Class ReportEssMfg
         da.Dispose()
         dtSQ.Dispose()
         dtpno.Dispose()
-        cn.Close()
+        Finally
+            cn.Close()
+        End Try
     End Sub 
 End Class
