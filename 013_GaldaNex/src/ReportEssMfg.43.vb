@@ -20,7 +20,7 @@ Partial Public Class ReportEssMfg
         Dim locRepMaster As Boolean = False
         Sk_CallDateDialog(locRepMaster)
         ' Exits returning Nothing, with the history left unchanged.
-        If locRepMaster = True Then Exit Function
+        If locRepMaster = True Then con2.Close() : Exit Function
 
         P_Dt1 = Format(cdt1, "yyyy/MM/dd")
         P_Dt2 = Format(cdt2, "yyyy/MM/dd")
