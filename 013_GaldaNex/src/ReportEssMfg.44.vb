@@ -14,7 +14,8 @@ Partial Public Class ReportEssMfg
             ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal dispRecord(,) As Object, ByVal LoginOperator As String,
             Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "") As Object
 
-        ' Errors are never raised here; any failing step is skipped and execution carries on.
+        ' Errors are never raised here; up to the stack write any failing step is skipped and
+        ' execution carries on.
         On Error Resume Next
         pmsConnectionString = constring
         Dim dt As Object
@@ -36,7 +37,9 @@ Partial Public Class ReportEssMfg
         End If
         P_Dt1 = VB.Format(cdt1, "yyyy/MM/dd")
         P_Dt2 = VB.Format(cdt2, "yyyy/MM/dd")
-        ' The pointer moves up before writing, so each opened report takes a fresh slot.
+        ' The pointer moves up before writing, so each opened report takes a fresh slot. A failing
+        ' stack write ends it and Nothing is returned.
+        On Error GoTo ErrHandler
         DispStack += 1
         dispRecord(DispStack, 0) = "Production - Product Cost Analysis |PMS|" & 3
         dispRecord(DispStack, 1) = myform
@@ -53,6 +56,9 @@ Partial Public Class ReportEssMfg
         AllRecords.Add("2", dispRecord)
         Ccn.Close()
         Return AllRecords
+ErrHandler:
+        Ccn.Close()
+        Return Nothing
     End Function
 
 End Class
