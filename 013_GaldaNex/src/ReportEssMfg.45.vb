@@ -45,12 +45,14 @@ Partial Public Class ReportEssMfg
         Tname = "Batch Table Name Selection"
         JK_LoadCusparty(Selectedfield, 0, Caption, Widths, Alignment, 1, Oleconn, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, Tname)
         If SK_FrmCusparty.JK_Close = True Then
+            Oleconn.Close()
             Exit Sub
         End If
 
         ' Both early exits come before the grid is cleared, so the previously shown report stays
         ' visible.
         If SK_FrmCusparty.DataGridView1.RowCount = 0 Then
+            Oleconn.Close()
             Exit Sub
         End If
 
@@ -149,6 +151,8 @@ Partial Public Class ReportEssMfg
                 ' A True return ends the report at once, before the grid is bound.
                 Progressstatus = JK_ReSetProgressbar("Product Cost Analysis", "Preparing...", 0, 0, "", -1)
                 If Progressstatus = True Then
+                    RsProcess.Dispose()
+                    Oleconn.Close()
                     Exit Sub
                 Else
                 End If
