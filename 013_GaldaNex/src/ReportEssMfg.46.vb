@@ -31,8 +31,7 @@ Partial Public Class ReportEssMfg
     ''' </summary>
     Public Function RG_ProductionCostWise(ByVal myform As Object, ByVal constring As String, ByVal UseReportDateUniv As Object, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal dispRecord As Object(,), ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "")
 
-        ' Any failing step, including the connection open or an out-of-range history write, is
-        ' skipped and the rest still runs.
+        ' Any failing step, including the connection open, is skipped and the rest still runs.
         On Error Resume Next
         pmsConnectionString = constring
         Dim dt As Object
@@ -54,7 +53,9 @@ Partial Public Class ReportEssMfg
         p_Dt1 = Format(cdt1, "yyyy/MM/dd")
         p_Dt2 = Format(cdt2, "yyyy/MM/dd")
 
-        ' Advancing first keeps the previous entry intact.
+        ' Advancing first keeps the previous entry intact. A failing history write closes the
+        ' connection and is raised to the caller.
+        On Error GoTo ProdCostWiseErr
         DispStack = DispStack + 1
         dispRecord(DispStack, 0) = "Production - Product Cost And Group Wise " & "|PMS|" & 3
         dispRecord(DispStack, 1) = myform
@@ -75,6 +76,10 @@ Partial Public Class ReportEssMfg
         con1.Close()
 
         Return myprodset
+
+ProdCostWiseErr:
+        con1.Close()
+        Err.Raise(Err.Number, Err.Source, Err.Description)
 
 
     End Function
