@@ -43,8 +43,8 @@ Partial Public Class ReportEssMfg
         ' "Charge Wise" and "Production Wise".
         JK_ModCusparty.JK_LoadCusparty(strSql, 0, RPCode, RPWidth, RPPos, 1, oconmain, 1, "", "", RPName, 1, lblClr, CMDDate, RPRange, 2, oconmain, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, "Select The Range")
         ' Nothing is built if the dialog was closed or it listed no charges.
-        If SK_FrmCusparty.JK_Close = True Then Exit Sub
-        If SK_FrmCusparty.DataGridView1.RowCount = 0 Then Exit Sub
+        If SK_FrmCusparty.JK_Close = True Then oconmain.Close() : Exit Sub
+        If SK_FrmCusparty.DataGridView1.RowCount = 0 Then oconmain.Close() : Exit Sub
         Dim dtp1Count, dtp2Count, dtp1Nv As Integer
         Dim strDt1, strDt2 As String, m1, m2, r1, r2 As Integer
         Dim PrdChgNo As String = ""
@@ -150,7 +150,7 @@ Partial Public Class ReportEssMfg
             da.SelectCommand.Parameters.AddWithValue("?", prdChgValue)
         Next
         da.Fill(dtp1)
-        If JK_Modprogress.JK_ReSetProgressbar("Product Cost And Group Wise", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+        If JK_Modprogress.JK_ReSetProgressbar("Product Cost And Group Wise", "Preparing...", 0, 0, "", -1) = True Then oconmain.Close() : Exit Sub
         If dtp1Nv <> 0 Then
             'PRODUCT GROUP WISE
             'FILL DATATABLE
