@@ -48,6 +48,7 @@ Partial Public Class ReportEssMfg
         Sk_CallDateDialog(Cancelled)
         ' A cancel returns before the stack changes, so no entry is recorded.
         If (Cancelled) Then
+            CN.Close()
             Return (Nothing)
         End If
         JK_ModCommonForAll.P_Dt1 = VB.Format$(JK_ModCommonForAll.cdt1, "dd/MM/yyyy")
