@@ -81,6 +81,7 @@ Partial Public Class ReportEssMfg
 
             ' A True result ends the report at once, before the grid is bound.
             If JK_ReSetProgressbar("PRODCUTION DETAIL REPORT", "Preparing...", 0, 0, "", -1) Then
+                cnt1.Close()
                 Exit Sub
             End If
             strdt = (Format((DtMain1.Rows(m).Item("dateofprocessing")), "dd/MM/yy"))
