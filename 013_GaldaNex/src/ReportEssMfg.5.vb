@@ -71,10 +71,10 @@ Partial Public Class ReportEssMfg
                   "", 0, 0, 0, _
                   0, 0, 0, 0, "Select The Range")
 
-        If SK_FrmCusparty.JK_Close Then Exit Sub
+        If SK_FrmCusparty.JK_Close Then con.Close() : Exit Sub
         ' A picker grid with a single row is treated as having nothing to choose, and no report is
         ' built.
-        If SK_FrmCusparty.DataGridView1.RowCount = 1 Then Exit Sub
+        If SK_FrmCusparty.DataGridView1.RowCount = 1 Then con.Close() : Exit Sub
         Dim selallcheck As Integer
         selallcheck = 0
         For I = 0 To SK_FrmCusparty.DataGridView1.Rows.Count - 1
@@ -151,6 +151,8 @@ Partial Public Class ReportEssMfg
 
                 ' A True return ends the sub at once, before the grid is bound.
                 If JK_ReSetProgressbar("PROTOCOL BMR EQUIPMENTS DETAIL", "Preparing...", 0, 0, "", -1) = True Then
+                    da.Dispose()
+                    con.Close()
                     Exit Sub
                 End If
 
