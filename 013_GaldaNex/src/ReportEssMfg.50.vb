@@ -40,10 +40,11 @@ Partial Public Class ReportEssMfg
 
         ' Closing the selection form stops the function before the history is touched.
         If SK_FrmCusparty.JK_Close = True Then
+            cndD.Close()
             Exit Function
         End If
 
-        If SK_FrmCusparty.DataGridView1.RowCount = 0 Then Exit Function
+        If SK_FrmCusparty.DataGridView1.RowCount = 0 Then cndD.Close() : Exit Function
 
         Dim SQrybatch As String
         Dim chinT As Integer = 0
