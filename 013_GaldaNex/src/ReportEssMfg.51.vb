@@ -31,6 +31,7 @@ Partial Public Class ReportEssMfg
         ' When the date dialog sets jh, skip the history entry and the report; the function then
         ' returns Nothing.
         If jh = True Then
+            cn.Close()
             GoTo err_handler
         End If
 
