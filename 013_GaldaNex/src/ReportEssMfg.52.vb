@@ -130,8 +130,11 @@ Partial Public Class ReportEssMfg
             tablen1 = 0
             If tablen > 0 Then
                 For ctotal As Integer = 0 To dtColumn.Rows.Count - 1
-                    ' A True result ends the report at once, and nothing below runs.
-                    If JK_ReSetProgressbar("Stock Shortage Report", "Preparing...") Then Exit Sub
+                    ' A True result closes the connection and ends the report.
+                    If JK_ReSetProgressbar("Stock Shortage Report", "Preparing...") Then
+                        cn.Close()
+                        Exit Sub
+                    End If
 
                     ' The comparison with the previous product's group ignores case. groupname is
                     ' unset at first, so the first product opens a group header.
@@ -186,10 +189,10 @@ Partial Public Class ReportEssMfg
                     dtbatch = New DataTable
                     da.Fill(dtbatch)
                     If IsDBNull(dtbatch.Rows(0)(0)) = False Then
-                        If InStr(1, Str(dtbatch.Rows(0)("")), ".") > 0 Then
-                            MyNewRow(5) = Format(dtbatch.Rows(0)(""), "#######.####") ' orderqty
+                        If InStr(1, Str(dtbatch.Rows(0)(0)), ".") > 0 Then
+                            MyNewRow(5) = Format(dtbatch.Rows(0)(0), "#######.####") ' orderqty
                         Else
-                            MyNewRow(5) = dtbatch.Rows(0)("") ' orderqty
+                            MyNewRow(5) = dtbatch.Rows(0)(0) ' orderqty
                         End If
                     End If
                     dtbatch.Dispose()
@@ -200,7 +203,10 @@ Partial Public Class ReportEssMfg
                     tablen = dtbatch.Rows.Count
                     If tablen > 0 Then
                         For ib As Integer = 0 To dtbatch.Rows.Count - 1
-                            If JK_ReSetProgressbar("Stock Shortage Report", "Preparing...") Then Exit Sub
+                            If JK_ReSetProgressbar("Stock Shortage Report", "Preparing...") Then
+                                cn.Close()
+                                Exit Sub
+                            End If
 
                             ' OleDb binds ? by position, so the single AddWithValue supplies the
                             ' batch name. The batch size is placed into the SQL text as a
@@ -213,8 +219,9 @@ Partial Public Class ReportEssMfg
                             da.Fill(dtqty)
                             tablen = 0
                             tablen = dtqty.Rows.Count
+                            batchsizeunit = 0
                             If tablen > 0 Then
-                                netbatchsize = netbatchsize + dtqty.Rows(0)(0)
+                                batchsizeunit = dtqty.Rows(0)(0)
                             End If
                             dtqty.Dispose()
                             cc = "select batchsizeunit from batchtable where batchtablename=?"
@@ -225,7 +232,9 @@ Partial Public Class ReportEssMfg
                             tablen = 0
                             tablen = dtqty.Rows.Count
                             If tablen > 0 Then
-                                netbatchsize = netbatchsize / dtqty.Rows(0)(0)
+                                netbatchsize = netbatchsize + batchsizeunit / dtqty.Rows(0)(0)
+                            Else
+                                netbatchsize = netbatchsize + batchsizeunit
                             End If
                         Next
                         If InStr(1, Str(netbatchsize), ".") > 0 Then
@@ -236,15 +245,15 @@ Partial Public Class ReportEssMfg
                         netbatchsize = 0
                     End If
                     ' The quantities are read back from the row, so they may be formatted strings.
-                    ' The subtraction below relies on late-bound Object conversion.
+                    ' They are converted with Val so the arithmetic below works on numbers.
                     If Not IsDBNull(MyNewRow(3)) Then
-                        reqty = MyNewRow(3)
+                        reqty = Val(MyNewRow(3))
                     End If
                     If Not IsDBNull(MyNewRow(4)) Then
-                        stockqty = MyNewRow(4)
+                        stockqty = Val(MyNewRow(4))
                     End If
                     If Not IsDBNull(MyNewRow(5)) Then
-                        orderqty = MyNewRow(5)
+                        orderqty = Val(MyNewRow(5))
                     End If
                     ' Shortfall is required minus (stock + ordered). For example, 100 - (30 + 20)
                     ' = 50, and at a purchase rate of 2.5 the amount is 125.00. A zero or negative
@@ -277,6 +286,14 @@ Partial Public Class ReportEssMfg
                     amt = 0
                     bs = 0
                 Next
+                If totalhead > 1 Then
+                    MyNewRow = dtMain.NewRow()
+                    dtMain.Rows.Add(MyNewRow)
+                    MyNewRow(0) = "Total"
+                    arlist.Add(dtMain.Rows.Count - 1 & ":" & 0 & ":B")
+                    MyNewRow(7) = Format(totalamtBygroup, "######0.00")
+                    arlist.Add(dtMain.Rows.Count - 1 & ":" & 7 & ":B")
+                End If
             End If
             ' tablen1 counts the listed products. A grand total is shown only when there is more
             ' than one.
