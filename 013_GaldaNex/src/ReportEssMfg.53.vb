@@ -96,7 +96,7 @@ Partial Public Class ReportEssMfg
         j = 0
         For Each dpr In dt1.Rows
             dr1 = dtMain.NewRow
-            dtMain.Rows.InsertAt(dr1, i)
+            dtMain.Rows.Add(dr1)
             j = j + 1
             dr1(0) = dpr.Item("Protocolname")
             dr1(1) = Format(dpr.Item("Batchsize"), "########0.00##")
@@ -217,6 +217,22 @@ Partial Public Class ReportEssMfg
             End If
 
         Next
+
+        If gtotal1 = 1 Then
+            dpr = dtMain.NewRow
+            dtMain.Rows.Add(dpr)
+            For j = 0 To dtMain.Columns.Count - 1
+                dpr(j) = "0"
+                ValueArray.Add(dtMain.Rows.Count - 1 & ":" & j & ":B")
+            Next
+            dpr(0) = "TOTAL"
+            Dim drLast() As DataRow
+            drLast = dt1.Select("Pno1 in (" & strCompvaltotal & ")")
+            For Each drr As DataRow In drLast
+                dpr.Item(drr.Item("Smonth")) += drr.Item("Qty")
+                dpr.Item("TOTAL") += drr.Item("Qty")
+            Next
+        End If
 
         'Add Grand Total Row
         dpr = dtMain.NewRow
