@@ -33,6 +33,7 @@ Partial Public Class ReportEssMfg
 
         ' Cancelling the date dialog returns Nothing and adds no stack entry.
         If IsAbort = True Then
+            cn.Close()
             Exit Function
         End If
 
@@ -103,17 +104,21 @@ LoopBtch:
                         0, 0, 0, 0, selWindowTitle)
         '--        
         If SK_FrmCusparty.JK_Close = True Then
+            cn.Close()
             Exit Function
         End If
         ' An empty list of batch tables ends the report and returns Nothing.
         If SK_FrmCusparty.DataGridView1.RowCount = 0 Then
+            cn.Close()
             Exit Function
         End If
 
         If SK_FrmCusparty.JK_Close = True Then
+            cn.Close()
             Exit Function
         End If
         If SK_FrmCusparty.DataGridView1.RowCount = 0 Then
+            cn.Close()
             Exit Function
         End If
         '--
@@ -130,6 +135,7 @@ LoopBtch:
             GoTo LoopBtch
         End If
         '--        
+        AllBatch = Nothing
         For j = 0 To SK_FrmCusparty.DataGridView1.Rows.Count - 1
             ' IsProdLike is always 5 here, so only ticked rows are added.
             If IsProdLike = 0 Or SK_FrmCusparty.DataGridView1.Rows(j).Cells(0).Value = True Then
