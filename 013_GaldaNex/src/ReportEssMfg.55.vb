@@ -19,6 +19,7 @@ Partial Public Class ReportEssMfg
         Dim cn As New OleDb.OleDbConnection
         cn.ConnectionString = constring
         cn.Open()
+        Try
         Dim da As New OleDbDataAdapter
         Dim dr As DataRow
         Dim dt As New DataTable
@@ -108,7 +109,7 @@ Partial Public Class ReportEssMfg
                 Sqlstr2 = "Select * From [; PWD=" & ctourPasswd & ";DATABASE=" & cmpAbbr & "].Product Where Val(Pno1) In (" & VAllpno & ") Order By Pname"
                 da.SelectCommand = New OleDbCommand(Sqlstr2, cn)
                 dt = New DataTable
-                da.Fill(dt)
+                If VAllpno <> "" Then da.Fill(dt)
                 noofrows = dt.Rows.Count
                 Dim Exchng As String
                 Exchng = ""
@@ -393,6 +394,8 @@ Partial Public Class ReportEssMfg
         dtMain.Dispose()
         dt.Dispose()
         dt2.Dispose()
-        cn.Close()
+        Finally
+            cn.Close()
+        End Try
     End Sub
 End Class
