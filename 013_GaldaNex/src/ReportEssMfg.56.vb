@@ -25,7 +25,7 @@ Partial Public Class ReportEssMfg
         Dim Pcode_Vals As String = String.Empty
         Dim Flg_1 As Boolean = False
         Call Sk_CallDateDialog(Flg_1)
-        If Flg_1 = True Then Return Nothing
+        If Flg_1 = True Then pmsCN.Close() : Return Nothing
 
         P_Dt1 = Format(cdt1, "dd/MM/yyyy")
         P_Dt2 = Format(cdt2, "dd/MM/yyyy")
@@ -50,9 +50,9 @@ Partial Public Class ReportEssMfg
 Fill:   'When nothing is selected, return to this level
         Call JK_LoadCusparty(susp_Qry, 0, susp_GridFill, col_wd, col_alignment, SSFCP, pmsCN, 0, "", "", "", EdHd, "", "", "", EdEx, Nothing, "", EdHd2Ex, "", "", "", 0, Nothing, "", EdJDC2, "", "", "", EdJackD, Nothing, "", EdAlterJ, EdAlterJc2_a, EdAlterJc2_b, EdAlterJc2_c, 0, 0, 0, Head_Str)
 
-        If SK_FrmCusparty.JK_Close = True Then Exit Function
+        If SK_FrmCusparty.JK_Close = True Then pmsCN.Close() : Exit Function
         Dim Pcode_Selct As Object = 0
-        If SK_FrmCusparty.DataGridView1.RowCount = 0 Then Exit Function
+        If SK_FrmCusparty.DataGridView1.RowCount = 0 Then pmsCN.Close() : Exit Function
         For i As Integer = 0 To SK_FrmCusparty.DataGridView1.Rows.Count - 1 Step +1
             ' Cell 0 is the check box, and cells 1 and 2 follow the Product Name, Pcode order.
             If SK_FrmCusparty.DataGridView1.Rows(i).Cells(0).Value = True Then
