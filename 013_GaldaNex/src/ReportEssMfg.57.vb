@@ -10,6 +10,7 @@ Partial Public Class ReportEssMfg
     Public Sub ar_StockLedgerProduct_Mfg(ByVal myform As Object, ByVal constring As String, ByVal P_Dt1 As String, ByVal P_Dt2 As String, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal P_Rtype As Object, ByVal dtMain As DataTable, ByVal LoginOperator As String, ByVal P_RtypeName As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
         Dim adocn As New OleDbConnection()
         adocn.ConnectionString = constring : adocn.Open() : Dim adoda As New OleDbDataAdapter
+        Try
 
         Dim dr As DataRow
         Dim fr As Font
@@ -373,7 +374,7 @@ Partial Public Class ReportEssMfg
                 If dtrelease.Select("invno='" + dro2("invno").ToString + "'").Count <> 0 Then
                     If dtrelease.Select("invno='" + dro2("invno").ToString + "'")(0)("invdate") = Format(ncddt1, "dd/MM/yyyy") Then
                         dr(0) = Format(ncddt1, "dd/MM/yyyy")
-                        dr(0) = Format(ncddt1, "dd/MM/yy") : dr(1) = "RLE-" + LTrim(Str(dro2("invno"))) : dr(3) = dro2("batchno")
+                        dr(0) = Format(ncddt1, "dd/MM/yyyy") : dr(1) = "RLE-" + LTrim(Str(dro2("invno"))) : dr(3) = dro2("batchno")
                         dr(4) = Format(dro2("quantity"), "########0.0###")
                         If Int(dro2("freequantity")) <> dro2("freequantity") Then dr(5) = Format(dro2("freequantity"), "########0.0###") Else dr(5) = dro2("freequantity")
                         dr(7) = Format(dro2("quantity") + dro2("freequantity"), "########0.0")
@@ -668,7 +669,7 @@ Partial Public Class ReportEssMfg
         dr(2) = "Total" : ar.Add(dtMain.Rows.Count - 1 & ":2:Y") : dr(3) = ptcount : ar.Add(dtMain.Rows.Count - 1 & ":3:BYA") : dr(4) = Format(closingstckinqty, "########0.0###") : ar.Add(dtMain.Rows.Count - 1 & ":4:Y") : dr(5) = Format(closingstckinfreeqty, "########0.0###") : ar.Add(dtMain.Rows.Count - 1 & ":5:Y")
         dr(6) = closingstckinreplqty : ar.Add(dtMain.Rows.Count - 1 & ":6:Y") : dr(7) = Format(closingstckinqty + closingstckinfreeqty + closingstckinreplqty, "########0.0###") : ar.Add(dtMain.Rows.Count - 1 & ":7:Y")
         dr(8) = Format(closingstckoutqty, "########0.0###") : ar.Add(dtMain.Rows.Count - 1 & ":8:Y") : dr(9) = Format(closingstckoutfreeqty, "########0.0###") : ar.Add(dtMain.Rows.Count - 1 & ":9:Y")
-        dr(10) = closingstckoutreplqty : ar.Add(dtMain.Rows.Count - 1 & ":10:Y") : dr(11) = Format(closingstckoutqty + closingstckoutfreeqty + closingstckoutreplqty, "########0.0###") : ar.Add(dtMain.Rows.Count - 1 & ":10:Y")
+        dr(10) = closingstckoutreplqty : ar.Add(dtMain.Rows.Count - 1 & ":10:Y") : dr(11) = Format(closingstckoutqty + closingstckoutfreeqty + closingstckoutreplqty, "########0.0###") : ar.Add(dtMain.Rows.Count - 1 & ":11:Y")
         dr(13) = Format(closingstckamt, "########0.0###") : ar.Add(dtMain.Rows.Count - 1 & ":13:Y")
         ' Setting DataSource to Nothing first makes the grid regenerate its columns from dtMain's
         ' schema. Widths are set for columns 0-13; column 14 keeps the default width.
@@ -722,6 +723,9 @@ Partial Public Class ReportEssMfg
         Call JK_CloseProgressbar()
 
         dtMain.Dispose() : dtsurplusdetail.Dispose() : dtbreakagedetail.Dispose() : dtshortagedetail.Dispose() : dtreplaceindetail.Dispose() : dtreplaceoutdetail.Dispose() : dtpackdetail.Dispose() : dtleavechallandetail.Dispose() : dttoutreturndetail.Dispose() : dtsalesreturndetail.Dispose() : dtdebitdetail.Dispose() : dttransferoutdetail.Dispose() : dtholddetail.Dispose() : dtsaledetail.Dispose() : dtprocessingindetail.Dispose() : dtprocessingoutdetail.Dispose() : adocn.Close()
+        Finally
+            adocn.Close()
+        End Try
     End Sub
 
 End Class
