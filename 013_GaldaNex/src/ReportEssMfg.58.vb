@@ -64,7 +64,7 @@ Partial Public Class ReportEssMfg
         Dim diff As New TimeSpan
         Dim totqty As Object
 
-        Dim P_stockitem As Object
+        Dim P_stockitem As Object = P_RtypeName
         Dim pinQTY As Double = 0
         Dim pfreeQty As Double = 0
         Dim pReplQTY As Double = 0
@@ -784,7 +784,7 @@ Partial Public Class ReportEssMfg
             ' Issue blocks from here on fill columns 8-11 and subtract from the balance. Their
             ' billed, free and replacement parts add to pOUTQTY, pFreeOutQTY and pReplOUTQTY.
             For i As Integer = 0 To dtStockrpout.Rows.Count - 1
-                xstrsql = "Select * from [; PWD=" & dbpwd & ";DATABASE=" & dbname & "].replaceout where lrno = ?"
+                xstrsql = "Select * from [; PWD=" & dbpwd & ";DATABASE=" & dbname & "].replaceout where invno = ?"
                 Dim dtemprplout As New DataTable
                 dtemprplout = New DataTable
                 daMIS = New OleDbDataAdapter(xstrsql, cnnstring)
@@ -1147,7 +1147,7 @@ Partial Public Class ReportEssMfg
                 End If
             Next
             For i As Integer = 0 To dtStockhold.Rows.Count - 1
-                xstrsql = "Select * from processing where Sno = ?"
+                xstrsql = "Select * from [; PWD=" & dbpwd & ";DATABASE=" & dbname & "].hold where invno = ?"
                 Dim dtemphold As New DataTable
                 dtemphold = New DataTable
                 daMIS = New OleDbDataAdapter(xstrsql, cnnstring)
