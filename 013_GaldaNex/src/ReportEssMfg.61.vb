@@ -278,9 +278,9 @@ Partial Public Class ReportEssMfg
             dr = dtMain.NewRow
             dtMain.Rows.Add(dr)
             While (c_sdate1 <= cdt2)
-                ' Inside the day loop, a True result leaves the method at once, and nothing after
-                ' this point runs.
-                If JK_ReSetProgressbar("Stock Ledger Company", "Preparing...") = True Then Exit Sub
+                ' Inside the day loop, a True result skips the rest of the report and goes straight
+                ' to closing the progress bar and the connections.
+                If JK_ReSetProgressbar("Stock Ledger Company", "Preparing...") = True Then GoTo CloseReport
                 For row As Integer = 0 To dtpurchase.Rows.Count - 1
                     sql = "Select * from purchase where sno =  '" & dtpurchase.Rows(row)("sno") & "'"
                     Dim dtpurchase2 As New DataTable
@@ -372,7 +372,8 @@ Partial Public Class ReportEssMfg
                         End If
                         dr(7) = Format(dtCredit.Rows(row)("quantity") + dtCredit.Rows(row)("quantityfree"), "########0.0###")
                         iopeningstock = iopeningstock + dtCredit.Rows(row)("quantity") + dtCredit.Rows(row)("quantityfree")
-                        rstring = rstring + dtCredit.Rows(row)("quantity") + dtCredit.Rows(row)("quantityfree")
+                        rstring = rstring + dtCredit.Rows(row)("quantity")
+                        sstring = sstring + dtCredit.Rows(row)("quantityfree")
                         dr(13) = Format(iopeningstock, "########0.0###")
                         dr(14) = Format(dtCredit.Rows(row)("quantity") * dtCredit.Rows(row)("rate1"), "########0.00")
                         dr = dtMain.NewRow
@@ -486,7 +487,7 @@ Partial Public Class ReportEssMfg
                     End If
                 Next
 
-                If JK_ReSetProgressbar("Stock Ledger Company", "Preparing...") = True Then Exit Sub
+                If JK_ReSetProgressbar("Stock Ledger Company", "Preparing...") = True Then GoTo CloseReport
 
                 For row As Integer = 0 To dtSale.Rows.Count - 1
                     sql = "Select * from [; PWD=" & st & ";DATABASE=" & dbnamepass & "].sale where invno =  '" & dtSale.Rows(row)("invno") & "'"
@@ -535,7 +536,7 @@ Partial Public Class ReportEssMfg
                         dtMain.Rows.Add(dr)
                     End If
                 Next
-                If JK_ReSetProgressbar("Stock Ledger Company", "Preparing...") = True Then Exit Sub
+                If JK_ReSetProgressbar("Stock Ledger Company", "Preparing...") = True Then GoTo CloseReport
                 For row As Integer = 0 To dtSample.Rows.Count - 1
                     sql = "Select * from [; PWD=" & st & ";DATABASE=" & dbnamepass & "].sample where invno =  '" & dtSample.Rows(row)("invno") & "'"
                     Dim dtSample2 As New DataTable
@@ -710,7 +711,7 @@ Partial Public Class ReportEssMfg
                 Next
 
                 For row As Integer = 0 To dtHold.Rows.Count - 1
-                    sql = "Select * from processing where Sno =  '" & dtHold.Rows(row)("invno") & "'"
+                    sql = "Select * from [; PWD=" & st & ";DATABASE=" & dbnamepass & "].hold where invno =  '" & dtHold.Rows(row)("invno") & "'"
                     Dim dtHoldclose1 = New DataTable
                     dtHoldclose1 = New DataTable
                     da.SelectCommand = New OleDbCommand(sql, cn)
@@ -734,10 +735,10 @@ Partial Public Class ReportEssMfg
                         dr(11) = Format(dtHold.Rows(row)("quantity") + dtHold.Rows(row)("freequantity"), "########0.0###")
                         d1 = d1 + dtHold.Rows(row)("quantity")
                         d2 = d2 + dtHold.Rows(row)("freequantity")
-                        iopeningstock = iopeningstock - dtHold.Rows(row)("quantity") + dtHold.Rows(row)("freequantity")
+                        iopeningstock = iopeningstock - dtHold.Rows(row)("quantity") - dtHold.Rows(row)("freequantity")
                         dr(12) = DecimalUpto24Num(dtHold.Rows(row)("rate"))
 
-                        dr(13) = Format(iopeningstock, "########.0###")
+                        dr(13) = Format(iopeningstock, "########0.0###")
                         dr(14) = Format(dtHold.Rows(row)("quantity") * dtHold.Rows(row)("rate"), "########0.00")
                         dr = dtMain.NewRow
                         dtMain.Rows.Add(dr)
@@ -745,7 +746,7 @@ Partial Public Class ReportEssMfg
                     End If
                 Next
 
-                If JK_ReSetProgressbar("Stock Ledger Company", "Preparing...") = True Then Exit Sub
+                If JK_ReSetProgressbar("Stock Ledger Company", "Preparing...") = True Then GoTo CloseReport
                 For row As Integer = 0 To dtBreak.Rows.Count - 1
                     sql = "Select * from [; PWD=" & st & ";DATABASE=" & dbnamepass & "].breakage where invno =  '" & dtBreak.Rows(row)("invno") & "'"
                     Dim dtbreak1 = New DataTable
@@ -924,24 +925,26 @@ Partial Public Class ReportEssMfg
         myform.dg.Columns(14).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleRight
         ' Styles are applied only after binding, because the rows they target exist in the grid
         ' only from then on. Binding the grid again builds new rows without these cell styles.
+        Dim FontBold As New Font("Tahoma", 8, FontStyle.Bold)
+        Dim FontItalic As New Font("Tahoma", 8, FontStyle.Italic)
         While (bodtmain <= Templist.Count - 1)
             rc = Templist.Item(bodtmain).ToString
             Dim biller() = rc.Split(":")
             iros_rows = Val(biller(0))
             iros_cols = Val(biller(1))
-            FontNew = New Font("Tahoma", 8, FontStyle.Bold)
+            FontNew = FontBold
             If biller(2) = "BY" Then
-                FontNew = New Font("Tahoma", 8, FontStyle.Bold)
+                FontNew = FontBold
                 myform.dg.Rows(iros_rows).Cells(iros_cols).Style.font = FontNew
                 myform.dg.Rows(iros_rows).Cells(iros_cols).Style.backcolor = Color.Yellow
             ElseIf biller(2) = "B" Then
-                FontNew = New Font("Tahoma", 8, FontStyle.Bold)
+                FontNew = FontBold
                 myform.dg.Rows(iros_rows).Cells(iros_cols).Style.font = FontNew
             ElseIf biller(2) = "Y" Then
                 myform.dg.Rows(iros_rows).Cells(iros_cols).Style.backcolor = Color.Yellow
 
             ElseIf biller(2) = "I" Then
-                FontNew = New Font("Tahoma", 8, FontStyle.Italic)
+                FontNew = FontItalic
                 myform.dg.Rows(iros_rows).Cells(iros_cols).Style.font = FontNew
             End If
             bodtmain = bodtmain + 1
@@ -949,6 +952,7 @@ Partial Public Class ReportEssMfg
 
 
         JK_CloseProgressbar()
+CloseReport:
         dtMain.Dispose()
         dtpurchase.Dispose()
         dtCredit.Dispose()
