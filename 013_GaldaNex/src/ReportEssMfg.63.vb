@@ -114,8 +114,8 @@ Partial Public Class ReportEssMfg
             ' The product number, name and group go only on the first batch row of each
             ' product.
             If vPno <> dr1.Item("pno1") Then
-                ' n is reset only when a total row is written, so it counts rows since the
-                ' last total rather than batches of the current product.
+                ' n is reset on every product change, so it counts the batches of the
+                ' previous product.
                 If n > 1 Then
                     ' The total is summed from the source table for the previous product (n1),
                     ' not taken from the running total variable. For example, batches of 10
@@ -148,6 +148,7 @@ Partial Public Class ReportEssMfg
                     dr = dtMain.NewRow
                     dtMain.Rows.Add(dr)
                 End If
+                n = 0
                 dr = dtMain.NewRow
                 dtMain.Rows.Add(dr)
                 dr(0) = dr1.Item("pno1")
