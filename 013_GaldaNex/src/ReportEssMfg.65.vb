@@ -121,6 +121,7 @@ Partial Public Class ReportEssMfg
         For i = 0 To DTS.Rows.Count - 1
             ' When this returns True the sub exits at once, before the grid is bound.
             If JK_Modprogress.JK_ReSetProgressbar("Stock Evaluation Report For All Company", "Preparing...", 0, 0, "", -1) = True Then
+                MyConn.Close()
                 Exit Sub
             End If
             ' A change of pno1 starts a new product. rw > 0 skips the subtotal before the first
@@ -217,11 +218,11 @@ Partial Public Class ReportEssMfg
             DRS(17) = Format(DTS.Rows(i)("instrate") * DTS.Rows(i)("quantity"), "########0.00")
             b2 = b2 + DTS.Rows(i)("instrate") * DTS.Rows(i)("quantity")
             b1 = b1 + DTS.Rows(i)("instrate") * DTS.Rows(i)("quantity")
-            ' This value uses mrp alone, so quantity changes neither the row nor the totals. For
-            ' example, an mrp of 112.3648 gives 12.36.
-            DRS(18) = Format((DTS.Rows(i)("mrp") * 12.3648) / 112.3648, "########0.00")
-            d2 = d2 + (DTS.Rows(i)("mrp") * 12.3648) / 112.3648
-            d1 = d1 + (DTS.Rows(i)("mrp") * 12.3648) / 112.3648
+            ' This value is the excise part of mrp times quantity. For example, an mrp of
+            ' 112.3648 with a quantity of one gives 12.36.
+            DRS(18) = Format((DTS.Rows(i)("mrp") * DTS.Rows(i)("quantity") * 12.3648) / 112.3648, "########0.00")
+            d2 = d2 + (DTS.Rows(i)("mrp") * DTS.Rows(i)("quantity") * 12.3648) / 112.3648
+            d1 = d1 + (DTS.Rows(i)("mrp") * DTS.Rows(i)("quantity") * 12.3648) / 112.3648
             ' Appends the next empty row, keeping DRS on the trailing row for either the next
             ' batch or a TOTAL.
             DRS = dtMain.NewRow()
