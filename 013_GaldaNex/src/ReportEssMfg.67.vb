@@ -17,7 +17,7 @@ Partial Public Class ReportEssMfg
         myform.lblGSTR.text = ""
         Dim CancelReport As Boolean = False
         JK_ModCommonForAll.Sk_CallDateDialog(CancelReport)
-        If CancelReport = True Then Exit Function
+        If CancelReport = True Then Acon.Close() : Exit Function
 
         ' The displayed dates come from cdt1 and cdt2, not from the parameters. cddt1 and cddt2
         ' are only passed on to ar_ProductStockReportGroupWise.
@@ -67,7 +67,7 @@ Partial Public Class ReportEssMfg
         DtlNoLines = "1"
         RepTitle = "Select Invoice Type Group Rate Wise Report"
         JK_ModCusparty.JK_LoadCusparty(ModName, 1, ModNameDesc, MODTFileName, ModuleCaption, 1, Acon, 0, "", "Including Processing In/Out Detail", Modtstr, 0, FilterFldList, GrpFldwidth, GrpNoLines, 1, Acon, FilterFldListDtl, 1, GrpFldwidthDtl, GrpNoLinesDtl, DtlNoLines, 2, Acon, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, RepTitle)
-        If SK_FrmCusparty.JK_Close = True Then Exit Function
+        If SK_FrmCusparty.JK_Close = True Then Acon.Close() : Exit Function
         Dim RptType As Object
         ' Both rows ticked or neither ticked gives 3. Only the first row gives 1, and only the
         ' second gives 2.
@@ -99,9 +99,9 @@ Partial Public Class ReportEssMfg
             If IncludeSubGroup = 0 Or SK_FrmCusparty.DataGridView2.Rows(SI1).Cells(0).Value = True Then
                 If GrupFindRpt = "" Then
                     ' This builds a quoted, comma-separated list, for example 'A','B'.
-                    GrupFindRpt = "'" & SK_FrmCusparty.DataGridView2.Rows(SI1).Cells(1).Value & "'"
+                    GrupFindRpt = "'" & Replace(SK_FrmCusparty.DataGridView2.Rows(SI1).Cells(1).Value, "'", "''") & "'"
                 Else
-                    GrupFindRpt = GrupFindRpt & "," & "'" & SK_FrmCusparty.DataGridView2.Rows(SI1).Cells(1).Value & "'"
+                    GrupFindRpt = GrupFindRpt & "," & "'" & Replace(SK_FrmCusparty.DataGridView2.Rows(SI1).Cells(1).Value, "'", "''") & "'"
                 End If
             End If
         Next
