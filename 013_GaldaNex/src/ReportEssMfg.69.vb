@@ -28,7 +28,7 @@ Partial Public Class ReportEssMfg
         Dim da As New OleDb.OleDbDataAdapter
         Dim LateDir As Boolean = False
         Call JK_ModCommonForAll.Sk_CallDateDialog(LateDir)
-        If LateDir = True Then Exit Function
+        If LateDir = True Then ADOCn.Close() : Exit Function
         P_Dt1 = Format(cdt1, "dd/MM/yyyy")
         P_Dt2 = Format(cdt2, "dd/MM/yyyy")
 
@@ -94,15 +94,15 @@ Partial Public Class ReportEssMfg
         SecGrpPara2 = "3000"
         Cgrp2 = "1"
         mHeader3 = "|SL|TRANSACTED RATE,ON RATE"
-        Spara2 = "SELECT TYPE"
+        Spara3 = "SELECT TYPE"
         SecGrpPara3 = "3000"
         Cgrp3 = "1"
         Prompt1 = "Select Invoice Type Report"
         ' First dialog. Its four lists hold report type, company/group view, summary type and rate
         ' basis.
         Call JK_ModCusparty.JK_LoadCusparty(mHeader, 1, Spara, SecGrpPara, Cgrp, 2, ADOCn, 0, "", "", mHeader1, 1, Spara1, SecGrpPara1, Cgrp1, 2, ADOCn, mHeader2, 1, Spara2, SecGrpPara2, Cgrp2, 2, ADOCn, mHeader3, 1, Spara3, SecGrpPara3, Cgrp3, 2, ADOCn, "", 0, 0, 0, 0, 0, 0, 0, Prompt1)
-        If common.SK_FrmCusparty.JK_Close = True Then Exit Function
-        If common.SK_FrmCusparty.DataGridView1.RowCount = 0 Then Exit Function
+        If common.SK_FrmCusparty.JK_Close = True Then ADOCn.Close() : Exit Function
+        If common.SK_FrmCusparty.DataGridView1.RowCount = 0 Then ADOCn.Close() : Exit Function
 
         ' Every choice from the first dialog must be read before the second dialog, because the
         ' second dialog reloads the same four grids.
@@ -169,7 +169,7 @@ Partial Public Class ReportEssMfg
         ' In this second dialog, grid 1 holds the names, grid 2 the tax names, grid 3 the three
         ' flags and grid 4 the rate basis.
         Call JK_ModCusparty.JK_LoadCusparty(mHeader, 0, Spara, SecGrpPara, Cgrp, 1, ADOCn, 0, "", "", mHeader1, 0, Spara1, SecGrpPara1, Cgrp1, 1, ADOCn, mHeader2, 1, Spara2, SecGrpPara2, Cgrp2, 1, ADOCn, mHeader3, 1, Spara3, SecGrpPara3, Cgrp3, 2, ADOCn, "", 0, 0, 0, 0, 0, 0, 0, Prompt1)
-        If common.SK_FrmCusparty.JK_Close = True Then Exit Function
+        If common.SK_FrmCusparty.JK_Close = True Then ADOCn.Close() : Exit Function
 
         If common.SK_FrmCusparty.DataGridView3.Rows(0).Cells(0).Value = True Then
             Taxst = 1
@@ -246,23 +246,23 @@ Partial Public Class ReportEssMfg
         End If
         If common.SK_FrmCusparty.DataGridView4.Rows(1).Cells(0).Value = True Then
             mStockFld = "First(Stock.SaleRate)"
-            StockFieldDispVal = common.SK_FrmCusparty.DataGridView4.Rows(1).Cells(0).Value
+            StockFieldDispVal = common.SK_FrmCusparty.DataGridView4.Rows(1).Cells(1).Value
         End If
         If common.SK_FrmCusparty.DataGridView4.Rows(2).Cells(0).Value = True Then
             mStockFld = "First(Stock.Traderate)"
-            StockFieldDispVal = common.SK_FrmCusparty.DataGridView4.Rows(2).Cells(0).Value
+            StockFieldDispVal = common.SK_FrmCusparty.DataGridView4.Rows(2).Cells(1).Value
         End If
         If common.SK_FrmCusparty.DataGridView4.Rows(3).Cells(0).Value = True Then
             mStockFld = "First(Stock.InstRate)"
-            StockFieldDispVal = common.SK_FrmCusparty.DataGridView4.Rows(3).Cells(0).Value
+            StockFieldDispVal = common.SK_FrmCusparty.DataGridView4.Rows(3).Cells(1).Value
         End If
         If common.SK_FrmCusparty.DataGridView4.Rows(4).Cells(0).Value = True Then
             mStockFld = "First(Stock.NetRate)"
-            StockFieldDispVal = common.SK_FrmCusparty.DataGridView4.Rows(4).Cells(0).Value
+            StockFieldDispVal = common.SK_FrmCusparty.DataGridView4.Rows(4).Cells(1).Value
         End If
         If common.SK_FrmCusparty.DataGridView4.Rows(5).Cells(0).Value = True Then
             mStockFld = "First(Stock.Mrp)"
-            StockFieldDispVal = common.SK_FrmCusparty.DataGridView4.Rows(5).Cells(0).Value
+            StockFieldDispVal = common.SK_FrmCusparty.DataGridView4.Rows(5).Cells(1).Value
         End If
         If LTrim(RTrim(TaxPG)) <> "" Then
             ' TaxPG is passed on with PRODUCTION ahead of the ticked names, e.g. "T1::T2" becomes
