@@ -39,12 +39,13 @@ Partial Public Class ReportEssMfg
 
         JK_LoadCusparty(Qry, 0, prsttl, fdon, tdon, 1, cn, 1, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, "Select The Range")
         If SK_FrmCusparty.JK_Close = True Then
+            cn.Close()
             Exit Sub
         End If
 
         ' A grid of a single row is treated as having nothing to choose, and the report is not
         ' built.
-        If SK_FrmCusparty.DataGridView1.RowCount = 1 Then Exit Sub
+        If SK_FrmCusparty.DataGridView1.RowCount = 1 Then cn.Close() : Exit Sub
 
         StockMaint = 0
 
@@ -125,6 +126,12 @@ Partial Public Class ReportEssMfg
             For j As Integer = 0 To dt.Rows.Count - 1
                 prot = dt.Rows(j).Item("Protocol")
                 If prot <> PrevProt Then
+                    If StepCntr > 0 And LTrim(RTrim(PrevFooter)) <> "" Then
+                        rw = dtMain.NewRow()
+                        dtMain.Rows.Add(rw)
+                        rw.Item(0) = "FOOTER"
+                        rw.Item(1) = PrevFooter
+                    End If
                     ' StpCntr is never reset, so it is above zero from the first step on. Every
                     ' protocol except the first gets a blank separator row.
                     If StpCntr > 0 Then
@@ -137,8 +144,8 @@ Partial Public Class ReportEssMfg
                     ' Entries read "row:column:flag", with Y for yellow and B for bold. They are
                     ' applied once the grid is bound.
                     aryList.Add(dtMain.Rows.Count - 1 & ":" & "0" & ":Y")
-                    ' Resetting here means a new protocol's first step writes no footer. A footer
-                    ' is written only when another step follows in the same protocol.
+                    ' The previous protocol's last footer is written above, so resetting here
+                    ' keeps a new protocol's first step from writing it again.
                     StepCntr = 0
                 End If
                 PrevProt = dt.Rows(j).Item("Protocol")
@@ -201,6 +208,12 @@ Partial Public Class ReportEssMfg
                 StepCntr = StepCntr + 1
                 cnt = cnt + 1
             Next j
+            If StepCntr > 0 And LTrim(RTrim(PrevFooter)) <> "" Then
+                rw = dtMain.NewRow()
+                dtMain.Rows.Add(rw)
+                rw.Item(0) = "FOOTER"
+                rw.Item(1) = PrevFooter
+            End If
         End If
 
         dt.Dispose()
