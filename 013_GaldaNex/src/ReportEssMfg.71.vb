@@ -243,11 +243,12 @@ Partial Public Class ReportEssMfg
                 If Strtemp1 <> Strtemp2 Then
                     ' A key whose lookup yields no stock rate keeps 0.00.
                     Str2 = "0.00"
+                    Str5 = "0.00"
                     ' With First(Stock.Mrp) and no Group By, this is an aggregate query, so P_SRS
                     ' must itself be an aggregate expression. Such a query returns one row even
                     ' when no Stock row matches, with nulls in both columns. The batch is compared
                     ' after trimming on both sides.
-                    Sql3 = "Select " & P_SRS & " As Strate,First(Stock.Mrp) As Mrp From Stock Where Val(Pno1) = '" & Str1 & "' And Ltrim(Rtrim(Batchno)) = ?"
+                    Sql3 = "Select " & P_SRS & " As Strate,First(Stock.Mrp) As Mrp From Stock Where Val(Pno1) = Val('" & Str1 & "') And Ltrim(Rtrim(Batchno)) = ?"
                     ' This runs on cn1, where Stock lives.
                     Da1.SelectCommand = New OleDbCommand(Sql3, cn1)
                     ' OLE DB binds parameters by position to the ? markers, and the name @Batchno
@@ -309,9 +310,9 @@ Partial Public Class ReportEssMfg
         ' such as the string "1", does the same. Every other value, including Nothing, puts the
         ' product group first.
         If P_Rt2 = 1 Then
-            PTStr = "iif(Party.Pname<>null,Ltrim(Rtrim(Party.Pname)),'BLANK')"
+            PTStr = "iif(Not IsNull(Party.Pname),Ltrim(Rtrim(Party.Pname)),'BLANK')"
         Else
-            PTStr = "iif(Product.GroupName<>null,Ltrim(Rtrim(Product.GroupName)),'BLANK')"
+            PTStr = "iif(Not IsNull(Product.GroupName),Ltrim(Rtrim(Product.GroupName)),'BLANK')"
         End If
         '================================================ 
         'Open Date Stock '  
