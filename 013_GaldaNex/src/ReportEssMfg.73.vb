@@ -30,7 +30,7 @@ Partial Public Class ReportEssMfg
         Call Sk_CallDateDialog(FlagForParticular_First_Or_OneOnly)
         ' The date dialog was cancelled, so the function returns Nothing and the display stack is
         ' left unchanged.
-        If FlagForParticular_First_Or_OneOnly = True Then Return Nothing
+        If FlagForParticular_First_Or_OneOnly = True Then jk_cnn.Close() : Return Nothing
         P_Dt1 = Format(cdt1, "dd/MM/yyyy")
         P_Dt2 = Format(cdt2, "dd/MM/yyyy")
 
@@ -71,9 +71,10 @@ Partial Public Class ReportEssMfg
         Call JK_LoadCusparty(Sstring, 0, VMA, VKEYD, VNAME, 2, jk_cnn, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, PrintHead)
         ' Closing the group dialog ends the function with Nothing returned and no stack entry.
         If SK_FrmCusparty.JK_Close = True Then
+            jk_cnn.Close()
             Exit Function
         End If
-        If SK_FrmCusparty.DataGridView1.RowCount = 0 Then Exit Function
+        If SK_FrmCusparty.DataGridView1.RowCount = 0 Then jk_cnn.Close() : Exit Function
         ' ColHead stays 0 when no group is ticked, and the next loop then includes every listed
         ' group.
         ColHead = 0
@@ -119,10 +120,12 @@ Partial Public Class ReportEssMfg
         ReportRateWise = "Select Rate Wise Op/Cl Amt Report"
         Call JK_LoadCusparty(Sstring, 1, VMA, VKEYD, VNAME, 2, jk_cnn, 0, "", "", PrintHead1, 1, VMA1, VKEYD1, VNAME1, 1, jk_cnn, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, ReportRateWise)
         If SK_FrmCusparty.JK_Close = True Then
+            jk_cnn.Close()
             Exit Function
         Else
             ' Ticking the second entry, SALE RATE, ends the function here without a report.
             If SK_FrmCusparty.DataGridView1.Rows(1).Cells(0).Value = True Then
+                jk_cnn.Close()
                 Exit Function
             End If
         End If
