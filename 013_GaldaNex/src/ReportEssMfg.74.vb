@@ -8,6 +8,7 @@ Partial Public Class ReportEssMfg
         pmsConnectionString = constring
         Dim Cnn As New System.Data.OleDb.OleDbConnection
         pmsOpenConnection(Cnn) 'connection   
+        Try
         Dim dispList As New System.Collections.Specialized.ListDictionary
         myform.dg.DataSource = Nothing
         myform.dg.Rows.Clear()
@@ -125,5 +126,8 @@ Partial Public Class ReportEssMfg
                 Return dispList
             End If
         End If
+        Finally
+            Cnn.Close()
+        End Try
     End Function
 End Class
