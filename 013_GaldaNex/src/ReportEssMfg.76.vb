@@ -161,5 +161,6 @@ Partial Public Class ReportEssMfg
         conReport.Close()
         Return ReturnFrm
 ExitProc:
+        conReport.Close()
     End Function
 End Class
