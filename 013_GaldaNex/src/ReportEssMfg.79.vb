@@ -27,6 +27,7 @@ Partial Public Class ReportEssMfg
 
         If v_return = True Then
             ' FDrawRecord is never assigned, so this returns Nothing.
+            conSrno.Close()
             Return FDrawRecord
         End If
         ' These use cdt1 and cdt2, not the cddt1 and cddt2 parameters.
@@ -65,10 +66,6 @@ Partial Public Class ReportEssMfg
         Dim MaxCusPartySelection As Long = 1
         JK_LoadCusparty(strGroupView, 1, Group1Selection, ozGroup1, Group2Selection, 2, conSrno, 0, "", "", ozGroup2, 1, Group3Selection, ozGroup3, 1, MaxCusPartySelection, conSrno, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, xSstr)
         If Not SK_FrmCusparty.JK_Close Then
-            ' A checked second row ends the function before anything is pushed on the stack.
-            If SK_FrmCusparty.DataGridView1.Rows(1).Cells(0).Value = True Then
-                Exit Function
-            End If
             Dim CSSel As Integer
             ' The first checked row wins. If none is checked, the mode is 0.
             If SK_FrmCusparty.DataGridView1.Rows(0).Cells(0).Value = True Then ''0 for LineWise
