@@ -65,11 +65,16 @@ Partial Public Class ReportEssMfg
         da.SelectCommand = New OleDb.OleDbCommand(s, cn2)
         da.Fill(dt)
         iRow = dt.Rows.Count
-        If JK_ReSetProgressbar("Protocol List", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+        If JK_ReSetProgressbar("Protocol List", "Preparing...", 0, 0, "", -1) = True Then
+            dt2.Dispose()
+            dt.Dispose()
+            cn2.Close()
+            Exit Sub
+        End If
 
 
         Dim P_TName1 As Object
-        P_TName1 = " SELECT '1' As Type,batchtable.batchtablename As Protocol, batchtable.BatchSizeLt As BatchSizeLt, batchtable.BatchSizeUnit As BatchSizeUnit, batchtabledetail1.pno As Pno1, Sum(batchtabledetail1.quantity) As Qty  FROM batchtable INNER JOIN batchtabledetail1 ON batchtable.batchtablename = batchtabledetail1.batchtablename Where batchtable.batchtablename IN (" & P_TName & ")  GROUP BY batchtable.batchtablename, batchtable.BatchSizeLt, batchtable.BatchSizeUnit, batchtabledetail1.pno, batchtabledetail1.quantity"
+        P_TName1 = " SELECT '1' As Type,batchtable.batchtablename As Protocol, batchtable.BatchSizeLt As BatchSizeLt, batchtable.BatchSizeUnit As BatchSizeUnit, batchtabledetail1.pno As Pno1, Sum(batchtabledetail1.quantity) As Qty  FROM batchtable INNER JOIN batchtabledetail1 ON batchtable.batchtablename = batchtabledetail1.batchtablename Where batchtable.batchtablename IN (" & P_TName & ")  GROUP BY batchtable.batchtablename, batchtable.BatchSizeLt, batchtable.BatchSizeUnit, batchtabledetail1.pno"
 
         Dim P_TName2 As Object
         P_TName2 = " SELECT '2' As Type,batchtable.batchtablename As Protocol, batchtable.BatchSizeLt As BatchSizeLt, batchtable.BatchSizeUnit As BatchSizeUnit, ProdCharge.Sname As Pno1, Sum(Batchtabledetail3.Quantity) AS Qty  FROM (batchtable INNER JOIN Batchtabledetail3 ON batchtable.batchtablename = Batchtabledetail3.BatchTableName) INNER JOIN ProdCharge ON Batchtabledetail3.Pno = ProdCharge.Sno Where batchtable.batchtablename IN ( " & P_TName & ")  GROUP BY batchtable.batchtablename, batchtable.BatchSizeLt, batchtable.BatchSizeUnit, ProdCharge.Sname "
