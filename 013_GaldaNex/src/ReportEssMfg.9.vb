@@ -64,7 +64,10 @@ Partial Public Class ReportEssMfg
 
         For i As Integer = 0 To tempApp.Rows.Count - 1
             ' A True result ends the report at once, before the grid is bound.
-            If JK_Modprogress.JK_ReSetProgressbar("Frequency List", "Preparing...") = True Then Exit Sub
+            If JK_Modprogress.JK_ReSetProgressbar("Frequency List", "Preparing...") = True Then
+                tmpConstring.Close()
+                Exit Sub
+            End If
             tmprow = dtMain.NewRow
             dtMain.Rows.Add(tmprow)
             tmprow(0) = tempApp.Rows(i)("Sno")
