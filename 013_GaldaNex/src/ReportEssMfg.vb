@@ -120,8 +120,16 @@ Partial Public Class ReportEssMfg
                     " Where Sname is not null" & _
                     " Order By Sname"
 
+        Err.Clear()
         MyDataAdapter = New System.Data.OleDb.OleDbDataAdapter(strSQL, cnnnn)
         MyDataAdapter.Fill(dt)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Exclamation, "LIST OF BMR STEPS")
+            JK_CloseProgressbar()
+            MyDataAdapter.Dispose()
+            cnnnn.Close()
+            Return
+        End If
 
         ' dtMain is ByVal, so the new table reaches only the grid and not the caller's dtmain.
         dtMain = Nothing
@@ -139,6 +147,8 @@ Partial Public Class ReportEssMfg
             ' A cancel returns before the grid is bound, so the grid keeps what it had before this
             ' call.
             If JK_ReSetProgressbar("LIST OF BMR STEPS", "Preparing...") = True Then
+                MyDataAdapter.Dispose()
+                cnnnn.Close()
                 Return
             End If
 
@@ -253,8 +263,16 @@ Partial Public Class ReportEssMfg
                     " Where Sname is not null" & _
                     " Order By Sno"
 
+        Err.Clear()
         MyDataAdapter.SelectCommand = New System.Data.OleDb.OleDbCommand(strSQL, cnnnn)
         MyDataAdapter.Fill(dt)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description, MsgBoxStyle.Exclamation, "LIST OF MFG PROCEDURE")
+            JK_CloseProgressbar()
+            MyDataAdapter.Dispose()
+            cnnnn.Close()
+            Return
+        End If
         Dim ValNo As Integer
         ValNo = dt.Rows.Count
 
@@ -271,6 +289,8 @@ Partial Public Class ReportEssMfg
         Dim i As Integer
         For i = 0 To dt.Rows.Count - 1
             If JK_ReSetProgressbar("LIST OF MFG PROCEDURE", "Preparing...") = True Then
+                MyDataAdapter.Dispose()
+                cnnnn.Close()
                 Return
             End If
 
