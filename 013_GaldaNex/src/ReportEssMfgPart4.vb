@@ -5,9 +5,10 @@ Partial Public Class ReportEssMfg
     ''' </summary>
     Sub ar_ReportDeprtmentList(ByVal myform As Object, ByVal constring As String, ByVal P_Dt1 As String, ByVal P_Dt2 As String, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal dtMain As DataTable, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
 
-        ' A statement that fails is skipped and execution goes on with the next one, so errors
+        ' A failed connection or query ends the report with a message to the user. After that a
+        ' statement that fails is skipped and execution goes on with the next one, so errors
         ' never reach the caller.
-        On Error Resume Next
+        On Error GoTo ErrHandler
         Dim pmsconn As System.Data.OleDb.OleDbConnection = New System.Data.OleDb.OleDbConnection()
         Dim dAdp1, dAdp2, dadp3, dadp4 As System.Data.OleDb.OleDbDataAdapter
         Dim sSql As String
@@ -26,6 +27,7 @@ Partial Public Class ReportEssMfg
         sSql = "select sno,sname from Department order by sno"
         dAdp1 = New System.Data.OleDb.OleDbDataAdapter(sSql, pmsconn)
         dAdp1.Fill(dtrep1)
+        On Error Resume Next
         Dim tmpi As Integer
         tmpi = dtrep1.Rows.Count
         dtMain = Nothing
@@ -37,7 +39,7 @@ Partial Public Class ReportEssMfg
         cntr1 = 0
         For cntr = 0 To dtrep1.Rows.Count - 1
             ' A True result stops the report before the grid is bound.
-            If (JK_Modprogress.JK_ReSetProgressbar("Department List", "Preparing...", 0, 0, "", -1) = True) Then Exit Sub
+            If (JK_Modprogress.JK_ReSetProgressbar("Department List", "Preparing...", 0, 0, "", -1) = True) Then pmsconn.Close() : Exit Sub
             drow = dtMain.NewRow
             dtMain.Rows.Add(drow)
             drow(0) = dtrep1.Rows(cntr)("Sno")
@@ -96,6 +98,10 @@ Partial Public Class ReportEssMfg
         dAdp1.Dispose()
         dtrep1.Dispose()
         pmsconn.Close()
+        Exit Sub
+ErrHandler:
+        pmsconn.Close()
+        MsgBox("Department List could not be prepared: " & Err.Description)
 
     End Sub
 
