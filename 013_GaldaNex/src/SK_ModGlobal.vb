@@ -233,7 +233,7 @@ Module SK_ModGlobal
             If LoginOperator.Trim = "" Then
                 LoginOperator = "NA"
             End If
-            Msg = "INSERT INTO USERLOG(Username , Udate , Utime , Rtype , Recno, Cname,ValueText)VALUES(?,#" + Format(Date.Now, "dd/MM/yyyy") + "#,#" + Format(Date.Now, "hh:mm:ss tt") + "#,?,?,?,?)"
+            Msg = "INSERT INTO USERLOG(Username , Udate , Utime , Rtype , Recno, Cname,ValueText)VALUES(?,#" + Format(Date.Now, "yyyy-MM-dd") + "#,#" + Format(Date.Now, "hh:mm:ss tt") + "#,?,?,?,?)"
             cmdAccess = New OleDbCommand(Msg, cnAccess)
             ' OLE DB binds each ? by position, so these must stay in the order Username, Rtype,
             ' Recno, Cname, ValueText.
@@ -326,13 +326,13 @@ Module SK_ModGlobal
     End Sub
 
     Public Function pmsProcessStatus(ByVal procId As Integer, Optional ByVal Details As String = "") As Boolean
-        Dim p As New System.Diagnostics.Process
-        p = p.GetProcessById(procId)
-        ' Kills the helper and reports True only when its main window title is "X".
-        If p.MainWindowTitle = "X" Then
-            p.Kill()
-            Return True
-        End If
+        Using p As System.Diagnostics.Process = System.Diagnostics.Process.GetProcessById(procId)
+            ' Kills the helper and reports True only when its main window title is "X".
+            If p.MainWindowTitle = "X" Then
+                p.Kill()
+                Return True
+            End If
+        End Using
         Return False
     End Function
 End Module
