@@ -109,17 +109,20 @@ Module common
 
         oCon = New OleDbConnection(conStr)
 
-        If oCon.State = ConnectionState.Closed Then
-            oCon.Open()
-        End If
+        Try
+            If oCon.State = ConnectionState.Closed Then
+                oCon.Open()
+            End If
 
-        Dim da As New OleDbDataAdapter(qu, oCon)
-        da.Fill(t)
-
-        If oCon.State = ConnectionState.Open Then
-            oCon.Close()
-            OleDbConnection.ReleaseObjectPool()
-        End If
+            Dim da As New OleDbDataAdapter(qu, oCon)
+            da.Fill(t)
+        Finally
+            If oCon.State = ConnectionState.Open Then
+                oCon.Close()
+                OleDbConnection.ReleaseObjectPool()
+            End If
+            oCon.Dispose()
+        End Try
 
         Return t
 
