@@ -121,16 +121,16 @@ Partial Public Class pmsdisplayMfgNew
 				
 			Case "EditGrid"
 				'UPGRADE_WARNING: Couldn't resolve default property of object TempMenu.Tag. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-				If TempMenu.Tag <> "" Then
+				If TempMenu.Text <> "Noneditable" Then
 					'UPGRADE_WARNING: Couldn't resolve default property of object TempMenu.Text. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 					TempMenu.Text = "Noneditable"
 					'UPGRADE_WARNING: Couldn't resolve default property of object TempMenu.Tag. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-					TempMenu.Tag = 1
+					TempMenu.Tag = "EditGrid"
 					' Passing True selects the whole cell content when editing starts.
 					dg.BeginEdit(True)
 				Else
 					'UPGRADE_WARNING: Couldn't resolve default property of object TempMenu.Tag. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-					TempMenu.Tag = ""
+					TempMenu.Tag = "EditGrid"
 					'UPGRADE_WARNING: Couldn't resolve default property of object TempMenu.Text. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 					TempMenu.Text = "Editable"
 					dg.EndEdit()
@@ -138,14 +138,14 @@ Partial Public Class pmsdisplayMfgNew
 				
 			Case "SplitGrid"
 				'UPGRADE_WARNING: Couldn't resolve default property of object TempMenu.Tag. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-				If TempMenu.Tag <> "" Then
+				If TempMenu.Text <> "Unsplit" Then
 					'UPGRADE_WARNING: Couldn't resolve default property of object TempMenu.Tag. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-					TempMenu.Tag = 1
+					TempMenu.Tag = "SplitGrid"
 					'UPGRADE_WARNING: Couldn't resolve default property of object TempMenu.Text. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 					TempMenu.Text = "Unsplit"
 				Else
 					'UPGRADE_WARNING: Couldn't resolve default property of object TempMenu.Tag. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-					TempMenu.Tag = ""
+					TempMenu.Tag = "SplitGrid"
 					'UPGRADE_WARNING: Couldn't resolve default property of object TempMenu.Text. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 					TempMenu.Text = "Split"
 				End If
@@ -157,8 +157,8 @@ Partial Public Class pmsdisplayMfgNew
 					'UPGRADE_WARNING: Couldn't resolve default property of object TempMenu.Text. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 					TempMenu.Text = "Freeze"
 					tindx = dg.CurrentCell.ColumnIndex
-					' Clearing Frozen unfreezes that column and the columns displayed after it.
-					dg.Columns(dg.ColumnCount - 1).Frozen = False
+					' Every column is cleared, so the columns frozen left of the current one are unfrozen too.
+					For Each c As DataGridViewColumn In dg.Columns : c.Frozen = False : Next
 				Else
 					'UPGRADE_WARNING: Couldn't resolve default property of object TempMenu.Text. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 					TempMenu.Text = "Unfreeze"
@@ -322,7 +322,7 @@ Partial Public Class pmsdisplayMfgNew
 	
 	Public Sub PopupMenuUnfreeze_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles PopupMenuUnfreeze.Click
 		On Error Resume Next
-		dg.Columns(0).Frozen = True
+		For Each c As DataGridViewColumn In dg.Columns : c.Frozen = False : Next
 	End Sub
 	
 	'=========================================================================================
@@ -416,7 +416,7 @@ Partial Public Class pmsdisplayMfgNew
 		x = dg.Parent.Parent.Parent.Text
 		If dg.Rows.Count > 0 Then
 			' A layout is saved only when the grid holds rows and the first cell is not blank.
-			If dg(0, 0).Value.ToString = "" Then
+			If Convert.ToString(dg(0, 0).Value) = "" Then
 				MsgBox("Please Display Any Report First. !!", MsgBoxStyle.Information, "PMS")
 				Exit Sub
 			End If
@@ -432,7 +432,7 @@ Partial Public Class pmsdisplayMfgNew
     Private Sub ToolStripContainer1_ContentPanel_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles ToolStripContainer1.MouseDown
         If e.Button = System.Windows.Forms.MouseButtons.Right Then
             PopupMenuForm11.Visible = True
-            PopupMenuForm11.Show(e.Location)
+            PopupMenuForm11.Show(ToolStripContainer1, e.Location)
         End If
     End Sub
 
