@@ -110,8 +110,8 @@ Module ResizeByResolutionjk
                     FixY += lessW
                     FixX += lessH
                 End If
-                ' Nothing in this module sets Reposition back to False. Every later call therefore
-                ' also resizes the form itself in Resize_For_ResolutionFull.
+                ' Nothing in this module sets Reposition back to False. Every later call that is not
+                ' grid-only therefore also resizes the form itself in Resize_For_ResolutionFull.
                 Reposition = True
 
                 Dim xCur As Double = Microsoft.VisualBasic.Compatibility.VB6.Support.TwipsPerPixelX
@@ -559,7 +559,7 @@ L0:
                 End If
             Next
         End If
-        If Reposition Then
+        If Reposition And Not onlyGrid Then
             If KScreenX = 1024 And KScreenY = 768 Then
                 vHeight = CDbl(CurrentForm.Height)
                 vWidth = CDbl(CurrentForm.Width)
@@ -570,8 +570,8 @@ L0:
                 vHeight = CDbl(CurrentForm.Height)
                 vWidth = CDbl(CurrentForm.Width)
             End If
-            ' This also runs in onlyGrid mode, so the form is resized even when only grid columns
-            ' were scaled. At 1920x1080 without fill, SFX is about 1.4056 and SFY about 1.3740, so
+            ' This is skipped in onlyGrid mode, so the form keeps its size when only grid columns
+            ' are scaled. At 1920x1080 without fill, SFX is about 1.4056 and SFY about 1.3740, so
             ' an 800x600 form becomes 1124x824.
             CurrentForm.Size = New Size(vWidth * SFX, vHeight * SFY)
         End If
