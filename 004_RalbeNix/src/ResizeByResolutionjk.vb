@@ -574,7 +574,7 @@ L2:
                 End If
             Next
         End If
-        If Reposition = True Then
+        If Reposition = True And onlyGrid = False Then
             If KScreenX = 1024 And KScreenY = 768 Then
                 SFH = myctl.Height
                 SFW = myctl.Width
