@@ -189,6 +189,7 @@ Public Class Class1
         Dim Dat As String
         P_V = 0
         Dat = target.Text
+        If IsDate(Dat) = False Then Return P_V
         If CType(Dat, Date) < Date.FromOADate(CDate(Mytable1000.Fields("yearfrom").Value).ToOADate() - 30) Or CType(Dat, Date) > Date.FromOADate(CDate(Mytable1000.Fields("yearto").Value).ToOADate() + 30) Then
             P_V = 1
             MsgBox("               PLEASE !!!" & Chr(13) & "Date Beyond Range Of Financial Year.")
@@ -348,6 +349,7 @@ Public Class Class1
 
         End If
         D_Range.Close()
+        D_Range.Dispose()
     End Sub
 
     ''' <summary>
@@ -400,6 +402,7 @@ Public Class Class1
 
         End If
         D_Range.Close()
+        D_Range.Dispose()
     End Sub
     Sub ExportToExcelWithCompInfo(ByVal tar As Object, ByVal Mytable1000 As DAO.Recordset)
         On Error Resume Next
@@ -629,8 +632,8 @@ displine_tar:
         pnt_row_tar = 0
         pnt_col_tar = 1
         If app_tar.Row <> app_tar.RowSel Then
-            rowstart_tar = app_tar.Row
-            rowend_tar = app_tar.RowSel
+            rowstart_tar = IIf(app_tar.Row < app_tar.RowSel, app_tar.Row, app_tar.RowSel)
+            rowend_tar = IIf(app_tar.Row < app_tar.RowSel, app_tar.RowSel, app_tar.Row)
         Else
             rowstart_tar = 1
             rowend_tar = app_tar.Rows - 1
@@ -694,7 +697,7 @@ displine_tar:
                 With objBook_tar
                     obj_Head = .Cells(pnt_row2_tar + 3, j_tar + 1)
                     pnt_txt_tar = ""
-                    obj_Head.Font.Name = pnt_font1_tar
+                    obj_Head.Font.Name = pnt_font1_tar.Name
                     obj_Head.Font.Italic = True
                     pnt_txt_tar = app_tar.get_TextMatrix(pnt_row_tar, pnt_col_tar)
                     If IsNumeric(pnt_txt_tar) Then
