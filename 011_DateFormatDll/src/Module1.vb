@@ -169,6 +169,7 @@ Public Module Module1
         ST = target.Text
         DateCheckFinStart = 0
 
+        If IsDate(ST) = False Then Exit Function
         If CDate(ST) < Mytable1000.Fields("yearfrom").Value Then
             DateCheckFinStart = 1
             MsgBox("               PLEASE !!!" & Chr(13) & "Date Should be > Of Financial Year.")
@@ -178,7 +179,7 @@ Public Module Module1
         DateCheckFinStart = DateCheckFinStart
     End Function
     ''' <summary>
-    ''' Same range test as DateCheck, but widened by 30 beyond yearfrom and yearto.
+    ''' Same range test as DateCheck, but widened by 30 days beyond yearfrom and yearto.
     ''' </summary>
     Public Function DateCheckExtra(ByRef target As Control, ByVal Mytable1000 As Dao.Recordset) As Object
         On Error Resume Next
@@ -186,7 +187,8 @@ Public Module Module1
         ST = target.Text
         DateCheckExtra = 0
 
-        If CDate(ST) < DateTime.FromOADate(Mytable1000.Fields("yearfrom").Value - 30) Or CDate(ST) > Mytable1000.Fields("yearto").Value + 30 Then
+        If IsDate(ST) = False Then Exit Function
+        If CDate(ST) < DateTime.FromOADate(CDate(Mytable1000.Fields("yearfrom").Value).ToOADate() - 30) Or CDate(ST) > DateTime.FromOADate(CDate(Mytable1000.Fields("yearto").Value).ToOADate() + 30) Then
             DateCheckExtra = 1
             MsgBox("               PLEASE !!!" & Chr(13) & "Date Beyond Range Of Financial Year.")
             target.Focus()
@@ -286,6 +288,7 @@ Public Module Module1
 
 
         dlg.Close()
+        dlg.Dispose()
 
     End Sub
     ''' <summary>
@@ -353,6 +356,7 @@ Public Module Module1
             P_Tdate = td
         End If
         dlg.Close()
+        dlg.Dispose()
 
     End Sub
     ''' <summary>
@@ -414,6 +418,7 @@ Public Module Module1
         End If
 
         dlg.Close()
+        dlg.Dispose()
     End Sub
     Sub ExportToExcelWithCompInfo(ByVal tar As Object, ByVal Mytable1000 As Dao.Recordset)
         On Error Resume Next
@@ -449,11 +454,11 @@ Public Module Module1
             R = 0
             C = 1
 
-            ' A multi-row selection exports only rows Row to RowSel. Otherwise every row from 1 to
-            ' Rows - 1 goes out, leaving row 0 for the heading.
+            ' A multi-row selection exports only its rows, from the upper to the lower. Otherwise
+            ' every row from 1 to Rows - 1 goes out, leaving row 0 for the heading.
             If sel.Row <> sel.RowSel Then
-                MR = sel.Row
-                MC = sel.RowSel
+                MR = IIf(sel.Row < sel.RowSel, sel.Row, sel.RowSel)
+                MC = IIf(sel.Row < sel.RowSel, sel.RowSel, sel.Row)
             Else
                 MR = 1
                 MC = sel.Rows - 1
@@ -545,7 +550,7 @@ Public Module Module1
                 If Mytable1000.Fields("bstno").Value <> "" Then
                     .value = Mytable1000.Fields("bstno").Value
                     .Font.Size = .Font.Size + 2
-                    .VerticalAlignment = Microsoft.Office.Interop.Excel.Constants.xlLeft
+                    .HorizontalAlignment = Microsoft.Office.Interop.Excel.Constants.xlLeft
                 End If
             End With
 
@@ -554,7 +559,7 @@ Public Module Module1
                 If Mytable1000.Fields("dlno").Value <> "" Then
                     .value = Mytable1000.Fields("dlno").Value
                     .Font.Size = .Font.Size + 2
-                    .VerticalAlignment = Microsoft.Office.Interop.Excel.Constants.xlRight
+                    .HorizontalAlignment = Microsoft.Office.Interop.Excel.Constants.xlRight
                 End If
             End With
 
@@ -586,7 +591,7 @@ Public Module Module1
                     With .Cells(K + 7, J + 1)
                         C3F = ""
 
-                        .Font.Name = fnt
+                        .Font.Name = fnt.Name
                         .Font.Italic = True
                         C3F = sel.get_TextMatrix(R, C)
                         ' Numeric text is formatted to at least two and at most four decimals; for
@@ -670,8 +675,8 @@ Public Module Module1
             C = 1
 
             If sel.Row <> sel.RowSel Then
-                MR = sel.Row
-                MC = sel.RowSel
+                MR = IIf(sel.Row < sel.RowSel, sel.Row, sel.RowSel)
+                MC = IIf(sel.Row < sel.RowSel, sel.RowSel, sel.Row)
             Else
                 MR = 1
                 MC = sel.Rows - 1
@@ -742,7 +747,7 @@ Public Module Module1
                     With .Cells(K + 3, J + 1)
                         C3F = ""
 
-                        .Font.Name = fnt
+                        .Font.Name = fnt.Name
                         .Font.Italic = True
                         C3F = sel.get_TextMatrix(R, C)
                         If IsNumeric(C3F) Then
@@ -794,7 +799,7 @@ Public Module Module1
     ''' </summary>
     Function FindAccountP(ByRef pno As Object, ByVal Db As Dao.Database) As Object
         On Error Resume Next
-        Dim Tbl As Dao.Recordset
+        Dim Tbl, Old As Dao.Recordset
 
         ' pno is ByRef, so the caller's variable comes back as trimmed text. Str puts a leading
         ' space before positive numbers, which LTrim removes; for example, 25 becomes "25".
@@ -811,200 +816,282 @@ Public Module Module1
 
         Tbl = Db.OpenRecordset("select company from product where company = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
         ' Right after a dynaset opens, DAO's RecordCount is 0 when no row matched and at least 1
-        ' otherwise, so this works as an existence test without MoveLast.
+        ' otherwise, so this works as an existence test without MoveLast. A later query that fails
+        ' (a table the database lacks) leaves Tbl on the last open, empty recordset, so that table
+        ' is skipped; Old is closed only once a new recordset has opened.
         If Tbl.RecordCount > 0 Then
             MsgBox("Record Exist In Product !!! Can Not Modify.")
             S = S + 1
+            Tbl.Close()
             Return S
         End If
 
+        Old = Tbl
         Tbl = Db.OpenRecordset("select pcode from sale where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
+        If Tbl IsNot Old Then Old.Close()
         If Tbl.RecordCount > 0 Then
             MsgBox("Record Exist In Sale !!! Can Not Modify.")
             S = S + 1
+            Tbl.Close()
             Return S
         End If
 
+        Old = Tbl
         Tbl = Db.OpenRecordset("select pcode from transferout where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
+        If Tbl IsNot Old Then Old.Close()
         If Tbl.RecordCount > 0 Then
             MsgBox("Record Exist In Transfer Out !!! Can Not Modify.")
             S = S + 1
+            Tbl.Close()
             Return S
         End If
 
 
+        Old = Tbl
         Tbl = Db.OpenRecordset("select pcode from replaceout where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
+        If Tbl IsNot Old Then Old.Close()
         If Tbl.RecordCount > 0 Then
             MsgBox("Record Exist In Replacement Out !!! Can Not Modify.")
             S = S + 1
+            Tbl.Close()
             Return S
         End If
 
+        Old = Tbl
         Tbl = Db.OpenRecordset("select pcode from sample where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
+        If Tbl IsNot Old Then Old.Close()
         If Tbl.RecordCount > 0 Then
             MsgBox("Record Exist In sample !!! Can Not Modify.")
             S = S + 1
+            Tbl.Close()
             Return S
         End If
 
 
+        Old = Tbl
         Tbl = Db.OpenRecordset("select pcode from debit where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
+        If Tbl IsNot Old Then Old.Close()
         If Tbl.RecordCount > 0 Then
             MsgBox("Record Exist In Return To Supplier !!! Can Not Modify.")
             S = S + 1
+            Tbl.Close()
             Return S
         End If
 
+        Old = Tbl
         Tbl = Db.OpenRecordset("select pcode from breakage where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
+        If Tbl IsNot Old Then Old.Close()
         If Tbl.RecordCount > 0 Then
             MsgBox("Record Exist In Breakage !!! Can Not Modify.")
             S = S + 1
+            Tbl.Close()
             Return S
         End If
 
 
+        Old = Tbl
         Tbl = Db.OpenRecordset("select pcode from pack where  pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
+        If Tbl IsNot Old Then Old.Close()
         If Tbl.RecordCount > 0 Then
             MsgBox("Record Exist In Packing Slip / Challan !!! Can Not Modify.")
             S = S + 1
+            Tbl.Close()
             Return S
         End If
 
+        Old = Tbl
         Tbl = Db.OpenRecordset("select pcode from purchase where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
+        If Tbl IsNot Old Then Old.Close()
         If Tbl.RecordCount > 0 Then
             MsgBox("Record Exist In Purcahse !!! Can Not Modify.")
             S = S + 1
+            Tbl.Close()
             Return S
         End If
 
+        Old = Tbl
         Tbl = Db.OpenRecordset("select pcode from transferin where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
+        If Tbl IsNot Old Then Old.Close()
         If Tbl.RecordCount > 0 Then
             MsgBox("Record Exist In Transfer In !!! Can Not Modify.")
             S = S + 1
+            Tbl.Close()
             Return S
         End If
 
+        Old = Tbl
         Tbl = Db.OpenRecordset("select pcode from replacein where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
+        If Tbl IsNot Old Then Old.Close()
         If Tbl.RecordCount > 0 Then
             MsgBox("Record Exist In Replacement In !!! Can Not Modify.")
             S = S + 1
+            Tbl.Close()
             Return S
         End If
 
+        Old = Tbl
         Tbl = Db.OpenRecordset("select pcode from credit where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
+        If Tbl IsNot Old Then Old.Close()
         If Tbl.RecordCount > 0 Then
             MsgBox("Record Exist In Credit !!! Can Not Modify.")
             S = S + 1
+            Tbl.Close()
             Return S
         End If
 
+        Old = Tbl
         Tbl = Db.OpenRecordset("select pcode from challan where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
+        If Tbl IsNot Old Then Old.Close()
         If Tbl.RecordCount > 0 Then
             MsgBox("Record Exist In Challan !!! Can Not Modify.")
             S = S + 1
+            Tbl.Close()
             Return S
         End If
 
+        Old = Tbl
         Tbl = Db.OpenRecordset("select pcode from companyorder where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
+        If Tbl IsNot Old Then Old.Close()
         If Tbl.RecordCount > 0 Then
             MsgBox("Record Exist In Order Form !!! Can Not Modify.")
             S = S + 1
+            Tbl.Close()
             Return S
         End If
 
+        Old = Tbl
         Tbl = Db.OpenRecordset("select pcode from companyscheme where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
+        If Tbl IsNot Old Then Old.Close()
         If Tbl.RecordCount > 0 Then
             MsgBox("Record Exist In Scheme Circular !!! Can Not Modify.")
             S = S + 1
+            Tbl.Close()
             Return S
         End If
 
-        Tbl = Db.OpenRecordset("select pcode from order where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
+        Old = Tbl
+        Tbl = Db.OpenRecordset("select pcode from [order] where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
+        If Tbl IsNot Old Then Old.Close()
         If Tbl.RecordCount > 0 Then
             MsgBox("Record Exist In Breakage !!! Can Not Modify.")
             S = S + 1
+            Tbl.Close()
             Return S
         End If
 
+        Old = Tbl
         Tbl = Db.OpenRecordset("select pcode from inventory where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
+        If Tbl IsNot Old Then Old.Close()
         If Tbl.RecordCount > 0 Then
             MsgBox("Record Exist In Inventory !!! Can Not Modify.")
             S = S + 1
+            Tbl.Close()
             Return S
         End If
 
+        Old = Tbl
         Tbl = Db.OpenRecordset("select pcode from moneydetail where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
+        If Tbl IsNot Old Then Old.Close()
         If Tbl.RecordCount > 0 Then
             MsgBox("Record Exist In Money Receipt !!! Can Not Modify.")
             S = S + 1
+            Tbl.Close()
             Return S
         End If
 
+        Old = Tbl
         Tbl = Db.OpenRecordset("select pcode from voucherdetail where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
+        If Tbl IsNot Old Then Old.Close()
         If Tbl.RecordCount > 0 Then
             MsgBox("Record Exist In Voucher !!! Can Not Modify.")
             S = S + 1
+            Tbl.Close()
             Return S
         End If
 
+        Old = Tbl
         Tbl = Db.OpenRecordset("select pcode from journaldetail where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
+        If Tbl IsNot Old Then Old.Close()
         If Tbl.RecordCount > 0 Then
             MsgBox("Record Exist In Journal !!! Can Not Modify.")
             S = S + 1
+            Tbl.Close()
             Return S
         End If
 
+        Old = Tbl
         Tbl = Db.OpenRecordset("select pcode from meeting where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
+        If Tbl IsNot Old Then Old.Close()
         If Tbl.RecordCount > 0 Then
             MsgBox("Record Exist In Meeting !!! Can Not Modify.")
             S = S + 1
+            Tbl.Close()
             Return S
         End If
 
+        Old = Tbl
         Tbl = Db.OpenRecordset("select pcode from partyshare where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
+        If Tbl IsNot Old Then Old.Close()
         If Tbl.RecordCount > 0 Then
             MsgBox("Record Exist In Party Sharing !!! Can Not Modify.")
             S = S + 1
+            Tbl.Close()
             Return S
         End If
 
+        Old = Tbl
         Tbl = Db.OpenRecordset("select pcode from wholesale where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
+        If Tbl IsNot Old Then Old.Close()
         If Tbl.RecordCount > 0 Then
             MsgBox("Record Exist In Whole Sale !!! Can Not Modify.")
             S = S + 1
+            Tbl.Close()
             Return S
         End If
 
         ' The tax plan refers to accounts through two columns, account and taxplanaccount, so both
         ' are checked.
+        Old = Tbl
         Tbl = Db.OpenRecordset("select account as pcode  from taxplan where account = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
+        If Tbl IsNot Old Then Old.Close()
         If Tbl.RecordCount > 0 Then
             MsgBox("Record Exist In Tax Plan !!! Can Not Modify.")
             S = S + 1
+            Tbl.Close()
             Return S
         End If
 
+        Old = Tbl
         Tbl = Db.OpenRecordset("select taxplanaccount as pcode  from taxplan where taxplanaccount = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
+        If Tbl IsNot Old Then Old.Close()
         If Tbl.RecordCount > 0 Then
             MsgBox("Record Exist In Tax Plan !!! Can Not Modify.")
             S = S + 1
+            Tbl.Close()
             Return S
         End If
 
+        Old = Tbl
         Tbl = Db.OpenRecordset("select partycode as pcode  from discount where partycode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
+        If Tbl IsNot Old Then Old.Close()
         If Tbl.RecordCount > 0 Then
             MsgBox("Record Exist In Discount !!! Can Not Modify.")
             S = S + 1
+            Tbl.Close()
             Return S
         End If
 
+        Old = Tbl
         Tbl = Db.OpenRecordset("select partycode as pcode  from partysharedetail where partycode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
+        If Tbl IsNot Old Then Old.Close()
         If Tbl.RecordCount > 0 Then
             MsgBox("Record Exist In Party Share !!! Can Not Modify.")
             S = S + 1
+            Tbl.Close()
             Return S
         End If
 
+        Tbl.Close()
         Return S
     End Function
     ''' <summary>
@@ -1170,6 +1257,10 @@ Public Module Module1
             I = 1
 
             While J <> 0
+                If J > 9 Then
+                    B = RupeesInWords(Val(Left(StrNum, J - 7))) & " Crore" & RupeesInWords(Val(Right(StrNum, 7)))
+                    J = 0
+                End If
 
                 If J = 9 Then
                     F = Ar(I)
