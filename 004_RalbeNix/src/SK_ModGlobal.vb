@@ -526,8 +526,8 @@ Function Sk_Fulldate(ByVal P_Dbox As MaskedTextBox) As Integer
                 RowCount = Val(EnRow) - Val(StRow) + 1
                 ColCnt = target.Cols - 1
             Else
-                StRow = target.Row
-                EnRow = target.RowSel
+                StRow = IIf(target.Row < target.RowSel, target.Row, target.RowSel)
+                EnRow = IIf(target.Row < target.RowSel, target.RowSel, target.Row)
                 StCol = target.Col
                 EnCol = target.ColSel
                 RowCount = Val(EnRow) - Val(StRow) + 1
