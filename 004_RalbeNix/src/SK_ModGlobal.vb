@@ -304,7 +304,7 @@ Function Sk_Fulldate(ByVal P_Dbox As MaskedTextBox) As Integer
                 ' of the column list, whatever their names. Date and time go in as literals, not
                 ' parameters.
                 mquery = "INSERT INTO USERLOG(Username , Udate , Utime , Rtype , Recno, Cname,ValueText)" & _
-                                  "VALUES(?,#" & VB.Format(Date.Now, "dd/MM/yyyy") & "#,#" & VB.Format(Date.Now, "hh:mm:ss tt") & "#,?,?,?,?)"
+                                  "VALUES(?,#" & VB.Format(Date.Now, "yyyy-MM-dd") & "#,#" & VB.Format(Date.Now, "hh:mm:ss tt") & "#,?,?,?,?)"
                 objcmd = New System.Data.OleDb.OleDbCommand(mquery, objCon)
                 objcmd.Parameters.AddWithValue("@Username", LoginOperator)
                 objcmd.Parameters.AddWithValue("@Rtype", StrRectype & "")
@@ -460,12 +460,12 @@ Function Sk_Fulldate(ByVal P_Dbox As MaskedTextBox) As Integer
     Function pmsProcessStatus(ByVal procId As Integer, Optional ByVal Details As String = "") As Boolean
         ' Id 0, a helper never started, is Windows' idle process (no window title); Linux has none.
         If procId = 0 Then Return False
-        Dim PList As New Process
-        PList = Process.GetProcessById(procId)
-        If PList.MainWindowTitle = "X" Then
-            PList.Kill()
-            Return True
-        End If
+        Using PList As Process = Process.GetProcessById(procId)
+            If PList.MainWindowTitle = "X" Then
+                PList.Kill()
+                Return True
+            End If
+        End Using
         Return False
     End Function
 
