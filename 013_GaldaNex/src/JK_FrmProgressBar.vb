@@ -287,7 +287,7 @@ Partial Friend Class JK_FrmProgressBar
 
                 If arg.ShowPicture = True Then
                     arg.ts = arg.stw.Elapsed
-                    arg.DisplayTime = arg.ts.TotalMilliseconds
+                    arg.DisplayTime = arg.ts.TotalMilliseconds + arg.DisplayTimePrev
                     My.Computer.FileSystem.WriteAllText(My.Application.Info.DirectoryPath & "\Operation\PrgImage\Record.txt", arg.DisplayIndex & "," & arg.DisplayTime, False)
                 End If
                 e.Cancel = True
