@@ -27,7 +27,7 @@ Partial Public Class ReportEssMfg
         Dim sqlstr, ItemNameList As String
         Dim JK_Close As Boolean = False
         Sk_CallDateDialog(JK_Close)
-        If JK_Close = True Then Return sel_Sql
+        If JK_Close = True Then cn.Close() : Return sel_Sql
 
         P_Dt1 = Format(cdt1, "dd/MM/yyyy")
         P_Dt2 = Format(cdt2, "dd/MM/yyyy")
@@ -39,8 +39,8 @@ Partial Public Class ReportEssMfg
         fld_name = "Select TYPE"
         beg_col = "500" : UseReportDateSelection = "1" : RPT_Name = "Select Production Type Report"
         JK_LoadCusparty(tbl_Names, 0, fld_name, beg_col, UseReportDateSelection, 1, cn, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, RPT_Name)
-        If SK_FrmCusparty.JK_Close = True Then Return sel_Sql
-        If SK_FrmCusparty.DataGridView1.RowCount = 0 Then Return sel_Sql
+        If SK_FrmCusparty.JK_Close = True Then cn.Close() : Return sel_Sql
+        If SK_FrmCusparty.DataGridView1.RowCount = 0 Then cn.Close() : Return sel_Sql
 
         ItemNameList = ""
         Dim Chk_YN As Object
