@@ -449,12 +449,11 @@ Partial Public Class ReportEssMfg
             Next
 
             For Each dro4 As DataRow In dtreplaceoutdetail.Rows
-                ' The replace-out header is found by its lrno column, which is matched against the
-                ' detail row's invno.
-                If dtreplaceout.Select("lrno='" + dro4("invno") + "'").Count <> 0 Then
-                    If dtreplaceout.Select("lrno='" + dro4("invno") + "'")(0)("invdate") = Format(ncddt1, "dd/MM/yyyy") Then
+                ' The replace-out header is found by its invno, as the detail query selects it.
+                If dtreplaceout.Select("invno='" + dro4("invno") + "'").Count <> 0 Then
+                    If dtreplaceout.Select("invno='" + dro4("invno") + "'")(0)("invdate") = Format(ncddt1, "dd/MM/yyyy") Then
                         dr(0) = Format(ncddt1, "dd/MM/yyyy") : dr(1) = "RPL OUT-" + LTrim(Str(dro4("invno")))
-                        Dim ptcode As String = "" : ptcode = dtreplaceout.Select("lrno='" + dro4("invno") + "'")(0)("pcode")
+                        Dim ptcode As String = "" : ptcode = dtreplaceout.Select("invno='" + dro4("invno") + "'")(0)("pcode")
                         dr(2) = dtparty.Select("pcode=" & ptcode)(0)("pname") : dr(3) = dro4("batchno")
                         dr(8) = Format(dro4("quantity"), "########0.0###")
                         If Int(dro4("freequantity")) <> dro4("freequantity") Then dr(9) = Format(dro4("freequantity"), "########0.0###") Else dr(9) = dro4("freequantity")
