@@ -145,9 +145,9 @@ Partial Public Class ReportEssMfg
         ' Each product adds a heading row with its opening stock, its dated movement rows, a Total
         ' row and a spacer.
         For cnt = 0 To dtfinishedprod.Rows.Count - 1
-            ' When this returns True the sub returns immediately, without binding the grid or
-            ' reaching the cleanup at the end.
-            If JK_ReSetProgressbar("Stock Ledger Company", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+            ' When this returns True the sub closes both connections and returns, without binding
+            ' the grid.
+            If JK_ReSetProgressbar("Stock Ledger Company", "Preparing...", 0, 0, "", -1) = True Then cn.Close() : ADOcn.Close() : Exit Sub
             var = ""
             ' pno1 is spliced into each SQL string below as a bare number. Str puts a leading
             ' space for the sign, which LTrim and RTrim remove.
@@ -733,22 +733,24 @@ Partial Public Class ReportEssMfg
         myform.dg.Columns.Item(13).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleRight
         myform.dg.Columns.Item(14).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleRight
 
+        Dim FontBold As New Font("Tahoma", 8, FontStyle.Bold)
+        Dim FontItalic As New Font("Tahoma", 8, FontStyle.Italic)
         For i = 0 To arrhead.Count - 1
             Dim ar() As String = arrhead(i).ToString.Split(":")
 
             ik = Val(ar(0))
             il = Val(ar(1))
             If ar(2) = "BY" Then
-                CurrFm = New Font("Tahoma", 8, FontStyle.Bold)
+                CurrFm = FontBold
                 myform.dg.Rows(ik).Cells(il).Style.font = CurrFm
                 myform.dg.Rows(ik).Cells(il).Style.backcolor = Color.Yellow
             ElseIf ar(2) = "B" Then
-                CurrFm = New Font("Tahoma", 8, FontStyle.Bold)
+                CurrFm = FontBold
                 myform.dg.Rows(ik).Cells(il).Style.font = CurrFm
             ElseIf ar(2) = "Y" Then
                 myform.dg.Rows(ik).Cells(il).Style.backcolor = Color.Yellow
             ElseIf ar(2) = "I" Then
-                CurrFm = New Font("Tahoma", 8, FontStyle.Italic)
+                CurrFm = FontItalic
                 myform.dg.Rows(ik).Cells(il).Style.font = CurrFm
             End If
         Next
