@@ -83,7 +83,7 @@ Partial Public Class ReportEssMfg
         DtMain.Rows.Add(drow)
         If RecCount > 0 Then
             For ax = 0 To (DtTmp.Rows.Count - 1)
-                If JK_Modprogress.JK_ReSetProgressbar("PROTOCOL BMR STEPS SUMMARY", "Preparing...", 0, 0, "", -1) = True Then Exit Sub
+                If JK_Modprogress.JK_ReSetProgressbar("PROTOCOL BMR STEPS SUMMARY", "Preparing...", 0, 0, "", -1) = True Then myconn.Close() : Exit Sub
                 fProtocol = DtTmp.Rows(ax).Item("Protocol")
                 If fProtocol <> fPreProtocol Then
                     If nSteps > 0 Then
