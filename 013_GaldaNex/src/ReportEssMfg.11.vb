@@ -46,6 +46,7 @@ Partial Public Class ReportEssMfg
             For j = 0 To dt.Rows.Count - 1
                 ' A True result ends the method at once, before the grid is bound.
                 If JK_ReSetProgressbar("Daily Mfg Register", "Preparing...", 0, 0, "", -1) Then
+                    conn.Close()
                     Exit Sub
                 End If
                 dr = dtMain.NewRow()
