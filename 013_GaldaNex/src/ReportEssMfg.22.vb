@@ -49,9 +49,10 @@ Partial Public Class ReportEssMfg
 
         JK_LoadCusparty(Gstring, 1, Query2, Query1, Title, 2, myConn, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, "Select The Range")
         ' Closing the choice form ends the report before the form is shown.
-        If SK_FrmCusparty.JK_Close Then Exit Sub
+        If SK_FrmCusparty.JK_Close Then myConn.Close() : Exit Sub
         ' A grid with a single row ends the report without output.
         If (SK_FrmCusparty.DataGridView1.RowCount = 1) Then
+            myConn.Close()
             Exit Sub
         Else
             ' A ticked first row selects mode 0: list every batch that has no issue slip or whose
@@ -102,7 +103,7 @@ Partial Public Class ReportEssMfg
         dt1.Dispose()
         ' If there are no raw-material groups, the form is already shown with its title but no
         ' grid.
-        If grpset = "" Then Exit Sub
+        If grpset = "" Then myConn.Close() : Exit Sub
         sstring1 = "Select Product.Pname As Product ,Purchasedetail.Pno1 As Pno1, Purchasedetail.Batchno As Batchno , Purchasedetail.Qtybilled As Batchsize , Purchasedetail.mfgdate As mfgdate,Purchasedetail.expdate As expdate,Purchase.Sno As Sno,Purchase.Invno As Invno ,  Purchase.Sdate As Sdate, Purchase.Invdate As Invdate,Party.Pname As Party  From [Purchase],[Purchasedetail],[Product],[Party] Where Purchase.Sno = Purchasedetail.Sno And Purchase.Pcode = Party.Pcode And Purchasedetail.Pno1 = Product.Pno1 And Product.Groupname In (" & grpset & ") And Purchase.Sdate Between ? And ? Order By Purchase.Sdate,Purchase.Sno"
 
         DA.SelectCommand() = New OleDb.OleDbCommand(sstring1, myConn)
@@ -126,7 +127,7 @@ Partial Public Class ReportEssMfg
         If icnt > 0 Then
             For i = 0 To dt1.Rows.Count - 1
                 ' A True result ends the report before the grid is filled.
-                If JK_ReSetProgressbar("Untested/Pending Raw Materials", "Preparing...", 0, 0, "", -1) Then Exit Sub
+                If JK_ReSetProgressbar("Untested/Pending Raw Materials", "Preparing...", 0, 0, "", -1) Then myConn.Close() : Exit Sub
                 ' These variables are not reset for each row, so a null field keeps the value from
                 ' the previous purchase row.
                 If Not IsDBNull(dt1.Rows(i)("sno")) Then sno = CInt(dt1.Rows(i)("sno"))
