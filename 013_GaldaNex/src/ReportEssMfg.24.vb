@@ -54,8 +54,9 @@ Partial Public Class ReportEssMfg
         Call JK_LoadCusparty(Filter, 1, FilterTitle, Filterendno, Ftype, 2, dbsql2, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, "Select The Range")
         ' Closing the selection window or leaving a single grid row ends the report before the
         ' form is shown.
-        If common.SK_FrmCusparty.JK_Close = True Then Exit Sub
+        If common.SK_FrmCusparty.JK_Close = True Then dbsql2.Close() : Exit Sub
         If common.SK_FrmCusparty.DataGridView1.RowCount = 1 Then
+            dbsql2.Close()
             Exit Sub
         End If
 
@@ -110,7 +111,7 @@ Partial Public Class ReportEssMfg
         dtself.Dispose()
 
         ' With no packing group, the IN list would be empty, so the report stops.
-        If batchno = "" Then Exit Sub
+        If batchno = "" Then dbsql2.Close() : Exit Sub
         ' Purchase, Purchasedetail, Product and Party come from the derived database through the
         ' bracketed PWD/DATABASE syntax. Islip comes from the connected one. P_Dt1 and P_Dt2 go
         ' between # as Access date literals, in the MM/dd/yyyy form Access reads.
@@ -130,6 +131,7 @@ Partial Public Class ReportEssMfg
             For j = 0 To dtself.Rows.Count - 1
                 ' A True result stops the loop and the sub before the grid is filled.
                 If JK_Modprogress.JK_ReSetProgressbar("Untested/Pending Packing Materials", "Preparing...", 0, 0, "", -1) = True Then
+                    dbsql2.Close()
                     Exit Sub
                 End If
 
