@@ -101,6 +101,7 @@ Partial Public Class ReportEssMfg
                 For i_Lop1 As Integer = 0 To Mdt.Rows.Count - 1
 
                     If JK_Modprogress.JK_ReSetProgressbar("Stock Group Wise", "Preparing...", 0, 0, "", -1) = True Then
+                        conn.Close()
                         Exit Sub
                     End If
 
@@ -244,6 +245,7 @@ Partial Public Class ReportEssMfg
             For iCount As Integer = 0 To Mdt.Rows.Count - 1
 
                 If JK_Modprogress.JK_ReSetProgressbar("Stock Group Wise", "Preparing...", 0, 0, "", -1) = True Then
+                    conn.Close()
                     Exit Sub
                 End If
 
