@@ -262,6 +262,7 @@ Partial Public Class ReportEssMfg
             ' A True return ends the report at once. The grid is bound only after the loop, so it
             ' is left as it was.
             If JK_ReSetProgressbar("Sales && Stock Statement All Summary", "Preparing...", 0, 0, "", -1) = True Then
+                dbConn.Close()
                 Exit Sub
 
             End If
