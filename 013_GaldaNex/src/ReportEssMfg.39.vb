@@ -22,7 +22,7 @@ Partial Public Class ReportEssMfg
 
         Dim TEST_L As Boolean = False
         Sk_CallDateDialog(TEST_L)
-        If TEST_L = True Then Return Nothing
+        If TEST_L = True Then SK_pmscn.Close() : Return Nothing
 
         P_Dt1 = Format(cdt1, "dd/MM/yyyy")
         P_Dt2 = Format(cdt2, "dd/MM/yyyy")
@@ -38,9 +38,10 @@ ReturnHere:
         Call JK_LoadCusparty(SQ2, 0, Y1, Y2, Y3, 2, Nothing, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, PNamescusstom)
 
         If SK_FrmCusparty.JK_Close = True Then
+            SK_pmscn.Close()
             Return Nothing
         Else
-            If SK_FrmCusparty.DataGridView1.RowCount = 0 Then Return Nothing
+            If SK_FrmCusparty.DataGridView1.RowCount = 0 Then SK_pmscn.Close() : Return Nothing
 
             Dim Z As Object = 0
             ' Exit For keeps only the first ticked row, so PName holds a single quoted name.
