@@ -17,7 +17,7 @@ Partial Public Class ReportEssMfg
         Dim IsPurchaseExcludeFlag As Boolean
         ' When the date dialog sets the flag, the function stops here and returns Nothing, before
         ' the history is touched.
-        Sk_CallDateDialog(JK_Close:=IsPurchaseExcludeFlag) : If IsPurchaseExcludeFlag Then Exit Function
+        Sk_CallDateDialog(JK_Close:=IsPurchaseExcludeFlag) : If IsPurchaseExcludeFlag Then Cn.Close() : Exit Function
         P_Dt1 = Format(cdt1, "dd/MM/yyyy")
         P_Dt2 = Format(cdt2, "dd/MM/yyyy")
         Dim PWD As String, DB As String
@@ -41,9 +41,11 @@ Partial Public Class ReportEssMfg
 
             Call JK_LoadCusparty(ssql, P_SqlType1:=0, P_Cnn1:=Cn, P_Header1:="Company Name,Sno", P_ColWidth1:="200,50", P_Align1:="1", P_SelType1:=2, ReportTitle:="Batch & Type Selection")
             If SK_FrmCusparty.JK_Close Then
+                Cn.Close()
                 Exit Function
             Else
                 If SK_FrmCusparty.DataGridView1.RowCount = 0 Then
+                    Cn.Close()
                     Exit Function
                 End If
             End If
