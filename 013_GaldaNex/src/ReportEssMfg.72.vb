@@ -21,7 +21,7 @@ Partial Public Class ReportEssMfg
 
         ' bol comes back True when the date dialog is cancelled; nothing is recorded then.
         Sk_CallDateDialog(bol)
-        If bol = True Then Exit Function
+        If bol = True Then pmsCn.Close() : Exit Function
         P_Dt1 = Format(cdt1, "dd/MM/yyyy")
         P_Dt2 = Format(cdt2, "dd/MM/yyyy")
 
@@ -53,7 +53,7 @@ Partial Public Class ReportEssMfg
                         "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, cutext)
 
         ' The selection dialog was closed, so no report is built and the stack is unchanged.
-        If SK_FrmCusparty.JK_Close = True Then Exit Function
+        If SK_FrmCusparty.JK_Close = True Then pmsCn.Close() : Exit Function
 
         If SK_FrmCusparty.DataGridView1.Rows(0).Cells(0).Value = True Then
 
@@ -76,7 +76,7 @@ Partial Public Class ReportEssMfg
             v = 0
         End If
 
-        If SK_FrmCusparty.DataGridView3.RowCount = 0 Then Exit Function
+        If SK_FrmCusparty.DataGridView3.RowCount = 0 Then pmsCn.Close() : Exit Function
         Dim selc As Object = 0
         ' selc becomes 5 once any group is ticked; 0 means none is ticked.
         For i As Integer = 0 To SK_FrmCusparty.DataGridView3.Rows.Count - 1
