@@ -27,6 +27,7 @@ Partial Public Class ReportEssMfg
         ' When the date dialog returns True, the function returns Nothing instead of the parameter
         ' dictionary.
         If rRetval = True Then
+            locConnection.Close()
             Return Returned
         End If
         P_Dt1 = Format(cdt1, "dd/MM/yyyy")
@@ -45,7 +46,7 @@ Partial Public Class ReportEssMfg
         Dim ZCaptionOfForm$ = "Select Rate Wise Op/Cl Amt Report"
         Dim ZFlagFM, ZFlagS
         Call JK_LoadCusparty(ZRateType, 1, ZCaption, ZCaptionLen, ZCaptionRowLimit, 2, CuspartyConnection, 0, "", "", ZRtSL, 1, ZCaptionSL, ZCaptionLenSL, ZCaptionRowLimitSL, 1, CuspartyConnection, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, ZCaptionOfForm)
-        If SK_FrmCusparty.JK_Close = True Then Exit Function
+        If SK_FrmCusparty.JK_Close = True Then locConnection.Close() : Exit Function
         ' The first ticked row wins. If no row is ticked, the purchase-rate basis (0) is used.
         If SK_FrmCusparty.DataGridView1.Rows(0).Cells(0).Value = True Then
             ZFlagFM = 0
