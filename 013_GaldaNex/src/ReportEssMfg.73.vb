@@ -88,9 +88,9 @@ Partial Public Class ReportEssMfg
             If ColHead = 0 Or SK_FrmCusparty.DataGridView1.Rows(X%).Cells(0).Value = True Then
                 ' This builds a quoted, comma-separated list from column 1, for example 'A','B'.
                 If StockTillDate = "" Then
-                    StockTillDate = "'" & SK_FrmCusparty.DataGridView1.Rows(X%).Cells(1).Value & "'"
+                    StockTillDate = "'" & Replace(SK_FrmCusparty.DataGridView1.Rows(X%).Cells(1).Value, "'", "''") & "'"
                 Else
-                    StockTillDate = StockTillDate & "," & "'" & SK_FrmCusparty.DataGridView1.Rows(X%).Cells(1).Value & "'"
+                    StockTillDate = StockTillDate & "," & "'" & Replace(SK_FrmCusparty.DataGridView1.Rows(X%).Cells(1).Value, "'", "''") & "'"
                 End If
             End If
         Next
