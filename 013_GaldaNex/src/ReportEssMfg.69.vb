@@ -209,9 +209,9 @@ Partial Public Class ReportEssMfg
                     End If
                 Else
                     If PCode = "" Then
-                        PCode = "GroupName = '" & common.SK_FrmCusparty.DataGridView1.Rows(i).Cells(1).Value & "'"
+                        PCode = "GroupName = '" & Replace(common.SK_FrmCusparty.DataGridView1.Rows(i).Cells(1).Value, "'", "''") & "'"
                     Else
-                        PCode = PCode & " Or GroupName = '" & common.SK_FrmCusparty.DataGridView1.Rows(i).Cells(1).Value & "'"
+                        PCode = PCode & " Or GroupName = '" & Replace(common.SK_FrmCusparty.DataGridView1.Rows(i).Cells(1).Value, "'", "''") & "'"
                     End If
                 End If
                 ' GrpPara joins the same names with "::", e.g. "A::B".
