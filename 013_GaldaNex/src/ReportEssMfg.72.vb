@@ -95,9 +95,9 @@ Partial Public Class ReportEssMfg
                 ' MultiSelec starts as Nothing, which equals "" here, so the first item gets no
                 ' leading comma.
                 If MultiSelec = "" Then
-                    MultiSelec = "'" & SK_FrmCusparty.DataGridView3.Rows(i).Cells(1).Value & "'"
+                    MultiSelec = "'" & Replace(SK_FrmCusparty.DataGridView3.Rows(i).Cells(1).Value, "'", "''") & "'"
                 Else
-                    MultiSelec = MultiSelec & ",'" & SK_FrmCusparty.DataGridView3.Rows(i).Cells(1).Value & "'"
+                    MultiSelec = MultiSelec & ",'" & Replace(SK_FrmCusparty.DataGridView3.Rows(i).Cells(1).Value, "'", "''") & "'"
                 End If
             End If
         Next
