@@ -122,12 +122,6 @@ Partial Public Class ReportEssMfg
         If SK_FrmCusparty.JK_Close = True Then
             jk_cnn.Close()
             Exit Function
-        Else
-            ' Ticking the second entry, SALE RATE, ends the function here without a report.
-            If SK_FrmCusparty.DataGridView1.Rows(1).Cells(0).Value = True Then
-                jk_cnn.Close()
-                Exit Function
-            End If
         End If
 
         ' ----------------------------------------------------
