@@ -70,7 +70,7 @@ Partial Public Class ReportEssMfg
         dtMain = New DataTable
         dtMain.Columns.Add(New DataColumn("PRODUCTION PLANNING", GetType(System.String)))
 
-        db1 = cdt1 : db2 = cdt2
+        db1 = DateSerial(Year(cdt1), Month(cdt1), 1) : db2 = cdt2
         dpr = dtMain.NewRow
         dtMain.Rows.Add(dpr)
         ValueArray.Add(dtMain.Rows.Count - 1 & ":0" & ":B")
