@@ -61,9 +61,9 @@ Partial Public Class ReportEssMfg
                         If para = "" Then
                             ' Builds a quoted, comma-separated list of column 1 values for the
                             ' report query.
-                            para = "'" & SK_FrmCusparty.DataGridView1.Rows(x).Cells(1).Value & "'"
+                            para = "'" & Replace(SK_FrmCusparty.DataGridView1.Rows(x).Cells(1).Value, "'", "''") & "'"
                         Else
-                            para += ",'" & SK_FrmCusparty.DataGridView1.Rows(x).Cells(1).Value & "'"
+                            para += ",'" & Replace(SK_FrmCusparty.DataGridView1.Rows(x).Cells(1).Value, "'", "''") & "'"
                         End If
 
                         IsAllrdy = IsAllrdy + 1
@@ -76,9 +76,9 @@ Partial Public Class ReportEssMfg
                 If Num_Selectedrow = 0 Then
                     For x As Integer = 0 To SK_FrmCusparty.DataGridView1.Rows.Count - 1
                         If para = "" Then
-                            para = "'" & SK_FrmCusparty.DataGridView1.Rows(x).Cells(1).Value & "'"
+                            para = "'" & Replace(SK_FrmCusparty.DataGridView1.Rows(x).Cells(1).Value, "'", "''") & "'"
                         Else
-                            para += ",'" & SK_FrmCusparty.DataGridView1.Rows(x).Cells(1).Value & "'"
+                            para += ",'" & Replace(SK_FrmCusparty.DataGridView1.Rows(x).Cells(1).Value, "'", "''") & "'"
                         End If
                         IsAllrdy = IsAllrdy + 1
                     Next
