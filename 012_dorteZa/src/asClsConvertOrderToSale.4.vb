@@ -589,7 +589,7 @@ Partial Public Class asClsConvertOrderToSale
 
                     astr = ""
 
-                    astr = "insert into moneydetail(mno,acctype,pcode,dramount,mdate)values('" & vadvno & "','Dr',1," & asTotal & ",#" & Format$(Now.Date, "MM/dd/yyyy") & "#)"
+                    astr = "insert into moneydetail(mno,acctype,pcode,dramount,mdate)values('" & vadvno & "','Dr',1," & asTotal & ",#" & Format$(asInvDate, "MM/dd/yyyy") & "#)"
                     asRunInsertUpdateQuery(astr, asCon)
 
                     astr = ""
