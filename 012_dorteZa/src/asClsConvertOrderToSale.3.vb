@@ -568,6 +568,7 @@ Partial Public Class asClsConvertOrderToSale
 
                 If l > 0 Then
                     sSql = "update orderin set WebToSale=true where sno=" & tbl3.Rows(j).Item("sno")
+                    asRunInsertUpdateQuery(sSql, asCon)
                 End If
 
             Next
