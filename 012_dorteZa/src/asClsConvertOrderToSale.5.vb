@@ -464,6 +464,7 @@ Partial Public Class asClsConvertOrderToSale
 
             If inTot > 0 Then
                 ssql = "update orderin set WebToSale=true where sno=" & rsApp.Rows(lnLopper).Item("sno")
+                asRunInsertUpdateQuery(ssql, asCon)
             End If
 
             Dim PaidAmount As Double = 0
