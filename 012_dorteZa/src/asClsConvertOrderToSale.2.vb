@@ -109,7 +109,7 @@ Partial Public Class asClsConvertOrderToSale
                     Dim ldttax As New DataTable
                     If lsbatchno.Trim = "" = False Then
                         If lnNegativeCheck = 0 Then
-                            lsquery = "Select * From Stock Where Pno1 = (" & Val(lsitno) & ") And batchno='" & lsbatchno & "' And ExpDate > #" & Format(System.DateTime.Now.Date, "MM/dd/yyyy") & "# Or Pno1 = (" & Val(lsitno) & ") And ExpDate is Null"
+                            lsquery = "Select * From Stock Where Pno1 = (" & Val(lsitno) & ") And batchno='" & lsbatchno & "' And ExpDate > #" & Format(System.DateTime.Now.Date, "MM/dd/yyyy") & "# Or Pno1 = (" & Val(lsitno) & ") And batchno='" & lsbatchno & "' And ExpDate is Null"
                         Else
                             If lnMRPDefault = 1 Then
                                 If ldtparameter.Rows(0).Item("negativebilling") = False Then
