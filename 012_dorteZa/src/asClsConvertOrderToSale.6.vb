@@ -50,7 +50,7 @@ Partial Public Class asClsConvertOrderToSale
         Dat = Today.Date
         ' Only the time of day is kept here. It goes into the insert as text, together with the
         ' date fixed to MM/dd/yyyy.
-        datt = Format(Now, "h:m:s")
+        datt = Format(Now, "H:m:s")
         sr = TabelName
         DBill = "" : q = "" : No = "" : DestBillNo = "" : DestBillNo = ""
         da = New OleDb.OleDbDataAdapter : dtt = New DataTable
@@ -128,6 +128,7 @@ NewNOIncr:
         Rs.Close()
         GoTo NewNoAlloc
 CR:
+        Rs.Close()
         NoVal = NewNo
         ' This key has the same form as the probe key, so after the insert this number is seen as
         ' taken.
