@@ -229,7 +229,7 @@ Partial Public Class asClsConvertOrderToSale
 
                                 ldblTotalAmt = Val(ldblTotalAmt) + Val(ldblTotalqty)
                                 If lnDefaultSort = 2 Then
-                                    lsScheme = Sk_PartyProductScheme(asCon, lngscheme, lsitno, ldblTotalqty, System.DateTime.Now.Date, 0, 0)
+                                    lsScheme = Sk_PartyProductScheme(asCon, lsNewPartyCode, lsitno, ldblTotalqty, System.DateTime.Now.Date, 0, 0)
                                 Else
                                     lsScheme = IIf(IsDBNull(ldttax.Rows(aCount).Item("Scheme")) = True, "", ldttax.Rows(aCount).Item("Scheme"))
                                 End If
