@@ -13,12 +13,13 @@ rm -f "$out"/results*.xml
 x=(); if [ -z "${DISPLAY:-}" ]; then x=(xvfb-run -a); fi
 classes=$(grep -l -E "<(Fact|Theory)" tests/*/*.vb | xargs grep -h -o -E "^Public Class [A-Za-z0-9_]+" | awk '{print $3}' | sort -u)
 for c in $classes; do
-  # Mono itself now and then aborts in native code (exit 134, "Got a SIGSEGV"); such a class runs once more.
+  # Mono itself now and then aborts in native code (exit 134, "Got a SIGSEGV"; or "Got a SIGABRT", then
+  # hangs until the timeout stops it, exit 124 or 137); such a class runs once more.
   for try in 1 2; do
     rm -f "$out/results_$c.xml"
     (cd "$out" && timeout -k 15 300 "${x[@]}" mono "$runner" Tests.dll -class "Tests.$c" -parallel none -noshadow -nologo -verbose -xml "results_$c.xml") > "$out/log_$c.txt" 2>&1
     rc=$?
-    [ $try -eq 1 ] && [ $rc -eq 134 ] && grep -q "Got a SIGSEGV" "$out/log_$c.txt" || break
+    [ $try -eq 1 ] && { [ $rc -eq 124 ] || [ $rc -eq 134 ] || [ $rc -eq 137 ]; } && grep -q "Got a SIG\(SEGV\|ABRT\)" "$out/log_$c.txt" || break
     echo "$c: Mono aborted, run again"
   done
   [ $rc -eq 0 ] || echo "$c: exit $rc"
