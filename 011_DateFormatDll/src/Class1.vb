@@ -733,7 +733,6 @@ displine_tar:
     ''' </summary>
     Function FindAccountP(ByRef pno As Object, ByVal Db As DAO.Database)
         On Error Resume Next
-        Dim RS, Old As DAO.Recordset
         ' pno is ByRef, so the caller's value comes back as a trimmed string; Str puts a leading
         ' space before positive numbers and LTrim removes it.
         pno = LTrim(Str(pno))
@@ -743,175 +742,103 @@ displine_tar:
         ' passes.
         If pno <= 10 Then MsgBox("Basic Accounts Record !!! Can Not Modify.") : Found += 1 : Return Found
         ' With a dynaset, RecordCount counts only the rows reached so far. It is still above zero
-        ' whenever any row matches, which is all these checks need. A query that fails (a table
-        ' the database lacks) leaves RS on the last open, empty recordset, so that table is
-        ' skipped; Old is closed only once a new recordset has opened.
-        RS = Db.OpenRecordset("select company " & _
+        ' whenever any row matches, which is all these checks need.
+        If RecordExist("select company " & _
                               "from product " & _
-                              "where company = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Product !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
-        Old = RS
-        RS = Db.OpenRecordset("select pcode " & _
+                              "where company = " + pno, Db) Then MsgBox("Record Exist In Product !!! Can Not Modify.") : Found += 1 : Return Found
+        If RecordExist("select pcode " & _
                               "from sale " & _
-                              "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS IsNot Old Then Old.Close()
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Sale !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
-        Old = RS
-        RS = Db.OpenRecordset("select pcode " & _
+                              "where pcode = " + pno, Db) Then MsgBox("Record Exist In Sale !!! Can Not Modify.") : Found += 1 : Return Found
+        If RecordExist("select pcode " & _
                               "from transferout " & _
-                              "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS IsNot Old Then Old.Close()
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Transfer Out !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
-        Old = RS
-        RS = Db.OpenRecordset("select pcode " & _
+                              "where pcode = " + pno, Db) Then MsgBox("Record Exist In Transfer Out !!! Can Not Modify.") : Found += 1 : Return Found
+        If RecordExist("select pcode " & _
                               "from replaceout " & _
-                              "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS IsNot Old Then Old.Close()
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Replacement Out !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
-        Old = RS
-        RS = Db.OpenRecordset("select pcode " & _
+                              "where pcode = " + pno, Db) Then MsgBox("Record Exist In Replacement Out !!! Can Not Modify.") : Found += 1 : Return Found
+        If RecordExist("select pcode " & _
                               "from sample " & _
-                              "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS IsNot Old Then Old.Close()
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In sample !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
-        Old = RS
-        RS = Db.OpenRecordset("select pcode " & _
+                              "where pcode = " + pno, Db) Then MsgBox("Record Exist In sample !!! Can Not Modify.") : Found += 1 : Return Found
+        If RecordExist("select pcode " & _
                               "from debit " & _
-                              "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS IsNot Old Then Old.Close()
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Return To Supplier !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
-        Old = RS
-        RS = Db.OpenRecordset("select pcode " & _
+                              "where pcode = " + pno, Db) Then MsgBox("Record Exist In Return To Supplier !!! Can Not Modify.") : Found += 1 : Return Found
+        If RecordExist("select pcode " & _
                               "from breakage " & _
-                              "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS IsNot Old Then Old.Close()
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Breakage !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
-        Old = RS
-        RS = Db.OpenRecordset("select pcode " & _
+                              "where pcode = " + pno, Db) Then MsgBox("Record Exist In Breakage !!! Can Not Modify.") : Found += 1 : Return Found
+        If RecordExist("select pcode " & _
                               "from pack" & _
-                              " where  pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS IsNot Old Then Old.Close()
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Packing Slip / Challan !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
-        Old = RS
-        RS = Db.OpenRecordset("select pcode " & _
+                              " where  pcode = " + pno, Db) Then MsgBox("Record Exist In Packing Slip / Challan !!! Can Not Modify.") : Found += 1 : Return Found
+        If RecordExist("select pcode " & _
                               "from purchase " & _
-                              "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS IsNot Old Then Old.Close()
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Purcahse !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
-        Old = RS
-        RS = Db.OpenRecordset("select pcode " & _
+                              "where pcode = " + pno, Db) Then MsgBox("Record Exist In Purcahse !!! Can Not Modify.") : Found += 1 : Return Found
+        If RecordExist("select pcode " & _
                               "from transferin " & _
-                              "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS IsNot Old Then Old.Close()
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Transfer In !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
-        Old = RS
-        RS = Db.OpenRecordset("select pcode " & _
+                              "where pcode = " + pno, Db) Then MsgBox("Record Exist In Transfer In !!! Can Not Modify.") : Found += 1 : Return Found
+        If RecordExist("select pcode " & _
                               "from replacein " & _
-                              "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS IsNot Old Then Old.Close()
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Replacement In !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
-        Old = RS
-        RS = Db.OpenRecordset("select pcode " & _
+                              "where pcode = " + pno, Db) Then MsgBox("Record Exist In Replacement In !!! Can Not Modify.") : Found += 1 : Return Found
+        If RecordExist("select pcode " & _
                               "from credit " & _
-                              "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS IsNot Old Then Old.Close()
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Credit !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
-        Old = RS
-        RS = Db.OpenRecordset("select pcode " & _
+                              "where pcode = " + pno, Db) Then MsgBox("Record Exist In Credit !!! Can Not Modify.") : Found += 1 : Return Found
+        If RecordExist("select pcode " & _
                               "from challan " & _
-                              "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS IsNot Old Then Old.Close()
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Challan !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
-        Old = RS
-        RS = Db.OpenRecordset("select pcode " & _
+                              "where pcode = " + pno, Db) Then MsgBox("Record Exist In Challan !!! Can Not Modify.") : Found += 1 : Return Found
+        If RecordExist("select pcode " & _
                               "from companyorder " & _
-                              "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS IsNot Old Then Old.Close()
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Order Form !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
-        Old = RS
-        RS = Db.OpenRecordset("select pcode " & _
+                              "where pcode = " + pno, Db) Then MsgBox("Record Exist In Order Form !!! Can Not Modify.") : Found += 1 : Return Found
+        If RecordExist("select pcode " & _
                               "from companyscheme " & _
-                              "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS IsNot Old Then Old.Close()
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Scheme Circular !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
-        Old = RS
-        RS = Db.OpenRecordset("select pcode " & _
+                              "where pcode = " + pno, Db) Then MsgBox("Record Exist In Scheme Circular !!! Can Not Modify.") : Found += 1 : Return Found
+        If RecordExist("select pcode " & _
                               "from [order] " & _
-                              "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS IsNot Old Then Old.Close()
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Breakage !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
-        Old = RS
-        RS = Db.OpenRecordset("select pcode " & _
+                              "where pcode = " + pno, Db) Then MsgBox("Record Exist In Breakage !!! Can Not Modify.") : Found += 1 : Return Found
+        If RecordExist("select pcode " & _
                               "from inventory " & _
-                              "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS IsNot Old Then Old.Close()
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Inventory !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
-        Old = RS
-        RS = Db.OpenRecordset("select pcode " & _
+                              "where pcode = " + pno, Db) Then MsgBox("Record Exist In Inventory !!! Can Not Modify.") : Found += 1 : Return Found
+        If RecordExist("select pcode " & _
                               "from moneydetail " & _
-                              "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS IsNot Old Then Old.Close()
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Money Receipt !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
-        Old = RS
-        RS = Db.OpenRecordset("select pcode " & _
+                              "where pcode = " + pno, Db) Then MsgBox("Record Exist In Money Receipt !!! Can Not Modify.") : Found += 1 : Return Found
+        If RecordExist("select pcode " & _
                               "from voucherdetail " & _
-                              "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS IsNot Old Then Old.Close()
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Voucher !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
-        Old = RS
-        RS = Db.OpenRecordset("select pcode " & _
+                              "where pcode = " + pno, Db) Then MsgBox("Record Exist In Voucher !!! Can Not Modify.") : Found += 1 : Return Found
+        If RecordExist("select pcode " & _
                               "from journaldetail " & _
-                              "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS IsNot Old Then Old.Close()
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Journal !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
-        Old = RS
-        RS = Db.OpenRecordset("select pcode " & _
+                              "where pcode = " + pno, Db) Then MsgBox("Record Exist In Journal !!! Can Not Modify.") : Found += 1 : Return Found
+        If RecordExist("select pcode " & _
                               "from meeting " & _
-                              "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS IsNot Old Then Old.Close()
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Meeting !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
-        Old = RS
-        RS = Db.OpenRecordset("select pcode " & _
+                              "where pcode = " + pno, Db) Then MsgBox("Record Exist In Meeting !!! Can Not Modify.") : Found += 1 : Return Found
+        If RecordExist("select pcode " & _
                               "from partyshare " & _
-                              "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS IsNot Old Then Old.Close()
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Party Sharing !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
-        Old = RS
-        RS = Db.OpenRecordset("select pcode " & _
+                              "where pcode = " + pno, Db) Then MsgBox("Record Exist In Party Sharing !!! Can Not Modify.") : Found += 1 : Return Found
+        If RecordExist("select pcode " & _
                               "from wholesale " & _
-                              "where pcode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS IsNot Old Then Old.Close()
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Whole Sale !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
-        Old = RS
+                              "where pcode = " + pno, Db) Then MsgBox("Record Exist In Whole Sale !!! Can Not Modify.") : Found += 1 : Return Found
         ' Tax plans are checked on both account columns. Discount and party share details store
         ' the code as partycode.
-        RS = Db.OpenRecordset("select account as pcode  " & _
+        If RecordExist("select account as pcode  " & _
                               "from taxplan " & _
-                              "where account = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS IsNot Old Then Old.Close()
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Tax Plan !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
-        Old = RS
-        RS = Db.OpenRecordset("select taxplanaccount as pcode  " & _
+                              "where account = " + pno, Db) Then MsgBox("Record Exist In Tax Plan !!! Can Not Modify.") : Found += 1 : Return Found
+        If RecordExist("select taxplanaccount as pcode  " & _
                               "from taxplan " & _
-                              "where taxplanaccount = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS IsNot Old Then Old.Close()
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Tax Plan !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
-        Old = RS
-        RS = Db.OpenRecordset("select partycode as pcode  " & _
+                              "where taxplanaccount = " + pno, Db) Then MsgBox("Record Exist In Tax Plan !!! Can Not Modify.") : Found += 1 : Return Found
+        If RecordExist("select partycode as pcode  " & _
                               "from discount " & _
-                              "where partycode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS IsNot Old Then Old.Close()
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Discount !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
-        Old = RS
-        RS = Db.OpenRecordset("select partycode as pcode  " & _
+                              "where partycode = " + pno, Db) Then MsgBox("Record Exist In Discount !!! Can Not Modify.") : Found += 1 : Return Found
+        If RecordExist("select partycode as pcode  " & _
                               "from partysharedetail " & _
-                              "where partycode = " + pno, DAO.RecordsetTypeEnum.dbOpenDynaset)
-        If RS IsNot Old Then Old.Close()
-        If RS.RecordCount > 0 Then MsgBox("Record Exist In Party Share !!! Can Not Modify.") : Found += 1 : RS.Close() : Return Found
-        RS.Close()
-
+                              "where partycode = " + pno, Db) Then MsgBox("Record Exist In Party Share !!! Can Not Modify.") : Found += 1 : Return Found
         Return Found
 
+    End Function
+    ''' <summary>
+    ''' True when the dynaset query finds a row; its recordset is closed before returning. A query
+    ''' that fails (a table the database lacks) finds none.
+    ''' </summary>
+    Private Function RecordExist(ByVal Sql As String, ByVal Db As DAO.Database) As Boolean
+        On Error Resume Next
+        Dim RS As DAO.Recordset = Db.OpenRecordset(Sql, DAO.RecordsetTypeEnum.dbOpenDynaset)
+        If RS Is Nothing Then Return False
+        RecordExist = RS.RecordCount > 0
+        RS.Close()
     End Function
     ''' <summary>
     ''' True when the trimmed text is 4 characters with no value in characters 2 and 3. An empty "

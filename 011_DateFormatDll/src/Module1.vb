@@ -799,8 +799,6 @@ Public Module Module1
     ''' </summary>
     Function FindAccountP(ByRef pno As Object, ByVal Db As Dao.Database) As Object
         On Error Resume Next
-        Dim Tbl, Old As Dao.Recordset
-
         ' pno is ByRef, so the caller's variable comes back as trimmed text. Str puts a leading
         ' space before positive numbers, which LTrim removes; for example, 25 becomes "25".
         pno = LTrim(Str(pno))
@@ -814,285 +812,187 @@ Public Module Module1
         End If
 
 
-        Tbl = Db.OpenRecordset("select company from product where company = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
         ' Right after a dynaset opens, DAO's RecordCount is 0 when no row matched and at least 1
-        ' otherwise, so this works as an existence test without MoveLast. A later query that fails
-        ' (a table the database lacks) leaves Tbl on the last open, empty recordset, so that table
-        ' is skipped; Old is closed only once a new recordset has opened.
-        If Tbl.RecordCount > 0 Then
+        ' otherwise, so this works as an existence test without MoveLast.
+        If RecordExist("select company from product where company = " + pno, Db) Then
             MsgBox("Record Exist In Product !!! Can Not Modify.")
             S = S + 1
-            Tbl.Close()
             Return S
         End If
 
-        Old = Tbl
-        Tbl = Db.OpenRecordset("select pcode from sale where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
-        If Tbl IsNot Old Then Old.Close()
-        If Tbl.RecordCount > 0 Then
+        If RecordExist("select pcode from sale where pcode = " + pno, Db) Then
             MsgBox("Record Exist In Sale !!! Can Not Modify.")
             S = S + 1
-            Tbl.Close()
             Return S
         End If
 
-        Old = Tbl
-        Tbl = Db.OpenRecordset("select pcode from transferout where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
-        If Tbl IsNot Old Then Old.Close()
-        If Tbl.RecordCount > 0 Then
+        If RecordExist("select pcode from transferout where pcode = " + pno, Db) Then
             MsgBox("Record Exist In Transfer Out !!! Can Not Modify.")
             S = S + 1
-            Tbl.Close()
             Return S
         End If
 
 
-        Old = Tbl
-        Tbl = Db.OpenRecordset("select pcode from replaceout where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
-        If Tbl IsNot Old Then Old.Close()
-        If Tbl.RecordCount > 0 Then
+        If RecordExist("select pcode from replaceout where pcode = " + pno, Db) Then
             MsgBox("Record Exist In Replacement Out !!! Can Not Modify.")
             S = S + 1
-            Tbl.Close()
             Return S
         End If
 
-        Old = Tbl
-        Tbl = Db.OpenRecordset("select pcode from sample where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
-        If Tbl IsNot Old Then Old.Close()
-        If Tbl.RecordCount > 0 Then
+        If RecordExist("select pcode from sample where pcode = " + pno, Db) Then
             MsgBox("Record Exist In sample !!! Can Not Modify.")
             S = S + 1
-            Tbl.Close()
             Return S
         End If
 
 
-        Old = Tbl
-        Tbl = Db.OpenRecordset("select pcode from debit where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
-        If Tbl IsNot Old Then Old.Close()
-        If Tbl.RecordCount > 0 Then
+        If RecordExist("select pcode from debit where pcode = " + pno, Db) Then
             MsgBox("Record Exist In Return To Supplier !!! Can Not Modify.")
             S = S + 1
-            Tbl.Close()
             Return S
         End If
 
-        Old = Tbl
-        Tbl = Db.OpenRecordset("select pcode from breakage where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
-        If Tbl IsNot Old Then Old.Close()
-        If Tbl.RecordCount > 0 Then
+        If RecordExist("select pcode from breakage where pcode = " + pno, Db) Then
             MsgBox("Record Exist In Breakage !!! Can Not Modify.")
             S = S + 1
-            Tbl.Close()
             Return S
         End If
 
 
-        Old = Tbl
-        Tbl = Db.OpenRecordset("select pcode from pack where  pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
-        If Tbl IsNot Old Then Old.Close()
-        If Tbl.RecordCount > 0 Then
+        If RecordExist("select pcode from pack where  pcode = " + pno, Db) Then
             MsgBox("Record Exist In Packing Slip / Challan !!! Can Not Modify.")
             S = S + 1
-            Tbl.Close()
             Return S
         End If
 
-        Old = Tbl
-        Tbl = Db.OpenRecordset("select pcode from purchase where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
-        If Tbl IsNot Old Then Old.Close()
-        If Tbl.RecordCount > 0 Then
+        If RecordExist("select pcode from purchase where pcode = " + pno, Db) Then
             MsgBox("Record Exist In Purcahse !!! Can Not Modify.")
             S = S + 1
-            Tbl.Close()
             Return S
         End If
 
-        Old = Tbl
-        Tbl = Db.OpenRecordset("select pcode from transferin where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
-        If Tbl IsNot Old Then Old.Close()
-        If Tbl.RecordCount > 0 Then
+        If RecordExist("select pcode from transferin where pcode = " + pno, Db) Then
             MsgBox("Record Exist In Transfer In !!! Can Not Modify.")
             S = S + 1
-            Tbl.Close()
             Return S
         End If
 
-        Old = Tbl
-        Tbl = Db.OpenRecordset("select pcode from replacein where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
-        If Tbl IsNot Old Then Old.Close()
-        If Tbl.RecordCount > 0 Then
+        If RecordExist("select pcode from replacein where pcode = " + pno, Db) Then
             MsgBox("Record Exist In Replacement In !!! Can Not Modify.")
             S = S + 1
-            Tbl.Close()
             Return S
         End If
 
-        Old = Tbl
-        Tbl = Db.OpenRecordset("select pcode from credit where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
-        If Tbl IsNot Old Then Old.Close()
-        If Tbl.RecordCount > 0 Then
+        If RecordExist("select pcode from credit where pcode = " + pno, Db) Then
             MsgBox("Record Exist In Credit !!! Can Not Modify.")
             S = S + 1
-            Tbl.Close()
             Return S
         End If
 
-        Old = Tbl
-        Tbl = Db.OpenRecordset("select pcode from challan where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
-        If Tbl IsNot Old Then Old.Close()
-        If Tbl.RecordCount > 0 Then
+        If RecordExist("select pcode from challan where pcode = " + pno, Db) Then
             MsgBox("Record Exist In Challan !!! Can Not Modify.")
             S = S + 1
-            Tbl.Close()
             Return S
         End If
 
-        Old = Tbl
-        Tbl = Db.OpenRecordset("select pcode from companyorder where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
-        If Tbl IsNot Old Then Old.Close()
-        If Tbl.RecordCount > 0 Then
+        If RecordExist("select pcode from companyorder where pcode = " + pno, Db) Then
             MsgBox("Record Exist In Order Form !!! Can Not Modify.")
             S = S + 1
-            Tbl.Close()
             Return S
         End If
 
-        Old = Tbl
-        Tbl = Db.OpenRecordset("select pcode from companyscheme where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
-        If Tbl IsNot Old Then Old.Close()
-        If Tbl.RecordCount > 0 Then
+        If RecordExist("select pcode from companyscheme where pcode = " + pno, Db) Then
             MsgBox("Record Exist In Scheme Circular !!! Can Not Modify.")
             S = S + 1
-            Tbl.Close()
             Return S
         End If
 
-        Old = Tbl
-        Tbl = Db.OpenRecordset("select pcode from [order] where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
-        If Tbl IsNot Old Then Old.Close()
-        If Tbl.RecordCount > 0 Then
+        If RecordExist("select pcode from [order] where pcode = " + pno, Db) Then
             MsgBox("Record Exist In Breakage !!! Can Not Modify.")
             S = S + 1
-            Tbl.Close()
             Return S
         End If
 
-        Old = Tbl
-        Tbl = Db.OpenRecordset("select pcode from inventory where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
-        If Tbl IsNot Old Then Old.Close()
-        If Tbl.RecordCount > 0 Then
+        If RecordExist("select pcode from inventory where pcode = " + pno, Db) Then
             MsgBox("Record Exist In Inventory !!! Can Not Modify.")
             S = S + 1
-            Tbl.Close()
             Return S
         End If
 
-        Old = Tbl
-        Tbl = Db.OpenRecordset("select pcode from moneydetail where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
-        If Tbl IsNot Old Then Old.Close()
-        If Tbl.RecordCount > 0 Then
+        If RecordExist("select pcode from moneydetail where pcode = " + pno, Db) Then
             MsgBox("Record Exist In Money Receipt !!! Can Not Modify.")
             S = S + 1
-            Tbl.Close()
             Return S
         End If
 
-        Old = Tbl
-        Tbl = Db.OpenRecordset("select pcode from voucherdetail where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
-        If Tbl IsNot Old Then Old.Close()
-        If Tbl.RecordCount > 0 Then
+        If RecordExist("select pcode from voucherdetail where pcode = " + pno, Db) Then
             MsgBox("Record Exist In Voucher !!! Can Not Modify.")
             S = S + 1
-            Tbl.Close()
             Return S
         End If
 
-        Old = Tbl
-        Tbl = Db.OpenRecordset("select pcode from journaldetail where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
-        If Tbl IsNot Old Then Old.Close()
-        If Tbl.RecordCount > 0 Then
+        If RecordExist("select pcode from journaldetail where pcode = " + pno, Db) Then
             MsgBox("Record Exist In Journal !!! Can Not Modify.")
             S = S + 1
-            Tbl.Close()
             Return S
         End If
 
-        Old = Tbl
-        Tbl = Db.OpenRecordset("select pcode from meeting where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
-        If Tbl IsNot Old Then Old.Close()
-        If Tbl.RecordCount > 0 Then
+        If RecordExist("select pcode from meeting where pcode = " + pno, Db) Then
             MsgBox("Record Exist In Meeting !!! Can Not Modify.")
             S = S + 1
-            Tbl.Close()
             Return S
         End If
 
-        Old = Tbl
-        Tbl = Db.OpenRecordset("select pcode from partyshare where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
-        If Tbl IsNot Old Then Old.Close()
-        If Tbl.RecordCount > 0 Then
+        If RecordExist("select pcode from partyshare where pcode = " + pno, Db) Then
             MsgBox("Record Exist In Party Sharing !!! Can Not Modify.")
             S = S + 1
-            Tbl.Close()
             Return S
         End If
 
-        Old = Tbl
-        Tbl = Db.OpenRecordset("select pcode from wholesale where pcode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
-        If Tbl IsNot Old Then Old.Close()
-        If Tbl.RecordCount > 0 Then
+        If RecordExist("select pcode from wholesale where pcode = " + pno, Db) Then
             MsgBox("Record Exist In Whole Sale !!! Can Not Modify.")
             S = S + 1
-            Tbl.Close()
             Return S
         End If
 
         ' The tax plan refers to accounts through two columns, account and taxplanaccount, so both
         ' are checked.
-        Old = Tbl
-        Tbl = Db.OpenRecordset("select account as pcode  from taxplan where account = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
-        If Tbl IsNot Old Then Old.Close()
-        If Tbl.RecordCount > 0 Then
+        If RecordExist("select account as pcode  from taxplan where account = " + pno, Db) Then
             MsgBox("Record Exist In Tax Plan !!! Can Not Modify.")
             S = S + 1
-            Tbl.Close()
             Return S
         End If
 
-        Old = Tbl
-        Tbl = Db.OpenRecordset("select taxplanaccount as pcode  from taxplan where taxplanaccount = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
-        If Tbl IsNot Old Then Old.Close()
-        If Tbl.RecordCount > 0 Then
+        If RecordExist("select taxplanaccount as pcode  from taxplan where taxplanaccount = " + pno, Db) Then
             MsgBox("Record Exist In Tax Plan !!! Can Not Modify.")
             S = S + 1
-            Tbl.Close()
             Return S
         End If
 
-        Old = Tbl
-        Tbl = Db.OpenRecordset("select partycode as pcode  from discount where partycode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
-        If Tbl IsNot Old Then Old.Close()
-        If Tbl.RecordCount > 0 Then
+        If RecordExist("select partycode as pcode  from discount where partycode = " + pno, Db) Then
             MsgBox("Record Exist In Discount !!! Can Not Modify.")
             S = S + 1
-            Tbl.Close()
             Return S
         End If
 
-        Old = Tbl
-        Tbl = Db.OpenRecordset("select partycode as pcode  from partysharedetail where partycode = " + pno, Dao.RecordsetTypeEnum.dbOpenDynaset)
-        If Tbl IsNot Old Then Old.Close()
-        If Tbl.RecordCount > 0 Then
+        If RecordExist("select partycode as pcode  from partysharedetail where partycode = " + pno, Db) Then
             MsgBox("Record Exist In Party Share !!! Can Not Modify.")
             S = S + 1
-            Tbl.Close()
             Return S
         End If
 
-        Tbl.Close()
         Return S
+    End Function
+    ''' <summary>
+    ''' True when the dynaset query finds a row; its recordset is closed before returning. A query
+    ''' that fails (a table the database lacks) finds none.
+    ''' </summary>
+    Private Function RecordExist(ByVal Sql As String, ByVal Db As Dao.Database) As Boolean
+        On Error Resume Next
+        Dim RS As Dao.Recordset = Db.OpenRecordset(Sql, Dao.RecordsetTypeEnum.dbOpenDynaset)
+        If RS Is Nothing Then Return False
+        RecordExist = RS.RecordCount > 0
+        RS.Close()
     End Function
     ''' <summary>
     ''' An untouched dd/MM/yyyy mask "  /  /    " trims to "/  /", four characters with spaces at
