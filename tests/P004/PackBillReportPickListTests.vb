@@ -3,7 +3,7 @@ Imports Xunit
 
 ' 004's Pack Bills entry on a database of two pack bills: the invoice pick list lays the invoice
 ' numbers from column FixedCols on, takes a mouse click on a tick box and the report shows the ticked bill only.
-Public Class Issue18PickListTests
+Public Class PackBillReportPickListTests
     <Fact>
     Public Sub PackBillPickListListsTheBillsAndTakesTheTick()
         Const Db As String = "pms004i18.accdb"
