@@ -5,7 +5,7 @@ Imports Xunit
 ' (pmsProgressBar.exe) on each record after the first and runs through both. The parts start
 ' the helper from Application.StartupPath, which in the tests is the xunit runner's folder: the
 ' build puts it beside Tests.dll, and the test copies it there.
-Public Class Issue18ProgressTests
+Public Class HsnProductListProgressTests
     <Fact>
     Public Sub HsnProductListRunsOverEveryProduct()
         Dim helper As String = IO.Path.Combine(Application.StartupPath, "pmsProgressBar.exe")
