@@ -1,8 +1,8 @@
 Imports Xunit
 
-' Issue 27: 004's report entries whose Jet SQL the data stand-in runs as Jet does, into 002's report
+' 004's report entries whose Jet SQL the data stand-in runs as Jet does, into 002's report
 ' window as the Reports menu runs them, the pick lists answered as a user would.
-Public Class Issue27ReportTests
+Public Class JetSqlReportEntryTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype,city) values (8,'CIPLA LTD',2,'MUMBAI')", "insert into party (pcode,pname,accounttype,city) values (7,'RAM STORES',1,'PATNA')",
         "insert into product (pno1,pname,company,saleable) values (3,'PARACETAMOL','8',1)", "insert into stock (pno1,batchno,quantity,netrate) values (3,'B1',40,30)",
