@@ -1,11 +1,11 @@
 Imports Xunit
 
-' Issue 28, point 15: Purchase > Company/Product Wise Debit Register, run as the start's Reports menu
+' Purchase > Company/Product Wise Debit Register, run as the start's Reports menu
 ' runs it into 002's report window Form11JK, its selection dialog accepted (all parties, Transferout
 ' ticked besides Sale), over December 2026: a party's sale of the company's product is listed
 ' (6 x 5 - 2 discount); a product's month cells sum its sale (3 x 10) and transfer out (2 x 10), and
 ' G TOTAL sums all parties (11 / 78).
-Public Class Issue28DebitRegisterTests
+Public Class CompanyProductDebitRegisterTests
     <Fact>
     Public Sub ListsThePartysSaleOfTheCompanysProduct()
         Dim t As New P002Db("insert into party (pcode,pname,accounttype) values (8,'CIPLA LTD',2)", "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)",
