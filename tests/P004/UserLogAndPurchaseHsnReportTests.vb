@@ -1,8 +1,8 @@
 Imports Xunit
 
-' Issue 28, points 14 and 15: report lines run as the start's Reports menu runs them, into 002's
+' Report lines run as the start's Reports menu runs them, into 002's
 ' report window Form11JK, each selection dialog accepted as it comes, over December 2026.
-Public Class Issue28ReportTests
+Public Class UserLogAndPurchaseHsnReportTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype) values (8,'CIPLA LTD',2)", "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)",
         "insert into party (pcode,pname,accounttype) values (21,'CGST 6%',20)", "insert into party (pcode,pname,accounttype) values (22,'SGST 6%',20)",
@@ -32,7 +32,7 @@ Public Class Issue28ReportTests
         Return f.MSHFlexGrid1.get_TextMatrix(row, col)
     End Function
 
-    ''' <summary>Point 14: the User Log lists the day's rows (a sale entered), not only deletions.</summary>
+    ''' <summary>The User Log lists the day's rows (a sale entered), not only deletions.</summary>
     <Fact>
     Public Sub UserLogListsTheDaysRows()
         JetStandIn.Jet.CreateDatabase(t.Dir & "/pmsur1.accdb", SchemaScript("pmsur.sql"))
@@ -43,7 +43,7 @@ Public Class Issue28ReportTests
         Assert.Equal("Sale Entry", Cell("ReportTelvilioNet.UserlogrecordRectype_Main", 3, 3))
     End Sub
 
-    ''' <summary>Point 15: the purchase HSN reports' tax columns (6% of 1400, the bill's two GST12 lines) and a credit note's amount (2 x 10).</summary>
+    ''' <summary>The purchase HSN reports' tax columns (6% of 1400, the bill's two GST12 lines) and a credit note's amount (2 x 10).</summary>
     <Theory>
     <InlineData("RG_PurchaseHSNSummary_Main", 1, 11, "84.00")>
     <InlineData("RG_HSNPurcahseCopyDateWise_Main", 1, 19, "84.00")>
