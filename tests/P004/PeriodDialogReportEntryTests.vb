@@ -1,9 +1,9 @@
 Imports Xunit
 
-' Issue 28's slips in 004's reports, each run as the start runs its line of the Reports menu: into
+' 004's sales, pack, order and outstanding reports, each run as the start runs its line of the Reports menu: into
 ' 002's report window Form11JK with no period of its own (the date dialog answered 01/12/2026 -
 ' 31/12/2026), the selection dialogs answered as a user would, on bills and orders worked out by hand.
-Public Class Issue28SlipTests
+Public Class PeriodDialogReportEntryTests
     Private ReadOnly t As New P002Db(
         "insert into state (statename,stateno) values ('BIHAR',1)", "insert into state (statename,stateno) values ('GOA',2)",
         "insert into district (districtname,districtno) values ('PATNA',1)", "insert into billseries (seriesname,billtype) values ('A','SALE')", "insert into billseries (seriesname,billtype) values ('B','SALE')",
