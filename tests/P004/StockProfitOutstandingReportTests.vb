@@ -1,8 +1,8 @@
 Imports Xunit
 
-' Issue 28 points 7-12: report entries run as the Reports menu runs them, into the report window
+' Stock, profit, outstanding and rack list report entries run as the Reports menu runs them, into the report window
 ' Form11JK, each selection dialog answered as a user would, on a company loaded through 002's Main.
-Public Class Issue28WorkerTests
+Public Class StockProfitOutstandingReportTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype) values (21,'ALPHA PHARMA',2)", "insert into party (pcode,pname,accounttype,partydistrict) values (7,'RAM STORES',1,1)",
         "insert into party (pcode,pname,accounttype,partydistrict) values (8,'SHYAM',1,2)", "insert into district (districtno,districtname) values (1,'PATNA')", "insert into district (districtno,districtname) values (2,'GAYA')",
