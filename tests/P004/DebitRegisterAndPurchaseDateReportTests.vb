@@ -1,12 +1,12 @@
 Imports Xunit
 
-' Issue 34: two of 004's report entries as the start's Reports menu runs them into 002's report window,
+' Two of 004's report entries as the start's Reports menu runs them into 002's report window,
 ' over December 2026, their selection dialogs accepted as a user would.
-Public Class Issue34Tests
+Public Class DebitRegisterAndPurchaseDateReportTests
     Private ReadOnly f As New PmsAcFrNet4.Form11JK With {.StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-3000, 0)}
 
     ''' <summary>Company/Product Wise Debit Register: RAM's first product is MOHAN's last (PARACETAMOL), and still gets its own row (10 / 100.00)
-    ''' under his name; RAM's TOTAL AVG(Q) is his own products' (10 + 5), though MOHAN's one product (3) comes before him (issue 40).</summary>
+    ''' under his name; RAM's TOTAL AVG(Q) is his own products' (10 + 5), though MOHAN's one product (3) comes before him.</summary>
     <Fact>
     Public Sub DebitRegisterStartsTheProductsAndTheirAverageAgainForTheNextParty()
         Dim t As New P002Db("insert into party (pcode,pname,accounttype) values (8,'CIPLA LTD',2)", "insert into party (pcode,pname,accounttype) values (6,'MOHAN MEDICALS',1)",
