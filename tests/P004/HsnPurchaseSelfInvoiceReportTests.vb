@@ -1,8 +1,8 @@
 Imports Xunit
 
-' Issue 53: GST / HSN purchase reports run as the Reports menu runs them, into Form11JK, over
+' GST / HSN purchase reports run as the Reports menu runs them, into Form11JK, over
 ' December 2026. Tax plan 12 is CGST 6% (gsttype 2) and SGST 6% (gsttype 0), as the GST settings store them.
-Public Class Issue53GstReportTests
+Public Class HsnPurchaseSelfInvoiceReportTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype) values (8,'CIPLA LTD',2)",
         "insert into party (pcode,pname,accounttype) values (21,'CGST 6%',20)", "insert into party (pcode,pname,accounttype) values (22,'SGST 6%',20)",
