@@ -1,8 +1,9 @@
 Imports Xunit
 
-' Issue 55's mends of the bill-wise and product-wise sale reports (ReportEssNet.22, .27, .28, .30)
-' and of the company stock report's picker (.217), each run by its entry as the menu runs it.
-Public Class Issue55BillProductTests
+' The bill-wise sale report (nk_SaleReportBillAll_g2192018), the product-wise ones (ProductWiseSaleReport_Original210220,
+' ProductWiseSaleReport_BatchWise_Original210220, ProductWiseSaleReport_BatchWise_OPTIMIZED03102019) and the company
+' stock report's picker (SK_StockReportDetail_Main), each run by its entry as the menu runs it.
+Public Class BillAndProductWiseSaleReportTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype) values (8,'CIPLA LTD',2)", "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)",
         "insert into product (pno1,pname,company,saleable) values (3,'PARACETAMOL','8',1)", "insert into product (pno1,pname,company,saleable) values (4,'CROCIN','8',1)",
