@@ -1,8 +1,8 @@
 Imports Xunit
 
-' Issue 55 (reviewer's mends to ReportEssNet.219-234): report entries run as the Reports menu runs
+' State wise collection, account group listing, rack list and outstanding entries run as the Reports menu runs
 ' them, into 002's report window Form11JK, the selection dialogs answered as a user would.
-Public Class Issue55CollectionAgeTests
+Public Class CollectionListingAgeingReportTests
     Private ReadOnly t As New P002Db(
         "insert into state (statename,stateno) values ('BIHAR',1)", "insert into state (statename,stateno) values ('GOA',2)",
         "insert into area (areaname,areano,stateno) values ('EAST',1,1)", "insert into area (areaname,areano,stateno) values ('WEST',2,2)",
