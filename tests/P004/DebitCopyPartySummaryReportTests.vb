@@ -1,8 +1,8 @@
 Imports Xunit
 
-' Issue 55: 004's party summary, bill copy, party/company and debit reports run as the Reports menu
+' 004's party summary, bill copy, party/company and debit reports run as the Reports menu
 ' runs them, into Form11JK, over December 2026, their selection dialogs answered as a user would.
-Public Class Issue55DebitPartyTests
+Public Class DebitCopyPartySummaryReportTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype) values (8,'CIPLA LTD',2)", "insert into party (pcode,pname,accounttype) values (9,'ZYDUS LTD',2)",
         "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)", "insert into party (pcode,pname,accounttype) values (21,'VAT 5%',20)",
