@@ -1,9 +1,9 @@
 Imports Xunit
 
-' Issue 55 (reviewer's mends, ReportEssNet.295-303): the monthly sale/purchase report, the date wise
+' The monthly sale/purchase report, the date wise
 ' profit analysis and the short list by minimum qty, run by their menu entries into 002's report
 ' window, the selection dialogs answered as a user would.
-Public Class Issue55MonthlyShortListTests
+Public Class MonthlySaleProfitShortListReportTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype) values (8,'CIPLA LTD',2)", "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)",
         "insert into product (pno1,pname,company) values (3,'PARACETAMOL','8')",
