@@ -1,8 +1,8 @@
 Imports Xunit
 
-' Issue 55's mends to the pack / challan and transacted stock reports (ReportEssNet.249-256), each
+' The pack / challan and transacted stock reports, each
 ' run as the start's Reports menu runs it: into 002's report window, the dialogs answered as a user would.
-Public Class Issue55PackStockTests
+Public Class PackChallanTransactedStockReportTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype) values (8,'CIPLA LTD',2)", "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)",
         "insert into party (pcode,pname,accounttype) values (30,'MOHAN',30)",
