@@ -1,8 +1,8 @@
 Imports Xunit
 
-' Issue 55: the profit product wise, challan product wise and purchase outstanding reports, run
+' The profit product wise, challan product wise and purchase outstanding reports, run
 ' as the Reports menu runs them into 002's report window, their dialogs answered as a user would.
-Public Class Issue55ProfitChallanTests
+Public Class ProfitChallanPurchaseOutstandingTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype) values (8,'CIPLA LTD',2)", "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)",
         "insert into product (pno1,pname,company,saleable) values (3,'PARACETAMOL','8',1)",
