@@ -1,8 +1,8 @@
 Imports Xunit
 
-' Issue 55: the profit analyses (product date wise, party wise, bill wise) as the Reports menu runs
+' The profit analyses (product date wise, party wise, bill wise) as the Reports menu runs
 ' them into 002's report window, their pick lists answered as a user would.
-Public Class Issue55ProfitMarginTests
+Public Class ProfitMarginAnalysisReportTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype,city) values (7,'RAM STORES',1,'PATNA')",
         "insert into product (pno1,pname,saleable) values (3,'PARACETAMOL',1)", "insert into stock (pno1,batchno,quantity,netrate) values (3,'B1',40,30)",
