@@ -1,8 +1,8 @@
 Imports Xunit
 
-' Issue 55: reports of ReportEssNet.238-245 run as the start's menu runs them (no period: the date
+' The credit bill, tax mismatch and purchase bill by product reports run as the start's menu runs them (no period: the date
 ' dialog gets December 2026), each selection dialog answered in turn.
-Public Class Issue55TaxColumnTests
+Public Class TaxDiffAndTaxColumnReportTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype,city,statecode) values (7,'RAM STORES',1,'PATNA','10')",
         "insert into party (pcode,pname,accounttype,city,statecode) values (9,'SHYAM',1,'GAYA','10')",
