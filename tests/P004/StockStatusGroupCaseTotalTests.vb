@@ -1,9 +1,9 @@
 Imports Xunit
 
-' Issue 57's mends to the batch wise stock report (ReportEssNet.345/346), run as the start's Reports
+' The batch wise stock report (StockStatusGroupAll_Main, StockStatusGroupAll), run as the start's Reports
 ' menu runs it: into 002's report window, the selection dialog accepted with nothing ticked (all groups,
 ' companies and batches).
-Public Class Issue57BatchStockTests
+Public Class StockStatusGroupCaseTotalTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype) values (8,'CIPLA LTD',2)",
         "insert into [group] (gno,groupname) values (1,'TABLETS')", "insert into unit (unitno,unitname) values (1,'NOS')",
