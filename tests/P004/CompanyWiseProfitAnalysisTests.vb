@@ -1,9 +1,9 @@
 Imports Xunit
 
-' Issue 57: the company wise profit analysis (Reports > Profit) as the menu runs it into 002's
+' The company wise profit analysis (Reports > Profit) as the menu runs it into 002's
 ' report window, its pick list answered as a user would. ALPHA sells 10+1 at 50 from cost 30
 ' (500, cost 330); BETA, listed last, 5 at 40 from cost 20 (200, cost 100).
-Public Class Issue57CompanyProfitTests
+Public Class CompanyWiseProfitAnalysisTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype,city) values (7,'RAM STORES',1,'PATNA')",
         "insert into party (pcode,pname,accounttype) values (20,'ALPHA PHARMA',2)", "insert into party (pcode,pname,accounttype) values (21,'BETA LABS',2)",
