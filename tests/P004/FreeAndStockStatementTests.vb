@@ -1,8 +1,8 @@
 Imports Xunit
 
-' Issue 57's Free & Stock Statement (ReportEssNet.340-342), run as the start's Reports
+' The Free & Stock Statement, run as the start's Reports
 ' menu runs it: into 002's report window, the chooser answered as a user would.
-Public Class Issue57FreeStockTests
+Public Class FreeAndStockStatementTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype) values (21,'ALPHA PHARMA',2)", "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)",
         "insert into product (pno1,pname,company,groupname) values (3,'PARACETAMOL','21','TABLET')",
