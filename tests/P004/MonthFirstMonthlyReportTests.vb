@@ -1,9 +1,9 @@
 Imports Xunit
 
-' Issue 57 (reviewer's mends, ReportEssNet.327-344): the company/product wise debit register and the
+' The company/product wise debit register and the
 ' company wise monthly comparative analysis on a machine whose dates are month first (en-US), run as
 ' the start's Reports menu runs them into 002's report window, the selection dialog accepted.
-Public Class Issue57MonthlyTests
+Public Class MonthFirstMonthlyReportTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype) values (8,'CIPLA LTD',2)", "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)",
         "insert into product (pno1,pname,company,groupname) values (3,'PARACETAMOL','8','TABLET')",
