@@ -1,8 +1,8 @@
 Imports Xunit
 
-' Issue 57 (reviewer's mends to ReportEssNet.307-310, 358, 359): the Outstanding menu's purchase
+' The Outstanding menu's purchase
 ' outstanding company wise and party age wise reports, run as the Reports menu runs them.
-Public Class Issue57OutstandingTests
+Public Class PurchaseOutstandingPartyAgeingTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype) values (30,'ACME PHARMA',2)",
         "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)",
