@@ -1,8 +1,9 @@
 Imports Xunit
 
-' Issue 57's mends of the product wise sale report (ReportEssNet.34, its batch wise .28) and its commission report (.35),
+' The product wise sale report (ProductWiseSaleReport_g25032019, its batch wise ProductWiseSaleReport_BatchWise_Original210220)
+' and its commission report (ProductWiseSaleReportCommission),
 ' each run by its menu entry on a machine whose dates read month first.
-Public Class Issue57ProductSaleTests
+Public Class ProductSaleCommissionReportTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype) values (8,'CIPLA LTD',2)", "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)",
         "insert into product (pno1,pname,company,saleable,commission) values (3,'PARACETAMOL','8',1,2)",
