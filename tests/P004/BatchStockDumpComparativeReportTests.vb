@@ -1,8 +1,8 @@
 Imports Xunit
 
-' Issue 57's mends to the batch wise stock, stock dump date wise and comparative sale reports (ReportEssNet.334-355),
+' The batch wise stock, stock dump date wise and comparative sale reports,
 ' each run as the start's Reports menu runs it: into 002's report window, the dialogs answered as a user would.
-Public Class Issue57StockComparativeTests
+Public Class BatchStockDumpComparativeReportTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype) values (8,'CIPLA LTD',2)", "insert into party (pcode,pname,accounttype,city) values (7,'RAM STORES',1,'PUNE')",
         "insert into product (pno1,pname,company,groupname,noofcase,prodpack) values (3,'PARACETAMOL','8','TABLET','10','3004')")
