@@ -1,9 +1,9 @@
 Imports Xunit
 
-' Issue 57's mends to the stock evaluation reports (ReportEssNet.319-326, .352-.354): Stock Evaluation
+' The stock evaluation reports: Stock Evaluation
 ' ALL Batchwise run by its menu entry into 002's report window, by levels (USE LEVEL ticked in the
 ' level dialog): level ALPHA holds PARACETAMOL, level BETA holds CROCIN.
-Public Class Issue57StockEvaluationTests
+Public Class StockEvaluationLevelTotalTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype) values (8,'CIPLA LTD',2)",
         "insert into product (pno1,pname,company) values (3,'PARACETAMOL','8')", "insert into product (pno1,pname,company) values (4,'CROCIN','8')",
