@@ -1,7 +1,7 @@
 Imports System.Data.OleDb
 Imports Xunit
 
-' The sales, day/month and collection report workers (issue 20) through their entries on a small
+' The sales, day/month and collection report workers through their entries on a small
 ' company database: three sale bills (cash 11, credit 12 and 13) and a cash transfer out, a receipt
 ' and a journal that credits one party and debits the other.
 Public Class SalesWorkerTests

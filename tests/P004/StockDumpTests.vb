@@ -1,6 +1,6 @@
 Imports Xunit
 
-' 004's Stock Dump reports (Detail, issue 40; Date Wise, issue 45) as the start's Reports menu runs them
+' 004's Stock Dump reports (Detail and Date Wise) as the start's Reports menu runs them
 ' into 002's report window, their selection dialog accepted as a user would.
 Public Class StockDumpTests
     Private ReadOnly f As New PmsAcFrNet4.Form11JK With {.StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-3000, 0)}
