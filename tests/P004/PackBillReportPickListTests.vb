@@ -6,7 +6,7 @@ Imports Xunit
 Public Class PackBillReportPickListTests
     <Fact>
     Public Sub PackBillPickListListsTheBillsAndTakesTheTick()
-        Const Db As String = "pms004i18.accdb"
+        Const Db As String = "pms004packbills.accdb"
         Dim cs As String = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=.\" & Db
         JetStandIn.Jet.CreateDatabase(Db, SchemaScript("pms.sql"))
         Using c As New OleDbConnection(cs)
