@@ -10,7 +10,7 @@ Public Class HsnProductListProgressTests
     Public Sub HsnProductListRunsOverEveryProduct()
         Dim helper As String = IO.Path.Combine(Application.StartupPath, "pmsProgressBar.exe")
         If Not IO.File.Exists(helper) OrElse IO.File.GetLastWriteTime(helper) < IO.File.GetLastWriteTime("pmsProgressBar.exe") Then IO.File.Copy("pmsProgressBar.exe", helper, True)
-        Const Db As String = "pms004i18p.accdb"
+        Const Db As String = "pms004hsnlist.accdb"
         Dim cs As String = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=.\" & Db
         JetStandIn.Jet.CreateDatabase(Db, SchemaScript("pms.sql"))
         Using c As New OleDbConnection(cs)
