@@ -2,7 +2,7 @@ Imports Xunit
 
 ' Issue 59's mends to the Order Vs Sale report (PartyProductByOrderIn_Main, ReportEssNet.37, and
 ' its worker in ReportEssNet.38), run as the Reports menu runs it over December 2026.
-Public Class Issue59G1OrderVsSaleTests
+Public Class OrderVsSaleReportTests
     Private Const Parties As String = "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)"
     Private ReadOnly f As New PmsAcFrNet4.Form11JK With {.StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-3000, 0)}
 
