@@ -2,7 +2,7 @@ Imports Xunit
 
 ' Issue 59 (reviewer's mends to ReportEssNet.360-364): the Outstanding menu's party age wise report
 ' (AgeOutParty_MAIN), run as the Reports menu runs it.
-Public Class Issue59G3AgeOutPartyTests
+Public Class AgeOutPartyReportTests
     Private ReadOnly t As New P002Db("insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)")
     ' Off the screen: the window's header row sets a hand cursor through user32, which Mono lacks.
     Private ReadOnly f As New PmsAcFrNet4.Form11JK With {.StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-3000, 0)}
