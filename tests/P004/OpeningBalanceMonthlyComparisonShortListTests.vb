@@ -3,7 +3,7 @@ Imports Xunit
 ' Issue 59 (reviewer's mends, ReportEssNet.377-388): the opening balance report (.382/.383) and the
 ' monthly comparison of all companies (.386/.387, its month bounds from .388's ReturnDate), run as the
 ' start's Reports menu runs them into 002's report window, each selection dialog answered.
-Public Class Issue59G5OpeningMonthlyTests
+Public Class OpeningBalanceMonthlyComparisonShortListTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype) values (8,'CIPLA LTD',2)", "insert into party (pcode,pname,accounttype,partydistrict) values (7,'RAM STORES',1,1)",
         "insert into product (pno1,pname,company) values (3,'PARACETAMOL','8')",
