@@ -3,7 +3,7 @@ Imports Xunit
 ' Issue 59 (reviewer's mends to ReportEssNet.389-404): the Company Wise Collection Report, the
 ' Dispatch Register and the Group Wise Profit Analysis, run as the Reports menu runs them into
 ' 002's report window over December 2026. ALPHA makes PARACETAMOL, BETA makes CROCIN (both TABLET).
-Public Class Issue59G6CollectionTests
+Public Class CompanyWiseCollectionDispatchGroupProfitTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype) values (20,'ALPHA PHARMA',2)", "insert into party (pcode,pname,accounttype) values (21,'BETA LABS',2)",
         "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)", "insert into [group] (gno,groupname) values (1,'TABLET')",
