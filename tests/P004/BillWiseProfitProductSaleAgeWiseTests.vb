@@ -3,7 +3,7 @@ Imports AxMSHierarchicalFlexGridLib
 
 ' Issue 59 (reviewer's mends to ReportEssNet.405-413): Bill Wise Detail Profit (.411/.412), Sale
 ' Report Product Wise (.408/.409) and Age Wise Party Outstanding (.406), run as the Reports menu runs them.
-Public Class Issue59G7ProfitTests
+Public Class BillWiseProfitProductSaleAgeWiseTests
     ' Sale 11: PARACETAMOL 10 at net 50 (cost 30) and CROCIN 10 at net 10 (cost 8): margin 220 on 380,
     ' 57.89%. Transfer out 11, the same number: PARACETAMOL 4 at 50, margin 80 on 120. Both: 300 on 500, 60%.
     Private ReadOnly t As New P002Db(
