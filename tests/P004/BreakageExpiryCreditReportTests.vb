@@ -2,7 +2,7 @@ Imports Xunit
 
 ' The Outstanding menu's Credit Report (Breakage/Expiry) (CreditReportBreakExp, ReportEssNet.430, and
 ' its worker in .431), run as the Reports menu runs it.
-Public Class Issue61CreditReportTests
+Public Class BreakageExpiryCreditReportTests
     Private ReadOnly t As New P002Db()
     ' Off the screen: the window's header row sets a hand cursor through user32, which Mono lacks.
     Private ReadOnly f As New PmsAcFrNet4.Form11JK With {.StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-3000, 0)}
