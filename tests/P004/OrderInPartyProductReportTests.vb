@@ -3,7 +3,7 @@ Imports Xunit
 ' Issue 61's mends to the Order In party/product reports (PartyProductByOrderIn, ReportEssNet.43,
 ' and MR_PendingPartyProductOrderIn, ReportEssNet.44), run as the Reports menu runs them
 ' (PartyProductByOrderIn_Main) over December 2026, and the same fault in the Order Vs Sale worker (ReportEssNet.38).
-Public Class Issue61G1OrderInPartyProductTests
+Public Class OrderInPartyProductReportTests
     Private ReadOnly f As New PmsAcFrNet4.Form11JK With {.StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-3000, 0)}
 
     ''' <summary>Two products named ALPHA (packs 1 X 10 and 1 X 20, rate 5) both ordered by RAM; only the second is sold (8).</summary>
