@@ -2,7 +2,7 @@ Imports Xunit
 
 ' Issue 61's mends to the pending order product summary (MR_ProductWisePendingOrder, ReportEssNet.46),
 ' run as the Reports menu runs it through PartyProductByOrderIn_Main over December 2026.
-Public Class Issue61G2PendingOrderProductTests
+Public Class PendingOrderPartyProductSummaryTests
     Private ReadOnly f As New PmsAcFrNet4.Form11JK With {.StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-3000, 0)}
 
     ''' <summary>RAM and SHYAM both ordered BETA; only SHYAM was sold it. With RAM alone ticked, RAM's 10 stay pending.</summary>
