@@ -4,7 +4,7 @@ Imports Xunit
 ' MR_QuotationSalePack_g17062019 in ReportEssNetMR) with an invoice of two lines, run as the
 ' Reports menu runs it over December 2026: quotation Q1 for 20 CROCIN to RAM, converted by sale S1
 ' (4 and 6) and then by sale S2 (5).
-Public Class Issue61G5QuotationSalePackTests
+Public Class QuotationSalePackTwoLineInvoiceTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)",
         "insert into [group] (gno,groupname) values (1,'TABS')", "insert into godown (godownname,godownno) values ('MAIN',1)",
