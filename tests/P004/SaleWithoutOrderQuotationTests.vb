@@ -2,7 +2,7 @@ Imports Xunit
 
 ' Issue 61 (reviewer's mends to ReportEssNet.449-460): sale without order or quotation,
 ' run as the Reports menu runs it over December 2026, in a company that keeps no godowns.
-Public Class Issue61G7WithoutOrderTests
+Public Class SaleWithoutOrderQuotationTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)",
         "insert into [group] (gno,groupname) values (1,'TABLETS')", "insert into product (pno1,pname,groupname) values (3,'ALPHA','TABLETS')")
