@@ -2,7 +2,7 @@ Imports Xunit
 
 ' Issue 61 (reviewer's mends to ReportEssNet.462-472): the party target achievement report
 ' (ReportEssNet.469/.470), run as the Reports menu runs it.
-Public Class Issue61G8PartyTargetTests
+Public Class PartyTargetAchievementTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)",
         "insert into party (pcode,pname,accounttype) values (8,'SHYAM',1)",
