@@ -2,7 +2,7 @@ Imports Xunit
 
 ' The Orders menu's Sale Order Register (MR_SaleOrderRegister_Main, ReportEssNet.456), run as the
 ' Reports menu runs it over December 2026, in a company that keeps godowns.
-Public Class Issue61SaleOrderRegisterTests
+Public Class SaleOrderRegisterGodownTests
     Private ReadOnly t As New P002Db("insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)",
         "insert into godown (godownname,godownno) values ('MAIN',1)", "insert into godown (godownname,godownno) values ('SIDE',2)",
         "insert into product (pno1,pname) values (3,'CROCIN')", "insert into product (pno1,pname) values (4,'DOLO')",
