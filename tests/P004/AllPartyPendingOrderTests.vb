@@ -4,7 +4,7 @@ Imports Xunit
 ' Report): the same faults in the copy the Orders menu runs (MR_AllPartyPendingOrder_Main,
 ' ReportEssNet.67, and its worker MR_PartyWiseOrderSale, ReportEssNet.68), run as the Reports menu
 ' runs it over December 2026, the party/product dialog accepted (all).
-Public Class Issue63G1AllPartyPendingTests
+Public Class AllPartyPendingOrderTests
     Private Const Product As String = "insert into product (pno1,pname,pack1,pack2) values (4,'BETA','1','10')"
     ' Off the screen: the window's header row sets a hand cursor through user32, which Mono lacks.
     Private ReadOnly f As New PmsAcFrNet4.Form11JK With {.StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-3000, 0)}
