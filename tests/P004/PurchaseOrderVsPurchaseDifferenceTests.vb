@@ -2,7 +2,7 @@ Imports Xunit
 
 ' Issue 63's mend to the purchase order versus purchase difference report (MR_PorderDiffPurchase,
 ' ReportEssNet.80), run as the Purchase menu runs it through MR_PorderDiffPurchase_Main over December 2026.
-Public Class Issue63G2PorderDiffPurchaseTests
+Public Class PurchaseOrderVsPurchaseDifferenceTests
     Private ReadOnly f As New PmsAcFrNet4.Form11JK With {.StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-3000, 0)}
 
     ''' <summary>RAM ordered BETA twice (10, then 5) and bought 6 against the first order, 5 against the second: the party's Total row shows 15 ordered, 11 bought, 4 pending.</summary>
