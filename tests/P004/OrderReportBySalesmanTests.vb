@@ -2,7 +2,7 @@ Imports Xunit
 
 ' Issue 63's mend to the Order report by salesman (MR_ShowOrderReportSaleperson, ReportEssNet.85),
 ' run as the Reports menu runs it (MR_ShowOrderReport_Main, "Order by SalesMan") over December 2026.
-Public Class Issue63G3OrderSalesmanTests
+Public Class OrderReportBySalesmanTests
     Private ReadOnly f As New PmsAcFrNet4.Form11JK With {.StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-3000, 0)}
 
     ''' <summary>
