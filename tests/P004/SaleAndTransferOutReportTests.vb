@@ -4,7 +4,7 @@ Imports Xunit
 ' December 2026: RAM STORES (HQtr AGRA) is sold and transferred out the same 10 + 1 PARACETAMOL (of
 ' CIPLA LTD, group TABLET) at 50, so the two halves of each report's query give equal rows. Each
 ' report is asked for both types, sale and transfer out.
-Public Class Issue63G4SaleTransferTests
+Public Class SaleAndTransferOutReportTests
     Private ReadOnly f As New PmsAcFrNet4.Form11JK With {.StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-3000, 0)}
     Private ReadOnly t As New P002Db("insert into party (pcode,pname,accounttype) values (8,'CIPLA LTD',2)",
         "insert into district (districtname,districtno) values ('AGRA',1)", "insert into party (pcode,pname,accounttype,partydistrict) values (7,'RAM STORES',1,1)",
