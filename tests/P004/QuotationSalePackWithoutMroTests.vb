@@ -4,7 +4,7 @@ Imports Xunit
 ' worker MR_QuotationSalePack_g17062019 in ReportEssNetMR), run as the Reports menu runs it over
 ' December 2026: quotation Q1 for 20 CROCIN to RAM, with a sale order SO9 of 3 but no MRO
 ' (challan number, date and quantity left empty), converted by sale S1 (5).
-Public Class Issue63G5QuotationSalePackTests
+Public Class QuotationSalePackWithoutMroTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)",
         "insert into [group] (gno,groupname) values (1,'TABS')", "insert into godown (godownname,godownno) values ('MAIN',1)",
