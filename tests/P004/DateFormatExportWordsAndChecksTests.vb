@@ -3,7 +3,7 @@ Imports Xunit
 ' Issue 65 (reviewer's mends to 011's Class1, the DateFormatDll whose instance 002 holds): the
 ' report window's Excel export, the amount in words, the account-in-use check and the widened
 ' date check, on a company loaded through 002's Main.
-Public Class Issue65G1DateFormatTests
+Public Class DateFormatExportWordsAndChecksTests
     Private ReadOnly c As New DateFormatDll.Class1
     Private ReadOnly t As New P002Db(
         "insert into groupaccount (groupaccno,groupname,grouptype,groupunder) values (1,'CAPITAL','L',0)",
