@@ -1,7 +1,6 @@
 Imports Xunit
 
-' Issue 59 (reviewer's mends to ReportEssNet.360-364): the Outstanding menu's party age wise report
-' (AgeOutParty_MAIN), run as the Reports menu runs it.
+' The Outstanding menu's party age wise report (AgeOutParty_MAIN), run as the Reports menu runs it.
 Public Class AgeOutPartyReportTests
     Private ReadOnly t As New P002Db("insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)")
     ' Off the screen: the window's header row sets a hand cursor through user32, which Mono lacks.
