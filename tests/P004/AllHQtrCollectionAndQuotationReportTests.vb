@@ -1,7 +1,7 @@
 Imports Xunit
 
-' Issue 59 (reviewer's mends to ReportEssNet.369-376): the collection report of all head quarters
-' and the quotation bill and product wise reports, run as the Reports menu runs them.
+' The collection report of all head quarters and the quotation bill and product wise reports, run
+' as the Reports menu runs them.
 Public Class AllHQtrCollectionAndQuotationReportTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype,partydistrict) values (7,'RAM STORES',1,1)",
