@@ -1,9 +1,8 @@
 Imports Xunit
 
-' Issue 63 (reviewer's mends to ReportEssNet.69-74, the unused copies of the All Party Pending
-' Report): the same faults in the copy the Orders menu runs (MR_AllPartyPendingOrder_Main,
-' ReportEssNet.67, and its worker MR_PartyWiseOrderSale, ReportEssNet.68), run as the Reports menu
-' runs it over December 2026, the party/product dialog accepted (all).
+' The All Party Pending Report that the Orders menu runs (MR_AllPartyPendingOrder_Main and its worker
+' MR_PartyWiseOrderSale), run as the Reports menu runs it over December 2026, the party/product
+' dialog accepted (all).
 Public Class AllPartyPendingOrderTests
     Private Const Product As String = "insert into product (pno1,pname,pack1,pack2) values (4,'BETA','1','10')"
     ' Off the screen: the window's header row sets a hand cursor through user32, which Mono lacks.
