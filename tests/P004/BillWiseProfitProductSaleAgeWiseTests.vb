@@ -1,8 +1,8 @@
 Imports Xunit
 Imports AxMSHierarchicalFlexGridLib
 
-' Issue 59 (reviewer's mends to ReportEssNet.405-413): Bill Wise Detail Profit (.411/.412), Sale
-' Report Product Wise (.408/.409) and Age Wise Party Outstanding (.406), run as the Reports menu runs them.
+' Bill Wise Detail Profit (SK_SaleTransferInvReport), Sale Report Product Wise (PartyProductByInvoice_mAIN)
+' and Age Wise Party Outstanding (Sk_AgewisePartyOut_040210_Main), run as the Reports menu runs them.
 Public Class BillWiseProfitProductSaleAgeWiseTests
     ' Sale 11: PARACETAMOL 10 at net 50 (cost 30) and CROCIN 10 at net 10 (cost 8): margin 220 on 380,
     ' 57.89%. Transfer out 11, the same number: PARACETAMOL 4 at 50, margin 80 on 120. Both: 300 on 500, 60%.
@@ -39,35 +39,35 @@ Public Class BillWiseProfitProductSaleAgeWiseTests
                          End Sub)
     End Sub
 
-    ''' <summary>A ticked invoice of two lines: its total row shows its margin % (mend of .412, lines 328-332).</summary>
+    ''' <summary>A ticked invoice of two lines: its total row shows its margin %.</summary>
     <Fact>
     Public Sub TickedInvoiceTotalShowsItsMarginPercent()
         Profit("SALE")
         Assert.Equal("220.00|57.89|", Row(3, "TOTAL : 2").Split({"|"c}, 14)(13))
     End Sub
 
-    ''' <summary>Every invoice: the two-line invoice's total and the grand total show their margin % (mend of .412, lines 505-512 and 566-573).</summary>
+    ''' <summary>Every invoice: the two-line invoice's total and the grand total show their margin %.</summary>
     <Fact>
     Public Sub AllInvoicesTotalAndGrandTotalShowTheirMarginPercent()
         Profit()
         Assert.Equal("57.89|60.00", Row(3, "TOTAL : 2").Split("|"c)(14) & "|" & Row(3, "GRAND TOTAL : ").Split("|"c)(14))
     End Sub
 
-    ''' <summary>A sale and a transfer out of one number: the transfer's line shows its number too (also mend of .412).</summary>
+    ''' <summary>A sale and a transfer out of one number: the transfer's line shows its number too.</summary>
     <Fact>
     Public Sub TransferOfTheSaleNumberShowsItsNumber()
         Profit()
         Assert.Equal("11|06/12/26|RAM STORES|PARACETAMOL", String.Join("|", Row(10, "4+0+0").Split("|"c).Take(4)))
     End Sub
 
-    ''' <summary>Both invoices ticked: the grand total row is written (also mend of .412, as .413's lines 612-620).</summary>
+    ''' <summary>Both invoices ticked: the grand total row is written.</summary>
     <Fact>
     Public Sub TwoTickedInvoicesGetTheGrandTotal()
         Profit("SALE", "TOUT")
         Assert.Equal("24+0+0|500.00|800.00|300.00|60.00|", Row(3, "GRAND TOTAL : ").Split({"|"c}, 11)(10))
     End Sub
 
-    ''' <summary>Sale Report Product Wise: a line whose batch has no stock row still shows its group (mend of .409, lines 331-336).</summary>
+    ''' <summary>Sale Report Product Wise: a line whose batch has no stock row still shows its group.</summary>
     <Fact>
     Public Sub ProductWiseShowsTheGroupOfABatchWithoutStock()
         t.Con.Execute("update saledetail set batchno='B9' where pno1=4")
@@ -75,7 +75,7 @@ Public Class BillWiseProfitProductSaleAgeWiseTests
         Assert.Equal("TAB", Row(2, "CROCIN").Split("|"c)(12))
     End Sub
 
-    ''' <summary>Age Wise Party Outstanding, the party D'SOUZA ticked: its bill is listed, the other party's not (mend of .406, lines 356-359).</summary>
+    ''' <summary>Age Wise Party Outstanding, the party D'SOUZA ticked: its bill is listed, the other party's not.</summary>
     <Fact>
     Public Sub AgeWiseListsTheTickedPartyWithAnApostrophe()
         t.Con.Execute("insert into party (pcode,pname,accounttype) values (9,'D''SOUZA',1)")
