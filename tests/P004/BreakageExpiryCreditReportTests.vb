@@ -1,7 +1,7 @@
 Imports Xunit
 
-' The Outstanding menu's Credit Report (Breakage/Expiry) (CreditReportBreakExp, ReportEssNet.430, and
-' its worker in .431), run as the Reports menu runs it.
+' The Outstanding menu's Credit Report (Breakage/Expiry) (CreditReportBreakExp and its worker
+' au_CreditReportBreakExp), run as the Reports menu runs it.
 Public Class BreakageExpiryCreditReportTests
     Private ReadOnly t As New P002Db()
     ' Off the screen: the window's header row sets a hand cursor through user32, which Mono lacks.
