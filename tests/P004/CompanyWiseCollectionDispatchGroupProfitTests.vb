@@ -1,8 +1,8 @@
 Imports Xunit
 
-' Issue 59 (reviewer's mends to ReportEssNet.389-404): the Company Wise Collection Report, the
-' Dispatch Register and the Group Wise Profit Analysis, run as the Reports menu runs them into
-' 002's report window over December 2026. ALPHA makes PARACETAMOL, BETA makes CROCIN (both TABLET).
+' The Company Wise Collection Report, the Dispatch Register and the Group Wise Profit Analysis, run as
+' the Reports menu runs them into 002's report window over December 2026. ALPHA makes PARACETAMOL,
+' BETA makes CROCIN (both TABLET).
 Public Class CompanyWiseCollectionDispatchGroupProfitTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype) values (20,'ALPHA PHARMA',2)", "insert into party (pcode,pname,accounttype) values (21,'BETA LABS',2)",
@@ -43,7 +43,7 @@ Public Class CompanyWiseCollectionDispatchGroupProfitTests
              "insert into adjustvalue (fromno,tono,amount,type,totype) values ('M1','S1',700,15,'Distribution')")
     End Sub
 
-    ''' <summary>By collection date: each company's amount of one invoice stays on its row (.394 mend), and a company absent from an invoice shows 00, not the receipt's book no.</summary>
+    ''' <summary>By collection date: each company's amount of one invoice stays on its row, and a company absent from an invoice shows 00, not the receipt's book no.</summary>
     <Fact>
     Public Sub ByCollectionDateKeepsEachCompanysAmountOfAnInvoice()
         SaleOfBothCompaniesPaid()
@@ -55,7 +55,7 @@ Public Class CompanyWiseCollectionDispatchGroupProfitTests
         Assert.Equal({"500.00|700.00|200.00|700.00|15", "100.00|100.00|00|00|16"}, rows.Take(2).Select(Function(r) String.Join("|", r.Split("|"c).Skip(6).Take(5))))
     End Sub
 
-    ''' <summary>With opening bills shown: an adjustment to an invoice not found (S9) writes no book no over S1's row or the header (.393, as the .396/.399 mends).</summary>
+    ''' <summary>With opening bills shown (RG_OpCollectionCompWise): an adjustment to an invoice not found (S9) writes no book no over S1's row or the header.</summary>
     <Fact>
     Public Sub ShowOpeningBillKeepsTheBookNoOfEachRow()
         SaleOfBothCompaniesPaid()
@@ -65,7 +65,7 @@ Public Class CompanyWiseCollectionDispatchGroupProfitTests
         Assert.Equal("INV NO|15", f.MSHFlexGrid1.get_TextMatrix(0, 0) & "|" & f.MSHFlexGrid1.get_TextMatrix(1, 10))
     End Sub
 
-    ''' <summary>The Dispatch Register's total counts the bills it lists (.391 mend).</summary>
+    ''' <summary>The Dispatch Register's total counts the bills it lists.</summary>
     <Fact>
     Public Sub DispatchRegisterTotalCountsTheListedBills()
         SaleOfBothCompaniesPaid()
@@ -73,7 +73,7 @@ Public Class CompanyWiseCollectionDispatchGroupProfitTests
         Assert.Contains("|Total-2|", Run("DispatchRegister_Main").Last(Function(r) r.Contains("Total-")))
     End Sub
 
-    ''' <summary>Sale and transfer: the same line (10 x 50 of B1 at cost 30, line 1) on each counts twice, 1000 sold at cost 600 (.403 mend).</summary>
+    ''' <summary>Sale and transfer: the same line (10 x 50 of B1 at cost 30, line 1) on each counts twice, 1000 sold at cost 600.</summary>
     <Fact>
     Public Sub GroupProfitCountsEqualSaleAndTransferLinesBoth()
         Exec("insert into sale (invno,invdate,pcode,gross,type) values ('S1',#12/05/2026#,7,500,'SALE')",
