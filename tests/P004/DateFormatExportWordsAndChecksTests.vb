@@ -1,6 +1,6 @@
 Imports Xunit
 
-' Issue 65 (reviewer's mends to 011's Class1, the DateFormatDll whose instance 002 holds): the
+' 011's Class1, the DateFormatDll whose instance 002 holds: the
 ' report window's Excel export, the amount in words, the account-in-use check and the widened
 ' date check, on a company loaded through 002's Main.
 Public Class DateFormatExportWordsAndChecksTests
