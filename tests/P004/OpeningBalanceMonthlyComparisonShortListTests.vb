@@ -1,8 +1,8 @@
 Imports Xunit
 
-' Issue 59 (reviewer's mends, ReportEssNet.377-388): the opening balance report (.382/.383) and the
-' monthly comparison of all companies (.386/.387, its month bounds from .388's ReturnDate), run as the
-' start's Reports menu runs them into 002's report window, each selection dialog answered.
+' The opening balance report (SK_OpeningReport_Main), the monthly comparison of all companies
+' (CompProductWiseSaleReportCompany_All_Main, its month bounds from ReturnDate) and the short list,
+' run as the start's Reports menu runs them into 002's report window, each selection dialog answered.
 Public Class OpeningBalanceMonthlyComparisonShortListTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype) values (8,'CIPLA LTD',2)", "insert into party (pcode,pname,accounttype,partydistrict) values (7,'RAM STORES',1,1)",
@@ -43,7 +43,7 @@ Public Class OpeningBalanceMonthlyComparisonShortListTests
         Return ReportWindow.Shown(f)
     End Function
 
-    ''' <summary>Party Wise over the listed parties of group 1 (RAM STORES, 7): party 1 of no listed group was listed too, its code taken from the group list.</summary>
+    ''' <summary>Party Wise over the listed parties of group 1 (RAM STORES, 7): party 1, of no listed group, is not listed.</summary>
     <Fact>
     Public Sub OpeningBalanceListsOnlyTheChosenGroupsParties()
         t.Con.Execute("insert into party (pcode,pname,accounttype) values (1,'GOPAL TRADERS',9)")
@@ -63,7 +63,7 @@ Public Class OpeningBalanceMonthlyComparisonShortListTests
         Assert.Equal("AGRA|RAM STORES||SHYAM", Cell(2, 0) & "|" & Cell(2, 1) & "|" & Cell(3, 0) & "|" & Cell(3, 1))
     End Sub
 
-    ''' <summary>December alone on a month-first machine: the company's name was left out on a one-month run, and the month's bounds read back month first summed January.</summary>
+    ''' <summary>December alone on a month-first machine: the one-month run names the company and sums December's sale.</summary>
     <Fact>
     Public Sub MonthlyComparisonOfOneMonthOnAMonthFirstMachineNamesTheCompanyAndItsSale()
         Dim shown As String = ""
@@ -72,7 +72,7 @@ Public Class OpeningBalanceMonthlyComparisonShortListTests
         Assert.StartsWith("CIPLA LTD|500.00|500.00|", shown)
     End Sub
 
-    ''' <summary>1 Nov - 1 Dec: December had no column, its sale landing in TOTAL.</summary>
+    ''' <summary>1 Nov - 1 Dec: December gets its own column before TOTAL, holding its sale.</summary>
     <Fact>
     Public Sub MonthlyComparisonEndingOnTheStartDayGivesTheLastMonthItsColumn()
         Dim shown As String = RunMonthly(New Date(2026, 11, 1), New Date(2026, 12, 1))
@@ -80,7 +80,7 @@ Public Class OpeningBalanceMonthlyComparisonShortListTests
         Assert.StartsWith("CIPLA LTD|0.00|500.00|500.00|", shown)
     End Sub
 
-    ''' <summary>Short list all: a product whose unit has no unit row showed the unit of the product listed before it.</summary>
+    ''' <summary>Short list all: a product whose unit has no unit row shows no unit, not that of the product listed before it.</summary>
     <Fact>
     Public Sub ShortListShowsNoUnitWhereTheProductsUnitIsMissing()
         For Each s In {"update product set pack1=10,unit='1' where pno1=3", "insert into unit (unitno,subhead1) values (1,'TAB')",
