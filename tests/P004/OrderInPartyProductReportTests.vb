@@ -1,8 +1,8 @@
 Imports Xunit
 
-' Issue 61's mends to the Order In party/product reports (PartyProductByOrderIn, ReportEssNet.43,
-' and MR_PendingPartyProductOrderIn, ReportEssNet.44), run as the Reports menu runs them
-' (PartyProductByOrderIn_Main) over December 2026, and the same fault in the Order Vs Sale worker (ReportEssNet.38).
+' The Order In party/product reports (PartyProductByOrderIn and MR_PendingPartyProductOrderIn) and
+' the Order Vs Sale worker (MR_PartyProductByOrderInIncludingNonSettledProduct), run as the Reports
+' menu runs them (PartyProductByOrderIn_Main) over December 2026.
 Public Class OrderInPartyProductReportTests
     Private ReadOnly f As New PmsAcFrNet4.Form11JK With {.StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-3000, 0)}
 
@@ -39,7 +39,7 @@ Public Class OrderInPartyProductReportTests
         Assert.Contains("ALPHA|1 X 20|20|8|12|", s)
     End Sub
 
-    ''' <summary>The report type answered "Order Vs Sale Report" (ReportEssNet.38): each ALPHA row shows its own issue.</summary>
+    ''' <summary>The report type answered "Order Vs Sale Report": each ALPHA row shows its own issue.</summary>
     <Fact>
     Public Sub OrderVsSaleIssueStaysWithItsProductOfTheSameName()
         Dim t = TwoAlphas()
