@@ -1,6 +1,6 @@
 Imports Xunit
 
-' Issue 63's mend to the Order report by salesman (MR_ShowOrderReportSaleperson, ReportEssNet.85),
+' The Order report by salesman (MR_ShowOrderReportSaleperson),
 ' run as the Reports menu runs it (MR_ShowOrderReport_Main, "Order by SalesMan") over December 2026.
 Public Class OrderReportBySalesmanTests
     Private ReadOnly f As New PmsAcFrNet4.Form11JK With {.StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-3000, 0)}
