@@ -1,7 +1,7 @@
 Imports Xunit
 
-' Issue 59's mends to the Order Vs Sale report (PartyProductByOrderIn_Main, ReportEssNet.37, and
-' its worker in ReportEssNet.38), run as the Reports menu runs it over December 2026.
+' The Order Vs Sale report (PartyProductByOrderIn_Main and its worker
+' MR_PartyProductByOrderInIncludingNonSettledProduct), run as the Reports menu runs it over December 2026.
 Public Class OrderVsSaleReportTests
     Private Const Parties As String = "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)"
     Private ReadOnly f As New PmsAcFrNet4.Form11JK With {.StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-3000, 0)}
