@@ -1,7 +1,7 @@
 Imports Xunit
 
-' Issue 61 (reviewer's mends to ReportEssNet.53-61): the Orders menu's pending order reports, run as
-' the Reports menu runs them over December 2026, each selection dialog accepted as it opens.
+' The Orders menu's pending order reports, run as the Reports menu runs them over December 2026,
+' each selection dialog accepted as it opens.
 Public Class OrdersMenuPendingOrderReportTests
     Private Const Party As String = "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)"
     Private Const Product As String = "insert into product (pno1,pname,pack1,pack2,groupname,company) values (4,'BETA','1','10','G1',9)"
