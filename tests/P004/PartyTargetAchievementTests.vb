@@ -1,7 +1,7 @@
 Imports Xunit
 
-' Issue 61 (reviewer's mends to ReportEssNet.462-472): the party target achievement report
-' (ReportEssNet.469/.470), run as the Reports menu runs it.
+' The party target achievement report (MR_PartyTargetAchievement_MAIN and its worker
+' MR_PartyTargetAchievement), run as the Reports menu runs it.
 Public Class PartyTargetAchievementTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)",
