@@ -1,6 +1,6 @@
 Imports Xunit
 
-' Issue 61's mends to the pending order product summary (MR_ProductWisePendingOrder, ReportEssNet.46),
+' The pending order product summary (MR_ProductWisePendingOrder),
 ' run as the Reports menu runs it through PartyProductByOrderIn_Main over December 2026.
 Public Class PendingOrderPartyProductSummaryTests
     Private ReadOnly f As New PmsAcFrNet4.Form11JK With {.StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-3000, 0)}
