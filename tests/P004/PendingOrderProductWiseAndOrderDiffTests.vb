@@ -1,8 +1,8 @@
 Imports Xunit
 
-' Issue 61's mends to the order reports of group 4, run as the Reports menu runs them over December
-' 2026: Pending Order Product Wise (MR_BillCopyProductWise, ReportEssNet.62, HQtr branch in .63) and
-' Order Vs Sale Difference (MR_OrdDiffSupply_Main, ReportEssNet.64, its worker in .65).
+' Pending Order Product Wise (MR_BillCopyProductWise, HQtr branch in MR_BillCopyHqtrSalesmanProductWise)
+' and Order Vs Sale Difference (MR_OrdDiffSupply_Main, its worker MR_OrdDiffSupply), run as the
+' Reports menu runs them over December 2026.
 Public Class PendingOrderProductWiseAndOrderDiffTests
     Private ReadOnly f As New PmsAcFrNet4.Form11JK With {.StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-3000, 0)}
     Private ReadOnly t As New P002Db("insert into party (pcode,pname,accounttype,city) values (7,'RAM STORES',1,'PATNA')",
