@@ -1,7 +1,7 @@
 Imports Xunit
 
-' Issue 63 (reviewer's mends to ReportTelvilioNet.2.vb and ReportTelvilioNet.3.vb): the Purchase
-' menu's single product bill copy and the User Log report, run as the Reports menu runs them.
+' The Purchase menu's single product bill copy (PurchaseReportBillCopyByProductSingle_Main) and the
+' User Log report (UserlogrecordRectype_Main) of ReportTelvilioNet, run as the Reports menu runs them.
 Public Class PurchaseBillCopyAndUserLogTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype) values (8,'CIPLA LTD',2)",
