@@ -1,7 +1,7 @@
 Imports Xunit
 
-' Issue 63's mend to the purchase order versus purchase difference report (MR_PorderDiffPurchase,
-' ReportEssNet.80), run as the Purchase menu runs it through MR_PorderDiffPurchase_Main over December 2026.
+' The purchase order versus purchase difference report (MR_PorderDiffPurchase), run as the
+' Purchase menu runs it through MR_PorderDiffPurchase_Main over December 2026.
 Public Class PurchaseOrderVsPurchaseDifferenceTests
     Private ReadOnly f As New PmsAcFrNet4.Form11JK With {.StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-3000, 0)}
 
