@@ -1,7 +1,7 @@
 Imports Xunit
 
-' Issue 59 (reviewer's mends to ReportEssNet.414-428): the purchase reports of the Purchase menu and
-' the bill wise payment detail, run as the Reports menu runs them into 002's report window.
+' The purchase reports of the Purchase menu and the bill wise payment detail, run as the Reports
+' menu runs them into 002's report window.
 Public Class PurchaseReportsAndBillWisePaymentTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype,city) values (30,'ACME PHARMA',2,NULL)",
