@@ -1,7 +1,7 @@
 Imports Xunit
 
-' Issue 61 (reviewer's mends to ReportEssNet.441-448): the Pack / Challan menu's quotation without
-' order report, and the two reports that share its godown step, run as the Reports menu runs them.
+' The Pack / Challan menu's quotation without order report, and the two reports that share its
+' godown step, run as the Reports menu runs them.
 Public Class QuotationWithoutOrderGodownTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)",
