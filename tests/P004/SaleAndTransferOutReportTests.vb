@@ -1,6 +1,6 @@
 Imports Xunit
 
-' Issue 63's mends to group 4's sale and transfer-out reports, run as the Reports menu runs them over
+' Sale and transfer-out reports, run as the Reports menu runs them over
 ' December 2026: RAM STORES (HQtr AGRA) is sold and transferred out the same 10 + 1 PARACETAMOL (of
 ' CIPLA LTD, group TABLET) at 50, so the two halves of each report's query give equal rows. Each
 ' report is asked for both types, sale and transfer out.
@@ -25,14 +25,14 @@ Public Class SaleAndTransferOutReportTests
                End Sub
     End Function
 
-    ''' <summary>Party product wise (ReportEssNet.94's UNION ALL): PARACETAMOL's 10 and 10 make 20.</summary>
+    ''' <summary>Party product wise (AnalysisSalesPayment_Original's UNION ALL): PARACETAMOL's 10 and 10 make 20.</summary>
     <Fact>
     Public Sub PartyProductWiseAddsAnEqualSaleAndTransferOut()
         ReportWindow.Run(f, t.Con.ConnectionString, "AnalysisSalesPayment_Main", Both())
         Assert.Contains("|PARACETAMOL||20|2|0|1000.00|", ReportWindow.Shown(f))
     End Sub
 
-    ''' <summary>The same, group wise (ReportEssNet.95: both halves of its query now have the same columns and keep gpname): the TABLET heading, then 20.</summary>
+    ''' <summary>The same, group wise (MR_AnalysisSalesPayment_Original: both halves of its query have the same columns and keep gpname): the TABLET heading, then 20.</summary>
     <Fact>
     Public Sub PartyProductGroupWiseShowsTheGroupAndAddsBoth()
         ReportWindow.Run(f, t.Con.ConnectionString, "AnalysisSalesPayment_Main", Both(5))
@@ -41,7 +41,7 @@ Public Class SaleAndTransferOutReportTests
         Assert.Contains("|PARACETAMOL|20|2|0|1000.00|", s)
     End Sub
 
-    ''' <summary>HQtr wise company summary (ReportEssNet.vb.vb's UNION ALL): PARACETAMOL under AGRA has 20, 2 free, 1000.00.</summary>
+    ''' <summary>HQtr wise company summary (SK_SaleTransferHQRCOMPReport_150208's UNION ALL): PARACETAMOL under AGRA has 20, 2 free, 1000.00.</summary>
     <Fact>
     Public Sub HQtrCompanySummaryAddsAnEqualSaleAndTransferOut()
         ReportWindow.Run(f, t.Con.ConnectionString, "SK_SaleTransferHQRCOMPReport_150208_Main", Both())
