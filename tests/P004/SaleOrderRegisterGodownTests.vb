@@ -1,6 +1,6 @@
 Imports Xunit
 
-' The Orders menu's Sale Order Register (MR_SaleOrderRegister_Main, ReportEssNet.456), run as the
+' The Orders menu's Sale Order Register (MR_SaleOrderRegister_Main), run as the
 ' Reports menu runs it over December 2026, in a company that keeps godowns.
 Public Class SaleOrderRegisterGodownTests
     Private ReadOnly t As New P002Db("insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)",
