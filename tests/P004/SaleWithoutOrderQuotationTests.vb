@@ -1,7 +1,7 @@
 Imports Xunit
 
-' Issue 61 (reviewer's mends to ReportEssNet.449-460): sale without order or quotation,
-' run as the Reports menu runs it over December 2026, in a company that keeps no godowns.
+' Sale without order or quotation, run as the Reports menu runs it over December 2026, in a company
+' that keeps no godowns.
 Public Class SaleWithoutOrderQuotationTests
     Private ReadOnly t As New P002Db(
         "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)",
