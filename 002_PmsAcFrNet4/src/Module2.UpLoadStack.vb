@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 Partial Module Module2
     ''' <summary>
-    ''' The earlier yearly databases the last-rate lookup (Module2.50) searches when the current
+    ''' The earlier yearly databases the last-rate lookup (asLoadSaleQtyF2) searches when the current
     ''' year has no row: dbNames(1 To dbCount) are companylist datafile names opened from WArea with
     ''' the connect string DbSetPassword; RsData holds the one open. The host's login fills them;
     ''' with dbCount 0 only the current year is searched.
