@@ -1,4 +1,4 @@
-' The SMS setting window (default instance): PMSModMailSMS.14 fills its management-person grid,
+' The SMS setting window (default instance): rKresigeMgtGrid and rkMgtLoadInGrid fill its management-person grid,
 ' asReadSMSSetting261113 its SMS fields, and asSaveSMSSetting261113 saves it; the message and tag
 ' grids stay hidden, as nothing here fills them.
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
