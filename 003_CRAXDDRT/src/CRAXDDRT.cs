@@ -619,7 +619,7 @@ namespace CRAXDDRT
 
     /// <summary>
     /// There is no COM here, so this is a plain class: new makes it, and OpenReport is done in
-    /// CRAXDDRT.Missing.cs; the extern InternalCall methods have no engine behind them.
+    /// CRAXDDRT.InterfacesAndReport.cs; the extern InternalCall methods have no engine behind them.
     /// FCanCreate marks the class as creatable.
     /// </summary>
     [System.Runtime.InteropServices.GuidAttribute("2B78E4B8-E7D0-49BF-8F16-CFD6324DB307")]
