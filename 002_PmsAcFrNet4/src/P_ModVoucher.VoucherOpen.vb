@@ -6,13 +6,13 @@ Partial Module P_ModVoucher
     ''' <summary>
     ''' Opens Sql on G_Con with its one ? bound to P_Value.
     ''' </summary>
-    Private Function VoucherOpen(ByVal Sql As String, ByVal P_Value As String) As ADODB.Recordset
+    Private Function OpenWithParameter(ByVal Sql As String, ByVal P_Value As String) As ADODB.Recordset
         Dim Cmd As New ADODB.Command
         Cmd.ActiveConnection = G_Con
         Cmd.CommandText = Sql
         Cmd.Parameters.Append(Cmd.CreateParameter("mno", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, Math.Max(1, Len(P_Value)), P_Value))
-        VoucherOpen = New ADODB.Recordset
-        VoucherOpen.Open(Cmd, , ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
+        OpenWithParameter = New ADODB.Recordset
+        OpenWithParameter.Open(Cmd, , ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
     End Function
 
     ''' <summary>
@@ -42,7 +42,7 @@ Partial Module P_ModVoucher
                 frmAdvance.txtTaxAmount.Text = VB6.Format(.Fields!AdvanceTaxAmount.Value, "###0.00")
                 ' The tax rows go back into the "account;percent;on amount;tax|PMS|..." text.
                 S = ""
-                Rs = VoucherOpen("select AccountNo,TaxPercent,OnAmount,TaxAmount from advancetax where invtype='VHR' and mno=?", VNO)
+                Rs = OpenWithParameter("select AccountNo,TaxPercent,OnAmount,TaxAmount from advancetax where invtype='VHR' and mno=?", VNO)
                 Do While Not Rs.EOF
                     S = S & IIf(S = "", "", "|PMS|") & Rs.Fields(0).Value & ";" & Rs.Fields(1).Value & ";" & Rs.Fields(2).Value & ";" & Rs.Fields(3).Value
                     Rs.MoveNext()
@@ -85,7 +85,7 @@ Partial Module P_ModVoucher
         End With
 
         ' Dr/Cr lines in the order they were entered: type, party name, debit, credit.
-        Rs = VoucherOpen("select voucherdetail.acctype, party.pname, voucherdetail.dramount, voucherdetail.cramount from voucherdetail left join party on voucherdetail.pcode = party.pcode where voucherdetail.mno=? order by val(voucherdetail.mno2)", VNO)
+        Rs = OpenWithParameter("select voucherdetail.acctype, party.pname, voucherdetail.dramount, voucherdetail.cramount from voucherdetail left join party on voucherdetail.pcode = party.pcode where voucherdetail.mno=? order by val(voucherdetail.mno2)", VNO)
         frmVhr.MSHFlexGrid1.Rows = 0
         Do While Not Rs.EOF
             R = frmVhr.MSHFlexGrid1.Rows
@@ -101,7 +101,7 @@ Partial Module P_ModVoucher
         SetBalanceV(frmVhr)
 
         ' Head/district shares as Combo6 lists them: "name  number" with the share beside it.
-        Rs = VoucherOpen("select district.districtname, voucherheadadj.districtno, voucherheadadj.headper from voucherheadadj left join district on voucherheadadj.districtno = district.districtno where voucherheadadj.mno=?", VNO)
+        Rs = OpenWithParameter("select district.districtname, voucherheadadj.districtno, voucherheadadj.headper from voucherheadadj left join district on voucherheadadj.districtno = district.districtno where voucherheadadj.mno=?", VNO)
         Do While Not Rs.EOF
             frmVhr.List1.Items.Add(Rs.Fields(0).Value & "  " & Rs.Fields(1).Value)
             frmVhr.List2.Items.Add("" & Rs.Fields(2).Value)
@@ -113,7 +113,7 @@ Partial Module P_ModVoucher
         frmVhr.LabelAdj.Text = SK_ModAdjustBillDAO.Sk_GetBillAdjDetailDAO(VNO, SK_ModAdjustBill.ADJ_TYPE.ADJ_VHR, Db)
 
         ' Reverse-charge rows into the columns VoucherAdd saves them from.
-        Rs = VoucherOpen("select ProductServe.ITEMNAME, r.batchno, r.ProdPack, r.purchaserate, r.quantity, r.freequantity, r.discountper, r.taxplan, r.scheme, r.discountamount, r.taxamt, r.total, r.pno1, r.invtype, r.mrp, r.UIDNO, r.gstProdCategory, r.onamt from voucherrevchargedetail r left join ProductServe on r.pno1 = ProductServe.ITEMNO where r.invtype='VHR' and r.sno=? order by r.ProductPos", VNO)
+        Rs = OpenWithParameter("select ProductServe.ITEMNAME, r.batchno, r.ProdPack, r.purchaserate, r.quantity, r.freequantity, r.discountper, r.taxplan, r.scheme, r.discountamount, r.taxamt, r.total, r.pno1, r.invtype, r.mrp, r.UIDNO, r.gstProdCategory, r.onamt from voucherrevchargedetail r left join ProductServe on r.pno1 = ProductServe.ITEMNO where r.invtype='VHR' and r.sno=? order by r.ProductPos", VNO)
         With pmsFrmRevChargeVHR.RkFlexGrid
             .Cols = 18
             .Rows = 1
