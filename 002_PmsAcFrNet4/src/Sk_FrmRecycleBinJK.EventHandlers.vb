@@ -13,7 +13,7 @@ Partial Friend Class Sk_FrmRecycleBinJK
 
 	Private Sub Text1_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles Text1.KeyPress, MaskEdBox1.KeyPress, MaskEdBox2.KeyPress
 		On Error Resume Next
-		If Asc(eventArgs.KeyChar) = 13 Then Call Sk_GetRecycleBin()
+		If Asc(eventArgs.KeyChar) = Keys.Return Then Call Sk_GetRecycleBin()
 	End Sub
 
 	Private Sub MSHFlexGrid1_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As AxMSHierarchicalFlexGridLib.DMSHFlexGridEvents_KeyDownEvent) Handles MSHFlexGrid1.KeyDownEvent
