@@ -8,7 +8,7 @@ Partial Friend Class frmMailSmsSet
 	''' </summary>
 	Private Sub txtmgtPersonNo_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtmgtPersonNo.KeyPress
 		On Error Resume Next
-		If Asc(eventArgs.KeyChar) = 13 AndAlso Not rkCheckDupMgtParty() Then Call rKAddNewRecordInGrid()
+		If Asc(eventArgs.KeyChar) = Keys.Return AndAlso Not rkCheckDupMgtParty() Then Call rKAddNewRecordInGrid()
 	End Sub
 
 	Private Sub dgSmsMgtPhNoSetting_DblClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles dgSmsMgtPhNoSetting.DblClick
