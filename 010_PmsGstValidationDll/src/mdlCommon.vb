@@ -41,10 +41,10 @@ Module mdlCommon
 
         Dim rngExcelToExportReportH As Microsoft.Office.Interop.Excel.Range
 
-        Dim xlVersion As Object = CreateObject("Excel.Application")
-        If xlVersion.Version >= 12 Then
+        Dim xlApp As Object = CreateObject("Excel.Application")
+        If xlApp.Version >= 12 Then
         End If
-        xlVersion.Quit()
+        xlApp.Quit()
 
         Dim misValue As Object = System.Reflection.Missing.Value
         Dim xlSheet As Object = mExcel.ActiveWorkbook.Sheets(sheet)
