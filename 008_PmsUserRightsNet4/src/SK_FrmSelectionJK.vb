@@ -18,10 +18,10 @@ Partial Class SK_FrmSelectionJK
                 HideModal(Me)
             Case 8
                 If Len(Label1.Text) > 0 Then Label1.Text = Strings.Left(Label1.Text, Len(Label1.Text) - 1)
-                SK_Resetgridtext((MSHFlexGrid1), Label1.Text)
+                SK_Resetgridtext(MSHFlexGrid1, Label1.Text)
             Case Else
                 Label1.Text = UCase(Label1.Text & Chr(eventArgs.keyAscii))
-                SK_Resetgridtext((MSHFlexGrid1), Label1.Text)
+                SK_Resetgridtext(MSHFlexGrid1, Label1.Text)
         End Select
     End Sub
 
