@@ -23,10 +23,10 @@ Partial Class SK_FrmMulticolSelectionJK
             SK_PickRow("20")
         ElseIf KeyAscii = 8 Then
             If Len(Label1.Text) > 0 Then Label1.Text = Strings.Left(Label1.Text, Len(Label1.Text) - 1)
-            SK_Resetgridtext((MSHFlexGrid1), Label1.Text)
+            SK_Resetgridtext(MSHFlexGrid1, Label1.Text)
         Else
             Label1.Text = UCase(Label1.Text & Chr(KeyAscii))
-            SK_Resetgridtext((MSHFlexGrid1), Label1.Text)
+            SK_Resetgridtext(MSHFlexGrid1, Label1.Text)
         End If
     End Sub
 
