@@ -418,7 +418,7 @@ ERRL:
 
         Dim calling As New ReportEssMfg
         calling = New ReportEssMfg
-        calling.functionMising(Me, PmsConMfg, UseReportDateUniv, Cdtt01, Cdtt02, DispStack, DispRecord, LoginOperator, "", "")
+        calling.K_ReportWashingMaster_List(Me, PmsConMfg, UseReportDateUniv, Cdtt01, Cdtt02, DispStack, DispRecord, LoginOperator, "", "")
 
         Exit Sub
 ERRL:
