@@ -89,7 +89,7 @@ Partial Public Class ReportEssMfg
         ValueArray.Add(dtMain.Rows.Count - 1 & ":" & i & ":B")
 
         'Fill Monthly Plan
-        sql = "SELECT * FROM PrPlanning Where Pdate Between #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# And #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "# And Protocolname In (" & P_TName & ") Order By Pdate,Protocolname"
+        sql = "SELECT * FROM PrPlanning Where Pdate Between #" & MfgJetDate(P_Dt1) & "# And #" & MfgJetDate(P_Dt2) & "# And Protocolname In (" & P_TName & ") Order By Pdate,Protocolname"
         adp.SelectCommand = New OleDbCommand(sql, con1)
         dt1 = New DataTable
         adp.Fill(dt1)
@@ -130,7 +130,7 @@ Partial Public Class ReportEssMfg
 
         sqlBatch = "SELECT batchtabledetail1.pno As Pno1,Format(PrPlanning.pdate,'MMM YY') As Smonth, Sum(batchtabledetail1.Quantity/batchtable.batchsizeunit*Prplanning.batchsize) AS Qty" & _
             " FROM (PrPlanning INNER JOIN batchtable ON PrPlanning.protocolname = batchtable.batchtablename) INNER JOIN batchtabledetail1 ON batchtable.batchtablename = batchtabledetail1.batchtablename" & _
-            " Where PrPlanning.Pdate Between #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# And #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "# And PrPlanning.Protocolname In (" & P_TName & ")" & _
+            " Where PrPlanning.Pdate Between #" & MfgJetDate(P_Dt1) & "# And #" & MfgJetDate(P_Dt2) & "# And PrPlanning.Protocolname In (" & P_TName & ")" & _
             " GROUP BY PrPlanning.pdate,batchtabledetail1.pno Order By batchtabledetail1.pno"
         adp.SelectCommand = New OleDbCommand(sqlBatch, con1)
         dt1 = New DataTable

@@ -116,7 +116,7 @@ Partial Public Class ReportEssMfg
         ' bracketed PWD/DATABASE syntax. Islip comes from the connected one. P_Dt1 and P_Dt2 go
         ' between # as Access date literals, in the MM/dd/yyyy form Access reads.
         S = "Select Product.Pname As Product ,Purchasedetail.Pno1 As Pno1, Purchasedetail.Batchno As Batchno , Purchasedetail.Qtybilled As Batchsize , Purchasedetail.mfgdate As mfgdate,Purchasedetail.expdate As expdate,Purchase.Sno As Sno,Purchase.Invno As Invno , Purchase.Sdate As Sdate, Purchase.Invdate As Invdate,Party.Pname As Party  From [; PWD=" & wcondition & ";DATABASE=" & mpath & "].[Purchase],[; PWD=" & wcondition & ";DATABASE=" & mpath & "].[Purchasedetail],[; PWD=" & wcondition & ";DATABASE=" & mpath & "].[Product],[; PWD=" & wcondition & ";DATABASE=" & mpath & "].[Party]" & _
-        "  Where Purchase.Sno = Purchasedetail.Sno And Purchase.Pcode = Party.Pcode And Purchasedetail.Pno1 = Product.Pno1 And Product.Groupname In (" & batchno & ") And Purchase.Sdate Between #" + Format(MfgDate(P_Dt1), "MM/dd/yyyy") + "# And #" + Format(MfgDate(P_Dt2), "MM/dd/yyyy") + "# Order By Purchase.Sdate,Purchase.Sno"
+        "  Where Purchase.Sno = Purchasedetail.Sno And Purchase.Pcode = Party.Pcode And Purchasedetail.Pno1 = Product.Pno1 And Product.Groupname In (" & batchno & ") And Purchase.Sdate Between #" + MfgJetDate(P_Dt1) + "# And #" + MfgJetDate(P_Dt2) + "# Order By Purchase.Sdate,Purchase.Sno"
 
         da.SelectCommand = New OleDbCommand(S, dbsql2)
         dtself = New DataTable

@@ -35,7 +35,7 @@ Partial Public Class ReportEssMfg
         Dim RPT_Name As Object
         Dim tbl_Names As Object, beg_col As Object, fld_name As Object, UseReportDateSelection As Object
         tbl_Names = "Select Distinct Protocolname As Sname From PrPlanning Where Prplanning.Pdate Between #" _
-        & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# And #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "# Order By Protocolname"
+        & MfgJetDate(P_Dt1) & "# And #" & MfgJetDate(P_Dt2) & "# Order By Protocolname"
         fld_name = "Select TYPE"
         beg_col = "500" : UseReportDateSelection = "1" : RPT_Name = "Select Production Type Report"
         JK_LoadCusparty(tbl_Names, 0, fld_name, beg_col, UseReportDateSelection, 1, cn, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, RPT_Name)

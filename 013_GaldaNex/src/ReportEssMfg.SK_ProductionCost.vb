@@ -27,7 +27,7 @@ Partial Public Class ReportEssMfg
         P_Dt1 = Format(cdt1, "dd/MM/yyyy")
         P_Dt2 = Format(cdt2, "dd/MM/yyyy")
 
-        SQ2 = "SELECT Processingname From Processing Where dateofprocessing Between #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# And #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "# Order By Processingname"
+        SQ2 = "SELECT Processingname From Processing Where dateofprocessing Between #" & MfgJetDate(P_Dt1) & "# And #" & MfgJetDate(P_Dt2) & "# Order By Processingname"
         Dim Y1 As Object = "SELECT ONE"
         Dim Y2 As Object = "200"
         Dim Y3 As Object = "1"

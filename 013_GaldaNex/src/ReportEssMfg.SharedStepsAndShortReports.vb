@@ -70,6 +70,11 @@ Partial Public Class ReportEssMfg
         Return Date.ParseExact(s, {"dd/MM/yyyy", "yyyy/MM/dd"}, Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None)
     End Function
 
+    ''' <summary>A report date string as MM/dd/yyyy, the order Jet reads a date in between # marks.</summary>
+    Private Function MfgJetDate(ByVal s As String) As String
+        Return Format(MfgDate(s), "MM/dd/yyyy")
+    End Function
+
     ''' <summary>Fills a table from SQL whose ? marks take Args in order (left empty when the query fails, as in the other workers).</summary>
     Private Function MfgTable(ByVal cn As OleDbConnection, ByVal Sql As String, ByVal ParamArray Args() As Object) As DataTable
         On Error Resume Next

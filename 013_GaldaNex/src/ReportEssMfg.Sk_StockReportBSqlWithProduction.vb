@@ -128,7 +128,7 @@ Partial Public Class ReportEssMfg
         '================================================ 
         'Open Date Stock 'Stock Only 
         '=============================================== 
-        Sql4 = "Select Max(Sta.Entdate) From Stock As Sta Where Sta.Pno1 = Stock.Pno1 And Sta.Entdate < #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#"
+        Sql4 = "Select Max(Sta.Entdate) From Stock As Sta Where Sta.Pno1 = Stock.Pno1 And Sta.Entdate < #" & MfgJetDate(P_Dt2) & "#"
         ' Sql4 correlates through the alias Sta: the Stock.Pno1 inside it refers to the outer
         ' Stock row of Sql5 or Sql6. It therefore yields that product's latest Entdate strictly
         ' before P_Dt2, whereas the unions use Entdate <= P_Dt2. Sql5 reads P_SRS from every Stock
@@ -144,7 +144,7 @@ Partial Public Class ReportEssMfg
         '=============================================== 
         Sql7 = "Select '1' As Type ,Processingindetail.inpno1 As Pno1,Processingindetail.BatchNo As Batchno,Processingindetail.Rate As Rate,Sum(Processingindetail.inpno1qty) As Qty From Processingindetail " & _
          "INNER JOIN Processing On Ltrim(Rtrim(Processing.Processingname)) = Ltrim(Rtrim(Processingindetail.Processingname)) " & _
-         "Where Processing.dateofprocessing < #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# " & _
+         "Where Processing.dateofprocessing < #" & MfgJetDate(P_Dt1) & "# " & _
          "Group By Processingindetail.inpno1,Processingindetail.BatchNo,Processingindetail.Rate"
 
         ' Sql7 and Sql8 read consumed input. Sql7 takes processings before P_Dt1 and Sql8 those
@@ -154,7 +154,7 @@ Partial Public Class ReportEssMfg
         ' so a batch consumed at two rates gives two rows.
         Sql8 = "Select '2' As Type ,Processingindetail.inpno1 As Pno1,Processingindetail.BatchNo As Batchno,Processingindetail.Rate As Rate,Sum(Processingindetail.inpno1qty) As Qty From Processingindetail " & _
          "INNER JOIN Processing On Ltrim(Rtrim(Processing.Processingname)) = Ltrim(Rtrim(Processingindetail.Processingname)) " & _
-         "Where Processing.dateofprocessing Between #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# And #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "# " & _
+         "Where Processing.dateofprocessing Between #" & MfgJetDate(P_Dt1) & "# And #" & MfgJetDate(P_Dt2) & "# " & _
          "Group By Processingindetail.inpno1,Processingindetail.BatchNo,Processingindetail.Rate"
 
         ' Sql9 and Sql10 repeat the same before/within split for produced output from
@@ -162,14 +162,14 @@ Partial Public Class ReportEssMfg
         ' belongs to and later become Temp.Dinteger.
         Sql9 = "Select '3' As Type ,ProcessingOutdetail.Outpno1 As Pno1,ProcessingOutdetail.BatchNo As Batchno,ProcessingOutdetail.Rate As Rate,Sum(ProcessingOutdetail.Outpno1qty) As Qty From ProcessingOutdetail " & _
          "INNER JOIN Processing On Ltrim(Rtrim(Processing.Processingname)) = Ltrim(Rtrim(ProcessingOutdetail.Processingname)) " & _
-         "Where Processing.dateofprocessing < #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# " & _
+         "Where Processing.dateofprocessing < #" & MfgJetDate(P_Dt1) & "# " & _
          "Group By ProcessingOutdetail.Outpno1,ProcessingOutdetail.BatchNo,ProcessingOutdetail.Rate"
 
         ' This is the in-period output set, Type '4', bounded by Between so both P_Dt1 and P_Dt2
         ' are included.
         Sql10 = "Select '4' As Type ,ProcessingOutdetail.Outpno1 As Pno1,ProcessingOutdetail.BatchNo As Batchno,ProcessingOutdetail.Rate As Rate,Sum(ProcessingOutdetail.Outpno1qty) As Qty From ProcessingOutdetail " & _
          "INNER JOIN Processing On Ltrim(Rtrim(Processing.Processingname)) = Ltrim(Rtrim(ProcessingOutdetail.Processingname)) " & _
-         "Where Processing.dateofprocessing Between #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# And #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "# " & _
+         "Where Processing.dateofprocessing Between #" & MfgJetDate(P_Dt1) & "# And #" & MfgJetDate(P_Dt2) & "# " & _
          "Group By ProcessingOutdetail.Outpno1,ProcessingOutdetail.BatchNo,ProcessingOutdetail.Rate"
 
 
@@ -321,7 +321,7 @@ Partial Public Class ReportEssMfg
                  PTStr & " + iif(Product.PURCHASETAX<>null,Product.PURCHASETAX,'BLANK') As CrtFld,Prodstockopening.Batchno As Batchno,Prodstockopening.Expdate As Expdate, " & _
                  "Sum(prodstockopening.quantity) As Qty , Sum(prodstockopening.quantityfree) As Free, " & _
                  "Sum(prodstockopening.quantity * prodstockopening.purchaserate) As Amount," & _
-                 "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Prodstockopening.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+                 "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Prodstockopening.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                  "prodstockopening.Mrp As Mrp " & _
                  "FROM Party INNER JOIN (product INNER JOIN prodstockopening ON product.pno1 = prodstockopening.pno1) On Party.Pcode = Product.Company " & _
                  "Group By product.pname,Party.Pname,product.pno1,Prodstockopening.Batchno,Prodstockopening.Expdate,Prodstockopening.Mrp,Product.PURCHASETAX,Product.Groupname"
@@ -332,10 +332,10 @@ Partial Public Class ReportEssMfg
         SqlT78 = "SELECT '1' As Type2,'0' As Type1,'B' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Saledetail.Taxper As TaxPer," & _
                   PTStr & " + iif(Saledetail.Taxper<>null,Saledetail.Taxper,'BLANK') As CrtFld,Saledetail.Batchno As Batchno,Saledetail.Expdate As Expdate, " & _
                  "Sum(saledetail.quantity) As Qty , Sum(saledetail.freequantity + saledetail.RepQty) As Free, Sum(saledetail.Amount - Saledetail.discount) As Amount," & _
-                 "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Saledetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+                 "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Saledetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                  "Saledetail.Mrp As Mrp " & _
                  "FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN saledetail ON product.pno1 = saledetail.pno1) INNER JOIN sale ON saledetail.invno = sale.invno " & _
-                 "Where Sale.Invdate < #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# " & _
+                 "Where Sale.Invdate < #" & MfgJetDate(P_Dt1) & "# " & _
                  "Group By product.pname,Party.Pname,product.pno1,Saledetail.Batchno,Saledetail.Expdate,Saledetail.Mrp,Saledetail.Taxper,Product.Groupname"
 
         '=============================================== 
@@ -344,10 +344,10 @@ Partial Public Class ReportEssMfg
         SqlT79 = "SELECT '2' As Type2,'0' As Type1,'B' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Packdetail.Taxper As TaxPer," & _
                 PTStr & " + iif(Packdetail.Taxper<>null,Packdetail.Taxper,'BLANK') As CrtFld,Packdetail.Batchno As Batchno,Packdetail.Expdate As Expdate, " & _
                 "Sum(Packdetail.quantity - Packdetail.ConvQty) As Qty, Sum(Packdetail.freequantity + Packdetail.RepQty) As Free, Sum(Packdetail.quantity * Packdetail.rate - Packdetail.discount) As Amount," & _
-                "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Packdetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+                "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Packdetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                 "Packdetail.Mrp As Mrp " & _
                 " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN Packdetail ON product.pno1 = Packdetail.pno1) INNER JOIN Pack ON Packdetail.invno = Pack.invno " & _
-                "Where Pack.Invdate < #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# " & _
+                "Where Pack.Invdate < #" & MfgJetDate(P_Dt1) & "# " & _
                 "Group By product.pname,Party.Pname,product.pno1,Packdetail.Batchno,Packdetail.Expdate,Packdetail.Mrp,Packdetail.Taxper,Product.Groupname"
 
 
@@ -357,10 +357,10 @@ Partial Public Class ReportEssMfg
         SqlT7A = "SELECT '3' As Type2,'0' As Type1,'B' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Sampledetail.Taxper As TaxPer," & _
                 PTStr & "  + iif(Sampledetail.Taxper<>null,Sampledetail.Taxper,'BLANK') As CrtFld,Sampledetail.Batchno As Batchno,Sampledetail.Expdate As Expdate, " & _
                 "Sum(Sampledetail.quantity) As Qty , Sum(Sampledetail.freequantity) As Free, Sum(Sampledetail.quantity * Sampledetail.rate - sampledetail.discount) As Amount," & _
-                "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Sampledetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+                "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Sampledetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                 "Sampledetail.Mrp As Mrp " & _
                 " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN Sampledetail ON product.pno1 = Sampledetail.pno1) INNER JOIN Sample ON Sampledetail.invno = Sample.invno " & _
-                "Where Sample.Invdate < #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# " & _
+                "Where Sample.Invdate < #" & MfgJetDate(P_Dt1) & "# " & _
                 "Group By product.pname,Party.Pname,product.pno1,Sampledetail.Batchno,Sampledetail.Expdate,Sampledetail.Mrp,Sampledetail.Taxper,Product.Groupname"
 
         '=============================================== 
@@ -369,10 +369,10 @@ Partial Public Class ReportEssMfg
         SqlT7B = "SELECT '4' As Type2,'0' As Type1,'A' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Purchasedetail.Taxper As TaxPer," & _
                 PTStr & " + iif(Purchasedetail.Taxper<>null,Purchasedetail.Taxper,'BLANK') As CrtFld,Purchasedetail.Batchno As Batchno,Purchasedetail.Expdate As Expdate, " & _
                "Sum(Purchasedetail.Qtybilled) As Qty, Sum(Purchasedetail.qtyfree + Purchasedetail.qtyRepl) As Free, Sum(Purchasedetail.Total + Purchasedetail.ExciseCstAmt - Purchasedetail.discountamount) As Amount," & _
-               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Purchasedetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Purchasedetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "Purchasedetail.Mrp As Mrp " & _
                " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN Purchasedetail ON product.pno1 = Purchasedetail.pno1) INNER JOIN Purchase ON Purchasedetail.Sno = Purchase.Sno " & _
-               "Where Purchase.Sdate < #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# " & _
+               "Where Purchase.Sdate < #" & MfgJetDate(P_Dt1) & "# " & _
                "Group By product.pname,Party.Pname,product.pno1,Purchasedetail.Batchno,Purchasedetail.Expdate,Purchasedetail.Mrp,Purchasedetail.Taxper,Product.Groupname"
 
         '=============================================== 
@@ -381,10 +381,10 @@ Partial Public Class ReportEssMfg
         SqlT7C = "SELECT '5' As Type2,'0' As Type1,'A' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Challandetail.Taxper As TaxPer," & _
                PTStr & "  + iif(Challandetail.Taxper<>null,Challandetail.Taxper,'BLANK') As CrtFld,Challandetail.Batchno As Batchno,Challandetail.Expdate As Expdate, " & _
                "Sum(Challandetail.Qtybilled - Challandetail.ConvQty) As Qty, Sum(Challandetail.qtyfree + Challandetail.qtyRepl) As Free, Sum(Challandetail.Qtybilled * Challandetail.Purchaserate - Challandetail.discountamount) As Amount," & _
-               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Challandetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Challandetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "Challandetail.Mrp As Mrp " & _
                " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN Challandetail ON product.pno1 = Challandetail.pno1) INNER JOIN Challan ON Challandetail.Sno = Challan.Sno " & _
-               "Where Challan.Sdate < #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# " & _
+               "Where Challan.Sdate < #" & MfgJetDate(P_Dt1) & "# " & _
                "Group By product.pname,Party.Pname,product.pno1,Challandetail.Batchno,Challandetail.Expdate,Challandetail.Mrp,Challandetail.Taxper,Product.Groupname"
 
         '=============================================== 
@@ -393,10 +393,10 @@ Partial Public Class ReportEssMfg
         SqlT7D = "SELECT '6' As Type2,'0' As Type1,'A' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Creditdetail.Taxtype As TaxPer," & _
                PTStr & "  + iif(Creditdetail.Taxtype<>null,Creditdetail.Taxtype,'BLANK') As CrtFld,Creditdetail.Batchno As Batchno,Creditdetail.Expdate As Expdate, " & _
                "Sum(creditdetail.quantity) As Qty, Sum(creditdetail.quantityfree) As Free, Sum(creditdetail.Amount - creditdetail.discount) As Amount," & _
-               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Creditdetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Creditdetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "Creditdetail.Mrp As Mrp " & _
                " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN creditdetail ON product.pno1 = creditdetail.pno1) INNER JOIN credit ON creditdetail.creditno = credit.creditno " & _
-               "Where Creditdetail.Status = 'F' And  Credit.Creditdate < #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# " & _
+               "Where Creditdetail.Status = 'F' And  Credit.Creditdate < #" & MfgJetDate(P_Dt1) & "# " & _
                "Group By product.pname,Party.Pname,product.pno1,Creditdetail.Batchno,Creditdetail.Expdate,Creditdetail.Mrp,Creditdetail.Taxtype,Product.GroupName"
 
         '=============================================== 
@@ -405,10 +405,10 @@ Partial Public Class ReportEssMfg
         SqlT7E = "SELECT '7' As Type2,'0' As Type1,'A' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Transferindetail.Taxper As TaxPer," & _
                PTStr & "  + iif(Transferindetail.Taxper<>null,Transferindetail.Taxper,'BLANK') As CrtFld,Transferindetail.Batchno As Batchno,Transferindetail.Expdate As Expdate, " & _
                "Sum(Transferindetail.Qtybilled) As Qty, Sum(Transferindetail.qtyfree + Transferindetail.qtyRepl) As Free, Sum(Transferindetail.Total + Transferindetail.ExciseCstAmt - Transferindetail.discountamount) As Amount," & _
-               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Transferindetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Transferindetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "Transferindetail.Mrp As Mrp " & _
                " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN Transferindetail ON product.pno1 = Transferindetail.pno1) INNER JOIN Transferin ON Transferindetail.Sno = Transferin.Sno " & _
-               "Where Transferin.Sdate < #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# " & _
+               "Where Transferin.Sdate < #" & MfgJetDate(P_Dt1) & "# " & _
                "Group By product.pname,Party.Pname,product.pno1,Transferindetail.Batchno,Transferindetail.Expdate,Transferindetail.Mrp,Transferindetail.Taxper,Product.Groupname"
 
         '=============================================== 
@@ -417,10 +417,10 @@ Partial Public Class ReportEssMfg
         SqlT7F = "SELECT '8' As Type2,'0' As Type1,'B' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Transferoutdetail.Taxper As TaxPer," & _
                PTStr & "  + iif(Transferoutdetail.Taxper<>null,Transferoutdetail.Taxper,'BLANK') As CrtFld,Transferoutdetail.Batchno As Batchno,Transferoutdetail.Expdate As Expdate," & _
                "Sum(Transferoutdetail.quantity) As Qty,Sum(Transferoutdetail.freequantity + Transferoutdetail.RepQty) As Free,Sum(Transferoutdetail.Amount-Transferoutdetail.discount) As Amount," & _
-               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Transferoutdetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Transferoutdetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "Transferoutdetail.Mrp As Mrp " & _
                " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN Transferoutdetail ON product.pno1 = Transferoutdetail.pno1) INNER JOIN Transferout ON Transferoutdetail.invno = Transferout.invno " & _
-               "Where Transferout.Invdate < #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# " & _
+               "Where Transferout.Invdate < #" & MfgJetDate(P_Dt1) & "# " & _
                "Group By product.pname,Party.Pname,product.pno1,Transferoutdetail.Batchno,Transferoutdetail.Expdate,Transferoutdetail.Mrp,Transferoutdetail.Taxper,Product.Groupname"
 
         '=============================================== 
@@ -429,10 +429,10 @@ Partial Public Class ReportEssMfg
         SqlT7G = "SELECT '9' As Type2,'0' As Type1,'A' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Replaceindetail.Taxtype As TaxPer," & _
                PTStr & "  + iif(Replaceindetail.Taxtype<>null,Replaceindetail.Taxtype,'BLANK') As CrtFld,Replaceindetail.Batchno As Batchno,Replaceindetail.Expdate As Expdate," & _
                "Sum(Replaceindetail.quantity) As Qty,Sum(Replaceindetail.quantityfree) As Free,Sum(Replaceindetail.quantity*Replaceindetail.rate1-Replaceindetail.discount) As Amount," & _
-               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Replaceindetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Replaceindetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "Replaceindetail.Mrp As Mrp" & _
                " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN Replaceindetail ON product.pno1 = Replaceindetail.pno1) INNER JOIN Replacein ON Replaceindetail.creditno = Replacein.creditno " & _
-               "Where Replaceindetail.Status = 'F' And Replacein.Creditdate < #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# " & _
+               "Where Replaceindetail.Status = 'F' And Replacein.Creditdate < #" & MfgJetDate(P_Dt1) & "# " & _
                " Group By product.pname,Party.Pname,product.pno1,Replaceindetail.Batchno,Replaceindetail.Expdate,Replaceindetail.Mrp,Replaceindetail.Taxtype,Product.Groupname"
 
         '=============================================== 
@@ -441,10 +441,10 @@ Partial Public Class ReportEssMfg
         SqlT7AA = "SELECT '10' As Type2,'0' As Type1,'B' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Replaceoutdetail.Taxper As TaxPer," & _
                PTStr & "  + iif(Replaceoutdetail.Taxper<>null,Replaceoutdetail.Taxper,'BLANK') As CrtFld,Replaceoutdetail.Batchno As Batchno,Replaceoutdetail.Expdate As Expdate, " & _
                "Sum(Replaceoutdetail.quantity) As Qty, Sum(Replaceoutdetail.freequantity) As Free, Sum(Replaceoutdetail.quantity * Replaceoutdetail.rate - Replaceoutdetail.discount) As Amount," & _
-               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Replaceoutdetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Replaceoutdetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "Replaceoutdetail.Mrp As Mrp " & _
                " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN Replaceoutdetail ON product.pno1 = Replaceoutdetail.pno1) INNER JOIN Replaceout ON Replaceoutdetail.invno = Replaceout.invno " & _
-             "Where Replaceout.Invdate < #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# " & _
+             "Where Replaceout.Invdate < #" & MfgJetDate(P_Dt1) & "# " & _
                "Group By product.pname,Party.Pname,product.pno1,Replaceoutdetail.Batchno,Replaceoutdetail.Expdate,Replaceoutdetail.Mrp,Replaceoutdetail.Taxper,Product.Groupname"
 
         '=============================================== 
@@ -453,10 +453,10 @@ Partial Public Class ReportEssMfg
         SqlT7BB = "SELECT '11' As Type2,'0' As Type1,'B' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Product.PURCHASETAX As TaxPer," & _
                PTStr & "  + iif(Product.PURCHASETAX<>null,Product.PURCHASETAX,'BLANK') As CrtFld,Shortagedetail.Batchno As Batchno,Shortagedetail.Expdate As Expdate, " & _
                "Sum(Shortagedetail.quantity) As Qty, Sum(Shortagedetail.freequantity) As Free, Sum(Shortagedetail.quantity * Shortagedetail.rate) As Amount," & _
-               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Shortagedetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Shortagedetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "Shortagedetail.Mrp As Mrp " & _
                " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN Shortagedetail ON product.pno1 = Shortagedetail.pno1) INNER JOIN Shortage ON Shortagedetail.invno = Shortage.invno " & _
-             "Where Shortage.Invdate < #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# " & _
+             "Where Shortage.Invdate < #" & MfgJetDate(P_Dt1) & "# " & _
                 "Group By product.pname,Party.Pname,product.pno1,Shortagedetail.Batchno,Shortagedetail.Expdate,Shortagedetail.Mrp,Product.PURCHASETAX,Product.Groupname"
 
         '=============================================== 
@@ -465,10 +465,10 @@ Partial Public Class ReportEssMfg
         SqlT7CC = "SELECT '12' As Type2,'0' As Type1,'A' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Product.PURCHASETAX As TaxPer," & _
                PTStr & "  + iif(Product.PURCHASETAX<>null,Product.PURCHASETAX,'BLANK') As CrtFld,Surplusdetail.Batchno As Batchno,Surplusdetail.Expdate As Expdate, " & _
                "Sum(Surplusdetail.quantity) As Qty, Sum(Surplusdetail.freequantity) As Free, Sum(Surplusdetail.quantity * Surplusdetail.rate) As Amount," & _
-               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Surplusdetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Surplusdetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "Surplusdetail.Mrp As Mrp " & _
                " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN Surplusdetail ON product.pno1 = Surplusdetail.pno1) INNER JOIN Surplus ON Surplusdetail.invno = Surplus.invno " & _
-               "Where Surplus.Invdate < #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# " & _
+               "Where Surplus.Invdate < #" & MfgJetDate(P_Dt1) & "# " & _
                "Group By product.pname,Party.Pname,product.pno1,Surplusdetail.Batchno,Surplusdetail.Expdate,Surplusdetail.Mrp,Product.PURCHASETAX,Product.Groupname"
         '=============================================== 
         'Breakagedetail 
@@ -476,10 +476,10 @@ Partial Public Class ReportEssMfg
         SqlT7DD = "SELECT '13' As Type2,'0' As Type1,'B' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Product.PURCHASETAX As TaxPer," & _
                PTStr & "  + iif(Product.PURCHASETAX<>null,Product.PURCHASETAX,'BLANK') As CrtFld,Breakagedetail.Batchno As Batchno,Breakagedetail.Expdate As Expdate, " & _
                "Sum(Breakagedetail.quantity) As Qty, Sum(Breakagedetail.freequantity) As Free, Sum(Breakagedetail.quantity * Breakagedetail.rate) As Amount," & _
-               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Breakagedetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Breakagedetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "Breakagedetail.Mrp As Mrp " & _
                " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN Breakagedetail ON product.pno1 = Breakagedetail.pno1) INNER JOIN Breakage ON Breakagedetail.invno = Breakage.invno " & _
-               "Where Breakage.Invdate < #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# " & _
+               "Where Breakage.Invdate < #" & MfgJetDate(P_Dt1) & "# " & _
                "Group By product.pname,Party.Pname,product.pno1,Breakagedetail.Batchno,Breakagedetail.Expdate,Breakagedetail.Mrp,Product.PURCHASETAX,Product.Groupname"
 
         '=============================================== 
@@ -488,10 +488,10 @@ Partial Public Class ReportEssMfg
         SqlT7EE = "SELECT '14' As Type2,'0' As Type1,'B' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Product.PURCHASETAX As TaxPer," & _
                PTStr & "  + iif(Product.PURCHASETAX<>null,Product.PURCHASETAX,'BLANK') As CrtFld,Holddetail.Batchno As Batchno,Holddetail.Expdate As Expdate, " & _
                "Sum(Holddetail.quantity) As Qty, Sum(Holddetail.freequantity) As Free, Sum(Holddetail.quantity * Holddetail.rate) As Amount," & _
-               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Holddetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Holddetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "Holddetail.Mrp As Mrp " & _
                "FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN Holddetail ON product.pno1 = Holddetail.pno1) INNER JOIN Hold ON Holddetail.invno = Hold.invno " & _
-               "Where Hold.Invdate < #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# " & _
+               "Where Hold.Invdate < #" & MfgJetDate(P_Dt1) & "# " & _
                "Group By product.pname,Party.Pname,product.pno1,Holddetail.Batchno,Holddetail.Expdate,Holddetail.Mrp,Product.PURCHASETAX,Product.Groupname"
 
         '=============================================== 
@@ -500,10 +500,10 @@ Partial Public Class ReportEssMfg
         SqlT7FF = "SELECT '15' As Type2,'0' As Type1,'A' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Product.PURCHASETAX As TaxPer," & _
                PTStr & " + iif(Product.PURCHASETAX<>null,Product.PURCHASETAX,'BLANK') As CrtFld,Releasedetail.Batchno As Batchno,Releasedetail.Expdate As Expdate, " & _
                "Sum(Releasedetail.quantity) As Qty, Sum(Releasedetail.freequantity) As Free, Sum(Releasedetail.quantity * Releasedetail.rate) As Amount," & _
-               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Releasedetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Releasedetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "Releasedetail.Mrp As Mrp" & _
                " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN Releasedetail ON product.pno1 = Releasedetail.pno1) INNER JOIN Release ON Releasedetail.invno = Release.invno " & _
-               "Where Release.Invdate < #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# " & _
+               "Where Release.Invdate < #" & MfgJetDate(P_Dt1) & "# " & _
                " Group By product.pname,Party.Pname,product.pno1,Releasedetail.Batchno,Releasedetail.Expdate,Releasedetail.Mrp,Product.PURCHASETAX,Product.Groupname"
 
         '=============================================== 
@@ -512,10 +512,10 @@ Partial Public Class ReportEssMfg
         SqlT7GG = "SELECT '16' As Type2,'0' As Type1,'B' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Debitdetail.Taxtype As TaxPer," & _
                PTStr & "  + iif(Debitdetail.Taxtype<>null,Debitdetail.Taxtype,'BLANK') As CrtFld,Debitdetail.Batchno As Batchno,Debitdetail.Expdate As Expdate, " & _
                "Sum(Debitdetail.quantity) As Qty, Sum(Debitdetail.quantityfree) As Free, Sum(Debitdetail.Amount - Debitdetail.discount) As Amount," & _
-               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Debitdetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Debitdetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "Debitdetail.Mrp As Mrp " & _
                " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN Debitdetail ON product.pno1 = Debitdetail.pno1) INNER JOIN Debit ON Debitdetail.creditno = Debit.creditno " & _
-               "Where Debitdetail.Status = 'F' And Debit.Creditdate < #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# " & _
+               "Where Debitdetail.Status = 'F' And Debit.Creditdate < #" & MfgJetDate(P_Dt1) & "# " & _
                "Group By product.pname,Party.Pname,product.pno1,Debitdetail.Batchno,Debitdetail.Expdate,Debitdetail.Mrp,Debitdetail.Taxtype,Product.Groupname"
 
         '=============================================== 
@@ -524,10 +524,10 @@ Partial Public Class ReportEssMfg
         SqlT7HH = "SELECT '17' As Type2,'0' As Type1,'A' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Salesreturndetail.Taxtype As TaxPer," & _
                PTStr & "  + iif(Salesreturndetail.Taxtype<>null,Salesreturndetail.Taxtype,'BLANK') As CrtFld,Salesreturndetail.Batchno As Batchno,Salesreturndetail.Expdate As Expdate, " & _
                "Sum(Salesreturndetail.quantity) As Qty , Sum(Salesreturndetail.quantityfree) As Free, Sum(Salesreturndetail.quantity * Salesreturndetail.rate1 - Salesreturndetail.discount) As Amount," & _
-                "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Salesreturndetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+                "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Salesreturndetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "Salesreturndetail.Mrp As Mrp " & _
                " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN Salesreturndetail ON product.pno1 = Salesreturndetail.pno1) INNER JOIN sale ON Salesreturndetail.Creditno = sale.invno " & _
-                "Where Sale.Invdate < #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# " & _
+                "Where Sale.Invdate < #" & MfgJetDate(P_Dt1) & "# " & _
                 "Group By product.pname,Party.Pname,product.pno1,Salesreturndetail.Batchno,Salesreturndetail.Expdate,Salesreturndetail.Mrp,Salesreturndetail.Taxtype,Product.Groupname"
 
         '=============================================== 
@@ -536,10 +536,10 @@ Partial Public Class ReportEssMfg
         SqlT7II = "SELECT '18' As Type2,'0' As Type1,'A' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Packreturndetail.Taxtype As TaxPer," & _
                PTStr & "  + iif(Packreturndetail.Taxtype<>null,Packreturndetail.Taxtype,'BLANK') As CrtFld,Packreturndetail.Batchno As Batchno,Packreturndetail.Expdate As Expdate, " & _
                "Sum(Packreturndetail.quantity) As Qty, Sum(Packreturndetail.quantityfree) As Free, Sum(Packreturndetail.quantity * Packreturndetail.rate1 - Packreturndetail.discount) As Amount," & _
-                "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Packreturndetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+                "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Packreturndetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "Packreturndetail.Mrp As Mrp " & _
                " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN Packreturndetail ON product.pno1 = Packreturndetail.pno1) INNER JOIN Pack ON Packreturndetail.Creditno = Pack.invno " & _
-                "Where Pack.Invdate < #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# " & _
+                "Where Pack.Invdate < #" & MfgJetDate(P_Dt1) & "# " & _
                 "Group By product.pname,Party.Pname,product.pno1,Packreturndetail.Batchno,Packreturndetail.Expdate,Packreturndetail.Mrp,Packreturndetail.Taxtype,Product.Groupname"
 
 
@@ -549,10 +549,10 @@ Partial Public Class ReportEssMfg
         SqlT7JJ = "SELECT '19' As Type2,'0' As Type1,'B' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Tinreturndetail.Taxtype As TaxPer," & _
                PTStr & "  + iif(Tinreturndetail.Taxtype<>null,Tinreturndetail.Taxtype,'BLANK') As CrtFld,TinReturnDetail.Batchno As Batchno,TinReturnDetail.Expdate As Expdate, " & _
                "Sum(TinReturnDetail.quantity) As Qty, Sum(TinReturnDetail.quantityfree) As Free, Sum(TinReturnDetail.quantity * TinReturnDetail.rate1 - TinReturnDetail.discount) As Amount," & _
-                "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Tinreturndetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+                "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Tinreturndetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "TinReturnDetail.Mrp As Mrp " & _
                " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN TinReturnDetail ON product.pno1 = TinReturnDetail.pno1) INNER JOIN Transferin ON TinReturnDetail.Creditno = Transferin.Sno " & _
-                "Where Transferin.Sdate < #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# " & _
+                "Where Transferin.Sdate < #" & MfgJetDate(P_Dt1) & "# " & _
                 "Group By product.pname,Party.Pname,product.pno1,TinReturnDetail.Batchno,TinReturnDetail.Expdate,TinReturnDetail.Mrp,Tinreturndetail.Taxtype,Product.Groupname"
 
         '=============================================== 
@@ -561,10 +561,10 @@ Partial Public Class ReportEssMfg
         SqlT7KK = "SELECT '20' As Type2,'0' As Type1,'A' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Toutreturndetail.Taxtype As Taxper," & _
                PTStr & "  + iif(toutreturndetail.Taxtype<>null,toutreturndetail.Taxtype,'BLANK') As CrtFld,toutreturndetail.Batchno As Batchno,toutreturndetail.Expdate As Expdate, " & _
                "Sum(toutreturndetail.quantity) As Qty, Sum(toutreturndetail.quantityfree) As Free, Sum(toutreturndetail.quantity * toutreturndetail.rate1 - toutreturndetail.discount) As Amount," & _
-                "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = toutreturndetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+                "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = toutreturndetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "toutreturndetail.Mrp As Mrp " & _
                " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN toutreturndetail ON product.pno1 = toutreturndetail.pno1) INNER JOIN Transferout ON toutreturndetail.Creditno = Transferout.invno " & _
-                "Where Transferout.Invdate < #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# " & _
+                "Where Transferout.Invdate < #" & MfgJetDate(P_Dt1) & "# " & _
                 "Group By product.pname,Party.Pname,product.pno1,toutreturndetail.Batchno,toutreturndetail.Expdate,toutreturndetail.Mrp,Toutreturndetail.Taxtype,Product.Groupname"
 
         '=============================================== 
@@ -573,10 +573,10 @@ Partial Public Class ReportEssMfg
         SqlT7LL = "SELECT '21' As Type2,'0' As Type1,'B' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Purreturndetail.Taxtype As TaxPer," & _
                PTStr & "  + iif(Purreturndetail.Taxtype<>null,Purreturndetail.Taxtype,'BLANK') As CrtFld,PurReturnDetail.Batchno As Batchno,PurReturnDetail.Expdate As Expdate, " & _
                "Sum(PurReturnDetail.quantity) As Qty, Sum(PurReturnDetail.quantityfree) As Free, Sum(PurReturnDetail.quantity * PurReturnDetail.rate1 - PurReturnDetail.discount) As Amount," & _
-                "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Purreturndetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+                "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Purreturndetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "PurReturnDetail.Mrp As Mrp " & _
                " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN PurReturnDetail ON product.pno1 = PurReturnDetail.pno1) INNER JOIN Purchase ON PurReturnDetail.Creditno = Purchase.Sno " & _
-                "Where Purchase.Sdate < #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# " & _
+                "Where Purchase.Sdate < #" & MfgJetDate(P_Dt1) & "# " & _
                 "Group By product.pname,Party.Pname,product.pno1,PurReturnDetail.Batchno,PurReturnDetail.Expdate,PurReturnDetail.Mrp,Purreturndetail.Taxtype,Product.Groupname"
 
         '=============================================== 
@@ -585,10 +585,10 @@ Partial Public Class ReportEssMfg
         SqlT7MM = "SELECT '22' As Type2,'1' As Type1,'B' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Saledetail.Taxper As TaxPer," & _
                   PTStr & "  + iif(Saledetail.Taxper<>null,Saledetail.Taxper,'BLANK') As CrtFld, Saledetail.Batchno As Batchno,Saledetail.Expdate As Expdate," & _
                   "Sum(saledetail.quantity) As Qty, Sum(saledetail.freequantity + saledetail.RepQty) As Free, Sum(saledetail.Amount - Saledetail.discount) As Amount," & _
-                 "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Saledetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+                 "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Saledetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
            "Saledetail.Mrp As Mrp " & _
            " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN saledetail ON product.pno1 = saledetail.pno1) INNER JOIN sale ON saledetail.invno = sale.invno " & _
-           "Where Sale.Invdate Between #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# And #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "# " & _
+           "Where Sale.Invdate Between #" & MfgJetDate(P_Dt1) & "# And #" & MfgJetDate(P_Dt2) & "# " & _
            "Group By product.pname,Party.Pname,product.pno1,Saledetail.Batchno,Saledetail.Expdate,Saledetail.Mrp,Saledetail.Taxper,Product.Groupname"
         '=============================================== 
         'Packdetail 
@@ -596,10 +596,10 @@ Partial Public Class ReportEssMfg
         SqlT7NN = "SELECT '23' As Type2,'2' As Type1,'B' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Packdetail.Taxper As TaxPer," & _
                  PTStr & "  + iif(Packdetail.Taxper<>null,Packdetail.Taxper,'BLANK') As CrtFld, Packdetail.Batchno As Batchno,Packdetail.Expdate As Expdate," & _
                  "Sum(Packdetail.quantity - Packdetail.ConvQty) As Qty, Sum(Packdetail.freequantity + Packdetail.RepQty) As Free, Sum(Packdetail.quantity * Packdetail.rate - Packdetail.discount) As Amount," & _
-                 "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Packdetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+                 "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Packdetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                  "Packdetail.Mrp As Mrp " & _
                  " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN Packdetail ON product.pno1 = Packdetail.pno1) INNER JOIN Pack ON Packdetail.invno = Pack.invno " & _
-                 "Where Pack.Invdate Between #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# And #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "# " & _
+                 "Where Pack.Invdate Between #" & MfgJetDate(P_Dt1) & "# And #" & MfgJetDate(P_Dt2) & "# " & _
                   "Group By product.pname,Party.Pname,product.pno1,Packdetail.Batchno,Packdetail.Expdate,Packdetail.Mrp,Packdetail.Taxper,Product.Groupname"
 
         '=============================================== 
@@ -608,10 +608,10 @@ Partial Public Class ReportEssMfg
         SqlT7OO = "SELECT '24' As Type2,'3' As Type1,'B' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Sampledetail.Taxper As TaxPer," & _
               PTStr & "  + iif(Sampledetail.Taxper<>null,Sampledetail.Taxper,'BLANK') As CrtFld, Sampledetail.Batchno As Batchno,Sampledetail.Expdate As Expdate," & _
               "Sum(Sampledetail.quantity) As Qty, Sum(Sampledetail.freequantity) As Free, Sum(Sampledetail.quantity * Sampledetail.rate - Sampledetail.discount) As Amount," & _
-              "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Sampledetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+              "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Sampledetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
               "Sampledetail.Mrp As Mrp " & _
               " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN Sampledetail ON product.pno1 = Sampledetail.pno1) INNER JOIN Sample ON Sampledetail.invno = Sample.invno " & _
-              "Where Sample.Invdate Between #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# And #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "# " & _
+              "Where Sample.Invdate Between #" & MfgJetDate(P_Dt1) & "# And #" & MfgJetDate(P_Dt2) & "# " & _
               "Group By product.pname,Party.Pname,product.pno1,Sampledetail.Batchno,Sampledetail.Expdate,Sampledetail.Mrp,Sampledetail.Taxper,Product.Groupname"
 
         '=============================================== 
@@ -620,10 +620,10 @@ Partial Public Class ReportEssMfg
         SqlT7PP = "SELECT '25' As Type2,'4' As Type1,'A' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Purchasedetail.Taxper As TaxPer," & _
               PTStr & "  + iif(Purchasedetail.Taxper<>null,Purchasedetail.Taxper,'BLANK') As CrtFld, Purchasedetail.Batchno As Batchno,Purchasedetail.Expdate As Expdate," & _
               "Sum(Purchasedetail.Qtybilled) As Qty, Sum(Purchasedetail.qtyfree + Purchasedetail.qtyRepl) As Free, Sum(Purchasedetail.Total + Purchasedetail.ExciseCstAmt - Purchasedetail.discountamount) As Amount," & _
-              "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Purchasedetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+              "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Purchasedetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
               "Purchasedetail.Mrp As Mrp " & _
               " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN Purchasedetail ON product.pno1 = Purchasedetail.pno1) INNER JOIN Purchase ON Purchasedetail.Sno = Purchase.Sno " & _
-              "Where Purchase.Sdate Between #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# And #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "# " & _
+              "Where Purchase.Sdate Between #" & MfgJetDate(P_Dt1) & "# And #" & MfgJetDate(P_Dt2) & "# " & _
               "Group By product.pname,Party.Pname,product.pno1,Purchasedetail.Batchno,Purchasedetail.Expdate,Purchasedetail.Mrp,Purchasedetail.Taxper,Product.Groupname"
 
         '=============================================== 
@@ -632,10 +632,10 @@ Partial Public Class ReportEssMfg
         SqlT7QQ = "SELECT '26' As Type2,'5' As Type1,'A' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Challandetail.Taxper As TaxPer," & _
                PTStr & "  + iif(Challandetail.Taxper<>null,Challandetail.Taxper,'BLANK') As CrtFld, Challandetail.Batchno As Batchno,Challandetail.Expdate As Expdate," & _
                "Sum(Challandetail.Qtybilled - Challandetail.ConvQty) As Qty, Sum(Challandetail.qtyfree + Challandetail.qtyRepl) As Free, Sum(Challandetail.Qtybilled * Challandetail.Purchaserate - Challandetail.discountamount) As Amount," & _
-               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Challandetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Challandetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "Challandetail.Mrp As Mrp  " & _
                " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN Challandetail ON product.pno1 = Challandetail.pno1) INNER JOIN Challan ON Challandetail.Sno = Challan.Sno " & _
-               "Where Challan.Sdate Between #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# And #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "# " & _
+               "Where Challan.Sdate Between #" & MfgJetDate(P_Dt1) & "# And #" & MfgJetDate(P_Dt2) & "# " & _
                "Group By product.pname,Party.Pname,product.pno1,Challandetail.Batchno,Challandetail.Expdate,Challandetail.Mrp,Challandetail.Taxper,Product.Groupname"
 
         '=============================================== 
@@ -644,10 +644,10 @@ Partial Public Class ReportEssMfg
         SqlT7RR = "SELECT '27' As Type2,'6' As Type1,'A' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Creditdetail.Taxtype As TaxPer," & _
               PTStr & "  + iif(Creditdetail.Taxtype<>null,Creditdetail.Taxtype,'BLANK') As CrtFld, Creditdetail.Batchno As Batchno,Creditdetail.Expdate As Expdate," & _
               "Sum(creditdetail.quantity) As Qty, Sum(creditdetail.quantityfree) As Free, Sum(creditdetail.Amount - creditdetail.discount) As Amount," & _
-              "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Creditdetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+              "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Creditdetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
               "Creditdetail.Mrp As Mrp " & _
               " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN creditdetail ON product.pno1 = creditdetail.pno1) INNER JOIN credit ON creditdetail.creditno = credit.creditno " & _
-              "Where Creditdetail.Status = 'F' And Credit.Creditdate Between #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# And #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "# " & _
+              "Where Creditdetail.Status = 'F' And Credit.Creditdate Between #" & MfgJetDate(P_Dt1) & "# And #" & MfgJetDate(P_Dt2) & "# " & _
               "Group By product.pname,Party.Pname,product.pno1,Creditdetail.Batchno,Creditdetail.Expdate,Creditdetail.Mrp,Creditdetail.Taxtype,Product.Groupname"
 
         '=============================================== 
@@ -656,10 +656,10 @@ Partial Public Class ReportEssMfg
         SqlT7SS = "SELECT '28' As Type2,'7' As Type1,'A' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Transferindetail.Taxper As TaxPer," & _
                PTStr & "  + iif(Transferindetail.Taxper<>null,Transferindetail.Taxper,'BLANK') As CrtFld, Transferindetail.Batchno As Batchno,Transferindetail.Expdate As Expdate," & _
                "Sum(Transferindetail.Qtybilled) As Qty, Sum(Transferindetail.qtyfree + Transferindetail.qtyRepl) As Free, Sum(Transferindetail.Total + Transferindetail.ExciseCstAmt - Transferindetail.discountamount) As Amount," & _
-               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Transferindetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Transferindetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "Transferindetail.Mrp As Mrp" &
                " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN Transferindetail ON product.pno1 = Transferindetail.pno1) INNER JOIN Transferin ON Transferindetail.Sno = Transferin.Sno " & _
-               " Where Transferin.Sdate Between #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# And #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "# " & _
+               " Where Transferin.Sdate Between #" & MfgJetDate(P_Dt1) & "# And #" & MfgJetDate(P_Dt2) & "# " & _
                "Group By product.pname,Party.Pname,product.pno1,Transferindetail.Batchno,Transferindetail.Expdate,Transferindetail.Mrp,Transferindetail.Taxper,Product.Groupname"
         '=============================================== 
         'Transferoutdetail 
@@ -667,10 +667,10 @@ Partial Public Class ReportEssMfg
         SqlT7TT = "SELECT '29' As Type2,'8' As Type1,'B' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Transferoutdetail.Taxper As Taxper," & _
                PTStr & "  + iif(Transferoutdetail.Taxper<>null,Transferoutdetail.Taxper,'BLANK') As CrtFld, Transferoutdetail.Batchno As Batchno,Transferoutdetail.Expdate As Expdate," & _
                "Sum(Transferoutdetail.quantity) As Qty, Sum(Transferoutdetail.freequantity + Transferoutdetail.RepQty) As Free, Sum(Transferoutdetail.Amount-Transferoutdetail.discount) As Amount," & _
-               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Transferoutdetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Transferoutdetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "Transferoutdetail.Mrp As Mrp" & _
                " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN Transferoutdetail ON product.pno1 = Transferoutdetail.pno1) INNER JOIN Transferout ON Transferoutdetail.invno = Transferout.invno " & _
-               " Where Transferout.Invdate Between #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# And #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "# " & _
+               " Where Transferout.Invdate Between #" & MfgJetDate(P_Dt1) & "# And #" & MfgJetDate(P_Dt2) & "# " & _
                "Group By product.pname,Party.Pname,product.pno1,Transferoutdetail.Batchno,Transferoutdetail.Expdate,Transferoutdetail.Mrp,Transferoutdetail.Taxper,Product.Groupname"
 
         '=============================================== 
@@ -679,10 +679,10 @@ Partial Public Class ReportEssMfg
         SqlT7UU = "SELECT '30' As Type2,'9' As Type1,'A' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Replaceindetail.Taxtype As TaxPer," & _
                PTStr & "  + iif(Replaceindetail.Taxtype<>null,Replaceindetail.Taxtype,'BLANK') As CrtFld, Replaceindetail.Batchno As Batchno,Replaceindetail.Expdate As Expdate," & _
                "Sum(Replaceindetail.quantity) As Qty, Sum(Replaceindetail.quantityfree) As Free, Sum(Replaceindetail.quantity * Replaceindetail.rate1 - Replaceindetail.discount) As Amount," & _
-               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Replaceindetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Replaceindetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "Replaceindetail.Mrp As Mrp" & _
                " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN Replaceindetail ON product.pno1 = Replaceindetail.pno1) INNER JOIN Replacein ON Replaceindetail.creditno = Replacein.creditno " & _
-               " Where Replaceindetail.Status = 'F' And Replacein.Creditdate Between #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# And #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "# " & _
+               " Where Replaceindetail.Status = 'F' And Replacein.Creditdate Between #" & MfgJetDate(P_Dt1) & "# And #" & MfgJetDate(P_Dt2) & "# " & _
                "Group By product.pname,Party.Pname,product.pno1,Replaceindetail.Batchno,Replaceindetail.Expdate,Replaceindetail.Mrp,Replaceindetail.Taxtype,Product.Groupname"
 
         '=============================================== 
@@ -691,10 +691,10 @@ Partial Public Class ReportEssMfg
         SqlT7VV = "SELECT '31' As Type2,'10' As Type1,'B' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Replaceoutdetail.Taxper As TaxPer," & _
                PTStr & "  + iif(Replaceoutdetail.Taxper<>null,Replaceoutdetail.Taxper,'BLANK') As CrtFld, Replaceoutdetail.Batchno As Batchno,Replaceoutdetail.Expdate As Expdate," & _
                "Sum(Replaceoutdetail.quantity) As Qty, Sum(Replaceoutdetail.freequantity) As Free, Sum(Replaceoutdetail.quantity * Replaceoutdetail.rate - Replaceoutdetail.discount) As Amount," & _
-               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Replaceoutdetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Replaceoutdetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "Replaceoutdetail.Mrp As Mrp" & _
                " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN Replaceoutdetail ON product.pno1 = Replaceoutdetail.pno1) INNER JOIN Replaceout ON Replaceoutdetail.invno = Replaceout.invno " & _
-               " Where Replaceout.Invdate Between #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# And #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "# " & _
+               " Where Replaceout.Invdate Between #" & MfgJetDate(P_Dt1) & "# And #" & MfgJetDate(P_Dt2) & "# " & _
                "Group By product.pname,Party.Pname,product.pno1,Replaceoutdetail.Batchno,Replaceoutdetail.Expdate,Replaceoutdetail.Mrp,Replaceoutdetail.Taxper,Product.Groupname"
 
         '=============================================== 
@@ -703,10 +703,10 @@ Partial Public Class ReportEssMfg
         SqlT7WW = "SELECT '32' As Type2,'11' As Type1,'B' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Product.PURCHASETAX As TaxPer," & _
                PTStr & "  + iif(Product.PURCHASETAX<>null,Product.PURCHASETAX,'BLANK') As CrtFld, Shortagedetail.Batchno As Batchno,Shortagedetail.Expdate As Expdate," & _
                "Sum(Shortagedetail.quantity) As Qty, Sum(Shortagedetail.freequantity) As Free, Sum(Shortagedetail.quantity * Shortagedetail.rate) As Amount," & _
-               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Shortagedetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Shortagedetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "Shortagedetail.Mrp As Mrp " & _
                " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN Shortagedetail ON product.pno1 = Shortagedetail.pno1) INNER JOIN Shortage ON Shortagedetail.invno = Shortage.invno " & _
-               "Where Shortage.Invdate Between #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# And #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "# " & _
+               "Where Shortage.Invdate Between #" & MfgJetDate(P_Dt1) & "# And #" & MfgJetDate(P_Dt2) & "# " & _
                "Group By product.pname,Party.Pname,product.pno1,Shortagedetail.Batchno,Shortagedetail.Expdate,Shortagedetail.Mrp,Product.PURCHASETAX,Product.Groupname"
 
         '=============================================== 
@@ -715,10 +715,10 @@ Partial Public Class ReportEssMfg
         SqlT7XX = "SELECT '33' As Type2,'12' As Type1,'A' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Product.PURCHASETAX As TaxPer," & _
                PTStr & "  + iif(Product.PURCHASETAX<>null,Product.PURCHASETAX,'BLANK') As CrtFld, Surplusdetail.Batchno As Batchno,Surplusdetail.Expdate As Expdate," & _
                "Sum(Surplusdetail.quantity) As Qty, Sum(Surplusdetail.freequantity) As Free, Sum(Surplusdetail.quantity * Surplusdetail.rate) As Amount," & _
-               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Surplusdetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Surplusdetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "Surplusdetail.Mrp As Mrp " & _
                " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN Surplusdetail ON product.pno1 = Surplusdetail.pno1) INNER JOIN Surplus ON Surplusdetail.invno = Surplus.invno " & _
-               "Where Surplus.Invdate Between #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# And #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "# " & _
+               "Where Surplus.Invdate Between #" & MfgJetDate(P_Dt1) & "# And #" & MfgJetDate(P_Dt2) & "# " & _
                "Group By product.pname,Party.Pname,product.pno1,Surplusdetail.Batchno,Surplusdetail.Expdate,Surplusdetail.Mrp,Product.PURCHASETAX,Product.Groupname"
         '=============================================== 
         'Breakagedetail 
@@ -726,10 +726,10 @@ Partial Public Class ReportEssMfg
         SqlT7YY = "SELECT '34' As Type2,'13' As Type1,'B' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Product.PURCHASETAX As TaxPer," & _
                PTStr & "  + iif(Product.PURCHASETAX<>null,Product.PURCHASETAX,'BLANK') As CrtFld, Breakagedetail.Batchno As Batchno,Breakagedetail.Expdate As Expdate," & _
                "Sum(Breakagedetail.quantity) As Qty, Sum(Breakagedetail.freequantity) As Free, Sum(Breakagedetail.quantity * Breakagedetail.rate) As Amount," & _
-               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Breakagedetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Breakagedetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "Breakagedetail.Mrp As Mrp " & _
                " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN Breakagedetail ON product.pno1 = Breakagedetail.pno1) INNER JOIN Breakage ON Breakagedetail.invno = Breakage.invno " & _
-               "Where Breakage.Invdate Between #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# And #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "# " & _
+               "Where Breakage.Invdate Between #" & MfgJetDate(P_Dt1) & "# And #" & MfgJetDate(P_Dt2) & "# " & _
                "Group By product.pname,Party.Pname,product.pno1,Breakagedetail.Batchno,Breakagedetail.Expdate,Breakagedetail.Mrp,Product.PURCHASETAX,Product.Groupname"
 
         '=============================================== 
@@ -738,10 +738,10 @@ Partial Public Class ReportEssMfg
         SqlT7ZZ = "SELECT '35' As Type2,'14' As Type1,'B' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Product.PURCHASETAX As TaxPer," & _
                PTStr & "  + iif(Product.PURCHASETAX<>null,Product.PURCHASETAX,'BLANK') As CrtFld, Holddetail.Batchno As Batchno,Holddetail.Expdate As Expdate," & _
                "Sum(Holddetail.quantity) As Qty, Sum(Holddetail.freequantity) As Free, Sum(Holddetail.quantity * Holddetail.rate) As Amount," & _
-               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Holddetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Holddetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "Holddetail.Mrp As Mrp " & _
                "FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN Holddetail ON product.pno1 = Holddetail.pno1) INNER JOIN Hold ON Holddetail.invno = Hold.invno " & _
-               "Where Hold.Invdate Between #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# And #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "# " & _
+               "Where Hold.Invdate Between #" & MfgJetDate(P_Dt1) & "# And #" & MfgJetDate(P_Dt2) & "# " & _
                "Group By product.pname,Party.Pname,product.pno1,Holddetail.Batchno,Holddetail.Expdate,Holddetail.Mrp,Product.PURCHASETAX,Product.Groupname"
 
         '=============================================== 
@@ -750,10 +750,10 @@ Partial Public Class ReportEssMfg
         SQLT7AB = "SELECT '36' As Type2,'15' As Type1,'A' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Product.PURCHASETAX As TaxPer," & _
                PTStr & "  + iif(Product.PURCHASETAX<>null,Product.PURCHASETAX,'BLANK') As CrtFld, Releasedetail.Batchno As Batchno,Releasedetail.Expdate As Expdate," & _
                "Sum(Releasedetail.quantity) As Qty, Sum(Releasedetail.freequantity) As Free, Sum(Releasedetail.quantity * Releasedetail.rate) As Amount," & _
-               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Releasedetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Releasedetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "Releasedetail.Mrp As Mrp " & _
                " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN Releasedetail ON product.pno1 = Releasedetail.pno1) INNER JOIN Release ON Releasedetail.invno = Release.invno " & _
-               "Where Release.Invdate Between #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# And #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "# " & _
+               "Where Release.Invdate Between #" & MfgJetDate(P_Dt1) & "# And #" & MfgJetDate(P_Dt2) & "# " & _
                "Group By product.pname,Party.Pname,product.pno1,Releasedetail.Batchno,Releasedetail.Expdate,Releasedetail.Mrp,Product.PURCHASETAX,Product.Groupname"
 
         '=============================================== 
@@ -762,10 +762,10 @@ Partial Public Class ReportEssMfg
         SqlT7BC = "SELECT '37' As Type2,'16' As Type1,'B' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Debitdetail.Taxtype As TaxPer," & _
                PTStr & "  + iif(Debitdetail.Taxtype<>null,Debitdetail.Taxtype,'BLANK') As CrtFld, Debitdetail.Batchno As Batchno,Debitdetail.Expdate As Expdate," & _
                "Sum(Debitdetail.quantity) As Qty, Sum(Debitdetail.quantityfree) As Free, Sum(Debitdetail.Amount - Debitdetail.discount) As Amount," & _
-               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Debitdetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Debitdetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "Debitdetail.Mrp As Mrp " & _
                " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN Debitdetail ON product.pno1 = Debitdetail.pno1) INNER JOIN Debit ON Debitdetail.creditno = Debit.creditno " & _
-               "Where Debitdetail.Status = 'F' And Debit.Creditdate Between #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# And #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "# " & _
+               "Where Debitdetail.Status = 'F' And Debit.Creditdate Between #" & MfgJetDate(P_Dt1) & "# And #" & MfgJetDate(P_Dt2) & "# " & _
                "Group By product.pname,Party.Pname,product.pno1,Debitdetail.Batchno,Debitdetail.Expdate,Debitdetail.Mrp,Debitdetail.Taxtype,Product.Groupname"
 
         '=============================================== 
@@ -774,10 +774,10 @@ Partial Public Class ReportEssMfg
         SqlT7CD = "SELECT '38' As Type2,'17' As Type1,'A' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Salesreturndetail.Taxtype As TaxPer," & _
                PTStr & "  + iif(Salesreturndetail.Taxtype<>null,Salesreturndetail.Taxtype,'BLANK') As CrtFld,Salesreturndetail.Batchno As Batchno,Salesreturndetail.Expdate As Expdate," & _
                " Sum(Salesreturndetail.quantity) As Qty , Sum(Salesreturndetail.quantityfree) As Free, Sum(Salesreturndetail.quantity * Salesreturndetail.rate1 - Salesreturndetail.discount) As Amount," & _
-               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Salesreturndetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Salesreturndetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "Salesreturndetail.Mrp As Mrp" & _
                " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN Salesreturndetail ON product.pno1 = Salesreturndetail.pno1) INNER JOIN sale ON Salesreturndetail.Creditno = sale.invno " & _
-               " Where Sale.Invdate Between #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# And #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "# " & _
+               " Where Sale.Invdate Between #" & MfgJetDate(P_Dt1) & "# And #" & MfgJetDate(P_Dt2) & "# " & _
                "Group By product.pname,Party.Pname,product.pno1,Salesreturndetail.Batchno,Salesreturndetail.Expdate,Salesreturndetail.Mrp,Salesreturndetail.Taxtype,Product.Groupname"
 
         '=============================================== 
@@ -786,10 +786,10 @@ Partial Public Class ReportEssMfg
         SqlT7DE = "SELECT '39' As Type2,'18' As Type1,'A' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Packreturndetail.Taxtype As TaxPer," & _
                PTStr & "  + iif(Packreturndetail.Taxtype<>null,Packreturndetail.Taxtype,'BLANK') As CrtFld,Packreturndetail.Batchno As Batchno,Packreturndetail.Expdate As Expdate," & _
                " Sum(Packreturndetail.quantity) As Qty, Sum(Packreturndetail.quantityfree) As Free, Sum(Packreturndetail.quantity * Packreturndetail.rate1 - Packreturndetail.discount) As Amount," & _
-               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Packreturndetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Packreturndetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "Packreturndetail.Mrp As Mrp " & _
                " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN Packreturndetail ON product.pno1 = Packreturndetail.pno1) INNER JOIN Pack ON Packreturndetail.Creditno = Pack.invno " & _
-               "Where Pack.Invdate Between #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# And #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "# " & _
+               "Where Pack.Invdate Between #" & MfgJetDate(P_Dt1) & "# And #" & MfgJetDate(P_Dt2) & "# " & _
                "Group By product.pname,Party.Pname,product.pno1,Packreturndetail.Batchno,Packreturndetail.Expdate,Packreturndetail.Mrp,Packreturndetail.Taxtype,Product.Groupname"
 
 
@@ -799,10 +799,10 @@ Partial Public Class ReportEssMfg
         SqlT7EF = "SELECT '40' As Type2,'19' As Type1,'B' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Tinreturndetail.Taxtype As TaxPer," & _
                PTStr & "  + iif(Tinreturndetail.Taxtype<>null,Tinreturndetail.Taxtype,'BLANK') As CrtFld,TinReturnDetail.Batchno As Batchno,TinReturnDetail.Expdate As Expdate," & _
                " Sum(TinReturnDetail.quantity) As Qty, Sum(TinReturnDetail.quantityfree) As Free, Sum(TinReturnDetail.quantity * TinReturnDetail.rate1 - TinReturnDetail.discount) As Amount," & _
-               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Tinreturndetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Tinreturndetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "TinReturnDetail.Mrp As Mrp " & _
                " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN TinReturnDetail ON product.pno1 = TinReturnDetail.pno1) INNER JOIN Transferin ON TinReturnDetail.Creditno = Transferin.Sno " & _
-               "Where Transferin.Sdate Between #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# And #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "# " & _
+               "Where Transferin.Sdate Between #" & MfgJetDate(P_Dt1) & "# And #" & MfgJetDate(P_Dt2) & "# " & _
                "Group By product.pname,Party.Pname,product.pno1,TinReturnDetail.Batchno,TinReturnDetail.Expdate,TinReturnDetail.Mrp,Tinreturndetail.Taxtype,Product.Groupname"
 
         '=============================================== 
@@ -811,10 +811,10 @@ Partial Public Class ReportEssMfg
         SqlT7GH = "SELECT '41' As Type2,'20' As Type1,'A' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Toutreturndetail.Taxtype As TaxPer," & _
                PTStr & "  + iif(toutreturndetail.Taxtype<>null,toutreturndetail.Taxtype,'BLANK') As CrtFld,toutreturndetail.Batchno As Batchno,toutreturndetail.Expdate As Expdate," & _
                " Sum(toutreturndetail.quantity) As Qty, Sum(toutreturndetail.quantityfree) As Free, Sum(toutreturndetail.quantity * toutreturndetail.rate1 - toutreturndetail.discount) As Amount," & _
-                "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = toutreturndetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+                "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = toutreturndetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "toutreturndetail.Mrp As Mrp" & _
                " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN toutreturndetail ON product.pno1 = toutreturndetail.pno1) INNER JOIN Transferout ON toutreturndetail.Creditno = Transferout.invno " & _
-               " Where Transferout.Invdate Between #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# And #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "# " & _
+               " Where Transferout.Invdate Between #" & MfgJetDate(P_Dt1) & "# And #" & MfgJetDate(P_Dt2) & "# " & _
                "Group By product.pname,Party.Pname,product.pno1,toutreturndetail.Batchno,toutreturndetail.Expdate,toutreturndetail.Mrp,Toutreturndetail.Taxtype,Product.Groupname"
 
         '=============================================== 
@@ -823,10 +823,10 @@ Partial Public Class ReportEssMfg
         SqlT7IJ = "SELECT '42' As Type2,'21' As Type1,'B' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,Purreturndetail.Taxtype As TaxPer," & _
                PTStr & "  + iif(Purreturndetail.Taxtype<>null,Purreturndetail.Taxtype,'BLANK') As CrtFld,PurReturnDetail.Batchno As Batchno,PurReturnDetail.Expdate As Expdate," & _
                " Sum(PurReturnDetail.quantity) As Qty, Sum(PurReturnDetail.quantityfree) As Free, Sum(PurReturnDetail.quantity * PurReturnDetail.rate1 - PurReturnDetail.discount) As Amount," & _
-               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Purreturndetail.Batchno And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Rate," & _
+               "(Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Purreturndetail.Batchno And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Rate," & _
                "PurReturnDetail.Mrp As Mrp" & _
                " FROM ((Party INNER JOIN product On Party.Pcode = Product.Company) INNER JOIN PurReturnDetail ON product.pno1 = PurReturnDetail.pno1) INNER JOIN Purchase ON PurReturnDetail.Creditno = Purchase.Sno " & _
-               " Where Purchase.Sdate Between #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# And #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "# " & _
+               " Where Purchase.Sdate Between #" & MfgJetDate(P_Dt1) & "# And #" & MfgJetDate(P_Dt2) & "# " & _
                "Group By product.pname,Party.Pname,product.pno1,PurReturnDetail.Batchno,PurReturnDetail.Expdate,PurReturnDetail.Mrp,Purreturndetail.Taxtype,Product.Groupname"
 
         '=============================================== 
@@ -835,7 +835,7 @@ Partial Public Class ReportEssMfg
         Sql12 = "SELECT '43' As Type2,'0' As Type1,'D' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,'PRODUCTION' As TaxPer," & _
                PTStr & " + 'PRODUCTION' As CrtFld,Temp.Dstring As Batchno,First(Stock.Expdate) As Expdate, Sum(Temp.DDouble) As Qty,'0' As Free, '0' As Amount," & _
                " (Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Temp.Dstring ) As Rate," & _
-               " (Select First(Stock.Mrp) From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Temp.Dstring And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Mrp" & _
+               " (Select First(Stock.Mrp) From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Temp.Dstring And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Mrp" & _
                " FROM ((TEMP LEFT JOIN Product On Temp.Dlong = Product.Pno1) LEFT JOIN Party On Product.Company = Party.Pcode) LEFT JOIN Stock On Temp.Dlong = Stock.Pno1 And Temp.Dstring = Stock.Batchno " & _
                "Where Temp.Dinteger = 1" & _
                " Group By product.pname,Party.Pname,product.pno1,Temp.Dstring,Stock.Expdate,Product.Groupname"
@@ -847,7 +847,7 @@ Partial Public Class ReportEssMfg
         Sql13 = "SELECT '44' As Type2,'0' As Type1,'C' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,'PRODUCTION' As TaxPer," & _
                PTStr & " + 'PRODUCTION' As CrtFld,Temp.Dstring As Batchno,First(Stock.Expdate) As Expdate, Sum(Temp.DDouble) As Qty,'0' As Free, '0' As Amount," & _
                " (Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Temp.Dstring ) As Rate," & _
-               " (Select First(Stock.Mrp) From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Temp.Dstring And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Mrp" & _
+               " (Select First(Stock.Mrp) From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Temp.Dstring And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Mrp" & _
                " FROM ((TEMP LEFT JOIN Product On Temp.Dlong = Product.Pno1) LEFT JOIN Party On Product.Company = Party.Pcode) LEFT JOIN Stock On Temp.Dlong = Stock.Pno1 And Temp.Dstring = Stock.Batchno " & _
                "Where Temp.Dinteger = 3" & _
                " Group By product.pname,Party.Pname,product.pno1,Temp.Dstring,Stock.Expdate,Product.Groupname"
@@ -858,7 +858,7 @@ Partial Public Class ReportEssMfg
         Sql14 = "SELECT '45' As Type2,'22' As Type1,'D' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,'PRODUCTION' As TaxPer," & _
                PTStr & " + 'PRODUCTION' As CrtFld,Temp.Dstring As Batchno,First(Stock.Expdate) As Expdate, Sum(Temp.DDouble) As Qty,'0' As Free, '0' As Amount," & _
                " (Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Temp.Dstring ) As Rate," & _
-               " (Select First(Stock.Mrp) From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Temp.Dstring And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Mrp" & _
+               " (Select First(Stock.Mrp) From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Temp.Dstring And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Mrp" & _
                " FROM ((TEMP LEFT JOIN Product On Temp.Dlong = Product.Pno1) LEFT JOIN Party On Product.Company = Party.Pcode) LEFT JOIN Stock On Temp.Dlong = Stock.Pno1 And Temp.Dstring = Stock.Batchno " & _
                "Where Temp.Dinteger = 2" & _
                " Group By product.pname,Party.Pname,product.pno1,Temp.Dstring,Stock.Expdate,Product.Groupname"
@@ -869,7 +869,7 @@ Partial Public Class ReportEssMfg
         Sql15 = "SELECT '46' As Type2,'23' As Type1,'C' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,'PRODUCTION' As TaxPer," & _
                PTStr & " + 'PRODUCTION' As CrtFld,Temp.Dstring As Batchno,First(Stock.Expdate) As Expdate, Sum(Temp.DDouble) As Qty,'0' As Free, '0' As Amount," & _
                " (Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Temp.Dstring ) As Rate," & _
-               " (Select First(Stock.Mrp) From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Temp.Dstring And Stock.Entdate <= #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "#) As Mrp" & _
+               " (Select First(Stock.Mrp) From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Temp.Dstring And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Mrp" & _
                " FROM ((TEMP LEFT JOIN Product On Temp.Dlong = Product.Pno1) LEFT JOIN Party On Product.Company = Party.Pcode) LEFT JOIN Stock On Temp.Dlong = Stock.Pno1 And Temp.Dstring = Stock.Batchno " & _
                "Where Temp.Dinteger = 4" & _
                " Group By  product.pname,Party.Pname,product.pno1,Temp.Dstring,Stock.Expdate,Product.Groupname"

@@ -117,7 +117,7 @@ Partial Public Class ReportEssMfg
                         " ISlip.Testrequired As Remarks, p.pname  " & _
                         "FROM ((ISlip INNER JOIN ISliptype ON ISlip.Type = ISliptype.Sno )  " & _
                         "left join [; PWD=" & ccClientPwd & ";DATABASE=" & repdbt & "].[product] as p on islip.pno1= p.pno1)  " & _
-                        "Where ISlip.Sdate Between #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# And #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "# And ISliptype.Sname In (" & p_types & ")  " & _
+                        "Where ISlip.Sdate Between #" & MfgJetDate(P_Dt1) & "# And #" & MfgJetDate(P_Dt2) & "# And ISliptype.Sname In (" & p_types & ")  " & _
                         "Order By ISliptype.Sname,ISlip.Sdate,ISlip.Sno"
 
         mysqladp.SelectCommand = New OleDbCommand(mySQL_GRID, mycon)

@@ -48,7 +48,7 @@ Partial Public Class ReportEssMfg
         ' left join keeps batches with no product row.
         Mysql = "SELECT batchtabledetail2.Pno AS Pno1, Prodstart.Sno AS Sno, Prodstart.Sdate AS Sdate, Prodstart.protocolname, product.pname " & _
                 "FROM (Prodstart INNER JOIN batchtabledetail2 ON Prodstart.Protocolname = batchtabledetail2.batchtablename) LEFT JOIN product ON batchtabledetail2.pno = product.pno1 " & _
-                "WHERE (((Prodstart.Sdate) Between #" & Format(MfgDate(P_Dt1), "MM/dd/yyyy") & "# And #" & Format(MfgDate(P_Dt2), "MM/dd/yyyy") & "# )) ORDER BY Prodstart.Sdate, Prodstart.Sno;"
+                "WHERE (((Prodstart.Sdate) Between #" & MfgJetDate(P_Dt1) & "# And #" & MfgJetDate(P_Dt2) & "# )) ORDER BY Prodstart.Sdate, Prodstart.Sno;"
         mydataadapter.SelectCommand = New OleDb.OleDbCommand(Mysql, cnReport)
         mydataadapter.Fill(DtStart)
         Dim Pcnt As Integer = DtStart.Rows.Count
