@@ -4,8 +4,8 @@ Imports PmsUserRightsNet4
 ' The start's Sub Main on a company file with a group STAFF (no Quick Sale), its member CLERK (no
 ' Account Master) and BOSS (no Modify of the sale invoice): switching user, the Operator Group
 ' window over the main window, 005's Run value and the "True" start that opens the recent item.
-Public Class Issue22StartTests
-    Private ReadOnly dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "pms22" & Guid.NewGuid().ToString("N"))
+Public Class StartSwitchUserAndAutoStartTests
+    Private ReadOnly dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "pmsusers" & Guid.NewGuid().ToString("N"))
     Private ReadOnly settings As String = dir & ".settings"
     Private ReadOnly con As New ADODB.Connection
 
