@@ -3,7 +3,7 @@ Imports Xunit
 ' Issue 23's jobs as the start reaches them: orders converted to invoices in the order-to-sale
 ' window, E-Way settings and the PMS Cloud Drive from the main menu, the Form B build's window and
 ' sheet, and web orders' Save.
-Public Class Issue23Tests
+Public Class OrderSaleEWayCloudFormBTests
     Implements IDisposable
     Private ReadOnly db As New P012Db
     Private ReadOnly server As WebStandIn.WebServer
