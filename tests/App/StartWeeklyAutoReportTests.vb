@@ -2,10 +2,10 @@ Imports Xunit
 
 ' The start with 004's weekly automatic report set (its settings file under OPERATION\AutoReport):
 ' after log-in its report window is open in the main window, with the bill of three days ago.
-Public Class Issue28StartTests
+Public Class StartWeeklyAutoReportTests
     <Fact>
     Public Sub WeeklyAutoReportWindowIsOpenAfterLogIn()
-        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "pms28" & Guid.NewGuid().ToString("N")), settings As String = dir & ".settings"
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "pmsauto" & Guid.NewGuid().ToString("N")), settings As String = dir & ".settings"
         Dim auto As String = IO.Path.Combine(Application.StartupPath, "OPERATION", "AutoReport"), seen As String = Nothing
         IO.File.WriteAllText(settings, IO.File.ReadAllText(IO.Path.Combine(Pms.StartUp.Home, "pms.settings")).Replace("DataFolder=data", "DataFolder=" & dir))
         IO.Directory.CreateDirectory(dir)
