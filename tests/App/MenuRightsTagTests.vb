@@ -3,8 +3,8 @@ Imports Xunit
 ' Issue 31: the rights that 008 writes into a menu item's Tag reach the window the start opens from
 ' that item. CLERK1 lacks Payment Voucher's Modify and Delete and Product's Entry; programmer lacks
 ' nothing.
-Public Class Issue31RightsTests
-    Private ReadOnly dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "pms31" & Guid.NewGuid().ToString("N"))
+Public Class MenuRightsTagTests
+    Private ReadOnly dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "pmsrights" & Guid.NewGuid().ToString("N"))
     Private ReadOnly con As New ADODB.Connection
 
     ''' <summary>Through the start's menu items as user: enters a voucher (narration RENT), opens it again to
