@@ -2,10 +2,10 @@ Imports Xunit
 
 ' Issue 37: Payment Voucher chosen again while its window is open says so, and the open window
 ' still saves its voucher.
-Public Class Issue37VoucherTests
+Public Class VoucherMenuChosenTwiceTests
     <Fact>
     Public Sub VoucherChosenAgainLeavesTheOpenWindowSaving()
-        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "pms37" & Guid.NewGuid().ToString("N")), settings As String = dir & ".settings", vno As String = ""
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "pmsvoucher" & Guid.NewGuid().ToString("N")), settings As String = dir & ".settings", vno As String = ""
         IO.File.WriteAllText(settings, IO.File.ReadAllText(IO.Path.Combine(Pms.StartUp.Home, "pms.settings")).Replace("DataFolder=data", "DataFolder=" & dir))
         IO.Directory.CreateDirectory(dir)
         JetStandIn.Jet.CreateDatabase(IO.Path.Combine(dir, "pms1.accdb"), SchemaScript("pms.sql"))
