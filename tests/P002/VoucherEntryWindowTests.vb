@@ -3,7 +3,7 @@ Imports AxMSHierarchicalFlexGridLib
 
 ' Issue 21: the voucher entry window as a user types it (lines through its Ok button), its layout,
 ' Accept Print, the recycle bin, and the settings windows, each opened through its Main entry.
-Public Class Issue21VoucherScreenTests
+Public Class VoucherEntryWindowTests
     Private Shared Function Open(ByVal t As P002Db) As Form
         t.Con.Execute("insert into groupaccount (groupaccno,groupname) values (16,'CASH IN HAND')")
         t.Con.Execute("insert into party (pcode,pname,accounttype) values (11,'RAM TRADERS',2)")
