@@ -3,7 +3,7 @@ Imports Xunit
 
 ' Issue 63 (reviewer's mend to 007's pmsPartyInfo.vb): the party balance fetched in the
 ' background for a label, on a company database made from the project's schema script.
-Public Class Issue63G6PartyBalanceTests
+Public Class BackgroundPartyBalanceTests
     Implements IDisposable
     Private ReadOnly dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "p007" & Guid.NewGuid().ToString("N"))
     Private ReadOnly cs As String
