@@ -2,14 +2,14 @@ Imports Xunit
 Imports PmsUserRightsNet4
 
 ' 008's pick list ends with Hide: the windows the modal dialog disabled take input again.
-Public Class Issue18ModalHideTests
+Public Class OperatorGroupPickHideTests
     Private Shared Sub Raise(ByVal c As Control, ByVal method As String, ByVal e As EventArgs)
         c.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
     End Sub
 
     <Fact>
     Public Sub GroupPickLeavesTheUserFormAndMainWindowEnabled()
-        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "i18m" & Guid.NewGuid().ToString("N"))
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "p008pick" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(dir)
         JetStandIn.Jet.CreateDatabase(IO.Path.Combine(dir, "pms1.mdb"), SchemaScript("pms.sql"))
         Dim con As New ADODB.Connection, m As New Main, host As New MDIForm1
