@@ -3,7 +3,7 @@ Imports PmsUserRightsNet4
 
 ' 008's idle log-out (JK_FrmTimerJK) over a main window logged in as programmer, whose idle time is
 ' 00:00: the log-in form it opens takes CLERK, whose rights must then be on the main window.
-Public Class Issue22IdleLogOutTests
+Public Class IdleLogOutTests
     <Fact>
     Public Sub LogInAfterIdleLogOutAppliesTheNewOperatorsRights()
         Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "p008i" & Guid.NewGuid().ToString("N"))
