@@ -4,13 +4,13 @@ Imports PmsUserRightsNet4
 ' Issue 63 (reviewer's mends to 008): the Operator Group window as the Utility menu opens it
 ' (Main.ShowOperatorGroupEntry) over 008's copy of the main menu, on a database made from
 ' schema/pms.sql; the group's member then logs in (Main.LoadMain).
-Public Class Issue63G7OperatorGroupTests
+Public Class OperatorGroupWindowTests
     Private ReadOnly con As New ADODB.Connection
     Private ReadOnly m As New Main
     Private ReadOnly host As New MDIForm1
 
     Public Sub New()
-        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "p008g7" & Guid.NewGuid().ToString("N"))
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "p008group" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(dir)
         JetStandIn.Jet.CreateDatabase(IO.Path.Combine(dir, "pms1.mdb"), SchemaScript("pms.sql"))
         con.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & dir & "\pms1.mdb")
