@@ -2,10 +2,10 @@ Imports Xunit
 
 ' Issue 27: 009's party master modification reads a supplier saved as Jet saves Yes (-1) as ticked,
 ' drawn ticked (with the start's Mono filter), and an edit of that row keeps it a supplier.
-Public Class Issue27SupplierTests
+Public Class PartyModificationSupplierTests
     <Fact>
     Public Sub SavedSupplierIsReadBackTickedAndKept()
-        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "i27" & Guid.NewGuid().ToString("N"))
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "p009supplier" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(dir)
         JetStandIn.Jet.CreateDatabase(IO.Path.Combine(dir, "pms1.accdb"), SchemaScript("pms.sql"))
         Dim con As New ADODB.Connection
