@@ -2,7 +2,7 @@ Imports Xunit
 
 ' Issue 30: a party with no district is edited in Account Master Edit, the window is opened again
 ' and the party edited a second time; both edits are in the party table.
-Public Class Issue30PartyEditTests
+Public Class PartyWithoutDistrictEditTests
     <Fact>
     Public Sub PartyWithoutDistrictTakesASecondEditAfterReopening()
         Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "p009" & Guid.NewGuid().ToString("N"))
