@@ -2,11 +2,11 @@ Imports Xunit
 
 ' Issue 63's mends to 009's Account Master Edit (JK_FrmPartyModificationJK.vb,
 ' Jk_Modpartymastermodification.vb), run as the start opens it (Main.jkShowPartyModification).
-Public Class Issue63G8PartyModificationTests
+Public Class PartyModificationKeyTests
     Private ReadOnly con As New ADODB.Connection
 
     Public Sub New()
-        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "i63g8" & Guid.NewGuid().ToString("N"))
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "p009keys" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(dir)
         JetStandIn.Jet.CreateDatabase(IO.Path.Combine(dir, "pms1.accdb"), SchemaScript("pms.sql"))
         con.Open("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & dir & "\pms1.accdb")
