@@ -4,10 +4,10 @@ Imports PmsGstValidationDll
 ' Issue 63's mend to the Form B item query (pmsMdlGSTReports.4.vb) and the same mend in the header
 ' query (pmsMdlGSTReports.5.vb): tax structures whose names hold a space, run through the e-invoice
 ' entry (clsMain.fnEInvoiceFormB) as the start's Sale > E-Invoice item runs it.
-Public Class Issue63G8FormBTests
+Public Class FormBSpacedTaxStructureTests
     <Fact>
     Public Sub FormBOfTaxStructuresNamedWithASpaceGivesHeaderAndItemRows()
-        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "i63g8" & Guid.NewGuid().ToString("N"))
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "p010formb" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(dir)
         JetStandIn.Jet.CreateDatabase(IO.Path.Combine(dir, "pms1.accdb"), SchemaScript("pms.sql"))
         Dim cs As String = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & dir & "\pms1.accdb"
