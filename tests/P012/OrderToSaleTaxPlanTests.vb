@@ -2,7 +2,7 @@ Imports Xunit
 
 ' Issue 30: an order of a product whose sale tax is a tax plan's name converts, in the order-to-sale
 ' window, to an invoice line that carries that tax.
-Public Class Issue30ConvertTests
+Public Class OrderToSaleTaxPlanTests
     Implements IDisposable
     Private ReadOnly db As New P012Db
 
