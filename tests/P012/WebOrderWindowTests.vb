@@ -2,7 +2,7 @@ Imports Xunit
 
 ' The day's web orders in the web-order window (menu Sale > Web Orders), shown fresh and refreshed
 ' over a saved split.
-Public Class Issue65G3WebOrderInfoTests
+Public Class WebOrderWindowTests
     Implements IDisposable
     Private ReadOnly db As New P012Db
 
