@@ -3,7 +3,7 @@ Imports Xunit
 ' Issue 24: 013's reports run from the menus of the report window pmsdisplayMfgNew, on a
 ' manufacturing file and its company file made in a folder of their own, named in the connection
 ' string with "\" as the start names them.
-Public Class Issue24MfgWindowTests
+Public Class MfgWindowReportsTests
     Inherits MfgWindowTest
 
     <Fact>
