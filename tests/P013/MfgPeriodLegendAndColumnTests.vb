@@ -3,7 +3,7 @@ Imports Xunit
 
 ' Issue 29: 013's openings of a later period, legends, Stock Group Wise processing and the saved
 ' column position, through the menus of the report window pmsdisplayMfgNew (MfgWindowTest).
-Public Class Issue29Tests
+Public Class MfgPeriodLegendAndColumnTests
     Inherits MfgWindowTest
 
     <Fact>
