@@ -3,7 +3,7 @@ Imports Xunit
 
 ' Issue 65: 013's pick list (JK_FrmCusparty) as the report menus show it; keys reach its grid as
 ' the keyboard sends them, through the grid's own key handling.
-Public Class Issue65G4PickListTests
+Public Class MfgPickListKeyTests
     Inherits MfgWindowTest
 
     ''' <summary>Presses the keys on the grid.</summary>
