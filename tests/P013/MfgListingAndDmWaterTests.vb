@@ -1,7 +1,7 @@
 Imports Xunit
 
 ' Issue 65 (helper 5): listing and D.M. water reports of 013 run from the report window's menus.
-Public Class Issue65G5MfgTests
+Public Class MfgListingAndDmWaterTests
     Inherits MfgWindowTest
 
     ''' <summary>Protocol Mfg Procedure Detail writes the footer of each protocol's last step.</summary>
