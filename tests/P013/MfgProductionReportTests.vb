@@ -2,7 +2,7 @@ Imports Xunit
 
 ' Issue 65 (helper 6): 013's production reports (Product Wise, Production Yield, Requisition
 ' Material [Monthly]) run from the menus of the report window, after the reviewer's mends.
-Public Class Issue65G6ProductionReportTests
+Public Class MfgProductionReportTests
     Inherits MfgWindowTest
 
     ''' <summary>Product Wise runs when the date dialog is answered with OK, and names the out products from the company file.</summary>
