@@ -2,7 +2,7 @@ Imports Xunit
 
 ' Issue 65 (helper 7): 013's planning and stock statement reports, through the menus of the report
 ' window pmsdisplayMfgNew (MfgWindowTest), with a second RAW product LACTOSE.
-Public Class Issue65G7PlanningReportsTests
+Public Class MfgPlanningAndStockStatementTests
     Inherits MfgWindowTest
 
     Public Sub New()
