@@ -2,7 +2,7 @@ Imports Xunit
 
 ' Issue 65 (helper 8): 013's stock reports from the menus of the report window pmsdisplayMfgNew
 ' (MfgWindowTest), on plain stock and movements.
-Public Class Issue65G8MfgStockTests
+Public Class MfgStockReportTests
     Inherits MfgWindowTest
 
     ''' <summary>All Stock Item Wise gives no Total row to a single-batch product that follows another single-batch one.</summary>
