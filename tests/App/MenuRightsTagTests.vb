@@ -1,6 +1,6 @@
 Imports Xunit
 
-' Issue 31: the rights that 008 writes into a menu item's Tag reach the window the start opens from
+' The rights that 008 writes into a menu item's Tag reach the window the start opens from
 ' that item. CLERK1 lacks Payment Voucher's Modify and Delete and Product's Entry; programmer lacks
 ' nothing.
 Public Class MenuRightsTagTests
