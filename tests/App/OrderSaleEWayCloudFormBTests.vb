@@ -1,6 +1,6 @@
 Imports Xunit
 
-' Issue 23's jobs as the start reaches them: orders converted to invoices in the order-to-sale
+' Jobs as the start reaches them: orders converted to invoices in the order-to-sale
 ' window, E-Way settings and the PMS Cloud Drive from the main menu, the Form B build's window and
 ' sheet, and web orders' Save.
 Public Class OrderSaleEWayCloudFormBTests
