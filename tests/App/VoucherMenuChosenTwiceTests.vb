@@ -1,6 +1,6 @@
 Imports Xunit
 
-' Issue 37: Payment Voucher chosen again while its window is open says so, and the open window
+' Payment Voucher chosen again while its window is open says so, and the open window
 ' still saves its voucher.
 Public Class VoucherMenuChosenTwiceTests
     <Fact>
