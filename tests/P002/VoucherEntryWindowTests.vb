@@ -1,7 +1,7 @@
 Imports Xunit
 Imports AxMSHierarchicalFlexGridLib
 
-' Issue 21: the voucher entry window as a user types it (lines through its Ok button), its layout,
+' The voucher entry window as a user types it (lines through its Ok button), its layout,
 ' Accept Print, the recycle bin, and the settings windows, each opened through its Main entry.
 Public Class VoucherEntryWindowTests
     Private Shared Function Open(ByVal t As P002Db) As Form
