@@ -1,7 +1,7 @@
 Imports Xunit
 Imports AxMSHierarchicalFlexGridLib
 
-' Issue 30: the voucher-type master's entry types, and the SMS and mail setting windows' Accept
+' The voucher-type master's entry types, and the SMS and mail setting windows' Accept
 ' and the SMS window's management persons, each opened through its Main entry as the start opens it.
 Public Class VoucherTypeSmsMailSettingsTests
     Private Shared Function OpenSms(ByVal t As P002Db) As Form
