@@ -1,8 +1,8 @@
 Imports System.Data.OleDb
 Imports Xunit
 
-' Issue 63 (reviewer's mend to 007's pmsPartyInfo.vb): the party balance fetched in the
-' background for a label, on a company database made from the project's schema script.
+' 007's pmsPartyInfo: the party balance fetched in the background for a label, on a company
+' database made from the project's schema script.
 Public Class BackgroundPartyBalanceTests
     Implements IDisposable
     Private ReadOnly dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "p007" & Guid.NewGuid().ToString("N"))
