@@ -1,7 +1,7 @@
 Imports Xunit
 Imports PmsUserRightsNet4
 
-' Issue 63 (reviewer's mends to 008): the Operator Group window as the Utility menu opens it
+' 008's Operator Group window as the Utility menu opens it
 ' (Main.ShowOperatorGroupEntry) over 008's copy of the main menu, on a database made from
 ' schema/pms.sql; the group's member then logs in (Main.LoadMain).
 Public Class OperatorGroupWindowTests
