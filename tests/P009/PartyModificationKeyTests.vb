@@ -1,7 +1,7 @@
 Imports Xunit
 
-' Issue 63's mends to 009's Account Master Edit (JK_FrmPartyModificationJK.vb,
-' Jk_Modpartymastermodification.vb), run as the start opens it (Main.jkShowPartyModification).
+' 009's Account Master Edit (JK_FrmPartyModificationJK, Jk_Modpartymastermodification): F3 on the
+' district column and the F2 name filter, run as the start opens it (Main.jkShowPartyModification).
 Public Class PartyModificationKeyTests
     Private ReadOnly con As New ADODB.Connection
 
