@@ -1,6 +1,6 @@
 Imports Xunit
 
-' Issue 27: 009's party master modification reads a supplier saved as Jet saves Yes (-1) as ticked,
+' 009's party master modification reads a supplier saved as Jet saves Yes (-1) as ticked,
 ' drawn ticked (with the start's Mono filter), and an edit of that row keeps it a supplier.
 Public Class PartyModificationSupplierTests
     <Fact>
