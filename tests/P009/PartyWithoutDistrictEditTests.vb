@@ -1,6 +1,6 @@
 Imports Xunit
 
-' Issue 30: a party with no district is edited in Account Master Edit, the window is opened again
+' A party with no district is edited in Account Master Edit, the window is opened again
 ' and the party edited a second time; both edits are in the party table.
 Public Class PartyWithoutDistrictEditTests
     <Fact>
