@@ -1,8 +1,8 @@
 Imports Xunit
 Imports PmsGstValidationDll
 
-' Issue 63's mend to the Form B item query (pmsMdlGSTReports.4.vb) and the same mend in the header
-' query (pmsMdlGSTReports.5.vb): tax structures whose names hold a space, run through the e-invoice
+' The Form B item query (MRV_EINVOICINGITEMSREPORT) and header query (MRV_EINVOICINGREPORT) on
+' tax structures whose names hold a space, run through the e-invoice
 ' entry (clsMain.fnEInvoiceFormB) as the start's Sale > E-Invoice item runs it.
 Public Class FormBSpacedTaxStructureTests
     <Fact>
