@@ -1,9 +1,9 @@
 Imports Xunit
 Imports PmsGstValidationDll
 
-' Form B of a company whose tax accounts are CGST and SGST only (no IGST account, issue 36); each
+' Form B of a company whose tax accounts are CGST and SGST only (no IGST account); each
 ' header row shows its bill's own date (the query formats a dd/MM/yyyy text again, which Jet reads
-' by the locale, issue 42); the workbook's Items sheet gives each product's own unit name (issue 46).
+' by the locale); the workbook's Items sheet gives each product's own unit name.
 Public Class FormBTests
     <Fact>
     Public Sub FormBOfACgstSgstOnlyCompanyGivesItsHeaderRows()
