@@ -1,6 +1,6 @@
 Imports Xunit
 
-' Issue 65: a cash bill converted in the order-to-sale window posts its receipt onto the party's
+' A cash bill converted in the order-to-sale window posts its receipt onto the party's
 ' and the cash account's running totals; the vehicle-wise export bills only the ticked orders; an
 ' EMI schedule balances its last row and saves a journal for every month.
 Public Class OrderToSaleCashBillAndEmiTests
