@@ -1,6 +1,6 @@
 Imports Xunit
 
-' Issue 36: a credit bill converted in the order-to-sale window takes the party's credit discount
+' A credit bill converted in the order-to-sale window takes the party's credit discount
 ' rule, or the general rule when the party has none, with the tax on the discounted amount.
 Public Class OrderToSaleCreditDiscountTests
     Implements IDisposable
