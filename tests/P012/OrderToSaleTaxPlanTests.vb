@@ -1,6 +1,6 @@
 Imports Xunit
 
-' Issue 30: an order of a product whose sale tax is a tax plan's name converts, in the order-to-sale
+' An order of a product whose sale tax is a tax plan's name converts, in the order-to-sale
 ' window, to an invoice line that carries that tax.
 Public Class OrderToSaleTaxPlanTests
     Implements IDisposable
