@@ -1,6 +1,6 @@
 Imports Xunit
 
-' Issue 41: Bank Stock DETAIL keeps to the companies or groups ticked in its second pick list.
+' Bank Stock DETAIL keeps to the companies or groups ticked in its second pick list.
 ' Through the report window pmsdisplayMfgNew's menus (MfgWindowTest); the company pick list reads
 ' Party from the manufacturing file.
 Public Class MfgBankStockDetailPickTests
