@@ -1,6 +1,6 @@
 Imports Xunit
 
-' Issue 27: 013's reports whose SQL the data stand-in runs as Jet does, from the report window's
+' 013's reports whose SQL the data stand-in runs as Jet does, from the report window's
 ' menus on a manufacturing file and its company file of their own.
 Public Class MfgChargesAndBankStockTests
     Inherits MfgWindowTest
