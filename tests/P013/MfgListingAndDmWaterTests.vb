@@ -1,6 +1,6 @@
 Imports Xunit
 
-' Issue 65 (helper 5): listing and D.M. water reports of 013 run from the report window's menus.
+' Listing and D.M. water reports of 013 run from the report window's menus.
 Public Class MfgListingAndDmWaterTests
     Inherits MfgWindowTest
 
