@@ -1,7 +1,7 @@
 Imports System.Data.OleDb
 Imports Xunit
 
-' Issue 29: 013's openings of a later period, legends, Stock Group Wise processing and the saved
+' 013's openings of a later period, legends, Stock Group Wise processing and the saved
 ' column position, through the menus of the report window pmsdisplayMfgNew (MfgWindowTest).
 Public Class MfgPeriodLegendAndColumnTests
     Inherits MfgWindowTest
