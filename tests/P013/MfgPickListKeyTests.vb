@@ -1,7 +1,7 @@
 Imports System.Reflection
 Imports Xunit
 
-' Issue 65: 013's pick list (JK_FrmCusparty) as the report menus show it; keys reach its grid as
+' 013's pick list (JK_FrmCusparty) as the report menus show it; keys reach its grid as
 ' the keyboard sends them, through the grid's own key handling.
 Public Class MfgPickListKeyTests
     Inherits MfgWindowTest
