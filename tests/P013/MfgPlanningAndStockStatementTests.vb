@@ -1,6 +1,6 @@
 Imports Xunit
 
-' Issue 65 (helper 7): 013's planning and stock statement reports, through the menus of the report
+' 013's planning and stock statement reports, through the menus of the report
 ' window pmsdisplayMfgNew (MfgWindowTest), with a second RAW product LACTOSE.
 Public Class MfgPlanningAndStockStatementTests
     Inherits MfgWindowTest
