@@ -1,7 +1,7 @@
 Imports Xunit
 
-' Issue 65 (helper 6): 013's production reports (Product Wise, Production Yield, Requisition
-' Material [Monthly]) run from the menus of the report window, after the reviewer's mends.
+' 013's production reports (Product Wise, Production Yield, Requisition
+' Material [Monthly]) run from the menus of the report window.
 Public Class MfgProductionReportTests
     Inherits MfgWindowTest
 
