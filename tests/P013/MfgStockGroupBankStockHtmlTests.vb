@@ -1,6 +1,6 @@
 Imports Xunit
 
-' Issue 35: Stock Group Wise gives one line per product and batch, with the processing rows' rates;
+' Stock Group Wise gives one line per product and batch, with the processing rows' rates;
 ' Bank Stock DETAIL's company total sums its products; To HTML writes the grid's last row. Through
 ' the report window pmsdisplayMfgNew's menus (MfgWindowTest).
 Public Class MfgStockGroupBankStockHtmlTests
