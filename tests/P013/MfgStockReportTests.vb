@@ -1,6 +1,6 @@
 Imports Xunit
 
-' Issue 65 (helper 8): 013's stock reports from the menus of the report window pmsdisplayMfgNew
+' 013's stock reports from the menus of the report window pmsdisplayMfgNew
 ' (MfgWindowTest), on plain stock and movements.
 Public Class MfgStockReportTests
     Inherits MfgWindowTest
