@@ -1,6 +1,6 @@
 Imports Xunit
 
-' Issue 24: 013's reports run from the menus of the report window pmsdisplayMfgNew, on a
+' 013's reports run from the menus of the report window pmsdisplayMfgNew, on a
 ' manufacturing file and its company file made in a folder of their own, named in the connection
 ' string with "\" as the start names them.
 Public Class MfgWindowReportsTests
@@ -97,7 +97,7 @@ Public Class MfgWindowReportsTests
         Exec(cs, "insert into Processing (Processingname,Dateofprocessing) values ('P1',#4/20/2024#); insert into ProcessingOutDetail (processingname,outpno1,outpno1qty,rate,BatchNo) values ('P1',1,50,2,'B1'); insert into Stock (Pno1,Batchno,Expdate) values (1,'B1',#4/30/2028#)")
         Run("SummaryToolStripMenuItem", "13/04/2024", "30/04/2024", "TABLET")
         Assert.Contains(Rows(), Function(x) x.Contains("PARACETAMOL") AndAlso x.Contains("|50|"))
-        ' EXP DATE is the product's last expiry, LAST(STOCK.EXPDATE) read through the OleDb reader (issue 42).
+        ' EXP DATE is the product's last expiry, LAST(STOCK.EXPDATE) read through the OleDb reader.
         Assert.Equal("30/04/28", f.dg.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells(1).Value & "" = "PARACETAMOL").Cells("EXP DATE").Value & "")
     End Sub
 
