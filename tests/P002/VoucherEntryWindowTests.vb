@@ -171,7 +171,7 @@ Public Class VoucherEntryWindowTests
         f.Dispose()
     End Sub
 
-    ' Sk_MaskDateConversion (Module2.9) on the voucher date: a day past the month's end is
+    ' Sk_MaskDateConversion (Module2) on the voucher date: a day past the month's end is
     ' refused with a warning, not rolled over into the next month.
     <Fact>
     Public Sub VoucherDatePastTheMonthEndIsRefusedNotRolledOver()
