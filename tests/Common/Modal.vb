@@ -3,7 +3,8 @@
 ''' act runs on it (inside the modal loop, on the UI thread).
 ''' </summary>
 Public Module Modal
-    Public Sub WhenShown(ByVal typeName As String, ByVal act As Action(Of Form))
+    ''' <summary>Gives the waiting timer, for a test to stop when the window may not come.</summary>
+    Public Function WhenShown(ByVal typeName As String, ByVal act As Action(Of Form)) As Timer
         Dim tm As New Timer With {.Interval = 50}
         AddHandler tm.Tick, Sub()
                                 For Each f As Form In Application.OpenForms
@@ -15,7 +16,8 @@ Public Module Modal
                                 Next
                             End Sub
         tm.Start()
-    End Sub
+        Return tm
+    End Function
 
     ''' <summary>The control of that name anywhere on the form.</summary>
     Public Function Ctl(ByVal f As Control, ByVal name As String) As Control

@@ -34,10 +34,10 @@ Friend Class P002Db
         rs.Close()
     End Function
 
-    ''' <summary>Answers the next message box with the given button.</summary>
-    Public Shared Sub Answer(ByVal result As DialogResult)
-        Modal.WhenShown("MessageBoxForm", Sub(f) f.DialogResult = result)
-    End Sub
+    ''' <summary>Answers the next message box with the given button (the waiting timer is given back).</summary>
+    Public Shared Function Answer(ByVal result As DialogResult) As Timer
+        Return Modal.WhenShown("MessageBoxForm", Sub(f) f.DialogResult = result)
+    End Function
 
     ''' <summary>Raises a key on a control as the keyboard would (KeyDown, or KeyPress for a character).</summary>
     Public Shared Sub Key(ByVal c As Control, ByVal k As Object)

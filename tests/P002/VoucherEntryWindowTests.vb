@@ -148,9 +148,11 @@ Public Class VoucherEntryWindowTests
         Dim v As Form = P002Db.OpenForm("SK_FrmMultiVchType")
         ' The serial number is checked on leaving it (not the control focus went to).
         Modal.Ctl(v, "Text1").Focus()
-        P002Db.Answer(DialogResult.OK)
+        Dim refusal As Timer = P002Db.Answer(DialogResult.OK)
         Modal.Ctl(v, "Text2").Focus()
         Assert.True(Modal.Ctl(v, "Text2").Focused)
+        ' A usable number shows no box: the answer must not wait on into the next test.
+        refusal.Stop()
         t.M.pmsShowMailSetting(t.Con, t.Db, "programmer")
         Dim m As Form = P002Db.OpenForm("_Frm_MailSMS")
         Assert.Equal("ac@example.com|smtp.example.com|587", Modal.Ctl(m, "Text28").Text & "|" & Modal.Ctl(m, "Text26").Text & "|" & Modal.Ctl(m, "Text2").Text)
