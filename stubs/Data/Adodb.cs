@@ -89,7 +89,7 @@ namespace ADODB
             {
                 var names = new[] { "Password", "User ID", "Mode", "Prompt", "Extended Properties", "Locale Identifier", "Persist Security Info", "Data Source", "Provider" };
                 return new Properties(names.Select(n => new Property(n,
-                    n == "Data Source" ? Jet.PathFromConnect(ConnectionString).Replace('/', '\\') : n == "Provider" ? (object)Provider : "")).ToList());
+                    n == "Data Source" ? Jet.PathFromConnect(ConnectionString).Replace('/', '\\') : n == "Provider" ? Provider : "")).ToList());
             }
         }
 
