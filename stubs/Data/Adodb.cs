@@ -350,7 +350,7 @@ namespace ADODB
     {
         internal RowSet Saved;
         bool open;
-        public int State => open ? 1 : 0;
+        public int State => open ? (int)ObjectStateEnum.adStateOpen : (int)ObjectStateEnum.adStateClosed;
         public int Position { get; set; }
         public void Open([Optional] object Source, int Mode = 0, int Options = -1, string UserName = "", string Password = "") { open = true; }
         public void Close() { open = false; Saved = null; }
