@@ -147,7 +147,7 @@ namespace ADODB
     {
         readonly Recordset rs;
         internal Fields(Recordset rs) { this.rs = rs; }
-        public int Count => rs.FieldCountPublic;
+        public int Count => rs.FieldCount;
         public Field this[object index] => new Field(rs, rs.ColumnIndex(index));
         public void Refresh() { }
         public IEnumerator GetEnumerator() { for (int i = 0; i < Count; i++) yield return new Field(rs, i); }
@@ -166,7 +166,6 @@ namespace ADODB
         /// <summary>Index name (kept; the code sets it before Open and never seeks).</summary>
         public string Index { get; set; }
         public int State => IsOpen ? (int)ObjectStateEnum.adStateOpen : (int)ObjectStateEnum.adStateClosed;
-        internal int FieldCountPublic => FieldCount;
 
         public Fields Fields => new Fields(this);
         /// <summary>Default member: rs("f") and rs!f give the Field; rs("f") = v sets its value. The Field converts and operates as its Value.</summary>

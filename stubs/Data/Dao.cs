@@ -226,7 +226,7 @@ namespace Microsoft.Office.Interop.Access.Dao
     {
         readonly Recordset rs;
         internal Fields(Recordset rs) { this.rs = rs; }
-        public int Count => rs.FieldCountPublic;
+        public int Count => rs.FieldCount;
         public Field this[object index] => new Field(rs, rs.ColumnIndex(index));
         public void Refresh() { }
         public IEnumerator GetEnumerator() { for (int i = 0; i < Count; i++) yield return new Field(rs, i); }
@@ -261,7 +261,6 @@ namespace Microsoft.Office.Interop.Access.Dao
         /// <summary>Queries run synchronously here.</summary>
         public bool StillExecuting => false;
         string index;
-        internal int FieldCountPublic => FieldCount;
 
         internal static Recordset Open(Database db, string source, IList<KeyValuePair<string, object>> args, RecordsetTypeEnum? type)
         {
