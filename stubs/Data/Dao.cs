@@ -297,16 +297,14 @@ namespace Microsoft.Office.Interop.Access.Dao
 
         void SortByIndex()
         {
+            var ord = indexCols.Select(c => data.Ordinal(c)).ToArray();
+            var keyed = view.ToList();
+            keyed.Sort((a, b) =>
             {
-                var ord = indexCols.Select(c => data.Ordinal(c)).ToArray();
-                var keyed = view.ToList();
-                keyed.Sort((a, b) =>
-                {
-                    foreach (var o in ord) { int c = Compare(data.Rows[a][o], data.Rows[b][o]); if (c != 0) return c; }
-                    return data.Ids[a].CompareTo(data.Ids[b]);
-                });
-                view = keyed; pos = 0;
-            }
+                foreach (var o in ord) { int c = Compare(data.Rows[a][o], data.Rows[b][o]); if (c != 0) return c; }
+                return data.Ids[a].CompareTo(data.Ids[b]);
+            });
+            view = keyed; pos = 0;
         }
 
         /// <summary>Seek on the current Index: "=", ">=", ">", "<=", "<" with up to 13 keys.</summary>
