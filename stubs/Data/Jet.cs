@@ -311,7 +311,7 @@ namespace JetStandIn
             Action close = () => { closeAdd(); var f = cat.Peek(); if (f[1] == 1) { sb.Append(") COLLATE NOCASE "); f[1] = 0; } };
             Action mark = () => { cat.Peek()[0] = cat.Peek()[2] = sb.Length; };
             int n = 0, i = 0, len = sql.Length, q = 0;
-            string lastTok = "", lastWord = "", prevWord = "";
+            string lastTok = "", lastWord = "";
             Func<int, string> nextTok = k => { while (k < len && char.IsWhiteSpace(sql[k])) k++; return k < len ? sql[k].ToString() : ""; };
             while (i < len)
             {
@@ -369,7 +369,7 @@ namespace JetStandIn
                     else if (w.Equals("Mod", StringComparison.OrdinalIgnoreCase)) sb.Append('%');
                     else if (CatStop.Contains(w)) { close(); sb.Append(w); mark(); }
                     else sb.Append(w);
-                    prevWord = lastWord; lastWord = w; lastTok = "w"; i = j; continue;
+                    lastWord = w; lastTok = "w"; i = j; continue;
                 }
                 if (ch == '@' && i + 1 < len && (char.IsLetter(sql[i + 1]) || sql[i + 1] == '_'))
                 {
