@@ -353,7 +353,7 @@ namespace JetStandIn
                     int j = i; while (j < len && (char.IsLetterOrDigit(sql[j]) || sql[j] == '_')) j++;
                     var w = sql.Substring(i, j - i);
                     var nt = nextTok(j);
-                    if (w.Equals("TOP", StringComparison.OrdinalIgnoreCase) && (prevWordIs(lastWord, "SELECT", "DISTINCT")))
+                    if (w.Equals("TOP", StringComparison.OrdinalIgnoreCase) && IsOneOf(lastWord, "SELECT", "DISTINCT"))
                     {
                         var m = Regex.Match(sql.Substring(j), @"^\s*(\d+)(\s+PERCENT\b)?", RegexOptions.IgnoreCase);
                         if (m.Success) { if (!m.Groups[2].Success) { limits.Pop(); limits.Push(m.Groups[1].Value); } i = j + m.Length; continue; }
@@ -412,7 +412,7 @@ namespace JetStandIn
             return sb.ToString();
         }
 
-        static bool prevWordIs(string w, params string[] names) => names.Any(x => x.Equals(w, StringComparison.OrdinalIgnoreCase));
+        static bool IsOneOf(string w, params string[] names) => names.Any(x => x.Equals(w, StringComparison.OrdinalIgnoreCase));
 
         /// <summary>A command for Jet SQL on an open SQLite connection; args bind to ? in order (or to @names).</summary>
         public static SqliteCommand Command(SqliteConnection c, string sql, IList<KeyValuePair<string, object>> args, bool dao = false)
