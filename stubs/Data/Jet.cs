@@ -745,9 +745,7 @@ namespace JetStandIn
                     var row = new object[r.FieldCount - first];
                     for (int k = first; k < r.FieldCount; k++)
                     {
-                        object v; try { v = r.GetValue(k); } catch { v = r.IsDBNull(k) ? DBNull.Value : (object)r.GetString(k); }
-                        if (v is float f) v = (double)f;
-                        if (v is long l && rs.Types[k - first] == typeof(int) && l >= int.MinValue && l <= int.MaxValue) v = (int)l;
+                        var v = ReadValue(r, k, rs.Types[k - first]);
                         v = AggregateDate(dates, k, v);
                         row[k - first] = v;
                     }
@@ -756,6 +754,15 @@ namespace JetStandIn
                 }
             }
             return rs;
+        }
+
+        /// <summary>Column k of the reader's row as a recordset holds it: a float as a double, a whole number in an Integer column as an int.</summary>
+        static object ReadValue(SqliteDataReader r, int k, Type type)
+        {
+            object v; try { v = r.GetValue(k); } catch { v = r.IsDBNull(k) ? DBNull.Value : (object)r.GetString(k); }
+            if (v is float f) v = (double)f;
+            if (v is long l && type == typeof(int) && l >= int.MinValue && l <= int.MaxValue) v = (int)l;
+            return v;
         }
 
         static readonly Regex Aggregates = new Regex(@"\b(J_FIRST|J_LAST|MIN|MAX)\s*\(", RegexOptions.IgnoreCase);
@@ -835,10 +842,7 @@ namespace JetStandIn
                         for (int k = 0; k < r.FieldCount; k++)
                         {
                             int o = Ordinal(r.GetName(k)); if (o < 0) continue;
-                            object v; try { v = r.GetValue(k); } catch { v = r.IsDBNull(k) ? DBNull.Value : (object)r.GetString(k); }
-                            if (v is float f) v = (double)f;
-                            if (v is long l && Types[o] == typeof(int) && l >= int.MinValue && l <= int.MaxValue) v = (int)l;
-                            row[o] = v;
+                            row[o] = ReadValue(r, k, Types[o]);
                         }
             }
         }
