@@ -95,13 +95,19 @@ namespace ADODB
 
         public Recordset Execute(string CommandText, [Optional] ref object RecordsAffected, int Options = -1)
         {
-            var c = Need();
-            if (System.Text.RegularExpressions.Regex.IsMatch(CommandText, @"^\s*(\(\s*)*SELECT\b", System.Text.RegularExpressions.RegexOptions.IgnoreCase))
+            Need();
+            return Run(CommandText, null, ref RecordsAffected);
+        }
+
+        /// <summary>A SELECT opens a forward-only, read-only recordset; any other statement runs and gives a closed one.</summary>
+        internal Recordset Run(string sql, IList<KeyValuePair<string, object>> args, ref object RecordsAffected)
+        {
+            if (System.Text.RegularExpressions.Regex.IsMatch(sql, @"^\s*(\(\s*)*SELECT\b", System.Text.RegularExpressions.RegexOptions.IgnoreCase))
             {
-                var rs = new Recordset(); rs.OpenOn(this, CommandText, null, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly);
+                var rs = new Recordset(); rs.OpenOn(this, sql, args, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly);
                 RecordsAffected = 0; return rs;
             }
-            using (var cmd = Jet.Command(c, CommandText, null)) RecordsAffected = cmd.ExecuteNonQuery();
+            using (var cmd = Jet.Command(Need(), sql, args)) RecordsAffected = cmd.ExecuteNonQuery();
             return new Recordset();
         }
 
@@ -333,13 +339,7 @@ namespace ADODB
             var vals = Args();
             if (Parameters is Array arr) { vals.Clear(); foreach (var v in arr) vals.Add(new KeyValuePair<string, object>(null, v)); }
             var sql = CommandType == CommandTypeEnum.adCmdTable || CommandType == CommandTypeEnum.adCmdTableDirect ? "SELECT * FROM [" + CommandText + "]" : CommandText;
-            if (System.Text.RegularExpressions.Regex.IsMatch(sql, @"^\s*(\(\s*)*SELECT\b", System.Text.RegularExpressions.RegexOptions.IgnoreCase))
-            {
-                var rs = new Recordset(); rs.OpenOn(con, sql, vals, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly);
-                RecordsAffected = 0; return rs;
-            }
-            using (var cmd = Jet.Command(con.Need(), sql, vals)) RecordsAffected = cmd.ExecuteNonQuery();
-            return new Recordset();
+            return con.Run(sql, vals, ref RecordsAffected);
         }
     }
 
