@@ -203,9 +203,8 @@ namespace JetStandIn
         {
             var rs = (JetRecordset)recordset;
             var names = rs.FieldNames;
-            var types = Enumerable.Range(0, names.Length).Select(i => rs.FieldType(i)).ToArray();
             for (int i = 0; i < names.Length; i++)
-                if (!table.Columns.Contains(names[i])) table.Columns.Add(names[i], types[i] == typeof(object) ? typeof(object) : types[i]);
+                if (!table.Columns.Contains(names[i])) table.Columns.Add(names[i], rs.FieldType(i));
             int n = 0;
             table.BeginLoadData();
             foreach (var r in rs.Rows.Skip(Math.Max(0, rs.pos)))
