@@ -10,19 +10,17 @@ namespace JetStandIn.Functions
     static class H
     {
         internal static readonly CultureInfo Inv = CultureInfo.InvariantCulture;
-        internal static bool N(object o) => o == null || o is DBNull;
-        internal static string S(object o) => Jet.Text(o);
         internal static object D(DateTime? d) => d.HasValue ? (object)Jet.DateText(d.Value) : null;
 
         internal static string Format(object v, string fmt)
         {
-            if (N(v)) return null;
-            if (string.IsNullOrEmpty(fmt)) return S(v);
+            if (Jet.IsNull(v)) return null;
+            if (string.IsNullOrEmpty(fmt)) return Jet.Text(v);
             bool dateFmt = System.Text.RegularExpressions.Regex.IsMatch(fmt, "[dmyhnsDMYHNS]") && !fmt.Contains("#") && !fmt.Contains("0");
             if (dateFmt)
             {
                 var d = v is string ? Jet.CultureDate((string)v) : Jet.ParseDate(Convert.ToDouble(v, Inv));
-                if (!d.HasValue) return S(v);
+                if (!d.HasValue) return Jet.Text(v);
                 return d.Value.ToString(NetDate(fmt), Inv);
             }
             double x;
@@ -75,7 +73,7 @@ namespace JetStandIn.Functions
     }
 
     [SqliteFunction(Name = "J_CAT", Arguments = -1, FuncType = FunctionType.Scalar)]
-    public class FCat : SqliteFunction { public override object Invoke(object[] a) => string.Concat(System.Linq.Enumerable.Select(a, x => H.S(x) ?? "")); }
+    public class FCat : SqliteFunction { public override object Invoke(object[] a) => string.Concat(System.Linq.Enumerable.Select(a, x => Jet.Text(x) ?? "")); }
     [SqliteFunction(Name = "J_ADD", Arguments = -1, FuncType = FunctionType.Scalar)]
     public class FAdd : SqliteFunction
     {
@@ -83,7 +81,7 @@ namespace JetStandIn.Functions
         {
             object r = a[0];
             for (int k = 1; k < a.Length; k++)
-                if (H.N(r) || H.N(a[k])) return null;
+                if (Jet.IsNull(r) || Jet.IsNull(a[k])) return null;
                 else if (r is string && a[k] is string) r = (string)r + a[k];
                 else if (r is long x && a[k] is long y) r = x + y;
                 else { double d = Jet.Num(r) + Jet.Num(a[k]); r = r is double || a[k] is double || d != Math.Floor(d) ? (object)d : (long)d; }
@@ -93,53 +91,53 @@ namespace JetStandIn.Functions
     [SqliteFunction(Name = "J_IIF", Arguments = -1, FuncType = FunctionType.Scalar)]
     public class FIif : SqliteFunction { public override object Invoke(object[] a) => Jet.Truth(a[0]) ? a[1] : (a.Length > 2 ? a[2] : null); }
     [SqliteFunction(Name = "J_VAL", Arguments = 1, FuncType = FunctionType.Scalar)]
-    public class FVal : SqliteFunction { public override object Invoke(object[] a) => H.N(a[0]) ? null : (object)(a[0] is string s ? Jet.Val(s) : Convert.ToDouble(a[0], H.Inv)); }
+    public class FVal : SqliteFunction { public override object Invoke(object[] a) => Jet.IsNull(a[0]) ? null : (object)(a[0] is string s ? Jet.Val(s) : Convert.ToDouble(a[0], H.Inv)); }
     [SqliteFunction(Name = "J_FORMAT", Arguments = -1, FuncType = FunctionType.Scalar)]
-    public class FFormat : SqliteFunction { public override object Invoke(object[] a) => H.Format(a[0], a.Length > 1 ? H.S(a[1]) : null); }
+    public class FFormat : SqliteFunction { public override object Invoke(object[] a) => H.Format(a[0], a.Length > 1 ? Jet.Text(a[1]) : null); }
     [SqliteFunction(Name = "J_UCASE", Arguments = 1, FuncType = FunctionType.Scalar)]
-    public class FUcase : SqliteFunction { public override object Invoke(object[] a) => H.S(a[0])?.ToUpperInvariant(); }
+    public class FUcase : SqliteFunction { public override object Invoke(object[] a) => Jet.Text(a[0])?.ToUpperInvariant(); }
     [SqliteFunction(Name = "J_LCASE", Arguments = 1, FuncType = FunctionType.Scalar)]
-    public class FLcase : SqliteFunction { public override object Invoke(object[] a) => H.S(a[0])?.ToLowerInvariant(); }
+    public class FLcase : SqliteFunction { public override object Invoke(object[] a) => Jet.Text(a[0])?.ToLowerInvariant(); }
     [SqliteFunction(Name = "J_LEN", Arguments = 1, FuncType = FunctionType.Scalar)]
-    public class FLen : SqliteFunction { public override object Invoke(object[] a) => H.N(a[0]) ? null : (object)(long)H.S(a[0]).Length; }
+    public class FLen : SqliteFunction { public override object Invoke(object[] a) => Jet.IsNull(a[0]) ? null : (object)(long)Jet.Text(a[0]).Length; }
     [SqliteFunction(Name = "J_MID", Arguments = -1, FuncType = FunctionType.Scalar)]
     public class FMid : SqliteFunction
     {
         public override object Invoke(object[] a)
         {
-            var s = H.S(a[0]); if (s == null) return null;
+            var s = Jet.Text(a[0]); if (s == null) return null;
             int st = (int)Jet.Num(a[1]) - 1; if (st >= s.Length) return "";
             int n = a.Length > 2 ? (int)Jet.Num(a[2]) : s.Length;
             return s.Substring(st, Math.Min(n, s.Length - st));
         }
     }
     [SqliteFunction(Name = "J_LEFT", Arguments = 2, FuncType = FunctionType.Scalar)]
-    public class FLeft : SqliteFunction { public override object Invoke(object[] a) { var s = H.S(a[0]); return s?.Substring(0, Math.Min(s.Length, (int)Jet.Num(a[1]))); } }
+    public class FLeft : SqliteFunction { public override object Invoke(object[] a) { var s = Jet.Text(a[0]); return s?.Substring(0, Math.Min(s.Length, (int)Jet.Num(a[1]))); } }
     [SqliteFunction(Name = "J_RIGHT", Arguments = 2, FuncType = FunctionType.Scalar)]
-    public class FRight : SqliteFunction { public override object Invoke(object[] a) { var s = H.S(a[0]); if (s == null) return null; int n = Math.Min(s.Length, (int)Jet.Num(a[1])); return s.Substring(s.Length - n); } }
+    public class FRight : SqliteFunction { public override object Invoke(object[] a) { var s = Jet.Text(a[0]); if (s == null) return null; int n = Math.Min(s.Length, (int)Jet.Num(a[1])); return s.Substring(s.Length - n); } }
     [SqliteFunction(Name = "J_INSTR", Arguments = -1, FuncType = FunctionType.Scalar)]
     public class FInstr : SqliteFunction
     {
         public override object Invoke(object[] a)
         {
             int st = 1, k = 0; if (a.Length > 2) { st = (int)Jet.Num(a[0]); k = 1; }
-            var s = H.S(a[k]); var f = H.S(a[k + 1]); if (s == null || f == null) return null;
+            var s = Jet.Text(a[k]); var f = Jet.Text(a[k + 1]); if (s == null || f == null) return null;
             if (st > s.Length + 1) return 0L;
             return (long)(s.IndexOf(f, st - 1, StringComparison.OrdinalIgnoreCase) + 1);
         }
     }
     [SqliteFunction(Name = "J_STR", Arguments = 1, FuncType = FunctionType.Scalar)]
-    public class FStr : SqliteFunction { public override object Invoke(object[] a) { if (H.N(a[0])) return null; var d = Jet.Num(a[0]); return (d >= 0 ? " " : "") + d.ToString("R", H.Inv); } }
+    public class FStr : SqliteFunction { public override object Invoke(object[] a) { if (Jet.IsNull(a[0])) return null; var d = Jet.Num(a[0]); return (d >= 0 ? " " : "") + d.ToString("R", H.Inv); } }
     [SqliteFunction(Name = "J_ISNULL", Arguments = 1, FuncType = FunctionType.Scalar)]
-    public class FIsNull : SqliteFunction { public override object Invoke(object[] a) => H.N(a[0]) ? -1L : 0L; }
+    public class FIsNull : SqliteFunction { public override object Invoke(object[] a) => Jet.IsNull(a[0]) ? -1L : 0L; }
     [SqliteFunction(Name = "J_CHR", Arguments = 1, FuncType = FunctionType.Scalar)]
     public class FChr : SqliteFunction { public override object Invoke(object[] a) => ((char)(int)Jet.Num(a[0])).ToString(); }
     [SqliteFunction(Name = "J_DATENORM", Arguments = 1, FuncType = FunctionType.Scalar)]
-    public class FDateNorm : SqliteFunction { public override object Invoke(object[] a) { var d = a[0] is string s ? Jet.CultureDate(s) : null; return d.HasValue ? Jet.DateText(d.Value) : H.N(a[0]) || Jet.Text(a[0]).Trim().Length == 0 ? null : a[0]; } }
+    public class FDateNorm : SqliteFunction { public override object Invoke(object[] a) { var d = a[0] is string s ? Jet.CultureDate(s) : null; return d.HasValue ? Jet.DateText(d.Value) : Jet.IsNull(a[0]) || Jet.Text(a[0]).Trim().Length == 0 ? null : a[0]; } }
     [SqliteFunction(Name = "J_CDATE", Arguments = 1, FuncType = FunctionType.Scalar)]
     public class FCDate : SqliteFunction { public override object Invoke(object[] a) => H.D(Jet.ParseDate(a[0])); }
     [SqliteFunction(Name = "J_CSTR", Arguments = 1, FuncType = FunctionType.Scalar)]
-    public class FCStr : SqliteFunction { public override object Invoke(object[] a) => H.S(a[0]); }
+    public class FCStr : SqliteFunction { public override object Invoke(object[] a) => Jet.Text(a[0]); }
     [SqliteFunction(Name = "J_CDBL", Arguments = 1, FuncType = FunctionType.Scalar)]
     public class FCDbl : SqliteFunction { public override object Invoke(object[] a) => Jet.Num(a[0]); }
     [SqliteFunction(Name = "J_CLNG", Arguments = 1, FuncType = FunctionType.Scalar)]
@@ -147,13 +145,13 @@ namespace JetStandIn.Functions
     [SqliteFunction(Name = "J_CINT", Arguments = 1, FuncType = FunctionType.Scalar)]
     public class FCInt : SqliteFunction { public override object Invoke(object[] a) => (long)Math.Round(Jet.Num(a[0]), MidpointRounding.ToEven); }
     [SqliteFunction(Name = "J_ISNUMERIC", Arguments = 1, FuncType = FunctionType.Scalar)]
-    public class FIsNumeric : SqliteFunction { public override object Invoke(object[] a) { double d; return !H.N(a[0]) && (!(a[0] is string) || double.TryParse((string)a[0], NumberStyles.Any, H.Inv, out d)) ? -1L : 0L; } }
+    public class FIsNumeric : SqliteFunction { public override object Invoke(object[] a) { double d; return !Jet.IsNull(a[0]) && (!(a[0] is string) || double.TryParse((string)a[0], NumberStyles.Any, H.Inv, out d)) ? -1L : 0L; } }
     [SqliteFunction(Name = "J_ISDATE", Arguments = 1, FuncType = FunctionType.Scalar)]
     public class FIsDate : SqliteFunction { public override object Invoke(object[] a) => a[0] is string && Jet.ParseDate(a[0]).HasValue ? -1L : 0L; }
     [SqliteFunction(Name = "J_INT", Arguments = 1, FuncType = FunctionType.Scalar)]
-    public class FInt : SqliteFunction { public override object Invoke(object[] a) => H.N(a[0]) ? null : (object)Math.Floor(Jet.Num(a[0])); }
+    public class FInt : SqliteFunction { public override object Invoke(object[] a) => Jet.IsNull(a[0]) ? null : (object)Math.Floor(Jet.Num(a[0])); }
     [SqliteFunction(Name = "J_FIX", Arguments = 1, FuncType = FunctionType.Scalar)]
-    public class FFix : SqliteFunction { public override object Invoke(object[] a) => H.N(a[0]) ? null : (object)Math.Truncate(Jet.Num(a[0])); }
+    public class FFix : SqliteFunction { public override object Invoke(object[] a) => Jet.IsNull(a[0]) ? null : (object)Math.Truncate(Jet.Num(a[0])); }
     [SqliteFunction(Name = "J_YEAR", Arguments = 1, FuncType = FunctionType.Scalar)]
     public class FYear : SqliteFunction { public override object Invoke(object[] a) { var d = Jet.ParseDate(a[0]); return d.HasValue ? (object)(long)d.Value.Year : null; } }
     [SqliteFunction(Name = "J_MONTH", Arguments = 1, FuncType = FunctionType.Scalar)]
@@ -173,7 +171,7 @@ namespace JetStandIn.Functions
         {
             var d1 = Jet.ParseDate(a[1]); var d2 = Jet.ParseDate(a[2]); if (!d1.HasValue || !d2.HasValue) return null;
             DateTime x = d1.Value, y = d2.Value;
-            switch ((H.S(a[0]) ?? "d").ToLowerInvariant())
+            switch ((Jet.Text(a[0]) ?? "d").ToLowerInvariant())
             {
                 case "yyyy": return (long)(y.Year - x.Year);
                 case "q": return (long)((y.Year - x.Year) * 4 + (y.Month - 1) / 3 - (x.Month - 1) / 3);
@@ -187,7 +185,7 @@ namespace JetStandIn.Functions
         }
     }
     [SqliteFunction(Name = "J_NZ", Arguments = -1, FuncType = FunctionType.Scalar)]
-    public class FNz : SqliteFunction { public override object Invoke(object[] a) => H.N(a[0]) ? (a.Length > 1 ? a[1] : 0L) : a[0]; }
+    public class FNz : SqliteFunction { public override object Invoke(object[] a) => Jet.IsNull(a[0]) ? (a.Length > 1 ? a[1] : 0L) : a[0]; }
     [SqliteFunction(Name = "J_NOW", Arguments = 0, FuncType = FunctionType.Scalar)]
     public class FNow : SqliteFunction { public override object Invoke(object[] a) => Jet.DateText(DateTime.Now); }
     [SqliteFunction(Name = "J_DATE", Arguments = 0, FuncType = FunctionType.Scalar)]
