@@ -7,10 +7,11 @@ using Mono.Data.Sqlite;
 
 namespace JetStandIn.Functions
 {
-    static class H
+    /// <summary>VBA Format and the date value the functions give (Jet date text, or Null).</summary>
+    static class Vba
     {
         internal static readonly CultureInfo Inv = CultureInfo.InvariantCulture;
-        internal static object D(DateTime? d) => d.HasValue ? (object)Jet.DateText(d.Value) : null;
+        internal static object DateOrNull(DateTime? d) => d.HasValue ? (object)Jet.DateText(d.Value) : null;
 
         internal static string Format(object v, string fmt)
         {
@@ -91,9 +92,9 @@ namespace JetStandIn.Functions
     [SqliteFunction(Name = "J_IIF", Arguments = -1, FuncType = FunctionType.Scalar)]
     public class FIif : SqliteFunction { public override object Invoke(object[] a) => Jet.Truth(a[0]) ? a[1] : (a.Length > 2 ? a[2] : null); }
     [SqliteFunction(Name = "J_VAL", Arguments = 1, FuncType = FunctionType.Scalar)]
-    public class FVal : SqliteFunction { public override object Invoke(object[] a) => Jet.IsNull(a[0]) ? null : (object)(a[0] is string s ? Jet.Val(s) : Convert.ToDouble(a[0], H.Inv)); }
+    public class FVal : SqliteFunction { public override object Invoke(object[] a) => Jet.IsNull(a[0]) ? null : (object)(a[0] is string s ? Jet.Val(s) : Convert.ToDouble(a[0], Vba.Inv)); }
     [SqliteFunction(Name = "J_FORMAT", Arguments = -1, FuncType = FunctionType.Scalar)]
-    public class FFormat : SqliteFunction { public override object Invoke(object[] a) => H.Format(a[0], a.Length > 1 ? Jet.Text(a[1]) : null); }
+    public class FFormat : SqliteFunction { public override object Invoke(object[] a) => Vba.Format(a[0], a.Length > 1 ? Jet.Text(a[1]) : null); }
     [SqliteFunction(Name = "J_UCASE", Arguments = 1, FuncType = FunctionType.Scalar)]
     public class FUcase : SqliteFunction { public override object Invoke(object[] a) => Jet.Text(a[0])?.ToUpperInvariant(); }
     [SqliteFunction(Name = "J_LCASE", Arguments = 1, FuncType = FunctionType.Scalar)]
@@ -127,7 +128,7 @@ namespace JetStandIn.Functions
         }
     }
     [SqliteFunction(Name = "J_STR", Arguments = 1, FuncType = FunctionType.Scalar)]
-    public class FStr : SqliteFunction { public override object Invoke(object[] a) { if (Jet.IsNull(a[0])) return null; var d = Jet.Num(a[0]); return (d >= 0 ? " " : "") + d.ToString("R", H.Inv); } }
+    public class FStr : SqliteFunction { public override object Invoke(object[] a) { if (Jet.IsNull(a[0])) return null; var d = Jet.Num(a[0]); return (d >= 0 ? " " : "") + d.ToString("R", Vba.Inv); } }
     [SqliteFunction(Name = "J_ISNULL", Arguments = 1, FuncType = FunctionType.Scalar)]
     public class FIsNull : SqliteFunction { public override object Invoke(object[] a) => Jet.IsNull(a[0]) ? -1L : 0L; }
     [SqliteFunction(Name = "J_CHR", Arguments = 1, FuncType = FunctionType.Scalar)]
@@ -135,7 +136,7 @@ namespace JetStandIn.Functions
     [SqliteFunction(Name = "J_DATENORM", Arguments = 1, FuncType = FunctionType.Scalar)]
     public class FDateNorm : SqliteFunction { public override object Invoke(object[] a) { var d = a[0] is string s ? Jet.CultureDate(s) : null; return d.HasValue ? Jet.DateText(d.Value) : Jet.IsNull(a[0]) || Jet.Text(a[0]).Trim().Length == 0 ? null : a[0]; } }
     [SqliteFunction(Name = "J_CDATE", Arguments = 1, FuncType = FunctionType.Scalar)]
-    public class FCDate : SqliteFunction { public override object Invoke(object[] a) => H.D(Jet.ParseDate(a[0])); }
+    public class FCDate : SqliteFunction { public override object Invoke(object[] a) => Vba.DateOrNull(Jet.ParseDate(a[0])); }
     [SqliteFunction(Name = "J_CSTR", Arguments = 1, FuncType = FunctionType.Scalar)]
     public class FCStr : SqliteFunction { public override object Invoke(object[] a) => Jet.Text(a[0]); }
     [SqliteFunction(Name = "J_CDBL", Arguments = 1, FuncType = FunctionType.Scalar)]
@@ -145,7 +146,7 @@ namespace JetStandIn.Functions
     [SqliteFunction(Name = "J_CINT", Arguments = 1, FuncType = FunctionType.Scalar)]
     public class FCInt : SqliteFunction { public override object Invoke(object[] a) => (long)Math.Round(Jet.Num(a[0]), MidpointRounding.ToEven); }
     [SqliteFunction(Name = "J_ISNUMERIC", Arguments = 1, FuncType = FunctionType.Scalar)]
-    public class FIsNumeric : SqliteFunction { public override object Invoke(object[] a) { double d; return !Jet.IsNull(a[0]) && (!(a[0] is string) || double.TryParse((string)a[0], NumberStyles.Any, H.Inv, out d)) ? -1L : 0L; } }
+    public class FIsNumeric : SqliteFunction { public override object Invoke(object[] a) { double d; return !Jet.IsNull(a[0]) && (!(a[0] is string) || double.TryParse((string)a[0], NumberStyles.Any, Vba.Inv, out d)) ? -1L : 0L; } }
     [SqliteFunction(Name = "J_ISDATE", Arguments = 1, FuncType = FunctionType.Scalar)]
     public class FIsDate : SqliteFunction { public override object Invoke(object[] a) => a[0] is string && Jet.ParseDate(a[0]).HasValue ? -1L : 0L; }
     [SqliteFunction(Name = "J_INT", Arguments = 1, FuncType = FunctionType.Scalar)]
@@ -162,7 +163,7 @@ namespace JetStandIn.Functions
     public class FDateSerial : SqliteFunction
     {
         public override object Invoke(object[] a) =>
-            H.D(new DateTime((int)Jet.Num(a[0]), 1, 1).AddMonths((int)Jet.Num(a[1]) - 1).AddDays(Jet.Num(a[2]) - 1));
+            Vba.DateOrNull(new DateTime((int)Jet.Num(a[0]), 1, 1).AddMonths((int)Jet.Num(a[1]) - 1).AddDays(Jet.Num(a[2]) - 1));
     }
     [SqliteFunction(Name = "J_DATEDIFF", Arguments = -1, FuncType = FunctionType.Scalar)]
     public class FDateDiff : SqliteFunction
