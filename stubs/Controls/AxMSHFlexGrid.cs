@@ -40,7 +40,7 @@ namespace AxMSHierarchicalFlexGridLib
         class ColInfo
         {
             public int Width = -1, Data;
-            public short Align = 9, AlignFixed = -1;
+            public short Align = (short)AlignmentSettings.flexAlignGeneral, AlignFixed = -1;
             public string DataField = "";
             public readonly Dictionary<int, string> Header = new Dictionary<int, string>();
         }
@@ -459,14 +459,14 @@ namespace AxMSHierarchicalFlexGridLib
         {
             set
             {
-                if (value == 0 || rows.Count <= fixedRows) return;
+                if (value == (int)SortSettings.flexSortNone || rows.Count <= fixedRows) return;
                 int r0 = Math.Min(row, rowSel), r1 = Math.Max(row, rowSel);
                 if (r0 == r1) { r0 = fixedRows; r1 = rows.Count - 1; }
                 r0 = Math.Max(r0, fixedRows);
                 int c0 = Math.Min(col, colSel), c1 = Math.Max(col, colSel);
                 var part = rows.GetRange(r0, r1 - r0 + 1);
                 List<RowData> sorted;
-                if (value == 9)
+                if (value == (int)SortSettings.flexSortCustom)
                 {
                     // Custom: the Compare event orders the rows by their index in the grid.
                     var idx = Enumerable.Range(r0, part.Count).ToList();
@@ -502,12 +502,12 @@ namespace AxMSHierarchicalFlexGridLib
         {
             switch (how)
             {
-                case 1: case 2:
+                case (int)SortSettings.flexSortGenericAscending: case (int)SortSettings.flexSortGenericDescending:
                     if (Information.IsNumeric(a) && Information.IsNumeric(b)) return Conversions.ToDouble(a).CompareTo(Conversions.ToDouble(b));
                     return string.Compare(a, b, StringComparison.CurrentCultureIgnoreCase);
-                case 3: case 4:
+                case (int)SortSettings.flexSortNumericAscending: case (int)SortSettings.flexSortNumericDescending:
                     return Conversion.Val(a).CompareTo(Conversion.Val(b));
-                case 5: case 6:
+                case (int)SortSettings.flexSortStringNoCaseAscending: case (int)SortSettings.flexSortStringNoCaseDescending:
                     return string.Compare(a, b, StringComparison.CurrentCultureIgnoreCase);
                 default:
                     return string.Compare(a, b, StringComparison.CurrentCulture);
@@ -673,7 +673,7 @@ namespace AxMSHierarchicalFlexGridLib
         static TextFormatFlags Flags(short al, string text)
         {
             var fl = TextFormatFlags.NoPrefix | TextFormatFlags.SingleLine | TextFormatFlags.EndEllipsis;
-            if (al == 9) al = (short)(Information.IsNumeric(text) ? 7 : 1);
+            if (al == (short)AlignmentSettings.flexAlignGeneral) al = (short)(Information.IsNumeric(text) ? AlignmentSettings.flexAlignRightCenter : AlignmentSettings.flexAlignLeftCenter);
             int hz = al / 3, vt = al % 3;
             fl |= hz == 0 ? TextFormatFlags.Left : hz == 1 ? TextFormatFlags.HorizontalCenter : TextFormatFlags.Right;
             fl |= vt == 0 ? TextFormatFlags.Top : vt == 1 ? TextFormatFlags.VerticalCenter : TextFormatFlags.Bottom;
