@@ -108,11 +108,11 @@ namespace IWshRuntimeLibrary
         // The file is made (or emptied) now but held open only from the first write to Close: in
         // VB6 a stream the code drops, as some callers do, closed at once and locked nothing.
         internal TextStream(string p, FileMode m, Encoding e) { new FileStream(p, m, FileAccess.Write).Dispose(); path = p; enc = e; }
-        TextWriter W() => writer ?? (writer = new StreamWriter(new FileStream(path, FileMode.Append, FileAccess.Write, FileShare.ReadWrite | FileShare.Delete), enc));
+        TextWriter Writer() => writer ?? (writer = new StreamWriter(new FileStream(path, FileMode.Append, FileAccess.Write, FileShare.ReadWrite | FileShare.Delete), enc));
         public bool AtEndOfStream => reader.Peek() < 0;
         public string ReadLine() => reader.ReadLine();
-        public void Write(string Text) => W().Write(Text);
-        public void WriteLine(string Text = "") => W().Write(Text + "\r\n");
+        public void Write(string Text) => Writer().Write(Text);
+        public void WriteLine(string Text = "") => Writer().Write(Text + "\r\n");
         public void Close() { reader?.Dispose(); writer?.Dispose(); }
     }
 
