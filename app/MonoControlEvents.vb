@@ -20,7 +20,7 @@ Public Class MonoControlEvents
     Implements IMessageFilter
     Private Const WM_CHAR As Integer = &H102
     Private Const WM_LBUTTONDOWN As Integer = &H201, WM_LBUTTONUP As Integer = &H202
-    Private Shared ReadOnly Inst As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
+    Private Shared ReadOnly NonPublicInstance As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
     Private Shared ReadOnly KeyPressKey As Object = GetType(Control).GetField("KeyPressEvent", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing)
     Private Shared ReadOnly Hooked As New ConditionalWeakTable(Of Control, Object)
 
@@ -35,13 +35,13 @@ Public Class MonoControlEvents
                 g.BeginInvoke(New MethodInvoker(Sub() g.ReadOnly = False))
             End If
             Dim box = TryCast(c, MaskedTextBox)
-            If m.Msg <> WM_CHAR OrElse box Is Nothing OrElse box.Mask = "" OrElse GetType(Control).GetField("suppressing_key_press", Inst).GetValue(box) Then Return False
+            If m.Msg <> WM_CHAR OrElse box Is Nothing OrElse box.Mask = "" OrElse GetType(Control).GetField("suppressing_key_press", NonPublicInstance).GetValue(box) Then Return False
             Dim args As Object() = {m}
-            If box.Parent IsNot Nothing AndAlso GetType(Control).GetMethod("ProcessKeyPreview", Inst).Invoke(box.Parent, args) Then Return True
+            If box.Parent IsNot Nothing AndAlso GetType(Control).GetMethod("ProcessKeyPreview", NonPublicInstance).Invoke(box.Parent, args) Then Return True
             Dim e As New KeyPressEventArgs(ChrW(CType(args(0), Message).WParam.ToInt32))
-            Dim h = TryCast(CType(GetType(Component).GetProperty("Events", Inst).GetValue(box), EventHandlerList)(KeyPressKey), KeyPressEventHandler)
+            Dim h = TryCast(CType(GetType(Component).GetProperty("Events", NonPublicInstance).GetValue(box), EventHandlerList)(KeyPressKey), KeyPressEventHandler)
             If h IsNot Nothing Then h(box, e)
-            If Not e.Handled Then GetType(MaskedTextBox).GetMethod("OnKeyPress", Inst).Invoke(box, {e})
+            If Not e.Handled Then GetType(MaskedTextBox).GetMethod("OnKeyPress", NonPublicInstance).Invoke(box, {e})
         Catch ex As Exception
             Application.OnThreadException(If(TypeOf ex Is TargetInvocationException, ex.InnerException, ex))
         End Try
@@ -51,8 +51,8 @@ Public Class MonoControlEvents
     Private Shared Sub HookCloseUp(ByVal p As DateTimePicker)
         If Hooked.TryGetValue(p, Nothing) Then Exit Sub
         Hooked.Add(p, Nothing)
-        Dim cal As Control = GetType(DateTimePicker).GetField("month_calendar", Inst).GetValue(p)
-        AddHandler cal.VisibleChanged, Sub() If Not cal.Visible Then GetType(DateTimePicker).GetMethod("OnCloseUp", Inst).Invoke(p, {EventArgs.Empty})
+        Dim cal As Control = GetType(DateTimePicker).GetField("month_calendar", NonPublicInstance).GetValue(p)
+        AddHandler cal.VisibleChanged, Sub() If Not cal.Visible Then GetType(DateTimePicker).GetMethod("OnCloseUp", NonPublicInstance).Invoke(p, {EventArgs.Empty})
     End Sub
 
     Private Shared Sub HookTicks(ByVal g As DataGridView)
