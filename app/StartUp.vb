@@ -195,8 +195,8 @@ Public Module StartUp
     Public Sub Main(ByVal args As String())
         Application.EnableVisualStyles()
         ' Mono's masked boxes and date pickers drop KeyPress and CloseUp, which the parts' date dialogs act in.
-        Static dropped As MonoControlEvents
-        If dropped Is Nothing AndAlso Type.GetType("Mono.Runtime") IsNot Nothing Then dropped = New MonoControlEvents : Application.AddMessageFilter(dropped)
+        Static monoEvents As MonoControlEvents
+        If monoEvents Is Nothing AndAlso Type.GetType("Mono.Runtime") IsNot Nothing Then monoEvents = New MonoControlEvents : Application.AddMessageFilter(monoEvents)
         Environment.SetEnvironmentVariable("PMS_SETTINGS", If(args.Length > 0 AndAlso File.Exists(args(0)), args(0), If(Environment.GetEnvironmentVariable("PMS_SETTINGS"), Path.Combine(Home, "pms.settings"))))
         ReadSettings(Environment.GetEnvironmentVariable("PMS_SETTINGS"))
         OpenDatabases()
