@@ -162,7 +162,7 @@ namespace ADODB
     [ProgId("ADODB.Recordset")]
     public class Recordset : JetRecordset, IDisposable
     {
-        object filter = 0;
+        object filter = (int)FilterGroupEnum.adFilterNone;
         protected override bool BatchMode => LockType == LockTypeEnum.adLockBatchOptimistic;
         public object ActiveConnection { get; set; }
         public CursorTypeEnum CursorType { get; set; } = CursorTypeEnum.adOpenForwardOnly;
@@ -203,10 +203,10 @@ namespace ADODB
             var rows = RowSet.Open(con.Need(), source, args, false);
             if (rows.Names.Count == 0) return;  // an action query: ADO leaves the recordset closed
             Load(rows);
-            filter = 0;
+            filter = (int)FilterGroupEnum.adFilterNone;
         }
 
-        internal void LoadRows(RowSet rs) { Load(rs); filter = 0; }
+        internal void LoadRows(RowSet rs) { Load(rs); filter = (int)FilterGroupEnum.adFilterNone; }
 
         public void Close()
         {
