@@ -1,4 +1,5 @@
-' Types the report files declare variables of but never use (ReportEssNet.124, .140, .373); the
+' Types that two report files (ReportEssNet.RG_PendingChallanPartyWise_Main_Fast.vb and
+' ReportEssNet.ProductWisePurchaseReport_Fast_Main.vb) declare variables of but never use; the
 ' forms and the printer class they named are not in the tree, so they stand here with no members.
 Public Class FrmSelDate
     Inherits Form
