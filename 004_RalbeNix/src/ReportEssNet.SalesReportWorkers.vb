@@ -3,7 +3,7 @@ Option Explicit On
 
 ''' <summary>
 ''' Report workers of the sales, purchase, pack, order, day/month and collection families that
-''' ReportEssNet.Written.vb hands on to: each reads the options its entry passes, runs its SQL with
+''' ReportEssNet.ReportWorkers.vb hands on to: each reads the options its entry passes, runs its SQL with
 ''' the values as parameters and fills myform.MSHFlexGrid1 through WrGridFill.
 ''' </summary>
 Partial Public Class ReportEssNet

@@ -3,7 +3,7 @@ Option Explicit On
 
 ''' <summary>
 ''' Report workers and helpers that the entries call and that stand nowhere else in the part.
-''' The workers of each family share one routine (ReportEssNet.Written.Sales.vb, .Stock.vb).
+''' The workers of each family share one routine (ReportEssNet.SalesReportWorkers.vb, .StockReportWorkers.vb).
 ''' </summary>
 Partial Public Class ReportEssNet
 
