@@ -189,7 +189,7 @@ Partial Public Class ReportEssNet
             ' skipped entirely: no header, totals or separator are written for it.
             tot4dayd = 0
             Dim pc As Integer = rspartyc.Fields("pcode").Value
-            CloseAgeOutRs(rsdistrict)
+            CloseRecordset(rsdistrict)
             rsdistrict = Nothing
             rsdistrict = New ADODB.Recordset
             ' Re-reads this party's own row by pcode. It supplies the name, city, phones and
@@ -197,7 +197,7 @@ Partial Public Class ReportEssNet
             rsdistrict.Open("select * from party where pcode=" & pc, myco, ADODB.CursorTypeEnum.adOpenStatic)
             Dim rowdel As Integer = 0
 
-            CloseAgeOutRs(rsopbal)
+            CloseRecordset(rsopbal)
             rsopbal = Nothing
             rsopbal = New ADODB.Recordset
             rsopbal.Open("select openingbalance.* from  openingbalance where paid < dramount and type = 'Distribution' and pcode = " & LTrim(Str(pc)) & " order by date,[no1]", myco, ADODB.CursorTypeEnum.adOpenStatic)
@@ -212,7 +212,7 @@ Partial Public Class ReportEssNet
 
             Dim rowcr As Integer = 0
 
-            CloseAgeOutRs(rscredit)
+            CloseRecordset(rscredit)
             rscredit = Nothing
             rscredit = New ADODB.Recordset
             rscredit.Open("select openingbalance.* from  openingbalance where paid < cramount and type = 'Credit' and pcode = " & LTrim(Str(pc)) & " order by date,no1", myco, ADODB.CursorTypeEnum.adOpenStatic)
@@ -224,7 +224,7 @@ Partial Public Class ReportEssNet
                     rscredit.MoveNext()
                 End While
             End If
-            CloseAgeOutRs(rssale)
+            CloseRecordset(rssale)
             rssale = Nothing
             rssale = New ADODB.Recordset
             ' A Null Cancel counts as not cancelled; only rows marked 'Y' are left out.
@@ -241,7 +241,7 @@ Partial Public Class ReportEssNet
             End If
 
             Dim rowsale As Integer = 0
-            CloseAgeOutRs(rsage)
+            CloseRecordset(rsage)
             rsage = Nothing
             rsage = New ADODB.Recordset
             ' The filter is paid <> gross rather than paid < gross, so an over-settled credit also
@@ -257,7 +257,7 @@ Partial Public Class ReportEssNet
             End If
 
             Dim rowtran As Integer = 0
-            CloseAgeOutRs(rstransfer)
+            CloseRecordset(rstransfer)
             rstransfer = Nothing
             rstransfer = New ADODB.Recordset
             rstransfer.Open("select transferout.* from  transferout where paid < gross and pcode = " & LTrim(Str(pc)) & " Order by [invdate],val(invno)", myco, ADODB.CursorTypeEnum.adOpenStatic)
@@ -271,7 +271,7 @@ Partial Public Class ReportEssNet
             End If
 
             Dim rowmoneyd As Integer = 0
-            CloseAgeOutRs(rsmoneydetail)
+            CloseRecordset(rsmoneydetail)
             rsmoneydetail = Nothing
             rsmoneydetail = New ADODB.Recordset
             rsmoneydetail.Open("select moneydetail.* from  moneydetail where paid < cramount and pcode = " & LTrim(Str(pc)) & " order by [mdate],val(mno)", myco, ADODB.CursorTypeEnum.adOpenStatic)
@@ -285,7 +285,7 @@ Partial Public Class ReportEssNet
             End If
 
             Dim rowjournald As Integer = 0
-            CloseAgeOutRs(rsjournaldetail)
+            CloseRecordset(rsjournaldetail)
             rsjournaldetail = Nothing
             rsjournaldetail = New ADODB.Recordset
             ' A row qualifies when either dramount or cramount exceeds paid.
@@ -299,7 +299,7 @@ Partial Public Class ReportEssNet
                 End While
             End If
             Dim rowmjournald As Integer = 0
-            CloseAgeOutRs(rsmjournaldetail)
+            CloseRecordset(rsmjournaldetail)
             rsmjournaldetail = Nothing
             rsmjournaldetail = New ADODB.Recordset
             rsmjournaldetail.Open("select mjournaldetail.* from  mjournaldetail where (paid < dramount or paid < cramount) and pcode = " & LTrim(Str(pc)) & " order by [mdate],val(mno)", myco, ADODB.CursorTypeEnum.adOpenStatic)
@@ -334,7 +334,7 @@ Partial Public Class ReportEssNet
                     remarks = remarks + ", " + rsdistrict.Fields("city").Value
                 End If
                 myform.mshflexgrid1.set_TextMatrix(myrow, 0, remarks)
-                CloseAgeOutRs(rsdistrict1)
+                CloseRecordset(rsdistrict1)
                 rsdistrict1 = Nothing
                 rsdistrict1 = New ADODB.Recordset
                 ' If the party's district is not found, the line shows "HQtr:" with nothing after
@@ -604,7 +604,7 @@ Partial Public Class ReportEssNet
                             myform.mshflexgrid1.set_TextMatrix(p, 10, Format((rsage.Fields("gross").Value - rsage.Fields("paid").Value) * -1, "########0.00"))
                             totbaladist = totbaladist - (rsage.Fields("gross").Value - rsage.Fields("paid").Value)
                             taamtd = taamtd - (rsage.Fields("gross").Value - rsage.Fields("paid").Value)
-                            CloseAgeOutRs(moneyrs)
+                            CloseRecordset(moneyrs)
                             moneyrs = Nothing
                             moneyrs = New ADODB.Recordset
                             ' The credit number is looked up as a receipt number in [money] to get
@@ -637,7 +637,7 @@ Partial Public Class ReportEssNet
                                 myform.mshflexgrid1.set_TextMatrix(p, 10, Format((rsmoneydetail.Fields("cramount").Value - rsmoneydetail.Fields("paid").Value) * -1, "########0.00"))
                                 totbaladist = totbaladist - (rsmoneydetail.Fields("cramount").Value - rsmoneydetail.Fields("paid").Value)
                                 taamtd = taamtd - (rsmoneydetail.Fields("cramount").Value - rsmoneydetail.Fields("paid").Value)
-                                CloseAgeOutRs(moneyrs)
+                                CloseRecordset(moneyrs)
                                 moneyrs = Nothing
                                 moneyrs = New ADODB.Recordset
                                 moneyrs.Open("SELECT * FROM [money] where mno='" & Replace(rsmoneydetail.Fields("mno").Value & "", "'", "''") & "'", myco, ADODB.CursorTypeEnum.adOpenStatic)
@@ -696,7 +696,7 @@ Partial Public Class ReportEssNet
                                 totbaladist = totbaladist + vdamt
                                 taamtd = taamtd + vdamt
 
-                                CloseAgeOutRs(rsjournal)
+                                CloseRecordset(rsjournal)
                                 rsjournal = Nothing
                                 rsjournal = New ADODB.Recordset
                                 rsjournal.Open("select * from journal where mno='" & Replace(rsjournaldetail.Fields("mno").Value & "", "'", "''") & "'", myco, ADODB.CursorTypeEnum.adOpenStatic)
@@ -923,19 +923,19 @@ Partial Public Class ReportEssNet
         End If
         ' Logs the window title and at most the first 200 characters of the heading.
         WriteUserlog(myform.text, Mid(CStr(myform.label3.text), 1, 200), constring, loginoperator)
-        CloseAgeOutRs(rsdistrict)
-        CloseAgeOutRs(rsdistrict1)
-        CloseAgeOutRs(rspartyc)
-        CloseAgeOutRs(rstransfer)
-        CloseAgeOutRs(rsopbal)
-        CloseAgeOutRs(rscredit)
-        CloseAgeOutRs(rssale)
-        CloseAgeOutRs(rsage)
-        CloseAgeOutRs(rsmoneydetail)
-        CloseAgeOutRs(rsjournaldetail)
-        CloseAgeOutRs(rsmjournaldetail)
-        CloseAgeOutRs(moneyrs)
-        CloseAgeOutRs(rsjournal)
+        CloseRecordset(rsdistrict)
+        CloseRecordset(rsdistrict1)
+        CloseRecordset(rspartyc)
+        CloseRecordset(rstransfer)
+        CloseRecordset(rsopbal)
+        CloseRecordset(rscredit)
+        CloseRecordset(rssale)
+        CloseRecordset(rsage)
+        CloseRecordset(rsmoneydetail)
+        CloseRecordset(rsjournaldetail)
+        CloseRecordset(rsmjournaldetail)
+        CloseRecordset(moneyrs)
+        CloseRecordset(rsjournal)
         myco.close()
 
         rsdistrict = Nothing
@@ -958,7 +958,7 @@ Partial Public Class ReportEssNet
         GC.Collect()
     End Function
 
-    Private Sub CloseAgeOutRs(ByVal r As ADODB.Recordset)
+    Private Sub CloseRecordset(ByVal r As ADODB.Recordset)
         If Not IsNothing(r) Then
             If r.State = 1 Then
                 r.Close()

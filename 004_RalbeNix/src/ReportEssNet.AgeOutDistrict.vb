@@ -172,7 +172,7 @@ Partial Public Class ReportEssNet
                     pmProcessStatus = SM.pmsSetProcess("Please Wait !!! Preparing Report ....", lblPro)
                 ElseIf SM.pmsProcessStatus(pmProcessStatus, "") Then
                     If pmsUseFastMode Then myform.MSHFlexGrid1.Redraw = True
-                    CloseAgeOutRs(rs7) : CloseAgeOutRs(rs10)
+                    CloseRecordset(rs7) : CloseRecordset(rs10)
                     conpms.Close()
                     Exit Sub
                 End If
@@ -712,7 +712,7 @@ Partial Public Class ReportEssNet
                     row = row + 2
                     lpRow = row
                 End If
-                CloseAgeOutRs(rs1) : CloseAgeOutRs(rs2) : CloseAgeOutRs(rs3) : CloseAgeOutRs(rs4) : CloseAgeOutRs(rs5) : CloseAgeOutRs(rs6) : CloseAgeOutRs(rs8) : CloseAgeOutRs(rs9)
+                CloseRecordset(rs1) : CloseRecordset(rs2) : CloseRecordset(rs3) : CloseRecordset(rs4) : CloseRecordset(rs5) : CloseRecordset(rs6) : CloseRecordset(rs8) : CloseRecordset(rs9)
                 rs.MoveNext()
             End While
             If Not IsNothing(rs) Then

@@ -365,9 +365,9 @@ Partial Public Class ReportEssNet
                             rsSale = Nothing
                         End If
                     End If
-                    CloseAgeOutRs(rsOrder)
-                    CloseAgeOutRs(rsSale)
-                    CloseAgeOutRs(rsRate)
+                    CloseRecordset(rsOrder)
+                    CloseRecordset(rsSale)
+                    CloseRecordset(rsRate)
                     If JK_ReSetProgressbar("Pending Order Party / Product Report ", "Preparing...", 0, 0, "", -1) Then GoTo CancelReport
                     rsParty.MoveNext()
                     If orderCount > 1 And curRow > partyRow + 2 Then

@@ -172,7 +172,7 @@ Partial Public Class ReportEssNet
                     grouppName = "Blank District"
                 End If
             Else
-                CloseAgeOutRs(rs1)
+                CloseRecordset(rs1)
                 rs1 = Nothing
                 rs1 = New ADODB.Recordset
                 grouppName = "Blank District"

@@ -130,7 +130,7 @@ Partial Public Class ReportEssNet
 
             S = "Gathering Information....."
 
-            CloseAgeOutRs(R11)
+            CloseRecordset(R11)
             R11 = Nothing
             R11 = New ADODB.Recordset
             R11.Open("select pname from party where pcode=" & R1.Fields(0).Value, pmscn, 3)

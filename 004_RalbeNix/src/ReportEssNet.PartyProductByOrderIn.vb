@@ -495,9 +495,9 @@ Partial Public Class ReportEssNet
                         RsS = Nothing
                     End If
                 End If
-                CloseAgeOutRs(RsP)
-                CloseAgeOutRs(RsS)
-                CloseAgeOutRs(RSBP)
+                CloseRecordset(RsP)
+                CloseRecordset(RsS)
+                CloseRecordset(RSBP)
                 If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then GoTo CancelReport
 
                 RSPARTY.MoveNext()

@@ -321,7 +321,7 @@ Partial Public Class ReportEssNet
             Else
                 SQL = "select sum(quantity) as qty1 from stock where pno1=" & oleview.Fields("pno1").Value
             End If
-            CloseAgeOutRs(oleview1)
+            CloseRecordset(oleview1)
             oleview1 = Nothing
             oleview1 = New ADODB.Recordset
             oleview1.Open(SQL, cn, 3)

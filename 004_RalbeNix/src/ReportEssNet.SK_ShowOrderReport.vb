@@ -191,7 +191,7 @@ Partial Public Class ReportEssNet
                 End If
             End If
 
-            CloseAgeOutRs(Rs)
+            CloseRecordset(Rs)
             Rs = Nothing
             Rs = New ADODB.Recordset
             Rs.Open(STrQ & " And Product.Company = " & LTrim(Str(PercentCount)) & " Group By Product.Company , Product.Pname,Product.pno,Product.prodpack,Product.producttype,Product.gstprodcategory,Product.itc Order By Product.Company , Product.Pname", Cn, ADODB.CursorTypeEnum.adOpenStatic)

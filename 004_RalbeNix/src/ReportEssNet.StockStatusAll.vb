@@ -448,7 +448,7 @@ Partial Public Class ReportEssNet
 
     Private Sub CloseStockStatusAll(ByVal cn As ADODB.Connection, ByVal ParamArray rsets() As ADODB.Recordset)
         For Each r As ADODB.Recordset In rsets
-            CloseAgeOutRs(r)
+            CloseRecordset(r)
         Next
         If cn.State = 1 Then cn.Close()
     End Sub
