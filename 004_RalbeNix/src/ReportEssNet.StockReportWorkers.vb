@@ -287,10 +287,10 @@ Partial Public Class ReportEssNet
         WsOutstanding(myform, constring, IIf(title & "" = "", "Age Wise Party OutStanding Report", title), CDate(cdt1), CDate(cdt2), s, LoginOperator, letterformat)
     End Sub
 
-    ''' <summary>Bills of the range by bill series (HQtr/series with test18 1): test13 type, test17 series, test20 HQtr numbers, test21 with opening, test14 with journal.</summary>
-    Public Sub SK_OutStandingsBillSeriesWise(myform, constring, ReportDate, ReportTime, cdt1, cdt2, test13, test17, test18, test16, test20, test14, test21, ageOutDate, LoginOperator, RptMenuPath, RptLegend, letterformat)
-        Dim s As New WsOutSel With {.Kind = Val(test13 & ""), .GroupBy = IIf(Val(test18 & "") = 1, "HQtr", "Series"), .ShowPaid = True, .ByRange = True, .AsOn = CDate(cdt2), .Series = test17, .IncludeOpening = Val(test21 & "") = 1, .IncludeJournal = Val(test14 & "") = 1}
-        If Val(test18 & "") = 1 Then s.HqtrNos = test20
+    ''' <summary>Bills of the range of the series in SeriesList, by series or, where ByHqtr is 1, by the HQtrs numbered in HqtrNos; IncludeOpening / IncludeJournal 1 add opening and journal entries.</summary>
+    Public Sub SK_OutStandingsBillSeriesWise(myform, constring, ReportDate, ReportTime, cdt1, cdt2, InvoiceType, SeriesList, ByHqtr, SeriesLen, HqtrNos, IncludeJournal, IncludeOpening, ageOutDate, LoginOperator, RptMenuPath, RptLegend, letterformat)
+        Dim s As New WsOutSel With {.Kind = Val(InvoiceType & ""), .GroupBy = IIf(Val(ByHqtr & "") = 1, "HQtr", "Series"), .ShowPaid = True, .ByRange = True, .AsOn = CDate(cdt2), .Series = SeriesList, .IncludeOpening = Val(IncludeOpening & "") = 1, .IncludeJournal = Val(IncludeJournal & "") = 1}
+        If Val(ByHqtr & "") = 1 Then s.HqtrNos = HqtrNos
         WsOutstanding(myform, constring, "OutStanding Bill Series Wise Report", CDate(cdt1), CDate(cdt2), s, LoginOperator, letterformat)
     End Sub
 
