@@ -352,7 +352,7 @@ Partial Public Class ReportEssNet
                     ' When pmsProcessStatus returns True, the sub exits at once and no totals are
                     ' written.
                     If pmsProcessStatus(As1, "") Then
-                        CloseStockStatusAll(Hcn, hrs, qtyrs1)
+                        CloseRecordsetsAndConnection(Hcn, hrs, qtyrs1)
                         Exit Sub
                     End If
                 End If
@@ -659,7 +659,7 @@ Partial Public Class ReportEssNet
                             If Val(s) = 1 Then
                             Else
                                 If pmsProcessStatus(As1, "") Then
-                                    CloseStockStatusAll(Hcn, hrs, qtyrs1)
+                                    CloseRecordsetsAndConnection(Hcn, hrs, qtyrs1)
                                     Exit Sub
                                 End If
                             End If

@@ -667,7 +667,7 @@ Partial Public Class ReportEssNet
                                 goproc = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", pot)
                             Else
                                 If SK_ModGlobal.pmsProcessStatus(goproc, "") Then
-                                    CloseStockStatusAll(cn1, rssd, rsm)
+                                    CloseRecordsetsAndConnection(cn1, rssd, rsm)
                                     Exit Sub
                                 End If
                             End If

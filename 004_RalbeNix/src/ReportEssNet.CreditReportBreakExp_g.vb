@@ -230,7 +230,7 @@ Partial Public Class ReportEssNet
         myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
         rowno = rowno + 1
 
-        CloseStockStatusAll(cn, rsCreditDetail, rs5, rs6, rs2, rs13)
+        CloseRecordsetsAndConnection(cn, rsCreditDetail, rs5, rs6, rs2, rs13)
 
     End Function
 

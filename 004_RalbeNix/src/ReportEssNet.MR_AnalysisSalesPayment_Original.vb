@@ -591,7 +591,7 @@ Partial Public Class ReportEssNet
                                 s = pmsSetProcess("Please Wait !!! Preparing Report.....", rpt_title)
                             Else
                                 If pmsProcessStatus(s, "") Then
-                                    CloseStockStatusAll(conn, rs_saledetail, rs_gr)
+                                    CloseRecordsetsAndConnection(conn, rs_saledetail, rs_gr)
                                     Exit Sub
                                 End If
                             End If

@@ -413,7 +413,7 @@ Partial Public Class ReportEssNet
                                     s = pmsSetProcess("Please Wait !!! Preparing Report.....", title)
                                 Else
                                     If pmsProcessStatus(s, "") Then
-                                        CloseStockStatusAll(conn, rstsize, rsts2)
+                                        CloseRecordsetsAndConnection(conn, rstsize, rsts2)
                                         Exit Sub
                                     End If
                                 End If

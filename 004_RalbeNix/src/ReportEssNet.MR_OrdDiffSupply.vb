@@ -108,7 +108,7 @@ Partial Public Class ReportEssNet
 
 
             If pmsUseFastMode = False Then
-                If JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then CloseStockStatusAll(cn, nep1, currrs) : Exit Sub
+                If JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then CloseRecordsetsAndConnection(cn, nep1, currrs) : Exit Sub
             End If
             CmdStr = "select sale.invno,sale.invdate,product.pname,sale.type,sum(saledetail.quantity) as quantity,party.pname as pparty,sale.remarks from ((sale left join saledetail on sale.invno=saledetail.invno) left join product on saledetail.pno1=product.pno1)left join party on sale.pcode=party.pcode where sale.orderno = '" & LTrim(RTrim(Str(nep1.Fields("sno").Value))) & "' and product.pno1 in (" & nep1.Fields("pno1").Value & ") and party.pcode in (" & pquantity & ") group by sale.invno,sale.invdate,product.pname,party.pname,sale.type,sale.remarks  " & " union select transferout.invno,transferout.invdate,product.pname,transferout.type,sum(transferoutdetail.quantity) as quantity,party.pname as pparty,transferout.remarks from ((transferout left join transferoutdetail on transferout.invno=transferoutdetail.invno) left join product on transferoutdetail.pno1=product.pno1)left join party on transferout.pcode=party.pcode where transferout.orderno = '" & LTrim(RTrim(Str(nep1.Fields("sno").Value))) & "' and product.pno1 in (" & nep1.Fields("pno1").Value & ") and party.pcode in (" & pquantity & ") group by transferout.invno,transferout.invdate,product.pname,party.pname,transferout.type,transferout.remarks order by pname,invno,type"
             currrs = Nothing
@@ -182,7 +182,7 @@ Partial Public Class ReportEssNet
             End If
 
             If pmsUseFastMode = False Then
-                If JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then CloseStockStatusAll(cn, nep1, currrs) : Exit Sub
+                If JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then CloseRecordsetsAndConnection(cn, nep1, currrs) : Exit Sub
             End If
             partyno = ""
             pname = ""
@@ -190,7 +190,7 @@ Partial Public Class ReportEssNet
             If currrs.EOF = False Then
                 Do While currrs.EOF = False
                     If pmsUseFastMode = False Then
-                        If JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then CloseStockStatusAll(cn, nep1, currrs) : Exit Sub
+                        If JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then CloseRecordsetsAndConnection(cn, nep1, currrs) : Exit Sub
                     End If
                     l = 0
                     partyno = nep1.Fields("pname").Value
@@ -220,7 +220,7 @@ Partial Public Class ReportEssNet
                     End If
                     pname = nep1.Fields("pname").Value
                     If pmsUseFastMode = False Then
-                        If JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then CloseStockStatusAll(cn, nep1, currrs) : Exit Sub
+                        If JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then CloseRecordsetsAndConnection(cn, nep1, currrs) : Exit Sub
                     End If
                     If rowflag = False Then
                         reccounter = reccounter + 1
@@ -354,7 +354,7 @@ Partial Public Class ReportEssNet
                 fg = k
             End If
             If pmsUseFastMode = False Then
-                If JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then CloseStockStatusAll(cn, nep1, currrs) : Exit Sub
+                If JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then CloseRecordsetsAndConnection(cn, nep1, currrs) : Exit Sub
             End If
             If billflag Then
                 openingtotal1 = openingtotal1 + Val(myform.MSHFlexGrid1.get_TextMatrix(k - 1, 5).ToString)
@@ -375,7 +375,7 @@ Partial Public Class ReportEssNet
             nep1.MoveNext()
         Loop
         If pmsUseFastMode = False Then
-            If JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then CloseStockStatusAll(cn, nep1, currrs) : Exit Sub
+            If JK_ReSetProgressbar("Order VS Sale Difference ", "Preparing...", 0, 0, "", -1) Then CloseRecordsetsAndConnection(cn, nep1, currrs) : Exit Sub
         End If
         If reccounter > 1 Then
             If fg <= (k - 2) Then
@@ -446,7 +446,7 @@ Partial Public Class ReportEssNet
 EndReport:
         If pmsUseFastMode = False Then JK_CloseProgressbar()
         If pmsUseFastMode Then myform.MSHFlexGrid1.Redraw = True
-        CloseStockStatusAll(cn, nep1, currrs)
+        CloseRecordsetsAndConnection(cn, nep1, currrs)
     End Sub
 
 End Class

@@ -491,7 +491,7 @@ Partial Public Class ReportEssNet
 
 EndReport:
         JK_Modprogress.JK_CloseProgressbar()
-        CloseStockStatusAll(Mycn, orsFinal, orsStmt)
+        CloseRecordsetsAndConnection(Mycn, orsFinal, orsStmt)
 
     End Sub
 

@@ -244,7 +244,7 @@ Partial Public Class ReportEssNet
             rs7.Open(paratrans, cn9, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
 
             If JK_ReSetProgressbar("Party Wise Order And Sale Report", "Preparing...", 0, 0, "", -1) Then
-                CloseStockStatusAll(cn9, rs3, rs7, rs8)
+                CloseRecordsetsAndConnection(cn9, rs3, rs7, rs8)
                 Exit Sub
             End If
 
@@ -260,7 +260,7 @@ Partial Public Class ReportEssNet
                 If rs3.RecordCount > 0 Then
                     Do Until rs3.EOF
                         If JK_ReSetProgressbar("Party Wise Order And Sale Report", "Preparing...", 0, 0, "", -1) Then
-                            CloseStockStatusAll(cn9, rs3, rs7, rs8)
+                            CloseRecordsetsAndConnection(cn9, rs3, rs7, rs8)
                             Exit Sub
                         End If
                         If Val(rs3.Fields("dtype").Value.ToString) = 0 Then
@@ -501,7 +501,7 @@ loopskip1:
                         .MSHFlexGrid1.set_TextMatrix(TotCol, 7, rs3.Fields("narration").Value.ToString)
 
                         If JK_ReSetProgressbar("Party Wise Order And Sale Report", "Preparing...", 0, 0, "", -1) Then
-                            CloseStockStatusAll(cn9, rs3, rs7, rs8)
+                            CloseRecordsetsAndConnection(cn9, rs3, rs7, rs8)
                             Exit Sub
                         End If
                         ifcols = ifcols + 1
@@ -515,14 +515,14 @@ nextrec1:
 
                     JK_CloseProgressbar()
                     MsgBox("NO Transaction Exist For The Current Selection!!, Exiting...", )
-                    CloseStockStatusAll(cn9, rs3, rs7, rs8)
+                    CloseRecordsetsAndConnection(cn9, rs3, rs7, rs8)
                     Exit Sub
 
                 End If
             Else
                 JK_CloseProgressbar()
                 MsgBox("NO Transaction Exist For The Current Selection!!, Exiting...", )
-                CloseStockStatusAll(cn9, rs3, rs7, rs8)
+                CloseRecordsetsAndConnection(cn9, rs3, rs7, rs8)
                 Exit Sub
 
             End If
@@ -570,7 +570,7 @@ nextrec1:
             myform.MSHFlexGrid1.set_ColPosition(2, .MSHFlexGrid1.get_Cols - 1)
             myform.MSHFlexGrid1.set_Cols(.MSHFlexGrid1.get_Cols - 1)
             If JK_ReSetProgressbar("Party Wise Order And Sale Report", "Preparing...", 0, 0, "", -1) Then
-                CloseStockStatusAll(cn9, rs3, rs7, rs8)
+                CloseRecordsetsAndConnection(cn9, rs3, rs7, rs8)
                 Exit Sub
             End If
             JK_CloseProgressbar()

@@ -153,7 +153,7 @@ Partial Public Class ReportEssNet
                 iProcess = pmsSetProcess("Please Wait !!! Preparing Report.....", strPDate)
             Else
                 If pmsProcessStatus(iProcess, "") = True Then
-                    CloseStockStatusAll(cn, rs2, rs)
+                    CloseRecordsetsAndConnection(cn, rs2, rs)
                     Exit Sub
                 End If
             End If

@@ -195,7 +195,7 @@ Partial Public Class ReportEssNet
             Recd11.Open(VQuery, dbget1, CursorTypeEnum.adOpenStatic)
         End If
 
-        If JK_ReSetProgressbar("Pending Order Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then CloseStockStatusAll(dbget1, Recd1, Recd11, Recd2) : Exit Function
+        If JK_ReSetProgressbar("Pending Order Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then CloseRecordsetsAndConnection(dbget1, Recd1, Recd11, Recd2) : Exit Function
 
         totalrows = Recd1.RecordCount
         totalrows30 = Recd11.RecordCount
@@ -205,7 +205,7 @@ Partial Public Class ReportEssNet
             Do While Not Recd1.EOF
                 v1 = 0
                 v2 = 0
-                If JK_ReSetProgressbar("Pending Order Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then CloseStockStatusAll(dbget1, Recd1, Recd11, Recd2) : Exit Function
+                If JK_ReSetProgressbar("Pending Order Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then CloseRecordsetsAndConnection(dbget1, Recd1, Recd11, Recd2) : Exit Function
 
                 vtc1 = 0
                 If wbtch = 1 Then
@@ -256,7 +256,7 @@ Partial Public Class ReportEssNet
                     End If
                 End If
 
-                If JK_ReSetProgressbar("Pending Order Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then CloseStockStatusAll(dbget1, Recd1, Recd11, Recd2) : Exit Function
+                If JK_ReSetProgressbar("Pending Order Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then CloseRecordsetsAndConnection(dbget1, Recd1, Recd11, Recd2) : Exit Function
 
                 If Val(Recd1.Fields("pp1").Value - v1) > 0 Then
                     myform.MSHFlexGrid1.set_TextMatrix(Vaa, 0, Recd1.Fields("pname").Value)
@@ -315,7 +315,7 @@ Partial Public Class ReportEssNet
                     End If
                     Vbb = Vbb + 1
 
-                    If JK_ReSetProgressbar("Pending Order Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then CloseStockStatusAll(dbget1, Recd1, Recd11, Recd2) : Exit Function
+                    If JK_ReSetProgressbar("Pending Order Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then CloseRecordsetsAndConnection(dbget1, Recd1, Recd11, Recd2) : Exit Function
 
                     If wbtch = 1 Then
                         VQuery = "select sum(quantity) as qty from stock where batchno='" & Replace(Recd1.Fields("batchno").Value & "", "'", "''") & "' and  pno1=" & Recd1.Fields("pno1").Value
@@ -342,7 +342,7 @@ Partial Public Class ReportEssNet
                         Recd3.Close()
                     End If
 
-                    If JK_ReSetProgressbar("Pending Order Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then CloseStockStatusAll(dbget1, Recd1, Recd11, Recd2) : Exit Function
+                    If JK_ReSetProgressbar("Pending Order Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then CloseRecordsetsAndConnection(dbget1, Recd1, Recd11, Recd2) : Exit Function
 
 
                     Vbb = Vbb + 1
@@ -372,7 +372,7 @@ Partial Public Class ReportEssNet
             End If
         End If
 
-        If JK_ReSetProgressbar("Pending Order Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then CloseStockStatusAll(dbget1, Recd1, Recd11, Recd2) : Exit Function
+        If JK_ReSetProgressbar("Pending Order Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then CloseRecordsetsAndConnection(dbget1, Recd1, Recd11, Recd2) : Exit Function
 
         If totalrows > 1 Then
 
@@ -410,7 +410,7 @@ Partial Public Class ReportEssNet
 
         End If
 
-        If JK_ReSetProgressbar("Pending Order Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then CloseStockStatusAll(dbget1, Recd1, Recd11, Recd2) : Exit Function
+        If JK_ReSetProgressbar("Pending Order Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then CloseRecordsetsAndConnection(dbget1, Recd1, Recd11, Recd2) : Exit Function
 
         vP105 = vP105 + vTT
         vP102 = vP102 + vC

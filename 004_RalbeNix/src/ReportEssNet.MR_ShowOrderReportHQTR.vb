@@ -158,7 +158,7 @@ Partial Public Class ReportEssNet
             Else
                 If pmsProcessStatus(processID, "") = True Then
                     If pmsUseFastMode = True Then myform.MSHFlexGrid1.Redraw = True
-                    CloseStockStatusAll(p_conn, rs3, rs1, rs2)
+                    CloseRecordsetsAndConnection(p_conn, rs3, rs1, rs2)
                     Exit Sub
                 End If
             End If

@@ -123,7 +123,7 @@ Partial Public Class ReportEssNet
                 hProcess = pmsSetProcess("Please Wait !!! Preparing Report.....", D)
             Else
                 If pmsProcessStatus(hProcess, "") = True Then
-                    CloseStockStatusAll(pmscn, R11, R1)
+                    CloseRecordsetsAndConnection(pmscn, R11, R1)
                     Exit Sub
                 End If
             End If

@@ -122,7 +122,7 @@ Partial Public Class ReportEssNet
                                 If pmsUseFastMode = True Then
                                     myform.MSHFlexGrid1.Redraw = True
                                 End If
-                                CloseStockStatusAll(CN, rssIG, rsspendig)
+                                CloseRecordsetsAndConnection(CN, rssIG, rsspendig)
                                 Exit Function
                             End If
                         End If

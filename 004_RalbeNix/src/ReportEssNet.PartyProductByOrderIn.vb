@@ -669,7 +669,7 @@ Partial Public Class ReportEssNet
         Exit Function
 
 CancelReport:
-        CloseStockStatusAll(p_conn, RsP, RsS, RSBP, RSO, RSPARTY)
+        CloseRecordsetsAndConnection(p_conn, RsP, RsS, RSBP, RSO, RSPARTY)
 
     End Function
 

@@ -55,7 +55,7 @@ Partial Public Class ReportEssNet
             rsCompany.Close()
             ' A dialog result of 5 ends the function before any query on the ranges runs.
             If Sk_CallDateDialog(constring, 0) = 5 Then
-                CloseStockStatusAll(mshCon, Recordpath)
+                CloseRecordsetsAndConnection(mshCon, Recordpath)
                 Exit Function
             End If
         Else
@@ -63,7 +63,7 @@ Partial Public Class ReportEssNet
             ' only when a date is missing.
             If Not IsDate(cdt1) Or cdt1 = CDate("12:00:00 AM") Or (Not IsDate(cdt2) Or cdt2 = CDate("12:00:00 AM")) Then
                 If Sk_CallDateDialog(constring, 0) = 5 Then
-                    CloseStockStatusAll(mshCon, Recordpath)
+                    CloseRecordsetsAndConnection(mshCon, Recordpath)
                     Exit Function
                 End If
             End If
@@ -104,7 +104,7 @@ Partial Public Class ReportEssNet
         fldlen = "4000"
         Sk_LoadCusparty(SQL, 1, Pnme, fldlen, fldtype, 2, mshCon, 0, "", "", "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, "Select The Range", "", "", False)
         If SK_FrmCusparty.cbCheckReject.Checked = True Then
-            CloseStockStatusAll(mshCon, Recordpath)
+            CloseRecordsetsAndConnection(mshCon, Recordpath)
             Exit Function
         Else
             ' Row 2 ticked selects the path that lists parties and products from both orders and
@@ -133,14 +133,14 @@ Partial Public Class ReportEssNet
                 typestring = "Select Party / Product Wise Report"
                 Sk_LoadCusparty(SQL, 0, Pnme, fldlen, fldtype, 1, mshCon, 0, "", "", SQL1, 0, Pno1, fldlen, fldtype, 1, mshCon, "", 0, "", "", "", 0, Nothing, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, typestring, "", "", False)
                 If SK_FrmCusparty.cbCheckReject.Checked = True Then
-                    CloseStockStatusAll(mshCon, Recordpath)
+                    CloseRecordsetsAndConnection(mshCon, Recordpath)
                     Exit Function
                 End If
                 ' A grid with only its header row means nothing matched the range, so there is
                 ' nothing to choose from.
                 If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
                     MsgBox("User has aborted report preparation!", 64, "Report Cancel")
-                    CloseStockStatusAll(mshCon, Recordpath)
+                    CloseRecordsetsAndConnection(mshCon, Recordpath)
                     Exit Function
                 End If
                 ' This path always shows negative pending balances and never uses batch detail or
@@ -151,7 +151,7 @@ Partial Public Class ReportEssNet
                 blnSalePending = False
                 Sr = 0
                 If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
-                    CloseStockStatusAll(mshCon, Recordpath)
+                    CloseRecordsetsAndConnection(mshCon, Recordpath)
                     Exit Function
                 Else
                     ' Party becomes the comma-separated column 3 values of the ticked rows; codes
@@ -181,7 +181,7 @@ Partial Public Class ReportEssNet
                 End If
                 Sr = 0
                 If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
-                    CloseStockStatusAll(mshCon, Recordpath)
+                    CloseRecordsetsAndConnection(mshCon, Recordpath)
                     Exit Function
                 Else
                     For counter = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
@@ -239,12 +239,12 @@ Partial Public Class ReportEssNet
                     Sk_LoadCusparty(SQL, 0, Pnme, fldlen, fldtype, 1, mshCon, 0, "", "", SQL1, 0, Pno1, fldlen, fldtype, 1, mshCon, ValTranst, 1, "", "3000", "1", 1, mshCon, "", 0, "", "", "", 0, Nothing, "", 0, 0, 0, 0, 0, 0, 0, False, typestring, "", "", False)
                 End If
                 If SK_FrmCusparty.cbCheckReject.Checked = True Then
-                    CloseStockStatusAll(mshCon, Recordpath)
+                    CloseRecordsetsAndConnection(mshCon, Recordpath)
                     Exit Function
                 End If
                 If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
                     MsgBox("User has aborted report preparation!", 64, "Report Cancel")
-                    CloseStockStatusAll(mshCon, Recordpath)
+                    CloseRecordsetsAndConnection(mshCon, Recordpath)
                     Exit Function
                 End If
                 StRadVsOrd = 0
@@ -285,7 +285,7 @@ Partial Public Class ReportEssNet
                 End If
                 Sr = 0
                 If SK_FrmCusparty.MSHFlexGrid1.Rows = 1 Then
-                    CloseStockStatusAll(mshCon, Recordpath)
+                    CloseRecordsetsAndConnection(mshCon, Recordpath)
                     Exit Function
                 Else
                     For counter = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
@@ -312,7 +312,7 @@ Partial Public Class ReportEssNet
                 End If
                 Sr = 0
                 If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
-                    CloseStockStatusAll(mshCon, Recordpath)
+                    CloseRecordsetsAndConnection(mshCon, Recordpath)
                     Exit Function
                 Else
                     For counter = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
@@ -356,7 +356,7 @@ Partial Public Class ReportEssNet
                 ' otherwise oby stays empty and blnSalePending stays False.
                 If Recordpath.RecordCount > 0 Then
                     If SK_FrmCusparty.MSHFlexGrid3.Rows = 1 Then
-                        CloseStockStatusAll(mshCon, Recordpath)
+                        CloseRecordsetsAndConnection(mshCon, Recordpath)
                         Exit Function
                     Else
                         For counter = 1 To SK_FrmCusparty.MSHFlexGrid3.Rows - 1
@@ -391,7 +391,7 @@ Partial Public Class ReportEssNet
             ' Both lists must end up non-empty. Reaching this exit adds no DispRecord row and
             ' returns no value.
             If Product = "" Or Party = "" Then
-                CloseStockStatusAll(mshCon, Recordpath)
+                CloseRecordsetsAndConnection(mshCon, Recordpath)
                 Exit Function
             End If
             cddt1 = cdt1

@@ -119,7 +119,7 @@ Partial Public Class ReportEssNet
                 If wtbat = 0 Then
                     If pmsUseFastMode = False Then
                         If JK_Modprogress.JK_ReSetProgressbar("Please Wait !!! Preparing Report..... ", "Preparing...", 0, 0, "", -1) = True Then
-                            CloseStockStatusAll(myconN, myRs, myRsD, myRsD1)
+                            CloseRecordsetsAndConnection(myconN, myRs, myRsD, myRsD1)
                             Exit Sub
                         End If
                     End If

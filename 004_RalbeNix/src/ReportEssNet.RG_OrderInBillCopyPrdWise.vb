@@ -231,7 +231,7 @@ Partial Public Class ReportEssNet
                 If Val(totalRec) = 1 Then
                     ProcessID = pmsSetProcess("Please Wait !!! Preparing Report.....", oldDt)
                 ElseIf pmsProcessStatus(ProcessID, "") = True Then
-                    CloseStockStatusAll(objCon, rsdbf1, rsdbf2)
+                    CloseRecordsetsAndConnection(objCon, rsdbf1, rsdbf2)
                     Exit Sub
                 End If
             End If

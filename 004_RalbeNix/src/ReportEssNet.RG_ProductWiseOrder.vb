@@ -286,7 +286,7 @@ Partial Public Class ReportEssNet
 
 
             If JK_ReSetProgressbar("Order IN Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then
-                CloseStockStatusAll(oEssCon, Rs, rs1, rsbatch, rscouter)
+                CloseRecordsetsAndConnection(oEssCon, Rs, rs1, rsbatch, rscouter)
                 Exit Function
             End If
 
@@ -305,7 +305,7 @@ Partial Public Class ReportEssNet
                     OPamt = 0
 
                     If JK_ReSetProgressbar("Order IN Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then
-                        CloseStockStatusAll(oEssCon, Rs, rs1, rsbatch, rscouter)
+                        CloseRecordsetsAndConnection(oEssCon, Rs, rs1, rsbatch, rscouter)
                         Exit Function
                     End If
 
@@ -378,7 +378,7 @@ Partial Public Class ReportEssNet
 
 
                     If JK_ReSetProgressbar("Order IN Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then
-                        CloseStockStatusAll(oEssCon, Rs, rs1, rsbatch, rscouter)
+                        CloseRecordsetsAndConnection(oEssCon, Rs, rs1, rsbatch, rscouter)
                         Exit Function
                     End If
 
@@ -434,7 +434,7 @@ Partial Public Class ReportEssNet
                     End If
 
                     If JK_ReSetProgressbar("Order IN Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then
-                        CloseStockStatusAll(oEssCon, Rs, rs1, rsbatch, rscouter)
+                        CloseRecordsetsAndConnection(oEssCon, Rs, rs1, rsbatch, rscouter)
                         Exit Function
                     End If
                     If SUP2 > 0 And pmsUseFastMode = False Then
@@ -468,7 +468,7 @@ Partial Public Class ReportEssNet
                     mCols = mCols + 1
 
                     If JK_ReSetProgressbar("Order IN Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then
-                        CloseStockStatusAll(oEssCon, Rs, rs1, rsbatch, rscouter)
+                        CloseRecordsetsAndConnection(oEssCon, Rs, rs1, rsbatch, rscouter)
                         Exit Function
                     End If
 
@@ -523,7 +523,7 @@ Partial Public Class ReportEssNet
                     End If
 
                     If JK_ReSetProgressbar("Order IN Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then
-                        CloseStockStatusAll(oEssCon, Rs, rs1, rsbatch, rscouter)
+                        CloseRecordsetsAndConnection(oEssCon, Rs, rs1, rsbatch, rscouter)
                         Exit Function
                     End If
 
@@ -557,7 +557,7 @@ Partial Public Class ReportEssNet
             End If
 
             If JK_ReSetProgressbar("Order IN Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then
-                CloseStockStatusAll(oEssCon, Rs, rs1, rsbatch, rscouter)
+                CloseRecordsetsAndConnection(oEssCon, Rs, rs1, rsbatch, rscouter)
                 Exit Function
             End If
             If SUP1 > 1 Then
@@ -602,7 +602,7 @@ Partial Public Class ReportEssNet
 
             End If
             If JK_ReSetProgressbar("Order IN Party / Product Summary Report ", "Preparing...", 0, 0, "", -1) Then
-                CloseStockStatusAll(oEssCon, Rs, rs1, rsbatch, rscouter)
+                CloseRecordsetsAndConnection(oEssCon, Rs, rs1, rsbatch, rscouter)
                 Exit Function
             End If
 

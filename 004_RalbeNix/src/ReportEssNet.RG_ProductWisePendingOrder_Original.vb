@@ -256,7 +256,7 @@ Partial Public Class ReportEssNet
                         fysdt = pmsSetProcess("Please Wait !!! Preparing Report.....", msgstr)
                     Else
                         If pmsProcessStatus(fysdt, msgstr) Then
-                            CloseStockStatusAll(mcn, rs1, rs2, rs3)
+                            CloseRecordsetsAndConnection(mcn, rs1, rs2, rs3)
                             Exit Function
                         End If
                     End If

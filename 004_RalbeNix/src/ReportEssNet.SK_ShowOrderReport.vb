@@ -164,7 +164,7 @@ Partial Public Class ReportEssNet
             If Val(mRecordCount) = 1 Then
                 nlop = SK_ModGlobal.pmsSetProcess("Please Wait !!! Preparing Report.....", Status)
             ElseIf SK_ModGlobal.pmsProcessStatus(nlop, "") Then
-                CloseStockStatusAll(Cn, Rs, RsC, RsP)
+                CloseRecordsetsAndConnection(Cn, Rs, RsC, RsP)
                 Exit Sub
             End If
 

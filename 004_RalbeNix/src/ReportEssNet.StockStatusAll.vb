@@ -171,7 +171,7 @@ Partial Public Class ReportEssNet
             ' A True result ends the report where it stands, with no subtotal, grand total or user
             ' log written.
             If JK_ReSetProgressbar("Stock Report Batch Wise All ", "Preparing...", 0, 0, "", -1) = True Then
-                CloseStockStatusAll(cn, stockrs, rs, rs1, rs2, stockrs1)
+                CloseRecordsetsAndConnection(cn, stockrs, rs, rs1, rs2, stockrs1)
                 Exit Sub
             End If
 
@@ -271,7 +271,7 @@ Partial Public Class ReportEssNet
             myform.MSHFlexGrid1.set_TextMatrix(j, 3, stockrs.Fields("batchno").Value)
             If rs2.Fields("useexpdate").Value = True Then
                 If JK_ReSetProgressbar("Stock Report Batch Wise All ", "Preparing...", 0, 0, "", -1) = True Then
-                    CloseStockStatusAll(cn, stockrs, rs, rs1, rs2, stockrs1)
+                    CloseRecordsetsAndConnection(cn, stockrs, rs, rs1, rs2, stockrs1)
                     Exit Sub
                 End If
                 If Not IsDBNull(stockrs.Fields("mfgdate").Value) Then myform.MSHFlexGrid1.set_TextMatrix(j, 4, Format(stockrs.Fields("mfgdate").Value, "dd/MM/yy"))
@@ -324,7 +324,7 @@ Partial Public Class ReportEssNet
 
                 While rs.EOF = False
                     If JK_ReSetProgressbar("Stock Report Batch Wise All ", "Preparing...", 0, 0, "", -1) = True Then
-                        CloseStockStatusAll(cn, stockrs, rs, rs1, rs2, stockrs1)
+                        CloseRecordsetsAndConnection(cn, stockrs, rs, rs1, rs2, stockrs1)
                         Exit Sub
                     End If
                     ' Str puts a leading space before positive numbers, so LTrim is needed to get
@@ -446,7 +446,7 @@ Partial Public Class ReportEssNet
         GC.Collect()
     End Sub
 
-    Private Sub CloseStockStatusAll(ByVal cn As ADODB.Connection, ByVal ParamArray rsets() As ADODB.Recordset)
+    Private Sub CloseRecordsetsAndConnection(ByVal cn As ADODB.Connection, ByVal ParamArray rsets() As ADODB.Recordset)
         For Each r As ADODB.Recordset In rsets
             CloseRecordset(r)
         Next

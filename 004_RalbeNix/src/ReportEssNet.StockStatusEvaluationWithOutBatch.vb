@@ -161,7 +161,7 @@ Partial Public Class ReportEssNet
         ' The same check runs before the query, for each record and for each totals row.
         If JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...",
                                0, 0, "", -1) = True Then
-            CloseStockStatusAll(cn1, rs3)
+            CloseRecordsetsAndConnection(cn1, rs3)
             Exit Sub
         End If
         rs3 = Nothing
@@ -171,14 +171,14 @@ Partial Public Class ReportEssNet
         If Err.Number <> 0 Then
             VB.MsgBox(Err.Description)
             JK_CloseProgressbar()
-            CloseStockStatusAll(cn1, rs3)
+            CloseRecordsetsAndConnection(cn1, rs3)
             Exit Sub
         End If
 
         If rs3.RecordCount > 0 Then
             If JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...",
                    0, 0, "", -1) = True Then
-                CloseStockStatusAll(cn1, rs3)
+                CloseRecordsetsAndConnection(cn1, rs3)
                 Exit Sub
             End If
             ' Row 0 takes the field names, and each record then appends one row, so N records
@@ -202,7 +202,7 @@ Partial Public Class ReportEssNet
                 Next
                 If JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...",
                        0, 0, "", -1) = True Then
-                    CloseStockStatusAll(cn1, rs3)
+                    CloseRecordsetsAndConnection(cn1, rs3)
                     Exit Sub
                 End If
                 myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
@@ -251,7 +251,7 @@ Partial Public Class ReportEssNet
             End With
             If JK_ReSetProgressbar(" All Without Batch Wise, Stock Evaluation ", "Preparing...",
                                    0, 0, "", -1) = True Then
-                CloseStockStatusAll(cn1, rs3)
+                CloseRecordsetsAndConnection(cn1, rs3)
                 Exit Sub
             End If
         Next
