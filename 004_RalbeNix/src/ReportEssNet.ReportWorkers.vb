@@ -95,7 +95,7 @@ Partial Public Class ReportEssNet
         WrCreditParty(myform, constring, CDate(cdt1), CDate(cdt2), WrSplitList(Searchcity & ""), WrSplitList(billseriesselect & ""), WrSplitList(typeofbillstring & ""), LoginOperator, letterformat)
     End Sub
 
-    Public Sub SalesCreditRegister(myform, constring, dt1, dt2, cdt1, cdt2, Qry, Cusparty_INV_NO, LoginOperator, RptMenuPath, RptLegend, a11)
+    Public Sub SalesCreditRegister(myform, constring, dt1, dt2, cdt1, cdt2, Qry, Cusparty_INV_NO, LoginOperator, RptMenuPath, RptLegend, letterformat)
         WrSalesCreditRegister(myform, constring, CDate(cdt1), CDate(cdt2), Val(Qry & ""), Cusparty_INV_NO & "", LoginOperator)
     End Sub
 
@@ -103,7 +103,7 @@ Partial Public Class ReportEssNet
         WrSaleBills(myform, constring, CDate(cdt1), CDate(cdt2), Val(scol3 & ""), WrFlag(EInvoiceDetail), WrFlag(UseOnlyPrintToPDF), WrFlag(Chkrejected), WrFlag(StChk1), WrFlag(StNChk2), WrFlag(StNChk3), LoginOperator, 0, 1)
     End Sub
 
-    Public Sub MR_EInvoiceSaleReportBillAll(myform, constring, CddtFrom, CddtTo, cdt1, cdt2, scol3, EInvoiceDetail, UseOnlyPrintToPDF, Chkrejected, dateTo, StChk1, RaiseJournalInSale, StNChk2, StNChk3, StNChk4, LoginOperator, RptMenuPath, RptLegend, a19)
+    Public Sub MR_EInvoiceSaleReportBillAll(myform, constring, CddtFrom, CddtTo, cdt1, cdt2, scol3, EInvoiceDetail, UseOnlyPrintToPDF, Chkrejected, dateTo, StChk1, RaiseJournalInSale, StNChk2, StNChk3, StNChk4, LoginOperator, RptMenuPath, RptLegend, letterformat)
         WrSaleBills(myform, constring, CDate(cdt1), CDate(cdt2), Val(scol3 & ""), WrFlag(EInvoiceDetail), WrFlag(UseOnlyPrintToPDF), WrFlag(Chkrejected), WrFlag(StChk1), WrFlag(StNChk2), WrFlag(StNChk3), LoginOperator, 0, If(WrFlag(StNChk4), 2, 1))
     End Sub
 
@@ -111,7 +111,7 @@ Partial Public Class ReportEssNet
         WrSaleBills(myform, constring, CDate(cdt1), CDate(cdt2), Val(rptrptopt & ""), WrFlag(ord), WrFlag(rptdisptotalqty), WrFlag(a9), WrFlag(rptshowcollectiondtl), WrFlag(rptshowonlycashbill), WrFlag(rptshowonlycreditbill), LoginOperator, letterformat)
     End Sub
 
-    Public Sub MR_SaleReportBillAll(myform, constring, fromDate, toDate, cdt1, cdt2, rptrptopt, ord, rptdisptotalqty, a9, rptshowdate, rptshowcollectiondtl, showinv1, rptshowonlycashbill, rptshowonlycreditbill, LoginOperator, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing, Optional a18 = Nothing)
+    Public Sub MR_SaleReportBillAll(myform, constring, fromDate, toDate, cdt1, cdt2, rptrptopt, ord, rptdisptotalqty, a9, rptshowdate, rptshowcollectiondtl, showinv1, rptshowonlycashbill, rptshowonlycreditbill, LoginOperator, Optional RptMenuPath = Nothing, Optional RptLegend = Nothing, Optional letterformat = Nothing)
         WrSaleBills(myform, constring, CDate(cdt1), CDate(cdt2), Val(rptrptopt & ""), WrFlag(ord), WrFlag(rptdisptotalqty), WrFlag(a9), WrFlag(rptshowcollectiondtl), WrFlag(rptshowonlycashbill), WrFlag(rptshowonlycreditbill), LoginOperator, 0)
     End Sub
 
@@ -139,7 +139,7 @@ Partial Public Class ReportEssNet
         WrOrders(myform, constring, CDate(cdt1), CDate(cdt2), "orderin", 2, Val(hqtrflag & "") = 1, New List(Of String), WrCodes(productbuffer), New List(Of String), "Pending Order Product Wise HQtr / Salesman", LoginOperator, 0, WrCodes(partybuffer), WrCodes(districtbuffer))
     End Sub
 
-    Public Sub SK_StateBillWiseSale(myform, constring, strDateFR, strDateTo, cdt1, cdt2, TempSelectionType, TempSelectionProductValue, LoginOperator, RptMenuPath, RptLegend, a11, billstate)
+    Public Sub SK_StateBillWiseSale(myform, constring, strDateFR, strDateTo, cdt1, cdt2, TempSelectionType, TempSelectionProductValue, LoginOperator, RptMenuPath, RptLegend, letterformat, billstate)
         WrStateBills(myform, constring, CDate(cdt1), CDate(cdt2), Val(TempSelectionType & ""), WrCodes(TempSelectionProductValue), WrFlag(billstate), LoginOperator)
     End Sub
 
