@@ -1,7 +1,7 @@
 Imports Xunit
 
 ' The SALE AMT column of the day / week / month reports (AddDwmActAmtColumn and the daily map it
-' reads in ReportEssNet.Written), run as the Reports menu runs it (SK_DayReport_Main) over December
+' reads in ReportEssNet.ReportWorkers), run as the Reports menu runs it (SK_DayReport_Main) over December
 ' 2026 on a machine whose dates are written dd-MM-yyyy (en-IN).
 Public Class DayReportSaleAmountTests
     Private ReadOnly f As New PmsAcFrNet4.Form11JK With {.StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-3000, 0)}

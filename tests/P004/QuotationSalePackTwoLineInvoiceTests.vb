@@ -1,7 +1,7 @@
 Imports Xunit
 
 ' The Quotation Vs Sale / Pack report (MR_QuotationSalePack_Main, worker
-' MR_QuotationSalePack_g17062019 in ReportEssNetMR) with an invoice of two lines, run as the
+' MR_QuotationSalePack_g17062019) with an invoice of two lines, run as the
 ' Reports menu runs it over December 2026: quotation Q1 for 20 CROCIN to RAM, converted by sale S1
 ' (4 and 6) and then by sale S2 (5).
 Public Class QuotationSalePackTwoLineInvoiceTests

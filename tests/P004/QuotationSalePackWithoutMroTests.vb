@@ -1,7 +1,7 @@
 Imports Xunit
 
 ' The Quotation Vs Sale / Pack report (MR_QuotationSalePack_Main,
-' worker MR_QuotationSalePack_g17062019 in ReportEssNetMR), run as the Reports menu runs it over
+' worker MR_QuotationSalePack_g17062019), run as the Reports menu runs it over
 ' December 2026: quotation Q1 for 20 CROCIN to RAM, with a sale order SO9 of 3 but no MRO
 ' (challan number, date and quantity left empty), converted by sale S1 (5).
 Public Class QuotationSalePackWithoutMroTests
