@@ -112,12 +112,7 @@ Public Class Main
         afUpdate.Dispose()
         Exit Sub
 SaleFailed:
-        ' The failed step is rolled back and the steps after it are skipped. GoTo -1 ends the
-        ' handled error first; without it a Rollback that fails here would still be raised.
-        On Error GoTo -1
-        On Error Resume Next
-        acrtransaction.Rollback()
-        afUpdate.Dispose()
+        RollBackSale(acrtransaction, afUpdate)
     End Sub
     Public Sub JK_AcceptSale(ByVal P_Sno As String)
         On Error GoTo SaleFailed
@@ -149,12 +144,7 @@ SaleFailed:
         afUpdate.Dispose()
         Exit Sub
 SaleFailed:
-        ' The failed step is rolled back and the steps after it are skipped. GoTo -1 ends the
-        ' handled error first; without it a Rollback that fails here would still be raised.
-        On Error GoTo -1
-        On Error Resume Next
-        acrtransaction.Rollback()
-        afUpdate.Dispose()
+        RollBackSale(acrtransaction, afUpdate)
     End Sub
     Public Sub JK_DeleteSale(ByVal P_Sno As String)
         On Error GoTo SaleFailed
@@ -185,9 +175,11 @@ SaleFailed:
         afUpdate.Dispose()
         Exit Sub
 SaleFailed:
-        ' The failed step is rolled back and the steps after it are skipped. GoTo -1 ends the
-        ' handled error first; without it a Rollback that fails here would still be raised.
-        On Error GoTo -1
+        RollBackSale(acrtransaction, afUpdate)
+    End Sub
+    ''' <summary>A failed step of accept, reject or delete: its transaction is rolled back and its command
+    ''' disposed; the steps after it are skipped. A Rollback or Dispose that fails in turn is ignored.</summary>
+    Private Sub RollBackSale(ByVal acrtransaction As OleDbTransaction, ByVal afUpdate As OleDbCommand)
         On Error Resume Next
         acrtransaction.Rollback()
         afUpdate.Dispose()
