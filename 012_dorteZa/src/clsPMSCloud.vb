@@ -30,9 +30,8 @@ Public Class clsPMSCloud
                 Dim readBytes As Byte() = New Byte(4095) {}          'define buffer length  
                 Dim bytesread As Integer = response.GetResponseStream().Read(readBytes, 0, 4096)        'returns number of bytes read        
                 tspeed += bytesread
-                Dim percent As Long = 0
-                If contentLength > 0 Then percent = tspeed * 100L / contentLength  'solve for percent complete
                 If contentLength > 0 Then
+                    Dim percent As Long = tspeed * 100L / contentLength  'solve for percent complete
                     obj.caption = percent & "% downloaded..."
                 Else
                     obj.caption = (tspeed \ 1024) & " KB downloaded..."
