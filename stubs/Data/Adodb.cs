@@ -93,11 +93,8 @@ namespace ADODB
             }
         }
 
-        public Recordset Execute(string CommandText, [Optional] ref object RecordsAffected, int Options = -1)
-        {
-            Need();
-            return Run(CommandText, null, ref RecordsAffected);
-        }
+        public Recordset Execute(string CommandText, [Optional] ref object RecordsAffected, int Options = -1) =>
+            Run(CommandText, null, ref RecordsAffected);
 
         /// <summary>A SELECT opens a forward-only, read-only recordset; any other statement runs and gives a closed one.</summary>
         internal Recordset Run(string sql, IList<KeyValuePair<string, object>> args, ref object RecordsAffected)
@@ -202,8 +199,7 @@ namespace ADODB
             ActiveConnection = con; Source = source;
             var rows = RowSet.Open(con.Need(), source, args, false);
             if (rows.Names.Count == 0) return;  // an action query: ADO leaves the recordset closed
-            Load(rows);
-            filter = (int)FilterGroupEnum.adFilterNone;
+            LoadRows(rows);
         }
 
         internal void LoadRows(RowSet rs) { Load(rs); filter = (int)FilterGroupEnum.adFilterNone; }
