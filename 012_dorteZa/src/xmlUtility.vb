@@ -182,33 +182,30 @@ Public Class xmlUtility
         ' once, with the new entry at the top. Blank lines and lines with an empty first field are
         ' dropped as well.
         Do While sr.Peek() >= 0 AndAlso recordCount < maxRecords
-            If recordCount < maxRecords Then
-                recentLINE = sr.ReadLine()
-                If recentLINE.Trim = "" Then
+            recentLINE = sr.ReadLine()
+            If recentLINE.Trim = "" Then
+
+            Else
+                asArray = Split(recentLINE, "|")
+                If asArray(0).ToUpper = "" Then
 
                 Else
-                    asArray = Split(recentLINE, "|")
-                    If asArray(0).ToUpper = "" Then
+                    If asArray(1).ToUpper <> asMethodName.ToUpper Then
+                        ' With asTp = 1 the line break comes before each old line, after the
+                        ' new entry, so the file ends without a trailing newline. With asTp =
+                        ' 0 the break follows each line.
+                        If asTp = 1 Then
+                            strCodeNarration.AppendLine()
 
-                    Else
-                        If asArray(1).ToUpper <> asMethodName.ToUpper Then
-                            ' With asTp = 1 the line break comes before each old line, after the
-                            ' new entry, so the file ends without a trailing newline. With asTp =
-                            ' 0 the break follows each line.
-                            If asTp = 1 Then
-                                strCodeNarration.AppendLine()
-
-                            End If
-                            strCodeNarration.Append(recentLINE)
-                            If asTp = 0 Then
-                                strCodeNarration.AppendLine()
-                            End If
-                            tmpArrayList.Add(recentLINE)
-                            recordCount = recordCount + 1
                         End If
+                        strCodeNarration.Append(recentLINE)
+                        If asTp = 0 Then
+                            strCodeNarration.AppendLine()
+                        End If
+                        tmpArrayList.Add(recentLINE)
+                        recordCount = recordCount + 1
                     End If
                 End If
-
             End If
         Loop
 
