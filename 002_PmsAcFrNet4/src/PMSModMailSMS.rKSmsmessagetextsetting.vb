@@ -192,6 +192,7 @@ Partial Module PMSModMailSMS
         Dim found As Object
         Dim i As Object
         Dim rs As New Recordset
+        found = _Frm_MailSMS
         ' UNION (not UNION ALL) removes duplicates. The second select returns 'Outstanding' once
         ' per table row, so it collapses to a single entry, and a name stored under both 'Entry'
         ' and 'Outstanding', such as 'Sale', is listed once. On an empty table neither select
@@ -202,11 +203,11 @@ Partial Module PMSModMailSMS
         i = rs.RecordCount
         With found
             ' The list is cleared first so that repeated calls do not add the items again.
-            Call .invoicetypeComboBox.Clear()
+            Call .invoicetypeComboBox.Items.Clear()
             ' When the query returns no rows, the box is left empty after the Clear.
             If i > 0 Then
                 Do While Not rs.EOF
-                    Call .invoicetypeComboBox.AddItem(rs.Fields("transactions").Value)
+                    Call .invoicetypeComboBox.Items.Add(rs.Fields("transactions").Value)
                     rs.MoveNext()
                 Loop
             End If

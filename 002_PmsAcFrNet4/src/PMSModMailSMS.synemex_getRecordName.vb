@@ -20,6 +20,7 @@ Partial Module PMSModMailSMS
         Dim sqlstr2 As String
         Dim RS As Object
         Dim RemarksStyle As String
+        RS = _Frm_MailSMS
 
         With RS
             'RS是否為空白時,預設為999
@@ -71,11 +72,11 @@ Partial Module PMSModMailSMS
             rssub2.Open("Select recordname From distributionparameter Where RemarksStyle =" & Val(RemarksStyle) & "", G_Con, 3)
             lRecord = rssub2.RecordCount
 
-            .recordNameCombo.Clear()
+            .recordNameCombo.Items.Clear()
 
             If lRecord > 0 Then
                 Do While Not rssub2.EOF
-                    .recordNameCombo.AddItem(rssub2.Fields("recordname").Value)
+                    .recordNameCombo.Items.Add(rssub2.Fields("recordname").Value)
 
                     rssub2.MoveNext()
                 Loop

@@ -63,6 +63,26 @@ Public Class VoucherTypeSmsMailSettingsTests
         m.Close()
     End Sub
 
+    ' The mail window's transaction list (mkm_mailsetting) and, for the chosen transaction, its
+    ' print layouts (synemex_getRecordName, distributionparameter by remarks style).
+    <Fact>
+    Public Sub MailWindowListsTheTransactionsAndTheChosenOnesRecordNames()
+        Dim t As New P002Db("insert into smsmessagetextsetting (type,transactions,p_type) values ('Entry','Sale',1)",
+                            "insert into smsmessagetextsetting (type,transactions,p_type) values ('Entry','Purchase',1)",
+                            "insert into distributionparameter (recordname,remarksstyle) values ('SALE BILL','1101')",
+                            "insert into distributionparameter (recordname,remarksstyle) values ('PURCHASE BILL','2101')")
+        t.M.pmsShowMailSetting(t.Con, t.Db, "programmer")
+        Dim m As Form = P002Db.OpenForm("_Frm_MailSMS")
+        Dim modl As Type = GetType(PmsAcFrNet4.Main).Assembly.GetType("PmsAcFrNet4.PMSModMailSMS")
+        Dim items = Function(n As String) String.Join("|", CType(Modal.Ctl(m, n), ComboBox).Items.Cast(Of Object)())
+        modl.GetMethod("mkm_mailsetting").Invoke(Nothing, Nothing)
+        Assert.Equal("Outstanding|Purchase|Sale", items("invoicetypeComboBox"))
+        Modal.Ctl(m, "invoicetypeComboBox").Text = "Sale"
+        modl.GetMethod("synemex_getRecordName").Invoke(Nothing, Nothing)
+        Assert.Equal("SALE BILL", items("recordNameCombo"))
+        m.Close()
+    End Sub
+
     <Fact>
     Public Sub DoubleClickOnAManagementPersonTakesThatRowOutNotTheLast()
         Dim t As New P002Db("insert into party (pcode,pname) values (11,'RAM TRADERS')", "insert into party (pcode,pname) values (12,'SHYAM')",
