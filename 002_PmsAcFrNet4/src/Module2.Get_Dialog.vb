@@ -279,7 +279,7 @@ pit:
                 ' for both.
                 xP = (xx / asWidthAllowed)
                 yP = (yy / asHeightAllowed)
-                Dim rr As Object = 1
+                Dim rr As Object = 0
                 If onlyGrid = True Then
                     Resize_For_Resolution((xP), (yP), asFrm, rr, True)
                 Else

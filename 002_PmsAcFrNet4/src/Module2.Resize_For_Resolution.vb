@@ -9,7 +9,7 @@ Imports AxMSHierarchicalFlexGridLib
 Partial Module Module2
 
     Public Sub Resize_For_Resolution(ByVal SFX As Single, ByVal SFY As Single, ByRef myform As Object, ByRef Wctl As Object, Optional ByRef onlyGrid As Boolean = False)
-        ' Errors are skipped statement by statement, so a control without FontSize, Move or Cols
+        ' Errors are skipped statement by statement, so a control without Cols
         ' keeps its other changes and the loop goes on.
         On Error Resume Next
 
@@ -29,14 +29,14 @@ Partial Module Module2
 
         With myform
             If Wctl = 0 Then
-                For i = 0 To .Count - 1
+                For i = 0 To .Controls.Count - 1
                     If Not onlyGrid Then
                         ' Combo boxes keep their height; only position, width and font are scaled.
                         If TypeOf .Controls(i) Is ComboBox Then
                             .Controls(i).Left = .Controls(i).Left * SFX
                             .Controls(i).Top = .Controls(i).Top * SFY
                             .Controls(i).Width = .Controls(i).Width * SFX
-                            .Controls(i).FontSize = .Controls(i).FontSize * DP
+                            .Controls(i).Font = New System.Drawing.Font(CStr(.Controls(i).Font.Name), CSng(.Controls(i).Font.Size * DP), CType(.Controls(i).Font.Style, System.Drawing.FontStyle))
                         ElseIf TypeOf .Controls(i) Is AxMSHFlexGrid Then
 
                             ' Column widths follow the horizontal factor only, and the grid font
@@ -47,12 +47,12 @@ Partial Module Module2
                             Next
 
 
-                            .Controls(i).Move(.Controls(i).Left * SFX, .Controls(i).Top * SFY, .Controls(i).Width * SFX, .Controls(i).Height * SFY)
+                            .Controls(i).SetBounds(.Controls(i).Left * SFX, .Controls(i).Top * SFY, .Controls(i).Width * SFX, .Controls(i).Height * SFY)
 
                         Else
 
-                            .Controls(i).Move(.Controls(i).Left * SFX, .Controls(i).Top * SFY, .Controls(i).Width * SFX, .Controls(i).Height * SFY)
-                            .Controls(i).FontSize = .Controls(i).FontSize * DP
+                            .Controls(i).SetBounds(.Controls(i).Left * SFX, .Controls(i).Top * SFY, .Controls(i).Width * SFX, .Controls(i).Height * SFY)
+                            .Controls(i).Font = New System.Drawing.Font(CStr(.Controls(i).Font.Name), CSng(.Controls(i).Font.Size * DP), CType(.Controls(i).Font.Style, System.Drawing.FontStyle))
                         End If
                     Else
                         ' In grid-only mode no control is moved or resized and no font changes.
