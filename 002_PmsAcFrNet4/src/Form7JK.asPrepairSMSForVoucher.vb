@@ -110,13 +110,14 @@ Partial Friend Class Form7JK
             PbDt = VB6.Format(Now, "HH:MM AM/PM")
             PbMop = VB.UCase(Combo1.Text)
             PbInd = 0
-            ' Every row starts from cleared values, so nothing from an earlier party carries into
-            ' the next row's message.
+            ' Every row starts from cleared party values, so nothing from an earlier party carries
+            ' into the next row's message; the entry type, time and payment mode are set again
+            ' from the voucher.
             For i = 0 To MSHFlexGrid1.Rows - 1
                 PbVhrTp = ""
                 PbVhr = ""
                 PbNo = ""
-                PbDt = ""
+                PbDt = VB6.Format(Now, "HH:MM AM/PM")
                 PbInd = 0
                 PbNm = ""
                 PbPartyNo = 0
@@ -135,7 +136,7 @@ Partial Friend Class Form7JK
                 pbemail = ""
                 pbdlno = ""
                 pbpincode = ""
-                PbVhrTp = ""
+                PbVhrTp = "Voucher"
                 PbAmt = 0
                 PbCredit = 0
                 PbCash = 0
@@ -148,7 +149,7 @@ Partial Friend Class Form7JK
                 PbRgNo = ""
                 PbAcNo = ""
                 PbRgDt = ""
-                PbMop = ""
+                PbMop = VB.UCase(Combo1.Text)
                 PbCqDt = ""
                 ' Only debit rows are used, matched without regard to case. Column 1 holds the
                 ' party name and column 2 the amount.
