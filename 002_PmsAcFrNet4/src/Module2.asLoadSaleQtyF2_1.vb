@@ -21,9 +21,7 @@ Partial Module Module2
             Dim well As Object
             Dim wTop, wHeight, wdt As Object, r, s, t, u, v, w, x, y As Object
             Dim lRet As Object
-            Dim pwd As String
             Dim xHndl As Object
-            Dim AreaList As Object
             Dim tblDef As Object
             Dim rs As Microsoft.Office.Interop.Access.Dao.Recordset
             Dim itype, Mainrec1, Mainrec2 As Object
@@ -141,16 +139,16 @@ Partial Module Module2
                 If rs.RecordCount > 0 Then
                     rs.MoveFirst()
                 Else
-                    ' No matching row in the current database. Each entry of AreaList is opened as
-                    ' WArea plus the entry plus ".accdb", from the last index to the first. The
+                    ' No matching row in the current database. Each earlier database of dbNames is
+                    ' opened as WArea plus the entry plus ".accdb", from dbCount down to 1. The
                     ' first database with rows supplies rs. If none has rows, the sub exits and
                     ' the popup is not shown.
                     rs.Close()
                     tempV = 0
-                    For i = AreaList To 1 Step -1
-                        k = AreaList(i)
+                    For i = dbCount To 1 Step -1
+                        k = dbNames(i)
                         k = WArea + k
-                        xHndl = DAODBEngine.Workspaces(0).OpenDatabase(k + ".accdb", False, False, ";pwd=" & pwd)
+                        xHndl = DAODBEngine.Workspaces(0).OpenDatabase(k + ".accdb", False, False, DbSetPassword)
                         If QtyshowcfgType1 = 2 Then
 
                             ' The query is opened on xHndl, so it reads from that earlier
