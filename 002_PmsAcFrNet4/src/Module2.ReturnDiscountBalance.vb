@@ -55,47 +55,45 @@ Partial Module Module2
             incdisc = "cashdiscount"
         End If
         ' Dates are read as dd/mm/yyyy text and rebuilt as #mm-dd-yyyy# for the Jet date literal.
-        ' Sale, transferout and wholesale are read from the database named by file; the others
-        ' from Db.
-        rec1 = Db.OpenRecordset("select sum(sale." & incdisc & ") as billtot from " & file & ".sale where invdate between " & "#" & Mid(ddt1, 4, 2) & "-" & Mid(ddt1, 1, 2) & "-" & Mid(ddt1, 7, 4) & "#" & " and " & "#" & Mid(ddt2, 4, 2) & "-" & Mid(ddt2, 1, 2) & "-" & Mid(ddt2, 7, 4) & "# ", DAO.RecordsetTypeEnum.dbOpenDynaset)
+        rec1 = Db.OpenRecordset("select sum(sale." & incdisc & ") as billtot from sale where invdate between " & "#" & Mid(ddt1, 4, 2) & "-" & Mid(ddt1, 1, 2) & "-" & Mid(ddt1, 7, 4) & "#" & " and " & "#" & Mid(ddt2, 4, 2) & "-" & Mid(ddt2, 1, 2) & "-" & Mid(ddt2, 7, 4) & "# ", DAO.RecordsetTypeEnum.dbOpenDynaset)
         rec7 = Db.OpenRecordset("select sum(purchase.cashdiscountamount) as billtot from purchase where sdate between " & "#" & Mid(ddt1, 4, 2) & "-" & Mid(ddt1, 1, 2) & "-" & Mid(ddt1, 7, 4) & "#" & " and " & "#" & Mid(ddt2, 4, 2) & "-" & Mid(ddt2, 1, 2) & "-" & Mid(ddt2, 7, 4) & "# ", DAO.RecordsetTypeEnum.dbOpenDynaset)
         ' Only transfers and credit notes with postinginaccount = true are counted; sale,
         ' wholesale and purchase take every row in the range.
-        rec2 = Db.OpenRecordset("select sum(transferout." & incdisc & ") as billtot from " & file & ".transferout where invdate between " & "#" & Mid(ddt1, 4, 2) & "-" & Mid(ddt1, 1, 2) & "-" & Mid(ddt1, 7, 4) & "#" & " and " & "#" & Mid(ddt2, 4, 2) & "-" & Mid(ddt2, 1, 2) & "-" & Mid(ddt2, 7, 4) & "# and postinginaccount = true", DAO.RecordsetTypeEnum.dbOpenDynaset)
+        rec2 = Db.OpenRecordset("select sum(transferout." & incdisc & ") as billtot from transferout where invdate between " & "#" & Mid(ddt1, 4, 2) & "-" & Mid(ddt1, 1, 2) & "-" & Mid(ddt1, 7, 4) & "#" & " and " & "#" & Mid(ddt2, 4, 2) & "-" & Mid(ddt2, 1, 2) & "-" & Mid(ddt2, 7, 4) & "# and postinginaccount = true", DAO.RecordsetTypeEnum.dbOpenDynaset)
         rec3 = Db.OpenRecordset("select sum(transferin.cashdiscountamount) as billtot from transferin where sdate between " & "#" & Mid(ddt1, 4, 2) & "-" & Mid(ddt1, 1, 2) & "-" & Mid(ddt1, 7, 4) & "#" & " and " & "#" & Mid(ddt2, 4, 2) & "-" & Mid(ddt2, 1, 2) & "-" & Mid(ddt2, 7, 4) & "# and postinginaccount = true", DAO.RecordsetTypeEnum.dbOpenDynaset)
-        rec4 = Db.OpenRecordset("select sum(wholesale." & incdisc & ") as billtot from " & file & ".wholesale where invdate between " & "#" & Mid(ddt1, 4, 2) & "-" & Mid(ddt1, 1, 2) & "-" & Mid(ddt1, 7, 4) & "#" & " and " & "#" & Mid(ddt2, 4, 2) & "-" & Mid(ddt2, 1, 2) & "-" & Mid(ddt2, 7, 4) & "#", DAO.RecordsetTypeEnum.dbOpenDynaset)
+        rec4 = Db.OpenRecordset("select sum(wholesale." & incdisc & ") as billtot from wholesale where invdate between " & "#" & Mid(ddt1, 4, 2) & "-" & Mid(ddt1, 1, 2) & "-" & Mid(ddt1, 7, 4) & "#" & " and " & "#" & Mid(ddt2, 4, 2) & "-" & Mid(ddt2, 1, 2) & "-" & Mid(ddt2, 7, 4) & "#", DAO.RecordsetTypeEnum.dbOpenDynaset)
         rec5 = Db.OpenRecordset("select sum(credit.cashdiscountamt) as billtot from credit where creditdate between " & "#" & Mid(ddt1, 4, 2) & "-" & Mid(ddt1, 1, 2) & "-" & Mid(ddt1, 7, 4) & "#" & " and " & "#" & Mid(ddt2, 4, 2) & "-" & Mid(ddt2, 1, 2) & "-" & Mid(ddt2, 7, 4) & "# and postinginaccount = true", DAO.RecordsetTypeEnum.dbOpenDynaset)
         ' SUM over no rows gives Null, which counts as zero. The format has no thousands
         ' separator, so Val later reads the whole number.
-        If IsDBNull(rec1.billtot) Then
+        If IsDBNull(rec1.Fields("billtot").Value) Then
             mytotsale = 0
         Else
-            mytotsale = VB6.Format(rec1.billtot, "#########0.00")
+            mytotsale = VB6.Format(rec1.Fields("billtot").Value, "#########0.00")
         End If
-        If IsDBNull(rec4.billtot) Then
+        If IsDBNull(rec4.Fields("billtot").Value) Then
             mytotcash = 0
         Else
-            mytotcash = VB6.Format(rec4.billtot, "#########0.00")
+            mytotcash = VB6.Format(rec4.Fields("billtot").Value, "#########0.00")
         End If
-        If IsDBNull(rec2.billtot) Then
+        If IsDBNull(rec2.Fields("billtot").Value) Then
             mytottrout = 0
         Else
-            mytottrout = VB6.Format(rec2.billtot, "##########0.00")
+            mytottrout = VB6.Format(rec2.Fields("billtot").Value, "##########0.00")
         End If
-        If IsDBNull(rec5.billtot) Then
+        If IsDBNull(rec5.Fields("billtot").Value) Then
             mytotcash4 = 0
         Else
-            mytotcash4 = VB6.Format(rec5.billtot, "##########0.00")
+            mytotcash4 = VB6.Format(rec5.Fields("billtot").Value, "##########0.00")
         End If
-        If IsDBNull(rec7.billtot) Then
+        If IsDBNull(rec7.Fields("billtot").Value) Then
             mytotpurch = 0
         Else
-            mytotpurch = VB6.Format(rec7.billtot, "#########0.00")
+            mytotpurch = VB6.Format(rec7.Fields("billtot").Value, "#########0.00")
         End If
-        If IsDBNull(rec3.billtot) Then
+        If IsDBNull(rec3.Fields("billtot").Value) Then
             mytottrin = 0
         Else
-            mytottrin = VB6.Format(rec3.billtot, "#########0.00")
+            mytottrin = VB6.Format(rec3.Fields("billtot").Value, "#########0.00")
         End If
         mms = 0
         mytotcash3 = 0
@@ -119,55 +117,55 @@ Partial Module Module2
         c14 = Db.OpenRecordset("select sum(mjournaldetail.cramount) as vfromtot from mjournaldetail where mno in (select mjournal.mno from mjournal where mdate between " & "#" & Mid(ddt1, 4, 2) & "-" & Mid(ddt1, 1, 2) & "-" & Mid(ddt1, 7, 4) & "#" & " and " & "#" & Mid(ddt2, 4, 2) & "-" & Mid(ddt2, 1, 2) & "-" & Mid(ddt2, 7, 4) & "#" & ") and pcode = " & LTrim(Str(Acc)), DAO.RecordsetTypeEnum.dbOpenDynaset)
         c15 = Db.OpenRecordset("select sum(mjournaldetail.dramount) as vtotot from mjournaldetail where mno in (select mjournal.mno from mjournal where mdate between " & "#" & Mid(ddt1, 4, 2) & "-" & Mid(ddt1, 1, 2) & "-" & Mid(ddt1, 7, 4) & "#" & " and " & "#" & Mid(ddt2, 4, 2) & "-" & Mid(ddt2, 1, 2) & "-" & Mid(ddt2, 7, 4) & "#" & ") and pcode = " & LTrim(Str(Acc)), DAO.RecordsetTypeEnum.dbOpenDynaset)
 
-        If IsDBNull(c4.mfromtot) Then
+        If IsDBNull(c4.Fields("mfromtot").Value) Then
             mmlep = 0
         Else
-            mmlep = VB6.Format(c4.mfromtot, "#########0.00")
+            mmlep = VB6.Format(c4.Fields("mfromtot").Value, "#########0.00")
         End If
-        If IsDBNull(c9.vfromtot) Then
+        If IsDBNull(c9.Fields("vfromtot").Value) Then
             vvlep = 0
         Else
-            vvlep = VB6.Format(c9.vfromtot, "##########0.00")
+            vvlep = VB6.Format(c9.Fields("vfromtot").Value, "##########0.00")
         End If
-        If IsDBNull(c10.mtotot) Then
+        If IsDBNull(c10.Fields("mtotot").Value) Then
             mmles = 0
         Else
-            mmles = VB6.Format(c10.mtotot, "#########0.00")
+            mmles = VB6.Format(c10.Fields("mtotot").Value, "#########0.00")
         End If
-        If IsDBNull(c8.vtotot) Then
+        If IsDBNull(c8.Fields("vtotot").Value) Then
             vvles = 0
         Else
-            vvles = VB6.Format(c8.vtotot, "#########0.00")
+            vvles = VB6.Format(c8.Fields("vtotot").Value, "#########0.00")
         End If
-        If IsDBNull(c7.vfromtot) Then
+        If IsDBNull(c7.Fields("vfromtot").Value) Then
             malep = 0
         Else
-            malep = VB6.Format(c7.vfromtot, "#########0.00")
+            malep = VB6.Format(c7.Fields("vfromtot").Value, "#########0.00")
         End If
-        If IsDBNull(c11.vtotot) Then
+        If IsDBNull(c11.Fields("vtotot").Value) Then
             males = 0
         Else
-            males = VB6.Format(c11.vtotot, "#########0.00")
+            males = VB6.Format(c11.Fields("vtotot").Value, "#########0.00")
         End If
-        If IsDBNull(c12.vfromtot) Then
+        If IsDBNull(c12.Fields("vfromtot").Value) Then
             valep = 0
         Else
-            valep = VB6.Format(c12.vfromtot, "########0.00")
+            valep = VB6.Format(c12.Fields("vfromtot").Value, "########0.00")
         End If
-        If IsDBNull(c13.vtotot) Then
+        If IsDBNull(c13.Fields("vtotot").Value) Then
             vales = 0
         Else
-            vales = VB6.Format(c13.vtotot, "#########0.00")
+            vales = VB6.Format(c13.Fields("vtotot").Value, "#########0.00")
         End If
-        If IsDBNull(c14.vfromtot) Then
+        If IsDBNull(c14.Fields("vfromtot").Value) Then
             mjlep = 0
         Else
-            mjlep = VB6.Format(c14.vfromtot, "#########0.00")
+            mjlep = VB6.Format(c14.Fields("vfromtot").Value, "#########0.00")
         End If
-        If IsDBNull(c15.vtotot) Then
+        If IsDBNull(c15.Fields("vtotot").Value) Then
             mjles = 0
         Else
-            mjles = VB6.Format(c15.vtotot, "#########0.00")
+            mjles = VB6.Format(c15.Fields("vtotot").Value, "#########0.00")
         End If
         ' Debits (debit postings, opening, sale, wholesale, transfer-out discounts) add and
         ' credits (credit postings, credit-note, purchase, transfer-in discounts) subtract.
