@@ -135,10 +135,10 @@ Partial Public Class ReportEssMfg
         For jCtr = 0 To SK_FrmCusparty.DataGridView1.Rows.Count - 1
             If (flagAll = 0 Or SK_FrmCusparty.DataGridView1.Rows(jCtr).Cells(0).Value = True) Then
                 If prtcl_name = "" Then
-                    ' This builds a quoted, comma-separated list, for example 'P1','P2'.
-                    prtcl_name = "'" & SK_FrmCusparty.DataGridView1.Rows(jCtr).Cells(1).Value & "'"
+                    ' This builds a tab-separated list of the names, for example P1<Tab>P2.
+                    prtcl_name = SK_FrmCusparty.DataGridView1.Rows(jCtr).Cells(1).Value
                 Else
-                    prtcl_name = prtcl_name & ",'" & SK_FrmCusparty.DataGridView1.Rows(jCtr).Cells(1).Value & "'"
+                    prtcl_name = prtcl_name & vbTab & SK_FrmCusparty.DataGridView1.Rows(jCtr).Cells(1).Value
                 End If
             End If '(08.02.07)
         Next

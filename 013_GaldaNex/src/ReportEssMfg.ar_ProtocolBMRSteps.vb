@@ -62,14 +62,19 @@ Partial Public Class ReportEssMfg
 
         JK_Modprogress.JK_ShowProgressbar("PROTOCOL BMR STEPS SUMMARY", "Preparing...", myform, 0, 0, "")
 
+        ' P_TName holds the chosen protocol names separated by tabs; each takes one "?" of the In list.
+        Dim PrtclNames() As String = P_TName.Split(ControlChars.Tab)
         StrQry = " SELECT BMR.Protocolname As Protocol, BMRSteps.Sname As Stepname, " & _
                     "BMRdetail.Type As TYpe, BMRdetail.PrintPos As Ppos," & _
                     "BMR.Rqtype As Rqtype, BMR.Rqmaterial As Rqmaterial, " & _
                     "BMR.StructureReportFile As StructureReportFile, " & _
                     "BMR.ProdReportFile As ProdReportFile  " & _
-                    "FROM BMR  INNER JOIN (BMRdetail INNER JOIN BMRSteps ON BMRdetail.Stepno = BMRSteps.Sno) ON BMR.Sno = BMRdetail.Sno  Where BMR.Protocolname In (" & P_TName & ") Order By BMR.Protocolname"
+                    "FROM BMR  INNER JOIN (BMRdetail INNER JOIN BMRSteps ON BMRdetail.Stepno = BMRSteps.Sno) ON BMR.Sno = BMRdetail.Sno  Where BMR.Protocolname In (" & String.Join(",", Enumerable.Repeat("?", PrtclNames.Length)) & ") Order By BMR.Protocolname"
 
         myDataAdapterMain.SelectCommand = New System.Data.OleDb.OleDbCommand(StrQry, myconn)
+        For Each PrtclName As String In PrtclNames
+            myDataAdapterMain.SelectCommand.Parameters.AddWithValue("?", PrtclName)
+        Next
         Dim trans As OleDb.OleDbTransaction
         Dim DtTmp As New DataTable
 

@@ -15,6 +15,14 @@ Public Class MfgListingAndDmWaterTests
         Assert.Contains("FOOTER|F2|", Rows())
     End Sub
 
+    ''' <summary>Protocol BMR Steps lists the steps of a protocol whose name holds an apostrophe.</summary>
+    <Fact>
+    Public Sub BmrStepsTakesAProtocolNamedWithAnApostrophe()
+        Exec(cs, "insert into BMRSteps (Sno,Sname) values (1,'MIXING'); insert into BMR (Sno,Protocolname) values (1,'O''NEIL TAB'); insert into BMRdetail (Sno,Stepno,Type,PrintPos) values (1,1,'M','N')")
+        Run("ProtocolBMRStepsToolStripMenuItem", Nothing, Nothing, "O'NEIL TAB")
+        Assert.Contains("MIXING|MANUFACTURING PROCEDURE|NEW PAGE", Rows())
+    End Sub
+
     ''' <summary>The protocol list sums a product listed on several detail rows into one line.</summary>
     <Fact>
     Public Sub ProtocolListSumsAProductsRows()
