@@ -408,7 +408,7 @@ Module mdlCommon
     End Sub
     Private Function getGstApiAccessToken(ByVal GstApiUser As clsApiUser) As String
         Try
-            Dim request As HttpWebRequest = DirectCast(System.Net.WebRequest.Create(clsMainM.apiUrl & "/api/AuthApi/" & GstApiUser.username & "/" & GstApiUser.password & "/" & GstApiUser.operatorCode & "/" & GstApiUser.RegistrationNo), HttpWebRequest)
+            Dim request As HttpWebRequest = DirectCast(System.Net.WebRequest.Create(clsMainM.apiUrl & "/api/AuthApi/" & GstApiUser.username & "/" & Uri.EscapeDataString(GstApiUser.password) & "/" & GstApiUser.operatorCode & "/" & GstApiUser.RegistrationNo), HttpWebRequest)
             request.Method = "GET"
             request.PreAuthenticate = True
             request.ContentType = "application/json"

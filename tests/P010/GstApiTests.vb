@@ -67,6 +67,46 @@ Public Class GstApiTests
     End Sub
 
     <Fact>
+    Public Sub TokenRequestCarriesAPasswordWithASlash()
+        Dim con As New ADODB.Connection
+        con.Open(cs)
+        con.Execute("update Operator set [Password]='pa/ss#1' where UserName='programmer'")
+        Dim m As New clsMain("REG1", cs, "programmer")
+        ' A listener of its own keeps the path of each request as sent, and answers as the stand-in does.
+        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        l.Start()
+        Dim port As Integer = CType(l.LocalEndpoint, Net.IPEndPoint).Port
+        l.Stop()
+        Dim paths As New List(Of String)
+        Dim listener As New Net.HttpListener
+        listener.Prefixes.Add("http://127.0.0.1:" & port & "/")
+        listener.Start()
+        Dim t As New Threading.Thread(Sub()
+                                          Try
+                                              Do
+                                                  Dim c = listener.GetContext()
+                                                  SyncLock paths
+                                                      paths.Add(c.Request.RawUrl)
+                                                  End SyncLock
+                                                  Dim b = Text.Encoding.UTF8.GetBytes(If(c.Request.RawUrl.StartsWith("/api/AuthApi/"), "{""Status"":""0"",""Result"":""""}", "[]"))
+                                                  c.Response.OutputStream.Write(b, 0, b.Length)
+                                                  c.Response.Close()
+                                              Loop
+                                          Catch ex As Exception
+                                          End Try
+                                      End Sub) With {.IsBackground = True}
+        t.Start()
+        clsMainM.apiUrl = "http://127.0.0.1:" & port
+        Dim tm As Timer = AnswerMessages()
+        Dim f As New frmLoginGstApi
+        f.Show()
+        tm.Stop()
+        f.Close()
+        listener.Close()
+        Assert.Contains(paths, Function(x) x.StartsWith("/api/AuthApi/") AndAlso x.Split("/"c).Select(AddressOf Uri.UnescapeDataString).SequenceEqual({"", "api", "AuthApi", "programmer", "pa/ss#1", "1", "REG1"}))
+    End Sub
+
+    <Fact>
     Public Sub EWaySettingsAreSavedLocally()
         Dim m As New clsMain("REG1", cs, "programmer")
         Dim tm As Timer = AnswerMessages()
