@@ -47,7 +47,7 @@ Partial Module SK_ModAdjustBillDAO
         Dim lst, ansamt As Object
         Dim ArrDr() As Double, ArrCr() As Double, ArrDr1() As Double, ArrCr1() As Double, ArrCl1() As Double
         Dim PrintComHead, PrintCustomHead, x As Object
-        Dim frmJournalEntry As Object
+        Dim frmJournalEntry As Object = PrintDialog
         Dim Mytable1, Mytable2, Mytable4, Mytable5, Mytable901 As Object
         Dim CompHead As Short, zHCol As Short
         Dim HColCnt, BlnkLineVar, ProductVar, zArrCtr, productheaderA, ZTemp, z1 As Object
@@ -456,6 +456,6 @@ L10:
         myrsJournal.Close()
         ' Closing the file first writes all output before the print form opens.
         FileClose(1)
-        frmJournalEntry.Show(1)
+        frmJournalEntry.ShowDialog()
     End Sub
 End Module
