@@ -24,7 +24,7 @@ Partial Module SK_ModAdjustBillDAO
         Dim P_Sndt As Object
         Dim P_Sn As String
         Dim P_Ent1 As Object
-        Dim Ctlvr7 As Object
+        Dim Ctlvr7 As Sk_FrmNmasterJK = Sk_FrmNmaster
 
         If KeyCode = System.Windows.Forms.Keys.F2 Then
             P_Frmname = P_Frm
@@ -36,7 +36,7 @@ Partial Module SK_ModAdjustBillDAO
                 P_Sn = P_Ctl.Text
 
                 If P_Type = 1 Then
-                    .Check1.Value = 1
+                    .Check1.Checked = 1
 
                     SK_GetNarration(P_Tbl, P_Fld)
                 Else
@@ -179,7 +179,7 @@ Partial Module SK_ModAdjustBillDAO
 
         Dim P_RecN As ADODB.Recordset, P_N1 As String
 
-        Dim Ctlvr7 As Object
+        Dim Ctlvr7 As Sk_FrmNmasterJK = Sk_FrmNmaster
 
         With Ctlvr7
 
@@ -192,6 +192,7 @@ Partial Module SK_ModAdjustBillDAO
             .MSHFlexGrid1.Cols = 1
 
             .MSHFlexGrid1.FixedRows = 1
+            .MSHFlexGrid1.FixedCols = 0
 
             P_RecN = New ADODB.Recordset
 
@@ -222,7 +223,7 @@ Partial Module SK_ModAdjustBillDAO
 
             .MSHFlexGrid1.SetFocus()
 
-            .MSHFlexGrid1.CellBackColor = &HFF00
+            .MSHFlexGrid1.CellBackColor = ColorTranslator.FromOle(&HFF00)
 
         End With
 
@@ -236,7 +237,7 @@ Partial Module SK_ModAdjustBillDAO
 
         Dim P_Dtyp
 
-        Dim Ctlvr7 As Object
+        Dim Ctlvr7 As Sk_FrmNmasterJK = Sk_FrmNmaster
 
         With Ctlvr7
 
@@ -249,6 +250,7 @@ Partial Module SK_ModAdjustBillDAO
             .MSHFlexGrid1.Cols = 1
 
             .MSHFlexGrid1.FixedRows = 1
+            .MSHFlexGrid1.FixedCols = 0
 
             P_Rec = New ADODB.Recordset
 
@@ -291,7 +293,7 @@ Partial Module SK_ModAdjustBillDAO
 
             .MSHFlexGrid1.Sort = 1
 
-            .MSHFlexGrid1.CellBackColor = &HFF00
+            .MSHFlexGrid1.CellBackColor = ColorTranslator.FromOle(&HFF00)
 
         End With
 

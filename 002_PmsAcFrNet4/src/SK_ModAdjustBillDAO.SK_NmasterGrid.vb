@@ -6,7 +6,7 @@ Partial Module SK_ModAdjustBillDAO
         ' its reset state.
         On Error Resume Next
         Dim Rs As Recordset
-        Dim fa As Object
+        Dim fa As Sk_FrmNmasterJK = Sk_FrmNmaster
         With fa
             .Label1.text = ""
             .MSHFlexGrid1.Sort = 0
@@ -15,6 +15,8 @@ Partial Module SK_ModAdjustBillDAO
             .MSHFlexGrid1.Rows = 2
             .MSHFlexGrid1.Cols = 1
             .MSHFlexGrid1.FixedRows = 1
+            ' With no fixed column the bound Ndetail field fills column 0, which is read back.
+            .MSHFlexGrid1.FixedCols = 0
             Rs = New ADODB.Recordset
             If P_Type = 4 Then
                 Rs.Open("Select Ndetail From NMaster WHERE SNO <=50000 order by Ndetail", G_Con, CursorTypeEnum.adOpenDynamic)
@@ -43,7 +45,7 @@ Partial Module SK_ModAdjustBillDAO
             .MSHFlexGrid1.FixedCols = 0 'this is used for check order by based on header nonly
             .MSHFlexGrid1.Sort = 1
             .MSHFlexGrid1.SetFocus()
-            .MSHFlexGrid1.CellBackColor = &HFF00
+            .MSHFlexGrid1.CellBackColor = ColorTranslator.FromOle(&HFF00)
         End With
     End Sub
 
