@@ -110,7 +110,7 @@ Partial Module Sk_ModGlobalForDAO
     End Sub
     Public Sub Form11Clear()
         On Error Resume Next
-        Dim Msh
+        Dim Msh = Form11
         Dim X, Y
         For X = 0 To Msh.MSHFlexGrid1.Rows - 1
             For Y = 0 To Msh.MSHFlexGrid1.Cols - 1

@@ -107,4 +107,18 @@ Public Class GridPrintTests
         Assert.Contains("VALUE2", t.Value("select Griddata from GridData where Sno=2"))
         r.Dispose()
     End Sub
+
+    <Fact>
+    Public Sub Form11ClearEmptiesTheReportGrid()
+        Dim t As New P002Db()
+        Dim r = Grid(t, Widths, {"NAME", "BALANCE"}, {"RAM TRADERS", "1500.00"}, {"SHYAM STORES", "250.00"})
+        ' The report window in use, as its print dialog records it.
+        Dim m As Type = GetType(PmsAcFrNet4.Main).Assembly.GetType("PmsAcFrNet4.P_ModVoucher")
+        m.GetField("Form11").SetValue(Nothing, r)
+        GetType(PmsAcFrNet4.Main).Assembly.GetType("PmsAcFrNet4.Sk_ModGlobalForDAO").GetMethod("Form11Clear").Invoke(Nothing, Nothing)
+        Dim g = CType(Modal.Ctl(r, "MSHFlexGrid1"), AxMSHFlexGrid)
+        Assert.Equal(2, g.Rows)
+        Assert.Equal("", g.get_TextMatrix(1, 0))
+        r.Dispose()
+    End Sub
 End Class
