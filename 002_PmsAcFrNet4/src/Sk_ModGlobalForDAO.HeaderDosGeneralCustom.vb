@@ -136,6 +136,7 @@ Partial Module Sk_ModGlobalForDAO
                         Case "SDDASH"
                             mms = mms
                         Case Else
+                            mms = MyTempSale.Fields(myA).Value & ""
 
                             If UCase(myE) = ("R") Then
                                 mms = Right(mms, sPos)
