@@ -36,7 +36,7 @@ Partial Module Module2
                             .Controls(i).Left = .Controls(i).Left * SFX
                             .Controls(i).Top = .Controls(i).Top * SFY
                             .Controls(i).Width = .Controls(i).Width * SFX
-                            .Controls(i).Font = New System.Drawing.Font(CStr(.Controls(i).Font.Name), CSng(.Controls(i).Font.Size * DP), CType(.Controls(i).Font.Style, System.Drawing.FontStyle))
+                            .Controls(i).Font = FontChangeSize(.Controls(i).Font, .Controls(i).Font.Size * DP)
                         ElseIf TypeOf .Controls(i) Is AxMSHFlexGrid Then
 
                             ' Column widths follow the horizontal factor only, and the grid font
@@ -52,7 +52,7 @@ Partial Module Module2
                         Else
 
                             .Controls(i).SetBounds(.Controls(i).Left * SFX, .Controls(i).Top * SFY, .Controls(i).Width * SFX, .Controls(i).Height * SFY)
-                            .Controls(i).Font = New System.Drawing.Font(CStr(.Controls(i).Font.Name), CSng(.Controls(i).Font.Size * DP), CType(.Controls(i).Font.Style, System.Drawing.FontStyle))
+                            .Controls(i).Font = FontChangeSize(.Controls(i).Font, .Controls(i).Font.Size * DP)
                         End If
                     Else
                         ' In grid-only mode no control is moved or resized and no font changes.
