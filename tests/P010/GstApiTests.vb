@@ -72,14 +72,12 @@ Public Class GstApiTests
         con.Open(cs)
         con.Execute("update Operator set [Password]='pa/ss#1' where UserName='programmer'")
         Dim m As New clsMain("REG1", cs, "programmer")
-        ' A listener of its own keeps the path of each request as sent, and answers as the stand-in does.
-        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        l.Start()
-        Dim port As Integer = CType(l.LocalEndpoint, Net.IPEndPoint).Port
-        l.Stop()
+        ' A listener of its own, on the stand-in's port, keeps the path of each request as sent, and
+        ' answers as the stand-in does.
+        server.Stop()
         Dim paths As New List(Of String)
         Dim listener As New Net.HttpListener
-        listener.Prefixes.Add("http://127.0.0.1:" & port & "/")
+        listener.Prefixes.Add(clsMainM.apiUrl & "/")
         listener.Start()
         Dim t As New Threading.Thread(Sub()
                                           Try
@@ -96,7 +94,6 @@ Public Class GstApiTests
                                           End Try
                                       End Sub) With {.IsBackground = True}
         t.Start()
-        clsMainM.apiUrl = "http://127.0.0.1:" & port
         Dim tm As Timer = AnswerMessages()
         Dim f As New frmLoginGstApi
         f.Show()
