@@ -58,10 +58,9 @@ Partial Public Class pmsSeldetec
                 For rowCnt = 0 To dg.Rows.Count - 1
                     lCmd = New OleDb.OleDbCommand
                     Dim CMD1 As String = ""
-                    ' Passing through Format and CDate keeps only the date part, so sdate carries
-                    ' no time of day.
-                    Dim ent_date As Date = CDate(Format(Date.Now, "dd/MM/yyyy"))
-                    Dim for_date As Date = CDate(Format(dtPick.Value, "dd/MM/yyyy"))
+                    ' .Date keeps only the date part, so sdate carries no time of day.
+                    Dim ent_date As Date = Date.Now.Date
+                    Dim for_date As Date = dtPick.Value.Date
                     Dim PartyCode As Long = 0
                     ' Rows without a positive product code in cell 1 are saved with party code 0.
                     If Val(dg.Rows(rowCnt).Cells(1).Value) > 0 Then
@@ -165,8 +164,8 @@ Partial Public Class pmsSeldetec
                 For rowCnt = 0 To dg.Rows.Count - 1
                     lCmd = New OleDb.OleDbCommand
                     Dim cmd1 As String = ""
-                    Dim ent_date As Date = CDate(Format(Date.Now, "dd/MM/yyyy"))
-                    Dim for_date As Date = CDate(Format(dtPick.Value, "dd/MM/yyyy"))
+                    Dim ent_date As Date = Date.Now.Date
+                    Dim for_date As Date = dtPick.Value.Date
                     Dim PartyCode As Long = 0
                     If Val(dg.Rows(rowCnt).Cells(1).Value) > 0 Then
                         ' Shortname is assigned to a Long here, so the first part of the column

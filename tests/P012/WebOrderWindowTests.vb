@@ -92,4 +92,29 @@ Public Class WebOrderWindowTests
             f.Close()
         End Try
     End Sub
+
+    ''' <summary>Saved on a month-first machine, the split keeps the picked date (5 June, not 6 May).</summary>
+    <Fact>
+    Public Sub SaveOnMonthFirstLocaleKeepsThePickedDate()
+        db.Exec("insert into party (pcode,pname) values (20,'RAM STORES')",
+                "insert into product (pno1,pname,salerate) values (1,'MILK',25)",
+                "insert into weborder (custordid,fordate,pcode,orderinno,ordershift,webordercounter,sno) values (501,#06/05/2024#,20,0,'0',1,1)",
+                "insert into weborderdetail (custordid,pno1,qty) values (501,1,10)")
+        Dim f As Form = OpenWebOrders()
+        Dim was = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            CType(Ctl(f, "dtPick"), DateTimePicker).Value = #6/5/2024#
+            CType(Ctl(f, "btnShow"), Button).PerformClick()
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+            Dim tm = WhenShown("MessageBoxForm", Sub(m) m.Close())
+            CType(Ctl(f, "btnSave"), Button).PerformClick()
+            tm.Stop()
+            Threading.Thread.CurrentThread.CurrentCulture = was
+            Assert.Equal(#6/5/2024#, CDate(db.Rows("select fordate from webordersaved").Rows(0)(0)))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = was
+            f.Close()
+        End Try
+    End Sub
 End Class
+
