@@ -259,9 +259,10 @@ Public Class JK_FrmCusparty
     Private Sub DataGridView2_DataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles DataGridView2.DataError
         e.ThrowException = False
     End Sub
-    Private Sub DataGridView3_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView3.CellContentClick
-        ' Runs as well as DataGridView3_MouseClick for the same click. In single mode it looks
-        ' only at the first check box cell of each row, because of the Exit For.
+    Private Sub DataGridView3_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+        ' Not joined to the grid's CellContentClick: DataGridView3_MouseClick ticks the row for
+        ' the same click, as in the other grids, and this would untick it again. In single mode
+        ' it looks only at the first check box cell of each row, because of the Exit For.
         Dim K As Integer = 0
         K = Val(DataGridView3.AccessibleDescription)
         ' Clears the first box of every row, the current one included, so the toggle below always

@@ -1,8 +1,8 @@
 Imports System.Reflection
 Imports Xunit
 
-' 013's pick list (JK_FrmCusparty) as the report menus show it; keys reach its grid as
-' the keyboard sends them, through the grid's own key handling.
+' 013's pick list (JK_FrmCusparty) as the report menus show it; keys and clicks reach its grid
+' as the keyboard and mouse send them, through the grid's own handling.
 Public Class MfgPickListKeyTests
     Inherits MfgWindowTest
 
@@ -25,5 +25,22 @@ Public Class MfgPickListKeyTests
                                           End Sub)
         Click("RawMaterialToolStripMenuItem")
         Assert.Contains(Rows(), Function(x) x.StartsWith("STARCH|B7|25.00"))
+    End Sub
+
+    ''' <summary>A click on SALE RATE's box in Stock Group Wise's single-choice rate list (grid 3) raises CellContentClick, then MouseClick, as the grid does; it ticks SALE RATE alone.</summary>
+    <Fact>
+    Public Sub ClickTicksTheBoxOfASingleChoiceList()
+        Dim ticks As String = ""
+        Modal.Dates("01/04/2026", "30/04/2026")
+        Modal.WhenShown("JK_FrmCusparty", Sub(p)
+                                              Dim g = CType(Modal.Ctl(p, "DataGridView3"), DataGridView)
+                                              g.CurrentCell = g(0, 1)
+                                              GetType(DataGridView).GetMethod("OnCellContentClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(g, {New DataGridViewCellEventArgs(0, 1)})
+                                              GetType(DataGridView).GetMethod("OnMouseClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(g, {New MouseEventArgs(MouseButtons.Left, 1, 10, 33, 0)})
+                                              ticks = String.Join(";", g.Rows.Cast(Of DataGridViewRow).Select(Function(x) x.Cells(0).Value))
+                                              CType(Modal.Ctl(p, "Command2"), Button).PerformClick()
+                                          End Sub)
+        Click("StockGroupWiseToolStripMenuItem")
+        Assert.Equal("False;True;False;False;False;False", ticks)
     End Sub
 End Class
