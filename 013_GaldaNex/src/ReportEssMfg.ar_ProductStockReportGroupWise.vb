@@ -11,6 +11,9 @@ Partial Public Class ReportEssMfg
 
         Dim Tquery As Object, Tquery1 As Object, tquery2 As Object
         Dim QryType As Object
+        ' qtype is 1 (Distribution), 2 (Transferout) or 3 (both); the queries below take them
+        ' as 0, 1 and 2.
+        QryType = qtype - 1
 
         Dim rs As Object, RS1 As Object, rs2 As Object, rs3 As Object, rs4 As Object, rs5 As Object, rs6 As Object, rs7 As Object, rs8 As Object, RS9 As Object, rs10 As Object, rs11 As Object, rs12 As Object, rs13 As Object
         Dim rs14 As Object, rs15 As Object, rs16 As Object, rs17 As Object, rs18 As Object, rs19 As Object, rs21 As Object, rs22 As Object, Rs23 As Object, Rs24 As Object, fld25 As Object, Rs25 As Object, Rec26 As Object

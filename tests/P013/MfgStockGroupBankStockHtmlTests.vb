@@ -1,6 +1,7 @@
 Imports Xunit
 
-' Stock Group Wise gives one line per product and batch, with the processing rows' rates;
+' Stock Group Wise gives one line per product and batch, with the processing rows' rates and,
+' picked Transferout, the transfers out;
 ' Bank Stock DETAIL's company total sums its products; To HTML writes the grid's last row. Through
 ' the report window pmsdisplayMfgNew's menus (MfgWindowTest).
 Public Class MfgStockGroupBankStockHtmlTests
@@ -33,6 +34,13 @@ Public Class MfgStockGroupBankStockHtmlTests
         Run("StockGroupWiseToolStripMenuItem", "01/04/2026", "30/04/2026", "PURCHASE RATE")
         Assert.Contains("PARACETAMOL|PB01||200|400.00|40|120.00|0|0.00|240|2.00|480.00", Rows())
         Assert.Contains("STARCH|ST01||100|100.00|0|0.00|60|90.00|40|1.00|40.00", Rows())
+    End Sub
+
+    <Fact>
+    Public Sub StockGroupWiseTransferOutListsTheTransfersOut()
+        Exec(mainCs, "insert into Transferout (invno,invdate) values ('T1',#4/12/2026#); insert into Transferoutdetail (invno,pno1,batchno,quantity,freequantity,repqty,amount,discount) values ('T1',1,'PB01',30,0,0,60,0)")
+        Run("StockGroupWiseToolStripMenuItem", "01/04/2026", "30/04/2026", "Transferout", "PURCHASE RATE")
+        Assert.Contains("PARACETAMOL|PB01||200|400.00|0|0.00|30|60.00|170|2.00|340.00", Rows())
     End Sub
 
     <Fact>
