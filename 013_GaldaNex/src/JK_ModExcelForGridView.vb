@@ -97,11 +97,12 @@ Module JK_ModExcelForGridView
         If XLtRow > Limit Then
             RmRow = XLtRow
             StRow1 = StRow1 + 1
-            XLtRow = Limit
-            RltRow = 1
+            XLtRow = Limit - 1
+            RltRow = 0
             CLen = XLtRow
             RwCount = 0
             Do While Val(XLtRow) <= Val(RmRow)
+                RwCount = 0
                 For intCol = FirstCol To xlToCol
                     ColX = 0
                     If (IsRedp = False Or target.Columns(intCol).Tag = 50) And target.Columns(intCol).Visible Then
