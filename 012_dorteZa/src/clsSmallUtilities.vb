@@ -327,12 +327,13 @@ Public Class clsSmallUtilities
 
             da = New System.Data.OleDb.OleDbDataAdapter
             da = New System.Data.OleDb.OleDbDataAdapter(sqlStr, tcmd.Connection)
+            dt = New DataTable
             da.Fill(dt)
             If dt.Rows.Count > 0 Then
                 Dim j As Integer
                 Dim tmpCode As String = ""
                 lst.Add(dt.Rows.Count)
-                For j = 1 To dt.Rows.Count - 1
+                For j = 0 To dt.Rows.Count - 1
                     ' Fields are joined with "|PMS|" and split on it again in
                     ' bg2_RunWorkerCompleted, so no field may contain that text. "#######" rounds
                     ' gross to whole units and turns a zero gross into an empty string.
@@ -472,9 +473,9 @@ Public Class clsSmallUtilities
                 End If
                 gObj2.Height = k
 
-                ' l is the count stored in lst(0). From five upward the first column narrows to
+                ' l is the count stored in lst(0). From four upward the first column narrows to
                 ' 1700 and the grid grows 100 wider to leave room for the scroll bar.
-                If (l - 1) > 3 Then
+                If l > 3 Then
                     gObj2.set_ColWidth(0, 1700)
                     gObj2.ScrollBars = 2
                     gObj2.Width = (gObj2.Width + 100)

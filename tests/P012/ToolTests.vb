@@ -90,4 +90,20 @@ Public Class ToolTests
         Assert.True(c.asExtractFile(IO.Path.Combine(dest, "bk1.zip"), dest))
         Assert.Equal("company data", IO.File.ReadAllText(IO.Path.Combine(dest, "pms1.mdb")))
     End Sub
+
+    ''' <summary>The last-invoice list of a company with no sale yet stays hidden.</summary>
+    <Fact>
+    Public Sub LastInvoiceListIsHiddenWithNoInvoice()
+        Using db As New P012Db
+            db.Exec("insert into parameter2 (fieldname1,fieldvalue1,FiledUsedName) values ('LASTINVGROSS',1,'3')")
+            Dim grid As New AxMSHierarchicalFlexGridLib.AxMSHFlexGrid With {.Cols = 5}
+            Call New dorteZa.clsSmallUtilities().asShowLastFinishedInvoiceAndGross(db.Cs, grid, "SALE", "op1")
+            Dim until = Now.AddSeconds(20)
+            Do While grid.Cols = 5 And Now < until
+                Application.DoEvents() : Threading.Thread.Sleep(20)
+            Loop
+            Assert.Equal(0, grid.Cols)
+            Assert.False(grid.Visible)
+        End Using
+    End Sub
 End Class
