@@ -75,6 +75,7 @@ Partial Public Class ReportEssNet
         Dim rend As Date
         Dim rcdt1 As Date
         Dim pro As Long
+        Dim pcd As Long
         Dim period As Object
 
         Dim rsbill As New ADODB.Recordset
@@ -223,35 +224,35 @@ Partial Public Class ReportEssNet
 
         ' list of products returned by the selected parties
         If qtype = 1 Then
-            temp = "select product.*,party.pname as party from (((product left join salesreturndetail on salesreturndetail.pno1=product.pno1)left join sale on sale.invno=salesreturndetail.creditno) left join party on party.pcode=sale.pcode)" & _
+            temp = "select product.*,party.pname as party,party.pcode from (((product left join salesreturndetail on salesreturndetail.pno1=product.pno1)left join sale on sale.invno=salesreturndetail.creditno) left join party on party.pcode=sale.pcode)" & _
                 "where sale.invdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and sale.pcode in (" + p_tprod + ")"
 
-            temp5 = "select product.*,party.pname as party from (((product left join creditdetail on creditdetail.pno1=product.pno1)left join credit on credit.creditno=creditdetail.creditno)left join party on party.pcode=credit.pcode)" & _
+            temp5 = "select product.*,party.pname as party,party.pcode from (((product left join creditdetail on creditdetail.pno1=product.pno1)left join credit on credit.creditno=creditdetail.creditno)left join party on party.pcode=credit.pcode)" & _
             "where credit.creditdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and credit.pcode in (" + p_tprod + ")"
 
-            temp13 = "select product.*, party.pname from (((product left join toutreturndetail on toutreturndetail.pno1=product.pno1)" & _
+            temp13 = "select product.*, party.pname,party.pcode from (((product left join toutreturndetail on toutreturndetail.pno1=product.pno1)" & _
                 "left join transferout on transferout.invno=toutreturndetail.creditno)left join party on party.pcode=transferout.pcode)" & _
                 " where transferout.invdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and transferout.pcode in (" + p_tprod + ")"
 
-            temp20 = "select product.*,party.pname from (((product left join replaceindetail on replaceindetail.pno1=product.pno1)left join replacein on replacein.creditno=replaceindetail.creditno)left join party on party.pcode=replacein.pcode)" & _
+            temp20 = "select product.*,party.pname,party.pcode from (((product left join replaceindetail on replaceindetail.pno1=product.pno1)left join replacein on replacein.creditno=replaceindetail.creditno)left join party on party.pcode=replacein.pcode)" & _
                 "where replacein.creditdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and replacein.pcode in (" + p_tprod + ")"
 
             cn = temp & " UNION " & temp5 & " UNION " & temp13 & " UNION " & temp20 & " order by party,pname "
 
         ElseIf qtype = 2 Then
-            temp = "select product.*,party.pname as party from (((product left join salesreturndetail on salesreturndetail.pno1=product.pno1)left join sale on sale.invno=salesreturndetail.creditno) left join party on party.pcode=sale.pcode)" & _
+            temp = "select product.*,party.pname as party,party.pcode from (((product left join salesreturndetail on salesreturndetail.pno1=product.pno1)left join sale on sale.invno=salesreturndetail.creditno) left join party on party.pcode=sale.pcode)" & _
                 "where sale.invdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and sale.pcode in (" + p_tprod + ")"
 
-            temp5 = "select product.*,party.pname as party from (((product left join creditdetail on creditdetail.pno1=product.pno1)left join credit on credit.creditno=creditdetail.creditno)left join party on party.pcode=credit.pcode)" & _
+            temp5 = "select product.*,party.pname as party,party.pcode from (((product left join creditdetail on creditdetail.pno1=product.pno1)left join credit on credit.creditno=creditdetail.creditno)left join party on party.pcode=credit.pcode)" & _
             "where credit.creditdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and credit.pcode in (" + p_tprod + ")"
 
             cn = temp & " UNION " & temp5 & " order by party,pname "
 
         ElseIf qtype = 3 Then
-            temp5 = "select product.*,party.pname as party from (((product left join creditdetail on creditdetail.pno1=product.pno1)left join credit on credit.creditno=creditdetail.creditno)left join party on party.pcode=credit.pcode)" & _
+            temp5 = "select product.*,party.pname as party,party.pcode from (((product left join creditdetail on creditdetail.pno1=product.pno1)left join credit on credit.creditno=creditdetail.creditno)left join party on party.pcode=credit.pcode)" & _
             "where credit.creditdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and credit.pcode in (" + p_tprod + ")"
 
-            temp13 = "select product.*, party.pname from (((product left join toutreturndetail on toutreturndetail.pno1=product.pno1)" & _
+            temp13 = "select product.*, party.pname,party.pcode from (((product left join toutreturndetail on toutreturndetail.pno1=product.pno1)" & _
                 "left join transferout on transferout.invno=toutreturndetail.creditno)left join party on party.pcode=transferout.pcode)" & _
                 " where transferout.invdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and transferout.pcode in (" + p_tprod + ")"
 
@@ -269,21 +270,21 @@ Partial Public Class ReportEssNet
         ' fast mode loads all status totals at once instead of querying per product
         If dorlelioUseFastMode Then
             listofpartiesdetailstatustotal = New System.Collections.Generic.Dictionary(Of String, Object())
-            cn = "select creditdetail.pno1 as pno1, creditdetail.status as status, sum(creditdetail.quantity + creditdetail.quantityfree) as m4ss1, sum(creditdetail.amount) as m4ss2 from  (creditdetail left join credit on credit.creditno=creditdetail.creditno) where credit.creditdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and credit.Pcode in (" + p_tprod + ") and creditdetail.status in ('B','E','F') group by creditdetail.pno1, creditdetail.status"
+            cn = "select credit.pcode as pcode, creditdetail.pno1 as pno1, creditdetail.status as status, sum(creditdetail.quantity + creditdetail.quantityfree) as m4ss1, sum(creditdetail.amount) as m4ss2 from  (creditdetail left join credit on credit.creditno=creditdetail.creditno) where credit.creditdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and credit.Pcode in (" + p_tprod + ") and creditdetail.status in ('B','E','F') group by credit.pcode, creditdetail.pno1, creditdetail.status"
             PmsLoadBreakagePartyStatusTotals(CN1, cn, listofpartiesdetailstatustotal)
-            cn = "select replaceindetail.pno1 as pno1, replaceindetail.status as status, sum(replaceindetail.quantity + replaceindetail.quantityfree) as m4ss1, sum(replaceindetail.amount) as m4ss2 from  (replaceindetail left join replacein on replaceindetail.creditno=replacein.creditno) where replacein.creditdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and replacein.pcode in (" + p_tprod + ") and replaceindetail.status in ('B','E','F') group by replaceindetail.pno1, replaceindetail.status"
+            cn = "select replacein.pcode as pcode, replaceindetail.pno1 as pno1, replaceindetail.status as status, sum(replaceindetail.quantity + replaceindetail.quantityfree) as m4ss1, sum(replaceindetail.amount) as m4ss2 from  (replaceindetail left join replacein on replaceindetail.creditno=replacein.creditno) where replacein.creditdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and replacein.pcode in (" + p_tprod + ") and replaceindetail.status in ('B','E','F') group by replacein.pcode, replaceindetail.pno1, replaceindetail.status"
             PmsLoadBreakagePartyStatusTotals(CN1, cn, listofpartiesdetailstatustotal)
 
             If qtype = 2 Then
-                cn = "select salesreturndetail.pno1 as pno1, salesreturndetail.status as status, sum(salesreturndetail.quantity + salesreturndetail.quantityfree) as m4ss1, sum(salesreturndetail.amount) as m4ss2 from  (salesreturndetail left join sale on salesreturndetail.creditno=sale.invno) where sale.invdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and sale.pcode in (" + p_tprod + ") and salesreturndetail.status in ('B','E','F') group by salesreturndetail.pno1, salesreturndetail.status"
+                cn = "select sale.pcode as pcode, salesreturndetail.pno1 as pno1, salesreturndetail.status as status, sum(salesreturndetail.quantity + salesreturndetail.quantityfree) as m4ss1, sum(salesreturndetail.amount) as m4ss2 from  (salesreturndetail left join sale on salesreturndetail.creditno=sale.invno) where sale.invdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and sale.pcode in (" + p_tprod + ") and salesreturndetail.status in ('B','E','F') group by sale.pcode, salesreturndetail.pno1, salesreturndetail.status"
                 PmsLoadBreakagePartyStatusTotals(CN1, cn, listofpartiesdetailstatustotal)
 
-                cn = "select toutreturndetail.pno1 as pno1, toutreturndetail.status as status, sum(toutreturndetail.quantity + toutreturndetail.quantityfree) as m4ss1, sum(toutreturndetail.amount) as m4ss2 from  (toutreturndetail left join transferout on toutreturndetail.creditno=transferout.invno) where transferout.invdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and transferout.pcode in (" + p_tprod + ") and toutreturndetail.status = 'B' group by toutreturndetail.pno1, toutreturndetail.status"
+                cn = "select transferout.pcode as pcode, toutreturndetail.pno1 as pno1, toutreturndetail.status as status, sum(toutreturndetail.quantity + toutreturndetail.quantityfree) as m4ss1, sum(toutreturndetail.amount) as m4ss2 from  (toutreturndetail left join transferout on toutreturndetail.creditno=transferout.invno) where transferout.invdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and transferout.pcode in (" + p_tprod + ") and toutreturndetail.status = 'B' group by transferout.pcode, toutreturndetail.pno1, toutreturndetail.status"
                 PmsLoadBreakagePartyStatusTotals(CN1, cn, listofpartiesdetailstatustotal)
             End If
 
             If qtype = 3 Then
-                cn = "select toutreturndetail.pno1 as pno1, toutreturndetail.status as status, sum(toutreturndetail.quantity + toutreturndetail.quantityfree) as m4ss1, sum(toutreturndetail.amount) as m4ss2 from  (toutreturndetail left join transferout on toutreturndetail.creditno=transferout.invno) where transferout.invdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and transferout.pcode in (" + p_tprod + ") and toutreturndetail.status in ('E','F') group by toutreturndetail.pno1, toutreturndetail.status"
+                cn = "select transferout.pcode as pcode, toutreturndetail.pno1 as pno1, toutreturndetail.status as status, sum(toutreturndetail.quantity + toutreturndetail.quantityfree) as m4ss1, sum(toutreturndetail.amount) as m4ss2 from  (toutreturndetail left join transferout on toutreturndetail.creditno=transferout.invno) where transferout.invdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and transferout.pcode in (" + p_tprod + ") and toutreturndetail.status in ('E','F') group by transferout.pcode, toutreturndetail.pno1, toutreturndetail.status"
                 PmsLoadBreakagePartyStatusTotals(CN1, cn, listofpartiesdetailstatustotal)
             End If
 
@@ -386,10 +387,11 @@ Partial Public Class ReportEssNet
 
             party = CStr(rstmp.Fields("party").Value)
             pro = CLng(rstmp.Fields("pno1").Value)
+            pcd = CLng(rstmp.Fields("pcode").Value)
 
             '----------------------------- Breakage ---------------------------------
             If dorlelioUseFastMode Then
-                PmsGetBreakagePartyStatusTotal(pro, "B", listofpartiesdetailstatustotal, pgtdetailstatusqty, pgtdetailstatusamt)
+                PmsGetBreakagePartyStatusTotal(pcd, pro, "B", listofpartiesdetailstatustotal, pgtdetailstatusqty, pgtdetailstatusamt)
                 If pgtdetailstatusqty > 0 Or pgtdetailstatusamt > 0 Then
                     grand1 = grand1 + pgtdetailstatusqty
                     grand2 = grand2 + pgtdetailstatusamt
@@ -398,7 +400,7 @@ Partial Public Class ReportEssNet
                     mystatuscount = 1
                 End If
             Else
-                cn = "select sum(creditdetail.quantity + creditdetail.quantityfree) as m4ss1,sum(creditdetail.amount) as m4ss2 from  (creditdetail left join credit on credit.creditno=creditdetail.creditno) where  credit.creditdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and credit.Pcode in (" + p_tprod + ") and creditdetail.pno1 = " + LTrim(Str(pro)) + " and creditdetail.status = 'B'"
+                cn = "select sum(creditdetail.quantity + creditdetail.quantityfree) as m4ss1,sum(creditdetail.amount) as m4ss2 from  (creditdetail left join credit on credit.creditno=creditdetail.creditno) where  credit.creditdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and credit.Pcode in (" + LTrim(Str(pcd)) + ") and creditdetail.pno1 = " + LTrim(Str(pro)) + " and creditdetail.status = 'B'"
 
                 rscreditnote = Nothing
                 rscreditnote = New ADODB.Recordset
@@ -418,7 +420,7 @@ Partial Public Class ReportEssNet
                     rscreditnote = Nothing
                 End If
 
-                cn = "select sum(replaceindetail.quantity+replaceindetail.quantityfree) as m4ss1,sum(replaceindetail.amount) as m4ss2 from  (replaceindetail left join replacein on replaceindetail.creditno=replacein.creditno) where replacein.creditdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and replacein.pcode in (" + p_tprod + ") and replaceindetail.pno1 = " + LTrim(Str(pro)) + " and replaceindetail.status = 'B'"
+                cn = "select sum(replaceindetail.quantity+replaceindetail.quantityfree) as m4ss1,sum(replaceindetail.amount) as m4ss2 from  (replaceindetail left join replacein on replaceindetail.creditno=replacein.creditno) where replacein.creditdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and replacein.pcode in (" + LTrim(Str(pcd)) + ") and replaceindetail.pno1 = " + LTrim(Str(pro)) + " and replaceindetail.status = 'B'"
 
                 rsreplacein = Nothing
                 rsreplacein = New ADODB.Recordset
@@ -439,7 +441,7 @@ Partial Public Class ReportEssNet
                 End If
 
                 If qtype = 2 Then
-                    cn = "select sum(salesreturndetail.quantity+salesreturndetail.quantityfree) as m4ss1,sum(salesreturndetail.amount) as m4ss2 from  (salesreturndetail left join sale on salesreturndetail.creditno=sale.invno)  where sale.invdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and sale.pcode in (" + p_tprod + ") and salesreturndetail.pno1=" + LTrim(Str(pro)) + " and salesreturndetail.status = 'B'"
+                    cn = "select sum(salesreturndetail.quantity+salesreturndetail.quantityfree) as m4ss1,sum(salesreturndetail.amount) as m4ss2 from  (salesreturndetail left join sale on salesreturndetail.creditno=sale.invno)  where sale.invdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and sale.pcode in (" + LTrim(Str(pcd)) + ") and salesreturndetail.pno1=" + LTrim(Str(pro)) + " and salesreturndetail.status = 'B'"
 
                     rssalesreturn = Nothing
                     rssalesreturn = New ADODB.Recordset
@@ -461,7 +463,7 @@ Partial Public Class ReportEssNet
                 End If
 
                 If qtype = 2 Then
-                    cn = "select sum(toutreturndetail.quantity+toutreturndetail.quantityfree) as m4ss1,sum(toutreturndetail.amount) as m4ss2 from  (toutreturndetail left join transferout on toutreturndetail.creditno=transferout.invno) where transferout.invdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and transferout.pcode in (" + p_tprod + ") and toutreturndetail.pno1 = " + LTrim(Str(pro)) + " and toutreturndetail.status = 'B'"
+                    cn = "select sum(toutreturndetail.quantity+toutreturndetail.quantityfree) as m4ss1,sum(toutreturndetail.amount) as m4ss2 from  (toutreturndetail left join transferout on toutreturndetail.creditno=transferout.invno) where transferout.invdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and transferout.pcode in (" + LTrim(Str(pcd)) + ") and toutreturndetail.pno1 = " + LTrim(Str(pro)) + " and toutreturndetail.status = 'B'"
 
                     rstoutreturn = Nothing
                     rstoutreturn = New ADODB.Recordset
@@ -497,7 +499,7 @@ Partial Public Class ReportEssNet
             pgtdetailstatusqty = 0
             pgtdetailstatusamt = 0
             If dorlelioUseFastMode Then
-                PmsGetBreakagePartyStatusTotal(pro, "E", listofpartiesdetailstatustotal, pgtdetailstatusqty, pgtdetailstatusamt)
+                PmsGetBreakagePartyStatusTotal(pcd, pro, "E", listofpartiesdetailstatustotal, pgtdetailstatusqty, pgtdetailstatusamt)
                 If pgtdetailstatusqty > 0 Or pgtdetailstatusamt > 0 Then
                     grand3 = grand3 + pgtdetailstatusqty
                     grand4 = grand4 + pgtdetailstatusamt
@@ -506,7 +508,7 @@ Partial Public Class ReportEssNet
                     mystatuscount = 1
                 End If
             Else
-                cn = "select sum(creditdetail.quantity+creditdetail.quantityfree) as m4ss1,sum(creditdetail.amount) as m4ss2 from  (creditdetail left join credit on creditdetail.creditno=credit.creditno) where credit.creditdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and credit.pcode in (" + p_tprod + ") and creditdetail.pno1 = " + LTrim(Str(pro)) + " and creditdetail.status = 'E'"
+                cn = "select sum(creditdetail.quantity+creditdetail.quantityfree) as m4ss1,sum(creditdetail.amount) as m4ss2 from  (creditdetail left join credit on creditdetail.creditno=credit.creditno) where credit.creditdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and credit.pcode in (" + LTrim(Str(pcd)) + ") and creditdetail.pno1 = " + LTrim(Str(pro)) + " and creditdetail.status = 'E'"
 
                 rstexpire = Nothing
                 rstexpire = New ADODB.Recordset
@@ -526,7 +528,7 @@ Partial Public Class ReportEssNet
                     rstexpire = Nothing
                 End If
 
-                cn = "select sum(replaceindetail.quantity+replaceindetail.quantityfree) as m4ss1,sum(replaceindetail.amount) as m4ss2 from  (replaceindetail left join replacein on replacein.creditno=replaceindetail.creditno)  where replacein.creditdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and replacein.pcode in (" + p_tprod + ") and replaceindetail.pno1 = " + LTrim(Str(pro)) + " and replaceindetail.status = 'E'"
+                cn = "select sum(replaceindetail.quantity+replaceindetail.quantityfree) as m4ss1,sum(replaceindetail.amount) as m4ss2 from  (replaceindetail left join replacein on replacein.creditno=replaceindetail.creditno)  where replacein.creditdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and replacein.pcode in (" + LTrim(Str(pcd)) + ") and replaceindetail.pno1 = " + LTrim(Str(pro)) + " and replaceindetail.status = 'E'"
 
                 rsreplaceinexpire = Nothing
                 rsreplaceinexpire = New ADODB.Recordset
@@ -547,7 +549,7 @@ Partial Public Class ReportEssNet
                 End If
 
                 If qtype = 2 Then
-                    cn = "select sum(salesreturndetail.quantity+salesreturndetail.quantityfree) as m4ss1,sum(salesreturndetail.amount) as m4ss2 from  (salesreturndetail left join sale on sale.invno=salesreturndetail.creditno) where sale.invdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and sale.pcode in (" + p_tprod + ") and salesreturndetail.pno1 = " + LTrim(Str(pro)) + " and salesreturndetail.status = 'E'"
+                    cn = "select sum(salesreturndetail.quantity+salesreturndetail.quantityfree) as m4ss1,sum(salesreturndetail.amount) as m4ss2 from  (salesreturndetail left join sale on sale.invno=salesreturndetail.creditno) where sale.invdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and sale.pcode in (" + LTrim(Str(pcd)) + ") and salesreturndetail.pno1 = " + LTrim(Str(pro)) + " and salesreturndetail.status = 'E'"
 
                     rstexpire = Nothing
                     rstexpire = New ADODB.Recordset
@@ -569,7 +571,7 @@ Partial Public Class ReportEssNet
                 End If
 
                 If qtype = 3 Then
-                    cn = "select sum(toutreturndetail.quantity+toutreturndetail.quantityfree) as m4ss1,sum(toutreturndetail.amount) as m4ss2 from  (toutreturndetail left join transferout on transferout.invno=toutreturndetail.creditno) where transferout.invdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and transferout.pcode in (" + p_tprod + ") and toutreturndetail.pno1 = " + LTrim(Str(pro)) + " and toutreturndetail.status = 'E'"
+                    cn = "select sum(toutreturndetail.quantity+toutreturndetail.quantityfree) as m4ss1,sum(toutreturndetail.amount) as m4ss2 from  (toutreturndetail left join transferout on transferout.invno=toutreturndetail.creditno) where transferout.invdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and transferout.pcode in (" + LTrim(Str(pcd)) + ") and toutreturndetail.pno1 = " + LTrim(Str(pro)) + " and toutreturndetail.status = 'E'"
 
                     rstoutexpire = Nothing
                     rstoutexpire = New ADODB.Recordset
@@ -605,7 +607,7 @@ Partial Public Class ReportEssNet
             pgtdetailstatusqty = 0
             pgtdetailstatusamt = 0
             If dorlelioUseFastMode Then
-                PmsGetBreakagePartyStatusTotal(pro, "F", listofpartiesdetailstatustotal, pgtdetailstatusqty, pgtdetailstatusamt)
+                PmsGetBreakagePartyStatusTotal(pcd, pro, "F", listofpartiesdetailstatustotal, pgtdetailstatusqty, pgtdetailstatusamt)
                 If pgtdetailstatusqty > 0 Or pgtdetailstatusamt > 0 Then
                     grand5 = grand5 + pgtdetailstatusqty
                     grand6 = grand6 + pgtdetailstatusamt
@@ -614,7 +616,7 @@ Partial Public Class ReportEssNet
                     mystatuscount = 1
                 End If
             Else
-                cn = "select sum(creditdetail.quantity+creditdetail.quantityfree) as m4ss1,sum(creditdetail.amount) as m4ss2 from  (creditdetail left join credit on credit.creditno=creditdetail.creditno) where credit.creditdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and credit.pcode in (" + p_tprod + ") and creditdetail.pno1 = " + LTrim(Str(pro)) + " and creditdetail.status = 'F'"
+                cn = "select sum(creditdetail.quantity+creditdetail.quantityfree) as m4ss1,sum(creditdetail.amount) as m4ss2 from  (creditdetail left join credit on credit.creditno=creditdetail.creditno) where credit.creditdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and credit.pcode in (" + LTrim(Str(pcd)) + ") and creditdetail.pno1 = " + LTrim(Str(pro)) + " and creditdetail.status = 'F'"
 
                 rstfree = Nothing
                 rstfree = New ADODB.Recordset
@@ -634,7 +636,7 @@ Partial Public Class ReportEssNet
                     rstfree = Nothing
                 End If
 
-                cn = "select sum(replaceindetail.quantity+replaceindetail.quantityfree) as m4ss1,sum(replaceindetail.amount) as m4ss2 from  (replaceindetail left join replacein on replaceindetail.creditno=replacein.creditno) where  replacein.creditdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and replacein.pcode in (" + p_tprod + ") and replaceindetail.pno1 = " + LTrim(Str(pro)) + " and replaceindetail.status = 'F'"
+                cn = "select sum(replaceindetail.quantity+replaceindetail.quantityfree) as m4ss1,sum(replaceindetail.amount) as m4ss2 from  (replaceindetail left join replacein on replaceindetail.creditno=replacein.creditno) where  replacein.creditdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and replacein.pcode in (" + LTrim(Str(pcd)) + ") and replaceindetail.pno1 = " + LTrim(Str(pro)) + " and replaceindetail.status = 'F'"
 
                 rsreplaceinfree = Nothing
                 rsreplaceinfree = New ADODB.Recordset
@@ -655,7 +657,7 @@ Partial Public Class ReportEssNet
                 End If
 
                 If qtype = 2 Then
-                    cn = "select sum(salesreturndetail.quantity+salesreturndetail.quantityfree) as m4ss1,sum(salesreturndetail.amount) as m4ss2 from  (salesreturndetail left join sale on sale.invno=salesreturndetail.creditno) where sale.invdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and sale.pcode in (" + p_tprod + ") and salesreturndetail.pno1 = " + LTrim(Str(pro)) + " and salesreturndetail.status = 'F'"
+                    cn = "select sum(salesreturndetail.quantity+salesreturndetail.quantityfree) as m4ss1,sum(salesreturndetail.amount) as m4ss2 from  (salesreturndetail left join sale on sale.invno=salesreturndetail.creditno) where sale.invdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and sale.pcode in (" + LTrim(Str(pcd)) + ") and salesreturndetail.pno1 = " + LTrim(Str(pro)) + " and salesreturndetail.status = 'F'"
 
                     rstfree = Nothing
                     rstfree = New ADODB.Recordset
@@ -677,7 +679,7 @@ Partial Public Class ReportEssNet
                 End If
 
                 If qtype = 3 Then
-                    cn = "select sum(toutreturndetail.quantity + toutreturndetail.quantityfree) as m4ss1,sum(toutreturndetail.amount) as m4ss2 from  (toutreturndetail left join transferout on toutreturndetail.creditno=transferout.invno) where transferout.invdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and transferout.pcode in (" + p_tprod + ") and toutreturndetail.pno1 = " + LTrim(Str(pro)) + " and toutreturndetail.status = 'F'"
+                    cn = "select sum(toutreturndetail.quantity + toutreturndetail.quantityfree) as m4ss1,sum(toutreturndetail.amount) as m4ss2 from  (toutreturndetail left join transferout on toutreturndetail.creditno=transferout.invno) where transferout.invdate between # " & p_Dt1 & " # and  # " & p_Dt2 & "# and transferout.pcode in (" + LTrim(Str(pcd)) + ") and toutreturndetail.pno1 = " + LTrim(Str(pro)) + " and toutreturndetail.status = 'F'"
 
                     rstfree = Nothing
                     rstfree = New ADODB.Recordset

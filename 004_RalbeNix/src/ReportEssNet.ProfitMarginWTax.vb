@@ -133,10 +133,10 @@ Partial Public Class ReportEssNet
 
         If rs.RecordCount > 0 Then rs.MoveFirst()
         Do While Not rs.EOF
-            ' The key is the numeric product number and the trimmed, upper-cased status, for
-            ' example "42|EXP". The lookup below builds it the same way, so padding and case do
-            ' not split totals.
-            Dim xKey As String = Val(rs.Fields("pno1").Value) & "|" & UCase(Trim(rs.Fields("status").Value))
+            ' The key is the numeric party code, the numeric product number and the trimmed,
+            ' upper-cased status, for example "7|42|EXP". The lookup below builds it the same way,
+            ' so padding and case do not split totals.
+            Dim xKey As String = Val(rs.Fields("pcode").Value) & "|" & Val(rs.Fields("pno1").Value) & "|" & UCase(Trim(rs.Fields("status").Value))
             Dim xQty As Double = 0 : Dim xAmt As Double = 0
             ' A null quantity or amount counts as 0.
             If Not IsDBNull(rs.Fields("m4ss1").Value) Then xQty = rs.Fields("m4ss1").Value
@@ -157,13 +157,13 @@ Partial Public Class ReportEssNet
         rs = Nothing
     End Sub
 
-    Private Sub PmsGetBreakagePartyStatusTotal(ByVal pPno1 As Long, ByVal pStatus As String, ByVal pTotalsByProductStatus As Generic.Dictionary(Of String, Object()), ByRef pQty As Double, ByRef pAmt As Double)
+    Private Sub PmsGetBreakagePartyStatusTotal(ByVal pPcode As Long, ByVal pPno1 As Long, ByVal pStatus As String, ByVal pTotalsByProductStatus As Generic.Dictionary(Of String, Object()), ByRef pQty As Double, ByRef pAmt As Double)
         On Error Resume Next
         ' Outputs are zeroed first, so an unknown key or a Nothing dictionary returns 0 and 0.
         pQty = 0 : pAmt = 0
         If pTotalsByProductStatus Is Nothing Then Exit Sub
 
-        Dim xKey As String = Val(pPno1) & "|" & UCase(Trim(pStatus))
+        Dim xKey As String = Val(pPcode) & "|" & Val(pPno1) & "|" & UCase(Trim(pStatus))
         If pTotalsByProductStatus.ContainsKey(xKey) Then
             pQty = Val(pTotalsByProductStatus(xKey)(0))
             pAmt = Val(pTotalsByProductStatus(xKey)(1))
