@@ -8,7 +8,7 @@ Imports System.Drawing.Printing
 Partial Public Class ReportEssNet
 
     Public Function MR_PartyProductByOrderInIncludingNonSettledProduct(ByVal myform As Object, ByVal constring As String, ByVal p_Dt1 As Object, ByVal p_Dt2 As Object, _
-                                  ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal P_TPROD1 As Object, ByVal p_tprod2 As Object, ByVal S_WISE As Boolean, _
+                                  ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal P_TPROD1 As Object, ByVal p_tprod2 As Object, ByVal salesmanCodes As Object, ByVal S_WISE As Boolean, _
                                   ByVal wbtch As Integer, ByVal P_TBAT As String, ByVal cbox2 As Integer, ByVal incldnstl As Integer, ByVal LoginOperator As String, _
                                   Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0) As Object
 
@@ -23,7 +23,7 @@ Partial Public Class ReportEssNet
         Dim wrd As Long
         Dim cyrfrom As Date
         Dim usdt1 As String, usdt5 As String, usdt6 As String, vq As String, notInPno As String
-        Dim s3 As Object, salesmanCodes As Object
+        Dim s3 As Object
         Dim rc7 As Integer
 
         ' party totals

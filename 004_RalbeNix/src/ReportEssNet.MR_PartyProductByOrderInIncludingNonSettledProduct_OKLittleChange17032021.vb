@@ -3,8 +3,8 @@ Imports ADODB
 
 Partial Public Class ReportEssNet
 
-    Public Function MR_PartyProductByOrderInIncludingNonSettledProduct_OKLittleChange17032021(ByVal myform As Object, ByVal constring As String, ByVal p_Dt1 As Object, ByVal p_Dt2 As Object, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal P_TPROD1 As Object, ByVal p_tprod2 As Object, ByVal S_WISE As Boolean, ByVal wbtch As Integer, ByVal P_TBAT As String, ByVal cbox2 As Integer, ByVal incldnstl As Integer, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
-        Dim spcodes, ssno1
+    Public Function MR_PartyProductByOrderInIncludingNonSettledProduct_OKLittleChange17032021(ByVal myform As Object, ByVal constring As String, ByVal p_Dt1 As Object, ByVal p_Dt2 As Object, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal P_TPROD1 As Object, ByVal p_tprod2 As Object, ByVal spcodes As Object, ByVal S_WISE As Boolean, ByVal wbtch As Integer, ByVal P_TBAT As String, ByVal cbox2 As Integer, ByVal incldnstl As Integer, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
+        Dim ssno1
         Dim gtot_cl_issueamt, gtot_cl_orderamt, gtot_cl_pendingqty, gtot_cl_issueqty, gtot_cl_orderqty, mtot_cl_orderamt, ctot1, mtot_cl_pendingqty, mtot_cl_orderqty, camt6, camt22, gtot_cl_pendingamt, ctot_op_orderqty, mtot_op_orderqty, gtot_op_orderqty, gtot_cl_qty As Double
 
         On Error Resume Next

@@ -533,7 +533,7 @@ Partial Public Class ReportEssNet
                 DispRecord(DispStack, 11) = CStr(bits)
                 DispRecord(DispStack, 12) = bit
 
-                MR_PartyProductByOrderInIncludingNonSettledProduct(myform, constring, t1, t2, cdt1, cdt2, col, col1, salespersonno, bits, bit, showneg, binv, LoginOperator, RptMenuPath, RptLegend, letterformat)
+                MR_PartyProductByOrderInIncludingNonSettledProduct(myform, constring, t1, t2, cdt1, cdt2, col, col1, byr, salespersonno, bits, bit, showneg, binv, LoginOperator, RptMenuPath, RptLegend, letterformat)
             ElseIf clients = 1 And bach = 0 Then
 
                 DispStack += 1
