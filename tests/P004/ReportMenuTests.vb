@@ -303,6 +303,22 @@ Public Class ReportMenuTests
         Assert.StartsWith("CIPLA LTD||1000.00|100.00|1100.00|", ReportWindow.Shown(f))
     End Sub
 
+    ''' <summary>Sale, daily: two returns of CIPLA's product on a bill that also sells ZYDUS's come off CIPLA's 500 once each, and ZYDUS's 200 stays whole.</summary>
+    <Fact>
+    Public Sub CompanyDailyReportTakesEachReturnOnceFromItsProductsCompany()
+        For Each s In {"insert into party (pcode,pname,accounttype) values (9,'ZYDUS',2)", "insert into product (pno1,pname,company) values (5,'DOLO','9')",
+                       "insert into saledetail (invno,pno1,quantity,rate) values (11,5,2,100)",
+                       "insert into salesreturndetail (creditno,pno1,amount,status) values ('11',3,50,'F')", "insert into salesreturndetail (creditno,pno1,amount,status) values ('11',3,50,'F')"}
+            t.Con.Execute(s)
+        Next
+        Run("SK_DailyCompanyReport_Main", Sub(d)
+                                               CType(Modal.Ctl(d, "MSHFlexGrid1"), AxMSHierarchicalFlexGridLib.AxMSHFlexGrid).set_TextMatrix(1, 1, "1")
+                                               CType(Modal.Ctl(d, "MSHFlexGrid2"), AxMSHierarchicalFlexGridLib.AxMSHFlexGrid).set_TextMatrix(1, 1, "1")
+                                               Accept(d)
+                                           End Sub)
+        Assert.StartsWith("CIPLA LTD||400.00|400.00|" & vbLf & "ZYDUS||200.00|200.00|", ReportWindow.Shown(f))
+    End Sub
+
     ''' <summary>The stock ledger's "INCLUDE OP QTY IN [IN TOTAL]" tick adds the opening 5 to the purchase's 50.</summary>
     <Fact>
     Public Sub StockLedgerTakesTheIncludeOpeningQtyTick()
