@@ -125,6 +125,9 @@ Partial Public Class ReportEssNet
             v = ""
             SKCON1 = New ADODB.Connection
             If UCase(rsvoucher.Fields("totype").Value) = "OPENING" Then
+                rsopening = New ADODB.Recordset
+                rsopening.Open("select * from companylist", SKCON, 3, -1)
+                If rsopening.RecordCount > 0 Then k6 = 1
                 If k6 = 1 Then
                     rsopening.MoveFirst()
                     While rsopening.EOF = False

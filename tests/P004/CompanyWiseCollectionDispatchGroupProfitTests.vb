@@ -65,6 +65,26 @@ Public Class CompanyWiseCollectionDispatchGroupProfitTests
         Assert.Equal("INV NO|15", f.MSHFlexGrid1.get_TextMatrix(0, 0) & "|" & f.MSHFlexGrid1.get_TextMatrix(1, 10))
     End Sub
 
+    ''' <summary>With opening bills shown: a receipt (book no 17) against an invoice of last year's data file, listed in companylist, shows that invoice as an O-DIST row.</summary>
+    <Fact>
+    Public Sub ShowOpeningBillListsAnOldYearInvoicePaid()
+        Dim old As String = t.Dir & "/old", c As New ADODB.Connection
+        JetStandIn.Jet.CreateDatabase(old & ".mdb", SchemaScript("pms.sql"))
+        c.Open("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & old & ".mdb")
+        For Each s In {"insert into party (pcode,pname,accounttype) values (20,'ALPHA PHARMA',2)", "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)",
+                       "insert into product (pno1,pname,company,groupname) values (3,'PARACETAMOL','20','TABLET')",
+                       "insert into sale (invno,invdate,pcode,gross,type) values ('S0',#03/20/2026#,7,300,'SALE')",
+                       "insert into saledetail (invno,pno1,batchno,quantity,rate,amount) values ('S0',3,'B1',6,50,300)"}
+            c.Execute(s)
+        Next
+        c.Close()
+        Exec("insert into companylist (companyno,datafile) values (1,'" & old & "')",
+             "insert into [money] (mno,mdate,mop,MRecno) values ('M3',#12/12/2026#,'C',17)",
+             "insert into adjustvalue (fromno,tono,amount,type,totype) values ('M3','S0',300,15,'Opening')")
+        Run("Sk_CollectionCompanyWise_MAIN", "3:1:1")
+        Assert.Contains("O-DIST-S0|", ReportWindow.Shown(f))
+    End Sub
+
     ''' <summary>The Dispatch Register's total counts the bills it lists.</summary>
     <Fact>
     Public Sub DispatchRegisterTotalCountsTheListedBills()
