@@ -31,4 +31,15 @@ Public Class DebitRegisterAndPurchaseDateReportTests
         Call New RalbeNix.ReportEssNet().PartyProductByInvoice_mAIN(f, t.Con.ConnectionString, True, New Date(2026, 12, 1), New Date(2026, 12, 31), 0, New Object(100, 20) {}, "op")
         Assert.Contains("SALE-11|05/12/26|PARACETAMOL|B1 []|10|0|50.00|500.00|0.00||0.00||||25/11/26|", Shown(f))
     End Sub
+
+    ''' <summary>Party Product By Invoice (27/11/2019 copy) by composition, transfers out only: RAM's transfer T1 (500.00) is listed under his name.</summary>
+    <Fact>
+    Public Sub PartyProductByInvoiceByCompositionListsTransfersOut()
+        Dim t As New P002Db("insert into party (pcode,pname,accounttype) values (8,'CIPLA LTD',2)", "insert into party (pcode,pname,accounttype) values (7,'RAM STORES',1)",
+            "insert into product (pno1,pname,company) values (3,'PARACETAMOL','8')", "insert into [comp] (compno,compname) values (1,'PARA 500')",
+            "insert into prodcompdetail (pno,compno) values ('3',1)", "insert into stock (pno1,batchno) values (3,'B1')",
+            "insert into transferout (invno,invdate,pcode,type) values ('T1',#12/05/2026#,7,'TOUT')", "insert into transferoutdetail (invno,pno1,batchno,quantity,rate,amount) values ('T1',3,'B1',10,50,500)")
+        Call New RalbeNix.ReportEssNet().PartyProductByInvoice_g27112019(0, f, t.Con.ConnectionString, "12/01/2026", "12/31/2026", New Date(2026, 12, 1), New Date(2026, 12, 31), 3, "7", "3", "8", "'PARA 500'", 1, 0, Nothing, "", 0, "op")
+        Assert.Contains("||RAM STORES|", Shown(f))
+    End Sub
 End Class
