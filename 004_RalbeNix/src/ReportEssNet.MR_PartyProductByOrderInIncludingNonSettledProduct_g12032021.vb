@@ -22,12 +22,11 @@ Partial Public Class ReportEssNet
     ''' zero. RS6, RS7 and RS8 are opened only when incldnstl = 1. A non-zero letterformat fills the
     ''' grid on a hidden form. No return value is assigned.
     ''' </summary>
-    Function MR_PartyProductByOrderInIncludingNonSettledProduct_g12032021(ByVal myform As Object, ByVal constring As String, ByVal p_Dt1 As Object, ByVal p_Dt2 As Object, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal P_TPROD1 As Object, ByVal p_tprod2 As Object, ByVal S_WISE As Boolean, ByVal wbtch As Integer, ByVal P_TBAT As String, ByVal cbox2 As Integer, ByVal incldnstl As Integer, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
+    Function MR_PartyProductByOrderInIncludingNonSettledProduct_g12032021(ByVal myform As Object, ByVal constring As String, ByVal p_Dt1 As Object, ByVal p_Dt2 As Object, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal P_TPROD1 As Object, ByVal p_tprod2 As Object, ByVal t1 As Object, ByVal S_WISE As Boolean, ByVal wbtch As Integer, ByVal P_TBAT As String, ByVal cbox2 As Integer, ByVal incldnstl As Integer, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
         ' Any statement that raises an error is skipped and the next one runs. A failed query
         ' therefore leaves its recordset closed or empty, and later reads of it are skipped in
         ' turn rather than stopping the report.
         On Error Resume Next
-        Dim t1
         Dim tpndgamt_tot, gtot_rp6, gtot_rp3, gtot_rp2, gtot_rp1, grou_tot2, tparty_qty, grou_tot3, grou_tot4, tparty_ppamt, tparty_amt, grntpndgamt_tot, tparty_ppqty, opngqty_tot, gtot_rp5, gtot_rp4 As Double
         Dim k1, bb, cc, t3, t4, xx2, xx3, sql2, sql2a, sql3, sql1a
         Dim errlog As New clsPmsErrorLog
