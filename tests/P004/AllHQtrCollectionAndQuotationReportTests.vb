@@ -50,4 +50,15 @@ Public Class AllHQtrCollectionAndQuotationReportTests
         Assert.Equal("CROCIN|1", f.MSHFlexGrid1.get_TextMatrix(3, 0) & "|" & rs.Fields(0).Value)
         c.Close()
     End Sub
+
+    ''' <summary>Quotation register with no godowns defined: RAM's quotation Q1 (5 CROCIN) is listed.</summary>
+    <Fact>
+    Public Sub QuotationRegisterWithoutGodownsListsTheQuotation()
+        For Each s In {"insert into [group] (gno,groupname) values (1,'TABLET')", "insert into product (pno1,pname,groupname) values (3,'CROCIN','TABLET')",
+                       "insert into quotation (invno,invdate,pcode) values ('Q1',#12/05/2026#,7)", "insert into quotationdetail (invno,pno1,quantity) values ('Q1',3,5)"}
+            t.Con.Execute(s)
+        Next
+        ReportWindow.Run(f, t.Con.ConnectionString, "MR_QuotationRegister_Main")
+        Assert.Contains("Q1|05/12/26|", ReportWindow.Shown(f))
+    End Sub
 End Class
