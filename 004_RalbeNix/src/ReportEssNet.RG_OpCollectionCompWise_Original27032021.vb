@@ -143,6 +143,9 @@ Partial Public Class ReportEssNet
                 Dim wgross As Double
                 Select Case UCase(rs.Fields("totype").Value)
                     Case "OPENING"
+                        rs_store = New ADODB.Recordset
+                        rs_store.Open("select * from companylist", dbcurr, CursorTypeEnum.adOpenStatic)
+                        If rs_store.RecordCount > 0 Then dcode = 1
                         If dcode = 1 Then
                             rs_store.MoveFirst()
                             Do While Not rs_store.EOF

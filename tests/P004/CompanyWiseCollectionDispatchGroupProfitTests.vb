@@ -65,7 +65,7 @@ Public Class CompanyWiseCollectionDispatchGroupProfitTests
         Assert.Equal("INV NO|15", f.MSHFlexGrid1.get_TextMatrix(0, 0) & "|" & f.MSHFlexGrid1.get_TextMatrix(1, 10))
     End Sub
 
-    ''' <summary>With opening bills shown: a receipt (book no 17) against an invoice of last year's data file, listed in companylist, shows that invoice as an O-DIST row.</summary>
+    ''' <summary>With opening bills shown: a receipt (book no 17) against an invoice of last year's data file, listed in companylist, shows that invoice as an O-DIST row (also in the 27/03/2021 copy).</summary>
     <Fact>
     Public Sub ShowOpeningBillListsAnOldYearInvoicePaid()
         Dim old As String = t.Dir & "/old", c As New ADODB.Connection
@@ -82,6 +82,8 @@ Public Class CompanyWiseCollectionDispatchGroupProfitTests
              "insert into [money] (mno,mdate,mop,MRecno) values ('M3',#12/12/2026#,'C',17)",
              "insert into adjustvalue (fromno,tono,amount,type,totype) values ('M3','S0',300,15,'Opening')")
         Run("Sk_CollectionCompanyWise_MAIN", "3:1:1")
+        Assert.Contains("O-DIST-S0|", ReportWindow.Shown(f))
+        Run("Sk_CollectionCompanyWise_MAIN_Original27032021", "3:1:1")
         Assert.Contains("O-DIST-S0|", ReportWindow.Shown(f))
     End Sub
 
