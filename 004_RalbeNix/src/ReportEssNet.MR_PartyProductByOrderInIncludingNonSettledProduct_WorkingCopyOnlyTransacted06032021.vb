@@ -6,11 +6,10 @@ Imports System.Data.OleDb
 Partial Public Class ReportEssNet
 
 
-    Public Function MR_PartyProductByOrderInIncludingNonSettledProduct_WorkingCopyOnlyTransacted06032021(ByVal myform As Object, ByVal constring As String, ByVal p_Dt1 As Object, ByVal p_Dt2 As Object, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal P_TPROD1 As Object, ByVal p_tprod2 As Object, ByVal S_WISE As Boolean, ByVal wbtch As Integer, ByVal P_TBAT As String, ByVal cbox2 As Integer, ByVal incldnstl As Integer, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
+    Public Function MR_PartyProductByOrderInIncludingNonSettledProduct_WorkingCopyOnlyTransacted06032021(ByVal myform As Object, ByVal constring As String, ByVal p_Dt1 As Object, ByVal p_Dt2 As Object, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal P_TPROD1 As Object, ByVal p_tprod2 As Object, ByVal rsp As Object, ByVal S_WISE As Boolean, ByVal wbtch As Integer, ByVal P_TBAT As String, ByVal cbox2 As Integer, ByVal incldnstl As Integer, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
 
         On Error Resume Next
         'orignal modified 14022021
-        Dim rsp As Object
         Dim dbAmtSum, dbPrAmtSum, dbCPiSum, dbTotSum, dbQtyTot, dbcpamt, dblq, dblPsum, dbCPSum, dbpramt, dbramt, dbCPiAmt, dapqty, dacpqty, dbQPTot, dbBalSum As Double
         Dim bsqty2st, bsvalstr, bsvl2stn As Object
         Dim errlog As New clsPmsErrorLog

@@ -9,9 +9,8 @@ Imports System.Data.OleDb
 
 Partial Public Class ReportEssNet
 
-    Public Function MR_PartyProductByOrderInIncludingNonSettledProduct_g17032021(ByVal myform As Object, ByVal constring As String, ByVal p_Dt1 As Object, ByVal p_Dt2 As Object, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal P_TPROD1 As Object, ByVal p_tprod2 As Object, ByVal S_WISE As Boolean, ByVal wbtch As Integer, ByVal P_TBAT As String, ByVal cbox2 As Integer, ByVal incldnstl As Integer, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
+    Public Function MR_PartyProductByOrderInIncludingNonSettledProduct_g17032021(ByVal myform As Object, ByVal constring As String, ByVal p_Dt1 As Object, ByVal p_Dt2 As Object, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal P_TPROD1 As Object, ByVal p_tprod2 As Object, ByVal pcode As Object, ByVal S_WISE As Boolean, ByVal wbtch As Integer, ByVal P_TBAT As String, ByVal cbox2 As Integer, ByVal incldnstl As Integer, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
         On Error Resume Next
-        Dim pcode As Object
         Dim oldmrv, oldmrv1, oldmrv2, finpendingqty, crdr2, pk8 As Double
         Dim oppostk5, oppostk6, oppostk7 As Double
         Dim grpcrdr112, grpnewdtt4, finpendingqty2, grpclqty, grpmrv, grpmrv1, grpcrdr1 As Double

@@ -7,9 +7,8 @@ Imports System.Security.Cryptography
 
 Partial Public Class ReportEssNet
 
-    Public Function MR_PartyProductByOrderInIncludingNonSettledProduct_gg12032021(ByVal myform As Object, ByVal constring As String, ByVal p_Dt1 As Object, ByVal p_Dt2 As Object, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal P_TPROD1 As Object, ByVal p_tprod2 As Object, ByVal S_WISE As Boolean, ByVal wbtch As Integer, ByVal P_TBAT As String, ByVal cbox2 As Integer, ByVal incldnstl As Integer, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
+    Public Function MR_PartyProductByOrderInIncludingNonSettledProduct_gg12032021(ByVal myform As Object, ByVal constring As String, ByVal p_Dt1 As Object, ByVal p_Dt2 As Object, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal P_TPROD1 As Object, ByVal p_tprod2 As Object, ByVal salesmancodes As Object, ByVal S_WISE As Boolean, ByVal wbtch As Integer, ByVal P_TBAT As String, ByVal cbox2 As Integer, ByVal incldnstl As Integer, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
         On Error Resume Next
-        Dim salesmancodes As Object
         Dim k, o, s, ordtemp, saletemp, strord, strsale, str2, str3, str4, str1, Prdt_Value1, strwhere As Object
         Dim E1 As New clsPmsErrorLog
         Dim Cn As New ADODB.Connection

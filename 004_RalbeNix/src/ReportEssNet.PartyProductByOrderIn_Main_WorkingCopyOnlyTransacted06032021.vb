@@ -424,7 +424,7 @@ Partial Public Class ReportEssNet
                 DispRecord(DispStack, 10) = CStr(blnSalePending)
                 DispRecord(DispStack, 11) = CStr(CheckBatch)
                 DispRecord(DispStack, 12) = FilterCostcentrecode
-                MR_PartyProductByOrderInIncludingNonSettledProduct_WorkingCopyOnlyTransacted06032021(myform, constring, filldt1, filldt2, cdt1, cdt2, Party, Product, blnSalePending, CheckBatch, FilterCostcentrecode, Minus_Bal, StRadExcOrd, LoginOperator, RptMenuPath, RptLegend, letterformat)
+                MR_PartyProductByOrderInIncludingNonSettledProduct_WorkingCopyOnlyTransacted06032021(myform, constring, filldt1, filldt2, cdt1, cdt2, Party, Product, oby, blnSalePending, CheckBatch, FilterCostcentrecode, Minus_Bal, StRadExcOrd, LoginOperator, RptMenuPath, RptLegend, letterformat)
             Else
                 ' StRadVsOrd and StRadPndOrd are only ever 0 or 1, so the four cases below cover
                 ' every combination. Only the report routine called differs between them; the row
