@@ -37,16 +37,6 @@ Public Class OrderVsSaleReportTests
         Assert.Contains("BETA|1 X 10|0.0|10.0|0.0|10.0|10.0|120.00|0.00|120.00|0.0|12|", Shown(t))
     End Sub
 
-    ''' <summary>The 12/03/2021 copy of the worker in salesman mode lists the salesmen it is given: RAVI, who took RAM's order for BETA.</summary>
-    <Fact>
-    Public Sub SalesmanModeOfTheMarchCopyListsTheGivenSalesmen()
-        Dim t As New P002Db(Parties, "insert into party (pcode,pname,accounttype,city) values (30,'RAVI',30,'PATNA')",
-            "insert into product (pno1,pname,pack1,pack2) values (4,'BETA','1','10')",
-            "insert into orderin (sno,[date],pcode,salespersonno) values (1,#12/05/2026#,7,30)", "insert into orderindetail (sno,pno1,quantity,rate) values (1,4,10,12)")
-        Call New RalbeNix.ReportEssNet().MR_PartyProductByOrderInIncludingNonSettledProduct_g12032021(f, t.Con.ConnectionString, "12/01/2026", "12/31/2026", New Date(2026, 12, 1), New Date(2026, 12, 31), "7", "4", "30", True, 0, "", 1, 1, "op")
-        Assert.Contains("RAVI,PATNA|", ReportWindow.Shown(f))
-    End Sub
-
     ''' <summary>SHYAM's order pending from November (ZETA) is listed under SHYAM only, not under RAM, who ordered BETA in December.</summary>
     <Fact>
     Public Sub PendingOpeningStaysWithItsParty()
@@ -58,13 +48,15 @@ Public Class OrderVsSaleReportTests
                         "ZETA|1 X 10|5.0|0.0|0.0|0.0|5.0|0.00|0.00|0.00|0.0|0|" & vbLf, Shown(t))
     End Sub
 
-    ''' <summary>The worker in salesman mode lists the salesmen it is given: RAVI, who took RAM's order for BETA.</summary>
+    ''' <summary>The worker and its 12/03/2021 copy in salesman mode list the salesmen they are given: RAVI, who took RAM's order for BETA.</summary>
     <Fact>
     Public Sub SalesmanModeListsTheGivenSalesmen()
         Dim t As New P002Db(Parties, "insert into party (pcode,pname,accounttype,city) values (30,'RAVI',30,'PATNA')",
             "insert into product (pno1,pname,pack1,pack2) values (4,'BETA','1','10')",
             "insert into orderin (sno,[date],pcode,salespersonno) values (1,#12/05/2026#,7,30)", "insert into orderindetail (sno,pno1,quantity,rate) values (1,4,10,12)")
         Call New RalbeNix.ReportEssNet().MR_PartyProductByOrderInIncludingNonSettledProduct(f, t.Con.ConnectionString, "12/01/2026", "12/31/2026", New Date(2026, 12, 1), New Date(2026, 12, 31), "7", "4", "30", True, 0, "", 1, 1, "op")
+        Assert.Contains("RAVI,PATNA|", ReportWindow.Shown(f))
+        Call New RalbeNix.ReportEssNet().MR_PartyProductByOrderInIncludingNonSettledProduct_g12032021(f, t.Con.ConnectionString, "12/01/2026", "12/31/2026", New Date(2026, 12, 1), New Date(2026, 12, 31), "7", "4", "30", True, 0, "", 1, 1, "op")
         Assert.Contains("RAVI,PATNA|", ReportWindow.Shown(f))
     End Sub
 End Class

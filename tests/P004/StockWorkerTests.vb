@@ -137,20 +137,6 @@ Public Class StockWorkerTests
         Assert.Equal(5, f.MSHFlexGrid1.Rows)
     End Sub
 
-    ''' <summary>Opening stock of the godown MAIN on 1 December by the 10/12/2020 copy: its opening 10, purchase 20 and sale 5 give 25; the sale from SHOP is not taken.</summary>
-    <Fact>
-    Public Sub GodownOpeningStockOfTheDecember2020CopyNetsTheGodownsMovement()
-        Exec("insert into prodstockopening (pno1,quantity,godownname) values (3,10,'MAIN');" &
-             "insert into purchase (sno,sdate,pcode) values ('5',#05/01/2026#,21);" &
-             "insert into purchasedetail (sno,pno1,qtybilled,godownname) values ('5',3,20,'MAIN');" &
-             "insert into sale (invno,invdate,pcode) values ('11',#06/01/2026#,22);" &
-             "insert into saledetail (invno,pno1,quantity,godownname) values ('11',3,5,'MAIN');" &
-             "insert into saledetail (invno,pno1,quantity,godownname) values ('11',3,7,'SHOP')")
-        Dim a As ADODB.Recordset = Nothing, b As ADODB.Recordset = Nothing, o As ADODB.Recordset = Nothing
-        Assert.Equal(25.0, CDbl(r.MR_ReturnOpeningStock_QUERYTOOCOMPLEX10122020(3, New Date(2026, 12, 1), cs, a, b, o, "MAIN")))
-        Assert.Equal("3|25", o.Fields("pno1").Value & "|" & CDbl(o.Fields("temp2").Value))
-    End Sub
-
     <Fact>
     Public Sub MultiUnitStockEvaluationKeepsTheTickedStockStates()
         Exec("insert into unitname (sno,unitname) values (1,'BOX');update product set unit='STRIP' where pno1=3;" &
@@ -166,7 +152,7 @@ Public Class StockWorkerTests
         Assert.Equal("Total|||||57.00||1113.00||1323.00||0.00", Row(7))
     End Sub
 
-    ''' <summary>Opening stock of the godown MAIN on 1 December: its opening 10, purchase 20 and sale 5 give 25; the sale from SHOP is not taken.</summary>
+    ''' <summary>Opening stock of the godown MAIN on 1 December, by the worker and its two copies: its opening 10, purchase 20 and sale 5 give 25; the sale from SHOP is not taken.</summary>
     <Fact>
     Public Sub GodownOpeningStockNetsTheGodownsReceiptsAndIssues()
         Exec("insert into prodstockopening (pno1,quantity,godownname) values (3,10,'MAIN');" &
@@ -179,6 +165,8 @@ Public Class StockWorkerTests
         Assert.Equal(25.0, CDbl(r.MR_ReturnOpeningStock(3, New Date(2026, 12, 1), cs, a, b, o, "MAIN")))
         Assert.Equal("3|25", o.Fields("pno1").Value & "|" & CDbl(o.Fields("temp2").Value))
         Assert.Equal(25.0, r.MR_ReturnOpeningStock_ErrorOnWindows10(3, New Date(2026, 12, 1), cs, a, b, o, "MAIN"))
+        Assert.Equal("3|25", o.Fields("pno1").Value & "|" & CDbl(o.Fields("temp2").Value))
+        Assert.Equal(25.0, CDbl(r.MR_ReturnOpeningStock_QUERYTOOCOMPLEX10122020(3, New Date(2026, 12, 1), cs, a, b, o, "MAIN")))
         Assert.Equal("3|25", o.Fields("pno1").Value & "|" & CDbl(o.Fields("temp2").Value))
     End Sub
 End Class
