@@ -214,7 +214,7 @@ Partial Public Class ReportEssNet
 						Else
 							sql = "SELECT saledetail.QUANTITY, SALEDETAIL.FREEQUANTITY, stock.netrate , saledetail.recpos FROM ((((saledetail LEFT JOIN sale ON sale.invno=saledetail.invno) LEFT JOIN stock ON (stock.PNO1=SALEDETAIL.PNO1 and saledetail.batchno=stock.batchno))LEFT JOIN product ON product.pno1=saledetail.pno1 )LEFT JOIN party ON party.pcode=product.company) where party.pname = '" & Replace(m_party, "'", "''") & "' AND SALE.invdate between # " & P_Dt1 & "# and # " & P_Dt2 & " # "
 							q = "SELECT transferoutdetail.QUANTITY, transferoutDETAIL.FREEQUANTITY, stock.netrate , transferoutdetail.recpos FROM ((((transferoutdetail LEFT JOIN transferout ON transferout.invno=transferoutdetail.invno) LEFT JOIN stock ON (stock.PNO1=transferoutDETAIL.PNO1 and stock.batchno=transferoutdetail.batchno))LEFT JOIN product ON product.pno1=transferoutdetail.pno1 )LEFT JOIN party ON party.pcode=product.company)  where  party.pname = '" & Replace(m_party, "'", "''") & "'AND TRANSFEROUT.invdate between # " & P_Dt1 & "# and # " & P_Dt2 & " # "
-							sql = sql & " UNION " & q
+							sql = sql & " UNION ALL " & q
 						End If
 						rs1 = Nothing
 						rs1 = New ADODB.Recordset
@@ -323,7 +323,7 @@ Partial Public Class ReportEssNet
 				Else
 					sql = "SELECT saledetail.QUANTITY, SALEDETAIL.FREEQUANTITY, iif(isnull( stock.netrate),0,stock.netrate) as netrate , saledetail.recpos FROM ((((saledetail LEFT JOIN sale ON sale.invno=saledetail.invno) LEFT JOIN stock ON (stock.PNO1=SALEDETAIL.PNO1 and saledetail.batchno=stock.batchno))LEFT JOIN product ON product.pno1=saledetail.pno1 )LEFT JOIN party ON party.pcode=product.company) where party.pname = '" & Replace(m_party, "'", "''") & "' AND SALE.invdate between # " & P_Dt1 & "# and # " & P_Dt2 & " # "
 					q = "SELECT transferoutdetail.QUANTITY, transferoutDETAIL.FREEQUANTITY, iif(isnull( stock.netrate),0,stock.netrate) as netrate , transferoutdetail.recpos FROM ((((transferoutdetail LEFT JOIN transferout ON transferout.invno=transferoutdetail.invno) LEFT JOIN stock ON (stock.PNO1=transferoutDETAIL.PNO1 and stock.batchno=transferoutdetail.batchno))LEFT JOIN product ON product.pno1=transferoutdetail.pno1 )LEFT JOIN party ON party.pcode=product.company)  where  party.pname = '" & Replace(m_party, "'", "''") & "'AND TRANSFEROUT.invdate between # " & P_Dt1 & "# and # " & P_Dt2 & " # "
-					sql = sql & " UNION " & q
+					sql = sql & " UNION ALL " & q
 				End If
 				rs1 = Nothing
 				rs1 = New ADODB.Recordset

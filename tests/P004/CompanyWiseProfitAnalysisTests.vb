@@ -83,13 +83,13 @@ Public Class CompanyWiseProfitAnalysisTests
         Assert.StartsWith("BETA LABS|200.00|100.00|100.00|100.00|", Run("MSHFlexGrid4:1", "MSHFlexGrid2:1")(4))
     End Sub
 
-    ''' <summary>HQtr/salesman wise over sales and transfers (both types ticked): RAVI's transfer of 2 x 50 of ALPHA's goods (cost 2 x 30) adds to ALPHA's 500 of sales (cost 330).</summary>
+    ''' <summary>HQtr/salesman wise over sales and transfers (both types ticked): RAVI's transfer of 10+1 x 50 of ALPHA's goods, a line like the sale's, adds its 500 and cost 330 to ALPHA's 500 of sales (cost 330).</summary>
     <Fact>
     Public Sub SalesmanWiseSalesAndTransfersAddUpPerCompany()
         t.Con.Execute("insert into party (pcode,pname,accounttype) values (30,'RAVI',30)")
         t.Con.Execute("update sale set salespersonno=30")
         t.Con.Execute("insert into transferout (invno,invdate,pcode,salespersonno,postinginreport) values ('T1',#12/06/2026#,7,30,-1)")
-        t.Con.Execute("insert into transferoutdetail (invno,pno1,batchno,quantity,rate) values ('T1',3,'B1',2,50)")
-        Assert.Contains("ALPHA PHARMA|600.00|390.00|", String.Join(vbLf, Run("MSHFlexGrid1:1 MSHFlexGrid1:2 MSHFlexGrid4:1", "MSHFlexGrid2:1")))
+        t.Con.Execute("insert into transferoutdetail (invno,pno1,batchno,quantity,freequantity,rate,recpos) values ('T1',3,'B1',10,1,50,'1')")
+        Assert.Contains("ALPHA PHARMA|1000.00|660.00|", String.Join(vbLf, Run("MSHFlexGrid1:1 MSHFlexGrid1:2 MSHFlexGrid4:1", "MSHFlexGrid2:1")))
     End Sub
 End Class
