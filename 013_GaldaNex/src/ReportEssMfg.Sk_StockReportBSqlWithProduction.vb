@@ -834,21 +834,21 @@ Partial Public Class ReportEssMfg
         '=============================================== 
         Sql12 = "SELECT '43' As Type2,'0' As Type1,'D' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,'PRODUCTION' As TaxPer," & _
                PTStr & " + 'PRODUCTION' As CrtFld,Temp.Dstring As Batchno,First(Stock.Expdate) As Expdate, Sum(Temp.DDouble) As Qty,'0' As Free, '0' As Amount," & _
-               " (Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Temp.Dstring ) As Rate," & _
-               " (Select First(Stock.Mrp) From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Temp.Dstring And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Mrp" & _
-               " FROM ((TEMP LEFT JOIN Product On Temp.Dlong = Product.Pno1) LEFT JOIN Party On Product.Company = Party.Pcode) LEFT JOIN Stock On Temp.Dlong = Stock.Pno1 And Temp.Dstring = Stock.Batchno " & _
+               " (Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Left(Temp.Dstring,InStr(Temp.Dstring,':$:')-1) ) As Rate," & _
+               " (Select First(Stock.Mrp) From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Left(Temp.Dstring,InStr(Temp.Dstring,':$:')-1) And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Mrp" & _
+               " FROM ((TEMP LEFT JOIN Product On Temp.Dlong = Product.Pno1) LEFT JOIN Party On Product.Company = Party.Pcode) LEFT JOIN Stock On Temp.Dlong = Stock.Pno1 And Left(Temp.Dstring,InStr(Temp.Dstring,':$:')-1) = Stock.Batchno " & _
                "Where Temp.Dinteger = 1" & _
                " Group By product.pname,Party.Pname,product.pno1,Temp.Dstring,Stock.Expdate,Product.Groupname"
 
         ' Sql12 takes Temp rows with Dinteger 1 (input before P_Dt1) as Type 'D'. This query takes
         ' Dinteger 3 (output before P_Dt1) as Type 'C', and both go into SqlBefore. Batchno here
         ' is Temp.Dstring, the packed ":$:" text written by the loop, and Qty comes from Ddouble.
-        ' Free and Amount are the text '0'.
+        ' Stock is matched on the batch before its first ":$:". Free and Amount are the text '0'.
         Sql13 = "SELECT '44' As Type2,'0' As Type1,'C' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,'PRODUCTION' As TaxPer," & _
                PTStr & " + 'PRODUCTION' As CrtFld,Temp.Dstring As Batchno,First(Stock.Expdate) As Expdate, Sum(Temp.DDouble) As Qty,'0' As Free, '0' As Amount," & _
-               " (Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Temp.Dstring ) As Rate," & _
-               " (Select First(Stock.Mrp) From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Temp.Dstring And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Mrp" & _
-               " FROM ((TEMP LEFT JOIN Product On Temp.Dlong = Product.Pno1) LEFT JOIN Party On Product.Company = Party.Pcode) LEFT JOIN Stock On Temp.Dlong = Stock.Pno1 And Temp.Dstring = Stock.Batchno " & _
+               " (Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Left(Temp.Dstring,InStr(Temp.Dstring,':$:')-1) ) As Rate," & _
+               " (Select First(Stock.Mrp) From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Left(Temp.Dstring,InStr(Temp.Dstring,':$:')-1) And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Mrp" & _
+               " FROM ((TEMP LEFT JOIN Product On Temp.Dlong = Product.Pno1) LEFT JOIN Party On Product.Company = Party.Pcode) LEFT JOIN Stock On Temp.Dlong = Stock.Pno1 And Left(Temp.Dstring,InStr(Temp.Dstring,':$:')-1) = Stock.Batchno " & _
                "Where Temp.Dinteger = 3" & _
                " Group By product.pname,Party.Pname,product.pno1,Temp.Dstring,Stock.Expdate,Product.Groupname"
 
@@ -857,9 +857,9 @@ Partial Public Class ReportEssMfg
         ' case those columns are null.
         Sql14 = "SELECT '45' As Type2,'22' As Type1,'D' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,'PRODUCTION' As TaxPer," & _
                PTStr & " + 'PRODUCTION' As CrtFld,Temp.Dstring As Batchno,First(Stock.Expdate) As Expdate, Sum(Temp.DDouble) As Qty,'0' As Free, '0' As Amount," & _
-               " (Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Temp.Dstring ) As Rate," & _
-               " (Select First(Stock.Mrp) From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Temp.Dstring And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Mrp" & _
-               " FROM ((TEMP LEFT JOIN Product On Temp.Dlong = Product.Pno1) LEFT JOIN Party On Product.Company = Party.Pcode) LEFT JOIN Stock On Temp.Dlong = Stock.Pno1 And Temp.Dstring = Stock.Batchno " & _
+               " (Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Left(Temp.Dstring,InStr(Temp.Dstring,':$:')-1) ) As Rate," & _
+               " (Select First(Stock.Mrp) From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Left(Temp.Dstring,InStr(Temp.Dstring,':$:')-1) And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Mrp" & _
+               " FROM ((TEMP LEFT JOIN Product On Temp.Dlong = Product.Pno1) LEFT JOIN Party On Product.Company = Party.Pcode) LEFT JOIN Stock On Temp.Dlong = Stock.Pno1 And Left(Temp.Dstring,InStr(Temp.Dstring,':$:')-1) = Stock.Batchno " & _
                "Where Temp.Dinteger = 2" & _
                " Group By product.pname,Party.Pname,product.pno1,Temp.Dstring,Stock.Expdate,Product.Groupname"
 
@@ -868,9 +868,9 @@ Partial Public Class ReportEssMfg
         ' as one row per date.
         Sql15 = "SELECT '46' As Type2,'23' As Type1,'C' As Type,product.pno1 As Pno1,product.pname As Product,Party.Pname As Company,Product.GroupName As GroupName,'PRODUCTION' As TaxPer," & _
                PTStr & " + 'PRODUCTION' As CrtFld,Temp.Dstring As Batchno,First(Stock.Expdate) As Expdate, Sum(Temp.DDouble) As Qty,'0' As Free, '0' As Amount," & _
-               " (Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Temp.Dstring ) As Rate," & _
-               " (Select First(Stock.Mrp) From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Temp.Dstring And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Mrp" & _
-               " FROM ((TEMP LEFT JOIN Product On Temp.Dlong = Product.Pno1) LEFT JOIN Party On Product.Company = Party.Pcode) LEFT JOIN Stock On Temp.Dlong = Stock.Pno1 And Temp.Dstring = Stock.Batchno " & _
+               " (Select " & P_SRS & " From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Left(Temp.Dstring,InStr(Temp.Dstring,':$:')-1) ) As Rate," & _
+               " (Select First(Stock.Mrp) From Stock Where Stock.Pno1 = Product.Pno1 And Stock.Batchno = Left(Temp.Dstring,InStr(Temp.Dstring,':$:')-1) And Stock.Entdate <= #" & MfgJetDate(P_Dt2) & "#) As Mrp" & _
+               " FROM ((TEMP LEFT JOIN Product On Temp.Dlong = Product.Pno1) LEFT JOIN Party On Product.Company = Party.Pcode) LEFT JOIN Stock On Temp.Dlong = Stock.Pno1 And Left(Temp.Dstring,InStr(Temp.Dstring,':$:')-1) = Stock.Batchno " & _
                "Where Temp.Dinteger = 4" & _
                " Group By  product.pname,Party.Pname,product.pno1,Temp.Dstring,Stock.Expdate,Product.Groupname"
 

@@ -53,4 +53,13 @@ Public Class MfgChargesAndBankStockTests
         Assert.Contains(Rows(), Function(x) x.StartsWith("PARACETAMOL|B1||70|140.00|0|0.00|20|60.00|50|100.00|"))
         Assert.Contains(Rows(), Function(x) x.StartsWith("CROCIN|C1||90|270.00|0|0.00|10|40.00|80|240.00|"))
     End Sub
+
+    <Fact>
+    Public Sub BankStockShowsTheExpiryOfAProducedBatch()
+        Exec(mainCs, "insert into Party (pcode,pname) values (8,'CIPLA'); insert into Product (pno1,pname,company,groupname) values (2,'CROCIN',8,'TABLET');" &
+             "insert into Stock (Pno1,pno2,Batchno,quantity,purchaserate,entdate,expdate) values (2,2,'C1',0,3,#4/1/2024#,#12/31/2026#)")
+        Exec(cs, "insert into Processing (Processingname,Dateofprocessing) values ('P1',#4/20/2024#); insert into ProcessingOutDetail (processingname,outpno1,outpno1qty,rate,BatchNo) values ('P1',2,40,3,'C1')")
+        Run("BankStockReportToolStripMenuItem", "01/04/2024", "30/04/2024", 2)
+        Assert.Contains(Rows(), Function(x) x.StartsWith("CROCIN|C1|12/2026|0|0.00|40|120.00|"))
+    End Sub
 End Class
