@@ -311,5 +311,6 @@ Partial Public Class ReportEssMfg
 			End If
 			ReturnOpeningStock_Mfg = mOS
 		End If
+		common.pmsCloseConnection(mcon)
 	End Function
 End Class
