@@ -55,6 +55,7 @@ Partial Public Class ReportEssMfg
         mcdt = DateAdd("d", -1, cdtt)
         xcdt = KE_as_TableDataListInDataTable("Select * From Company", M1Connection).Rows(0).Item("YearFrom")
         If mcdt < xcdt Then
+            Call pmsCloseConnection(M1Connection)
             Return tproductionopening
         Else
             ' Each Date is turned into text by the current culture, then Mid reorders it into the
@@ -230,6 +231,7 @@ Partial Public Class ReportEssMfg
             If Not IsDBNull(Storerec1.Rows(0).Item("Temp")) Then
                 tproductionopening = tproductionopening + Storerec1.Rows(0).Item("Temp")
             End If
+            Call pmsCloseConnection(M1Connection)
             Return tproductionopening
         End If
     End Function
