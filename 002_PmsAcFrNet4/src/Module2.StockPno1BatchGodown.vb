@@ -49,6 +49,9 @@ Partial Module Module2
         ' ending the SQL string literal early.
         Dim sbth As String = Replace(bth, "'", "''")
         Dim sgod As String = Replace(ggod, "'", "''")
+        ' The Index lines above fail harmlessly where a table object is not set, so Err is cleared for
+        ' the check after the queries.
+        Err.Clear()
         ' Str puts a leading space before a non-negative number, for example Str(42) gives " 42".
         ' The trims strip it before it goes into the SQL.
         rs = Db.OpenRecordset("select prodstockopening.* from prodstockopening where (pno1=" & _
@@ -101,6 +104,13 @@ Partial Module Module2
         LTrim(RTrim(Str(PPno))) & " and fromgno='" & sgod & "' and batchno = '" & sbth & "'", RecordsetTypeEnum.dbOpenDynaset)
         rstocktrn1 = Db.OpenRecordset("select stocktransfer.* from stocktransfer where pno1=" & _
             LTrim(RTrim(Str(PPno))) & " and togno='" & sgod & "' and batchno = '" & sbth & "'", RecordsetTypeEnum.dbOpenDynaset)
+        ' A query that failed to open would make its loop below spin for ever.
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            rs.Close() : rs1.Close() : rs2.Close() : rs3.Close() : rs4.Close() : rs5.Close() : rs6.Close() : rs7.Close() : rs8.Close() : rs9.Close() : rs10.Close()
+            rs11.Close() : rs12.Close() : rs13.Close() : rs14.Close() : rs15.Close() : rs16.Close() : rs17.Close() : rs20a.Close() : rstocktrn.Close() : rstocktrn1.Close()
+            Exit Function
+        End If
 
         ' MoveFirst on an empty DAO recordset raises an error, so it runs only when rows exist. On
         ' an empty recordset EOF is already True, so its loop below does nothing.
