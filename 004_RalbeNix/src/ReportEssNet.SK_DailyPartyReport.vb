@@ -10,6 +10,10 @@ Partial Public Class ReportEssNet
         Dim p As ADODB.Connection
         p = New ADODB.Connection
         p.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
         Dim trs As New ADODB.Recordset
         Dim trs1 As New ADODB.Recordset
         Dim trs2 As New ADODB.Recordset
@@ -193,6 +197,7 @@ Partial Public Class ReportEssNet
                 End If
                 trs = Nothing
                 trs = New ADODB.Recordset
+                Err.Clear()
                 trs.Open(sqlstring10, p, ADODB.CursorTypeEnum.adOpenStatic)
                 lx = trs.RecordCount
                 lx2 = st4
@@ -262,10 +267,17 @@ Partial Public Class ReportEssNet
                 trs = Nothing
                 trs = New ADODB.Recordset
 
+                Err.Clear()
                 trs.Open(sqlstring10, p, ADODB.CursorTypeEnum.adOpenStatic)
 
                 lx = trs.RecordCount
                 lx2 = st4
+            End If
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                JK_CloseProgressbar()
+                p.Close()
+                Exit Sub
             End If
 
 
@@ -524,7 +536,14 @@ Partial Public Class ReportEssNet
             End If
             trs5 = Nothing
             trs5 = New ADODB.Recordset
+            Err.Clear()
             trs5.Open(sqlstring10, p, ADODB.CursorTypeEnum.adOpenStatic)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                JK_CloseProgressbar()
+                p.Close()
+                Exit Sub
+            End If
 
             '.. Display into grid
             m1 = 2
@@ -774,7 +793,7 @@ Partial Public Class ReportEssNet
                     " Where Sale.Invdate Between #" & p_Dt1 & "# And #" & p_Dt2 & "# " & _
                     " and party.pcode in (0)   Group By Sale.Invdate "
 
-                sqlstring3 = "Select distinct party.pcode,party.pname,party.city from sale " & _
+                sqlstring3 = "Select distinct party.pcode,party.pname as party,party.city from sale " & _
                              "inner join party on sale.pcode=party.pcode Where Sale.Invdate Between #" & p_Dt1 & "# And #" & p_Dt2 & "# and party.pcode in" & _
                              " (" & P_TPROD1 & ") "
                 ''Transferout
@@ -787,7 +806,7 @@ Partial Public Class ReportEssNet
                     " Where Transferout.Invdate Between #" & p_Dt1 & "# And #" & p_Dt2 & "# " & _
                     " and party.pcode in (0)   Group By Transferout.Invdate "
 
-                sqlstring15 = "Select distinct party.pcode,party.pname,party.city from Transferout " & _
+                sqlstring15 = "Select distinct party.pcode,party.pname as party,party.city from Transferout " & _
                              "inner join party on Transferout.pcode=party.pcode Where Transferout.Invdate Between #" & p_Dt1 & "# And #" & p_Dt2 & "# and party.pcode in" & _
                              " (" & P_TPROD1 & ") "
 
@@ -834,6 +853,7 @@ Partial Public Class ReportEssNet
 
             trs = Nothing
             trs = New ADODB.Recordset
+            Err.Clear()
             trs.Open(sqlstring10, p, ADODB.CursorTypeEnum.adOpenStatic)
             lx = trs.RecordCount
             lx2 = st4
@@ -841,6 +861,12 @@ Partial Public Class ReportEssNet
             trs1 = Nothing
             trs1 = New ADODB.Recordset
             trs1.Open(sqlstring4, p, ADODB.CursorTypeEnum.adOpenStatic)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                JK_CloseProgressbar()
+                p.Close()
+                Exit Sub
+            End If
             '.. Abort operation.
             If pmsProcessStatus(entry, "") Then p.Close() : Exit Sub
 

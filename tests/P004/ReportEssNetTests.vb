@@ -191,6 +191,14 @@ Public Class ReportEssNetTests
         Assert.Equal({"ZYDUS", "PARACETAMOL|PARA 500"}, {Cell(4, 0) & Cell(4, 7) & Cell(4, 8), Cell(5, 0) & "|" & Cell(5, 7)})
     End Sub
 
+    ''' <summary>D-W-M party wise, weekly, of sale and transfer out for RAM STORES: the sale of 5/12 (500) and the transfer of 9/12 (300), with no Monday between them, make one week of 800.</summary>
+    <Fact>
+    Public Sub DailyPartyReportWeeklyOfSaleAndTransferAddsBoth()
+        Exec("insert into transferout (invno,invdate,pcode,gross) values ('T1',#12/09/2026#,7,300)")
+        r.SK_DailyPartyReport(f, cs, 3, 2, "12/01/2026", "12/31/2026", d1, d2, "7", "", 0, False, "op", "", "", 1)
+        Assert.Equal("05/12/26-09/12/26|RAM STORES||800.00|800.00|800.00|800.00", Cell(0, 2) & "|" & String.Join("|", Enumerable.Range(0, 6).Select(Function(c) Cell(1, c))))
+    End Sub
+
     <Fact>
     Public Sub AdvancedReportReturnsSaleBillRows()
         Dim res = New RalbeNix.AdvancedReport.AdvancedReportMasterCreator().Create(New RalbeNix.AdvancedReport.AdvancedReportRequest With {
