@@ -9,6 +9,10 @@ Partial Public Class ReportEssNet
         Dim oErrorLog As New clsPmsErrorLog
         Dim MyCon As New ADODB.Connection
         MyCon.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
 
         myform.mshflexgrid1.fixedrows = 1
         myform.mshflexgrid1.set_cols(0)
@@ -117,7 +121,13 @@ Partial Public Class ReportEssNet
 
         rs = Nothing
         rs = New ADODB.Recordset
+        Err.Clear()
         rs.Open(Ssql, MyCon, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            MyCon.Close()
+            Exit Sub
+        End If
         rs.MoveFirst()
 
         dm = 0
