@@ -11,7 +11,8 @@ Partial Public Class ReportEssNet
 #Region "Product Wise Sale Report With Party Areawise Company wise Detail Removed Operator"
     Function ProductWiseSaleReportDetailCompanyAArea_Main(ByVal myform As Object, ByVal constring As String, ByVal UseReportDateUniv As Boolean, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispRecord(,) As Object, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0) As Object 'updated(01/10/20007)
         ' Any failing statement is skipped and execution continues with the next one, so later
-        ' steps can run on values that were never set.
+        ' steps can run on values that were never set; only a failed connection open or company
+        ' query is shown and ends the step.
         On Error Resume Next
         Dim o As New clsPmsErrorLog
         myform.mshflexgrid1.rows = 0
@@ -37,7 +38,12 @@ Partial Public Class ReportEssNet
         Dim newstack As Object
         '*** Open the DataSource.
         Dim mycon As New ADODB.Connection
+        Err.Clear()
         mycon.Open(constring) 'updated
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Function
+        End If
 
         cdt1 = cddt1
         cdt2 = cddt2
@@ -46,7 +52,13 @@ Partial Public Class ReportEssNet
         If UseReportDateUniv = False Then
             Dim rs As New ADODB.Recordset
             str = "SELECT yearfrom, yearto,prefix From company"
+            Err.Clear()
             rs.Open(str, mycon, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                mycon.Close()
+                Exit Function
+            End If
             ' A value that is not a date, or that reads as bare midnight, counts as unset, and the
             ' company's financial year is used instead.
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
