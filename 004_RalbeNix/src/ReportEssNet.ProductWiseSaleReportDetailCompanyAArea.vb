@@ -40,6 +40,10 @@ Partial Public Class ReportEssNet
         Dim GSCNT6 As Double
         Dim pms_cnt As New ADODB.Connection
         pms_cnt.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
         Dim pms_rs As New ADODB.Recordset
         Dim pmsr As New ADODB.Recordset
 
@@ -159,7 +163,13 @@ Partial Public Class ReportEssNet
 
         pms_rs = Nothing
         pms_rs = New ADODB.Recordset
+        Err.Clear()
         pms_rs.Open(q, pms_cnt, ADODB.CursorTypeEnum.adOpenStatic)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            pms_cnt.Close()
+            Exit Sub
+        End If
         If pms_rs.RecordCount > 0 Then pms_rs.MoveFirst() Else Exit Sub
         Do While Not pms_rs.EOF
             LCnt = pms_rs.AbsolutePosition
