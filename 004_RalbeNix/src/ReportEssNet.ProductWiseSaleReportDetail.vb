@@ -11,6 +11,10 @@ Partial Public Class ReportEssNet
         Dim qstr As String
         Dim con As New ADODB.Connection
         con.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Function
+        End If
 
         Dim oldClsr, item_discount, item_type, m_str, BatchToPrint, SPos, m_promotionstr As String
         Dim k, j, i, TRow, ns, rv As Integer
@@ -248,7 +252,14 @@ Partial Public Class ReportEssNet
 
         rs = Nothing
         rs = New ADODB.Recordset
+        Err.Clear()
         rs.Open(qstr, con, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            rs1.Close()
+            con.Close()
+            Exit Function
+        End If
 
         If rs.RecordCount > 0 Then rs.MoveFirst()
         myform.MSHFlexGrid1.Rows = myform.MSHFlexGrid1.Rows + 1
