@@ -12,6 +12,10 @@ Partial Public Class ReportEssNet
         Dim myer As New clsPmsErrorLog
         Dim conmain As New ADODB.Connection
         conmain.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
         myform.MSHFLexgrid1.rows = 0
         myform.MSHFLexgrid1.set_cols(0)
         myform.label3.text = ""
@@ -212,7 +216,13 @@ Partial Public Class ReportEssNet
 
             rs = Nothing
             rs = New ADODB.Recordset
+            Err.Clear()
             rs.Open(QRY, conmain, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                conmain.Close()
+                Exit Sub
+            End If
 
             Vtot = 0
             VTOT1 = 0

@@ -375,6 +375,34 @@ Public Class ReportMenuTests
         Assert.Contains("GRAND TOTAL : |" & New String("|"c, 20) & "0.00||1005.20|", ReportWindow.Shown(f))
     End Sub
 
+    ''' <summary>
+    ''' Company wise price list of all companies, one of them D'SOUZA LABS: the failed query is shown and the report ends.
+    ''' (It looped for ever; here its window holds it at row 1000 on its own thread, so the test fails, but that thread stays.)
+    ''' </summary>
+    <Fact>
+    Public Sub CompanyPriceListWhoseQueryFailsSaysSoAndEnds()
+        t.Con.Execute("insert into party (pcode,pname,accounttype) values (9,'D''SOUZA LABS',2)")
+        t.Con.Execute("update product set company='9' where pno1=4")
+        Dim said As Boolean
+        Dim th As New Threading.Thread(Sub()
+                                           Modal.WhenShown("MessageBoxForm", Sub(m)
+                                                                                 said = True
+                                                                                 m.DialogResult = DialogResult.OK
+                                                                             End Sub)
+                                           ReportWindow.Run(New TaxDiffAndTaxColumnReportTests.EndlessReport With {.MSHFlexGrid1 = New EndlessGrid}, t.Con.ConnectionString, "PriceListAll_Main", Tick(1), Tick())
+                                       End Sub) With {.IsBackground = True}
+        th.SetApartmentState(Threading.ApartmentState.STA)
+        th.Start()
+        Assert.True(th.Join(30000))
+        Assert.True(said)
+    End Sub
+
+    ''' <summary>The endless report's grid with the column count the price list's entry sets.</summary>
+    Public Class EndlessGrid
+        Inherits TaxDiffAndTaxColumnReportTests.EndlessReport.Grid
+        Public Property Cols As Integer
+    End Class
+
     ''' <summary>Company wise outstanding: the last (here the only) company's two bills get their total row.</summary>
     <Fact>
     Public Sub CompanyOutstandingCollectionTotalsTheLastCompany()
