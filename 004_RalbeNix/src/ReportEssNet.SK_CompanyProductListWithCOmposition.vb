@@ -11,7 +11,7 @@ Partial Public Class ReportEssNet
     Public Sub SK_CompanyProductListWithCOmposition(ByVal myform As Object, ByVal constring As Object, ByVal P_TPROD1 As Object, ByVal R_Col As Object)
 
         ' A failing statement is skipped and the next one runs, so the report does not stop on an
-        ' error.
+        ' error; only a failed connection open or party query is shown and ends the report.
         On Error Resume Next
 
         Dim M_Quality As Long, ii, i, k, j
@@ -28,6 +28,10 @@ Partial Public Class ReportEssNet
 
         Dim MyConn As New ADODB.Connection
         MyConn.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
 
         Dim RSet As New ADODB.Recordset
         Dim RSet1 As New ADODB.Recordset
@@ -162,7 +166,13 @@ Partial Public Class ReportEssNet
             PartyMarks = "NULL"
         End If
         PartyCmd.CommandText = "Select * From Party Where pcode in (" & PartyMarks & ") order by pname"
+        Err.Clear()
         RSet.Open(PartyCmd, Type.Missing, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            MyConn.Close()
+            Exit Sub
+        End If
 
         Do While Not RSet.EOF
 
