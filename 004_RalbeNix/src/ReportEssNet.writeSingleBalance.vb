@@ -115,8 +115,7 @@ Partial Public Class ReportEssNet
         Dim accounttype As Integer
         Dim totalTransactionBalance As Double
         Dim strSQL As String = String.Empty
-        ' pmsFillDataTable returns an empty table when the query fails, so an unknown account and
-        ' a database error both return 0 here.
+        ' An unknown account returns 0 here; a failed query raises in pmsFillDataTable.
         dtPartyInfo = pmsFillDataTable("SELECT accounttype, dropening, cropening FROM party WHERE pcode=" & accountCode, connectionString)
         If dtPartyInfo.Rows.Count = 0 Then
             Return 0
@@ -452,10 +451,10 @@ Partial Public Class ReportEssNet
                 End Using
             End Using
         Catch ex As Exception
-
+            Throw
         End Try
-        ' Errors are swallowed, so a failed connection or query returns an empty table. Callers
-        ' see zero rows and cannot tell that apart from no data.
+        ' A failed connection or query is passed on to the caller, so it is not taken for a
+        ' table with no rows.
         Return dt
     End Function
 
