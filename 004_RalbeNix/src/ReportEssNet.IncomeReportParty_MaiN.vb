@@ -13,6 +13,10 @@ Partial Public Class ReportEssNet
         Dim erobj As New clsPmsErrorLog
         Dim mycon As New ADODB.Connection
         mycon.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Function
+        End If
 
         myform.MSHFlexGrid1.rows = 0
         myform.MSHFlexGrid1.set_cols(0)
@@ -26,7 +30,13 @@ Partial Public Class ReportEssNet
         If UseReportDateUniv = False Then
             Dim myrs As New ADODB.Recordset
             by = "SELECT yearfrom, yearto,prefix From company"
+            Err.Clear()
             myrs.Open(by, mycon, 3)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                mycon.Close()
+                Exit Function
+            End If
             ' A date equal to plain midnight, which is the Date default, counts as unset, so the
             ' company's financial year is used instead.
             If IsDate(cdt1) = False Or cdt1 = "12:00:00 AM" Or IsDate(cdt2) = False Or cdt2 = "12:00:00 AM" Then
