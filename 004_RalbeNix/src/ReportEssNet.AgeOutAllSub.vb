@@ -21,6 +21,10 @@ Partial Public Class ReportEssNet
         'Opens Connection
         Dim myco As New ADODB.Connection
         myco.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Function
+        End If
 
         ' Clears the grid before rebuilding, so a rerun does not mix with earlier output.
         myform.mshflexgrid1.rows = 0
@@ -144,7 +148,13 @@ Partial Public Class ReportEssNet
         rspartyc = New ADODB.Recordset
         ' Only parties with accounttype 1 and a matching district are listed, grouped by district
         ' name, then by name and city.
+        Err.Clear()
         rspartyc.Open("select party.*,district.districtname from  party inner join district on party.partydistrict=district.districtno where accounttype=1 order by districtname,pname,city", myco, ADODB.CursorTypeEnum.adOpenStatic)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            myco.Close()
+            Exit Function
+        End If
         If rspartyc.RecordCount > 0 Then
             rspartyc.MoveFirst()
         End If
