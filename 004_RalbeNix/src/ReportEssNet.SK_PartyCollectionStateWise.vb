@@ -10,6 +10,10 @@ Partial Public Class ReportEssNet
         Dim g As New clsDorlelioErrorLog
         Dim Cn As New ADODB.Connection
         Cn.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
         Dim InterestTcoll As Double
         Dim DraftOnlyTcoll As Double
         Dim StateChequeTcoll As Double
@@ -92,7 +96,13 @@ Partial Public Class ReportEssNet
         SqlStr = "SELECT STATE.* FROM STATE WHERE STATE.STATENO IN(" & P_TCOM & ") "
         RS = Nothing
         RS = New ADODB.Recordset
+        Err.Clear()
         RS.Open(SqlStr, Cn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Cn.Close()
+            Exit Sub
+        End If
         If RS.RecordCount > 0 Then
             RS.MoveFirst()
 
