@@ -10,6 +10,10 @@ Partial Public Class ReportEssNet
         Dim s As New clsPmsErrorLog
         Dim conn As New ADODB.Connection
         conn.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Function
+        End If
         Dim var1 As Double = 0
         Dim i As Integer = 0
         Dim s_columns(30) As String
@@ -177,7 +181,15 @@ Partial Public Class ReportEssNet
                 rs1.Close()
             End If
 
+            Err.Clear()
             Call rs1.Open(Qry1, conn, 3)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                rs2.Close()
+                conn.Close()
+                Call JK_Modprogress.JK_CloseProgressbar()
+                Exit Function
+            End If
             If rs1.RecordCount > 0 Then rs1.MoveFirst()
             i = 0
             i = i + 1

@@ -147,6 +147,13 @@ Partial Public Class ReportEssNet
             End If
 
         End If
+        ' With no type ticked there is no query to run.
+        If selstatus.Length = 0 Then
+            MsgBox("Please Select Type !", MsgBoxStyle.Information)
+            SK_FrmCusparty.Close()
+            db.Close()
+            Exit Function
+        End If
 
         If SK_FrmCusparty.MSHFlexGrid2.Rows = 1 Then
             SK_FrmCusparty.Close()

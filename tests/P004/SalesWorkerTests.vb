@@ -116,4 +116,20 @@ Public Class SalesWorkerTests
         r.SaleReportBillCopyByProductDatewise_Main(f, cs, True, d1, d2, 0, New Object(100, 20) {}, "op", "", "", 1)
         Assert.Equal({"12", "Bill Total SALE 12", "Total"}, Rows().Select(Function(x) x.Split("|"c)(0)))
     End Sub
+
+    ''' <summary>Bill copy party wise (custom) II with no type ticked: it says so and shows no report, in place of an empty one.</summary>
+    <Fact>
+    Public Sub BillCopyPartyWiseCustomIIWithNoTypeTickedAsksForOne()
+        Exec("insert into billseries (seriesname) values ('1');insert into party (pcode,pname,accounttype) values (9,'CIPLA',2)")
+        Dim box As String = ""
+        Dim tm = Modal.WhenShown("MessageBoxForm", Sub(m)
+                                                       box = String.Join(" ", m.GetType().GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) CStr(fi.GetValue(m))))
+                                                       m.Close()
+                                                   End Sub)
+        Modal.Dates("01/11/2026", "31/12/2026")
+        Answer("1,1,0")
+        r.SaleReportBillCopyByPartyCustomIIDatewise_Main(f, cs, d1, d2)
+        tm.Stop()
+        Assert.Contains("Please Select Type !", box)
+    End Sub
 End Class
