@@ -10,6 +10,10 @@ Partial Public Class ReportEssNet
         On Error Resume Next
         Dim cnn As New ADODB.Connection
         cnn.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
         Dim Rs1 As New ADODB.Recordset
         Dim Rs2 As New ADODB.Recordset
         Dim Rs3 As New ADODB.Recordset
@@ -176,9 +180,15 @@ Partial Public Class ReportEssNet
         End If
         Rs1 = Nothing
         Rs1 = New ADODB.Recordset
+        Err.Clear()
         With Rs1
             .Open(qtext, cnn, CursorTypeEnum.adOpenStatic)
         End With
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            cnn.Close()
+            Exit Sub
+        End If
         Totalrecord = Rs1.RecordCount
         TotalRecord1 = Totalrecord + 5
         ABC = 1
