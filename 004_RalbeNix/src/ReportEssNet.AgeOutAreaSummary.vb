@@ -14,7 +14,8 @@ Partial Public Class ReportEssNet
     ''' </summary>
     Sub AgeOutAreaSummary(ByVal myform As Object, ByVal constring As String, ByVal p_Dt1 As String, ByVal p_Dt2 As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal P_TCOM As Object, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "")
         ' Every runtime error is skipped and the next statement runs, so no error ever reaches the
-        ' caller; a line that fails leaves its target variable unchanged.
+        ' caller; a line that fails leaves its target variable unchanged. Only a failed connection
+        ' open or district query is shown and ends the report.
         On Error Resume Next
 
         Dim errcode As Object
@@ -22,6 +23,10 @@ Partial Public Class ReportEssNet
         Dim myserver As New Connection
 
         myserver.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
 
         Dim n_ptn, preamt, dramt, tstnamt, gr0, tstnamt0, tstnamt30, tstnamt45, tstnamt60, tstnamtmor60, dist_tamt, gross As Double
         Dim distcode, sql, stnname, remarks, tarea, vtyp As String
@@ -135,7 +140,13 @@ Partial Public Class ReportEssNet
         sql = "select * from district where district.districtno in(" & DistrictNoList(P_TCOM) & ") order by district.districtname"
         rsdist = Nothing
         rsdist = New Recordset
+        Err.Clear()
         rsdist.Open(sql, myserver, CursorTypeEnum.adOpenStatic)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            myserver.Close()
+            Exit Sub
+        End If
         If rsdist.RecordCount > 0 Then rsdist.MoveFirst()
         tdist = rsdist.RecordCount
         Dim i As Integer
