@@ -15,11 +15,16 @@ Partial Public Class ReportEssNet
     ''' </summary>
     Public Sub AgeOutAreaSummaryAllHeadQtrSeriesWise(ByVal myform As Object, ByVal constring As String, ByVal p_Dt1 As String, ByVal p_Dt2 As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal LoginOperator As String, ByVal rPtype As Integer, ByVal Hqtr As String, ByVal SrName As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
         ' Any statement that fails is skipped and execution goes on with the next one. A failed
-        ' query or field read leaves the earlier value in place instead of stopping the report.
+        ' query or field read leaves the earlier value in place instead of stopping the report;
+        ' only a failed connection open or headquarters query is shown and ends the report.
         On Error Resume Next
         Dim clsErrLog As New clsPmsErrorLog 'pms error log
         Dim ADOCn As New ADODB.Connection 'pms error log
         ADOCn.Open(constring) 'pms error log
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
         ' Clearing rows and columns first drops anything left in the grid from an earlier report
         ' before it is resized.
         myform.mshflexgrid1.rows = 0
@@ -193,7 +198,13 @@ Partial Public Class ReportEssNet
         Dim seriesInList As String = TextInList(SrName)
         RsDistrict = Nothing
         RsDistrict = New ADODB.Recordset
+        Err.Clear()
         RsDistrict.Open(query, ADOCn, ADODB.CursorTypeEnum.adOpenStatic)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            ADOCn.Close()
+            Exit Sub
+        End If
         ' Static cursors give an accurate RecordCount, which the empty checks and AbsolutePosition
         ' rely on.
         If RsDistrict.RecordCount > 0 Then RsDistrict.MoveFirst()
