@@ -282,6 +282,9 @@ Partial Public Class ReportEssNet
                         query = "select sale.* from sale " + _
                                "where paid < gross And (Sale.Cancel Is Null Or Sale.Cancel <> 'Y') and pcode = " + LTrim(Str(pcode)) + " and SeriesName in (" + seriesInList + ") order by [invdate],autoinc"
                     End If
+                ElseIf rPtype = 2 Then
+                    ' Transfer out alone ages no sale.
+                    query = "select sale.* from sale where 1 = 0"
                 End If
                 If Not IsNothing(RsSale) AndAlso RsSale.State = 1 Then RsSale.Close()
                 RsSale = Nothing

@@ -274,6 +274,19 @@ Public Class ReportMenuTests
         Assert.StartsWith("GAYA|-40.00|0.00|0.00|0.00|-40.00|" & vbLf & "PATNA|0.00|100.00|0.00|0.00|100.00|", ReportWindow.Shown(f))
     End Sub
 
+    ' HQtr / series wise of transfer out alone: RAM STORES (PATNA) owes a transfer of 250 and holds an opening credit of 40, 10 of it adjusted.
+    <Fact>
+    Public Sub AgeingByHQtrOfTransferOutAloneTotalsTheTransferLessTheOpeningCredit()
+        For Each s In {"delete from sale", "delete from moneydetail", "update parameter set outstandingage1=30,outstandingage2=60,outstandingage3=90",
+                       "insert into district (districtname,districtno) values ('PATNA',1)", "update party set partydistrict=1 where pcode=7",
+                       "insert into transferout (invno,invdate,pcode,gross,paid) values ('T1',#12/05/2026#,7,250,0)",
+                       "insert into openingbalance (pcode,type,no1,[date],cramount,paid) values (7,'Credit','C1',#04/01/2026#,40,10)"}
+            t.Con.Execute(s)
+        Next
+        Run("AgeOutAreaSummaryAllHead_main", Tick(), Tick(2))
+        Assert.Matches("^PATNA\|([-0-9.]+\|){4}220\.00\|" & vbLf, ReportWindow.Shown(f))
+    End Sub
+
     ''' <summary>An area none of whose parties owes anything, reported first, leaves the column heads in place.</summary>
     <Fact>
     Public Sub AgeingByAreaKeepsTheHeadsWhenTheFirstAreaHasNothingOpen()
