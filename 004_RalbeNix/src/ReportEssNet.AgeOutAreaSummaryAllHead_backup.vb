@@ -186,6 +186,9 @@ Partial Public Class ReportEssNet
                             Else
                                 psname = "select sale.* from sale where paid < gross  and pcode = " & LTrim(Str(pcode)) + " and SeriesName in (" & SrName & ") order by [invdate],autoinc"
                             End If
+                        ElseIf rPtype = 2 Then
+                            ' Transfer out alone ages no sale.
+                            psname = "select sale.* from sale where 1 = 0"
                         End If
                         If Not IsNothing(rstemp4) AndAlso rstemp4.State = 1 Then rstemp4.Close()
                         rstemp4 = Nothing
