@@ -10,6 +10,10 @@ Partial Public Class ReportEssNet
         Dim errlog As New clsPmsErrorLog
         Dim cn As New ADODB.Connection
         cn.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
 
         Dim fmsg As String
         Dim ssStatusWindows As String
@@ -105,7 +109,13 @@ Partial Public Class ReportEssNet
             mparty2 = "Select pcode,pname,address1,address2,address3,city,state,phone1,phone2,phone3,cstno,bstno, pamt from (" & mparty1 & ")as dd order by pamt desc "
             rs_Grid = Nothing
             rs_Grid = New ADODB.Recordset
+            Err.Clear()
             rs_Grid.Open(mparty2, cn, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                cn.Close()
+                Exit Sub
+            End If
             If rs_Grid.RecordCount > 0 Then
                 rs_Grid.MoveFirst()
             End If
@@ -161,7 +171,13 @@ Partial Public Class ReportEssNet
             mparty2 = "Select party.pcode,party.pname,party.address1,party.address2,party.address3,party.city,party.state,party.phone1,party.phone2,party.phone3,party.cstno,party.bstno,sum(sale.paid)as pamt from sale left join party on sale.pcode=party.pcode where party.pcode in(" & pccode & ") and sale.invdate between # " & p_Dt1 & "# and # " & p_Dt2 & " # group by party.pcode,party.pname,party.address1,party.address2,party.address3,party.city,party.state,party.phone1,party.phone2,party.phone3,party.cstno,party.bstno order by party.pname "
             rs_Grid = Nothing
             rs_Grid = New ADODB.Recordset
+            Err.Clear()
             rs_Grid.Open(mparty2, cn, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                cn.Close()
+                Exit Sub
+            End If
             If rs_Grid.RecordCount > 0 Then
                 rs_Grid.MoveFirst()
             End If

@@ -6,11 +6,15 @@ Partial Public Class ReportEssNet
     Public Function MR_PartyListAmt(ByVal myform As Object, ByVal constring As String, ByVal UseReportDateUniv As Object, ByVal cddt1 As Date, ByVal cddt2 As Date _
                               , ByVal DispStack As Object, ByVal DispRecord As Object(,), ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0) As Object
         ' A failing statement is skipped and the next one runs, so the method continues without
-        ' stopping at the first error.
+        ' stopping at the first error; only a failed connection open is shown and ends it.
         On Error Resume Next
         Dim objerror As New clsPmsErrorLog
         Dim lxcn4 As New ADODB.Connection
         lxcn4.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Function
+        End If
         myform.mshflexgrid1.rows = 0
         myform.mshflexgrid1.cols = 0
         myform.Label3.Text = ""
