@@ -7,8 +7,8 @@ Partial Public Class ReportEssNet
     ''' records the choices in the display history and runs the report.
     ''' </summary>
     Function SK_PartyCompReport_Main(ByVal myform As Object, ByVal constring As String, ByVal UseReportDateUniv As Boolean, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispRecord As Object(,), ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0) As Object
-        ' Any failing statement is skipped and the next one runs, so a failed con.Open or query
-        ' does not stop the later steps.
+        ' Any failing statement is skipped and the next one runs; only a failed con.Open or
+        ' company year query is shown and ends the report.
         On Error Resume Next
         Dim err_handler As New clsPmsErrorLog
         Dim SqlText As String
@@ -44,6 +44,10 @@ Partial Public Class ReportEssNet
         Dim CheckR As Object
 
         con.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Function
+        End If
         myform.mshflexgrid1.rows = 0
         myform.mshflexgrid1.set_cols(0)
         myform.Label3.Text = ""
@@ -58,7 +62,13 @@ Partial Public Class ReportEssNet
         If UseReportDateUniv = False Then
             rs = New ADODB.Recordset
             SqlText = "SELECT yearfrom, yearto,prefix From company"
+            Err.Clear()
             rs.Open(SqlText, con, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                con.Close()
+                Exit Function
+            End If
 
             ' A midnight time with no date part counts as unset, so the company year range is used
             ' instead.
