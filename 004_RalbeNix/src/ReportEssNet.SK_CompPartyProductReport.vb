@@ -15,6 +15,10 @@ Partial Public Class ReportEssNet
         Dim k As New clsPmsErrorLog
         Dim c As New ADODB.Connection
         c.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
         Dim rs As New ADODB.Recordset
         Dim top As Integer
         Dim lr, lf, trc, cname, product, party, msg, mtext, city, tpno As String
@@ -149,6 +153,7 @@ Partial Public Class ReportEssNet
             ElseIf P_RTYPE = 3 Then
                 mlr = lf & " UNION ALL " & tpno & ""
             End If
+            Err.Clear()
             If P_RT = 1 Then
                 rs = Nothing
                 rs = New ADODB.Recordset
@@ -157,6 +162,12 @@ Partial Public Class ReportEssNet
                 rs = Nothing
                 rs = New ADODB.Recordset
                 rs.Open(mlr & " Order By Product,Party", c, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
+            End If
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                SK_ModGlobal.pmsCloseProcess(uid)
+                c.Close()
+                Exit Sub
             End If
             totalc = rs.RecordCount
             Dim ln As Integer

@@ -11,13 +11,17 @@ Partial Public Class ReportEssNet
 
     Function SK_CompPartyProductReport_Main(ByVal myform As Object, ByVal constring As String, ByVal UseReportDateUniv As Boolean, ByVal cddt1 As Date, ByVal cddt2 As Date, _
                   ByVal DispStack As Object, ByVal DispRecord(,) As Object, ByVal LoginOperator As String) As Object
-        ' Any failing step is passed over and the next line runs, so a failed open or query gives
-        ' an empty or partial report rather than an error.
+        ' Any failing step is passed over and the next line runs, so a failed query gives an
+        ' empty or partial report rather than an error; a failed connection open is shown and ends it.
         On Error Resume Next
         Dim K As Object
         Dim myErrorLog As New clsPmsErrorLog
         Dim mycon1 As New ADODB.Connection
         mycon1.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Function
+        End If
         ' The grid, count label and title are cleared before any dialog, so leaving early at a
         ' cancel leaves them empty.
         myform.mshflexgrid1.rows = 0
