@@ -5,6 +5,10 @@ Partial Public Class ReportEssNet
         Dim gclsPmsErrorLog As New clsPmsErrorLog
         Dim cnn As New ADODB.Connection
         cnn.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
         Dim mp_var As Integer
         Dim mp_prod1 As String
         Dim mp_prod2 As String
@@ -150,7 +154,13 @@ Partial Public Class ReportEssNet
         End If
         rsmain = Nothing
         rsmain = New ADODB.Recordset
+        Err.Clear()
         rsmain.Open(strg, cnn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            cnn.Close()
+            Exit Sub
+        End If
         mp_var = rsmain.RecordCount
         If mp_var > 0 Then
             lngrows = rsmain.RecordCount

@@ -3,7 +3,8 @@ Partial Public Class ReportEssNet
     Public Function SK_CompanyPartySaleReport_main(ByVal myform As Object, ByVal constring As String, ByVal UseReportDateUniv As Boolean, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispRecord(,) As Object, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0) As Object
 
 
-        ' Any statement that fails is skipped and the run carries on with the next one.
+        ' Any statement that fails is skipped and the run carries on with the next one; only a
+        ' failed connection open is shown and ends the run.
         On Error Resume Next
         Dim rd As ADODB.Recordset
 
@@ -40,6 +41,10 @@ Partial Public Class ReportEssNet
         Dim i As Object
 
         dbAccounts.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Function
+        End If
         myform.mshflexgrid1.rows = 0
         myform.mshflexgrid1.set_cols(0)
         myform.label3.text = ""
