@@ -10,6 +10,10 @@ Partial Public Class ReportEssNet
         Dim pErrLog As New clsPmsErrorLog
         Dim myConn As Connection = New ADODB.Connection
         myConn.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
         Dim totalamt, amount, botamt, toamt, totamt As Double
         Dim Sqlstr As String
         Dim xdate As String
@@ -60,7 +64,13 @@ Partial Public Class ReportEssNet
                          "(select hold.invno from hold where invdate between # " & p_Dt1 & "# and # " & p_Dt2 & "# ))) and product.company in (" & GPno & ") order by party.pname,Product.pname"
         rs3 = Nothing
         rs3 = New ADODB.Recordset
+        Err.Clear()
         rs3.Open(selistr, myConn, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            myConn.Close()
+            Exit Sub
+        End If
 
         Columnno = 0
         myform.MSHFlexGrid1.Rows = 3
@@ -225,7 +235,7 @@ Partial Public Class ReportEssNet
                 Else
                     myform.MSHFlexGrid1.set_ColWidth(2, 0)
                 End If
-                Sqlstr = "SELECT UNIT.subhead1 FROM unit WHERE unit.unitno =" & rs3.Fields("UNIT").Value & ""
+                Sqlstr = "SELECT UNIT.subhead1 FROM unit WHERE unit.unitno =" & Val(rs3.Fields("UNIT").Value) & ""
                 rs = Nothing
                 rs = New ADODB.Recordset
                 rs.Open(Sqlstr, myConn, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)

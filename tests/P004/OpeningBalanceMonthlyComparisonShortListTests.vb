@@ -93,4 +93,16 @@ Public Class OpeningBalanceMonthlyComparisonShortListTests
         Assert.Contains("|PARACETAMOL|", shown)
         Assert.Equal("10TAB|20", Cell(3, 3) & "|" & Cell(4, 3))
     End Sub
+
+    ''' <summary>Short list all: a product saved with no unit shows none, not the unit of the product listed before it.</summary>
+    <Fact>
+    Public Sub ShortListShowsNoUnitForAProductSavedWithoutOne()
+        For Each s In {"update product set pack1=10,unit='1' where pno1=3", "insert into unit (unitno,subhead1) values (1,'TAB')",
+                       "insert into product (pno1,pname,company,pack1) values (4,'VITAMIN C','8',20)",
+                       "insert into saledetail (invno,pno1,batchno,quantity,rate,amount) values ('11',4,'V1',1,10,10)"}
+            t.Con.Execute(s)
+        Next
+        ReportWindow.Run(f, t.Con.ConnectionString, "ShortListProdAll_Main")
+        Assert.Equal("10TAB|20", Cell(3, 3) & "|" & Cell(4, 3))
+    End Sub
 End Class
