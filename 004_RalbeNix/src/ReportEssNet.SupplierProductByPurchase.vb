@@ -235,17 +235,17 @@ Partial Public Class ReportEssNet
 				myform.MSHFlexGrid1.set_TextMatrix(spos, 14, "Goods")
 			End If
 
-			If Val(rs1.Fields("gstProdCategory").Value) = 0 Then
+			If Val(rs1.Fields("gstProdCategory").Value & "") = 0 Then
 				myform.MSHFlexGrid1.set_TextMatrix(spos, 15, "Gst Applicable")
-			ElseIf Val(rs1.Fields("gstProdCategory").Value) = 1 Then
+			ElseIf Val(rs1.Fields("gstProdCategory").Value & "") = 1 Then
 				myform.MSHFlexGrid1.set_TextMatrix(spos, 15, "Gst Applicable")
-			ElseIf Val(rs1.Fields("gstProdCategory").Value) = 2 Then
+			ElseIf Val(rs1.Fields("gstProdCategory").Value & "") = 2 Then
 				myform.MSHFlexGrid1.set_TextMatrix(spos, 15, "Nil Rated")
-			ElseIf Val(rs1.Fields("gstProdCategory").Value) = 3 Then
+			ElseIf Val(rs1.Fields("gstProdCategory").Value & "") = 3 Then
 				myform.MSHFlexGrid1.set_TextMatrix(spos, 15, "Exempted")
-			ElseIf Val(rs1.Fields("gstProdCategory").Value) = 4 Then
+			ElseIf Val(rs1.Fields("gstProdCategory").Value & "") = 4 Then
 				myform.MSHFlexGrid1.set_TextMatrix(spos, 15, "Non Gst")
-			ElseIf Val(rs1.Fields("gstProdCategory").Value) = 5 Then
+			ElseIf Val(rs1.Fields("gstProdCategory").Value & "") = 5 Then
 				myform.MSHFlexGrid1.set_TextMatrix(spos, 15, "Zero Rated")
 			End If
 			If Val(rs1.Fields("ITC").Value) = 1 Then
@@ -253,7 +253,7 @@ Partial Public Class ReportEssNet
 			ElseIf Val(rs1.Fields("ITC").Value) = 2 Then
 				myform.MSHFlexGrid1.set_TextMatrix(spos, 16, "False")
 			End If
-			myform.MSHFlexGrid1.set_TextMatrix(spos, 13, rs1.Fields("PRODPACK").Value)
+			myform.MSHFlexGrid1.set_TextMatrix(spos, 13, rs1.Fields("PRODPACK").Value & "")
 			i = i + 1
 			rs1.MoveNext()
 		Loop

@@ -11,12 +11,16 @@ Partial Public Class ReportEssNet
     ''' Exits with no result when the dialog is cancelled or a list has no rows.
     ''' </summary>
     Function SupplierProductByPurchase_Main(ByVal myform As Object, ByVal constring As String, ByVal UseReportDateUniv As Boolean, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispRecord(,) As Object, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
-        ' A failing statement is skipped and the next one runs, so a failed connection or query
-        ' does not stop the method.
+        ' A failing statement is skipped and the next one runs; only a failed connection open,
+        ' company query or report run is shown and ends the method.
         On Error Resume Next
         Dim myole As New clsPmsErrorLog
         Dim adoConn As New Connection
         adoConn.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Function
+        End If
         myform.mshflexgrid1.rows = 0
         myform.mshflexgrid1.cols = 0
         cdt1 = cddt1
@@ -44,7 +48,13 @@ Partial Public Class ReportEssNet
             Dim tmpsdt1, myedt1, tmpfdt, tmptdt As Date
 
             Str3 = "SELECT yearfrom, yearto,prefix From company"
+            Err.Clear()
             tmprs.Open(Str3, adoConn, CursorTypeEnum.adOpenStatic)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                adoConn.Close()
+                Exit Function
+            End If
             ' With no usable dates passed in, the first company row's financial year becomes the
             ' range. tmpsdtfrom is only set here. Otherwise it keeps the default Date value, which
             ' is still stored and passed on.
@@ -272,7 +282,13 @@ Partial Public Class ReportEssNet
         DispRecord(DispStack, 10) = s5
         DispRecord(DispStack, 11) = CStr(tmpsdtfrom)
 
+        Err.Clear()
         Call SupplierProductByPurchase(myform, constring, cb, di, cdt1, cdt2, s1, s2, suppliermode, s5, tmpsdtfrom, LoginOperator, RptMenuPath, RptLegend, letterformat)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            adoConn.Close()
+            Exit Function
+        End If
 
         ' retval11 is one shared field that is cleared on every call, so an earlier returned
         ' result is overwritten.

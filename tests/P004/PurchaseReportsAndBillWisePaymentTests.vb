@@ -9,6 +9,12 @@ Public Class PurchaseReportsAndBillWisePaymentTests
     ' Off the screen: the window's header row sets a hand cursor through user32, which Mono lacks.
     Private ReadOnly f As New PmsAcFrNet4.Form11JK With {.StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-3000, 0)}
 
+    ''' <summary>The reports start the progress helper from Application.StartupPath, the runner's folder.</summary>
+    Public Sub New()
+        Dim helper As String = IO.Path.Combine(Application.StartupPath, "pmsProgressBar.exe")
+        If Not IO.File.Exists(helper) OrElse IO.File.GetLastWriteTime(helper) < IO.File.GetLastWriteTime("pmsProgressBar.exe") Then IO.File.Copy("pmsProgressBar.exe", helper, True)
+    End Sub
+
     Private Sub Seed(ParamArray sql() As String)
         For Each s In sql
             t.Con.Execute(s)
@@ -53,6 +59,28 @@ Public Class PurchaseReportsAndBillWisePaymentTests
         PurchaseAndTransferIn()
         ReportWindow.Run(f, t.Con.ConnectionString, "SupplierProductByPurchase_Main")
         Assert.Contains("ACME PHARMA", ReportWindow.Shown(f))
+    End Sub
+
+    ''' <summary>Supplier product by purchase: a bill of two products with no pack or GST category lists both lines, and no message.</summary>
+    <Fact>
+    Public Sub SupplierProductListsEveryLineOfProductsWithNoPackOrGstCategory()
+        Seed("insert into product (pno1,pname,company) values (2,'ZINCO','30')",
+             "insert into purchase (type,sno,sdate,invno,invdate,pcode) values ('PUR','5',#12/02/2026#,'P5',#12/02/2026#,30)",
+             "insert into purchasedetail (type,sno,pno1,batchno,qtybilled,purchaserate,total) values ('PUR','5',1,'B1',10,5,50)",
+             "insert into purchasedetail (type,sno,pno1,batchno,qtybilled,purchaserate,total) values ('PUR','5',2,'B2',4,25,100)")
+        Dim said As String = ""
+        Dim tm As New Timer With {.Interval = 50}
+        AddHandler tm.Tick, Sub()
+                                Dim m = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.GetType().Name = "MessageBoxForm" AndAlso x.Visible)
+                                If m Is Nothing Then Exit Sub
+                                said &= CStr(m.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(m))
+                                m.DialogResult = DialogResult.OK
+                            End Sub
+        tm.Start()
+        ReportWindow.Run(f, t.Con.ConnectionString, "SupplierProductByPurchase_Main")
+        tm.Stop()
+        Assert.Equal("", said)
+        Assert.Contains("|ZINCO|B2|4|", ReportWindow.Shown(f))
     End Sub
 
     ''' <summary>Bill wise purchase challan over December: the June challan stays out.</summary>
