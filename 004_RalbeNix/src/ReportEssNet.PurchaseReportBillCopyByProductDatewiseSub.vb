@@ -10,12 +10,17 @@ Partial Public Class ReportEssNet
     ''' </summary>
     Public Sub PurchaseReportBillCopyByProductDatewiseSub(ByVal myform As Object, ByVal constring As String, ByVal p_Dt1 As String, ByVal p_Dt2 As String, ByVal cdt1 As Date, ByVal cdt2 As Date, ByVal qtype As Integer, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0, Optional pmsUseFastMode As Boolean = False)
         ' With this, a failing statement is skipped and the next one runs, so a failed query or
-        ' missing field leaves cells blank instead of stopping the report.
+        ' missing field leaves cells blank instead of stopping the report; only a failed connection
+        ' open or bill query is shown and ends the report.
         On Error Resume Next
 
         Dim g As New clsPmsErrorLog
         Dim myconn As ADODB.Connection = New ADODB.Connection()
         myconn.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
 
         Dim taxno, S, delqry, actsdate, dd1, Sno, RecNo, SEL, ActionCaption, T, caption, datefld As String
         Dim d, rowincr, Intcol, ctr, ROW, rowincr1, prgbar2, dd, td, x, ii, ontype, beforepur As Integer
@@ -307,6 +312,7 @@ Partial Public Class ReportEssNet
         ' The filter and sort use the invoice date, not sdate.
         actsdate = "invdate"
 
+        Err.Clear()
         If qtype = 1 Then
             RS7 = Nothing
             RS7 = New ADODB.Recordset
@@ -325,6 +331,11 @@ Partial Public Class ReportEssNet
             RS7 = Nothing
             RS7 = New ADODB.Recordset
             RS7.Open(SEL & T & " order by " & actsdate & "", myconn, ADODB.CursorTypeEnum.adOpenStatic)
+        End If
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            myconn.Close()
+            Exit Sub
         End If
 
         If RS7.RecordCount > 0 Then
