@@ -13,6 +13,10 @@ Partial Public Class ReportEssNet
         On Error Resume Next
         Dim adoconst As ADODB.Connection = New ADODB.Connection
         adoconst.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
         Dim sql, Str1, strtemp, ar As String
         Dim tot_rec As Long
         Dim tot As Long
@@ -86,7 +90,13 @@ Partial Public Class ReportEssNet
             tot_rec = 0
             rsCheck = Nothing
             rsCheck = New ADODB.Recordset
+            Err.Clear()
             rsCheck.Open(sql, adoconst, 3, LockTypeEnum.adLockUnspecified)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                adoconst.Close()
+                Exit Sub
+            End If
             I = 2
 
             If rsCheck.RecordCount > 0 Then
