@@ -10,6 +10,10 @@ Partial Public Class ReportEssNet
         Dim _Log As New clsPmsErrorLog
         Dim Dbc As New ADODB.Connection
         Dbc.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
 
         Dim k As Integer, s As Double, kk As Integer
         Dim j As Integer, m As String, prevm As String
@@ -81,7 +85,13 @@ Partial Public Class ReportEssNet
 
         RRDT4 = Nothing
         RRDT4 = New ADODB.Recordset
+        Err.Clear()
         RRDT4.Open(xsql, Dbc, ADODB.CursorTypeEnum.adOpenStatic)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Dbc.Close()
+            Exit Sub
+        End If
         kk = 2
 
         If RRDT4.RecordCount > 0 Then
