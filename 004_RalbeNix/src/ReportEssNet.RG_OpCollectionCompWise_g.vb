@@ -14,6 +14,10 @@ Partial Public Class ReportEssNet
         On Error Resume Next
         Dim Cn As New ADODB.Connection
         Cn.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
         myform.mshflexgrid1.rows = 0
         myform.mshflexgrid1.set_cols(0)
         Dim S As String
@@ -45,7 +49,13 @@ Partial Public Class ReportEssNet
         Dim RsQty2 As New ADODB.Recordset
         Dim rs_pmat As New ADODB.Recordset
         A = "SELECT DISTINCT PARTY.PNAME FROM PARTY WHERE PARTY.PCODE IN(" & P_TPROD1 & ") ORDER BY PNAME"
+        Err.Clear()
         rs_pmat.Open(A, Cn, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Cn.Close()
+            Exit Sub
+        End If
         myfor.MSHFlexGrid1.Clear()
         myfor.MSHFlexGrid1.Rows = 1
         myfor.MSHFlexGrid1.set_Cols(5)
@@ -111,7 +121,13 @@ Partial Public Class ReportEssNet
         A = "SELECT adjustvalue.tono,adjustvalue.TOTYPE,len(adjustvalue.tono) as linv,SUM(adjustvalue.AMOUNT)AS AMT,[MONEY].MRecno AS MRecno FROM (adjustvalue LEFT JOIN [money] ON [money].mno=adjustvalue.fromno) WHERE adjustvalue.totype IN('DISTRIBUTION','TRANSFEROUT')AND adjustvalue.type=15 AND [MONEY].MDATE between # " & p_Dt1 & "# and # " & p_Dt2 & "#  GROUP BY adjustvalue.tono,adjustvalue.TOTYPE,[money].MRecno UNION ALL SELECT adjustvalue.tono,adjustvalue.TOTYPE,len(adjustvalue.tono) as linv,SUM(adjustvalue.amount) AS AMT,'' as MRECNO FROM (adjustvalue LEFT JOIN journal ON journal.mno=adjustvalue.fromno) WHERE adjustvalue.totype IN('DISTRIBUTION','TRANSFEROUT')AND adjustvalue.type=20 AND JOURNAL.MDATE between # " & p_Dt1 & "# and # " & p_Dt2 & "#  GROUP BY adjustvalue.tono,adjustvalue.TOTYPE "
         A = A & " UNION ALL SELECT adjustvalue.tono,adjustvalue.TOTYPE,len(adjustvalue.tono) as linv,SUM(adjustvalue.amount) AS AMT,'' AS MRecno FROM (adjustvalue LEFT JOIN credit ON CREDIT.CREDITNO=adjustvalue.fromno) WHERE adjustvalue.totype IN('DISTRIBUTION','TRANSFEROUT')AND adjustvalue.type=3 AND CREDIT.CREDITDATE between # " & p_Dt1 & "# and # " & p_Dt2 & "# GROUP BY adjustvalue.tono,adjustvalue.TOTYPE"
         A = A & " UNION ALL SELECT adjustvalue.tono,adjustvalue.TOTYPE,len(adjustvalue.tono) as linv,SUM(adjustvalue.AMOUNT)AS AMT,[MONEY].MRecno AS MRecno FROM (adjustvalue LEFT JOIN [money] ON [money].mno=adjustvalue.fromno) WHERE adjustvalue.totype IN('Opening')AND adjustvalue.type=15 AND [MONEY].MDATE between # " & p_Dt1 & "# and # " & p_Dt2 & "#  GROUP BY adjustvalue.tono,adjustvalue.TOTYPE,[money].MRecno"
+        Err.Clear()
         RsQty1.Open(A & " ORDER BY linv,adjustvalue.tono", Cn, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Cn.Close()
+            Exit Sub
+        End If
         RsQty1.MoveFirst()
         Do While RsQty1.EOF = False
             nct = nct + 1
@@ -135,7 +151,13 @@ Partial Public Class ReportEssNet
                         If cndum.State = ObjectStateEnum.adStateOpen Then
                             cndum.Close()
                         End If
+                        Err.Clear()
                         cndum.Open(S)
+                        If Err.Number <> 0 Then
+                            MsgBox(Err.Description)
+                            Cn.Close()
+                            Exit Sub
+                        End If
 
                         Itmcode = ""
                         twocent = 0
@@ -145,7 +167,14 @@ Partial Public Class ReportEssNet
                         If RsQty.State = ObjectStateEnum.adStateOpen Then
                             RsQty.Close()
                         End If
+                        Err.Clear()
                         RsQty.Open(A, cndum, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
+                        If Err.Number <> 0 Then
+                            MsgBox(Err.Description)
+                            cndum.Close()
+                            Cn.Close()
+                            Exit Sub
+                        End If
                         If RsQty.RecordCount > 0 Then
                             RsQty.MoveFirst()
                             Itemcol = myfor.MSHFlexGrid1.Rows
@@ -197,7 +226,13 @@ Partial Public Class ReportEssNet
                 If RsQty.State = ObjectStateEnum.adStateOpen Then
                     RsQty.Close()
                 End If
+                Err.Clear()
                 RsQty.Open(A, Cn, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
+                If Err.Number <> 0 Then
+                    MsgBox(Err.Description)
+                    Cn.Close()
+                    Exit Sub
+                End If
                 If RsQty.RecordCount > 0 Then
                     RsQty.MoveFirst()
                     Itemcol = myfor.MSHFlexGrid1.Rows
