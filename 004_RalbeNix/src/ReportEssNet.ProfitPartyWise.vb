@@ -9,6 +9,10 @@ Partial Public Class ReportEssNet
         Dim errlog As New clsPmsErrorLog
         Dim cn As New ADODB.Connection
         cn.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Function
+        End If
         Dim typequerystr As String
         Dim billseriessize As String
         Dim processmessage As String
@@ -187,7 +191,13 @@ Partial Public Class ReportEssNet
 
             rs2 = Nothing
             rs2 = New ADODB.Recordset
+            Err.Clear()
             rs2.Open(ledger, cn, CursorTypeEnum.adOpenStatic)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                cn.Close()
+                Exit Function
+            End If
 
             If rs2.RecordCount > 0 Then
                 rs2.MoveFirst()
