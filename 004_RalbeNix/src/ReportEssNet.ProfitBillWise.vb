@@ -11,6 +11,10 @@ Partial Public Class ReportEssNet
         Dim objPmsErrorLog As New clsPmsErrorLog
         Dim tcn As New ADODB.Connection
         tcn.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Function
+        End If
         Dim cst As Double, totEPech As Double, totEXDis As Double, perv11 As Double, pervsel As Double, m1 As Double, EPech As Double, diffperc As Double, gost11 As Double, exSAleTot As Double, d9 As Double, costval As Double, Selrone As Double, totsel As Double, totgross As Double, tot8 As Double, tot7 As Double, tot6 As Double, s10 As Double, s9 As Double, s12 As Double, tot11 As Double
         Dim slcode2 As String, tsql As String, taxplancon As String, pnam As String, sql2 As String, BILLSERISESIZE As String, txt As String, p_rem As String
         Dim chkdt1 As Date = CDate(Mid(P_Dt1, 4, 2) & "/" & Mid(P_Dt1, 1, 2) & "/" & Mid(P_Dt1, 9, 2))
@@ -206,7 +210,16 @@ Partial Public Class ReportEssNet
         rs = New ADODB.Recordset
 
         taxplancon = ApplyProfitBillWiseSeriesFilter(taxplancon, SeriesVal, P_Dt1, P_Dt2)
+        Err.Clear()
         rs.Open(taxplancon, tcn, 3, -1)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            rssale.Close()
+            rstrout.Close()
+            rstaxplan.Close()
+            tcn.Close()
+            Exit Function
+        End If
 
         If rs.RecordCount > 0 Then rs.MoveFirst()
 
