@@ -6,6 +6,10 @@ Partial Public Class ReportEssNet
         Dim ObjError As New clsPmsErrorLog
         Dim con As New ADODB.Connection
         con.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Function
+        End If
         Dim rs As New ADODB.Recordset
         Dim RSP As New ADODB.Recordset
         Dim RSSR As New ADODB.Recordset
@@ -165,7 +169,14 @@ Partial Public Class ReportEssNet
 
         RSP = Nothing
         RSP = New ADODB.Recordset
+        Err.Clear()
         RSP.Open(st, con, 3, -1)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            pmsCloseProcess(ProcessID)
+            con.Close()
+            Exit Function
+        End If
         If RSP.RecordCount <= 0 Then
             MsgBox("No Transaction Found!!, Exiting")
         Else

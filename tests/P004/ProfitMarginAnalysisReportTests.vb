@@ -103,4 +103,21 @@ Public Class ProfitMarginAnalysisReportTests
         Assert.Equal("500.00|500.00|330.00|", rows(0).Substring(rows(0).IndexOf("|PATNA|") + 7, 21))
         Assert.Equal(rows(0).Substring(rows(0).IndexOf("|PATNA|") + 7), rows.First(Function(x) x.StartsWith("TOTAL")).Substring(11))
     End Sub
+
+    ''' <summary>The old bill wise worker with less credit and less sale return: its query fails (the F5 part carries credit columns the other parts lack), and the box says the error, not "No Transaction Found".</summary>
+    <Fact>
+    Public Sub OldBillWiseWhoseQueryFailsShowsTheErrorNotNoTransactionFound()
+        Dim boxes As String = "", tm As New Timer With {.Interval = 50}
+        AddHandler tm.Tick, Sub()
+                                Dim m = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(d) d.GetType().Name = "MessageBoxForm" AndAlso d.Visible)
+                                If m Is Nothing Then Exit Sub
+                                boxes &= String.Join(" ", m.GetType().GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) CStr(fi.GetValue(m)))) & ";"
+                                m.Close()
+                            End Sub
+        tm.Start()
+        Call New RalbeNix.ReportEssNet().MR_ProfitBillWise_org29012020(f, t.Con.ConnectionString, "12/01/2026", "12/31/2026", New Date(2026, 12, 1), New Date(2026, 12, 31), "2", "1", "True", "False", "01/12/2026", 1, "0", "0", "0", "stock.netrate", "op")
+        tm.Stop()
+        Assert.NotEqual("", boxes)
+        Assert.DoesNotContain("No Transaction Found", boxes)
+    End Sub
 End Class
