@@ -11,6 +11,10 @@ Partial Public Class ReportEssNet
         Dim oCon As New ADODB.Connection
 
         oCon.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Function
+        End If
 
         Dim mstr(5) As String
 
@@ -188,7 +192,13 @@ Partial Public Class ReportEssNet
 
             rs = Nothing
             rs = New ADODB.Recordset
+            Err.Clear()
             rs.Open(sql, oCon, ADODB.CursorTypeEnum.adOpenStatic)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                oCon.Close()
+                Exit Function
+            End If
 
             If rs.RecordCount > 0 Then
 
