@@ -8,7 +8,7 @@ Partial Public Class ReportEssNet
     Function MR_USL_UserlogrecordRectype_Main(ByVal myform As Object, ByVal constring As String, ByVal UseReportDateUniv As Boolean, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispRecord As Object(,), ByVal LoginOperator As String, _
     Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0, Optional ByVal orgConStr As String = "") As Object
         ' Any failing statement is skipped and the next one runs, so one failed step does not stop
-        ' the report path.
+        ' the report path; only a failed connection open is shown and ends it.
         On Error Resume Next
 
         Dim errLog As New clsPmsErrorLog
@@ -46,6 +46,12 @@ Partial Public Class ReportEssNet
 
         masterCon = New ADODB.Connection
         masterCon.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            odbcon.Close()
+            masterCon.Close()
+            Exit Function
+        End If
         If Not UseReportDateUniv Then
 
             rs = New ADODB.Recordset
@@ -158,14 +164,14 @@ Partial Public Class ReportEssNet
 
 
             ' Ticked rows (column 1 = 1) give a quoted list from column 2, for example
-            ' 'ADMIN','FRONT'. When nothing is ticked, every row is used.
+            ' 'ADMIN','D''SOUZA'. When nothing is ticked, every row is used.
             flg = 0
             For i = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
                 If SK_FrmCusparty.MSHFlexGrid1.TextMatrix(i, 1) = 1 Then
                     If pkey = "" Then
-                        pkey = "'" & SK_FrmCusparty.MSHFlexGrid1.TextMatrix(i, 2) & "'"
+                        pkey = "'" & Replace(SK_FrmCusparty.MSHFlexGrid1.TextMatrix(i, 2), "'", "''") & "'"
                     Else
-                        pkey = pkey + ",'" & SK_FrmCusparty.MSHFlexGrid1.TextMatrix(i, 2) & "'"
+                        pkey = pkey + ",'" & Replace(SK_FrmCusparty.MSHFlexGrid1.TextMatrix(i, 2), "'", "''") & "'"
 
                     End If
                     flg = 1
@@ -176,9 +182,9 @@ Partial Public Class ReportEssNet
                 For i = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
 
                     If pkey = "" Then
-                        pkey = "'" & SK_FrmCusparty.MSHFlexGrid1.TextMatrix(i, 2) & "'"
+                        pkey = "'" & Replace(SK_FrmCusparty.MSHFlexGrid1.TextMatrix(i, 2), "'", "''") & "'"
                     Else
-                        pkey = pkey + ",'" & SK_FrmCusparty.MSHFlexGrid1.TextMatrix(i, 2) & "'"
+                        pkey = pkey + ",'" & Replace(SK_FrmCusparty.MSHFlexGrid1.TextMatrix(i, 2), "'", "''") & "'"
 
                     End If
                 Next
@@ -193,9 +199,9 @@ Partial Public Class ReportEssNet
 
 
                     If pkey1 = "" Then
-                        pkey1 = "'" & SK_FrmCusparty.MSHFlexGrid2.TextMatrix(i, 2) & "'"
+                        pkey1 = "'" & Replace(SK_FrmCusparty.MSHFlexGrid2.TextMatrix(i, 2), "'", "''") & "'"
                     Else
-                        pkey1 = pkey1 + ",'" & SK_FrmCusparty.MSHFlexGrid2.TextMatrix(i, 2) & "'"
+                        pkey1 = pkey1 + ",'" & Replace(SK_FrmCusparty.MSHFlexGrid2.TextMatrix(i, 2), "'", "''") & "'"
 
                     End If
                     flg = 1
@@ -207,9 +213,9 @@ Partial Public Class ReportEssNet
                 For i = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
 
                     If pkey1 = "" Then
-                        pkey1 = "'" & SK_FrmCusparty.MSHFlexGrid2.TextMatrix(i, 2) & "'"
+                        pkey1 = "'" & Replace(SK_FrmCusparty.MSHFlexGrid2.TextMatrix(i, 2), "'", "''") & "'"
                     Else
-                        pkey1 = pkey1 + ",'" & SK_FrmCusparty.MSHFlexGrid2.TextMatrix(i, 2) & "'"
+                        pkey1 = pkey1 + ",'" & Replace(SK_FrmCusparty.MSHFlexGrid2.TextMatrix(i, 2), "'", "''") & "'"
 
                     End If
                 Next

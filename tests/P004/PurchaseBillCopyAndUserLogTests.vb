@@ -39,4 +39,20 @@ Public Class PurchaseBillCopyAndUserLogTests
         Assert.StartsWith("User Log Report|PMS|", CStr(stack(1, 0)))
         Assert.Null(stack(2, 0))
     End Sub
+
+    ''' <summary>Modified User Log over a user whose name has an apostrophe (D'SOUZA): the user's entry is listed, the report does not hang.</summary>
+    <Fact>
+    Public Sub ModifiedUserLogListsAUserWhoseNameHasAnApostrophe()
+        JetStandIn.Jet.CreateDatabase(t.Dir & "/pmsur1.accdb", SchemaScript("pmsur.sql"))
+        Dim c As New ADODB.Connection
+        c.Open("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & t.Dir & "\pmsur1.accdb")
+        c.Execute("insert into userlog (username,udate,utime,rtype,recno) values ('D''SOUZA',#12/10/2026#,#10:00:00#,'Sale Entry','11')")
+        c.Close()
+        Run("UserlogrecordRectype_Main", Sub(x)
+                                             Dim g = CType(Modal.Ctl(x, "MSHFlexGrid1"), AxMSHierarchicalFlexGridLib.AxMSHFlexGrid)
+                                             g.set_TextMatrix(1, 1, "0") : g.set_TextMatrix(2, 1, "1")
+                                             Accept(x)
+                                         End Sub)
+        Assert.Equal("D'SOUZA|Sale Entry", f.MSHFlexGrid1.get_TextMatrix(3, 1) & "|" & f.MSHFlexGrid1.get_TextMatrix(3, 3))
+    End Sub
 End Class
