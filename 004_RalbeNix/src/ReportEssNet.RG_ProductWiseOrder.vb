@@ -6,6 +6,10 @@ Partial Public Class ReportEssNet
         Dim oPmserrorlog As New clsPmsErrorLog
         Dim oEssCon As New ADODB.Connection
         oEssCon.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Function
+        End If
         Dim OPqty, OPamt As Double
         Dim SUP1, SUP2, SUP3 As Double
         Dim sql As String
@@ -178,28 +182,36 @@ Partial Public Class ReportEssNet
             'make query for transaction sum
             If wbtch = 1 Then
 
-                sql = "select product.pname,product.pack1,product.pack2,orderindetail.batchno, sum(quantity+free) as pp1,sum(quantity*rate) as pp2,product.pno1 as pno1 from (orderindetail left join product on product.pno1=OrderIndetail.pno1)left join OrderIn on OrderIn.sno=OrderIndetail.sno where OrderIn.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") and orderindetail.batchno in (" & P_TBAT & ") group by product.pname,product.pack1,product.pack2,orderindetail.batchno,product.pno1  order by product.pname,product.pack1,product.pack2,orderindetail.batchno,product.pno1"
+                sql = "select product.pname,product.pack1,product.pack2,orderindetail.batchno, sum(quantity+free) as pp1,sum(quantity*rate) as pp2,product.pno1 as pno1 from (orderindetail left join product on product.pno1=OrderIndetail.pno1)left join OrderIn on OrderIn.sno=OrderIndetail.sno where OrderIn.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and orderin.pcode in (" & P_TPROD1 & ") and product.pno1 in (" & p_tprod2 & ") and orderindetail.batchno in (" & P_TBAT & ") group by product.pname,product.pack1,product.pack2,orderindetail.batchno,product.pno1  order by product.pname,product.pack1,product.pack2,orderindetail.batchno,product.pno1"
                 Rs = Nothing
                 Rs = New ADODB.Recordset
+                Err.Clear()
                 Rs.Open(sql, oEssCon, 3, -1)
 
-                sql = "select product.pname,product.pack1,product.pack2,orderindetail.batchno,product.pno1 as pno1,last(orderindetail.rate) as ratee from (orderindetail left join product on product.pno1=OrderIndetail.pno1)left join OrderIn on OrderIn.sno=OrderIndetail.sno where OrderIn.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") and orderindetail.batchno in (" & P_TBAT & ") group by product.pname,product.pack1,product.pack2,orderindetail.batchno,product.pno1  order by product.pname,product.pack1,product.pack2,orderindetail.batchno,product.pno1"
+                sql = "select product.pname,product.pack1,product.pack2,orderindetail.batchno,product.pno1 as pno1,last(orderindetail.rate) as ratee from (orderindetail left join product on product.pno1=OrderIndetail.pno1)left join OrderIn on OrderIn.sno=OrderIndetail.sno where OrderIn.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and orderin.pcode in (" & P_TPROD1 & ") and product.pno1 in (" & p_tprod2 & ") and orderindetail.batchno in (" & P_TBAT & ") group by product.pname,product.pack1,product.pack2,orderindetail.batchno,product.pno1  order by product.pname,product.pack1,product.pack2,orderindetail.batchno,product.pno1"
                 rs1 = Nothing
                 rs1 = New ADODB.Recordset
                 rs1.Open(sql, oEssCon, 3, -1)
 
             Else
 
-                sql = "select product.pname,product.pack1,product.pack2, sum(quantity+free) as pp1,sum(quantity*rate) as pp2,product.pno1 as pno1 from (orderindetail left join product on product.pno1=OrderIndetail.pno1)left join OrderIn on OrderIn.sno=OrderIndetail.sno where OrderIn.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") group by product.pname,product.pack1,product.pack2,product.pno1  order by product.pname,product.pack1,product.pack2,product.pno1"
+                sql = "select product.pname,product.pack1,product.pack2, sum(quantity+free) as pp1,sum(quantity*rate) as pp2,product.pno1 as pno1 from (orderindetail left join product on product.pno1=OrderIndetail.pno1)left join OrderIn on OrderIn.sno=OrderIndetail.sno where OrderIn.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and orderin.pcode in (" & P_TPROD1 & ") and product.pno1 in (" & p_tprod2 & ") group by product.pname,product.pack1,product.pack2,product.pno1  order by product.pname,product.pack1,product.pack2,product.pno1"
                 Rs = Nothing
                 Rs = New ADODB.Recordset
+                Err.Clear()
                 Rs.Open(sql, oEssCon, 3, -1)
 
-                sql = "select product.pname,product.pack1,product.pack2,product.pno1 as pno1,last(orderindetail.rate) as ratee from (orderindetail left join product on product.pno1=OrderIndetail.pno1)left join OrderIn on OrderIn.sno=OrderIndetail.sno where OrderIn.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") group by product.pname,product.pack1,product.pack2,product.pno1  order by product.pname,product.pack1,product.pack2,product.pno1"
+                sql = "select product.pname,product.pack1,product.pack2,product.pno1 as pno1,last(orderindetail.rate) as ratee from (orderindetail left join product on product.pno1=OrderIndetail.pno1)left join OrderIn on OrderIn.sno=OrderIndetail.sno where OrderIn.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and orderin.pcode in (" & P_TPROD1 & ") and product.pno1 in (" & p_tprod2 & ") group by product.pname,product.pack1,product.pack2,product.pno1  order by product.pname,product.pack1,product.pack2,product.pno1"
                 rs1 = Nothing
                 rs1 = New ADODB.Recordset
                 rs1.Open(sql, oEssCon, 3, -1)
 
+            End If
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                JK_CloseProgressbar()
+                CloseRecordsetsAndConnection(oEssCon, Rs, rs1, rsbatch, rscouter)
+                Exit Function
             End If
 
             If pmsUseFastMode = True Then
@@ -210,9 +222,9 @@ Partial Public Class ReportEssNet
                 oDicSaleA = CreateObject("Scripting.Dictionary")
 
                 If wbtch = 1 Then
-                    sql = "select orderindetail.pno1,orderindetail.batchno,orderin.pcode from (orderindetail left join product on product.pno1=orderindetail.pno1)left join orderin on orderin.sno=orderindetail.sno where orderin.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") and orderindetail.batchno in (" & P_TBAT & ") group by orderindetail.pno1,orderindetail.batchno,orderin.pcode"
+                    sql = "select orderindetail.pno1,orderindetail.batchno,orderin.pcode from (orderindetail left join product on product.pno1=orderindetail.pno1)left join orderin on orderin.sno=orderindetail.sno where orderin.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and orderin.pcode in (" & P_TPROD1 & ") and product.pno1 in (" & p_tprod2 & ") and orderindetail.batchno in (" & P_TBAT & ") group by orderindetail.pno1,orderindetail.batchno,orderin.pcode"
                 Else
-                    sql = "select orderindetail.pno1,orderin.pcode from (orderindetail left join product on product.pno1=orderindetail.pno1)left join orderin on orderin.sno=orderindetail.sno where orderin.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & p_tprod2 & ") group by orderindetail.pno1,orderin.pcode"
+                    sql = "select orderindetail.pno1,orderin.pcode from (orderindetail left join product on product.pno1=orderindetail.pno1)left join orderin on orderin.sno=orderindetail.sno where orderin.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and orderin.pcode in (" & P_TPROD1 & ") and product.pno1 in (" & p_tprod2 & ") group by orderindetail.pno1,orderin.pcode"
                 End If
                 rsz = New ADODB.Recordset
                 rsz.Open(sql, oEssCon, 3, -1)
@@ -334,7 +346,7 @@ Partial Public Class ReportEssNet
 
 
                         If wbtch = 1 Then
-                            sql = "select distinct orderin.pcode from (orderindetail left join product on product.pno1=orderindetail.pno1)left join orderin on orderin.sno=orderindetail.sno where orderin.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & Rs.Fields("pno1").Value & ") and orderindetail.batchno in ('" & Replace(Rs.Fields("batchno").Value & "", "'", "''") & "') "
+                            sql = "select distinct orderin.pcode from (orderindetail left join product on product.pno1=orderindetail.pno1)left join orderin on orderin.sno=orderindetail.sno where orderin.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and orderin.pcode in (" & P_TPROD1 & ") and product.pno1 in (" & Rs.Fields("pno1").Value & ") and orderindetail.batchno in ('" & Replace(Rs.Fields("batchno").Value & "", "'", "''") & "') "
                             dataTbl = New System.Data.DataTable
                             Using temppcode = New System.Data.OleDb.OleDbDataAdapter(sql, New System.Data.OleDb.OleDbConnection(constring.ToString))
                                 temppcode.Fill(dataTbl)
@@ -354,7 +366,7 @@ Partial Public Class ReportEssNet
 
 
                         Else
-                            sql = "select distinct orderin.pcode from (orderindetail left join product on product.pno1=orderindetail.pno1)left join orderin on orderin.sno=orderindetail.sno where orderin.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and product.pno1 in (" & Rs.Fields("pno1").Value & ") "
+                            sql = "select distinct orderin.pcode from (orderindetail left join product on product.pno1=orderindetail.pno1)left join orderin on orderin.sno=orderindetail.sno where orderin.date between  # " & p_Dt1 & "# and # " & p_Dt2 & "# and orderin.pcode in (" & P_TPROD1 & ") and product.pno1 in (" & Rs.Fields("pno1").Value & ") "
                             dataTbl = New System.Data.DataTable
                             Using temppcode = New System.Data.OleDb.OleDbDataAdapter(sql, New System.Data.OleDb.OleDbConnection(constring.ToString))
                                 temppcode.Fill(dataTbl)
