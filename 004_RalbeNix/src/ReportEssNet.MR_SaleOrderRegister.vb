@@ -19,6 +19,10 @@ Partial Public Class ReportEssNet
         Dim RecCnt As Object, RecCnt2 As Object
         Dim oCn As New ADODB.Connection
         oCn.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
 
         Dim SRPos(15) As String
         Dim StrTitle As String
@@ -74,7 +78,13 @@ Partial Public Class ReportEssNet
             End If
             rsProd = Nothing
             rsProd = New ADODB.Recordset
+            Err.Clear()
             rsProd.Open(SQLS, oCn, ADODB.CursorTypeEnum.adOpenStatic)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                oCn.Close()
+                Exit Sub
+            End If
             If rsProd.RecordCount > 0 Then
                 RecVar = Val(rsProd.RecordCount)
                 ReDim TotalQty(RecVar, 2)
@@ -151,7 +161,13 @@ Partial Public Class ReportEssNet
             If SQLS <> "" Then
                 rs2 = Nothing
                 rs2 = New ADODB.Recordset
+                Err.Clear()
                 rs2.Open(SQLS, oCn, ADODB.CursorTypeEnum.adOpenStatic)
+                If Err.Number <> 0 Then
+                    MsgBox(Err.Description)
+                    oCn.Close()
+                    Exit Sub
+                End If
             End If
             If SQLS <> "" Then
                 rsProd = Nothing
