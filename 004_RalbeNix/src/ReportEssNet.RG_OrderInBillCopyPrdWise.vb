@@ -6,6 +6,10 @@ Partial Public Class ReportEssNet
         Dim myLog As New clsPmsErrorLog
         Dim objCon As ADODB.Connection = New ADODB.Connection
         objCon.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
         Dim sql As String
         Dim rctr, tctr As Integer
         Dim typ As Object
@@ -197,7 +201,14 @@ Partial Public Class ReportEssNet
         PartyWiseProdTotalAmount = 0
         rsdbf1 = Nothing
         rsdbf1 = New ADODB.Recordset
+        Err.Clear()
         rsdbf1.Open(sql, objCon, 3, -1)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            If pmsUseFastMode Then myform.MSHFlexGrid1.Redraw = True
+            objCon.Close()
+            Exit Sub
+        End If
         If pmsUseFastMode Then
             avlBatchStockColl = CreateObject("Scripting.Dictionary")
             avlStockColl = CreateObject("Scripting.Dictionary")
