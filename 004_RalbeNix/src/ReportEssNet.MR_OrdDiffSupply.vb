@@ -7,6 +7,10 @@ Partial Public Class ReportEssNet
         Dim errlog As New clsPmsErrorLog
         Dim cn As New ADODB.Connection
         cn.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
         Dim fg, tempk, rw As Object
         Dim k, l, reccounter, countersame, rowcounter, currrow, grandtotalrow As Integer
         Dim totalvalue, totalissues, openingtotal1, issuetoday, grandtotal, gtot1, grandtotal1, openingtotal2 As Double
@@ -444,6 +448,7 @@ Partial Public Class ReportEssNet
         Exit Sub
 
 EndReport:
+        MsgBox(Err.Description)
         If pmsUseFastMode = False Then JK_CloseProgressbar()
         If pmsUseFastMode Then myform.MSHFlexGrid1.Redraw = True
         CloseRecordsetsAndConnection(cn, nep1, currrs)
