@@ -16,6 +16,10 @@ Partial Public Class ReportEssNet
         Dim qty1 As Long
         Dim qty2, opngt1, a6, rsval1, a9, opvalue1, closst1, qty5, hitx1, qty3, qty4, blk, blank, block As Double
         cn9.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Sub
+        End If
 
         Dim BlnNewParty As Boolean = False
         rs3 = New ADODB.Recordset
@@ -146,7 +150,15 @@ Partial Public Class ReportEssNet
             rs5 = Nothing
             rs5 = New ADODB.Recordset
 
+            Err.Clear()
             rs5.Open(par5, cn9, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                JK_CloseProgressbar()
+                oledbConn1.Close()
+                cn9.Close()
+                Exit Sub
+            End If
             If Not rs5.EOF Then
                 Dim lcounter As Long = 0
                 While Not rs5.EOF
@@ -194,7 +206,15 @@ Partial Public Class ReportEssNet
             rs5 = Nothing
             rs5 = New ADODB.Recordset
 
+            Err.Clear()
             rs5.Open(par8, cn9, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                JK_CloseProgressbar()
+                oledbConn1.Close()
+                cn9.Close()
+                Exit Sub
+            End If
             If Not rs5.EOF Then
                 Dim lcounter As Long = 0
                 While Not rs5.EOF
@@ -230,7 +250,14 @@ Partial Public Class ReportEssNet
             t1 = "Select dtype,type,pno1,pname,invno2 as invno,invdate,narration,pcode,partyy, city,districtname ,csno,sum(qty) as qty2,sum(relqty) as relqty2,sum(amt) as amt2,sum(relamt) as relamt2 from (" & par6 & " union all " & par7 & " UNION ALL " & par4 & ") where pno1 in (" & Rsource1 & ") and pcode in (" & P_TPROD1 & ") group by type,dtype,pno1,pname,invno2,invdate,narration,pcode,partyy, city,districtname ,csno order by partyy,pname,invdate,type,csno"
             rs3 = Nothing
             rs3 = New ADODB.Recordset
+            Err.Clear()
             rs3.Open(t1, cn9, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockUnspecified)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                JK_CloseProgressbar()
+                CloseRecordsetsAndConnection(cn9, rs3, rs7, rs8)
+                Exit Sub
+            End If
 
             'OPENING QTY
             par3 = ""
