@@ -9,6 +9,10 @@ Partial Public Class ReportEssNet
         Dim c_ErrorLog As New clsPmsErrorLog
         Dim p_conn As New ADODB.Connection
         p_conn.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Function
+        End If
         Dim COL As Integer
         Dim D_P_V_P As Double
         Dim D_P_T_P As Double
@@ -179,7 +183,14 @@ Partial Public Class ReportEssNet
 
         RSPARTY = Nothing
         RSPARTY = New ADODB.Recordset
+        Err.Clear()
         RSPARTY.Open(TQry, p_conn, ADODB.CursorTypeEnum.adOpenStatic)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            JK_CloseProgressbar()
+            p_conn.Close()
+            Exit Function
+        End If
         If RSPARTY.RecordCount > 0 Then
             RSPARTY.MoveFirst()
             RECCOUNT11 = RSPARTY.RecordCount
@@ -188,6 +199,7 @@ Partial Public Class ReportEssNet
                 If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then GoTo CancelReport
                 ENTRYNO = RSPARTY.Fields("pcode").Value
 
+                Err.Clear()
                 If S_WISE Then
                     If wbtch = 1 Then
                         TQry = "select product.pname,product.pack1,product.pack2,orderindetail.batchno, sum(quantity+free) as pp1,sum(quantity*rate) as pp2,product.pno1 as pno1  " & _
@@ -314,6 +326,12 @@ Partial Public Class ReportEssNet
                         RsS.Open(TQry, p_conn, ADODB.CursorTypeEnum.adOpenStatic)
 
                     End If
+                End If
+                If Err.Number <> 0 Then
+                    MsgBox(Err.Description)
+                    JK_CloseProgressbar()
+                    CloseRecordsetsAndConnection(p_conn, RsP, RsS, RSBP, RSPARTY)
+                    Exit Function
                 End If
 
                 If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) = True Then GoTo CancelReport
