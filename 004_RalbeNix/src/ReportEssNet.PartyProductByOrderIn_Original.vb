@@ -11,6 +11,10 @@ Partial Public Class ReportEssNet
         On Error Resume Next
         Dim conn As New ADODB.Connection
         conn.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Function
+        End If
         Dim cbatch As Double
         Dim crelqty, cbatchqty As Double
         Dim crelqtyt As Double
@@ -138,7 +142,13 @@ Partial Public Class ReportEssNet
         End If
         RsOrder = Nothing
         RsOrder = New ADODB.Recordset
+        Err.Clear()
         RsOrder.Open(RS23, conn, ADODB.CursorTypeEnum.adOpenStatic)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            conn.Close()
+            Exit Function
+        End If
         If RsOrder.RecordCount > 0 Then
             RsOrder.MoveFirst()
             recd = RsOrder.RecordCount
@@ -160,6 +170,7 @@ Partial Public Class ReportEssNet
                     End If
                 End If
                 cvpcode = RsOrder.Fields("pcode").Value
+                Err.Clear()
                 If S_WISE = True Then
                     If wbtch = 1 Then
                         RS23 = "select product.pname,product.pack1,product.pack2,orderindetail.batchno, sum(quantity+free) as pp1,sum(quantity*rate) as pp2,product.pno1 as pno1  " & _
@@ -222,6 +233,12 @@ Partial Public Class ReportEssNet
                         RS6 = New ADODB.Recordset
                         RS6.Open(RS23, conn, ADODB.CursorTypeEnum.adOpenStatic)
                     End If
+                End If
+                If Err.Number <> 0 Then
+                    MsgBox(Err.Description)
+                    SK_ModGlobal.pmsCloseProcess(EntryProcess)
+                    CloseRecordsetsAndConnection(conn, RSINPS, RS231, RS6, RsOrder)
+                    Exit Function
                 End If
                 cbatch = RSINPS.RecordCount
                 cbatchqty = RS6.RecordCount
