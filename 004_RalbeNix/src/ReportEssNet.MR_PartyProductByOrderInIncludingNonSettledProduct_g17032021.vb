@@ -19,6 +19,10 @@ Partial Public Class ReportEssNet
         Dim pmsErrLog As New clsPmsErrorLog
         Dim adoConnection As New ADODB.Connection
         adoConnection.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Function
+        End If
         Dim pk5, abc2, abc1, pk6, abc3, abc, oppostk, oppostk2 As Double
         Dim sqlstr, recpay As String
         Dim i, k, j, leftc, ocp As Integer
@@ -193,6 +197,7 @@ Partial Public Class ReportEssNet
                 sqlstr = "SELECT party.pname,party.pcode,party.city FROM party WHERE party.pcode IN (" & P_TPROD1 & ") ORDER BY party.pname "
             End If
 
+            Err.Clear()
             dbRsTempB = Nothing
             dbRsTempB = New ADODB.Recordset
             dbRsTempB.Open(sqlstr, adoConnection, 3, -1)
@@ -333,6 +338,12 @@ Partial Public Class ReportEssNet
 
                 End If
 
+            End If
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                JK_CloseProgressbar()
+                CloseRecordsetsAndConnection(adoConnection, dbRsTempB, dbRsTempA)
+                Exit Function
             End If
 
             If S_WISE = True Then
@@ -526,10 +537,10 @@ Partial Public Class ReportEssNet
                         filtc = "select pname,pack1,pack2,batchno, 0 as pp1,0 as pp2,pno1 from (" & filtb & ")"
 
                     Else
-                        filta = "Select pno1,pname,pack1,pack2,invno,invdate,narration,pcode,partyy" & _
+                        filta = "Select MRV.pno1,MRV.pname,MRV.pack1,MRV.pack2,MRV.invno,MRV.invdate,MRV.narration,MRV.pcode,MRV.partyy" & _
                             ",iif(temp5.dlong1 is null,0,temp5.dlong1) as dlong11,iif(temp5.dlong2 is null,0,temp5.dlong2) as dlong22 from (" & S6 & " union all " & S7 & ") AS MRV " & _
                         "LEFT JOIN temp5 on (MRV.PCODE=temp5.dlong1 and MRV.pno1=temp5.dlong2) " & _
-               "group by pno1,pname,pack1,pack2,invno,invdate,narration,pcode,partyy,temp5.dlong1,temp5.dlong2 order by partyy,pname,invdate"
+               "group by MRV.pno1,MRV.pname,MRV.pack1,MRV.pack2,MRV.invno,MRV.invdate,MRV.narration,MRV.pcode,MRV.partyy,temp5.dlong1,temp5.dlong2 order by MRV.partyy,MRV.pname,MRV.invdate"
 
                         filtb = "Select distinct pno1,pname,pack1,pack2 from (" & filta & ") where ((pcode<>dlong11 and pno1<>dlong22) or (pcode=dlong11 and pno1<>dlong22) or (pcode<>dlong11 and pno1=dlong22)) "
 
@@ -558,6 +569,7 @@ Partial Public Class ReportEssNet
                         End If
                     End If
 
+                    Err.Clear()
                     If S_WISE = True Then
 
                         If wbtch = 1 Then
@@ -709,6 +721,12 @@ Partial Public Class ReportEssNet
 
                         End If
                     End If
+                    If Err.Number <> 0 Then
+                        MsgBox(Err.Description)
+                        JK_CloseProgressbar()
+                        CloseRecordsetsAndConnection(adoConnection, Mdbrs11, Mdbrs12, Mdbrs21, dbRsTempB, dbRsTempA)
+                        Exit Function
+                    End If
 
                     If JK_ReSetProgressbar("Order In Party / Product Report ", "Preparing...", 0, 0, "", -1) Then GoTo CancelReport
 
@@ -741,18 +759,18 @@ Partial Public Class ReportEssNet
                             Mdbrs21.Filter = ADODB.FilterGroupEnum.adFilterNone
                             If S_WISE = True Then
                                 If wbtch = 1 Then
-                                    Mdbrs21.Filter = "pname='" & Mdbrs11.Fields("pname").Value & "' and batchno='" & Mdbrs11.Fields("batchno").Value & "'"
+                                    Mdbrs21.Filter = "pname='" & Mdbrs11.Fields("pname").Value.ToString.Replace("'", "''") & "' and batchno='" & Mdbrs11.Fields("batchno").Value & "'"
                                     abc2 = Mdbrs21.RecordCount
                                 Else
-                                    Mdbrs21.Filter = "pname='" & Mdbrs11.Fields("pname").Value & "'"
+                                    Mdbrs21.Filter = "pname='" & Mdbrs11.Fields("pname").Value.ToString.Replace("'", "''") & "'"
                                     abc2 = Mdbrs21.RecordCount
                                 End If
                             Else
                                 If wbtch = 1 Then
-                                    Mdbrs21.Filter = "pname='" & Mdbrs11.Fields("pname").Value & "' and batchno='" & Mdbrs11.Fields("batchno").Value & "'"
+                                    Mdbrs21.Filter = "pname='" & Mdbrs11.Fields("pname").Value.ToString.Replace("'", "''") & "' and batchno='" & Mdbrs11.Fields("batchno").Value & "'"
                                     abc2 = Mdbrs21.RecordCount
                                 Else
-                                    Mdbrs21.Filter = "pname='" & Mdbrs11.Fields("pname").Value & "'"
+                                    Mdbrs21.Filter = "pname='" & Mdbrs11.Fields("pname").Value.ToString.Replace("'", "''") & "'"
                                     abc2 = Mdbrs21.RecordCount
                                 End If
                             End If

@@ -59,4 +59,16 @@ Public Class OrderVsSaleReportTests
         Call New RalbeNix.ReportEssNet().MR_PartyProductByOrderInIncludingNonSettledProduct_g12032021(f, t.Con.ConnectionString, "12/01/2026", "12/31/2026", New Date(2026, 12, 1), New Date(2026, 12, 31), "7", "4", "30", True, 0, "", 1, 1, "op")
         Assert.Contains("RAVI,PATNA|", ReportWindow.Shown(f))
     End Sub
+
+    ''' <summary>The 17/03/2021 copy, party wise without batch: RAM's order for BETA (10 at 12, 4 sold) is listed, not an empty report.</summary>
+    <Fact>
+    Public Sub PartyWiseCopyOf17032021ListsTheOrder()
+        Dim t As New P002Db(Parties, "insert into product (pno1,pname,pack1,pack2) values (4,'BETA','1','10')",
+            "insert into orderin (sno,[date],pcode) values (1,#12/05/2026#,7)", "insert into orderindetail (sno,pno1,quantity,rate) values (1,4,10,12)",
+            "insert into sale (invno,invdate,pcode) values ('11',#12/06/2026#,7)", "insert into saledetail (invno,pno1,quantity,rate) values ('11',4,4,12)")
+        Dim m = Modal.WhenShown("MessageBoxForm", Sub(x) x.Close())
+        Call New RalbeNix.ReportEssNet().MR_PartyProductByOrderInIncludingNonSettledProduct_g17032021(f, t.Con.ConnectionString, "12/01/2026", "12/31/2026", New Date(2026, 12, 1), New Date(2026, 12, 31), "7", "4", "", False, 0, "", 1, 1, "op")
+        m.Stop()
+        Assert.Contains("BETA|1 X 10|0.0|10.0|4.0|6.0|", ReportWindow.Shown(f))
+    End Sub
 End Class
