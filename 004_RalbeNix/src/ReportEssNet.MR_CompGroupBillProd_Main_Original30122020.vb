@@ -3,11 +3,16 @@ Imports System.Data.OleDb
 Partial Public Class ReportEssNet
 
     Function MR_CompGroupBillProd_Main_Original30122020(ByVal myform As Object, ByVal constring As String, ByVal UseReportDateUniv As Boolean, ByVal cddt1 As Date, ByVal cddt2 As Date, ByVal DispStack As Object, ByVal DispRecord(,) As Object, ByVal LoginOperator As String, Optional ByVal RptMenuPath As String = "", Optional ByVal RptLegend As String = "", Optional ByVal letterformat As Integer = 0)
-        ' Any failing statement is skipped, and the next one runs.
+        ' Any failing statement is skipped, and the next one runs; only a failed connection open or
+        ' company query is shown and ends the report.
         On Error Resume Next
         Dim k As New clsPmsErrorLog
         Dim pcn As New Connection
         pcn.Open(constring)
+        If Err.Number <> 0 Then
+            MsgBox(Err.Description)
+            Exit Function
+        End If
 
         myform.mshflexgrid1.rows = 0
         myform.mshflexgrid1.set_cols(0)
@@ -23,7 +28,13 @@ Partial Public Class ReportEssNet
         If UseReportDateUniv = False Then
             Dim rs1 As New Recordset
             whr = "SELECT yearfrom, yearto,prefix From company"
+            Err.Clear()
             rs1.Open(whr, pcn, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockUnspecified)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                pcn.Close()
+                Exit Function
+            End If
             ' A midnight value counts as no date, and the company's financial year is used
             ' instead.
             If Not IsDate(cdt1) Or cdt1 = "12:00:00 AM" Or Not IsDate(cdt2) Or cdt2 = "12:00:00 AM" Then
