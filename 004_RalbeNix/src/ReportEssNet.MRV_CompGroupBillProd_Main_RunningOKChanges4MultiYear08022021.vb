@@ -9,12 +9,17 @@ Partial Public Class ReportEssNet
                                     Optional ByVal WArea1$ = "", Optional ByVal RptMenuPath$ = "", Optional ByVal RptLegend$ = "", _
                               Optional ByVal letterformat% = 0)
 
-        ' A failing statement is skipped and execution goes on, so errors do not stop the report.
+        ' A failing statement is skipped and execution goes on, so errors do not stop the report;
+        ' only a failed connection open or company query is shown and ends it.
         On Error Resume Next
         With myform
             Dim objPmsErrorLog As New clsPmsErrorLog
             Dim Conn As Connection = New Connection   '' Database Connection
             Conn.Open(constring)
+            If Err.Number <> 0 Then
+                MsgBox(Err.Description)
+                Exit Function
+            End If
             .mshflexgrid1.rows = 0
             .mshflexgrid1.set_cols(0)
 
@@ -39,7 +44,13 @@ Partial Public Class ReportEssNet
             If UseReportDateUniv = False Then
                 Dim RSTCMP1 As Recordset = New Recordset
                 Dim strsql$ = "SELECT yearfrom, yearto,prefix From company"
+                Err.Clear()
                 RSTCMP1.Open(strsql, Conn, CursorTypeEnum.adOpenStatic)
+                If Err.Number <> 0 Then
+                    MsgBox(Err.Description)
+                    Conn.Close()
+                    Exit Function
+                End If
                 Dim locyearfrom As Date
 
                 ' Comparing a Date with "12:00:00 AM" matches the default Date value (midnight of
@@ -213,10 +224,10 @@ Partial Public Class ReportEssNet
 
             If (DispType = 1) Then
                 MRV_CompGroupBillProdCommission(myform, constring, cdStr1, cdStr2, Module1.cdt1, Module1.cdt2, incCompany, incParty, _
-                incChg, DispType, LoginOperator, RptMenuPath, RptLegend, letterformat)
+                incChg, DispType, False, Nothing, Nothing, Nothing, LoginOperator, RptMenuPath, RptLegend, letterformat)
             Else
                 MRV_CompGroupBillProd(myform, constring, cdStr1, cdStr2, Module1.cdt1, Module1.cdt2, incCompany, incParty, _
-                incChg, DispType, LoginOperator, RptMenuPath, RptLegend, letterformat)
+                incChg, DispType, False, Nothing, Nothing, Nothing, LoginOperator, RptMenuPath, RptLegend, letterformat)
             End If
 
             ' The same dictionary is cleared and refilled on each call. Key "1" holds the stack
