@@ -169,9 +169,9 @@ Partial Public Class ReportEssNet
             For i = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
                 If SK_FrmCusparty.MSHFlexGrid1.TextMatrix(i, 1) = 1 Then
                     If pkey = "" Then
-                        pkey = "'" & Replace(SK_FrmCusparty.MSHFlexGrid1.TextMatrix(i, 2), "'", "''") & "'"
+                        pkey = ReportTelvilioNet.QuoteLogValue(SK_FrmCusparty.MSHFlexGrid1.TextMatrix(i, 2))
                     Else
-                        pkey = pkey + ",'" & Replace(SK_FrmCusparty.MSHFlexGrid1.TextMatrix(i, 2), "'", "''") & "'"
+                        pkey = pkey + "," & ReportTelvilioNet.QuoteLogValue(SK_FrmCusparty.MSHFlexGrid1.TextMatrix(i, 2))
 
                     End If
                     flg = 1
@@ -182,9 +182,9 @@ Partial Public Class ReportEssNet
                 For i = 1 To SK_FrmCusparty.MSHFlexGrid1.Rows - 1
 
                     If pkey = "" Then
-                        pkey = "'" & Replace(SK_FrmCusparty.MSHFlexGrid1.TextMatrix(i, 2), "'", "''") & "'"
+                        pkey = ReportTelvilioNet.QuoteLogValue(SK_FrmCusparty.MSHFlexGrid1.TextMatrix(i, 2))
                     Else
-                        pkey = pkey + ",'" & Replace(SK_FrmCusparty.MSHFlexGrid1.TextMatrix(i, 2), "'", "''") & "'"
+                        pkey = pkey + "," & ReportTelvilioNet.QuoteLogValue(SK_FrmCusparty.MSHFlexGrid1.TextMatrix(i, 2))
 
                     End If
                 Next
@@ -199,9 +199,9 @@ Partial Public Class ReportEssNet
 
 
                     If pkey1 = "" Then
-                        pkey1 = "'" & Replace(SK_FrmCusparty.MSHFlexGrid2.TextMatrix(i, 2), "'", "''") & "'"
+                        pkey1 = ReportTelvilioNet.QuoteLogValue(SK_FrmCusparty.MSHFlexGrid2.TextMatrix(i, 2))
                     Else
-                        pkey1 = pkey1 + ",'" & Replace(SK_FrmCusparty.MSHFlexGrid2.TextMatrix(i, 2), "'", "''") & "'"
+                        pkey1 = pkey1 + "," & ReportTelvilioNet.QuoteLogValue(SK_FrmCusparty.MSHFlexGrid2.TextMatrix(i, 2))
 
                     End If
                     flg = 1
@@ -213,9 +213,9 @@ Partial Public Class ReportEssNet
                 For i = 1 To SK_FrmCusparty.MSHFlexGrid2.Rows - 1
 
                     If pkey1 = "" Then
-                        pkey1 = "'" & Replace(SK_FrmCusparty.MSHFlexGrid2.TextMatrix(i, 2), "'", "''") & "'"
+                        pkey1 = ReportTelvilioNet.QuoteLogValue(SK_FrmCusparty.MSHFlexGrid2.TextMatrix(i, 2))
                     Else
-                        pkey1 = pkey1 + ",'" & Replace(SK_FrmCusparty.MSHFlexGrid2.TextMatrix(i, 2), "'", "''") & "'"
+                        pkey1 = pkey1 + "," & ReportTelvilioNet.QuoteLogValue(SK_FrmCusparty.MSHFlexGrid2.TextMatrix(i, 2))
 
                     End If
                 Next

@@ -340,7 +340,7 @@ Partial Public Class ReportTelvilioNet
     ''' Wraps the value in single quotes and doubles any quote inside, so it's becomes 'it''s' in
     ''' the SQL list.
     ''' </summary>
-    Private Shared Function QuoteLogValue(ByVal value As Object) As String
+    Friend Shared Function QuoteLogValue(ByVal value As Object) As String
         Return "'" & CStr(value).Replace("'", "''") & "'"
     End Function
 End Class
